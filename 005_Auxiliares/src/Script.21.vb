@@ -1,0 +1,423 @@
+Imports System.Data.SqlClient
+Imports System.Net.Mail
+Imports System.IO.Compression
+Imports System.Drawing.Printing
+Imports Auxiliares.DataSetPesquisaTableAdapters
+Imports Auxiliares.Constantes
+
+Partial Public Class Script
+    ''' <summary>
+    ''' Converts TB_UNIDADE_MEDIDA.COD_UNIDADE_MEDIDA into a plain INT NOT NULL key, whether it is
+    ''' currently an IDENTITY or a NUMERIC column. If the table or column is missing, both tests
+    ''' compare NULL, so nothing runs. The three strings must be joined in this order so BEGIN and
+    ''' END balance.
+    ''' </summary>
+    Private Shared Function AltUnidadeMedida() As String
+        ' Identity branch. The FK must go before the PK it references, and both must go before the
+        ' column can be dropped. Rows are parked in #AUX because dropping the column loses the key
+        ' values. The DELETE empties the table so the NOT NULL column can be added without a
+        ' default. The keys are restored after the rows go back.
+        AltUnidadeMedida = " IF (SELECT IS_IDENTITY FROM SYS.COLUMNS WHERE NAME = 'COD_UNIDADE_MEDIDA' AND 
+ 			OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_UNIDADE_MEDIDA')) = 1 
+ BEGIN 
+ 		IF EXISTS(SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_PRODUTO_BASICO_TB_UNIDADE_MEDIDA_FK') 
+ 		BEGIN 
+ 				ALTER TABLE TB_PRODUTO_BASICO 
+ 					DROP CONSTRAINT TB_PRODUTO_BASICO_TB_UNIDADE_MEDIDA_FK 
+           ALTER TABLE TB_PRODUTO_BASICO 
+              ALTER COLUMN COD_UNIDADE_MEDIDA INT 
+ 		END 
+ 		IF EXISTS(SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_UNIDADE_MEDIDA_PK') 
+ 		BEGIN 
+ 				ALTER TABLE TB_UNIDADE_MEDIDA 
+ 					DROP CONSTRAINT TB_UNIDADE_MEDIDA_PK 
+ 		END 
+  
+ 		CREATE TABLE #AUX( 
+ 					COD_UNIDADE_MEDIDA INT, 
+ 					DSC_UNIDADE_MEDIDA VARCHAR(30), 
+ 					DTA_ULT_ALTERACAO DATETIME) 
+  
+ 		INSERT INTO #AUX( 
+ 			COD_UNIDADE_MEDIDA, 
+ 			DSC_UNIDADE_MEDIDA, 
+ 			DTA_ULT_ALTERACAO) 
+ 			(( 
+ 			SELECT 
+ 			COD_UNIDADE_MEDIDA, 
+ 			DSC_UNIDADE_MEDIDA, 
+ 			DTA_ULT_ALTERACAO 
+ 			FROM TB_UNIDADE_MEDIDA)) 
+  
+ 		DELETE TB_UNIDADE_MEDIDA 
+  
+ 		ALTER TABLE TB_UNIDADE_MEDIDA 
+ 			DROP COLUMN COD_UNIDADE_MEDIDA 
+  
+ 		ALTER TABLE TB_UNIDADE_MEDIDA 
+ 			ADD COD_UNIDADE_MEDIDA INT NOT NULL 
+  
+ 		INSERT INTO TB_UNIDADE_MEDIDA( 
+ 					COD_UNIDADE_MEDIDA, 
+ 					DSC_UNIDADE_MEDIDA, 
+ 					DTA_ULT_ALTERACAO) 
+ 					(( 
+ 					SELECT 
+ 					COD_UNIDADE_MEDIDA, 
+ 					DSC_UNIDADE_MEDIDA, 
+ 					DTA_ULT_ALTERACAO 
+ 					FROM #AUX)) 
+  
+ 		DROP TABLE #AUX 
+  
+ 		ALTER TABLE TB_UNIDADE_MEDIDA 
+ 			ADD CONSTRAINT TB_UNIDADE_MEDIDA_PK PRIMARY KEY(COD_UNIDADE_MEDIDA) 
+  
+ 		ALTER TABLE TB_PRODUTO_BASICO 
+ 			ADD CONSTRAINT TB_PRODUTO_BASICO_TB_UNIDADE_MEDIDA_FK FOREIGN KEY (COD_UNIDADE_MEDIDA) 
+ 			REFERENCES TB_UNIDADE_MEDIDA (COD_UNIDADE_MEDIDA) 
+  
+ END 
+"
+
+        ' Runs when the column is not an identity.
+        AltUnidadeMedida &= " ELSE 
+ BEGIN 
+"
+
+        ' 108 is the NUMERIC system_type_id in sys.types. ALTER COLUMN converts values in place,
+        ' so no copy is needed. The constraints still have to be dropped first, because a key
+        ' column cannot be altered.
+        AltUnidadeMedida &= " IF (SELECT SYSTEM_TYPE_ID FROM SYS.COLUMNS  
+ 						  WHERE  
+ 						  NAME = 'COD_UNIDADE_MEDIDA' AND 
+ 						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_UNIDADE_MEDIDA')) = 108 
+ BEGIN 
+ 		IF EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_PRODUTO_BASICO_TB_UNIDADE_MEDIDA_FK') 
+ 		BEGIN 
+ 				ALTER TABLE TB_PRODUTO_BASICO 
+ 					DROP CONSTRAINT TB_PRODUTO_BASICO_TB_UNIDADE_MEDIDA_FK 
+ 		END 
+  
+ 		IF EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_UNIDADE_MEDIDA_PK') 
+ 		BEGIN 
+ 				ALTER TABLE TB_UNIDADE_MEDIDA 
+ 					DROP CONSTRAINT TB_UNIDADE_MEDIDA_PK 
+ 		END 
+  
+ 		ALTER TABLE TB_UNIDADE_MEDIDA 
+ 			ALTER COLUMN COD_UNIDADE_MEDIDA INT NOT NULL 
+ END 
+"
+
+        ' Closes the ELSE block opened above.
+        AltUnidadeMedida &= " END 
+"
+        Return AltUnidadeMedida
+    End Function
+
+
+    Private Shared Function AltUsuario() As String
+        ' Widens the user name column to 50 and never narrows it. MAX_LENGTH counts bytes, which
+        ' equals characters for VARCHAR. If the column is missing, the comparison is NULL and
+        ' nothing runs.
+        AltUsuario = " IF (SELECT MAX_LENGTH FROM SYS.COLUMNS WHERE NAME = 'DSC_USUARIO_SISTEMA' AND
+		  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_USUARIO_SISTEMA')) < 50
+ BEGIN 
+		ALTER TABLE TB_USUARIO_SISTEMA
+			ALTER COLUMN DSC_USUARIO_SISTEMA VARCHAR(50) NOT NULL
+ END
+"
+        Return AltUsuario
+    End Function
+
+    ''' <summary>
+    ''' Creates TB_APRESENTACAO, or adds whichever of its columns are missing. Every step is
+    ''' guarded, so the script can be rerun.
+    ''' </summary>
+    Private Shared Function Apresentacao() As String
+        Try
+
+            Apresentacao = "IF NOT EXISTS (SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_APRESENTACAO') 
+BEGIN 
+ 
+CREATE TABLE TB_APRESENTACAO( 
+			 COD_APRESENTACAO VARCHAR(3) NOT NULL, 
+			 DSC_APRESENTACAO VARCHAR(30) NULL, 
+			 COD_GRUPO_PRODUTO NVARCHAR(2) NOT NULL,  
+			 DTA_ULT_ALTERACAO DATETIME) 
+ 
+END 
+ELSE 
+BEGIN 
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =  
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_APRESENTACAO') AND  
+						  NAME = 'COD_APRESENTACAO') 
+        BEGIN 
+			ALTER TABLE TB_APRESENTACAO 
+				ADD  COD_APRESENTACAO VARCHAR(3) NOT NULL 
+ 
+        END 
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS 
+					WHERE OBJECT_ID =  
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_APRESENTACAO') AND 
+						  NAME = 'DSC_APRESENTACAO') 
+        BEGIN 
+			ALTER TABLE TB_APRESENTACAO 
+				ADD  DSC_APRESENTACAO VARCHAR(30) NULL 
+ 
+        END 
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =  
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_APRESENTACAO') AND  
+						  NAME = 'COD_GRUPO_PRODUTO') 
+        BEGIN 
+			ALTER TABLE TB_APRESENTACAO 
+				ADD  COD_GRUPO_PRODUTO NVARCHAR(2) NOT NULL 
+ 
+        END 
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =  
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_APRESENTACAO') AND  
+						  NAME = 'DTA_ULT_ALTERACAO') 
+        BEGIN 
+			ALTER TABLE TB_APRESENTACAO 
+				ADD  DTA_ULT_ALTERACAO DATETIME 
+ 
+        END 
+ 
+END 
+"
+            ' Appended after the column block so both key columns exist before the composite key
+            ' is added. The name check skips it on reruns.
+            Apresentacao &= " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_APRESENTACAO_PK') 
+ BEGIN 
+ALTER TABLE TB_APRESENTACAO 
+				ADD CONSTRAINT TB_APRESENTACAO_PK PRIMARY KEY (COD_APRESENTACAO,COD_GRUPO_PRODUTO) 
+ END 
+"
+        Catch ex As Exception
+            ' Any failure yields an empty script for this table rather than a partial one.
+            Apresentacao = String.Empty
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Declared without a return type, so the script string comes back as Object.
+    ''' </summary>
+    Private Shared Function ArquivoEmail()
+
+        Try
+
+            ' Passwords are held as VARBINARY(50), so they are bytes, not text.
+            ArquivoEmail = " IF NOT EXISTS ( SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_ARQUIVO_EMAIL') 
+ BEGIN 
+ 
+	 CREATE TABLE TB_ARQUIVO_EMAIL( 
+		 COD_FABRICANTE VARCHAR(7) NOT NULL, 
+		 DSC_ARQUIVO_EMAIL VARCHAR(100), 
+		 DSC_DESTINATARIO_EMAIL VARCHAR(100), 
+		 SMTP_ARQUIVO_EMAIL VARCHAR(100), 
+		 PWD_ARQUIVO_EMAIL VARBINARY(50)) 
+ 
+ END 
+ ELSE 
+ BEGIN 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_EMAIL')  
+						  AND NAME = 'COD_FABRICANTE') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_EMAIL 
+			ADD COD_FABRICANTE VARCHAR(7) NOT NULL 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS 
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+													WHERE NAME = 'TB_ARQUIVO_EMAIL')  
+						  AND NAME = 'DSC_ARQUIVO_EMAIL') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_EMAIL 
+			ADD DSC_ARQUIVO_EMAIL VARCHAR(100) 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS 
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+													WHERE NAME = 'TB_ARQUIVO_EMAIL')  
+						  AND NAME = 'DSC_DESTINATARIO_EMAIL') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_EMAIL 
+			ADD DSC_DESTINATARIO_EMAIL VARCHAR(100) 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_EMAIL')  
+						  AND NAME = 'SMTP_ARQUIVO_EMAIL') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_EMAIL 
+			ADD SMTP_ARQUIVO_EMAIL VARCHAR(100) 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_EMAIL')  
+						  AND NAME = 'PWD_ARQUIVO_EMAIL') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_EMAIL 
+			ADD PWD_ARQUIVO_EMAIL VARBINARY(50) 
+	END 
+ END 
+"
+            ' One e-mail setting row per manufacturer.
+            ArquivoEmail &= " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_ARQUIVO_EMAIL_PK') 
+ BEGIN 
+	ALTER TABLE TB_ARQUIVO_EMAIL 
+		   ADD CONSTRAINT TB_ARQUIVO_EMAIL_PK PRIMARY KEY (COD_FABRICANTE) 
+ END 
+"
+        Catch ex As Exception
+            ArquivoEmail = String.Empty
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' Creates TB_ARQUIVO_FTP, or adds its missing columns. Unlike the e-mail table, it is keyed by
+    ''' an identity, so a manufacturer may have several FTP rows.
+    ''' </summary>
+    Private Shared Function ArquivoFtp()
+
+        Try
+
+            ' Adding IDENTITY to an existing table numbers the rows already there. The nullable
+            ' columns added with DEFAULT lack WITH VALUES, so existing rows get NULL and the
+            ' default only fills later inserts.
+            ArquivoFtp = " IF NOT EXISTS ( SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_ARQUIVO_FTP') 
+ BEGIN 
+ 
+	 CREATE TABLE TB_ARQUIVO_FTP( 
+		 IDE_ARQUIVO_FTP INT IDENTITY(1,1) NOT NULL, 
+		 COD_FABRICANTE VARCHAR(7) NOT NULL, 
+		 DSC_ARQUIVO_FTP VARCHAR(100), 
+		 PWD_ARQUIVO_FTP VARBINARY(50), 
+		 DSC_ARQUIVO VARCHAR(50), 
+		 DSC_USUARIO VARCHAR(50), 
+		 FLAG_ARQUIVO_FTP CHAR(1), 
+	    DSC_CAMINHO TEXT, 
+     DTA_ULT_ALTERACAO DATETIME DEFAULT(GETDATE()), 
+     TMP_COMUNICACAO INT DEFAULT(0), 
+     FLG_PASSIVE VARCHAR(1), 
+     FLG_COMUNICACAO VARCHAR(2) DEFAULT('F')) 
+		  
+ END 
+ ELSE 
+ BEGIN 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'IDE_ARQUIVO_FTP') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD IDE_ARQUIVO_FTP INT IDENTITY(1,1) NOT NULL 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'COD_FABRICANTE') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD COD_FABRICANTE VARCHAR(7) NOT NULL 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'DSC_ARQUIVO_FTP') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD DSC_ARQUIVO_FTP VARCHAR(100) 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'PWD_ARQUIVO_FTP') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD PWD_ARQUIVO_FTP VARBINARY(50) 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'DSC_ARQUIVO') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD DSC_ARQUIVO VARCHAR(50) 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'DSC_USUARIO') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD DSC_USUARIO VARCHAR(50) 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'FLAG_ARQUIVO_FTP') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD FLAG_ARQUIVO_FTP CHAR(1) 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'DSC_CAMINHO') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD  DSC_CAMINHO TEXT
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'DTA_ULT_ALTERACAO') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD  DTA_ULT_ALTERACAO DATETIME DEFAULT (GETDATE())
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'TMP_COMUNICACAO') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD  TMP_COMUNICACAO INT DEFAULT(0) 
+	END 
+	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  
+						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  
+													WHERE NAME = 'TB_ARQUIVO_FTP')  
+						  AND NAME = 'FLG_PASSIVE') 
+	BEGIN 
+		 ALTER TABLE TB_ARQUIVO_FTP 
+			ADD  FLG_PASSIVE VARCHAR(1) 
+	END 
+ IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_COMUNICACAO'  AND 
+ 					 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ARQUIVO_FTP')) 
+ BEGIN 
+              ALTER TABLE TB_ARQUIVO_FTP 
+                  ADD FLG_COMUNICACAO VARCHAR(2) DEFAULT('F') 
+ END 
+END 
+"
+
+            ' Kept after the column block so IDE_ARQUIVO_FTP exists before the key references it.
+            ArquivoFtp &= " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_ARQUIVO_FTP_PK') 
+ BEGIN 
+	ALTER TABLE TB_ARQUIVO_FTP 
+		ADD CONSTRAINT TB_ARQUIVO_FTP_PK PRIMARY KEY (IDE_ARQUIVO_FTP) 
+ END 
+"
+        Catch ex As Exception
+            ' Any failure yields an empty script for this table.
+            ArquivoFtp = String.Empty
+        End Try
+
+    End Function
+End Class

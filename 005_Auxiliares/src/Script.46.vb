@@ -1,0 +1,68 @@
+Imports System.Data.SqlClient
+
+Partial Public Class Script
+    ''' <summary>
+    ''' Builds a SQL Server script that can be run repeatedly, because the table, each column and
+    ''' the key are created only when absent.
+    ''' </summary>
+    Private Shared Function Orcamento_Auxiliar() As String
+        Dim instructionSql As String
+
+        ' The three key columns are NOT NULL because SQL Server rejects a primary key on nullable
+        ' columns.
+        instructionSql = " IF NOT EXISTS (SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTO_AUXILIAR')
+ BEGIN
+	 CREATE TABLE TB_ORCAMENTO_AUXILIAR(
+				  NRO_ORCAMENTO VARCHAR(15) NOT NULL,
+				  DTA_ORCAMENTO DATETIME NOT NULL,
+				  COD_LOJA VARCHAR(10) NOT NULL,
+				  FLG_BAIXA_ESTOQUE varchar(1),
+				  DSC_NFE_MENSAGEM TEXT)
+ END
+ ELSE
+ BEGIN
+	IF Not EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE name = 'NRO_ORCAMENTO' AND 
+	                      OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTO_AUXILIAR'))
+	BEGIN
+		ALTER TABLE TB_ORCAMENTO_AUXILIAR
+			ADD NRO_ORCAMENTO VARCHAR(15) NOT NULL
+	END
+	IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE name = 'DTA_ORCAMENTO' AND 
+	                      OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTO_AUXILIAR'))
+	BEGIN
+		ALTER TABLE TB_ORCAMENTO_AUXILIAR
+			ADD DTA_ORCAMENTO DATETIME NOT NULL
+	END
+	IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE name = 'COD_LOJA' AND 
+	                      OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTO_AUXILIAR'))
+	BEGIN
+		ALTER TABLE TB_ORCAMENTO_AUXILIAR
+			ADD COD_LOJA VARCHAR(10) NOT NULL
+	END
+	IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE name = 'FLG_BAIXA_ESTOQUE' AND 
+	                      OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTO_AUXILIAR'))
+	BEGIN
+		ALTER TABLE TB_ORCAMENTO_AUXILIAR
+			ADD FLG_BAIXA_ESTOQUE varchar(1)
+	END
+	IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE name = 'DSC_NFE_MENSAGEM' AND 
+	                      OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTO_AUXILIAR'))
+	BEGIN
+		ALTER TABLE TB_ORCAMENTO_AUXILIAR
+			ADD DSC_NFE_MENSAGEM TEXT
+	END
+ END
+"
+
+        ' This is appended after the table block so all three key columns exist before the
+        ' constraint is added. Any object already named TB_ORCAMENTO_AUXILIAR_PK skips this step.
+        instructionSql += " IF NOT EXISTS(SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_ORCAMENTO_AUXILIAR_PK')
+ BEGIN
+	 ALTER TABLE TB_ORCAMENTO_AUXILIAR
+		ADD CONSTRAINT TB_ORCAMENTO_AUXILIAR_PK PRIMARY KEY (NRO_ORCAMENTO,DTA_ORCAMENTO,COD_LOJA)
+ END
+"
+        Return instructionSql
+    End Function
+
+End Class

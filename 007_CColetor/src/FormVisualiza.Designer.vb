@@ -1,0 +1,215 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FormVisualiza
+    Inherits System.Windows.Forms.Form
+
+    'Descartar substituições de formulário para limpar a lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Exigido pelo Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'OBSERVAÇÃO: o procedimento a seguir é exigido pelo Windows Form Designer
+    'Pode ser modificado usando o Windows Form Designer.  
+    'Não o modifique usando o editor de códigos.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FormVisualiza))
+        Me.ProdutosDataGridView = New System.Windows.Forms.DataGridView()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.F5Button = New System.Windows.Forms.Button()
+        Me.F6Button = New System.Windows.Forms.Button()
+        Me.F9Button = New System.Windows.Forms.Button()
+        Me.F12Button = New System.Windows.Forms.Button()
+        Me.MsgLabel = New System.Windows.Forms.Label()
+        CType(Me.ProdutosDataGridView, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'ProdutosDataGridView
+        '
+        Me.ProdutosDataGridView.AllowUserToAddRows = False
+        Me.ProdutosDataGridView.AllowUserToDeleteRows = False
+        Me.ProdutosDataGridView.AllowUserToOrderColumns = True
+        Me.ProdutosDataGridView.AllowUserToResizeRows = False
+        Me.ProdutosDataGridView.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
+        Me.ProdutosDataGridView.BackgroundColor = System.Drawing.Color.White
+        Me.ProdutosDataGridView.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.ProdutosDataGridView.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+        Me.ProdutosDataGridView.Location = New System.Drawing.Point(15, 9)
+        Me.ProdutosDataGridView.Name = "ProdutosDataGridView"
+        Me.ProdutosDataGridView.RowHeadersVisible = False
+        Me.ProdutosDataGridView.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.ProdutosDataGridView.Size = New System.Drawing.Size(753, 213)
+        Me.ProdutosDataGridView.TabIndex = 0
+        '
+        'Label1
+        '
+        Me.Label1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label1.Location = New System.Drawing.Point(8, 282)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(768, 2)
+        Me.Label1.TabIndex = 1
+        '
+        'Label2
+        '
+        Me.Label2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label2.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label2.Location = New System.Drawing.Point(8, 4)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(768, 2)
+        Me.Label2.TabIndex = 2
+        '
+        'Label3
+        '
+        Me.Label3.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label3.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label3.Location = New System.Drawing.Point(8, 224)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(768, 2)
+        Me.Label3.TabIndex = 3
+        '
+        'Label4
+        '
+        Me.Label4.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.Label4.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label4.Location = New System.Drawing.Point(8, 6)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(2, 276)
+        Me.Label4.TabIndex = 4
+        '
+        'Label5
+        '
+        Me.Label5.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label5.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label5.Location = New System.Drawing.Point(774, 7)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(2, 276)
+        Me.Label5.TabIndex = 5
+        '
+        'F5Button
+        '
+        Me.F5Button.Anchor = System.Windows.Forms.AnchorStyles.Bottom
+        Me.F5Button.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.F5Button.Image = CType(resources.GetObject("F5Button.Image"), System.Drawing.Image)
+        Me.F5Button.Location = New System.Drawing.Point(202, 251)
+        Me.F5Button.Name = "F5Button"
+        Me.F5Button.Size = New System.Drawing.Size(75, 27)
+        Me.F5Button.TabIndex = 6
+        Me.F5Button.Text = "F5"
+        Me.F5Button.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.F5Button.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
+        Me.F5Button.UseVisualStyleBackColor = True
+        '
+        'F6Button
+        '
+        Me.F6Button.Anchor = System.Windows.Forms.AnchorStyles.Bottom
+        Me.F6Button.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.F6Button.Image = CType(resources.GetObject("F6Button.Image"), System.Drawing.Image)
+        Me.F6Button.Location = New System.Drawing.Point(293, 254)
+        Me.F6Button.Name = "F6Button"
+        Me.F6Button.Size = New System.Drawing.Size(75, 27)
+        Me.F6Button.TabIndex = 7
+        Me.F6Button.Text = "F6"
+        Me.F6Button.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.F6Button.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
+        Me.F6Button.UseVisualStyleBackColor = True
+        '
+        'F9Button
+        '
+        Me.F9Button.Anchor = System.Windows.Forms.AnchorStyles.Bottom
+        Me.F9Button.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.F9Button.Image = CType(resources.GetObject("F9Button.Image"), System.Drawing.Image)
+        Me.F9Button.Location = New System.Drawing.Point(384, 254)
+        Me.F9Button.Name = "F9Button"
+        Me.F9Button.Size = New System.Drawing.Size(75, 27)
+        Me.F9Button.TabIndex = 8
+        Me.F9Button.Text = "F9"
+        Me.F9Button.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.F9Button.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
+        Me.F9Button.UseVisualStyleBackColor = True
+        '
+        'F12Button
+        '
+        Me.F12Button.Anchor = System.Windows.Forms.AnchorStyles.Bottom
+        Me.F12Button.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.F12Button.Image = CType(resources.GetObject("F12Button.Image"), System.Drawing.Image)
+        Me.F12Button.Location = New System.Drawing.Point(474, 254)
+        Me.F12Button.Name = "F12Button"
+        Me.F12Button.Size = New System.Drawing.Size(75, 27)
+        Me.F12Button.TabIndex = 9
+        Me.F12Button.Text = "F12"
+        Me.F12Button.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.F12Button.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
+        Me.F12Button.UseVisualStyleBackColor = True
+        '
+        'MsgLabel
+        '
+        Me.MsgLabel.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.MsgLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.MsgLabel.ForeColor = System.Drawing.Color.DarkRed
+        Me.MsgLabel.Location = New System.Drawing.Point(13, 230)
+        Me.MsgLabel.Name = "MsgLabel"
+        Me.MsgLabel.Size = New System.Drawing.Size(756, 20)
+        Me.MsgLabel.TabIndex = 11
+        Me.MsgLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'FormVisualiza
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(10.0!, 19.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(784, 288)
+        Me.Controls.Add(Me.MsgLabel)
+        Me.Controls.Add(Me.F12Button)
+        Me.Controls.Add(Me.F9Button)
+        Me.Controls.Add(Me.F6Button)
+        Me.Controls.Add(Me.F5Button)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.ProdutosDataGridView)
+        Me.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.KeyPreview = True
+        Me.Margin = New System.Windows.Forms.Padding(5, 4, 5, 4)
+        Me.Name = "FormVisualiza"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Seleção De Produto(s)"
+        CType(Me.ProdutosDataGridView, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Public WithEvents ProdutosDataGridView As DataGridView
+    Friend WithEvents Label1 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents F5Button As Button
+    Friend WithEvents F6Button As Button
+    Friend WithEvents F9Button As Button
+    Friend WithEvents F12Button As Button
+    Friend WithEvents MsgLabel As Label
+End Class

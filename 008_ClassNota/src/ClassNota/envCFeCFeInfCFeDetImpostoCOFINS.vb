@@ -1,0 +1,28 @@
+Imports System.Xml.Serialization
+
+
+Namespace ClassNota
+    Public Class envCFeCFeInfCFeDetImpostoCOFINS
+        Inherits System.Object
+
+        Private itemField As Object
+
+        Public Sub New()
+            MyBase.New
+        End Sub
+
+
+        ''' <summary>
+        ''' Holds a single COFINS group typed as Object; nothing in this class limits which type is
+        ''' assigned.
+        ''' </summary>
+        Public Property Item() As Object
+            Get
+                Return Me.itemField
+            End Get
+            Set
+                Me.itemField = value
+            End Set
+        End Property
+    End Class
+End Namespace

@@ -1,0 +1,65 @@
+Imports System.Xml.Serialization
+
+
+Namespace ClassNota
+    ''' <summary>
+    ''' Tax substitution group for the item's COFINS. Its child elements are described by two lists,
+    ''' Items and ItemsElementName.
+    ''' </summary>
+    Public Class envCFeCFeInfCFeDetImpostoCOFINSST
+        Inherits System.Object
+
+        Private itemsField As System.Collections.Generic.List(Of String)
+
+        Private itemsElementNameField As System.Collections.Generic.List(Of ItemsChoiceType3)
+
+        Private vCOFINSField As String
+
+        Public Sub New()
+            MyBase.New
+            ' Both lists start empty, so callers can call Add without checking for null.
+            Me.itemsElementNameField = New System.Collections.Generic.List(Of ItemsChoiceType3)
+            Me.itemsField = New System.Collections.Generic.List(Of String)
+        End Sub
+
+
+        ''' <summary>
+        ''' The serializer writes Items(i) under the element name at ItemsElementName(i), so the two
+        ''' lists must have the same length and the same order.
+        ''' </summary>
+        <System.Xml.Serialization.XmlChoiceIdentifierAttribute("ItemsElementName")>
+        Public Property Items() As System.Collections.Generic.List(Of String)
+            Get
+                Return Me.itemsField
+            End Get
+            Set
+                Me.itemsField = value
+            End Set
+        End Property
+
+
+        ''' <summary>
+        ''' The serializer does not write this list as an element; it only names the entries of
+        ''' Items.
+        ''' </summary>
+        <System.Xml.Serialization.XmlIgnoreAttribute()>
+        Public Property ItemsElementName() As System.Collections.Generic.List(Of ItemsChoiceType3)
+            Get
+                Return Me.itemsElementNameField
+            End Get
+            Set
+                Me.itemsElementNameField = value
+            End Set
+        End Property
+
+
+        Public Property vCOFINS() As String
+            Get
+                Return Me.vCOFINSField
+            End Get
+            Set
+                Me.vCOFINSField = value
+            End Set
+        End Property
+    End Class
+End Namespace

@@ -1,0 +1,51 @@
+Partial Class FormCpa011
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label66 As System.Windows.Forms.Label
+    Friend WithEvents Label100 As System.Windows.Forms.Label
+    Friend WithEvents Label102 As System.Windows.Forms.Label
+    Public WithEvents ModeloFreteTextBox As System.Windows.Forms.TextBox
+    Public WithEvents FreteNotaTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrIPITextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrOutrosTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrLiquidoTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrRepasseTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrBrutoTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrSubsTextBox As System.Windows.Forms.TextBox
+    Public WithEvents DescGeralTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents RetidoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents NotaTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ModeloTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents SerieTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents InscricaoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents CnpjTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents FabricanteTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents SubstituicaoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents IPITextBox As System.Windows.Forms.TextBox
+    Friend WithEvents IsentoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents PercTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents OutrosTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents BaseTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents RecebidoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents DscProdutoTextBox As System.Windows.Forms.TextBox
+    Public WithEvents SubstituidoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label106 As System.Windows.Forms.Label
+    Friend WithEvents Label107 As System.Windows.Forms.Label
+    Friend WithEvents Label110 As System.Windows.Forms.Label
+    Friend WithEvents Label119 As System.Windows.Forms.Label
+    Friend WithEvents Label115 As System.Windows.Forms.Label
+    Friend WithEvents Label116 As System.Windows.Forms.Label
+    Friend WithEvents Label118 As System.Windows.Forms.Label
+    Friend WithEvents Label108 As System.Windows.Forms.Label
+    Friend WithEvents Label114 As System.Windows.Forms.Label
+    Friend WithEvents Label117 As System.Windows.Forms.Label
+    Friend WithEvents Label62 As System.Windows.Forms.Label
+    Friend WithEvents F12ConfirmaButton As System.Windows.Forms.Button
+    Public WithEvents ProdutoNotaDataGridView As System.Windows.Forms.DataGridView
+    Friend WithEvents EmissaoMaskedTextBox As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label63 As System.Windows.Forms.Label
+    Friend WithEvents DataMaskedTextBox As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label64 As System.Windows.Forms.Label
+    Friend WithEvents F8AlteraButton As System.Windows.Forms.Button
+    Friend WithEvents EstLabel As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class FormRecPen
+    Inherits System.Windows.Forms.Form
+
+End Class

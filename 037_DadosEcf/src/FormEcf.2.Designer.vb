@@ -1,0 +1,55 @@
+Partial Class FormEcf
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents TerminalLabel As Label
+    Friend WithEvents TerminalComboBox As ComboBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label5 As Label
+    Private WithEvents NumSerieTextBox As TextBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label9 As Label
+    Private WithEvents CooInicialTextBox As TextBox
+    Private WithEvents CooFinalTextBox As TextBox
+    Private WithEvents CooReducaoZTextBox As TextBox
+    Friend WithEvents Label10 As Label
+    Private WithEvents NumCFInicialTextBox As TextBox
+    Private WithEvents NumCFFinalTextBox As TextBox
+    Friend WithEvents Label11 As Label
+    Private WithEvents ContadorRedZTextBox As TextBox
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label13 As Label
+    Private WithEvents GTInicialTextBox As TextBox
+    Private WithEvents GtFinalTextBox As TextBox
+    Friend WithEvents Label14 As Label
+    Private WithEvents ContadorReinicioTextBox As TextBox
+    Friend WithEvents Label15 As Label
+    Friend WithEvents Label16 As Label
+    Private WithEvents QtdCanceladosTextBox As TextBox
+    Friend WithEvents Label17 As Label
+    Private WithEvents ValorCancelamentosTextBox As TextBox
+    Friend WithEvents Label18 As Label
+    Friend WithEvents HoraEmissaoMaskedTextBox As MaskedTextBox
+    Private WithEvents ValorDescontosTextBox As TextBox
+    Friend WithEvents Label19 As Label
+    Private WithEvents VendaBrutaTextBox As TextBox
+    Friend WithEvents Label20 As Label
+    Friend WithEvents Label21 As Label
+    Friend WithEvents Label22 As Label
+    Friend WithEvents Label23 As Label
+    Friend WithEvents Label24 As Label
+    Friend WithEvents Label25 As Label
+    Friend WithEvents F12Button As Button
+    Friend WithEvents F9Button As Button
+    Friend WithEvents Label26 As Label
+    Friend WithEvents Label27 As Label
+    Friend WithEvents Label31 As Label
+    Friend WithEvents Label32 As Label
+    Private WithEvents Cod6TextBox As TextBox
+    Private WithEvents Cod5TextBox As TextBox
+    Private WithEvents Cod4TextBox As TextBox
+End Class

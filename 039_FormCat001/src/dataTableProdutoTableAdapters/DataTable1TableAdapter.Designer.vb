@@ -1,0 +1,10 @@
+Namespace dataTableProdutoTableAdapters
+    
+    Public Class DataTable1TableAdapter
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
+    End Class
+    
+End Namespace

@@ -1,0 +1,55 @@
+Partial Class FormCli001
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents EnderecoTextBox As System.Windows.Forms.TextBox
+    Public WithEvents EnderecoLabel As System.Windows.Forms.Label
+    Public WithEvents CepTextBox As System.Windows.Forms.TextBox
+    Public WithEvents CepLabel As System.Windows.Forms.Label
+    Public WithEvents FoneLabel As System.Windows.Forms.Label
+    Public WithEvents CnpjCpfTextBox As System.Windows.Forms.TextBox
+    Public WithEvents CnpfCpfLabel As System.Windows.Forms.Label
+    Public WithEvents F11Button As System.Windows.Forms.Button
+    Public WithEvents F10Button As System.Windows.Forms.Button
+    Public WithEvents F8Button As System.Windows.Forms.Button
+    Public WithEvents F5Button As System.Windows.Forms.Button
+    Public WithEvents TicketSimplificadoCheckBox As System.Windows.Forms.CheckBox
+    Public WithEvents ComissaoEntregaLabel As System.Windows.Forms.Label
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents ComissaoLabel As System.Windows.Forms.Label
+    Public WithEvents ResponsavelLabel As System.Windows.Forms.Label
+    Public WithEvents ResponsavelTextBox As System.Windows.Forms.TextBox
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents DebitonoCupomCheckBox As System.Windows.Forms.CheckBox
+    Public WithEvents MoedaLabel As System.Windows.Forms.Label
+    Public WithEvents ValorCorrigidoCheckBox As System.Windows.Forms.CheckBox
+    Public WithEvents LimiteCreditoCheckBox As System.Windows.Forms.CheckBox
+    Public WithEvents PercentualEncargosLabel As System.Windows.Forms.Label
+    Public WithEvents EncargosLabel As System.Windows.Forms.Label
+    Public WithEvents PercentoJurosLabel As System.Windows.Forms.Label
+    Public WithEvents JurosDiaLabel As System.Windows.Forms.Label
+    Public WithEvents PromocaosnLabel As System.Windows.Forms.Label
+    Public WithEvents PromocaoDescricaoLabel As System.Windows.Forms.Label
+    Public WithEvents PromocaoTextBox As System.Windows.Forms.TextBox
+    Public WithEvents SobrepoeLabel As System.Windows.Forms.Label
+    Public WithEvents PromocaoLabel As System.Windows.Forms.Label
+    Public WithEvents SobreComboBox As System.Windows.Forms.ComboBox
+    Public WithEvents LimitadorLabel As System.Windows.Forms.Label
+    Public WithEvents PercentoDescontoLabel As System.Windows.Forms.Label
+    Public WithEvents DescontoLabel As System.Windows.Forms.Label
+    Public WithEvents PercentagemLabel As System.Windows.Forms.Label
+    Public WithEvents FatutaLabel As System.Windows.Forms.Label
+    Public WithEvents DiasdeCarenciaLabel As System.Windows.Forms.Label
+    Public WithEvents VencimentoMaskedTextBox As System.Windows.Forms.MaskedTextBox
+    Public WithEvents VencimentoLabel As System.Windows.Forms.Label
+    Public WithEvents BloqueadoCheckBox As System.Windows.Forms.CheckBox
+    Public WithEvents TipoClienteComboBox As System.Windows.Forms.ComboBox
+    Public WithEvents TipoLabel As System.Windows.Forms.Label
+    Public WithEvents CodigoTextBox As System.Windows.Forms.TextBox
+    Public WithEvents ClienteTextBox As System.Windows.Forms.TextBox
+    Public WithEvents ClienteLabel As System.Windows.Forms.Label
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,54 @@
+Partial Class FormLay002
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TamanhoLabel As System.Windows.Forms.Label
+    Friend WithEvents RodapeTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents TamanhoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ConteudoLabel As System.Windows.Forms.Label
+    Friend WithEvents CabecalhoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents CorpoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents InicioTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents InicioLabel As System.Windows.Forms.Label
+    Friend WithEvents ConteudoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents InicioButton As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents CamposListBox As System.Windows.Forms.ListBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents DataLabel As System.Windows.Forms.Label
+    Friend WithEvents ZerosLabel As System.Windows.Forms.Label
+    Friend WithEvents CasaDecimalLabel As System.Windows.Forms.Label
+    Friend WithEvents F4Button As System.Windows.Forms.Button
+    Friend WithEvents F6Button As System.Windows.Forms.Button
+    Friend WithEvents F9Button As System.Windows.Forms.Button
+    Friend WithEvents F12Button As System.Windows.Forms.Button
+    Friend WithEvents CodigoLabel As System.Windows.Forms.Label
+    Friend WithEvents NumeroLabel As System.Windows.Forms.Label
+    Friend WithEvents EmpresaLabel As System.Windows.Forms.Label
+    Friend WithEvents DescricaoLabel As System.Windows.Forms.Label
+    Friend WithEvents CasaDecimalPanel As System.Windows.Forms.Panel
+    Friend WithEvents VirgulaRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents PontoRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents NadaRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents ZerosPanel As System.Windows.Forms.Panel
+    Friend WithEvents SimRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents NaoRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents OpcaoPanel As System.Windows.Forms.Panel
+    Friend WithEvents InclusaoRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents AlteracaoRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents ConsultaRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents CabecalhoPanel As System.Windows.Forms.Panel
+    Friend WithEvents RodapeRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents CorpoRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents CabecalhoRadioButton As System.Windows.Forms.RadioButton
+End Class

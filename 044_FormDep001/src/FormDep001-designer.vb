@@ -1,0 +1,4 @@
+Partial Class FormDep001
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,56 @@
+Partial Class FormSped001
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents FreteNotaTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrIPITextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrOutrosTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrLiquidoTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrRepasseTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrBrutoTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrSubsTextBox As System.Windows.Forms.TextBox
+    Public WithEvents DescGeralTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents RetidoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents NotaTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ModeloTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents SerieTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents InscricaoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents TaxIdBox As System.Windows.Forms.TextBox
+    Friend WithEvents RelacionadoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents SubstituicaoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents IPITextBox As System.Windows.Forms.TextBox
+    Friend WithEvents IsentoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents PercTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents OutrosTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents BaseTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents RecebidoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents DscProdutoTextBox As System.Windows.Forms.TextBox
+    Public WithEvents SubstituidoTextBox As System.Windows.Forms.TextBox
+    Public WithEvents VlrDescTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents CfopLabel As System.Windows.Forms.Label
+    Friend WithEvents F3PesquisaButton As System.Windows.Forms.Button
+    Friend WithEvents F4InserirButton As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents VlrProdLabel As System.Windows.Forms.Label
+    Friend WithEvents QtdProdLabel As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents QtdeLabel As System.Windows.Forms.Label
+    Friend WithEvents ItensLabel As System.Windows.Forms.Label
+    Friend WithEvents VlrTotalLabel As System.Windows.Forms.Label
+    Friend WithEvents Label66 As System.Windows.Forms.Label
+    Friend WithEvents Label100 As System.Windows.Forms.Label
+    Friend WithEvents Label102 As System.Windows.Forms.Label
+    Friend WithEvents Label106 As System.Windows.Forms.Label
+    Friend WithEvents Label107 As System.Windows.Forms.Label
+    Friend WithEvents Label110 As System.Windows.Forms.Label
+    Friend WithEvents Label119 As System.Windows.Forms.Label
+    Friend WithEvents Label115 As System.Windows.Forms.Label
+    Friend WithEvents Label116 As System.Windows.Forms.Label
+    Friend WithEvents Label118 As System.Windows.Forms.Label
+    Friend WithEvents Label108 As System.Windows.Forms.Label
+    Friend WithEvents Label114 As System.Windows.Forms.Label
+    Friend WithEvents Label117 As System.Windows.Forms.Label
+    Friend WithEvents Label62 As System.Windows.Forms.Label
+End Class

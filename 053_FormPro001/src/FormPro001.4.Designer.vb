@@ -1,0 +1,52 @@
+Partial Class FormPro001
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents EmbalagemTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents PrecocompraTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents DataLabel As System.Windows.Forms.Label
+    Friend WithEvents PrecoVendaLabel As System.Windows.Forms.Label
+    Friend WithEvents MargemLabel As System.Windows.Forms.Label
+    Friend WithEvents EmbalagemLabel As System.Windows.Forms.Label
+    Friend WithEvents PrecocompraLabel As System.Windows.Forms.Label
+    Friend WithEvents DescricaoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents CodigoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents DescricaoLabel As System.Windows.Forms.Label
+    Friend WithEvents CodigoLabel As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents ClassificacaoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents IpiTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents IpiLabel As System.Windows.Forms.Label
+    Friend WithEvents ClassificacaoLabel As System.Windows.Forms.Label
+    Friend WithEvents SituaçãoLabel As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents TributacaoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents TributaçãoLabel As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents SituacaoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents F10ProdButton As System.Windows.Forms.Button
+    Public WithEvents F10Button As System.Windows.Forms.Button
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents PerCofinsTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents PerPisTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents PisTextBox As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,51 @@
+Partial Class FormFiscal001
+	Inherits System.Windows.Forms.Form
+
+	Private WithEvents label28 As System.Windows.Forms.Label
+	Private WithEvents label27 As System.Windows.Forms.Label
+	Private WithEvents MvaIntlabel As System.Windows.Forms.Label
+	Private WithEvents MvaEstlabel As System.Windows.Forms.Label
+	Private WithEvents MvacomboBox As System.Windows.Forms.ComboBox
+	Private WithEvents label24 As System.Windows.Forms.Label
+	Private WithEvents label22 As System.Windows.Forms.Label
+	Private WithEvents CFOPcomboBox As System.Windows.Forms.ComboBox
+	Private WithEvents label21 As System.Windows.Forms.Label
+	Private WithEvents F4button As System.Windows.Forms.Button
+	Private WithEvents label20 As System.Windows.Forms.Label
+	Private WithEvents OperacaocomboBox As System.Windows.Forms.ComboBox
+	Private WithEvents CofinscomboBox As System.Windows.Forms.ComboBox
+	Private WithEvents PiscomboBox As System.Windows.Forms.ComboBox
+	Private WithEvents IpitextBox As System.Windows.Forms.TextBox
+	Private WithEvents label19 As System.Windows.Forms.Label
+	Private WithEvents label18 As System.Windows.Forms.Label
+	Private WithEvents OrigemcomboBox As System.Windows.Forms.ComboBox
+	Private WithEvents label16 As System.Windows.Forms.Label
+	Private WithEvents SituacaocomboBox As System.Windows.Forms.ComboBox
+	Private WithEvents TributacaotextBox As System.Windows.Forms.TextBox
+	Private WithEvents label17 As System.Windows.Forms.Label
+	Private WithEvents TributacaocomboBox As System.Windows.Forms.ComboBox
+	Private WithEvents F12button As System.Windows.Forms.Button
+	Private WithEvents F9button As System.Windows.Forms.Button
+	Private WithEvents label15 As System.Windows.Forms.Label
+	Private WithEvents TipoComboBox As System.Windows.Forms.ComboBox
+	Private WithEvents label13 As System.Windows.Forms.Label
+	Private WithEvents DentroradioButton As System.Windows.Forms.RadioButton
+	Private WithEvents EntradaradioButton As System.Windows.Forms.RadioButton
+	Private WithEvents ForaradioButton As System.Windows.Forms.RadioButton
+	Private WithEvents label12 As System.Windows.Forms.Label
+	Private WithEvents SaidaradioButton As System.Windows.Forms.RadioButton
+	Private WithEvents CpfradioButton As System.Windows.Forms.RadioButton
+	Private WithEvents Cofinslabel As System.Windows.Forms.Label
+	Private WithEvents label14 As System.Windows.Forms.Label
+	Private WithEvents Pislabel As System.Windows.Forms.Label
+	Private WithEvents label7 As System.Windows.Forms.Label
+	Private WithEvents DescricaotextBox As System.Windows.Forms.TextBox
+	Private WithEvents label6 As System.Windows.Forms.Label
+	Private WithEvents ClassificacaotextBox As System.Windows.Forms.TextBox
+	Private WithEvents CnpjradioButton As System.Windows.Forms.RadioButton
+	Private WithEvents label5 As System.Windows.Forms.Label
+	Private WithEvents label4 As System.Windows.Forms.Label
+	Private WithEvents label3 As System.Windows.Forms.Label
+	Private WithEvents label2 As System.Windows.Forms.Label
+	Private WithEvents label1 As System.Windows.Forms.Label
+End Class

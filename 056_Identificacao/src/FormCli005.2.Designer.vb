@@ -1,0 +1,56 @@
+Partial Class FormCli005
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents saldoLabel As System.Windows.Forms.Label
+    Friend WithEvents debitoLabel As System.Windows.Forms.Label
+    Friend WithEvents clienteTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents clienteLabel As System.Windows.Forms.Label
+    Friend WithEvents empDebLabel As System.Windows.Forms.Label
+    Friend WithEvents empSldLabel As System.Windows.Forms.Label
+    Friend WithEvents promocaoLabel As System.Windows.Forms.Label
+    Friend WithEvents nr_tabLabel As System.Windows.Forms.Label
+    Friend WithEvents ds_prmLabel As System.Windows.Forms.Label
+    Friend WithEvents descontoLabel As System.Windows.Forms.Label
+    Friend WithEvents pc_dscLabel As System.Windows.Forms.Label
+    Friend WithEvents percentLabel As System.Windows.Forms.Label
+    Friend WithEvents id_dscLabel As System.Windows.Forms.Label
+    Friend WithEvents limiteLabel As System.Windows.Forms.Label
+    Friend WithEvents empLimLabel As System.Windows.Forms.Label
+    Friend WithEvents faturarLabel As System.Windows.Forms.Label
+    Friend WithEvents pc_pgtdpLabel As System.Windows.Forms.Label
+    Friend WithEvents percent2Label As System.Windows.Forms.Label
+    Friend WithEvents dspFecLabel As System.Windows.Forms.Label
+    Friend WithEvents dt_vencLabel As System.Windows.Forms.Label
+    Friend WithEvents dspcarLabel As System.Windows.Forms.Label
+    Friend WithEvents nr_carencLabel As System.Windows.Forms.Label
+    Friend WithEvents dspDiaLabel As System.Windows.Forms.Label
+    Friend WithEvents jurosdiaLabel As System.Windows.Forms.Label
+    Friend WithEvents pc_acrescLabel As System.Windows.Forms.Label
+    Friend WithEvents percent3Label As System.Windows.Forms.Label
+    Friend WithEvents dispDpnLabel As System.Windows.Forms.Label
+    Friend WithEvents dependTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents dpnDebitoLabel As System.Windows.Forms.Label
+    Friend WithEvents funDebLabel As System.Windows.Forms.Label
+    Friend WithEvents dpnSldLabel As System.Windows.Forms.Label
+    Friend WithEvents funSldLabel As System.Windows.Forms.Label
+    Friend WithEvents cpfCnpjLabel As System.Windows.Forms.Label
+    Friend WithEvents nr_cfcpfTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents telefoneLabel As System.Windows.Forms.Label
+    Friend WithEvents nr_foneTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents cepLabel As System.Windows.Forms.Label
+    Friend WithEvents nr_cepTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents enderecoLabel As System.Windows.Forms.Label
+    Friend WithEvents ds_endTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents complementoLabel As System.Windows.Forms.Label
+    Friend WithEvents ds_complTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents bairroLabel As System.Windows.Forms.Label
+    Friend WithEvents ds_bairTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents cidadeLabel As System.Windows.Forms.Label
+    Friend WithEvents ds_municTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents estadoLabel As System.Windows.Forms.Label
+    Friend WithEvents ufComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents dataLabel As System.Windows.Forms.Label
+    Friend WithEvents celularLabel As System.Windows.Forms.Label
+    Friend WithEvents nr_celTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents faxLabel As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,15 @@
+Public Class ClassRespostaFarmaciasAPP
+    ''' <summary>
+    ''' Keeps the JSON field name as written and omits null values.
+    ''' </summary>
+    <Auxiliares.JSONKuiper.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
+    Class RetornoAPI
+        Inherits Auxiliares.JSONKuiper.CustomJavaScriptSerializer
+
+        ''' <summary>
+        ''' O campou JSON é message
+        ''' </summary>
+        Public Property message As String
+
+    End Class
+End Class

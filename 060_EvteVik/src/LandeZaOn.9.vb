@@ -1,0 +1,270 @@
+Imports Almevik.CmdGeral.uCmdGeral
+Imports Almevik.clsConexao
+Imports System.Data.SqlClient
+Imports System.Text.RegularExpressions
+
+Partial Public Class LandeZaOn
+    ''' <summary>
+    ''' Turns a list that is already quoted inside, like "01', '02", into "01','02" so that callers
+    ''' can wrap it in IN ('…'). Quotes left inside a value are doubled, so O'B becomes O''B.
+    ''' Callers skip empty input, so this never builds IN ('').
+    ''' </summary>
+    Private Shared Function ListaValoresInSql(sValores As String) As String
+        Dim partes As String() = Regex.Split(sValores, "'\s*,\s*'")
+        For i As Integer = 0 To partes.Length - 1
+            partes(i) = partes(i).Replace("'", "''")
+        Next
+        Return String.Join("','", partes)
+    End Function
+    Public Shared Function ComplEst(sCodLoja As String,
+                                    sAtributo1 As String,
+                                    sFabricante As String,
+                                    sCodLinha As String,
+                                    sDtInicial As String,
+                                    sDtFinal As String,
+                                    bAtual As Boolean) As String
+        Dim sSql As String = " SELECT
+ PE.COD_LOJA,
+ LP.DSC_LINHA_PRODUTO,
+ LP.COD_LINHA_PRODUTO,
+"
+        If bAtual Then
+            ' Cost and average cost are per package and are divided by QTA_EMBALAGEM, with null or
+            ' 0 counted as 1. For example, 5 units at VALOR_COMPRA 24 with QTA_EMBALAGEM 12 gives
+            ' 5 * 2 = 10. SUM(1) counts the stock rows in each group.
+            sSql += " SUM(ISNULL(PE.QTA_ESTOQUE,0)) AS QTA_ESTOQUE, 
+ SUM(PE.QTA_ESTOQUE * (PE.VALOR_COMPRA / Case When ISNULL(PE.QTA_EMBALAGEM,1) = 0 Then 1 Else ISNULL(PE.QTA_EMBALAGEM,1) End )) As VALOR_COMPRA, 
+ SUM(PE.QTA_ESTOQUE * PE.VALOR_VENDA) AS VALOR_VENDA, 
+ SUM(PE.QTA_ESTOQUE * (PE.VALOR_PMU / CASE WHEN ISNULL(PE.QTA_EMBALAGEM,1) = 0 THEN 1 ELSE ISNULL(PE.QTA_EMBALAGEM,1) END)) AS VALOR_PMU,  
+ SUM(1) AS QTD_ITENS 
+"
+        Else
+            ' Stock on the date is taken from I.QTD_ESTOQUE (the last movement up to the end of
+            ' the day). Failing that, it is ID.QTD_ESTOQUE_ANTERIOR (the stock before the first
+            ' movement from that time on). Otherwise it falls back to today's PE.QTA_ESTOQUE. The
+            ' same CASE is repeated in every column and in the WHERE, so all of them must change
+            ' together.
+            sSql += " SUM(CASE WHEN I.QTD_ESTOQUE IS NOT NULL THEN I.QTD_ESTOQUE WHEN ID.QTD_ESTOQUE_ANTERIOR IS NOT NULL THEN ID.QTD_ESTOQUE_ANTERIOR ELSE PE.QTA_ESTOQUE END) AS QTA_ESTOQUE,  
+ SUM((CASE WHEN I.QTD_ESTOQUE IS NOT NULL THEN I.QTD_ESTOQUE WHEN ID.QTD_ESTOQUE_ANTERIOR IS NOT NULL THEN ID.QTD_ESTOQUE_ANTERIOR ELSE PE.QTA_ESTOQUE END) * CONVERT(DECIMAL(12,2),ISNULL((PE.VALOR_COMPRA / (CASE WHEN ISNULL(PE.QTA_EMBALAGEM,0 ) = 0 THEN 1 ELSE ISNULL( PE.QTA_EMBALAGEM,0) END)),0))) AS VALOR_COMPRA,  
+ SUM((CASE WHEN I.QTD_ESTOQUE IS NOT NULL THEN I.QTD_ESTOQUE WHEN ID.QTD_ESTOQUE_ANTERIOR IS NOT NULL THEN ID.QTD_ESTOQUE_ANTERIOR ELSE PE.QTA_ESTOQUE END) *(ISNULL(PE.VALOR_PMU,0) / CASE WHEN ISNULL(PE.QTA_EMBALAGEM,1) = 0 THEN 1 ELSE ISNULL(PE.QTA_EMBALAGEM,1) END )) AS VALOR_PMU,  
+ SUM((CASE WHEN I.QTD_ESTOQUE IS NOT NULL THEN I.QTD_ESTOQUE WHEN ID.QTD_ESTOQUE_ANTERIOR IS NOT NULL THEN ID.QTD_ESTOQUE_ANTERIOR ELSE PE.QTA_ESTOQUE END) *PE.VALOR_VENDA) AS VALOR_VENDA, 
+ SUM(1) AS QTD_ITENS 
+"
+        End If
+        ' NOLOCK reads without shared locks, so the totals can include uncommitted changes.
+        sSql += " FROM TB_PRODUTO_ESTOQUE PE (NOLOCK)
+ LEFT OUTER JOIN TB_PRODUTO_BASICO PB (NOLOCK) ON
+ PB.COD_PRODUTO = PE.COD_PRODUTO
+ LEFT OUTER JOIN TB_LINHA_PRODUTO LP (NOLOCK) ON
+ LP.COD_LINHA_PRODUTO = ISNULL(PB.COD_LINHA_PRODUTO,'')
+ LEFT OUTER JOIN TB_EMPRESAS E (NOLOCK) ON
+ E.COD_LOJA = PE.COD_LOJA
+"
+        If bAtual = False Then
+            Dim sDtFim As String = Replace(sDtFinal, "'", "''")
+            sSql += " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO I (NOLOCK) ON
+ I.COD_LOJA = PE.COD_LOJA AND
+ I.COD_PRODUTO = PE.COD_PRODUTO AND
+ I.DTA_MOVIMENTACAO = (SELECT TOP 1 DTA_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO <= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO DESC) AND
+ I.NRO_MOVIMENTACAO = (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO <= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO DESC ) AND 
+ I.IDE_SEQFIS = (SELECT TOP 1 IDE_SEQFIS FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO <= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO DESC, IDE_SEQFIS DESC )
+ LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO ID (NOLOCK) ON
+ ID.COD_LOJA = PE.COD_LOJA AND
+ ID.COD_PRODUTO = PE.COD_PRODUTO AND
+ ID.DTA_MOVIMENTACAO = (SELECT TOP 1 DTA_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO >= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO ASC) AND
+ ID.NRO_MOVIMENTACAO = (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO >= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO ASC ) AND 
+ ID.IDE_SEQFIS = (SELECT TOP 1 IDE_SEQFIS FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO >= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO ASC, IDE_SEQFIS ASC )
+"
+        End If
+        sSql += " WHERE 
+ PE.STATUS_PRODUTO = 'A' "
+        If bAtual = False Then
+            ' This uses the same stock-on-date expression as the SELECT, so only products with
+            ' positive stock on that date are counted.
+            sSql += " AND (CASE WHEN I.QTD_ESTOQUE IS NOT NULL THEN I.QTD_ESTOQUE WHEN ID.QTD_ESTOQUE_ANTERIOR IS NOT NULL THEN ID.QTD_ESTOQUE_ANTERIOR ELSE PE.QTA_ESTOQUE END) > 0 
+"
+        Else
+            sSql += " AND ISNULL(PE.QTA_ESTOQUE,0) > 0 
+"
+        End If
+        ' These filters test PB columns in the WHERE. When any of them is set, stock rows with no
+        ' TB_PRODUTO_BASICO match are dropped.
+        If sCodLinha <> String.Empty Then sSql += " AND PB.COD_LINHA_PRODUTO IN ('" + ListaValoresInSql(sCodLinha) + "') "
+        If sCodLoja <> String.Empty Then sSql += " AND PE.COD_LOJA IN ('" + ListaValoresInSql(sCodLoja) + "') "
+        If sFabricante <> String.Empty Then sSql += " AND PB.COD_FABRICANTE IN ('" + ListaValoresInSql(sFabricante) + "') "
+        If sAtributo1 <> String.Empty Then sSql += " AND PB.COD_ATRIBUTO_1 IN ('" + ListaValoresInSql(sAtributo1) + "') "
+        ' E.DSC_LOJA is grouped so that the ORDER BY can sort by store name.
+        sSql += " GROUP BY E.DSC_LOJA,  PE.COD_LOJA,  LP.DSC_LINHA_PRODUTO,  LP.COD_LINHA_PRODUTO 
+ ORDER BY E.DSC_LOJA, LP.DSC_LINHA_PRODUTO 
+"
+        Return sSql
+    End Function
+    Public Shared Function ComplEstCurva(sCodLoja As String,
+                                         sAtributo1 As String,
+                                         sFabricante As String,
+                                         sCodLinha As String,
+                                         sDtInicial As String,
+                                         sDtFinal As String,
+                                         bAtual As Boolean) As String
+        Dim sSql As String = " SELECT
+ PE.COD_LOJA,
+ LP.DSC_LINHA_PRODUTO,
+ LP.COD_LINHA_PRODUTO,
+ CASE WHEN ISNULL(PE.CURVA_ABCQ,'D') = '' THEN 'D' ELSE ISNULL(PE.CURVA_ABCQ,'D') END AS CURVA_ABCQ, 
+"
+        If bAtual Then
+            sSql += " SUM(ISNULL(PE.QTA_ESTOQUE,0)) AS QTA_ESTOQUE, 
+ SUM(PE.QTA_ESTOQUE * (PE.VALOR_COMPRA / Case When ISNULL(PE.QTA_EMBALAGEM,1) = 0 Then 1 Else ISNULL(PE.QTA_EMBALAGEM,1) End )) As VALOR_COMPRA, 
+ SUM(PE.QTA_ESTOQUE * PE.VALOR_VENDA) AS VALOR_VENDA, 
+ SUM(PE.QTA_ESTOQUE * (PE.VALOR_PMU / CASE WHEN ISNULL(PE.QTA_EMBALAGEM,1) = 0 THEN 1 ELSE ISNULL(PE.QTA_EMBALAGEM,1) END)) AS VALOR_PMU,  
+ SUM(1) AS QTD_ITENS 
+"
+        Else
+            sSql += " SUM(CASE WHEN I.QTD_ESTOQUE IS NOT NULL THEN I.QTD_ESTOQUE WHEN ID.QTD_ESTOQUE_ANTERIOR IS NOT NULL THEN ID.QTD_ESTOQUE_ANTERIOR ELSE PE.QTA_ESTOQUE END) AS QTA_ESTOQUE,  
+ SUM((CASE WHEN I.QTD_ESTOQUE IS NOT NULL THEN I.QTD_ESTOQUE WHEN ID.QTD_ESTOQUE_ANTERIOR IS NOT NULL THEN ID.QTD_ESTOQUE_ANTERIOR ELSE PE.QTA_ESTOQUE END) * CONVERT(DECIMAL(12,2),ISNULL((PE.VALOR_COMPRA / (CASE WHEN ISNULL(PE.QTA_EMBALAGEM,0 ) = 0 THEN 1 ELSE ISNULL( PE.QTA_EMBALAGEM,0) END)),0))) AS VALOR_COMPRA,  
+ SUM((CASE WHEN I.QTD_ESTOQUE IS NOT NULL THEN I.QTD_ESTOQUE WHEN ID.QTD_ESTOQUE_ANTERIOR IS NOT NULL THEN ID.QTD_ESTOQUE_ANTERIOR ELSE PE.QTA_ESTOQUE END) *(ISNULL(PE.VALOR_PMU,0) / CASE WHEN ISNULL(PE.QTA_EMBALAGEM,1) = 0 THEN 1 ELSE ISNULL(PE.QTA_EMBALAGEM,1) END )) AS VALOR_PMU,  
+ SUM((CASE WHEN I.QTD_ESTOQUE IS NOT NULL THEN I.QTD_ESTOQUE WHEN ID.QTD_ESTOQUE_ANTERIOR IS NOT NULL THEN ID.QTD_ESTOQUE_ANTERIOR ELSE PE.QTA_ESTOQUE END) *PE.VALOR_VENDA) AS VALOR_VENDA, 
+ SUM(1) AS QTD_ITENS 
+"
+        End If
+        sSql += " FROM TB_PRODUTO_ESTOQUE PE (NOLOCK)
+ LEFT OUTER JOIN TB_PRODUTO_BASICO PB (NOLOCK) ON
+ PB.COD_PRODUTO = PE.COD_PRODUTO
+ LEFT OUTER JOIN TB_LINHA_PRODUTO LP (NOLOCK) ON
+ LP.COD_LINHA_PRODUTO = ISNULL(PB.COD_LINHA_PRODUTO,'')
+ LEFT OUTER JOIN TB_EMPRESAS E (NOLOCK) ON
+ E.COD_LOJA = PE.COD_LOJA
+"
+        If bAtual = False Then
+            Dim sDtFim As String = Replace(sDtFinal, "'", "''")
+            sSql += " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO I (NOLOCK) ON
+ I.COD_LOJA = PE.COD_LOJA AND
+ I.COD_PRODUTO = PE.COD_PRODUTO AND
+ I.DTA_MOVIMENTACAO = (SELECT TOP 1 DTA_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO <= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO DESC) AND
+ I.NRO_MOVIMENTACAO = (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO <= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO DESC ) AND 
+ I.IDE_SEQFIS = (SELECT TOP 1 IDE_SEQFIS FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO <= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO DESC, IDE_SEQFIS DESC )
+ LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO ID (NOLOCK) ON
+ ID.COD_LOJA = PE.COD_LOJA AND
+ ID.COD_PRODUTO = PE.COD_PRODUTO AND
+ ID.DTA_MOVIMENTACAO = (SELECT TOP 1 DTA_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO >= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO ASC) AND
+ ID.NRO_MOVIMENTACAO = (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO >= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO ASC ) AND 
+ ID.IDE_SEQFIS = (SELECT TOP 1 IDE_SEQFIS FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = PE.COD_PRODUTO AND COD_LOJA = PE.COD_LOJA AND DTA_MOVIMENTACAO >= '" & sDtFim & " 23:59:59' ORDER BY DTA_MOVIMENTACAO ASC, IDE_SEQFIS ASC )
+"
+        End If
+        sSql += " WHERE 
+ PE.STATUS_PRODUTO = 'A' "
+        If bAtual = False Then
+            sSql += " AND (CASE WHEN I.QTD_ESTOQUE IS NOT NULL THEN I.QTD_ESTOQUE WHEN ID.QTD_ESTOQUE_ANTERIOR IS NOT NULL THEN ID.QTD_ESTOQUE_ANTERIOR ELSE PE.QTA_ESTOQUE END) > 0 
+"
+        Else
+            sSql += " AND ISNULL(PE.QTA_ESTOQUE,0) > 0 
+"
+        End If
+        If sCodLinha <> String.Empty Then sSql += " AND PB.COD_LINHA_PRODUTO IN ('" + ListaValoresInSql(sCodLinha) + "') "
+        If sCodLoja <> String.Empty Then sSql += " AND PE.COD_LOJA IN ('" + ListaValoresInSql(sCodLoja) + "') "
+        If sFabricante <> String.Empty Then sSql += " AND PB.COD_FABRICANTE IN ('" + ListaValoresInSql(sFabricante) + "') "
+        If sAtributo1 <> String.Empty Then sSql += " AND PB.COD_ATRIBUTO_1 IN ('" + ListaValoresInSql(sAtributo1) + "') "
+        sSql += " GROUP BY E.DSC_LOJA,  PE.COD_LOJA,  LP.DSC_LINHA_PRODUTO,  LP.COD_LINHA_PRODUTO, 
+ ISNULL(PE.CURVA_ABCQ,'D') 
+ ORDER BY E.DSC_LOJA, LP.DSC_LINHA_PRODUTO 
+"
+        Return sSql
+    End Function
+    Public Shared Function CondicaoVenda(Strutura As Almevik.ProPublicas.PadraoSelecao, sCodLoja As String) As String
+        Dim sSql As String
+        Try
+            sSql = " SELECT 
+ TB_PRODUTO_BASICO.COD_PRODUTO 
+ FROM TB_PRODUTO_BASICO 
+ LEFT OUTER JOIN TB_PRODUTO_ESTOQUE ON 
+ TB_PRODUTO_BASICO.COD_PRODUTO=TB_PRODUTO_ESTOQUE.COD_PRODUTO 
+ LEFT OUTER JOIN TB_CLASSIFICACAO ON 
+ TB_CLASSIFICACAO.COD_CLASSIFICACAO = TB_PRODUTO_BASICO.COD_CLASSIFICACAO 
+ LEFT OUTER JOIN TB_PRODUTO_RELACIONA ON 
+ TB_PRODUTO_BASICO.COD_PRODUTO = TB_PRODUTO_RELACIONA.COD_PRODUTO 
+ LEFT OUTER JOIN TB_PRODUTO_DETALHE ON 
+ TB_PRODUTO_RELACIONA.COD_DETALHE = TB_PRODUTO_DETALHE.COD_DETALHE 
+ LEFT OUTER JOIN TB_EMPRESAS ON 
+ TB_PRODUTO_ESTOQUE.COD_LOJA=TB_EMPRESAS.COD_LOJA 
+ LEFT OUTER JOIN TB_FABRICANTE ON 
+ TB_FABRICANTE.COD_FABRICANTE = TB_PRODUTO_BASICO.COD_FABRICANTE 
+ LEFT OUTER JOIN TB_LINHA_PRODUTO ON 
+ TB_LINHA_PRODUTO.COD_LINHA_PRODUTO = TB_PRODUTO_BASICO.COD_LINHA_PRODUTO 
+ LEFT OUTER JOIN TB_ATRIBUTO_1 ON 
+ TB_ATRIBUTO_1.COD_ATRIBUTO_1 = TB_PRODUTO_BASICO.COD_ATRIBUTO_1 
+ LEFT OUTER JOIN TB_ATRIBUTO_2 ON 
+ TB_ATRIBUTO_2.COD_ATRIBUTO_2= TB_PRODUTO_BASICO.COD_ATRIBUTO_2 
+ LEFT OUTER JOIN TB_ENDERECO_PRODUTO ON 
+ TB_PRODUTO_ESTOQUE.COD_ENDERECO_PRODUTO = TB_ENDERECO_PRODUTO.COD_ENDERECO_PRODUTO 
+ LEFT OUTER JOIN TB_GRUPO_PRODUTO ON 
+ TB_PRODUTO_BASICO.COD_GRUPO_PRODUTO = TB_GRUPO_PRODUTO.COD_GRUPO_PRODUTO 
+ LEFT OUTER JOIN TB_UNIDADE_MEDIDA ON 
+ TB_UNIDADE_MEDIDA.COD_UNIDADE_MEDIDA = TB_PRODUTO_BASICO.COD_UNIDADE_MEDIDA 
+"
+            ' Only the store's main fiscal operation (FLG_PRINCIPAL = 'S') is joined, so each
+            ' product and store gets at most that one operation.
+            sSql += " LEFT OUTER JOIN TB_OPERACAO_FISCAL 
+ ON  TB_OPERACAO_FISCAL.COD_CLASSIFICACAO = TB_PRODUTO_BASICO.COD_CLASSIFICACAO
+ AND  TB_OPERACAO_FISCAL.COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA
+ AND TB_OPERACAO_FISCAL.FLG_PRINCIPAL='S' 
+ LEFT OUTER JOIN TB_DADOS_OPERACAO ON 
+ TB_DADOS_OPERACAO.COD_CLASSIFICACAO = TB_PRODUTO_BASICO.COD_CLASSIFICACAO AND 
+ TB_DADOS_OPERACAO.FLG_TIPO_OPERACAO = TB_OPERACAO_FISCAL.FLG_TIPO_OPERACAO AND 
+ TB_DADOS_OPERACAO.FLG_OPERACAO = TB_OPERACAO_FISCAL.FLG_OPERACAO AND 
+ TB_DADOS_OPERACAO.FLG_CGCPF = TB_OPERACAO_FISCAL.FLG_CGCPF AND 
+ TB_DADOS_OPERACAO.FLG_ESTADO = TB_OPERACAO_FISCAL.FLG_ESTADO AND 
+ TB_DADOS_OPERACAO.COD_LOJA = TB_OPERACAO_FISCAL.COD_LOJA AND 
+ TB_DADOS_OPERACAO.COD_PRODUTO = TB_PRODUTO_BASICO.COD_PRODUTO 
+"
+            sSql += " LEFT OUTER JOIN TB_CONTROLADO ON 
+ TB_CONTROLADO.COD_PRODUTO=TB_PRODUTO_BASICO.COD_PRODUTO AND 
+  TB_CONTROLADO.COD_LOJA=TB_PRODUTO_ESTOQUE.COD_LOJA
+"
+
+            ' The promotion tables are joined only when a promotion code is given. sTipoPromo "L"
+            ' matches by product line, and any other value matches by product.
+            If Strutura.sCodPromo <> String.Empty Then
+                sSql += " LEFT OUTER JOIN TB_PROMOCAO ON 
+ TB_PROMOCAO.COD_PROMOCAO = '" & Replace(Strutura.sCodPromo, "'", "''") & "' AND 
+ ISNULL(TB_PROMOCAO.DTA_FIMVAL, GETDATE()) >= ISNULL(TB_EMPRESAS.DTA_FATURAMENTO,GETDATE()) 
+ LEFT OUTER JOIN TB_PROMO_LOJA ON 
+ TB_PROMO_LOJA.COD_PROMOCAO = TB_PROMOCAO.COD_PROMOCAO 
+"
+                Select Case Strutura.sTipoPromo
+                    Case "L"
+                        sSql += " LEFT OUTER JOIN TB_PROMO_LINHA ON 
+ TB_PROMO_LINHA.COD_PROMOCAO = TB_PROMOCAO.COD_PROMOCAO AND 
+ TB_PROMO_LINHA.COD_LINHA_PRODUTO = TB_PRODUTO_BASICO.COD_LINHA_PRODUTO 
+"
+                    Case Else
+                        sSql += " LEFT OUTER JOIN TB_PROMO_PRODUTO ON 
+ TB_PROMO_PRODUTO.COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND 
+ TB_PROMO_PRODUTO.COD_PROMOCAO = TB_PROMOCAO.COD_PROMOCAO 
+"
+                End Select
+            End If
+
+            Almevik.StringConexao.RetornaSelecao(sSql, Strutura, False)
+
+            ' The store filter is added after RetornaSelecao has run on sSql.
+            If sCodLoja <> "" Then
+                ' The choice between AND and WHERE depends on whether "WHERE" appears anywhere in
+                ' the text. The test is case-sensitive. Index 0 cannot occur because the query
+                ' starts with a space.
+                If sSql.IndexOf("WHERE") > 0 Then
+                    sSql += " AND 
+ TB_PRODUTO_ESTOQUE.COD_LOJA = '" + Replace(sCodLoja, "'", "''") + "' "
+                Else
+                    sSql += " WHERE 
+ TB_PRODUTO_ESTOQUE.COD_LOJA = '" + Replace(sCodLoja, "'", "''") + "' "
+                End If
+            End If
+
+        Catch ex As Exception
+            ' Only the original message is kept, with "SelectSelecao" in front of it. The original
+            ' exception is not attached.
+            Throw New Exception("SelectSelecao" + vbCrLf + ex.Message)
+        End Try
+        Return sSql
+    End Function
+End Class

@@ -1,0 +1,51 @@
+Partial Class FormQui001
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label As System.Windows.Forms.Label
+    Friend WithEvents vendaDataGridView As System.Windows.Forms.DataGridView
+    Friend WithEvents produtoDataGridView As System.Windows.Forms.DataGridView
+    Friend WithEvents comprasLabel As System.Windows.Forms.Label
+    Friend WithEvents SaldoEncargoLabel As System.Windows.Forms.Label
+    Friend WithEvents PercentagemAcrescimoLabel As System.Windows.Forms.Label
+    Friend WithEvents valorTotalLabel As System.Windows.Forms.Label
+    Friend WithEvents SaldoLabel As System.Windows.Forms.Label
+    Friend WithEvents AcrescimoLabel As System.Windows.Forms.Label
+    Friend WithEvents DescontoLabel As System.Windows.Forms.Label
+    Friend WithEvents TotalaReceberLabel As System.Windows.Forms.Label
+    Friend WithEvents PagamentoLabel As System.Windows.Forms.Label
+    Friend WithEvents PagamentoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents AcrescimoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents DescontoTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents DepLabel As System.Windows.Forms.Label
+    Friend WithEvents flagLabel As System.Windows.Forms.Label
+    Friend WithEvents clienteLabel As System.Windows.Forms.Label
+    Friend WithEvents perctFaturaLabel As System.Windows.Forms.Label
+    Friend WithEvents AtualizadoLabel As System.Windows.Forms.Label
+    Friend WithEvents DependenteLabel As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents dtaPgtTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents PeriodoLabel As System.Windows.Forms.Label
+    Friend WithEvents AteLabel As System.Windows.Forms.Label
+    Friend WithEvents JurosLabel As System.Windows.Forms.Label
+    Friend WithEvents F5Button As System.Windows.Forms.Button
+    Friend WithEvents F6Button As System.Windows.Forms.Button
+    Friend WithEvents F7Button As System.Windows.Forms.Button
+    Friend WithEvents F9Button As System.Windows.Forms.Button
+    Friend WithEvents PercentagemDescontoLabel As System.Windows.Forms.Label
+    Friend WithEvents dePeriodoLabel As System.Windows.Forms.Label
+    Friend WithEvents atePeriodoLabel As System.Windows.Forms.Label
+    Friend WithEvents jurosDiaLabel As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents cpaLabel As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents f12Button As System.Windows.Forms.Button
+    Friend WithEvents atrasadoLabel As System.Windows.Forms.Label
+    Friend WithEvents lojaLabel As System.Windows.Forms.Label
+    Friend WithEvents codLojaLabel As System.Windows.Forms.Label
+    Friend WithEvents InformativoLabel As System.Windows.Forms.Label
+    Friend WithEvents TimerProd As System.Windows.Forms.Timer
+End Class

@@ -1,0 +1,607 @@
+Partial Public Class CommandSql
+
+#Region "Empresa"
+
+    Public Shared Function UpdateEmpresa() As String
+
+        Try
+
+            ' The INSERT lists its columns in a different order from the UPDATE: FLG_TROCO comes
+            ' before FLG_KIT, and COD_REGIME sits near the end. Only the INSERT column list and
+            ' its VALUES list have to stay paired position by position. The UPDATE pairs each
+            ' column by name.
+            Dim sSQL As String = " IF EXISTS(SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA=@CODLOJA)
+  BEGIN
+     UPDATE TB_EMPRESAS SET 
+        DSC_LOJA=@DSCLOJA,
+        DTA_ULT_ALTERACAO=GETDATE(),
+        FLAG_EMPRESA=@FLAGEMPRESA,
+        COD_GRUPO=@CODGRUPO,
+        COD_REGIME=@CODREGIME,
+        QTD_PARCELAS=@QTDPARCELAS,
+        DSC_RAZAO_SOCIAL=@DSCRAZAOSOCIAL,
+        NRO_CNPJ=@NROCNPJ,
+        NRO_IMOVEL=@NROIMOVEL,
+        DSC_BAIRRO=@DSCBAIRRO,
+        DSC_ENDERECO=@DSCENDERECO,
+        NRO_CEP=@NROCEP,
+        DSC_MUNICIPIO=@DSCMUNICIPIO,
+        NRO_DDD=@NRODDD,
+        NRO_TELEFONE=@NROTELEFONE,
+        UF=@UF,
+        DSC_INSCRICAO_ESTADUAL=@DSCINSCRICAOESTADUAL,
+        DSC_EMAIL=@DSCEMAIL,
+        DSC_FANTASIA=@DSCFANTASIA,
+        DSC_COMPLEMENTO=@DSCCOMPLEMENTO,
+        COD_RAMO=@CODRAMO,
+        COD_VERSAO=@CODVERSAO,
+        COD_USUARIO=@CODUSUARIO,
+        DTA_FATURAMENTO=@DTAFATURAMENTO,
+        DTA_FATURAMENTO_ANTERIOR=@DTAFATURAMENTOANTERIOR,
+        FLG_KIT=@FLGKIT,
+        FLG_TROCO=@FLGTROCO,
+        FLG_CODIGO_CLIENTE=@FLGCODIGOCLIENTE,
+        FLG_CODIGO_DEPENDENTE=@FLGCODIGODEPENDENTE,
+        FLG_COMPRA_CLIENTE=@FLGCOMPRACLIENTE,
+        FLG_SOMA_QUANTIDADE=@FLGSOMAQUANTIDADE,
+        COD_DESCONTO_VENDEDOR=@CODDESCONTOVENDEDOR,
+        FLG_CONFIRMA_ORCAMENTO=@FLGCONFIRMAORCAMENTO,
+        FLG_SOBRE_DESCONTO=@FLGSOBREDESCONTO,
+        FLG_CODIGO_PRODUTO=@FLGCODIGOPRODUTO,
+        FLG_CODIGO_FORNECEDOR=@FLGCODIGOFORNECEDOR,
+        FLG_CODIGO_ORCAMENTO=@FLGCODIGOORCAMENTO,
+        FLG_CADASTRO_PRODUTO=@FLGCADASTROPRODUTO,
+        IDE_CASAS_QUANTIDADE=@IDECASASQUANTIDADE,
+        IDE_CASAS_VALOR=@IDECASASVALOR,
+        FLG_MARGEM_FIXO=@FLGMARGEMFIXO,
+        FLG_SEM_ESTOQUE=@FLGSEMESTOQUE,
+        FLG_ARREDONDAMENTO=@FLGARREDONDAMENTO,
+        FLG_ACRESCIMO=@FLGACRESCIMO,
+        FLG_TIPO_ACRESCIMO=@FLGTIPOACRESCIMO,
+        PER_ACRESCIMO=@PERACRESCIMO,
+        NRO_DIAS_BACKUP=@NRODIASBACKUP,
+        NRO_DIAS_ORCAMENTO=@NRODIASORCAMENTO,
+        PER_MAXIMO_PRECO=@PERMAXIMOPRECO,
+        COD_TABELA_PADRAO=@CODTABELAPADRAO,
+        FLG_COMISSAO=@FLGCOMISSAO,
+        SMTP_EMAIL=@SMTPEMAIL,
+        PWD_EMAIL=@PWDEMAIL,
+        NRO_PORTA=@NROPORTA,
+        DSC_PRAZO=@DSCPRAZO,
+        DSC_AVISTA=@DSCAVISTA,
+        FLG_QUANTIDADE=@FLGQUANTIDADE,
+        FLG_ESTOQUE=@FLGESTOQUE,
+        FLG_RECEPCAO=@FLGRECEPCAO,
+        NRO_INICIAL=@NROINICIAL,
+        MTS_LOJA=@MTSLOJA,
+        QTD_FUNCIONARIOS=@QTDFUNCIONARIOS,
+        FLG_ATUALIZA_LOJAS=@FLGATUALIZALOJAS,
+        FLG_PRECO=@FLGPRECO,
+        NRO_IP=@NROIP,
+        DSC_BANCO=@DSCBANCO,
+        DSC_USUARIO=@DSCUSUARIO,
+        FLG_FISCAL=@FLGFISCAL,
+        PWD_BANCO=@PWDBANCO,         FLG_ORCAMENTO = @FLGORCAMENTO 
+     WHERE COD_LOJA=@CODLOJA
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_EMPRESAS 
+        (COD_LOJA, 
+         DSC_LOJA,  
+         DTA_ULT_ALTERACAO, 
+         FLAG_EMPRESA, COD_GRUPO,
+         QTD_PARCELAS, DSC_RAZAO_SOCIAL, NRO_CNPJ, NRO_IMOVEL, DSC_BAIRRO,
+         DSC_ENDERECO, NRO_CEP, DSC_MUNICIPIO, NRO_DDD, NRO_TELEFONE,
+         UF, DSC_INSCRICAO_ESTADUAL, DSC_EMAIL, DSC_FANTASIA, DSC_COMPLEMENTO,
+         COD_RAMO, COD_VERSAO, COD_USUARIO, DTA_FATURAMENTO, DTA_FATURAMENTO_ANTERIOR,
+         FLG_TROCO, FLG_KIT, FLG_CODIGO_CLIENTE, FLG_CODIGO_DEPENDENTE, FLG_COMPRA_CLIENTE, FLG_SOMA_QUANTIDADE,
+         COD_DESCONTO_VENDEDOR, FLG_CONFIRMA_ORCAMENTO, FLG_SOBRE_DESCONTO, FLG_CODIGO_PRODUTO, FLG_CODIGO_FORNECEDOR,
+         FLG_CODIGO_ORCAMENTO, FLG_CADASTRO_PRODUTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, FLG_MARGEM_FIXO,
+         FLG_SEM_ESTOQUE, FLG_ARREDONDAMENTO, FLG_ACRESCIMO, FLG_TIPO_ACRESCIMO, PER_ACRESCIMO, NRO_DIAS_BACKUP, NRO_DIAS_ORCAMENTO,
+         PER_MAXIMO_PRECO, COD_TABELA_PADRAO, FLG_COMISSAO, SMTP_EMAIL, PWD_EMAIL,
+         NRO_PORTA, DSC_PRAZO, DSC_AVISTA, FLG_QUANTIDADE, FLG_ESTOQUE,
+         FLG_RECEPCAO, NRO_INICIAL, MTS_LOJA, QTD_FUNCIONARIOS, FLG_ATUALIZA_LOJAS,
+         FLG_PRECO, NRO_IP, DSC_BANCO, DSC_USUARIO, PWD_BANCO, FLG_FISCAL, COD_REGIME, FLG_ORCAMENTO)
+     VALUES
+        (@CODLOJA, @DSCLOJA, GETDATE(), @FLAGEMPRESA, @CODGRUPO,
+         @QTDPARCELAS, @DSCRAZAOSOCIAL, @NROCNPJ, @NROIMOVEL, @DSCBAIRRO,
+         @DSCENDERECO, @NROCEP, @DSCMUNICIPIO, @NRODDD, @NROTELEFONE,
+         @UF, @DSCINSCRICAOESTADUAL, @DSCEMAIL, @DSCFANTASIA, @DSCCOMPLEMENTO,
+         @CODRAMO, @CODVERSAO, @CODUSUARIO, @DTAFATURAMENTO, @DTAFATURAMENTOANTERIOR,
+         @FLGTROCO, @FLGKIT, @FLGCODIGOCLIENTE, @FLGCODIGODEPENDENTE, @FLGCOMPRACLIENTE, @FLGSOMAQUANTIDADE,
+         @CODDESCONTOVENDEDOR, @FLGCONFIRMAORCAMENTO, @FLGSOBREDESCONTO, @FLGCODIGOPRODUTO, @FLGCODIGOFORNECEDOR,
+         @FLGCODIGOORCAMENTO, @FLGCADASTROPRODUTO, @IDECASASQUANTIDADE, @IDECASASVALOR, @FLGMARGEMFIXO,
+         @FLGSEMESTOQUE, @FLGARREDONDAMENTO, @FLGACRESCIMO,@FLGTIPOACRESCIMO, @PERACRESCIMO, @NRODIASBACKUP, @NRODIASORCAMENTO,
+         @PERMAXIMOPRECO, @CODTABELAPADRAO, @FLGCOMISSAO, @SMTPEMAIL, @PWDEMAIL,
+         @NROPORTA, @DSCPRAZO, @DSCAVISTA, @FLGQUANTIDADE, @FLGESTOQUE,
+         @FLGRECEPCAO, @NROINICIAL, @MTSLOJA, @QTDFUNCIONARIOS, @FLGATUALIZALOJAS,
+         @FLGPRECO, @NROIP, @DSCBANCO, @DSCUSUARIO, @PWDBANCO, @FLGFISCAL, @CODREGIME, @FLGORCAMENTO)
+"
+
+            ' Closes the ELSE block that the literal above opens. The literal stops after the
+            ' INSERT's VALUES list, so without this the batch has an unmatched BEGIN and will not
+            ' parse.
+            sSQL += "  END "
+
+            Return sSQL
+
+        Catch ex As Exception
+            ' On an exception the caller gets an empty string instead of SQL. Callers must treat
+            ' an empty result as failure and not execute it.
+            Return String.Empty
+        End Try
+
+    End Function
+
+#End Region
+
+#Region "Enderecos"
+
+    ''' <summary>
+    ''' Upsert for TB_ENDERECOS keyed on the pair of client and address type. A client keeps one row
+    ''' per address type here, and a new type adds a row instead of replacing an existing one.
+    ''' </summary>
+    Public Shared Function UpdateEnderecos() As String
+
+        Try
+
+            ' The EXISTS test and the UPDATE's WHERE must use the same key columns. If they drift
+            ' apart, a row that exists can fail the test and be inserted again as a duplicate.
+            Dim sSQL As String =
+ " IF EXISTS(SELECT COD_CLIENTE FROM TB_ENDERECOS WHERE COD_CLIENTE=@CODCLIENTE And COD_TIPO_ENDERECO=@CODTIPOENDERECO)
+  BEGIN
+     UPDATE TB_ENDERECOS SET 
+        NRO_CEP=@NROCEP,
+        NOME_LOGRADOURO=@NOMELOGRADOURO,
+        NRO_IMOVEL=@NROIMOVEL,
+        COMPL_LOGR=@COMPLLOGR,
+        BAIRRO=@BAIRRO,
+        MUNICIPIO=@MUNICIPIO,
+        NRO_FONE=@NROFONE, DTA_ULT_ALTERACAO=GETDATE()
+     WHERE COD_CLIENTE=@CODCLIENTE
+        And COD_TIPO_ENDERECO=@CODTIPOENDERECO
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_ENDERECOS 
+        (COD_CLIENTE, COD_TIPO_ENDERECO,         NOME_LOGRADOURO, NRO_CEP,          NRO_IMOVEL, COMPL_LOGR,          BAIRRO, MUNICIPIO, NRO_FONE, DTA_ULT_ALTERACAO)
+        VALUES
+        (@CODCLIENTE, @CODTIPOENDERECO,        @NOMELOGRADOURO, @NROCEP,        @NROIMOVEL, @COMPLLOGR,        @BAIRRO, @MUNICIPIO, @NROFONE, GETDATE())
+  END"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+    End Function
+
+#End Region
+
+#Region "EnderecoPrd"
+
+    Public Shared Function UpdateEnderecoPrd() As String
+
+        Try
+
+            Dim sSQL As String = _
+ " IF EXISTS(SELECT COD_ENDERECO_PRODUTO FROM TB_ENDERECO_PRODUTO WHERE COD_ENDERECO_PRODUTO=@CODENDERECOPRODUTO)
+  BEGIN
+     UPDATE TB_ENDERECO_PRODUTO SET 
+        DSC_ENDERECO_PRODUTO=@DSCENDERECOPRODUTO,
+        DTA_ULT_ALTERACAO=GETDATE()
+     WHERE COD_ENDERECO_PRODUTO=@CODENDERECOPRODUTO
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_ENDERECO_PRODUTO 
+        (COD_ENDERECO_PRODUTO, DSC_ENDERECO_PRODUTO, DTA_ULT_ALTERACAO)
+        VALUES
+        (@CODENDERECOPRODUTO, @DSCENDERECOPRODUTO, GETDATE())
+  END"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+    End Function
+
+#End Region
+
+#Region "Estoque"
+
+    ''' <summary>
+    ''' This is a plain UPDATE with no insert branch, unlike the other builders here. If a store and
+    ''' product pair has no TB_PRODUTO_ESTOQUE row, zero rows match and the quantity is not stored.
+    ''' QTA_ESTOQUE is replaced outright, not added to.
+    ''' </summary>
+    Public Shared Function UpdateEstoque() As String
+
+        Try
+
+            Dim sSQL As String = _
+ " UPDATE TB_PRODUTO_ESTOQUE SET 
+  QTA_ESTOQUE=@QTAESTOQUE,
+  DTA_ULT_ALTERACAO=GETDATE()
+  WHERE COD_LOJA=@CODLOJA 
+  And COD_PRODUTO=@CODPRODUTO
+"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+    End Function
+
+#End Region
+
+#Region "Fabricante"
+
+    Public Shared Function UpdateFabricante() As String
+
+        Try
+
+            ' Every column except the key is overwritten on update, so the caller must pass
+            ' current values for fields it did not change. A parameter left out of the command
+            ' fails the whole batch.
+            Dim sSQL As String = _
+ " IF EXISTS(SELECT COD_FABRICANTE FROM TB_FABRICANTE WHERE COD_FABRICANTE=@CODFABRICANTE) 
+  BEGIN
+     UPDATE TB_FABRICANTE SET  
+        COD_INTERNO=@CODINTERNO,
+        DSC_BAIRRO=@DSCBAIRRO,
+        DSC_ESPECIALISTA=@DSCESPECIALISTA,
+        DSC_ENDERECO=@DSCENDERECO,
+        DSC_FANTASIA=@DSCFANTASIA,
+        DSC_MUNICIPIO=@DSCMUNICIPIO,
+        DSC_RAZAO=@DSCRAZAO,
+        COD_ORGAO=@CODORGAO,
+        COD_ORGAOUF=@CODORGAOUF,
+        NRO_CEP=@NROCEP,
+        CNPJCPF=@CNPJCPF,
+        INSCRICAO_ESTADUAL=@INSCRICAOESTADUAL,
+        DTA_VALIDADE=@DTAVALIDADE,
+        DDD_FAX=@DDDFAX,
+        NRO_FAX=@NROFAX,
+        DDD_TELEFONE=@DDDTELEFONE,
+        NRO_TELEFONE=@NROTELEFONE,
+        STATUS_FABRICANTE=@STATUSFABRICANTE,
+        COD_TIPO_FABRICANTE= @CODTIPOFABRICANTE,
+        FLAG_PRECO=@FLAGPRECO,
+        FLAG_CADASTRO=@FLAGCADASTRO,
+        FLAG_PEDIDO=@FLAGPEDIDO,
+        FLAG_CONSIGNADO=@FLAGCONSIGNADO,
+        FLAG_NOTA=@FLAGNOTA,
+        FLAG_SISTEMA_PRECO=@FLAGSISTEMAPRECO,
+        FLAG_SISTEMA_PEDIDO=@FLAGSISTEMAPEDIDO,
+        FLAG_SISTEMA_NOTA=@FLAGSISTEMANOTA,
+        DSC_PRECO=@DSCPRECO,
+        DSC_PEDIDO_PROGRAMA=@DSCPEDIDOPROGRAMA,
+        DSC_PEDIDO_ENVIAR=@DSCPEDIDOENVIAR,
+        DSC_PEDIDO_RECEBER=@DSCPEDIDORECEBER,
+        DSC_NOTA=@DSCNOTA,
+        DDD_CELULAR=@DDDCELULAR,
+        NRO_CELULAR=@NROCELULAR,
+        NRO_AGENCIA=@NROAGENCIA,
+        NRO_CONTA=@NROCONTA,
+        DSC_EMAIL=@DSCEMAIL,
+        DSC_SITE=@DSCSITE,
+        UF=@UF,
+        NRO_BANCO=@NROBANCO,
+        DTA_ULT_ALTERACAO=GETDATE(),
+        FLAG_ESTOQUE=@FLAGESTOQUE
+     WHERE 
+        COD_FABRICANTE = @CODFABRICANTE 
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_FABRICANTE
+       (COD_FABRICANTE, COD_INTERNO, DSC_BAIRRO, DSC_ESPECIALISTA, DSC_ENDERECO,
+        DSC_FANTASIA, DSC_MUNICIPIO, DSC_RAZAO, COD_ORGAO, COD_ORGAOUF,
+        NRO_CEP, CNPJCPF, INSCRICAO_ESTADUAL, DTA_VALIDADE, DDD_FAX,
+        NRO_FAX, DDD_TELEFONE, NRO_TELEFONE, STATUS_FABRICANTE, COD_TIPO_FABRICANTE,
+        FLAG_PRECO, FLAG_CADASTRO, FLAG_PEDIDO, FLAG_CONSIGNADO, FLAG_NOTA,
+        FLAG_SISTEMA_PRECO, FLAG_SISTEMA_PEDIDO, FLAG_SISTEMA_NOTA, DSC_PRECO, DSC_PEDIDO_PROGRAMA,
+        DSC_PEDIDO_ENVIAR, DSC_PEDIDO_RECEBER, DSC_NOTA, DDD_CELULAR, NRO_CELULAR,
+        NRO_AGENCIA, NRO_CONTA, DSC_EMAIL, DSC_SITE, UF,
+        NRO_BANCO, FLAG_ESTOQUE, DTA_ULT_ALTERACAO)
+     VALUES 
+       (@CODFABRICANTE, @CODINTERNO, @DSCBAIRRO, @DSCESPECIALISTA, @DSCENDERECO,
+        @DSCFANTASIA, @DSCMUNICIPIO, @DSCRAZAO, @CODORGAO, @CODORGAOUF,
+        @NROCEP, @CNPJCPF, @INSCRICAOESTADUAL, @DTAVALIDADE, @DDDFAX,
+        @NROFAX, @DDDTELEFONE, @NROTELEFONE, @STATUSFABRICANTE, @CODTIPOFABRICANTE,
+        @FLAGPRECO, @FLAGCADASTRO, @FLAGPEDIDO, @FLAGCONSIGNADO, @FLAGNOTA,
+        @FLAGSISTEMAPRECO, @FLAGSISTEMAPEDIDO, @FLAGSISTEMANOTA, @DSCPRECO, @DSCPEDIDOPROGRAMA,
+        @DSCPEDIDOENVIAR, @DSCPEDIDORECEBER, @DSCNOTA, @DDDCELULAR, @NROCELULAR,
+        @NROAGENCIA, @NROCONTA, @DSCEMAIL, @DSCSITE, @UF,
+        @NROBANCO, @FLAGESTOQUE, GETDATE())
+  END
+"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+    End Function
+
+#End Region
+
+#Region "Gaveta"
+
+    Public Shared Function UpdateGavetas() As String
+
+        Try
+
+            Dim sSQL As String = _
+ " IF EXISTS(SELECT COD_GAVETAS FROM TB_GAVETAS WHERE  COD_GAVETAS = @CODGAVETAS) 
+  BEGIN
+     UPDATE TB_GAVETAS SET  
+        DSC_GAVETAS=@DSCGAVETAS,
+        DTA_ULT_ALTERACAO=GETDATE()
+     WHERE 
+        COD_GAVETAS = @CODGAVETAS
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_GAVETAS
+       (COD_GAVETAS, DSC_GAVETAS, DTA_ULT_ALTERACAO)
+     VALUES 
+       (@CODGAVETAS, @DSCGAVETAS, GETDATE())
+  END
+"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+    End Function
+
+#End Region
+
+#Region "Grupo Comissao"
+
+    Public Shared Function UpdateGrpComissao() As String
+
+        Try
+
+            Dim sSQL As String = _
+" IF EXISTS(SELECT COD_GRUPO_COMISSAO FROM TB_GRUPO_COMISSAO WHERE COD_GRUPO_COMISSAO = @CODGRUPOCOMISSAO ) 
+  BEGIN
+     UPDATE TB_GRUPO_COMISSAO SET  
+        DSC_GRUPO_COMISSAO=@DSCGRUPOCOMISSAO,
+        DTA_ULT_ALTERACAO=GETDATE()
+     WHERE 
+        COD_GRUPO_COMISSAO = @CODGRUPOCOMISSAO 
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_GRUPO_COMISSAO
+       (COD_GRUPO_COMISSAO, DSC_GRUPO_COMISSAO, DTA_ULT_ALTERACAO)
+     VALUES 
+       (@CODGRUPOCOMISSAO, @DSCGRUPOCOMISSAO, GETDATE())
+  END
+"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+
+    End Function
+
+#End Region
+
+#Region "Grupo Comissao Linha"
+
+    ''' <summary>
+    ''' Upsert for TB_GRUPO_COMISSAO_LINHA keyed on commission group plus product line. COD_LOJA is
+    ''' written as data and not matched. A second call for the same group and line with another
+    ''' store overwrites the row's store, rate and limiter instead of adding a per-store row.
+    ''' </summary>
+    Public Shared Function UpdateGrpComLinha() As String
+
+        Try
+
+            Dim sSQL As String = _
+" IF EXISTS(SELECT COD_GRUPO_COMISSAO FROM TB_GRUPO_COMISSAO_LINHA WHERE  COD_GRUPO_COMISSAO = @CODGRUPOCOMISSAO And COD_LINHA_PRODUTO=@CODLINHAPRODUTO) 
+  BEGIN
+     UPDATE TB_GRUPO_COMISSAO_LINHA SET  
+        VL_PERC_COMISSAO=@VLPERCCOMISSAO,
+        COD_LOJA=@CODLOJA,
+        PER_LIMITADOR=@PERLIMITADOR,
+        DTA_ULT_ALTERACAO=GETDATE()
+     WHERE 
+        COD_GRUPO_COMISSAO = @CODGRUPOCOMISSAO And COD_LINHA_PRODUTO=@CODLINHAPRODUTO 
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_GRUPO_COMISSAO_LINHA
+       (COD_GRUPO_COMISSAO, COD_LINHA_PRODUTO, VL_PERC_COMISSAO,
+        PER_LIMITADOR, COD_LOJA, DTA_ULT_ALTERACAO)
+     VALUES 
+       (@CODGRUPOCOMISSAO, @CODLINHAPRODUTO, @VLPERCCOMISSAO, 
+        @PERLIMITADOR, @CODLOJA, GETDATE())
+  END
+"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+
+    End Function
+
+#End Region
+
+#Region "Grupo Cliente"
+
+    Public Shared Function UpdateGrupoCli() As String
+
+        Try
+
+            Dim sSQL As String =
+" IF EXISTS(SELECT COD_GRUPO FROM TB_GRUPO WHERE COD_GRUPO=@CODGRUPO)
+  BEGIN
+     UPDATE TB_GRUPO SET 
+        DSC_GRUPO=@DSCGRUPO,
+        DTA_ULT_ALTERACAO=GETDATE()
+     WHERE COD_GRUPO=@CODGRUPO
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_GRUPO  
+        (COD_GRUPO, DSC_GRUPO, DTA_ULT_ALTERACAO)
+        VALUES
+        (@CODGRUPO, @DSCGRUPO, GETDATE())
+  END"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+    End Function
+
+#End Region
+
+#Region "Grupo Produto"
+
+    Public Shared Function UpdateGrupoPrd() As String
+
+        Try
+
+            Dim sSQL As String = _
+" IF EXISTS(SELECT COD_GRUPO_PRODUTO FROM TB_GRUPO_PRODUTO WHERE  COD_GRUPO_PRODUTO = @CODGRUPOPRODUTO) 
+  BEGIN
+     UPDATE TB_GRUPO_PRODUTO SET  
+        DSC_GRUPO_PRODUTO=@DSCGRUPOPRODUTO,
+        DTA_ULT_ALTERACAO=GETDATE()
+     WHERE 
+        COD_GRUPO_PRODUTO = @CODGRUPOPRODUTO  
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_GRUPO_PRODUTO
+       (COD_GRUPO_PRODUTO, DSC_GRUPO_PRODUTO, DTA_ULT_ALTERACAO)
+     VALUES 
+       (@CODGRUPOPRODUTO, @DSCGRUPOPRODUTO, GETDATE())
+  END
+"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+    End Function
+
+#End Region
+
+#Region "ICMS Relacionados"
+
+    ''' <summary>
+    ''' Upsert for TB_ICMS_RELACIONADO keyed on UF, store and PER_ORIGEM. Because the origin rate is
+    ''' part of the match, only PER_DESTINO can change on an existing row. For example, with a row
+    ''' (UF SP, store 1, origin 12), a call with origin 18 inserts a second row instead of updating
+    ''' the first.
+    ''' </summary>
+    Public Shared Function UpdateIcmsRelacionado() As String
+
+        Try
+
+            Dim sSQL As String =
+" IF EXISTS(SELECT UF FROM TB_ICMS_RELACIONADO  WHERE  UF = @UF And  COD_LOJA=@CODLOJA And  PER_ORIGEM=@PERORIGEM ) 
+  BEGIN
+     UPDATE TB_ICMS_RELACIONADO SET  
+        PER_DESTINO=@PERDESTINO,
+        DTA_ULT_ALTERACAO=GETDATE()
+     WHERE 
+        UF = @UF And 
+        COD_LOJA=@CODLOJA And 
+        PER_ORIGEM=@PERORIGEM 
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_ICMS_RELACIONADO
+       (UF,
+        COD_LOJA, 
+        PER_DESTINO,
+        PER_ORIGEM,  
+        DTA_ULT_ALTERACAO)
+        VALUES 
+       (@UF,
+        @CODLOJA, 
+        @PERDESTINO,
+        @PERORIGEM, 
+        GETDATE())
+  END
+"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+    End Function
+
+#End Region
+
+#Region "ImpCheque"
+
+    ''' <summary>
+    ''' Upsert for TB_IMPRESSORAS_CHEQUE keyed on printer code plus store. The same printer code
+    ''' used in two stores gives two independent rows.
+    ''' </summary>
+    Public Shared Function UpdateImpCheque() As String
+
+        Try
+
+            Dim sSQL As String =
+" IF EXISTS(SELECT COD_IMPRESSORAS_CHEQUE FROM TB_IMPRESSORAS_CHEQUE WHERE  COD_IMPRESSORAS_CHEQUE = @CODIMPRESSORASCHEQUE And COD_LOJA=@CODLOJA) 
+  BEGIN
+     UPDATE TB_IMPRESSORAS_CHEQUE SET  
+        DSC_IMPRESSORAS_CHEQUE=@DSCIMPRESSORASCHEQUE,
+        DSC_COMPLEMENTO=@DSCCOMPLEMENTO,
+        DSC_AUXILIAR=@DSCAUXILIAR, 
+        DTA_ULT_ALTERACAO=GETDATE()
+     WHERE 
+        COD_IMPRESSORAS_CHEQUE = @CODIMPRESSORASCHEQUE And COD_LOJA=@CODLOJA
+  END
+  ELSE
+  BEGIN
+     INSERT INTO TB_IMPRESSORAS_CHEQUE
+       (COD_IMPRESSORAS_CHEQUE, COD_LOJA, DSC_COMPLEMENTO, DSC_IMPRESSORAS_CHEQUE, DSC_AUXILIAR, DTA_ULT_ALTERACAO)
+     VALUES 
+       (@CODIMPRESSORASCHEQUE, @CODLOJA, @DSCCOMPLEMENTO, @DSCIMPRESSORASCHEQUE, @DSCAUXILIAR, GETDATE())
+  END
+"
+
+            Return sSQL
+
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+
+
+    End Function
+
+#End Region
+
+End Class

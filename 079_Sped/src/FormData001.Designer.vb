@@ -1,0 +1,167 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FormData001
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FormData001))
+        Me.AteLabel = New System.Windows.Forms.Label()
+        Me.F9Button = New System.Windows.Forms.Button()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.faturamentoLabel = New System.Windows.Forms.Label()
+        Me.TEditDataInicial = New ZenreRa.TEditData(Me.components)
+        Me.TEditDataFinal = New ZenreRa.TEditData(Me.components)
+        Me.SuspendLayout()
+        '
+        'AteLabel
+        '
+        Me.AteLabel.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.AteLabel.AutoSize = True
+        Me.AteLabel.Location = New System.Drawing.Point(116, 60)
+        Me.AteLabel.Name = "AteLabel"
+        Me.AteLabel.Size = New System.Drawing.Size(34, 19)
+        Me.AteLabel.TabIndex = 2
+        Me.AteLabel.Text = "Até"
+        '
+        'F9Button
+        '
+        Me.F9Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.F9Button.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold)
+        Me.F9Button.Image = CType(resources.GetObject("F9Button.Image"), System.Drawing.Image)
+        Me.F9Button.Location = New System.Drawing.Point(93, 96)
+        Me.F9Button.Name = "F9Button"
+        Me.F9Button.Size = New System.Drawing.Size(75, 23)
+        Me.F9Button.TabIndex = 4
+        Me.F9Button.Text = "F9"
+        Me.F9Button.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.F9Button.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
+        Me.F9Button.UseVisualStyleBackColor = True
+        '
+        'Label1
+        '
+        Me.Label1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label1.Location = New System.Drawing.Point(6, 128)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(261, 2)
+        Me.Label1.TabIndex = 5
+        '
+        'Label2
+        '
+        Me.Label2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label2.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label2.Location = New System.Drawing.Point(6, 6)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(261, 2)
+        Me.Label2.TabIndex = 6
+        '
+        'Label3
+        '
+        Me.Label3.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.Label3.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label3.Location = New System.Drawing.Point(6, 7)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(2, 123)
+        Me.Label3.TabIndex = 7
+        '
+        'Label4
+        '
+        Me.Label4.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label4.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label4.Location = New System.Drawing.Point(265, 7)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(2, 123)
+        Me.Label4.TabIndex = 8
+        '
+        'faturamentoLabel
+        '
+        Me.faturamentoLabel.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.faturamentoLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.faturamentoLabel.ForeColor = System.Drawing.Color.FromArgb(CType(CType(142, Byte), Integer), CType(CType(45, Byte), Integer), CType(CType(77, Byte), Integer))
+        Me.faturamentoLabel.Location = New System.Drawing.Point(13, 22)
+        Me.faturamentoLabel.Name = "faturamentoLabel"
+        Me.faturamentoLabel.Size = New System.Drawing.Size(245, 21)
+        Me.faturamentoLabel.TabIndex = 0
+        Me.faturamentoLabel.Text = "Data de Movimentação"
+        Me.faturamentoLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'TEditDataInicial
+        '
+        Me.TEditDataInicial.InputType = ZenreRa.TEditData._ITipo.Numerico
+        Me.TEditDataInicial.Location = New System.Drawing.Point(18, 57)
+        Me.TEditDataInicial.MaxLength = 10
+        Me.TEditDataInicial.Name = "TEditDataInicial"
+        Me.TEditDataInicial.Size = New System.Drawing.Size(90, 26)
+        Me.TEditDataInicial.TabIndex = 1
+        Me.TEditDataInicial.Text = "__/__/____"
+        Me.TEditDataInicial.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'TEditDataFinal
+        '
+        Me.TEditDataFinal.InputType = ZenreRa.TEditData._ITipo.Numerico
+        Me.TEditDataFinal.Location = New System.Drawing.Point(160, 57)
+        Me.TEditDataFinal.MaxLength = 10
+        Me.TEditDataFinal.Name = "TEditDataFinal"
+        Me.TEditDataFinal.Size = New System.Drawing.Size(90, 26)
+        Me.TEditDataFinal.TabIndex = 3
+        Me.TEditDataFinal.Text = "__/__/____"
+        Me.TEditDataFinal.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'FormData001
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(10.0!, 19.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(273, 136)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.TEditDataFinal)
+        Me.Controls.Add(Me.TEditDataInicial)
+        Me.Controls.Add(Me.faturamentoLabel)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.F9Button)
+        Me.Controls.Add(Me.AteLabel)
+        Me.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.KeyPreview = True
+        Me.Margin = New System.Windows.Forms.Padding(5, 4, 5, 4)
+        Me.Name = "FormData001"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents AteLabel As System.Windows.Forms.Label
+    Friend WithEvents F9Button As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents faturamentoLabel As System.Windows.Forms.Label
+    Friend WithEvents TEditDataInicial As ZenreRa.TEditData
+    Friend WithEvents TEditDataFinal As ZenreRa.TEditData
+End Class
