@@ -123,7 +123,7 @@ namespace clsSATImprime
                         case clsPublicas.eTipoImpressora.BemaMP2500TH:
                         case clsPublicas.eTipoImpressora.BemaMP4200TH:
                         case clsPublicas.eTipoImpressora.BemaMP100STH:
-                            clsBematech vBematech = new clsBematech();
+                            clsBemaESCPOS vBematech = new clsBemaESCPOS();
                             vBematech.Impressora = Impressora;
                             vBematech.DadosAdicionaisCfg = DadosAdicionaisCfg;
                             vBematech.QualFuncao = QualFuncao;

@@ -30,6 +30,8 @@ namespace clsSATImprime.BEMATECH
         public string tpExtrato { get; set; }
         public int tpAcionarGuilhotina { get; set; }
         public clsPublicas.eTamanho Tamanho { get; set; }
+        public string TipoTextoLivre { get; set; }
+        public string LogoMarca { get; set; }
         public string Xml { get; set; }
         public string XmlFile { get; set; }
         public char XmlTipo { get; set; }
