@@ -1,0 +1,44 @@
+namespace CadastroCalreLia.Properties
+{
+    [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0")]
+    [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
+    [global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
+    internal class Resources
+    {
+        private static global::System.Resources.ResourceManager resourceMan;
+
+        private static global::System.Globalization.CultureInfo resourceCulture;
+
+        internal Resources()
+        {
+        }
+
+        internal static global::System.Resources.ResourceManager ResourceManager
+        {
+            get
+            {
+                if ((resourceMan == null))
+                {
+                    resourceMan = new global::System.Resources.ResourceManager("CadastroCalreLia.Properties.Resources", typeof(Resources).Assembly);
+                }
+                return resourceMan;
+            }
+        }
+
+        internal static global::System.Globalization.CultureInfo Culture
+        {
+            get { return resourceCulture; }
+            set { resourceCulture = value; }
+        }
+
+        internal static global::System.Drawing.Bitmap imgIntegrar
+        {
+            get { return ((global::System.Drawing.Bitmap)(ResourceManager.GetObject("imgIntegrar", resourceCulture))); }
+        }
+
+        internal static global::System.Drawing.Bitmap imgSair
+        {
+            get { return ((global::System.Drawing.Bitmap)(ResourceManager.GetObject("imgSair", resourceCulture))); }
+        }
+    }
+}

@@ -1,0 +1,34 @@
+using System.IO;
+using System.Text.RegularExpressions;
+using Xunit;
+using ZENDABEX;
+
+namespace Tests.P064
+{
+    public class clsNETGINTests
+    {
+        // Job: identifying a finger. Without a reader it fails with the SDK's "code|text".
+        [Fact]
+        public void Identificar_WithoutReader_FailsWithCodeAndText()
+        {
+            var dig = new clsNETGIN { FileDB = Path.Combine(Path.GetTempPath(), "digitais.fdb"), Dados = "42" };
+            Assert.False(dig.Identificar());
+            Assert.Matches(new Regex(@"^[1-9][0-9]*\|.+"), dig.MsgErro);
+            Assert.Equal("42", dig.Dados);
+        }
+
+        // Enrolment refuses an ID that is not a positive number before touching the reader or files.
+        [Fact]
+        public void Cadastrar_RefusesInvalidId()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
+            Directory.CreateDirectory(dir);
+            var dig = new clsNETGIN { FileDB = Path.Combine(dir, "digitais.fdb"), Dados = "0" };
+
+            Assert.False(dig.Cadastrar());
+            Assert.Equal("-1|ID tem que ser um numero e maior do que ZERO", dig.MsgErro);
+            Assert.Empty(Directory.GetFiles(dir));
+            Directory.Delete(dir);
+        }
+    }
+}
