@@ -6,7 +6,6 @@ Imports System.ServiceProcess
 Imports System.Data.Odbc
 Imports System.Xml.Serialization
 Imports System.Data.SqlClient
-Imports Interop
 Imports System.Web.Script.Serialization
 Imports Newtonsoft.Json
 

@@ -383,6 +383,18 @@ Partial Public Class Script
     End Function
 
     ''' <summary>
+    ''' Drops the tables the structure scripts retire, where one is still there, after the general
+    ''' script has run.
+    ''' </summary>
+    Public Shared Function DeletaTabela() As String
+        Dim lTabelas As New List(Of DropTable)
+        For Each sTabela As String In {"TB_SUBGRUPO_FINANCEIRO", "TB_COFIS", "TB_ECOMMERCE", "TB_ECOMMERCE_VENDA"}
+            lTabelas.Add(New DropTable(sTabela, True))
+        Next
+        Return DropTable.StringSQL(lTabelas)
+    End Function
+
+    ''' <summary>
     ''' This follows the same pattern as Vendas for TB_VIA_APLICACAO: it creates the table with all
     ''' three columns if it is missing, otherwise adds each missing column, and then adds the key.
     ''' On a complete table the script changes nothing.

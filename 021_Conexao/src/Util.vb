@@ -899,7 +899,7 @@ Public Class Util
                                           ByVal sMaq As String, _
                                           ByVal sVersao As String) As Boolean
 
-        Dim sCript As String = New String(CType(String.Empty, Char()))
+        Dim sVerifica As String = New String(CType(String.Empty, Char()))
         Dim sSheet As String = New String(CType(String.Empty, Char()))
         Dim objUteis As New Auxiliares.Data
         Dim sql As New GenericCommand
@@ -927,8 +927,8 @@ Public Class Util
                 strDados.sPWD Is Nothing AndAlso _
                 strDados.sUser Is Nothing Then
                 strDados = Nothing
-                Publicas.objINI.VarIni("PING", "Verifica", sCript, System.IO.Path.Combine(CurDir(), "online.ini"), "RW")
-                sCript = sCript.ToUpper
+                Publicas.objINI.VarIni("PING", "Verifica", sVerifica, System.IO.Path.Combine(CurDir(), "online.ini"), "RW")
+                sVerifica = sVerifica.ToUpper
                 If strDados.sIP Is Nothing Then
                     strDados.sIP = String.Empty
                 End If
@@ -1026,7 +1026,7 @@ Public Class Util
             If bRet Then
 
                 bRet = sqlAds.GenericConnect(ConexaoADO, strDados.sIP, strDados.sPorta, _
-                                            strDados.sUser, strDados.sPWD, strDados.sBD, strDados.iTimer, sCript = "S")
+                                            strDados.sUser, strDados.sPWD, strDados.sBD, strDados.iTimer, sVerifica = "S")
 
                 If Not bRet Then
                     If wTela IsNot Nothing Then

@@ -1,0 +1,36 @@
+''' <summary>
+''' Text helpers for SQL literals, fixed-width fields and delimited lists.
+''' </summary>
+Public Class SStrings
+
+    ''' <summary>
+    ''' With bSimples, the text between single quotes with its own single quotes doubled, as a SQL
+    ''' literal; without it, between double quotes.
+    ''' </summary>
+    Public Function QuotedStr(ByVal sTexto As String, Optional ByVal bSimples As Boolean = True) As String
+        If bSimples Then Return "'" & ("" & sTexto).Replace("'", "''") & "'"
+        Return """" & sTexto & """"
+    End Function
+
+    ''' <summary>The iPos-th piece (from 1) of sTexto cut at each sSeparador, or "" when there is none.</summary>
+    Public Function RetString(ByVal sTexto As String, ByVal sSeparador As String, ByVal iPos As Integer) As String
+        Dim aPartes() As String = Split("" & sTexto, sSeparador)
+        If iPos < 1 OrElse iPos > aPartes.Length Then Return String.Empty
+        Return aPartes(iPos - 1)
+    End Function
+
+    ''' <summary>sTexto cut or filled on the right with cCaracter to iTamanho characters.</summary>
+    Public Function PadR(ByVal sTexto As String, ByVal iTamanho As Integer, Optional ByVal cCaracter As Char = " "c) As String
+        sTexto = "" & sTexto
+        If sTexto.Length > iTamanho Then Return sTexto.Substring(0, iTamanho)
+        Return sTexto.PadRight(iTamanho, cCaracter)
+    End Function
+
+    ''' <summary>sTexto cut to iTamanho characters or filled on the left with cCaracter.</summary>
+    Public Function PadL(ByVal sTexto As String, ByVal iTamanho As Integer, Optional ByVal cCaracter As Char = " "c) As String
+        sTexto = "" & sTexto
+        If sTexto.Length > iTamanho Then Return sTexto.Substring(0, iTamanho)
+        Return sTexto.PadLeft(iTamanho, cCaracter)
+    End Function
+
+End Class
