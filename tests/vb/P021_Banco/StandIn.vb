@@ -1,0 +1,77 @@
+Imports System.Data.SqlClient
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports Conexao
+Imports Xunit
+
+Namespace P021Banco
+
+    ''' <summary>
+    ''' Starts the SQL Server stand-in (stubs/SqlServer) on a free loopback port with a data folder of
+    ''' its own, and opens connections to it the way the program does, through ADOSeven.GenericSql.
+    ''' </summary>
+    Public Class StandIn
+        Implements IDisposable
+
+        Public Const Loja As String = "LOJA"
+        Public ReadOnly Porta As Integer
+        Private bEstruturado As Boolean
+        Private ReadOnly sPasta As String
+        Private ReadOnly oProcesso As Process
+
+        Public Sub New()
+            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
+            oLivre.Start()
+            Porta = CType(oLivre.LocalEndpoint, IPEndPoint).Port
+            oLivre.Stop()
+            sPasta = Path.Combine(Path.GetTempPath(), "sqlstandin_" & Guid.NewGuid.ToString("N"))
+            Directory.CreateDirectory(sPasta)
+            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+            Dim sDll As String = Nothing
+            While sDir IsNot Nothing AndAlso sDll Is Nothing
+                If File.Exists(Path.Combine(sDir, "stubs", "SqlServer", "bin", "SqlServer.dll")) Then sDll = Path.Combine(sDir, "stubs", "SqlServer", "bin", "SqlServer.dll")
+                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
+            End While
+            Assert.NotNull(sDll)
+            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & Porta & " """ & sPasta & """") With {
+                .UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim sLinha As String = oProcesso.StandardOutput.ReadLine()
+            Assert.Contains("listening", sLinha)
+        End Sub
+
+        ''' <summary>A new connection to the database, opened by GenericConnect with the host and port as the settings give them.</summary>
+        Public Function Conectar(ByVal sBanco As String) As SqlConnection
+            Dim oCn As Object = Nothing
+            Assert.True(New ADOSeven.GenericSql().GenericConnect(oCn, "127.0.0.1," & Porta, Porta, "sa", "senha", sBanco, 30, False))
+            Return CType(oCn, SqlConnection)
+        End Function
+
+        ''' <summary>Builds the program's structure in the LOJA database once, through Util.VerificaBanco, as a first start does.</summary>
+        Public Function Estruturar() As Boolean
+            SyncLock Me
+                If Not bEstruturado Then
+                    Dim oDados As New Util.Server With {.sIP = "127.0.0.1," & Porta, .sPorta = CStr(Porta), .sUser = "sa", .sPWD = "senha", .sBD = Loja, .iTimer = 60}
+                    bEstruturado = Util.VerificaBanco(Nothing, oDados, Auxiliares.Auxiliar.TipoConexao.Local, True, "", "N", "")
+                End If
+                Return bEstruturado
+            End SyncLock
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            SqlConnection.ClearAllPools()
+            Try
+                oProcesso.Kill()
+                oProcesso.WaitForExit(5000)
+            Catch ex As InvalidOperationException
+            End Try
+            Try
+                Directory.Delete(sPasta, True)
+            Catch ex As IOException
+            End Try
+        End Sub
+
+    End Class
+
+End Namespace
