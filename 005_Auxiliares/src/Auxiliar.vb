@@ -7,6 +7,21 @@ Public Class Auxiliar
     Public Enum TipoConexao
         Local
         ShopDono
+        ' The same two databases under the other names the callers use.
+        Padrao = Local
+        LocalSqlServer = Local
+        tcLocal = Local
+        Sérver = Local
+        OffLine = Local
+        oOffLine = Local
+        Online = ShopDono
+        oOnline = ShopDono
+        tcShopOnLine = ShopDono
+        ' The partner ERP integration reads and writes the web database under these.
+        Remota = ShopDono
+        EmThread = ShopDono
+        Upload = ShopDono
+        Descarga = ShopDono
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>
@@ -49,7 +64,7 @@ Public Class Auxiliar
     End Function
 
     ''' <summary>Ends sPath with sSeparador when it does not already end with it.</summary>
-    Public Sub AjeitaPath(ByRef sPath As String, ByVal sSeparador As String)
+    Public Sub AjeitaPath(ByRef sPath As String, Optional ByVal sSeparador As String = "\")
         sPath = "" & sPath
         If Not sPath.EndsWith(sSeparador) Then sPath &= sSeparador
     End Sub
@@ -81,5 +96,131 @@ Public Class Auxiliar
         FechaShow(oForm)
         oForm = Nothing
     End Sub
+
+    ''' <summary>
+    ''' sNumero with exactly iCasas decimals, cut toward zero when bTrunca, else rounded; "," and "."
+    ''' are both read as the decimal point, and the result uses the current culture's. Text that is
+    ''' no number comes back unchanged.
+    ''' </summary>
+    Public Function FormatDec(ByVal sNumero As String, ByVal iCasas As Integer, Optional ByVal bTrunca As Boolean = True) As String
+        Dim sDefault As String = sNumero
+        Try
+            sNumero = ("" & sNumero).Replace(",", ".")
+            Dim sMascara As String = "0." & New String("0"c, Math.Max(iCasas, 0))
+            If bTrunca Then Return Trim(Format(Trunca(CDec(Val(sNumero)), iCasas), sMascara))
+            Return Trim(Format(Val(sNumero), sMascara))
+        Catch ex As Exception
+            Return sDefault
+        End Try
+    End Function
+
+    ''' <summary>dValor cut toward zero to iCasas places: 1.239 with 2 gives 1.23, -1.239 gives -1.23.</summary>
+    Public Function Trunca(ByVal dValor As Decimal, Optional ByVal iCasas As Integer = 2) As Decimal
+        Dim dFator As Decimal = CDec(10 ^ Math.Max(iCasas, 0))
+        Return Decimal.Truncate(dValor * dFator) / dFator
+    End Function
+
+    ''' <summary>dValor rounded to iCasas places, halves away from zero: 1.235 with 2 gives 1.24.</summary>
+    Public Function Arred(ByVal dValor As Decimal, Optional ByVal iCasas As Integer = 2) As Decimal
+        Return Math.Round(dValor, Math.Max(iCasas, 0), MidpointRounding.AwayFromZero)
+    End Function
+
+    ''' <summary>
+    ''' The states (UF) whose stores run under the fiscal program (PAF-ECF) rules. No file of the
+    ''' program names them, so the list starts empty.
+    ''' </summary>
+    Public ReadOnly lsPAF As New List(Of String)
+
+    ''' <summary>Brings the program's window with this handle to the front.</summary>
+    Public Sub WinTop000(ByVal hWnd As IntPtr)
+        Dim oControle As Control = Control.FromHandle(hWnd)
+        If oControle Is Nothing Then Return
+        Dim oForm As Form = oControle.FindForm
+        If oForm Is Nothing Then Return
+        oForm.TopMost = True
+        oForm.BringToFront()
+        oForm.Activate()
+        oForm.TopMost = False
+    End Sub
+
+    ''' <summary>
+    ''' Shows a new notice with sMsg over oTela. With iTempo above zero it stays that many
+    ''' milliseconds and closes; otherwise the caller closes it through FechaShow.
+    ''' </summary>
+    Public Shared Sub IniciaShow(ByRef oShow As FrmShowAlert, ByVal sMsg As String, ByVal oTela As IWin32Window, Optional ByVal iTempo As Integer = 0, Optional ByVal bAtualiza As Boolean = True)
+        FechaShow(oShow)
+        oShow = New FrmShowAlert
+        oShow.lblMSG.Text = sMsg
+        oShow.Show(oTela)
+        If bAtualiza Then
+            oShow.Refresh()
+            Application.DoEvents()
+        End If
+        If iTempo > 0 Then
+            Threading.Thread.Sleep(iTempo)
+            FechaShowAndNull(oShow)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Sends a message through the sender's SMTP server to each address in aDestinos, with the files
+    ''' in oAnexos (one path or a list of paths) attached; bCopia sends a copy to the sender. True
+    ''' once the server takes it.
+    ''' </summary>
+    Public Function EnviarEmail(ByVal sAssunto As String, ByVal sMensagem As String, ByVal aDestinos As ArrayList, ByVal sRemetente As String,
+                                ByVal sSenha As String, ByVal sSmtp As String, ByVal oAnexos As Object, ByVal iPorta As Integer,
+                                ByVal bCopia As Boolean, ByVal bSsl As Boolean) As Boolean
+        Using oEmail As New Net.Mail.MailMessage()
+            oEmail.From = New Net.Mail.MailAddress(sRemetente)
+            For Each sDestino As Object In aDestinos
+                If ("" & sDestino).Trim <> String.Empty Then oEmail.To.Add(("" & sDestino).Trim)
+            Next
+            If bCopia Then oEmail.CC.Add(sRemetente)
+            oEmail.Subject = sAssunto
+            oEmail.Body = sMensagem
+            Dim lAnexos As New List(Of String)
+            If TypeOf oAnexos Is String Then
+                lAnexos.Add(oAnexos)
+            ElseIf oAnexos IsNot Nothing Then
+                For Each sArquivo As Object In oAnexos
+                    lAnexos.Add("" & sArquivo)
+                Next
+            End If
+            For Each sArquivo As String In lAnexos
+                If sArquivo.Trim <> String.Empty Then oEmail.Attachments.Add(New Net.Mail.Attachment(sArquivo))
+            Next
+            Using oSmtp As New Net.Mail.SmtpClient(sSmtp)
+                If iPorta > 0 Then oSmtp.Port = iPorta
+                oSmtp.EnableSsl = bSsl
+                oSmtp.Credentials = New Net.NetworkCredential(sRemetente, sSenha)
+                oSmtp.Send(oEmail)
+            End Using
+        End Using
+        Return True
+    End Function
+
+    ''' <summary>Closes the notice form, if any; the form of the C# callers, which pass it by reference.</summary>
+    Public Shared Sub FechaShow(ByRef oShow As FrmShowAlert)
+        FechaShow(CType(oShow, Form))
+    End Sub
+
+    ''' <summary>
+    ''' The JSON text sJson (a String or StringBuilder) as XML under a "root" element, to be read by tag or
+    ''' through a DataSet: with sNo, only that member of the top object (an array gives one element per
+    ''' item); without it, the whole object. Empty when the member is missing.
+    ''' </summary>
+    Public Function DesmontaJson(ByVal sJson As Object, ByVal sNo As String) As String
+        Dim oJson As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.Linq.JObject.Parse(sJson.ToString)
+        If sNo <> String.Empty Then
+            If oJson(sNo) Is Nothing Then Return String.Empty
+            oJson = New Newtonsoft.Json.Linq.JObject(New Newtonsoft.Json.Linq.JProperty(sNo, oJson(sNo)))
+        End If
+        Return Newtonsoft.Json.JsonConvert.DeserializeXmlNode(oJson.ToString, "root").OuterXml
+    End Function
+
+    ''' <summary>sTexto with the accents and the cedilla taken off the letters, as SStrings.SemAcento.</summary>
+    Public Function TiraAcento(ByVal sTexto As String) As String
+        Return Publicas.objSTR.SemAcento(sTexto)
+    End Function
 
 End Class

@@ -58,4 +58,62 @@ Public Class ClassINI
         File.WriteAllLines(sArquivo, lLinhas)
     End Sub
 
+    ''' <summary>VarIni, telling whether the key stands in the file or was written.</summary>
+    Public Function VarInis(ByVal INIsecao As String, ByVal INIchave As String, ByRef INIvalor As String, ByVal FileName As String, Optional ByVal Acao As String = "R") As Boolean
+        If INIchave Is Nothing Then
+            ' No key reads the names of the section's keys, each ended by a null character.
+            Dim sLista As String = String.Empty
+            Dim bSecao As Boolean = False
+            If File.Exists(FileName) Then
+                For Each sLinha As String In File.ReadAllLines(FileName)
+                    sLinha = sLinha.Trim
+                    If sLinha.StartsWith("[") AndAlso sLinha.EndsWith("]") Then
+                        bSecao = String.Equals(sLinha.Substring(1, sLinha.Length - 2).Trim, INIsecao, StringComparison.OrdinalIgnoreCase)
+                    ElseIf bSecao AndAlso sLinha.Contains("=") Then
+                        sLista &= sLinha.Substring(0, sLinha.IndexOf("=")).Trim & vbNullChar
+                    End If
+                Next
+            End If
+            INIvalor = sLista
+            Return sLista <> String.Empty
+        End If
+        Dim sLido As String = Nothing
+        VarIni(INIsecao, INIchave, sLido, FileName, "R")
+        VarIni(INIsecao, INIchave, INIvalor, FileName, Acao)
+        Return sLido IsNot Nothing OrElse ("" & Acao).ToUpper.Contains("W")
+    End Function
+
+    ''' <summary>Takes the key out of its section; the rest of the file stays as it was.</summary>
+    Public Sub DelChave(ByVal sSecao As String, ByVal sChave As String, ByVal sArquivo As String)
+        If Not File.Exists(sArquivo) Then Return
+        Dim lLinhas As New List(Of String)(File.ReadAllLines(sArquivo))
+        Dim bSecao As Boolean = False
+        Dim sLinha As String
+        For i As Integer = 0 To lLinhas.Count - 1
+            sLinha = lLinhas(i).Trim
+            If sLinha.StartsWith("[") AndAlso sLinha.EndsWith("]") Then
+                If bSecao Then Return
+                bSecao = String.Equals(sLinha.Substring(1, sLinha.Length - 2).Trim, sSecao, StringComparison.OrdinalIgnoreCase)
+            ElseIf bSecao AndAlso sLinha.Contains("=") AndAlso String.Equals(sLinha.Substring(0, sLinha.IndexOf("=")).Trim, sChave, StringComparison.OrdinalIgnoreCase) Then
+                lLinhas.RemoveAt(i)
+                File.WriteAllLines(sArquivo, lLinhas)
+                Return
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Takes the section out with all its keys; the rest of the file stays as it was.</summary>
+    Public Sub DelSecao(ByVal sSecao As String, ByVal sArquivo As String)
+        If Not File.Exists(sArquivo) Then Return
+        Dim lLinhas As New List(Of String)
+        Dim bSecao As Boolean = False
+        Dim sLinha As String
+        For Each sOriginal As String In File.ReadAllLines(sArquivo)
+            sLinha = sOriginal.Trim
+            If sLinha.StartsWith("[") AndAlso sLinha.EndsWith("]") Then bSecao = String.Equals(sLinha.Substring(1, sLinha.Length - 2).Trim, sSecao, StringComparison.OrdinalIgnoreCase)
+            If Not bSecao Then lLinhas.Add(sOriginal)
+        Next
+        File.WriteAllLines(sArquivo, lLinhas)
+    End Sub
+
 End Class

@@ -2,7 +2,7 @@ Imports System.Globalization
 
 ''' <summary>
 ''' Date conversions between the program's text forms: dd/MM/yyyy on screen, yyyyMMdd in fields and
-''' yyyy-MM-ddTHH:mm:ss for the database, which SQL Server reads whatever its language.
+''' yyyyMMdd HH:mm:ss for the database, which SQL Server reads whatever its language.
 ''' </summary>
 Public Class Data
 
@@ -20,9 +20,79 @@ Public Class Data
         Return dData.ToString("yyyyMMdd", _oCultura)
     End Function
 
-    ''' <summary>Date and time as yyyy-MM-ddTHH:mm:ss, with the milliseconds when bMilissegundos.</summary>
+    ''' <summary>Date and time as yyyyMMdd HH:mm:ss, with the milliseconds when bMilissegundos.</summary>
     Public Function DToST(ByVal dData As Date, Optional ByVal bMilissegundos As Boolean = False) As String
-        Return dData.ToString(If(bMilissegundos, "yyyy-MM-ddTHH:mm:ss.fff", "yyyy-MM-ddTHH:mm:ss"), _oCultura)
+        Return dData.ToString(If(bMilissegundos, "yyyyMMdd HH:mm:ss.fff", "yyyyMMdd HH:mm:ss"), _oCultura)
+    End Function
+
+    ''' <summary>The culture saved by CultureChange("A"), put back by CultureChange("V").</summary>
+    Private Shared _oCulturaAnterior As CultureInfo
+
+    ''' <summary>A date as dd/MM/yyyy.</summary>
+    Public Function DToC(ByVal dData As Date) As String
+        Return dData.ToString("dd/MM/yyyy", _oCultura)
+    End Function
+
+    ''' <summary>Date and time as dd/MM/yyyy HH:mm:ss.</summary>
+    Public Function DToCT(ByVal dData As Date) As String
+        Return dData.ToString("dd/MM/yyyy HH:mm:ss", _oCultura)
+    End Function
+
+    ''' <summary>dd/MM/yyyy to yyyyMMdd; text that is no date gives "".</summary>
+    Public Function CToS(ByVal sData As String) As String
+        Dim dData As Date = CToD(sData)
+        If dData = Date.MinValue Then Return String.Empty
+        Return DToS(dData)
+    End Function
+
+    ''' <summary>yyyyMMdd (or a date value) to dd/MM/yyyy; anything else gives "".</summary>
+    Public Function SToC(ByVal oData As Object) As String
+        Dim dData As Date = SToD(oData)
+        If dData = Date.MinValue Then Return String.Empty
+        Return DToC(dData)
+    End Function
+
+    ''' <summary>yyyyMMdd to a date; a date value is taken as it is, and anything else gives Date.MinValue.</summary>
+    Public Function SToD(ByVal oData As Object) As Date
+        If TypeOf oData Is Date Then Return CDate(oData)
+        Dim dRet As Date
+        If Date.TryParseExact(("" & oData).Trim, "yyyyMMdd", _oCultura, DateTimeStyles.None, dRet) Then Return dRet
+        Return Date.MinValue
+    End Function
+
+    ''' <summary>A date value, yyyyMMdd or dd/MM/yyyy as a date with its time; anything else gives Date.MinValue.</summary>
+    Public Function DToDT(ByVal oData As Object) As Date
+        If TypeOf oData Is Date Then Return CDate(oData)
+        Dim dRet As Date = SToD(oData)
+        If dRet = Date.MinValue Then dRet = CToD("" & oData)
+        Return dRet
+    End Function
+
+    ''' <summary>True when sData is a real date written dd/MM/yyyy.</summary>
+    Public Function ValidaData(ByVal sData As String) As Boolean
+        Return CToD(sData) <> Date.MinValue
+    End Function
+
+    ''' <summary>
+    ''' "A" saves the thread's culture and switches to pt-BR, so dates and values typed dd/MM/yyyy
+    ''' and 0,00 parse; "V" puts the saved culture back.
+    ''' </summary>
+    Public Sub CultureChange(ByVal cModo As Char)
+        Select Case Char.ToUpper(cModo)
+            Case "A"c
+                _oCulturaAnterior = Threading.Thread.CurrentThread.CurrentCulture
+                Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
+            Case "V"c
+                If _oCulturaAnterior IsNot Nothing Then Threading.Thread.CurrentThread.CurrentCulture = _oCulturaAnterior
+                _oCulturaAnterior = Nothing
+        End Select
+    End Sub
+
+    ''' <summary>yyyyMMdd HH:mm:ss, as DToST writes it, to a date with its time; anything else gives Date.MinValue.</summary>
+    Public Function SToDT(ByVal sData As String) As Date
+        Dim dRet As Date
+        If Date.TryParseExact(("" & sData).Trim, "yyyyMMdd HH:mm:ss", _oCultura, DateTimeStyles.None, dRet) Then Return dRet
+        Return Date.MinValue
     End Function
 
 End Class

@@ -24,6 +24,11 @@ Public Module Publicas
     Public objAUX As New Auxiliar
     Public objSTR As New SStrings
     Public objINI As New ClassINI
+    Public objDATA As New Data
+    ''' <summary>The program's trace file.</summary>
+    Public objLogERR As New LogSistema
+    ''' <summary>The folder of the shared settings files (7shop.ini and the like), ending in "\"; empty means the working folder.</summary>
+    Public sWinDir As String = String.Empty
     ''' <summary>The row of the store in TB_EMPRESAS, once it is read.</summary>
     Public drEmpresa As DataRow
     Public sPathDBF As String = String.Empty
@@ -38,5 +43,10 @@ Public Module Publicas
     Public Function EnumDescription(ByVal eValor As [Enum]) As String
         Return eValor.GetDescriptionAttributeOrName()
     End Function
+
+    ''' <summary>The partner ERPs the integration reaches; each name heads its settings section ("Nexus_Integracao_ERP").</summary>
+    Public Enum enumERPParceiros
+        Nexus
+    End Enum
 
 End Module

@@ -33,4 +33,32 @@ Public Class SStrings
         Return sTexto.PadLeft(iTamanho, cCaracter)
     End Function
 
+    ''' <summary>How many times sProcura stands in sTexto.</summary>
+    Public Function Occurs(ByVal sTexto As String, ByVal sProcura As String) As Integer
+        If String.IsNullOrEmpty(sTexto) OrElse String.IsNullOrEmpty(sProcura) Then Return 0
+        Return (sTexto.Length - sTexto.Replace(sProcura, String.Empty).Length) \ sProcura.Length
+    End Function
+
+    ''' <summary>sTexto cut to iTamanho characters or centred between cCaracter fillings.</summary>
+    Public Function PadC(ByVal sTexto As String, ByVal iTamanho As Integer, Optional ByVal cCaracter As Char = " "c) As String
+        sTexto = "" & sTexto
+        If sTexto.Length >= iTamanho Then Return sTexto.Substring(0, iTamanho)
+        Return sTexto.PadLeft(sTexto.Length + (iTamanho - sTexto.Length) \ 2, cCaracter).PadRight(iTamanho, cCaracter)
+    End Function
+
+    ''' <summary>sTexto with the accents and the cedilla taken off the letters.</summary>
+    Public Function SemAcento(ByVal sTexto As String) As String
+        Dim sDecomposto As String = ("" & sTexto).Normalize(System.Text.NormalizationForm.FormD)
+        Dim oRet As New System.Text.StringBuilder
+        For Each cLetra As Char In sDecomposto
+            If Globalization.CharUnicodeInfo.GetUnicodeCategory(cLetra) <> Globalization.UnicodeCategory.NonSpacingMark Then oRet.Append(cLetra)
+        Next
+        Return oRet.ToString.Normalize(System.Text.NormalizationForm.FormC)
+    End Function
+
+    ''' <summary>True when sTexto is one of the items of sLista, each ended by sSeparador ("S;N;").</summary>
+    Public Function InList(ByVal sTexto As String, ByVal sLista As String, ByVal sSeparador As String) As Boolean
+        Return ("" & sLista).Split({sSeparador}, StringSplitOptions.RemoveEmptyEntries).Contains("" & sTexto)
+    End Function
+
 End Class

@@ -22,7 +22,13 @@ namespace clsBarrasQrCode
             FenreLix = 7,
             EvteVik = 8,
             Operacao = 9,
-            Precos = 10
+            Precos = 10,
+            // The screens ask under these names for the entries above: the point of sale
+            // (FormCaixa) for FenreLix, the product screen for Precos, the maintenance menu for
+            // the knowledge base.
+            Caixa = FenreLix,
+            Produto = Precos,
+            Manutencao = BasedeConhecimentos
         }
         /// <summary>
         /// Built fresh in the constructor; lookups take the first entry whose Codigo matches, so a

@@ -1,5 +1,5 @@
 using clsCorreios.Classes;
-using clsCorreios.Classes.clsRetornoConsulta;
+using static clsCorreios.Classes.clsRetornoConsulta;
 using clsCorreios.wsCorreios;
 using System;
 using System.Linq;

@@ -2297,7 +2297,7 @@ Public Class ADOSeven
         ''' </param>
         ''' <returns>True Para Execução Efetuada Com Sucesso. False Para Não Afetação Do Objeto</returns>
         Public Function GenericExecSqlNonQuery(ByVal GC As GenericCommand, _
-        ByVal bDisplayMessage As Boolean, Optional ByVal bQtdRow As Boolean = False, _
+        Optional ByVal bDisplayMessage As Boolean = True, Optional ByVal bQtdRow As Boolean = False, _
         Optional ByVal bTimer As Boolean = True, Optional ByVal bTransaction As Boolean = True) As Boolean
 
             Try
@@ -2336,7 +2336,7 @@ Public Class ADOSeven
         ''' (Não Deve Possuir Espaços, Etc.)</param>
         ''' <returns>True Para Leitura Obtida, False Para Ausência De Dados</returns>
         Public Function GenericReadSql(ByRef Table As DataTable, ByVal GC As GenericCommand, _
-        ByVal TableName As String, _
+        Optional ByVal TableName As String = "", _
         Optional ByRef retorno As Exception = Nothing, Optional ByVal bTimer As Boolean = True) As Boolean
 
 
@@ -2375,7 +2375,7 @@ Public Class ADOSeven
         ''' (Não Deve Possuir Espaços, Etc.)</param>
         ''' <returns>True Para Leitura Obtida, False Para Ausência De Dados</returns>
         Public Function GenericReadSql(ByRef Table As DataSet, ByVal GC As GenericCommand, _
-        ByVal TableName As String, _
+        Optional ByVal TableName As String = "", _
         Optional ByRef retorno As Exception = Nothing, Optional ByVal bTimer As Boolean = True) As Boolean
 
 

@@ -11,7 +11,8 @@ namespace clsCorreios.Classes
             Rastreio = 1
         }
 
-        public enum enumIntegracoes { SIGEP = 0 }
+        // The e-commerce screens name the same SIGEP web service viaSIGEP and clsWS_DIRETO.
+        public enum enumIntegracoes { SIGEP = 0, viaSIGEP = SIGEP, clsWS_DIRETO = SIGEP }
 
         public static Form wTela = null;
 

@@ -1,5 +1,5 @@
 using clsCorreios.wsCorreios;
-using clsRetornoConsulta;
+using static clsCorreios.Classes.clsRetornoConsulta;
 using System;
 using System.Threading.Tasks;
 

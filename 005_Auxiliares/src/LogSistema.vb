@@ -1,0 +1,20 @@
+Imports System.IO
+
+''' <summary>
+''' The program's trace file: one line per entry, with the time in front, in Log\yyyyMMdd.log
+''' under the working folder.
+''' </summary>
+Public Class LogSistema
+
+    ''' <summary>Appends sTexto to the day's log; a log that cannot be written is let go.</summary>
+    Public Sub LogSimples(ByVal sTexto As String)
+        Try
+            Dim sPasta As String = Path.Combine(CurDir(), "Log")
+            Directory.CreateDirectory(sPasta)
+            File.AppendAllText(Path.Combine(sPasta, Date.Now.ToString("yyyyMMdd") & ".log"),
+                               Date.Now.ToString("dd/MM/yyyy HH:mm:ss.fff") & " " & sTexto & vbCrLf, System.Text.Encoding.Default)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+End Class

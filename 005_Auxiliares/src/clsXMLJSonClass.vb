@@ -1,0 +1,19 @@
+Imports System.Web.Script.Serialization
+
+''' <summary>
+''' Turns the program's classes into JSON text and back, through the framework's
+''' JavaScriptSerializer, as the JSON helpers beside it do.
+''' </summary>
+Public Class clsXMLJSonClass
+
+    ''' <summary>oObjeto as JSON text: public properties and fields by their own names.</summary>
+    Public Function GerarClassToJSON(Of T)(ByVal oObjeto As T) As String
+        Return New JavaScriptSerializer With {.MaxJsonLength = Integer.MaxValue}.Serialize(oObjeto)
+    End Function
+
+    ''' <summary>The JSON text read into a new T; text that is no JSON throws.</summary>
+    Public Function GerarJSonToClass(Of T)(ByVal sJSON As String) As T
+        Return New JavaScriptSerializer With {.MaxJsonLength = Integer.MaxValue}.Deserialize(Of T)(sJSON)
+    End Function
+
+End Class
