@@ -199,7 +199,7 @@ Public Class Auxiliar
         Return True
     End Function
 
-    ''' <summary>Closes the notice form, if any; the form of the C# callers, which pass it by reference.</summary>
+    ''' <summary>Closes the notice form, if any, for the callers that pass it by reference (the C# parts).</summary>
     Public Shared Sub FechaShow(ByRef oShow As FrmShowAlert)
         FechaShow(CType(oShow, Form))
     End Sub
