@@ -153,7 +153,7 @@ Partial Class FormMin001
         'TEditMin
         '
         Me.TEditMin.Decimais = 0
-        Me.TEditMin.InputType = ZenreRa.TEdit._ITipo.Numerico
+        Me.TEditMin.InputType = ZenreRa.TEdit._ITipo.Integer
         Me.TEditMin.Location = New System.Drawing.Point(183, 48)
         Me.TEditMin.MaxLength = 17
         Me.TEditMin.Name = "TEditMin"
@@ -164,7 +164,7 @@ Partial Class FormMin001
         'TEditDemInf
         '
         Me.TEditDemInf.Decimais = 0
-        Me.TEditDemInf.InputType = ZenreRa.TEdit._ITipo.Numerico
+        Me.TEditDemInf.InputType = ZenreRa.TEdit._ITipo.Integer
         Me.TEditDemInf.Location = New System.Drawing.Point(183, 83)
         Me.TEditDemInf.MaxLength = 17
         Me.TEditDemInf.Name = "TEditDemInf"
@@ -175,7 +175,7 @@ Partial Class FormMin001
         'TEditDemanda
         '
         Me.TEditDemanda.Decimais = 0
-        Me.TEditDemanda.InputType = ZenreRa.TEdit._ITipo.Numerico
+        Me.TEditDemanda.InputType = ZenreRa.TEdit._ITipo.Integer
         Me.TEditDemanda.Location = New System.Drawing.Point(183, 118)
         Me.TEditDemanda.MaxLength = 17
         Me.TEditDemanda.Name = "TEditDemanda"

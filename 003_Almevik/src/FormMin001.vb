@@ -31,7 +31,7 @@ Public Class FormMin001
 
         ' These settings replace the designer's Numerico, 0 decimals and MaxLength 17. All three
         ' edits share 4 decimals so the values formatted in Load fit the fields.
-        Me.TEditDemanda.InputType = TEdit._ITipo.Currency
+        Me.TEditDemanda.InputType = TEdit._ITipo.Decimal
         Me.TEditDemInf.InputType = Me.TEditDemanda.InputType
         Me.TEditMin.InputType = Me.TEditDemanda.InputType
 

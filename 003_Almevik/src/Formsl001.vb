@@ -134,7 +134,7 @@ Public Class Formsl001
                 pesquisaTextBox.Select()
                 pesquisaTextBox.SelectAll()
             Else
-                drPesquisa = objbrowser.BrowseTable(objtable, "Detalhe", "G", , , , True, True, , , )
+                drPesquisa = objbrowser.BrowseTable(objtable, "Detalhe", "G", , , , True, True, , )
                 If Not drPesquisa Is Nothing Then
                     Me.Close()
                 Else
@@ -290,13 +290,13 @@ Public Class Formsl001
                 Case "B"
                     oMsg.Refresh()
                     oMsg.lblMSG.Refresh()
-                    AuxString = CStr(StringConexao.Produto_Fornecedor())
+                    AuxString = CStr(StringConexao.Produto_Fornecedor(False))
                     If Trim(pesquisaTextBox.Text) = String.Empty Then
                         If MessageBox.Show(Me, "Sem Informações a Pesquisa Pode Demorar, Continua Mesmo Assim ?", "Informação", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then
                             Exit Sub
                         End If
                     End If
-                    If ProPublicas.objAUX.TestNumero(Trim(pesquisaTextBox.Text)) = False Then
+                    If Auxiliares.Publicas.objAUX.TestNumero(Trim(pesquisaTextBox.Text)) = False Then
                         AuxString = AuxString.Replace("TB_PRODUTO_FORNECEDOR.COD_FABRICANTE = @CODFAB", "TB_FABRICANTE.DSC_FANTASIA LIKE @CODFAB + '%'")
                     End If
                     AuxString = AuxString.Replace("STATUS_PROFAB = 'A' AND", "")
@@ -391,7 +391,7 @@ Public Class Formsl001
                 pesquisaTextBox.SelectAll()
                 Exit Sub
             Else
-                drPesquisa = objbrowser.BrowseTable(objtable, "FABRICANTE", "F", , , , True, True, , , )
+                drPesquisa = objbrowser.BrowseTable(objtable, "FABRICANTE", "F", , , , True, True, , )
                 If Not drPesquisa Is Nothing Then
                     Me.Close()
                 Else
@@ -416,7 +416,7 @@ Public Class Formsl001
 
             oMsg.Refresh()
 
-            oGenericSql.CommandText = StringConexao.PromoProduto(pesquisaTextBox.Text)
+            oGenericSql.CommandText = StringConexao.PromoProduto(pesquisaTextBox.Text, False)
             With oGenericSql.Parameters
                 .Clear()
                 .AddWithValue("@codloja", Trim(Auxiliares.Publicas.drEmpresa("COD_LOJA").ToString))
@@ -435,7 +435,7 @@ Public Class Formsl001
                 pesquisaTextBox.SelectAll()
                 Exit Sub
             Else
-                drPesquisa = objbrowser.BrowseTable(objtable, "Promoção", "M", , , , True, True, , , )
+                drPesquisa = objbrowser.BrowseTable(objtable, "Promoção", "M", , , , True, True, , )
                 If Not drPesquisa Is Nothing Then
                     Me.Close()
                 Else
@@ -465,7 +465,7 @@ Public Class Formsl001
 
             oMsg.Refresh()
             If cOpcao.ToString.ToUpper = "P" Then
-                If ProPublicas.objAUX.TestNumero(pesquisaTextBox.Text) Then
+                If Auxiliares.Publicas.objAUX.TestNumero(pesquisaTextBox.Text) Then
                     sStatus = CStr(IIf(AtivoRadioButton.Checked, "", "E"))
                 Else
                     sStatus = CStr(IIf(AtivoRadioButton.Checked, "A", "E"))

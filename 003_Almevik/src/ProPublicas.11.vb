@@ -114,7 +114,7 @@ Partial Public Class ProPublicas
             VerificaBarra = False
             strBarra = Nothing
 
-            Configuracao(Nothing, "CODIGO DE BARRA", "TIPO DE BARRA", sConteudo, ConfiguracaoEnum.VelteNor, String.Empty, sCodLoja, tpConexao, "R")
+            Configuracao(Nothing, "CODIGO DE BARRA", "TIPO DE BARRA", sConteudo, ConfiguracaoEnum.SeteShop, String.Empty, sCodLoja, tpConexao, "R")
             If sConteudo.Trim <> String.Empty AndAlso sEan.Length >= 13 Then
                 'Prefixo da Configuração do Tipo de Etiqueta
                 sPrefixo = sEan.Substring(0, 1)

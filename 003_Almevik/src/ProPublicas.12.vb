@@ -10,10 +10,10 @@ Partial Public Class ProPublicas
 #Region "Dados Inicial"
 
     Public Shared Function VerDadosInicial(ByVal wTela As IWin32Window, ByRef strDados As Conexao.Util.Server,
-                                       ByRef oConexao As Object, ByVal bCript As Boolean, ByVal bVerBanco As Boolean,
-                                       ByRef sCodLoja As String, ByRef bVerificaLoja As Boolean,
-                                        ByVal bContinua As Boolean, ByVal bLimpaLog As Boolean,
-                                        ByVal eTipo As TipoConexao, Optional ByVal bMaster As Boolean = False) As Boolean
+                                       ByRef oConexao As Object, Optional ByVal bCript As Boolean = False, Optional ByVal bVerBanco As Boolean = False,
+                                       Optional ByRef sCodLoja As String = "", Optional ByRef bVerificaLoja As Boolean = True,
+                                        Optional ByVal bContinua As Boolean = False, Optional ByVal bLimpaLog As Boolean = False,
+                                        Optional ByVal eTipo As TipoConexao = TipoConexao.Local, Optional ByVal bMaster As Boolean = False) As Boolean
 
         Dim dtb As New DataTable
         Dim dtI As New DataTable

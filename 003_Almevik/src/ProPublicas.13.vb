@@ -681,6 +681,7 @@ Sai:
         Dim sEstDe As String
         Dim sEstAte As String
         Dim sDtNovo As String
+        Dim bFiltraStatus As Boolean
 
     End Structure
 

@@ -343,7 +343,7 @@ Partial Public Class ProPublicas
     ''' returns "" and puts the current holder's token in sControleEmUso. Pass the returned token to
     ''' ControlarExecucaoLiberado to release.
     ''' </summary>
-    Public Shared Function ControlarExecucaoAutorizado(ByVal enumCodMetodo As ControlarExecucao, ByVal sDscMetodo As String, ByVal iTimeOut As Integer, ByRef sControleEmUso As String, Optional ByVal tpConexao As Auxiliares.Auxiliar.TipoConexao = Auxiliar.TipoConexao.LocalSqlServer) As String
+    Public Shared Function ControlarExecucaoAutorizado(ByVal enumCodMetodo As ControlarExecucao, ByVal sDscMetodo As String, ByVal iTimeOut As Integer, Optional ByRef sControleEmUso As String = "", Optional ByVal tpConexao As Auxiliares.Auxiliar.TipoConexao = Auxiliar.TipoConexao.LocalSqlServer) As String
 
         Dim objCmd As New Conexao.GenericCommand
         Dim objAdoSeven As New Conexao.ADOSeven.GenericSql

@@ -197,9 +197,6 @@ Partial Public Class StringConexao
         End Try
     End Function
 
-    Private Shared Function TextoSql(ByVal sValor As String) As String
-        Return If(sValor, String.Empty).Replace("'", "''")
-    End Function
 
     Public Shared Function Nota() As String
         Try

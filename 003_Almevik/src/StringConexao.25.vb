@@ -650,15 +650,5 @@ Partial Public Class StringConexao
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Doubles each single quote so it stays inside the surrounding SQL literal, e.g. D'AGUA
-    ''' becomes D''AGUA. Nothing is returned unchanged, and VB concatenation treats it as "".
-    ''' </summary>
-    Private Shared Function TextoSql(ByVal sValor As String) As String
-        If sValor Is Nothing Then
-            Return sValor
-        End If
-        Return sValor.Replace("'", "''")
-    End Function
 
 End Class

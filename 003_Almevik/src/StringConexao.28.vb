@@ -567,14 +567,5 @@ Partial Public Class StringConexao
 
     End Function
 
-    ''' <summary>
-    ''' Doubles each single quote so a value can sit inside a quoted SQL literal. For example,
-    ''' D'AGUA becomes D''AGUA. Nothing is returned unchanged, and the methods that call .Trim on
-    ''' the result then throw.
-    ''' </summary>
-    Private Shared Function TextoSql(ByVal sValor As String) As String
-        If sValor Is Nothing Then Return sValor
-        Return sValor.Replace("'", "''")
-    End Function
 
 End Class

@@ -4,16 +4,6 @@ Imports Conexao.CnxSQL
 Imports Conexao.Tabelas
 Partial Public Class StringConexao
 
-    ''' <summary>
-    ''' Doubles single quotes so the value can sit inside a '...' literal. Nothing is returned
-    ''' unchanged and then concatenates as an empty string.
-    ''' </summary>
-    Private Shared Function EscapaAspas(ByVal sValor As String) As String
-        If sValor Is Nothing Then
-            Return sValor
-        End If
-        Return sValor.Replace("'", "''")
-    End Function
 
     ''' <summary>
     ''' Builds the product price and stock listing for one store from the filters in strSel.

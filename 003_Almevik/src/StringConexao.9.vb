@@ -1,10 +1,6 @@
 Imports Auxiliares.Publicas
 
 Partial Public Class StringConexao
-    Private Shared Function DobraAspas(sValor As String) As String
-        If sValor Is Nothing Then Return sValor
-        Return sValor.Replace("'", "''")
-    End Function
     Public Shared Function InsertPrdEstoque(strEstoque As ClassEstrutura.TB_PRODUTO_ESTOQUE) As String
         Try
             If strEstoque.sCOD_PRODUTO Is Nothing OrElse strEstoque.sCOD_PRODUTO = String.Empty Then

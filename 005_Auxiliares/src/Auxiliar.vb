@@ -14,6 +14,7 @@ Public Class Auxiliar
         Sérver = Local
         OffLine = Local
         oOffLine = Local
+        Servidor = Local
         Online = ShopDono
         oOnline = ShopDono
         tcShopOnLine = ShopDono
@@ -22,6 +23,15 @@ Public Class Auxiliar
         EmThread = ShopDono
         Upload = ShopDono
         Descarga = ShopDono
+        ' The store's own database, as the reports name it.
+        Comercial = Local
+        SqlServer = Local
+        ' The store's settings database, as the supplier register reads it.
+        Regional = Local
+        Coringa = Local
+        RW = Local
+        ' The collector import reads its layout setting under this name.
+        ViaArquivoIni = Local
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>
@@ -221,6 +231,97 @@ Public Class Auxiliar
     ''' <summary>sTexto with the accents and the cedilla taken off the letters, as SStrings.SemAcento.</summary>
     Public Function TiraAcento(ByVal sTexto As String) As String
         Return Publicas.objSTR.SemAcento(sTexto)
+    End Function
+
+    ''' <summary>
+    ''' True when sCodigo is a GTIN (EAN-8, UPC-12, EAN-13 or GTIN-14): digits only, of one of those
+    ''' lengths, ending in the modulo-10 check digit (weights 3 and 1 from the right).
+    ''' </summary>
+    Public Shared Function ValidaEAN(ByVal sCodigo As String) As Boolean
+        Dim sEan As String = ("" & sCodigo).Trim
+        If Not {8, 12, 13, 14}.Contains(sEan.Length) OrElse Not sEan.All(Function(c) c >= "0"c AndAlso c <= "9"c) Then Return False
+        Dim iSoma As Integer = 0
+        For i As Integer = sEan.Length - 2 To 0 Step -1
+            iSoma += (AscW(sEan(i)) - 48) * If((sEan.Length - 2 - i) Mod 2 = 0, 3, 1)
+        Next
+        Return (10 - iSoma Mod 10) Mod 10 = AscW(sEan(sEan.Length - 1)) - 48
+    End Function
+
+    ''' <summary>
+    ''' True when sDocumento is a valid CPF (11 digits) or CNPJ (14 digits): digits only, both check
+    ''' digits computed modulo 11 (CPF weights 10..2 and 11..2, CNPJ weights 5..2,9..2 and 6..2,9..2).
+    ''' </summary>
+    Public Function ValidCGCPF(ByVal sDocumento As String) As Boolean
+        sDocumento = ("" & sDocumento).Trim
+        If Not TestNumero(sDocumento) OrElse (sDocumento.Length <> 11 AndAlso sDocumento.Length <> 14) Then Return False
+        Dim aPesos() As Integer = If(sDocumento.Length = 11, {11, 10, 9, 8, 7, 6, 5, 4, 3, 2}, {6, 5, 4, 3, 2, 9, 8, 7, 6, 5, 4, 3, 2})
+        For iDigito As Integer = sDocumento.Length - 2 To sDocumento.Length - 1
+            Dim iSoma As Integer = 0
+            For i As Integer = 0 To iDigito - 1
+                iSoma += (AscW(sDocumento(i)) - 48) * aPesos(aPesos.Length - iDigito + i)
+            Next
+            Dim iResto As Integer = iSoma Mod 11
+            If AscW(sDocumento(iDigito)) - 48 <> If(iResto < 2, 0, 11 - iResto) Then Return False
+        Next
+        Return True
+    End Function
+
+    ''' <summary>An address found for a CEP; sErro holds the failure when the look-up found none.</summary>
+    Public Structure CEP
+        Dim sCep As String
+        Dim sRua As String
+        Dim sBairro As String
+        Dim sCidade As String
+        Dim sUf As String
+        Dim sErro As String
+    End Structure
+
+    ''' <summary>
+    ''' The CEP look-up by JSON API. No API address is named in the program's settings, so it answers
+    ''' with that error in sErro, and the callers go on to VerificaCep_XML.
+    ''' </summary>
+    Public Function VerificaCep_API(ByVal wTela As IWin32Window, ByVal sCep As String) As CEP
+        Return New CEP With {.sErro = "Consulta de CEP por API não configurada."}
+    End Function
+
+    ''' <summary>
+    ''' The CEP look-up through the post office's XML web service (clsCorreios), at the address its
+    ''' settings give; a failure comes back in sErro.
+    ''' </summary>
+    Public Function VerificaCep_XML(ByVal wTela As IWin32Window, ByVal sCep As String) As CEP
+        Try
+            Dim oEndereco = New clsCorreios.clsCorreios(TryCast(wTela, Form)).ConsultarCEP(sCep).Result
+            Return New CEP With {.sCep = oEndereco.CEP, .sRua = oEndereco.Logradouro, .sBairro = oEndereco.Bairro,
+                                 .sCidade = oEndereco.Localidade, .sUf = oEndereco.UF, .sErro = String.Empty}
+        Catch ex As Exception
+            Return New CEP With {.sErro = If(ex.InnerException, ex).Message}
+        End Try
+    End Function
+
+    ''' <summary>The customer types of TB_TIPO_CLIENTE (COD_TIPO_CLIENTE), as Script seeds them.</summary>
+    Public Enum tipoClienteEnum
+        Normal = 1
+        Crediario = 2
+        ContaCorrente = 3
+        Convenio = 4
+        PBM = 5
+        ConvenioOnLine = 6
+    End Enum
+
+    ''' <summary>
+    ''' The Windows folder and its system folder, each ending in "\"; empty where the machine has
+    ''' none, so that the settings files kept there are looked for in the working folder.
+    ''' </summary>
+    Public Sub GetWindowsDir(ByRef sWinDir As String, Optional ByRef sSysDir As String = "")
+        sWinDir = "" & Environment.GetEnvironmentVariable("WINDIR")
+        If sWinDir <> String.Empty Then AjeitaPath(sWinDir)
+        sSysDir = If(sWinDir = String.Empty, String.Empty, Environment.SystemDirectory)
+        If sSysDir <> String.Empty Then AjeitaPath(sSysDir)
+    End Sub
+
+    ''' <summary>The digits test of TestNumero, as callers that name a mode ("C": each character) and a flag ask for it.</summary>
+    Public Function TestNumero(ByVal sTexto As String, ByVal sModo As String, ByVal sOpcao As String) As Boolean
+        Return TestNumero(sTexto)
     End Function
 
 End Class

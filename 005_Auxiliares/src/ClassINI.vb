@@ -116,4 +116,27 @@ Public Class ClassINI
         File.WriteAllLines(sArquivo, lLinhas)
     End Sub
 
+    ''' <summary>
+    ''' Puts the lines of the section ("Key=Value", as they stand, comments and blank lines left out)
+    ''' into aLinhas, after clearing it when bLimpar is set. True when the section stands in the file.
+    ''' </summary>
+    Public Function oldLerSecao(ByVal sSecao As String, ByRef aLinhas As ArrayList, ByVal sArquivo As String, ByVal bLimpar As Boolean) As Boolean
+        Dim bSecao As Boolean = False
+        Dim bAchou As Boolean = False
+        Dim sLinha As String
+        If bLimpar Then aLinhas.Clear()
+        If Not File.Exists(sArquivo) Then Return False
+        For Each sOriginal As String In File.ReadAllLines(sArquivo)
+            sLinha = sOriginal.Trim
+            If sLinha.StartsWith("[") AndAlso sLinha.EndsWith("]") Then
+                If bSecao Then Exit For
+                bSecao = String.Equals(sLinha.Substring(1, sLinha.Length - 2).Trim, sSecao, StringComparison.OrdinalIgnoreCase)
+                bAchou = bAchou OrElse bSecao
+            ElseIf bSecao AndAlso sLinha <> String.Empty AndAlso Not sLinha.StartsWith(";") Then
+                aLinhas.Add(sLinha)
+            End If
+        Next
+        Return bAchou
+    End Function
+
 End Class

@@ -38,9 +38,10 @@ Public Class Data
         Return dData.ToString("dd/MM/yyyy HH:mm:ss", _oCultura)
     End Function
 
-    ''' <summary>dd/MM/yyyy to yyyyMMdd; text that is no date gives "".</summary>
+    ''' <summary>dd/MM/yyyy to yyyyMMdd, and a month MM/yyyy to yyyyMM; text that is neither gives "".</summary>
     Public Function CToS(ByVal sData As String) As String
         Dim dData As Date = CToD(sData)
+        If dData = Date.MinValue AndAlso Date.TryParseExact(("" & sData).Trim, "M/yyyy", _oCultura, DateTimeStyles.None, dData) Then Return dData.ToString("yyyyMM", _oCultura)
         If dData = Date.MinValue Then Return String.Empty
         Return DToS(dData)
     End Function
@@ -93,6 +94,47 @@ Public Class Data
         Dim dRet As Date
         If Date.TryParseExact(("" & sData).Trim, "yyyyMMdd HH:mm:ss", _oCultura, DateTimeStyles.None, dRet) Then Return dRet
         Return Date.MinValue
+    End Function
+
+    ''' <summary>A date value, or dd/MM/yyyy with or without its time, as yyyyMMdd HH:mm:ss (DToST); anything else gives "".</summary>
+    Public Function CToST(ByVal oData As Object) As String
+        Dim dRet As Date
+        If TypeOf oData Is Date Then Return DToST(CDate(oData))
+        If Not Date.TryParseExact(("" & oData).Trim, {"d/M/yyyy H:mm:ss", "d/M/yyyy H:mm", "d/M/yyyy"}, _oCultura, DateTimeStyles.None, dRet) Then Return String.Empty
+        Return DToST(dRet)
+    End Function
+
+    ''' <summary>The time of dData as HH:mm:ss.</summary>
+    Public Function DToHS(ByVal dData As Date) As String
+        Return dData.ToString("HH:mm:ss", _oCultura)
+    End Function
+
+    ''' <summary>yyyyMMdd, with or without " HH:mm:ss", as dd/MM/yyyy with the same time part; anything else gives "".</summary>
+    Public Function SToCT(ByVal sData As String) As String
+        Dim dRet As Date
+        Dim sTexto As String = ("" & sData).Trim
+        If Date.TryParseExact(sTexto, "yyyyMMdd HH:mm:ss", _oCultura, DateTimeStyles.None, dRet) Then Return DToCT(dRet)
+        Return SToC(sTexto)
+    End Function
+
+    ''' <summary>The name of month iMes (1 to 12) in Portuguese, as the reports write it ("Janeiro").</summary>
+    Public Function NomeMes(ByVal iMes As Integer) As String
+        Return {"Janeiro", "Fevereiro", "Março", "Abril", "Maio", "Junho", "Julho", "Agosto", "Setembro", "Outubro", "Novembro", "Dezembro"}(iMes - 1)
+    End Function
+
+    ''' <summary>A date as dd/MM/yy when bAnoCurto, else as dd/MM/yyyy.</summary>
+    Public Function DToC(ByVal dData As Date, ByVal bAnoCurto As Boolean) As String
+        Return dData.ToString(If(bAnoCurto, "dd/MM/yy", "dd/MM/yyyy"), _oCultura)
+    End Function
+
+    ''' <summary>The time now as HH:mm:ss (iFormato 0, the only form the callers ask for).</summary>
+    Public Function HorarioAtual(Optional ByVal iFormato As Integer = 0) As String
+        Return Date.Now.ToString("HH:mm:ss", _oCultura)
+    End Function
+
+    ''' <summary>The days from dInicio to dFim, negative when dFim comes first.</summary>
+    Public Function DifData(ByVal dInicio As Date, ByVal dFim As Date) As Integer
+        Return CInt((dFim.Date - dInicio.Date).TotalDays)
     End Function
 
 End Class

@@ -17,4 +17,9 @@ Public Class LogSistema
         End Try
     End Sub
 
+    ''' <summary>The same entry as LogSimples, under the name the reports call.</summary>
+    Public Sub LogSistema(ByVal sTexto As String)
+        LogSimples(sTexto)
+    End Sub
+
 End Class

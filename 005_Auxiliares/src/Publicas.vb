@@ -49,4 +49,46 @@ Public Module Publicas
         Nexus
     End Enum
 
+    ''' <summary>
+    ''' One file over FTP: "A" sends sArquivo into the folder sHost, "B" brings the file of the same name
+    ''' from sHost into sArquivo, "C" deletes that file on the server. sHost is the server address with
+    ''' its folder ("ftp://" is added when missing); bPassivo sets passive mode. False, with the
+    ''' server's answer shown, when the transfer fails.
+    ''' </summary>
+    Public Function FtpFile(ByVal sTipo As String, ByVal sHost As String, ByVal sUsuario As String, ByVal sSenha As String, ByVal sArquivo As String, ByVal bPassivo As Boolean) As Boolean
+        Try
+            Dim sRemoto As String = ("" & sHost).Trim
+            If sRemoto.IndexOf("://") < 0 Then sRemoto = "ftp://" & sRemoto
+            objAUX.AjeitaPath(sRemoto, "/")
+            Dim oPedido As Net.FtpWebRequest = CType(Net.WebRequest.Create(sRemoto & IO.Path.GetFileName(sArquivo)), Net.FtpWebRequest)
+            oPedido.Credentials = New Net.NetworkCredential(sUsuario, sSenha)
+            oPedido.UsePassive = bPassivo
+            oPedido.UseBinary = True
+            oPedido.KeepAlive = False
+            Select Case sTipo.ToUpper
+                Case "A"
+                    oPedido.Method = Net.WebRequestMethods.Ftp.UploadFile
+                    Dim aDados() As Byte = IO.File.ReadAllBytes(sArquivo)
+                    Using oEnvio As IO.Stream = oPedido.GetRequestStream()
+                        oEnvio.Write(aDados, 0, aDados.Length)
+                    End Using
+                    oPedido.GetResponse().Close()
+                Case "B"
+                    oPedido.Method = Net.WebRequestMethods.Ftp.DownloadFile
+                    Using oResposta As Net.WebResponse = oPedido.GetResponse(), oArquivo As IO.FileStream = IO.File.Create(sArquivo)
+                        oResposta.GetResponseStream().CopyTo(oArquivo)
+                    End Using
+                Case "C"
+                    oPedido.Method = Net.WebRequestMethods.Ftp.DeleteFile
+                    oPedido.GetResponse().Close()
+                Case Else
+                    Return False
+            End Select
+            Return True
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Erro FtpFile", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
+        End Try
+    End Function
+
 End Module

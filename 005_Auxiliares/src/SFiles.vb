@@ -32,4 +32,39 @@ Public Class SFiles
         oArquivo.Flush()
     End Sub
 
+    ''' <summary>
+    ''' Opens the existing sArquivo for reading and writing in oArquivo, trying again for up to
+    ''' iEspera milliseconds while the file is in use; bFim tells whether it is empty. False when
+    ''' it cannot be opened.
+    ''' </summary>
+    Public Function AbrirArquivo(ByVal sArquivo As String, ByRef oArquivo As FileStream, ByVal iEspera As Integer, ByRef bFim As Boolean) As Boolean
+        Dim dLimite As Date = Date.Now.AddMilliseconds(iEspera)
+        Do
+            Try
+                oArquivo = New FileStream(sArquivo, FileMode.Open, FileAccess.ReadWrite, FileShare.Read)
+                bFim = (oArquivo.Length = 0)
+                Return True
+            Catch ex As IOException When Date.Now < dLimite AndAlso File.Exists(sArquivo)
+                Threading.Thread.Sleep(100)
+            Catch ex As Exception
+                oArquivo = Nothing
+                Return False
+            End Try
+        Loop
+    End Function
+
+    ''' <summary>
+    ''' Deletes the files of sMascara (folder and pattern) written more than iDias days before
+    ''' sData (yyyyMMdd; empty is today); cTipo "1" compares their creation date instead.
+    ''' </summary>
+    Public Sub EliminaLogs(ByVal sMascara As String, ByVal cTipo As Char, ByVal sData As String, ByVal iDias As Integer)
+        Dim sPasta As String = Path.GetDirectoryName(sMascara)
+        Dim dLimite As Date = If(String.IsNullOrEmpty(sData), Date.Today, New Data().SToD(sData)).AddDays(-iDias)
+        If sPasta = String.Empty Then sPasta = "."
+        If Not Directory.Exists(sPasta) Then Return
+        For Each sArquivo As String In Directory.GetFiles(sPasta, Path.GetFileName(sMascara))
+            If If(cTipo = "1"c, File.GetCreationTime(sArquivo), File.GetLastWriteTime(sArquivo)) < dLimite Then File.Delete(sArquivo)
+        Next
+    End Sub
+
 End Class

@@ -50,4 +50,15 @@ Public Class SMessages
         End Select
     End Function
 
+    ''' <summary>The answers SvMsgBox's buttons give, by position, written into sRetornos as numbers.</summary>
+    Public Enum Botoes
+        Botao2 = DialogResult.Yes
+        Botao3 = DialogResult.No
+    End Enum
+
+    ''' <summary>The message's alignment, as SvMsgBox takes it.</summary>
+    Public Enum LabelAlign
+        MiddleCenter = ContentAlignment.MiddleCenter
+    End Enum
+
 End Class

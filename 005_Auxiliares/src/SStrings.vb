@@ -61,4 +61,24 @@ Public Class SStrings
         Return ("" & sLista).Split({sSeparador}, StringSplitOptions.RemoveEmptyEntries).Contains("" & sTexto)
     End Function
 
+    ''' <summary>iTamanho spaces.</summary>
+    Public Function Space(ByVal iTamanho As Integer) As String
+        Return New String(" "c, Math.Max(iTamanho, 0))
+    End Function
+
+    ''' <summary>sTexto written iVezes times in a row.</summary>
+    Public Function Replicate(ByVal sTexto As String, ByVal iVezes As Integer) As String
+        Return String.Concat(Enumerable.Repeat("" & sTexto, Math.Max(iVezes, 0)))
+    End Function
+
+    ''' <summary>
+    ''' The number in sValor (comma or point for decimals) with iCasas decimals and a point as the
+    ''' separator, as the data files take it; with iTamanho above 0, filled on the left with cCaracter.
+    ''' </summary>
+    Public Function SetPoint(ByVal sValor As String, ByVal iCasas As Integer, ByVal iTamanho As Integer, ByVal cCaracter As Char) As String
+        Dim sRet As String = CDec(Val(("" & sValor).Trim.Replace(",", "."))).ToString("F" & Math.Max(iCasas, 0), Globalization.CultureInfo.InvariantCulture)
+        If iTamanho > 0 Then sRet = sRet.PadLeft(iTamanho, cCaracter)
+        Return sRet
+    End Function
+
 End Class

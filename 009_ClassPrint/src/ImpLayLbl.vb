@@ -233,8 +233,8 @@ Public Class ImpLayLbl
             bTeste = (sAuxiliar.ToUpper = "S")
 
             '*** Pega Configuração de Impressão no Ambiente Correto
-            ProPublicas.Configuracao(wTela, "Etiqueta", "Saida da Impressora", sSaidaImp, ProPublicas.ConfiguracaoEnum.vParamIni, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
-            ProPublicas.Configuracao(wTela, "Etiqueta", "Debug", sModoDebug, ProPublicas.ConfiguracaoEnum.vParamIni, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
+            ProPublicas.Configuracao(wTela, "Etiqueta", "Saida da Impressora", sSaidaImp, ProPublicas.ConfiguracaoEnum.SeteShop, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
+            ProPublicas.Configuracao(wTela, "Etiqueta", "Debug", sModoDebug, ProPublicas.ConfiguracaoEnum.SeteShop, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
             If sSaidaImp.Trim.Length <= 0 Then
                 Throw New Exception("ImprimeEtq -> Chave : 'Saida da Impressora' da Seção: 'Etiqueta', Não definida em 7Shop.ini ")
             End If
@@ -386,8 +386,8 @@ Public Class ImpLayLbl
             sCfgLay = sCfgLay + "etiqueta.ini" 'Agrega o nome do arquivo de Layout
 
             '*** Pega Configuração de Impressão no Ambiente Correto
-            ProPublicas.Configuracao(wTela, "Etiqueta", "Saida da Impressora", sSaidaImp, ProPublicas.ConfiguracaoEnum.vParamIni, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
-            ProPublicas.Configuracao(wTela, "Etiqueta", "Debug", sModoDebug, ProPublicas.ConfiguracaoEnum.vParamIni, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
+            ProPublicas.Configuracao(wTela, "Etiqueta", "Saida da Impressora", sSaidaImp, ProPublicas.ConfiguracaoEnum.SeteShop, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
+            ProPublicas.Configuracao(wTela, "Etiqueta", "Debug", sModoDebug, ProPublicas.ConfiguracaoEnum.SeteShop, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
             If sSaidaImp.Trim.Length <= 0 Then
                 Throw New Exception("ImprimeEtq -> Chave : 'Saida da Impressora' da Seção: 'Etiqueta', Não definida em 7Shop.ini ")
             End If
@@ -536,8 +536,8 @@ Public Class ImpLayLbl
             sCfgLay = CurDir() & "\Etiqueta.ini" 'Agrega o nome do arquivo de Layout
 
             '*** Checa qual o destino da Impressão(Pode ser arquivo, LPT.. etc)
-            ProPublicas.Configuracao(wTela, "Etiqueta", "Saida da Impressora", sSaidaImp, ProPublicas.ConfiguracaoEnum.vParamIni, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
-            ProPublicas.Configuracao(wTela, "Etiqueta", "Debug", sModoDebug, ProPublicas.ConfiguracaoEnum.vParamIni, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
+            ProPublicas.Configuracao(wTela, "Etiqueta", "Saida da Impressora", sSaidaImp, ProPublicas.ConfiguracaoEnum.SeteShop, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
+            ProPublicas.Configuracao(wTela, "Etiqueta", "Debug", sModoDebug, ProPublicas.ConfiguracaoEnum.SeteShop, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
             If sSaidaImp.Trim.Length <= 0 Then
                 Throw New Exception("ImprimeEtq -> Chave : 'Saida da Impressora' da Seção: 'Etiqueta', Não definida em 7Shop.ini ")
             End If
@@ -664,8 +664,8 @@ Public Class ImpLayLbl
             sCfgLay = CurDir() & "\Etiqueta.ini" 'Agrega o nome do arquivo de Layout
 
             '*** Checa qual o destino da Impressão(Pode ser arquivo, LPT.. etc)
-            ProPublicas.Configuracao(wTela, "Etiqueta", "Saida da Impressora", sSaidaImp, ProPublicas.ConfiguracaoEnum.vParamIni, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
-            ProPublicas.Configuracao(wTela, "Etiqueta", "Debug", sModoDebug, ProPublicas.ConfiguracaoEnum.vParamIni, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
+            ProPublicas.Configuracao(wTela, "Etiqueta", "Saida da Impressora", sSaidaImp, ProPublicas.ConfiguracaoEnum.SeteShop, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
+            ProPublicas.Configuracao(wTela, "Etiqueta", "Debug", sModoDebug, ProPublicas.ConfiguracaoEnum.SeteShop, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
             If sSaidaImp.Trim.Length <= 0 Then
                 Throw New Exception("ImprimeEtq -> Chave : 'Saida da Impressora' da Seção: 'Etiqueta', Não definida em 7Shop.ini ")
             End If

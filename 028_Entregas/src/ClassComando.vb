@@ -8,7 +8,7 @@ Imports Almevik
 ''' </summary>
 Public Class ClassComando
 
-    Private Shared _oData As Auxiliares.Data
+    Private Shared _oData As New Auxiliares.Data
 
     ''' <summary>
     ''' Sets all five delivery fields on every call. An empty argument writes NULL, which clears
@@ -488,6 +488,20 @@ Public Class ClassComando
             Return sValor
         End If
         Return sValor.Replace("'", "''")
+
+    End Function
+
+    ''' <summary>
+    ''' An active user marked as deliverer (FLG_ENTREGADOR 'S'). Parameter: @CODENTREGADOR.
+    ''' </summary>
+    Public Shared Function Entregador() As String
+
+        Entregador = " SELECT COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA " & vbCrLf &
+                     " FROM TB_USUARIO_SISTEMA (NOLOCK) " & vbCrLf &
+                     " WHERE " & vbCrLf &
+                     " COD_USUARIO_SISTEMA = @CODENTREGADOR AND " & vbCrLf &
+                     " FLG_ENTREGADOR = 'S' AND " & vbCrLf &
+                     " ISNULL(ST_REG, 'A') = 'A' " & vbCrLf
 
     End Function
 

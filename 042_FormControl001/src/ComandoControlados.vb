@@ -156,7 +156,7 @@ Public Class ComandoControlados
                 "  '" & SqlTexto(strControlado._sDscLista) & "',        " & vbCrLf &
                 "  '" & strControlado._cFlgBMPO & "',         " & vbCrLf &
                 "  '" & strControlado._cFlgMensal & "',       " & vbCrLf &
-                "  '" & SqlTexto(strControlado._sQtdPadrao) & "',       " & vbCrLf &
+                "  '" & SqlTexto(strControlado._sQtdPadrao.Replace(",", ".")) & "',       " & vbCrLf &
                 "  '" & strControlado._cFlgSNGPC & "',        " & vbCrLf &
                 "        GETDATE() )             " & vbCrLf
             str += " END " & vbCrLf &

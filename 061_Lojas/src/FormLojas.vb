@@ -162,9 +162,9 @@ Public Class FormLojas
                     ' today.
                     If sCodLoja <> Trim(CodigoTextBox.Text) Then
                         If drEmpresa IsNot Nothing Then
-                            Registra_Ocor("Deletou Loja " + My.Computer.Name + vbNewLine + Trim(CodigoTextBox.Text), _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "E", sCodLoja, sUser, Nothing)
+                            Registra_Ocor("Deletou Loja " + My.Computer.Name + vbNewLine + Trim(CodigoTextBox.Text), _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "E", sCodLoja, Almevik.ProPublicas.sUser, Nothing)
                         Else
-                            Registra_Ocor("Deletou Loja " + My.Computer.Name + vbNewLine + Trim(CodigoTextBox.Text), _oData.DToS(Date.Now), sCodLoja, "E", sCodLoja, sUser, Nothing)
+                            Registra_Ocor("Deletou Loja " + My.Computer.Name + vbNewLine + Trim(CodigoTextBox.Text), _oData.DToS(Date.Now), sCodLoja, "E", sCodLoja, Almevik.ProPublicas.sUser, Nothing)
                         End If
                     End If
                     _oMsg.Refresh()

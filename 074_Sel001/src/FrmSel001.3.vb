@@ -153,7 +153,7 @@ Partial Public Class FrmSel001
 
                 oSalvando.dValoripi = Val(ValorIpiTextBox.Text.Replace(",", "."))
 
-                oSelecionado.sVencimento = IIf(Trim(VencimentoMaskedTextBox.Text.Replace("/", "").Trim()) = "", String.Empty, _oData.CToS(VencimentoMaskedTextBox.Text))
+                oSalvando.sVencimento = IIf(Trim(VencimentoMaskedTextBox.Text.Replace("/", "").Trim()) = "", String.Empty, _oData.CToS(VencimentoMaskedTextBox.Text))
                 ' The chosen promotion is used for one selection only. Clearing drPromo keeps it
                 ' from carrying over to the next row unless it is picked again.
                 If drPromo IsNot Nothing AndAlso Trim(drPromo.Item("cod_promocao").ToString()) <> String.Empty Then
@@ -179,11 +179,11 @@ Partial Public Class FrmSel001
                     Orcamentos = "N"
                 End If
 
-                ' When the shared selection has neither sales nor quotes marked but carries a
-                ' sales start or end date, the row is marked as sales.
-                If oSelecionado.bVenda = False AndAlso oSelecionado.bOrcamento = False Then
-                    If oSelecionado.sVendade IsNot Nothing AndAlso oSelecionado.sVendade <> String.Empty OrElse _
-                       oSelecionado.sVendaate IsNot Nothing AndAlso oSelecionado.sVendaate <> String.Empty Then
+                ' When the row has neither sales nor quotes marked but carries a sales start or
+                ' end date, it is marked as sales.
+                If oSalvando.bVenda = False AndAlso oSalvando.bOrcamento = False Then
+                    If oSalvando.sVendade IsNot Nothing AndAlso oSalvando.sVendade <> String.Empty OrElse _
+                       oSalvando.sVendaate IsNot Nothing AndAlso oSalvando.sVendaate <> String.Empty Then
                         oSalvando.bVenda = True
                         vendas = "S"
                     End If

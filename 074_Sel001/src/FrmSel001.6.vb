@@ -521,7 +521,7 @@ Partial Public Class FrmSel001
 
             'cadeado de orcamento
             If OrcamentosRadioButton.Enabled = True Then
-                Call Configuracao(Me, "GERAL", "Grava Orcamento", varRetorno2, ConfiguracaoEnum.ConfigSimNao, String.Empty, sCodLoja, Auxiliar.TipoConexao.SERVIDOR, "R")
+                Call Configuracao(Me, "GERAL", "Grava Orcamento", varRetorno2, ConfiguracaoEnum.Valnevik, String.Empty, sCodLoja, Auxiliar.TipoConexao.SERVIDOR, "R")
                 ' Anything but "S" locks quotes off and falls back to sales. In case I
                 ' VendasRadioButton is itself disabled, so the result is a checked but disabled
                 ' sales button.

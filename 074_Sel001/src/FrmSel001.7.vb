@@ -82,7 +82,7 @@ Partial Public Class FrmSel001
             Dim bPesq As Boolean = False
             selecionarProduto = String.Empty
             PsqProduto(sDescricao, String.Empty, "A", GC, drPesquisa, sCodLoja,
-                       1, bPesquisou, bTecnica, "P", True, bPesq)
+                       1, bPesquisou, _bTecnica, "P", True, bPesq)
             If drPesquisa IsNot Nothing Then
                 ' se encontrou
                 selecionarProduto = drPesquisa.Item("DSC_Produto")
@@ -129,9 +129,9 @@ Partial Public Class FrmSel001
             ' earlier pick. It is set only when a row is chosen.
             sCodFab = String.Empty
             ' lê o banco e coloca no dataTatble
-            GC.CommandText = StringConexao.Fabricante(sFabri:=FabricanteTextBox.Text,
-                                                      sStatus:="S", bbloq:=False, bGrupo:=True)
-            If oADOSeven.GenericReadSql(dtFabricante, GC, "FABRICANTE", bComTrava:=True) Then
+            GC.CommandText = StringConexao.Fabricante(sPesquisa:=FabricanteTextBox.Text,
+                                                      cTipo:="S")
+            If oADOSeven.GenericReadSql(dtFabricante, GC, "FABRICANTE", bTimer:=True) Then
                 If dtFabricante.Rows.Count > 0 Then
                     ' se encontrou pela menos um faricnate
                     FechaShow(oMsg)
@@ -190,7 +190,7 @@ Partial Public Class FrmSel001
             ' GC is shared by the form and this query takes no parameters, so parameters left from
             ' an earlier command are removed.
             GC.Parameters.Clear()
-            If oADOSeven.GenericReadSql(dtFabricante, GC, "DETALHE", bComTrava:=True) Then
+            If oADOSeven.GenericReadSql(dtFabricante, GC, "DETALHE", bTimer:=True) Then
                 FechaShow(oMsg)
                 ' o ideal fosse aproveitar o dataTable que está preenchido na tela
                 drPesquisa = Browse.BrowseTable(dtFabricante, "DETALHE", "G")
@@ -277,7 +277,7 @@ Partial Public Class FrmSel001
                 oSelecionado.dEmb <> 100 OrElse
                 oSelecionado.dMin <> 100 OrElse
                 oSelecionado.dValoripi > 0 OrElse
-                oSelecionado.cCurva <> 0 OrElse
+                AscW(oSelecionado.cCurva) <> 0 OrElse
                 oSelecionado.sDescricaode <> String.Empty OrElse
                 oSelecionado.sDescricaoate <> String.Empty OrElse
                 oSelecionado.sSubstancia <> String.Empty OrElse

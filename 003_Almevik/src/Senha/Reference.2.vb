@@ -16,15 +16,6 @@ Namespace Senha
     ''' operation.
     ''' </summary>
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1055.0")>  _
-    Public Delegate Sub ConectarCompletedEventHandler(ByVal sender As Object, ByVal e As ConectarCompletedEventArgs)
-    
-    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1055.0")>  _
-    Public Delegate Sub RetornaSenhaCompletedEventHandler(ByVal sender As Object, ByVal e As RetornaSenhaCompletedEventArgs)
-    
-    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1055.0")>  _
-    Public Delegate Sub SenForcCompletedEventHandler(ByVal sender As Object, ByVal e As SenForcCompletedEventArgs)
-    
-    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1055.0")>  _
     Public Delegate Sub SenForcDelCompletedEventHandler(ByVal sender As Object, ByVal e As SenForcDelCompletedEventArgs)
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1055.0")>  _

@@ -7,15 +7,16 @@ using System.Linq;
 using System.Text;
 using System.Threading;
 using Auxiliares;
-using Auxiliares.Auxiliar;
-using Auxiliares.Publicas;
+using static Auxiliares.Auxiliar;
+using static Auxiliares.Publicas;
 using clsIntegracoes.Forms;
 using IntegracaoERP;
 using IntegracaoERP.Conexao;
 using IntegracaoERP.Comandos;
+using clsIntegracaoERP;
 using Nexus.Conexao;
 using Nexus.JSON;
-using Nexus.JSON.Vendas;
+using static Nexus.JSON.Vendas;
 
 namespace Nexus
 {

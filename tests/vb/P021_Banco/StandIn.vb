@@ -53,7 +53,12 @@ Namespace P021Banco
             SyncLock Me
                 If Not bEstruturado Then
                     Dim oDados As New Util.Server With {.sIP = "127.0.0.1," & Porta, .sPorta = CStr(Porta), .sUser = "sa", .sPWD = "senha", .sBD = Loja, .iTimer = 60}
+                    ' The structure is built as at the program's first start: no company row read yet
+                    ' (Script.Reducao takes the UF default from it), whatever an earlier test left there.
+                    Dim drEmpresa As DataRow = Auxiliares.Publicas.drEmpresa
+                    Auxiliares.Publicas.drEmpresa = Nothing
                     bEstruturado = Util.VerificaBanco(Nothing, oDados, Auxiliares.Auxiliar.TipoConexao.Local, True, "", "N", "")
+                    Auxiliares.Publicas.drEmpresa = drEmpresa
                 End If
                 Return bEstruturado
             End SyncLock

@@ -1,5 +1,6 @@
 using Auxiliares;
 using IntegracaoERP.Comandos;
+using clsIntegracaoERP;
 using Npgsql;
 using System;
 using System.Collections.Generic;
@@ -514,27 +515,27 @@ namespace IntegracaoERP.Conexao
                                         oResult[iRowIndex].TimeOutProdutos = Convert.ToInt32(sValor);
                                         break;
                                     case "BDBANCO":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sBanco = sValor;
                                         break;
                                     case "BDHOST":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sHost = sValor;
                                         break;
                                     case "BDPORTA":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sPorta = sValor;
                                         break;
                                     case "BDSCHEMA":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sSchema = sValor;
                                         break;
                                     case "BDSENHA":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sSenha = sValor;
                                         break;
                                     case "BDUSUARIO":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sUsuario = sValor;
                                         break;
                                     case "TIMEOUTVENDAS":
@@ -956,27 +957,27 @@ namespace IntegracaoERP.Conexao
                                         oResult[iRowIndex].TimeOutProdutos = Convert.ToInt32(sValor);
                                         break;
                                     case "BDBANCO":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sBanco = sValor;
                                         break;
                                     case "BDHOST":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sHost = sValor;
                                         break;
                                     case "BDPORTA":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sPorta = sValor;
                                         break;
                                     case "BDSCHEMA":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sSchema = sValor;
                                         break;
                                     case "BDSENHA":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sSenha = sValor;
                                         break;
                                     case "BDUSUARIO":
-                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new Conexao.DadosBancoIntegracoes();
+                                        if (oResult[iRowIndex].oDadosBancoIntegracoes == null) oResult[iRowIndex].oDadosBancoIntegracoes = new DadosBancoIntegracoes();
                                         oResult[iRowIndex].oDadosBancoIntegracoes.sUsuario = sValor;
                                         break;
                                     case "TIMEOUTVENDAS":

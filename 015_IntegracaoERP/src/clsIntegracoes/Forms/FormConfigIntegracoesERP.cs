@@ -210,7 +210,7 @@ namespace clsIntegracoes.Forms
                         switch (clsEnum.ToEnumFromString<Publicas.enumERPParceiros>(sDscIntegracao))
                         {
                             //AQUI DA PARA INICIALIZAR ALGUMAS VARIAVEIS
-                            case Publicas.enumERPParceiros.NEXUS:
+                            case Publicas.enumERPParceiros.Nexus:
                                 // Codigo is the enum's description, not its name.
                                 sCodIntegracao = clsEnum.ToDescriptionFromEnum(clsEnum.ToEnumFromString<Publicas.enumERPParceiros>(sDscIntegracao));
                                 break;
@@ -318,7 +318,7 @@ namespace clsIntegracoes.Forms
             switch (clsEnum.ToEnumFromString<Publicas.enumERPParceiros>(sDscIntegracao))
             {
 
-                case Publicas.enumERPParceiros.NEXUS:
+                case Publicas.enumERPParceiros.Nexus:
                     if (oIntegracoesCadastradas != null)
                         iPos = oIntegracoesCadastradas.FindIndex(oItem => oItem.Descricao == sDscIntegracao);
 
@@ -794,7 +794,7 @@ namespace clsIntegracoes.Forms
             // tEdit_NX_TimeOutVendas
             // 
             this.tEdit_NX_TimeOutVendas.Decimais = 0;
-            this.tEdit_NX_TimeOutVendas.InputType = global::ZenreRa.TEdit._ITipo.Int;
+            this.tEdit_NX_TimeOutVendas.InputType = global::ZenreRa.TEdit._ITipo.Integer;
             this.tEdit_NX_TimeOutVendas.Location = new System.Drawing.Point(416, 35);
             this.tEdit_NX_TimeOutVendas.MaxLength = 8;
             this.tEdit_NX_TimeOutVendas.Name = "tEdit_NX_TimeOutVendas";
@@ -818,7 +818,7 @@ namespace clsIntegracoes.Forms
             // tEdit_NX_TimeOutProdutos
             // 
             this.tEdit_NX_TimeOutProdutos.Decimais = 0;
-            this.tEdit_NX_TimeOutProdutos.InputType = global::ZenreRa.TEdit._ITipo.Int;
+            this.tEdit_NX_TimeOutProdutos.InputType = global::ZenreRa.TEdit._ITipo.Integer;
             this.tEdit_NX_TimeOutProdutos.Location = new System.Drawing.Point(137, 35);
             this.tEdit_NX_TimeOutProdutos.MaxLength = 8;
             this.tEdit_NX_TimeOutProdutos.Name = "tEdit_NX_TimeOutProdutos";

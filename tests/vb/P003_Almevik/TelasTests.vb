@@ -1,0 +1,109 @@
+Imports System.Windows.Forms
+Imports Almevik
+Imports Xunit
+
+Namespace P003
+
+    ''' <summary>
+    ''' The picker screens other parts open and read back: the period (FormDat002) and the list
+    ''' browser (FormbrowsePrd), driven through their own key handlers while shown as dialogs.
+    ''' </summary>
+    Public Class TelasTests
+        Implements IDisposable
+
+        Public Sub New()
+            Dim dt As New DataTable
+            dt.Columns.Add("DTA_FATURAMENTO", GetType(Date))
+            Auxiliares.Publicas.drEmpresa = dt.Rows.Add(New Date(2024, 3, 15))
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Auxiliares.Publicas.drEmpresa = Nothing
+        End Sub
+
+        Private Shared Function Periodo(ByVal responder As Action(Of Form)) As FormDat002
+            Dim oForm As New FormDat002
+            Tela.Durante(Function() oForm.ShowDialog(), responder)
+            Return oForm
+        End Function
+
+        <Fact>
+        Public Sub PeriodoDigitadoVoltaComoAnoMesDia()
+            Dim oForm = Periodo(Sub(f)
+                                    Tela.Controle(Of MaskedTextBox)(f, "InicioMaskedTextBox").Text = "01/03/2024"
+                                    Dim oFinal = Tela.Controle(Of MaskedTextBox)(f, "FinalMaskedTextBox")
+                                    oFinal.Text = "15/03/2024"
+                                    Tela.Tecla(oFinal, Keys.Enter)
+                                End Sub)
+            Assert.False(oForm._bF9)
+            Assert.Equal("20240301", oForm.sDtInicio)
+            Assert.Equal("20240315", oForm.sDtFinal)
+        End Sub
+
+        <Fact>
+        Public Sub PeriodoAbreNoDiaDoFaturamentoEF9Cancela()
+            Dim sAberto As String = Nothing
+            Dim oForm = Periodo(Sub(f)
+                                    sAberto = Tela.Controle(Of MaskedTextBox)(f, "FinalMaskedTextBox").Text
+                                    Tela.Tecla(f, Keys.F9)
+                                End Sub)
+            Assert.Equal("15/03/2024", sAberto)
+            Assert.True(oForm._bF9)
+            Assert.Equal(String.Empty, oForm.sDtInicio)
+        End Sub
+
+        <Fact>
+        Public Sub PeriodoAcimaDoLimiteNaoFecha()
+            Dim sAviso As String = Nothing
+            Dim oForm As New FormDat002 With {._iMaxDia = 10}
+            Tela.Durante(Function() oForm.ShowDialog(),
+                         Sub(f)
+                             If f Is oForm AndAlso sAviso Is Nothing Then
+                                 Tela.Controle(Of MaskedTextBox)(f, "InicioMaskedTextBox").Text = "01/03/2024"
+                                 Dim oFinal = Tela.Controle(Of MaskedTextBox)(f, "FinalMaskedTextBox")
+                                 oFinal.Text = "15/03/2024"
+                                 sAviso = ""
+                                 Tela.Tecla(oFinal, Keys.Enter)
+                                 Tela.Tecla(f, Keys.F9)
+                             ElseIf f IsNot oForm Then
+                                 sAviso = f.Text
+                                 f.Close()
+                             End If
+                         End Sub)
+            Assert.Equal("Atenção", sAviso)
+            Assert.Equal(String.Empty, oForm.sDtFinal)
+        End Sub
+
+        <Fact>
+        Public Sub ListaDevolveALinhaEscolhidaComEnter()
+            Dim dt As New DataTable
+            dt.Columns.Add("COD_LOJA")
+            dt.Columns.Add("DSC_LOJA")
+            dt.Rows.Add("0001", "CENTRO")
+            dt.Rows.Add("0002", "BAIRRO")
+            Dim oBrowse As New FormbrowsePrd
+            Dim drEscolha = Tela.Durante(Function() oBrowse.BrowseTable(dt, "Lojas", "L"),
+                                         Sub(f)
+                                             Dim oGrade = Tela.Controle(Of DataGridView)(f, "DataGrid")
+                                             oGrade.CurrentCell = oGrade.Rows(1).Cells("DSC_LOJA")
+                                             Tela.Tecla(oGrade, Keys.Enter)
+                                         End Sub)
+            Assert.Same(dt.Rows(1), drEscolha)
+            Assert.False(oBrowse._bEsc)
+        End Sub
+
+        <Fact>
+        Public Sub ListaComEscNaoDevolveNada()
+            Dim dt As New DataTable
+            dt.Columns.Add("COD_LOJA")
+            dt.Columns.Add("DSC_LOJA")
+            dt.Rows.Add("0001", "CENTRO")
+            Dim oBrowse As New FormbrowsePrd
+            Assert.Null(Tela.Durante(Function() oBrowse.BrowseTable(dt, "Lojas", "L"),
+                                     Sub(f) Tela.Tecla(Tela.Controle(Of DataGridView)(f, "DataGrid"), Keys.Escape)))
+            Assert.True(oBrowse._bEsc)
+        End Sub
+
+    End Class
+
+End Namespace
