@@ -79,6 +79,11 @@ Namespace P043
             oForm.BeginInvoke(New Action(Sub() Controle(Of Button)(oForm, sBotao).PerformClick()))
         End Sub
 
+        ''' <summary>The key pressed on the control, through its own key handling, once the step has returned.</summary>
+        Public Shared Sub Tecla(ByVal oControle As Control, ByVal eTecla As Keys)
+            oControle.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oControle, {New KeyEventArgs(eTecla)})))
+        End Sub
+
     End Class
 
 End Namespace
