@@ -90,7 +90,11 @@ namespace Tests.P015
                 { UseShellExecute = false, RedirectStandardOutput = true });
                 Assert.Contains("listening", oSql.StandardOutput.ReadLine());
                 var oDados = new Conexao.Util.Server { sIP = "127.0.0.1," + PortaSql, sPorta = PortaSql.ToString(), sUser = "sa", sPWD = "senha", sBD = Loja, iTimer = 120 };
+                // Built as at a first start: no company row yet (Script.Reducao reads its UF), whatever an earlier test left.
+                var drEmpresa = Auxiliares.Publicas.drEmpresa;
+                Auxiliares.Publicas.drEmpresa = null;
                 Assert.True(Conexao.Util.VerificaBanco(null, oDados, Auxiliar.TipoConexao.Local, true, "", "N", ""));
+                Auxiliares.Publicas.drEmpresa = drEmpresa;
                 EscreverCfg(true);
             }
             catch

@@ -41,7 +41,11 @@ namespace Tests.P020
             Assert.Contains("listening", oProcesso.StandardOutput.ReadLine());
 
             var oDados = new Util.Server { sIP = "127.0.0.1," + iPorta, sPorta = iPorta.ToString(), sUser = "sa", sPWD = "senha", sBD = "LOJA", iTimer = 60 };
+            // Built as at a first start: no company row yet (Script.Reducao reads its UF), whatever an earlier test left.
+            var drEmpresa = Auxiliares.Publicas.drEmpresa;
+            Auxiliares.Publicas.drEmpresa = null;
             Assert.True(Util.VerificaBanco(null, oDados, Auxiliar.TipoConexao.Local, true, "", "N", ""));
+            Auxiliares.Publicas.drEmpresa = drEmpresa;
             object oCn = null;
             Assert.True(new ADOSeven.GenericSql().GenericConnect(ref oCn, "127.0.0.1," + iPorta, iPorta, "sa", "senha", "LOJA", 30, false));
             Conexao = (SqlConnection)oCn;
