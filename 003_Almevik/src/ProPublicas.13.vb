@@ -428,6 +428,17 @@ Sai:
         Valnevik = 7
         Cobranca = 8
         Comissao = 9
+        ' Other names callers give the program's own settings (FLG_TIPO 1, as FormSistema writes them)
+        ConfiguraçãoLocal = Apotheke
+        Indivudual = Apotheke
+        RetornarConfiguracao = Apotheke
+        Client_Regional = Apotheke
+        [String] = Apotheke
+        Ler = Apotheke
+        Funcionalidade = Apotheke
+        ConfigLocal = Apotheke
+        ConexaoSistema = Apotheke
+        ckSisRecursive = Apotheke
 
     End Enum
 

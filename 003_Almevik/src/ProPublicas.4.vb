@@ -224,7 +224,7 @@ Partial Public Class ProPublicas
     ''' sValorDefault is both input and output. It is trimmed, Nothing becomes empty, and a read
     ''' replaces it with the stored DSC_VALOR.
     ''' </summary>
-    Public Shared Sub Configuracao(ByVal wTela As IWin32Window, ByVal sSecao As String, ByVal sChave As String, ByRef sValorDefault As String, ByVal eTipoIni As ConfiguracaoEnum, ByVal sTerminal As String, ByVal sCodLoja As String, ByVal tpConexao As Auxiliar.TipoConexao, ByVal sTipo As String)
+    Public Shared Sub Configuracao(ByVal wTela As IWin32Window, ByVal sSecao As String, ByVal sChave As String, ByRef sValorDefault As String, Optional ByVal eTipoIni As ConfiguracaoEnum = ConfiguracaoEnum.Apotheke, Optional ByVal sTerminal As String = "", Optional ByVal sCodLoja As String = "", Optional ByVal tpConexao As Auxiliar.TipoConexao = Auxiliar.TipoConexao.Local, Optional ByVal sTipo As String = "R")
         Dim objConfig As New DataTable
         Dim objAdoSeven As New ADOSeven.GenericSql
         Dim tpServer As New Util.Server

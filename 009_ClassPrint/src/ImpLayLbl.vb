@@ -4,7 +4,7 @@ Imports Auxiliares.Publicas
 Imports Almevik
 
 ''' <summary>
-''' Builds printer command text for product labels from layout sections in etiqueta.ini (current
+''' Builds printer command text for product labels from layout sections in Etiqueta.ini (current
 ''' directory) and rows of a DataTable. It produces one label unit per unit of the row's QTD column
 ''' and sends each finished batch to the "Saida da Impressora" output.
 ''' </summary>
@@ -45,10 +45,10 @@ Public Class ImpLayLbl
 
             '*** Identifica o LBL(Ppla) correto a ser usado na Impressão ***'
             sPathLay = System.Environment.GetEnvironmentVariable("WINDIR") & "\7shop.ini"
-            ' etiqueta.ini is resolved against the process current directory, as are tempPrint.txt
+            ' Etiqueta.ini is resolved against the process current directory, as are tempPrint.txt
             ' and ETIQUETA.TXT below.
             sCfgLay = CurDir() & "\"  'Return Diretório local
-            sCfgLay = sCfgLay + "etiqueta.ini" 'Agrega o nome do arquivo de Layout
+            sCfgLay = sCfgLay + "Etiqueta.ini" 'Agrega o nome do arquivo de Layout
 
             '*** Checa qual o destino da Impressão(Pode ser arquivo, LPT.. etc)
             objINI.VarIni("Etiqueta", "Saida da Impressora", sSaidaImp, sPathLay, "R")
@@ -224,7 +224,7 @@ Public Class ImpLayLbl
             '*** Identifica o LBL(Ppla) correto a ser usado na Impressão ***'
             sPathLay = System.Environment.GetEnvironmentVariable("WINDIR") & "\7shop.ini"
             sCfgLay = CurDir() & "\"  'Return Diretório local
-            sCfgLay = sCfgLay + "etiqueta.ini" 'Agrega o nome do arquivo de Layout
+            sCfgLay = sCfgLay + "Etiqueta.ini" 'Agrega o nome do arquivo de Layout
 
             '*** Verifica se está em modo de Teste
             objINI.VarIni("Etiqueta", "Teste", sAuxiliar, sPathLay, "R")
@@ -383,7 +383,7 @@ Public Class ImpLayLbl
             '*** Identifica o LBL(Ppla) correto a ser usado na Impressão ***'
             sPathLay = System.Environment.GetEnvironmentVariable("WINDIR") & "\7shop.ini"
             sCfgLay = CurDir() & "\"  'Return Diretório local
-            sCfgLay = sCfgLay + "etiqueta.ini" 'Agrega o nome do arquivo de Layout
+            sCfgLay = sCfgLay + "Etiqueta.ini" 'Agrega o nome do arquivo de Layout
 
             '*** Pega Configuração de Impressão no Ambiente Correto
             ProPublicas.Configuracao(wTela, "Etiqueta", "Saida da Impressora", sSaidaImp, ProPublicas.ConfiguracaoEnum.SeteShop, String.Empty, ProPublicas.sCodLoja, oTipo, "R")
