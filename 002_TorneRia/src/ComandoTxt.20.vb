@@ -302,7 +302,7 @@ Partial Public Class ComandoTxt
                                             " TB_CONSUMIDOR_PRINC.COD_CLIENTE='" & Literal_Sql(sCodCliente) & "' AND " & vbCrLf &
                                             " TB_CONSUMIDOR_PRINC.COD_CONSUMIDOR=TB_CONSUMIDOR_SEC.COD_CONSUMIDOR_RELAC "
 
-                    If Publicas.objAUX.TestNumero(sCodConsumidor.Substring(0, 1)) Then
+                    If Auxiliares.Publicas.objAUX.TestNumero(sCodConsumidor.Substring(0, 1)) Then
                         Selecionar_Consumidor = Selecionar_Consumidor & "  AND TB_CONSUMIDOR_SEC.COD_DEPENDENTE= '" & Literal_Sql(sCodConsumidor) & "' "
                     Else
                         Selecionar_Consumidor = Selecionar_Consumidor & "  AND TB_CONSUMIDOR_SEC.NOME_CONSUMIDOR= '" & Literal_Sql(sCodConsumidor) & "' "
@@ -393,7 +393,7 @@ Partial Public Class ComandoTxt
                                                       " TB_CONSUMIDOR_SEC.FLAG_BLOQUEIO = 'B') AND " & vbCrLf &
                                                       " TB_CONSUMIDOR_PRINC.COD_CLIENTE='" & Literal_Sql(sCodCliente) & "'"
 
-                    If sPesquisa <> String.Empty AndAlso Publicas.objAUX.TestNumero(sPesquisa.Substring(0, 1)) Then
+                    If sPesquisa <> String.Empty AndAlso Auxiliares.Publicas.objAUX.TestNumero(sPesquisa.Substring(0, 1)) Then
                         Pesquisa_Sl001 = Pesquisa_Sl001 & " AND TB_CONSUMIDOR_SEC.COD_DEPENDENTE = '" & Literal_Sql(sPesquisa) & "'" & vbCrLf &
                                                           " ORDER BY TB_CONSUMIDOR_SEC.NOME_CONSUMIDOR"
                     Else
@@ -405,7 +405,7 @@ Partial Public Class ComandoTxt
                     Pesquisa_Sl001 = Pesquisa_Sl001 & " WHERE " & vbCrLf &
                                                       " TB_CONSUMIDOR_SEC.FLAG_BLOQUEIO = 'E' AND " & vbCrLf &
                                                       " TB_CONSUMIDOR_PRINC.COD_CLIENTE='" & Literal_Sql(sCodCliente) & "' "
-                    If sPesquisa <> String.Empty AndAlso Publicas.objAUX.TestNumero(sPesquisa.Substring(0, 1)) Then
+                    If sPesquisa <> String.Empty AndAlso Auxiliares.Publicas.objAUX.TestNumero(sPesquisa.Substring(0, 1)) Then
                         Pesquisa_Sl001 = Pesquisa_Sl001 & " AND TB_CONSUMIDOR_SEC.COD_DEPENDENTE = '" & Literal_Sql(sPesquisa) & "'" & vbCrLf &
                                                           " ORDER BY TB_CONSUMIDOR_SEC.NOME_CONSUMIDOR"
                     Else

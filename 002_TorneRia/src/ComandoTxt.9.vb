@@ -344,7 +344,7 @@ Partial Public Class ComandoTxt
                      & " TB_PRODUTO_ESTOQUE.COD_PRODUTO = TB_ITENS_MOVIMENTACAO.COD_PRODUTO AND " & vbNewLine _
                      & " TB_PRODUTO_ESTOQUE.COD_LOJA = TB_ITENS_MOVIMENTACAO.COD_LOJA " & vbNewLine _
                      & " LEFT OUTER JOIN TB_USUARIO_SISTEMA ON " & vbNewLine _
-                     & " TB_USUARIO_SISTEMA.COD_USUARIO_SISTEM = TB_ITENS_MOVIMENTACAO.COD_VENDEDOR " & vbNewLine _
+                     & " TB_USUARIO_SISTEMA.COD_USUARIO_SISTEMA = TB_ITENS_MOVIMENTACAO.COD_VENDEDOR " & vbNewLine _
                      & " WHERE " & vbNewLine _
                      & " TB_ITENS_MOVIMENTACAO.FLG_MOVIMENTACAO = 'V' AND " & vbNewLine _
                      & " TB_DADOS_VENDAS.NRO_VENDA = @NROVENDA AND " & vbNewLine _

@@ -17,7 +17,7 @@ Public Class Diversos
     Private Shared envFileString As String
     Private Shared SysDirString As String
     Private Shared winDirString As String = String.Empty
-    Private Shared oFuncao As New Auxiliares.SFuncoes
+    Private Shared oFuncao As New SFuncoes
 #End Region
 #Region " Criptografia "
     Public Shared Function Decrypt(ByVal data As String) As String

@@ -447,7 +447,7 @@ TESTE2:         decSaldo = dSoma - decAVista
             End With
             If adoGenericSql.GenericReadSql(dtDebito, command, "Debito", Nothing, True) Then
                 ' A NULL DEBITO counts as zero.
-                debito = Auxiliar.GetValueDBNull(dtDebito.Rows(0)("DEBITO"), 0)
+                debito = Diversos.GetValueDBNull(dtDebito.Rows(0)("DEBITO"), 0)
             End If
 
             CommandText = ComandoTxt.Debito_Cliente("B")
@@ -468,7 +468,7 @@ TESTE2:         decSaldo = dSoma - decAVista
 
 
             If adoGenericSql.GenericReadSql(dtDebito, command, "DEBITO", Nothing, True) Then
-                debito = debito + Auxiliar.GetValueDBNull(dtDebito.Rows(0)("DEBITO"), 0)
+                debito = debito + Diversos.GetValueDBNull(dtDebito.Rows(0)("DEBITO"), 0)
             End If
 
             debitoCliente = Str(debito)
@@ -517,9 +517,9 @@ TESTE2:         decSaldo = dSoma - decAVista
         If adoGenericSql.GenericReadSql(dtDebito, command, "DEBITO", Nothing, True) Then
             ' Returns are subtracted from the debit only when DEVOLUCAO is not NULL.
             If dtDebito.Rows(0)("DEVOLUCAO") Is DBNull.Value Then
-                debitoDep = Auxiliar.GetValueDBNull(dtDebito.Rows(0)("DEBITO"), 0)
+                debitoDep = Diversos.GetValueDBNull(dtDebito.Rows(0)("DEBITO"), 0)
             Else
-                debitoDep = Auxiliar.GetValueDBNull(dtDebito.Rows(0)("DEBITO"), 0) - Auxiliar.GetValueDBNull(dtDebito.Rows(0)("DEVOLUCAO"), 0)
+                debitoDep = Diversos.GetValueDBNull(dtDebito.Rows(0)("DEBITO"), 0) - Diversos.GetValueDBNull(dtDebito.Rows(0)("DEVOLUCAO"), 0)
             End If
 
         End If

@@ -52,11 +52,6 @@ Partial Public Module Publicas
 
     Private oAdoSeven As New ADOSeven.GenericSql
 
-    Private dAux2 As Decimal
-    Private dAux3 As Decimal
-    Private dAux4 As Decimal
-    Private dAux5 As Decimal
-    Private dAux6 As Decimal
     Private daux7 As Decimal
     Private daux8 As Decimal
     Private dDif As Decimal

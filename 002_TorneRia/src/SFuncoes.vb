@@ -21,7 +21,7 @@ Public Class SFuncoes
    Public ReadOnly cstSepCampos As String = "|"
    Private oFormat As New Auxiliares.SStrings
    Private oUtil As New Conexao.Util
-   Private oVar As New Auxiliares.VarInis
+   Private oVar As New Auxiliares.ClassINI
    Private oData As New Auxiliares.Data
    Public Shared x As Integer = 0
    Public Shared ObjAux As New Auxiliares.Auxiliar
@@ -655,7 +655,7 @@ Public Class SFuncoes
             ' Nothing is recorded unless the company's FLG_COMISSAO is "S".
             If Trim(drEmpresa("FLG_COMISSAO").ToString.ToUpper) = "S" Then
 
-               Almevik.ProPublicas.Configuracao(Nothing, "Comissao", "Margem de Produto", fl_comissao, Almevik.ProPublicas.ConfiguracaoEnum.Leitura, String.Empty, Almevik.ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.SqlServer, "RW")
+               Almevik.ProPublicas.Configuracao(Nothing, "Comissao", "Margem de Produto", fl_comissao, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.SqlServer, "RW")
                For i = 0 To dgProduto.Rows.Count - 1
                   dtcomissao = New DataTable
 
@@ -1123,6 +1123,7 @@ Public Class SFuncoes
       Dim ofncCon As New SFuncoes
       Dim Commit As Boolean
       Dim bExecutaLimpeza As Boolean
+      Dim Quitacao As Boolean
 
       Try
          Quitacao = False
