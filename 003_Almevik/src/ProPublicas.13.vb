@@ -387,6 +387,8 @@ Sai:
         COD_PRODUTO
         VALOR_VENDA
         VALOR_COMPRA
+        DSC_COR
+        COD_TAMANHO
 
     End Enum
 
@@ -439,6 +441,8 @@ Sai:
         ConfigLocal = Apotheke
         ConexaoSistema = Apotheke
         ckSisRecursive = Apotheke
+        tpString = Apotheke
+        LerTexto = Apotheke
 
     End Enum
 

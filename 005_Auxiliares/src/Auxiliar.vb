@@ -32,6 +32,8 @@ Public Class Auxiliar
         RW = Local
         ' The collector import reads its layout setting under this name.
         ViaArquivoIni = Local
+        ' The NF-e XML download reads its folder and certificate settings under this name.
+        ConnSISTEMA = Local
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>

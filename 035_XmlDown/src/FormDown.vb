@@ -366,7 +366,7 @@ Public Class FormDown
 
             Dim Uf As String = ClassNota.Nota.BuscaCodUf(Auxiliares.Publicas.drEmpresa.Item("UF").ToString, Auxiliares.Auxiliar.TipoConexao.ConnSISTEMA)
 
-            DownLoadXMLNFeKuiper = SefazDownLoad.DownLoadXMLNFeKuiper(frmShow, Chave, Auxiliares.Publicas.drEmpresa.Item("NRO_CNPJ").ToString, Uf, sFileXML, Auxiliares.Auxiliar.TipoConexao.ConnSISTEMA)
+            DownLoadXMLNFeKuiper = SefazDownLoad.DownLoadXMLNFeWelsarel(frmShow, Chave, Auxiliares.Publicas.drEmpresa.Item("NRO_CNPJ").ToString, Uf, sFileXML, Auxiliares.Auxiliar.TipoConexao.ConnSISTEMA)
 
             Auxiliares.Auxiliar.FechaShowAndNull(frmShow)
 

@@ -33,7 +33,7 @@ Public Class FormCat001
     Dim _sCodLoja As String = String.Empty
     Dim _sCodAux As String = String.Empty
     Dim _oComando As New GenericCommand()
-    Dim _oAdo As New Conexao.BraneRo.GenericSql()
+    Dim _oAdo As New Conexao.ADOSeven.GenericSql()
     Dim _oMsg As New FrmShowAlert()
     Dim _oData As New Auxiliares.Data()
     Dim _bTecnica As Boolean

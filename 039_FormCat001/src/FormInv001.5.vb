@@ -76,7 +76,7 @@ Partial Public Class FormInv001
             oCmdSelect.Parameters.AddWithValue("@NROINVENTARIO", CatalogoTextBox.Text.Trim())
             oCmdSelect.Parameters.AddWithValue("@NROMOVIMENTACAO", CatalogoTextBox.Text.Trim())
             oCmdSelect.Parameters.AddWithValue("@CODLOJA", _sCodLoja)
-            oCmdSelect.Parameters.AddWithValue("@CODUSUARIO", sUser)
+            oCmdSelect.Parameters.AddWithValue("@CODUSUARIO", Almevik.ProPublicas.sUser)
             oCmdSelect.Parameters.AddWithValue("@DTAMOVIMENTACAO", _sDataMov)
             Mensagem("Verificando Produtos !")
             If Directory.Exists("c:\dsv") Then
@@ -269,7 +269,7 @@ Partial Public Class FormInv001
                         ' quotes doubled so the value stays inside its quotes.
                         _oCommando.CommandText =
                             sbApoio.ToString().Replace("@CODLOJA", "'" & Replace(_sCodLoja, "'", "''") & "'").Replace("@NROINVENTARIO", "'" & Replace(CatalogoTextBox.Text.Trim(), "'", "''") & "'").
-                                    Replace("@NROMOVIMENTACAO", "'" & Replace(CatalogoTextBox.Text.Trim(), "'", "''") & "'").Replace("@CODUSUARIO", "'" & Replace(sUser, "'", "''") & "'").
+                                    Replace("@NROMOVIMENTACAO", "'" & Replace(CatalogoTextBox.Text.Trim(), "'", "''") & "'").Replace("@CODUSUARIO", "'" & Replace(Almevik.ProPublicas.sUser, "'", "''") & "'").
                                     Replace("@DTAMOVIMENTACAO", "'" & Replace(_sDataMov, "'", "''") & "'")
 
                         If Not _oAdo.THGenericExecSqlNonQuery(_oCommando, False, False, False, False) Then
@@ -287,7 +287,7 @@ Partial Public Class FormInv001
                 Mensagem("Gravando Produtos " & ProdutoDataGridView.Rows.Count & " de " & ProdutoDataGridView.Rows.Count)
                     _oCommando.CommandText =
                     sbApoio.ToString().Replace("@CODLOJA", "'" & Replace(_sCodLoja, "'", "''") & "'").Replace("@NROINVENTARIO", "'" & Replace(CatalogoTextBox.Text.Trim(), "'", "''") & "'").
-                                    Replace("@NROMOVIMENTACAO", "'" & Replace(CatalogoTextBox.Text.Trim(), "'", "''") & "'").Replace("@CODUSUARIO", "'" & Replace(sUser, "'", "''") & "'").
+                                    Replace("@NROMOVIMENTACAO", "'" & Replace(CatalogoTextBox.Text.Trim(), "'", "''") & "'").Replace("@CODUSUARIO", "'" & Replace(Almevik.ProPublicas.sUser, "'", "''") & "'").
                                     Replace("@DTAMOVIMENTACAO", "'" & Replace(_sDataMov, "'", "''") & "'")
 
                     If Not _oAdo.THGenericExecSqlNonQuery(_oCommando, False, False, False, False) Then
@@ -444,7 +444,7 @@ Partial Public Class FormInv001
                 .AddWithValue("@STATUSINVENTARIOPRODUTO", "A")
                 .AddWithValue("@TIPINVENTARIO", _sImprimir)
                 .AddWithValue("@DTAMOVIMENTACAO", sDtaImp)
-                .AddWithValue("@CODUSUARIO", sUser)
+                .AddWithValue("@CODUSUARIO", Almevik.ProPublicas.sUser)
                 .AddWithValue("@VLRESTOQUE", sVlrTot)
                 .AddWithValue("@VLRINFORMADO", 0D)
                 .AddWithValue("@CODLOJA", _sCodLoja)

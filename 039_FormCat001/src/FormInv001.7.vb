@@ -31,7 +31,7 @@ Partial Public Class FormInv001
                 ' The backup file name includes the user only when column 36 is visible. For
                 ' example, count "15" on page 2 without the user gives "INV15.2" in the current
                 ' directory.
-                sDSN = CurDir() & "\" & "INV" & _sNroInv & sUser & "." & _iPage
+                sDSN = CurDir() & "\" & "INV" & _sNroInv & Almevik.ProPublicas.sUser & "." & _iPage
             Else
                 sDSN = CurDir() & "\" & "INV" & _sNroInv & "." & _iPage
             End If
@@ -151,7 +151,7 @@ Partial Public Class FormInv001
 
                     ' The log entry carries the full backup contents, so the restored values can
                     ' be traced later.
-                    Call Registra_Ocor("Restaurou Invetário " & CatalogoTextBox.Text & " Arquivo " & sDSN & vbCrLf & sbLine.ToString, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "X", "", sUser, Nothing)
+                    Call Registra_Ocor("Restaurou Invetário " & CatalogoTextBox.Text & " Arquivo " & sDSN & vbCrLf & sbLine.ToString, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "X", "", Almevik.ProPublicas.sUser, Nothing)
                     sMsgRet = "Restauração Concluida, "
                     If _dsLote.Tables.Count > 0 Then
                         sLine = String.Empty
@@ -362,7 +362,7 @@ Partial Public Class FormInv001
                                                  objAUX.FormatDec(.Item("QTA_ESTOQUE"), iCasasQtd, True),
                                                  .Item("QTA_ESTOQUE_MINIMO"),
                                                  .Item("QTA_DEMANDA_INFORMADA"),
-                                                 .Item("VALOR_VENDA"),
+                                                 .Item("VALOR_VENDA1"),
                                                  .Item("VALOR_COMPRA"),
                                                  .Item("VALOR_PMU"),
                                                  .Item("QTA_EMBALAGEM"),
@@ -390,7 +390,7 @@ Partial Public Class FormInv001
                 ' Grid row i is assumed to match table row i, which holds only if the grid was
                 ' empty before this fill.
                 With ProdutoDataGridView.Rows(i)
-                    ' Totals use VALOR_VENDA1, not the VALOR_VENDA shown in the grid. Only
+                    ' Totals use VALOR_VENDA1, the unit price the grid holds in VALORVENDA. Only
                     ' positive values add, so shortages never reduce the difference total. For
                     ' example, stock 10 at 2.50 adds 25.00.
                     If Convert.ToDecimal(.Cells(7).Value) > Decimal.Zero Then dTotPosQtd += Convert.ToDecimal(.Cells(7).Value) * Convert.ToDecimal(_dtInvPrd.Rows(i)("VALOR_VENDA1"))

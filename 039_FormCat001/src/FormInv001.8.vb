@@ -308,7 +308,7 @@ Partial Public Class FormInv001
                         strLote.dQtaLote = CType(_dsLote.Tables(i).Rows(x).Item("QTD"), Decimal)
                         strLote.sNroLote = _dsLote.Tables(i).Rows(x).Item("LOTE").ToString
 
-                        sListSql.AppendLine(SQLCommandClass.AtualizaLote(strLote.sCodProd, strLote.sDtaFab, strLote.sDtaVen, strLote.dQtaLote, strLote.sNroLote))
+                        sListSql.AppendLine(SQLCommandClass.AtualizaLote(strLote.sCodProd, strLote.sDtaFab, strLote.sDtaVen, strLote.dQtaLote, strLote.sNroLote, "I"))
                     Next
                 Next
             End If

@@ -215,6 +215,15 @@ Partial Public Class FormInv001
     End Function
 
     ''' <summary>
+    ''' The writes' counterpart of THGenericReadSql, through GenericSql.THGenericExecSqlNonQuery.
+    ''' </summary>
+    Private Function THGenericExecSqlNonQuery(ByVal oCommand As GenericCommand, ByVal bDisplayMessage As Boolean, _
+                                              Optional ByVal bQtdRow As Boolean = False, _
+                                              Optional ByVal bTimer As Boolean = True) As Boolean
+        Return _oAdo.THGenericExecSqlNonQuery(oCommand, bDisplayMessage, bQtdRow, bTimer)
+    End Function
+
+    ''' <summary>
     ''' Enter with a catalogue loads its pages. If pages can be chosen, focus moves to the page
     ''' list. Otherwise the page is opened at once through F12.
     ''' </summary>

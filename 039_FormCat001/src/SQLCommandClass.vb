@@ -253,7 +253,7 @@ Public Class SQLCommandClass
         End Try
         Return sSql
     End Function
-    Public Shared Function InventarioPrd(ByVal sSts As String) As String
+    Public Shared Function InventarioPrd(Optional ByVal sSts As String = "") As String
         Dim sSql As String
         Try
             ' Nullable quantities are replaced with 0, and COD_TIPO_DIGITACAO with 1 when the

@@ -92,7 +92,7 @@ Partial Public Class FormFor001
             End If
             ' The change is logged only after a successful execute. The log uses the company's
             ' billing date, the store code and the record code from the screen.
-            Registra_Ocor("Alteração Efetuada !" & vbCrLf & VerificaTela(), _oData.DToST(CDate(drEmpresa.Item("DTA_FATURAMENTO")), False), Trim(drEmpresa.Item("COD_LOJA").ToString), "F", Trim(CodigoTextBox.Text), sUser, Nothing)
+            Registra_Ocor("Alteração Efetuada !" & vbCrLf & VerificaTela(), _oData.DToST(CDate(drEmpresa.Item("DTA_FATURAMENTO")), False), Trim(drEmpresa.Item("COD_LOJA").ToString), "F", Trim(CodigoTextBox.Text), Almevik.ProPublicas.sUser, Nothing)
             Primeiro(False)
             Return True
         Catch ex As Exception

@@ -38,7 +38,7 @@ Partial Public Class FormLay001
                         ' The delete uses IDE_ARQUIVO_FTP from the loaded settings row, so _drFtp
                         ' must already be loaded. It is keyed by that id, the record number and
                         ' VerificaFlag(False).
-                        _oComando.CommandText = DeletaRegistro(CStr(_drFtp.Item("IDE_ARQUIVO_FTP")), nCont, VerificaFlag(False))
+                        _oComando.CommandText = CommandFabricante.DeletaRegistro(CStr(_drFtp.Item("IDE_ARQUIVO_FTP")), nCont, VerificaFlag(False))
                         _oComando.CommandText += ControlChars.CrLf + sComando
                         ' The list is reloaded only on success, so after a failed batch the combo
                         ' still shows the old entries.

@@ -79,14 +79,14 @@ Partial Public Class FormLay001
                     End If
                     DescricaoTextBox.Enabled = bDesc
                     If PrecoRadioButton.Checked Then
-                        If CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("COLUNA").Value = Campos.Alfa.ToString Then
+                        If CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("COLUNA").Value = Campos.COD_LINHA_PRODUTO.ToString Then
                             If MessageBox.Show("Confirma Inserir Código de Linha Fixo ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                                 bComplemento = True
                                 CompletarTextBox.MaxLength = 2
                             End If
                         End If
 
-                        If CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("COLUNA").Value = Campos.Numerico.ToString Then
+                        If CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("COLUNA").Value = Campos.STATUS_PRODUTO.ToString Then
                             bComplemento = True
                         End If
                     End If

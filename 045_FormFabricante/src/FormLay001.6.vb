@@ -116,7 +116,7 @@ Partial Public Class FormLay001
             ' straight to Tamanho. Only price files get these fill checks.
             If _auxFlag = False AndAlso Not F9Button.Focused AndAlso PrecoRadioButton.Checked Then
                 ' The Situacao field accepts only "A" or "E" as its fill value.
-                If CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("COLUNA").Value = Campos.Situacao.ToString() Then
+                If CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("COLUNA").Value = Campos.STATUS_PRODUTO.ToString() Then
                     If CompletarTextBox.Text <> "A" AndAlso CompletarTextBox.Text <> "E" Then
                         MessageBox.Show("Digite  A  Para Ativo ou  E Para Excluído !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         CompletarTextBox.Select()
@@ -124,7 +124,7 @@ Partial Public Class FormLay001
                         _auxFlag = True
                         Call FinalizaRegistro()
                     End If
-                ElseIf CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("COLUNA").Value = Campos.CodLinha.ToString() AndAlso Not InicioTextBox.Enabled AndAlso Not FinalTextBox.Enabled AndAlso Not TamanhoTextBox.Enabled Then
+                ElseIf CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("COLUNA").Value = Campos.COD_LINHA_PRODUTO.ToString() AndAlso Not InicioTextBox.Enabled AndAlso Not FinalTextBox.Enabled AndAlso Not TamanhoTextBox.Enabled Then
                     If Trim(CompletarTextBox.Text) <> String.Empty Then
                         _auxTable = New DataTable
                         _oComando.CommandText = CommandFabricante.LinhaProduto(Trim(CompletarTextBox.Text))
@@ -222,16 +222,16 @@ Partial Public Class FormLay001
                         ' Entry and exit headers need a Processo field, bodies need a Codigo
                         ' field, and footers of any file type need Processo. Any other combination
                         ' leaves rowsReg as Nothing and returns False.
-                        rowsReg = _dtReg.Select("IDE_CAMPO = '" & CStr(CInt(Campos.Processo)) & "'")
+                        rowsReg = _dtReg.Select("IDE_CAMPO = '" & CStr(CInt(Identificador.EntSaiCabecalho)) & "'")
                     End If
                 ElseIf CorpoRadioButton.Checked Then
                     If EntradaRadioButton.Checked OrElse SaidaRadioButton.Checked Then
-                        rowsReg = _dtReg.Select("IDE_CAMPO = '" & CStr(CInt(Campos.Codigo)) & "'")
+                        rowsReg = _dtReg.Select("IDE_CAMPO = '" & CStr(CInt(Identificador.EntSaiCorpo)) & "'")
                     ElseIf PromocaoRadioButton.Checked Then
-                        rowsReg = _dtReg.Select("IDE_CAMPO = '" & CStr(CInt(Campos.SubGrupo)) & "'")
+                        rowsReg = _dtReg.Select("IDE_CAMPO = '" & CStr(CInt(Identificador.PromoCorpo)) & "'")
                     End If
                 ElseIf RodapeRadioButton.Checked Then
-                    rowsReg = _dtReg.Select("IDE_CAMPO = '" & CStr(CInt(Campos.Processo)) & "'")
+                    rowsReg = _dtReg.Select("IDE_CAMPO = '" & CStr(CInt(Identificador.EntSaiRodape)) & "'")
                 End If
                 If Not rowsReg Is Nothing Then
                     VerificaIdentificador = rowsReg.Length > 0
