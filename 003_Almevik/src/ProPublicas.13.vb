@@ -443,6 +443,7 @@ Sai:
         ckSisRecursive = Apotheke
         tpString = Apotheke
         LerTexto = Apotheke
+        Caracter = Apotheke
 
     End Enum
 

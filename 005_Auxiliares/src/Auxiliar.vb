@@ -34,6 +34,10 @@ Public Class Auxiliar
         ViaArquivoIni = Local
         ' The NF-e XML download reads its folder and certificate settings under this name.
         ConnSISTEMA = Local
+        ' The controlled-drug reports read their settings under this name.
+        NaoTerminado = Local
+        ' The label printing reads its printer setting under this name.
+        ConexaoPadrao = Local
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>
@@ -325,5 +329,10 @@ Public Class Auxiliar
     Public Function TestNumero(ByVal sTexto As String, ByVal sModo As String, ByVal sOpcao As String) As Boolean
         Return TestNumero(sTexto)
     End Function
+
+    ''' <summary>Moves the focus on to the next control, as the Tab key does.</summary>
+    Public Shared Sub TabWindows()
+        SendKeys.Send("{TAB}")
+    End Sub
 
 End Class

@@ -61,4 +61,10 @@ Public Class SMessages
         MiddleCenter = ContentAlignment.MiddleCenter
     End Enum
 
+    ''' <summary>The program's standard question for a function key: F9 leaves the screen, F12 saves.</summary>
+    Public Shared Function MsgDefault(ByVal sTecla As String) As DialogResult
+        Dim sMensagem As String = If(("" & sTecla).ToUpper = "F9", "Confirma Saída ?", "Confirma Alterações ?")
+        Return MessageBox.Show(sMensagem, "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+    End Function
+
 End Class

@@ -16,4 +16,11 @@ Public Class clsXMLJSonClass
         Return New JavaScriptSerializer With {.MaxJsonLength = Integer.MaxValue}.Deserialize(Of T)(sJSON)
     End Function
 
+    ''' <summary>The XML text read into a new T through XmlSerializer; text that does not fit T throws.</summary>
+    Public Function GerarXMLToClass01(Of T)(ByVal sXML As String) As T
+        Using oLeitor As New IO.StringReader(sXML)
+            Return CType(New Xml.Serialization.XmlSerializer(GetType(T)).Deserialize(oLeitor), T)
+        End Using
+    End Function
+
 End Class

@@ -2590,6 +2590,14 @@ Public Class ADOSeven
 #End Region 'Fim - Métodos Emulando Os Originais (Com Threads)
 #End Region 'Fim - THREAD ENABLED FUNCTIONS
 
+        ''' <summary>The table read as GenericReadSql(DataTable) reads it, for callers that name its type.</summary>
+        Public Function GenericReadSql(Of T As DataTable)(ByRef Table As T, ByVal GC As GenericCommand,
+        Optional ByVal TableName As String = "", Optional ByRef retorno As Exception = Nothing, Optional ByVal bTimer As Boolean = True) As Boolean
+            Dim dtTabela As DataTable = Table
+            GenericReadSql = Me.GenericReadSql(dtTabela, GC, TableName, retorno, bTimer)
+            Table = CType(dtTabela, T)
+        End Function
+
     End Class
 #End Region 'Fim - GENERIC SQL
 

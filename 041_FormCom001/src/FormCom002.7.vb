@@ -207,7 +207,7 @@ Partial Public Class FormCom002
                                             End If
                                             If Not .sCNPJ Is Nothing AndAlso Trim(.sCNPJ) <> String.Empty Then
                                                 dtLoja = New DataTable
-                                                _oComando.CommandText = CommandComunicacao.DadosLojas()
+                                                _oComando.CommandText = CommandComunicacao.DadosLojas("B")
                                                 _oComando.Parameters.Clear()
                                                 _oComando.Parameters.AddWithValue("@NROCNPJ", Trim(.sCNPJ))
                                                 If _oAdo.GenericReadSql(dtLoja, _oComando, "Loja") Then

@@ -495,6 +495,8 @@ Public Class TEditData
     Public Enum _ITipo
         DiaMesAno = 0
         MesAno = 1
+        ' The name the controlled-drug date screen gives a full date.
+        inDate = DiaMesAno
     End Enum
     Private _InputType As _ITipo
 

@@ -517,7 +517,8 @@ namespace SqlServerStandIn
                     string name = Encoding.Unicode.GetString(p, pos, n * 2); pos += n * 2;
                     int flags = p[pos++];
                     var (t, v) = ReadParam(p, ref pos);
-                    ps.Add(new Param { Name = name, Type = t, Value = v, Output = (flags & 1) != 0, Default = (flags & 2) != 0 });
+                    // SQL Server compares names without their trailing blanks, so "@P " binds @P.
+                    ps.Add(new Param { Name = name.TrimEnd(), Type = t, Value = v, Output = (flags & 1) != 0, Default = (flags & 2) != 0 });
                 }
                 if (pos < p.Length) pos++;
                 var missing = ps.Skip(2).FirstOrDefault(x => x.Default);
