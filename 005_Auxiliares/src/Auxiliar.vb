@@ -335,4 +335,10 @@ Public Class Auxiliar
         SendKeys.Send("{TAB}")
     End Sub
 
+    ''' <summary>Enter moves the focus on as Tab does; the Enter key itself goes no further.</summary>
+    Public Sub EnterTAB(ByVal e As KeyEventArgs)
+        e.SuppressKeyPress = True
+        TabWindows()
+    End Sub
+
 End Class

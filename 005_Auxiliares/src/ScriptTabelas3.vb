@@ -451,6 +451,9 @@ Partial Public Class Script
             ListScript.Add(New CreateTableDefault("nro_cgcpf", "varchar(15)"))
             ListScript.Add(New CreateTableDefault("lim_desc_digitado", "decimal(5,2)"))
             ListScript.Add(New CreateTableDefault("dta_ult_alteracao", "datetime"))
+            ' The SNGPC login of a pharmacist and the stores (";"-separated) the pharmacist answers for.
+            ListScript.Add(New CreateTableDefault("pwd_sngpc", "varchar(50)"))
+            ListScript.Add(New CreateTableDefault("dsc_lojas", "varchar(100)"))
 
             retorno = CreateTableDefault.StringCreate("TB_USUARIO_SISTEMA", "COD_USUARIO_SISTEMA", ListScript)
         Catch ex As Exception

@@ -164,7 +164,7 @@ Partial Public Class FormMovimentacao
                         strExMovimentacao.sFlag = _drPesquisa("FLG_MOV").ToString
                         ' The log entry is written before the delete runs, so it exists even if
                         ' the delete then fails.
-                        Registra_Ocor("Movimentação de Controlado Excluida Movimentação: " & strExMovimentacao.sMovimentacao & " " & "Data: " & strExMovimentacao.sDataMovimentacao & " Produto: " & strExMovimentacao.sDscProduto & " Ide_seqfis: " & CStr(strExMovimentacao.iSeqfis) & " Tipo: " & strExMovimentacao.sFlag & "!", strExMovimentacao.sDataMovimentacao, sCodLoja, "V", strExMovimentacao.sProduto, sUser, Nothing)
+                        Registra_Ocor("Movimentação de Controlado Excluida Movimentação: " & strExMovimentacao.sMovimentacao & " " & "Data: " & strExMovimentacao.sDataMovimentacao & " Produto: " & strExMovimentacao.sDscProduto & " Ide_seqfis: " & CStr(strExMovimentacao.iSeqfis) & " Tipo: " & strExMovimentacao.sFlag & "!", strExMovimentacao.sDataMovimentacao, sCodLoja, "V", strExMovimentacao.sProduto, Almevik.ProPublicas.sUser, Nothing)
                         _oComando.CommandText = ClassComandos.Exclusao(strExMovimentacao.sLoja, strExMovimentacao.sProduto, strExMovimentacao.sMovimentacao, strExMovimentacao.sFlag, strExMovimentacao.sDataMovimentacao, CStr(strExMovimentacao.iSeqfis))
                         ' The same delete is prepared for the local connection only when VerBancos
                         ' returns False. It runs only after the main delete has succeeded.
@@ -399,15 +399,15 @@ Partial Public Class FormMovimentacao
                         sMsg = sMsg & ", QUANTIDADE : " & drow("QUANTIDADE").ToString & ", " & "MOVIMENTACAO : " & _drPesquisa("NRO_MOVIMENTACAO").ToString &
                                ", " & "TIPO : " & _drPesquisa("FLG_MOV").ToString & "  DATA DA MOVIMENTACAO : " & _oData.DToST(CDate(_drPesquisa("DTA_MOVIMENTACAO").ToString), False) & "  SEQFIS : " & _drPesquisa("IDE_SEQFIS").ToString.Trim
 
-                        Registra_Ocor(sMsg, _oData.DToST(CDate(sData), False), _sLoja, "V", _drPesquisa("COD_PRODUTO").ToString, sUser, Nothing)
-                        Registra_Ocor(_oComando.CommandText, _oData.DToST(CDate(sData), False), _sLoja, "V", _drPesquisa("COD_PRODUTO").ToString, sUser, Nothing)
+                        Registra_Ocor(sMsg, _oData.DToST(CDate(sData), False), _sLoja, "V", _drPesquisa("COD_PRODUTO").ToString, Almevik.ProPublicas.sUser, Nothing)
+                        Registra_Ocor(_oComando.CommandText, _oData.DToST(CDate(sData), False), _sLoja, "V", _drPesquisa("COD_PRODUTO").ToString, Almevik.ProPublicas.sUser, Nothing)
 
                         drow = Nothing
                     Next
                 End If
             Else
-                Registra_Ocor("Atualização de Controlado Realizada.", _oData.DToST(CDate(sData), False), _sLoja, "V", _drPesquisa("COD_PRODUTO").ToString, sUser, Nothing)
-                Registra_Ocor(_oComando.CommandText, _oData.DToST(CDate(sData), False), _sLoja, "V", _drPesquisa("COD_PRODUTO").ToString, sUser, Nothing)
+                Registra_Ocor("Atualização de Controlado Realizada.", _oData.DToST(CDate(sData), False), _sLoja, "V", _drPesquisa("COD_PRODUTO").ToString, Almevik.ProPublicas.sUser, Nothing)
+                Registra_Ocor(_oComando.CommandText, _oData.DToST(CDate(sData), False), _sLoja, "V", _drPesquisa("COD_PRODUTO").ToString, Almevik.ProPublicas.sUser, Nothing)
             End If
 
         Catch ex As Exception

@@ -982,7 +982,7 @@ Public Class Gerar_XML
         Try
             sData = DateTime.Now.ToString
 
-            Registra_Ocor("Envio de SNGPC Realizado. Hash : " & _sHash, _oData.DToST(sData, False), _sLoja, "V", ProPublicas.sUser, ProPublicas.sUser, Nothing)
+            Util.Registra_Ocor("Envio de SNGPC Realizado. Hash : " & _sHash, _oData.DToST(sData, False), _sLoja, "V", ProPublicas.sUser, ProPublicas.sUser, Nothing)
         Catch ex As Exception
             Throw New Exception("Ocorrencia -" & vbNewLine & ex.Message)
         End Try

@@ -75,17 +75,17 @@ Public Class Cadastro
                             If TorneRia.publica.oCliDataRow IsNot Nothing Then
 
                                 If TorneRia.publica.oCliDataRow("vlr_limite_credito") IsNot DBNull.Value Then
-                                    Call New FormHandle(wTela, codClienteString, sCPFTeste, "", Almevik.ProPublicas.sUser, CDec(TorneRia.publica.oCliDataRow("vlr_limite_credito")), True, False, "O"c)
+                                    Dim oHandle As New FormHandle(wTela, codClienteString, sCPFTeste, "", Almevik.ProPublicas.sUser, CDec(TorneRia.publica.oCliDataRow("vlr_limite_credito")), True, False, "O"c)
                                 Else
-                                    Call New FormHandle(wTela, codClienteString, sCPFTeste, "", Almevik.ProPublicas.sUser, 0, True, False, "O"c)
+                                    Dim oHandle As New FormHandle(wTela, codClienteString, sCPFTeste, "", Almevik.ProPublicas.sUser, 0, True, False, "O"c)
                                 End If
                             Else
-                                Call New FormHandle(wTela, codClienteString, sCPFTeste, "", "", 0, True, False, "O"c)
+                                Dim oHandle As New FormHandle(wTela, codClienteString, sCPFTeste, "", "", 0, True, False, "O"c)
                             End If
                         Catch ex As Exception
                             ' If reading the customer row fails, the dialog still opens, but with
                             ' no limit and no user.
-                            Call New FormHandle(wTela, codClienteString, sCPFTeste, "", "", 0, True, False, "O"c)
+                            Dim oHandle As New FormHandle(wTela, codClienteString, sCPFTeste, "", "", 0, True, False, "O"c)
                         End Try
 
                         If sCPFTeste <> String.Empty Then

@@ -254,7 +254,7 @@ Partial Friend Class FormDep001
             Dim bRet As Boolean
 
             bRet = False
-            sSelectString = TorneRia.ComandoTxt.selectDepend(sCodCli)
+            sSelectString = TorneRia.ComandoTxt.selectDependProperty(sCodCli, "", "T"c, "")
             oComando.CommandText = sSelectString
             oComando.Connection = GenericCommand.GenericConnection
             Me.oAdo.GenericReadSql(Me.objtable, Me.oComando, "Dependente")

@@ -145,7 +145,7 @@ Public Class Formdep002
                 limpaform()
                 ' "U" lets the user type the code; any other setting generates it and locks the
                 ' field.
-                If Publicas.drEmpresa("FLG_CODIGO_DEPENDENTE").ToString = "U" Then
+                If Auxiliares.Publicas.drEmpresa("FLG_CODIGO_DEPENDENTE").ToString = "U" Then
                     codigoMaskEdit.Enabled = True
                 Else
                     checkcodmax(sCodMax, "D")
@@ -552,7 +552,7 @@ Public Class Formdep002
                     limiteMaskEdit.Enabled = True
                 End If
                 bCadastro = True
-                If Publicas.drEmpresa("FLG_CODIGO_DEPENDENTE").ToString = "U" Then
+                If Auxiliares.Publicas.drEmpresa("FLG_CODIGO_DEPENDENTE").ToString = "U" Then
                     codigoMaskEdit.Focus()
                 Else
                     CdepCodMax(sCodMax)
@@ -635,7 +635,7 @@ Public Class Formdep002
                     sCodCmp = String.Empty
                     sDadosCompl = String.Empty
                     sCodMax = drdepdep(iRecord)("cod_dependente")
-                    sDadosCompl = sDadosCompl & Publicas.objSTR.PadR(sCodMax, 11, " "c)
+                    sDadosCompl = sDadosCompl & Auxiliares.Publicas.objSTR.PadR(sCodMax, 11, " "c)
 
                     ' Names longer than 30 characters are cut so the columns stay aligned.
                     If drdepdep(iRecord)("nome_consumidor").ToString.Length > 30 Then
@@ -644,7 +644,7 @@ Public Class Formdep002
 
                     Else
                         sCodMax = drdepdep(iRecord)("nome_consumidor")
-                        sDadosCompl = sDadosCompl & Publicas.objSTR.PadR(sCodMax, 30, " "c) & " "
+                        sDadosCompl = sDadosCompl & Auxiliares.Publicas.objSTR.PadR(sCodMax, 30, " "c) & " "
                     End If
 
                     If drdepdep(iRecord)("flag_bloqueio") = "A" Then
@@ -654,13 +654,13 @@ Public Class Formdep002
                     Else
                         ' An unknown status prints as 7 blanks.
                         sCodMax = String.Empty
-                        sCodMax = Publicas.objSTR.PadL(sCodMax, 7, " "c)
+                        sCodMax = Auxiliares.Publicas.objSTR.PadL(sCodMax, 7, " "c)
                     End If
 
-                    sDadosCompl = sDadosCompl & Publicas.objSTR.PadR(sCodMax, 7, " "c) & " "
+                    sDadosCompl = sDadosCompl & Auxiliares.Publicas.objSTR.PadR(sCodMax, 7, " "c) & " "
 
                     sCodMax = drdepdep(iRecord)("vlr_limite")
-                    sDadosCompl = sDadosCompl & Publicas.objSTR.PadR(sCodMax, 10, " "c) & " "
+                    sDadosCompl = sDadosCompl & Auxiliares.Publicas.objSTR.PadR(sCodMax, 10, " "c) & " "
 
                     sCodigo = drdepdep(iRecord)("cod_dependente")
                     sCod = drdepdep(iRecord)("cod_consumidor_relac")
@@ -673,7 +673,7 @@ Public Class Formdep002
 
                     ClassComun.AtualizaValores(sCodMax, vlrsdosconta, sCodCmp, sCod1, True)
 
-                    sDadosCompl = sDadosCompl & Publicas.objSTR.PadR(sCodMax, 10, " "c) & " "
+                    sDadosCompl = sDadosCompl & Auxiliares.Publicas.objSTR.PadR(sCodMax, 10, " "c) & " "
 
                     ofile.AddText(stream, sDadosCompl & vbCrLf)
 
@@ -1056,7 +1056,7 @@ Public Class Formdep002
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Try
             Timer1.Enabled = False
-            Publicas.objAUX.WinTop000(CInt(Handle))
+            Auxiliares.Publicas.objAUX.WinTop000(CInt(Handle))
         Catch ex As Exception
             Timer1.Enabled = True
 

@@ -85,7 +85,7 @@ Public Class Formsl001
 
                         Else
 
-                            If Publicas.objAUX.TestNumero(Me.pesquisaTextBox.Text) = True Then
+                            If Auxiliares.Publicas.objAUX.TestNumero(Me.pesquisaTextBox.Text) = True Then
                                 ConsulPro = ComandoTxt.Produto_Movimentado("B", Me.pesquisaTextBox.Text)
                             Else
                                 ConsulPro = ComandoTxt.Produto_Movimentado("C", Me.pesquisaTextBox.Text)

@@ -974,7 +974,7 @@ Final:
                     Next
                     ' After the sort, row 0 is the first description in alphabetical order, and
                     ' its details fill the labels.
-                    ProdutosDataGridView.Sort(ProdutosDataGridView.Columns("descricao"), ComponentModel.ListSortDirection.Ascending)
+                    ProdutosDataGridView.Sort(ProdutosDataGridView.Columns("descricao"), System.ComponentModel.ListSortDirection.Ascending)
                     ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(0).Cells("codigo")
                     ProdutosDataGridView.Rows(0).Selected = True
                     With ProdutosDataGridView.Rows(0)
