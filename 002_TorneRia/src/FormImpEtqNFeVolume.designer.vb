@@ -124,7 +124,7 @@ Partial Class FormImpEtqNFeVolume
         '
         Me.EditTotalVolume.Decimais = 0
         Me.EditTotalVolume.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.EditTotalVolume.InputType = ZenreRa.TEdit._ITipo.SomenteNumero
+        Me.EditTotalVolume.InputType = ZenreRa.TEdit._ITipo.Type_Cpf_01_SemOutras
         Me.EditTotalVolume.Location = New System.Drawing.Point(295, 75)
         Me.EditTotalVolume.MaxLength = 15
         Me.EditTotalVolume.Name = "EditTotalVolume"
@@ -138,7 +138,7 @@ Partial Class FormImpEtqNFeVolume
         '
         Me.EditIniciarEm.Decimais = 0
         Me.EditIniciarEm.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.EditIniciarEm.InputType = ZenreRa.TEdit._ITipo.SomenteNumero
+        Me.EditIniciarEm.InputType = ZenreRa.TEdit._ITipo.Type_Cpf_01_SemOutras
         Me.EditIniciarEm.Location = New System.Drawing.Point(110, 75)
         Me.EditIniciarEm.MaxLength = 15
         Me.EditIniciarEm.Name = "EditIniciarEm"

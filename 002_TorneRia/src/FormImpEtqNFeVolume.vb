@@ -42,12 +42,12 @@ Public Class FormImpEtqNFeVolume
         Me.ControlBox = True
 
         EditIniciarEm.Decimais = 15
-        EditIniciarEm.InputType = TEdit._ITipo.SomenteNumero
+        EditIniciarEm.InputType = TEdit._ITipo.Type_Cpf_01_SemOutras
         EditIniciarEm.Decimais = 0
 
         ' Five characters limits the package total to 99999, overriding the designer's 15.
         EditTotalVolume.MaxLength = 5
-        EditTotalVolume.InputType = TEdit._ITipo.SomenteNumero
+        EditTotalVolume.InputType = TEdit._ITipo.Type_Cpf_01_SemOutras
         EditTotalVolume.Decimais = 0
 
         ' Matching the form colour makes the read-only carrier box look like a label. Load
@@ -77,7 +77,7 @@ Public Class FormImpEtqNFeVolume
         If m.Msg = 71 Then
             'Ativa o formulário
             'mais na frente
-            If Application.OpenForms.Count > 0 AndAlso Application.OpenForms(Application.OpenForms.Count - 1).Name = Name AndAlso Not Focused Then
+            If Application.OpenForms(Application.OpenForms.Count - 1).Name = Name AndAlso Not Focused Then
                 Activate()
                 Focus()
             End If
@@ -379,11 +379,11 @@ Public Class FormImpEtqNFeVolume
                 If strDSC_TIPO_MODELO = "PPLA" Then
                     ' The same type string chosen above selects the printer routine, so the table
                     ' shape always matches the routine that reads it.
-                    oImpLay.Ppla_Sem_Barra(Me, dtInfo, strEtiquetaCodigo, Auxiliares.Auxiliar.TipoConexao.Local)
+                    oImpLay.Ppla_Sem_Barra(Me, dtInfo, strEtiquetaCodigo, Auxiliares.Auxiliar.TipoConexao.tc_None)
 
                     ' 100 x 70 mm OK
                 ElseIf strDSC_TIPO_MODELO = "PPLB" Then
-                    oImpLay.Pplb_Sem_Barra(Me, dtInfo, strEtiquetaCodigo, Auxiliares.Auxiliar.TipoConexao.Local)
+                    oImpLay.Pplb_Sem_Barra(Me, dtInfo, strEtiquetaCodigo, Auxiliares.Auxiliar.TipoConexao.tc_None)
 
                     ' 100 x 100 mm OK
                 ElseIf strDSC_TIPO_MODELO = "WINDOWS" Then

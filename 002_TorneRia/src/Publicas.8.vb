@@ -84,10 +84,10 @@ Partial Public Module Publicas
                             ' the report code and the trimmed customer code. For example, customer
                             ' " 15 " gives "PRA101-15". An empty result means the built-in report
                             ' is used.
-                            Configuracao(oTela, "RELATORIOS-EXTERNO", "PRA101-" & Trim(oCliDataRow.Item("COD_CLIENTE").ToString), sExterno, ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
+                            Configuracao(oTela, "RELATORIOS-EXTERNO", "PRA101-" & Trim(oCliDataRow.Item("COD_CLIENTE").ToString), sExterno, ProPublicas.ConfiguracaoEnum.strTabela, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
 
                             If sExterno = String.Empty Then
-                                Configuracao(oTela, "Relatorio", "ColPra102", strRetorno, ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
+                                Configuracao(oTela, "Relatorio", "ColPra102", strRetorno, ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
                                 Call Pra101(oRetorno, I, i0, ware, vendaDataGridView, oStream, oTela)
                             Else
                                 ' The parameters are stored before Shell so the external program
@@ -99,19 +99,19 @@ Partial Public Module Publicas
                                     ' start gets 00:00:00 and the end gets 23:59:59 so both days
                                     ' are included in full.
                                     If dateDe <> Nothing AndAlso objAUX.TestData(dateDe) Then
-                                        Configuracao(oTela, "Pra101", "Inicio", oData.DToS(dateDe) & " 00:00:00", ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Pra101", "Inicio", oData.DToS(dateDe) & " 00:00:00", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                     If dateAte <> Nothing AndAlso objAUX.TestData(dateAte) Then
-                                        Configuracao(oTela, "Pra101", "Fim", oData.DToS(dateAte) & " 23:59:59", ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Pra101", "Fim", oData.DToS(dateAte) & " 23:59:59", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                     If oRetorno <> String.Empty Then Configuracao(oTela, "Pra101", "Ordem", oRetorno, "4", String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     ' A consumer code on oDepDepDataRow takes precedence over one
                                     ' on oDepDataRow. If neither has a code, nothing is written
                                     ' and the last stored consumer stays.
                                     If oDepDepDataRow IsNot Nothing AndAlso GetValueDBNull(oDepDepDataRow.Item("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
-                                        Configuracao(oTela, "Pra101", "Consumidor", oDepDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Pra101", "Consumidor", oDepDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     ElseIf oDepDataRow IsNot Nothing AndAlso GetValueDBNull(oDepDataRow.Item("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
-                                        Configuracao(oTela, "Pra101", "Consumidor", oDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Pra101", "Consumidor", oDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                 Catch ex As Exception
                                 End Try
@@ -124,7 +124,7 @@ Partial Public Module Publicas
                             sExterno = String.Empty
                             Configuracao(oTela, "RELATORIOS-EXTERNO", "PRA102-" & Trim(oCliDataRow.Item("COD_CLIENTE").ToString), sExterno, "1", String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
 
-                            Configuracao(oTela, "Relatorio", "ColPra102", strRetorno, ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
+                            Configuracao(oTela, "Relatorio", "ColPra102", strRetorno, ProPublicas.ConfiguracaoEnum.strTabela, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
 
                             If sExterno = String.Empty Then
                                 ' A fresh FormColunas is created so column choices from an earlier
@@ -151,16 +151,16 @@ Partial Public Module Publicas
                             Else
                                 Try
                                     If dateDe <> Nothing AndAlso objAUX.TestData(dateDe) Then
-                                        Configuracao(oTela, "Pra102", "Inicio", oData.DToS(dateDe) & " 00:00:00", ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Pra102", "Inicio", oData.DToS(dateDe) & " 00:00:00", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                     If dateAte <> Nothing AndAlso objAUX.TestData(dateAte) Then
-                                        Configuracao(oTela, "Pra102", "Fim", oData.DToS(dateAte) & " 23:59:59", ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Pra102", "Fim", oData.DToS(dateAte) & " 23:59:59", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
-                                    If oRetorno <> String.Empty Then Configuracao(oTela, "Pra102", "Ordem", oRetorno, ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                    If oRetorno <> String.Empty Then Configuracao(oTela, "Pra102", "Ordem", oRetorno, ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     If oDepDepDataRow IsNot Nothing AndAlso GetValueDBNull(oDepDepDataRow.Item("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
-                                        Configuracao(oTela, "Pra102", "Consumidor", oDepDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Pra102", "Consumidor", oDepDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     ElseIf oDepDataRow IsNot Nothing AndAlso GetValueDBNull(oDepDataRow.Item("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
-                                        Configuracao(oTela, "Pra102", "Consumidor", oDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Pra102", "Consumidor", oDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                 Catch ex As Exception
                                 End Try
@@ -183,7 +183,7 @@ Partial Public Module Publicas
                             Call TKTDBCLI(oStream, sFile, oRetorno, vendaDataGridView, oTela)
                         Case "PRALOJAS"
                             sExterno = String.Empty
-                            Configuracao(oTela, "RELATORIOS-EXTERNO", "PRALOJAS-" & Trim(oCliDataRow.Item("COD_CLIENTE").ToString), sExterno, ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
+                            Configuracao(oTela, "RELATORIOS-EXTERNO", "PRALOJAS-" & Trim(oCliDataRow.Item("COD_CLIENTE").ToString), sExterno, ProPublicas.ConfiguracaoEnum.strTabela, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
 
                             If sExterno = String.Empty Then
                                 ' The file left under the same name by an earlier run is removed
@@ -200,16 +200,16 @@ Partial Public Module Publicas
                             Else
                                 Try
                                     If dateDe <> Nothing AndAlso objAUX.TestData(dateDe) Then
-                                        Configuracao(oTela, "PraLojas", "Inicio", oData.DToS(dateDe) & " 00:00:00", ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "PraLojas", "Inicio", oData.DToS(dateDe) & " 00:00:00", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                     If dateAte <> Nothing AndAlso objAUX.TestData(dateAte) Then
-                                        Configuracao(oTela, "PraLojas", "Fim", oData.DToS(dateAte) & " 23:59:59", ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "PraLojas", "Fim", oData.DToS(dateAte) & " 23:59:59", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
-                                    If oRetorno <> String.Empty Then Configuracao(oTela, "PraLojas", "Ordem", oRetorno, ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                    If oRetorno <> String.Empty Then Configuracao(oTela, "PraLojas", "Ordem", oRetorno, ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     If oDepDepDataRow IsNot Nothing AndAlso GetValueDBNull(oDepDepDataRow.Item("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
-                                        Configuracao(oTela, "PraLojas", "Consumidor", oDepDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "PraLojas", "Consumidor", oDepDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     ElseIf oDepDataRow IsNot Nothing AndAlso GetValueDBNull(oDepDataRow.Item("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
-                                        Configuracao(oTela, "PraLojas", "Consumidor", oDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "PraLojas", "Consumidor", oDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                 Catch ex As Exception
                                 End Try
@@ -222,7 +222,7 @@ Partial Public Module Publicas
                             Call MaiorCompra(oStream, sFile, oRetorno, oTela)
                         Case "EXTRATO"
                             sExterno = String.Empty
-                            Configuracao(oTela, "RELATORIOS-EXTERNO", "EXTRATO-" & Trim(oCliDataRow.Item("COD_CLIENTE").ToString), sExterno, ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
+                            Configuracao(oTela, "RELATORIOS-EXTERNO", "EXTRATO-" & Trim(oCliDataRow.Item("COD_CLIENTE").ToString), sExterno, ProPublicas.ConfiguracaoEnum.strTabela, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
 
                             If sExterno = String.Empty Then
                                 If IO.File.Exists(sFile) Then File.Delete(sFile)
@@ -233,16 +233,16 @@ Partial Public Module Publicas
                             Else
                                 Try
                                     If dateDe <> Nothing AndAlso objAUX.TestData(dateDe) Then
-                                        Configuracao(oTela, "PraLojas", "Inicio", oData.DToS(dateDe) & " 00:00:00", ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "PraLojas", "Inicio", oData.DToS(dateDe) & " 00:00:00", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                     If dateAte <> Nothing AndAlso objAUX.TestData(dateAte) Then
-                                        Configuracao(oTela, "PraLojas", "Fim", oData.DToS(dateAte) & " 23:59:59", ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "PraLojas", "Fim", oData.DToS(dateAte) & " 23:59:59", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
-                                    If oRetorno <> String.Empty Then Configuracao(oTela, "PraLojas", "Ordem", oRetorno, ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                    If oRetorno <> String.Empty Then Configuracao(oTela, "PraLojas", "Ordem", oRetorno, ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     If oDepDepDataRow IsNot Nothing AndAlso GetValueDBNull(oDepDepDataRow.Item("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
-                                        Configuracao(oTela, "PraLojas", "Consumidor", oDepDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "PraLojas", "Consumidor", oDepDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     ElseIf oDepDataRow IsNot Nothing AndAlso GetValueDBNull(oDepDataRow.Item("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
-                                        Configuracao(oTela, "PraLojas", "Consumidor", oDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "PraLojas", "Consumidor", oDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                 Catch ex As Exception
                                 End Try

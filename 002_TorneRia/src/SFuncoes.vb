@@ -655,7 +655,7 @@ Public Class SFuncoes
             ' Nothing is recorded unless the company's FLG_COMISSAO is "S".
             If Trim(drEmpresa("FLG_COMISSAO").ToString.ToUpper) = "S" Then
 
-               Almevik.ProPublicas.Configuracao(Nothing, "Comissao", "Margem de Produto", fl_comissao, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.SqlServer, "RW")
+               Almevik.ProPublicas.Configuracao(Nothing, "Comissao", "Margem de Produto", fl_comissao, Almevik.ProPublicas.ConfiguracaoEnum.Leitura, String.Empty, Almevik.ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.SqlServer, "RW")
                For i = 0 To dgProduto.Rows.Count - 1
                   dtcomissao = New DataTable
 

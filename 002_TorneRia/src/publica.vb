@@ -224,13 +224,13 @@ Public Class publica
                     dadosHost.DB = objAUX.Cript(dadosHost.DB, "X")
                 End If
 
-                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Port", retString, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy", dadosHost.proxy, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-Port", dadosHost.proxyport, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-PWD", dadosHost.proxypw, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-UID", dadosHost.proxyuid, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Time-Out", dadosHost.TimeOut, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "SSL", sSSL, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Port", retString, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy", dadosHost.proxy, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-Port", dadosHost.proxyport, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-PWD", dadosHost.proxypw, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-UID", dadosHost.proxyuid, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Time-Out", dadosHost.TimeOut, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "SSL", sSSL, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
                 ' SSL is True only for exactly "S". Any other text, including "s" or empty, gives
                 ' False.
                 dadosHost.SSL = (sSSL = "S")
@@ -262,11 +262,11 @@ Public Class publica
                     dadosHost.DB = objAUX.Cript(dadosHost.DB, "X")
                 End If
 
-                Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Proxy", dadosHost.proxy, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Proxy-Port", dadosHost.proxyport, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Proxy-UID", dadosHost.proxyuid, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Time-Out", dadosHost.TimeOut, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Convenio ", "SSL", sSSL, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Proxy", dadosHost.proxy, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Proxy-Port", dadosHost.proxyport, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Proxy-UID", dadosHost.proxyuid, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Time-Out", dadosHost.TimeOut, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Convenio ", "SSL", sSSL, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
                 dadosHost.SSL = (sSSL = "S")
             End If
 
@@ -589,12 +589,12 @@ Public Class publica
             objINI.VarIni("Cliente", "User", dadosHost.UID, ArquivoNumerico, "R")
             objINI.VarIni("Cliente", "Banco", dadosHost.DB, ArquivoNumerico, "R")
 
-            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy", dadosHost.proxy, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
-            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-Port", dadosHost.proxyport, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
-            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-PWD", dadosHost.proxypw, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
-            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-UID", dadosHost.proxyuid, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
-            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Time-Out", dadosHost.TimeOut, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
-            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "SSL", sSSL, Almevik.ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
+            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy", dadosHost.proxy, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
+            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-Port", dadosHost.proxyport, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
+            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-PWD", dadosHost.proxypw, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
+            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Proxy-UID", dadosHost.proxyuid, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
+            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "Time-Out", dadosHost.TimeOut, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
+            Almevik.ProPublicas.Configuracao(Nothing, "Conexao", "SSL", sSSL, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "R")
             dadosHost.SSL = (sSSL = "S")
 
             ' Returns True only when IP, DB, PassWord and UID were all read with non-empty values

@@ -444,6 +444,11 @@ Sai:
         tpString = Apotheke
         LerTexto = Apotheke
         Caracter = Apotheke
+        strTabela = Apotheke
+        Gravar = Apotheke
+        Leitura = Apotheke
+        ' The external reports' parameters: TorneRia writes the order of the same section as type 4
+        strExterno = Clien
 
     End Enum
 

@@ -38,6 +38,8 @@ Public Class Auxiliar
         NaoTerminado = Local
         ' The label printing reads its printer setting under this name.
         ConexaoPadrao = Local
+        ' The volume labels read their printer setting under this name.
+        tc_None = Local
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>

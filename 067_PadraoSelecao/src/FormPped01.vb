@@ -448,10 +448,10 @@ Public Class FormPped01
         End Try
     End Sub
     ''' <summary>
-    ''' Other methods find these columns by name in other casing ("SEL", "DIAS", "LINHA", "CURVA",
-    ''' "CODIGO", "Estoquede"). The column collection ignores case in name lookups. The order of the
-    ''' columns must match the argument order of every Rows.Add in Preencher, with the checkbox last
-    ''' and left unset.
+    ''' Other methods find the cells by name in other casing ("SEL", "DIAS", "LINHA", "CURVA",
+    ''' "CODIGO"), which cell lookups allow; columns are looked up here as added, since Mono's column
+    ''' collection matches names with their case. The order of the columns must match the argument
+    ''' order of every Rows.Add in Preencher, with the checkbox last and left unset.
     ''' </summary>
     Private Sub Desenhar()
         Dim cb As New DataGridViewCheckBoxColumn
@@ -476,11 +476,11 @@ Public Class FormPped01
                 .Columns.Add("Curva", "Curva")
                 .Columns("Curva").Width = 100
                 .Columns.Add("EstoqueDe", "Est. De")
-                .Columns("Estoquede").Width = 100
-                .Columns("Estoquede").ValueType = Type.GetType("Decimal")
+                .Columns("EstoqueDe").Width = 100
+                .Columns("EstoqueDe").ValueType = Type.GetType("Decimal")
                 .Columns.Add("EstoqueAte", "Est. Ate")
-                .Columns("Estoqueate").Width = 100
-                .Columns("Estoqueate").ValueType = Type.GetType("Decimal")
+                .Columns("EstoqueAte").Width = 100
+                .Columns("EstoqueAte").ValueType = Type.GetType("Decimal")
                 .Columns.Add("Codigo", "Codigo_Linha")
                 .Columns("Codigo").Width = 100
                 .Columns("Codigo").Visible = False

@@ -25,6 +25,8 @@ Partial Public Class TEdit
         SomenteNumero = 0
         [Integer] = 1
         [Decimal] = 2
+        ' The volume label screen's counts, digits only.
+        Type_Cpf_01_SemOutras = SomenteNumero
     End Enum
     ''' <summary>
     ''' Registers the control with the designer's container so it is disposed along with it.

@@ -1,0 +1,175 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports Almevik
+Imports Conexao
+Imports Tests.P043
+Imports TorneRia
+Imports Xunit
+
+Namespace P002
+
+    ''' <summary>
+    ''' The customer and store-credit jobs of TorneRia as the point of sale, the settlement and the
+    ''' customer screens call them, for customer 000123 (limit 100,00) of store 0001: one open title
+    ''' of 40,00, a sale on credit of 25,00 and a return of 5,00, against the SQL Server stand-in.
+    ''' </summary>
+    Public Class ClienteTests
+        Implements IClassFixture(Of P021Banco.StandIn), IDisposable
+
+        Private Const Cliente As String = "000123"
+        Private ReadOnly oLoja As P042.Loja
+        Private ReadOnly oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            oLoja = New P042.Loja(oFixture)
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
+            oLoja.Executa(Auxiliares.Script.Alimenta_MeioPagto)
+            oLoja.Executa("DELETE FROM TB_CLI_OBS DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_DADOS_VENDAS DELETE FROM TB_VENDAS " &
+                          "DELETE FROM TB_CONSUMIDOR_SEC DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = @C " &
+                          "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA IN ('V1', 'V2') DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA IN ('V1', 'V2') " &
+                          "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG, MASTER, LIM_DESC_DIGITADO) VALUES ('V1', 'VERA', 'A', 'N', 10) " &
+                          "INSERT INTO TB_ACESSOS (COD_LOJA, COD_USUARIO_SISTEMA, ID_MODULO) VALUES ('0001', 'V1', 601) " &
+                          "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG, MASTER, LIM_DESC_DIGITADO) VALUES ('V2', 'VITOR', 'A', 'N', 50) " &
+                          "INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, VLR_LIMITE_CREDITO, PERCT_FATURA, COD_TIPO_CLIENTE, DTA_INCLUSAO, FLAG_GERA_COD_DEPENDENTE, SENHA, STATUS_CLIENTE) " &
+                          "VALUES (@C, 'MERCADO BOM', 'MERCADO BOM LTDA', 100, 10, 2, '20240101', 'N', '', 'A') " &
+                          "INSERT INTO TB_CONSUMIDOR_SEC (COD_CLIENTE, COD_CONSUMIDOR, COD_CONSUMIDOR_RELAC, COD_DEPENDENTE, NOME_CONSUMIDOR, VLR_LIMITE, COD_TIPO_CONSUMIDOR, FLAG_BLOQUEIO) VALUES (@C, '1', '1', '01', 'JOSE', 50, 'D', 'N') " &
+                          "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, DTA_TITULO_FINANCEIRO, COD_RELACIONADO, VLR_TITULO, STS_TITULO_FINANCEIRO, FLG_TITULO_FINANCEIRO, COD_LOJA, NRO_PARCELA_ATUAL) " &
+                          "VALUES ('900', '20240401', @C, 40, 'A', 'C', '0001', 1) " &
+                          "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('000010', '20240410 10:00:00', '0001', 'A', 25) " &
+                          "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('000011', '20240412 10:00:00', '0001', 'D', 5) " &
+                          "INSERT INTO TB_DADOS_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, FLG_DADOS_VENDAS, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('000010', '20240410 10:00:00', '0001', 'A', 'I', @C, '1') " &
+                          "INSERT INTO TB_DADOS_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, FLG_DADOS_VENDAS, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('000011', '20240412 10:00:00', '0001', 'D', 'I', @C, '1') " &
+                          "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, COD_LOJA, DTA_HRA_MOVIMENTACAO, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('000010', '0001', '20240410 10:00:00', 1, 4, 25, @C, '1') " &
+                          "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, COD_LOJA, DTA_HRA_MOVIMENTACAO, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('000011', '0001', '20240412 10:00:00', 1, 4, 5, @C, '1')",
+                          "@C", Cliente)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Thread.CurrentThread.CurrentCulture = oCultura
+            oLoja.Dispose()
+        End Sub
+
+        <Fact>
+        Public Sub DebitoESaldoDoClienteSomamTitulosEVendasMenosDevolucoes()
+            Dim sDebito As String = Nothing, sSaldo As String = Nothing
+            Diversos.GetDebitoSaldoCliente(Cliente, 100, sDebito, sSaldo, GenericCommand.GenericConnection)
+            Assert.Equal("60,00", sDebito)
+            Assert.Equal("40,00", sSaldo)
+            ' Without a limit there is no balance to spend.
+            Diversos.GetDebitoSaldoCliente(Cliente, 0, sDebito, sSaldo, GenericCommand.GenericConnection)
+            Assert.Equal("0,00", sSaldo)
+        End Sub
+
+        <Fact>
+        Public Sub TituloDaAlteracaoDeVencimentoGravaComONumeroLivreEOTotalDoEstadoT()
+            ' As the due-date change (072 FormAltVct) fills it: the next free number of the customer.
+            Dim sNumero As String = Cliente
+            Assert.True(Publicas.GeraNroTitulo(sNumero, GenericCommand.GenericConnection))
+            Assert.Equal("1", sNumero)
+            Dim oTitulo As New Publicas.Titulo With {
+                .nroTitulo = sNumero, .dtaGeracao = New Date(2024, 4, 29), .dtaVenc = New Date(2024, 5, 29), .codCliente = Cliente, .CodConsumidor = "1",
+                .valorTotal = 110D, .ValorJuros = 5D, .ValorAcrescimo = 3D, .ValorDesconto = 2D, .valorPgt = DBNull.Value, .valorEncargo = 0,
+                .dtaPgt = DBNull.Value, .NroTituloGerado = DBNull.Value, .flagAtualizado = "N", .observacao = "ALTERADO", .codEstTit = "T",
+                .Statustitulo = "A", .codLojaGeracao = "0001"}
+            Assert.True(Publicas.GravaTitulo(oTitulo, 2, 1))
+
+            Dim dr As DataRow = oLoja.Ler("SELECT * FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO = '1'").Rows(0)
+            ' State "T" stores the total less interest and surcharge plus the discount.
+            Assert.Equal(104D, CDec(dr("VLR_TITULO")))
+            Assert.Equal("C", dr("FLG_TITULO_FINANCEIRO").ToString)
+            Assert.Equal("R", dr("FLG_CTA").ToString)
+            Assert.Equal(2, CInt(dr("NRO_PARCELA")))
+            Assert.True(IsDBNull(dr("COD_CAIXA")))
+            sNumero = Cliente
+            Publicas.GeraNroTitulo(sNumero, GenericCommand.GenericConnection)
+            Assert.Equal("2", sNumero)
+        End Sub
+
+        <Fact>
+        Public Sub InsertDoTituloLevaOsValoresDadosComoSqlLiteral()
+            Dim sInsert As String = ComandoTxt.Inserir_Titulo(New Publicas.Titulo With {
+                .nroTitulo = "902", .dtaGeracao = "20240429", .codLojaGeracao = "0001", .codCliente = "O'NEIL", .valorTotal = "12,50", .observacao = "OBS"})
+            Dim sValores As String = sInsert.Substring(sInsert.IndexOf("VALUES"))
+            ' Nothing goes as NULL or 0, quotes are doubled, the decimal comma turns into a point,
+            ' the note gets the date and time appended, and a missing instalment is the first.
+            Assert.Contains(" '902', " & vbCrLf & " '20240429', " & vbCrLf & " NULL, ", sValores)
+            Assert.Contains(" 12.50, " & vbCrLf & " 'O''NEIL', " & vbCrLf & " NULL, " & vbCrLf & " 0, ", sValores)
+            Assert.Contains(" 'OBS' + convert(varchar,GETDATE(), 112)", sValores)
+            Assert.EndsWith(" 1 " & vbCrLf & " ) ", sInsert)
+            Assert.True(oLoja.Ler("SELECT COUNT(*) AS N FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO = '902'").Rows(0)("N") = 0)
+            oLoja.Executa(sInsert.Replace("'O''NEIL'", "'" & Cliente & "'"))
+            Assert.Equal(12.5D, CDec(oLoja.Ler("SELECT VLR_TITULO FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO = '902'").Rows(0)(0)))
+        End Sub
+
+        <Fact>
+        Public Sub ObservacaoDoClienteGravaLeEAtualiza()
+            Dim sTexto As String = Nothing
+            Assert.False(Publicas.CheckObs(Cliente, "1", sTexto))
+            Assert.True(Publicas.InsertObsCli(Cliente, "1", "NAO VENDER FIADO", GenericCommand.GenericConnection))
+            Assert.True(Publicas.CheckObs(Cliente, "1", sTexto))
+            Assert.Equal("NAO VENDER FIADO", sTexto)
+            Assert.True(Publicas.UpdateObsCli(Cliente, "1", "LIBERADO", GenericCommand.GenericConnection))
+            Assert.True(Publicas.GetObsCli(Cliente, "1", sTexto))
+            Assert.Equal("LIBERADO", sTexto)
+        End Sub
+
+        <Fact>
+        Public Sub DescontoAcimaDoLimiteDoUsuarioOuSemPermissaoERecusado()
+            Assert.True(Publicas.AutorizarDesconto("V1", "10", "0001"))
+            Dim bAutorizou As Boolean = True
+            Passos.Executar(Sub() bAutorizou = Publicas.AutorizarDesconto("V1", "15", "0001"), Passos.Responde("Desconto Maior Que o Configurado !", "OK"))
+            Assert.False(bAutorizou)
+            Passos.Executar(Sub() bAutorizou = Publicas.AutorizarDesconto("V2", "1", "0001"), Passos.Responde("Usuário Não Tem Permissão Para Dar Desconto !", "OK"))
+            Assert.False(bAutorizou)
+        End Sub
+
+        <Fact>
+        Public Sub AcrescimoPorAtrasoContaSoOsDiasAlemDaCarencia()
+            Dim dPrazo As Decimal = 1, dDaVenda As Decimal
+            Dim oDiversos As New Diversos
+            ' 20 days late with 5 days of grace at 0,1% a day on 200,00: 15 × 0,1 × 200 / 100.
+            oDiversos.DiasPrazo(dPrazo, 5, "20240430", New Date(2024, 4, 10), 0.1D, 200, dDaVenda)
+            Assert.Equal(3D, dDaVenda)
+            Assert.Equal(4D, dPrazo)
+            dDaVenda = 0
+            oDiversos.DiasPrazo(dPrazo, 30, "20240430", New Date(2024, 4, 10), 0.1D, 200, dDaVenda)
+            Assert.Equal(0D, dDaVenda)
+            Assert.Equal(4D, dPrazo)
+        End Sub
+
+        <Fact>
+        Public Sub DebitosDoClienteEm40ColunasPorConsumidor()
+            Dim oCli As DataRow = oLoja.Ler("SELECT * FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", Cliente).Rows(0)
+            publica.oCliDataRow = oCli
+            publica.oDepDataRow = Nothing
+            publica.oDepDepDataRow = Nothing
+            publica.dateDe = Nothing
+            publica.dateAte = Nothing
+            For i As Integer = 0 To Publicas.ttRelatorio.Length - 1
+                Publicas.ttRelatorio(i) = New Publicas.tRelatorio With {.sCodigo = If(i = 7, "TKTDBCLI", "L1"), .bMarcado = (i = 7)}
+            Next
+            Dim sTexto As String = Nothing
+            Passos.Executar(Sub() Publicas.GeraTxtRelatorio("V1", New DataGridView, Nothing),
+                            Function(f)
+                                If f.Name <> "FormRelatorio" Then Return False
+                                sTexto = Passos.Controle(Of TextBox)(f, "RelatorioTextBox").Text
+                                f.Close()
+                                Return True
+                            End Function)
+
+            ' The report file goes beside the program, as every report does.
+            File.Delete(Path.Combine(Application.StartupPath, "TKTDBCLIV1.TXT"))
+            Dim lsLinhas As String() = sTexto.Split({vbCrLf}, StringSplitOptions.None)
+            Assert.Equal("TKTDBCLI-Débitos dos Clientes", lsLinhas(1).Trim)
+            Assert.Equal("MERCADO BOM", lsLinhas(2).Trim)
+            Assert.Equal(New String("-"c, 40), lsLinhas(4))
+            ' The sale less the return of consumer 01, then the total.
+            Assert.Equal("01 JOSE".PadRight(28) & "20,00".PadLeft(12), lsLinhas(6))
+            Assert.Equal("Total:".PadRight(28) & "20,00".PadLeft(12), lsLinhas(8))
+            Assert.True(lsLinhas.Take(9).All(Function(s) s.Length <= 40))
+        End Sub
+
+    End Class
+
+End Namespace
