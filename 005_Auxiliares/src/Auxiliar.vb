@@ -40,6 +40,8 @@ Public Class Auxiliar
         ConexaoPadrao = Local
         ' The volume labels read their printer setting under this name.
         tc_None = Local
+        ' The note maintenance reads its tax settings under this name.
+        MySql = Local
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>

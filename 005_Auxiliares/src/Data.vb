@@ -53,11 +53,11 @@ Public Class Data
         Return DToC(dData)
     End Function
 
-    ''' <summary>yyyyMMdd to a date; a date value is taken as it is, and anything else gives Date.MinValue.</summary>
+    ''' <summary>yyyyMMdd (a time after it is dropped) to a date; a date value is taken as it is, and anything else gives Date.MinValue.</summary>
     Public Function SToD(ByVal oData As Object) As Date
         If TypeOf oData Is Date Then Return CDate(oData)
         Dim dRet As Date
-        If Date.TryParseExact(("" & oData).Trim, "yyyyMMdd", _oCultura, DateTimeStyles.None, dRet) Then Return dRet
+        If Date.TryParseExact(("" & oData).Trim, {"yyyyMMdd", "yyyyMMdd HH:mm:ss"}, _oCultura, DateTimeStyles.None, dRet) Then Return dRet.Date
         Return Date.MinValue
     End Function
 

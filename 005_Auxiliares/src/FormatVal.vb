@@ -248,13 +248,11 @@ Public Class FormatVal
         End Try
     End Sub
 
-    ''' <summary>The same, on a text kept outside a text box (a label's).</summary>
+    ''' <summary>The same formatting for a value held in a String: it passes through a TextBox and comes back formatted.</summary>
     Public Shared Sub Valor(ByRef e As System.Windows.Forms.KeyPressEventArgs, ByRef sValor As String, ByVal bfocus As Boolean, Optional ByVal casas As Integer = 2)
-        Using oTexto As New System.Windows.Forms.TextBox
-            oTexto.Text = sValor
-            Valor(e, oTexto, bfocus, casas)
-            sValor = oTexto.Text
-        End Using
+        Dim oTexto As New System.Windows.Forms.TextBox With {.Text = sValor}
+        Valor(e, oTexto, bfocus, casas)
+        sValor = oTexto.Text
     End Sub
 
 End Class

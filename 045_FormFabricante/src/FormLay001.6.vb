@@ -219,9 +219,9 @@ Partial Public Class FormLay001
             If _dtReg.Rows.Count > 0 Then
                 If CabecalhoRadioButton.Checked Then
                     If EntradaRadioButton.Checked OrElse SaidaRadioButton.Checked Then
-                        ' Entry and exit headers need a Processo field, bodies need a Codigo
-                        ' field, and footers of any file type need Processo. Any other combination
-                        ' leaves rowsReg as Nothing and returns False.
+                        ' Entry and exit headers need their identifier field (IDE_CAMPO 12),
+                        ' bodies theirs (7), and footers of any file type theirs (12). Any other
+                        ' combination leaves rowsReg as Nothing and returns False.
                         rowsReg = _dtReg.Select("IDE_CAMPO = '" & CStr(CInt(Identificador.EntSaiCabecalho)) & "'")
                     End If
                 ElseIf CorpoRadioButton.Checked Then

@@ -130,6 +130,23 @@ Namespace P002
         End Sub
 
         <Fact>
+        Public Sub SelecaoDeClientesSemNinguemAvisa()
+            ' As the menu's customer button opens it: the filter runs the customer query, and a
+            ' selection that finds nobody says so before the screen closes.
+            oLoja.Executa("DELETE FROM TB_CLIENTE WHERE FLAG_SEXO = 'M'")
+            Using oForm As New Formrelcli
+                Passos.Executar(Sub() oForm.ShowDialog(),
+                                Passos.Em(Of Formrelcli)(
+                                    Sub(f)
+                                        Passos.Controle(Of ComboBox)(f, "SexoComboBox").SelectedItem = "Masculino"
+                                        Passos.Clica(f, "F12Button")
+                                    End Sub),
+                                Passos.Responde("Não Há Cliente Para Esta Seleção !", "OK"))
+            End Using
+            Assert.Equal("Masculino", Formrelcli.sSexo)
+        End Sub
+
+        <Fact>
         Public Sub ServidorDoConvenioVemDoDadosCfgDecifrado()
             Dim oHost As New publica.DadosHost
             Assert.True(New publica().ConfigHost(oHost, "O"c))

@@ -64,6 +64,7 @@ Namespace P045
             Next
         End Sub
 
+        ''' <summary>F4 takes the first free code when the company numbers automatically; F12 inserts the manufacturer, active.</summary>
         <Fact>
         Public Sub FabricanteNovoRecebeCodigoAutomaticoEGrava()
             Abrir(False, "S", {({"1", "ACHE", "A", "A"}), ({"2", "BAYER", "A", "A"})}, Sair,
@@ -220,8 +221,6 @@ Namespace P045
             Evento(Roteiro.Controle(Of Control)(f, "InicioTextBox"), "OnGotFocus")
             Preencher(f, "DescricaoTextBox", sFixo, "InicioTextBox", "1", "FinalTextBox", "3", "TamanhoTextBox", "3")
             Evento(Roteiro.Controle(Of Control)(f, "SeparadorPanel"), "OnValidated")
-            Dim dtDbg As DataTable = CType(f.GetType.GetField("_dtReg", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), DataTable)
-            IO.File.AppendAllText("/tmp/p045dbg.txt", sDescricao & " focus=" & If(f.ActiveControl Is Nothing, "-", f.ActiveControl.Name) & " rows=" & dtDbg.Rows.Count & ": " & String.Join(" / ", dtDbg.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray))) & vbLf)
         End Sub
 
         ''' <summary>A header with its identifier field is saved with F12: the transfer settings and the record's field in its place.</summary>

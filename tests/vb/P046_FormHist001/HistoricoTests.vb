@@ -92,12 +92,26 @@ Namespace P046
             Assert.Empty(aLinhas)
         End Sub
 
-        ''' <summary>By month the days add up to one row, whose closing stock is checked against the current stock: one short of it is marked ERRO.</summary>
+        ''' <summary>
+        ''' By month the days add up to one row, whose closing stock is checked against the current
+        ''' stock: one short of it is marked ERRO. F1 on the month lists its movements (FormDet001).
+        ''' </summary>
         <Fact>
-        Public Sub HistoricoMensalMarcaEstoqueQueNaoFecha()
+        Public Sub HistoricoMensalMarcaEstoqueQueNaoFechaEDetalhaOMes()
             Dim aLinhas As New List(Of String)
-            Abrir(True, 11, Produto("4601"), Periodo("01/03/2024", "31/03/2024"), Ler(aLinhas))
+            Dim aDetalhe As New List(Of String)
+            Abrir(True, 11, Produto("4601"), Periodo("01/03/2024", "31/03/2024"),
+                  Roteiro.Na(Of Global.FormHist001.FormHist001)(Sub(f) Roteiro.Tecla(Roteiro.Controle(Of Control)(f, "ProdutoDataGridView"), Keys.F1)),
+                  Roteiro.Na(Of Global.FormHist001.FormDet001)(
+                      Sub(f)
+                          For Each oLinha As DataGridViewRow In Roteiro.Controle(Of DataGridView)(f, "MovDataGridView").Rows
+                              aDetalhe.Add(oLinha.Cells("DTA_MOVIMENTACAO").Value & " " & oLinha.Cells("Numero").Value & " " & oLinha.Cells("Movimentacao").Value & " " & oLinha.Cells("Operacao").Value & " " & CInt(oLinha.Cells("QTD").Value))
+                          Next
+                          Roteiro.Tecla(f, Keys.F9)
+                      End Sub),
+                  Ler(aLinhas))
             Assert.Equal({"MARÇO: 5 12 0 0 5 ERRO"}, aLinhas)
+            Assert.Equal({"18/03/2024 10:00:00 100 COMPRA E 2", "19/03/2024 11:00:00 200 VENDA S 5"}, aDetalhe)
         End Sub
 
     End Class
