@@ -248,11 +248,13 @@ Public Class FormatVal
         End Try
     End Sub
 
-    ''' <summary>The same formatting for a value held in a String: it passes through a TextBox and comes back formatted.</summary>
+    ''' <summary>The same, on a text kept outside a text box (a label's).</summary>
     Public Shared Sub Valor(ByRef e As System.Windows.Forms.KeyPressEventArgs, ByRef sValor As String, ByVal bfocus As Boolean, Optional ByVal casas As Integer = 2)
-        Dim oTexto As New System.Windows.Forms.TextBox With {.Text = sValor}
-        Valor(e, oTexto, bfocus, casas)
-        sValor = oTexto.Text
+        Using oTexto As New System.Windows.Forms.TextBox
+            oTexto.Text = sValor
+            Valor(e, oTexto, bfocus, casas)
+            sValor = oTexto.Text
+        End Using
     End Sub
 
 End Class

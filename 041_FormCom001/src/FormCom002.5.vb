@@ -246,6 +246,7 @@ Partial Public Class FormCom002
             .AddWithValue("@FLAGPEDIDO", "G")
             .AddWithValue("@CODLOJA", sCodLoja)
             .AddWithValue("@FLAGRELACIONA", "F")
+            .AddWithValue("@DTAPRAZOENTREGA", DBNull.Value)
           End With
           If Not _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True) Then
             InsertPedido = False

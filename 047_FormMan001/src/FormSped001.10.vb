@@ -10,20 +10,9 @@ Partial Public Class FormSped001
     'Dados da Nota --'
 
     'diversas
-    Private _bMudou As Boolean,
-            _bRec As Boolean,
-            _bGridCfop As Boolean,
-            _bCalc As Boolean,
-            _hasSelection As Boolean,
-            _bNovo As Boolean
-    Private _quantity As Decimal,
-            _auxLiquid As Decimal
+    Private _bMudou As Boolean
 
-    Private _drNota As DataRow,
-            _drRelacionado As DataRow,
-            _drProduto As DataRow
-    Private _sCfop As String,
-            _sTipoRel As String
+    Private _drNota As DataRow
 
 #End Region
 
@@ -142,7 +131,7 @@ Partial Public Class FormSped001
                         ' 1234.56.
                         dNovoValor = Val(BaseTextBox.Text.Replace(".", "").Replace(",", "."))
                         Dim Perc As Decimal = Val(PercTextBox.Text.Replace(".", "").Replace(",", "."))
-                        FormatVal.Valor(e, sender.text, 10, 3)
+                        FormatVal.Valor(e, CType(sender, TextBox), 10, 3)
                         If Val(BaseTextBox.Text.Replace(".", "").Replace(",", ".")) > dNovoValor Then
                             ' The rate is the base times the product's TRIBUTACAO over 100, to 3
                             ' places. For example, a base of 1.000,000 at 18 gives 180,000. Both
@@ -157,7 +146,7 @@ Partial Public Class FormSped001
                         '500 X 100 / 1500 =33,33333
                         ' quando o valor não for digitado no total de X
                         dNovoValor = Val(IPITextBox.Text.Replace(".", "").Replace(",", "."))
-                        FormatVal.Valor(e, sender.text, 10, 3)
+                        FormatVal.Valor(e, CType(sender, TextBox), 10, 3)
                         If Val(IPITextBox.Text.Replace(".", "").Replace(",", ".")) > dNovoValor Then
                             ' Both branches set the box to twice the new value minus the old one,
                             ' so the step is doubled. For example, 10,000 raised to 15,000 becomes

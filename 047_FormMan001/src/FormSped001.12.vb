@@ -57,7 +57,7 @@ Partial Public Class FormSped001
         End Try
     End Sub
 
-    Private Sub CnpjTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles CnpjTextBox.Validated
+    Private Sub CnpjTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TaxIdBox.Validated
 
         Try
             ' CNPJ runs only after the field has passed validation, that is, once focus has

@@ -14,7 +14,7 @@ Partial Public Class FormSped001
     ''' bInicia = True clears the whole screen, including the grid columns and rows, the header and
     ''' the totals. False clears only the current product fields.
     ''' </summary>
-    Private Sub Limpatela(bInicia As Boolean)
+    Private Sub Limpatela(Optional bInicia As Boolean = False)
 
         Try
 

@@ -336,7 +336,7 @@ Sair:
                 .Columns.Add("DATA", "Data") '7
                 .Columns("DATA").Width = 80
                 .Columns("DATA").Visible = False '10/02/2021
-                .Columns.Add("Altera", "%") '8
+                .Columns.Add("ALTERA", "%") '8
                 .Columns("ALTERA").Width = 60
                 .Columns("ALTERA").ValueType = GetType(Decimal)
                 .Columns("ALTERA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
@@ -974,7 +974,7 @@ Final:
                     Next
                     ' After the sort, row 0 is the first description in alphabetical order, and
                     ' its details fill the labels.
-                    ProdutosDataGridView.Sort(ProdutosDataGridView.Columns("descricao"), System.ComponentModel.ListSortDirection.Ascending)
+                    ProdutosDataGridView.Sort(ProdutosDataGridView.Columns("DESCRICAO"), System.ComponentModel.ListSortDirection.Ascending)
                     ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(0).Cells("codigo")
                     ProdutosDataGridView.Rows(0).Selected = True
                     With ProdutosDataGridView.Rows(0)

@@ -27,6 +27,7 @@ Public Class DetalheProdutoForm
     Dim oComando As New Conexao.GenericCommand
     Dim oPesquisa As New PesquisaForm
     Dim sTipo As String = String.Empty
+    Dim LastSQLException As Exception
     Dim oData As New Auxiliares.Data
 
 #Region "Rotinas"

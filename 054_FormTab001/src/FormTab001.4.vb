@@ -32,7 +32,7 @@ Partial Public Class FormTab001
             VerCampos = True
 
             Select Case CInt(TabelaComboBox.SelectedValue)
-                Case Tb_Auxiliares.Acomp
+                Case Tb_Auxiliares.Acompanhamento
                     ' For Acomp the complement is checked before the related group, so only the
                     ' first missing value is reported.
                     If ComplementoMaskedTextBox.Text = String.Empty Then
@@ -56,7 +56,7 @@ Partial Public Class FormTab001
                         End If
                     End If
 
-                Case Tb_Auxiliares.Apresentacao
+                Case Tb_Auxiliares.Apresentacao_do_Produto
                     If ComplementoMaskedTextBox.Text = String.Empty Then
                         MessageBox.Show(Me, "Informe Grupo De Produtos Relacionado !", "Atenção",
                                         MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -67,7 +67,7 @@ Partial Public Class FormTab001
                         Exit Try
                     End If
 
-                Case Tb_Auxiliares.Classificacao_Fiscal_ClassiFiscal
+                Case Tb_Auxiliares.Classificacao_Fiscal
                     If DescricaoTextBox.Text = String.Empty Then
                         MessageBox.Show(Me, "Informe Descrição !", "Atenção",
                                         MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -78,7 +78,7 @@ Partial Public Class FormTab001
                         Exit Try
                     End If
 
-                Case Tb_Auxiliares.Ocorrência
+                Case Tb_Auxiliares.Ocorrencias_de_Estoque
                     If ComplementoMaskedTextBox.Text = String.Empty Then
                         MessageBox.Show(Me, "Informe Tipo de Operação !", "Atenção",
                                         MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -89,7 +89,7 @@ Partial Public Class FormTab001
                         Exit Try
                     End If
 
-                Case Tb_Auxiliares.Linha
+                Case Tb_Auxiliares.Linhas_de_Produto
                     ' The limiter is optional: an empty value passes, and only a negative number
                     ' is rejected.
                     If AuxiliarTextBox.Text <> String.Empty Then
@@ -129,39 +129,39 @@ Partial Public Class FormTab001
             _iColunas = 0 : _iCod = 0 : _iDsc = 0 : _iCompl = 0 : _iAux = 0
 
             Select Case CInt(TabelaComboBox.SelectedValue)
-                Case Tb_Auxiliares.Acomp
+                Case Tb_Auxiliares.Acompanhamento
                     ' For example, for Acomp the code takes up to 3 characters, the description
                     ' 30, the complement 1 and the auxiliary field 2, shown in 4 columns.
                     _iColunas = 4 : _iCod = 3 : _iDsc = 30 : _iCompl = 1 : _iAux = 2
 
-                Case Tb_Auxiliares.Apresentacao
+                Case Tb_Auxiliares.Apresentacao_do_Produto
                     _iColunas = 3 : _iCod = 3 : _iDsc = 30 : _iCompl = 2
 
-                Case Tb_Auxiliares.Arquivo_Magnético
+                Case Tb_Auxiliares.Arquivo_Magnetico
                     _iColunas = 3 : _iCod = 2 : _iDsc = 20 : _iCompl = 1
 
                 Case Tb_Auxiliares.Atributo_1, Tb_Auxiliares.Atributo_2
                     _iColunas = 2 : _iCod = 5 : _iDsc = 30
 
-                Case Tb_Auxiliares.Classificacao_Fiscal_ClassiFiscal, Tb_Auxiliares.Pis_Cofins,
-                   Tb_Auxiliares.Tipo_de_Livro_ANVISA, Tb_Auxiliares.Tipo_de_Receituário_ANVISA, Tb_Auxiliares.Tipo_de_Tabela_Preço,
-                   Tb_Auxiliares.Unidades_de_Medida, Tb_Auxiliares.Via_de_Aplicação
+                Case Tb_Auxiliares.Classificacao_Fiscal, Tb_Auxiliares.Grupo_de_Produtos,
+                   Tb_Auxiliares.Tipo_de_Livro, Tb_Auxiliares.Tipo_de_Receituario, Tb_Auxiliares.Tipos_de_Produtos,
+                   Tb_Auxiliares.Unidade_de_Produto, Tb_Auxiliares.Via_Aplicacao_Injetaveis
 
                     _iColunas = 2 : _iCod = 2 : _iDsc = 20
 
                 Case Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP
                     _iColunas = 4 : _iCod = 5 : _iDsc = 50 : _iCompl = 1 : _iAux = 1
 
-                Case Tb_Auxiliares.Consulta_Cheque
+                Case Tb_Auxiliares.Consulta_de_Cheque
                     _iColunas = 3 : _iCod = 3 : _iDsc = 30 : _iCompl = 1
 
                 Case Tb_Auxiliares.ECommerce
                     _iColunas = 3 : _iCod = 1 : _iDsc = 30 : _iCompl = 1
 
-                Case Tb_Auxiliares.Endpr_Tributação_ICMS
+                Case Tb_Auxiliares.Endereços_de_Produtos
                     _iColunas = 2 : _iCod = 10 : _iDsc = 20
 
-                Case Tb_Auxiliares.Gavetas_Cheque_Unificado
+                Case Tb_Auxiliares.Gavetas
                     _iColunas = 2 : _iCod = 1 : _iDsc = 30
 
                 Case Tb_Auxiliares.Gerenciador_NFe
@@ -170,57 +170,57 @@ Partial Public Class FormTab001
                 Case Tb_Auxiliares.Gerenciador_TEF
                     _iColunas = 4 : _iCod = 1 : _iDsc = 30 : _iCompl = 1 : _iAux = 30
 
-                Case Tb_Auxiliares.Grupo_de_Comissão
+                Case Tb_Auxiliares.Grupos_de_Comissao
                     _iColunas = 2 : _iCod = 2 : _iDsc = 50
 
-                Case Tb_Auxiliares.Grupo_de_Clientes, Tb_Auxiliares.PDV_Setores
+                Case Tb_Auxiliares.Grupo_de_Clientes, Tb_Auxiliares.Setor_de_Clientes
                     _iColunas = 2 : _iCod = 2 : _iDsc = 40
 
-                Case Tb_Auxiliares.ICMS_Individualizado, Tb_Auxiliares.ICMS_Relacionado
+                Case Tb_Auxiliares.ICMS_Relacionado, Tb_Auxiliares.ICMS_Relacionado
                     ' The ICMS tables allow a 10-character code with a 5-character complement and
                     ' auxiliary field, although HabCampo keeps AuxiliarTextBox disabled for them.
                     _iColunas = 3 : _iCod = 10 : _iDsc = 30 : _iCompl = 5 : _iAux = 5
 
-                Case Tb_Auxiliares.IPI_Relacionado
+                Case Tb_Auxiliares.ICMS_Relacionado
                     _iColunas = 3 : _iCod = 5 : _iDsc = 5 : _iCompl = 2
 
-                Case Tb_Auxiliares.Impressoras_Cheque, Tb_Auxiliares.Impressoras_Fiscal, Tb_Auxiliares.Balanca
+                Case Tb_Auxiliares.Impressoras_de_Cheques, Tb_Auxiliares.Impressoras_Fiscais, Tb_Auxiliares.Balancas
                     _iColunas = 4 : _iCod = 1 : _iDsc = 30 : _iCompl = 1 : _iAux = 20
 
-                Case Tb_Auxiliares.Linha
+                Case Tb_Auxiliares.Linhas_de_Produto
                     _iColunas = 4 : _iCod = 2 : _iDsc = 40 : _iCompl = 1 : _iAux = 5
 
-                Case Tb_Auxiliares.Milhagem_Premio
+                Case Tb_Auxiliares.Milhagem_Premios
                     _iColunas = 3 : _iCod = 3 : _iDsc = 30 : _iCompl = 11
 
-                Case Tb_Auxiliares.Motivo_Estorno
+                Case Tb_Auxiliares.Motivo_do_Estorno
                     _iColunas = 2 : _iCod = 3 : _iDsc = 20
 
                 Case Tb_Auxiliares.MVA
                     _iColunas = 4 : _iCod = 7 : _iDsc = 50 : _iCompl = 5 : _iAux = 5
 
-                Case Tb_Auxiliares.Ocorrência
+                Case Tb_Auxiliares.Ocorrencias_de_Estoque
                     _iColunas = 5 : _iCod = 10 : _iDsc = 50 : _iCompl = 1 : _iAux = 1
 
                 Case Tb_Auxiliares.PBM
                     _iColunas = 3 : _iCod = 1 : _iDsc = 30 : _iCompl = 1
 
-                Case Tb_Auxiliares.Situação_Tributária_Org
+                Case Tb_Auxiliares.Situacao_Tributaria
                     _iColunas = 2 : _iCod = 10 : _iDsc = 20
 
                 Case Tb_Auxiliares.Tipo_de_Documento
                     _iColunas = 2 : _iCod = 5 : _iDsc = 25
 
-                Case Tb_Auxiliares.Tipo_de_Cliente
+                Case Tb_Auxiliares.Tipos_de_Clientes
                     _iColunas = 2 : _iCod = 3 : _iDsc = 40
 
-                Case Tb_Auxiliares.Tipo_de_Fornecedor
+                Case Tb_Auxiliares.Tipos_de_Fornecedor
                     _iColunas = 2 : _iCod = 1 : _iDsc = 40
 
-                Case Tb_Auxiliares.Tipo_Pessoa
+                Case Tb_Auxiliares.Tributos
                     _iColunas = 2 : _iCod = 1 : _iDsc = 20
 
-                Case Tb_Auxiliares.Unidade_Federação_UF
+                Case Tb_Auxiliares.Unidades_da_Federacao
                     _iColunas = 2 : _iCod = 2 : _iDsc = 50
 
                 Case Else
@@ -386,15 +386,15 @@ Partial Public Class FormTab001
             ' Neither CommandText nor _iColunas is reset here. A table with no case keeps both
             ' from the previous selection, and Pis_Cofins keeps the column count set earlier.
             Select Case CInt(TabelaComboBox.SelectedValue)
-                Case Tb_Auxiliares.Acomp
+                Case Tb_Auxiliares.Acompanhamento
                     _oComando.CommandText = StringConexao.SelectAcomp
                     _iColunas = 4
 
-                Case Tb_Auxiliares.Apresentacao
+                Case Tb_Auxiliares.Apresentacao_do_Produto
                     _oComando.CommandText = StringConexao.SelectApresentacao
                     _iColunas = 3
 
-                Case Tb_Auxiliares.Arquivo_Magnético
+                Case Tb_Auxiliares.Arquivo_Magnetico
                     _oComando.CommandText = StringConexao.SelectArquivoMagnetico
                     _iColunas = 3
 
@@ -406,12 +406,12 @@ Partial Public Class FormTab001
                     _oComando.CommandText = StringConexao.SelectAtributo2
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Balanca
+                Case Tb_Auxiliares.Balancas
 
                     _oComando.CommandText = StringConexao.SelectBalanca
                     _iColunas = 4
 
-                Case Tb_Auxiliares.Classificacao_Fiscal_ClassiFiscal
+                Case Tb_Auxiliares.Classificacao_Fiscal
                     _oComando.CommandText = SelectClassificacaoFiscal()
                     _iColunas = 2
 
@@ -419,7 +419,7 @@ Partial Public Class FormTab001
                     _oComando.CommandText = StringConexao.SelectCfop()
                     _iColunas = 4
 
-                Case Tb_Auxiliares.Consulta_Cheque
+                Case Tb_Auxiliares.Consulta_de_Cheque
                     _oComando.CommandText = StringConexao.SelectConsultaCheque()
                     _iColunas = 3
 
@@ -429,11 +429,11 @@ Partial Public Class FormTab001
                     _iColunas = 3
 
 
-                Case Tb_Auxiliares.Endpr_Tributação_ICMS
+                Case Tb_Auxiliares.Endereços_de_Produtos
                     _oComando.CommandText = StringConexao.SelectEndpr
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Gavetas_Cheque_Unificado
+                Case Tb_Auxiliares.Gavetas
                     _oComando.CommandText = StringConexao.SelectGavetas
                     _iColunas = 2
 
@@ -447,36 +447,36 @@ Partial Public Class FormTab001
                     _oComando.CommandText = StringConexao.SelectGrupoCliente
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Grupo_de_Comissão
+                Case Tb_Auxiliares.Grupos_de_Comissao
                     _oComando.CommandText = StringConexao.SelectGrupoComissao
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Pis_Cofins
+                Case Tb_Auxiliares.Grupo_de_Produtos
 
                     _oComando.CommandText = StringConexao.SelectUncp
 
-                Case Tb_Auxiliares.ICMS_Individualizado, Tb_Auxiliares.ICMS_Relacionado
+                Case Tb_Auxiliares.ICMS_Relacionado, Tb_Auxiliares.ICMS_Relacionado
                     _oComando.CommandText = IcmsSelect()
                     _iColunas = 3
 
-                Case Tb_Auxiliares.IPI_Relacionado
+                Case Tb_Auxiliares.ICMS_Relacionado
                     _oComando.CommandText = IcmsRelacionado(String.Empty, String.Empty)
                     _iColunas = 4
-                Case Tb_Auxiliares.Impressoras_Cheque
+                Case Tb_Auxiliares.Impressoras_de_Cheques
                     _oComando.CommandText = StringConexao.SelectImpressorasCheque
                     _iColunas = 4
-                Case Tb_Auxiliares.Impressoras_Fiscal
+                Case Tb_Auxiliares.Impressoras_Fiscais
                     _oComando.CommandText = StringConexao.SelectImpressorasFiscal
                     _iColunas = 4
-                Case Tb_Auxiliares.Linha
+                Case Tb_Auxiliares.Linhas_de_Produto
                     _oComando.CommandText = SelectLinha()
                     _iColunas = 4
 
-                Case Tb_Auxiliares.Milhagem_Premio
+                Case Tb_Auxiliares.Milhagem_Premios
                     _oComando.CommandText = StringConexao.SelectMilhagemPremio
                     _iColunas = 3
 
-                Case Tb_Auxiliares.Motivo_Estorno
+                Case Tb_Auxiliares.Motivo_do_Estorno
                     _oComando.CommandText = StringConexao.SelectMotivoEstorno
                     _iColunas = 2
 
@@ -484,7 +484,7 @@ Partial Public Class FormTab001
                     _oComando.CommandText = StringConexao.SelectMVA
                     _iColunas = 4
 
-                Case Tb_Auxiliares.Ocorrência
+                Case Tb_Auxiliares.Ocorrencias_de_Estoque
                     _oComando.CommandText = StringConexao.SelectOcorrenciaEstoque
                     _iColunas = 5
 
@@ -492,15 +492,15 @@ Partial Public Class FormTab001
                     _oComando.CommandText = SelectPBM()
                     _iColunas = 3
 
-                Case Tb_Auxiliares.PDV_Setores
+                Case Tb_Auxiliares.Setor_de_Clientes
                     _oComando.CommandText = StringConexao.SelectSetorClientes
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Situação_Tributária_Org
+                Case Tb_Auxiliares.Situacao_Tributaria
                     _oComando.CommandText = StringConexao.SelectSitTrib
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Tipo_de_Cliente
+                Case Tb_Auxiliares.Tipos_de_Clientes
                     _oComando.CommandText = StringConexao.SelectTipoCliente
                     _iColunas = 2
 
@@ -508,33 +508,33 @@ Partial Public Class FormTab001
                     _oComando.CommandText = StringConexao.SelectTipoDocumento
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Tipo_de_Fornecedor
+                Case Tb_Auxiliares.Tipos_de_Fornecedor
                     _oComando.CommandText = StringConexao.SelectTipoFornecedor
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Tipo_de_Livro_ANVISA
+                Case Tb_Auxiliares.Tipo_de_Livro
                     _oComando.CommandText = StringConexao.SelectTipoLivro
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Tipo_de_Receituário_ANVISA
+                Case Tb_Auxiliares.Tipo_de_Receituario
                     _oComando.CommandText = StringConexao.SelectTipoReceituario
                     _iColunas = 2
-                Case Tb_Auxiliares.Tipo_de_Tabela_Preço
+                Case Tb_Auxiliares.Tipos_de_Produtos
                     _oComando.CommandText = StringConexao.SelectIdprdsp
                     _iColunas = 2
-                Case Tb_Auxiliares.Tipo_Pessoa
+                Case Tb_Auxiliares.Tributos
                     _oComando.CommandText = StringConexao.SelectTrib
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Unidades_de_Medida
+                Case Tb_Auxiliares.Unidade_de_Produto
                     _oComando.CommandText = StringConexao.SelectUnidade
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Unidade_Federação_UF
+                Case Tb_Auxiliares.Unidades_da_Federacao
                     _oComando.CommandText = StringConexao.SelectUf
                     _iColunas = 2
 
-                Case Tb_Auxiliares.Via_de_Aplicação
+                Case Tb_Auxiliares.Via_Aplicacao_Injetaveis
                     _oComando.CommandText = StringConexao.SelectViaAplicacao
                     _iColunas = 2
 
@@ -590,34 +590,34 @@ Partial Public Class FormTab001
             ' F4Button.Enabled serves as the edit-mode flag here. Every case must be decided
             ' before the buttons below copy its state.
             Select Case CInt(TabelaComboBox.SelectedValue)
-                Case Tb_Auxiliares.Acomp, Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP,
-                     Tb_Auxiliares.Gerenciador_TEF, Tb_Auxiliares.Impressoras_Cheque, Tb_Auxiliares.Impressoras_Fiscal,
-                     Tb_Auxiliares.Linha, Tb_Auxiliares.MVA, Tb_Auxiliares.Gerenciador_NFe
+                Case Tb_Auxiliares.Acompanhamento, Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP,
+                     Tb_Auxiliares.Gerenciador_TEF, Tb_Auxiliares.Impressoras_de_Cheques, Tb_Auxiliares.Impressoras_Fiscais,
+                     Tb_Auxiliares.Linhas_de_Produto, Tb_Auxiliares.MVA, Tb_Auxiliares.Gerenciador_NFe
 
                     ComplementoMaskedTextBox.Enabled = True
                     AuxiliarTextBox.Enabled = True
 
-                Case Tb_Auxiliares.Balanca
+                Case Tb_Auxiliares.Balancas
                     ComplementoMaskedTextBox.Enabled = True
                     AuxiliarTextBox.Enabled = True
-                Case Tb_Auxiliares.Atributo_1, Tb_Auxiliares.Atributo_2, Tb_Auxiliares.Classificacao_Fiscal_ClassiFiscal,
-                     Tb_Auxiliares.Endpr_Tributação_ICMS, Tb_Auxiliares.Gavetas_Cheque_Unificado, Tb_Auxiliares.Grupo_de_Clientes,
-                     Tb_Auxiliares.Pis_Cofins, Tb_Auxiliares.Grupo_de_Comissão, Tb_Auxiliares.Motivo_Estorno, Tb_Auxiliares.PDV_Setores,
-                     Tb_Auxiliares.Situação_Tributária_Org, Tb_Auxiliares.Tipo_de_Documento, Tb_Auxiliares.Tipo_de_Livro_ANVISA,
-                     Tb_Auxiliares.Tipo_de_Tabela_Preço, Tb_Auxiliares.Tipo_de_Cliente, Tb_Auxiliares.Tipo_de_Fornecedor,
-                     Tb_Auxiliares.Unidades_de_Medida, Tb_Auxiliares.Unidade_Federação_UF, Tb_Auxiliares.Via_de_Aplicação
+                Case Tb_Auxiliares.Atributo_1, Tb_Auxiliares.Atributo_2, Tb_Auxiliares.Classificacao_Fiscal,
+                     Tb_Auxiliares.Endereços_de_Produtos, Tb_Auxiliares.Gavetas, Tb_Auxiliares.Grupo_de_Clientes,
+                     Tb_Auxiliares.Grupo_de_Produtos, Tb_Auxiliares.Grupos_de_Comissao, Tb_Auxiliares.Motivo_do_Estorno, Tb_Auxiliares.Setor_de_Clientes,
+                     Tb_Auxiliares.Situacao_Tributaria, Tb_Auxiliares.Tipo_de_Documento, Tb_Auxiliares.Tipo_de_Livro,
+                     Tb_Auxiliares.Tipos_de_Produtos, Tb_Auxiliares.Tipos_de_Clientes, Tb_Auxiliares.Tipos_de_Fornecedor,
+                     Tb_Auxiliares.Unidade_de_Produto, Tb_Auxiliares.Unidades_da_Federacao, Tb_Auxiliares.Via_Aplicacao_Injetaveis
 
                     ComplementoMaskedTextBox.Enabled = False
                     AuxiliarTextBox.Enabled = False
 
-                Case Tb_Auxiliares.Apresentacao, Tb_Auxiliares.Arquivo_Magnético, Tb_Auxiliares.Consulta_Cheque,
-                     Tb_Auxiliares.IPI_Relacionado, Tb_Auxiliares.Milhagem_Premio, Tb_Auxiliares.PBM,
+                Case Tb_Auxiliares.Apresentacao_do_Produto, Tb_Auxiliares.Arquivo_Magnetico, Tb_Auxiliares.Consulta_de_Cheque,
+                     Tb_Auxiliares.ICMS_Relacionado, Tb_Auxiliares.Milhagem_Premios, Tb_Auxiliares.PBM,
                      Tb_Auxiliares.ECommerce
 
                     ComplementoMaskedTextBox.Enabled = True
                     AuxiliarTextBox.Enabled = False
 
-                Case Tb_Auxiliares.Tipo_Pessoa
+                Case Tb_Auxiliares.Tributos
                     ComplementoMaskedTextBox.Enabled = False
                     AuxiliarTextBox.Enabled = False
 
@@ -626,7 +626,7 @@ Partial Public Class FormTab001
                     ExcluirButton.Enabled = False
                     F4Button.Enabled = False
 
-                Case Tb_Auxiliares.Ocorrência
+                Case Tb_Auxiliares.Ocorrencias_de_Estoque
                     ' As with the code, the operation type of an Ocorrência may only be set on a
                     ' new entry, not while editing.
                     ComplementoMaskedTextBox.Enabled = Not F4Button.Enabled
@@ -637,7 +637,7 @@ Partial Public Class FormTab001
                     TipoLabel.Visible = True
                     Tipo2Label.Visible = True
 
-                Case Tb_Auxiliares.ICMS_Individualizado, Tb_Auxiliares.ICMS_Relacionado
+                Case Tb_Auxiliares.ICMS_Relacionado, Tb_Auxiliares.ICMS_Relacionado
                     ComplementoMaskedTextBox.Enabled = True
                     AuxiliarTextBox.Enabled = False
 

@@ -52,18 +52,18 @@ Partial Public Class FormTab001
                     sAuxiliar = "Grupo de Produtos"
                 Case Tb_Auxiliares.Apresentacao_do_Produto
                     sRelacaoComplemento = "Grupo do Produto"
-                Case Tb_Auxiliares.Arquivo_Magnetico_Loja, Tb_Auxiliares.Cheques_do_Cliente, Tb_Auxiliares.PBM_Loja, Tb_Auxiliares.eCommerce
+                Case Tb_Auxiliares.Arquivo_Magnetico, Tb_Auxiliares.Consulta_de_Cheque, Tb_Auxiliares.PBM, Tb_Auxiliares.eCommerce
                     sRelacaoComplemento = "A-Ativo / I-Inativo"
-                Case Tb_Auxiliares.Balanca
+                Case Tb_Auxiliares.Balancas
                     sRelacaoComplemento = "Enviar Preço (S/N)"
                     sAuxiliar = "Configuração"
-                Case Tb_Auxiliares.CFOP
+                Case Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP
                     sRelacaoComplemento = "Cpa/Transf/Vda/Dev/Brinde/Out"
                     sAuxiliar = "Entrada / Saída"
-                Case Tb_Auxiliares.Gerenciador_NFe_Loja
+                Case Tb_Auxiliares.Gerenciador_NFe
                     sRelacaoComplemento = "A-Ativo / I-Inativo"
                     sAuxiliar = "Integração"
-                Case Tb_Auxiliares.Gerenciador_TEF_Loja
+                Case Tb_Auxiliares.Gerenciador_Tef
                     sRelacaoComplemento = "A-Ativo / I-Inativo"
                     sAuxiliar = "Rede / Cartão"
                 Case Tb_Auxiliares.ICMS_Interestadual_ENTRADA, Tb_Auxiliares.ICMS_Interestadual_SAIDA
@@ -72,15 +72,15 @@ Partial Public Class FormTab001
                     DscCodigoLabel.Visible = True
                 Case Tb_Auxiliares.ICMS_Relacionado
                     sRelacaoComplemento = "ESTADO"
-                Case Tb_Auxiliares.Impressora_de_Cheques_da_Loja, Tb_Auxiliares.Impressora_Fiscal_da_Loja
+                Case Tb_Auxiliares.Impressoras_de_Cheques, Tb_Auxiliares.Impressoras_Fiscais
                     sRelacaoComplemento = "Configuração Padrão (S/N)"
                     sAuxiliar = "Configuração"
-                Case Tb_Auxiliares.Linha_e_Grupo_de_Produtos
+                Case Tb_Auxiliares.Linhas_de_Produto
                     sRelacaoComplemento = "Permite Desconto (S/N)"
                     sAuxiliar = "Limitador %"
-                Case Tb_Auxiliares.Milhagem_Premio
+                Case Tb_Auxiliares.Milhagem_Premios
                     sRelacaoComplemento = "Quantidade Atingida"
-                Case Tb_Auxiliares.Ocorrencia_de_Estoque
+                Case Tb_Auxiliares.Ocorrencias_de_Estoque
                     sRelacaoComplemento = "Acerto/Entrada/Saída"
                     sAuxiliar = "Psicoprótico (S/N)"
                 Case Tb_Auxiliares.MVA
@@ -172,7 +172,7 @@ Partial Public Class FormTab001
                     ' Cep and Cpp open their own maintenance dialogs and never use the browser.
                     ' Inativar runs after the dialog closes, and nothing is filled in on this
                     ' form.
-                    Case Tb_Auxiliares.Cep
+                    Case Tb_Auxiliares.Cadastro_CEP
                         '=======================================================================
                         'Formularios Próprios 
                         '=======================================================================
@@ -184,20 +184,20 @@ Partial Public Class FormTab001
                         'Fim Formularioes Próprios
                         '=======================================================================
 
-                    Case Tb_Auxiliares.Atributo1
-                        _oComando.CommandText = Comando.Atributo1()
+                    Case Tb_Auxiliares.Atributo_1
+                        _oComando.CommandText = Comando.Atributo1(String.Empty)
 
-                    Case Tb_Auxiliares.Atributo2
-                        _oComando.CommandText = Comando.Atributo2()
+                    Case Tb_Auxiliares.Atributo_2
+                        _oComando.CommandText = Comando.Atributo2(String.Empty)
 
-                    Case Tb_Auxiliares.Classificacao_Produto
-                        _oComando.CommandText = StringConexao.Classificacao(sCodLoja:=ProPublicas.sCodLoja)
+                    Case Tb_Auxiliares.Classificacao_Fiscal
+                        _oComando.CommandText = StringConexao.Classificacao(String.Empty, String.Empty, String.Empty, sCodLoja:=ProPublicas.sCodLoja)
 
-                    Case Tb_Auxiliares.CFOP
-                        _oComando.CommandText = Comando.CFOP()
+                    Case Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP
+                        _oComando.CommandText = Comando.CFOP(String.Empty)
 
                     Case Tb_Auxiliares.eCommerce
-                        _oComando.CommandText = Comando.eCommerceLoja()
+                        _oComando.CommandText = Comando.eCommerceLoja(String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             ' Store-scoped tables clear the parameters and pass the current store
@@ -205,17 +205,17 @@ Partial Public Class FormTab001
                             .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA"))
                         End With
 
-                    Case Tb_Auxiliares.Endereco_Produtos
-                        _oComando.CommandText = Comando.EnderecoProduto()
+                    Case Tb_Auxiliares.Endereços_de_Produtos
+                        _oComando.CommandText = Comando.EnderecoProduto(String.Empty)
 
-                    Case Tb_Auxiliares.Grupo_de_Cliente
-                        _oComando.CommandText = Comando.GrupoCliente()
+                    Case Tb_Auxiliares.Grupo_de_Clientes
+                        _oComando.CommandText = Comando.GrupoCliente(String.Empty)
 
-                    Case Tb_Auxiliares.Grupo_de_Produto
-                        _oComando.CommandText = Comando.GrupoProduto()
+                    Case Tb_Auxiliares.Grupo_de_Produtos
+                        _oComando.CommandText = Comando.GrupoProduto(String.Empty)
 
                     Case Tb_Auxiliares.ICMS_Interestadual_ENTRADA
-                        _oComando.CommandText = Comando.ICMSEntradaSaida()
+                        _oComando.CommandText = Comando.ICMSEntradaSaida(String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             ' Both interstate ICMS tables use the same query. Only
@@ -225,7 +225,7 @@ Partial Public Class FormTab001
                         End With
 
                     Case Tb_Auxiliares.ICMS_Interestadual_SAIDA
-                        _oComando.CommandText = Comando.ICMSEntradaSaida()
+                        _oComando.CommandText = Comando.ICMSEntradaSaida(String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             .AddWithValue("@FLAGINTERESTADUAL", "S")
@@ -233,133 +233,133 @@ Partial Public Class FormTab001
                         End With
 
                     Case Tb_Auxiliares.ICMS_Relacionado
-                        _oComando.CommandText = Comando.IcmsRelacionado()
+                        _oComando.CommandText = Comando.IcmsRelacionado(String.Empty, String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA"))
                         End With
 
-                    Case Tb_Auxiliares.Linha_e_Grupo_de_Produtos
-                        _oComando.CommandText = Comando.LinhaProduto()
+                    Case Tb_Auxiliares.Linhas_de_Produto
+                        _oComando.CommandText = Comando.LinhaProduto(String.Empty)
 
-                    Case Tb_Auxiliares.Ocorrencia_de_Estoque
-                        _oComando.CommandText = Comando.OcorrenciaEstoque()
+                    Case Tb_Auxiliares.Ocorrencias_de_Estoque
+                        _oComando.CommandText = Comando.OcorrenciaEstoque(String.Empty)
 
-                    Case Tb_Auxiliares.Setor_de_Cliente
-                        _oComando.CommandText = Comando.SetorClientes()
+                    Case Tb_Auxiliares.Setor_de_Clientes
+                        _oComando.CommandText = Comando.SetorClientes(String.Empty)
 
                     Case Tb_Auxiliares.Situacao_Tributaria
-                        _oComando.CommandText = Comando.SituacaoTributaria()
+                        _oComando.CommandText = Comando.SituacaoTributaria(String.Empty)
 
                     Case Tb_Auxiliares.Tipo_de_Documento
-                        _oComando.CommandText = Comando.TipoDocumento()
+                        _oComando.CommandText = Comando.TipoDocumento(String.Empty)
 
-                    Case Tb_Auxiliares.Tipo_de_Produto
-                        _oComando.CommandText = Comando.TipoProduto()
+                    Case Tb_Auxiliares.Tipos_de_Produtos
+                        _oComando.CommandText = Comando.TipoProduto(String.Empty)
 
-                    Case Tb_Auxiliares.Tipo_Cliente
-                        _oComando.CommandText = Comando.TipoCliente()
+                    Case Tb_Auxiliares.Tipos_de_Clientes
+                        _oComando.CommandText = Comando.TipoCliente(String.Empty)
 
-                    Case Tb_Auxiliares.Tipo_Fornecedor
-                        _oComando.CommandText = Comando.TipoFornecedor()
+                    Case Tb_Auxiliares.Tipos_de_Fornecedor
+                        _oComando.CommandText = Comando.TipoFornecedor(String.Empty)
 
                     Case Tb_Auxiliares.Tributos
-                        _oComando.CommandText = Comando.Tributos()
+                        _oComando.CommandText = Comando.Tributos(String.Empty)
 
-                    Case Tb_Auxiliares.Unidade_de_Medida
-                        _oComando.CommandText = Comando.UnidadeProduto()
+                    Case Tb_Auxiliares.Unidade_de_Produto
+                        _oComando.CommandText = Comando.UnidadeProduto(String.Empty)
 
-                    Case Tb_Auxiliares.UF
-                        _oComando.CommandText = Comando.UnidadesFederecao()
+                    Case Tb_Auxiliares.Unidades_da_Federacao
+                        _oComando.CommandText = Comando.UnidadesFederecao(String.Empty)
 
                     Case Tb_Auxiliares.Acompanhamento
-                        _oComando.CommandText = Comando.AcompProduto()
+                        _oComando.CommandText = Comando.AcompProduto(String.Empty)
                         ' Acompanhamento is the only table that sets a column count here. With 4,
                         ' PreencheTela fills columns 0 to 3 (code, description, complement and
                         ' auxiliary) and does not set FlagOperacaoTextBox.
                         _iColunas = 4
 
                     Case Tb_Auxiliares.Apresentacao_do_Produto
-                        _oComando.CommandText = Comando.ApresentacaoProduto()
+                        _oComando.CommandText = Comando.ApresentacaoProduto(String.Empty)
 
-                    Case Tb_Auxiliares.Arquivo_Magnetico_Loja
-                        _oComando.CommandText = Comando.ArquivoMagneticoLoja()
+                    Case Tb_Auxiliares.Arquivo_Magnetico
+                        _oComando.CommandText = Comando.ArquivoMagneticoLoja(String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA"))
                         End With
 
-                    Case Tb_Auxiliares.Balanca
-                        _oComando.CommandText = Comando.Balanca()
+                    Case Tb_Auxiliares.Balancas
+                        _oComando.CommandText = Comando.Balanca(String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA"))
                         End With
 
-                    Case Tb_Auxiliares.Cheques_do_Cliente
-                        _oComando.CommandText = Comando.ConsultaChequeLoja()
+                    Case Tb_Auxiliares.Consulta_de_Cheque
+                        _oComando.CommandText = Comando.ConsultaChequeLoja(String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA"))
                         End With
 
-                    Case Tb_Auxiliares.Cpp
+                    Case Tb_Auxiliares.Detalhes_de_Produtos
                         oForm.ShowDialog()
                         Me.Inativar()
                         Exit Sub
 
                     Case Tb_Auxiliares.Gavetas
-                        _oComando.CommandText = Comando.Gavetas()
+                        _oComando.CommandText = Comando.Gavetas(String.Empty)
 
-                    Case Tb_Auxiliares.Gerenciador_NFe_Loja
-                        _oComando.CommandText = Comando.GerenciadorNFeLoja()
+                    Case Tb_Auxiliares.Gerenciador_NFe
+                        _oComando.CommandText = Comando.GerenciadorNFeLoja(String.Empty)
 
-                    Case Tb_Auxiliares.Gerenciador_TEF_Loja
-                        _oComando.CommandText = Comando.GerenciadorTEFLoja()
+                    Case Tb_Auxiliares.Gerenciador_Tef
+                        _oComando.CommandText = Comando.GerenciadorTEFLoja(String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA"))
                         End With
 
-                    Case Tb_Auxiliares.Grupo_de_Comissao
-                        _oComando.CommandText = Comando.GrupoComissao()
+                    Case Tb_Auxiliares.Grupos_de_Comissao
+                        _oComando.CommandText = Comando.GrupoComissao(String.Empty)
 
-                    Case Tb_Auxiliares.Impressora_de_Cheques_da_Loja
-                        _oComando.CommandText = Comando.ImpressorasChequeLoja()
+                    Case Tb_Auxiliares.Impressoras_de_Cheques
+                        _oComando.CommandText = Comando.ImpressorasChequeLoja(String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA"))
                         End With
 
-                    Case Tb_Auxiliares.Impressora_Fiscal_da_Loja
-                        _oComando.CommandText = Comando.ImpressorasFiscalLoja()
+                    Case Tb_Auxiliares.Impressoras_Fiscais
+                        _oComando.CommandText = Comando.ImpressorasFiscalLoja(String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA"))
                         End With
 
-                    Case Tb_Auxiliares.Milhagem_Premio
-                        _oComando.CommandText = Comando.MilhagemPremio()
+                    Case Tb_Auxiliares.Milhagem_Premios
+                        _oComando.CommandText = Comando.MilhagemPremio(String.Empty)
 
-                    Case Tb_Auxiliares.PBM_Loja
-                        _oComando.CommandText = Comando.PBMLoja()
+                    Case Tb_Auxiliares.PBM
+                        _oComando.CommandText = Comando.PBMLoja(String.Empty)
                         With _oComando.Parameters
                             .Clear()
                             .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA"))
                         End With
 
-                    Case Tb_Auxiliares.Tipo_livro_fiscal
-                        _oComando.CommandText = Comando.TipoLivro()
+                    Case Tb_Auxiliares.Tipo_de_Livro
+                        _oComando.CommandText = Comando.TipoLivro(String.Empty)
 
-                    Case Tb_Auxiliares.Via_Aplicacao
-                        _oComando.CommandText = Comando.ViaAplicacao()
+                    Case Tb_Auxiliares.Via_Aplicacao_Injetaveis
+                        _oComando.CommandText = Comando.ViaAplicacao(String.Empty)
 
-                    Case Tb_Auxiliares.Motivo_de_Estorno
-                        _oComando.CommandText = Comando.MotivoEstorno()
+                    Case Tb_Auxiliares.Motivo_do_Estorno
+                        _oComando.CommandText = Comando.MotivoEstorno(String.Empty)
                     Case Tb_Auxiliares.Tipo_de_Receituario
-                        _oComando.CommandText = Comando.TipoReceituario()
+                        _oComando.CommandText = Comando.TipoReceituario(String.Empty)
                     Case Tb_Auxiliares.MVA
-                        _oComando.CommandText = Comando.MVA()
+                        _oComando.CommandText = Comando.MVA(String.Empty)
                 End Select
             End If
 
@@ -546,7 +546,7 @@ Partial Public Class FormTab001
         Try
             Select Case CInt(TabelaComboBox.SelectedValue)
 
-                Case Tb_Auxiliares.CFOP
+                Case Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP
                     ' For CFOP the auxiliary field accepts only E or S, upper-cased as typed, plus
                     ' control keys such as Backspace. Every other key is swallowed.
                     e.KeyChar = Char.ToUpper(e.KeyChar)
@@ -561,7 +561,7 @@ Partial Public Class FormTab001
                         Call FormatVal.Valor(e, AuxiliarTextBox, False, iCasasVlr)
                     End If
 
-                Case Tb_Auxiliares.Linha_e_Grupo_de_Produtos
+                Case Tb_Auxiliares.Linhas_de_Produto
                     If Not AuxiliarTextBox.Text = String.Empty Then
                         ' Linha_e_Grupo_de_Produtos uses a fixed 2 decimal places instead of
                         ' iCasasVlr.

@@ -26,7 +26,7 @@ Public Class PesquisaForm
             lblPesquisa.Text = ObterDescricao(iTipo)
 
             Select Case _iTipo
-                Case Tb_Auxiliares.DCB_ID
+                Case Tb_Auxiliares.Detalhes_de_Produtos
                     PesquisaTextBox.Select()
                     PesquisaTextBox.Text = String.Empty
                     Panel2.Visible = True
@@ -53,35 +53,35 @@ Public Class PesquisaForm
                 Case Keys.Enter
 
                     Select Case _iTipo
-                        Case Tb_Auxiliares.Atributo1_ID
+                        Case Tb_Auxiliares.Atributo_1
                             _oComando.CommandText = Comando.Atributo1(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.Atributo2_ID
+                        Case Tb_Auxiliares.Atributo_2
                             _oComando.CommandText = Comando.Atributo2(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.Balanca_ID
+                        Case Tb_Auxiliares.Balancas
                             _oComando.CommandText = Comando.Balanca(PesquisaTextBox.Text.Trim)
                             With _oComando.Parameters
                                 .Clear()
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.Classificacao_ID
+                        Case Tb_Auxiliares.Classificacao_Fiscal
                             _oComando.CommandText = Almevik.StringConexao.Classificacao("", PesquisaTextBox.Text.Trim, "", Almevik.ProPublicas.sCodLoja)
 
-                        Case Tb_Auxiliares.CFOP_ID
+                        Case Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP
                             _oComando.CommandText = Comando.CFOP(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.Enderecamento_ID
+                        Case Tb_Auxiliares.Endereços_de_Produtos
                             _oComando.CommandText = Comando.EnderecoProduto(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.GrupoCliente_ID
+                        Case Tb_Auxiliares.Grupo_de_Clientes
                             _oComando.CommandText = Comando.GrupoCliente(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.GrupoProduto_ID
+                        Case Tb_Auxiliares.Grupo_de_Produtos
                             _oComando.CommandText = Comando.GrupoProduto(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.ICMS_Entrada_ID
+                        Case Tb_Auxiliares.ICMS_Interestadual_ENTRADA
                             _oComando.CommandText = Comando.ICMSEntradaSaida(PesquisaTextBox.Text.Trim)
                             With _oComando.Parameters
                                 .Clear()
@@ -89,7 +89,7 @@ Public Class PesquisaForm
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.ICMS_Saida_ID
+                        Case Tb_Auxiliares.ICMS_Interestadual_SAIDA
                             _oComando.CommandText = Comando.ICMSEntradaSaida(PesquisaTextBox.Text.Trim)
                             With _oComando.Parameters
                                 .Clear()
@@ -97,129 +97,129 @@ Public Class PesquisaForm
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.IcmsRelacionado_ID
+                        Case Tb_Auxiliares.ICMS_Relacionado
                             _oComando.CommandText = Comando.IcmsRelacionado(PesquisaTextBox.Text.Trim, String.Empty)
                             With _oComando.Parameters
                                 .Clear()
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.LinhaProduto_ID
+                        Case Tb_Auxiliares.Linhas_de_Produto
                             _oComando.CommandText = Comando.LinhaProduto(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.OcorrenciaEstoque_ID
+                        Case Tb_Auxiliares.Ocorrencias_de_Estoque
                             _oComando.CommandText = Comando.OcorrenciaEstoque(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.SetorCliente_ID
+                        Case Tb_Auxiliares.Setor_de_Clientes
                             _oComando.CommandText = Comando.SetorClientes(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.SituacaoTributaria_ID
+                        Case Tb_Auxiliares.Situacao_Tributaria
                             _oComando.CommandText = Comando.SituacaoTributaria(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.TipoDocumento_ID
+                        Case Tb_Auxiliares.Tipo_de_Documento
                             _oComando.CommandText = Comando.TipoDocumento(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.TipoProduto_ID
+                        Case Tb_Auxiliares.Tipos_de_Produtos
                             _oComando.CommandText = Comando.TipoProduto(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.TipoCliente_ID
+                        Case Tb_Auxiliares.Tipos_de_Clientes
                             _oComando.CommandText = Comando.TipoCliente(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.TipoFornecedor_ID
+                        Case Tb_Auxiliares.Tipos_de_Fornecedor
                             _oComando.CommandText = Comando.TipoFornecedor(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.Tributos_ID
+                        Case Tb_Auxiliares.Tributos
                             _oComando.CommandText = Comando.Tributos(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.UnidadeProduto_ID
+                        Case Tb_Auxiliares.Unidade_de_Produto
                             _oComando.CommandText = Comando.UnidadeProduto(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.UnidadesFederecao_ID
+                        Case Tb_Auxiliares.Unidades_da_Federacao
                             _oComando.CommandText = Comando.UnidadesFederecao(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.AcomProduto_ID
+                        Case Tb_Auxiliares.Acompanhamento
                             _oComando.CommandText = Comando.AcompProduto(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.ApresentacaoProduto_ID
+                        Case Tb_Auxiliares.Apresentacao_do_Produto
                             _oComando.CommandText = Comando.ApresentacaoProduto(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.ArquivoMagneticoLoja_ID
+                        Case Tb_Auxiliares.Arquivo_Magnetico
                             _oComando.CommandText = Comando.ArquivoMagneticoLoja(PesquisaTextBox.Text.Trim)
                             With _oComando.Parameters
                                 .Clear()
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.ConsultaChequeLoja_ID
+                        Case Tb_Auxiliares.Consulta_de_Cheque
                             _oComando.CommandText = Comando.ConsultaChequeLoja(PesquisaTextBox.Text.Trim)
                             With _oComando.Parameters
                                 .Clear()
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.ECommerceLoja_ID
+                        Case Tb_Auxiliares.eCommerce
                             _oComando.CommandText = Comando.eCommerceLoja(PesquisaTextBox.Text.Trim)
                             With _oComando.Parameters
                                 .Clear()
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.Gavetas_ID
+                        Case Tb_Auxiliares.Gavetas
                             _oComando.CommandText = Comando.Gavetas(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.GerenciadorNFeLoja_ID
+                        Case Tb_Auxiliares.Gerenciador_NFe
                             _oComando.CommandText = Comando.GerenciadorNFeLoja(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.GerenciadorTEFLoja_ID
+                        Case Tb_Auxiliares.Gerenciador_Tef
                             _oComando.CommandText = Comando.GerenciadorTEFLoja(PesquisaTextBox.Text.Trim)
                             With _oComando.Parameters
                                 .Clear()
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.GrupoComissao_ID
+                        Case Tb_Auxiliares.Grupos_de_Comissao
                             _oComando.CommandText = Comando.GrupoComissao(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.ImpressorasChequeLoja_ID
+                        Case Tb_Auxiliares.Impressoras_de_Cheques
                             _oComando.CommandText = Comando.ImpressorasChequeLoja(PesquisaTextBox.Text.Trim)
                             With _oComando.Parameters
                                 .Clear()
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.ImpressorasFiscalLoja_ID
+                        Case Tb_Auxiliares.Impressoras_Fiscais
                             _oComando.CommandText = Comando.ImpressorasFiscalLoja(PesquisaTextBox.Text.Trim)
                             With _oComando.Parameters
                                 .Clear()
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.MilhagemPremio_ID
+                        Case Tb_Auxiliares.Milhagem_Premios
                             _oComando.CommandText = Comando.MilhagemPremio(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.PBMLoja_ID
+                        Case Tb_Auxiliares.PBM
                             _oComando.CommandText = Comando.PBMLoja(PesquisaTextBox.Text.Trim)
                             With _oComando.Parameters
                                 .Clear()
                                 .AddWithValue("@CODLOJA", Publicas.drEmpresa.Item("COD_LOJA"))
                             End With
 
-                        Case Tb_Auxiliares.TipoLivro_ID
+                        Case Tb_Auxiliares.Tipo_de_Livro
                             _oComando.CommandText = Comando.TipoLivro(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.Via_Aplicacao_ID
+                        Case Tb_Auxiliares.Via_Aplicacao_Injetaveis
                             _oComando.CommandText = Comando.ViaAplicacao(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.MotivoEstorno_ID
+                        Case Tb_Auxiliares.Motivo_do_Estorno
                             _oComando.CommandText = Comando.MotivoEstorno(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.TipoReceituario_ID
+                        Case Tb_Auxiliares.Tipo_de_Receituario
                             _oComando.CommandText = Comando.TipoReceituario(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.MVA_ID
+                        Case Tb_Auxiliares.MVA
                             _oComando.CommandText = Comando.MVA(PesquisaTextBox.Text.Trim)
 
-                        Case Tb_Auxiliares.DCB_ID
+                        Case Tb_Auxiliares.Detalhes_de_Produtos
 
                             If AtivoRadioButton.Checked = True Then
                                 oForm.sStatus = "A"
