@@ -127,9 +127,9 @@ Namespace P028
         Public Sub EstornoDoRecebimentoSoComAutorizacao()
             Executa("UPDATE TB_VENDAS SET COD_ENTREGADOR = 'E1', COD_USUARIO_LIBERADO = 'C1', DTA_LIBERADO = '20240315 11:00:00', COD_USUARIO_RECEBIDO = 'C1', DTA_RECEBIDO = '20240315 12:00:00'")
             Dim Todas = Passos.Em(Of Entregas.FormEntregas)(Sub(f)
-                                                                 Tela.Controle(Of CheckBox)(f, "AbertasCheckBox").Checked = False
-                                                                 f.BeginInvoke(New Action(Sub() Tela.Tecla(f, Keys.F5)))
-                                                             End Sub)
+                                Tela.Controle(Of CheckBox)(f, "AbertasCheckBox").Checked = False
+                                f.BeginInvoke(New Action(Sub() Tela.Tecla(f, Keys.F5)))
+                            End Sub)
             Entregas(False, False, Linhas(0), Todas, Linhas(1),
                      Passos.Em(Of Entregas.FormEntregas)(Sub(f) Assert.False(Tela.Controle(Of Button)(f, "F8Button").Enabled)), Tecla(Keys.F8), Tecla(Keys.F9))
             Assert.NotEqual(DBNull.Value, Venda()("DTA_RECEBIDO"))
@@ -147,15 +147,19 @@ Namespace P028
             Entregas(False, False,
                      Passos.Em(Of Entregas.FormEntregas)(Sub(f) Assert.Equal(Color.LightGreen, Tela.Controle(Of DataGridView)(f, "EntregasDataGridView").Rows(0).DefaultCellStyle.BackColor)),
                      Tecla(Keys.F3),
-                     Passos.Em(Of Entregas.FormInfo)(Sub(f)
-                                                          Dim oGrade As DataGridView = CType(f.Controls("ProdutosDataGridView"), DataGridView)
-                                                          Dim lLinhas As New List(Of String)
-                                                          For i As Integer = 0 To oGrade.Rows.Count - 1
-                                                              lLinhas.Add(CStr(oGrade.Rows(i).Cells(0).Value) & "|" & CStr(oGrade.Rows(i).Cells(6).Value) & "|" & oGrade.Rows(i).DefaultCellStyle.BackColor.Name)
-                                                          Next
-                                                          aLinhas = lLinhas.ToArray
-                                                          f.Close()
-                                                      End Sub),
+                     Function(oTopo)
+                         ' The products load in Shown, after a DoEvents: wait until they are there.
+                         If Not TypeOf oTopo Is Entregas.FormInfo OrElse CType(oTopo.Controls("ProdutosDataGridView"), DataGridView).RowCount = 0 Then Return False
+                         Dim f As Form = oTopo
+                         Dim oGrade As DataGridView = CType(f.Controls("ProdutosDataGridView"), DataGridView)
+                         Dim lLinhas As New List(Of String)
+                         For i As Integer = 0 To oGrade.Rows.Count - 1
+                             lLinhas.Add(CStr(oGrade.Rows(i).Cells(0).Value) & "|" & CStr(oGrade.Rows(i).Cells(6).Value) & "|" & oGrade.Rows(i).DefaultCellStyle.BackColor.Name)
+                         Next
+                         aLinhas = lLinhas.ToArray
+                         f.Close()
+                         Return True
+                     End Function,
                      Tecla(Keys.F9))
             Assert.Equal({"100|N|0", "200|S|LightGreen"}, aLinhas)
         End Sub
