@@ -74,17 +74,23 @@ Namespace P051
             End Using
         End Sub
 
+        ''' <summary>A step on the screen once its own loading has enabled the control sNome (the change panel first, then F12).</summary>
+        Private Shared Function Pronto(ByVal sNome As String, ByVal acao As Action(Of FormPre002.FormPre002)) As Func(Of Form, Boolean)
+            Return Function(oTopo) TypeOf oTopo Is FormPre002.FormPre002 AndAlso Passos.Controle(Of Control)(oTopo, sNome).Enabled AndAlso
+                                   Passos.Em(acao)(oTopo)
+        End Function
+
         ''' <summary>A new margin on the whole list: the sale price follows cost and margin, and F12 saves it.</summary>
         <Fact>
         Public Sub MargemNovaRecalculaVendaEGrava()
-            Abrir(Passos.Em(Of FormPre002.FormPre002)(
+            Abrir(Pronto("ValorTextBox",
                       Sub(oForm)
                           Passos.Controle(Of RadioButton)(oForm, "ValorRadioButton").Checked = True
                           Passos.Controle(Of RadioButton)(oForm, "MargemRadioButton").Checked = True
                           Passos.Controle(Of TextBox)(oForm, "ValorTextBox").Text = "100"
                           Passos.Tecla(Passos.Controle(Of MaskedTextBox)(oForm, "ValidadeMaskedTextBox"), Keys.Enter)
                       End Sub),
-                  Passos.Em(Of FormPre002.FormPre002)(
+                  Pronto("F12Button",
                       Sub(oForm)
                           Dim oLinha As DataGridViewRow = Passos.Controle(Of DataGridView)(oForm, "ProdutosDataGridView").Rows(0)
                           Assert.Equal(20D, CDec(oLinha.Cells("VENDA").Value))
@@ -103,7 +109,7 @@ Namespace P051
         ''' <summary>A change dated after the store's day is kept in TB_PRECO for that day, not applied.</summary>
         <Fact>
         Public Sub MudancaDatadaFicaPendente()
-            Abrir(Passos.Em(Of FormPre002.FormPre002)(
+            Abrir(Pronto("ValorTextBox",
                       Sub(oForm)
                           Passos.Controle(Of RadioButton)(oForm, "ValorRadioButton").Checked = True
                           Passos.Controle(Of RadioButton)(oForm, "MargemRadioButton").Checked = True
@@ -112,7 +118,7 @@ Namespace P051
                           oData.Text = Date.Today.AddDays(3).ToString("dd/MM/yyyy")
                           Passos.Tecla(oData, Keys.Enter)
                       End Sub),
-                  Passos.Em(Of FormPre002.FormPre002)(Sub(oForm) Passos.Clica(oForm, "F12Button")),
+                  Pronto("F12Button", Sub(oForm) Passos.Clica(oForm, "F12Button")),
                   Passos.Responde("Confirma Alterações ?", "Yes"),
                   Passos.Responde("Dados Salvos com Sucesso !" & vbCrLf & "Confirma Geração de Etiquetas ?", "No"))
 
