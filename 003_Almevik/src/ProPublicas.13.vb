@@ -449,6 +449,33 @@ Sai:
         Leitura = Apotheke
         ' The external reports' parameters: TorneRia writes the order of the same section as type 4
         strExterno = Clien
+        ' The e-commerce part (014) reads its settings under these names
+        Ambos = Apotheke
+        AppConfig = Apotheke
+        CharBox = Apotheke
+        Configurar = Apotheke
+        IP = Apotheke
+        Senha = Apotheke
+        Usuario_Local = Apotheke
+        ' The benefit programs (069) read and write their settings under these names
+        Geral = Apotheke
+        EstacaoTrabalho = Apotheke
+        Local = Apotheke
+        Terminal = Apotheke
+        Convencional = Apotheke
+        enumAguarde = Apotheke
+        ModuloSistemaOnLineWC = Apotheke
+        ConfigTabela = Apotheke
+        Vendedor = Apotheke
+        TB_CONFIGURACAO = Apotheke
+        Empresa = Apotheke
+        ChaveSimples = Apotheke
+        Usuario = Apotheke
+        [Texto] = Apotheke
+        Grava = Apotheke
+        DiretorioCmd = Apotheke
+        ' The profitability screen (073) reads its settings under this name
+        Variavel = Apotheke
 
     End Enum
 

@@ -148,7 +148,7 @@ Partial Public Class ProPublicas
     End Sub
 
 
-    Public Shared Function Arredondar(ByVal sFuncao As String, ByVal dValor As Decimal, ByVal dQtdOuValor As Decimal, ByVal sArredondar As String, ByVal cForcaArredondamento As Char) As Decimal
+    Public Shared Function Arredondar(ByVal sFuncao As String, ByVal dValor As Decimal, ByVal dQtdOuValor As Decimal, Optional ByVal sArredondar As String = "N", Optional ByVal cForcaArredondamento As Char = "N"c) As Decimal
         Arredondar = 0
 
         ' A forced rounding also forces sArredondar to "S", so both branches below take the

@@ -42,6 +42,39 @@ Public Class Auxiliar
         tc_None = Local
         ' The note maintenance reads its tax settings under this name.
         MySql = Local
+        ' The benefit programs open the store's database under this name.
+        Normal = Local
+        ' The ECF data screen sends its readings to the web database under this name.
+        WEB = ShopDono
+        ' The ECF data screen opened to look only: its fields and save are disabled.
+        Consulta = 2
+        ' The e-commerce part (014) names the store's database and the web one so.
+        BDExclusivo = Local
+        BancoLocal = Local
+        ExGestaoBDLocal = Local
+        NaoDefinido = Local
+        Principal = Local
+        PadrãoSite = Local
+        Nuvem = ShopDono
+        BDNuvem = ShopDono
+        BancoNuvem = ShopDono
+        ExGestaoBDNuvem = ShopDono
+        Remoto = ShopDono
+        Insumo = ShopDono
+        ' The price-checker export (032) reads the store's products and settings under this name.
+        OracleNativo = Local
+        ' The benefit programs (069) name the store's database so too.
+        SgdAuxiliar = Local
+        ConexaoDB2 = Local
+        ConexaoCRM = Local
+        Banco = Local
+        Arquivo = Local
+        SomenteBanco = Local
+        MSSQL = Local
+        ADM = Local
+        conWSPBM = Local
+        ' The profitability screen (073) reads the store's settings under this name.
+        Matricial = Local
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>
@@ -118,11 +151,11 @@ Public Class Auxiliar
     End Sub
 
     ''' <summary>
-    ''' sNumero with exactly iCasas decimals, cut toward zero when bTrunca, else rounded; "," and "."
+    ''' sNumero with exactly iCasas decimals (2 when not given), cut toward zero when bTrunca, else rounded; "," and "."
     ''' are both read as the decimal point, and the result uses the current culture's. Text that is
     ''' no number comes back unchanged.
     ''' </summary>
-    Public Function FormatDec(ByVal sNumero As String, ByVal iCasas As Integer, Optional ByVal bTrunca As Boolean = True) As String
+    Public Function FormatDec(ByVal sNumero As String, Optional ByVal iCasas As Integer = 2, Optional ByVal bTrunca As Boolean = True) As String
         Dim sDefault As String = sNumero
         Try
             sNumero = ("" & sNumero).Replace(",", ".")
@@ -344,5 +377,78 @@ Public Class Auxiliar
         e.SuppressKeyPress = True
         TabWindows()
     End Sub
+
+    ''' <summary>The system's temporary folder.</summary>
+    Public Sub GetWindowsTemp(ByRef sPath As String)
+        sPath = IO.Path.GetTempPath()
+    End Sub
+
+    ''' <summary>Lets the user pick a folder, starting at sInicial; True with the choice in sPasta, False when cancelled.</summary>
+    Public Function MyOpenFolderDialog(ByVal oDono As IWin32Window, ByVal sInicial As String, ByRef sPasta As String) As Boolean
+        Using oDialogo As New FolderBrowserDialog
+            oDialogo.SelectedPath = sInicial
+            If oDialogo.ShowDialog(oDono) <> DialogResult.OK Then Return False
+            sPasta = oDialogo.SelectedPath
+            Return True
+        End Using
+    End Function
+
+    ''' <summary>The whole number at the start of sValor, as a Long; blank is zero.</summary>
+    Public Function IXROVELStrToInt64(ByVal sValor As String) As Long
+        Return CLng(Fix(Val(("" & sValor).Trim)))
+    End Function
+
+    ''' <summary>oValor, or oDefault when it is Nothing or a database null.</summary>
+    Public Function GetValueDBNull(ByVal oValor As Object, ByVal oDefault As Object) As Object
+        If oValor Is Nothing OrElse IsDBNull(oValor) Then Return oDefault
+        Return oValor
+    End Function
+
+    ''' <summary>oValor read as a number in the Brazilian form (comma for decimals), or dDefault when it isn't one.</summary>
+    Public Function GetValueDecimal(ByVal oValor As Object, ByVal dDefault As Decimal) As Decimal
+        Dim dRet As Decimal
+        If Decimal.TryParse(("" & Convert.ToString(oValor)).Trim, Globalization.NumberStyles.Number, New Globalization.CultureInfo("pt-BR"), dRet) Then Return dRet
+        Return dDefault
+    End Function
+
+    ''' <summary>oConteudo, or oDefault when it is Nothing.</summary>
+    Public Function GetValueNothing(ByVal oConteudo As Object, Optional ByVal oDefault As Object = "") As Object
+        Return If(oConteudo IsNot Nothing, oConteudo, oDefault)
+    End Function
+
+    ''' <summary>
+    ''' The row as one JSON object, its columns as names: numbers and booleans bare when bTipado,
+    ''' everything else as strings; a database null is null.
+    ''' </summary>
+    Public Function MontaJson(ByVal drLinha As DataRow, ByVal bTipado As Boolean) As String
+        Dim oPares As New List(Of String)
+        For Each dc As DataColumn In drLinha.Table.Columns
+            oPares.Add(New Web.Script.Serialization.JavaScriptSerializer().Serialize(dc.ColumnName) & ":" & ValorJson(drLinha(dc), bTipado))
+        Next
+        Return "{" & String.Join(",", oPares) & "}"
+    End Function
+
+    ''' <summary>Each row of the table as a JSON object (see the row form), joined with sSeparador, or a comma when it is empty.</summary>
+    Public Function MontaJson(ByVal dtDados As DataTable, ByVal sSeparador As String, ByVal bTipado As Boolean) As String
+        Dim oLinhas As New List(Of String)
+        For Each dr As DataRow In dtDados.Rows
+            oLinhas.Add(MontaJson(dr, bTipado))
+        Next
+        Return String.Join(If(String.IsNullOrEmpty(sSeparador), ",", sSeparador), oLinhas)
+    End Function
+
+    Private Shared Function ValorJson(ByVal oValor As Object, ByVal bTipado As Boolean) As String
+        If oValor Is Nothing OrElse IsDBNull(oValor) Then Return "null"
+        If bTipado AndAlso (TypeOf oValor Is Decimal OrElse TypeOf oValor Is Integer OrElse TypeOf oValor Is Long OrElse TypeOf oValor Is Double OrElse TypeOf oValor Is Short) Then
+            Return Convert.ToString(oValor, Globalization.CultureInfo.InvariantCulture)
+        End If
+        If bTipado AndAlso TypeOf oValor Is Boolean Then Return If(CBool(oValor), "true", "false")
+        Return New Web.Script.Serialization.JavaScriptSerializer().Serialize(Convert.ToString(oValor, Globalization.CultureInfo.InvariantCulture))
+    End Function
+
+    ''' <summary>The point of sale's module in TB_ACESSOS, as the e-commerce part checks a default salesman.</summary>
+    Public Enum ATENDIMENTO
+        ID_MODULO
+    End Enum
 
 End Class

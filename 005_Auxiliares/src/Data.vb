@@ -8,10 +8,10 @@ Public Class Data
 
     Private Shared ReadOnly _oCultura As CultureInfo = CultureInfo.InvariantCulture
 
-    ''' <summary>dd/MM/yyyy to a date; text that is no date gives Date.MinValue.</summary>
+    ''' <summary>dd/MM/yyyy (or dd/MM/yy, as a short-year mask gives it) to a date; text that is no date gives Date.MinValue.</summary>
     Public Function CToD(ByVal sData As String) As Date
         Dim dRet As Date
-        If Date.TryParseExact(("" & sData).Trim, "d/M/yyyy", _oCultura, DateTimeStyles.None, dRet) Then Return dRet
+        If Date.TryParseExact(("" & sData).Trim, {"d/M/yyyy", "d/M/yy"}, _oCultura, DateTimeStyles.None, dRet) Then Return dRet
         Return Date.MinValue
     End Function
 
@@ -135,6 +135,33 @@ Public Class Data
     ''' <summary>The days from dInicio to dFim, negative when dFim comes first.</summary>
     Public Function DifData(ByVal dInicio As Date, ByVal dFim As Date) As Integer
         Return CInt((dFim.Date - dInicio.Date).TotalDays)
+    End Function
+
+    ''' <summary>The moment now as yyyyMMddHHmmss, for file names (iFormato 0, the only form the callers ask for).</summary>
+    Public Function TimeStamp(Optional ByVal iFormato As Integer = 0) As String
+        Return Date.Now.ToString("yyyyMMddHHmmss", _oCultura)
+    End Function
+
+    ''' <summary>dd/MM/yyyy, with or without the time, to a date; anything else gives Date.MinValue.</summary>
+    Public Function CToDT(ByVal sData As String) As Date
+        Dim dRet As Date
+        If Date.TryParseExact(("" & sData).Trim, {"d/M/yyyy H:mm:ss", "d/M/yyyy H:mm", "d/M/yyyy"}, _oCultura, DateTimeStyles.None, dRet) Then Return dRet
+        Return Date.MinValue
+    End Function
+
+    ''' <summary>
+    ''' A date (yyyyMMdd text or a date value) in another form. "T": the three-digit day of the year
+    ''' ("001" to "366"), the extension of the daily data files; blank when the date can't be read.
+    ''' </summary>
+    Public Function ConvData(ByVal oData As Object, ByVal cTipo As Char) As String
+        Dim dData As Date
+        If TypeOf oData Is Date Then
+            dData = CDate(oData)
+        ElseIf Not Date.TryParseExact(("" & Convert.ToString(oData)).Trim, "yyyyMMdd", _oCultura, DateTimeStyles.None, dData) Then
+            Return String.Empty
+        End If
+        If Char.ToUpperInvariant(cTipo) = "T"c Then Return dData.DayOfYear.ToString("000", _oCultura)
+        Return String.Empty
     End Function
 
 End Class

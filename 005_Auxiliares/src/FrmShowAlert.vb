@@ -25,4 +25,11 @@ Public Class FrmShowAlert
         Me.ResumeLayout(False)
     End Sub
 
+    ''' <summary>Set when Escape is pressed on the notice; the task's owner reads it to stop the task.</summary>
+    Public _bEsc As Boolean
+
+    Private Sub FrmShowAlert_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = System.Windows.Forms.Keys.Escape Then _bEsc = True
+    End Sub
+
 End Class

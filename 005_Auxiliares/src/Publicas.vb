@@ -14,6 +14,34 @@ Public Module Publicas
     ''' <summary>Platform codes of TB_ECOMMERCE_CONFIG; each member's description is its COD_ECOMMERCE.</summary>
     Public Enum enumeCommerce
         <Description("")> eNaoInformado
+        ' The platforms the e-commerce part (014) integrates; the codes are this program's own.
+        <Description("01")> eMagento2
+        <Description("02")> eNuvemShop
+        <Description("03")> eVtex
+        <Description("04")> eEsealshirts
+        <Description("05")> eTray
+        <Description("06")> eInfinite
+        <Description("07")> eWoocommerce
+        <Description("08")> eYapay
+        <Description("09")> eLinxAtatacado
+        <Description("10")> eShopFacil
+        <Description("11")> eBlockShop
+        <Description("12")> Magento
+        <Description("13")> MagentoAPI
+        <Description("14")> VTEX
+        <Description("15")> NAPP
+        <Description("16")> EComPlus
+        <Description("17")> FarmaciaAPP
+        <Description("18")> RAPPI
+        <Description("19")> iFoodMercado
+        <Description("20")> WEBFarmas
+        <Description("21")> ePadoca
+        <Description("22")> Entretela
+        <Description("23")> Avanti
+        <Description("24")> Bling
+        <Description("25")> CORREIOS
+        <Description("26")> enuCorreios
+        <Description("27")> enuSmartEnvios
     End Enum
 
     ' Window messages and class styles the forms handle.
@@ -90,5 +118,16 @@ Public Module Publicas
             Return False
         End Try
     End Function
+
+    ''' <summary>The full name of the shared 7Shop.ini; empty until a caller sets it from sWinDir.</summary>
+    Public sINISHP As String = String.Empty
+
+    ''' <summary>The folder of the daily and archived data files (sales, cash, notes), ending in "\"; empty means the working folder.</summary>
+    Public sPathDBFE As String = String.Empty
+
+    ''' <summary>Customer types of TB_TIPO_CLIENTE (the codes Script seeds); 1, "Normal", is the plain consumer.</summary>
+    Public Enum enumTipoCliente
+        Consumidor = 1
+    End Enum
 
 End Module

@@ -6,7 +6,7 @@
 Public Class SMessages
 
     Public Function SvMsgBox(ByVal sTitulo As String, ByVal sMensagem As String, ByVal eIcone As MessageBoxIcon, ByVal sRetornos As String, ByVal sBotoes As String,
-                             Optional ByVal oTela As IWin32Window = Nothing, Optional ByVal ePadrao As DialogResult = DialogResult.None,
+                             Optional ByRef oTela As IWin32Window = Nothing, Optional ByVal ePadrao As DialogResult = DialogResult.None,
                              Optional ByVal eAlinhamento As ContentAlignment = ContentAlignment.MiddleLeft) As DialogResult
         Dim aRetornos() As String = ("" & sRetornos).Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
         Dim aBotoes() As String = ("" & sBotoes).Split(";"c)

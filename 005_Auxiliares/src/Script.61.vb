@@ -46,6 +46,7 @@ Partial Public Class Script
             retorno += Cofins()
             retorno += Pis()
             retorno += Classificacao()
+            retorno += Cest()
             retorno += Codigo_Alternativo()
             retorno += DEV()
             retorno += Dev_Prod()

@@ -613,6 +613,25 @@ Partial Public Class Script
         Return sRet
     End Function
 
+    ''' <summary>
+    ''' The CEST codes of each NCM (TB_CLASSIFICACAO), as the NCM import of 036 fills them: a new
+    ''' code takes the highest COD_CEST plus one.
+    ''' </summary>
+    Private Shared Function Cest() As String
+        Try
+            Dim ListScript As New List(Of CreateTableDefault)
+
+            ListScript.Add(New CreateTableDefault("cod_cest", "int not null"))
+            ListScript.Add(New CreateTableDefault("dsc_cest", "varchar(10) not null"))
+            ListScript.Add(New CreateTableDefault("cod_classificacao", "varchar(2)"))
+            ListScript.Add(New CreateTableDefault("dta_ult_alteracao", "datetime"))
+
+            Return CreateTableDefault.StringCreate("TB_CEST", "COD_CEST", ListScript)
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+    End Function
+
 #End Region
 
 End Class

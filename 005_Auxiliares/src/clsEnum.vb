@@ -253,6 +253,7 @@ Public Module clsEnum
     '/// <summary>
     '/// Retorna a descrição do Membro do ENUMERADOR na propriedade Description do DescriptionAttribute, ou o 999999 caso contrário na exceção
     '/// </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ToDescriptionFromEnum(ByVal EnumConstant As [System].Enum) As String
         Try
             Dim attr As DescriptionAttribute() = CType(EnumConstant.GetType().GetField(EnumConstant.ToString()).GetCustomAttributes(GetType(DescriptionAttribute), False), DescriptionAttribute())

@@ -23,4 +23,9 @@ Public Class clsWin32
         Return (iAlto << 16) Or (iBaixo And &HFFFF)
     End Function
 
+    ''' <summary>SendMessage with the message number unsigned, as the C# screens write it.</summary>
+    Public Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal Msg As UInteger, ByVal wParam As Integer, ByVal lParam As Integer) As IntPtr
+        Return SendMessage(hWnd, CInt(Msg), wParam, lParam)
+    End Function
+
 End Class

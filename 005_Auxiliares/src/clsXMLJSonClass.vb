@@ -23,4 +23,13 @@ Public Class clsXMLJSonClass
         End Using
     End Function
 
+    ''' <summary>oObjeto as XML text through XmlSerializer.</summary>
+    Public Function GerarClassToXML(Of T)(ByVal oObjeto As T) As String
+        Using oEscritor As New IO.StringWriter()
+            Dim oSerializador As New Xml.Serialization.XmlSerializer(GetType(T))
+            oSerializador.Serialize(oEscritor, oObjeto)
+            Return oEscritor.ToString()
+        End Using
+    End Function
+
 End Class

@@ -591,7 +591,7 @@ Public Class FormSat
             sFileName = sFileName.Replace(".\", sPathTemp)
             objAUX.AjeitaPath(sFileName, "\")
 
-            lSAT.QualFuncao = clsSATImprime.Classes.clsPublicas.eQualFuncao.Imprime
+            lSAT.QualFuncao = clsSATImprime.Classes.clsPublicas.eQualFuncao.DanfeSAT
 
             ' Sale XML files are named "AD" plus the access key with "CFE" removed, and any other
             ' record uses "ADC". For example, key "CFE123" gives "AD123.xml" or "ADC123.xml".
@@ -614,10 +614,10 @@ Public Class FormSat
             End If
           Else
             If _eTipoOpe = ClassSAT.SAT.TipoSat.AcionarGaveta Then 'Gaveta
-              lSAT.QualFuncao = clsSATImprime.Classes.clsPublicas.eQualFuncao.AbrirGaveta
+              lSAT.QualFuncao = clsSATImprime.Classes.clsPublicas.eQualFuncao.AcionarGaveta
             Else
               lSAT.asTexto = _sTextoLivre
-              lSAT.QualFuncao = clsSATImprime.Classes.clsPublicas.eQualFuncao.ImprimeTexto
+              lSAT.QualFuncao = clsSATImprime.Classes.clsPublicas.eQualFuncao.TextoLivre
             End If
           End If
           If sLogDir.ToUpper = "S" Then

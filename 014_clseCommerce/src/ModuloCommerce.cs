@@ -3,11 +3,9 @@ using System.Xml.Serialization;
 using System.Windows.Forms;
 using System.Net.Http;
 using System.Web.Script.Serialization;
-using clseCommerce.Classes.JSON.WooCommerce;
 using clseCommerce.Classes;
 using clseCommerce.Classes.JSON;
 using clseCommerce.Classes.JSON.EComPlus;
-using clseCommerce.Classes.JSON.Magento;
 using System.Security.Cryptography;
 
 namespace clseCommerce

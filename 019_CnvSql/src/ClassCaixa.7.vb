@@ -190,7 +190,7 @@ Partial Public Class ClassCaixa
     ''' On failure, returns a fresh table with no columns instead of throwing.
     ''' </summary>
     Private Shared Sub Cxm(ByRef dtCxm As DataTable)
-        dtCxm = New Data.DataTable
+        dtCxm = New DataTable
         Try
             With dtCxm
                 .Columns.Add("cd_user")
@@ -208,7 +208,7 @@ Partial Public Class ClassCaixa
                 .Columns.Add("hr_stamp")
             End With
         Catch ex As Exception
-            dtCxm = New Data.DataTable
+            dtCxm = New DataTable
         End Try
     End Sub
     ''' <summary>

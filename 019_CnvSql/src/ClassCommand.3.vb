@@ -432,14 +432,6 @@ Partial Public Class ClassCommand
 #End Region
 
 #Region " EscaparTexto "
-    ''' <summary>
-    ''' Doubles each single quote so the text stays inside its SQL literal, e.g. D'AGUA becomes
-    ''' D''AGUA. It adds no surrounding quotes. It fails on Nothing, which is why callers replace
-    ''' Nothing first.
-    ''' </summary>
-    Private Shared Function EscaparTexto(ByVal sTexto As String) As String
-        Return sTexto.Replace("'", "''")
-    End Function
 #End Region
 
 End Class

@@ -3,15 +3,6 @@ Imports System.Data.SqlClient
 Partial Public Class ClassCommand
 
     ''' <summary>
-    ''' Doubles single quotes so the value can sit inside a T-SQL string literal. Nothing becomes an
-    ''' empty string, so callers that want NULL must test for it before calling.
-    ''' </summary>
-    Private Shared Function EscapeQuotes(ByVal valor As String) As String
-        If valor Is Nothing Then Return String.Empty
-        Return valor.Replace("'", "''")
-    End Function
-
-    ''' <summary>
     ''' Only the client and consumer codes become NULL when empty. The remaining text fields go in
     ''' as an empty literal ''. If the argument is a reference type, the caller's fields are left
     ''' holding their SQL form.

@@ -32,7 +32,7 @@ Partial Public Class ClassDbf
 
             If File.Exists(Publicas.sPathDBFE & stabela) Then
 
-                DBF.AbreTMP(arq, "prds", Publicas.sPathDBFE & stabela, Publicas.sPathDBF, "cd_prd;", "prds", "", False, True)
+                DBF.AbreTMP(arq, "prds", Publicas.sPathDBFE & stabela, Publicas.sPathDBF, "cd_prd;", "prds", "", False, True, False, False)
                 If arq >= 0 Then
                     ConstrucaoPrdestd(BuscaPrdEstd)
                     Dim iLen As Integer
@@ -48,7 +48,7 @@ Partial Public Class ClassDbf
                                 ' The code is padded on the left to the cd_prd width so it lines
                                 ' up with the stored key. A miss ends the scan and leaves the
                                 ' table with no rows.
-                                ibuscar = DBF.Find(arq, objSTR.PadL(sCdPrd, iLen), True)
+                                ibuscar = DBF.Find(arq, objSTR.PadL(sCdPrd, iLen), True, False)
                                 If Not ibuscar Then
                                     Exit Do
                                 End If
@@ -225,12 +225,12 @@ Partial Public Class ClassDbf
                             ' right-aligned to the cd_prd width. The prefixes "A", "E" and blank
                             ' are tried in that order and the first hit wins. For code "123" in a
                             ' 6-wide field, the first key tried is "A   123".
-                            bEncontrou = DBF.Find(arqPr1, "A" & objSTR.PadL(Trim(DBF.FieldAsString(arqPmu, "cd_prd")), ilenPr1, " "c), True)
+                            bEncontrou = DBF.Find(arqPr1, "A" & objSTR.PadL(Trim(DBF.FieldAsString(arqPmu, "cd_prd")), ilenPr1, " "c), True, False)
                             If Not bEncontrou Then
-                                bEncontrou = DBF.Find(arqPr1, "E" & objSTR.PadL(Trim(DBF.FieldAsString(arqPmu, "cd_prd")), ilenPr1, " "c), True)
+                                bEncontrou = DBF.Find(arqPr1, "E" & objSTR.PadL(Trim(DBF.FieldAsString(arqPmu, "cd_prd")), ilenPr1, " "c), True, False)
                             End If
                             If Not bEncontrou Then
-                                bEncontrou = DBF.Find(arqPr1, " " & objSTR.PadL(Trim(DBF.FieldAsString(arqPmu, "cd_prd")), ilenPr1, " "c), True)
+                                bEncontrou = DBF.Find(arqPr1, " " & objSTR.PadL(Trim(DBF.FieldAsString(arqPmu, "cd_prd")), ilenPr1, " "c), True, False)
                             End If
                             If bEncontrou Then
                                 cDescricao = Trim(DBF.FieldAsString(arqPr1, "ds_prd"))
@@ -244,9 +244,9 @@ Partial Public Class ClassDbf
                                 ' This is the same three-prefix search against for1, done once for
                                 ' each purchase slot. OrElse stops at the first prefix that
                                 ' matches.
-                                If (DBF.Find(arqForBas, "A" & objSTR.PadL(DBF.FieldAsString(arqPmu, "cd_for0" & i.ToString), ilenFor1, " "c), True) _
-                                                    OrElse DBF.Find(arqForBas, "E" & objSTR.PadL(DBF.FieldAsString(arqPmu, "cd_for0" & i.ToString), ilenFor1, " "c), True) _
-                                                    OrElse DBF.Find(arqForBas, " " & objSTR.PadL(DBF.FieldAsString(arqPmu, "cd_for0" & i.ToString), ilenFor1, " "c), True)) Then
+                                If (DBF.Find(arqForBas, "A" & objSTR.PadL(DBF.FieldAsString(arqPmu, "cd_for0" & i.ToString), ilenFor1, " "c), True, False) _
+                                                    OrElse DBF.Find(arqForBas, "E" & objSTR.PadL(DBF.FieldAsString(arqPmu, "cd_for0" & i.ToString), ilenFor1, " "c), True, False) _
+                                                    OrElse DBF.Find(arqForBas, " " & objSTR.PadL(DBF.FieldAsString(arqPmu, "cd_for0" & i.ToString), ilenFor1, " "c), True, False)) Then
 
                                     fornecedor(i - 1) = DBF.FieldAsString(arqForBas, "nr_cgcpf").Trim
 

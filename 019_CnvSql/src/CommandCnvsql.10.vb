@@ -175,21 +175,6 @@ Partial Public Class CommandCnvsql
 
     End Function
 
-    ''' <summary>
-    ''' Returns the trimmed text unchanged if it is a plain decimal number. An optional sign,
-    ''' digits, an optional fraction and an optional exponent are accepted, for example "-3.5E2" or
-    ''' "42". Values such as ".5", "5." or "1,000" raise FormatException, and so does an empty
-    ''' string after trimming. Nothing is quoted, so only text matching this pattern reaches the
-    ''' SQL.
-    ''' </summary>
-    Private Shared Function LiteralNumerico(valor As Object) As String
-        Dim sValor As String = CStr(valor).Trim()
-        If Not Regex.IsMatch(sValor, "^[+-]?[0-9]+(\.[0-9]+)?([eE][+-]?[0-9]+)?$") Then
-            Throw New FormatException()
-        End If
-        Return sValor
-    End Function
-
 #End Region
 
 #Region "SELECT"

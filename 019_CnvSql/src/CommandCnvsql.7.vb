@@ -7,22 +7,6 @@ Partial Public Class CommandCnvsql
 
 
     ''' <summary>
-    ''' Turns a value into an unquoted SQL number. A decimal comma becomes a point, so "12,5" gives
-    ''' "12.5". The replaced text is what gets returned, not the parsed Double. Text such as
-    ''' "1.234,56" becomes "1.234.56", fails the invariant-culture parse and throws FormatException.
-    ''' </summary>
-    Private Shared Function LiteralNumerico(valor As Object) As String
-        Dim sValor As String = valor.ToString().Replace(",", ".")
-        Dim dValor As Double
-        ' The parse only checks the text. A failure here escapes to the caller's Try, so the whole
-        ' command comes back empty.
-        If Not Double.TryParse(sValor, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, dValor) Then
-            Throw New FormatException("Valor numérico inválido.")
-        End If
-        Return sValor
-    End Function
-
-    ''' <summary>
     ''' Returns one T-SQL batch as text, or String.Empty if any conversion throws. Each argument is
     ''' overwritten with its SQL literal: DBNull becomes NULL, text is quoted and numbers go through
     ''' LiteralNumerico. The checks are written as "= value", so under the default ANSI_NULLS

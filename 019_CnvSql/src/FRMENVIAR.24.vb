@@ -24,14 +24,6 @@ Partial Public Class frmEnviar
 #Region " Metodos "
 
     ''' <summary>
-    ''' Doubles single quotes so any value can sit inside a '...' T-SQL literal. A null or DBNull
-    ''' value becomes an empty string, not the text "Nothing".
-    ''' </summary>
-    Private Shared Function TextoSql(ByVal valor As Object) As String
-        Return Convert.ToString(valor).Replace("'", "''")
-    End Function
-
-    ''' <summary>
     ''' Order matters. Missing stores and client dependents are created first, so the sale inserts
     ''' that follow find them. Sales that occur once in VENDAS are copied in bulk. Sales that occur
     ''' more than once are then sent row by row, inserting or updating. On any exception the result

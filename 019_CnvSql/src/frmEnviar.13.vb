@@ -18,7 +18,7 @@ Partial Public Class frmEnviar
 #Region "Mensagens"
 
 
-    Private Sub Mensagem(ByVal sMsg As String, ByVal bDesconecta As Boolean)
+    Private Sub Mensagem(ByVal sMsg As String, Optional ByVal bDesconecta As Boolean = False)
 
         Dim Mostraform As MsgErr
         Dim bConectou As Boolean = False
@@ -114,7 +114,7 @@ Partial Public Class frmEnviar
 #End Region
 
 #Region "Atualizar Label Form"
-    Private Sub MostrarNatela(ByVal sTab As String, ByVal iTotal As Integer, ByVal iAtual As Integer)
+    Private Sub MostrarNatela(ByVal sTab As String, Optional ByVal iTotal As Integer = 0, Optional ByVal iAtual As Integer = 0)
         Try
             If Me.InvokeRequired Then
                 Dim Mostraform As MosTab = New MosTab(AddressOf MostrarNatela)

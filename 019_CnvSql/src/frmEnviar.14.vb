@@ -382,8 +382,8 @@ Partial Public Class frmEnviar
             Next i
             ' Reached only when the loop finishes. Removing the sections makes the next run start
             ' from the first row.
-            Call objINI.oldDelSecao("Produtos", CurDir() & "\CNVSQL.INI")
-            Call objINI.oldDelSecao("Cfop", CurDir() & "\CNVSQL.INI")
+            Call objINI.DelSecao("Produtos", CurDir() & "\CNVSQL.INI")
+            Call objINI.DelSecao("Cfop", CurDir() & "\CNVSQL.INI")
             ' The count is every row read, including skipped and failed ones.
             Call Mensagem("Produto(s): " & CType(oDtProd.Rows.Count, String) & vbCrLf, False)
         Catch ex As Exception

@@ -43,7 +43,7 @@ Partial Public Class frmEnviar
                 End If
             End If
 
-            oAdo.CommandText = Classificacao(sClasFis, "", "", sCodLoja)
+            oAdo.CommandText = StringConexao.Classificacao(sClasFis, "", "", sCodLoja)
             oDt = New DataTable
 
             If _sqlAdapter.GenericReadSql(oDt, oAdo, "CLASFIS", Nothing, True) Then

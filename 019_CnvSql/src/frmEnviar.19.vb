@@ -142,7 +142,7 @@ Partial Public Class frmEnviar
 
         Try
             Dim oCon As New System.Data.OleDb.OleDbConnection
-            Dim dt As New Data.DataTable
+            Dim dt As New DataTable
 
             Dim sPath As New String(String.Empty)
             Dim sCodBarr As New String(String.Empty)

@@ -5,14 +5,6 @@ Imports Auxiliares
 Partial Public Class frmEnviar
 	Inherits System.Windows.Forms.Form
 
-		''' <summary>
-		''' Doubles single quotes so the value can sit inside a '...' SQL literal, e.g. A'B becomes
-		''' A''B. Nothing gives an empty string.
-		''' </summary>
-		Private Shared Function TextoSql(ByVal valor As Object) As String
-			Return Convert.ToString(valor).Replace("'", "''")
-		End Function
-
 #Region "PAGAMENTO"
 
 		Private Sub Pagamento()

@@ -16,7 +16,7 @@ Partial Public Class frmEnviar
     ''' </summary>
     Public Function PreencheItens(ByVal sDtaVenda As String, ByVal drVdre As DataRow, ByVal sStatus As String, ByVal sCdNatf As String,
                                   ByVal sNrCgcPf As String, ByVal sTpPgt As String, ByVal iCdMaq As Int32, ByVal dVlDscCx As Decimal, ByVal dPcDscf As Decimal,
-                                  ByVal sIdAcuCli As String, ByRef aItens As TB_ITENS_MOVIMENTACAO(), ByVal drItem As DataRow, ByVal drKit() As DataRow, ByVal dtTabdiv As DataTable) As Boolean
+                                  ByVal sIdAcuCli As String, ByRef aItens As ClassEstrutura.TB_ITENS_MOVIMENTACAO(), ByVal drItem As DataRow, ByVal drKit() As DataRow, ByVal dtTabdiv As DataTable) As Boolean
         Dim objData = New Auxiliares.Data
         Dim strRetorno As New Almevik.Desconto.strRetorno
         Dim sClassFis As New String(String.Empty)
@@ -73,7 +73,7 @@ Partial Public Class frmEnviar
                 ReDim Preserve aItens(aItens.Length)
             End If
 
-            aItens(aItens.Length - 1) = New TB_ITENS_MOVIMENTACAO
+            aItens(aItens.Length - 1) = New ClassEstrutura.TB_ITENS_MOVIMENTACAO
 
             If drVdre("VL_VDA").ToString.Trim <> String.Empty Then
                 ' Truncated, not rounded, to iCasasVlr decimal places. The same figure serves as

@@ -305,8 +305,8 @@ Partial Public Class frmEnviar
     ''' Copies the payment flags, then fills each rate that its flag ("S" in any case) enables.
     ''' Rates whose flag is off, or whose table is empty, keep their previous values.
     ''' </summary>
-    Private Sub VerComissao(ByRef strComissao As TB_ITENS_COMISSAO,
-                            strItem As TB_ITENS_MOVIMENTACAO,
+    Private Sub VerComissao(ByRef strComissao As ClassEstrutura.TB_ITENS_COMISSAO,
+                            strItem As ClassEstrutura.TB_ITENS_MOVIMENTACAO,
                             sCliente As String,
                             sCodCartao As String,
                             sQtd As String,

@@ -45,8 +45,6 @@ Public Class FormCadNcm
     Dim sMaxLinhaUpdate As String = New String(String.Empty)
     Dim sGrpProd As String = New String(String.Empty)
 
-    Dim oConnExcel As New OleDb.OleDbConnection()
-    Dim daCession As OleDb.OleDbDataAdapter
     Dim dtExcel As New DataTable()
     Dim sb As New Text.StringBuilder
     Dim bInicio As Boolean = True
@@ -62,33 +60,23 @@ Public Class FormCadNcm
       For n As Integer = 0 To objSTR.Occurs(_sPath, ";") - 1
         sPath = objSTR.RetString(_sPath, ";", n + 1)
 
-        If Not oConnExcel Is Nothing Then
-          If CBool(oConnExcel.State) Then oConnExcel.Close() : oConnExcel.Dispose()
-        End If
-
         sDirName = IO.Path.GetDirectoryName(sPath)
 
         ' A bare file name is taken from the current directory.
         If sDirName = String.Empty Then sPath = CurDir() & "\" & sPath
 
-        oConnExcel.ConnectionString = "PROVIDER=MICROSOFT.ACE.OLEDB.12.0;" & _
-                                       "DATA SOURCE=" & sPath & _
-                                       ";EXTENDED PROPERTIES='EXCEL 12.0" & _
-                                       " XML;HDR=YES';"
-
-        oConnExcel.Open()
-
-        If CBool(oConnExcel.State) Then
-
-          ' HDR=YES makes the first sheet row the column names. Rows without a barcode are
-          ' dropped.
-          daCession = New OleDb.OleDbDataAdapter(" SELECT  *  FROM [PLANILHA1$] " & _
-                                                  " WHERE  [CODIGO DE BARRAS] IS NOT NULL " & _
-                                                  " ORDER BY DESCRICAO ", oConnExcel)
-
+          ' The sheet PLANILHA1 is read through ExcelDataReader: its first row names the columns.
           dtExcel = New DataTable()
-
-          daCession.Fill(dtExcel)
+          Using oLeitor = ExcelDataReader.ExcelReaderFactory.CreateReader(IO.File.OpenRead(sPath))
+            Do
+              If oLeitor.Name.ToUpper = "PLANILHA1" AndAlso oLeitor.Read() Then
+                For c As Integer = 0 To oLeitor.FieldCount - 1 : dtExcel.Columns.Add("" & oLeitor.GetValue(c)) : Next
+                While oLeitor.Read() : dtExcel.Rows.Add(Enumerable.Range(0, dtExcel.Columns.Count).Select(Function(c) oLeitor.GetValue(c)).ToArray()) : End While
+              End If
+            Loop While oLeitor.NextResult()
+          End Using
+          ' Rows without a barcode are dropped; a missing sheet or column fails here.
+          dtExcel = New DataView(dtExcel, "[CODIGO DE BARRAS] IS NOT NULL", "DESCRICAO", DataViewRowState.CurrentRows).ToTable()
 
           If dtExcel.Rows.Count > 0 Then
 
@@ -148,8 +136,6 @@ Public Class FormCadNcm
             End If
 
           End If
-
-        End If
 
       Next
 

@@ -406,7 +406,7 @@ Partial Public Class FormEcf
         Try
             ' Fills oGen.Connection with the WEB connection. The SQL runs only if this returns
             ' True, otherwise the function returns False.
-            bRet = VerDadosInicial(, sServer, oGen.Connection, , , _sCodLoja,,,, TipoConexao.WEB)
+            bRet = VerDadosInicial(Me, sServer, oGen.Connection, , , _sCodLoja,,,, TipoConexao.WEB)
 
             If bRet = True Then
                 oGen.CommandText = sSQL

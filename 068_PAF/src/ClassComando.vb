@@ -1103,7 +1103,7 @@ Public Class ClassComando
     ''' Lists fiscal terminals only (FLG_TIPO_TERMINAL 'F'). NRO_SERIE_IMPRESSORA is NULL when the
     ''' terminal has no TB_PAF row.
     ''' </summary>
-    Public Shared Function Terminal(ByVal sCodLoja As String, ByVal sTerminal As String) As String
+    Public Shared Function Terminal(ByVal sCodLoja As String, Optional ByVal sTerminal As String = "") As String
         Dim MComand As String = " SELECT " & vbNewLine _
          & " T.COD_TERMINAL, " & vbNewLine _
          & " T.COD_LOJA, " & vbNewLine _

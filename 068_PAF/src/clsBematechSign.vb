@@ -1,6 +1,8 @@
 Imports System.IO
 
 Public Class clsBematechSign
+	' generateEAD comes from the signing library's stand-in, which can be loaded here.
+	Inherits SignBema.Assinatura
 	''' <summary>
 	''' Returns True or throws; never False.
 	''' </summary>
@@ -34,7 +36,6 @@ Public Class clsBematechSign
 	'<<DLL ASSINATURA BEMATECH ECF - PAF - ASSINATUTA E Hash
 	Declare Function genkkey Lib "sign_bema.dll" (ByVal cChavePublica As String, ByVal cChavePrivada As String) As Integer
 	Declare Function setLibType Lib "sign_bema.dll" (ByVal iTipo As Integer) As Integer
-	Declare Function generateEAD Lib "sign_bema.dll" (ByVal cNomeArquivo As String, ByVal cChavePublica As String, ByVal cChavePrivada As String, ByVal cRegistroEAD As String, ByVal iGrava As Integer) As Integer
 	Declare Function validateFile Lib "sign_bema.dll" (ByVal cNomeArquivo As String, ByVal cChavePublica As String, ByVal cChavePrivada As String) As Integer
 	Declare Function md5FromFile Lib "sign_bema.dll" (ByVal cNomeArquivo As String, ByVal cMD5 As String) As Integer
 End Class

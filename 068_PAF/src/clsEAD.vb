@@ -7,7 +7,8 @@ Imports System.Runtime.InteropServices
 Imports System
 Imports Auxiliares.Publicas
 Public Class clsEAD
-	Public Shared sFileChave As String = "PAF\GKKUIPER.DLL"
+	' Built with the system's separator: a relative path with "\" is not found on every system.
+	Public Shared sFileChave As String = "PAF" & Path.DirectorySeparatorChar & "GKKUIPER.DLL"
 	Public Shared Function AssinaturaEAD(ByVal sFile As String, Optional bGrava As Boolean = True, Optional ByRef sEad As String = "") As Boolean
 		' Buffers start as 256 spaces for the reads and signing call to fill.
 		Dim sChvPrivada As String = " ".PadLeft(256)

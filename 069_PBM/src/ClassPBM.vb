@@ -959,7 +959,7 @@ Public Class ClassPBM
                     ConfirmaPreAutorizacao = strRetorno.bTrnOk
 
                 Case PREVSAUDE
-                    ConfirmaPreAutorizacao = PrevSaude.ConfirmaPre(wTela, strAutorizacao, strRetorno)
+                    ConfirmaPreAutorizacao = PBM.PrevSaude.ConfirmaPre(wTela, strAutorizacao, strRetorno)
 
                 Case VIDALINK4
                     frmVidaLink = New FormVidaLink
@@ -1203,7 +1203,7 @@ Public Class ClassPBM
             Select Case sTipo
 
                 Case EPHARMA
-                    ConfirmaRecebimento = Epharma.Confirma(wtela, strPAR, strRetorno)
+                    ConfirmaRecebimento = PBM.Epharma.Confirma(wtela, strPAR, strRetorno)
 
                 Case FARMACIA_POPULAR
                     With strPAR.strPopular
@@ -1227,7 +1227,7 @@ Public Class ClassPBM
                     End With
 
                 Case FUNCIONALCARD
-                    ConfirmaRecebimento = FuncionalCard.Confirma(wtela, strPAR, strRetorno)
+                    ConfirmaRecebimento = PBM.FuncionalCard.Confirma(wtela, strPAR, strRetorno)
 
                 Case FUNCIONALCARD_WS
                     frmAguarde1 = New FormAguarde
@@ -1240,7 +1240,7 @@ Public Class ClassPBM
                     ConfirmaRecebimento = strRetorno.bTrnOk
 
                 Case PREVSAUDE
-                    ConfirmaRecebimento = PrevSaude.Confirma(wtela, strPAR, strRetorno)
+                    ConfirmaRecebimento = PBM.PrevSaude.Confirma(wtela, strPAR, strRetorno)
 
                 Case VIDALINK4
                     ConfirmaRecebimento = VidaLink.Confirma(strPAR, strRetorno)

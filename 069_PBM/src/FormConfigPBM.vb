@@ -1194,7 +1194,7 @@ Public Class FormConfigPBM
                 dtDados = New DataTable
 
                 ' Promotions are filtered by the company's billing date and the current store.
-                _oComando.CommandText = ClassComando.Promocao(_oData.DToS(Publicas.drEmpresa.Item("DTA_FATURAMENTO")), ProPublicas.sCodLoja)
+                _oComando.CommandText = ClassComando.Promocao(CfgPbmPublic._oData.DToS(Publicas.drEmpresa.Item("DTA_FATURAMENTO")), ProPublicas.sCodLoja)
 
                 ' An empty result returns False, but the table still exists; CarregaCombo checks
                 ' the rows itself.

@@ -44,6 +44,11 @@ Public Class clsElloMais
         <Description("Histórico de Cliente")>
         historico_cliente
 
+        ' The names FormAguarde reads the functions under.
+        CancelamentoTOTAL = Cancelamento_TOTAL
+        CancelamentoPARCIAL = Cancelamento_PARCIAL
+        HistoricoCliente = historico_cliente
+
     End Enum
 
     ''' <summary>
@@ -88,9 +93,9 @@ Public Class clsElloMais
         _strWSCfg.sToken = ""
         _strWSCfg.UserName = "1"
 
-        Call ProPublicas.Configuracao(wTela, "ElloMais", "URL", _strWSCfg.sURL, ConfiguracaoEnum.enumAguarde, , sCodLoja, Conexao.Conexao.TipoConexao.conWSPBM)
-        Call ProPublicas.Configuracao(wTela, "ElloMais", "Token", _strWSCfg.sToken, ConfiguracaoEnum.enumAguarde, , sCodLoja, Conexao.Conexao.TipoConexao.conWSPBM)
-        Call ProPublicas.Configuracao(wTela, "ElloMais", "Usuario", _strWSCfg.UserName, ConfiguracaoEnum.enumAguarde, , sCodLoja, Conexao.Conexao.TipoConexao.conWSPBM)
+        Call ProPublicas.Configuracao(wTela, "ElloMais", "URL", _strWSCfg.sURL, ConfiguracaoEnum.enumAguarde, , sCodLoja, Auxiliar.TipoConexao.conWSPBM)
+        Call ProPublicas.Configuracao(wTela, "ElloMais", "Token", _strWSCfg.sToken, ConfiguracaoEnum.enumAguarde, , sCodLoja, Auxiliar.TipoConexao.conWSPBM)
+        Call ProPublicas.Configuracao(wTela, "ElloMais", "Usuario", _strWSCfg.UserName, ConfiguracaoEnum.enumAguarde, , sCodLoja, Auxiliar.TipoConexao.conWSPBM)
 
         ' Comunicar appends the method name to sURL with nothing in between, so sURL must end in
         ' "/" once this line has run.
@@ -535,7 +540,7 @@ Public Class clsElloMais
         Dim sNroCartao As String = New String(String.Empty)
         Dim sNroCPF As String = New String(String.Empty)
 
-        Dim oFormCli As FormBuscarCliente
+        Dim oFormCli As FormPSBuscarCliente
 
         PreAutorizacao = False
 
@@ -570,7 +575,7 @@ Public Class clsElloMais
 
                     If (String.IsNullOrEmpty(strPar.sCartao)) Then
 
-                        oFormCli = New FormBuscarCliente
+                        oFormCli = New FormPSBuscarCliente
 
                         oFormCli._oAguarde = oAguarde
                         oFormCli._oBeneficiario = Nothing

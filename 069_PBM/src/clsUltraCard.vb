@@ -23,6 +23,10 @@ Public Class clsUltraCard
         <DescriptionAttribute("Cancelamento TOTAL")> Cancelamento_TOTAL
         <DescriptionAttribute("Consultar Autorização")> Consultar_Autorizacao
         <DescriptionAttribute("Grupos de Produtos")> Grupos_de_Produtos
+        ' The names FormAguarde reads the functions under.
+        CancelamentoTOTAL = Cancelamento_TOTAL
+        ConsultarTransacao = Consultar_Autorizacao
+        ObterGruposProd = Grupos_de_Produtos
     End Enum
 #End Region
 #Region "Estruturas"

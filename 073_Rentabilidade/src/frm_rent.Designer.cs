@@ -6,13 +6,11 @@ using System.Windows.Forms;
 using System.Data;
 using Conexao;
 using Almevik;
-using Conexao.ADOSeven;
-using Conexao.ADOSeven.Kernel;
+using static Conexao.ADOSeven;
 using Auxiliares;
 using System.Data.SqlClient;
 using System.Data.OleDb;
 using System.Linq;
-using Conexao.LogOpera.Negocio;
 
 
 namespace Rentabilidade

@@ -160,7 +160,7 @@ Partial Public Class Comandos_ICMS_IPI
             ' sForne is a comma-separated list of supplier codes to exclude. An empty value means
             ' no exclusion.
             If sForne <> String.Empty Then
-                sSQL.Append(" AND NTA.COD_RELACIONA NOT IN (" & ListaSQL(sForne) & ")" & vbNewLine)
+                sSQL.Append(" AND NTA.COD_RELACIONA NOT IN (" & ListaTextoSql(sForne) & ")" & vbNewLine)
             End If
 
             ' Every non-aggregated expression of the SELECT must appear here, and computed ones
@@ -202,7 +202,7 @@ Partial Public Class Comandos_ICMS_IPI
         End Try
     End Function
 
-    Private Shared Function ListaSQL(sLista As String) As String
+    Private Shared Function ListaTextoSql(sLista As String) As String
         Dim aItens As New System.Collections.Generic.List(Of String)
         For Each sItem As String In sLista.Split(","c)
             Dim sValor As String = sItem.Trim()

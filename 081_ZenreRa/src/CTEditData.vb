@@ -497,6 +497,8 @@ Public Class TEditData
         MesAno = 1
         ' The name the controlled-drug date screen gives a full date.
         inDate = DiaMesAno
+        ' The SPED period screen's date fields.
+        Numerico = DiaMesAno
     End Enum
     Private _InputType As _ITipo
 

@@ -1,7 +1,7 @@
 using System;
 using Auxiliares;
 using System.Net;
-using eCommerce;
+using static clseCommerce.eCommerce;
 using System.ComponentModel;
 using clseCommerce.Classes.JSON.Magento;
 using System.IO;

@@ -8,7 +8,7 @@
 #region Minhas Bibliotecas
 using System.Windows.Forms;
 using Auxiliares;
-using eCommerce;
+using static clseCommerce.eCommerce;
 using System.Collections.Generic;
 using RetornoHTTP = clseCommerce.Classes.JSON.RetornoHTTP;
 using Category_Tree = clseCommerce.Classes.JSON.Category_Tree;

@@ -1,9 +1,9 @@
 using Auxiliares;
 using System.Collections.Generic;
 using System.Windows.Forms;
-using clseCommerce.Classes.JSON.RetornoHTTP;
+using static clseCommerce.Classes.JSON.RetornoHTTP;
 using System.Net;
-using eCommerce;
+using static clseCommerce.eCommerce;
 using Brand_List = clseCommerce.Classes.JSON.Brand_List;
 using Category_Tree = clseCommerce.Classes.JSON.Category_Tree;
 

@@ -1,6 +1,6 @@
 using Conexao;
-using Conexao.ADOSeven;
-using Conexao.Util;
+using static Conexao.ADOSeven;
+using static Conexao.Util;
 using System;
 using System.Collections.Generic;
 using System.Data;

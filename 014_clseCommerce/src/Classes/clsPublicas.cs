@@ -1,8 +1,5 @@
 using clseCommerce.Properties;
 using clsBarrasQrCode;
-using clseCommerce.Classes.NF_e_NFC_e_Defs;
-using clsMensagem;
-using clsSmartCriptoAuxiliar;
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -21,7 +18,7 @@ using clsCorreios;
 using System.Drawing.Imaging;
 using Conexao;
 using Auxiliares;
-using Conexao.ADOSeven;
+using static Conexao.ADOSeven;
 using Almevik;
 using System.Dynamic;
 
@@ -70,12 +67,12 @@ namespace clseCommerce.Classes
 
 			try
 			{
-				if (oeComm.ConectarEm == Auxiliar.TipoConexao.LOCAL || _bMesmoBco)
+				if (oeComm.ConectarEm == Auxiliar.TipoConexao.Local || _bMesmoBco)
 				{
 					oComando = _oComandoLocal;
 					oAdo = _oAdoLocal;
 				}
-				else if (oeComm.ConectarEm == Auxiliar.TipoConexao.NUVEM || _bMesmoBco)
+				else if (oeComm.ConectarEm == Auxiliar.TipoConexao.Nuvem || _bMesmoBco)
 				{
 					oComando = _oComandoNuvem;
 					oAdo = _oAdoNuvem;
@@ -96,7 +93,7 @@ namespace clseCommerce.Classes
 							sDadostransportadora = Auxiliares.Publicas.objSTR.RetString(sDadostransportadora, "|", 2);
 							if (sDadostransportadora == oServicosEtiquetas.lidServico.ToString())
 							{
-								sCommmand = clsComandos.UpdateEtiquetaeCommerce(sStsTrack);
+								sCommmand = clsComandos.UpdateEtiquetaeCommerce(sStsTrack, null);
 								sDtaOrcamento = oItem.SubItems[oColumnHeader["dta_orcamento"].Index].Text;
 								sCommmand = MyExtensions.Parametro(sCommmand, "codloja", Almevik.ProPublicas.sCodLoja);
 								sCommmand = MyExtensions.Parametro(sCommmand, "nroorcamento", oItem.SubItems[oColumnHeader["nro_orcamento"].Index].Text);
@@ -134,12 +131,12 @@ namespace clseCommerce.Classes
 
 			try
 			{
-				if (oeComm.ConectarEm == Auxiliar.TipoConexao.LOCAL || _bMesmoBco)
+				if (oeComm.ConectarEm == Auxiliar.TipoConexao.Local || _bMesmoBco)
 				{
 					oComando = _oComandoLocal;
 					oAdo = _oAdoLocal;
 				}
-				else if (oeComm.ConectarEm == Auxiliar.TipoConexao.NUVEM || _bMesmoBco)
+				else if (oeComm.ConectarEm == Auxiliar.TipoConexao.Nuvem || _bMesmoBco)
 				{
 					oComando = _oComandoNuvem;
 					oAdo = _oAdoNuvem;
@@ -206,7 +203,7 @@ namespace clseCommerce.Classes
 				oComando = new GenericCommand();
 				sServer = new Conexao.Util.Server();
 
-				if (tpConexao == Auxiliar.TipoConexao.LOCAL || _bMesmoBco)
+				if (tpConexao == Auxiliar.TipoConexao.Local || _bMesmoBco)
 				{
 					if (_oConexaoLocal != null)
 					{
@@ -244,7 +241,7 @@ namespace clseCommerce.Classes
 					_MyDtFatat = Auxiliares.Publicas.objDATA.DToS((System.DateTime)Auxiliares.Publicas.drEmpresa["DTA_FATURAMENTO"]);
 					_MyUF = Auxiliares.Publicas.drEmpresa["UF"].ToString();
 
-					if (tpConexao == Auxiliar.TipoConexao.LOCAL || _bMesmoBco)
+					if (tpConexao == Auxiliar.TipoConexao.Local || _bMesmoBco)
 					{
 						_oConexaoLocal = oConn;
 						_oComandoLocal = oComando;
@@ -252,7 +249,7 @@ namespace clseCommerce.Classes
 						_strDadosLocal = sServer;
 						_oAdoLocal = oAdo;
 					}
-					if (tpConexao == Auxiliar.TipoConexao.NUVEM || _bMesmoBco)
+					if (tpConexao == Auxiliar.TipoConexao.Nuvem || _bMesmoBco)
 					{
 						_oConexaoNuvem = oConn;
 						_oComandoNuvem = oComando;
@@ -305,7 +302,7 @@ namespace clseCommerce.Classes
                 _oAdoLocal = new GenericSql();
                 _strDadosLocal = new Conexao.Util.Server();
                 _bMesmoBco = Almevik.ProPublicas.VerBancos();
-                bResult = Almevik.ProPublicas.VerDadosInicial(oeComm.Tela, ref _strDadosLocal, ref _oConexaoLocal, false, false, ref Almevik.ProPublicas.sCodLoja, ref bComStatus, false, false, Auxiliar.TipoConexao.LOCAL, false);
+                bResult = Almevik.ProPublicas.VerDadosInicial(oeComm.Tela, ref _strDadosLocal, ref _oConexaoLocal, false, false, ref Almevik.ProPublicas.sCodLoja, ref bComStatus, false, false, Auxiliar.TipoConexao.Local, false);
                 if (bResult)
                 {
                     _oComandoLocal.Connection = (SqlConnection)_oConexaoLocal;
@@ -338,7 +335,7 @@ namespace clseCommerce.Classes
 					_oComandoNuvem = new GenericCommand();
 					_oAdoNuvem = new GenericSql();
 					_strDadosNuvem = new Conexao.Util.Server();
-					bResult = Almevik.ProPublicas.VerDadosInicial(oeComm.Tela, ref _strDadosNuvem, ref _oConexaoNuvem, false, false, ref Almevik.ProPublicas.sCodLoja, ref bComStatus, false, false, Auxiliar.TipoConexao.NUVEM, false); 
+					bResult = Almevik.ProPublicas.VerDadosInicial(oeComm.Tela, ref _strDadosNuvem, ref _oConexaoNuvem, false, false, ref Almevik.ProPublicas.sCodLoja, ref bComStatus, false, false, Auxiliar.TipoConexao.Nuvem, false); 
 					if (bResult)
 					{
 						_oComandoNuvem.Connection = (SqlConnection)_oConexaoNuvem;
@@ -422,12 +419,12 @@ namespace clseCommerce.Classes
 			try
 			{
 				sSecao += "_TRANSPORTADORAS";
-				if (oeComm.ConectarEm == Auxiliar.TipoConexao.LOCAL || _bMesmoBco)
+				if (oeComm.ConectarEm == Auxiliar.TipoConexao.Local || _bMesmoBco)
 				{
 					oComando = _oComandoLocal;
 					oAdo = _oAdoLocal;
 				}
-				else if (oeComm.ConectarEm == Auxiliar.TipoConexao.NUVEM || _bMesmoBco)
+				else if (oeComm.ConectarEm == Auxiliar.TipoConexao.Nuvem || _bMesmoBco)
 				{
 					oComando = _oComandoNuvem;
 					oAdo = _oAdoNuvem;
@@ -526,14 +523,14 @@ namespace clseCommerce.Classes
 			try
 			{
 				_bMesmoBco = Almevik.ProPublicas.VerBancos();
-				if (tpConexao == Auxiliar.TipoConexao.LOCAL || _bMesmoBco)
+				if (tpConexao == Auxiliar.TipoConexao.Local || _bMesmoBco)
 				{
 					if (_oAdoLocal != null && _oConexaoLocal != null)
 					{
 						_oAdoLocal.GenericDisconnect(ref _oConexaoLocal);
 					}
 				}
-				if (tpConexao == Auxiliar.TipoConexao.NUVEM || _bMesmoBco)
+				if (tpConexao == Auxiliar.TipoConexao.Nuvem || _bMesmoBco)
 				{
 					if (_oAdoNuvem != null && _oConexaoNuvem != null)
 					{

@@ -10,8 +10,8 @@ using System.Security.Cryptography.X509Certificates;
 using System.Net.NetworkInformation;
 using Almevik;
 using Conexao;
-using clseCommerce.Classes.JSON.RAPPI_Retorno;
-using clseCommerce.Classes.JSON.RAPPI_Product_Envio;
+using static clseCommerce.Classes.JSON.RAPPI_Retorno;
+using static clseCommerce.Classes.JSON.RAPPI_Product_Envio;
 using System.Linq;
 using System.Net;
 

@@ -1,10 +1,10 @@
 using Almevik;
 using Auxiliares;
-using clseCommerce.Classes.JSON.ePadoca_Erro;
+using static clseCommerce.Classes.JSON.ePadoca_Erro;
 using clseCommerce.Classes.JSON.ePadoca_LojasAcesso_Retorno;
 using clseCommerce.Classes.JSON.ePadoca_Pedidos_Retorno;
-using clseCommerce.Classes.JSON.ePadoca_Token_Retorno;
-using clseCommerce.Classes.JSON.RetornoHTTP;
+using static clseCommerce.Classes.JSON.ePadoca_Token_Retorno;
+using static clseCommerce.Classes.JSON.RetornoHTTP;
 using clseCommerce.Classes.XML;
 using clseCommerce.Classes.XML.clsA7EstoqueExport;
 using clseCommerce.DTO;
@@ -23,7 +23,7 @@ using System.Threading.Tasks;
 using System.Windows.Forms;
 using static Auxiliares.clsEnum;
 using static Auxiliares.Publicas;
-using static eCommerce;
+using static clseCommerce.eCommerce;
 
 namespace clseCommerce.Classes
 {

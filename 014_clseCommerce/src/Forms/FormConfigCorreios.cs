@@ -5,7 +5,7 @@ using System.Collections.Generic;
 using clsCorreios;
 using clsCorreios.wsCorreios;
 using Auxiliares;
-using eCommerce;
+using static clseCommerce.eCommerce;
 
 namespace clseCommerce.Forms
 {

@@ -2,7 +2,7 @@ using System;
 using System.Data;
 using System.Windows.Forms;
 using System.Drawing;
-using eCommerce;
+using static clseCommerce.eCommerce;
 using Auxiliares;
 using clsCorreios;
 

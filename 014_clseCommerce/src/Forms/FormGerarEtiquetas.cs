@@ -224,7 +224,7 @@ namespace clseCommerce.Forms
                     switch (enum_eCommerce)
                     {
                         case Auxiliares.Publicas.enumeCommerce.Bling:
-                        case Auxiliares.Publicas.enumeCommerce.VTex:
+                        case Auxiliares.Publicas.enumeCommerce.VTEX:
                             {
                                 string sIdeTransportadora;
                                 int iPos = -1;
@@ -628,11 +628,11 @@ namespace clseCommerce.Forms
                         File.WriteAllText("sigep_xml_plp.xml", sCodAdm);
                         //
                         Validando_XML.ValidacaoXML oValidaXML = new Validando_XML.ValidacaoXML();
-                        oValidaXML.ValidarXml("sigep_xml_plp.xml", "SIGEPWEB_VALIDADOR_XML_V2.XSD");
+                        oValidaXML.ValidarXml(File.ReadAllText("sigep_xml_plp.xml"), "SIGEPWEB_VALIDADOR_XML_V2.XSD", null);
                         //
-                        if (!String.IsNullOrEmpty(oValidaXML.Mensagem))
+                        if (oValidaXML.Mensagem != null)
                         {
-                            throw new Exception(oValidaXML.Mensagem);
+                            throw new Exception(String.Join("\n", oValidaXML.Mensagem));
                         }
                     }
 

@@ -7,7 +7,7 @@ using System.IO;
 using System.Threading.Tasks;
 using System.Windows.Forms;
 using System.Linq;
-using static eCommerce;
+using static clseCommerce.eCommerce;
 
 namespace clseCommerce.Forms
 {

@@ -45,3 +45,16 @@ Namespace My
         End Property
     End Class
 End Namespace
+
+Namespace My
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module MySettingsProperty
+
+        Friend ReadOnly Property Settings() As Global.CadNcm.My.MySettings
+            Get
+                Return Global.CadNcm.My.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace

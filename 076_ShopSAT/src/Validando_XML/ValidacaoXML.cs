@@ -27,7 +27,7 @@ namespace Validando_XML
             this.mensagemWarning = null;
         }
 
-        public void ValidarXml(string sXML, string schemaFilename)
+        public void ValidarXml(string sXML, string schemaFilename, string sNamespace = "CFe")
         {
             XmlReaderSettings settings = new XmlReaderSettings();
             settings.ValidationType = ValidationType.Schema;
@@ -38,9 +38,9 @@ namespace Validando_XML
             var schemaSet = new XmlSchemaSet();
             settings.Schemas = schemaSet;
 
-            // The schema is registered under the "CFe" target namespace; a document in another
-            // namespace is not checked against it.
-            schemaSet.Add("CFe", schemaFilename);
+            // The schema is registered under the "CFe" target namespace unless another is given
+            // (null takes the schema's own); a document in another namespace is not checked against it.
+            schemaSet.Add(sNamespace, schemaFilename);
 
             settings.ValidationEventHandler += this.ValidationEventHandler;
 
