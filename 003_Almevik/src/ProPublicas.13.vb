@@ -476,6 +476,9 @@ Sai:
         DiretorioCmd = Apotheke
         ' The profitability screen (073) reads its settings under this name
         Variavel = Apotheke
+        ' The card payment part (018) reads the TEF folders and URL that 060 FormConfigTEF writes as type 2
+        Arquivo = SeteShop
+        Estacao = SeteShop
 
     End Enum
 

@@ -75,6 +75,16 @@ Public Class Auxiliar
         conWSPBM = Local
         ' The profitability screen (073) reads the store's settings under this name.
         Matricial = Local
+        ' The benefit-price lookup program (066) opens the store's database under this name.
+        ownDatabase = Local
+        ' The PIX settings of the card payment part (018) are read from the store's database under this name.
+        cnSQL = Local
+        ' The integrations (057) read the store's database under these; the products screen's File mode only shows.
+        Secundaria = Local
+        Retaguarda = Local
+        Firebird = Local
+        DataBase = Local
+        File = 3
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>

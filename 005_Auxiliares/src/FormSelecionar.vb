@@ -11,6 +11,8 @@ Public Class FormSelecionar
     Enum enumOrdenar
         Codigo
         Descricao
+        ' Keeps the list in the order it was filled (an enum's declared order).
+        Original
     End Enum
 
     Private _CodigoLista As Integer
@@ -129,7 +131,7 @@ Public Class FormSelecionar
             ' Fill order does not matter here (Hashtable order is unspecified) because the sort
             ' decides what is shown. The first sorted row is preselected so Enter works at once.
             If dgvSelecao.Rows.Count > 0 Then
-                dgvSelecao.Sort(dgvSelecao.Columns(_Ordenar.ToString()), System.ComponentModel.ListSortDirection.Ascending)
+                If _Ordenar <> enumOrdenar.Original Then dgvSelecao.Sort(dgvSelecao.Columns(_Ordenar.ToString()), System.ComponentModel.ListSortDirection.Ascending)
                 dgvSelecao.ClearSelection()
                 dgvSelecao.Rows(0).Selected = True
                 dgvSelecao.CurrentCell = dgvSelecao.Rows(0).Cells("descricao")

@@ -9,6 +9,7 @@ Public Module Publicas
     ''' <summary>Terminal codes of TB_TEF; each member's description is its COD_TEF.</summary>
     Public Enum enumTEF
         <Description("V")> ConvCard
+        <Description("P")> VPOSPIX
     End Enum
 
     ''' <summary>Platform codes of TB_ECOMMERCE_CONFIG; each member's description is its COD_ECOMMERCE.</summary>
@@ -121,6 +122,9 @@ Public Module Publicas
 
     ''' <summary>The full name of the shared 7Shop.ini; empty until a caller sets it from sWinDir.</summary>
     Public sINISHP As String = String.Empty
+
+    ''' <summary>The program's own Apotheke.ini in the working folder.</summary>
+    Public sINIAPO As String = CurDir() & "\Apotheke.ini"
 
     ''' <summary>The folder of the daily and archived data files (sales, cash, notes), ending in "\"; empty means the working folder.</summary>
     Public sPathDBFE As String = String.Empty

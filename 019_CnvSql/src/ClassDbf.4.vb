@@ -197,8 +197,8 @@ Partial Public Class ClassDbf
                     ' Only links with both a kit code and a product code are copied.
                     If Trim(Conexao.ADOSeven.DBF.FieldAsString(iArquivo, "cd_prd")) <> String.Empty AndAlso
                         Trim(Conexao.ADOSeven.DBF.FieldAsString(iArquivo, "cd_kit")) <> String.Empty Then
-                        Dt.Rows.Add(Conexao.ADOSeven.DBF.FieldAsString(iArquivo, "cd_kit"),
-                                    Conexao.ADOSeven.DBF.FieldAsString(iArquivo, "cd_prd"),
+                        Dt.Rows.Add(Conexao.ADOSeven.DBF.FieldAsString(iArquivo, "cd_prd"),
+                                    Conexao.ADOSeven.DBF.FieldAsString(iArquivo, "cd_kit"),
                                     Val(Conexao.ADOSeven.DBF.FieldAsString(iArquivo, "qt_ped")))
                     End If
                     Conexao.ADOSeven.DBF.RNext(iArquivo)

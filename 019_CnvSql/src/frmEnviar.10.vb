@@ -78,7 +78,8 @@ Partial Public Class frmEnviar
 
                     ' The lookup uses the same key as the write: id_abc, tp_abc and the store
                     ' code, so one curve exists per key and store.
-                    If _sqlAdapter.GenericReadSql(dtFima, oComando, "Curvas") Then
+                    ' GenericReadSql answers False when no row comes back: that is the insert case.
+                    If _sqlAdapter.GenericReadSql(dtFima, oComando, "Curvas") OrElse dtFima.Rows.Count = 0 Then
                         If dtFima.Rows.Count > 0 Then
                             oComando.CommandText = CommandCnvsql.UpdateCurvas
                         Else
@@ -166,7 +167,7 @@ Partial Public Class frmEnviar
                         .AddWithValue("@NROINICIAL", Convert.ToInt32(dtLinha.Rows(I).Item("qt_iparc")))
                     End With
 
-                    If _sqlAdapter.GenericReadSql(dtFima, oComando, "Curvas") Then
+                    If _sqlAdapter.GenericReadSql(dtFima, oComando, "Curvas") OrElse dtFima.Rows.Count = 0 Then
                         If dtFima.Rows.Count > 0 Then
                             oComando.CommandText = CommandCnvsql.UpdateCrediario
                         Else

@@ -45,6 +45,41 @@ Partial Public Class frmEnviar
         End If
     End Sub
 
+    ''' <summary>Copies the kit lines of prdkit.dbf into TB_KIT for the store, updating a line it already holds.</summary>
+    Private Function Kit() As Boolean
+        Dim dtKit As DataTable
+        Dim dtTem As DataTable
+        Try
+            MostrarNatela("Kit")
+            dtKit = ClassDbf.BuscaKit()
+            For I As Integer = 0 To dtKit.Rows.Count - 1
+                MostrarNatela("Kit", dtKit.Rows.Count - 1, I)
+                Try
+                    dtTem = New DataTable
+                    oComando.CommandText = CommandCnvsql.SelectPrdKit
+                    With oComando.Parameters
+                        .Clear()
+                        .AddWithValue("@CODPRODUTO", Trim(dtKit.Rows(I).Item("cd_prd")))
+                        .AddWithValue("@CODKIT", Trim(dtKit.Rows(I).Item("cd_kit")))
+                        .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA").Trim)
+                    End With
+                    If _sqlAdapter.GenericReadSql(dtTem, oComando, "Kit") AndAlso dtTem.Rows.Count > 0 Then
+                        oComando.CommandText = CommandCnvsql.UpdatePrdKit
+                    Else
+                        oComando.CommandText = CommandCnvsql.InsertPrdKit
+                    End If
+                    oComando.Parameters.AddWithValue("@QTAPEDIDO", CDec(dtKit.Rows(I).Item("qt_ped")))
+                    Kit = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
+                Catch ex As Exception
+                    Mensagem("KIT -->" & vbNewLine & "Kit = " & Trim(dtKit.Rows(I).Item("cd_kit")) & " e Produto = " & Trim(dtKit.Rows(I).Item("cd_prd")) & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+                End Try
+            Next
+        Catch ex As Exception
+            Mensagem("ERRO KIT -->" & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+            Return False
+        End Try
+    End Function
+
 #Region "Etapas sem conversão nestes arquivos"
 
     ''' <summary>A step the list offers whose conversion no file of this part holds: the log says so and nothing is sent.</summary>
@@ -69,9 +104,6 @@ Partial Public Class frmEnviar
         Return EtapaAusente("Fabricantes/Fornecedores")
     End Function
 
-    Private Function Kit() As Boolean
-        Return EtapaAusente("Produto Kit")
-    End Function
 
     Private Function Gavetas() As Boolean
         Return EtapaAusente("Gavetas")

@@ -251,11 +251,7 @@ Partial Public Class FormSped001
 
             _drNota = _frmPesquisa.drNota
 
-            ' For "V" the related code is not read, so _relatedCode keeps whatever value it
-            ' already had.
-            If _sTipoOper <> "V" Then
-                _relatedCode = _drNota("COD_RELACIONA").ToString
-            End If
+            _relatedCode = _drNota("COD_RELACIONA").ToString
 
             Desenhar()
             PreencheNota(_drNota)

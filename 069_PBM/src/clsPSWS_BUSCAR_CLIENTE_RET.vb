@@ -1,21 +1,8 @@
 ''' <summary>
-''' Reply of the PrevSaude beneficiary search: the customers found for the name,
-''' CPF or card asked.
+''' The customer search reply under the name the search screen (FormPSBuscarCliente) gives it: the
+''' screen is filled from clsElloMais.JSONBuscarCliente, so its Rootobject and Cliente are those of
+''' clsBUSCAR_CLIENTE_RET.
 ''' </summary>
 Public Class clsPSWS_BUSCAR_CLIENTE_RET
-
-    Public Class Rootobject
-        Public Property clientes As List(Of Cliente)
-        Public Property status As Integer
-        Public Property msg As String
-    End Class
-
-    Public Class Cliente
-        Public Property nome As String
-        Public Property numero_cartao As String
-        Public Property cpf As String
-        Public Property telefone As String
-        Public Property endereco As String
-    End Class
-
+    Inherits clsBUSCAR_CLIENTE_RET
 End Class

@@ -636,8 +636,6 @@ Partial Public Class Comandos_ICMS_IPI
                    vbNewLine &
                    " (SELECT IDE_NOTA FROM TB_VENDAS WHERE IDE_NOTA = NTA.IDE_NOTA) IS NULL " & vbNewLine
 
-            If bHomol Then CMD &= " AND T.FLG_TIPO_TERMINAL <> 'H' " & vbNewLine
-
             ' Block 5 takes 'N' movement notes of model 55 from partners flagged 'F', 'L' or 'T'
             ' in either direction. Customer ('C') notes are taken only for entries, because
             ' customer exits are taken by blocks 2 and 3. IND_OPER and IND_EMIT follow

@@ -6,6 +6,16 @@ namespace wfrmMsgRetorno
     public partial class frmMsgDisplay : Form
     {
         /// <summary>
+        /// How a result is shown, as the seconds the window stays open (_iShow): information waits
+        /// for the operator, a receipt closes by itself.
+        /// </summary>
+        public enum Type
+        {
+            MsgInformation = 0,
+            MsgImpressao = 5
+        }
+
+        /// <summary>
         /// The owner argument is not used, and the window centres on screen.
         /// </summary>
         public frmMsgDisplay(Form form)

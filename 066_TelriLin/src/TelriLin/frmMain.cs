@@ -33,7 +33,7 @@ namespace TelriLin
         /// success the opened connection becomes GenericCommand.GenericConnection for every later
         /// command.
         /// </summary>
-        public static Boolean Conectar(Boolean bLoja, Boolean bMsg, Boolean bContinue)
+        public static Boolean Conectar(Boolean bLoja, Boolean bMsg, Boolean bContinue = false)
         {
             String sRetorno = String.Empty;
 

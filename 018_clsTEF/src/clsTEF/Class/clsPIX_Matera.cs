@@ -1503,6 +1503,8 @@ namespace clsTEF.Class
                     if (retorno.RetornoCodigo == 200 || retorno.RetornoCodigo == 201)
                     {
                         clsResult._oRetornoGeneric = retorno.APIRestResult;
+                        bRetorno = true;
+                        this._Resultado = "000000";
                     }
                     else
                     {

@@ -436,10 +436,10 @@ namespace clsTEF.Class
                     oCC.s012_000 = clsDadosTrn._NSU;
                     // Confirm and undo carry the control code of the earlier transaction in place
                     // of the receipt date and time used by the cancellation. bConfirmar selects
-                    // CNF, and false selects DNC.
+                    // CNF, and false selects NCN.
                     oCC.s027_000 = clsDadosTrn._TEFCodigoControle;
 
-                    oCC.Executar(bConfirmar ? clsConvCardTxt.TEF_Funcoes.CNF : clsConvCardTxt.TEF_Funcoes.DNC, ref clsResult);
+                    oCC.Executar(bConfirmar ? clsConvCardTxt.TEF_Funcoes.CNF : clsConvCardTxt.TEF_Funcoes.NCN, ref clsResult);
                 }
             }
             catch (System.Exception ex)
@@ -633,7 +633,7 @@ namespace clsTEF.Class
                     oCC.s012_000 = clsDadosTrn._NSU;
                     oCC.s027_000 = clsDadosTrn._TEFCodigoControle;
 
-                    oCC.Executar(bConfirmar ? clsGerenciadorPadraoTxt.TEF_Funcoes.CNF : clsGerenciadorPadraoTxt.TEF_Funcoes.DNC, ref clsResult);
+                    oCC.Executar(bConfirmar ? clsGerenciadorPadraoTxt.TEF_Funcoes.CNF : clsGerenciadorPadraoTxt.TEF_Funcoes.NCN, ref clsResult);
                 }
             }
             catch (System.Exception ex)
@@ -892,7 +892,7 @@ namespace clsTEF.Class
                     oCC.s012_000 = clsDadosTrn._NSU;
                     oCC.s027_000 = clsDadosTrn._TEFCodigoControle;
 
-                    oCC.Executar(bConfirmar ? clsSitefTxt.TEF_Funcoes.CNF : clsSitefTxt.TEF_Funcoes.DNC, ref clsResult);
+                    oCC.Executar(bConfirmar ? clsSitefTxt.TEF_Funcoes.CNF : clsSitefTxt.TEF_Funcoes.NCN, ref clsResult);
                 }
             }
             catch (System.Exception ex)

@@ -6,7 +6,7 @@ using System.Windows.Forms;
 using System.Data;
 
 using Conexao;
-using Conexao.ADOSeven;
+using static Conexao.ADOSeven;
 
 using Auxiliares;
 

@@ -6,7 +6,7 @@ using Auxiliares;
 using Almevik;
 
 using Conexao;
-using Conexao.ADOSeven;
+using static Conexao.ADOSeven;
 
 namespace TelriLin.FuncionalCard
 {
@@ -235,6 +235,14 @@ namespace TelriLin.FuncionalCard
 
                     sDir = @"c:\EllaNor\";
                     sFile = System.IO.Path.Combine(sDir, @"LSTPP_" + frmMain.sCdPBM.Trim() + ".TXT");
+
+                    // The shared 7Shop.ini in the Windows folder, as the other PBM callers name it.
+                    if (String.IsNullOrEmpty(Publicas.sINISHP))
+                    {
+                        String sSysDir = String.Empty;
+                        Publicas.objAUX.GetWindowsDir(ref Publicas.sINISHP, ref sSysDir);
+                        Publicas.sINISHP = System.IO.Path.Combine(Publicas.sINISHP, "7Shop.ini");
+                    }
 
                     // The INI entry overrides the default path; the "RW" mode may also record it.
                     Publicas.objINI.VarIni("Funcional Card", "Arquivo de Preco", ref sFile, Publicas.sINISHP, "RW");

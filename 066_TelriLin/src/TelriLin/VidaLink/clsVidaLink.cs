@@ -6,7 +6,7 @@ using Auxiliares;
 using Almevik;
 
 using Conexao;
-using Conexao.ADOSeven;
+using static Conexao.ADOSeven;
 
 namespace TelriLin.VidaLink
 {

@@ -1,0 +1,290 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Data.SqlClient;
+using System.Diagnostics;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Threading;
+using Almevik;
+using Auxiliares;
+using clseCommerce;
+using Conexao;
+using Tests.P021Banco;
+using Xunit;
+
+namespace Tests.P014
+{
+    /// <summary>
+    /// The e-commerce worker as the background services (077, 078) start it: the facade lists the
+    /// store's active platforms from TB_ECOMMERCE_CONFIG and runs NAPP's download against the NAPP
+    /// stand-in (stubs/Loja), whose orders each test writes into its data folder, into the database stand-in.
+    /// </summary>
+    public class PedidosTests : IClassFixture<StandIn>, IDisposable
+    {
+        const string Token = "token-teste";
+        readonly StandIn oBanco;
+        readonly string sAnterior = Environment.CurrentDirectory;
+        readonly string sPasta = Path.Combine(Path.GetTempPath(), "ecommerce_" + Guid.NewGuid().ToString("N"));
+        readonly string sPedidos;
+        readonly int iPorta;
+        readonly Process oLoja;
+        readonly List<string> lMensagens = new List<string>();
+        readonly eCommerce oeCommerce;
+
+        public PedidosTests(StandIn oFixture)
+        {
+            oBanco = oFixture;
+            Assert.True(oBanco.Estruturar());
+            sPedidos = Path.Combine(sPasta, "pedidos");
+            Directory.CreateDirectory(sPedidos);
+            Environment.CurrentDirectory = sPasta;
+            string sDados = Path.Combine(sPasta, "Dados.cfg");
+            foreach (string sSecao in new[] { "IXROVEL", "Online" })
+                foreach (string[] aChave in new[] { new[] { "IP", "127.0.0.1," + oBanco.Porta }, new[] { "Porta", oBanco.Porta.ToString() }, new[] { "User", "sa" }, new[] { "Senha", "senha" }, new[] { "Banco", StandIn.Loja } })
+                {
+                    string sValor = Publicas.objAUX.Cript(aChave[1], 'X');
+                    Publicas.objINI.VarIni(sSecao, aChave[0], ref sValor, sDados, "W");
+                }
+            string sLoja = "0001", sVerifica = "N";
+            Publicas.objINI.VarIni("Contrato", "Loja", ref sLoja, sDados, "W");
+            Publicas.objINI.VarIni("PING", "Verifica", ref sVerifica, Path.Combine(sPasta, "online.ini"), "W");
+            ProPublicas.sUser = "ADMIN";
+            ProPublicas.sCodLoja = "";
+            Executa("IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " +
+                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " +
+                    "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = GETDATE(), IDE_CASAS_QUANTIDADE = 0, IDE_CASAS_VALOR = 2, QTD_DIAS = 30, DTA_SENHA = GETDATE() WHERE COD_LOJA = '0001' " +
+                    "DELETE FROM TB_ECOMMERCE_CONFIG WHERE COD_LOJA = '0001' " +
+                    "INSERT INTO TB_ECOMMERCE_CONFIG (COD_ECOMMERCE, DSC_ECOMMERCE, STATUS_ECOMMERCE, COD_LOJA, DTA_ULT_ALTERACAO) VALUES (@COD, 'NAPP', 'A', '0001', GETDATE())",
+                    "@COD", Publicas.EnumDescription(Publicas.enumeCommerce.NAPP));
+
+            TcpListener oLivre = new TcpListener(IPAddress.Loopback, 0);
+            oLivre.Start();
+            iPorta = ((IPEndPoint)oLivre.LocalEndpoint).Port;
+            oLivre.Stop();
+            string sDll = null;
+            for (string sDir = AppDomain.CurrentDomain.BaseDirectory; sDir != null && sDll == null; sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar)))
+                if (File.Exists(Path.Combine(sDir, "stubs", "Loja", "bin", "Loja.dll")))
+                    sDll = Path.Combine(sDir, "stubs", "Loja", "bin", "Loja.dll");
+            Assert.NotNull(sDll);
+            oLoja = Process.Start(new ProcessStartInfo("dotnet", "\"" + sDll + "\" " + iPorta + " \"" + sPedidos + "\" " + Token) { UseShellExecute = false, RedirectStandardOutput = true });
+            Assert.Contains("listening", oLoja.StandardOutput.ReadLine());
+
+            oeCommerce = new eCommerce { ConectarEm = Auxiliar.TipoConexao.Local };
+            oeCommerce.DisplayMessage += (sTexto, bErro) => { lock (lMensagens) lMensagens.Add((bErro ? "ERRO " : "") + sTexto); };
+        }
+
+        /// <summary>NAPP's settings as its settings screen writes them, and the store's active platforms read back.</summary>
+        void Configurar(string sToken, string sVendedor)
+        {
+            Assert.True(oeCommerce.Ativo);
+            int i = oeCommerce.DadosConfiguracao(Publicas.enumeCommerce.NAPP, "R");
+            Assert.True(i >= 0);
+            oeCommerce.Ativos[i].URL = "http://127.0.0.1:" + iPorta + "/v2/";
+            oeCommerce.Ativos[i].Token = sToken;
+            oeCommerce.Ativos[i].VendedorPadrao = sVendedor;
+            oeCommerce.Ativos[i].ContatoPadrao = "1";
+            oeCommerce.Ativos[i].Venda = true;
+            oeCommerce.DadosConfiguracao(Publicas.enumeCommerce.NAPP, "W");
+            Assert.True(oeCommerce.Ativo);
+        }
+
+        /// <summary>An order as NAPP's order detail gives it: each item is (EAN, quantity, unit price).</summary>
+        void Pedido(int iPedido, string sStatus, decimal dDesconto, params object[] aItens)
+        {
+            var sItens = new List<string>();
+            decimal dItens = 0;
+            for (int i = 0; i < aItens.Length; i += 3)
+            {
+                decimal dTotal = Convert.ToDecimal(aItens[i + 1]) * Convert.ToDecimal(aItens[i + 2]);
+                dItens += dTotal;
+                sItens.Add(string.Format(System.Globalization.CultureInfo.InvariantCulture,
+                    "{{\"name\":\"Produto {0}\",\"external_sku\":\"S{0}\",\"quantity\":{1},\"sku\":{{\"sku\":\"S{0}\",\"ean\":\"{0}\"}},\"values_amount\":{{\"unit\":{2},\"total\":{3}}}}}",
+                    aItens[i], aItens[i + 1], aItens[i + 2], dTotal));
+            }
+            File.WriteAllText(Path.Combine(sPedidos, iPedido + ".json"), string.Format(System.Globalization.CultureInfo.InvariantCulture,
+                "{{\"code\":\"P{0}\",\"date\":\"{1:yyyy-MM-ddTHH:mm:ss}\",\"status\":\"{2}\"," +
+                "\"values_amount\":{{\"discount\":{3},\"items\":{4},\"change\":0,\"total\":{5}}}," +
+                "\"shipping\":{{\"type\":\"DELIVERY\",\"address\":{{\"receiver_name\":\"Maria\",\"street\":\"Rua A\",\"number\":\"10\",\"neighborhood\":\"Centro\",\"city\":\"Sao Paulo\",\"state\":\"SP\",\"zip_code\":\"01001000\"}}}}," +
+                "\"customer\":{{\"name\":\"Maria da Silva\",\"document\":\"123.456.789-09\",\"email\":\"maria{0}@exemplo.com\"}}," +
+                "\"items\":[{6}]}}",
+                iPedido, DateTime.Now, sStatus, dDesconto, dItens, dItens - dDesconto, string.Join(",", sItens)));
+        }
+
+        /// <summary>Runs the worker's download ("D", as 077 starts it) until bAte holds or a minute passes, then stops it as the services do.</summary>
+        void Baixar(Func<bool> bAte)
+        {
+            Thread oThread = new Thread(oeCommerce.Executar) { IsBackground = true };
+            oThread.Start("D");
+            Stopwatch oTempo = Stopwatch.StartNew();
+            while (!bAte() && oTempo.Elapsed < TimeSpan.FromSeconds(60))
+                Thread.Sleep(500);
+            eCommerce.bTerminar = true;
+            Assert.True(oThread.Join(30000));
+            eCommerce.bTerminar = false;
+            Assert.Equal(eCommerce.ThreadStatus.TerminateZero, oeCommerce._tsStatus);
+        }
+
+        string Feed(string sToken)
+        {
+            using (WebClient oWeb = new WebClient())
+            {
+                oWeb.Headers.Add("integration-token", sToken);
+                return oWeb.DownloadString("http://127.0.0.1:" + iPorta + "/v2/orders/feed?limit=10");
+            }
+        }
+
+        DataTable Ler(string sTexto, string sPedido)
+        {
+            DataTable dt = new DataTable();
+            using (SqlConnection oCn = oBanco.Conectar(StandIn.Loja))
+            {
+                GenericCommand oCmd = new GenericCommand(sTexto, oCn);
+                oCmd.Parameters.AddWithValue("@PEDIDO", sPedido);
+                Exception oErro = null;
+                new ADOSeven.GenericSql().GenericReadSql(ref dt, oCmd, "Tabela", ref oErro, true);
+                Assert.Null(oErro);
+            }
+            return dt;
+        }
+
+        void Executa(string sTexto, params object[] aParametros)
+        {
+            using (SqlConnection oCn = oBanco.Conectar(StandIn.Loja))
+            {
+                GenericCommand oCmd = new GenericCommand(sTexto, oCn);
+                for (int i = 0; i < aParametros.Length; i += 2)
+                    oCmd.Parameters.AddWithValue((string)aParametros[i], aParametros[i + 1]);
+                Assert.True(new ADOSeven.GenericSql().GenericExecSqlNonQuery(oCmd, false, false, true, false), sTexto);
+            }
+        }
+
+        const string SqlVenda = "SELECT C.NRO_ORCAMENTO, C.VLR_VENDA, C.IDE_PEDIDO, O.COD_CLIENTE, O.COD_ATENDENTE FROM TB_ECOMC C INNER JOIN TB_ORCAMENTOS O ON O.COD_LOJA = C.COD_LOJA AND O.NRO_ORCAMENTO = C.NRO_ORCAMENTO AND O.DTA_ORCAMENTO = C.DTA_ORCAMENTO WHERE C.NRO_ECOMMERCE = @PEDIDO";
+        const string SqlItens = "SELECT I.COD_PRODUTO, I.QTD_PEDIDO, I.VLR_LIQUIDO FROM TB_ITENS_ORCAMENTO I INNER JOIN TB_ECOMC C ON I.COD_LOJA = C.COD_LOJA AND I.NRO_ORCAMENTO = C.NRO_ORCAMENTO AND I.DTA_ORCAMENTO = C.DTA_ORCAMENTO WHERE C.NRO_ECOMMERCE = @PEDIDO ORDER BY I.COD_PRODUTO";
+
+        [Fact]
+        public void PedidoPagoDaLojaEntraNoBancoEConfirma()
+        {
+            Configurar(Token, "22");
+            Pedido(1001, "PAYMENT_APPROVED", 0, "7891000100103", 2, 10.50m, "7891000100202", 1, 5m);
+
+            Baixar(() => Ler(SqlVenda, "1001").Rows.Count > 0 && Feed(Token) == "[]");
+
+            DataTable dtVenda = Ler(SqlVenda, "1001");
+            Assert.True(dtVenda.Rows.Count == 1, string.Join("\n", lMensagens));
+            Assert.Equal(26m, Convert.ToDecimal(dtVenda.Rows[0]["VLR_VENDA"]));
+            Assert.Equal("P1001", dtVenda.Rows[0]["IDE_PEDIDO"].ToString().Trim());
+            Assert.Equal("22", dtVenda.Rows[0]["COD_ATENDENTE"].ToString().Trim());
+            Assert.NotEqual("", dtVenda.Rows[0]["COD_CLIENTE"].ToString().Trim());
+            DataTable dtItens = Ler(SqlItens, "1001");
+            Assert.Equal(2, dtItens.Rows.Count);
+            Assert.Equal("7891000100103", dtItens.Rows[0]["COD_PRODUTO"].ToString().Trim());
+            Assert.Equal(2m, Convert.ToDecimal(dtItens.Rows[0]["QTD_PEDIDO"]));
+            Assert.Equal(21m, Convert.ToDecimal(dtItens.Rows[0]["VLR_LIQUIDO"]));
+            Assert.Equal("[]", Feed(Token));
+        }
+
+        [Fact]
+        public void DescontoDoPedidoRateadoNosItens()
+        {
+            Configurar(Token, "22");
+            Pedido(1002, "PAYMENT_APPROVED", 2.60m, "7891000100103", 2, 10.50m, "7891000100202", 1, 5m);
+
+            Baixar(() => Ler(SqlItens, "1002").Rows.Count == 2 && Feed(Token) == "[]");
+
+            DataTable dtItens = Ler(SqlItens, "1002");
+            Assert.True(dtItens.Rows.Count == 2, string.Join("\n", lMensagens));
+            Assert.Equal(18.90m, Convert.ToDecimal(dtItens.Rows[0]["VLR_LIQUIDO"]));
+            Assert.Equal(4.50m, Convert.ToDecimal(dtItens.Rows[1]["VLR_LIQUIDO"]));
+            Assert.Equal(23.40m, Convert.ToDecimal(Ler(SqlVenda, "1002").Rows[0]["VLR_VENDA"]));
+        }
+
+        [Fact]
+        public void PedidoJaFaturadoSoEConfirmado()
+        {
+            Configurar(Token, "22");
+            Pedido(1003, "INVOICED", 0, "7891000100103", 1, 10.50m);
+
+            Baixar(() => Feed(Token) == "[]");
+
+            Assert.Equal("[]", Feed(Token));
+            Assert.Equal(0, Ler(SqlVenda, "1003").Rows.Count);
+        }
+
+        [Fact]
+        public void SemVendedorPadraoNadaEBaixado()
+        {
+            Configurar(Token, "");
+            Pedido(1004, "PAYMENT_APPROVED", 0, "7891000100103", 1, 10.50m);
+
+            Baixar(() => { lock (lMensagens) return lMensagens.Exists(m => m.Contains("Vendedor Padrao nao Cadastrado")); });
+
+            Assert.Contains(lMensagens, m => m.StartsWith("ERRO ") && m.Contains("Vendedor Padrao nao Cadastrado"));
+            Assert.Contains("\"order_id\":1004", Feed(Token));
+            Assert.Equal(0, Ler(SqlVenda, "1004").Rows.Count);
+        }
+
+        [Fact]
+        public void ServicoPausadoNaoBaixaAteSerRetomado()
+        {
+            Configurar(Token, "22");
+            Pedido(1005, "PAYMENT_APPROVED", 0, "7891000100103", 1, 10.50m);
+            eCommerce.bSuspend = true;
+            try
+            {
+                Thread oThread = new Thread(oeCommerce.Executar) { IsBackground = true };
+                oThread.Start("D");
+                Stopwatch oTempo = Stopwatch.StartNew();
+                while (oeCommerce._tsStatus != eCommerce.ThreadStatus.AtZero && oTempo.Elapsed < TimeSpan.FromSeconds(10))
+                    Thread.Sleep(100);
+                Assert.Equal(eCommerce.ThreadStatus.Suspended, oeCommerce._tsStatus);
+                Thread.Sleep(1000);
+                Assert.Contains("\"order_id\":1005", Feed(Token));
+
+                eCommerce.bSuspend = false;
+                while (Ler(SqlVenda, "1005").Rows.Count == 0 && oTempo.Elapsed < TimeSpan.FromSeconds(60))
+                    Thread.Sleep(500);
+                eCommerce.bTerminar = true;
+                Assert.True(oThread.Join(30000));
+                Assert.Equal(eCommerce.ThreadStatus.Stopped, oeCommerce._tsStatus);
+                Assert.Equal(1, Ler(SqlVenda, "1005").Rows.Count);
+            }
+            finally
+            {
+                eCommerce.bSuspend = false;
+                eCommerce.bTerminar = false;
+            }
+        }
+
+        [Fact]
+        public void PlataformaInativaNaoEstaAtiva()
+        {
+            Executa("UPDATE TB_ECOMMERCE_CONFIG SET STATUS_ECOMMERCE = 'I' WHERE COD_LOJA = '0001'");
+
+            Assert.False(oeCommerce.Ativo);
+            Assert.Empty(oeCommerce.Ativos);
+        }
+
+        public void Dispose()
+        {
+            eCommerce.bTerminar = false;
+            try
+            {
+                oLoja.Kill();
+                oLoja.WaitForExit(5000);
+            }
+            catch (InvalidOperationException)
+            {
+            }
+            Environment.CurrentDirectory = sAnterior;
+            try
+            {
+                Directory.Delete(sPasta, true);
+            }
+            catch (IOException)
+            {
+            }
+        }
+    }
+}

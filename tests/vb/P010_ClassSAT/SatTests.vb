@@ -1,0 +1,163 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Text
+Imports System.Threading
+Imports Auxiliares.Publicas
+Imports ClassSAT
+Imports Tests.P043
+Imports Xunit
+
+Namespace P010
+
+    ''' <summary>
+    ''' A sale sent to the SAT as the checkout does (004 FormCheckOut GravaSat through SAT.Generico):
+    ''' FormSat writes the request file into the integrator's request folder (7shop.ini [SAT] ENVIO),
+    ''' waits for its reply in the reply folder and keeps the receipt in TB_CFEC. The test plays the
+    ''' SAT integrator on those folders; the database is the SQL Server stand-in.
+    ''' </summary>
+    Public Class SatTests
+        Implements IClassFixture(Of P021Banco.StandIn), IDisposable
+
+        Private Const Chave As String = "CFe35240412345678000195590000012340001234567890"
+        Private ReadOnly oLoja As P042.Loja
+        Private ReadOnly sEnvio As String
+        Private ReadOnly sResposta As String
+        Private ReadOnly sWindirAnterior As String = Environment.GetEnvironmentVariable("WINDIR")
+        Private ReadOnly oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Private ReadOnly oLatin As Encoding = Encoding.GetEncoding("ISO-8859-1")
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
+            oLoja = New P042.Loja(oFixture)
+            oLoja.Executa("UPDATE TB_EMPRESAS SET NRO_CNPJ = '12345678000195', DSC_RAZAO_SOCIAL = 'FARMACIA CENTRO LTDA', DSC_ENDERECO = 'RUA A', NRO_IMOVEL = '10', " &
+                          "DSC_BAIRRO = 'CENTRO', DSC_MUNICIPIO = 'SAO PAULO', NRO_CEP = '01001000', DSC_INSCRICAO_ESTADUAL = '111222333444', DSC_FANTASIA = 'FARMACIA' " &
+                          "WHERE COD_LOJA = '0001'")
+            drEmpresa = oLoja.Ler("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = '0001'").Rows(0)
+            ' The shared settings (7shop.ini) sit in the Windows folder: here the test's own.
+            Environment.SetEnvironmentVariable("WINDIR", oLoja.Pasta)
+            sEnvio = Path.Combine(oLoja.Pasta, "Req")
+            sResposta = Path.Combine(oLoja.Pasta, "Resp")
+            objINI.VarIni("SAT", "ENVIO", sEnvio, Path.Combine(oLoja.Pasta, "7shop.ini"), "W")
+            objINI.VarIni("SAT", "RESPOSTA", sResposta, Path.Combine(oLoja.Pasta, "7shop.ini"), "W")
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("WINDIR", sWindirAnterior)
+            sWinDir = String.Empty
+            sINISHP = String.Empty
+            drEmpresa = Nothing
+            Thread.CurrentThread.CurrentCulture = oCultura
+            oLoja.Dispose()
+        End Sub
+
+        ''' <summary>
+        ''' The integrator: waits for the terminal's request (intpos.001), answers with the lines that
+        ''' resposta makes of it, and gives the request's lines.
+        ''' </summary>
+        Private Function Integrador(ByVal resposta As Func(Of String(), String)) As Task(Of String())
+            Return Task.Run(Function()
+                                Dim sPedido As String = Path.Combine(sEnvio, "intpos.001")
+                                Dim sTexto As String = String.Empty
+                                Dim dFim As Date = Now.AddSeconds(30)
+                                Do Until sTexto.Contains("91|") OrElse Now > dFim
+                                    Thread.Sleep(100)
+                                    If File.Exists(sPedido) Then sTexto = File.ReadAllText(sPedido, oLatin)
+                                Loop
+                                Dim aLinhas As String() = sTexto.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                                Dim sTemp As String = Path.Combine(oLoja.Pasta, "resposta.tmp")
+                                ' With no request the answer is a refusal, so the screen never waits on.
+                                File.WriteAllText(sTemp, If(aLinhas.Length = 0, "09|0|" & vbCrLf & "30|sem pedido|", resposta(aLinhas)), oLatin)
+                                File.Move(sTemp, Path.Combine(sResposta, "intpos.001"))
+                                Return aLinhas
+                            End Function)
+        End Function
+
+        ''' <summary>Sends sale sVenda (a dipyrone at 18% ICMS, paid 4,50 in cash and 5,00 by card) as the checkout does.</summary>
+        Private Function Vender(ByVal sVenda As String, ByVal ParamArray aPassos() As Func(Of Form, Boolean)) As Boolean
+            Dim oImpressora As New SAT.ImpressoraSat With {.sTerminal = "1", .sPorta = "", .sPortaCfg = "115200;"}
+            Dim oProduto As New SAT.ProdutoSat With {
+                .sSeq = "1", .sIcms = "T1800", .sQtd = "2", .sVlrUnitario = "5", .sDesconto = "0,50", .sCodPrd = "7891000100103", .sNcm = "30049099",
+                .sCfop = "5102", .sUnidade = "UN", .sDscPrd = "DIPIRONA 500MG", .sOrigemIcms = "0", .sCodSitIcms = "000", .sModBc = "0",
+                .sCodPis = "01", .sPerPis = "1,65", .sCodCofins = "01", .sPerCofins = "7,60", .sIndRegra = "A", .sCest = "1300100",
+                .sLeiImposto = "1,23", .svItem = "9,50"}
+            Dim lsPagamentos As New List(Of SAT.PagamentoSat) From {
+                New SAT.PagamentoSat With {.sFormaPgt = "03", .sValorPgt = "5,00", .sAdmC = "001", .dValor = 5D},
+                New SAT.PagamentoSat With {.sFormaPgt = "01", .sValorPgt = "4,50", .sAdmC = "", .dValor = 4.5D}}
+            Dim oVenda As New SAT.VendaSat With {
+                .sNroVda = sVenda, .sDtaVda = "2024-04-29 10:30:00", .sAcrDesc = "D$", .sValorAcrDesc = "0,00", .sCnpj = "", .sNome = "",
+                .sNrSerie = "001", .sInfo = "", .sValorLei12741 = "1,23", .sStReg = "V",
+                .lsMsgPromocional = New List(Of String) From {"OBRIGADO PELA PREFERENCIA"}}
+            Dim bRealizou As Boolean
+            Passos.Executar(Sub() bRealizou = SAT.Generico(Nothing, SAT.TipoSat.EnviarDadosVenda, oImpressora, lsPagamentos, New List(Of SAT.ProdutoSat) From {oProduto}, oVenda, Nothing, New SAT.RetornoSat), aPassos)
+            Return bRealizou
+        End Function
+
+        Private Function Cupom(ByVal sVenda As String) As DataTable
+            Return oLoja.Ler("SELECT KEY_ACESSO, NRO_CONTROLE, NRO_MODELO, NRO_FABRICACAO, NRO_CNPJ, STS_CFEC FROM TB_CFEC WHERE COD_LOJA = '0001' AND NRO_VENDA = @V", "@V", sVenda)
+        End Function
+
+        <Fact>
+        Public Sub VendaVaiAoSatEOCupomFicaGravado()
+            Dim oSat = Integrador(Function(a) a(0) & vbCrLf & "09|1|" & vbCrLf & "30|Emitido com sucesso|" & vbCrLf & "71|12345678909|" & vbCrLf &
+                                              "72|000123|" & vbCrLf & "73|" & Chave & "|" & vbCrLf & "79|59|" & vbCrLf & "80|1|" & vbCrLf)
+
+            Assert.True(Vender("1001"))
+
+            Dim aPedido As String() = oSat.Result
+            Assert.Equal("00|EnviarDadosVenda| || |1001|11222333000181|001| |", aPedido(0))
+            Assert.StartsWith("01|12345678000195||FARMACIA CENTRO LTDA|RUA A-10||CENTRO|", aPedido(1))
+            Assert.Equal("10|1|T1800|2.0000|5.000|D$|0.50|7891000100103|30049099|5102|UN|DIPIRONA 500MG||0|000|0|01|1.65|01|7.60|A|1300100|1.23||9.50|", aPedido(2))
+            Assert.Equal("12|D$|0.00|", aPedido(3))
+            ' Payments go by value, the smaller first; the card's administrator only where there is one.
+            Assert.Equal("14|01|4.50|", aPedido(4))
+            Assert.Equal("14|03|5.00|001|", aPedido(5))
+            Assert.Equal("15|1.23|", aPedido(6))
+            ' Each promotional message fills the printer's 48 columns, ending in a point.
+            Assert.Equal("16|" & "OBRIGADO PELA PREFERENCIA".PadRight(47) & ".|", aPedido(7))
+            Assert.StartsWith("21|", aPedido(8))
+            Assert.StartsWith("17||115200;|", aPedido(9))
+            Assert.StartsWith("91|", aPedido(10))
+
+            Assert.Equal(Chave, SAT._strRetorno.sChAcesso)
+            Assert.True(SAT._bEmitiuSAT)
+            Dim dt As DataTable = Cupom("1001")
+            Assert.Equal(1, dt.Rows.Count)
+            With dt.Rows(0)
+                Assert.Equal(Chave, .Item("KEY_ACESSO").ToString)
+                Assert.Equal("000123", .Item("NRO_CONTROLE").ToString)
+                Assert.Equal("59", .Item("NRO_MODELO").ToString)
+                ' The SAT's serial number, as the key carries it.
+                Assert.Equal(Chave.Substring(25, 9), .Item("NRO_FABRICACAO").ToString)
+                Assert.Equal("12345678909", .Item("NRO_CNPJ").ToString)
+                Assert.Equal("V", .Item("STS_CFEC").ToString)
+            End With
+        End Sub
+
+        ''' <summary>
+        ''' A refusal, or an answer that names the sale but carries no access key, is a failed sale:
+        ''' nothing is kept, and the screen shows the SAT's message until OK.
+        ''' </summary>
+        <Theory>
+        <InlineData("09|0|")>
+        <InlineData("09|1|")>
+        Public Sub SemChaveOuRecusadaNaoGrava(ByVal sRetorno As String)
+            Dim oSat = Integrador(Function(a) a(0) & vbCrLf & sRetorno & vbCrLf & "30|Rejeicao: 1999|" & vbCrLf)
+            Dim sMensagem As String = Nothing
+
+            Assert.False(Vender("1002",
+                                Function(oTopo)
+                                    If Not TypeOf oTopo Is FormSat OrElse Not Passos.Controle(Of Button)(oTopo, "OkButton").Visible Then Return False
+                                    sMensagem = Passos.Controle(Of Label)(oTopo, "MsgLabel").Text
+                                    Passos.Clica(oTopo, "OkButton")
+                                    Return True
+                                End Function))
+
+            oSat.Wait()
+            Assert.Contains("Rejeicao: 1999", sMensagem)
+            Assert.False(SAT._bEmitiuSAT)
+            Assert.Equal(0, Cupom("1002").Rows.Count)
+        End Sub
+
+    End Class
+
+End Namespace

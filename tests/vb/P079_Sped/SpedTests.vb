@@ -1,0 +1,133 @@
+Imports Sped
+Imports Tests.P021Banco
+Imports Tests.P074
+Imports Xunit
+
+Namespace P079
+
+    ''' <summary>
+    ''' The three files the fiscal menu (060 FormFiscal) generates through Sped.*.Main(Me, "", False):
+    ''' EFD-ICMS/IPI, EFD-PIS/COFINS and SINTEGRA, each from the March rows of the stand-in.
+    ''' </summary>
+    Public Class SpedTests
+        Implements IClassFixture(Of StandIn)
+
+        Private ReadOnly oBanco As StandIn
+
+        Public Sub New(ByVal oFixture As StandIn)
+            oBanco = oFixture
+        End Sub
+
+        ''' <summary>
+        ''' EFD-ICMS/IPI without inventory: the company and period in 0000, the supplier (0150) and
+        ''' product (0200) of the March note, the note (C100) with its item (C170) and its CFOP total
+        ''' (C190); the April note stays out; every block and 9900 count matches the file.
+        ''' </summary>
+        <Fact>
+        Public Sub IcmsIpiDoPeriodo()
+            Using oLoja As New Escrituracao(oBanco)
+                Roteiro.Durante(Function() Executa(Sub() Call New EFD_ICMS_IPI().Main(Nothing, String.Empty, False)),
+                                Escrituracao.Marco(),
+                                Roteiro.Aviso("Geração de SPED ICMS/IPI:", "Gerar"),
+                                Roteiro.Aviso("Geração de Inventário:", "Não"),
+                                Roteiro.Aviso("Arquivo Sped Gerado com Sucesso"))
+                Dim aLinhas As String() = oLoja.Linhas("SPED", "SPED.txt")
+                Dim r0000 = Escrituracao.Registros(aLinhas, "0000").Single
+                Assert.Equal({"01032026", "31032026", "FARMACIA CENTRO LTDA", "11222333000181"}, r0000.Skip(4).Take(4))
+                Assert.Equal("44555666000199", Escrituracao.Registros(aLinhas, "0150").Single()(5))
+                Assert.Equal(oLoja.Produto, Escrituracao.Registros(aLinhas, "0200").Single()(2))
+                Dim rC100 = Escrituracao.Registros(aLinhas, "C100").Single
+                Assert.Equal({oLoja.Fornecedor, "55", "00", "1", "1234"}, rC100.Skip(4).Take(5))
+                Assert.Equal({"02032026", "02032026", "100,00"}, rC100.Skip(10).Take(3))
+                Assert.Equal({"100,00", "18,00"}, rC100.Skip(21).Take(2))
+                Dim rC170 = Escrituracao.Registros(aLinhas, "C170").Single
+                Assert.Equal({oLoja.Produto, "DIPIRONA 500MG", "10", "UN", "100,00"}, rC170.Skip(3).Take(5))
+                Assert.Equal({"000", "1102", "18,00", "100,00", "100,00", "18,00"}, Escrituracao.Registros(aLinhas, "C190").Single.Skip(2).Take(6))
+                Escrituracao.ConfereTotais(aLinhas)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' EFD-ICMS/IPI with the inventory valued at purchase cost, motive 02: block H takes the stock
+        ''' of the last movement up to the period's end (20 after the March note, not the 30 of April),
+        ''' at 10,00 a unit: H005 and H010 value it at 200,00, H020 follows each H010, and H990 and
+        ''' 9900 count them.
+        ''' </summary>
+        <Fact>
+        Public Sub IcmsIpiComInventario()
+            Using oLoja As New Escrituracao(oBanco)
+                oLoja.Programa.Executar("UPDATE TB_ITENS_MOVIMENTACAO SET QTD_ESTOQUE = CASE NRO_MOVIMENTACAO WHEN '1234' THEN 20 ELSE 30 END WHERE COD_LOJA = @LOJA", "@LOJA", oLoja.Loja)
+                Roteiro.Durante(Function() Executa(Sub() Call New EFD_ICMS_IPI().Main(Nothing, String.Empty, False)),
+                                Escrituracao.Marco(),
+                                Roteiro.Aviso("Geração de SPED ICMS/IPI:", "Gerar"),
+                                Roteiro.Aviso("Geração de Inventário:", "Compra"),
+                                Roteiro.Aviso("Motivo do Inventário:", "02"),
+                                Roteiro.Aviso("Arquivo Sped Gerado com Sucesso"))
+                Dim aLinhas As String() = oLoja.Linhas("SPED", "SPED.txt")
+                Assert.Equal({"31032026", "200,00", "02"}, Escrituracao.Registros(aLinhas, "H005").Single.Skip(2).Take(3))
+                Assert.Equal({oLoja.Produto, "UN", "20,000", "10,00", "200,00"}, Escrituracao.Registros(aLinhas, "H010").Single.Skip(2).Take(5))
+                Assert.Equal({"500", "200,00", "0,00"}, Escrituracao.Registros(aLinhas, "H020").Single.Skip(2).Take(3))
+                Escrituracao.ConfereTotais(aLinhas)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' EFD-PIS/COFINS: the company (0140) and its establishment (C010) own the March note (C100)
+        ''' and its item (C170); the counts close.
+        ''' </summary>
+        <Fact>
+        Public Sub PisCofinsDoPeriodo()
+            Using oLoja As New Escrituracao(oBanco)
+                Roteiro.Durante(Function() Executa(Sub() Call New EFD_PIS_COFINS().Main(Nothing, String.Empty, False)),
+                                Escrituracao.Marco(),
+                                Roteiro.Aviso("Geração de SPED PIS/COFINS:", "Gerar"),
+                                Roteiro.Aviso("Sped Gerado com Sucesso"))
+                Dim aLinhas As String() = oLoja.Linhas("PIS_COFINS", "PIS_COFINS.txt")
+                Assert.Equal({"01032026", "31032026", "FARMACIA CENTRO LTDA", "11222333000181"}, Escrituracao.Registros(aLinhas, "0000").Single.Skip(6).Take(4))
+                Assert.Equal("11222333000181", Escrituracao.Registros(aLinhas, "0140").Single()(4))
+                Assert.Equal("11222333000181", Escrituracao.Registros(aLinhas, "C010").Single()(2))
+                Dim rC100 = Escrituracao.Registros(aLinhas, "C100").Single
+                Assert.Equal({oLoja.Fornecedor, "55", "00", "1", "1234"}, rC100.Skip(4).Take(5))
+                Assert.Equal("100,00", rC100(12))
+                Assert.Equal(oLoja.Produto, Escrituracao.Registros(aLinhas, "C170").Single()(3))
+                Escrituracao.ConfereTotais(aLinhas)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' SINTEGRA with every type marked: the March note as type 50 (total 100,00, base 100,00,
+        ''' ICMS 18,00) and 54 (its item), the stock in 74, the product in 75 and 88, one type 90 line
+        ''' per type with its count and the file's total; every line 126 characters.
+        ''' </summary>
+        <Fact>
+        Public Sub SintegraDoPeriodo()
+            Using oLoja As New Escrituracao(oBanco)
+                Roteiro.Durante(Function() Executa(Sub() Call New Sintegra().Main(Nothing, String.Empty, False)),
+                                Escrituracao.Marco(),
+                                Roteiro.Na(Of FormFiltro)(Sub(f) Roteiro.Controle(Of Button)(f, "F12").PerformClick()),
+                                Roteiro.Aviso("Arquivo Sintegra Gerado com Sucesso"))
+                Dim aLinhas As String() = oLoja.Linhas("SINTEGRA", "Sintegra.txt").Where(Function(s) s <> ChrW(26)).ToArray
+                Assert.All(aLinhas, Sub(s) Assert.Equal(126, s.Length))
+                Assert.Equal({"10", "11", "50", "54", "74", "75", "88", "90", "90", "90", "90", "90"}, aLinhas.Select(Function(s) s.Substring(0, 2)))
+                Dim s50 As String = aLinhas(2)
+                Assert.Equal("44555666000199", s50.Substring(2, 14))
+                Assert.Equal("20260302", s50.Substring(30, 8))
+                Assert.Equal("001234", s50.Substring(45, 6))
+                Assert.Equal({"0000000010000", "0000000010000", "0000000001800"}, {s50.Substring(56, 13), s50.Substring(69, 13), s50.Substring(82, 13)})
+                Assert.Equal(oLoja.Produto, aLinhas(3).Substring(37, 14).Trim)
+                Dim a90 = aLinhas.Where(Function(s) s.StartsWith("90")).ToArray
+                Assert.Equal({"5000000001", "5400000001", "7400000001", "7500000001", "8800000001"}, a90.Select(Function(s) s.Substring(30, 10)))
+                Assert.Equal("99" & CStr(aLinhas.Length).PadLeft(8, "0"c), a90.Last.Substring(40, 10))
+                Assert.All(a90, Sub(s) Assert.Equal("5", s.Substring(125)))
+            End Using
+        End Sub
+
+        ''' <summary>The menu's call (a Sub) as the function Roteiro.Durante runs.</summary>
+        Private Shared Function Executa(ByVal chamada As Action) As Boolean
+            chamada()
+            Return True
+        End Function
+
+    End Class
+
+End Namespace
