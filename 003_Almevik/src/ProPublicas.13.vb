@@ -479,6 +479,8 @@ Sai:
         ' The card payment part (018) reads the TEF folders and URL that 060 FormConfigTEF writes as type 2
         Arquivo = SeteShop
         Estacao = SeteShop
+        ' The integrations (057) read the TLS protocol of the product API under this name
+        yandeh_Protocolo = Apotheke
 
     End Enum
 

@@ -461,4 +461,11 @@ Public Class Auxiliar
         ID_MODULO
     End Enum
 
+    ''' <summary>The JSON text as a DataSet read from DesmontaJson's XML: each member of the top object is a table of that name (an array gives one row per item).</summary>
+    Public Function DatasetJson(ByVal sJson As String) As DataSet
+        Dim dsRet As New DataSet
+        dsRet.ReadXml(New IO.StringReader(DesmontaJson(sJson, String.Empty)))
+        Return dsRet
+    End Function
+
 End Class

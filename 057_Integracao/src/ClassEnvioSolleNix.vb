@@ -4,8 +4,8 @@
 ''' </summary>
 Public Class ClassEnvioSolleNix
 
-    <Auxiliares.JSONKuiper.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
-    Public Class Dados_Estoque : Inherits Auxiliares.JSONKuiper.CustomJavaScriptSerializer
+    <Auxiliares.JSONWelsarel.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
+    Public Class Dados_Estoque : Inherits Auxiliares.JSONWelsarel.CustomJavaScriptSerializer
         ''' <summary>
         ''' Members of the nested Dado classes carry no access modifier. In Visual Basic they are
         ''' therefore Public, the same as these explicitly declared ones.
@@ -35,8 +35,8 @@ Public Class ClassEnvioSolleNix
     End Class
 
 
-    <Auxiliares.JSONKuiper.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
-    Public Class Dados_Venda : Inherits Auxiliares.JSONKuiper.CustomJavaScriptSerializer
+    <Auxiliares.JSONWelsarel.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
+    Public Class Dados_Venda : Inherits Auxiliares.JSONWelsarel.CustomJavaScriptSerializer
         Public Property cnpj As String
         Public Property tipo As String
         ''' <summary>
@@ -82,8 +82,8 @@ Public Class ClassEnvioSolleNix
     End Class
 
 
-    <Auxiliares.JSONKuiper.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
-    Public Class Dados_Compras : Inherits Auxiliares.JSONKuiper.CustomJavaScriptSerializer
+    <Auxiliares.JSONWelsarel.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
+    Public Class Dados_Compras : Inherits Auxiliares.JSONWelsarel.CustomJavaScriptSerializer
         Public Property cnpj As String
         Public Property tipo As String
         Public Property dados As List(Of Dado)
@@ -129,14 +129,14 @@ Public Class ClassEnvioSolleNix
     End Class
 
 
-    <Auxiliares.JSONKuiper.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
-    Public Class Dados_Contas_Pagar : Inherits Auxiliares.JSONKuiper.CustomJavaScriptSerializer
+    <Auxiliares.JSONWelsarel.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
+    Public Class Dados_Contas_Pagar : Inherits Auxiliares.JSONWelsarel.CustomJavaScriptSerializer
         Public Property cnpj As String
         Public Property tipo As String
         Public Property dados As List(Of Dado)
-        Public Class Dado : Inherits Auxiliares.JSONKuiper.CustomJavaScriptSerializer
-            <Auxiliares.JSONKuiper.JsonPropertyAttribute(Ignored:=True)>
-            Public Property IdControleKuiper As String
+        Public Class Dado : Inherits Auxiliares.JSONWelsarel.CustomJavaScriptSerializer
+            <Auxiliares.JSONWelsarel.JsonPropertyAttribute(Ignored:=True)>
+            Public Property IdControleWelsarel As String
 
             Property vlr_pago As String
             Property cnpj_loja As String

@@ -1303,4 +1303,9 @@ ProximoRegistro:
 
   End Sub
 
+  ''' <summary>The dispatcher's running state: a status above it asks the pass to stop.</summary>
+  Private Enum ToolStripStatusLabelEnumStatus
+    StatusProcessando = ClassIntegracoes.ThreadStatus.Started
+  End Enum
+
 End Class

@@ -92,8 +92,8 @@ Public Class ClassIntegracoes
         RaiseEvent onInfoLabel(sTexto, bErro)
     End Sub
 
-    Public Sub onDisplayMessageClasses(ByVal sTexto As String, ByVal bErro As Boolean)
-        onDisplayMessage(sTexto, bErro)
+    Public Sub onDisplayMessageClasses(ByVal msg As String, ByVal log As Boolean)
+        onDisplayMessage(msg, log)
     End Sub
 
     Public Sub Executar(ByVal oQuemChama As Object)
@@ -551,7 +551,7 @@ Public Class ClassIntegracoes
                         For Each wO As FieldInfo In aordPro
                             sCampo = wO.Name.ToUpper
                             ' Nao Executa se for Campo CodigoIntegracao, CodigoWelsarel, DescricaoIntegracao
-                            If Not ("CODIGOINTEGRACAO") = sCampo AndAlso Not ("CODIGOKUIPER") = sCampo AndAlso Not ("DESCRICAOINTEGRACAO") = sCampo Then
+                            If Not ("CODIGOINTEGRACAO") = sCampo AndAlso Not ("CODIGOWELSAREL") = sCampo AndAlso Not ("DESCRICAOINTEGRACAO") = sCampo Then
                                 If wO.FieldType Is GetType(Short) OrElse wO.FieldType Is GetType(Integer) OrElse wO.FieldType Is GetType(Long) Then
                                     If wO.GetValue(w) > 0 Then
                                         sValor = wO.GetValue(w)

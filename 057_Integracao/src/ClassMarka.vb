@@ -7,7 +7,7 @@ Imports Almevik.ProPublicas
 ''' </summary>
 Public Class ClassMarka
     Private _oComando As New Conexao.GenericCommand
-    Private _oAdo As New Conexao.BraneRo.GenericSql
+    Private _oAdo As New Conexao.ADOSeven.GenericSql
 
 
 #Region "Montar Xml"

@@ -2,9 +2,9 @@ Public Class ClassRespostaFarmaciasAPP
     ''' <summary>
     ''' Keeps the JSON field name as written and omits null values.
     ''' </summary>
-    <Auxiliares.JSONKuiper.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
+    <Auxiliares.JSONWelsarel.JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
     Class RetornoAPI
-        Inherits Auxiliares.JSONKuiper.CustomJavaScriptSerializer
+        Inherits Auxiliares.JSONWelsarel.CustomJavaScriptSerializer
 
         ''' <summary>
         ''' O campou JSON é message

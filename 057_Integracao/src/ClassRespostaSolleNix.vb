@@ -1,10 +1,10 @@
 Imports Auxiliares
-Imports Auxiliares.JSONKuiper
+Imports Auxiliares.JSONWelsarel
 
 Public Class ClassRespostaSolleNix
 	<JsonClass(DoNotLowerCaseFirstLetter:=True, SerializeNullValues:=False)>
 	Public Class RetornoAPI
-		Inherits Auxiliares.JSONKuiper.CustomJavaScriptSerializer
+		Inherits Auxiliares.JSONWelsarel.CustomJavaScriptSerializer
 
 		''' <summary>
 		''' This property matches the reply's lowercase "message" key, which PostDados checks for

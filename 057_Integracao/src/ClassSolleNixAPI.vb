@@ -208,7 +208,7 @@ Public Class ClassSolleNixAPI
 				Try
 					' A parse failure is ignored, and the raw reply text becomes the message
 					' below.
-					oRetornoAPI = JSONKuiper.CustomJavaScriptSerializer.JsonDeserialize(Of ClassRespostaSolleNix.RetornoAPI)(oRetornoHTTP.APIRestResult)
+					oRetornoAPI = JSONWelsarel.CustomJavaScriptSerializer.JsonDeserialize(Of ClassRespostaSolleNix.RetornoAPI)(oRetornoHTTP.APIRestResult)
 				Catch ex As Exception
 				End Try
 			End If

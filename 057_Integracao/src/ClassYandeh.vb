@@ -1996,4 +1996,12 @@ tentanovamente:
         End Try
     End Function
 
+    ''' <summary>The protocol that the INTEGRACAO/TLS setting picks by number for the product API's calls.</summary>
+    Private Enum TipoTls
+        Ssl3
+        Tls
+        Tls11
+        Tls12
+    End Enum
+
 End Class

@@ -1,4 +1,4 @@
-Imports Auxiliares.JSONKuiper
+Imports Auxiliares.JSONWelsarel
 
 ''' <summary>
 ''' Property names are serialized exactly as written, so CNPJCPF keeps its capital first letter, and

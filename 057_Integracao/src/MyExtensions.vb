@@ -1,4 +1,5 @@
 Module MyExtensions
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Parametro(sTexto As String, sParam As String, oConteudo As Object, Optional ByVal bSemAspas As Boolean = False) As String
         If oConteudo Is Nothing Then
             sTexto = sTexto.Replace("@" & sParam, "NULL")

@@ -484,7 +484,7 @@ namespace Rentabilidade
             {
                 iLine = rent_dataGrid.CurrentRow.Index;
                 iColum = rent_dataGrid.CurrentCell.ColumnIndex;
-                iColumnIndex = rent_dataGrid.Columns["seleciona"].Index;
+                iColumnIndex = rent_dataGrid.Columns["Seleciona"].Index;
 
                 if (iColum == iColumnIndex)
                 {
@@ -746,7 +746,7 @@ namespace Rentabilidade
                     {
                         decimal dVal = 0;
                         decimal dPerc = 0;
-                        dVal = (decimal)rent_dataGrid.Rows[iLinha].Cells[iColuna].Value - (decimal)rent_dataGrid.Rows[iLinha].Cells["$ imposto"].Value;
+                        dVal = (decimal)rent_dataGrid.Rows[iLinha].Cells[iColuna].Value - (decimal)rent_dataGrid.Rows[iLinha].Cells["$ Imposto"].Value;
                         dVal = (decimal)rent_dataGrid.Rows[iLinha].Cells["VALOR_VENDA"].Value - dVal;
 
                         rent_dataGrid.Rows[iLinha].Cells["$ Rentab."].Value = oMat.FormatDec(dVal.ToString(), 2, true);

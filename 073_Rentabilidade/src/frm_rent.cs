@@ -137,7 +137,7 @@ namespace Rentabilidade
                 rent_dataGrid.Columns["% Rentab."].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight;
                 rent_dataGrid.Columns["$ Imposto"].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight;
 
-                rent_dataGrid.Columns["PRODUTO"].Width = 160;
+                rent_dataGrid.Columns["Produto"].Width = 160;
                 rent_dataGrid.Columns["$ Compra"].Width = 80;
                 rent_dataGrid.Columns["Margem"].Width = 80;
                 rent_dataGrid.Columns["$ Venda"].Width = 80;
@@ -146,7 +146,7 @@ namespace Rentabilidade
                 rent_dataGrid.Columns["% Rentab."].Width = 85;
                 rent_dataGrid.Columns["$ Imposto"].Width = 70;
 
-                rent_dataGrid.Columns["PRODUTO"].DisplayIndex = 1;
+                rent_dataGrid.Columns["Produto"].DisplayIndex = 1;
                 rent_dataGrid.Columns["$ Compra"].DisplayIndex = 2;
                 rent_dataGrid.Columns["Margem"].DisplayIndex = 3;
                 rent_dataGrid.Columns["$ Venda"].DisplayIndex = 4;
@@ -190,7 +190,7 @@ namespace Rentabilidade
 
                     rent_dataGrid.Columns["$ Rentab2."].DisplayIndex = 6;
                     rent_dataGrid.Columns["% Rentab2."].DisplayIndex = 7;
-                    rent_dataGrid.Columns["PRODUTO"].Width = 230;
+                    rent_dataGrid.Columns["Produto"].Width = 230;
                 }
                 sel.HeaderText = "S";
                 sel.Name = "Seleciona";
@@ -208,11 +208,9 @@ namespace Rentabilidade
                 }
                 rent_dataGrid.Columns.Add(sel);
 
-                // Column lookup by name ignores case, so "seleciona" finds the column named
-                // "Seleciona".
-                rent_dataGrid.Columns["seleciona"].Width = 30;
+                rent_dataGrid.Columns["Seleciona"].Width = 30;
                 // The selection checkbox is always placed last.
-                rent_dataGrid.Columns["seleciona"].DisplayIndex = (rent_dataGrid.Columns.Count - 1);
+                rent_dataGrid.Columns["Seleciona"].DisplayIndex = (rent_dataGrid.Columns.Count - 1);
             }
             catch (Exception ex)
             {

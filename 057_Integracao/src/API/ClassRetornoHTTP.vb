@@ -1,4 +1,4 @@
-Imports Auxiliares.JSONKuiper
+Imports Auxiliares.JSONWelsarel
 
 Namespace API
     Public Class ClassRetornoHTTP

@@ -1,5 +1,5 @@
 Imports Auxiliares
-Imports Auxiliares.JSONKuiper
+Imports Auxiliares.JSONWelsarel
 
 Namespace API
     ''' <summary>

@@ -25,8 +25,9 @@ Namespace P031
         <Fact>
         Public Sub FornecedoresDoIniFicamFora()
             Using oLoja As New Escrituracao(oBanco)
-                Dim sOutro As String = "B" & oLoja.Fornecedor.Substring(1)
-                Dim sTerceiro As String = "C" & oLoja.Fornecedor.Substring(1)
+                ' The supplier's code is hexadecimal: X and Y never give it again.
+                Dim sOutro As String = "X" & oLoja.Fornecedor.Substring(1)
+                Dim sTerceiro As String = "Y" & oLoja.Fornecedor.Substring(1)
                 oLoja.Fornecer(sOutro, "77888999000155")
                 oLoja.Nota(sOutro, "77888999000155", "5678", New Date(2026, 3, 5, 9, 0, 0))
                 oLoja.Fornecer(sTerceiro, "12312312000112")
