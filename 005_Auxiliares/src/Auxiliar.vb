@@ -433,7 +433,7 @@ Public Class Auxiliar
     Public Function MontaJson(ByVal drLinha As DataRow, ByVal bTipado As Boolean) As String
         Dim oPares As New List(Of String)
         For Each dc As DataColumn In drLinha.Table.Columns
-            oPares.Add(New Web.Script.Serialization.JavaScriptSerializer().Serialize(dc.ColumnName) & ":" & ValorJson(drLinha(dc), bTipado))
+            oPares.Add(_oJson.Serialize(dc.ColumnName) & ":" & ValorJson(drLinha(dc), bTipado))
         Next
         Return "{" & String.Join(",", oPares) & "}"
     End Function
@@ -453,8 +453,10 @@ Public Class Auxiliar
             Return Convert.ToString(oValor, Globalization.CultureInfo.InvariantCulture)
         End If
         If bTipado AndAlso TypeOf oValor Is Boolean Then Return If(CBool(oValor), "true", "false")
-        Return New Web.Script.Serialization.JavaScriptSerializer().Serialize(Convert.ToString(oValor, Globalization.CultureInfo.InvariantCulture))
+        Return _oJson.Serialize(Convert.ToString(oValor, Globalization.CultureInfo.InvariantCulture))
     End Function
+
+    Private Shared ReadOnly _oJson As New Web.Script.Serialization.JavaScriptSerializer
 
     ''' <summary>The point of sale's module in TB_ACESSOS, as the e-commerce part checks a default salesman.</summary>
     Public Enum ATENDIMENTO
