@@ -80,6 +80,200 @@ Partial Public Class frmEnviar
         End Try
     End Function
 
+    ''' <summary>Sends the titles of tabcta.dbf issued from the typed date on through CadastraFinanceiro; a title already held only has its status updated.</summary>
+    Private Function Financeiro() As Boolean
+        Dim dtFin As DataTable
+        Dim sSql As String
+        Try
+            MostrarNatela("Financeiro")
+            ' The titles issued from the date typed on the screen on, which the send asks for when Financeiro is ticked.
+            dtFin = ClassDbf.BuscaTabCta(oData.CToS(DataMaskedTextBox.Text))
+            For I As Integer = 0 To dtFin.Rows.Count - 1
+                MostrarNatela("Financeiro", dtFin.Rows.Count - 1, I)
+                Try
+                    sSql = CadastraFinanceiro(dtFin.Rows(I))
+                    If sSql <> String.Empty Then
+                        oComando.CommandText = sSql
+                        oComando.Parameters.Clear()
+                        Financeiro = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
+                    End If
+                Catch ex As Exception
+                    Mensagem("FINANCEIRO -->" & vbNewLine & "Titulo = " & Trim(dtFin.Rows(I).Item("nr_tit")) & " e Cliente = " & Trim(dtFin.Rows(I).Item("cd_cli")) & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+                End Try
+            Next
+        Catch ex As Exception
+            Mensagem("ERRO FINANCEIRO -->" & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Copies the suppliers of forbas.dbf into TB_FABRICANTE, then the product-supplier links of
+    ''' prdfor.dbf into TB_PRODUTO_FORNECEDOR for the store, updating what each already holds.
+    ''' </summary>
+    Private Function Fabricante() As Boolean
+        Dim dtFor As DataTable
+        Dim dtTem As DataTable
+        Try
+            MostrarNatela("Fabricante")
+            dtFor = ClassDbf.BuscaForbas()
+            For I As Integer = 0 To dtFor.Rows.Count - 1
+                MostrarNatela("Fabricante", dtFor.Rows.Count - 1, I)
+                Try
+                    With dtFor.Rows(I)
+                        dtTem = New DataTable
+                        oComando.CommandText = CommandCnvsql.SelectForbas
+                        oComando.Parameters.Clear()
+                        oComando.Parameters.AddWithValue("@CODFABRICANTE", Trim(.Item("cd_for")))
+                        If _sqlAdapter.GenericReadSql(dtTem, oComando, "Fabricante") AndAlso dtTem.Rows.Count > 0 Then
+                            oComando.CommandText = CommandCnvsql.UpdateForbas
+                        Else
+                            oComando.CommandText = CommandCnvsql.InsertForbas
+                        End If
+                        With oComando.Parameters
+                            .AddWithValue("@DSCFANTASIA", Trim(dtFor.Rows(I).Item("ds_fanta")))
+                            .AddWithValue("@CODTIPOFABRICANTE", IIf(Trim(dtFor.Rows(I).Item("tp_for")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("tp_for"))))
+                            .AddWithValue("@DSCRAZAO", Trim(dtFor.Rows(I).Item("ds_razsc")))
+                            .AddWithValue("@CODINTERNO", IIf(Trim(dtFor.Rows(I).Item("cd_int")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("cd_int"))))
+                            .AddWithValue("@DSCESPECIALISTA", Trim(dtFor.Rows(I).Item("ds_contt")))
+                            For Each aFone As String() In {({"nr_fax", "@DDDFAX", "@NROFAX"}), ({"nr_fone", "@DDDTELEFONE", "@NROTELEFONE"}), ({"nr_cel", "@DDDCELULAR", "@NROCELULAR"})}
+                                ' As Contas sends its phones: a number opening with 0 carries its DDD in
+                                ' the first three characters, and a longer number keeps its last eight.
+                                Dim sFone As String = Trim(dtFor.Rows(I).Item(aFone(0)))
+                                .AddWithValue(aFone(1), If(sFone.StartsWith("0"), CObj(Strings.Left(sFone, 3)), DBNull.Value))
+                                .AddWithValue(aFone(2), If(sFone = String.Empty, DBNull.Value, CObj(Strings.Right(sFone, 8))))
+                            Next
+                            .AddWithValue("@NROBANCO", IIf(Trim(dtFor.Rows(I).Item("nr_bco")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_bco"))))
+                            .AddWithValue("@NROCONTA", IIf(Trim(dtFor.Rows(I).Item("nr_cc")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_cc"))))
+                            .AddWithValue("@NROAGENCIA", IIf(Trim(dtFor.Rows(I).Item("nr_ag")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_ag"))))
+                            .AddWithValue("@CNPJ", IIf(Trim(dtFor.Rows(I).Item("nr_cgcpf")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_cgcpf"))))
+                            .AddWithValue("@INSCRICAOESTADUAL", IIf(Trim(dtFor.Rows(I).Item("nr_doc")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_doc"))))
+                            .AddWithValue("@CODORGAO", IIf(Trim(dtFor.Rows(I).Item("id_emis")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("id_emis"))))
+                            .AddWithValue("@CODORGAOUF", IIf(Trim(dtFor.Rows(I).Item("id_ufemis")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("id_ufemis"))))
+                            .AddWithValue("@DSCENDERECO", IIf(Trim(dtFor.Rows(I).Item("ds_end")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_end"))))
+                            .AddWithValue("@DSCBAIRRO", IIf(Trim(dtFor.Rows(I).Item("ds_bair")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_bair"))))
+                            .AddWithValue("@NROCEP", IIf(Trim(dtFor.Rows(I).Item("nr_cep")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_cep"))))
+                            .AddWithValue("@DSCMUNICIPIO", IIf(Trim(dtFor.Rows(I).Item("ds_munic")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_munic"))))
+                            .AddWithValue("@CODUF", IIf(Trim(dtFor.Rows(I).Item("cd_uf")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("cd_uf"))))
+                            .AddWithValue("@DSCEMAIL", IIf(Trim(dtFor.Rows(I).Item("ds_email")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_email"))))
+                            .AddWithValue("@DSCSITE", IIf(Trim(dtFor.Rows(I).Item("ds_site")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_site"))))
+                            .AddWithValue("@STATUSFABRICANTE", Trim(dtFor.Rows(I).Item("st_reg")))
+                            .AddWithValue("@FLAGPRECO", Trim(dtFor.Rows(I).Item("cd_pre")))
+                            .AddWithValue("@FLAGSISTEMAPRECO", Trim(dtFor.Rows(I).Item("cd_presys")))
+                            .AddWithValue("@DSCPRECO", IIf(Trim(dtFor.Rows(I).Item("ds_compre")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_compre"))))
+                            .AddWithValue("@FLAGPEDIDO", Trim(dtFor.Rows(I).Item("cd_ped")))
+                            .AddWithValue("@FLAGSISTEMAPEDIDO", Trim(dtFor.Rows(I).Item("cd_pedsys")))
+                            .AddWithValue("@DSCPEDIDOENVIAR", IIf(Trim(dtFor.Rows(I).Item("ds_compede")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_compede"))))
+                            .AddWithValue("@DSCPEDIDORECEBER", IIf(Trim(dtFor.Rows(I).Item("ds_compedr")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_compedr"))))
+                            .AddWithValue("@FLAGNOTA", Trim(dtFor.Rows(I).Item("cd_not")))
+                            .AddWithValue("@DSCNOTA", IIf(Trim(dtFor.Rows(I).Item("ds_comnot")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_comnot"))))
+                            .AddWithValue("@FLAGCONSIGNADO", Trim(dtFor.Rows(I).Item("id_estq")))
+                            .AddWithValue("@FLAGSISTEMANOTA", Trim(dtFor.Rows(I).Item("cd_notsys")))
+                        End With
+                    End With
+                    Fabricante = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
+                Catch ex As Exception
+                    Mensagem("FABRICANTE -->" & vbNewLine & "Fabricante = " & Trim(dtFor.Rows(I).Item("cd_for")) & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+                End Try
+            Next
+
+            MostrarNatela("Produto Fornecedor")
+            dtFor = ClassDbf.BuscaPrdFor()
+            For I As Integer = 0 To dtFor.Rows.Count - 1
+                MostrarNatela("Produto Fornecedor", dtFor.Rows.Count - 1, I)
+                Try
+                    dtTem = New DataTable
+                    oComando.CommandText = CommandCnvsql.SelectPrdFor
+                    With oComando.Parameters
+                        .Clear()
+                        .AddWithValue("@CODPRODUTO", Trim(dtFor.Rows(I).Item("cd_prd")))
+                        .AddWithValue("@CODFABRICANTE", Trim(dtFor.Rows(I).Item("cd_for")))
+                        .AddWithValue("@CODLOJA", drEmpresa("COD_LOJA").Trim)
+                    End With
+                    If _sqlAdapter.GenericReadSql(dtTem, oComando, "PrdFor") AndAlso dtTem.Rows.Count > 0 Then
+                        oComando.CommandText = CommandCnvsql.UpdatePrdFor
+                    Else
+                        oComando.CommandText = CommandCnvsql.InsertPrdFor
+                    End If
+                    oComando.Parameters.AddWithValue("@STATUSPROFAB", Trim(dtFor.Rows(I).Item("st_reg")))
+                    Fabricante = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
+                Catch ex As Exception
+                    Mensagem("PRODUTO FORNECEDOR -->" & vbNewLine & "Fabricante = " & Trim(dtFor.Rows(I).Item("cd_for")) & " e Produto = " & Trim(dtFor.Rows(I).Item("cd_prd")) & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+                End Try
+            Next
+        Catch ex As Exception
+            Mensagem("ERRO FABRICANTE -->" & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>Marks as controlled, in the store's stock, each product of prdpsi.dbf.</summary>
+    Private Function Psicotropico() As Boolean
+        Dim dtPsi As DataTable
+        Try
+            MostrarNatela("Psicotropico")
+            dtPsi = ClassDbf.BuscaPsico()
+            For I As Integer = 0 To dtPsi.Rows.Count - 1
+                MostrarNatela("Psicotropico", dtPsi.Rows.Count - 1, I)
+                Try
+                    oComando.CommandText = CommandCnvsql.UpdatePsico(dtPsi.Rows(I).Item("cd_prd"))
+                    oComando.Parameters.Clear()
+                    Psicotropico = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
+                Catch ex As Exception
+                    Mensagem("PSICOTROPICO -->" & vbNewLine & "Produto = " & dtPsi.Rows(I).Item("cd_prd") & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+                End Try
+            Next
+        Catch ex As Exception
+            Mensagem("ERRO PSICOTROPICO -->" & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Copies the lots of prdvenc.dbf into TB_LOTE for the store: a lot already held for the product
+    ''' is updated, a new one is entered under the store's next movement number.
+    ''' </summary>
+    Private Function Lote_Vencimento() As Boolean
+        Dim dtVenc As DataTable
+        Dim dtTem As DataTable
+        Try
+            MostrarNatela("Lote/Vencimento")
+            dtVenc = ClassDbf.BuscaPrdVenc()
+            For I As Integer = 0 To dtVenc.Rows.Count - 1
+                MostrarNatela("Lote/Vencimento", dtVenc.Rows.Count - 1, I)
+                Try
+                    With dtVenc.Rows(I)
+                        dtTem = New DataTable
+                        oComando.CommandText = CommandCnvsql.SelectPrdVenc(False)
+                        oComando.Parameters.Clear()
+                        oComando.Parameters.AddWithValue("@CODPRODUTO", .Item("cd_prd"))
+                        oComando.Parameters.AddWithValue("@NROLOTE", .Item("nr_lote"))
+                        oComando.Parameters.AddWithValue("@CODLOJA", drEmpresa("COD_LOJA").Trim)
+                        If _sqlAdapter.GenericReadSql(dtTem, oComando, "Lote") AndAlso dtTem.Rows.Count > 0 Then
+                            oComando.CommandText = CommandCnvsql.UpdatePrdVenc(False)
+                        Else
+                            dtTem = New DataTable
+                            oComando.CommandText = CommandCnvsql.SelectLoteMov(drEmpresa("COD_LOJA").Trim)
+                            _sqlAdapter.GenericReadSql(dtTem, oComando, "Lote")
+                            oComando.CommandText = CommandCnvsql.InsertPrdVenc
+                            oComando.Parameters.AddWithValue("@NROMOVIMENTACAO", dtTem.Rows(0).Item("NRO_MOVIMENTACAO").ToString)
+                        End If
+                        oComando.Parameters.AddWithValue("@QTALOTE", .Item("qt_est"))
+                        oComando.Parameters.AddWithValue("@QTAENTRADA", .Item("qt_est"))
+                        oComando.Parameters.AddWithValue("@DTAVENCIMENTO", IIf(.Item("cd_amd") = String.Empty, DBNull.Value, .Item("cd_amd")))
+                        oComando.Parameters.AddWithValue("@DTAFABRICACAO", IIf(.Item("dt_fab") = String.Empty, DBNull.Value, .Item("dt_fab")))
+                    End With
+                    Lote_Vencimento = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
+                Catch ex As Exception
+                    Mensagem("LOTE VENCIMENTO -->" & vbNewLine & "Lote = " & dtVenc.Rows(I).Item("nr_lote") & " e Produto = " & dtVenc.Rows(I).Item("cd_prd") & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+                End Try
+            Next
+        Catch ex As Exception
+            Mensagem("ERRO LOTE VENCIMENTO -->" & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+            Return False
+        End Try
+    End Function
+
 #Region "Etapas sem conversão nestes arquivos"
 
     ''' <summary>A step the list offers whose conversion no file of this part holds: the log says so and nothing is sent.</summary>
@@ -95,15 +289,6 @@ Partial Public Class frmEnviar
     Private Function Linha() As Boolean
         Return EtapaAusente("Linhas de Produtos")
     End Function
-
-    Private Function Financeiro() As Boolean
-        Return EtapaAusente("Financeiro")
-    End Function
-
-    Private Function Fabricante() As Boolean
-        Return EtapaAusente("Fabricantes/Fornecedores")
-    End Function
-
 
     Private Function Gavetas() As Boolean
         Return EtapaAusente("Gavetas")
@@ -125,16 +310,8 @@ Partial Public Class frmEnviar
         Return EtapaAusente("PBM")
     End Function
 
-    Private Function Psicotropico() As Boolean
-        Return EtapaAusente("Psicotrópicos")
-    End Function
-
     Private Function PlanoContas() As Boolean
         Return EtapaAusente("Plano de Contas")
-    End Function
-
-    Private Function Lote_Vencimento() As Boolean
-        Return EtapaAusente("Lote/Validade")
     End Function
 
 #End Region

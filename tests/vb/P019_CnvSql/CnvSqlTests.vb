@@ -1,4 +1,4 @@
-Imports System.Globalization
+﻿Imports System.Globalization
 Imports System.IO
 Imports System.Threading
 Imports Auxiliares.Publicas
@@ -22,6 +22,8 @@ Namespace P019
         Private ReadOnly sAnterior As String = Environment.CurrentDirectory
         Private ReadOnly oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
         Private ReadOnly oSql As New ADOSeven.GenericSql
+        ''' <summary>The date typed on the screen, from which titles and customers are converted.</summary>
+        Private sDataConversao As String = String.Empty
 
         Public Sub New(ByVal oFixture As P021Banco.StandIn)
             oBanco = oFixture
@@ -79,6 +81,7 @@ Namespace P019
             Dim lPassos As New List(Of Func(Of Form, Boolean)) From {
                 Passos.Em(Of CnvSql.frmEnviar)(Sub(f)
                                                    Passos.Controle(Of TextBox)(f, "CaminhoTextBox").Text = sDbf
+                                                   Passos.Controle(Of MaskedTextBox)(f, "DataMaskedTextBox").Text = sDataConversao
                                                    For Each iItem As Integer In aItens
                                                        Passos.Controle(Of CheckedListBox)(f, "chkLstTabelas").SetItemChecked(iItem, True)
                                                    Next
@@ -152,6 +155,68 @@ Namespace P019
             Dim sUltimo As String = String.Empty
             objINI.VarInis("Conversor", "Ultimo", sUltimo, Path.Combine(sPasta, "cnvsql.ini"), "R")
             Assert.Equal("28", sUltimo)
+        End Sub
+
+        <Fact>
+        Public Sub PsicotropicosDoDbfMarcamOProdutoComoControladoNaLoja()
+            Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('900100', '900200') " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, FLAG_CONTROLE) VALUES ('900100', '0001', 'N') " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, FLAG_CONTROLE) VALUES ('900200', '0001', 'N')")
+            Dbf.Grava(Path.Combine(sDbf, "PRDPSI.dbf"), {"CD_PRD,C,13", "ST_REG,C,1"}, {"900100", "A"})
+            Dim sLog As String = Converte({37})
+            Assert.False(sLog.Contains("PSICOTROPICO"), sLog)
+            Dim dt = Le("SELECT COD_PRODUTO, FLAG_CONTROLE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('900100', '900200') ORDER BY COD_PRODUTO")
+            Assert.Equal({"900100|S", "900200|N"}, dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1)).ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub LotesDoDbfEntramComAProximaMovimentacaoEOsExistentesSaoAtualizados()
+            Executa("DELETE FROM TB_LOTE " &
+                    "INSERT INTO TB_LOTE (NRO_LOTE, COD_PRODUTO, COD_LOJA, STATUS_LOTE, QTA_LOTE, NRO_MOVIMENTACAO) VALUES ('L1', '100', '0001', 'A', 1, '41')")
+            ' prdvenc is one of the daily files, read from the program's folder; only active lots are sent.
+            Dbf.Grava(Path.Combine(sPasta, "PRDVENC.dbf"), {"CD_PRD,C,13", "CD_AMD,C,8", "QT_EST,N,6", "NR_LOTE,C,20", "ST_REG,C,1", "DT_FAB,C,8"},
+                      {"100", "20250630", "5", "L1", "A", "20240101"}, {"400", "20251399", "1", "L4", "A", ""},
+                      {"200", "20251231", "3", "L2", "A", ""}, {"300", "20251231", "2", "L3", "I", ""})
+            ' A lot whose date the database refuses is logged, and the ones after it still go in.
+            Dim sLog As String = Converte({44})
+            Assert.Contains("Lote = L4 e Produto = 400", sLog)
+            Dim dt = Le("SELECT NRO_LOTE, COD_PRODUTO, QTA_LOTE, NRO_MOVIMENTACAO, DTA_VENCIMENTO, DTA_FABRICACAO FROM TB_LOTE WHERE COD_LOJA = '0001' ORDER BY NRO_LOTE")
+            Assert.Equal({"L1|100|5|41|30/06/2025|01/01/2024", "L2|200|3|42|31/12/2025|"},
+                         dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1) & "|" & CDec(r(2)).ToString("0.###") & "|" & r(3) & "|" &
+                                                             CDate(r(4)).ToString("dd/MM/yyyy") & "|" & If(IsDBNull(r(5)), "", CDate(r(5)).ToString("dd/MM/yyyy"))).ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub FabricantesEProdutosDoFornecedorEntramNaBaseEOsExistentesSaoAtualizados()
+            Executa("DELETE FROM TB_PRODUTO_FORNECEDOR DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE IN ('F01', 'F02') " &
+                    "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA) VALUES ('F01', 'VELHO') " &
+                    "INSERT INTO TB_PRODUTO_FORNECEDOR (COD_PRODUTO, COD_FABRICANTE, COD_LOJA, STATUS_PROFAB) VALUES ('100', 'F02', '0001', 'I')")
+            Dbf.Grava(Path.Combine(sDbf, "FORBAS.dbf"), {"CD_FOR,C,7", "DS_FANTA,C,30", "TP_FOR,C,1", "NR_FONE,C,15", "ST_REG,C,1"},
+                      {"F01", "EMS", "F", "01133334444", "A"}, {"F02", "MEDLEY", "F", "", "A"})
+            Dbf.Grava(Path.Combine(sDbf, "PRDFOR.dbf"), {"CD_FOR,C,7", "CD_PRD,C,13", "ST_REG,C,1"}, {"F01", "100", "A"}, {"F02", "100", "A"})
+            Dim sLog As String = Converte({15})
+            Assert.False(sLog.Contains("FABRICANTE") OrElse sLog.Contains("FORNECEDOR"), sLog)
+            Dim dt = Le("SELECT COD_FABRICANTE, DSC_FANTASIA, DDD_TELEFONE, NRO_TELEFONE FROM TB_FABRICANTE WHERE COD_FABRICANTE IN ('F01', 'F02') ORDER BY COD_FABRICANTE")
+            Assert.Equal({"F01|EMS|011|33334444", "F02|MEDLEY||"}, dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1) & "|" & r(2).ToString & "|" & r(3).ToString).ToArray)
+            dt = Le("SELECT COD_FABRICANTE, STATUS_PROFAB FROM TB_PRODUTO_FORNECEDOR WHERE COD_PRODUTO = '100' AND COD_LOJA = '0001' ORDER BY COD_FABRICANTE")
+            Assert.Equal({"F01|A", "F02|A"}, dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1)).ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub TitulosDoDbfEntramNoFinanceiroEOJaGravadoSoMudaDeStatus()
+            Executa("INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, COD_RELACIONADO, COD_LOJA, DTA_TITULO_FINANCEIRO, NRO_PARCELA_ATUAL, STS_TITULO_FINANCEIRO, VLR_TITULO) " &
+                    "VALUES ('T1', 'C01', '0001', '20240301', 1, 'X', 99)")
+            ' A title due by the billing date (15/03/2024) and not yet paid is entered as paid in full.
+            ' Titles issued before the typed date stay out, as does a record with no title number.
+            sDataConversao = "01/02/2024"
+            Dbf.Grava(Path.Combine(sDbf, "TABCTA.dbf"), {"NR_TIT,C,10", "CD_CLI,C,7", "DT_EMIS,C,8", "DT_VENC,C,8", "TP_SERV,C,2", "TP_PGT,C,1", "VL_NMTIT,N,10,2", "VL_PGT,N,10,2", "NR_PARATU,N,2"},
+                      {"T1", "C01", "20240301", "20240401", "CR", "", "100.50", "", "1"}, {"T2", "C02", "20240201", "20240301", "CR", "", "50", "", "1"},
+                      {"", "C03", "20240201", "20240301", "CR", "", "10", "", "1"}, {"T0", "C04", "20240131", "20240301", "CR", "", "10", "", "1"})
+            Dim sLog As String = Converte({14})
+            Assert.False(sLog.Contains("FINANCEIRO"), sLog)
+            Dim dt = Le("SELECT NRO_TITULO_FINANCEIRO, COD_RELACIONADO, STS_TITULO_FINANCEIRO, VLR_TITULO, VLR_PAGAMENTO, FLG_SERVICO FROM TB_TITULO_FINANCEIRO ORDER BY NRO_TITULO_FINANCEIRO")
+            Assert.Equal({"T1|C01|A|99|", "T2|C02|Q|50|50"},
+                         dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1) & "|" & r(2) & "|" & CDec(r(3)).ToString("0.##") & "|" & If(IsDBNull(r(4)), "", CDec(r(4)).ToString("0.##"))).ToArray)
         End Sub
 
         <Fact>
