@@ -2,8 +2,8 @@ Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' Loading a native library and finding one of its functions by name, for the parts that call a
-''' vendor's DLL whose name comes from a setting. Windows only: elsewhere the call fails and the
-''' caller's own error path reports it.
+''' vendor's DLL whose name comes from a setting. On Mono, the kernel32 stand-in (stubs/Kernel32)
+''' serves these calls.
 ''' </summary>
 Public Class cppInterop
 
