@@ -47,6 +47,17 @@ Public Class clsPrevSaudeWS
         Almevik.ProPublicas.Configuracao(wTela, sSecao, "Token", oDados.sToken, Almevik.ProPublicas.ConfiguracaoEnum.Geral, String.Empty, Almevik.ProPublicas.sCodLoja, tpConexao, sModo)
     End Sub
 
+    ''' <summary>Shows the waiting screen with the operation's message, keeps the terminal the caller names and starts the client from the settings.</summary>
+    Private Shared Sub Iniciar(ByVal oAguarde As FormAguarde, ByVal sMsgPadrao As String, ByVal sDisplay As String, ByVal sCodTerminal As String)
+        oAguarde._iTimeOut = -999
+        oAguarde._sMsgPadrao = sMsgPadrao
+        oAguarde.sTpMsg = "999"
+        oAguarde.Display(sDisplay)
+        oAguarde.Start()
+        If (Not String.IsNullOrEmpty(sCodTerminal)) Then _sTerminal = sCodTerminal.Trim
+        WC.IniciarWC(oAguarde)
+    End Sub
+
     ''' <summary>
     ''' Plans, then the plan screen (which sends the items through WC_ValidarProdutos), then the
     ''' authorised items for the operator to accept with F12. Leaving either screen answers "-2".
@@ -59,17 +70,8 @@ Public Class clsPrevSaudeWS
         Dim bRet As Boolean = False
 
         Try
-            oAguarde._iTimeOut = -999
-            oAguarde._sMsgPadrao = "Aguardando Informações do Beneficiário"
-            oAguarde.sTpMsg = "999"
-            oAguarde.Display("Verificando Configurações Para PrevSaudeWS")
-            oAguarde.Start()
             strRetorno.bTrnOk = False
-            If (Not String.IsNullOrEmpty(strPar.sCodTerminal)) Then
-                _sTerminal = strPar.sCodTerminal.Trim
-            End If
-            oAguarde.Display("Buscando Planos (PrevSaudeWS)")
-            WC.IniciarWC(oAguarde)
+            Iniciar(oAguarde, "Aguardando Informações do Beneficiário", "Buscando Planos (PrevSaudeWS)", strPar.sCodTerminal)
             sJSON = WC.Comunicar(Method.GET, "planos", Nothing, strRetorno.sMsg)
             If (sJSON Is Nothing) Then Exit Try
             oPlanos = WC._oJSON.GerarJSonToClass(Of List(Of clsPSWS_PLANOS_RET.Rootobject))(sJSON)
@@ -123,16 +125,8 @@ Public Class clsPrevSaudeWS
         Dim bRet As Boolean = False
 
         Try
-            oAguarde._iTimeOut = -999
-            oAguarde._sMsgPadrao = "Aguardando Envio de Fechamento de Venda"
-            oAguarde.sTpMsg = "999"
-            oAguarde.Display("Verificando Configurações Para PrevSaudeWS")
-            oAguarde.Start()
             strRetorno.bTrnOk = False
-            If (Not String.IsNullOrEmpty(strPar.sCodTerminal)) Then
-                _sTerminal = strPar.sCodTerminal.Trim
-            End If
-            WC.IniciarWC(oAguarde)
+            Iniciar(oAguarde, "Aguardando Envio de Fechamento de Venda", "Verificando Configurações Para PrevSaudeWS", strPar.sCodTerminal)
             If (WC_FecharVenda(strPar, strRetorno, oAguarde)) Then
                 bRet = WC_ConfirmarVenda(strPar, strRetorno, oAguarde)
             End If
@@ -157,16 +151,8 @@ Public Class clsPrevSaudeWS
         Dim bRet As Boolean = False
 
         Try
-            oAguarde._iTimeOut = -999
-            oAguarde._sMsgPadrao = "Aguardando Informações Para Devolução"
-            oAguarde.sTpMsg = "999"
-            oAguarde.Display("Verificando Configurações Para PrevSaudeWS")
-            oAguarde.Start()
             strRetorno.bTrnOk = False
-            If (Not String.IsNullOrEmpty(strPar.sCodTerminal)) Then
-                _sTerminal = strPar.sCodTerminal.Trim
-            End If
-            WC.IniciarWC(oAguarde)
+            Iniciar(oAguarde, "Aguardando Informações Para Devolução", "Verificando Configurações Para PrevSaudeWS", strPar.sCodTerminal)
             If (String.IsNullOrEmpty(strPar.sNroAutorizacao) AndAlso Not PegarNroAutorizacao(oAguarde, strPar.sNroAutorizacao, strRetorno.sMsg)) Then Exit Try
 
             oEnvio.itens = New List(Of clsPSWS_CANCELAR_PRODUTOS.Iten)
@@ -211,16 +197,8 @@ Public Class clsPrevSaudeWS
         Dim bRet As Boolean = False
 
         Try
-            oAguarde._iTimeOut = -999
-            oAguarde._sMsgPadrao = "Aguardando Informações da Autorização"
-            oAguarde.sTpMsg = "999"
-            oAguarde.Display("Verificando Configurações Para PrevSaudeWS")
-            oAguarde.Start()
             strRetorno.bTrnOk = False
-            If (Not String.IsNullOrEmpty(strPar.sCodTerminal)) Then
-                _sTerminal = strPar.sCodTerminal.Trim
-            End If
-            WC.IniciarWC(oAguarde)
+            Iniciar(oAguarde, "Aguardando Informações da Autorização", "Verificando Configurações Para PrevSaudeWS", strPar.sCodTerminal)
             If (String.IsNullOrEmpty(strPar.sNroAutorizacao) AndAlso Not PegarNroAutorizacao(oAguarde, strPar.sNroAutorizacao, strRetorno.sMsg)) Then Exit Try
 
             sJSON = WC.Comunicar(Method.GET, "autorizacoes/" & strPar.sNroAutorizacao.Trim, Nothing, strRetorno.sMsg)
@@ -266,16 +244,8 @@ Public Class clsPrevSaudeWS
         Dim bRet As Boolean = False
 
         Try
-            oAguarde._iTimeOut = -999
-            oAguarde._sMsgPadrao = "Aguardando Validação Produtos"
-            oAguarde.sTpMsg = "999"
-            oAguarde.Display("Enviando Produtos (PrevSaudeWS)")
-            oAguarde.Start()
             strRetorno.bTrnOk = False
-            If (Not String.IsNullOrEmpty(strPar.sCodTerminal)) Then
-                _sTerminal = strPar.sCodTerminal.Trim
-            End If
-            WC.IniciarWC(oAguarde)
+            Iniciar(oAguarde, "Aguardando Validação Produtos", "Enviando Produtos (PrevSaudeWS)", strPar.sCodTerminal)
 
             oEnvio.plano = CInt(Val(strPar.strDadosPadrao.sCOD_CONVENIO))
             oEnvio.matricula = If(strPar.sCartao, "").Trim
