@@ -132,9 +132,9 @@ Partial Public Class frmEnviar
                         End If
                         With oComando.Parameters
                             .AddWithValue("@DSCFANTASIA", Trim(dtFor.Rows(I).Item("ds_fanta")))
-                            .AddWithValue("@CODTIPOFABRICANTE", IIf(Trim(dtFor.Rows(I).Item("tp_for")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("tp_for"))))
+                            .AddWithValue("@CODTIPOFABRICANTE", TextoOuNulo(dtFor.Rows(I).Item("tp_for")))
                             .AddWithValue("@DSCRAZAO", Trim(dtFor.Rows(I).Item("ds_razsc")))
-                            .AddWithValue("@CODINTERNO", IIf(Trim(dtFor.Rows(I).Item("cd_int")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("cd_int"))))
+                            .AddWithValue("@CODINTERNO", TextoOuNulo(dtFor.Rows(I).Item("cd_int")))
                             .AddWithValue("@DSCESPECIALISTA", Trim(dtFor.Rows(I).Item("ds_contt")))
                             For Each aFone As String() In {({"nr_fax", "@DDDFAX", "@NROFAX"}), ({"nr_fone", "@DDDTELEFONE", "@NROTELEFONE"}), ({"nr_cel", "@DDDCELULAR", "@NROCELULAR"})}
                                 ' As Contas sends its phones: a number opening with 0 carries its DDD in
@@ -143,30 +143,30 @@ Partial Public Class frmEnviar
                                 .AddWithValue(aFone(1), If(sFone.StartsWith("0"), CObj(Strings.Left(sFone, 3)), DBNull.Value))
                                 .AddWithValue(aFone(2), If(sFone = String.Empty, DBNull.Value, CObj(Strings.Right(sFone, 8))))
                             Next
-                            .AddWithValue("@NROBANCO", IIf(Trim(dtFor.Rows(I).Item("nr_bco")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_bco"))))
-                            .AddWithValue("@NROCONTA", IIf(Trim(dtFor.Rows(I).Item("nr_cc")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_cc"))))
-                            .AddWithValue("@NROAGENCIA", IIf(Trim(dtFor.Rows(I).Item("nr_ag")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_ag"))))
-                            .AddWithValue("@CNPJ", IIf(Trim(dtFor.Rows(I).Item("nr_cgcpf")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_cgcpf"))))
-                            .AddWithValue("@INSCRICAOESTADUAL", IIf(Trim(dtFor.Rows(I).Item("nr_doc")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_doc"))))
-                            .AddWithValue("@CODORGAO", IIf(Trim(dtFor.Rows(I).Item("id_emis")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("id_emis"))))
-                            .AddWithValue("@CODORGAOUF", IIf(Trim(dtFor.Rows(I).Item("id_ufemis")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("id_ufemis"))))
-                            .AddWithValue("@DSCENDERECO", IIf(Trim(dtFor.Rows(I).Item("ds_end")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_end"))))
-                            .AddWithValue("@DSCBAIRRO", IIf(Trim(dtFor.Rows(I).Item("ds_bair")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_bair"))))
-                            .AddWithValue("@NROCEP", IIf(Trim(dtFor.Rows(I).Item("nr_cep")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("nr_cep"))))
-                            .AddWithValue("@DSCMUNICIPIO", IIf(Trim(dtFor.Rows(I).Item("ds_munic")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_munic"))))
-                            .AddWithValue("@CODUF", IIf(Trim(dtFor.Rows(I).Item("cd_uf")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("cd_uf"))))
-                            .AddWithValue("@DSCEMAIL", IIf(Trim(dtFor.Rows(I).Item("ds_email")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_email"))))
-                            .AddWithValue("@DSCSITE", IIf(Trim(dtFor.Rows(I).Item("ds_site")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_site"))))
+                            .AddWithValue("@NROBANCO", TextoOuNulo(dtFor.Rows(I).Item("nr_bco")))
+                            .AddWithValue("@NROCONTA", TextoOuNulo(dtFor.Rows(I).Item("nr_cc")))
+                            .AddWithValue("@NROAGENCIA", TextoOuNulo(dtFor.Rows(I).Item("nr_ag")))
+                            .AddWithValue("@CNPJ", TextoOuNulo(dtFor.Rows(I).Item("nr_cgcpf")))
+                            .AddWithValue("@INSCRICAOESTADUAL", TextoOuNulo(dtFor.Rows(I).Item("nr_doc")))
+                            .AddWithValue("@CODORGAO", TextoOuNulo(dtFor.Rows(I).Item("id_emis")))
+                            .AddWithValue("@CODORGAOUF", TextoOuNulo(dtFor.Rows(I).Item("id_ufemis")))
+                            .AddWithValue("@DSCENDERECO", TextoOuNulo(dtFor.Rows(I).Item("ds_end")))
+                            .AddWithValue("@DSCBAIRRO", TextoOuNulo(dtFor.Rows(I).Item("ds_bair")))
+                            .AddWithValue("@NROCEP", TextoOuNulo(dtFor.Rows(I).Item("nr_cep")))
+                            .AddWithValue("@DSCMUNICIPIO", TextoOuNulo(dtFor.Rows(I).Item("ds_munic")))
+                            .AddWithValue("@CODUF", TextoOuNulo(dtFor.Rows(I).Item("cd_uf")))
+                            .AddWithValue("@DSCEMAIL", TextoOuNulo(dtFor.Rows(I).Item("ds_email")))
+                            .AddWithValue("@DSCSITE", TextoOuNulo(dtFor.Rows(I).Item("ds_site")))
                             .AddWithValue("@STATUSFABRICANTE", Trim(dtFor.Rows(I).Item("st_reg")))
                             .AddWithValue("@FLAGPRECO", Trim(dtFor.Rows(I).Item("cd_pre")))
                             .AddWithValue("@FLAGSISTEMAPRECO", Trim(dtFor.Rows(I).Item("cd_presys")))
-                            .AddWithValue("@DSCPRECO", IIf(Trim(dtFor.Rows(I).Item("ds_compre")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_compre"))))
+                            .AddWithValue("@DSCPRECO", TextoOuNulo(dtFor.Rows(I).Item("ds_compre")))
                             .AddWithValue("@FLAGPEDIDO", Trim(dtFor.Rows(I).Item("cd_ped")))
                             .AddWithValue("@FLAGSISTEMAPEDIDO", Trim(dtFor.Rows(I).Item("cd_pedsys")))
-                            .AddWithValue("@DSCPEDIDOENVIAR", IIf(Trim(dtFor.Rows(I).Item("ds_compede")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_compede"))))
-                            .AddWithValue("@DSCPEDIDORECEBER", IIf(Trim(dtFor.Rows(I).Item("ds_compedr")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_compedr"))))
+                            .AddWithValue("@DSCPEDIDOENVIAR", TextoOuNulo(dtFor.Rows(I).Item("ds_compede")))
+                            .AddWithValue("@DSCPEDIDORECEBER", TextoOuNulo(dtFor.Rows(I).Item("ds_compedr")))
                             .AddWithValue("@FLAGNOTA", Trim(dtFor.Rows(I).Item("cd_not")))
-                            .AddWithValue("@DSCNOTA", IIf(Trim(dtFor.Rows(I).Item("ds_comnot")) = String.Empty, DBNull.Value, Trim(dtFor.Rows(I).Item("ds_comnot"))))
+                            .AddWithValue("@DSCNOTA", TextoOuNulo(dtFor.Rows(I).Item("ds_comnot")))
                             .AddWithValue("@FLAGCONSIGNADO", Trim(dtFor.Rows(I).Item("id_estq")))
                             .AddWithValue("@FLAGSISTEMANOTA", Trim(dtFor.Rows(I).Item("cd_notsys")))
                         End With
@@ -205,6 +205,11 @@ Partial Public Class frmEnviar
             Mensagem("ERRO FABRICANTE -->" & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
             Return False
         End Try
+    End Function
+
+    ''' <summary>The DBF field without its padding, or NULL when it is blank.</summary>
+    Private Shared Function TextoOuNulo(ByVal oCampo As Object) As Object
+        Return IIf(Trim(oCampo) = String.Empty, DBNull.Value, Trim(oCampo))
     End Function
 
     ''' <summary>Marks as controlled, in the store's stock, each product of prdpsi.dbf.</summary>

@@ -90,11 +90,9 @@ Public Class clsWSConvenio
         End Select
     End Sub
 
-    ''' <summary>The MD5 of the text as 32 hexadecimal digits.</summary>
+    ''' <summary>The MD5 of the text as 32 hexadecimal digits, as UltraCard computes it.</summary>
     Public Shared Function GetMD5(ByVal sTexto As String) As String
-        Using oMD5 As Security.Cryptography.MD5 = Security.Cryptography.MD5.Create()
-            Return String.Concat(oMD5.ComputeHash(Text.Encoding.UTF8.GetBytes(sTexto)).Select(Function(b) b.ToString("X2")))
-        End Using
+        Return clsUltraCard.GetMD5(sTexto)
     End Function
 
     Private Shared Sub Iniciar(ByVal oAguarde As FormAguarde, ByVal sMsgPadrao As String, ByVal sCodTerminal As String)
