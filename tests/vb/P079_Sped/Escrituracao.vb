@@ -10,7 +10,7 @@ Namespace P079
     ''' (DISTRIBUIDORA), a product in stock (30 units, bought at 10,00) and the supplier's note 1234
     ''' of 02/03/2026 (10 units at 10,00, ICMS 18%), plus note 777 of April, outside the March period.
     ''' The files the generators write land in the program's working folder; the folder-opening
-    ''' call they make after writing finds an "explorer" of this folder on the path.
+    ''' call they make after writing finds stubs/explorer, which the test run puts on the path.
     ''' </summary>
     Friend NotInheritable Class Escrituracao
         Implements IDisposable
@@ -19,7 +19,6 @@ Namespace P079
         Public ReadOnly Loja As String = "S" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
         Public ReadOnly Fornecedor As String = Guid.NewGuid.ToString("N").Substring(0, 7).ToUpper
         Public ReadOnly Produto As String = Guid.NewGuid.ToString("N").Substring(0, 12).ToUpper
-        Private ReadOnly sPath As String = Environment.GetEnvironmentVariable("PATH")
 
         Public Sub New(ByVal oBanco As StandIn)
             Programa = New Programa(oBanco, Loja)
@@ -32,9 +31,6 @@ Namespace P079
                               "@LOJA", Loja, "@PROD", Produto)
             Nota(Fornecedor, "44555666000199", "1234", New Date(2026, 3, 2, 10, 0, 0))
             Nota(Fornecedor, "44555666000199", "777", New Date(2026, 4, 2, 10, 0, 0))
-            File.WriteAllText(Path.Combine(CurDir(), "explorer"), "#!/bin/sh" & vbLf & "exit 0" & vbLf)
-            Process.Start("chmod", "+x """ & Path.Combine(CurDir(), "explorer") & """").WaitForExit()
-            Environment.SetEnvironmentVariable("PATH", CurDir() & Path.PathSeparator & sPath)
         End Sub
 
         ''' <summary>A supplier of the store's notes.</summary>
@@ -92,7 +88,6 @@ Namespace P079
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            Environment.SetEnvironmentVariable("PATH", sPath)
             Programa.Dispose()
         End Sub
 
