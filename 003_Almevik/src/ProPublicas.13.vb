@@ -481,6 +481,16 @@ Sai:
         Estacao = SeteShop
         ' The integrations (057) read the TLS protocol of the product API under this name
         yandeh_Protocolo = Apotheke
+        ' The notes (008) read and write their settings under these names
+        Loja = Apotheke
+        sConfig = Apotheke
+        chave_ini = Apotheke
+        Escrita = Apotheke
+        CanaisTerminais = Apotheke
+        CanaisLoja = Apotheke
+        BD = Apotheke
+        TEXTO_ESTATICO = Apotheke
+        PATHs = Apotheke
 
     End Enum
 

@@ -77,6 +77,19 @@ Public Class Auxiliar
         Matricial = Local
         ' The benefit-price lookup program (066) opens the store's database under this name.
         ownDatabase = Local
+        ' The notes (008) open the store's database under these names, and the web one as CONEXAO_ONLINE.
+        CONEXAO_LOCAL = Local
+        SisAcbr_SQLServer = Local
+        DedicadaComBase = Local
+        enumLocal = Local
+        jPafECF = Local
+        Release = Local
+        Medver = Local
+        Leitura = Local
+        Access = Local
+        LerRegistro = Local
+        LerArqINI = Local
+        CONEXAO_ONLINE = ShopDono
         ' The PIX settings of the card payment part (018) are read from the store's database under this name.
         cnSQL = Local
         ' The integrations (057) read the store's database under these; the products screen's File mode only shows.
@@ -284,6 +297,24 @@ Public Class Auxiliar
     ''' <summary>sTexto with the accents and the cedilla taken off the letters, as SStrings.SemAcento.</summary>
     Public Function TiraAcento(ByVal sTexto As String) As String
         Return Publicas.objSTR.SemAcento(sTexto)
+    End Function
+
+    ''' <summary>
+    ''' sTexto without the characters a fiscal document's text does not take: only letters, digits,
+    ''' spaces and . , - / ( ) : ; % + * stay.
+    ''' </summary>
+    Public Function TiraCaracter(ByVal sTexto As String) As String
+        Return New String(("" & sTexto).Where(Function(c) Char.IsLetterOrDigit(c) OrElse c = " "c OrElse ".,-/():;%+*".Contains(c)).ToArray())
+    End Function
+
+    ''' <summary>
+    ''' The IBGE code of the city from the notes' table in NOTA.INI (section the UF, key the city
+    ''' without accents, in capitals); "" when it holds none.
+    ''' </summary>
+    Public Function VerificaIbge(ByVal sCidade As String, ByVal sUf As String) As String
+        Dim sCodigo As String = ""
+        Publicas.objINI.VarIni(("" & sUf).Trim.ToUpper, TiraAcento(("" & sCidade).Trim).ToUpper, sCodigo, IO.Path.Combine(CurDir(), "NOTA.INI"), "R")
+        Return ("" & sCodigo).Trim
     End Function
 
     ''' <summary>

@@ -23,6 +23,17 @@ Public Class clsXMLJSonClass
         End Using
     End Function
 
+    ''' <summary>
+    ''' The first element named sTag in the XML file, as text (the NF-e inside an nfeProc file);
+    ''' "" when the file holds none.
+    ''' </summary>
+    Public Function GetTAGFileXMLToString(ByVal sArquivo As String, ByVal sTag As String) As String
+        Dim oDoc As New Xml.XmlDocument()
+        oDoc.Load(sArquivo)
+        Dim oNos As Xml.XmlNodeList = oDoc.GetElementsByTagName(sTag)
+        Return If(oNos.Count > 0, oNos(0).OuterXml, "")
+    End Function
+
     ''' <summary>oObjeto as XML text through XmlSerializer.</summary>
     Public Function GerarClassToXML(Of T)(ByVal oObjeto As T) As String
         Using oEscritor As New IO.StringWriter()

@@ -6,6 +6,7 @@ Public Module DecimalExtensions
     ''' <summary>
     ''' Function Arredondar
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Arredondar(pValor As Decimal) As Decimal
         ' Math.Round defaults to banker's rounding, so 2.345 becomes 2.34 and 2.355 becomes 2.36.
         Return Math.Round(pValor, 2)

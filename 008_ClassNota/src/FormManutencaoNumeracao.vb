@@ -425,7 +425,7 @@ Public Class FormManutencaoNumeracao
                 sSQL = sSQL.Parametro("stsnfe", If(oRow.Cells(1).Value, ""), False, False)
                 sSQL = sSQL.Parametro("nroserie", xNroSerie, False, False)
                 sSQL = sSQL.Parametro("nromodelo", "55".ToString, False, False)
-                sSQL = sSQL.Parametro("codusuariosistema", sUser, False, False)
+                sSQL = sSQL.Parametro("codusuariosistema", Almevik.ProPublicas.sUser, False, False)
             Next
             If sSQL <> String.Empty Then
 

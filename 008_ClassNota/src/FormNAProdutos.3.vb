@@ -414,16 +414,16 @@ Partial Public Class FormNAProdutos
                 If objAUX.IXROVELStrToFloat(TextBoxIPIPer.Text) > 0 Then
                     dBase = (objAUX.IXROVELStrToFloat(TextBoxValorUnitario.Text) *
                         objAUX.IXROVELStrToFloat(TextBoxQuantidade.Text)) - objAUX.IXROVELStrToFloat(TextBoxDesconto.Text)
-                    TextBoxBCUFDest.Text = Arredondar("V", 1, dBase, "", "S"c)
-                    TextBoxIPIVal.Text = Arredondar("V", 1, dBase * objAUX.IXROVELStrToFloat(TextBoxIPIPer.Text) / 100, "", "S"c)
+                    TextBoxBCUFDest.Text = Almevik.ProPublicas.Arredondar("V", 1, dBase, "", "S"c)
+                    TextBoxIPIVal.Text = Almevik.ProPublicas.Arredondar("V", 1, dBase * objAUX.IXROVELStrToFloat(TextBoxIPIPer.Text) / 100, "", "S"c)
                 End If
 
             Case "P"
                 If objAUX.IXROVELStrToFloat(TextBoxIPIVal.Text) > 0 Then
                     dBase = (objAUX.IXROVELStrToFloat(TextBoxValorUnitario.Text) *
                         objAUX.IXROVELStrToFloat(TextBoxQuantidade.Text)) - objAUX.IXROVELStrToFloat(TextBoxDesconto.Text)
-                    dBase = Arredondar("V", 1, dBase, "", "S"c)
-                    TextBoxIPIPer.Text = Arredondar("V", 1, (objAUX.IXROVELStrToFloat(TextBoxIPIVal.Text / dBase) * 100), "", "S"c)
+                    dBase = Almevik.ProPublicas.Arredondar("V", 1, dBase, "", "S"c)
+                    TextBoxIPIPer.Text = Almevik.ProPublicas.Arredondar("V", 1, (objAUX.IXROVELStrToFloat(TextBoxIPIVal.Text / dBase) * 100), "", "S"c)
                 End If
 
         End Select

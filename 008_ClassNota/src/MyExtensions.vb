@@ -1,5 +1,6 @@
 Module MyExtensions
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Parametro(ByVal sTexto As String, ByVal sParam As String, ByVal oConteudo As Object, Optional ByVal bSemAspas As Boolean = False, Optional ByVal bLiteralString As Boolean = False) As String
         If oConteudo Is Nothing OrElse oConteudo Is DBNull.Value Then
             sTexto = sTexto.Replace("@" & sParam, "NULL")

@@ -298,7 +298,7 @@ Partial Public Class Nota
             ' Entry notes add the quantity to stock and every other type subtracts it. The
             ' quantity is written in invariant form, so the SQL always reads like "qta_estoque +
             ' 2.5".
-            sComandoSQL = Parametro(sComandoSQL, "qtaestoquefinalidade", "qta_estoque" & If(oNFe.ide.tpNf = TipoDaNota.EntradaOuEletronico, " + ", " - ") & dQtde.ToString(Globalization.CultureInfo.InvariantCulture), True, False)
+            sComandoSQL = Parametro(sComandoSQL, "qtaestoquefinalidade", "qta_estoque" & If(oNFe.ide.tpNf = Invoicy.EnvioIdeTpNf.Entrada, " + ", " - ") & dQtde.ToString(Globalization.CultureInfo.InvariantCulture), True, False)
             sComandoSQL = Parametro(sComandoSQL, "codproduto", sCodigo, False, False)
 
         Catch EX As Exception

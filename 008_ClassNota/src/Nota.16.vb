@@ -11,10 +11,10 @@ Partial Public Class Nota
 
         Dim sSql As String = ""
         Dim sCodBarra As String
-        Dim linha As Invoicy.EnvioDet
+        Dim linha As Invoicy.EnvioDetItem
         Try
 
-            linha = oNFe.det.Item(iDet - 1)
+            linha = oNFe.det(iDet - 1)
             Dim iReg As Integer = -1
 
             sCodBarra = If(linha.prod.cEAN, "").Trim
@@ -26,7 +26,7 @@ Partial Public Class Nota
             End If
 
             If iReg = -1 Then
-                iReg = strProduto.FindIndex(Function(ByVal s As NotaProduto) s.sCodInt = linha.prod.cProd)
+                iReg = strProduto.FindIndex(Function(ByVal s As NotaProduto) s.sCodProduto = linha.prod.cProd)
             End If
 
             sSql = sSql & ClassComando.InsertMovimentacaoEstoqueProduto()
@@ -93,10 +93,10 @@ Partial Public Class Nota
 
         Dim sSql As String = ""
         Dim sCodBarra As String
-        Dim linha As Invoicy.EnvioDet
+        Dim linha As Invoicy.EnvioDetItem
         Try
 
-            linha = oNFe.det.Item(iDet - 1)
+            linha = oNFe.det(iDet - 1)
             Dim iReg As Integer = -1
 
             sCodBarra = If(linha.prod.cEAN, "").Trim
@@ -108,7 +108,7 @@ Partial Public Class Nota
             End If
 
             If iReg = -1 Then
-                iReg = strProduto.FindIndex(Function(ByVal s As NotaProduto) s.sCodInt = linha.prod.cProd)
+                iReg = strProduto.FindIndex(Function(ByVal s As NotaProduto) s.sCodProduto = linha.prod.cProd)
             End If
 
             sSql = sSql & ClassComando.InsertMovimentacaoLoteProduto()
@@ -122,7 +122,7 @@ Partial Public Class Nota
             sSql = sSql.Parametro("statuslotefinalidade_u", "(CASE WHEN QTA_LOTE" & If(oNFe.ide.tpNf = Invoicy.EnvioIdeTpNf.Entrada, " + ", " - ") & "@qtdpedido > 0 THEN 'A' ELSE 'E' END)", True, True)
 
             sSql = sSql.Parametro("qtaestoquefinalidade", "QTA_LOTE" & If(oNFe.ide.tpNf = Invoicy.EnvioIdeTpNf.Entrada, " + ", " - ") & "@qtdpedido", True)
-            sSql = sSql.Parametro("qtdpedido", linha.prod.Rastro.Item(0).qLote)
+            sSql = sSql.Parametro("qtdpedido", linha.prod.Rastro(0).qLote)
             sSql = sSql.Parametro("codproduto", sCodBarra)
 
         Catch ex As Exception

@@ -103,7 +103,7 @@ Partial Public Class Nota
                     If Not oDiferencalST Is Nothing AndAlso oDiferencalST.oProdutos IsNot Nothing AndAlso oDiferencalST.oProdutos.Count > 0 Then
                         ' nItem is compared with the zero-based position in strProdutos, before
                         ' any merging.
-                        iIdxIniDet = oDiferencalST.oProdutos.FindIndex(Function(f) f.nItem = iIdxExt)
+                        iIdxIniDet = oDiferencalST.oProdutos.FindIndex(Function(f) f.SeqItem = iIdxExt)
                     End If
 
                     oProduto.sDscProduto = objAUX.TiraCaracter(oProduto.sDscProduto)

@@ -20,7 +20,7 @@ Partial Public Class Nota
     ''' ProPublicas.sUser as the system user. Any failure is rethrown as a new exception prefixed
     ''' with "Erro UpdateNfe", and only the original message is kept.
     ''' </summary>
-    Friend Shared Function UpdateNfe(sCodLoja As String, sNroSerie As String, sNroModelo As String, sNroNfe As String, sStsNfe As String, oConexao As Object, eOnline As Auxiliares.Auxiliar.TipoConexao) As Boolean
+    Friend Shared Function UpdateNfe(sCodLoja As String, sNroSerie As String, sNroModelo As String, sNroNfe As String, Optional sStsNfe As String = "", Optional oConexao As Object = Nothing, Optional eOnline As Auxiliares.Auxiliar.TipoConexao = Auxiliares.Auxiliar.TipoConexao.Local) As Boolean
         Dim Sql As New Conexao.GenericCommand
         Dim bRet As Boolean
 

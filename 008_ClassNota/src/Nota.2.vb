@@ -377,6 +377,18 @@ Partial Public Class Nota
     ''' user confirms with OK and both the number and the date/time are non-empty. Any exception is
     ''' shown to the user, both values are cleared, and False is returned.
     ''' </summary>
+    ''' <summary>
+    ''' The day's sales with an NF-e (or only sale sNroVenda) for the cancellation choice, newest
+    ''' first: dta_hra_venda, nro_nota, nro_venda, nome_fantasia, cod_consumidor, vlr_venda.
+    ''' </summary>
+    Public Shared Function GetVendasNFeCHK(oMsg As FrmShowAlert, sNroVenda As String) As DataTable
+        Dim dt As New DataTable
+        Dim oCmd As New Conexao.GenericCommand
+        oCmd.CommandText = ClassComando.SelectNotaEmitidasCHK(ProPublicas.sCodLoja, objDATA.DToS(drEmpresa("DTA_FATURAMENTO")), sNroVenda)
+        If Not ExecuteSQLRead(dt, oCmd, "TB_VENDAS", _enumTipoConexao) Then Return Nothing
+        Return dt
+    End Function
+
     Public Shared Function CancelarVendaSelecao(oTela As IWin32Window, ByRef sNroVenda As String,
                                ByRef sDtaHraVenda As String) As Boolean
 

@@ -24,8 +24,8 @@ Partial Public Class Nota
                                      ByVal lstNrRef As List(Of String), strLoja As NotaCliente, strCliente As NotaCliente,
                                      ByVal sMsgCompl As String,
                                      ByVal oConexao As Object,
-                                     ByVal lstPagamento As List(Of FormaPagamentoNFe), lstMsgPromocional As List(Of String), lstFatura As List(Of Fatura),
-                                     ByVal bReferencia As Boolean, ByVal sDadosAdicionais As String) As Boolean
+                                     ByVal lstPagamento As List(Of FormaPagamentoNFe), Optional lstMsgPromocional As List(Of String) = Nothing, Optional lstFatura As List(Of Fatura) = Nothing,
+                                     Optional ByVal bReferencia As Boolean = False, Optional ByVal sDadosAdicionais As String = "") As Boolean
 
         Dim oPafPVVUF As PDVVUF.clsPDVVUF = New PDVVUF.clsPDVVUF
         Dim i As Integer
@@ -372,12 +372,63 @@ Sair:
     End Sub
 
 
-    Private Shared Sub ExecutarProcesso(sProcesso As String, sParametros As String)
+    Private Shared Sub ExecutarProcesso(sProcesso As String, Optional sParametros As String = "")
         sProcesso = If(sProcesso, "").Trim
         sParametros = If(sParametros, "").Trim
         ' Wait is True, so this blocks the calling thread until the started program exits.
         Shell(sProcesso & If(sParametros <> "", " ", "") & sParametros, AppWinStyle.NormalFocus, True)
     End Sub
+
+    ''' <summary>
+    ''' Runs the command from the folder sDiretorio, hidden or not, waiting for it to end when
+    ''' bEsperar; bFoco gives it the focus.
+    ''' </summary>
+    Private Shared Sub ExecutarProcesso(sProcesso As String, sDiretorio As String, bOculto As Boolean, bEsperar As Boolean, bFoco As Boolean)
+        Dim sAtual As String = CurDir()
+        Try
+            If If(sDiretorio, "").Trim <> "" AndAlso IO.Directory.Exists(sDiretorio.Trim) Then ChDir(sDiretorio.Trim)
+            Shell(If(sProcesso, "").Trim, If(bOculto, AppWinStyle.Hide, If(bFoco, AppWinStyle.NormalFocus, AppWinStyle.NormalNoFocus)), bEsperar)
+        Finally
+            ChDir(sAtual)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The program's name in a command, as the process list shows it: "C:\NTF\SHPNFE.EXE C:\x.TXT"
+    ''' gives "SHPNFE".
+    ''' </summary>
+    Private Shared Function GetShortNameFile(sComando As String) As String
+        sComando = If(sComando, "").Trim
+        Dim iExe As Integer = sComando.ToUpper.IndexOf(".EXE")
+        If iExe >= 0 Then sComando = sComando.Substring(0, iExe)
+        Return IO.Path.GetFileNameWithoutExtension(sComando.Split(" "c)(0))
+    End Function
+
+    ''' <summary>
+    ''' The read beside ExecuteSQL: fills dt from oCommand, connecting first when its connection is
+    ''' closed. False when there is no connection or the read fails.
+    ''' </summary>
+    Friend Shared Function ExecuteSQLRead(ByRef dt As DataTable, ByVal oCommand As Conexao.GenericCommand, ByVal sTabela As String, ByVal tpConexao As TipoConexao) As Boolean
+        Dim bConectado As Boolean = False
+        Try
+            bConectado = CType(oCommand.Connection, Data.SqlClient.SqlConnection).State = ConnectionState.Open
+        Catch exErro As Exception
+        End Try
+        If Not bConectado AndAlso Not ProPublicas.VerDadosInicial(_oTela, New Server, oCommand.Connection, False, False, sCodLoja, True, False, False, tpConexao, False) Then Return False
+        dt = New DataTable
+        Return New GenericSql().GenericReadSql(dt, oCommand, sTabela)
+    End Function
+
+    ''' <summary>
+    ''' A command line run on a thread (Executar waits for the program to end).
+    ''' </summary>
+    Public Class ShellProcesso
+        Public sComando As String = ""
+
+        Public Sub Executar()
+            ExecutarProcesso(sComando)
+        End Sub
+    End Class
 
     'para outros itens da clase 
     Private Shared Function ExecuteSQL(ByRef oCommand As Conexao.GenericCommand, ByVal tpConexao As TipoConexao) As Boolean
@@ -437,7 +488,7 @@ Sair:
                 Try
                     ' Logging failures are ignored so that they cannot break the retry loop.
                     clsInvoicy.CriaLog(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") & " [ExecuteSQL] (Exception): " & vbCrLf & _exResult.ToString & vbCrLf & If(sVariaveis.Trim <> String.Empty, "-- variaveis" & vbCrLf & sVariaveis & vbCrLf, "") & If(oCommand Is Nothing OrElse If(oCommand.CommandText, "").Trim = String.Empty, "", "Comando: " & vbCrLf & oCommand.CommandText & vbCrLf), "ERR")
-                    Util.Registra_Ocor("[ExecuteSQL] (Exception): " & _exResult.ToString, objDATA.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", sCodLoja, sUser, oCommand.Connection)
+                    Util.Registra_Ocor("[ExecuteSQL] (Exception): " & _exResult.ToString, objDATA.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", sCodLoja, ProPublicas.sUser, oCommand.Connection)
                 Catch ex As Exception
                 End Try
 
@@ -448,7 +499,7 @@ Sair:
             If sExecutarnovamente = "N" Then
                 If Windows.Forms.MessageBox.Show(objTela, "Erro ao Gravar Informações na Base de Dados !" & vbCrLf & If(Not _exResult Is Nothing, _exResult.Message & vbCrLf, "") & "Tenta Novamente ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then
                     sExecutarnovamente = "S"
-                    clsInvoicy.CriaLog(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") & " [ExecuteSQL]: " & vbCrLf & "Abandonado Pelo Operador: " & sUser, "ERR")
+                    clsInvoicy.CriaLog(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") & " [ExecuteSQL]: " & vbCrLf & "Abandonado Pelo Operador: " & ProPublicas.sUser, "ERR")
                 End If
             End If
         End While

@@ -85,7 +85,7 @@ Partial Class Nota
             _oMsg.Refresh()
 
             With oCmd
-                bResult = Almevik.ProPublicas.VerDadosInicial(Nothing, objServer, .Connection, , , Almevik.ProPublicas.sCodLoja, tpConexao:=tpConexao)
+                bResult = Almevik.ProPublicas.VerDadosInicial(Nothing, objServer, .Connection, , , Almevik.ProPublicas.sCodLoja, eTipo:=tpConexao)
             End With
 
             ' This exception is caught below and rethrown with the "Erro GravaNfeAvulsas" prefix.

@@ -224,7 +224,7 @@ Partial Public Class Nota
             If oXML.infNFe.det IsNot Nothing AndAlso oXML.infNFe.det.Count > 0 Then
                 ' Only the first item's CFOP is kept; it is later passed to InsertNota.
                 sCodCFOP = oXML.infNFe.det(0).prod.CFOP
-                MontaProdutosAvulsas(sTexto, oXML, lProds, iTime_Wait, sUser, _oMsg, s, oDadosNfe.sOperacao)
+                MontaProdutosAvulsas(sTexto, oXML, lProds, iTime_Wait, Almevik.ProPublicas.sUser, _oMsg, s, oDadosNfe.sOperacao)
             End If
 
 
@@ -304,7 +304,7 @@ Partial Public Class Nota
             ' sNFeArq is always empty at this point, so the file is NFEA_<user>.TXT. Each user
             ' gets a separate name, but two runs by the same user share one file.
             If sNFeArq.Trim = String.Empty Then
-                sNFeArq = "NFEA_" & sUser & ".TXT"
+                sNFeArq = "NFEA_" & Almevik.ProPublicas.sUser & ".TXT"
             End If
 
             ' Ten spaces hold the place until the invoice number is known.
@@ -486,7 +486,7 @@ Partial Public Class Nota
 RegistraNota:
                     If GravaNFeFromXMLWithSimulador Then
                         ' Logged with code B1 only after the database step succeeded.
-                        Registra_Ocor("Usuário " & sUser & " Emitiu NFe Avulsas (Serie: " & oDadosNfe.sNroSerie & " Nota: " & oDadosNfe.sNrNfe & " Valor: " & objAUX.FormatDec(s.dVlBrt.ToString, 2, True) & " Cliente: " & dDest.sCodCliente & "-" & dDest.sDscRazao & ")", objDATA.DToST(drEmpresa("DTA_FATURAMENTO"), False), sCodLoja, "B1", oDadosNfe.sNrNfe, sUser, oCmd.Connection)
+                        Registra_Ocor("Usuário " & Almevik.ProPublicas.sUser & " Emitiu NFe Avulsas (Serie: " & oDadosNfe.sNroSerie & " Nota: " & oDadosNfe.sNrNfe & " Valor: " & objAUX.FormatDec(s.dVlBrt.ToString, 2, True) & " Cliente: " & dDest.sCodCliente & "-" & dDest.sDscRazao & ")", objDATA.DToST(drEmpresa("DTA_FATURAMENTO"), False), sCodLoja, "B1", oDadosNfe.sNrNfe, Almevik.ProPublicas.sUser, oCmd.Connection)
                     End If
                 Else
                     'RESPOSTA DA AUTORIZAÇÃO SEFAZ .INI
@@ -513,7 +513,7 @@ RegistraNota:
                 If Not s.sMensagem Is Nothing AndAlso s.sMensagem <> String.Empty Then
                     sMsgErr = sMsgErr & " Mensagem: " & s.sMensagem
                 End If
-                Registra_Ocor("Não Foi Possível Gravar a nota!" & sMsgErr & vbCrLf & sTexto, objDATA.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "D1", sCodLoja, sUser, oCmd.Connection)
+                Registra_Ocor("Não Foi Possível Gravar a nota!" & sMsgErr & vbCrLf & sTexto, objDATA.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "D1", sCodLoja, Almevik.ProPublicas.sUser, oCmd.Connection)
             End If
 
         Catch ex As Exception

@@ -23,7 +23,7 @@ Partial Public Class Nota
     ' GRAVA NOTA SAIDA
     Public Shared Function GravaNotaFiscal(ByVal wtela As System.Windows.Forms.IWin32Window, ByVal strLoja As NotaCliente, ByVal strCliente As NotaCliente, _
                             ByRef strProduto As List(Of NotaProduto), ByRef strDadosNota As DadosNota, _
-                            ByVal strTrans As Transportador, ByVal tpConexao As TipoConexao, ByVal lstPagamento As List(Of FormaPagamentoNFe), _
+                            ByVal strTrans As Transportador, ByVal tpConexao As TipoConexao, Optional ByVal lstPagamento As List(Of FormaPagamentoNFe) = Nothing, _
                             Optional ByVal sDespesas As String = "N", Optional ByVal sManual As String = "", Optional ByRef strFatura As List(Of Fatura) = Nothing, _
                             Optional ByVal sTipOcor As String = "7", Optional ByVal bForcaCfop As Boolean = False, Optional ByVal sCfopPadrao As String = "", _
                             Optional ByVal dOutrosPagto As Decimal = 0) As Boolean
@@ -191,7 +191,7 @@ Partial Public Class Nota
 
                 ' This keeps the last 7 characters, zero-padded. For example "1234" becomes
                 ' "0001234", and "123456789" becomes "3456789".
-                sArquivoNota = Right(sArquivoNota.PadLeft(50, "0"c), 7)
+                sArquivoNota = Strings.Right(sArquivoNota.PadLeft(50, "0"c), 7)
                 ' The file name is "D" + 7 digits + ".", then the machine code padded to 3 (e.g.
                 ' "5" gives "D0001234.005"). Without a machine code, the extension is derived from
                 ' the billing date.
@@ -265,7 +265,7 @@ Partial Public Class Nota
                         ' Answering No returns before any number is reserved or any file is
                         ' written.
                         If sCFop = String.Empty AndAlso _
-                            MessageBox.Show("Não há CFOP Selecionado. Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.No Then
+                            MessageBox.Show("Não há CFOP Selecionado. Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.No Then
                             bRetorno = False
                             Return bRetorno
                         End If
@@ -374,7 +374,7 @@ Partial Public Class Nota
                     objINI.VarIni("Gerais", "Transportador", "N", Path.Combine(sCaminho, "Notas.ini"), "W")
 
                     Dim frmt As New FormTransportadora With {._oCNX = cCmd.Connection, ._sDadosPadrao = "", .sDiretorioArquivoTexto = sCaminho, ._strTransport = strTrans, ._tpConexao = tpConexao}
-                    If Not frmt.ShowDialog(wtela) = DialogResult.OK Then
+                    If Not frmt.ShowDialog(wtela) = Windows.Forms.DialogResult.OK Then
                         Throw New Exception("Abandonado Pelo Operador.")
                     End If
 
@@ -515,7 +515,7 @@ Partial Public Class Nota
                             If MessageBox.Show(wtela, _
                                                 "Arquivo de Resposta não Localizado !" & vbNewLine & "Abandona NFE ?", "Atenção", _
                                                 MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = _
-                                                DialogResult.Yes Then
+                                                Windows.Forms.DialogResult.Yes Then
                                 bAbandona = False
 
                                 If bNotaOrcamento Then

@@ -114,7 +114,7 @@ Partial Public Class Nota
             ' If() guards against Nothing before Trim. A blank date falls back to PegaData, and
             ' the same value is used later to find the saved invoice.
             If If(strDadosNota.sData, String.Empty).Trim = String.Empty Then
-                strDadosNota.sData = objDATA.DToST(PegaData(), False)
+                strDadosNota.sData = objDATA.DToST(Util.PegaData(), False)
             End If
 
             ' Set before the branch so operations X and V, which create no order, still go on to
@@ -193,7 +193,7 @@ Partial Public Class Nota
                 .AddWithValue("@VLRBASERETIDA", 0)
                 .AddWithValue("@VLRSUBSTITUICAO", strNota.dVlrSubst)
                 .AddWithValue("@VLRSUBSTITUIDO", 0)
-                .AddWithValue("@CODLOJA", sCodLoja)
+                .AddWithValue("@CODLOJA", ProPublicas.sCodLoja)
                 .AddWithValue("@VLRFRETE", strNota.dVlFret)
                 .AddWithValue("@VLRREPASSE", 0)
                 .AddWithValue("@IDEPEDIDO", If(strDadosNota.sIdePedido.ToString.Trim = String.Empty, DBNull.Value, strDadosNota.sIdePedido.ToString.Trim))
@@ -233,7 +233,7 @@ Partial Public Class Nota
                 .AddWithValue("@VLRPARCELA", strNota.dVlParc)
                 .AddWithValue("@VLRSEGU", DBNull.Value)
                 .AddWithValue("@FLAGRELACIONA", strCliente.sFlagCliente)
-                .AddWithValue("@CODUSUARIOSISTEMA", sUser)
+                .AddWithValue("@CODUSUARIOSISTEMA", ProPublicas.sUser)
                 .AddWithValue("@NROPROTOCOLO", strNota.sNro_Protocolo)
 
             End With
@@ -257,7 +257,7 @@ Partial Public Class Nota
 
                     ' The new id is found by store, customer, date, CNPJ and number. These must
                     ' match the values just inserted, or a different row could be returned.
-                    g_SQL.CommandText = ClassComando.PegaIdeNota(sCodLoja, strCliente.sCodCliente, strDadosNota.sData, strCliente.sNroCnpj, strNota.sNrNota)
+                    g_SQL.CommandText = ClassComando.PegaIdeNota(ProPublicas.sCodLoja, strCliente.sCodCliente, strDadosNota.sData, strCliente.sNroCnpj, strNota.sNrNota)
 
                     ' If no row comes back and no error is stored, sIdeNota keeps its previous
                     ' value.

@@ -74,7 +74,7 @@ Partial Public Class Nota
 
                     .AddWithValue("@NROPEDIDO", strSQL)
                     .AddWithValue("@CODRELACIONA", sCodRelaciona)
-                    .AddWithValue("@CODUSER", sUser)
+                    .AddWithValue("@CODUSER", ProPublicas.sUser)
                     .AddWithValue("@DTAEMISSAO", strDtaEmissao)
                     .AddWithValue("@DSCCABECARIO", "NOTA FISCAL")
                     .AddWithValue("@DTAENTREGA", DBNull.Value)
@@ -207,7 +207,7 @@ Partial Public Class Nota
                 pedidoGenericCommand.Connection = oConexao
 
                 dataMovimentacao = objDATA.DToST(PegaData(), False)
-                flagOperacao = If(XMLInvoicy.ide.tpNF = ClassNota.Invoicy.Envio_ide_tpNF.NFEntrada, "E", "S")
+                flagOperacao = If(XMLInvoicy.ide.tpNF = ClassNota.Invoicy.EnvioIdeTpNf.Entrada, "E", "S")
 
                 pedidoGenericCommand.CommandText = ClassComando.InsertMovimentacaoEstoque()
 
@@ -217,7 +217,7 @@ Partial Public Class Nota
                 pedidoGenericCommand.CommandText = pedidoGenericCommand.CommandText.Parametro("dscmovimentacao", _
                                                                           "NFE AVULSAS: " & _
                                                                           XMLInvoicy.ide.nNF, False, False)
-                pedidoGenericCommand.CommandText = pedidoGenericCommand.CommandText.Parametro("codusuario", sUser, False, False)
+                pedidoGenericCommand.CommandText = pedidoGenericCommand.CommandText.Parametro("codusuario", ProPublicas.sUser, False, False)
                 pedidoGenericCommand.CommandText = pedidoGenericCommand.CommandText.Parametro("flgoperacao", flagOperacao, False, False)
                 pedidoGenericCommand.CommandText = pedidoGenericCommand.CommandText.Parametro("codocorrenciaestoque", If(flagOperacao = "E", "ENT", "SAI"), False, False)
 

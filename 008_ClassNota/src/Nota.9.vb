@@ -157,7 +157,7 @@ Partial Public Class Nota
     End Function
 
     Private Shared Sub LerIni(ByRef sDiretorio As String, ByRef sExe As String, ByRef sLayOut As String, ByRef cDescricao As String, ByRef cCfop As String, ByVal sUsuario As String,
-                              ByVal tpConexao As Auxiliares.Auxiliar.TipoConexao, ByRef sDespesas As String)
+                              ByVal tpConexao As Auxiliares.Auxiliar.TipoConexao, Optional ByRef sDespesas As String = "")
         Try
             'Le o nome do executavel
             Configuracao(Nothing, "ARQUIVO TEXTO", "PRINCIPAL", sExe, ProPublicas.ConfiguracaoEnum.sConfig, String.Empty, ProPublicas.sCodLoja, tpConexao, "RW")

@@ -249,6 +249,11 @@ Partial Public Class clsInvoicy
         <Description("Enviar NFe")> EnviarNFe = 0
         <Description("Download do XML")> DownloadXML
     End Enum
+    ' The service's addresses a function goes to: its reception, or its query (XML download).
+    Public Enum enumURLs
+        Recepcao = 0
+        Consulta
+    End Enum
     Public Enum enum_ADM
         <Description("Cancelamento")> Cancelamento = 0
         <Description("CC-e e Manisfestação do Destinatário")> CCe

@@ -7,6 +7,8 @@ Imports Auxiliares
 Partial Public Class clsInvoicy
 #Region "Declarações"
 #Region "Enum"
+    ' An older set of these enums: clsInvoicy.7.vb holds the set that FormAguarde and the callers use.
+#If False Then
 
     ''' <summary>
     ''' Descriptions are the strings that callers pass as sFuncao. Changing one breaks the lookup in
@@ -49,6 +51,7 @@ Partial Public Class clsInvoicy
         nenhum
     End Enum
 
+#End If
 #End Region '=> "Fim|Enum"
 
 #Region "Variáveis Locais"
@@ -473,7 +476,7 @@ Partial Public Class clsInvoicy
         sBusca = strCfgAdic.sTpEmp
         ' First lookup is by company type, then by CFOP, then by CFOP_CST. Each match with a
         ' non-empty message is appended with "; " and marked sIncluido = "S".
-        iPos = strCfgAdic.oMsgAdicionais.FindIndex(Function(x) x.sChave = sBusca)
+        iPos = strCfgAdic.oMsgAdicionais.FindIndex(Function(x) x.sCodigo = sBusca)
         If iPos > -1 AndAlso Not String.IsNullOrEmpty(strCfgAdic.oMsgAdicionais(iPos).sMensagem) Then
             strMsg = strCfgAdic.oMsgAdicionais(iPos)
             sMensagem = sMensagem & If(sMensagem <> String.Empty, "; ", "") & strCfgAdic.oMsgAdicionais(iPos).sMensagem
@@ -484,7 +487,7 @@ Partial Public Class clsInvoicy
         End If
         sBusca = If(oDetItem.prod.CFOP, "")
         If sBusca <> String.Empty Then
-            iPos = strCfgAdic.oMsgAdicionais.FindIndex(Function(x) x.sChave = sBusca)
+            iPos = strCfgAdic.oMsgAdicionais.FindIndex(Function(x) x.sCodigo = sBusca)
             If iPos > -1 AndAlso Not String.IsNullOrEmpty(strCfgAdic.oMsgAdicionais(iPos).sMensagem) Then
                 strMsg = strCfgAdic.oMsgAdicionais(iPos)
                 sMensagem = sMensagem & If(sMensagem <> String.Empty, "; ", "") & strCfgAdic.oMsgAdicionais(iPos).sMensagem
@@ -497,7 +500,7 @@ Partial Public Class clsInvoicy
             ' CFOP "5102" with CST "40" gives "5102_40".
             sBusca = sBusca & "_" & clsEnum.ToNameXmlAttrNameFromEnum(Of Global.ClassNota.Invoicy.EnvioDetItemImpostoICMSCST)(oDetItem.imposto.ICMS.CST).PadLeft(2, "0"c)
             If sBusca <> String.Empty Then
-                iPos = strCfgAdic.oMsgAdicionais.FindIndex(Function(x) x.sChave = sBusca)
+                iPos = strCfgAdic.oMsgAdicionais.FindIndex(Function(x) x.sCodigo = sBusca)
                 If iPos > -1 AndAlso Not String.IsNullOrEmpty(strCfgAdic.oMsgAdicionais(iPos).sMensagem) Then
                     strMsg = strCfgAdic.oMsgAdicionais(iPos)
                     sMensagem = sMensagem & If(sMensagem <> String.Empty, "; ", "") & strMsg.sMensagem

@@ -27,6 +27,19 @@ Partial Public Class TEdit
         [Decimal] = 2
         ' The volume label screen's counts, digits only.
         Type_Cpf_01_SemOutras = SomenteNumero
+        ' The note screens' fields (008): free text takes no restriction, the others the ones above.
+        Texto = 3
+        iTexto = Texto
+        Telefone = SomenteNumero
+        Numero = SomenteNumero
+        Numeros = SomenteNumero
+        Inteiro = [Integer]
+        Inteiro_Positivo = [Integer]
+        iInteger = [Integer]
+        tInteger = [Integer]
+        iCurrency = [Decimal]
+        tFloat = [Decimal]
+        Porcentagem = [Decimal]
     End Enum
     ''' <summary>
     ''' Registers the control with the designer's container so it is disposed along with it.

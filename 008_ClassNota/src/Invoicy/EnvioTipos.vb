@@ -1,0 +1,1074 @@
+' The Invoicy layout's types that the envelope classes beside this file name (xsd style), with the members the part uses.
+Imports System.Xml.Serialization
+
+Namespace Invoicy
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioCobr
+        Public Property fat As EnvioCobrFat
+        <XmlArray("dup"), XmlArrayItem("dupItem")> Public Property dup As EnvioCobrDupDupItem()
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoCOFINS
+        Public Property CST_cofins As EnvioDetItemImpostoCOFINSCST_cofins
+        Public Property pCOFINS As Decimal
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoCOFINSST
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoDevol
+        Public Property pDevol As Decimal
+        Public Property IPIDevol As EnvioDetItemImpostoDevolIPIDevol
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoICMS
+        Public Property orig As String
+        Public Property CST As EnvioDetItemImpostoICMSCST
+        Public Property modBC As EnvioDetItemImpostoICMSModBC
+        <XmlIgnore()> Public Property modBCSpecified As Boolean
+        Public Property vBC As Decimal
+        Public Property pRedBC As Decimal
+        Public Property pICMS As Decimal
+        Public Property vICMS_icms As Decimal
+        Public Property pFCP As Decimal
+        Public Property vFCP As Decimal
+        Public Property modBCST As EnvioDetItemImpostoICMSModBCST
+        Public Property pMVAST As Decimal
+        Public Property pRedBCST As Decimal
+        Public Property vBCST As Decimal
+        Public Property pICMSST As Decimal
+        Public Property vICMSST_icms As Decimal
+        Public Property vBCFCPST As Decimal
+        Public Property pFCPST As Decimal
+        Public Property vFCPST As Decimal
+        Public Property vBCSTRet As Decimal
+        Public Property vICMSDeson As Decimal
+        Public Property motDesICMS As EnvioDetItemImpostoICMSMotDesICMS
+        <XmlIgnore()> Public Property motDesICMSSpecified As Boolean
+        Public Property pCredSN As Decimal
+        Public Property vCredICMSSN As Decimal
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoICMSUFDest
+        Public Property vBCUFDest As Decimal
+        Public Property pFCPUFDest As Decimal
+        Public Property pICMSUFDest As Decimal
+        Public Property pICMSInter As Decimal
+        Public Property pICMSInterPart As Decimal
+        Public Property vFCPUFDest As Decimal
+        Public Property vICMSUFDest As Decimal
+        Public Property vICMSUFRemet As Decimal
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoII
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoIPI
+        Public Property CSTIPI As EnvioDetItemImpostoIPICSTIPI
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoISSQN
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoPIS
+        Public Property CST_pis As EnvioDetItemImpostoPISCST_pis
+        Public Property pPIS As Decimal
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoPISST
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemProdArma
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemProdDetExportItem
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemProdMed
+        <XmlArray("med"), XmlArrayItem("medItem")> Public Property medItem As EnvioDetItemProdMedMedItem()
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemProdRastroRastroItem
+        Public Property nLote As String
+        Public Property qLote As Decimal
+        <XmlElement(DataType:="date")> Public Property dFab As Date
+        <XmlElement(DataType:="date")> Public Property dVal As Date
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioEventoEventoEveInfEvedetComprovanteEntrega
+        Public Property nProtCE As String
+        Public Property tpAutor As String
+        Public Property dhEntrega As String
+        Public Property fusoEntrega As String
+        Public Property nDoc As String
+        Public Property xNome As String
+        Public Property latitude As String
+        Public Property longitude As String
+        Public Property hashEntrega As String
+        Public Property dhHashEntrega As String
+        Public Property fusoHashEntrega As String
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioInfAdic
+        Public Property infAdFisco As String
+        Public Property infCpl As String
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioInfIntermed
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioInfSuplem
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioParametros
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioTotal
+        Public Property ICMStot As EnvioTotalICMStot
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioTranspVolItemLacresItem
+        Public Property nLacre As String
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeCUF
+        <XmlEnum("11")> Item11
+        <XmlEnum("12")> Item12
+        <XmlEnum("13")> Item13
+        <XmlEnum("14")> Item14
+        <XmlEnum("15")> Item15
+        <XmlEnum("16")> Item16
+        <XmlEnum("17")> Item17
+        <XmlEnum("21")> Item21
+        <XmlEnum("22")> Item22
+        <XmlEnum("23")> Item23
+        <XmlEnum("24")> Item24
+        <XmlEnum("25")> Item25
+        <XmlEnum("26")> Item26
+        <XmlEnum("27")> Item27
+        <XmlEnum("28")> Item28
+        <XmlEnum("29")> Item29
+        <XmlEnum("31")> Item31
+        <XmlEnum("32")> Item32
+        <XmlEnum("33")> Item33
+        <XmlEnum("35")> Item35
+        <XmlEnum("41")> Item41
+        <XmlEnum("42")> Item42
+        <XmlEnum("43")> Item43
+        <XmlEnum("50")> Item50
+        <XmlEnum("51")> Item51
+        <XmlEnum("52")> Item52
+        <XmlEnum("53")> Item53
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeMod
+        <XmlEnum("55")> Item55
+        <XmlEnum("65")> Item65
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeTpNf
+        <XmlEnum("0")> Entrada
+        <XmlEnum("1")> Saida
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeIdDest
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeIndFinal
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeIndPres
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+        <XmlEnum("5")> Item5
+        <XmlEnum("9")> Item9
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeIndIntermed
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeTpImp
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+        <XmlEnum("5")> Item5
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeTpEmis
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+        <XmlEnum("5")> Item5
+        <XmlEnum("6")> Item6
+        <XmlEnum("7")> Item7
+        <XmlEnum("9")> Item9
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeTpAmb
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeFinNFe
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioEmitCRT
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDestIndIEDest
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("9")> Item9
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioTranspModFrete
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+        <XmlEnum("9")> Item9
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioPagItemTPag
+        <XmlEnum("01")> Item01
+        <XmlEnum("02")> Item02
+        <XmlEnum("03")> Item03
+        <XmlEnum("04")> Item04
+        <XmlEnum("05")> Item05
+        <XmlEnum("10")> Item10
+        <XmlEnum("11")> Item11
+        <XmlEnum("12")> Item12
+        <XmlEnum("13")> Item13
+        <XmlEnum("15")> Item15
+        <XmlEnum("16")> Item16
+        <XmlEnum("17")> Item17
+        <XmlEnum("18")> Item18
+        <XmlEnum("19")> Item19
+        <XmlEnum("20")> Item20
+        <XmlEnum("90")> Item90
+        <XmlEnum("99")> Item99
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioPagItemIndPag_pag
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioPagItemCardTBand
+        <XmlEnum("01")> Item01
+        <XmlEnum("02")> Item02
+        <XmlEnum("03")> Item03
+        <XmlEnum("04")> Item04
+        <XmlEnum("05")> Item05
+        <XmlEnum("06")> Item06
+        <XmlEnum("07")> Item07
+        <XmlEnum("08")> Item08
+        <XmlEnum("09")> Item09
+        <XmlEnum("99")> Item99
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdDProd
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdIndTot
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdIndEscala
+        S
+        N
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdNTipoItem
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioTotalISSQNtotCRegTrib
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+        <XmlEnum("5")> Item5
+        <XmlEnum("6")> Item6
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeNFRefItemMod_refNFE
+        <XmlEnum("01")> Item01
+        <XmlEnum("02")> Item02
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeNFRefItemCUF_refNFE
+        <XmlEnum("11")> Item11
+        <XmlEnum("12")> Item12
+        <XmlEnum("13")> Item13
+        <XmlEnum("14")> Item14
+        <XmlEnum("15")> Item15
+        <XmlEnum("16")> Item16
+        <XmlEnum("17")> Item17
+        <XmlEnum("21")> Item21
+        <XmlEnum("22")> Item22
+        <XmlEnum("23")> Item23
+        <XmlEnum("24")> Item24
+        <XmlEnum("25")> Item25
+        <XmlEnum("26")> Item26
+        <XmlEnum("27")> Item27
+        <XmlEnum("28")> Item28
+        <XmlEnum("29")> Item29
+        <XmlEnum("31")> Item31
+        <XmlEnum("32")> Item32
+        <XmlEnum("33")> Item33
+        <XmlEnum("35")> Item35
+        <XmlEnum("41")> Item41
+        <XmlEnum("42")> Item42
+        <XmlEnum("43")> Item43
+        <XmlEnum("50")> Item50
+        <XmlEnum("51")> Item51
+        <XmlEnum("52")> Item52
+        <XmlEnum("53")> Item53
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioIdeNFRefItemMod_refECF
+        <XmlEnum("2B")> Item2B
+        <XmlEnum("2C")> Item2C
+        <XmlEnum("2D")> Item2D
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdDetDIItemTpViaTransp
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+        <XmlEnum("5")> Item5
+        <XmlEnum("6")> Item6
+        <XmlEnum("7")> Item7
+        <XmlEnum("8")> Item8
+        <XmlEnum("9")> Item9
+        <XmlEnum("10")> Item10
+        <XmlEnum("11")> Item11
+        <XmlEnum("12")> Item12
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdDetDIItemTpIntermedio
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdVeicProdTpOp
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdVeicProdCondVeic
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdVeicProdTpRest
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+        <XmlEnum("9")> Item9
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdVeicProdVIN
+        R
+        N
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdArmaArmaItemTpArma
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum ItemChoiceType
+        CNPJ_emit
+        CPF_emit
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum ItemChoiceType1
+        CNPJ_dest
+        CPF_dest
+        idEstrangeiro
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum ItemChoiceType2
+        CNPJ_ret
+        CPF_ret
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum ItemChoiceType3
+        CNPJ_entr
+        CPF_entr
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum ItemChoiceType4
+        CNPJ_aut
+        CPF_aut
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum ItemChoiceType5
+        balsa
+        vagao
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum ItemChoiceType6
+        CNPJ_transp
+        CPF_transp
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioEmitEnderEmitUF
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioRetiradaUF_ret
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioEntregaUF_entr
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdCombUFcons
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdDetDIItemUFDesemb
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemProdDetDIItemUFTerceiro
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioExportaUFEmbarq
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDestEnderDestUF_dest
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+        EX
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioTranspTransportaUF_transp
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+        EX
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioTranspVeicTranspUF_veictransp
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+        EX
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioTranspReboqueItemUF_rebtransp
+        AC
+        AL
+        AM
+        AP
+        BA
+        CE
+        DF
+        ES
+        GO
+        MA
+        MG
+        MS
+        MT
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
+        EX
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioTranspRetTranspCFOP_transp
+        <XmlEnum("5351")> Item5351
+        <XmlEnum("5352")> Item5352
+        <XmlEnum("5353")> Item5353
+        <XmlEnum("5354")> Item5354
+        <XmlEnum("5355")> Item5355
+        <XmlEnum("5356")> Item5356
+        <XmlEnum("5357")> Item5357
+        <XmlEnum("5359")> Item5359
+        <XmlEnum("5360")> Item5360
+        <XmlEnum("5931")> Item5931
+        <XmlEnum("5932")> Item5932
+        <XmlEnum("6351")> Item6351
+        <XmlEnum("6352")> Item6352
+        <XmlEnum("6353")> Item6353
+        <XmlEnum("6354")> Item6354
+        <XmlEnum("6355")> Item6355
+        <XmlEnum("6356")> Item6356
+        <XmlEnum("6357")> Item6357
+        <XmlEnum("6359")> Item6359
+        <XmlEnum("6360")> Item6360
+        <XmlEnum("6931")> Item6931
+        <XmlEnum("6932")> Item6932
+        <XmlEnum("7358")> Item7358
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioCobrDupDupItem
+        Public Property nDup As String
+        <XmlElement(DataType:="date")> Public Property dVenc As Date
+        <XmlIgnore()> Public Property dVencSpecified As Boolean
+        Public Property vDup As Decimal
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoIPICSTIPI
+        Public Property CST_IPI As EnvioDetItemImpostoIPICSTIPICST_IPI
+        Public Property vBC_IPI As Decimal
+        <XmlIgnore()> Public Property vBC_IPISpecified As Boolean
+        Public Property pIPI As Decimal
+        <XmlIgnore()> Public Property pIPISpecified As Boolean
+        Public Property qUnid_IPI As Decimal
+        <XmlIgnore()> Public Property qUnid_IPISpecified As Boolean
+        Public Property vUnid_IPI As Decimal
+        <XmlIgnore()> Public Property vUnid_IPISpecified As Boolean
+        Public Property vIPI As Decimal
+        <XmlIgnore()> Public Property vIPISpecified As Boolean
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Class EnvioDetItemImpostoDevolIPIDevol
+        Public Property vIPIDevol As Decimal
+    End Class
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemImpostoICMSCST
+        <XmlEnum("00")> Item00
+        <XmlEnum("10")> Item10
+        <XmlEnum("20")> Item20
+        <XmlEnum("30")> Item30
+        <XmlEnum("40")> Item40
+        <XmlEnum("41")> Item41
+        <XmlEnum("50")> Item50
+        <XmlEnum("51")> Item51
+        <XmlEnum("60")> Item60
+        <XmlEnum("70")> Item70
+        <XmlEnum("90")> Item90
+        <XmlEnum("101")> Item101
+        <XmlEnum("102")> Item102
+        <XmlEnum("103")> Item103
+        <XmlEnum("201")> Item201
+        <XmlEnum("202")> Item202
+        <XmlEnum("203")> Item203
+        <XmlEnum("300")> Item300
+        <XmlEnum("400")> Item400
+        <XmlEnum("500")> Item500
+        <XmlEnum("900")> Item900
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemImpostoICMSModBC
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemImpostoICMSModBCST
+        <XmlEnum("0")> Item0
+        <XmlEnum("1")> Item1
+        <XmlEnum("2")> Item2
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+        <XmlEnum("5")> Item5
+        <XmlEnum("6")> Item6
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemImpostoICMSMotDesICMS
+        <XmlEnum("1")> Item1
+        <XmlEnum("3")> Item3
+        <XmlEnum("4")> Item4
+        <XmlEnum("5")> Item5
+        <XmlEnum("6")> Item6
+        <XmlEnum("7")> Item7
+        <XmlEnum("8")> Item8
+        <XmlEnum("9")> Item9
+        <XmlEnum("10")> Item10
+        <XmlEnum("11")> Item11
+        <XmlEnum("12")> Item12
+        <XmlEnum("16")> Item16
+        <XmlEnum("90")> Item90
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemImpostoIPICSTIPICST_IPI
+        <XmlEnum("00")> Item00
+        <XmlEnum("01")> Item01
+        <XmlEnum("02")> Item02
+        <XmlEnum("03")> Item03
+        <XmlEnum("04")> Item04
+        <XmlEnum("05")> Item05
+        <XmlEnum("49")> Item49
+        <XmlEnum("50")> Item50
+        <XmlEnum("51")> Item51
+        <XmlEnum("52")> Item52
+        <XmlEnum("53")> Item53
+        <XmlEnum("54")> Item54
+        <XmlEnum("55")> Item55
+        <XmlEnum("99")> Item99
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemImpostoPISCST_pis
+        <XmlEnum("01")> Item01
+        <XmlEnum("02")> Item02
+        <XmlEnum("03")> Item03
+        <XmlEnum("04")> Item04
+        <XmlEnum("05")> Item05
+        <XmlEnum("06")> Item06
+        <XmlEnum("07")> Item07
+        <XmlEnum("08")> Item08
+        <XmlEnum("09")> Item09
+        <XmlEnum("49")> Item49
+        <XmlEnum("50")> Item50
+        <XmlEnum("51")> Item51
+        <XmlEnum("52")> Item52
+        <XmlEnum("53")> Item53
+        <XmlEnum("54")> Item54
+        <XmlEnum("55")> Item55
+        <XmlEnum("56")> Item56
+        <XmlEnum("60")> Item60
+        <XmlEnum("61")> Item61
+        <XmlEnum("62")> Item62
+        <XmlEnum("63")> Item63
+        <XmlEnum("64")> Item64
+        <XmlEnum("65")> Item65
+        <XmlEnum("66")> Item66
+        <XmlEnum("67")> Item67
+        <XmlEnum("70")> Item70
+        <XmlEnum("71")> Item71
+        <XmlEnum("72")> Item72
+        <XmlEnum("73")> Item73
+        <XmlEnum("74")> Item74
+        <XmlEnum("75")> Item75
+        <XmlEnum("98")> Item98
+        <XmlEnum("99")> Item99
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemImpostoCOFINSCST_cofins
+        <XmlEnum("01")> Item01
+        <XmlEnum("02")> Item02
+        <XmlEnum("03")> Item03
+        <XmlEnum("04")> Item04
+        <XmlEnum("05")> Item05
+        <XmlEnum("06")> Item06
+        <XmlEnum("07")> Item07
+        <XmlEnum("08")> Item08
+        <XmlEnum("09")> Item09
+        <XmlEnum("49")> Item49
+        <XmlEnum("50")> Item50
+        <XmlEnum("51")> Item51
+        <XmlEnum("52")> Item52
+        <XmlEnum("53")> Item53
+        <XmlEnum("54")> Item54
+        <XmlEnum("55")> Item55
+        <XmlEnum("56")> Item56
+        <XmlEnum("60")> Item60
+        <XmlEnum("61")> Item61
+        <XmlEnum("62")> Item62
+        <XmlEnum("63")> Item63
+        <XmlEnum("64")> Item64
+        <XmlEnum("65")> Item65
+        <XmlEnum("66")> Item66
+        <XmlEnum("67")> Item67
+        <XmlEnum("70")> Item70
+        <XmlEnum("71")> Item71
+        <XmlEnum("72")> Item72
+        <XmlEnum("73")> Item73
+        <XmlEnum("74")> Item74
+        <XmlEnum("75")> Item75
+        <XmlEnum("98")> Item98
+        <XmlEnum("99")> Item99
+    End Enum
+End Namespace
+
+' The document's events and service note, which the answers may carry and nothing reads.
+<Serializable(), XmlType(AnonymousType:=True)>
+Public Class DocumentoEventosItem
+End Class
+
+<Serializable(), XmlType(AnonymousType:=True)>
+Public Class DocumentoNFSe
+End Class

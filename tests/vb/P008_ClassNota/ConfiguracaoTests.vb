@@ -1,0 +1,50 @@
+Imports ClassNota
+Imports Xunit
+
+Namespace P008
+
+    ''' <summary>
+    ''' The NF-e service's settings screen as 060 FormSistema opens it (clsInvoicy.Executar_Configuracao):
+    ''' what is typed and saved with F12 is what the service's client reads back.
+    ''' </summary>
+    Public Class ConfiguracaoTests
+        Implements IClassFixture(Of P021Banco.StandIn), IDisposable
+
+        Private ReadOnly oLoja As P042.Loja
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            oLoja = New P042.Loja(oFixture)
+            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'INVOICYWS%'")
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'INVOICYWS%'")
+            oLoja.Dispose()
+        End Sub
+
+        <Fact>
+        Public Sub ConfiguracaoGravadaERelida()
+            Dim strEnvio As New ClassPublicas.strEnvio With {.sCodInt = "I", .sDscInt = clsInvoicy.WS._sSecaoCfg, .tpConexao = Auxiliares.Auxiliar.TipoConexao.Local}
+            Dim strResposta As New ClassPublicas.strResposta
+            P043.Passos.Executar(Sub() Assert.True(clsInvoicy.Executar_Configuracao(Nothing, "1", strEnvio, strResposta)),
+                P043.Passos.Em(Of FormConfigNFe)(
+                    Sub(f)
+                        P043.Passos.Controle(Of TextBox)(f, "TextBox001").Text = "https://127.0.0.1:8795/"
+                        P043.Passos.Controle(Of TextBox)(f, "TextBox002").Text = "PARCEIRO01"
+                        P043.Passos.Controle(Of TextBox)(f, "TextBox003").Text = "CHAVE-EMPRESA"
+                        P043.Passos.Controle(Of TextBox)(f, "TextBox004").Text = "2"
+                        P043.Passos.Clica(f, "F12Button")
+                    End Sub),
+                P043.Passos.Em(Of FormConfigNFe)(Sub(f) P043.Passos.Clica(f, "F9Button")))
+
+            Dim strCfg As New clsInvoicy.WS.WSCfg
+            clsInvoicy.WS.BuscarDadosWS(Nothing, strCfg, clsInvoicy.WS._sSecaoCfg, Auxiliares.Auxiliar.TipoConexao.Local, "R")
+            Assert.Equal("https://127.0.0.1:8795/", strCfg.sURL)
+            Assert.Equal("PARCEIRO01", strCfg.sEmpPK)
+            Assert.Equal("CHAVE-EMPRESA", strCfg.sEmpCA)
+            Assert.Equal("2", strCfg.sTpAmb)
+        End Sub
+
+    End Class
+
+End Namespace
