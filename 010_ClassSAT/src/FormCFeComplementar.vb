@@ -909,7 +909,7 @@ Public Class FormCFeComplementar
     Private Function SelecionarProdutos(ByRef dtSelecao As DataTable) As Boolean
 
         Dim frmSelecao As FormGridCheckBox = Nothing
-        Dim lstColumnsVisible As List(Of clsColumnsVisible)
+        Dim lstColumnsVisible As List(Of Nota.clsColumnsVisible)
         Dim dt As DataTable = Nothing
 
         SelecionarProdutos = False
@@ -934,13 +934,13 @@ Public Class FormCFeComplementar
 
             Next
 
-            lstColumnsVisible = New List(Of clsColumnsVisible)
+            lstColumnsVisible = New List(Of Nota.clsColumnsVisible)
 
-            lstColumnsVisible.Add(New clsColumnsVisible("CHECKBOX_PRODUTO", "", 30, True))
-            lstColumnsVisible.Add(New clsColumnsVisible("IDE_PRODUTO", "Seq", 30, False))
-            lstColumnsVisible.Add(New clsColumnsVisible("COD_PRODUTO", "Código", 120, False))
-            lstColumnsVisible.Add(New clsColumnsVisible("COD_EAN", "EAN", 120, False))
-            lstColumnsVisible.Add(New clsColumnsVisible("DSC_PRODUTO", "Descrição", 250, False))
+            lstColumnsVisible.Add(New Nota.clsColumnsVisible("CHECKBOX_PRODUTO", "", 30, True))
+            lstColumnsVisible.Add(New Nota.clsColumnsVisible("IDE_PRODUTO", "Seq", 30, False))
+            lstColumnsVisible.Add(New Nota.clsColumnsVisible("COD_PRODUTO", "Código", 120, False))
+            lstColumnsVisible.Add(New Nota.clsColumnsVisible("COD_EAN", "EAN", 120, False))
+            lstColumnsVisible.Add(New Nota.clsColumnsVisible("DSC_PRODUTO", "Descrição", 250, False))
 
             frmSelecao._objData = New DataTable
             ' The selection form gets a copy, so its edits never reach dt.
