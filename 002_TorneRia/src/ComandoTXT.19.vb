@@ -123,7 +123,7 @@ Partial Public Class ComandoTxt
         Return sSql
     End Function
 
-    Public Shared Function DepDep(ByVal sTipo As String, ByVal sCompl As String, ByVal sCodCli As String) As Object
+    Public Shared Function DepDep(ByVal sTipo As String, Optional ByVal sCompl As String = "", Optional ByVal sCodCli As String = "") As Object
         Try
             DepDep = String.Empty
             sCodCli = Replace(sCodCli, "'", "''")
@@ -495,7 +495,7 @@ Partial Public Class ComandoTxt
         End Try
     End Function
 
-    Public Shared Function Cnpj_Cpf(ByVal sCgcpf As String, ByVal sCodDependente As String, ByVal sCodCliente As String, Optional ByVal bOnlyCpf As Boolean = False) As String
+    Public Shared Function Cnpj_Cpf(ByVal sCgcpf As String, Optional ByVal sCodDependente As String = "", Optional ByVal sCodCliente As String = "", Optional ByVal bOnlyCpf As Boolean = False) As String
         Try
             sCgcpf = Replace(sCgcpf, "'", "''")
             sCodDependente = Replace(sCodDependente, "'", "''")

@@ -75,7 +75,7 @@ Partial Public Class ComandoTxt
         End Try
     End Function
 
-    Public Shared ReadOnly Property selectClienteProperty(ByVal pesquisaString As String, ByVal statusString As String, ByVal tpChar As Char, ByVal sSetor As String)
+    Public Shared ReadOnly Property selectClienteProperty(Optional ByVal pesquisaString As String = "", Optional ByVal statusString As String = "", Optional ByVal tpChar As Char = Nothing, Optional ByVal sSetor As String = "")
         Get
             pesquisaString = Replace(pesquisaString, "'", "''")
             Dim selectString As String = New [String]("".ToCharArray)

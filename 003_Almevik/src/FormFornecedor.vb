@@ -6,6 +6,8 @@ Imports Auxiliares
 
 Public Class FormFornecedor
     Public _sCodFor As New List(Of String)
+    ''' <summary>The customer whose register opened the picker (Alt+F of 040 FormCli001).</summary>
+    Public _sCodCli As String = String.Empty
     ''' <summary>
     ''' True means the dialog was cancelled. Only F12 sets it to False, after filling _sCodFor.
     ''' </summary>

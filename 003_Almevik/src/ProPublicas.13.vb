@@ -481,6 +481,14 @@ Sai:
         Estacao = SeteShop
         ' The integrations (057) read the TLS protocol of the product API under this name
         yandeh_Protocolo = Apotheke
+        ' The customer register (040) reads its settings under these names
+        Value = Apotheke
+        Loja_String = Apotheke
+        Machine_String = Apotheke
+        User_String = Apotheke
+        Configuracao = Apotheke
+        ConfigWindows = Apotheke
+        INT = Apotheke
 
     End Enum
 
@@ -531,6 +539,7 @@ Sai:
         funcSAI
         funcTAB
         func999
+        funcNULL
     End Enum
 
     Public Structure Calrelia

@@ -220,6 +220,11 @@ Partial Public Class ProPublicas
 
     End Function
 
+    ''' <summary>A setting of the program's own (the F10 settings), read into sValor as Configuracao reads it.</summary>
+    Public Shared Sub ConfiguracaoF10(ByVal wTela As IWin32Window, ByVal sSecao As String, ByVal sChave As String, ByRef sValor As String)
+        Configuracao(wTela, sSecao, sChave, sValor)
+    End Sub
+
     ''' <summary>
     ''' sValorDefault is both input and output. It is trimmed, Nothing becomes empty, and a read
     ''' replaces it with the stored DSC_VALOR.

@@ -85,6 +85,10 @@ Public Class Auxiliar
         Firebird = Local
         DataBase = Local
         File = 3
+        ' The customer register (040) reads the store's settings under these.
+        WRITE = Local
+        usuario = Local
+        Origem = Local
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>
@@ -359,6 +363,9 @@ Public Class Auxiliar
         Convenio = 4
         PBM = 5
         ConvenioOnLine = 6
+        ' The customer register's products-to-expire list (040) names the personal customer so.
+        Fisica = Normal
+        Pessoal = Normal
     End Enum
 
     ''' <summary>

@@ -139,4 +139,14 @@ Public Class ClassINI
         Return bAchou
     End Function
 
+    ''' <summary>DelSecao under the name the layout screens call.</summary>
+    Public Sub oldDelSecao(ByVal sSecao As String, ByVal sArquivo As String)
+        DelSecao(sSecao, sArquivo)
+    End Sub
+
+End Class
+
+''' <summary>The settings file class under the name the customer screens declare it.</summary>
+Public Class VarInis
+    Inherits ClassINI
 End Class

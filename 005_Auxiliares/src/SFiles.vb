@@ -25,11 +25,27 @@ Public Class SFiles
         Loop
     End Function
 
-    ''' <summary>Writes sTexto at the stream's position in the program's text encoding.</summary>
-    Public Sub AddText(ByVal oArquivo As FileStream, ByVal sTexto As String)
+    ''' <summary>Writes sTexto at the stream's position in the program's text encoding; True once written.</summary>
+    Public Function AddText(ByVal oArquivo As FileStream, ByVal sTexto As String) As Boolean
         Dim aBytes() As Byte = System.Text.Encoding.Default.GetBytes("" & sTexto)
         oArquivo.Write(aBytes, 0, aBytes.Length)
         oArquivo.Flush()
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Reads the next line from the stream's position into sLinha, without its line break, in the
+    ''' program's text encoding; bFim turns True once the end of the file is reached.
+    ''' </summary>
+    Public Sub FGets(ByVal oArquivo As FileStream, ByRef sLinha As String, ByRef bFim As Boolean)
+        Dim lBytes As New List(Of Byte)
+        Dim iByte As Integer = oArquivo.ReadByte()
+        While iByte >= 0 AndAlso iByte <> 10
+            If iByte <> 13 Then lBytes.Add(CByte(iByte))
+            iByte = oArquivo.ReadByte()
+        End While
+        sLinha = System.Text.Encoding.Default.GetString(lBytes.ToArray)
+        bFim = (oArquivo.Position >= oArquivo.Length)
     End Sub
 
     ''' <summary>

@@ -12,6 +12,17 @@ Public Class SStrings
         Return """" & sTexto & """"
     End Function
 
+    ''' <summary>
+    ''' The digits of a CPF (11) as 000.000.000-00 or of a CNPJ (14) as 00.000.000/0000-00; any
+    ''' other text comes back as it is.
+    ''' </summary>
+    Public Function FormatCnpjCpf(ByVal sCnpjCpf As String) As String
+        sCnpjCpf = ("" & sCnpjCpf).Trim
+        If sCnpjCpf.Length = 11 AndAlso IsNumeric(sCnpjCpf) Then Return sCnpjCpf.Substring(0, 3) & "." & sCnpjCpf.Substring(3, 3) & "." & sCnpjCpf.Substring(6, 3) & "-" & sCnpjCpf.Substring(9, 2)
+        If sCnpjCpf.Length = 14 AndAlso IsNumeric(sCnpjCpf) Then Return sCnpjCpf.Substring(0, 2) & "." & sCnpjCpf.Substring(2, 3) & "." & sCnpjCpf.Substring(5, 3) & "/" & sCnpjCpf.Substring(8, 4) & "-" & sCnpjCpf.Substring(12, 2)
+        Return sCnpjCpf
+    End Function
+
     ''' <summary>The iPos-th piece (from 1) of sTexto cut at each sSeparador, or "" when there is none.</summary>
     Public Function RetString(ByVal sTexto As String, ByVal sSeparador As String, ByVal iPos As Integer) As String
         Dim aPartes() As String = Split("" & sTexto, sSeparador)

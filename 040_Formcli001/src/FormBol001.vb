@@ -90,7 +90,7 @@ Public Class FormBol001
                 Dim sMensagem As String = ""
                 ' Checks permission 505 for this user in the current company's store before
                 ' anything is changed.
-                If Permissao.Autoriza_Modulo_Funcao(505, sUser, Publicas.drEmpresa("COD_LOJA"), GenericCommand.GenericConnection, True, sMensagem, False) Then
+                If Permissao.Autoriza_Modulo_Funcao(505, sUser, Auxiliares.Publicas.drEmpresa("COD_LOJA"), GenericCommand.GenericConnection, True, sMensagem, False) Then
                     If MessageBox.Show("Confirma Quitação dos Títulos Selecionados ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information,
                                    MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
                         ' CommandText is reassigned for each checked row, so nothing carries over
@@ -101,7 +101,7 @@ Public Class FormBol001
 
                                 'comandos de atualizacao da venda relacionada ao titulo
                                 oComando.CommandText = ComandoTxt.Atualiza_Venda_Itens("A", Trim(BoletoDataGridView.Rows(i).Cells("cod_cliente").Value), "", Trim(BoletoDataGridView.Rows(i).Cells("nro_titulo").Value), oData.DToST(CDate(BoletoDataGridView.Rows(i).Cells("dta_geracao_titulo").Value), False),
-                                                                                       oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO"))) & " " & oData.DToHS(Date.Now()), "", "", sUser, Publicas.drEmpresa("COD_LOJA"))
+                                                                                       oData.DToS(CDate(Auxiliares.Publicas.drEmpresa("DTA_FATURAMENTO"))) & " " & oData.DToHS(Date.Now()), "", "", sUser, Auxiliares.Publicas.drEmpresa("COD_LOJA"))
 
 
                                 Try
@@ -115,7 +115,7 @@ Public Class FormBol001
                                     If SFuncoes.PegaVendaTitulo(Trim(BoletoDataGridView.Rows(i).Cells("nro_titulo").Value), Trim(BoletoDataGridView.Rows(i).Cells("cod_cliente").Value), dtVenda, True) Then
                                         For k As Integer = 0 To dtVenda.Rows.Count - 1
                                             sComando &= ComandoTxt.Atualiza_Venda_Itens("B", dtVenda.Rows(k)("COD_CLIENTE"), dtVenda.Rows(k)("COD_CONSUMIDOR"), "", "",
-                                                  Publicas.drEmpresa("DTA_FATURAMENTO"),
+                                                  Auxiliares.Publicas.drEmpresa("DTA_FATURAMENTO"),
                                                   dtVenda.Rows(k)("NRO_VENDA"), oData.DToST(CDate(dtVenda.Rows(k)("DTA_HRA_VENDA")), False),
                                                   sUser, dtVenda.Rows(k)("COD_LOJA"))
                                         Next
@@ -191,7 +191,7 @@ Public Class FormBol001
                     ' both carry valor_total, 06 is empty and 08 is fixed at 1. Commas are
                     ' stripped from formatted amounts, so "150,00" becomes "15000".
                     sinfoarq &= (("01=" & oData.DToS(CDate(BoletoDataGridView.Rows(i).Cells("dta_vencimento").Value))) & vbCrLf &
-                            ("02=" & oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO")))) & vbCrLf &
+                            ("02=" & oData.DToS(CDate(Auxiliares.Publicas.drEmpresa("DTA_FATURAMENTO")))) & vbCrLf &
                             ("03=" & oAux.FormatDec(BoletoDataGridView.Rows(i).Cells("valor_total").Value, 2, True).Replace(",", "")) & vbCrLf &
                             ("04=" & oAux.FormatDec(BoletoDataGridView.Rows(i).Cells("valor_desconto").Value, 2, True).Replace(",", "")) & vbCrLf &
                             ("05=" & oAux.FormatDec(BoletoDataGridView.Rows(i).Cells("valor_total").Value, 2, True).Replace(",", "")) & vbCrLf &

@@ -204,7 +204,7 @@ Partial Public Class FormCli001
         With oComando.Parameters
           .Clear()
           .AddWithValue("@CODPROMOCAO", Trim(PromocaoTextBox.Text))
-          .AddWithValue("@CODLOJA", publicas.drEmpresa("COD_LOJA"))
+          .AddWithValue("@CODLOJA", Auxiliares.Publicas.drEmpresa("COD_LOJA"))
         End With
 
         If _oAdo.GenericReadSql(dtPromocao, oComando, "") AndAlso dtPromocao.Rows.Count > 0 Then
@@ -245,19 +245,19 @@ Partial Public Class FormCli001
         ' The length counts every character of the trimmed text, punctuation included. Up to 11
         ' characters is taken as CPF.
         If CnpjCpfTextBox.Text.Trim.Count() <= 11 Then   'CPF
-          clsEnum.SetSelectedValue(Of clsEnumeradores.enumindIEDest)(ComboBoxFlagindIEDest, clsEnumeradores.enumindIEDest.Não_Contribuinte)
+          clsEnum.SetSelectedValue(Of clsEnumeradores.enumindIEDest)(ComboBoxFlagindIEDest, clsEnumeradores.enumindIEDest.NFeNaoContribuinteISENTO)
 
         Else
           ' An empty IE, or one containing "isento" in any case, makes the client non-contributor
           ' when its state is in sUFsContribIsentos, and exempt contributor otherwise.
           If InscricaoTextBox.Text.Trim = "" OrElse InscricaoTextBox.Text.Trim.IndexOf("isento", StringComparison.InvariantCultureIgnoreCase) > -1 Then
-            If publicas.objSTR.InList(sUFSigla, sUFsContribIsentos, ";") Then
-              clsEnum.SetSelectedValue(Of clsEnumeradores.enumindIEDest)(ComboBoxFlagindIEDest, clsEnumeradores.enumindIEDest.Não_Contribuinte)
+            If Auxiliares.Publicas.objSTR.InList(sUFSigla, sUFsContribIsentos, ";") Then
+              clsEnum.SetSelectedValue(Of clsEnumeradores.enumindIEDest)(ComboBoxFlagindIEDest, clsEnumeradores.enumindIEDest.NFeNaoContribuinteISENTO)
             Else
-              clsEnum.SetSelectedValue(Of clsEnumeradores.enumindIEDest)(ComboBoxFlagindIEDest, clsEnumeradores.enumindIEDest.Contribuinte_Isento)
+              clsEnum.SetSelectedValue(Of clsEnumeradores.enumindIEDest)(ComboBoxFlagindIEDest, clsEnumeradores.enumindIEDest.NFeContribuinteISENTO)
             End If
           Else
-            clsEnum.SetSelectedValue(Of clsEnumeradores.enumindIEDest)(ComboBoxFlagindIEDest, clsEnumeradores.enumindIEDest.Contribuinte_ICMS)
+            clsEnum.SetSelectedValue(Of clsEnumeradores.enumindIEDest)(ComboBoxFlagindIEDest, clsEnumeradores.enumindIEDest.NFeContribuinteICMS)
 
           End If
         End If
@@ -325,12 +325,12 @@ ComboBoxCondicao.KeyDown, InscricaoTextBox.KeyDown, ComboBoxFlagindIEDest.KeyDow
                 If drpesquisar Is Nothing OrElse drpesquisar IsNot Nothing AndAlso CepTextBox.Text <> drpesquisar("NRO_CEP").ToString Then
                   If CepTextBox.Text.Trim <> String.Empty Then
                     Try
-                      _strCep = publicas.objAUX.VerificaCep_API(Me, CepTextBox.Text.Trim)
+                      _strCep = Auxiliares.Publicas.objAUX.VerificaCep_API(Me, CepTextBox.Text.Trim)
 
                       ' The XML lookup is tried only when the API reports an error. Errors from
                       ' either lookup are ignored, and only fields still empty are filled.
                       If _strCep.sErro <> String.Empty Then
-                        _strCep = publicas.objAUX.VerificaCep_XML(Me, CepTextBox.Text.Trim)
+                        _strCep = Auxiliares.Publicas.objAUX.VerificaCep_XML(Me, CepTextBox.Text.Trim)
                       End If
 
                     Catch ex As Exception
@@ -338,16 +338,16 @@ ComboBoxCondicao.KeyDown, InscricaoTextBox.KeyDown, ComboBoxFlagindIEDest.KeyDow
                     If Not _strCep.sCep Is Nothing AndAlso _strCep.sCep <> String.Empty Then
 
                       If EnderecoTextBox.Text.Trim = String.Empty Then
-                        EnderecoTextBox.Text = publicas.objSTR.PadL(_strCep.sRua, 50, " "c).Trim
+                        EnderecoTextBox.Text = Auxiliares.Publicas.objSTR.PadL(_strCep.sRua, 50, " "c).Trim
                       End If
                       If CidadeTextBox.Text.Trim = String.Empty Then
-                        CidadeTextBox.Text = publicas.objSTR.PadL(_strCep.sCidade, 30, " "c).Trim
+                        CidadeTextBox.Text = Auxiliares.Publicas.objSTR.PadL(_strCep.sCidade, 30, " "c).Trim
                       End If
                       If EstadoComboBox.Text.Trim = String.Empty Then
                         EstadoComboBox.Text = ProPublicas.GetNomeTab(_strCep.sUf, "UF", String.Empty)
                       End If
                       If BairroTextBox.Text.Trim = String.Empty Then
-                        BairroTextBox.Text = publicas.objSTR.PadL(_strCep.sBairro, 25, " "c).Trim
+                        BairroTextBox.Text = Auxiliares.Publicas.objSTR.PadL(_strCep.sBairro, 25, " "c).Trim
                       End If
                     End If
                   End If

@@ -59,7 +59,7 @@ Partial Public Class FormCli001
                 DiasdeCarenciaLabel.Text = "Dias a Prazo"
                 DiasBackupTextBox.Text = "35"
                 'Cliente - PR-0065481
-                If cConvenio = "O" AndAlso Publicas.drEmpresa.Item("FLG_CODIGO_CLIENTE").ToString = "U" Then
+                If cConvenio = "O" AndAlso Auxiliares.Publicas.drEmpresa.Item("FLG_CODIGO_CLIENTE").ToString = "U" Then
                     CodigoTextBox.Enabled = True
                     CodigoTextBox.Focus()
                 Else
@@ -68,7 +68,7 @@ Partial Public Class FormCli001
                     sSql = "1"
                     'Pega nome da nova instancia
                     Configuracao(Me, "CLIENTE", "CODIGO INICIAL", sSql, ConfiguracaoEnum.Value, String.Empty, sCodLoja, TipoConexao.Principal, "RW")
-                    If Not Publicas.objAUX.TestNumeroInt(sSql) Then
+                    If Not Auxiliares.Publicas.objAUX.TestNumeroInt(sSql) Then
                         sSql = "1"
                     End If
                     ' The validated starting code is handed to ComandoTxt.Codigo_Cliente, so the

@@ -100,30 +100,30 @@ Partial Public Class FormCli001
             ' The blank state entry is added before FillCombo, while the other lists get their
             ' blank after the loaded items.
             EstadoComboBox.Items.Add(String.Empty)
-            FillCombo(EstadoComboBox, "UF")
+            Diversos.FillCombo(EstadoComboBox, "UF")
 
-            FillCombo(GrupoComboBox, "GRUPO")
+            Diversos.FillCombo(GrupoComboBox, "GRUPO")
             ' "ADICIONAR..." and a blank are appended after the loaded items, so they come last in
             ' the list.
             GrupoComboBox.Items.Add("ADICIONAR...")
             GrupoComboBox.Items.Add(String.Empty)
 
-            FillCombo(SetorComboBox, "SETOR")
+            Diversos.FillCombo(SetorComboBox, "SETOR")
             SetorComboBox.Items.Add("ADICIONAR...")
             SetorComboBox.Items.Add(String.Empty)
 
-            FillCombo(TipoDocumentoComboBox, "DOCUMENTO")
+            Diversos.FillCombo(TipoDocumentoComboBox, "DOCUMENTO")
             TipoDocumentoComboBox.Items.Add("ADICIONAR...")
             TipoDocumentoComboBox.Items.Add(String.Empty)
 
-            FillCombo(TipoClienteComboBox, "CLIENTE")
+            Diversos.FillCombo(TipoClienteComboBox, "CLIENTE")
 
 
-            FillCombo(TipoContatoComboBox, "CONTATO")
+            Diversos.FillCombo(TipoContatoComboBox, "CONTATO")
             TipoContatoComboBox.Items.Add("ADICIONAR...")
             TipoContatoComboBox.Items.Add(String.Empty)
 
-            FillCombo(SobreComboBox, "SOBRE")
+            Diversos.FillCombo(SobreComboBox, "SOBRE")
             ' Index 2 is the third item, so this default applies only when at least three items
             ' exist.
             If SobreComboBox.Items.Count > 2 Then

@@ -62,7 +62,7 @@ Partial Public Class FormCli001
             DiasBackupTextBox.Text = String.Empty
 
             If Trim(sL) <> String.Empty Then
-                If Publicas.objAUX.TestNumero(sL) = True Then
+                If Auxiliares.Publicas.objAUX.TestNumero(sL) = True Then
                     DiasdeCarenciaTextBox.Text = sL
                 Else
                     DiasdeCarenciaTextBox.Text = String.Empty
@@ -280,7 +280,7 @@ Partial Public Class FormCli001
                 ' empty value set by LimpaForm.
                 If Not String.Equals(.Item("COD_FABRICANTE").ToString, String.Empty) Then
 
-                    TransportadorTextBox.Text = GetNomeTab(.Item("COD_FABRICANTE"), "TRANSPORTADOR", "")
+                    TransportadorTextBox.Text = Diversos.GetNomeTab(.Item("COD_FABRICANTE"), "TRANSPORTADOR", "")
 
                 End If
 
@@ -294,7 +294,7 @@ Partial Public Class FormCli001
 
                 Else
 
-                    clsEnum.SetSelectedValue(Of enumindIEDest)(ComboBoxFlagindIEDest, enumindIEDest.ND)
+                    clsEnum.SetSelectedValue(Of enumindIEDest)(ComboBoxFlagindIEDest, enumindIEDest.NaoInformado)
 
                 End If
 

@@ -47,15 +47,15 @@ Partial Public Class FormCli001
                     .AddWithValue("@COMPL", IIf(ComplementoTextBox.Text = String.Empty, DBNull.Value, ComplementoTextBox.Text.Replace("'", "")))
                     .AddWithValue("@BAIR", IIf(BairroTextBox.Text = String.Empty, DBNull.Value, BairroTextBox.Text.Replace("'", "")))
                     .AddWithValue("@MUN", IIf(CidadeTextBox.Text = String.Empty, DBNull.Value, CidadeTextBox.Text.Replace("'", "")))
-                    .AddWithValue("@ESTADO", GetCodTab(EstadoComboBox.Text, "UF", DBNull.Value))
+                    .AddWithValue("@ESTADO", TorneRia.Diversos.GetCodTab(EstadoComboBox.Text, "UF", DBNull.Value))
                     .AddWithValue("@PA", sPais)
                     .AddWithValue("@INCLUSAO", oData.DToS(Date.Now))
                     .AddWithValue("@ESTADUAL", IIf(InscricaoTextBox.Text = String.Empty, DBNull.Value, InscricaoTextBox.Text))
-                    .AddWithValue("@TIPODOCUMENTO", GetCodTab(TipoDocumentoComboBox.Text, "DOCUMENTO", DBNull.Value))
+                    .AddWithValue("@TIPODOCUMENTO", TorneRia.Diversos.GetCodTab(TipoDocumentoComboBox.Text, "DOCUMENTO", DBNull.Value))
                     .AddWithValue("@DOCUMENTO", IIf(DocumentoTextBox.Text = String.Empty, DBNull.Value, DocumentoTextBox.Text))
-                    .AddWithValue("@GRUPO", GetCodTab(GrupoComboBox.Text, "GRUPO", DBNull.Value))
-                    .AddWithValue("@SETOR", GetCodTab(SetorComboBox.Text, "SETOR", DBNull.Value))
-                    .AddWithValue("@TIPOCLIENTE", GetCodTab(TipoClienteComboBox.Text, "CLIENTE", DBNull.Value))
+                    .AddWithValue("@GRUPO", TorneRia.Diversos.GetCodTab(GrupoComboBox.Text, "GRUPO", DBNull.Value))
+                    .AddWithValue("@SETOR", TorneRia.Diversos.GetCodTab(SetorComboBox.Text, "SETOR", DBNull.Value))
+                    .AddWithValue("@TIPOCLIENTE", TorneRia.Diversos.GetCodTab(TipoClienteComboBox.Text, "CLIENTE", DBNull.Value))
                     .AddWithValue("@STATUS", IIf(BloqueadoCheckBox.Checked, "B", "A"))
                     strData = VencimentoMaskedTextBox.Text
                     ' Strips the mask's "/" and "\" literals, so a mask with nothing typed is
@@ -70,7 +70,7 @@ Partial Public Class FormCli001
                     .AddWithValue("@CARENCIA", IIf(DiasdeCarenciaTextBox.Text = String.Empty, DBNull.Value, Val(DiasdeCarenciaTextBox.Text)))
                     .AddWithValue("@FATURA", IIf(FaturaMaskedTextBox.Text = String.Empty, DBNull.Value, Val(FaturaMaskedTextBox.Text)))
                     .AddWithValue("@DESC", IIf(DescontoMaskedTextBox.Text = String.Empty, DBNull.Value, Decimal.Parse(DescontoMaskedTextBox.Text)))
-                    .AddWithValue("@TIPODESCONTO", GetCodTab(SobreComboBox.Text, "SOBRE", DBNull.Value))
+                    .AddWithValue("@TIPODESCONTO", TorneRia.Diversos.GetCodTab(SobreComboBox.Text, "SOBRE", DBNull.Value))
                     .AddWithValue("@TESTE", IIf(LimitadorLabel.Text = "N", "N", Trim(LimitadorLabel.Text)))
                     .AddWithValue("@PROMO", IIf(Trim(PromocaoTextBox.Text) = String.Empty, DBNull.Value, Trim(PromocaoTextBox.Text)))
                     ' Stores the answer already kept in msgSobr; only Yes maps to "S".
@@ -140,7 +140,7 @@ Partial Public Class FormCli001
 
                     .AddWithValue("@CODPBM", DBNull.Value)
                     .AddWithValue("@FLGPBM", "N")
-                    .AddWithValue("@CODFABRICANTE", GetCodTab(TransportadorTextBox.Text, "TRANSPORTADOR", DBNull.Value))
+                    .AddWithValue("@CODFABRICANTE", TorneRia.Diversos.GetCodTab(TransportadorTextBox.Text, "TRANSPORTADOR", DBNull.Value))
                     .AddWithValue("@CODSUFRAMA", Trim(SuframaTextBox.Text))
                     ' If evaluates only the chosen branch. DirectCast gives both branches the
                     ' Object type so NULL can be returned. Non-blank text is split on " - " by
@@ -166,7 +166,7 @@ Partial Public Class FormCli001
                     .AddWithValue("@PA", sPais)
                     .AddWithValue("@INCLUSAO", oData.DToST(Date.Now, False))
                     .AddWithValue("@ESTADUAL", DBNull.Value)
-                    .AddWithValue("@TIPODOCUMENTO", GetCodTab(TipoDocumentoComboBox.Text, "DOCUMENTO", DBNull.Value))
+                    .AddWithValue("@TIPODOCUMENTO", TorneRia.Diversos.GetCodTab(TipoDocumentoComboBox.Text, "DOCUMENTO", DBNull.Value))
                     .AddWithValue("@DOCUMENTO", IIf(DocumentoTextBox.Text = String.Empty, DBNull.Value, DocumentoTextBox.Text))
                     .AddWithValue("@GRUPO", DBNull.Value)
                     .AddWithValue("@SETOR", DBNull.Value)

@@ -141,7 +141,7 @@ Public Class FormLCli001
         ' 300 ms.
         Try
             Timer1.Enabled = False
-            Call Publicas.objAUX.WinTop000(Me.Handle)
+            Call Auxiliares.Publicas.objAUX.WinTop000(Me.Handle)
         Catch
             Timer1.Enabled = True
         End Try

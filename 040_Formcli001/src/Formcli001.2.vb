@@ -32,7 +32,7 @@ Partial Public Class FormCli001
     Dim frmCliente As New FormCliente
     Dim frmTab As New FormTab001.AlterForm
     Private _frmCep As New Almevik.FormCep001
-    Dim sCdUser As String = String.Empty
+    Public sCdUser As String = String.Empty
     Dim sNomeIden As String = String.Empty
     Dim sHandle As String = String.Empty
     Dim sUFsContribIsentos As String = String.Empty

@@ -18,28 +18,6 @@ Partial Public Class Formimprime
 #Region "Declarações"
 #Region "Variáveis"
 
-    Dim sAuxItens As String
-    Dim sImp As String
-    Dim sPath As String
-    Dim sLinha As String
-    Dim sTotalGeral As String
-    Dim sItensGeral As String
-    Dim _sCodLoja As String
-    Dim iAuxCount As Int32
-    Dim x As Int32
-
-    Private dtTababc As DataTable
-    Private dtOffline As DataTable
-    Public drDepe As DataRow()
-
-
-    Dim oComando As GenericCommand
-
-    Private _frmDia As Formdia003
-    Private arrSelCon As ArrayList
-    Private _frmSel As Sel001.FrmSel001
-    Public Shared datafinal As String
-    Public Shared dias As Integer
 
 #End Region        '' Variaves Globais
 #Region "Methodos"   '' Methodos Globais

@@ -10,14 +10,6 @@ Imports System.IO
 Partial Public Class Formimprime
     Inherits System.Windows.Forms.Form
 
-    Dim sPesPro As String
-    Dim sCodCli As String
-    Public sDep As String
-    Dim iLinha As Integer
-    Dim i As Integer
-    Dim dDias As Decimal
-    Dim dValor As Decimal
-    Private oJuros As Juros
 
     ''' <summary>
     ''' Builds an empty table with a "Loja_Qui" column followed by one column per COD_LOJA. When the

@@ -15,8 +15,6 @@ Imports FormTab001
 Partial Public Class Formimprime
     Inherits System.Windows.Forms.Form
 
-    Private sRelatorio As String
-    Public drCliente As DataRow
 
     ' obejeto ADO
 

@@ -4,10 +4,6 @@ Imports Conexao.Conexao
 Partial Public Class Formimprime
     Inherits System.Windows.Forms.Form
 
-    Dim sDscCli As String
-
-    Public bVenci As Boolean
-    Public bImpri As Boolean
     ''' <summary>
     ''' COMANDO CLI008 ENVIA UM INT COM INDICE DE 0 A N DO DATAROW COM DADOS DE INCIO AO FIM NA ORDEM DECRESCELNTE DE TOTAL
     ''' RETORNAR VALOR_ABC QTD_ITENS_ABC = DADOS NORMAIS DO SQL

@@ -13,7 +13,6 @@ Imports Microsoft.Reporting.WinForms
 Partial Public Class Formimprime
     Inherits Form
 
-    Private sNomPro As String
 
     ''' Objetivo.....: Imprimir no arquivo TXT o Relatorio dos Clientes com o telefone, nome fantasia.
     Private Sub RelCli009T(ByRef slinha As String, ByRef y As Integer, ByRef x As Integer, ByRef i As Integer, ByRef sfile As IO.Stream, ByRef espec As Integer)
@@ -310,7 +309,7 @@ Partial Public Class Formimprime
 
             Else
                 'para imprimir devolucao no ultimo registro
-                oCmd.CommandText = RelCli009()
+                oCmd.CommandText = ComandoTxt.RelCli009()
 
                 With oCmd.Parameters
 

@@ -65,7 +65,7 @@ Partial Public Class Formimprime
                     sPath = CurDir() & "\" & "GER206" & FormCli001.sUser & ".TXT"
                     sImp = "GER206"
                     oSfile.CriarArquivo(path, sfile, 5000)
-                    slinha = "CAB=" & objSTR.PadR("SISTEMA WELSAREL", 68, " ") & "Data da Geração " & ods.DToC(drEmpresa("DTA_FATURAMENTO")) & " " & ods.DToH(Date.Now)
+                    slinha = "CAB=" & objSTR.PadR("SISTEMA WELSAREL", 68, " ") & "Data da Geração " & ods.DToC(drEmpresa("DTA_FATURAMENTO")) & " " & ods.DToHS(Date.Now)
                     oSfile.AddText(sfile, slinha & vbCrLf)
                     slinha = "CAB=" & "RELATÓRIO QUITAÇÃO DIÁRIA                 >Ger206<                  Posição: " & DataDe & " a " & DataAte
                     oSfile.AddText(sfile, slinha & vbCrLf)

@@ -221,21 +221,6 @@ Partial Public Class Formimprime
 
     End Sub
 
-    ''' <summary>
-    ''' This holds the parts of one balance calculation. Fields that are never assigned stay at 0.
-    ''' </summary>
-    Private Structure vlrStruct
-        Dim dCompra As Decimal,
-            dSaldo As Decimal,
-            dTitulo As Decimal,
-            dTotal As Decimal,
-            dDesc As Decimal,
-            dDescPc As Decimal,
-            dAcrescPc As Decimal,
-            dAcresc As Decimal,
-            dEncargo As Decimal
-    End Structure
-
     Function AtualizaValores(ByRef saldo As String, Optional ByVal cliente As DataRow = Nothing) As Boolean
         Try
 
@@ -380,15 +365,15 @@ Partial Public Class Formimprime
             ' of the current balance. For example, 0.1 a day for 10 days is 1, and 1/100 of 500.00
             ' gives 5.00 interest. Each step is passed through vbNetTrunca to 2 places before the
             ' next step uses it.
-            dVlrLiquido = Auxiliares.Publicas.objAUX.vbNetTrunca((dVlrLiquido / 100) * dSaldoAtual, 2)
+            dVlrLiquido = Auxiliares.Publicas.objAUX.Trunca((dVlrLiquido / 100) * dSaldoAtual, 2)
 
-            objvlr.dAcresc = Auxiliares.Publicas.objAUX.vbNetTrunca(dSaldoAtual * (objvlr.dAcrescPc / 100), 2)
+            objvlr.dAcresc = Auxiliares.Publicas.objAUX.Trunca(dSaldoAtual * (objvlr.dAcrescPc / 100), 2)
 
             ' The discount percent applies only to the interest plus the surcharge, never to the
             ' balance itself.
-            objvlr.dDesc = Auxiliares.Publicas.objAUX.vbNetTrunca(((dVlrLiquido + objvlr.dAcresc) * (objvlr.dDescPc / 100)), 2)
+            objvlr.dDesc = Auxiliares.Publicas.objAUX.Trunca(((dVlrLiquido + objvlr.dAcresc) * (objvlr.dDescPc / 100)), 2)
 
-            objvlr.dTotal = Auxiliares.Publicas.objAUX.vbNetTrunca(((dVlrLiquido + objvlr.dAcresc) - objvlr.dDesc), 2)
+            objvlr.dTotal = Auxiliares.Publicas.objAUX.Trunca(((dVlrLiquido + objvlr.dAcresc) - objvlr.dDesc), 2)
 
             ' The result is balance + (interest + surcharge - discount) + titulo - desconto. For
             ' example, 500.00 + 5.00 + 20.00 - 10.00 gives 515.00 when no surcharge or discount
