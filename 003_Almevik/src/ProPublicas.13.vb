@@ -491,6 +491,14 @@ Sai:
         BD = Apotheke
         TEXTO_ESTATICO = Apotheke
         PATHs = Apotheke
+        ' The customer register (040) reads its settings under these names
+        Value = Apotheke
+        Loja_String = Apotheke
+        Machine_String = Apotheke
+        User_String = Apotheke
+        Configuracao = Apotheke
+        ConfigWindows = Apotheke
+        INT = Apotheke
 
     End Enum
 
@@ -541,6 +549,7 @@ Sai:
         funcSAI
         funcTAB
         func999
+        funcNULL
     End Enum
 
     Public Structure Calrelia
