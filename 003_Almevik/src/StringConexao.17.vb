@@ -615,7 +615,7 @@ Partial Public Class StringConexao
                    " TB_FABRICANTE.DSC_PEDIDO_PROGRAMA, " & vbCrLf & _
                    " TB_FABRICANTE.DSC_PEDIDO_ENVIAR, " & vbCrLf & _
                    " TB_FABRICANTE.DSC_PEDIDO_RECEBER, " & vbCrLf & _
-                   " TB_ARQUIVO_EMAIL.COD_FABRICANTE, " & vbCrLf & _
+                   " TB_FABRICANTE.COD_FABRICANTE, " & vbCrLf & _
                    " TB_ARQUIVO_EMAIL.DSC_ARQUIVO_EMAIL, " & vbCrLf & _
                    " TB_ARQUIVO_EMAIL.DSC_DESTINATARIO_EMAIL, " & vbCrLf & _
                    " TB_ARQUIVO_EMAIL.SMTP_ARQUIVO_EMAIL, " & vbCrLf & _

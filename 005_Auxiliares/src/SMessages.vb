@@ -10,7 +10,7 @@ Public Class SMessages
                              Optional ByVal eAlinhamento As ContentAlignment = ContentAlignment.MiddleLeft) As DialogResult
         Dim aRetornos() As String = ("" & sRetornos).Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
         Dim aBotoes() As String = ("" & sBotoes).Split(";"c)
-        Using oForm As New Form, oPainel As New FlowLayoutPanel, oTexto As New Label
+        Using oForm As New FormMessage, oPainel As New FlowLayoutPanel, oTexto As New Label
             oForm.Text = sTitulo
             oForm.FormBorderStyle = FormBorderStyle.FixedDialog
             oForm.StartPosition = If(oTela Is Nothing, FormStartPosition.CenterScreen, FormStartPosition.CenterParent)
@@ -67,4 +67,9 @@ Public Class SMessages
         Return MessageBox.Show(sMensagem, "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
     End Function
 
+End Class
+
+''' <summary>The window SMessages.SvMsgBox shows its message and captioned buttons in.</summary>
+Public Class FormMessage
+    Inherits Form
 End Class
