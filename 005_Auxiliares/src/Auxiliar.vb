@@ -26,6 +26,7 @@ Public Class Auxiliar
         ' The store's own database, as the reports name it.
         Comercial = Local
         SqlServer = Local
+        Sql = Local
         ' The store's settings database, as the supplier register reads it.
         Regional = Local
         Coringa = Local

@@ -56,37 +56,34 @@ namespace clseCommerce
         }
 
         /// <summary>Reads the store's active platforms into Ativos; true when there is at least one.</summary>
-        public bool Ativo
+        public bool Ativo()
         {
-            get
+            Ativos = new List<eCommerceAtivos>();
+            try
             {
-                Ativos = new List<eCommerceAtivos>();
-                try
+                if (clsPublicas.ConectarBancoDados(this, ConectarEm))
                 {
-                    if (clsPublicas.ConectarBancoDados(this, ConectarEm))
-                    {
-                        bool bLocal = ConectarEm == Auxiliar.TipoConexao.Local || clsPublicas._bMesmoBco;
-                        GenericCommand oComando = bLocal ? clsPublicas._oComandoLocal : clsPublicas._oComandoNuvem;
-                        GenericSql oAdo = bLocal ? clsPublicas._oAdoLocal : clsPublicas._oAdoNuvem;
-                        DataTable dtDados = null;
-                        Exception oErro = null;
-                        oComando.Parameters.Clear();
-                        oComando.CommandText = StringConexao.SelecteCommerceConfig("S;");
-                        oComando.Parameters.AddWithValue("@codloja", ProPublicas.sCodLoja);
-                        oComando.Parameters.AddWithValue("@statusecommerce", "A");
-                        if (oAdo.GenericReadSql(ref dtDados, oComando, "TB_ECOMMERCE_CONFIG", ref oErro, true) && dtDados != null)
-                            foreach (DataRow dr in dtDados.Rows)
-                                Ativos.Add(new eCommerceAtivos(dr["COD_ECOMMERCE"].ToString().Trim(), dr["DSC_ECOMMERCE"].ToString().Trim(), dr["STATUS_ECOMMERCE"].ToString().Trim()));
-                        if (oErro != null)
-                            throw oErro;
-                    }
+                    bool bLocal = ConectarEm == Auxiliar.TipoConexao.Local || clsPublicas._bMesmoBco;
+                    GenericCommand oComando = bLocal ? clsPublicas._oComandoLocal : clsPublicas._oComandoNuvem;
+                    GenericSql oAdo = bLocal ? clsPublicas._oAdoLocal : clsPublicas._oAdoNuvem;
+                    DataTable dtDados = null;
+                    Exception oErro = null;
+                    oComando.Parameters.Clear();
+                    oComando.CommandText = StringConexao.SelecteCommerceConfig("S;");
+                    oComando.Parameters.AddWithValue("@codloja", ProPublicas.sCodLoja);
+                    oComando.Parameters.AddWithValue("@statusecommerce", "A");
+                    if (oAdo.GenericReadSql(ref dtDados, oComando, "TB_ECOMMERCE_CONFIG", ref oErro, true) && dtDados != null)
+                        foreach (DataRow dr in dtDados.Rows)
+                            Ativos.Add(new eCommerceAtivos(dr["COD_ECOMMERCE"].ToString().Trim(), dr["DSC_ECOMMERCE"].ToString().Trim(), dr["STATUS_ECOMMERCE"].ToString().Trim()));
+                    if (oErro != null)
+                        throw oErro;
                 }
-                finally
-                {
-                    clsPublicas.DesconectarBancoDados(ConectarEm);
-                }
-                return Ativos.Count > 0;
             }
+            finally
+            {
+                clsPublicas.DesconectarBancoDados(ConectarEm);
+            }
+            return Ativos.Count > 0;
         }
 
         /// <summary>Opens the settings screen of the active platforms.</summary>

@@ -259,9 +259,9 @@ Partial Public Class FormPrm001
                                             ' the typed one. Columns 11 and 12 both receive the
                                             ' final price.
                                             decValtot = (.Cells(7).Value * decPerc) / 100
-                                            decValFinal = Convert.ToDecimal(objAUX.Arredondar(CStr(.Cells(7).Value + decValtot), 3, False).ToString)
+                                            decValFinal = Convert.ToDecimal(objAUX.FormatDec(CStr(.Cells(7).Value + decValtot), 3, False).ToString)
                                             decValtot = ((decValFinal - .Cells(7).Value) / .Cells(7).Value) * 100
-                                            .Cells(10).Value = Convert.ToDecimal(objAUX.Arredondar(decValtot.ToString, 3, False))
+                                            .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec(decValtot.ToString, 3, False))
                                             .Cells(11).Value = decValFinal
                                             .Cells(12).Value = .Cells(11).Value
                                         End With

@@ -213,7 +213,7 @@ Partial Public Class FormPrm001
                         AlterarVisualGrid(sTipoTabela)
                         PesquisaProduto()
                     End If
-                    HabilitaLinha(LinhaRadioButton.Checked)
+                    HabilitaLinha(LinhaRadioButton.Checked, False)
                     ' The grid is left disabled after loading; the add paths enable it only while
                     ' they insert rows.
                     ProdutoDataGridView.Enabled = False
@@ -231,7 +231,7 @@ Partial Public Class FormPrm001
                     Select Case MessageBox.Show("Inclui  Nova Tabela ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                         Case Windows.Forms.DialogResult.Yes
                             ProdutoDataGridView.Columns.Clear()
-                            IniciarTela()
+                            IniciarTela(False)
                             _bAddTab = True
                             ' When the selection returns Nothing no rows are added, yet the
                             ' function still goes on to Habilita below.
@@ -475,7 +475,7 @@ Partial Public Class FormPrm001
                         ' the code even if adding the row fails; it is empty if reading the code
                         ' itself fails.
                         CodProd = dr("cod_produto").ToString.Trim
-                        PreencheProduto(dr)
+                        PreencheProduto(dr, True)
 
                     Catch ex As Exception
 

@@ -275,7 +275,7 @@ Partial Public Class FormPrm001
         If sdelet <> String.Empty Then
           Registra_Ocor("Os Produtos Deletado da Promoção " & Tabela1TextBox.Text & " São : " & sdelet,
                         objDATA.DToST(CDate(drEmpresa("DTA_FATURAMENTO")), False), sCodLoja, "M",
-                        Tabela1TextBox.Text, sUser, Nothing)
+                        Tabela1TextBox.Text, Almevik.ProPublicas.sUser, Nothing)
         End If
       End If
     Catch ex As Exception

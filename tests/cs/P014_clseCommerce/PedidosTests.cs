@@ -78,7 +78,7 @@ namespace Tests.P014
         /// <summary>NAPP's settings as its settings screen writes them, and the store's active platforms read back.</summary>
         void Configurar(string sToken, string sVendedor)
         {
-            Assert.True(oeCommerce.Ativo);
+            Assert.True(oeCommerce.Ativo());
             int i = oeCommerce.DadosConfiguracao(Publicas.enumeCommerce.NAPP, "R");
             Assert.True(i >= 0);
             oeCommerce.Ativos[i].URL = "http://127.0.0.1:" + iPorta + "/v2/";
@@ -87,7 +87,7 @@ namespace Tests.P014
             oeCommerce.Ativos[i].ContatoPadrao = "1";
             oeCommerce.Ativos[i].Venda = true;
             oeCommerce.DadosConfiguracao(Publicas.enumeCommerce.NAPP, "W");
-            Assert.True(oeCommerce.Ativo);
+            Assert.True(oeCommerce.Ativo());
         }
 
         /// <summary>An order as NAPP's order detail gives it: each item is (EAN, quantity, unit price).</summary>
@@ -262,7 +262,7 @@ namespace Tests.P014
         {
             Executa("UPDATE TB_ECOMMERCE_CONFIG SET STATUS_ECOMMERCE = 'I' WHERE COD_LOJA = '0001'");
 
-            Assert.False(oeCommerce.Ativo);
+            Assert.False(oeCommerce.Ativo());
             Assert.Empty(oeCommerce.Ativos);
         }
 
