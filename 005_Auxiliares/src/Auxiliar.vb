@@ -287,6 +287,14 @@ Public Class Auxiliar
     End Function
 
     ''' <summary>
+    ''' sTexto without accents, keeping only printable ASCII characters other than those XML reserves
+    ''' (&amp; &lt; &gt; &quot; ').
+    ''' </summary>
+    Public Function TiraCaracter(ByVal sTexto As String) As String
+        Return New String(TiraAcento("" & sTexto).Where(Function(c) c >= " "c AndAlso c <= "~"c AndAlso "&<>""'".IndexOf(c) < 0).ToArray)
+    End Function
+
+    ''' <summary>
     ''' True when sCodigo is a GTIN (EAN-8, UPC-12, EAN-13 or GTIN-14): digits only, of one of those
     ''' lengths, ending in the modulo-10 check digit (weights 3 and 1 from the right).
     ''' </summary>

@@ -510,7 +510,7 @@ Public Class FormKit001
                         _oMsg.Show(Me)
                         _oMsg.lblMSG.Refresh()
                         _oMsg.Refresh()
-                        _oComando.CommandText = Almevik.StringConexao.RecProduto(ProPublicas.sCodLoja, ProdutoTextBox.Text, False)
+                        _oComando.CommandText = Almevik.StringConexao.RecProduto(ProPublicas.sCodLoja, ProdutoTextBox.Text, False, String.Empty, String.Empty, String.Empty)
                         ' The command object is shared with the kit queries, so parameters left by
                         ' an earlier call are removed.
                         _oComando.Parameters.Clear()

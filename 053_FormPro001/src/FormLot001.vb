@@ -70,9 +70,9 @@ Public Class FormLot001
                         _oComando.CommandText = vSql
                         If Not _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True) Then
                             MessageBox.Show("Não Foi Possivel Alterar Lote !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                            Registra_Ocor("Não Foi Possivel Alterar Lote : " & vbNewLine & vSql, vHistorico, sCodLoja, "P", Trim(sCodProd), sUser, Nothing)
+                            Registra_Ocor("Não Foi Possivel Alterar Lote : " & vbNewLine & vSql, vHistorico, sCodLoja, "P", Trim(sCodProd), Almevik.ProPublicas.sUser, Nothing)
                         Else
-                            Registra_Ocor("Alterou Lote: " & vbNewLine & vSql, vHistorico, sCodLoja, "P", Trim(sCodProd), sUser, Nothing)
+                            Registra_Ocor("Alterou Lote: " & vbNewLine & vSql, vHistorico, sCodLoja, "P", Trim(sCodProd), Almevik.ProPublicas.sUser, Nothing)
                         End If
                     End If
                 End If

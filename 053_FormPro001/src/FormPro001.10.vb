@@ -1,4 +1,4 @@
-Imports ZenreRa.TFuncEvents
+Imports Auxiliares.FormatVal
 Imports System.Data.SqlClient
 Imports System.ServiceModel
 Imports System.ServiceModel.Description

@@ -263,7 +263,7 @@ Partial Public Class FormPro001
         Dim _oDt As New DataTable
         Try
             VerLote = False
-            _oComando.CommandText = Verifica_Lote()
+            _oComando.CommandText = CommandProduto.Verifica_Lote()
             With _oComando.Parameters
                 ' The command object is shared by the form, so parameters from any earlier use are
                 ' cleared before these are added.

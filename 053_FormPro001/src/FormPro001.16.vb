@@ -253,7 +253,7 @@ Partial Public Class FormPro001
                         _frmCadtab.bProduto = True
                         _frmCadtab.sCad = "ATRIBUTO_1"
                         _frmCadtab.ShowDialog()
-                        FillCombo(Atributo1ComboBox, "ATRIBUTO1", False, "", Nothing)
+                        ProPublicas.FillCombo(Atributo1ComboBox, "ATRIBUTO1", False, "", Nothing)
                         ' The sentinel is appended after the refill so it stays as the last item.
                         Atributo1ComboBox.Items.Add("ADICIONAR...")
                         ' An empty description leaves the combo text unchanged.
@@ -281,7 +281,7 @@ Partial Public Class FormPro001
                         _frmCadtab.bProduto = True
                         _frmCadtab.sCad = "ATRIBUTO_2"
                         _frmCadtab.ShowDialog()
-                        FillCombo(Atributo2ComboBox, "ATRIBUTO2", False, "", Nothing)
+                        ProPublicas.FillCombo(Atributo2ComboBox, "ATRIBUTO2", False, "", Nothing)
                         Atributo2ComboBox.Items.Add("ADICIONAR...")
                         If _frmCadtab.sDescricao <> String.Empty Then
                             Atributo2ComboBox.Text = _frmCadtab.sDescricao

@@ -230,16 +230,16 @@ Partial Public Class FormPro001
                     ' All four unit combos read the same "MEDIDA" list, so a unit added from any
                     ' one of them is reloaded into every one.
                     If xAltera Then
-                        FillCombo(AlturaComboBox, "MEDIDA", False, "", Nothing)
+                        Almevik.ProPublicas.FillCombo(AlturaComboBox, "MEDIDA", False, "", Nothing)
                         ' "ADICIONAR..." is added after each FillCombo call so the add option
                         ' follows the loaded units. Choosing it and pressing Enter opens the
                         ' lookup dialog.
                         AlturaComboBox.Items.Add("ADICIONAR...")
-                        FillCombo(LarguraComboBox, "MEDIDA", False, "", Nothing)
+                        Almevik.ProPublicas.FillCombo(LarguraComboBox, "MEDIDA", False, "", Nothing)
                         LarguraComboBox.Items.Add("ADICIONAR...")
-                        FillCombo(ComplComboBox, "MEDIDA", False, "", Nothing)
+                        Almevik.ProPublicas.FillCombo(ComplComboBox, "MEDIDA", False, "", Nothing)
                         ComplComboBox.Items.Add("ADICIONAR...")
-                        FillCombo(ComprimentoComboBox, "MEDIDA", False, "", Nothing)
+                        Almevik.ProPublicas.FillCombo(ComprimentoComboBox, "MEDIDA", False, "", Nothing)
                         ComprimentoComboBox.Items.Add("ADICIONAR...")
 
                     End If
@@ -294,7 +294,7 @@ Partial Public Class FormPro001
                     If EnderecoComboBox.Text = "ADICIONAR..." Then
                         _frmCadtab = New FormTab001.AlterForm() With {.bProduto = True, .sCad = "ENDERECO_PRODUTO"}
                         _frmCadtab.ShowDialog()
-                        FillCombo(EnderecoComboBox, "ENDERECO", False, "", Nothing)
+                        Almevik.ProPublicas.FillCombo(EnderecoComboBox, "ENDERECO", False, "", Nothing)
                         EnderecoComboBox.Items.Add("ADICIONAR...")
                         ' After the refill, the text shown is the location of the loaded record
                         ' when _drPesquisa is set, and empty otherwise. This keeps "ADICIONAR..."

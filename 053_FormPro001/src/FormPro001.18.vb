@@ -169,7 +169,7 @@ Partial Public Class FormPro001
                         _frmCadtab.sCad = "GRUPO_PRODUTO"
                         _frmCadtab.ShowDialog()
                         GrupoComboBox.Items.Clear()
-                        FillCombo(GrupoComboBox, "GRUPO", False, "", Nothing)
+                        ProPublicas.FillCombo(GrupoComboBox, "GRUPO", False, "", Nothing)
                         GrupoComboBox.Items.Add("ADICIONAR...")
                         ' When a record is loaded, the text is pointed back at that record's group
                         ' so the sentinel does not stay as the shown value. With no record loaded,
@@ -202,7 +202,7 @@ Partial Public Class FormPro001
                         _frmCadtab.sCad = "LINHA_PRODUTO"
                         _frmCadtab.ShowDialog()
                         LinhaComboBox.Items.Clear()
-                        FillCombo(LinhaComboBox, "LINHA", False, "", Nothing)
+                        ProPublicas.FillCombo(LinhaComboBox, "LINHA", False, "", Nothing)
                         LinhaComboBox.Items.Add("ADICIONAR...")
                         If Not _drPesquisa Is Nothing Then
                             LinhaComboBox.Text = GetNomeTab(_drPesquisa.Item("COD_LINHA_PRODUTO").ToString, "LINHA", "")
@@ -461,7 +461,7 @@ Partial Public Class FormPro001
                         _frmCadtab.sCad = "TIPO_PRODUTO"
                         _frmCadtab.ShowDialog()
                         TipoComboBox.Items.Clear()
-                        FillCombo(TipoComboBox, "TIPO", False, "", Nothing)
+                        ProPublicas.FillCombo(TipoComboBox, "TIPO", False, "", Nothing)
                         TipoComboBox.Items.Add("ADICIONAR...")
                         If Not _drPesquisa Is Nothing Then
                             TipoComboBox.Text = GetNomeTab(_drPesquisa.Item("COD_TIPO_PRODUTO").ToString, "TIPO", "")
@@ -489,7 +489,7 @@ Partial Public Class FormPro001
                         _frmCadtab.bProduto = True
                         _frmCadtab.sCad = "UNIDADE"
                         _frmCadtab.ShowDialog()
-                        FillCombo(UnidadeComboBox, "UNIDADE", False, "", Nothing)
+                        ProPublicas.FillCombo(UnidadeComboBox, "UNIDADE", False, "", Nothing)
                         UnidadeComboBox.Items.Add("ADICIONAR...")
                     ElseIf GrupoComboBox.Enabled Then
                         GrupoComboBox.Select()

@@ -43,7 +43,7 @@ Partial Public Class FormPro001
                     _oMsg.lblMSG.Text = "Aguarde ..."
                     _oMsg.Show(Me)
                     _oMsg.lblMSG.Refresh()
-                    With _oComando.Parameters()
+                    With _oComando.Parameters
 
                         .Clear()
                         .AddWithValue("@CODLOJA", sCodLoja)

@@ -58,7 +58,7 @@ Partial Public Class FormPro001
                             For xIndex = 0 To tTable.Rows.Count - 1
 
                                 _oComando.CommandText += CommandProduto.Codigo_Alternativo(CodigoTextBox.Text.Trim, _drPesquisa.Item("COD_PRODUTO"), "Alteracao de Codigo", "", _drPesquisa.Item("COD_PRODUTO"), "", tTable.Rows(xIndex).Item("COD_LOJA"))
-                                _oComando.CommandText += CommandProduto.Deletado(_drPesquisa.Item("COD_PRODUTO"), "P", CodigoTextBox.Text.Trim, tTable.Rows(xIndex).Item("COD_LOJA").ToString, 0, "Usuário " & sUser & " Trocou Codigo do Produto")
+                                _oComando.CommandText += CommandProduto.Deletado(_drPesquisa.Item("COD_PRODUTO"), "P", CodigoTextBox.Text.Trim, tTable.Rows(xIndex).Item("COD_LOJA").ToString, 0, "Usuário " & ProPublicas.sUser & " Trocou Codigo do Produto")
                             Next
                         Else
                             MessageBox.Show(Me, "Não Foi Possível Encontrar Loja Cadastrada!", "ATenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -67,12 +67,12 @@ Partial Public Class FormPro001
 
 
                         If _oAdo.GenericExecSqlNonQuery(_oComando, True, False, False, True) Then
-                            Registra_Ocor("Usuario " & sUser & " Alterou Codigo " & _drPesquisa.Item("COD_PRODUTO") & " Para " & CodigoTextBox.Text.Trim, _sData, sCodLoja, "P", Trim(CodigoTextBox.Text), sUser, Nothing)
+                            Registra_Ocor("Usuario " & ProPublicas.sUser & " Alterou Codigo " & _drPesquisa.Item("COD_PRODUTO") & " Para " & CodigoTextBox.Text.Trim, _sData, sCodLoja, "P", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
                             _drPesquisa.Item("COD_PRODUTO") = CodigoTextBox.Text.Trim
                             LerTabela()
 
                         Else
-                            Registra_Ocor("Usuario Tentou Alterou Codigo " & _drPesquisa.Item("COD_PRODUTO") & " Para " & CodigoTextBox.Text.Trim, _sData, sCodLoja, "P", Trim(CodigoTextBox.Text), sUser, Nothing)
+                            Registra_Ocor("Usuario Tentou Alterou Codigo " & _drPesquisa.Item("COD_PRODUTO") & " Para " & CodigoTextBox.Text.Trim, _sData, sCodLoja, "P", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
                             MessageBox.Show(Me, "Não Foi Possivel Alterar Codigo!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             CodigoTextBox.Text = _drPesquisa.Item("COD_PRODUTO")
 
@@ -110,8 +110,8 @@ Partial Public Class FormPro001
                         If sCodLojaTransf = String.Empty Then
                             sCodLojaTransf = sCodLoja
                         End If
-                        Registra_Ocor("Alterada Demanda Calculada " & Publicas.objAUX.FormatDec(DcalculadaTextBox.Text, iCasasQtd, True) & " Para Todos Produtos da Seleção :" & vbCrLf & sCB, _
-                                      _sData, sCodLojaTransf, "P", Trim(CodigoTextBox.Text), sUser, Nothing)
+                        Registra_Ocor("Alterada Demanda Calculada " & Auxiliares.Publicas.objAUX.FormatDec(DcalculadaTextBox.Text, iCasasQtd, True) & " Para Todos Produtos da Seleção :" & vbCrLf & sCB, _
+                                      _sData, sCodLojaTransf, "P", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
                     End If
                 End If
             End If

@@ -14,23 +14,9 @@ Partial Public Class FormPro001
     Inherits System.Windows.Forms.Form
 
 
-    Dim _sData,
-        _sCodAux As String
-    Dim _bPreenche,
-        _bLinha,
-        _bPreco,
-        bShow,
-        _bTecnica,
-        _bCadAlt,
-        _bFiscal As Boolean
+    Dim _bPreenche As Boolean
 
-    Public _bAtivacao,
-           _bInserir,
-           _bRecepcao,
-           _bCadRecep As Boolean
-
-    Public _sCodLoja,
-        _sDscLoja As String
+    Public _bAtivacao As Boolean
 
     Private Sub FormPro001_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
@@ -48,8 +34,8 @@ Partial Public Class FormPro001
 
             ' _bLinha gates the line combo and _bPreco gates the price fields. Both are checked
             ' against the shared connection assigned just above.
-            _bLinha = Permissao.Autoriza_Modulo_Funcao(614, sUser, sCodLoja, _oComando.Connection, False, "", False)
-            _bPreco = Permissao.Autoriza_Modulo_Funcao(623, sUser, sCodLoja, _oComando.Connection, False, "", False)
+            _bLinha = Permissao.Autoriza_Modulo_Funcao(614, ProPublicas.sUser, sCodLoja, _oComando.Connection, False, "", False)
+            _bPreco = Permissao.Autoriza_Modulo_Funcao(623, ProPublicas.sUser, sCodLoja, _oComando.Connection, False, "", False)
 
             _bPreenche = False
 
@@ -394,7 +380,7 @@ Partial Public Class FormPro001
                     End If
 
                     ' The log shows both quantities with iCasasQtd decimals.
-                    Registra_Ocor("Alterada Demanda Calculada de " & objAUX.FormatDec(iQtdeCAnt, iCasasQtd, True) & " Para " & objAUX.FormatDec(DcalculadaTextBox.Text, iCasasQtd, True), _sData, sLoja, "P", Trim(CodigoTextBox.Text), sUser, Nothing)
+                    Registra_Ocor("Alterada Demanda Calculada de " & objAUX.FormatDec(iQtdeCAnt, iCasasQtd, True) & " Para " & objAUX.FormatDec(DcalculadaTextBox.Text, iCasasQtd, True), _sData, sLoja, "P", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
 
                 End If
             Else
@@ -416,7 +402,7 @@ Partial Public Class FormPro001
 
             ' The store code comes from the parameter, which hides the shared sCodLoja. The date
             ' is the company billing date, not today.
-            _oComando.CommandText = CommandProduto.InvForcado(sUser,
+            _oComando.CommandText = CommandProduto.InvForcado(ProPublicas.sUser,
                                                            sNroInv,
                                                            _oData.DToS(drEmpresa("DTA_FATURAMENTO")),
                                                            sCodLoja,
@@ -628,7 +614,7 @@ Partial Public Class FormPro001
 
                                 ' The log includes the target store, the user and the executed SQL
                                 ' text.
-                                Registra_Ocor("Cadastro Inicial " & Trim(_frmLoja.arrCodLojas(i)) & " Usuário " & sUser & vbCrLf & _oComando.CommandText, _sData, sCodLoja, "P", Trim(CodigoTextBox.Text), sUser, Nothing)
+                                Registra_Ocor("Cadastro Inicial " & Trim(_frmLoja.arrCodLojas(i)) & " Usuário " & ProPublicas.sUser & vbCrLf & _oComando.CommandText, _sData, sCodLoja, "P", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
 
                             End If
 

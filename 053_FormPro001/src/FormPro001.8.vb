@@ -43,7 +43,7 @@ Partial Public Class FormPro001
             _sData = _oData.DToST(Util.PegaData, False)
 
             _oComando.Connection() = GenericCommand.GenericConnection
-            _oComando.CommandText = StringConexao.Loja()
+            _oComando.CommandText = StringConexao.Loja(String.Empty)
 
             ' The store list is reloaded on each insert and replaces the shared table used by the
             ' loop below.
@@ -294,7 +294,7 @@ Partial Public Class FormPro001
                 ' Reloads the product from the database so the form shows what was actually
                 ' stored.
                 If PesquisaProd() Then
-                    preenche(_drPesquisa)
+                    preenche(_drPesquisa, Nothing)
                 Else
                     MessageBox.Show(Me, "Produto Não Encontrado.", "Atençao", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If

@@ -336,7 +336,7 @@ Partial Public Class FormPro001
                                 If _oAdo.GenericExecSqlNonQuery(_oComando) Then
                                     Registra_Ocor("Zerou Lote em Cadastro de produto e Adicionou Lotes" & vbCr & vbLf & _oComando.CommandText,
                                                   _oData.DToS(drEmpresa.Item("DTA_FATURAMENTO")), sCodLoja, "P",
-                                                  _drPesquisa("COD_PRODUTO"), sUser)
+                                                  _drPesquisa("COD_PRODUTO"), ProPublicas.sUser)
                                     Lote = True
                                 End If
                             End If

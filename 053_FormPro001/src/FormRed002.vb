@@ -70,7 +70,7 @@ Public Class FormRed002
       Select Case m.Msg
          Case &H112  '' WM_SYSCOMMAND
             If m.WParam.ToInt32 = &HF020 Then '' Minimizar
-               Publicas.objAUX.MostrarDesktop()
+               Auxiliares.Publicas.objAUX.MostrarDesktop()
                Exit Sub
             End If
       End Select
@@ -398,7 +398,7 @@ Public Class FormRed002
                   If InUF(Me.DataGridViewUF.Rows(iUF).Cells(0).Value.ToString.Trim, Me.dtDadosRed) Then
                      ' Builds the quoted, comma-separated list for the IN clause, for example
                      ' 'SP', 'RJ'.
-                     sDelete &= If(sDelete = String.Empty, "", ", ") & Publicas.objSTR.QuotedStr(Me.DataGridViewUF.Rows(iUF).Cells(0).Value.ToString.Trim, True)
+                     sDelete &= If(sDelete = String.Empty, "", ", ") & Auxiliares.Publicas.objSTR.QuotedStr(Me.DataGridViewUF.Rows(iUF).Cells(0).Value.ToString.Trim, True)
                   End If
 
                End If
@@ -409,8 +409,8 @@ Public Class FormRed002
             If sDelete <> String.Empty Then
                Me.oComando.CommandText &= "delete from tb_reducao " & vbCrLf &
                                          "   where " & vbCrLf &
-                                          "      cod_produto = " & Publicas.objSTR.QuotedStr(sCodProduto, True) & vbCrLf &
-                                          "      and cod_loja = " & Publicas.objSTR.QuotedStr(sCodLoja, True) & vbCrLf &
+                                          "      cod_produto = " & Auxiliares.Publicas.objSTR.QuotedStr(sCodProduto, True) & vbCrLf &
+                                          "      and cod_loja = " & Auxiliares.Publicas.objSTR.QuotedStr(sCodLoja, True) & vbCrLf &
                                           "      and uf in (" & sDelete & ") " & vbCrLf &
                                           " " & vbCrLf
 
@@ -531,7 +531,7 @@ Public Class FormRed002
          Me.DataGridViewUF.Columns("dsc_uf").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
          Me.DataGridViewUF.Columns("per_reducao").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
-         rAux = dtAux.Select("uf = " & Publicas.objSTR.QuotedStr(Publicas.drEmpresa("uf").ToString.Trim, True))
+         rAux = dtAux.Select("uf = " & Auxiliares.Publicas.objSTR.QuotedStr(Auxiliares.Publicas.drEmpresa("uf").ToString.Trim, True))
 
          If rAux IsNot Nothing AndAlso rAux.Count > 0 Then
 
@@ -603,9 +603,9 @@ Public Class FormRed002
       Dim sRet As String = "0,0000"
       Dim rAux() As DataRow
       If dtDados IsNot Nothing Then
-         rAux = dtDados.Select("UF = " & Publicas.objSTR.QuotedStr(sUF, True))
+         rAux = dtDados.Select("UF = " & Auxiliares.Publicas.objSTR.QuotedStr(sUF, True))
          If rAux IsNot Nothing AndAlso rAux.Count > 0 Then
-            sRet = Publicas.objAUX.FormatDec(rAux(0).Item("per_reducao").ToString.Trim, 4, True)
+            sRet = Auxiliares.Publicas.objAUX.FormatDec(rAux(0).Item("per_reducao").ToString.Trim, 4, True)
          End If
       End If
 
@@ -619,7 +619,7 @@ Public Class FormRed002
       Dim bRet As Boolean = False
       Dim rAux() As DataRow
       If dtDados IsNot Nothing Then
-         rAux = dtDados.Select("UF = " & Publicas.objSTR.QuotedStr(sUF, True))
+         rAux = dtDados.Select("UF = " & Auxiliares.Publicas.objSTR.QuotedStr(sUF, True))
          bRet = (rAux IsNot Nothing AndAlso rAux.Count > 0)
       End If
 

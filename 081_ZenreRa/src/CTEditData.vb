@@ -499,6 +499,8 @@ Public Class TEditData
         inDate = DiaMesAno
         ' The SPED period screen's date fields.
         Numerico = DiaMesAno
+        ' The product screen's validity date.
+        Caracter = DiaMesAno
     End Enum
     Private _InputType As _ITipo
 

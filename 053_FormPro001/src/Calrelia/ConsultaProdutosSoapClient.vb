@@ -5,8 +5,8 @@ Namespace Calrelia
 <System.Diagnostics.DebuggerStepThroughAttribute(),  _
  System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")>  _
 Partial Public Class ConsultaProdutosSoapClient
-    Inherits System.ServiceModel.ClientBase(Of FormPro001.Calrelia.ConsultaProdutosSoap)
-    Implements FormPro001.Calrelia.ConsultaProdutosSoap
+    Inherits System.ServiceModel.ClientBase(Of Global.FormPro001.Calrelia.ConsultaProdutosSoap)
+    Implements Global.FormPro001.Calrelia.ConsultaProdutosSoap
     
     ''' <summary>
     ''' Uses the only config endpoint for this contract. WCF throws if there are none or several.
@@ -41,19 +41,19 @@ Partial Public Class ConsultaProdutosSoapClient
     ''' <summary>
     ''' Blocks until the reply arrives. SOAP faults and transport errors surface here as exceptions.
     ''' </summary>
-    Public Function MetodoConsultaProduto(ByVal chave As String) As String Implements FormPro001.Calrelia.ConsultaProdutosSoap.MetodoConsultaProduto
+    Public Function MetodoConsultaProduto(ByVal chave As String) As String Implements Global.FormPro001.Calrelia.ConsultaProdutosSoap.MetodoConsultaProduto
         Return MyBase.Channel.MetodoConsultaProduto(chave)
     End Function
     
-    Public Function MetodoConsultaProdutoXML(ByVal xml As String) As String Implements FormPro001.Calrelia.ConsultaProdutosSoap.MetodoConsultaProdutoXML
+    Public Function MetodoConsultaProdutoXML(ByVal xml As String) As String Implements Global.FormPro001.Calrelia.ConsultaProdutosSoap.MetodoConsultaProdutoXML
         Return MyBase.Channel.MetodoConsultaProdutoXML(xml)
     End Function
     
-    Public Function EnviaRecebeDados(ByVal nomeServico As String, ByVal dados As String) As String Implements FormPro001.Calrelia.ConsultaProdutosSoap.EnviaRecebeDados
+    Public Function EnviaRecebeDados(ByVal nomeServico As String, ByVal dados As String) As String Implements Global.FormPro001.Calrelia.ConsultaProdutosSoap.EnviaRecebeDados
         Return MyBase.Channel.EnviaRecebeDados(nomeServico, dados)
     End Function
     
-    Public Function Produtos(ByVal xml As String) As String Implements FormPro001.Calrelia.ConsultaProdutosSoap.Produtos
+    Public Function Produtos(ByVal xml As String) As String Implements Global.FormPro001.Calrelia.ConsultaProdutosSoap.Produtos
         Return MyBase.Channel.Produtos(xml)
     End Function
 End Class
