@@ -501,6 +501,8 @@ Public Class TEditData
         Numerico = DiaMesAno
         ' The note screens' dates (008).
         Data = DiaMesAno
+        ' The product screen's validity date.
+        Caracter = DiaMesAno
     End Enum
     Private _InputType As _ITipo
 
