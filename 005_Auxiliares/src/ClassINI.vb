@@ -36,6 +36,8 @@ Public Class ClassINI
         If sModo.Contains("R") AndAlso iChave >= 0 Then
             sLinha = lLinhas(iChave)
             sValor = sLinha.Substring(sLinha.IndexOf("=") + 1).Trim
+            ' A value written between quotes (QuotedStr) is read without them.
+            If sValor.Length > 1 AndAlso (sValor(0) = """"c OrElse sValor(0) = "'"c) AndAlso sValor.EndsWith(sValor(0)) Then sValor = sValor.Substring(1, sValor.Length - 2)
             Return
         End If
         If Not sModo.Contains("W") Then Return
@@ -100,6 +102,11 @@ Public Class ClassINI
                 Return
             End If
         Next
+    End Sub
+
+    ''' <summary>DelChave under the name the settings screens call.</summary>
+    Public Sub oldDelChave(ByVal sSecao As String, ByVal sChave As String, ByVal sArquivo As String)
+        DelChave(sSecao, sChave, sArquivo)
     End Sub
 
     ''' <summary>Takes the section out with all its keys; the rest of the file stays as it was.</summary>
