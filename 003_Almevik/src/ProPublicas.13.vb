@@ -481,6 +481,10 @@ Sai:
         Estacao = SeteShop
         ' The integrations (057) read the TLS protocol of the product API under this name
         yandeh_Protocolo = Apotheke
+        ' The collection part (011) reads its settings under these names
+        iString = Apotheke
+        CampoSql = Apotheke
+        TabelaLoja = Apotheke
 
     End Enum
 

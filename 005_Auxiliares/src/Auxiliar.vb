@@ -38,6 +38,10 @@ Public Class Auxiliar
         NaoTerminado = Local
         ' The label printing reads its printer setting under this name.
         ConexaoPadrao = Local
+        ' The collection part (011) reads its settings under these names.
+        Fox = Local
+        Empresa = Local
+        OracleManagedDataAccess = Local
         ' The volume labels read their printer setting under this name.
         tc_None = Local
         ' The note maintenance reads its tax settings under this name.
@@ -70,7 +74,7 @@ Public Class Auxiliar
         Banco = Local
         Arquivo = Local
         SomenteBanco = Local
-        MSSQL = Local
+        MsSql = Local
         ADM = Local
         conWSPBM = Local
         ' The profitability screen (073) reads the store's settings under this name.
@@ -124,6 +128,12 @@ Public Class Auxiliar
     Public Function TestNumeroInt(ByVal sTexto As String) As Boolean
         Dim iValor As Integer
         Return Integer.TryParse(("" & sTexto).Trim, Globalization.NumberStyles.AllowLeadingSign, Globalization.CultureInfo.InvariantCulture, iValor)
+    End Function
+
+    ''' <summary>True when sTexto is a whole number that fits a Long, with or without a sign.</summary>
+    Public Function TestNumeroInt64(ByVal sTexto As String) As Boolean
+        Dim lValor As Long
+        Return Long.TryParse(("" & sTexto).Trim, Globalization.NumberStyles.AllowLeadingSign, Globalization.CultureInfo.InvariantCulture, lValor)
     End Function
 
     ''' <summary>Ends sPath with sSeparador when it does not already end with it.</summary>
@@ -265,6 +275,12 @@ Public Class Auxiliar
     ''' <summary>Closes the notice form, if any, for the callers that pass it by reference (the C# parts).</summary>
     Public Shared Sub FechaShow(ByRef oShow As FrmShowAlert)
         FechaShow(CType(oShow, Form))
+    End Sub
+
+    ''' <summary>FechaShowAndNull for the callers that pass the notice by reference (the C# parts).</summary>
+    Public Shared Sub FechaShowAndNull(ByRef oShow As FrmShowAlert)
+        FechaShow(CType(oShow, Form))
+        oShow = Nothing
     End Sub
 
     ''' <summary>

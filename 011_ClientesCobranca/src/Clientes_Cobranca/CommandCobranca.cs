@@ -104,8 +104,8 @@ namespace Clientes_Cobranca
         {
             ComandoSQL.Clear();
             ComandoSQL.AppendLine("SELECT COD_CLIENTE AS CODIGO,");
-            ComandoSQL.AppendLine("   TB_TITULO_FINANCEIRO.COD_LOJA AS LOJA,");
-            ComandoSQL.AppendLine("   NRO_TITULO_FINANCEIRO AS TITULO,");
+            ComandoSQL.AppendLine("   TB_TITULO_FINANCEIRO.COD_LOJA AS loja,");
+            ComandoSQL.AppendLine("   NRO_TITULO_FINANCEIRO AS titulo,");
             // A payment that is null or 0 falls back to the face value. A title of 150.00 with no
             // payment shows 150.00, and with a payment of 140.00 it shows 140.00.
             ComandoSQL.AppendLine("   (case when isnull(VLR_PAGAMENTO, 0) = 0");
@@ -113,20 +113,20 @@ namespace Clientes_Cobranca
             ComandoSQL.AppendLine("         VLR_TITULO");
             ComandoSQL.AppendLine("      else");
             ComandoSQL.AppendLine("         VLR_PAGAMENTO");
-            ComandoSQL.AppendLine("   end) as VLR_PAGAMENTO,");
-            ComandoSQL.AppendLine("   VLR_TITULO AS VLR_TITULO,");
+            ComandoSQL.AppendLine("   end) as vlr_pagamento,");
+            ComandoSQL.AppendLine("   VLR_TITULO AS vlr_titulo,");
             ComandoSQL.AppendLine("   VLR_JUROS AS JUROS,");
             ComandoSQL.AppendLine("   VLR_DESCONTO AS DESCONTO,");
             ComandoSQL.AppendLine("   NRO_PARCELA_ATUAL AS NRO_PARATU,");
-            ComandoSQL.AppendLine("   TB_TITULO_FINANCEIRO.DTA_VENCIMENTO AS VENCIMENTO,");
+            ComandoSQL.AppendLine("   TB_TITULO_FINANCEIRO.DTA_VENCIMENTO AS vencimento,");
             ComandoSQL.AppendLine("   DTA_TITULO_FINANCEIRO AS EMISSAO,");
             ComandoSQL.AppendLine("   CNPJ_CPF,");
             ComandoSQL.AppendLine("   NRO_FONE AS TELEFONE,");
-            ComandoSQL.AppendLine("   RAZAO_SOCIAL AS NOME,");
+            ComandoSQL.AppendLine("   RAZAO_SOCIAL AS nome,");
             ComandoSQL.AppendLine("   COD_TIPO_CLIENTE AS TIPO,");
             ComandoSQL.AppendLine("   isnull(NOME_LOGRADOURO, '') as endereco, ");
             ComandoSQL.AppendLine("   isnull(nro_imovel, '') as nro_imovel, ");
-            ComandoSQL.AppendLine("   isnull(BAIRRO, '') as bairro,");
+            ComandoSQL.AppendLine("   isnull(BAIRRO, '') as BAIRRO,");
             ComandoSQL.AppendLine("   isnull(NRO_CEP, '') AS CEP,");
             ComandoSQL.AppendLine("   isnull(MUNICIPIO, '') AS CIDADE,");
             ComandoSQL.AppendLine("   isnull(UF, '') AS ESTADO,");

@@ -3,7 +3,7 @@ using System.Linq;
 using System.Text;
 using System.Windows.Forms;
 using Conexao;
-using Conexao.ADOSeven;
+using static Conexao.ADOSeven;
 using System.Data;
 using Auxiliares;
 using System.IO;

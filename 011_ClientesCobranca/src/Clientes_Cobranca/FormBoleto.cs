@@ -2,7 +2,7 @@ using System;
 using System.Data;
 using System.Windows.Forms;
 using Conexao;
-using Conexao.ADOSeven;
+using static Conexao.ADOSeven;
 using Auxiliares;
 using Almevik;
 using System.Collections.Generic;

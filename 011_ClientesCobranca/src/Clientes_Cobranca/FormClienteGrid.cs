@@ -3,7 +3,7 @@ using System.Data;
 using System.Linq;
 using System.Windows.Forms;
 using Conexao;
-using Conexao.ADOSeven;
+using static Conexao.ADOSeven;
 using Auxiliares;
 
 namespace Clientes_Cobranca

@@ -4,7 +4,7 @@ using Almevik;
 using Boleto;
 using Cobranca;
 using Conexao;
-using Conexao.ADOSeven;
+using static Conexao.ADOSeven;
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -14,6 +14,7 @@ using System.Linq;
 using System.Text;
 using System.Windows.Forms;
 using ZenreRa;
+using Publicas = Auxiliares.Publicas;
 
 namespace Clientes_Cobranca
 {
@@ -567,8 +568,8 @@ namespace Clientes_Cobranca
                 dtGrid.DataSource = dtTitulo;
                 
                 // These names must match the aliases returned by SelectTitulo; a missing one
-                // throws and is reported by the catch below. Lookups by column name ignore case,
-                // which is why "seleciona" and "Seleciona" reach the same column.
+                // throws and is reported by the catch below. The column names are written in the
+                // aliases' case, since a column lookup by name may match case exactly.
                 dtGrid.Columns["CODIGO"].Visible = false;
                 dtGrid.Columns["EMISSAO"].Visible = false;
                 dtGrid.Columns["CNPJ_CPF"].Visible = false;
@@ -587,7 +588,7 @@ namespace Clientes_Cobranca
                 dtGrid.Columns["JUROS_DIA"].Visible = false;
 
                 sel.HeaderText = "S";
-                sel.Name = "Seleciona";
+                sel.Name = "seleciona";
                 sel.DisplayIndex = 0;
                 sel.Width = 30;
                 sel.TrueValue = true;

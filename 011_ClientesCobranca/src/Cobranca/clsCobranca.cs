@@ -136,7 +136,7 @@ namespace Cobranca
                     // step ran, even if no grid row was ticked.
                     if (sbRemessaTXT.ToString() != String.Empty)
                     {
-                        sRota = "REMESSA\\";
+                        sRota = "REMESSA" + System.IO.Path.DirectorySeparatorChar;
 
                         if (!System.IO.Directory.Exists(sRota))
                         {
@@ -750,7 +750,7 @@ namespace Cobranca
                     sbRemessaTXT.Append("9");
                     sbRemessaTXT.Append("".PadRight(393, ' '));
                     // The trailer number follows the last detail. For example, 2 rows give 000004.
-                    sbRemessaTXT.Append(iRegistros.ToString().PadLeft(6, '0').Substring(0, 6) + " ");
+                    sbRemessaTXT.Append(iRegistros.ToString().PadLeft(6, '0').Substring(0, 6));
                     sbRemessaTXT.Append("\n");
 
                 }
