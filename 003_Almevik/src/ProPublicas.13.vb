@@ -499,6 +499,10 @@ Sai:
         Configuracao = Apotheke
         ConfigWindows = Apotheke
         INT = Apotheke
+        ' The collection part (011) reads its settings under these names
+        iString = Apotheke
+        CampoSql = Apotheke
+        TabelaLoja = Apotheke
 
     End Enum
 
