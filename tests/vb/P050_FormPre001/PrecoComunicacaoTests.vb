@@ -13,14 +13,17 @@ Namespace P050
     ''' products picked in FormVisualiza, their new prices or promotion saved.
     ''' </summary>
     Public Class PrecoComunicacaoTests
-        Implements IClassFixture(Of P021Banco.StandIn), IDisposable
+        Implements IClassFixture(Of P021Banco.StandIn), IClassFixture(Of ServidorFornecedor), IDisposable
 
         Private Const Produto As String = "7891000000011"
         Private ReadOnly oLoja As P042.Loja
         Private ReadOnly sArquivos As String
         Private ReadOnly oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
 
-        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+        Private ReadOnly oServidor As ServidorFornecedor
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn, ByVal oFornecedor As ServidorFornecedor)
+            oServidor = oFornecedor
             oLoja = New P042.Loja(oFixture)
             Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
             sArquivos = Path.Combine(oLoja.Pasta, "fornecedor") & "\"
@@ -45,7 +48,7 @@ Namespace P050
         ''' </summary>
         Private Sub Fornecedor(ByVal sComunicacao As String, ByVal sHost As String, ByVal sUsuario As String, ByVal sSenha As String)
             oLoja.Executa("INSERT INTO TB_ARQUIVO_FTP (COD_FABRICANTE, FLAG_ARQUIVO_FTP, DSC_ARQUIVO, DSC_CAMINHO, DSC_ARQUIVO_FTP, DSC_USUARIO, PWD_ARQUIVO_FTP, FLG_PASSIVE, FLG_COMUNICACAO) " &
-                          "VALUES ('50', 'P', 'PRECO.TXT', @CAMINHO, @HOST, @USER, CONVERT(VARBINARY(50), @SENHA), 'S', @COM)",
+                          "VALUES ('50', 'P', 'PRECO.TXT', @CAMINHO, @HOST, @USER, CONVERT(VARBINARY(50), CONVERT(VARCHAR(50), @SENHA)), 'S', @COM)",
                           "@CAMINHO", sArquivos, "@HOST", sHost, "@USER", sUsuario, "@SENHA", sSenha, "@COM", sComunicacao)
             Dim iFtp As Integer = CInt(oLoja.Ler("SELECT IDE_ARQUIVO_FTP FROM TB_ARQUIVO_FTP WHERE COD_FABRICANTE = '50'").Rows(0)(0))
             For Each aCampo As Object() In {New Object() {1, "CÓDIGO DO PRODUTO", "S", "TB_PRODUTO_BASICO", "COD_PRODUTO", 0, 13},
@@ -88,11 +91,11 @@ Namespace P050
             End Using
         End Sub
 
-        ''' <summary>The products of the file, all picked with F6, saved with F12.</summary>
-        Private Shared Function Seleciona() As Func(Of Form, Boolean)
+        ''' <summary>The iProdutos products of the file, all picked with F6, saved with F12.</summary>
+        Private Shared Function Seleciona(Optional ByVal iProdutos As Integer = 1) As Func(Of Form, Boolean)
             Return Passos.Em(Of FormPre001.FormVisualiza)(
                 Sub(f)
-                    Assert.Equal(1, Passos.Controle(Of DataGridView)(f, "DadosDataGridView").RowCount)
+                    Assert.Equal(iProdutos, Passos.Controle(Of DataGridView)(f, "DadosDataGridView").RowCount)
                     Passos.Tecla(f, Keys.F6)
                     Passos.Tecla(f, Keys.F12)
                 End Sub)
@@ -115,6 +118,90 @@ Namespace P050
                       Fecha())
             Assert.Equal(12.5D, CDec(Preco()("VALOR_VENDA")))
             Assert.Equal(8D, CDec(Preco()("VALOR_COMPRA")))
+        End Sub
+
+        ''' <summary>The supplier's FTP server holds the file: it is downloaded with the supplier's host, user and password, then applied.</summary>
+        <Fact>
+        Public Sub ArquivoDoFtpAtualizaPrecos()
+            Fornecedor("F", "127.0.0.1:" & oServidor.PortaFtp, ServidorFornecedor.Usuario, ServidorFornecedor.Senha)
+            File.WriteAllText(Path.Combine(oServidor.Pasta, "PRECO.TXT"), Produto & "0000001390" & "0000000910" & vbCrLf)
+            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
+                      Escolhe("Fixa Margem", "Não"),
+                      Passos.Responde("Confirma  Download do Arquivo ?", "Yes"),
+                      Escolhe("PRECO.TXT", "Atualizar"),
+                      Seleciona(),
+                      Passos.Responde("Imprime Etiqueta ?", "No"),
+                      Fecha())
+            Assert.Equal(13.9D, CDec(Preco()("VALOR_VENDA")))
+            Assert.Equal(9.1D, CDec(Preco()("VALOR_COMPRA")))
+        End Sub
+
+        ''' <summary>
+        ''' The supplier's web server answers the store's CNPJ and the supplier's password with its
+        ''' price list in pages; the prices at the ICMS rate typed (18%) are laid out as the file.
+        ''' </summary>
+        <Fact>
+        Public Sub ServidorWebAtualizaPrecos()
+            Fornecedor("W", "http://127.0.0.1:" & oServidor.PortaHttp & "/", "", ServidorFornecedor.Senha)
+            Auxiliares.Publicas.drEmpresa("NRO_CNPJ") = "12345678000190"
+            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
+                      Escolhe("Fixa Margem", "Não"),
+                      Passos.Responde("Confirma  Comunicação Com WebServer ?", "Yes"),
+                      Passos.Em(Of FormPre001.FormAliq)(Sub(f)
+                                                            Passos.Controle(Of TextBox)(f, "AliquotaTextBox").Text = "18"
+                                                            Passos.Tecla(f, Keys.Enter)
+                                                        End Sub),
+                      Escolhe("PRECO.TXT", "Atualizar"),
+                      Seleciona(3),
+                      Passos.Responde("Imprime Etiqueta ?", "No"),
+                      Fecha())
+            Assert.Equal(14.75D, CDec(Preco()("VALOR_VENDA")))
+            Assert.Equal(8.5D, CDec(Preco()("VALOR_COMPRA")))
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    ''' The supplier's FTP and web servers (stubs/Fornecedor) on free loopback ports, serving a folder
+    ''' of its own that holds the web server's price list.
+    ''' </summary>
+    Public Class ServidorFornecedor
+        Implements IDisposable
+
+        Public Const Usuario As String = "loja"
+        Public Const Senha As String = "preco50"
+        Public ReadOnly PortaFtp As Integer = PortaLivre()
+        Public ReadOnly PortaHttp As Integer = PortaLivre()
+        Public ReadOnly Pasta As String = Path.Combine(Path.GetTempPath(), "fornecedor_" & Guid.NewGuid.ToString("N"))
+        Private ReadOnly oProcesso As Diagnostics.Process
+
+        Public Sub New()
+            Directory.CreateDirectory(Pasta)
+            File.WriteAllText(Path.Combine(Pasta, "precos.json"),
+                              "[{""EAN"":""7891000000011"",""NOME"":""DIPIRONA"",""PF_18"":8.5,""PMC_18"":14.75}," &
+                              "{""EAN"":""7891000000028"",""NOME"":""PARACETAMOL"",""PF_18"":3.1,""PMC_18"":5.2}," &
+                              "{""EAN"":""7891000000035"",""NOME"":""IBUPROFENO"",""PF_18"":4,""PMC_18"":7}]")
+            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+            While Not File.Exists(Path.Combine(sDir, "stubs", "Fornecedor", "bin", "Fornecedor.dll"))
+                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
+            End While
+            oProcesso = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("dotnet", """" & Path.Combine(sDir, "stubs", "Fornecedor", "bin", "Fornecedor.dll") & """ " &
+                                                  PortaFtp & " " & PortaHttp & " " & Usuario & " " & Senha & " """ & Pasta & """") With {
+                                                  .UseShellExecute = False, .RedirectStandardOutput = True})
+            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+        End Sub
+
+        Private Shared Function PortaLivre() As Integer
+            Dim oLivre As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            oLivre.Start()
+            PortaLivre = CType(oLivre.LocalEndpoint, Net.IPEndPoint).Port
+            oLivre.Stop()
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            oProcesso.Kill()
+            oProcesso.WaitForExit(5000)
+            Directory.Delete(Pasta, True)
         End Sub
 
     End Class
