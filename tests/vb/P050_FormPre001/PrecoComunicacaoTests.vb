@@ -28,7 +28,7 @@ Namespace P050
             Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
             sArquivos = Path.Combine(oLoja.Pasta, "fornecedor") & "\"
             Directory.CreateDirectory(sArquivos)
-            oLoja.Executa("DELETE FROM TB_ARQUIVO_LAYOUT DELETE FROM TB_ARQUIVO_FTP DELETE FROM TB_CAMPOS WHERE FLAG_CAMPO = 'PP' " &
+            oLoja.Executa("DELETE FROM TB_ARQUIVO_LAYOUT DELETE FROM TB_ARQUIVO_FTP DELETE FROM TB_CAMPOS WHERE FLAG_CAMPO IN ('PP', 'MC', 'MP') DELETE FROM TB_PROMO_LOJA DELETE FROM TB_PROMO_PRODUTO DELETE FROM TB_PROMOCAO " &
                           "DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = '50' " &
                           "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD " &
                           "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, FLAG_PRECO, FLAG_SISTEMA_PRECO, FLAG_CADASTRO, STATUS_FABRICANTE) VALUES ('50', 'FORNECEDOR', 'S', 'N', 'A', 'A') " &
@@ -47,18 +47,31 @@ Namespace P050
         ''' item layout: product code, sale and purchase price with 2 implied decimals.
         ''' </summary>
         Private Sub Fornecedor(ByVal sComunicacao As String, ByVal sHost As String, ByVal sUsuario As String, ByVal sSenha As String)
+            Layout(Arquivo("P", "PRECO.TXT", sArquivos, sComunicacao, sHost, sUsuario, sSenha), "P",
+                   New Object() {"P", 1, "CÓDIGO DO PRODUTO", "S", "TB_PRODUTO_BASICO", "COD_PRODUTO", 0, 13},
+                   New Object() {"P", 1, "VALOR DE VENDA", "D", "TB_PRODUTO_ESTOQUE", "VALOR_VENDA", 13, 10},
+                   New Object() {"P", 1, "VALOR DE COMPRA", "D", "TB_PRODUTO_ESTOQUE", "VALOR_COMPRA", 23, 10})
+        End Sub
+
+        ''' <summary>The supplier's file of kind sFlag ('P' prices, 'M' promotion) and where it is fetched from; gives its IDE_ARQUIVO_FTP.</summary>
+        Private Function Arquivo(ByVal sFlag As String, ByVal sArquivo As String, ByVal sCaminho As String, ByVal sComunicacao As String,
+                                 ByVal sHost As String, ByVal sUsuario As String, ByVal sSenha As String) As Integer
             oLoja.Executa("INSERT INTO TB_ARQUIVO_FTP (COD_FABRICANTE, FLAG_ARQUIVO_FTP, DSC_ARQUIVO, DSC_CAMINHO, DSC_ARQUIVO_FTP, DSC_USUARIO, PWD_ARQUIVO_FTP, FLG_PASSIVE, FLG_COMUNICACAO) " &
-                          "VALUES ('50', 'P', 'PRECO.TXT', @CAMINHO, @HOST, @USER, CONVERT(VARBINARY(50), CONVERT(VARCHAR(50), @SENHA)), 'S', @COM)",
-                          "@CAMINHO", sArquivos, "@HOST", sHost, "@USER", sUsuario, "@SENHA", sSenha, "@COM", sComunicacao)
-            Dim iFtp As Integer = CInt(oLoja.Ler("SELECT IDE_ARQUIVO_FTP FROM TB_ARQUIVO_FTP WHERE COD_FABRICANTE = '50'").Rows(0)(0))
-            For Each aCampo As Object() In {New Object() {1, "CÓDIGO DO PRODUTO", "S", "TB_PRODUTO_BASICO", "COD_PRODUTO", 0, 13},
-                                           New Object() {2, "VALOR DE VENDA", "D", "TB_PRODUTO_ESTOQUE", "VALOR_VENDA", 13, 10},
-                                           New Object() {3, "VALOR DE COMPRA", "D", "TB_PRODUTO_ESTOQUE", "VALOR_COMPRA", 23, 10}}
-                oLoja.Executa("INSERT INTO TB_CAMPOS (DSC_CAMPO, FLAG_CAMPO, FLAG_TIPO, IDE_CAMPO, DSC_TABELA, DSC_CAMPO_TABELA) VALUES (@DSC, 'PP', @TIPO, @IDE, @TAB, @COL) " &
+                          "VALUES ('50', @FLAG, @ARQ, @CAMINHO, @HOST, @USER, CONVERT(VARBINARY(50), CONVERT(VARCHAR(50), @SENHA)), 'S', @COM)",
+                          "@FLAG", sFlag, "@ARQ", sArquivo, "@CAMINHO", sCaminho, "@HOST", sHost, "@USER", sUsuario, "@SENHA", sSenha, "@COM", sComunicacao)
+            Return CInt(oLoja.Ler("SELECT IDE_ARQUIVO_FTP FROM TB_ARQUIVO_FTP WHERE COD_FABRICANTE = '50' AND FLAG_ARQUIVO_FTP = @FLAG", "@FLAG", sFlag).Rows(0)(0))
+        End Function
+
+        ''' <summary>Layout fields of the file: record, its first line, field name, type, table and column it fills, start and size (2 implied decimals).</summary>
+        Private Sub Layout(ByVal iFtp As Integer, ByVal sFlag As String, ByVal ParamArray aCampos()() As Object)
+            For iCampo As Integer = 0 To aCampos.Length - 1
+                Dim aCampo() As Object = aCampos(iCampo)
+                oLoja.Executa("INSERT INTO TB_CAMPOS (DSC_CAMPO, FLAG_CAMPO, FLAG_TIPO, IDE_CAMPO, DSC_TABELA, DSC_CAMPO_TABELA) VALUES (@DSC, @FLG, @TIPO, @IDE, @TAB, @COL) " &
                               "INSERT INTO TB_ARQUIVO_LAYOUT (COD_ARQUIVO_FTP, COD_CAMPO, DSC_DESCRICAO, NUM_INICIO, NUM_FINAL, NUM_TAMANHO, QTA_CASAS, FLAG_DECIMAL, FLAG_ARQUIVO_LAYOUT, FLAG_REGISTRO, QTA_REGISTRO, NUM_SEQ) " &
-                              "SELECT @FTP, COD_CAMPO, @DSC, @INI, @FIM, @TAM, 2, 'N', 'P', 'P', 1, @IDE FROM TB_CAMPOS WHERE FLAG_CAMPO = 'PP' AND IDE_CAMPO = @IDE",
-                              "@FTP", iFtp, "@IDE", aCampo(0), "@DSC", aCampo(1), "@TIPO", aCampo(2), "@TAB", aCampo(3), "@COL", aCampo(4),
-                              "@INI", CStr(aCampo(5)), "@FIM", CStr(CInt(aCampo(5)) + CInt(aCampo(6)) - 1), "@TAM", CStr(aCampo(6)))
+                              "SELECT @FTP, COD_CAMPO, @DSC, @INI, @FIM, @TAM, 2, 'N', @ARQ, @REG, @QTA, @IDE FROM TB_CAMPOS WHERE FLAG_CAMPO = @FLG AND IDE_CAMPO = @IDE",
+                              "@FTP", iFtp, "@ARQ", sFlag, "@FLG", sFlag & CStr(aCampo(0)), "@REG", aCampo(0), "@QTA", aCampo(1), "@IDE", iCampo + 1,
+                              "@DSC", aCampo(2), "@TIPO", aCampo(3), "@TAB", aCampo(4), "@COL", aCampo(5),
+                              "@INI", CStr(aCampo(6)), "@FIM", CStr(CInt(aCampo(6)) + CInt(aCampo(7)) - 1), "@TAM", CStr(aCampo(7)))
             Next
         End Sub
 
@@ -157,6 +170,121 @@ Namespace P050
                       Fecha())
             Assert.Equal(14.75D, CDec(Preco()("VALOR_VENDA")))
             Assert.Equal(8.5D, CDec(Preco()("VALOR_COMPRA")))
+        End Sub
+
+        ''' <summary>After the update the offer labels are printed: the label screen lists the products whose price changed on the store's day.</summary>
+        <Fact>
+        Public Sub EtiquetasDosPrecosAlterados()
+            Fornecedor("F", "", "", "senha")
+            File.WriteAllText(sArquivos & "PRECO.TXT", Produto & "0000001250" & "0000000800" & vbCrLf)
+            Auxiliares.Publicas.drEmpresa("DTA_FATURAMENTO") = Date.Today
+            Dim lsEtiquetas As New List(Of String)
+            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
+                      Escolhe("Fixa Margem", "Não"),
+                      Escolhe("PRECO.TXT", "Atualizar"),
+                      Seleciona(),
+                      Passos.Responde("Imprime Etiqueta ?", "Yes"),
+                      Passos.Em(Of Produto_Etiqueta.FormEtq001)(
+                          Sub(f)
+                              For Each oLinha As DataGridViewRow In Passos.Controle(Of DataGridView)(f, "ProdutoDataGridView").Rows
+                                  lsEtiquetas.Add(oLinha.Cells(0).Value.ToString & " " & CDec(oLinha.Cells(2).Value).ToString("0.00", CultureInfo.InvariantCulture))
+                              Next
+                              f.DialogResult = DialogResult.Cancel
+                          End Sub),
+                      Fecha())
+            Assert.Equal({Produto & " 12.50"}, lsEtiquetas)
+        End Sub
+
+        ''' <summary>
+        ''' The supplier's promotion file: its header names the promotion, each item a product at a
+        ''' fixed offer price; the picked products enter the promotion for the store at the discount
+        ''' that price gives on the registered one.
+        ''' </summary>
+        <Fact>
+        Public Sub ArquivoDePromocaoCriaAPromocao()
+            Promocao()
+            File.WriteAllText(Path.Combine(oLoja.Pasta, "promocao", "PROMO.TXT"),
+                              "PRM050 OFERTA DO FORNECEDOR" & vbCrLf & Produto & "0000000850" & vbCrLf)
+            Comunicar(Escolhe("Selecione uma Opção", "Promoção"),
+                      Escolhe("PROMO.TXT", "Atualizar"),
+                      Seleciona(),
+                      Passos.Responde("Identifica Promoção?", "No"),
+                      Fecha())
+            Dim drPromo As DataRow = oLoja.Ler("SELECT DSC_PROMOCAO, FLAG_PROMOCAO, STATUS_PROMOCAO, FLAG_SHARE, FLAG_IDENTIFICA FROM TB_PROMOCAO WHERE COD_PROMOCAO = 'PRM050'").Rows(0)
+            Assert.Equal({"OFERTA DO FORNECEDOR", "F", "A", "L", "N"}, drPromo.ItemArray.Select(Function(o) o.ToString.Trim).ToArray)
+            Dim drProd As DataRow = oLoja.Ler("SELECT NRO_DESCONTO, VLR_FINAL FROM TB_PROMO_PRODUTO WHERE COD_PROMOCAO = 'PRM050' AND COD_PRODUTO = @PROD", "@PROD", Produto).Rows(0)
+            Assert.Equal(15D, CDec(drProd("NRO_DESCONTO")))
+            Assert.Equal(8.5D, CDec(drProd("VLR_FINAL")))
+            Assert.Equal("0001", oLoja.Ler("SELECT COD_LOJA FROM TB_PROMO_LOJA WHERE COD_PROMOCAO = 'PRM050'").Rows(0)(0).ToString)
+        End Sub
+
+        ''' <summary>An offer price above the product's registered price is refused with a warning, and the product stays out of the promotion.</summary>
+        <Fact>
+        Public Sub PromocaoAcimaDoPrecoNaoEntra()
+            Promocao()
+            File.WriteAllText(Path.Combine(oLoja.Pasta, "promocao", "PROMO.TXT"),
+                              "PRM050 OFERTA DO FORNECEDOR" & vbCrLf & Produto & "0000001200" & vbCrLf)
+            Comunicar(Escolhe("Selecione uma Opção", "Promoção"),
+                      Escolhe("PROMO.TXT", "Atualizar"),
+                      Passos.Responde("DIPIRONA 500MG Valor de Cadastro R$ 10,00 Inferior a Promoção R$ 12,00", "OK"),
+                      Seleciona(0))
+            Assert.Equal(0, oLoja.Ler("SELECT COD_PRODUTO FROM TB_PROMO_PRODUTO").Rows.Count)
+        End Sub
+
+        ''' <summary>The supplier's promotion file, kept in its folder with no FTP settings: header line with code and name, items with product and offer price.</summary>
+        Private Sub Promocao()
+            Directory.CreateDirectory(Path.Combine(oLoja.Pasta, "promocao"))
+            Layout(Arquivo("M", "PROMO.TXT", Path.Combine(oLoja.Pasta, "promocao", "PROMO.TXT"), "F", "", "", "senha"), "M",
+                   New Object() {"C", 1, "CÓDIGO DA PROMOÇÃO", "S", "TB_PROMOCAO", "COD_PROMOCAO", 0, 7},
+                   New Object() {"C", 1, "DESCRIÇÃO DA PROMOÇÃO", "S", "TB_PROMOCAO", "DSC_PROMOCAO", 7, 20},
+                   New Object() {"P", 2, "CÓDIGO DO PRODUTO", "S", "TB_PROMO_PRODUTO", "COD_PRODUTO", 0, 13},
+                   New Object() {"P", 2, "PREÇO DE OFERTA", "D", "TB_PROMO_PRODUTO", "NRO_DESCONTO", 13, 10})
+        End Sub
+
+        ''' <summary>The web server refuses the supplier's password: its message is shown and no price changes.</summary>
+        <Fact>
+        Public Sub ServidorWebRecusaASenha()
+            Fornecedor("W", "http://127.0.0.1:" & oServidor.PortaHttp & "/", "", "outra")
+            Auxiliares.Publicas.drEmpresa("NRO_CNPJ") = "12345678000190"
+            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
+                      Escolhe("Fixa Margem", "Não"),
+                      Passos.Responde("Confirma  Comunicação Com WebServer ?", "Yes"),
+                      Passos.Em(Of FormPre001.FormAliq)(Sub(f) Passos.Tecla(f, Keys.Enter)),
+                      Passos.Responde("Código de Erro: " & vbNewLine & "401" & vbNewLine & vbNewLine & "Menssagem: " & vbNewLine & "Senha inválida" & vbNewLine, "OK"))
+            Assert.Equal(10D, CDec(Preco()("VALOR_VENDA")))
+        End Sub
+
+        ''' <summary>The store's CNPJ, which the web server identifies it by, is blank: nothing is asked of the server.</summary>
+        <Fact>
+        Public Sub ServidorWebSemCnpjNaoComunica()
+            Fornecedor("W", "http://127.0.0.1:" & oServidor.PortaHttp & "/", "", ServidorFornecedor.Senha)
+            Auxiliares.Publicas.drEmpresa("NRO_CNPJ") = ""
+            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
+                      Escolhe("Fixa Margem", "Não"),
+                      Passos.Responde("Confirma  Comunicação Com WebServer ?", "Yes"),
+                      Passos.Responde("CNPJ em Branco. Verifique!", "OK"))
+            Assert.Equal(10D, CDec(Preco()("VALOR_VENDA")))
+        End Sub
+
+        ''' <summary>With FTP settings but no file name, nothing is downloaded.</summary>
+        <Fact>
+        Public Sub FtpSemNomeDeArquivoNaoBaixa()
+            Layout(Arquivo("P", "", sArquivos, "F", "127.0.0.1:" & oServidor.PortaFtp, ServidorFornecedor.Usuario, ServidorFornecedor.Senha), "P",
+                   New Object() {"P", 1, "CÓDIGO DO PRODUTO", "S", "TB_PRODUTO_BASICO", "COD_PRODUTO", 0, 13})
+            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
+                      Escolhe("Fixa Margem", "Não"),
+                      Passos.Responde("Confirma  Download do Arquivo ?", "Yes"),
+                      Passos.Responde("Não Existe Nome de Arquivo Configurado !", "OK"))
+            Assert.Empty(Directory.GetFiles(sArquivos.TrimEnd("\"c)))
+        End Sub
+
+        ''' <summary>A supplier whose price file has no layout fields: the screen says so and reads nothing.</summary>
+        <Fact>
+        Public Sub SemLayoutDePrecoAvisa()
+            Arquivo("P", "PRECO.TXT", sArquivos, "F", "", "", "senha")
+            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
+                      Escolhe("Fixa Margem", "Não"),
+                      Passos.Responde("Não Existe Layout De Preço Configurado Para FORNECEDOR.", "OK"))
         End Sub
 
     End Class
