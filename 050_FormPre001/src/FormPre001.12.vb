@@ -43,7 +43,7 @@ Partial Public Class FormPre001
             ' whether the margin stays (the answer to "Fixa Margem", else the product's own).
             For Each sColuna As String In {"DSC_PRODUTO", "VALOR_VENDA", "CADASTRO_VENDA", "CADASTRO_COMPRA", "FIXA"}
                 If Not dtLido.Columns.Contains(sColuna) Then
-                    dtLido.Columns.Add(sColuna)
+                    dtLido.Columns.Add(New DataColumn(sColuna) With {.DefaultValue = String.Empty})
                     dtRegistro.Columns.Add(sColuna)
                 End If
             Next

@@ -30,7 +30,7 @@ Namespace P050
             Directory.CreateDirectory(sArquivos)
             oLoja.Executa("DELETE FROM TB_ARQUIVO_LAYOUT DELETE FROM TB_ARQUIVO_FTP DELETE FROM TB_CAMPOS WHERE FLAG_CAMPO IN ('PP', 'MC', 'MP') DELETE FROM TB_PROMO_LOJA DELETE FROM TB_PROMO_PRODUTO DELETE FROM TB_PROMOCAO " &
                           "DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = '50' " &
-                          "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD " &
+                          "DELETE FROM TB_PRODUTO_FORNECEDOR DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO LIKE '789100000%' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO LIKE '789100000%' " &
                           "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, FLAG_PRECO, FLAG_SISTEMA_PRECO, FLAG_CADASTRO, STATUS_FABRICANTE) VALUES ('50', 'FORNECEDOR', 'S', 'N', 'A', 'A') " &
                           "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO) VALUES (@PROD, 'DIPIRONA 500MG') " &
                           "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, FLG_MARGEM, STATUS_PRODUTO) " &
@@ -104,6 +104,15 @@ Namespace P050
             End Using
         End Sub
 
+        ''' <summary>Prices from the supplier's web server, with sSenha as the supplier's password and sCnpj as the store's: the update asked for, then aPassos.</summary>
+        Private Sub PrecoDaWeb(ByVal sSenha As String, ByVal sCnpj As String, ByVal ParamArray aPassos() As Func(Of Form, Boolean))
+            Fornecedor("W", "http://127.0.0.1:" & oServidor.PortaHttp & "/", "", sSenha)
+            Auxiliares.Publicas.drEmpresa("NRO_CNPJ") = sCnpj
+            Comunicar({Escolhe("Selecione uma Opção", "Preço"),
+                       Escolhe("Fixa Margem", "Não"),
+                       Passos.Responde("Confirma  Comunicação Com WebServer ?", "Yes")}.Concat(aPassos).ToArray)
+        End Sub
+
         ''' <summary>The iProdutos products of the file, all picked with F6, saved with F12.</summary>
         Private Shared Function Seleciona(Optional ByVal iProdutos As Integer = 1) As Func(Of Form, Boolean)
             Return Passos.Em(Of FormPre001.FormVisualiza)(
@@ -155,11 +164,7 @@ Namespace P050
         ''' </summary>
         <Fact>
         Public Sub ServidorWebAtualizaPrecos()
-            Fornecedor("W", "http://127.0.0.1:" & oServidor.PortaHttp & "/", "", ServidorFornecedor.Senha)
-            Auxiliares.Publicas.drEmpresa("NRO_CNPJ") = "12345678000190"
-            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
-                      Escolhe("Fixa Margem", "Não"),
-                      Passos.Responde("Confirma  Comunicação Com WebServer ?", "Yes"),
+            PrecoDaWeb(ServidorFornecedor.Senha, "12345678000190",
                       Passos.Em(Of FormPre001.FormAliq)(Sub(f)
                                                             Passos.Controle(Of TextBox)(f, "AliquotaTextBox").Text = "18"
                                                             Passos.Tecla(f, Keys.Enter)
@@ -170,6 +175,49 @@ Namespace P050
                       Fecha())
             Assert.Equal(14.75D, CDec(Preco()("VALOR_VENDA")))
             Assert.Equal(8.5D, CDec(Preco()("VALOR_COMPRA")))
+        End Sub
+
+        ''' <summary>
+        ''' A file with the new cost only: answering "Sim" to "Fixa Margem" keeps the product's margin
+        ''' and raises the sale price to it; "Não" keeps the sale price and the margin follows.
+        ''' </summary>
+        <Theory>
+        <InlineData("Sim", 15, 66.67)>
+        <InlineData("Não", 10, 11.11)>
+        Public Sub CustoNovoComOuSemMargemFixa(ByVal sFixa As String, ByVal dVenda As Decimal, ByVal dMargem As Decimal)
+            Layout(Arquivo("P", "PRECO.TXT", sArquivos, "F", "", "", "senha"), "P",
+                   New Object() {"P", 1, "CÓDIGO DO PRODUTO", "S", "TB_PRODUTO_BASICO", "COD_PRODUTO", 0, 13},
+                   New Object() {"P", 1, "VALOR DE COMPRA", "D", "TB_PRODUTO_ESTOQUE", "VALOR_COMPRA", 13, 10})
+            File.WriteAllText(sArquivos & "PRECO.TXT", Produto & "0000000900" & vbCrLf)
+            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
+                      Escolhe("Fixa Margem", sFixa),
+                      Escolhe("PRECO.TXT", "Atualizar"),
+                      Seleciona(),
+                      Passos.Responde("Imprime Etiqueta ?", "No"),
+                      Fecha())
+            Dim drPreco As DataRow = oLoja.Ler("SELECT VALOR_VENDA, VALOR_COMPRA, PER_MARGEM FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '0001' AND COD_PRODUTO = @PROD", "@PROD", Produto).Rows(0)
+            Assert.Equal(9D, CDec(drPreco("VALOR_COMPRA")))
+            Assert.Equal(dVenda, Math.Round(CDec(drPreco("VALOR_VENDA")), 2))
+            Assert.Equal(dMargem, Math.Round(CDec(drPreco("PER_MARGEM")), 2))
+        End Sub
+
+        ''' <summary>A supplier set to register products ("T"): a product of the file the store lacks is created with the file's prices, in the store.</summary>
+        <Fact>
+        Public Sub FornecedorQueCadastraCriaOProdutoNovo()
+            oLoja.Executa("UPDATE TB_FABRICANTE SET FLAG_CADASTRO = 'T' WHERE COD_FABRICANTE = '50'")
+            Fornecedor("F", "", "", "senha")
+            File.WriteAllText(sArquivos & "PRECO.TXT", "7891000000028" & "0000000520" & "0000000310" & vbCrLf)
+            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
+                      Escolhe("Fixa Margem", "Não"),
+                      Escolhe("PRECO.TXT", "Atualizar"),
+                      Seleciona(),
+                      Passos.Responde("Imprime Etiqueta ?", "No"),
+                      Fecha())
+            Dim dtNovo As DataTable = oLoja.Ler("SELECT VALOR_VENDA, VALOR_COMPRA, STATUS_PRODUTO FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '0001' AND COD_PRODUTO = '7891000000028'")
+            Assert.Equal(1, dtNovo.Rows.Count)
+            Assert.Equal(5.2D, CDec(dtNovo.Rows(0)("VALOR_VENDA")))
+            Assert.Equal(3.1D, CDec(dtNovo.Rows(0)("VALOR_COMPRA")))
+            Assert.Equal("A", dtNovo.Rows(0)("STATUS_PRODUTO").ToString)
         End Sub
 
         ''' <summary>After the update the offer labels are printed: the label screen lists the products whose price changed on the store's day.</summary>
@@ -244,11 +292,7 @@ Namespace P050
         ''' <summary>The web server refuses the supplier's password: its message is shown and no price changes.</summary>
         <Fact>
         Public Sub ServidorWebRecusaASenha()
-            Fornecedor("W", "http://127.0.0.1:" & oServidor.PortaHttp & "/", "", "outra")
-            Auxiliares.Publicas.drEmpresa("NRO_CNPJ") = "12345678000190"
-            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
-                      Escolhe("Fixa Margem", "Não"),
-                      Passos.Responde("Confirma  Comunicação Com WebServer ?", "Yes"),
+            PrecoDaWeb("outra", "12345678000190",
                       Passos.Em(Of FormPre001.FormAliq)(Sub(f) Passos.Tecla(f, Keys.Enter)),
                       Passos.Responde("Código de Erro: " & vbNewLine & "401" & vbNewLine & vbNewLine & "Menssagem: " & vbNewLine & "Senha inválida" & vbNewLine, "OK"))
             Assert.Equal(10D, CDec(Preco()("VALOR_VENDA")))
@@ -257,11 +301,7 @@ Namespace P050
         ''' <summary>The store's CNPJ, which the web server identifies it by, is blank: nothing is asked of the server.</summary>
         <Fact>
         Public Sub ServidorWebSemCnpjNaoComunica()
-            Fornecedor("W", "http://127.0.0.1:" & oServidor.PortaHttp & "/", "", ServidorFornecedor.Senha)
-            Auxiliares.Publicas.drEmpresa("NRO_CNPJ") = ""
-            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
-                      Escolhe("Fixa Margem", "Não"),
-                      Passos.Responde("Confirma  Comunicação Com WebServer ?", "Yes"),
+            PrecoDaWeb(ServidorFornecedor.Senha, "",
                       Passos.Responde("CNPJ em Branco. Verifique!", "OK"))
             Assert.Equal(10D, CDec(Preco()("VALOR_VENDA")))
         End Sub
@@ -310,9 +350,10 @@ Namespace P050
                               "{""EAN"":""7891000000028"",""NOME"":""PARACETAMOL"",""PF_18"":3.1,""PMC_18"":5.2}," &
                               "{""EAN"":""7891000000035"",""NOME"":""IBUPROFENO"",""PF_18"":4,""PMC_18"":7}]")
             Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            While Not File.Exists(Path.Combine(sDir, "stubs", "Fornecedor", "bin", "Fornecedor.dll"))
+            While sDir IsNot Nothing AndAlso Not File.Exists(Path.Combine(sDir, "stubs", "Fornecedor", "bin", "Fornecedor.dll"))
                 sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
             End While
+            Assert.NotNull(sDir)
             oProcesso = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("dotnet", """" & Path.Combine(sDir, "stubs", "Fornecedor", "bin", "Fornecedor.dll") & """ " &
                                                   PortaFtp & " " & PortaHttp & " " & Usuario & " " & Senha & " """ & Pasta & """") With {
                                                   .UseShellExecute = False, .RedirectStandardOutput = True})
