@@ -100,7 +100,7 @@ Namespace P074
         End Function
 
         Private Shared Function EhAviso(ByVal oForm As Form) As Boolean
-            Return oForm.GetType.FullName.Contains("MessageBox") OrElse (oForm.GetType Is GetType(Form) AndAlso Controles(oForm).OfType(Of Button).Any)
+            Return oForm.GetType.FullName.Contains("MessageBox") OrElse TypeOf oForm Is Auxiliares.FormMessage OrElse (oForm.GetType Is GetType(Form) AndAlso Controles(oForm).OfType(Of Button).Any)
         End Function
 
         ''' <summary>The text of a message box (Mono draws it, so it sits in a field) or of the labels of the program's own box.</summary>
