@@ -251,7 +251,7 @@ Partial Public Class FormPrm001
                     'linha não tem ação
                     Exit Select
                 Case "P"
-                    If ProdutoDataGridView.Columns.Contains("compre") Then
+                    If ProdutoDataGridView.Columns.Contains("Compre") Then
                         ProdutoDataGridView.Columns("Compre").Visible = False
                         ' Pague visibility always follows Compre, so both columns show only for
                         ' quantity tables.
@@ -259,7 +259,7 @@ Partial Public Class FormPrm001
                     End If
                     Exit Select
                 Case "Q"
-                    If ProdutoDataGridView.Columns.Contains("compre") Then
+                    If ProdutoDataGridView.Columns.Contains("Compre") Then
                         ProdutoDataGridView.Columns("Compre").Visible = True
                         ProdutoDataGridView.Columns("Pague").Visible = ProdutoDataGridView.Columns("Compre").Visible
                     End If

@@ -256,11 +256,11 @@ Partial Public Class FormPrm001
                             Atributo2Label.Text = .Cells("Atributo2").Value
                         End If
 
-                        If ProdutoDataGridView.Columns.IndexOf(ProdutoDataGridView.Columns("fabricante")) >= 0 Then
+                        If ProdutoDataGridView.Columns.IndexOf(ProdutoDataGridView.Columns("Fabricante")) >= 0 Then
                             FabricanteLabel.Text = .Cells("fabricante").Value
                         End If
 
-                        If ProdutoDataGridView.Columns.IndexOf(ProdutoDataGridView.Columns("estoque")) >= 0 Then
+                        If ProdutoDataGridView.Columns.IndexOf(ProdutoDataGridView.Columns("ESTOQUE")) >= 0 Then
                             EstoqueLabel.Text = .Cells("estoque").Value
                         End If
                     End If

@@ -59,9 +59,9 @@ Public Class FormPromoImp
                 ' Sort reorders the dgProduto instance itself, so its rows are written in code or
                 ' line order. If the named column is missing, Columns returns Nothing, Sort
                 ' throws, and the grid is not drawn.
-                dgProduto.Sort(dgProduto.Columns("PRODUTO"), System.ComponentModel.ListSortDirection.Ascending)
+                dgProduto.Sort(dgProduto.Columns("Produto"), System.ComponentModel.ListSortDirection.Ascending)
             Else
-                dgProduto.Sort(dgProduto.Columns("LINHA"), System.ComponentModel.ListSortDirection.Ascending)
+                dgProduto.Sort(dgProduto.Columns("Linha"), System.ComponentModel.ListSortDirection.Ascending)
             End If
             Desenhar()
         Catch ex As Exception

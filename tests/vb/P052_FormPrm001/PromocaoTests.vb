@@ -18,6 +18,7 @@ Namespace P052
         Private Const Produto As String = "5200001"
         Private ReadOnly oBanco As StandIn
         Private Shared ReadOnly oMostrados As New HashSet(Of Form)
+        Private Shared oFalha As Exception
 
         Public Sub New(ByVal oFixture As StandIn)
             oBanco = oFixture
@@ -35,12 +36,18 @@ Namespace P052
                                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) " &
                                    "VALUES (@LOJA, @PROD, 10, 10, 50, 15, 1, 4, 'A')", "@PROD", Produto, "@LOJA", Loja)
                 If acao IsNot Nothing Then acao(oPrograma)
-                Roteiro.Durante(Function()
-                                    Using oForm As New FormPrm001.FormPrm001
-                                        AddHandler oForm.Shown, Sub() oMostrados.Add(oForm)
-                                        Return oForm.ShowDialog()
-                                    End Using
-                                End Function, aPassos)
+                oFalha = Nothing
+                Try
+                    Roteiro.Durante(Function()
+                                        Using oForm As New FormPrm001.FormPrm001
+                                            AddHandler oForm.Shown, Sub() oMostrados.Add(oForm)
+                                            Return oForm.ShowDialog()
+                                        End Using
+                                    End Function, aPassos)
+                Catch ex As Exception When oFalha IsNot Nothing
+                End Try
+                oMostrados.Clear()
+                If oFalha IsNot Nothing Then Throw New Exception(oFalha.Message, oFalha)
             Finally
                 oPrograma.Dispose()
             End Try
@@ -48,7 +55,16 @@ Namespace P052
 
         ''' <summary>A step on the promotion screen once it is shown (its Load already lets the timer in, and Shown clears the screen).</summary>
         Private Shared Function Tela(ByVal acao As Action(Of Form)) As Roteiro.Passo
-            Return New Roteiro.Passo With {.Quando = Function(f) oMostrados.Contains(f), .Faz = acao}
+            Return New Roteiro.Passo With {.Quando = Function(f) oMostrados.Contains(f),
+                                           .Faz = Sub(f)
+                                                      Try
+                                                          acao(f)
+                                                      Catch ex As Exception
+                                                          ' A failed check ends the screen, and the test reports it.
+                                                          oFalha = If(oFalha, ex)
+                                                          f.Close()
+                                                      End Try
+                                                  End Sub}
         End Function
 
         Private Shared Sub Texto(ByVal oForm As Form, ByVal sNome As String, ByVal sTexto As String)
@@ -77,20 +93,57 @@ Namespace P052
                                             End Sub)
         End Function
 
+        Private Shared Sub Clica(ByVal oForm As Form, ByVal sNome As String)
+            Dim oBotao As Object = Roteiro.Controle(Of Control)(oForm, sNome)
+            oBotao.PerformClick()
+        End Sub
+
+        ''' <summary>The header a new table needs: description and validity.</summary>
+        Private Shared Sub Cabecalho(ByVal oForm As Form)
+            Texto(oForm, "Tabela2TextBox", "SEMANA DO TESTE")
+            Texto(oForm, "InicioMaskedTextBox", "01/03/2024")
+            Texto(oForm, "FinalMaskedTextBox", "31/03/2024")
+        End Sub
+
+        ''' <summary>A table already saved for the store, inactive ("E") or active: by product, 20% off the product.</summary>
+        Private Shared Sub Existente(ByVal oProg As Programa, ByVal sStatus As String)
+            oProg.Executar("INSERT INTO TB_PROMOCAO (COD_PROMOCAO, DSC_PROMOCAO, DTA_INIVAL, DTA_FIMVAL, STATUS_PROMOCAO, FLAG_TABELA, FLAG_IDENTIFICA, FLAG_CRM, FLAG_CLI, FLAG_PROMOCAO, FLAG_SHARE, PER_INDICE, FLAG_ECOMMERCE, COD_ECOMMERCE, DTA_ULT_ALTERACAO) " &
+                           "VALUES ('522', 'QUINZENA', '20240301', '20240315', @STATUS, 'P', 'N', 'N', 'N', 'D', 'L', 0, 'N', '', GETDATE()) " &
+                           "INSERT INTO TB_PROMO_LOJA (COD_LOJA, COD_PROMOCAO, DTA_ULT_ALTERACAO) VALUES (@LOJA, '522', GETDATE()) " &
+                           "INSERT INTO TB_PROMO_PRODUTO (COD_PRODUTO, COD_PROMOCAO, NRO_DESCONTO, VLR_FINAL, STATUS_PRODUTO, QTD_PAGUE, QTD_COMPRE, DTA_ULT_ALTERACAO) " &
+                           "VALUES (@PROD, '522', 20, 12, 'A', 0, 0, GETDATE())", "@STATUS", sStatus, "@LOJA", Loja, "@PROD", Produto)
+        End Sub
+
+        ''' <summary>Table 522 typed and Enter: the browse of the tables found, confirmed.</summary>
+        Private Shared Function Carrega() As Roteiro.Passo()
+            Return {Tela(Sub(f)
+                             Texto(f, "Tabela1TextBox", "522")
+                             Roteiro.Tecla(Roteiro.Controle(Of Control)(f, "Tabela1TextBox"), Keys.Enter)
+                         End Sub),
+                    Roteiro.Na(Of FormbrowsePrd)(Sub(f) Roteiro.Tecla(Roteiro.Controle(Of DataGridView)(f, "DataGrid"), Keys.Enter))}
+        End Function
+
+        Private Shared Function Sai() As Roteiro.Passo
+            Return Tela(Sub(f) Roteiro.Tecla(f, Keys.Escape))
+        End Function
+
+        Private Function Ler(ByVal sSql As String) As DataTable
+            Using oCn As New Programa(oBanco, Loja)
+                Return oCn.Executar(sSql)
+            End Using
+        End Function
+
         <Fact>
         Public Sub PromocaoPorProdutoGravadaComDescontoNaLoja()
-            Dim dtPromo, dtProd, dtLoja As DataTable
             Abrir(Nothing,
                   NovaTabela("521").Concat({
                   Selecao(),
                   Tela(Sub(f)
                            Assert.Equal(1, Grade(f).Rows.Count)
-                           Texto(f, "Tabela2TextBox", "SEMANA DO TESTE")
-                           Texto(f, "InicioMaskedTextBox", "01/03/2024")
-                           Texto(f, "FinalMaskedTextBox", "31/03/2024")
+                           Cabecalho(f)
                            Roteiro.Tecla(f, Keys.F4)
                            Grade(f).CurrentCell.Value = 10D
-                           Grade(f).CurrentRow.Cells("CHK").Value = True
+                           Roteiro.Tecla(f, Keys.F5)
                            Roteiro.Tecla(Grade(f), Keys.Enter)
                            Assert.Equal(13.5D, CDec(Grade(f).CurrentRow.Cells("Final").Value))
                            Roteiro.Tecla(f, Keys.F12)
@@ -100,11 +153,8 @@ Namespace P052
                            Assert.Equal("", Roteiro.Controle(Of Control)(f, "Tabela1TextBox").Text)
                            Roteiro.Tecla(f, Keys.Escape)
                        End Sub)}).ToArray)
-            Using oCn As New Programa(oBanco, Loja)
-                dtPromo = oCn.Executar("SELECT DSC_PROMOCAO, STATUS_PROMOCAO, FLAG_TABELA, FLAG_PROMOCAO, FLAG_SHARE, DTA_INIVAL, DTA_FIMVAL FROM TB_PROMOCAO WHERE COD_PROMOCAO = '521'")
-                dtProd = oCn.Executar("SELECT COD_PRODUTO, NRO_DESCONTO, VLR_FINAL, STATUS_PRODUTO FROM TB_PROMO_PRODUTO WHERE COD_PROMOCAO = '521'")
-                dtLoja = oCn.Executar("SELECT COD_LOJA FROM TB_PROMO_LOJA WHERE COD_PROMOCAO = '521'")
-            End Using
+            Dim dtPromo As DataTable = Ler("SELECT DSC_PROMOCAO, STATUS_PROMOCAO, FLAG_TABELA, FLAG_PROMOCAO, FLAG_SHARE, DTA_INIVAL, DTA_FIMVAL FROM TB_PROMOCAO WHERE COD_PROMOCAO = '521'")
+            Dim dtProd As DataTable = Ler("SELECT COD_PRODUTO, NRO_DESCONTO, VLR_FINAL, STATUS_PRODUTO FROM TB_PROMO_PRODUTO WHERE COD_PROMOCAO = '521'")
             Assert.Equal(1, dtPromo.Rows.Count)
             With dtPromo.Rows(0)
                 Assert.Equal("SEMANA DO TESTE", .Item("DSC_PROMOCAO"))
@@ -116,7 +166,218 @@ Namespace P052
             Assert.Equal(Produto, dtProd.Rows(0).Item("COD_PRODUTO"))
             Assert.Equal(10D, CDec(dtProd.Rows(0).Item("NRO_DESCONTO")))
             Assert.Equal(13.5D, CDec(dtProd.Rows(0).Item("VLR_FINAL")))
-            Assert.Equal(Loja, dtLoja.Rows(0).Item("COD_LOJA"))
+            Assert.Equal(Loja, Ler("SELECT COD_LOJA FROM TB_PROMO_LOJA WHERE COD_PROMOCAO = '521'").Rows(0).Item(0))
+        End Sub
+
+        ''' <summary>An inactive table loaded and activated with the Ativa button: the status changes in the database and the act is logged.</summary>
+        <Fact>
+        Public Sub TabelaInativaAtivadaPeloBotao()
+            Abrir(Sub(p) Existente(p, "E"),
+                  Carrega().Concat({
+                  Tela(Sub(f)
+                           Assert.Equal("EXCLUIDA", Roteiro.Controle(Of Control)(f, "StatusLabel").Text)
+                           Assert.Equal(20D, CDec(Grade(f).Rows(0).Cells("Desconto").Value))
+                           Clica(f, "AtivaButton")
+                           Assert.Equal("ATIVA", Roteiro.Controle(Of Control)(f, "StatusLabel").Text)
+                           Roteiro.Tecla(f, Keys.F9)
+                       End Sub),
+                  Roteiro.Aviso("Confirma Abandono das Alterações ?", "Yes"),
+                  Sai()}).ToArray)
+            Assert.Equal("A", Ler("SELECT STATUS_PROMOCAO FROM TB_PROMOCAO WHERE COD_PROMOCAO = '522'").Rows(0).Item(0))
+            Assert.Equal(1, Ler("SELECT COD_RELACIONADO FROM TB_OCORRENCIA WHERE COD_RELACIONADO = '522' AND DSC_OCORRENCIA = 'Usuário Ativou Tabela 522'").Rows.Count)
+        End Sub
+
+        ''' <summary>A table by product line: the line picked by its description, its discount typed on the grid.</summary>
+        <Fact>
+        Public Sub PromocaoPorLinhaGravaODescontoDaLinha()
+            Abrir(Sub(p) p.Executar("IF NOT EXISTS (SELECT 1 FROM TB_LINHA_PRODUTO WHERE COD_LINHA_PRODUTO = '52') INSERT INTO TB_LINHA_PRODUTO (COD_LINHA_PRODUTO, DSC_LINHA_PRODUTO) VALUES ('52', 'LINHA PROMO')"),
+                  NovaTabela("523").Concat({
+                  Roteiro.Na(Of FrmSel001)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                  Tela(Sub(f)
+                           Cabecalho(f)
+                           Clica(f, "LinhaRadioButton")
+                           Assert.Equal("Linha", Grade(f).Columns(1).Name)
+                           Texto(f, "DescricaoTextBox", "LINHA PR")
+                           Roteiro.Tecla(Roteiro.Controle(Of Control)(f, "DescricaoTextBox"), Keys.Enter)
+                       End Sub),
+                  Roteiro.Na(Of FormbrowsePrd)(Sub(f) Roteiro.Tecla(Roteiro.Controle(Of DataGridView)(f, "DataGrid"), Keys.Enter)),
+                  Tela(Sub(f)
+                           Assert.Equal("52", Grade(f).Rows(0).Cells(0).Value)
+                           Grade(f).CurrentCell = Grade(f).Rows(0).Cells(2)
+                           Grade(f).CurrentCell.Value = 12D
+                           Roteiro.Tecla(Grade(f), Keys.Enter)
+                           Roteiro.Tecla(f, Keys.F12)
+                       End Sub),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                  Sai()}).ToArray)
+            Assert.Equal("L", Ler("SELECT FLAG_TABELA FROM TB_PROMOCAO WHERE COD_PROMOCAO = '523'").Rows(0).Item(0))
+            Dim dtLinha As DataTable = Ler("SELECT COD_LINHA_PRODUTO, NRO_DESCONTO, STATUS_PRODUTO FROM TB_PROMO_LINHA WHERE COD_PROMOCAO = '523'")
+            Assert.Equal(1, dtLinha.Rows.Count)
+            Assert.Equal("52", dtLinha.Rows(0).Item("COD_LINHA_PRODUTO"))
+            Assert.Equal(12D, CDec(dtLinha.Rows(0).Item("NRO_DESCONTO")))
+        End Sub
+
+        ''' <summary>A quantity table: buy 3 pay 2 gives a third off, and the rule is kept with the product.</summary>
+        <Fact>
+        Public Sub PromocaoPorQuantidadeLevaTresPagaDois()
+            Abrir(Nothing,
+                  NovaTabela("524").Concat({
+                  Selecao(),
+                  Tela(Sub(f)
+                           Cabecalho(f)
+                           Clica(f, "QtdRadionButton")
+                           Assert.True(Grade(f).Columns("Compre").Visible)
+                           Roteiro.Tecla(f, Keys.F4)
+                           Grade(f).CurrentCell = Grade(f).Rows(0).Cells("Compre")
+                           Grade(f).Rows(0).Cells("Compre").Value = 3
+                           Grade(f).Rows(0).Cells("Pague").Value = 2
+                           Roteiro.Tecla(Grade(f), Keys.Enter)
+                           Assert.Equal(10D, CDec(Grade(f).Rows(0).Cells("Final").Value))
+                           Assert.Equal(30D, CDec(Grade(f).Rows(0).Cells("Final_visual").Value))
+                           Roteiro.Tecla(f, Keys.F5)
+                           ' Back to the first column: Mono's grid, scrolled sideways, fails to paint once F12 clears its columns.
+                           Grade(f).CurrentCell = Grade(f).Rows(0).Cells(0)
+                           Roteiro.Tecla(f, Keys.F12)
+                       End Sub),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                  Sai()}).ToArray)
+            Dim dtPromo As DataTable = Ler("SELECT FLAG_TABELA, FLAG_IDENTIFICA FROM TB_PROMOCAO WHERE COD_PROMOCAO = '524'")
+            Assert.Equal("Q|N", String.Join("|", dtPromo.Rows(0).Item(0), dtPromo.Rows(0).Item(1)))
+            Dim dtProd As DataTable = Ler("SELECT QTD_COMPRE, QTD_PAGUE, NRO_DESCONTO, VLR_FINAL FROM TB_PROMO_PRODUTO WHERE COD_PROMOCAO = '524'")
+            Assert.Equal(1, dtProd.Rows.Count)
+            Assert.Equal("3|2", String.Join("|", CInt(dtProd.Rows(0).Item(0)), CInt(dtProd.Rows(0).Item(1))))
+            Assert.Equal(33.33D, CDec(dtProd.Rows(0).Item("NRO_DESCONTO")))
+            Assert.Equal(10D, CDec(dtProd.Rows(0).Item("VLR_FINAL")))
+        End Sub
+
+        ''' <summary>
+        ''' The e-commerce price (014's active platforms): a table for the store's NAPP channel at final price, with a
+        ''' surcharge over every product; it is kept with the channel's code even above the sale price.
+        ''' </summary>
+        <Fact>
+        Public Sub PrecoDoECommerceComAcrescimo()
+            Dim sCanal As String = Auxiliares.Publicas.EnumDescription(Auxiliares.Publicas.enumeCommerce.NAPP)
+            Abrir(Sub(p) p.Executar("DELETE FROM TB_ECOMMERCE_CONFIG WHERE COD_LOJA = @LOJA " &
+                                    "INSERT INTO TB_ECOMMERCE_CONFIG (COD_ECOMMERCE, DSC_ECOMMERCE, STATUS_ECOMMERCE, COD_LOJA, DTA_ULT_ALTERACAO) VALUES (@COD, 'NAPP', 'A', @LOJA, GETDATE())",
+                                    "@LOJA", Loja, "@COD", sCanal),
+                  NovaTabela("525").Concat({
+                  Selecao(),
+                  Tela(Sub(f)
+                           Cabecalho(f)
+                           Clica(f, "PrecoFinalRadioButton")
+                           Dim oCanal = Roteiro.Controle(Of ComboBox)(f, "ComboBoxeCommerce")
+                           Assert.Equal({"", "TODOS", "NAPP"}, oCanal.Items.Cast(Of String))
+                           oCanal.SelectedIndex = 2
+                           GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oCanal, {EventArgs.Empty})
+                           Texto(f, "TextBoxECAcrescimo", "10")
+                           Roteiro.Tecla(Roteiro.Controle(Of Control)(f, "TextBoxECAcrescimo"), Keys.Enter)
+                       End Sub),
+                  Roteiro.Aviso("Acrescentar +10,00% no Valor Final de TODOS Produtos Marcados ?", "Yes"),
+                  Tela(Sub(f)
+                           Assert.Equal(16.5D, CDec(Grade(f).Rows(0).Cells("Final").Value))
+                           Assert.Equal(10D, CDec(Grade(f).Rows(0).Cells("Desconto").Value))
+                           Roteiro.Tecla(f, Keys.F4)
+                           Roteiro.Tecla(f, Keys.F5)
+                           Roteiro.Tecla(f, Keys.F12)
+                       End Sub),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                  Sai()}).ToArray)
+            Dim dtPromo As DataTable = Ler("SELECT FLAG_PROMOCAO, FLAG_ECOMMERCE, COD_ECOMMERCE FROM TB_PROMOCAO WHERE COD_PROMOCAO = '525'")
+            Assert.Equal("F|S|" & sCanal, String.Join("|", dtPromo.Rows(0).Item(0), dtPromo.Rows(0).Item(1), dtPromo.Rows(0).Item(2)))
+            Assert.Equal(16.5D, CDec(Ler("SELECT VLR_FINAL FROM TB_PROMO_PRODUTO WHERE COD_PROMOCAO = '525'").Rows(0).Item(0)))
+        End Sub
+
+        ''' <summary>F7 on a loaded table: the text file of its prices, then the promotion list (PRE103) shown to print.</summary>
+        <Fact>
+        Public Sub ImpressaoArquivoTextoEListaDePromocao()
+            Dim sArquivo As String = Nothing
+            Dim sLista As String = Nothing
+            Abrir(Sub(p) Existente(p, "A"),
+                  Carrega().Concat({
+                  Tela(Sub(f) Roteiro.Tecla(f, Keys.F7)),
+                  Roteiro.Na(Of FormPrm001.FormPromoImp)(Sub(f) Roteiro.Tecla(Roteiro.Controle(Of DataGridView)(f, "RelDataGridView"), Keys.Enter)),
+                  Roteiro.Aviso("Gerado com Sucesso !"),
+                  Roteiro.Na(Of FormPrm001.FormPromoImp)(Sub(f)
+                                                             sArquivo = IO.File.ReadAllText(IO.Path.Combine(CurDir(), "Promo", "QUINZENA.TXT"))
+                                                             Dim oGrade = Roteiro.Controle(Of DataGridView)(f, "RelDataGridView")
+                                                             oGrade.CurrentCell = oGrade.Rows(1).Cells(0)
+                                                             Roteiro.Tecla(oGrade, Keys.Enter)
+                                                         End Sub),
+                  New Roteiro.Passo With {.Quando = Function(f) f.Name = "FormRelatorio",
+                                          .Faz = Sub(f)
+                                                     sLista = Roteiro.Controle(Of Control)(f, "RelatorioTextBox").Text
+                                                     Roteiro.Tecla(f, Keys.F9)
+                                                 End Sub},
+                  Roteiro.Na(Of FormPrm001.FormPromoImp)(Sub(f) Roteiro.Tecla(Roteiro.Controle(Of DataGridView)(f, "RelDataGridView"), Keys.Escape)),
+                  Tela(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                  Roteiro.Aviso("Confirma Abandono das Alterações ?", "Yes"),
+                  Sai()}).ToArray)
+            Dim aLinhas = sArquivo.Split({vbCrLf}, StringSplitOptions.None)
+            Assert.Equal("Tabela QUINZENA De 01/03/2024 Ate 15/03/2024", aLinhas(0))
+            Assert.Equal(Produto.PadRight(14) & " " & "PROMO PRODUTO".PadRight(35) & " " & "15,00".PadLeft(10) & " " & "12,00".PadLeft(10), aLinhas(3))
+            Assert.Contains(">PRE103<", sLista)
+            Assert.Contains("522-QUINZENA", sLista)
+            Assert.Contains("Validade: 15/03/2024", sLista)
+            Assert.Contains(Produto.PadRight(14) & " " & "PROMO PRODUTO".PadRight(35) & " " & "15,00".PadLeft(10) & " " & "20,00".PadLeft(10) & " " & "12,00".PadLeft(10), sLista)
+        End Sub
+
+        ''' <summary>F12 checks the validity dates, then that the table has products: neither case writes the table.</summary>
+        <Fact>
+        Public Sub SemDataOuSemProdutoNadaEGravado()
+            Abrir(Nothing,
+                  NovaTabela("526").Concat({
+                  Selecao(),
+                  Tela(Sub(f)
+                           Texto(f, "Tabela2TextBox", "SEM DATA")
+                           Roteiro.Tecla(f, Keys.F12)
+                       End Sub),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                  Roteiro.Aviso("Verifique a Data Inicial da Promoção !"),
+                  Tela(Sub(f)
+                           Texto(f, "InicioMaskedTextBox", "01/03/2024")
+                           Roteiro.Tecla(f, Keys.F12)
+                       End Sub),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                  Roteiro.Aviso("Verifique a Data Final da Promoção !"),
+                  Sai()}).ToArray)
+            Abrir(Nothing,
+                  NovaTabela("527").Concat({
+                  Roteiro.Na(Of FrmSel001)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                  Tela(Sub(f)
+                           Cabecalho(f)
+                           Roteiro.Tecla(f, Keys.F12)
+                       End Sub),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                  Roteiro.Aviso("Necessário Informar Produto da Promoção!"),
+                  Sai()}).ToArray)
+            Assert.Equal(0, Ler("SELECT COD_PROMOCAO FROM TB_PROMOCAO WHERE COD_PROMOCAO IN ('526', '527')").Rows.Count)
+        End Sub
+
+        ''' <summary>The grid's rules: a final price above the sale price and a quantity rule paying more than it takes are refused.</summary>
+        <Fact>
+        Public Sub FinalAcimaDaVendaECompreMenorQuePagueSaoRecusados()
+            Abrir(Nothing,
+                  NovaTabela("528").Concat({
+                  Selecao(),
+                  Tela(Sub(f)
+                           Clica(f, "PrecoFinalRadioButton")
+                           Roteiro.Tecla(f, Keys.F4)
+                           Assert.Equal(11, Grade(f).CurrentCell.ColumnIndex)
+                           Grade(f).CurrentCell.Value = 20D
+                           Roteiro.Tecla(Grade(f), Keys.Enter)
+                       End Sub),
+                  Roteiro.Aviso("Valor Final Maior que Valor de Venda !"),
+                  Tela(Sub(f)
+                           Assert.Equal(15D, CDec(Grade(f).Rows(0).Cells("Final").Value))
+                           Assert.Equal(0D, CDec(Grade(f).Rows(0).Cells("Desconto").Value))
+                           Clica(f, "QtdRadionButton")
+                           Grade(f).CurrentCell = Grade(f).Rows(0).Cells("Compre")
+                           Grade(f).Rows(0).Cells("Pague").Value = 2
+                           Roteiro.Tecla(Grade(f), Keys.Enter)
+                       End Sub),
+                  Roteiro.Aviso("Valor Compre Menor que Valor Pague Verifique !"),
+                  Tela(Sub(f) Assert.Equal(0D, CDec(Grade(f).Rows(0).Cells("Desconto").Value))),
+                  Sai()}).ToArray)
         End Sub
 
     End Class
