@@ -129,7 +129,7 @@ Partial Public Class FormTrans001
                                         dExcesso2 = dExcesso
                                         dExcesso = 0
                                     End If
-                                    If dExcesso > 0 Then
+                                    If dExcesso2 > 0 Then
                                         dValTransf = dtProduto.Rows(i).Item("VALOR_COMPRA") * dExcesso2
                                         _sLojaOrigem = dtProduto.Rows(i).Item("COD_LOJA")
                                         ' In a store row, the store's own stock, pending, minimum,

@@ -36,6 +36,7 @@ Namespace P052
                                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) " &
                                    "VALUES (@LOJA, @PROD, 10, 10, 50, 15, 1, 4, 'A')", "@PROD", Produto, "@LOJA", Loja)
                 If acao IsNot Nothing Then acao(oPrograma)
+                ProPublicas.bMultiloja = False
                 oFalha = Nothing
                 Try
                     Roteiro.Durante(Function()

@@ -1,0 +1,119 @@
+Imports Almevik
+Imports Sel001
+Imports Tests.P021Banco
+Imports Tests.P074
+Imports Xunit
+
+Namespace P055
+
+    ''' <summary>
+    ''' The transfer between stores as 060's formCompras opens it (New FormTrans001.Transferencia,
+    ''' Inicializa): the two stores picked, the transfer selection (30 days of stock, 60 without sales),
+    ''' then the screen's suggestion from the store with too much stock to the store that lacks it.
+    ''' </summary>
+    Public Class TransferenciaTests
+        Implements IClassFixture(Of StandIn)
+
+        Private Const Produto As String = "5500001"
+        Private ReadOnly oBanco As StandIn
+
+        Public Sub New(ByVal oFixture As StandIn)
+            oBanco = oFixture
+        End Sub
+
+        ''' <summary>
+        ''' Store 551 holds 20 units selling 0,2 a day (6 in 30 days: 14 too many); store 552 holds none
+        ''' and sells 1 a day (it lacks 30). Neither sold it in the last 60 days.
+        ''' </summary>
+        Private Sub Abrir(ByVal dEstoque552 As Decimal, ParamArray aPassos() As Roteiro.Passo)
+            Using oProg As New Programa(oBanco, "551")
+                oProg.Executar("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = @PROD DELETE FROM TB_TRANSLOJA " &
+                               "DELETE FROM TB_EMPRESAS WHERE COD_LOJA IN ('551', '552') " &
+                               "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF, DTA_FATURAMENTO) VALUES ('551', 'CENTRO', 'M', 'SP', '20240320'), ('552', 'BAIRRO', 'F', 'SP', '20240320') " &
+                               "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD " &
+                               "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'TRANSF PRODUTO', 'UN') " &
+                               "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_DEMANDA_CALCULADA, QTA_DEMANDA_INFORMADA, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO, DTA_ULTIMA_VENDA) " &
+                               "VALUES ('551', @PROD, 20, 0.2, 0, 1, 8, 8, 12, 'A', '20200101'), ('552', @PROD, @EST, 1, 0, 1, 8, 8, 12, 'A', '20200101')",
+                               "@PROD", Produto, "@EST", dEstoque552)
+                Roteiro.Durante(Function()
+                                    Call New FormTrans001.Transferencia().Inicializa(Nothing)
+                                    Return True
+                                End Function, aPassos)
+            End Using
+        End Sub
+
+        ''' <summary>Both stores ticked and confirmed.</summary>
+        Private Shared Function Lojas() As Roteiro.Passo
+            Return Roteiro.Na(Of FormLoja)(Sub(f)
+                                               For Each oLinha As DataGridViewRow In Roteiro.Controle(Of DataGridView)(f, "LojasDataGridView").Rows
+                                                   oLinha.Cells("check").Value = {"551", "552"}.Contains(oLinha.Cells("cod_loja").Value.ToString.Trim)
+                                               Next
+                                               Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                           End Sub)
+        End Function
+
+        ''' <summary>The transfer selection: the product by its description, 30 days of stock, 60 and 90 days without sales and purchases.</summary>
+        Private Shared Function Selecao() As Roteiro.Passo
+            Return Roteiro.Na(Of FrmSel001)(Sub(f)
+                                                For Each aCampo In {({"DescricaodeTextBox", "TRANSF PRODUTO"}), ({"descricaoateTextBox", "TRANSF PRODUTO"}),
+                                                                    ({"DiaTextBox", "30"}), ({"DiasNVdaTextBox", "60"}), ({"DiasCpaTextBox", "90"})}
+                                                    Roteiro.Controle(Of Control)(f, aCampo(0)).Text = aCampo(1)
+                                                Next
+                                                Roteiro.Tecla(f, Keys.F12)
+                                            End Sub)
+        End Function
+
+        ''' <summary>
+        ''' Mono's grid raises SelectionChanged inside Rows.Add before the row's values are set, so the
+        ''' screen's first fill of its labels fails once as it opens (Shown then fills them from the row).
+        ''' </summary>
+        Private Shared Function AvisoDoMono() As Roteiro.Passo
+            Return Roteiro.Aviso("Object reference not set to an instance of an object")
+        End Function
+
+        ''' <summary>A step on the transfer screen once its grid holds the suggestion.</summary>
+        Private Shared Function Tela(ByVal acao As Action(Of Form)) As Roteiro.Passo
+            Return New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormTrans001.FormTrans001 AndAlso Grade(f).Rows.Count > 0, .Faz = acao}
+        End Function
+
+        Private Shared Function Grade(ByVal oForm As Form) As DataGridView
+            Return Roteiro.Controle(Of DataGridView)(oForm, "ProdutosDataGridView")
+        End Function
+
+        Private Function Ler(ByVal sSql As String) As DataTable
+            Using oCn As New Programa(oBanco, "551")
+                Return oCn.Executar(sSql, "@PROD", Produto)
+            End Using
+        End Function
+
+        ''' <summary>
+        ''' The store lacking more than the other has too much gets the whole excess (14), marked; the rest
+        ''' (0) goes to discard/promotion. F12 writes the order: its header from 552 to 551 and its item.
+        ''' </summary>
+        <Fact>
+        Public Sub PedidoDeTransferenciaEntreDuasLojas()
+            Dim aSugestao As String() = Nothing
+            Abrir(0D, Lojas(), Selecao(), AvisoDoMono(),
+                  Tela(Sub(f)
+                           aSugestao = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("LOJAOR").Value, r.Cells("LOJADEST").Value, r.Cells("QTD_PEDIDO").Value, r.Cells("Sel").Value)).ToArray
+                           Roteiro.Tecla(f, Keys.F12)
+                       End Sub),
+                  Roteiro.Aviso("Confirma Geração de Pedido ?", "Yes"),
+                  Roteiro.Aviso("Pedido de Transferência Gerado com Sucesso !"))
+            Assert.Equal({"552|551|14,00|True", "Descarte/Promoção|551|0,00|False"}, aSugestao)
+            Dim dtTrans As DataTable = Ler("SELECT NRO_TRANSLOJA, COD_LOJA_ORIGEM, COD_LOJA_DESTINO, FLAG_TRANSLOJA FROM TB_TRANSLOJA")
+            Assert.Equal(1, dtTrans.Rows.Count)
+            Assert.Equal("552|551|P", String.Join("|", dtTrans.Rows(0)("COD_LOJA_ORIGEM"), dtTrans.Rows(0)("COD_LOJA_DESTINO"), dtTrans.Rows(0)("FLAG_TRANSLOJA")))
+            Dim dtItem As DataTable = Ler("SELECT NRO_MOVIMENTACAO, COD_LOJA, QTD_PEDIDO, FLG_MOVIMENTACAO, FLG_OPERACAO, IDE_SEQFIS, VLR_COMPRA FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = @PROD")
+            Assert.Equal(1, dtItem.Rows.Count)
+            With dtItem.Rows(0)
+                Assert.Equal(dtTrans.Rows(0)("NRO_TRANSLOJA").ToString, .Item("NRO_MOVIMENTACAO").ToString)
+                Assert.Equal("552|T|P|1", String.Join("|", .Item("COD_LOJA"), .Item("FLG_MOVIMENTACAO"), .Item("FLG_OPERACAO"), .Item("IDE_SEQFIS")))
+                Assert.Equal(14D, CDec(.Item("QTD_PEDIDO")))
+                Assert.Equal(8D, CDec(.Item("VLR_COMPRA")))
+            End With
+        End Sub
+
+    End Class
+
+End Namespace
