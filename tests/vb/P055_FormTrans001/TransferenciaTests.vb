@@ -95,12 +95,12 @@ Namespace P055
             Dim aSugestao As String() = Nothing
             Abrir(0D, Lojas(), Selecao(), AvisoDoMono(),
                   Tela(Sub(f)
-                           aSugestao = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("LOJAOR").Value, r.Cells("LOJADEST").Value, r.Cells("QTD_PEDIDO").Value, r.Cells("Sel").Value)).ToArray
+                           aSugestao = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("LOJAOR").Value, r.Cells("LOJADEST").Value, CDbl(r.Cells("QTD_PEDIDO").Value), r.Cells("Sel").Value)).ToArray
                            Roteiro.Tecla(f, Keys.F12)
                        End Sub),
                   Roteiro.Aviso("Confirma Geração de Pedido ?", "Yes"),
                   Roteiro.Aviso("Pedido de Transferência Gerado com Sucesso !"))
-            Assert.Equal({"552|551|14,00|True", "Descarte/Promoção|551|0,00|False"}, aSugestao)
+            Assert.Equal({"552|551|14|True", "Descarte/Promoção|551|0|False"}, aSugestao)
             Dim dtTrans As DataTable = Ler("SELECT NRO_TRANSLOJA, COD_LOJA_ORIGEM, COD_LOJA_DESTINO, FLAG_TRANSLOJA FROM TB_TRANSLOJA")
             Assert.Equal(1, dtTrans.Rows.Count)
             Assert.Equal("552|551|P", String.Join("|", dtTrans.Rows(0)("COD_LOJA_ORIGEM"), dtTrans.Rows(0)("COD_LOJA_DESTINO"), dtTrans.Rows(0)("FLAG_TRANSLOJA")))
