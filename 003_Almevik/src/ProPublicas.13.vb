@@ -481,6 +481,14 @@ Sai:
         Estacao = SeteShop
         ' The integrations (057) read the TLS protocol of the product API under this name
         yandeh_Protocolo = Apotheke
+        ' The back office (060) reads its own settings under these names, and the web portal's under Campo
+        CadastroLoja = Apotheke
+        Integracao = Apotheke
+        cValor = Apotheke
+        ComboBox = Apotheke
+        sConfiguracaoN = Apotheke
+        HABILITADO = Apotheke
+        Campo = Online
 
     End Enum
 

@@ -56,6 +56,10 @@ Public Class Auxiliar
         Principal = Local
         PadrãoSite = Local
         Nuvem = ShopDono
+        ' The back office names its own store database so (TorlaFen is the program's older name).
+        TorlaFen = Local
+        Ado = Local
+        Automatica = Local
         BDNuvem = ShopDono
         BancoNuvem = ShopDono
         ExGestaoBDNuvem = ShopDono
@@ -279,6 +283,14 @@ Public Class Auxiliar
             oJson = New Newtonsoft.Json.Linq.JObject(New Newtonsoft.Json.Linq.JProperty(sNo, oJson(sNo)))
         End If
         Return Newtonsoft.Json.JsonConvert.DeserializeXmlNode(oJson.ToString, "root").OuterXml
+    End Function
+
+    ''' <summary>The web portal's address when the store's WEB/URL setting is empty; none is set here.</summary>
+    Public _sURL As String = String.Empty
+
+    ''' <summary>sTexto with only its letters, digits and spaces; Nothing gives an empty string.</summary>
+    Public Function TiraCaracter(ByVal sTexto As String) As String
+        Return New String(("" & sTexto).Where(Function(c) Char.IsLetterOrDigit(c) OrElse c = " "c).ToArray)
     End Function
 
     ''' <summary>sTexto with the accents and the cedilla taken off the letters, as SStrings.SemAcento.</summary>

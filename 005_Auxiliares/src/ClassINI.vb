@@ -36,6 +36,9 @@ Public Class ClassINI
         If sModo.Contains("R") AndAlso iChave >= 0 Then
             sLinha = lLinhas(iChave)
             sValor = sLinha.Substring(sLinha.IndexOf("=") + 1).Trim
+            ' As the Windows profile functions read it, a value written between quotes (the database
+            ' settings screen writes them so) comes back without them.
+            If sValor.Length >= 2 AndAlso (sValor(0) = """"c OrElse sValor(0) = "'"c) AndAlso sValor(sValor.Length - 1) = sValor(0) Then sValor = sValor.Substring(1, sValor.Length - 2)
             Return
         End If
         If Not sModo.Contains("W") Then Return
@@ -82,6 +85,11 @@ Public Class ClassINI
         VarIni(INIsecao, INIchave, INIvalor, FileName, Acao)
         Return sLido IsNot Nothing OrElse ("" & Acao).ToUpper.Contains("W")
     End Function
+
+    ''' <summary>The older name of DelChave, under which the start clears the Online keys.</summary>
+    Public Sub oldDelChave(ByVal sSecao As String, ByVal sChave As String, ByVal sArquivo As String)
+        DelChave(sSecao, sChave, sArquivo)
+    End Sub
 
     ''' <summary>Takes the key out of its section; the rest of the file stays as it was.</summary>
     Public Sub DelChave(ByVal sSecao As String, ByVal sChave As String, ByVal sArquivo As String)

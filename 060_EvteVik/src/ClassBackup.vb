@@ -53,7 +53,7 @@ Public Class ClassBackup
                     ' argument is replaced by the result of Autoriza_Modulo_Funcao.
                     bVerAutori = True
                 Else
-                    bVerAutori = Permissao.Autoriza_Modulo_Funcao(0, sUser, sCodLoja, objSQL.Connection, True, "")
+                    bVerAutori = Permissao.Autoriza_Modulo_Funcao(0, Almevik.ProPublicas.sUser, sCodLoja, objSQL.Connection, True, "")
                 End If
                 '
                 If bVerAutori Then
@@ -116,14 +116,14 @@ Public Class ClassBackup
                         objSQL.CommandText += " BACKUP DATABASE @BANCO " & vbNewLine & _
                                               " TO DISK = '" & sCaminho.Replace("'", "''") & "'"
                         objAdo.GenericExecSqlNonQuery(objSQL)
-                        Registra_Ocor("Usuário Fez Backup do Banco de Dados Local, Caminho " & sCaminho & " Maquina " & My.Computer.Name & "!", objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, sUser, objSQL.Connection)
+                        Registra_Ocor("Usuário Fez Backup do Banco de Dados Local, Caminho " & sCaminho & " Maquina " & My.Computer.Name & "!", objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, Almevik.ProPublicas.sUser, objSQL.Connection)
                     Catch ex As Exception
                         ' Yes logs the error locally, skips the online log and goes on. No
                         ' rethrows, and the outer handler wraps the message again.
                         If MessageBox.Show(wTela, "Erro ao Fazer o Backup do Banco Local !" & vbNewLine & _
                                            "Continua Mesmo Assim?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = System.Windows.Forms.DialogResult.Yes Then
                             bRegOnline = False
-                            Registra_Ocor("Erro ao Fazer Backup do Banco de Dados Local, Caminho " & sCaminho & " Maquina " & My.Computer.Name & "!" & ex.Message, objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, sUser, conAux)
+                            Registra_Ocor("Erro ao Fazer Backup do Banco de Dados Local, Caminho " & sCaminho & " Maquina " & My.Computer.Name & "!" & ex.Message, objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, Almevik.ProPublicas.sUser, conAux)
                         Else
                             Throw New Exception("Erro ao Fazer Backup " & vbNewLine & _
                                                 ex.Message)
@@ -158,18 +158,18 @@ Public Class ClassBackup
                             If bConected Then
                                 If VerDadosInicial(wTela, objServidor, conAux, , , sDescConn, False, , , TipoConexao.Online) Then
                                     '
-                                    Registra_Ocor("Usuário Fez Backup do Banco de Dados Local, Caminho " & sCaminho & " Maquina " & My.Computer.Name & "!", objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, sUser, conAux)
+                                    Registra_Ocor("Usuário Fez Backup do Banco de Dados Local, Caminho " & sCaminho & " Maquina " & My.Computer.Name & "!", objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, Almevik.ProPublicas.sUser, conAux)
                                     '
                                     DesconectarBase(conAux)
                                     '
                                 End If
                             Else
-                                Registra_Ocor("Não Foi Possível Registrar Log de Backup no Banco de Dados Online " & sCaminho & " Maquina " & My.Computer.Name & "!", objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, sUser, objSQL.Connection)
+                                Registra_Ocor("Não Foi Possível Registrar Log de Backup no Banco de Dados Online " & sCaminho & " Maquina " & My.Computer.Name & "!", objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, Almevik.ProPublicas.sUser, objSQL.Connection)
                             End If
                         End If
                     Catch ex As Exception
                         Registra_Ocor("Não Foi Possível Registrar Log de Backup no Banco de Dados Online " & sCaminho & " Maquina " & My.Computer.Name & "!" & vbNewLine & _
-                                      ex.Message, objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, sUser, objSQL.Connection)
+                                      ex.Message, objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, Almevik.ProPublicas.sUser, objSQL.Connection)
                     End Try
                     FechaShow(objAguarde)
                     '
@@ -212,7 +212,7 @@ Public Class ClassBackup
             '
             If VerDadosInicial(wTela, objServidor, objSQL.Connection, , , sDescConn) Then
                 '
-                If Permissao.Autoriza_Modulo_Funcao(0, sUser, sCodLoja, objSQL.Connection, True, "") Then
+                If Permissao.Autoriza_Modulo_Funcao(0, Almevik.ProPublicas.sUser, sCodLoja, objSQL.Connection, True, "") Then
                     '
                     If MessageBox.Show(wTela, "Você Perderá Todas as Informações Efetuado Após Esse Backup! Continue?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.No Then
                         Exit Sub
@@ -314,13 +314,13 @@ Public Class ClassBackup
                             objSQL.Connection = connMaster
                         End If
                         '
-                        Util.Registra_Ocor("Usuário Restaurou Backup do Banco de Dados Local!", objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, sUser, objSQL.Connection)
+                        Util.Registra_Ocor("Usuário Restaurou Backup do Banco de Dados Local!", objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, Almevik.ProPublicas.sUser, objSQL.Connection)
                         '
                         objServidor = Nothing
                         '
                         If VerDadosInicial(wTela, objServidor, conAux, , , sDescConn, False, , , TipoConexao.Online) Then
                             '
-                            Util.Registra_Ocor("Usuário Restaurou Backup do Banco de Dados Local!", objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, sUser, conAux)
+                            Util.Registra_Ocor("Usuário Restaurou Backup do Banco de Dados Local!", objDt.DToST(drEmpresa("DTA_FATURAMENTO")), sDescConn, "2", sDescConn, Almevik.ProPublicas.sUser, conAux)
                             '
                             DesconectarBase(conAux)
                             '

@@ -17,7 +17,7 @@ Imports FormMov001
 
 Partial Public Class ClassRemota
 
-    Private Shared Function VerificaJson(strIMenProd As List(Of Calrelia), _
+    Private Shared Function VerificaJson(strIMenProd As List(Of Almevik.ProPublicas.Calrelia), _
                                            ByRef sbCritica As StringBuilder, _
                                            sCodRegime As String, _
                                            wTela As IWin32Window, _

@@ -9,10 +9,10 @@ Public Class FormEstoque
         Dim bInventario As Boolean = False
         Try
             'Verifica Permissão para Inventário
-            bInventario = Autoriza_Modulo_Funcao(ModFun.eInventario, sUser, sCodLoja, Conexao.GenericConnection)
+            bInventario = Autoriza_Modulo_Funcao(ModFun.eInventario, sUser, sCodLoja, Conexao.GenericCommand.GenericConnection)
             ' Either the stock right or the inventory right is enough to open the valuation
             ' screen. Both rights are queried on every click.
-            If Autoriza_Modulo_Funcao(ModFun.eEstoque, sUser, sCodLoja, Conexao.GenericConnection) Or bInventario Then
+            If Autoriza_Modulo_Funcao(ModFun.eEstoque, sUser, sCodLoja, Conexao.GenericCommand.GenericConnection) Or bInventario Then
                 Call Tela(False, Me)
                 objform.ShowDialog()
                 Call Tela(False, Me)
@@ -32,7 +32,7 @@ Public Class FormEstoque
         Dim objform As New FormAcerto
         Try
             ' This screen needs only the adjustment-delete right. No other right grants access.
-            If Autoriza_Modulo_Funcao(ModFun.eAcertaDelete, sUser, sCodLoja, Conexao.GenericConnection) Then
+            If Autoriza_Modulo_Funcao(ModFun.eAcertaDelete, sUser, sCodLoja, Conexao.GenericCommand.GenericConnection) Then
                 Call Tela(False, Me)
                 objform.ShowDialog(Me)
                 Call Tela(False, Me)
@@ -46,31 +46,14 @@ Public Class FormEstoque
         End Try
     End Sub
 
-    Private Sub ImprimeButton_Click(sender As Object, e As EventArgs) Handles ImprimeButtonRedim.Click
-        Dim objform As New Estoque_Imprime.FrmEscolha
-        Try
-            If Autoriza_Modulo_Funcao(ModFun.eImprime, sUser, sCodLoja, Conexao.GenericConnection) Then
-                Call Tela(True, Me)
-                objform.ShowDialog()
-                Call Tela(False, Me)
-            Else
-                MessageBox.Show("Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            End If
-        Catch ex As Exception
-            MessageBox.Show(ex.Message, "Erro PrecoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Me.Visible = True
-            Exit Sub
-        End Try
-    End Sub
-
     Private Sub InventarioButton_Click(sender As Object, e As EventArgs) Handles InventarioButtonRedim.Click
         Dim objform As New FormCat001.FormCat001
         Dim bInventario As Boolean = False
         Try
             'Verifica Permissão para Inventário
-            bInventario = Autoriza_Modulo_Funcao(ModFun.eInventario, sUser, sCodLoja, Conexao.GenericConnection)
+            bInventario = Autoriza_Modulo_Funcao(ModFun.eInventario, sUser, sCodLoja, Conexao.GenericCommand.GenericConnection)
             ' As with valuation, either right opens the inventory screen.
-            If Autoriza_Modulo_Funcao(ModFun.eEstoque, sUser, sCodLoja, Conexao.GenericConnection) Or bInventario Then
+            If Autoriza_Modulo_Funcao(ModFun.eEstoque, sUser, sCodLoja, Conexao.GenericCommand.GenericConnection) Or bInventario Then
                 Call Tela(False, Me)
                 ' The screen receives the inventory right on its own. A user who has only the
                 ' stock right opens it with this flag False.
@@ -91,39 +74,13 @@ Public Class FormEstoque
     Private Sub ManutençãoButton_Click(sender As Object, e As EventArgs) Handles ManutençãoButtonRedim.Click
         Dim objform As New FormMan001.FormSped001
         Try
-            If Autoriza_Modulo_Funcao(ModFun.eMANUTENCAO, sUser, sCodLoja, Conexao.GenericConnection) Then
+            If Autoriza_Modulo_Funcao(ModFun.eMANUTENCAO, sUser, sCodLoja, Conexao.GenericCommand.GenericConnection) Then
                 Call Tela(False, Me)
                 objform.ShowDialog()
                 Call Tela(False, Me)
             Else
                 MessageBox.Show(Me, "Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
-        Catch ex As Exception
-            MessageBox.Show(Me, ex.Message, "Erro MovimentacaoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Me.Visible = True
-            Exit Sub
-        End Try
-    End Sub
-
-    Private Sub MovimentacaoButton_Click(sender As Object, e As EventArgs) Handles MovimentacaoButtonRedim.Click
-        Dim objform As New FormMov001.FormInv006
-        Try
-            With objform
-                ' All four movement rights are queried and stored on the screen before it opens,
-                ' so the screen can enable each operation separately.
-                ._strPermis.bMovimentacao = Autoriza_Modulo_Funcao(ModFun.eMovimentacao, sUser, sCodLoja, Conexao.GenericConnection)
-                ._strPermis.bEntrada = Autoriza_Modulo_Funcao(ModFun.eEntrada, sUser, sCodLoja, Conexao.GenericConnection)
-                ._strPermis.bSaida = Autoriza_Modulo_Funcao(ModFun.eSAIDA, sUser, sCodLoja, Conexao.GenericConnection)
-                ._strPermis.bTransferencia = Autoriza_Modulo_Funcao(ModFun.eTransferencia, sUser, sCodLoja, Conexao.GenericConnection)
-                ' The screen opens when at least one of the four rights is granted.
-                If ._strPermis.bMovimentacao Or ._strPermis.bEntrada Or ._strPermis.bSaida Or ._strPermis.bTransferencia Then
-                    Call Tela(True, Me)
-                    objform.ShowDialog()
-                    Call Tela(False, Me)
-                Else
-                    MessageBox.Show(Me, "Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                End If
-            End With
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro MovimentacaoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Visible = True
@@ -138,7 +95,7 @@ Public Class FormEstoque
         Try
             'Verifica Conexão Com Servidor Local
             If Almevik.ProPublicas.VerDadosInicial(Me, oServer, oConexaoLocal, False) Then
-                If Autoriza_Modulo_Funcao(ModFun.eControlados, sUser, sCodLoja, Conexao.GenericConnection) Then 'Verifica Permissão No Servidor Principal
+                If Autoriza_Modulo_Funcao(ModFun.eControlados, sUser, sCodLoja, Conexao.GenericCommand.GenericConnection) Then 'Verifica Permissão No Servidor Principal
                     ' The screen borrows this connection. The Finally block disconnects it once
                     ' the dialog returns, so the screen must not keep it after closing.
                     objform._oConexaoLocal = oConexaoLocal

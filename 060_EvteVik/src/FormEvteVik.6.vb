@@ -83,7 +83,7 @@ Partial Public Class FormEvteVik
 
                     Registra_Ocor("Iniciou Produto Auxiliar",
                                   _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja,
-                                  "7", sCodLoja, sUser, Nothing)
+                                  "7", sCodLoja, Almevik.ProPublicas.sUser, Nothing)
 
                     _oMsg.lblMSG.Text = "Selecionando Produto Para ListaST!"
                     _oMsg.Refresh()

@@ -283,6 +283,10 @@ Partial Public Class FormSistema
         End Try
 
     End Function
+    ''' <summary>The program's own setting (type 1) of that section and key, for the store and no terminal.</summary>
+    Private Function RetornaRow(dtDados As DataTable, sSecao As String, sChave As String) As DataRow()
+        Return RetornaRow(dtDados, sSecao, sChave, "1", String.Empty)
+    End Function
     ''' <summary>
     ''' Same filter without the key, returning every row of the section.
     ''' </summary>

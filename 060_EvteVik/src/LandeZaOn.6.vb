@@ -479,8 +479,4 @@ Partial Public Class LandeZaOn
 
     End Function
 
-    Private Shared Function TextoSql(sValor As String) As String
-        Return If(sValor, String.Empty).Replace("'", "''")
-    End Function
-
 End Class

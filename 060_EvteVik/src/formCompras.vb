@@ -9,6 +9,15 @@ Imports Almevik.ProPublicas
 ''' function code.
 ''' </summary>
 Public Class FormCompras
+    ''' <summary>Written in formCompras.024.vb, which opens part 024's screen; the keys call it here too.</summary>
+    Partial Private Sub ManutençãoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    End Sub
+    ''' <summary>Written in formCompras.023.vb, which opens part 023's screen; the keys call it here too.</summary>
+    Partial Private Sub PedidoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    End Sub
+    ''' <summary>Written in formCompras.025.vb, which opens part 025's screen; the keys call it here too.</summary>
+    Partial Private Sub RecepcaoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    End Sub
 
     Public _bAdmin As Boolean
     Public _bTotal As Boolean
@@ -99,110 +108,6 @@ Public Class FormCompras
 
     End Sub
 
-    Private Sub ManutençãoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManutençãoButtonRedim.Click
-
-        Dim frmComTela As New CpaMan001.FormCpa010
-
-        Try
-
-            If Autoriza_Modulo_Funcao(462, sUser, sCodLoja, GenericConnection, False) = True Then
-
-                Tela(True, Me)
-
-                ' Both flags are set by whoever opens this form. They must be copied before
-                ' ShowDialog and are forwarded only to the maintenance screen.
-                frmComTela._bAdmin = _bAdmin
-                frmComTela._bTotal = _bTotal
-
-                frmComTela.ShowDialog(Me)
-                Tela(False, Me)
-
-            Else
-                MessageBox.Show("Usuário Não Autorizado !",
-                                "Atenção",
-                                MessageBoxButtons.OK,
-                                MessageBoxIcon.Information)
-            End If
-
-        Catch oExcept As Exception
-            MessageBox.Show(oExcept.Message, "Erro ManutençãoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-
-            Visible = True
-        End Try
-
-    End Sub
-
-    Private Sub PedidoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PedidoButtonRedim.Click
-
-        Dim frmComTela As New CpaAut001.Automatica
-
-        Try
-
-            If Autoriza_Modulo_Funcao(460, sUser, sCodLoja, GenericConnection, False) = True Then
-
-                Tela(True, Me)
-                ' Orders and transfers are opened through Inicializa with this form rather than
-                ' ShowDialog.
-                frmComTela.Inicializa(Me)
-                Tela(False, Me)
-
-            Else
-                MessageBox.Show("Usuário Não Autorizado !",
-                                "Atenção",
-                                MessageBoxButtons.OK,
-                                MessageBoxIcon.Information)
-            End If
-
-        Catch oExcept As Exception
-            MessageBox.Show(oExcept.Message, "Erro PedidoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-
-            Visible = True
-        End Try
-
-    End Sub
-
-    Private Sub RecepcaoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RecepcaoButtonRedim.Click
-
-        Dim frmComTela As New CpaRec001.FormRecPen
-
-        Try
-
-            If Autoriza_Modulo_Funcao(463, sUser, sCodLoja, GenericConnection, False) = True Then
-
-                ' Only a company whose COD_RAMO is "M" gets the controlled-products warning.
-                ' Cancel leaves before the receiving screen opens, so no Tela call runs on that
-                ' path.
-                If drEmpresa("COD_RAMO").ToString = "M" Then
-                    If MessageBox.Show(
-                         "Antes de Receber Notas com Produtos Controlados, " & ControlChars.NewLine &
-                         "Certifique-se que o Cadastro dos Mesmos Estejam Corretos ! ",
-                         "Atenção",
-                         MessageBoxButtons.OKCancel,
-                         MessageBoxIcon.Warning) = DialogResult.Cancel Then
-                        Exit Sub
-                    End If
-                End If
-
-
-                Tela(True, Me)
-                frmComTela.ShowDialog()
-                Tela(False, Me)
-
-            Else
-                MessageBox.Show("Usuário Não Autorizado !",
-                                "Atenção",
-                                MessageBoxButtons.OK,
-                                MessageBoxIcon.Information)
-            End If
-
-        Catch oExcept As Exception
-            MessageBox.Show(oExcept.Message, "Erro RecepcaoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-
-            Visible = True
-        End Try
-
-    End Sub
-
     ''' <summary>
     ''' Errors from Close are ignored, so F9 never shows a message.
     ''' </summary>
@@ -212,33 +117,6 @@ Public Class FormCompras
 
         Catch ex As Exception
 
-        End Try
-
-    End Sub
-
-    Private Sub TransferenciaButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TransferenciaButtonRedim.Click
-
-        Dim frmComTela As New FormTrans001.Transferencia
-
-        Try
-
-            If Autoriza_Modulo_Funcao(461, sUser, sCodLoja, GenericConnection, False) = True Then
-
-                Tela(True, Me)
-                frmComTela.Inicializa(Me)
-                Tela(False, Me)
-
-            Else
-                MessageBox.Show("Usuário Não Autorizado !",
-                                "Atenção",
-                                MessageBoxButtons.OK,
-                                MessageBoxIcon.Information)
-            End If
-
-        Catch oExcept As Exception
-            MessageBox.Show(oExcept.Message, "Erro TransferenciaButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-
-            Visible = True
         End Try
 
     End Sub

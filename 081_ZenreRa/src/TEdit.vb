@@ -27,6 +27,8 @@ Partial Public Class TEdit
         [Decimal] = 2
         ' The volume label screen's counts, digits only.
         Type_Cpf_01_SemOutras = SomenteNumero
+        ' The settings screen's login screen duration, in whole numbers.
+        Inteiro = [Integer]
     End Enum
     ''' <summary>
     ''' Registers the control with the designer's container so it is disposed along with it.

@@ -1,0 +1,126 @@
+Imports System.IO
+Imports System.Reflection
+Imports Almevik
+Imports Auxiliares.Publicas
+Imports Conexao
+Imports Tests.P043
+Imports Xunit
+
+Namespace P060
+
+    ''' <summary>
+    ''' The program as a user meets it: the back-office menu FormEvteVik opened from a working folder of
+    ''' its own, against the SQL Server stand-in, where the store 0001 and a master user T60 exist.
+    ''' With bConfigurado the folder holds Dados.cfg pointing at the stand-in, as after a first start.
+    ''' </summary>
+    Public MustInherit Class Programa
+        Implements IClassFixture(Of P021Banco.StandIn), IDisposable
+
+        Public Const Usuario As String = "T60"
+        Public Const Senha As String = "60606"
+        Protected ReadOnly oBanco As P021Banco.StandIn
+        Protected ReadOnly sPasta As String
+        Private ReadOnly sAnterior As String = Environment.CurrentDirectory
+        Private ReadOnly oSql As New ADOSeven.GenericSql
+
+        Protected Sub New(ByVal oFixture As P021Banco.StandIn, ByVal bConfigurado As Boolean)
+            oBanco = oFixture
+            drEmpresa = Nothing
+            ProPublicas.sCodLoja = String.Empty
+            ' The user logged in a moment ago: the modules' logins check the session without the
+            ' login screen while it lasts (the settings' DURACAO TELA LOGIN, in minutes).
+            Util.oUsuarioLogado = New UsuarioLogado With {.Codigo = Usuario, .Nome = "TESTE", .Senha = Senha, .DataLogIn = Date.Now}
+            Assert.True(oBanco.Estruturar())
+            sPasta = Path.Combine(Path.GetTempPath(), "evtevik_" & Guid.NewGuid.ToString("N"))
+            Directory.CreateDirectory(sPasta)
+            Environment.CurrentDirectory = sPasta
+            objINI.VarIni("PING", "Verifica", "N", Arquivo("online.ini"), "W")
+            objINI.VarIni("CONTRATO", "IP", "127.0.0.1," & oBanco.Porta, Arquivo("online.ini"), "W")
+            If bConfigurado Then
+                For Each sSecao As String In {"IXROVEL", "Online"}
+                    For Each aChave As String() In {({"IP", "127.0.0.1," & oBanco.Porta}), ({"Porta", CStr(oBanco.Porta)}), ({"User", "sa"}), ({"Senha", "senha"}), ({"Banco", P021Banco.StandIn.Loja})}
+                        objINI.VarIni(sSecao, aChave(0), objAUX.Cript(aChave(1), "X"c), Arquivo("Dados.cfg"), "W")
+                    Next
+                Next
+                objINI.VarIni("Contrato", "Loja", "0001", Arquivo("Dados.cfg"), "W")
+            End If
+            Executa("IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
+                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
+                    "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = @DATA, QTD_DIAS = 30, DTA_SENHA = GETDATE() WHERE COD_LOJA = '0001' " &
+                    "IF NOT EXISTS (SELECT COD_USUARIO_SISTEMA FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = @USU) " &
+                    "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES (@USU, 'TESTE', @SENHA, 'A', 'S') " &
+                    EvteVik.LandeZaOn.GravaConfig("0001", "GERAL", "DURACAO TELA LOGIN", "1", "", "30", Usuario),
+                    "@DATA", Date.Today, "@USU", Usuario, "@SENHA", objSTR.PadL(Trim(objAUX.Cript(objSTR.PadL(Senha, 5, " "c), "X"c)), 5, " "c))
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If TypeOf GenericCommand.GenericConnection Is Data.SqlClient.SqlConnection Then oSql.GenericDisconnect(GenericCommand.GenericConnection)
+            drEmpresa = Nothing
+            ProPublicas.sCodLoja = String.Empty
+            Environment.CurrentDirectory = sAnterior
+            Try
+                Directory.Delete(sPasta, True)
+            Catch ex As IOException
+            End Try
+        End Sub
+
+        Protected Function Arquivo(ByVal sNome As String) As String
+            Return Path.Combine(sPasta, sNome)
+        End Function
+
+        Protected Sub Executa(ByVal sTexto As String, ParamArray aParametros() As Object)
+            Using oCn = oBanco.Conectar(P021Banco.StandIn.Loja)
+                Dim oCmd As New GenericCommand(sTexto, oCn)
+                For i As Integer = 0 To aParametros.Length - 1 Step 2
+                    oCmd.Parameters.AddWithValue(CStr(aParametros(i)), aParametros(i + 1))
+                Next
+                Assert.True(oSql.GenericExecSqlNonQuery(oCmd, False, False, True, False))
+            End Using
+        End Sub
+
+        Protected Function Ler(ByVal sTexto As String) As DataTable
+            Dim dt As New DataTable
+            Using oCn = oBanco.Conectar(P021Banco.StandIn.Loja)
+                oSql.GenericReadSql(dt, New GenericCommand(sTexto, oCn), "Tabela")
+            End Using
+            Return dt
+        End Function
+
+        ''' <summary>Opens the menu, as the program's start does, and plays the steps on whatever is on top.</summary>
+        Protected Sub Abrir(ByVal ParamArray aPassos() As Func(Of Form, Boolean))
+            Using oMenu As New EvteVik.FormEvteVik
+                Passos.Executar(Sub() oMenu.ShowDialog(), aPassos)
+            End Using
+        End Sub
+
+        ''' <summary>A step on the menu once its start has run and enabled its buttons.</summary>
+        Protected Shared Function Menu(ByVal acao As Action(Of EvteVik.FormEvteVik)) As Func(Of Form, Boolean)
+            Return Function(oTopo) TypeOf oTopo Is EvteVik.FormEvteVik AndAlso Passos.Controle(Of Button)(oTopo, "SairButton").Enabled AndAlso Passos.Em(acao)(oTopo)
+        End Function
+
+        ''' <summary>The menu's button clicked, as the user does.</summary>
+        Protected Shared Function Botao(ByVal sBotao As String) As Func(Of Form, Boolean)
+            Return Menu(Sub(oMenu) Passos.Clica(oMenu, sBotao))
+        End Function
+
+        ''' <summary>A step on the screen of type T: checks it, then closes it as its own F9 does.</summary>
+        Protected Shared Function Fecha(Of T As Form)(Optional ByVal verifica As Action(Of T) = Nothing) As Func(Of Form, Boolean)
+            Return Passos.Em(Of T)(Sub(oTela)
+                                       If verifica IsNot Nothing Then verifica(oTela)
+                                       Passos.Tecla(oTela, Keys.F9)
+                                   End Sub)
+        End Function
+
+        ''' <summary>The menu closed through its Sair button.</summary>
+        Protected Shared Function Sair() As Func(Of Form, Boolean)
+            Return Botao("SairButton")
+        End Function
+
+        ''' <summary>A private field of the menu (the start's state), read as the program holds it.</summary>
+        Protected Shared Function Campo(Of T)(ByVal oMenu As EvteVik.FormEvteVik, ByVal sNome As String) As T
+            Return CType(GetType(EvteVik.FormEvteVik).GetField(sNome, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(oMenu), T)
+        End Function
+
+    End Class
+
+End Namespace
