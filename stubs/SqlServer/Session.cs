@@ -307,6 +307,9 @@ namespace SqlServerStandIn
                         if (si.IsOn) identityInsert.Add(t.Name); else identityInsert.Remove(t.Name);
                         break;
                     }
+                case WaitForStatement wf when wf.WaitForOption == WaitForOption.Delay:
+                    System.Threading.Thread.Sleep(TimeSpan.Parse(Conv.ToText(Eval(wf.Parameter, out var wt), wt), CultureInfo.InvariantCulture));
+                    break;
                 case RaiseErrorStatement re: RaiseError(re); break;
                 case ThrowStatement th:
                     if (th.ErrorNumber == null) throw lastError ?? new TsqlException(10704, "To rethrow an error, a THROW statement must be used inside a CATCH block. Insert the THROW statement inside a CATCH block, or add error parameters to the THROW statement.");

@@ -103,12 +103,33 @@ Namespace P060
             Return Menu(Sub(oMenu) Passos.Clica(oMenu, sBotao))
         End Function
 
-        ''' <summary>A step on the screen of type T: checks it, then closes it as its own F9 does.</summary>
+        ''' <summary>
+        ''' A step on the screen of type T once its loading is over: screens that read the database
+        ''' while loading let the message loop run, so the step waits until T has stayed on top half a second.
+        ''' </summary>
+        Protected Shared Function Pronta(Of T As Form)(ByVal acao As Action(Of T)) As Func(Of Form, Boolean)
+            Dim iVezes As Integer = 0
+            Return Function(oTopo)
+                       If Not TypeOf oTopo Is T Then Return False
+                       iVezes += 1
+                       Return iVezes > 5 AndAlso Passos.Em(acao)(oTopo)
+                   End Function
+        End Function
+
+        ''' <summary>The screen of type T, once loaded, checked and then closed as its own F9 does.</summary>
         Protected Shared Function Fecha(Of T As Form)(Optional ByVal verifica As Action(Of T) = Nothing) As Func(Of Form, Boolean)
-            Return Passos.Em(Of T)(Sub(oTela)
-                                       If verifica IsNot Nothing Then verifica(oTela)
-                                       Passos.Tecla(oTela, Keys.F9)
-                                   End Sub)
+            Return Pronta(Of T)(Sub(oTela)
+                                    If verifica IsNot Nothing Then verifica(oTela)
+                                    Passos.Tecla(oTela, Keys.F9)
+                                End Sub)
+        End Function
+
+        ''' <summary>The menu with its licence found in force: the tests of the modules begin behind the check.</summary>
+        Protected Shared Function Liberado() As Func(Of Form, Boolean)
+            Return Function(oTopo)
+                       If oTopo.Text = "Erro IsConnectedToInternet" Then oTopo.Controls.OfType(Of Button).First.PerformClick()
+                       Return Menu(Sub(oMenu) GetType(EvteVik.FormEvteVik).GetField("_bBloqueado", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oMenu, False))(oTopo)
+                   End Function
         End Function
 
         ''' <summary>The menu closed through its Sair button.</summary>
