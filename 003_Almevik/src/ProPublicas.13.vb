@@ -503,6 +503,14 @@ Sai:
         iString = Apotheke
         CampoSql = Apotheke
         TabelaLoja = Apotheke
+        ' The back office (060) reads its own settings under these names, and the web portal's under Campo
+        CadastroLoja = Apotheke
+        Integracao = Apotheke
+        cValor = Apotheke
+        ComboBox = Apotheke
+        sConfiguracaoN = Apotheke
+        HABILITADO = Apotheke
+        Campo = Online
 
     End Enum
 
