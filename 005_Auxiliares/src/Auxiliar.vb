@@ -322,11 +322,6 @@ Public Class Auxiliar
     ''' <summary>The web portal's address when the store's WEB/URL setting is empty; none is set here.</summary>
     Public _sURL As String = String.Empty
 
-    ''' <summary>sTexto with only its letters, digits and spaces; Nothing gives an empty string.</summary>
-    Public Function TiraCaracter(ByVal sTexto As String) As String
-        Return New String(("" & sTexto).Where(Function(c) Char.IsLetterOrDigit(c) OrElse c = " "c).ToArray)
-    End Function
-
     ''' <summary>sTexto with the accents and the cedilla taken off the letters, as SStrings.SemAcento.</summary>
     Public Function TiraAcento(ByVal sTexto As String) As String
         Return Publicas.objSTR.SemAcento(sTexto)

@@ -110,11 +110,6 @@ Public Class ClassINI
         Next
     End Sub
 
-    ''' <summary>DelChave under the name the settings screens call.</summary>
-    Public Sub oldDelChave(ByVal sSecao As String, ByVal sChave As String, ByVal sArquivo As String)
-        DelChave(sSecao, sChave, sArquivo)
-    End Sub
-
     ''' <summary>Takes the section out with all its keys; the rest of the file stays as it was.</summary>
     Public Sub DelSecao(ByVal sSecao As String, ByVal sArquivo As String)
         If Not File.Exists(sArquivo) Then Return

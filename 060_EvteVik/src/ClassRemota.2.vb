@@ -39,7 +39,7 @@ Partial Public Class ClassRemota
         Dim iContador, iTotal As Integer
         Dim bRetornoOk, bEanValido, bAtualizaLista As Boolean
         Dim oCommand As New GenericCommand
-        Dim wsCalrelia As New EvteVik.Calrelia.ConsultaProdutosSoapClient
+        Dim wsCalrelia As New FormPro001.Calrelia.ConsultaProdutosSoapClient
         Dim stCalrelia As Almevik.ProPublicas.Calrelia
         Dim sbXml As New StringBuilder
         Dim sbLog As New StringBuilder
