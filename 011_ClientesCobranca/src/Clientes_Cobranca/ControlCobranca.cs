@@ -251,7 +251,7 @@ namespace Clientes_Cobranca
                                     // the remessa folder. A file with the same name is deleted
                                     // first because the writer below opens it with OpenOrCreate
                                     // and would otherwise overwrite it only in part.
-                                    sArqCon = sArqCon + "\\remessa\\CR" + oData.DToST(DateTime.Now, false).Replace(":", "") + ".txt";
+                                    sArqCon = sArqCon + "\\REMESSA\\CR" + oData.DToST(DateTime.Now, false).Replace(":", "") + ".txt";
                                     if (File.Exists(sArqCon))
                                     {
                                         File.Delete(sArqCon);

@@ -150,7 +150,24 @@ namespace Tests.P011
         {
             Conta("001", "BANCO DO BRASIL");
             string sArquivo = null;
-            Cobranca(Titulos("01/01/2024").Concat(Gerar(s => sArquivo = s)).Concat(Sair()).ToArray());
+            // F4 first: the account's agreement number, saved by F12 in its settings.
+            var aConvenio = new[]
+            {
+                Passos.Em<FormGerar>(f =>
+                {
+                    if (Passos.Controle<ComboBox>(f, "comboBoxBancoConta").Items.Count == 0) return false;
+                    Passos.Tecla(f, Keys.F4);
+                    return true;
+                }),
+                Passos.Em<FormCadBanco>(f =>
+                {
+                    Passos.Controle<TextBox>(f, "sConvenio").Text = "7654321";
+                    Passos.Tecla(f, Keys.F12);
+                    return true;
+                })
+            };
+            Cobranca(aConvenio.Concat(Titulos("01/01/2024")).Concat(Gerar(s => sArquivo = s)).Concat(Sair()).ToArray());
+            Assert.Equal("7654321", Executar("SELECT DSC_VALOR FROM TB_CONFIGURACAO WHERE COD_LOJA = '011' AND DSC_SECAO = 'COBRANCA_001_17_1234_98765' AND DSC_CHAVE = 'CONVENIO'").Rows[0][0]);
 
             // Sequence 1, billing date 20/03: R + bank + MMDD + sequence.
             Assert.Equal(Path.Combine("REMESSA", "R001032001.REM"), sArquivo);
@@ -159,13 +176,14 @@ namespace Tests.P011
             Assert.Equal(10, aLinhas.Length);
             Assert.All(aLinhas, s => Assert.Equal(240, s.Length));
             Assert.Equal("00100000", aLinhas[0].Substring(0, 8));
-            Assert.Equal("211222333000181", aLinhas[0].Substring(17, 15));
+            Assert.Equal("211222333000181" + "007654321", aLinhas[0].Substring(17, 24));
             Assert.Equal("01234" + "5" + "000000098765" + "0", aLinhas[0].Substring(52, 19));
             Assert.Equal("FARMACIA CENTRO LTDA", aLinhas[0].Substring(72, 30).Trim());
             Assert.Equal("000001", aLinhas[0].Substring(157, 6));
             Assert.Equal("0010001R", aLinhas[1].Substring(0, 7) + aLinhas[1].Substring(8, 1));
             string sP = aLinhas[2];
             Assert.Equal("0010001300001P", sP.Substring(0, 14));
+            Assert.Equal("7654321" + "0000001101", sP.Substring(37, 17));
             Assert.Equal("1101", sP.Substring(62, 15).Trim());
             Assert.Equal("10042024", sP.Substring(77, 8));
             Assert.Equal("000000000015050", sP.Substring(85, 15));
@@ -215,6 +233,27 @@ namespace Tests.P011
             Assert.Equal("9", aLinhas[3].Substring(0, 1));
             Assert.Equal("000004", aLinhas[3].Substring(394));
             Assert.Equal("E", Remessa("NRO_TITULO_FINANCEIRO = '1102'"));
+        }
+
+        /// <summary>F3 (return file) asks first for the bank, from the store's accounts; leaving it with F9 reads nothing.</summary>
+        [Fact]
+        public void RetornoPedeOBancoDaLoja()
+        {
+            Conta("001", "BANCO DO BRASIL");
+            string sBanco = null;
+            var oEscolha = new FormEscolha { _oTela = new Form() };
+            Passos.Executar(() => oEscolha.ShowDialog(),
+                Passos.Em<FormEscolha>(f => { Passos.Tecla(f, Keys.F3); return true; }),
+                Passos.Em<FormBanco>(f =>
+                {
+                    var oBancos = Passos.Controle<ComboBox>(f, "BancocomboBox");
+                    if (oBancos.Items.Count == 0) return false;
+                    sBanco = oBancos.Text;
+                    Passos.Controle<Button>(f, "F9Button").PerformClick();
+                    return true;
+                }));
+            Assert.Equal("BANCO DO BRASIL", sBanco);
+            Assert.False(oEscolha.Visible);
         }
 
         /// <summary>Without a bank account of the store the screen says so and closes.</summary>
