@@ -67,6 +67,7 @@ Public Class ClassBoleto
 
         oBoleto.dvalor = dValor
         oBoleto.sDocumento = oDados.sSeqFis
+        oBoleto.sNumero = oDados.sSeqFis
         If Publicas.objAUX.TestNumeroInt(oBoleto.sDocumento) Then oBoleto.iSequencial = Convert.ToInt32(oBoleto.sDocumento)
         oBoleto.sEmissao = sDtTit.Substring(0, 8)
         oBoleto.sVencimento = sDtaVencimento

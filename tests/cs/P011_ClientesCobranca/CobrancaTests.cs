@@ -98,7 +98,7 @@ namespace Tests.P011
             })
         };
 
-        /// <summary>F12 on the loaded grid, the remittance confirmed, and its notice; returns the steps and, once run, the file's lines.</summary>
+        /// <summary>F12 on the loaded grid, the remittance confirmed, and its notice, whose file path goes to arquivo.</summary>
         static Func<Form, bool>[] Gerar(Action<string> arquivo) => new[]
         {
             Passos.Em<FormGerar>(f =>
