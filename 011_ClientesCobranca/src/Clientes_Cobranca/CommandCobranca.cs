@@ -58,10 +58,10 @@ namespace Clientes_Cobranca
             ComandoSQL.Clear();
             // DISTINCT keeps one row per customer even when the customer has several open titles.
             ComandoSQL.AppendLine("SELECT distinct ");
-            ComandoSQL.AppendLine("   cli.COD_CLIENTE, ");
-            ComandoSQL.AppendLine("   cli.RAZAO_SOCIAL, ");
-            ComandoSQL.AppendLine("   cli.CNPJ_CPF, ");
-            ComandoSQL.AppendLine("   cli.NRO_FONE, ");
+            ComandoSQL.AppendLine("   cli.COD_CLIENTE AS cod_cliente, ");
+            ComandoSQL.AppendLine("   cli.RAZAO_SOCIAL AS razao_social, ");
+            ComandoSQL.AppendLine("   cli.CNPJ_CPF AS cnpj_cpf, ");
+            ComandoSQL.AppendLine("   cli.NRO_FONE AS nro_fone, ");
             ComandoSQL.AppendLine("   cli.COD_TIPO_CLIENTE, ");
             ComandoSQL.AppendLine("   cli.DTA_VENCIMENTO ");
             // READPAST skips rows that are locked by other transactions. A title being written at

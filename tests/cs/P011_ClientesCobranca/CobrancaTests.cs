@@ -33,7 +33,7 @@ namespace Tests.P011
             // Two open receivable titles of one customer in store 011, a third of another store.
             Pasta.Executar(oBanco.Conexao,
                 "DELETE FROM TB_BANCO DELETE FROM TB_DADOS_BANCO DELETE FROM TB_CONFIGURACAO WHERE COD_LOJA = '011' " +
-                "DELETE FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = 'C11' DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = 'C11' " +
+                "DELETE FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO IN ('C11', 'C12') DELETE FROM TB_CLIENTE WHERE COD_CLIENTE IN ('C11', 'C12') " +
                 "INSERT INTO TB_CLIENTE (COD_CLIENTE, RAZAO_SOCIAL, NOME_FANTASIA, CNPJ_CPF, NOME_LOGRADOURO, NRO_IMOVEL, BAIRRO, NRO_CEP, MUNICIPIO, UF, JUROS_DIA, DTA_INCLUSAO, COD_TIPO_CLIENTE, STATUS_CLIENTE, SENHA, FLAG_GERA_COD_DEPENDENTE) " +
                 "VALUES ('C11', 'MARIA DA SILVA', 'MARIA', '12345678909', 'RUA DAS FLORES', '45', 'CENTRO', '01310100', 'SAO PAULO', 'SP', 0, '20240101', 1, 'A', '', 'N') " +
                 "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, COD_LOJA, COD_RELACIONADO, FLG_TITULO_FINANCEIRO, STS_TITULO_FINANCEIRO, COD_ESTADO_TITULO, FLG_CTA, " +
@@ -78,17 +78,28 @@ namespace Tests.P011
                 new[] { Passos.Em<FormEscolha>(f => { Passos.Tecla(f, Keys.F2); return true; }) }.Concat(aPassos).ToArray());
         }
 
-        /// <summary>FormGerar once its accounts are loaded: the titles of every customer from sDe on, Enter on each field as the user does.</summary>
-        static Func<Form, bool>[] Titulos(string sDe) => new[]
+        /// <summary>
+        /// FormGerar once its accounts are loaded: the titles from sDe on, of every customer or of the
+        /// one whose name starts with sCliente (picked in the search), Enter on each field as the user does.
+        /// </summary>
+        static Func<Form, bool>[] Titulos(string sDe, string sCliente = "") => new[]
         {
             Passos.Em<FormGerar>(f =>
             {
                 if (Passos.Controle<ComboBox>(f, "comboBoxBancoConta").Items.Count == 0) return false;
+                Passos.Controle<Control>(f, "tb_cliente").Text = sCliente;
                 Passos.Controle<Control>(f, "tb_cliente").Focus();
                 Passos.Tecla(f, Keys.Enter);
                 return true;
             }),
-            Passos.Responde("Consultar TODOS os Títulos em Aberto ?", "Yes"),
+            sCliente == "" ? Passos.Responde("Consultar TODOS os Títulos em Aberto ?", "Yes") : Passos.Em<FormClienteGrid>(f =>
+            {
+                var oGrade = Passos.Controle<DataGridView>(f, "dtg_Cliente");
+                if (oGrade.Rows.Count == 0) return false;
+                Assert.Equal(1, oGrade.Rows.Count);
+                Passos.Tecla(f, Keys.Enter);
+                return true;
+            }),
             Passos.Em<FormGerar>(f =>
             {
                 Passos.Controle<Control>(f, "tEditDataDe").Text = sDe;
@@ -206,8 +217,15 @@ namespace Tests.P011
         public void RemessaCnab400DoItau()
         {
             Conta("341", "ITAU");
+            // Another customer's title, left out by the search for MARIA.
+            Pasta.Executar(oBanco.Conexao,
+                "INSERT INTO TB_CLIENTE (COD_CLIENTE, RAZAO_SOCIAL, NOME_FANTASIA, CNPJ_CPF, DTA_INCLUSAO, COD_TIPO_CLIENTE, STATUS_CLIENTE, SENHA, FLAG_GERA_COD_DEPENDENTE) " +
+                "VALUES ('C12', 'JOSE PEREIRA', 'JOSE', '98765432100', '20240101', 1, 'A', '', 'N') " +
+                "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, COD_LOJA, COD_RELACIONADO, FLG_TITULO_FINANCEIRO, STS_TITULO_FINANCEIRO, COD_ESTADO_TITULO, FLG_CTA, " +
+                "DTA_TITULO_FINANCEIRO, DTA_VENCIMENTO, VLR_TITULO, VLR_PAGAMENTO, VLR_JUROS, VLR_DESCONTO, NRO_PARCELA_ATUAL) VALUES " +
+                "('1201', '011', 'C12', 'C', 'A', 'T', 'R', '20240301', '20240410', 10, 0, 0, 0, 1)");
             string sArquivo = null;
-            Cobranca(Titulos("01/01/2024").Concat(Gerar(s => sArquivo = s)).Concat(Sair()).ToArray());
+            Cobranca(Titulos("01/01/2024", "MARIA").Concat(Gerar(s => sArquivo = s)).Concat(Sair()).ToArray());
 
             // IT + sequence + MMDD of the billing date.
             Assert.Equal(Path.Combine("REMESSA", "IT010320.REM"), sArquivo);
@@ -233,6 +251,7 @@ namespace Tests.P011
             Assert.Equal("9", aLinhas[3].Substring(0, 1));
             Assert.Equal("000004", aLinhas[3].Substring(394));
             Assert.Equal("E", Remessa("NRO_TITULO_FINANCEIRO = '1102'"));
+            Assert.Equal("", Remessa("NRO_TITULO_FINANCEIRO = '1201'"));
         }
 
         /// <summary>F3 (return file) asks first for the bank, from the store's accounts; leaving it with F9 reads nothing.</summary>
