@@ -33,7 +33,7 @@ namespace Tests.P011
             // Two open receivable titles of one customer in store 011, a third of another store.
             Pasta.Executar(oBanco.Conexao,
                 "DELETE FROM TB_BANCO DELETE FROM TB_DADOS_BANCO DELETE FROM TB_CONFIGURACAO WHERE COD_LOJA = '011' " +
-                "DELETE FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = 'C11' DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = 'C11' " +
+                "DELETE FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO IN ('C11', 'C12') DELETE FROM TB_CLIENTE WHERE COD_CLIENTE IN ('C11', 'C12') " +
                 "INSERT INTO TB_CLIENTE (COD_CLIENTE, RAZAO_SOCIAL, NOME_FANTASIA, CNPJ_CPF, NOME_LOGRADOURO, NRO_IMOVEL, BAIRRO, NRO_CEP, MUNICIPIO, UF, JUROS_DIA, DTA_INCLUSAO, COD_TIPO_CLIENTE, STATUS_CLIENTE, SENHA, FLAG_GERA_COD_DEPENDENTE) " +
                 "VALUES ('C11', 'MARIA DA SILVA', 'MARIA', '12345678909', 'RUA DAS FLORES', '45', 'CENTRO', '01310100', 'SAO PAULO', 'SP', 0, '20240101', 1, 'A', '', 'N') " +
                 "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, COD_LOJA, COD_RELACIONADO, FLG_TITULO_FINANCEIRO, STS_TITULO_FINANCEIRO, COD_ESTADO_TITULO, FLG_CTA, " +
@@ -78,17 +78,28 @@ namespace Tests.P011
                 new[] { Passos.Em<FormEscolha>(f => { Passos.Tecla(f, Keys.F2); return true; }) }.Concat(aPassos).ToArray());
         }
 
-        /// <summary>FormGerar once its accounts are loaded: the titles of every customer from sDe on, Enter on each field as the user does.</summary>
-        static Func<Form, bool>[] Titulos(string sDe) => new[]
+        /// <summary>
+        /// FormGerar once its accounts are loaded: the titles from sDe on, of every customer or of the
+        /// one whose name starts with sCliente (picked in the search), Enter on each field as the user does.
+        /// </summary>
+        static Func<Form, bool>[] Titulos(string sDe, string sCliente = "") => new[]
         {
             Passos.Em<FormGerar>(f =>
             {
                 if (Passos.Controle<ComboBox>(f, "comboBoxBancoConta").Items.Count == 0) return false;
+                Passos.Controle<Control>(f, "tb_cliente").Text = sCliente;
                 Passos.Controle<Control>(f, "tb_cliente").Focus();
                 Passos.Tecla(f, Keys.Enter);
                 return true;
             }),
-            Passos.Responde("Consultar TODOS os Títulos em Aberto ?", "Yes"),
+            sCliente == "" ? Passos.Responde("Consultar TODOS os Títulos em Aberto ?", "Yes") : Passos.Em<FormClienteGrid>(f =>
+            {
+                var oGrade = Passos.Controle<DataGridView>(f, "dtg_Cliente");
+                if (oGrade.Rows.Count == 0) return false;
+                Assert.Equal(1, oGrade.Rows.Count);
+                Passos.Tecla(f, Keys.Enter);
+                return true;
+            }),
             Passos.Em<FormGerar>(f =>
             {
                 Passos.Controle<Control>(f, "tEditDataDe").Text = sDe;
@@ -98,7 +109,7 @@ namespace Tests.P011
             })
         };
 
-        /// <summary>F12 on the loaded grid, the remittance confirmed, and its notice; returns the steps and, once run, the file's lines.</summary>
+        /// <summary>F12 on the loaded grid, the remittance confirmed, and its notice, whose file path goes to arquivo.</summary>
         static Func<Form, bool>[] Gerar(Action<string> arquivo) => new[]
         {
             Passos.Em<FormGerar>(f =>
@@ -150,7 +161,24 @@ namespace Tests.P011
         {
             Conta("001", "BANCO DO BRASIL");
             string sArquivo = null;
-            Cobranca(Titulos("01/01/2024").Concat(Gerar(s => sArquivo = s)).Concat(Sair()).ToArray());
+            // F4 first: the account's agreement number, saved by F12 in its settings.
+            var aConvenio = new[]
+            {
+                Passos.Em<FormGerar>(f =>
+                {
+                    if (Passos.Controle<ComboBox>(f, "comboBoxBancoConta").Items.Count == 0) return false;
+                    Passos.Tecla(f, Keys.F4);
+                    return true;
+                }),
+                Passos.Em<FormCadBanco>(f =>
+                {
+                    Passos.Controle<TextBox>(f, "sConvenio").Text = "7654321";
+                    Passos.Tecla(f, Keys.F12);
+                    return true;
+                })
+            };
+            Cobranca(aConvenio.Concat(Titulos("01/01/2024")).Concat(Gerar(s => sArquivo = s)).Concat(Sair()).ToArray());
+            Assert.Equal("7654321", Executar("SELECT DSC_VALOR FROM TB_CONFIGURACAO WHERE COD_LOJA = '011' AND DSC_SECAO = 'COBRANCA_001_17_1234_98765' AND DSC_CHAVE = 'CONVENIO'").Rows[0][0]);
 
             // Sequence 1, billing date 20/03: R + bank + MMDD + sequence.
             Assert.Equal(Path.Combine("REMESSA", "R001032001.REM"), sArquivo);
@@ -159,13 +187,14 @@ namespace Tests.P011
             Assert.Equal(10, aLinhas.Length);
             Assert.All(aLinhas, s => Assert.Equal(240, s.Length));
             Assert.Equal("00100000", aLinhas[0].Substring(0, 8));
-            Assert.Equal("211222333000181", aLinhas[0].Substring(17, 15));
+            Assert.Equal("211222333000181" + "007654321", aLinhas[0].Substring(17, 24));
             Assert.Equal("01234" + "5" + "000000098765" + "0", aLinhas[0].Substring(52, 19));
             Assert.Equal("FARMACIA CENTRO LTDA", aLinhas[0].Substring(72, 30).Trim());
             Assert.Equal("000001", aLinhas[0].Substring(157, 6));
             Assert.Equal("0010001R", aLinhas[1].Substring(0, 7) + aLinhas[1].Substring(8, 1));
             string sP = aLinhas[2];
             Assert.Equal("0010001300001P", sP.Substring(0, 14));
+            Assert.Equal("7654321" + "0000001101", sP.Substring(37, 17));
             Assert.Equal("1101", sP.Substring(62, 15).Trim());
             Assert.Equal("10042024", sP.Substring(77, 8));
             Assert.Equal("000000000015050", sP.Substring(85, 15));
@@ -188,8 +217,15 @@ namespace Tests.P011
         public void RemessaCnab400DoItau()
         {
             Conta("341", "ITAU");
+            // Another customer's title, left out by the search for MARIA.
+            Pasta.Executar(oBanco.Conexao,
+                "INSERT INTO TB_CLIENTE (COD_CLIENTE, RAZAO_SOCIAL, NOME_FANTASIA, CNPJ_CPF, DTA_INCLUSAO, COD_TIPO_CLIENTE, STATUS_CLIENTE, SENHA, FLAG_GERA_COD_DEPENDENTE) " +
+                "VALUES ('C12', 'JOSE PEREIRA', 'JOSE', '98765432100', '20240101', 1, 'A', '', 'N') " +
+                "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, COD_LOJA, COD_RELACIONADO, FLG_TITULO_FINANCEIRO, STS_TITULO_FINANCEIRO, COD_ESTADO_TITULO, FLG_CTA, " +
+                "DTA_TITULO_FINANCEIRO, DTA_VENCIMENTO, VLR_TITULO, VLR_PAGAMENTO, VLR_JUROS, VLR_DESCONTO, NRO_PARCELA_ATUAL) VALUES " +
+                "('1201', '011', 'C12', 'C', 'A', 'T', 'R', '20240301', '20240410', 10, 0, 0, 0, 1)");
             string sArquivo = null;
-            Cobranca(Titulos("01/01/2024").Concat(Gerar(s => sArquivo = s)).Concat(Sair()).ToArray());
+            Cobranca(Titulos("01/01/2024", "MARIA").Concat(Gerar(s => sArquivo = s)).Concat(Sair()).ToArray());
 
             // IT + sequence + MMDD of the billing date.
             Assert.Equal(Path.Combine("REMESSA", "IT010320.REM"), sArquivo);
@@ -215,6 +251,28 @@ namespace Tests.P011
             Assert.Equal("9", aLinhas[3].Substring(0, 1));
             Assert.Equal("000004", aLinhas[3].Substring(394));
             Assert.Equal("E", Remessa("NRO_TITULO_FINANCEIRO = '1102'"));
+            Assert.Equal("", Remessa("NRO_TITULO_FINANCEIRO = '1201'"));
+        }
+
+        /// <summary>F3 (return file) asks first for the bank, from the store's accounts; leaving it with F9 reads nothing.</summary>
+        [Fact]
+        public void RetornoPedeOBancoDaLoja()
+        {
+            Conta("001", "BANCO DO BRASIL");
+            string sBanco = null;
+            var oEscolha = new FormEscolha { _oTela = new Form() };
+            Passos.Executar(() => oEscolha.ShowDialog(),
+                Passos.Em<FormEscolha>(f => { Passos.Tecla(f, Keys.F3); return true; }),
+                Passos.Em<FormBanco>(f =>
+                {
+                    var oBancos = Passos.Controle<ComboBox>(f, "BancocomboBox");
+                    if (oBancos.Items.Count == 0) return false;
+                    sBanco = oBancos.Text;
+                    Passos.Controle<Button>(f, "F9Button").PerformClick();
+                    return true;
+                }));
+            Assert.Equal("BANCO DO BRASIL", sBanco);
+            Assert.False(oEscolha.Visible);
         }
 
         /// <summary>Without a bank account of the store the screen says so and closes.</summary>
