@@ -22,10 +22,10 @@ Namespace P055
         End Sub
 
         ''' <summary>
-        ''' Store 551 holds 20 units selling 0,2 a day (6 in 30 days: 14 too many); store 552 holds none
-        ''' and sells 1 a day (it lacks 30). Neither sold it in the last 60 days.
+        ''' Store 551 holds dEstoque551 units selling 0,2 a day (6 in 30 days: with 20, 14 too many); store
+        ''' 552 holds none and sells 1 a day (it lacks 30). Neither sold it in the last 60 days.
         ''' </summary>
-        Private Sub Abrir(ByVal dEstoque552 As Decimal, ParamArray aPassos() As Roteiro.Passo)
+        Private Sub Abrir(ByVal dEstoque551 As Decimal, ParamArray aPassos() As Roteiro.Passo)
             Using oProg As New Programa(oBanco, "551")
                 oProg.Executar("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = @PROD DELETE FROM TB_TRANSLOJA " &
                                "DELETE FROM TB_EMPRESAS WHERE COD_LOJA IN ('551', '552') " &
@@ -33,8 +33,8 @@ Namespace P055
                                "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD " &
                                "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'TRANSF PRODUTO', 'UN') " &
                                "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_DEMANDA_CALCULADA, QTA_DEMANDA_INFORMADA, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO, DTA_ULTIMA_VENDA) " &
-                               "VALUES ('551', @PROD, 20, 0.2, 0, 1, 8, 8, 12, 'A', '20200101'), ('552', @PROD, @EST, 1, 0, 1, 8, 8, 12, 'A', '20200101')",
-                               "@PROD", Produto, "@EST", dEstoque552)
+                               "VALUES ('551', @PROD, @EST, 0.2, 0, 1, 8, 8, 12, 'A', '20200101'), ('552', @PROD, 0, 1, 0, 1, 8, 8, 12, 'A', '20200101')",
+                               "@PROD", Produto, "@EST", dEstoque551)
                 Roteiro.Durante(Function()
                                     Call New FormTrans001.Transferencia().Inicializa(Nothing)
                                     Return True
@@ -93,7 +93,7 @@ Namespace P055
         <Fact>
         Public Sub PedidoDeTransferenciaEntreDuasLojas()
             Dim aSugestao As String() = Nothing
-            Abrir(0D, Lojas(), Selecao(), AvisoDoMono(),
+            Abrir(20D, Lojas(), Selecao(), AvisoDoMono(),
                   Tela(Sub(f)
                            aSugestao = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("LOJAOR").Value, r.Cells("LOJADEST").Value, CDbl(r.Cells("QTD_PEDIDO").Value), r.Cells("Sel").Value)).ToArray
                            Roteiro.Tecla(f, Keys.F12)
@@ -112,6 +112,54 @@ Namespace P055
                 Assert.Equal(14D, CDec(.Item("QTD_PEDIDO")))
                 Assert.Equal(8D, CDec(.Item("VLR_COMPRA")))
             End With
+        End Sub
+
+        ''' <summary>
+        ''' F7 with one store's report and the discard rows left out: EXC002, the excesses report, lists the
+        ''' product the store 551 sends to 552 under the selection's days.
+        ''' </summary>
+        <Fact>
+        Public Sub RelatorioDeExcessosDaLoja()
+            Dim sRelatorio As String = Nothing
+            Abrir(20D, Lojas(), Selecao(), AvisoDoMono(),
+                  Tela(Sub(f) Roteiro.Tecla(f, Keys.F7)),
+                  Roteiro.Aviso("Relatório de Remanejamento:", "&Loja"),
+                  Roteiro.Aviso("Ignora Descarte/Promoção?", "Yes"),
+                  New Roteiro.Passo With {.Quando = Function(f) f.Name = "FormRelatorio",
+                                          .Faz = Sub(f)
+                                                     sRelatorio = Roteiro.Controle(Of Control)(f, "RelatorioTextBox").Text
+                                                     Roteiro.Tecla(f, Keys.F9)
+                                                     ' The screen hid itself to print; Mono keeps a hidden dialog open where .NET ends it,
+                                                     ' and as it closes, its label fill fails once more on Mono.
+                                                     Application.OpenForms.OfType(Of FormTrans001.FormTrans001).First.Close()
+                                                 End Sub}, AvisoDoMono())
+            Dim aLinhas As String() = sRelatorio.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.StartsWith("551", aLinhas(0))
+            Assert.Contains("EXC002 - Excessos", aLinhas(1))
+            Assert.Contains("30 Dias / Não Vendidos a 60 Dias", aLinhas(1))
+            Dim aProduto As String() = aLinhas.Where(Function(l) l.Contains("TRANSF PRODUTO")).ToArray
+            Assert.Single(aProduto)
+            Assert.StartsWith("551  TRANSF PRODUTO", aProduto(0))
+            Assert.EndsWith("552", aProduto(0).TrimEnd)
+            Assert.Equal(0, Ler("SELECT NRO_TRANSLOJA FROM TB_TRANSLOJA").Rows.Count)
+        End Sub
+
+        ''' <summary>No store with stock to spare: the screen says so and closes. With the suggestion unmarked, F12 writes nothing.</summary>
+        <Fact>
+        Public Sub SemExcessoOuSemItemMarcadoNadaEGerado()
+            Abrir(5D, Lojas(), Selecao(), Roteiro.Aviso("Não Há Dados Para Essa Seleção!"))
+            Abrir(20D, Lojas(), Selecao(), AvisoDoMono(),
+                  Tela(Sub(f)
+                           Roteiro.Tecla(f, Keys.F8)
+                           Grade(f).CurrentCell = Grade(f).Rows(0).Cells("Sel")
+                           Roteiro.Tecla(Grade(f), Keys.F5)
+                           Assert.False(CBool(Grade(f).Rows(0).Cells("Sel").Value))
+                           Roteiro.Tecla(f, Keys.F12)
+                       End Sub),
+                  Roteiro.Aviso("Confirma Geração de Pedido ?", "Yes"),
+                  Roteiro.Aviso("Não Há Itens Marcados para Movimentação !"),
+                  Tela(Sub(f) Roteiro.Tecla(f, Keys.F9)))
+            Assert.Equal(0, Ler("SELECT NRO_TRANSLOJA FROM TB_TRANSLOJA").Rows.Count)
         End Sub
 
     End Class
