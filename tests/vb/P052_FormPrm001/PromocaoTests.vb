@@ -35,8 +35,8 @@ Namespace P052
                                    "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_LINHA_PRODUTO) VALUES (@PROD, 'PROMO PRODUTO', '52') " &
                                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) " &
                                    "VALUES (@LOJA, @PROD, 10, 10, 50, 15, 1, 4, 'A')", "@PROD", Produto, "@LOJA", Loja)
-                If acao IsNot Nothing Then acao(oPrograma)
                 ProPublicas.bMultiloja = False
+                If acao IsNot Nothing Then acao(oPrograma)
                 oFalha = Nothing
                 Try
                     Roteiro.Durante(Function()
@@ -186,6 +186,36 @@ Namespace P052
                   Sai()}).ToArray)
             Assert.Equal("A", Ler("SELECT STATUS_PROMOCAO FROM TB_PROMOCAO WHERE COD_PROMOCAO = '522'").Rows(0).Item(0))
             Assert.Equal(1, Ler("SELECT COD_RELACIONADO FROM TB_OCORRENCIA WHERE COD_RELACIONADO = '522' AND DSC_OCORRENCIA = 'Usuário Ativou Tabela 522'").Rows.Count)
+        End Sub
+
+        ''' <summary>On a multi-store system a table for some stores: the stores ticked on the store picker are linked to it.</summary>
+        <Fact>
+        Public Sub PromocaoDasLojasEscolhidas()
+            Abrir(Sub(p)
+                      IO.File.AppendAllText(IO.Path.Combine(CurDir(), "Dados.cfg"), "Multiloja=S" & vbCrLf)
+                      p.Executar("IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '53') INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('53', 'OUTRA', 'F', 'SP')")
+                  End Sub,
+                  NovaTabela("529").Concat({
+                  Selecao(),
+                  Tela(Sub(f)
+                           Cabecalho(f)
+                           Roteiro.Tecla(f, Keys.F4)
+                           Grade(f).CurrentCell.Value = 10D
+                           Roteiro.Tecla(f, Keys.F5)
+                           Roteiro.Tecla(Grade(f), Keys.Enter)
+                           Clica(f, "LojaRadioButton")
+                       End Sub),
+                  Roteiro.Na(Of FormLoja)(Sub(f)
+                                              For Each oLinha As DataGridViewRow In Roteiro.Controle(Of DataGridView)(f, "LojasDataGridView").Rows
+                                                  oLinha.Cells("check").Value = {"52", "53"}.Contains(oLinha.Cells("cod_loja").Value.ToString.Trim)
+                                              Next
+                                              Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                          End Sub),
+                  Tela(Sub(f) Roteiro.Tecla(f, Keys.F12)),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                  Sai()}).ToArray)
+            Assert.Equal("L", Ler("SELECT FLAG_SHARE FROM TB_PROMOCAO WHERE COD_PROMOCAO = '529'").Rows(0).Item(0))
+            Assert.Equal({"52", "53"}, Ler("SELECT COD_LOJA FROM TB_PROMO_LOJA WHERE COD_PROMOCAO = '529' ORDER BY COD_LOJA").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
         End Sub
 
         ''' <summary>A table by product line: the line picked by its description, its discount typed on the grid.</summary>
