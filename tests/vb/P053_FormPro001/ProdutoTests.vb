@@ -10,7 +10,7 @@ Namespace P053
     ''' on a store of its own in the stand-in's LOJA database whose company row the program reads as
     ''' at its start.
     ''' </summary>
-    Public Class ProdutoTests
+    Partial Public Class ProdutoTests
         Implements IClassFixture(Of StandIn)
 
         Private ReadOnly oBanco As StandIn
@@ -25,6 +25,8 @@ Namespace P053
             Using oPrograma As New Programa(oBanco, sLoja)
                 ProPublicas.bMultiloja = False
                 ProPublicas.sUser = "00001"
+                oPrograma.Executar("IF NOT EXISTS (SELECT 1 FROM TB_LINHA_PRODUTO WHERE COD_LINHA_PRODUTO = '53') " &
+                                   "INSERT INTO TB_LINHA_PRODUTO (COD_LINHA_PRODUTO, DSC_LINHA_PRODUTO) VALUES ('53', 'PERFUMARIA')")
                 oPrograma.Executar("INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, DSC_FANTASIA, UF, NRO_CNPJ, COD_REGIME, FLG_FISCAL, FLG_CODIGO_PRODUTO, " &
                                    "DTA_FATURAMENTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, COD_RAMO) " &
                                    "VALUES (@LOJA, 'LOJA TESTE', 'LOJA TESTE', 'SP', '11222333000181', '3', 'N', 'N', GETDATE(), 2, 2, 'F')", "@LOJA", sLoja)
@@ -38,10 +40,66 @@ Namespace P053
             End Using
         End Sub
 
+        ''' <summary>Past the selection (F12, then leaving the list with F9) to the register itself.</summary>
+        Private Shared ReadOnly Entrada As Roteiro.Passo() = {
+            Roteiro.Na(Of Sel001.FrmSel001)(Sub(f) Roteiro.Tecla(f, Keys.F12)),
+            Roteiro.Na(Of Formsl001)(Sub(f) Roteiro.Tecla(f, Keys.F9))}
+
+        Private Shared Function Tela(ByVal acao As Action(Of Form)) As Roteiro.Passo
+            Return Roteiro.Na(Of FormPro001.FormPro001)(acao)
+        End Function
+
+        Private Shared Sub Texto(ByVal oForm As Form, ByVal sNome As String, ByVal sTexto As String)
+            Roteiro.Controle(Of Control)(oForm, sNome).Text = sTexto
+        End Sub
+
+        ''' <summary>A store without products offers a new one at once; typed in: the code (Enter), then description, line, cost, margin and price; F12 saves it.</summary>
+        Private Shared Function Novo(ByVal sCodigo As String, ByVal sLinha As String) As Roteiro.Passo()
+            Return Entrada.Concat({
+                Roteiro.Aviso("Cadastrar Novo Produto ?", "Yes"),
+                Roteiro.Aviso("Manter Dados do Produto Visualizado ?", "No"),
+                Roteiro.Aviso("Código de Produto em Branco."),
+                Tela(Sub(f)
+                         Texto(f, "CodigoTextBox", sCodigo)
+                         Roteiro.Tecla(Roteiro.Controle(Of Control)(f, "CodigoTextBox"), Keys.Enter)
+                     End Sub),
+                Tela(Sub(f)
+                         Texto(f, "DescricaoTextBox", "SABONETE TESTE")
+                         Texto(f, "LinhaComboBox", sLinha)
+                         Texto(f, "EmbalagemTextBox", "12")
+                         Texto(f, "PrecocompraTextBox", "10,00")
+                         Texto(f, "MargemTextBox", "50,0000")
+                         Texto(f, "PrecoVendaTextBox", "15,00")
+                         Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                     End Sub)}).ToArray
+        End Function
+
         ''' <summary>The register opens on the product selection; leaving it closes the register.</summary>
         <Fact>
         Public Sub AbreNaSelecaoESaiSemEscolher()
             Abrir({Roteiro.Na(Of Sel001.FrmSel001)(Sub(f) Roteiro.Tecla(f, Keys.F9)), Roteiro.Aviso("Permitir Desconto na Venda ?", "No")})
+        End Sub
+
+        ''' <summary>A new product is saved with its prices in the store and read back on the screen.</summary>
+        <Fact>
+        Public Sub ProdutoNovoGravadoComPrecos()
+            Dim sCodigo As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            Abrir(Novo(sCodigo, "PERFUMARIA").Concat({
+                      Tela(Sub(f) Roteiro.Controle(Of Button)(f, "F9Button").PerformClick()),
+                      Roteiro.Aviso("Permitir Desconto na Venda ?", "No"),
+                      Roteiro.Aviso("Código já Cadastrado Para o Produto SABONETE TESTE !")}).ToArray,
+                  Sub(oPrograma)
+                      Dim dt As DataTable = oPrograma.Executar("SELECT B.DSC_PRODUTO, B.COD_LINHA_PRODUTO, E.VALOR_COMPRA, E.PER_MARGEM, E.VALOR_VENDA, E.QTA_EMBALAGEM " &
+                                                               "FROM TB_PRODUTO_BASICO B JOIN TB_PRODUTO_ESTOQUE E ON E.COD_PRODUTO = B.COD_PRODUTO " &
+                                                               "WHERE B.COD_PRODUTO = @PROD AND E.COD_LOJA = @LOJA", "@PROD", sCodigo, "@LOJA", sLoja)
+                      Assert.Equal(1, dt.Rows.Count)
+                      Assert.Equal("SABONETE TESTE", dt.Rows(0)("DSC_PRODUTO").ToString.Trim)
+                      Assert.Equal("53", dt.Rows(0)("COD_LINHA_PRODUTO").ToString.Trim)
+                      Assert.Equal(10D, CDec(dt.Rows(0)("VALOR_COMPRA")))
+                      Assert.Equal(50D, CDec(dt.Rows(0)("PER_MARGEM")))
+                      Assert.Equal(15D, CDec(dt.Rows(0)("VALOR_VENDA")))
+                      Assert.Equal(12D, CDec(dt.Rows(0)("QTA_EMBALAGEM")))
+                  End Sub)
         End Sub
 
     End Class
