@@ -295,7 +295,7 @@ Proximo:
         Dim dtBusca As New DataTable
         Dim frmTela As New FormbrowsePrd
         Dim gcDados As New GenericCommand
-        Dim altForm As New AlterForm
+        Dim altForm As New FormTab001.AlterForm
 
         Try
             If dPerFcp <= 0 OrElse sUF = String.Empty Then Exit Sub
@@ -320,7 +320,7 @@ Proximo:
         Dim dtBusca As New DataTable
         Dim frmTela As New FormbrowsePrd
         Dim gcDados As New GenericCommand
-        Dim altForm As AlterForm
+        Dim altForm As FormTab001.AlterForm
 
         Try
             ' Cleared first so the caller sees Nothing on every path that finds no classification.
@@ -339,7 +339,7 @@ Proximo:
                     gcDados.CommandText = StringConexao.CodClassfis
                     If _oAdo.GenericReadSql(dtBusca, gcDados, "Classfis") AndAlso
                        dtBusca.Rows.Count > 0 Then
-                        altForm = New AlterForm
+                        altForm = New FormTab001.AlterForm
                         altForm.bProduto = True
                         altForm.sCad = "CLASSIFICACAO"
                         altForm.descricaoTextBox.Text = sDscClas

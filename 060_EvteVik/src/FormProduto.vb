@@ -376,26 +376,16 @@ Public Class FormProduto
             _oMsg.Show(Me)
             _oMsg.Refresh()
 
-            ConnExcel.ConnectionString = "PROVIDER=MICROSOFT.ACE.OLEDB.12.0;" & _
-                                    "DATA SOURCE=" & sArquivo & ";" & _
-                                    "EXTENDED PROPERTIES='EXCEL 12.0 XML;HDR=YES';"
-
-            ConnExcel.Open()
-            If Not (ConnExcel.State = ConnectionState.Closed) Then
-
-                DtAdapter = New OleDbDataAdapter(
-                    " SELECT  * " & vbCrLf &
-                    " FROM [DadosFiscais$] ", ConnExcel)
-                DtAdapter.Fill(DtTable)
-
-                ConnExcel.Close()
-            Else
-
-                If (ConnExcel.State = ConnectionState.Closed) Then
-                    MessageBox.Show(Me, "NÃO FOI POSSÍVEL CONECTAR AO EXCEL.", "ATENÇÃO")
-                End If
-                Exit Sub
-            End If
+            ' The sheet DadosFiscais is read through ExcelDataReader, as the ACE OLE DB provider isn't on
+            ' Mono: its first row names the columns.
+            Using oLeitor = ExcelDataReader.ExcelReaderFactory.CreateReader(IO.File.OpenRead(sArquivo))
+                Do
+                    If oLeitor.Name.ToUpper = "DADOSFISCAIS" AndAlso oLeitor.Read() Then
+                        For c As Integer = 0 To oLeitor.FieldCount - 1 : DtTable.Columns.Add("" & oLeitor.GetValue(c)) : Next
+                        While oLeitor.Read() : DtTable.Rows.Add(Enumerable.Range(0, DtTable.Columns.Count).Select(Function(c) oLeitor.GetValue(c)).ToArray()) : End While
+                    End If
+                Loop While oLeitor.NextResult()
+            End Using
 
             If DtTable.Rows.Count > 0 Then
                 sCondInsert = String.Empty
