@@ -21,6 +21,15 @@ Partial Public Module Publicas
     Public Const cstretErrodoSistema As String = "Erro no Sistema"
     Private Const cstSepCampo As String = "="
     Private bQuitacao As Boolean = False
+    ''' <summary>Raised while the settlement (072) is paying titles.</summary>
+    Public Property Quitacao As Boolean
+        Get
+            Return bQuitacao
+        End Get
+        Set(value As Boolean)
+            bQuitacao = value
+        End Set
+    End Property
 
     Public ttCliObs As Publicas.TTB_CLI_OBS
 

@@ -24,7 +24,7 @@ Public Class SFuncoes
    Private oVar As New Auxiliares.ClassINI
    Private oData As New Auxiliares.Data
    Public Shared x As Integer = 0
-   Public Shared ObjAux As New Auxiliares.Auxiliar
+   Friend Shared ObjAux As New Auxiliares.Auxiliar
    Public Shared objStr As New Auxiliares.SStrings
 
    ' ------------------------------------------------------------------------------------------

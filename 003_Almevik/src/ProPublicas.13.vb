@@ -511,6 +511,10 @@ Sai:
         sConfiguracaoN = Apotheke
         HABILITADO = Apotheke
         Campo = Online
+        ' The settlement (072) reads its settings under these names
+        Codigo = Apotheke
+        Numerico = Apotheke
+        CadSetor = Apotheke
 
     End Enum
 

@@ -111,6 +111,9 @@ Public Class Auxiliar
         WRITE = Local
         usuario = Local
         Origem = Local
+        ' The settlement (072) reads its settings under these names.
+        Geral = Local
+        traz_setor = Local
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>
@@ -421,6 +424,11 @@ Public Class Auxiliar
         ' The customer register's products-to-expire list (040) names the personal customer so.
         Fisica = Normal
         Pessoal = Normal
+        ' Types a store registers beyond the six the structure script creates, as the settlement (072) names them.
+        tecnologiaVenda = 7
+        lojaFaturamento = 8
+        FundoFixo = 9
+        FundoRotativo = 10
     End Enum
 
     ''' <summary>

@@ -60,4 +60,12 @@ Public Class ClassCommand
         Return sCmd
 
     End Function
+    ''' <summary>The payments of one sale with the name of each means (FormPagto).</summary>
+    Public Shared Function PagamentosVenda() As String
+        Return " SELECT M.DSC_MEIO_PAGTO, P.VLR_PAGAMENTO, P.QTD_PARCELAS
+ FROM TB_PAGAMENTOS P
+ LEFT OUTER JOIN TB_MEIOS_PAGTO M ON M.COD_MEIO_PAGTO = P.COD_MEIO_PAGAMENTO
+ WHERE P.COD_CLIENTE = @CODCLI AND P.COD_CONSUMIDOR = @CODCONS AND P.COD_LOJA = @CODLOJA AND
+ P.NRO_PAGAMENTO = @NROVENDA AND P.DTA_HRA_MOVIMENTACAO = @DTAVENDA "
+    End Function
 End Class

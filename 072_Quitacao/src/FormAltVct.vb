@@ -171,7 +171,7 @@ Public Class FormAltVct
                 If ClassFuncao.AtualizaVenda(_dgvVenda.SelectedRows(0).Cells("coluna1").Value, _
                                  _dgvVenda.SelectedRows(0).Cells("coluna4").Value, _
                                  _dgvVenda.SelectedRows(0).Cells("COD_LOJA").Value, "T", _
-                                 _dgvVenda.SelectedRows(0).Cells("tipo").Value, _
+                                 _dgvVenda.SelectedRows(0).Cells("TIPO").Value, _
                                  _oComando) Then
                     For i As Integer = 0 To Iparcelas - 1
 

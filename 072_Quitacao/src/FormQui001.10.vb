@@ -53,8 +53,8 @@ Partial Public Class FormQui001
                                     Me.frmPagto.oDados.sCodCliente = .Cells("COD_CLIENTE").Value.ToString()
                                     Me.frmPagto.oDados.sCodConsumidor = .Cells("COD_CONSUMIDOR").Value.ToString()
                                     Me.frmPagto.oDados.sCodLoja = .Cells("COD_LOJA").Value.ToString()
-                                    Me.frmPagto.oDados.sNroVenda = .Cells("COLUNA1").Value.ToString()
-                                    Me.frmPagto.oDados.sDtaHraVenda = Me.oData.CToST(CStr(.Cells("COLUNA4").Value))
+                                    Me.frmPagto.oDados.sNroVenda = .Cells("coluna1").Value.ToString()
+                                    Me.frmPagto.oDados.sDtaHraVenda = Me.oData.CToST(CStr(.Cells("coluna4").Value))
                                 End With
                                 ' Modal, so the sales grid stays blocked until payment is finished
                                 ' or cancelled.

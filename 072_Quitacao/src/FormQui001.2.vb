@@ -15,9 +15,9 @@ Partial Public Class FormQui001
                 If oFocused.GetType Is vendaDataGridView.GetType Then
                     F5Button.Enabled = False
                     If oFocused Is vendaDataGridView Then
-                        Marcado = "Marcar"
+                        Marcado = "MARCAR"
                     ElseIf oFocused Is produtoDataGridView Then
-                        Marcado = "MarcarPRD"
+                        Marcado = "MARCARPRD"
                     End If
                     ' The toggle needs a selected row, but focus returns to the grid in either
                     ' case.
@@ -66,9 +66,9 @@ Partial Public Class FormQui001
                         F6Button.Enabled = False
 
                         If oFocused Is vendaDataGridView Then
-                            Marcado = "Marcar"
+                            Marcado = "MARCAR"
                         ElseIf oFocused Is produtoDataGridView Then
-                            Marcado = "MarcarPRD"
+                            Marcado = "MARCARPRD"
                         End If
 
                         ' The new value is the inverse of the first selected row's mark, and every

@@ -34,8 +34,8 @@ Partial Public Class FormQui001
                 oValores.dAcrescPc = 0
             End If
 
-            dEncPct = GetValueDBNull(publica.oCliDataRow.Item("ENCARGOS"), 0)
-            dJurosDia = GetValueDBNull(publica.oCliDataRow.Item("JUROS_DIA"), 0)
+            dEncPct = objAUX.GetValueDBNull(publica.oCliDataRow.Item("ENCARGOS"), 0)
+            dJurosDia = objAUX.GetValueDBNull(publica.oCliDataRow.Item("JUROS_DIA"), 0)
 
             AtualizaSaldoEncargoCompras(oValores.dSaldo, oValores.dEncargo, oValores.dCompra, dTitulo, oValores.dPrazo)
 
@@ -331,8 +331,8 @@ Partial Public Class FormQui001
 
                                 ' Titles count net of their discount, with a missing discount
                                 ' taken as 0. They are added to both purchases and dtitulo.
-                                dCompras += Format(.Cells("coluna2").Value - (GetValueNothing(.Cells("DESCONTO").Value, 0)), "#,###,##0.00")
-                                dtitulo += Format(.Cells("coluna2").Value - (GetValueNothing(.Cells("DESCONTO").Value, 0)), "#,###,##0.00")
+                                dCompras += Format(.Cells("coluna2").Value - (objAUX.GetValueNothing(.Cells("DESCONTO").Value, 0)), "#,###,##0.00")
+                                dtitulo += Format(.Cells("coluna2").Value - (objAUX.GetValueNothing(.Cells("DESCONTO").Value, 0)), "#,###,##0.00")
                                 nTitulo += 1
 
                             Case Else

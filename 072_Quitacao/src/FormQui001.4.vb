@@ -334,7 +334,7 @@ Partial Public Class FormQui001
         vendaDataGridView.Columns("coluna2").Width = 65
         vendaDataGridView.Columns("coluna2").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         Call vendaDataGridView.Columns.Add("coluna3", "%")
-        vendaDataGridView.Columns("Coluna3").Width = 40
+        vendaDataGridView.Columns("coluna3").Width = 40
         vendaDataGridView.Columns("coluna3").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         Call vendaDataGridView.Columns.Add("coluna4", "Data")
         vendaDataGridView.Columns("coluna4").Width = 90

@@ -113,10 +113,10 @@ Partial Public Class FormQui001
     Private Sub MarcaProduto()
         Try
             If produtoDataGridView.RowCount > 0 Then
-                If produtoDataGridView.SelectedRows(0).Cells("MarcarPRD").Value = True Then
-                    produtoDataGridView.SelectedRows(0).Cells("MarcarPRD").Value = False
+                If produtoDataGridView.SelectedRows(0).Cells("MARCARPRD").Value = True Then
+                    produtoDataGridView.SelectedRows(0).Cells("MARCARPRD").Value = False
                 Else
-                    produtoDataGridView.SelectedRows(0).Cells("MarcarPRD").Value = True
+                    produtoDataGridView.SelectedRows(0).Cells("MARCARPRD").Value = True
                 End If
             End If
         Catch ex As Exception
@@ -393,7 +393,7 @@ Partial Public Class FormQui001
 
         Try
 
-            If vendaDataGridView.SelectedRows(0).Cells("Tipo").Value = "V" Then
+            If vendaDataGridView.SelectedRows(0).Cells("TIPO").Value = "V" Then
 
                 oFrmVct.ParcelaTextBox.Text = "1"
                 oFrmVct.DataMaskedTextBox.Text = oData.DToC(vendaDataGridView.SelectedRows(0).Cells("coluna4").Value)
@@ -443,7 +443,7 @@ Partial Public Class FormQui001
 
             For c = 0 To vendaDataGridView.RowCount - 1
                 If vendaDataGridView.Rows(c).Cells("MARCAR").Value AndAlso _
-                    vendaDataGridView.Rows(c).Cells("Tipo").Value = "V" Then
+                    vendaDataGridView.Rows(c).Cells("TIPO").Value = "V" Then
 
                     If Not oSB.ToString.Trim = String.Empty Then
                         oSB.Append(" OR ")

@@ -1,0 +1,91 @@
+Imports System.Globalization
+Imports System.Threading
+Imports Tests.P043
+Imports TorneRia
+Imports Xunit
+
+Namespace P072
+
+    ''' <summary>
+    ''' The settlement as the back-office menu opens it (060 FormCliente, Fechamento): FormSl003
+    ''' picks customer 000072 of store 0001, then FormQui001 settles its credit sales, against the
+    ''' SQL Server stand-in. The customer has two sales on credit: 000701 of 30,00 and 000702 of
+    ''' 20,00.
+    ''' </summary>
+    Public Class QuitacaoTests
+        Implements IClassFixture(Of P021Banco.StandIn), IDisposable
+
+        Private Const Cliente As String = "000072"
+        Private ReadOnly oLoja As P042.Loja
+        Private ReadOnly oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            oLoja = New P042.Loja(oFixture)
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
+            oLoja.Executa(Auxiliares.Script.Alimenta_MeioPagto)
+            oLoja.Executa("DELETE FROM TB_TITULO_VENDA DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_ITENS_MOVIMENTACAO DELETE FROM TB_DADOS_VENDAS DELETE FROM TB_VENDAS " &
+                          "DELETE FROM TB_CONSUMIDOR_SEC DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = @C " &
+                          "INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, VLR_LIMITE_CREDITO, PERCT_FATURA, COD_TIPO_CLIENTE, DTA_INCLUSAO, FLAG_GERA_COD_DEPENDENTE, SENHA, STATUS_CLIENTE) " &
+                          "VALUES (@C, 'PADARIA SOL', 'PADARIA SOL LTDA', 500, 0, 2, '20240101', 'N', '', 'A')",
+                          "@C", Cliente)
+            Venda("000701", "20240410 10:00:00", 30D)
+            Venda("000702", "20240420 11:00:00", 20D)
+        End Sub
+
+        ''' <summary>A sale on credit (means 4) of one item, status open, as the point of sale writes it.</summary>
+        Private Sub Venda(ByVal sNro As String, ByVal sData As String, ByVal dValor As Decimal)
+            oLoja.Executa("INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA, COD_CAIXA) VALUES (@N, @D, '0001', 'A', @V, 'ADMIN') " &
+                          "INSERT INTO TB_DADOS_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, FLG_DADOS_VENDAS, COD_CLIENTE, COD_CONSUMIDOR) VALUES (@N, @D, '0001', 'A', 'I', @C, '') " &
+                          "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, COD_LOJA, DTA_HRA_MOVIMENTACAO, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, COD_CLIENTE, COD_CONSUMIDOR) VALUES (@N, '0001', @D, 1, 4, @V, @C, '') " &
+                          "INSERT INTO TB_ITENS_MOVIMENTACAO (FLG_MOVIMENTACAO, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_LOJA, IDE_SEQFIS, COD_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_DESC_TOTAL, VLR_LIQUIDO, STS_ITEM_MOVIMENTACAO) " &
+                          "VALUES ('V', @N, @D, '0001', 1, '1', 1, @V, 0, @V, 'A')",
+                          "@N", sNro, "@D", sData, "@V", dValor, "@C", Cliente)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Thread.CurrentThread.CurrentCulture = oCultura
+            oLoja.Dispose()
+        End Sub
+
+        ''' <summary>
+        ''' 060's Fechamento: FormSl003 first, the settlement screen only after its OK, with the
+        ''' store typed there. The customer is searched by code and confirmed with F12 in aPassos'
+        ''' place; then aPassos play FormQui001 and its dialogs.
+        ''' </summary>
+        Private Function Fechamento(ByVal ParamArray aPassos() As Func(Of Form, Boolean)) As Quitacao.FormQui001
+            Dim FormQui001 As New Quitacao.FormQui001
+            Dim FormSl003 As New Quitacao.FormSl003
+            Dim lPassos As New List(Of Func(Of Form, Boolean)) From {
+                Passos.Em(Of Quitacao.FormSl003)(Sub(f)
+                                                      Passos.Controle(Of TextBox)(f, "clienteTextBox").Text = Cliente
+                                                      Passos.Tecla(Passos.Controle(Of TextBox)(f, "clienteTextBox"), Keys.Enter)
+                                                  End Sub),
+                Passos.Em(Of Quitacao.FormSl003)(Sub(f)
+                                                      Assert.True(Passos.Controle(Of Button)(f, "F12Button").Enabled, "cliente não achado")
+                                                      Passos.Controle(Of MaskedTextBox)(f, "medtDe").Text = "01/04/2024"
+                                                      Passos.Controle(Of MaskedTextBox)(f, "medtAte").Text = "30/04/2024"
+                                                      Passos.Clica(f, "F12Button")
+                                                  End Sub)}
+            lPassos.AddRange(aPassos)
+            Passos.Executar(Sub()
+                                If FormSl003.ShowDialog() = DialogResult.OK Then
+                                    FormQui001.sLoja = Trim(FormSl003.LojaTextBox.Text)
+                                    FormQui001.ShowDialog()
+                                End If
+                            End Sub, lPassos.ToArray)
+            Return FormQui001
+        End Function
+
+        <Fact>
+        Public Sub VendasDoClienteAparecemNaTelaDeQuitacao()
+            Dim iLinhas As Integer = -1
+            Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
+                                                             iLinhas = Passos.Controle(Of DataGridView)(f, "vendaDataGridView").RowCount
+                                                             Passos.Clica(f, "F9Button")
+                                                         End Sub))
+            Assert.Equal(2, iLinhas)
+        End Sub
+
+    End Class
+
+End Namespace
