@@ -88,7 +88,7 @@ Public Class ClassBoleto
         strSite.sTokenConta = oDados.sToken
 
         sNomArq = sNroTit & ".PDF"
-        sPathPDF = CurDir() & "\BOLETO\" & sNomArq
+        sPathPDF = IO.Path.Combine(CurDir(), "BOLETO", sNomArq)
 
         If ClassCloud.GeraBoleto(oBoleto, oRetorno, strSite, sPathPDF, False) Then Return True
         If oBoleto.sErro <> String.Empty Then MessageBox.Show(oTela, oBoleto.sErro, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

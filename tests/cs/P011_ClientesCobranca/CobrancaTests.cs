@@ -47,9 +47,11 @@ namespace Tests.P011
             GenericCommand.GenericConnection = oBanco.Conexao;
             Almevik.ProPublicas.sCodLoja = "011";
             var dt = new DataTable();
-            foreach (string sColuna in new[] { "NRO_CNPJ", "DSC_RAZAO_SOCIAL" }) dt.Columns.Add(sColuna);
+            foreach (string sColuna in new[] { "NRO_CNPJ", "DSC_RAZAO_SOCIAL", "DSC_FANTASIA", "UF", "NRO_CEP", "DSC_ENDERECO", "NRO_IMOVEL", "DSC_BAIRRO",
+                                               "DSC_MUNICIPIO", "DSC_COMPLEMENTO", "DSC_EMAIL", "PWD_EMAIL", "SMTP_EMAIL" }) dt.Columns.Add(sColuna);
             dt.Columns.Add("DTA_FATURAMENTO", typeof(DateTime));
-            Auxiliares.Publicas.drEmpresa = dt.Rows.Add("11222333000181", "FARMACIA CENTRO LTDA", new DateTime(2024, 3, 20));
+            Auxiliares.Publicas.drEmpresa = dt.Rows.Add("11222333000181", "FARMACIA CENTRO LTDA", "FARMACIA CENTRO", "SP", "01001000", "PRACA DA SE", "1", "SE",
+                                                        "SAO PAULO", "", "", "", "", new DateTime(2024, 3, 20));
         }
 
         public void Dispose()
@@ -254,6 +256,51 @@ namespace Tests.P011
             Assert.Equal("", Remessa("NRO_TITULO_FINANCEIRO = '1201'"));
         }
 
+        /// <summary>
+        /// F3 on the chosen customer's titles issues one slip each through the cloud service
+        /// (stubs/BoletoApi), on the account whose bank, address and token F4 sets: the PDFs land
+        /// under BOLETO and the titles are marked with their slip.
+        /// </summary>
+        [Fact]
+        public void BoletosDosTitulosDoCliente()
+        {
+            Conta("001", "BANCO DO BRASIL");
+            using (var oServico = new Servico())
+            {
+                var aPassos = new[]
+                {
+                    Passos.Em<FormGerar>(f =>
+                    {
+                        if (Passos.Controle<ComboBox>(f, "comboBoxBancoConta").Items.Count == 0) return false;
+                        Passos.Tecla(f, Keys.F4);
+                        return true;
+                    }),
+                    Passos.Em<FormCadBanco>(f =>
+                    {
+                        foreach (var aCampo in new[] { new[] { "sBanco", "001" }, new[] { "sEndereco", oServico.sEndereco }, new[] { "sToken", "conta011" }, new[] { "sCodCarteira", "17" } })
+                            Passos.Controle<TextBox>(f, aCampo[0]).Text = aCampo[1];
+                        Passos.Tecla(f, Keys.F12);
+                        return true;
+                    })
+                }.Concat(Titulos("01/01/2024", "MARIA")).Concat(new[]
+                {
+                    Passos.Em<FormGerar>(f =>
+                    {
+                        if (Passos.Controle<DataGridView>(f, "dtGrid").Rows.Count == 0) return false;
+                        Passos.Tecla(f, Keys.F3);
+                        return true;
+                    })
+                }).Concat(Sair());
+                Cobranca(aPassos.ToArray());
+            }
+            Assert.Equal(new object[] { "S", "S" }, Executar("SELECT ISNULL(FLG_BOLETO, '') FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = 'C11' AND COD_LOJA = '011' ORDER BY NRO_TITULO_FINANCEIRO").Rows.Cast<DataRow>().Select(r => r[0]));
+            string sPdf = File.ReadAllText(Path.Combine(oPasta.Caminho, "BOLETO", "1101.PDF"), System.Text.Encoding.GetEncoding("ISO-8859-1"));
+            foreach (string sCampo in new[] { "boleto.documento: 1101", "boleto.valor: 150.50", "boleto.vencimento: 2024-04-10", "boleto.pagador.nome: MARIA",
+                                              "boleto.pagador.cprf: 123.456.789-09", "boleto.conta.banco: 001", "boleto.beneficiario.nome: FARMACIA CENTRO" })
+                Assert.Contains(sCampo, sPdf);
+            Assert.True(File.Exists(Path.Combine(oPasta.Caminho, "BOLETO", "1102.PDF")));
+        }
+
         /// <summary>F3 (return file) asks first for the bank, from the store's accounts; leaving it with F9 reads nothing.</summary>
         [Fact]
         public void RetornoPedeOBancoDaLoja()
@@ -315,6 +362,33 @@ namespace Tests.P011
                 Passos.Responde("É Necessário Selecionar Título !", "OK")
             }).Concat(Sair()).ToArray());
             Assert.False(Directory.Exists(Path.Combine(oPasta.Caminho, "REMESSA")));
+        }
+    }
+
+    /// <summary>The bank-slip service stand-in (stubs/BoletoApi) on a free loopback port.</summary>
+    sealed class Servico : IDisposable
+    {
+        public readonly string sEndereco;
+        readonly System.Diagnostics.Process oProcesso;
+
+        public Servico()
+        {
+            var oLivre = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            oLivre.Start();
+            int iPorta = ((System.Net.IPEndPoint)oLivre.LocalEndpoint).Port;
+            oLivre.Stop();
+            string sDll = null;
+            for (var oDir = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory); oDir != null && sDll == null; oDir = oDir.Parent)
+                if (File.Exists(Path.Combine(oDir.FullName, "stubs", "BoletoApi", "bin", "BoletoApi.dll"))) sDll = Path.Combine(oDir.FullName, "stubs", "BoletoApi", "bin", "BoletoApi.dll");
+            Assert.NotNull(sDll);
+            oProcesso = System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("dotnet", "\"" + sDll + "\" " + iPorta) { UseShellExecute = false, RedirectStandardOutput = true });
+            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine());
+            sEndereco = "http://127.0.0.1:" + iPorta;
+        }
+
+        public void Dispose()
+        {
+            try { oProcesso.Kill(); oProcesso.WaitForExit(5000); } catch (InvalidOperationException) { }
         }
     }
 }
