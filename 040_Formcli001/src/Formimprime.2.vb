@@ -625,10 +625,8 @@ Partial Public Class Formimprime
 
             RelatorioDataGridView.Columns.Add("RELATORIO", "RELATORIO")
 
-            ' Column lookup by name in a DataGridView ignores case, so "Relatorio" finds the
-            ' "RELATORIO" column.
-            RelatorioDataGridView.Columns("Relatorio").Visible = True
-            RelatorioDataGridView.Columns("Relatorio").Width = 325
+            RelatorioDataGridView.Columns("RELATORIO").Visible = True
+            RelatorioDataGridView.Columns("RELATORIO").Width = 325
 
             ' The order of these rows sets the indexes that Chamada switches on. Insert or move a
             ' row only together with its Case.

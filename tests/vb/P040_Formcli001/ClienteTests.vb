@@ -19,8 +19,9 @@ Namespace P040
         Public Sub New(ByVal oFixture As P021Banco.StandIn)
             oLoja = New P042.Loja(oFixture)
             Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
-            ' The store's tables as the program's start fills them (customer and document types).
+            ' The store's tables as the program's start fills them (customer, document and note types).
             oLoja.Executa(Auxiliares.Script.Alimenta_Tabelas(False), "@CODLOJA", "0001")
+            oLoja.Executa("DELETE FROM TB_CLI_OBS WHERE COD_CLIENTE LIKE '40%' DELETE FROM TB_CLIENTE WHERE COD_CLIENTE LIKE '40%'")
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -29,12 +30,13 @@ Namespace P040
         End Sub
 
         ''' <summary>
-        ''' Opens the register as 060 does and plays the user: the search is left with F9, then each
-        ''' of aPassos runs on the register in turn (a step returns False to wait); a message box
-        ''' is answered from respostas by its text (else No, else OK), other dialogs by naTela.
-        ''' The register closes once the steps are done.
+        ''' Opens the register as 060 does and plays the user: the first search finds customer
+        ''' sCodigo by its code (or is left with F9 when it is Nothing), then each of aPassos runs on
+        ''' the register in turn (a step returns False to wait); a message box is answered from
+        ''' respostas by its text (else No, else OK), other dialogs by naTela. The register closes
+        ''' once the steps are done.
         ''' </summary>
-        Private Sub Cadastro(ByVal respostas As Dictionary(Of String, DialogResult), ByVal naTela As Func(Of Form, Boolean), ByVal ParamArray aPassos() As Func(Of Form, Boolean))
+        Private Sub Cadastro(ByVal sCodigo As String, ByVal respostas As Dictionary(Of String, DialogResult), ByVal naTela As Func(Of Form, Boolean), ByVal ParamArray aPassos() As Func(Of Form, Boolean))
             Dim oTela As New Formcli001.FormCli001
             Dim iPasso As Integer = 0
             Dim bBusca As Boolean = False
@@ -45,25 +47,43 @@ Namespace P040
                                   oLog.AppendLine(f.GetType().Name & " | " & f.Text & " | " & sMsg)
                                   If sMsg IsNot Nothing Then
                                       Dim eResposta As DialogResult
-                                      If respostas.TryGetValue(sMsg, eResposta) Then
-                                          P003.Tela.Botao(f, eResposta).PerformClick()
-                                      Else
-                                          If P003.Tela.Botao(f, DialogResult.No) IsNot Nothing Then P003.Tela.Botao(f, DialogResult.No).PerformClick() Else P003.Tela.Botao(f, DialogResult.OK).PerformClick()
-                                      End If
+                                      If Not respostas.TryGetValue(sMsg, eResposta) Then eResposta = If(P003.Tela.Botao(f, DialogResult.No) Is Nothing, DialogResult.OK, DialogResult.No)
+                                      P003.Tela.Botao(f, eResposta).PerformClick()
                                   ElseIf f.GetType().Name = "Formsl004" AndAlso Not bBusca Then
                                       bBusca = True
-                                      P003.Tela.Tecla(f, Keys.F9)
+                                      If sCodigo Is Nothing Then P003.Tela.Tecla(f, Keys.F9) Else Busca(f, sCodigo)
+                                  ElseIf f.GetType().Name = "browseForm" AndAlso sCodigo IsNot Nothing Then
+                                      Escolhe(f, sCodigo)
                                   ElseIf f Is oTela AndAlso bBusca Then
-                                      If iPasso < aPassos.Length Then
-                                          If aPassos(iPasso)(f) Then iPasso += 1
-                                      Else
+                                      If iPasso >= aPassos.Length Then
                                           f.Close()
+                                      ElseIf aPassos(iPasso)(f) Then
+                                          iPasso += 1
                                       End If
                                   ElseIf naTela Is Nothing OrElse Not naTela(f) Then
                                       f.Close()
                                   End If
                               End Sub)
             Assert.True(iPasso = aPassos.Length, oLog.ToString)
+        End Sub
+
+        ''' <summary>Types sTexto in the customer search and presses Enter.</summary>
+        Private Shared Sub Busca(ByVal f As Form, ByVal sTexto As String)
+            Campo(f, "pesquisaTextBox").Text = sTexto
+            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Campo(f, "pesquisaTextBox"), {New KeyPressEventArgs(Chr(13))})
+        End Sub
+
+        ''' <summary>Chooses customer sCodigo in the search's pick list.</summary>
+        Private Shared Sub Escolhe(ByVal f As Form, ByVal sCodigo As String)
+            Dim oGrade As DataGridView = f.Controls.OfType(Of DataGridView).First
+            oGrade.CurrentCell = oGrade.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("COD_CLIENTE").Value.ToString.Trim = sCodigo).Cells(0)
+            P003.Tela.Tecla(f, Keys.Enter)
+        End Sub
+
+        ''' <summary>A customer of type 4 (agreement) on file.</summary>
+        Private Sub Cliente(ByVal sCodigo As String, ByVal sNome As String)
+            oLoja.Executa("INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, COD_TIPO_CLIENTE, DTA_INCLUSAO, STATUS_CLIENTE, FLAG_LIMITE_CREDITO, FLAG_MILHAGEM, FLAG_GERA_COD_DEPENDENTE, SENHA) " &
+                          "VALUES (@C, @N, @N, 4, '20240101', 'A', 'N', 'N', 'N', '')", "@C", sCodigo, "@N", sNome)
         End Sub
 
         Private Shared Function Campo(ByVal f As Form, ByVal sNome As String) As Control
@@ -77,22 +97,168 @@ Namespace P040
                    End Function
         End Function
 
+        ''' <summary>A step for a dialog of that type name (naTela).</summary>
+        Private Shared Function Em(ByVal sTipo As String, ByVal acao As Action(Of Form)) As Func(Of Form, Boolean)
+            Return Function(f)
+                       If f.GetType().Name <> sTipo Then Return False
+                       acao(f)
+                       Return True
+                   End Function
+        End Function
+
         <Fact>
         Public Sub ClienteNovoGravadoComDependenteEAchadoNaBusca()
             Dim sCodigo As String = Nothing
-            Cadastro(New Dictionary(Of String, DialogResult),
-                     Nothing,
+            Dim iDependente As Integer = 0
+            Dim bBuscou As Boolean = False
+            Dim sAchado As String = Nothing
+            oLoja.Executa("UPDATE TB_EMPRESAS SET FLG_CODIGO_DEPENDENTE = 'A' WHERE COD_LOJA = '0001'")
+            Auxiliares.Publicas.drEmpresa("FLG_CODIGO_DEPENDENTE") = "A"
+            Cadastro(Nothing, New Dictionary(Of String, DialogResult) From {{"Gravar Alterações ?", DialogResult.Yes}},
+                     Function(f)
+                         Select Case f.GetType().Name
+                             Case "FormDep001"
+                                 ' The dependants' screen (044): one dependant saved, then F9.
+                                 iDependente += 1
+                                 If iDependente = 1 Then
+                                     Campo(f, "nomeTextBox").Text = "PEDRO PEREIRA"
+                                     Passos.Clica(f, "f12Button")
+                                 Else
+                                     Passos.Clica(f, "f9Button")
+                                 End If
+                             Case "Formsl004"
+                                 ' The search finds the saved customer by name.
+                                 Busca(f, "ANA PEREIRA")
+                                 bBuscou = True
+                             Case "browseForm"
+                                 Escolhe(f, sCodigo)
+                             Case Else
+                                 Return False
+                         End Select
+                         Return True
+                     End Function,
                      Clica("F4Button"),
                      Function(f)
                          sCodigo = Campo(f, "CodigoTextBox").Text
                          Campo(f, "ClienteTextBox").Text = "ANA PEREIRA"
                          Campo(f, "CnpjCpfTextBox").Text = "52998224725"
-                         CType(Campo(f, "TipoClienteComboBox"), ComboBox).Text = "Crediário"
+                         CType(Campo(f, "TipoClienteComboBox"), ComboBox).Text = "Convênio"
+                         Return True
+                     End Function,
+                     Clica("F12Button"),
+                     Clica("F8Button"),
+                     Clica("F4Button"),
+                     Function(f)
+                         ' A new customer on screen, dropped; then the search brings the saved one back.
+                         Campo(f, "ClienteTextBox").Text = String.Empty
+                         Passos.Controle(Of Button)(f, "CancelarButton").PerformClick()
+                         Passos.Controle(Of Button)(f, "F3Button").PerformClick()
+                         Return True
+                     End Function,
+                     Function(f)
+                         sAchado = Campo(f, "CodigoTextBox").Text & " " & Campo(f, "ClienteTextBox").Text
+                         Return True
+                     End Function)
+            Dim dt As DataTable = oLoja.Ler("SELECT NOME_FANTASIA, CNPJ_CPF, COD_TIPO_CLIENTE FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", sCodigo)
+            Assert.True(dt.Rows.Count = 1, oLog.ToString)
+            Assert.Equal("ANA PEREIRA", dt.Rows(0)("NOME_FANTASIA").ToString.Trim)
+            Assert.Equal(4, CInt(dt.Rows(0)("COD_TIPO_CLIENTE")))
+            Dim dtDep As DataTable = oLoja.Ler("SELECT NOME_CONSUMIDOR FROM TB_CONSUMIDOR_SEC WHERE COD_CLIENTE = @C", "@C", sCodigo)
+            Assert.Contains("PEDRO PEREIRA", dtDep.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString.Trim))
+            Assert.True(bBuscou, oLog.ToString)
+            Assert.Equal(sCodigo & " ANA PEREIRA", sAchado)
+        End Sub
+
+        <Fact>
+        Public Sub LimiteDeCreditoGravadoNaAlteracao()
+            Cliente("4001", "LIMITE LTDA")
+            Cadastro("4001", New Dictionary(Of String, DialogResult) From {{"Confirma Alterações ?", DialogResult.Yes}}, Nothing,
+                     Function(f)
+                         Assert.Equal("LIMITE LTDA", Campo(f, "ClienteTextBox").Text.Trim)
+                         CType(Campo(f, "LimiteCreditoCheckBox"), CheckBox).Checked = True
+                         Campo(f, "LimiteMaskedTextBox").Text = "500,00"
                          Return True
                      End Function,
                      Clica("F12Button"))
-            Dim dt As DataTable = oLoja.Ler("SELECT COD_CLIENTE, NOME_FANTASIA, CNPJ_CPF, COD_TIPO_CLIENTE FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", sCodigo)
+            Dim dr As DataRow = oLoja.Ler("SELECT FLAG_LIMITE_CREDITO, VLR_LIMITE_CREDITO FROM TB_CLIENTE WHERE COD_CLIENTE = '4001'").Rows(0)
+            Assert.True("S" = dr("FLAG_LIMITE_CREDITO").ToString, oLog.ToString)
+            Assert.Equal(500D, CDec(dr("VLR_LIMITE_CREDITO")))
+        End Sub
+
+        <Fact>
+        Public Sub ObservacaoDoClienteGravada()
+            Cliente("4002", "NOTA LTDA")
+            Cadastro("4002", New Dictionary(Of String, DialogResult),
+                     Em("Formcliobs", Sub(f)
+                                          Campo(f, "observacaoTextBox").Text = "ENTREGAR SO A TARDE"
+                                          Passos.Controle(Of Button)(f, "F12Button").PerformClick()
+                                          Passos.Clica(f, "F9Button")
+                                      End Sub),
+                     Clica("F6Button"))
+            Dim dt As DataTable = oLoja.Ler("SELECT TEXTO FROM TB_CLI_OBS WHERE COD_CLIENTE = '4002'")
             Assert.True(dt.Rows.Count = 1, oLog.ToString)
+            Assert.Equal("ENTREGAR SO A TARDE", dt.Rows(0)(0).ToString)
+        End Sub
+
+        <Fact>
+        Public Sub RelatorioDeAtivosListaOCliente()
+            Dim sRelatorio As String = Nothing
+            Cliente("4003", "RELATORIO LTDA")
+            Cadastro("4003", New Dictionary(Of String, DialogResult),
+                     Function(f)
+                         Select Case f.GetType().Name
+                             Case "Formimprime"
+                                 ' The first report of the list: the active customers; the list closes once it is shown.
+                                 Dim oGrade As DataGridView = Passos.Controle(Of DataGridView)(f, "RelatorioDataGridView")
+                                 oGrade.CurrentCell = oGrade.Rows(0).Cells(0)
+                                 If sRelatorio Is Nothing Then Passos.Tecla(oGrade, Keys.Enter) Else f.Close()
+                             Case "Formrelcli"
+                                 Passos.Clica(f, "F12Button")
+                             Case "Formdat001"
+                                 ' Customers registered in 2024.
+                                 Campo(f, "InicioMaskedTextBox").Text = "01/01/2024"
+                                 Campo(f, "FinalMaskedTextBox").Text = "31/12/2024"
+                                 Passos.Tecla(Campo(f, "FinalMaskedTextBox"), Keys.Enter)
+                             Case "FormRelatAtivo"
+                                 sRelatorio = String.Join(vbLf, f.Controls.OfType(Of Microsoft.Reporting.WinForms.ReportViewer).First.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                                 f.Close()
+                             Case Else
+                                 Return False
+                         End Select
+                         Return True
+                     End Function,
+                     Clica("F7Button"))
+            Assert.True(sRelatorio IsNot Nothing, oLog.ToString)
+            Assert.Contains("RELATORIO LTDA", sRelatorio)
+            Assert.Contains("Ativos", sRelatorio)
+        End Sub
+
+        <Fact>
+        Public Sub SemNomeNaoGrava()
+            Dim iAntes As Integer = CInt(oLoja.Ler("SELECT COUNT(*) FROM TB_CLIENTE").Rows(0)(0))
+            Cadastro(Nothing, New Dictionary(Of String, DialogResult), Nothing,
+                     Clica("F4Button"),
+                     Function(f)
+                         Campo(f, "ClienteTextBox").Text = String.Empty
+                         Return True
+                     End Function,
+                     Clica("F12Button"))
+            Assert.Contains("Nome ou Código do Cliente Não Informado !", oLog.ToString)
+            Assert.Equal(iAntes, CInt(oLoja.Ler("SELECT COUNT(*) FROM TB_CLIENTE").Rows(0)(0)))
+        End Sub
+
+        <Fact>
+        Public Sub CpfInvalidoPerguntaAntesDeSeguir()
+            Cadastro(Nothing, New Dictionary(Of String, DialogResult), Nothing,
+                     Clica("F4Button"),
+                     Function(f)
+                         Campo(f, "CnpjCpfTextBox").Focus()
+                         Campo(f, "CnpjCpfTextBox").Text = "52998224700"
+                         Campo(f, "ClienteTextBox").Focus()
+                         Return True
+                     End Function,
+                     Function(f) f.ActiveControl Is Campo(f, "CnpjCpfTextBox"))
+            Assert.Contains("Cnpj/Cpf Inválido,  Continua Mesmo Assim ?", oLog.ToString)
         End Sub
 
     End Class
