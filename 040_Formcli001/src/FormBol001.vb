@@ -302,9 +302,7 @@ Public Class FormBol001
             BoletoDataGridView.Columns.Add("bairro", "")
             BoletoDataGridView.Columns("bairro").Visible = False
 
-            ' Added as "Razao_Social" and looked up as "razao_social". DataGridView column names
-            ' are matched case-insensitively, so both refer to the same column.
-            BoletoDataGridView.Columns.Add("Razao_Social", "")
+            BoletoDataGridView.Columns.Add("razao_social", "")
             BoletoDataGridView.Columns("razao_social").Visible = False
 
             BoletoDataGridView.Columns.Add("cnpj_cpf", "")

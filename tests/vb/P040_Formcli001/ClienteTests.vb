@@ -21,7 +21,7 @@ Namespace P040
             Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
             ' The store's tables as the program's start fills them (customer, document and note types).
             oLoja.Executa(Auxiliares.Script.Alimenta_Tabelas(False), "@CODLOJA", "0001")
-            oLoja.Executa("DELETE FROM TB_CLI_OBS WHERE COD_CLIENTE LIKE '40%' DELETE FROM TB_CLIENTE WHERE COD_CLIENTE LIKE '40%'")
+            oLoja.Executa("DELETE FROM TB_CLI_OBS WHERE COD_CLIENTE LIKE '40%' DELETE FROM TB_ENDERECOS WHERE COD_CLIENTE LIKE '40%' DELETE FROM TB_CLIENTE WHERE COD_CLIENTE LIKE '40%'")
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -259,6 +259,114 @@ Namespace P040
                      End Function,
                      Function(f) f.ActiveControl Is Campo(f, "CnpjCpfTextBox"))
             Assert.Contains("Cnpj/Cpf Inválido,  Continua Mesmo Assim ?", oLog.ToString)
+        End Sub
+
+        <Fact>
+        Public Sub BoletoGravaOArquivoDoTituloEAvisaQueOProgramaFalta()
+            Cliente("4004", "BOLETO LTDA")
+            oLoja.Executa("DELETE FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = '4004' " &
+                          "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, DTA_TITULO_FINANCEIRO, DTA_VENCIMENTO, COD_RELACIONADO, VLR_TITULO, STS_TITULO_FINANCEIRO, FLG_TITULO_FINANCEIRO, COD_LOJA, NRO_PARCELA_ATUAL) " &
+                          "VALUES ('4104', '20240401', '20240510', '4004', 150, 'A', 'C', '0001', 1)")
+            Dim bMarcado As Boolean = False
+            Cadastro("4004", New Dictionary(Of String, DialogResult),
+                     Function(f)
+                         Select Case f.GetType().Name
+                             Case "Formimprime"
+                                 ' The boleto, for the customer on screen (not a chosen title).
+                                 Dim oGrade As DataGridView = Passos.Controle(Of DataGridView)(f, "RelatorioDataGridView")
+                                 oGrade.CurrentCell = oGrade.Rows(1).Cells(0)
+                                 If Not bMarcado Then Passos.Tecla(oGrade, Keys.Enter) Else f.Close()
+                             Case "FormBol001"
+                                 If bMarcado Then
+                                     f.Close()
+                                 Else
+                                     Dim oGrade As DataGridView = Passos.Controle(Of DataGridView)(f, "BoletoDataGridView")
+                                     Assert.Equal(1, oGrade.Rows.Count)
+                                     oGrade.Rows(0).Cells("coluna7").Value = True
+                                     bMarcado = True
+                                     Passos.Clica(f, "F12Button")
+                                 End If
+                             Case Else
+                                 Return False
+                         End Select
+                         Return True
+                     End Function,
+                     Clica("F7Button"))
+            Dim sArquivo As String = IO.Path.Combine(oLoja.Pasta, "BOLADMIN.txt")
+            Assert.True(IO.File.Exists(sArquivo), oLog.ToString)
+            Dim sTexto As String = IO.File.ReadAllText(sArquivo)
+            Assert.Contains("01=20240510", sTexto)
+            Assert.Contains("03=15000", sTexto)
+            Assert.Contains("07=4104", sTexto)
+            Assert.Contains("15=BOLETO LTDA", sTexto)
+            ' The slip program is not installed: its start fails and the screen says so.
+            Assert.Contains("MessageBoxForm | Erro F12Button_Click | File not found.", oLog.ToString)
+        End Sub
+
+        <Fact>
+        Public Sub VendasPorLojaSomamAsVendasAPrazoDoPeriodo()
+            Dim dtRelatorio As DataTable = Nothing
+            Cliente("4005", "VENDAS LTDA")
+            oLoja.Executa(Auxiliares.Script.Alimenta_MeioPagto)
+            oLoja.Executa("INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('4201', '20240410 10:00:00', '0001', 'A', 80) " &
+                          "INSERT INTO TB_DADOS_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, FLG_DADOS_VENDAS, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('4201', '20240410 10:00:00', '0001', 'A', 'I', '4005', '1') " &
+                          "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, COD_LOJA, DTA_HRA_MOVIMENTACAO, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('4201', '0001', '20240410 10:00:00', 1, 4, 80, '4005', '1') " &
+                          "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('4202', '20240320 10:00:00', '0001', 'A', 30) " &
+                          "INSERT INTO TB_DADOS_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, FLG_DADOS_VENDAS, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('4202', '20240320 10:00:00', '0001', 'A', 'I', '4005', '1') " &
+                          "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, COD_LOJA, DTA_HRA_MOVIMENTACAO, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('4202', '0001', '20240320 10:00:00', 1, 4, 30, '4005', '1')")
+            Try
+                Cadastro("4005", New Dictionary(Of String, DialogResult),
+                         Function(f)
+                             Select Case f.GetType().Name
+                                 Case "Formimprime"
+                                     ' The last report of the list: sales per store.
+                                     Dim oGrade As DataGridView = Passos.Controle(Of DataGridView)(f, "RelatorioDataGridView")
+                                     oGrade.CurrentCell = oGrade.Rows(12).Cells(0)
+                                     If dtRelatorio Is Nothing Then Passos.Tecla(oGrade, Keys.Enter) Else f.Close()
+                                 Case "Formdat001"
+                                     Campo(f, "InicioMaskedTextBox").Text = "01/04/2024"
+                                     Campo(f, "FinalMaskedTextBox").Text = "30/04/2024"
+                                     Passos.Tecla(Campo(f, "FinalMaskedTextBox"), Keys.Enter)
+                                 Case "FormRelatorio"
+                                     Dim oViewer = f.Controls.OfType(Of Microsoft.Reporting.WinForms.ReportViewer).First
+                                     dtRelatorio = CType(CType(oViewer.LocalReport.DataSources(0).Value, BindingSource).DataSource, DataTable)
+                                     f.Close()
+                                 Case Else
+                                     Return False
+                             End Select
+                             Return True
+                         End Function,
+                         Clica("F7Button"))
+            Finally
+                oLoja.Executa("DELETE FROM TB_PAGAMENTOS WHERE NRO_PAGAMENTO LIKE '42%' DELETE FROM TB_DADOS_VENDAS WHERE NRO_VENDA LIKE '42%' DELETE FROM TB_VENDAS WHERE NRO_VENDA LIKE '42%'")
+            End Try
+            Assert.True(dtRelatorio IsNot Nothing, oLog.ToString)
+            Dim dr As DataRow = dtRelatorio.Select("COD_CLIENTE = '4005'").Single
+            Assert.Equal("0001", dr("COD_LOJA").ToString)
+            ' Only April's sale, past due since 10/04 with no interest set: its amount.
+            Assert.Equal(80D, CDec(dr("VENDAS")))
+        End Sub
+
+        <Fact>
+        Public Sub EnderecoDeCobrancaGravadoComARazaoSocial()
+            Cliente("4006", "ENDERECO LTDA")
+            Cadastro("4006", New Dictionary(Of String, DialogResult),
+                     Em("FormEnd001", Sub(f)
+                                          Assert.Equal("ENDERECO LTDA", Campo(f, "RazaoTextBox").Text)
+                                          CType(Campo(f, "TipoComboBox"), ComboBox).Text = "COBRANÇA"
+                                          Campo(f, "RazaoTextBox").Text = "ENDERECO E CIA LTDA"
+                                          Campo(f, "EnderecoTextBox").Text = "RUA DAS FLORES"
+                                          Campo(f, "NumeroTextBox").Text = "12"
+                                          Campo(f, "MunicipioTextBox").Text = "SAO PAULO"
+                                          Passos.Controle(Of Button)(f, "F12Button").PerformClick()
+                                          Passos.Clica(f, "F9Button")
+                                      End Sub),
+                     Clica("F10Button"))
+            Dim dt As DataTable = oLoja.Ler("SELECT COD_TIPO_ENDERECO, NOME_LOGRADOURO, NRO_IMOVEL, MUNICIPIO FROM TB_ENDERECOS WHERE COD_CLIENTE = '4006'")
+            Assert.True(dt.Rows.Count = 1, oLog.ToString)
+            Assert.Equal(3, CInt(dt.Rows(0)("COD_TIPO_ENDERECO")))
+            Assert.Equal("RUA DAS FLORES", dt.Rows(0)("NOME_LOGRADOURO").ToString)
+            Assert.Equal("ENDERECO E CIA LTDA", oLoja.Ler("SELECT RAZAO_SOCIAL FROM TB_CLIENTE WHERE COD_CLIENTE = '4006'").Rows(0)(0).ToString)
         End Sub
 
     End Class
