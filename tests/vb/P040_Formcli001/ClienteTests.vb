@@ -369,6 +369,18 @@ Namespace P040
             Assert.Equal("ENDERECO E CIA LTDA", oLoja.Ler("SELECT RAZAO_SOCIAL FROM TB_CLIENTE WHERE COD_CLIENTE = '4006'").Rows(0)(0).ToString)
         End Sub
 
+        <Fact>
+        Public Sub ClienteSemMovimentoExcluidoNaLimpeza()
+            Cliente("4007", "EXCLUIR LTDA")
+            Cadastro("4007", New Dictionary(Of String, DialogResult) From {{"Confirma Exclusão da Base de Dados do Cliente ?", DialogResult.Yes}},
+                     Em("FormLCli001", Sub(f)
+                                           Passos.Controle(Of Button)(f, "F12Button").PerformClick()
+                                           Passos.Clica(f, "F9Button")
+                                       End Sub),
+                     Clica("ExcluirButton"))
+            Assert.True(oLoja.Ler("SELECT COD_CLIENTE FROM TB_CLIENTE WHERE COD_CLIENTE = '4007'").Rows.Count = 0, oLog.ToString)
+        End Sub
+
     End Class
 
 End Namespace
