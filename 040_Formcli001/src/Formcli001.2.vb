@@ -33,7 +33,7 @@ Partial Public Class FormCli001
     Dim frmTab As New FormTab001.AlterForm
     Private _frmCep As New Almevik.FormCep001
     Public sCdUser As String = String.Empty
-    Dim sNomeIden As String = String.Empty
+    Public sNomeIden As String = String.Empty
     Dim sHandle As String = String.Empty
     Dim sUFsContribIsentos As String = String.Empty
     Dim sAuxCombo As String = String.Empty

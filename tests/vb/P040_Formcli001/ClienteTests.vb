@@ -381,6 +381,34 @@ Namespace P040
             Assert.True(oLoja.Ler("SELECT COD_CLIENTE FROM TB_CLIENTE WHERE COD_CLIENTE = '4007'").Rows.Count = 0, oLog.ToString)
         End Sub
 
+        ''' <summary>
+        ''' The quick registration the point-of-sale identification (056) opens: the register stays
+        ''' hidden, asks the CPF until a valid one is given and saves the customer under the typed name.
+        ''' </summary>
+        <Fact>
+        Public Sub IdentificacaoCadastraComCpfValido()
+            Dim iCpf As Integer = 0
+            Dim oTela As New Formcli001.FormCli001 With {.bIden = True, .sCdUser = "ADMIN", .sNomeIden = "CARLOS IDENTIFICADO"}
+            oLoja.Executa("DELETE FROM TB_CLIENTE WHERE CNPJ_CPF = '39053344705'")
+            P003.Tela.Durante(Function() oTela.ShowDialog(),
+                              Sub(f)
+                                  Dim sMsg As String = Passos.Mensagem(f)
+                                  oLog.AppendLine(f.GetType().Name & " | " & f.Text & " | " & sMsg)
+                                  If sMsg IsNot Nothing Then
+                                      P003.Tela.Botao(f, If(P003.Tela.Botao(f, DialogResult.No) Is Nothing, DialogResult.OK, DialogResult.No)).PerformClick()
+                                  ElseIf f.GetType().Name = "FormCgCpf" Then
+                                      ' An invalid CPF first, then a valid one.
+                                      iCpf += 1
+                                      Campo(f, "CnpjCpfTextBox").Text = If(iCpf = 1, "39053344700", "39053344705")
+                                      Passos.Clica(f, "F12Button")
+                                  End If
+                              End Sub)
+            Assert.Contains("CPF\CNPJ Inválido.", oLog.ToString)
+            Dim dt As DataTable = oLoja.Ler("SELECT NOME_FANTASIA FROM TB_CLIENTE WHERE CNPJ_CPF = '39053344705'")
+            Assert.True(dt.Rows.Count = 1, oLog.ToString)
+            Assert.Equal("CARLOS IDENTIFICADO", dt.Rows(0)(0).ToString.Trim)
+        End Sub
+
     End Class
 
 End Namespace
