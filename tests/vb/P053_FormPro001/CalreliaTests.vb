@@ -1,0 +1,134 @@
+Imports System.Configuration
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Xml.Linq
+Imports Almevik
+Imports Tests.P021Banco
+Imports Tests.P074
+Imports Xunit
+
+Namespace P053
+
+    ''' <summary>
+    ''' A product's tax data fetched from the Calrelia stand-in (stubs/Calrelia) when its EAN is typed
+    ''' in the register of a store whose fiscal source is the web service (FLG_FISCAL "I"). The stand-in
+    ''' runs on a free loopback port with a product list of its own; the program's configuration
+    ''' endpoint for Calrelia.ConsultaProdutosSoap points at it for the test and is taken back after.
+    ''' </summary>
+    Public Class CalreliaTests
+        Implements IClassFixture(Of StandIn), IDisposable
+
+        Private Const Ean As String = "7891234567895"
+        Private Const Ncm As String = "33051000"
+        Private ReadOnly oBanco As StandIn
+        Private ReadOnly sLoja As String = "C" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
+        Private ReadOnly sPasta As String = Path.Combine(Path.GetTempPath(), "calrelia_" & Guid.NewGuid.ToString("N"))
+        Private ReadOnly sConfig As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
+        Private ReadOnly sConfigAnterior As String
+        Private ReadOnly oProcesso As Process
+
+        Public Sub New(ByVal oFixture As StandIn)
+            oBanco = oFixture
+            Directory.CreateDirectory(sPasta)
+            Dim sDados As String = Path.Combine(sPasta, "calrelia.xml")
+            Call New XElement("Calrelia", New XElement("Cliente", New XAttribute("CNPJ", "11222333000181")),
+                              New XElement("Produto", New XAttribute("EAN", Ean), New XAttribute("NCM", Ncm), New XAttribute("CEST", "2003700"),
+                                           New XAttribute("CST", "000"), New XAttribute("simbPDV", "T"), New XAttribute("pICMSPDV", "18.00"),
+                                           New XAttribute("CFOPVenda", "5102"), New XAttribute("pIPI", "0"),
+                                           New XAttribute("CSTPISCOFINSEntrada", "50"), New XAttribute("CSTPISCOFINSSaida", "01"))).Save(sDados)
+            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
+            oLivre.Start()
+            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
+            oLivre.Stop()
+            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+            Dim sDll As String = Nothing
+            While sDir IsNot Nothing AndAlso sDll Is Nothing
+                If File.Exists(Path.Combine(sDir, "stubs", "Calrelia", "bin", "Calrelia.dll")) Then sDll = Path.Combine(sDir, "stubs", "Calrelia", "bin", "Calrelia.dll")
+                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
+            End While
+            Assert.NotNull(sDll)
+            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & iPorta & " """ & sDados & """") With {
+                .UseShellExecute = False, .RedirectStandardOutput = True})
+            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+            ' The endpoint as the program's configuration carries it, in the running configuration file.
+            sConfigAnterior = File.ReadAllText(sConfig)
+            Dim oConfig As XDocument = XDocument.Parse(sConfigAnterior)
+            oConfig.Root.Elements("system.serviceModel").Remove()
+            oConfig.Root.Add(New XElement("system.serviceModel", New XElement("client",
+                             New XElement("endpoint", New XAttribute("address", "http://127.0.0.1:" & iPorta & "/ConsultaProdutos.asmx"),
+                                          New XAttribute("binding", "basicHttpBinding"), New XAttribute("contract", "Calrelia.ConsultaProdutosSoap"),
+                                          New XAttribute("name", "ConsultaProdutosSoap")))))
+            oConfig.Save(sConfig)
+            Recarregar()
+        End Sub
+
+        ''' <summary>
+        ''' The configuration read again from its file: RefreshSection, and on Mono, whose client
+        ''' configuration keeps the file it first read, that cache emptied.
+        ''' </summary>
+        Private Shared Sub Recarregar()
+            ConfigurationManager.RefreshSection("system.serviceModel/client")
+            Dim oSistema As Object = GetType(ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.GetValue(Nothing)
+            oSistema?.GetType.GetField("cfg", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.SetValue(oSistema, Nothing)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            File.WriteAllText(sConfig, sConfigAnterior)
+            Recarregar()
+            Try
+                oProcesso.Kill()
+                oProcesso.WaitForExit(5000)
+            Catch ex As InvalidOperationException
+            End Try
+            Directory.Delete(sPasta, True)
+        End Sub
+
+        ''' <summary>
+        ''' Typing the EAN and Enter asks the service: the NCM's classification gets the answer's sale
+        ''' operation (taxed 18%, CST 000) and its PIS/COFINS codes, and the screen shows the NCM.
+        ''' </summary>
+        <Fact>
+        Public Sub EanDigitadoTrazDadosFiscais()
+            Dim sNcmTela As String = Nothing
+            Using oPrograma As New Programa(oBanco, sLoja)
+                ProPublicas.bMultiloja = False
+                ProPublicas.sUser = "00001"
+                oPrograma.Executar(Auxiliares.Script.Alimenta_Tabelas(False), "@CODLOJA", sLoja)
+                oPrograma.Executar("INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, DSC_FANTASIA, UF, NRO_CNPJ, COD_REGIME, FLG_FISCAL, FLG_CODIGO_PRODUTO, " &
+                                   "DTA_FATURAMENTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, COD_RAMO) " &
+                                   "VALUES (@LOJA, 'LOJA TESTE', 'LOJA TESTE', 'SP', '11222333000181', '3', 'I', 'N', GETDATE(), 2, 2, 'F')", "@LOJA", sLoja)
+                Dim sClasse As String = CStr(oPrograma.Executar(StringConexao.CodClassfis()).Rows(0)("Codigo"))
+                oPrograma.Executar("INSERT INTO TB_CLASSIFICACAO (COD_CLASSIFICACAO, DSC_CLASSIFICACAO, DTA_ULT_ALTERACAO) VALUES (@COD, @NCM, GETDATE())", "@COD", sClasse, "@NCM", Ncm)
+                Auxiliares.Publicas.drEmpresa = oPrograma.Executar(StringConexao.Empresas(sLoja)).Rows(0)
+                Dim oForm As New FormPro001.FormPro001 With {._bAdmin = True, ._bTotal = False, ._bAtivacao = True}
+                Roteiro.Durante(Function() oForm.ShowDialog(),
+                                Roteiro.Na(Of Sel001.FrmSel001)(Sub(f) Roteiro.Tecla(f, Keys.F12)),
+                                Roteiro.Na(Of Formsl001)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                                Roteiro.Aviso("Cadastrar Novo Produto ?", "Yes"),
+                                Roteiro.Aviso("Manter Dados do Produto Visualizado ?", "No"),
+                                Roteiro.Aviso("Código de Produto em Branco."),
+                                Roteiro.Na(Of FormPro001.FormPro001)(Sub(f)
+                                                                         Roteiro.Controle(Of Control)(f, "CodigoTextBox").Text = Ean
+                                                                         Roteiro.Tecla(Roteiro.Controle(Of Control)(f, "CodigoTextBox"), Keys.Enter)
+                                                                     End Sub),
+                                Roteiro.Na(Of FormPro001.FormPro001)(Sub(f)
+                                                                         sNcmTela = Roteiro.Controle(Of Control)(f, "ClassificacaoTextBox").Text
+                                                                         f.Close()
+                                                                     End Sub),
+                                Roteiro.Aviso("Permitir Desconto na Venda ?", "No"))
+                Assert.Equal(Ncm, sNcmTela)
+                Dim dt As DataTable = oPrograma.Executar("SELECT COD_TRIBUTACAO, PER_TRIBUTACAO, COD_SITUACAO, COD_PIS, COD_COFINS FROM TB_OPERACAO_FISCAL " &
+                                                         "WHERE COD_CLASSIFICACAO = @COD AND COD_LOJA = @LOJA AND FLG_TIPO_OPERACAO = 'V'", "@COD", sClasse, "@LOJA", sLoja)
+                Assert.Equal(1, dt.Rows.Count)
+                Assert.Equal("T", dt.Rows(0)("COD_TRIBUTACAO").ToString.Trim)
+                Assert.Equal(18D, CDec(dt.Rows(0)("PER_TRIBUTACAO")))
+                Assert.Equal("000", dt.Rows(0)("COD_SITUACAO").ToString.Trim)
+                Assert.Equal("01", dt.Rows(0)("COD_PIS").ToString.Trim)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
