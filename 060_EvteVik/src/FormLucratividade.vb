@@ -648,8 +648,8 @@ Public Class FormLucratividade
                 .Columns.Add("VLR_PMU", "Custo")
                 .Columns("VLR_PMU").ValueType = GetType(Decimal)
                 .Columns("VLR_PMU").Width = 80
-                .Columns("VLR_pmu").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("VLR_pmu").DefaultCellStyle.Font = oFont
+                .Columns("VLR_PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
+                .Columns("VLR_PMU").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("VLR_LUCRO_BRUTO", "Bruto")
                 .Columns("VLR_LUCRO_BRUTO").ValueType = GetType(Decimal)

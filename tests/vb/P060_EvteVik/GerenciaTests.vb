@@ -59,6 +59,47 @@ Namespace P060
             Assert.Contains(sProduto & " | PRECO NOVO TESTE", sRelatorio)
         End Sub
 
+        ''' <summary>
+        ''' Lucratividade: the period and the selection give the product's sales, all marked; F4 shows
+        ''' their totals (sale, average cost, gross profit).
+        ''' </summary>
+        <Fact>
+        Public Sub LucratividadeTotalizaAsVendasMarcadas()
+            Dim sProduto As String = "L60" & Guid.NewGuid.ToString("N").Substring(0, 9)
+            Executa("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO) VALUES (@PROD, 'LUCRO TESTE') " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_VENDA, VALOR_COMPRA, QTA_EMBALAGEM, STATUS_PRODUTO) VALUES ('0001', @PROD, 20, 8, 1, 'A') " &
+                    "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, VLR_PMU, VLR_DESC_TOTAL) " &
+                    "VALUES ('0001', @PROD, @PROD, 'V', @DATA, 1, 2, 20, 40, 8, 0)", "@PROD", sProduto, "@DATA", Date.Today.AddHours(10))
+            Dim lTotais As New List(Of String)
+            Try
+                Abre("LucratividadeButton",
+                     Passos.Em(Of Almevik.FormDat002)(Sub(oData)
+                                                          oData.InicioMaskedTextBox.Text = Date.Today.ToString("dd/MM/yyyy")
+                                                          oData.FinalMaskedTextBox.Text = Date.Today.ToString("dd/MM/yyyy")
+                                                          Passos.Tecla(oData.FinalMaskedTextBox, Keys.Enter)
+                                                      End Sub),
+                     Passos.Em(Of Sel001.FrmSel001)(Sub(f)
+                                                        Passos.Controle(Of Control)(f, "DescricaodeTextBox").Text = "LUCRO TESTE"
+                                                        Passos.Tecla(f, Keys.F12)
+                                                    End Sub),
+                     Pronta(Of EvteVik.FormLucratividade)(Sub(oTela)
+                                                              Assert.Equal(1, Passos.Controle(Of DataGridView)(oTela, "ProdutoDataGridView").RowCount)
+                                                              Passos.Tecla(oTela, Keys.F4)
+                                                          End Sub),
+                     Pronta(Of EvteVik.FormTotal)(Sub(oTela)
+                                                      For Each oLinha As DataGridViewRow In Passos.Controle(Of DataGridView)(oTela, "TotaisDataGridView").Rows
+                                                          lTotais.Add(oLinha.Cells(0).Value & "=" & oLinha.Cells(1).Value)
+                                                      Next
+                                                      oTela.Close()
+                                                  End Sub),
+                     Fecha(Of EvteVik.FormLucratividade)(),
+                     Passos.Responde("Confirma Abandono ?", "Yes"))
+            Finally
+                Executa("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD", "@PROD", sProduto)
+            End Try
+            Assert.Equal({"VENDA=40,00", "PMU=16,00", "LUCRO BRUTO=24,00"}, lTotais.Take(3))
+        End Sub
+
     End Class
 
 End Namespace

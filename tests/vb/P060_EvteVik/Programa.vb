@@ -22,9 +22,12 @@ Namespace P060
         Protected ReadOnly sPasta As String
         Private ReadOnly sAnterior As String = Environment.CurrentDirectory
         Private ReadOnly oSql As New ADOSeven.GenericSql
+        Private ReadOnly oCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
         Protected Sub New(ByVal oFixture As P021Banco.StandIn, ByVal bConfigurado As Boolean)
             oBanco = oFixture
+            ' The program runs with Brazilian number formats (README: LANG=pt_BR.UTF-8).
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
             drEmpresa = Nothing
             ProPublicas.sCodLoja = String.Empty
             ' The user logged in a moment ago: the modules' logins check the session without the
@@ -58,6 +61,7 @@ Namespace P060
             drEmpresa = Nothing
             ProPublicas.sCodLoja = String.Empty
             Environment.CurrentDirectory = sAnterior
+            Threading.Thread.CurrentThread.CurrentCulture = oCultura
             Try
                 Directory.Delete(sPasta, True)
             Catch ex As IOException
