@@ -143,10 +143,10 @@ Public Class Auxiliar
         Return New Data().CToD(sData) <> Date.MinValue
     End Function
 
-    ''' <summary>True when sTexto holds digits only.</summary>
+    ''' <summary>True when sTexto is a number: digits, with decimals after one comma as amounts are typed (10,00); callers that must refuse the comma test for it first.</summary>
     Public Function TestNumero(ByVal sTexto As String) As Boolean
-        sTexto = ("" & sTexto).Trim
-        Return sTexto <> String.Empty AndAlso sTexto.All(Function(c) Char.IsDigit(c))
+        Dim aPartes() As String = ("" & sTexto).Trim.Split(","c)
+        Return aPartes.Length <= 2 AndAlso aPartes.All(Function(p) p <> String.Empty AndAlso p.All(Function(c) Char.IsDigit(c)))
     End Function
 
     ''' <summary>True when sTexto is a whole number, with or without a sign.</summary>
@@ -442,9 +442,10 @@ Public Class Auxiliar
         If sSysDir <> String.Empty Then AjeitaPath(sSysDir)
     End Sub
 
-    ''' <summary>The digits test of TestNumero, as callers that name a mode ("C": each character) and a flag ask for it.</summary>
+    ''' <summary>Digits only, as callers that name a mode ("C": each character) and a flag ask for it.</summary>
     Public Function TestNumero(ByVal sTexto As String, ByVal sModo As String, ByVal sOpcao As String) As Boolean
-        Return TestNumero(sTexto)
+        sTexto = ("" & sTexto).Trim
+        Return sTexto <> String.Empty AndAlso sTexto.All(Function(c) Char.IsDigit(c))
     End Function
 
     ''' <summary>Moves the focus on to the next control, as the Tab key does.</summary>

@@ -18,16 +18,23 @@ Namespace P072
         Private Const Cliente As String = "000072"
         Private ReadOnly oLoja As P042.Loja
         Private ReadOnly oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Private ReadOnly oCulturaUI As CultureInfo = Thread.CurrentThread.CurrentUICulture
 
         Public Sub New(ByVal oFixture As P021Banco.StandIn)
             oLoja = New P042.Loja(oFixture)
+            ' The screen reads typed amounts by the interface culture's digit grouping, as on a Brazilian machine.
             Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
+            Thread.CurrentThread.CurrentUICulture = New CultureInfo("pt-BR")
             oLoja.Executa(Auxiliares.Script.Alimenta_MeioPagto)
-            oLoja.Executa("DELETE FROM TB_TITULO_VENDA DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_ITENS_MOVIMENTACAO DELETE FROM TB_DADOS_VENDAS DELETE FROM TB_VENDAS " &
+            oLoja.Executa("DELETE FROM TB_QUITACAO DELETE FROM TB_TITULO_VENDA DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_ITENS_MOVIMENTACAO DELETE FROM TB_DADOS_VENDAS DELETE FROM TB_VENDAS " &
                           "DELETE FROM TB_CONSUMIDOR_SEC DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = @C " &
                           "INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, VLR_LIMITE_CREDITO, PERCT_FATURA, COD_TIPO_CLIENTE, DTA_INCLUSAO, FLAG_GERA_COD_DEPENDENTE, SENHA, STATUS_CLIENTE) " &
-                          "VALUES (@C, 'PADARIA SOL', 'PADARIA SOL LTDA', 500, 0, 2, '20240101', 'N', '', 'A')",
+                          "VALUES (@C, 'PADARIA SOL', 'PADARIA SOL LTDA', 500, 0, 2, '20240101', 'N', '', 'A') " &
+                          "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA = 'Q1' DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'Q1' " &
+                          "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG, MASTER, LIM_DESC_DIGITADO) VALUES ('Q1', 'QUITA', 'A', 'N', 10) " &
+                          "INSERT INTO TB_ACESSOS (COD_LOJA, COD_USUARIO_SISTEMA, ID_MODULO) VALUES ('0001', 'Q1', 601)",
                           "@C", Cliente)
+            Almevik.ProPublicas.sUser = "Q1"
             Venda("000701", "20240410 10:00:00", 30D)
             Venda("000702", "20240420 11:00:00", 20D)
         End Sub
@@ -44,6 +51,7 @@ Namespace P072
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Thread.CurrentThread.CurrentCulture = oCultura
+            Thread.CurrentThread.CurrentUICulture = oCulturaUI
             oLoja.Dispose()
         End Sub
 
@@ -75,6 +83,51 @@ Namespace P072
                             End Sub, lPassos.ToArray)
             Return FormQui001
         End Function
+
+        ''' <summary>With both sales marked, as the screen opens, types sCampo's percentage with Enter, pays the total with F12 and dates the titles 31/05/2024.</summary>
+        Private Sub Quita(ByVal sCampo As String, ByVal sPct As String)
+            Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
+                                                             Passos.Controle(Of TextBox)(f, sCampo).Text = sPct
+                                                             Passos.Tecla(Passos.Controle(Of TextBox)(f, sCampo), Keys.Enter)
+                                                         End Sub),
+                       Passos.Em(Of Quitacao.FormQui001)(Sub(f) Passos.Clica(f, "f12Button")),
+                       Passos.Responde("Confirma Fechamento de Conta ?", "Yes"),
+                       Passos.Em(Of Quitacao.FormDatPgt)(Sub(f)
+                                                             Passos.Controle(Of MaskedTextBox)(f, "maskVencTit").Text = "31/05/2024"
+                                                             Passos.Tecla(Passos.Controle(Of MaskedTextBox)(f, "maskVencTit"), Keys.Enter)
+                                                         End Sub),
+                       Passos.Em(Of Quitacao.FormDatPgt)(Sub(f) Passos.Tecla(Passos.Controle(Of MaskedTextBox)(f, "maskProFec"), Keys.Enter)))
+        End Sub
+
+        ''' <summary>The title the settlement wrote for both sales, after checking that both sales passed to it.</summary>
+        Private Function Titulo() As DataRow
+            Dim dt As DataTable = oLoja.Ler("SELECT * FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = @C", "@C", Cliente)
+            Assert.Equal(1, dt.Rows.Count)
+            Assert.Equal(2, oLoja.Ler("SELECT NRO_VENDA FROM TB_VENDAS WHERE STS_VENDA = 'T'").Rows.Count)
+            Assert.Equal(2, oLoja.Ler("SELECT NRO_VENDA FROM TB_TITULO_VENDA WHERE COD_CLIENTE = @C AND NRO_TITULO = @T", "@C", Cliente, "@T", dt.Rows(0)("NRO_TITULO_FINANCEIRO")).Rows.Count)
+            Assert.Equal(New Date(2024, 5, 31), CDate(dt.Rows(0)("DTA_VENCIMENTO")))
+            Assert.Equal("T", dt.Rows(0)("COD_ESTADO_TITULO").ToString)
+            Return dt.Rows(0)
+        End Function
+
+        <Fact>
+        Public Sub TitulosQuitadosComDesconto()
+            Quita("DescontoTextBox", "10,00")
+            Dim dr As DataRow = Titulo()
+            Assert.Equal(5D, CDec(dr("VLR_DESCONTO")))
+            Assert.Equal(45D, CDec(dr("VLR_PAGAMENTO")))
+            Assert.Equal(45D, CDec(dr("VLR_TITULO")))
+        End Sub
+
+        <Fact>
+        Public Sub TitulosQuitadosComAcrescimo()
+            Quita("AcrescimoTextBox", "10,00")
+            Dim dr As DataRow = Titulo()
+            ' The surcharge is kept beside the title; the amount paid is the sales' total the screen asked for.
+            Assert.Equal(5D, CDec(dr("VLR_ACRESCIMO")))
+            Assert.Equal(0D, CDec(dr("VLR_DESCONTO")))
+            Assert.Equal(50D, CDec(dr("VLR_PAGAMENTO")))
+        End Sub
 
         <Fact>
         Public Sub VendasDoClienteAparecemNaTelaDeQuitacao()
