@@ -130,6 +130,35 @@ Namespace P072
         End Sub
 
         <Fact>
+        Public Sub RelatorioDeComprasDoClienteMostraAsVendas()
+            Dim sTexto As String = Nothing
+            Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f) Passos.Clica(f, "F7Button")),
+                       Passos.Em(Of Quitacao.formRelatorio)(Sub(f)
+                                                                Dim dg As DataGridView = Passos.Controle(Of DataGridView)(f, "relatorioDataGrid")
+                                                                dg.ClearSelection()
+                                                                dg.Rows(2).Selected = True
+                                                                P003.Tela.Tecla(f, Keys.F5)
+                                                                Passos.Tecla(f, Keys.Return)
+                                                            End Sub),
+                       Passos.Em(Of Auxiliares.FormMessage)(Sub(f) f.Controls.OfType(Of FlowLayoutPanel).First.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Código").PerformClick()),
+                       Function(f)
+                           If f.Name <> "FormRelatorio" Then Return False
+                           sTexto = Passos.Controle(Of TextBox)(f, "RelatorioTextBox").Text
+                           f.Close()
+                           Return True
+                       End Function,
+                       Passos.Em(Of Quitacao.FormQui001)(Sub(f) Passos.Clica(f, "F9Button")))
+            IO.File.Delete(IO.Path.Combine(Application.StartupPath, "PRA101Q1.TXT"))
+            ' The report file goes beside the program; the screen shows its lines.
+            Dim lsLinhas As String() = sTexto.Split({vbCrLf}, StringSplitOptions.None)
+            Assert.Contains("PRA101 - Compras do Cliente", lsLinhas(1))
+            Assert.Contains("Empresa : PADARIA SOL", lsLinhas(3))
+            Assert.Equal({"0001", "000701", "10/04/2024", "30,00", "0,00", "30,00", "30,00"}, lsLinhas.First(Function(l) l.Contains("000701")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries))
+            Assert.Equal({"0001", "000702", "20/04/2024", "20,00", "0,00", "20,00", "20,00"}, lsLinhas.First(Function(l) l.Contains("000702")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries))
+            Assert.EndsWith("50,00", lsLinhas.First(Function(l) l.StartsWith("Total Geral:")))
+        End Sub
+
+        <Fact>
         Public Sub VendasDoClienteAparecemNaTelaDeQuitacao()
             Dim iLinhas As Integer = -1
             Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
