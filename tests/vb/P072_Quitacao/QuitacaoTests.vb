@@ -158,6 +158,81 @@ Namespace P072
             Assert.EndsWith("50,00", lsLinhas.First(Function(l) l.StartsWith("Total Geral:")))
         End Sub
 
+        ''' <summary>Types sValor in the screen's box and presses Enter there.</summary>
+        Private Shared Function Digita(ByVal sCampo As String, ByVal sValor As String) As Func(Of Form, Boolean)
+            Return Passos.Em(Of Quitacao.FormQui001)(Sub(f)
+                                                         Passos.Controle(Of TextBox)(f, sCampo).Text = sValor
+                                                         Passos.Tecla(Passos.Controle(Of TextBox)(f, sCampo), Keys.Enter)
+                                                     End Sub)
+        End Function
+
+        <Fact>
+        Public Sub DescontoAcimaDoLimiteDoUsuarioEPagamentoDiferenteDoTotalSaoRecusados()
+            Dim sDesconto As String = Nothing
+            Fechamento(Digita("DescontoTextBox", "20,00"),
+                       Passos.Responde("Desconto Maior Que o Configurado !", "OK"),
+                       Passos.Em(Of Quitacao.FormQui001)(Sub(f) sDesconto = Passos.Controle(Of TextBox)(f, "DescontoTextBox").Text),
+                       Digita("PagamentoTextBox", "60,00"),
+                       Passos.Responde("Valor de Pagamento Supera Valor a Receber !", "OK"),
+                       Digita("PagamentoTextBox", "40,00"),
+                       Passos.Responde("Valor de PAGAMENTO Diferente do Valor a Receber Não é Permitido Para Clientes Tipo CONVÊNIO e CREDIÁRIO !", "OK"),
+                       Passos.Em(Of Quitacao.FormQui001)(Sub(f) Passos.Clica(f, "F9Button")))
+            Assert.Equal("0,00", sDesconto)
+            Assert.Equal(0, oLoja.Ler("SELECT NRO_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = @C", "@C", Cliente).Rows.Count)
+        End Sub
+
+        <Fact>
+        Public Sub BuscaSemClienteEPeriodoInvertidoNaoConfirmam()
+            Dim FormSl003 As New Quitacao.FormSl003
+            Dim eResultado As DialogResult
+            Passos.Executar(Sub() eResultado = FormSl003.ShowDialog(),
+                            Passos.Em(Of Quitacao.FormSl003)(Sub(f)
+                                                                 Passos.Controle(Of TextBox)(f, "clienteTextBox").Text = "999999"
+                                                                 Passos.Tecla(Passos.Controle(Of TextBox)(f, "clienteTextBox"), Keys.Enter)
+                                                             End Sub),
+                            Passos.Responde("Não Foi Possível Encontrar Cliente Para Essa Pesquisa.", "OK"),
+                            Passos.Em(Of Quitacao.FormSl003)(Sub(f)
+                                                                 Assert.False(Passos.Controle(Of Button)(f, "F12Button").Enabled)
+                                                                 Passos.Controle(Of TextBox)(f, "clienteTextBox").Text = Cliente
+                                                                 Passos.Tecla(Passos.Controle(Of TextBox)(f, "clienteTextBox"), Keys.Enter)
+                                                             End Sub),
+                            Passos.Em(Of Quitacao.FormSl003)(Sub(f)
+                                                                 Passos.Controle(Of MaskedTextBox)(f, "medtDe").Text = "30/04/2024"
+                                                                 Passos.Controle(Of MaskedTextBox)(f, "medtAte").Text = "01/04/2024"
+                                                                 Passos.Clica(f, "F12Button")
+                                                             End Sub),
+                            Passos.Responde("Dados Inválidos !", "OK"),
+                            Passos.Em(Of Quitacao.FormSl003)(Sub(f) Passos.Clica(f, "F9Button")))
+            Assert.Equal(DialogResult.Cancel, eResultado)
+        End Sub
+
+        ''' <summary>Toggles the mark of the sale on row i as the grid's click on its MARCAR cell does.</summary>
+        Private Shared Sub Marca(ByVal f As Form, ByVal i As Integer)
+            Dim dg As DataGridView = Passos.Controle(Of DataGridView)(f, "vendaDataGridView")
+            dg.CurrentCell = dg.Rows(i).Cells("MARCAR")
+            dg.ClearSelection()
+            dg.Rows(i).Selected = True
+            f.GetType.GetMethod("vendaDataGridView_CellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {dg, New DataGridViewCellEventArgs(dg.Columns("MARCAR").Index, i)})
+        End Sub
+
+        <Fact>
+        Public Sub NotaFiscalSemVendaMarcadaNaoEGerada()
+            Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
+                                                             Marca(f, 0)
+                                                             Marca(f, 1)
+                                                             Passos.Clica(f, "F7Button")
+                                                         End Sub),
+                       Passos.Em(Of Quitacao.formRelatorio)(Sub(f)
+                                                                Dim dg As DataGridView = Passos.Controle(Of DataGridView)(f, "relatorioDataGrid")
+                                                                dg.ClearSelection()
+                                                                dg.Rows(11).Selected = True
+                                                                P003.Tela.Tecla(f, Keys.F5)
+                                                                Passos.Tecla(f, Keys.Return)
+                                                            End Sub),
+                       Passos.Responde("Não Existe Venda Selecionada Para Geração de Nota Fiscal.", "OK"),
+                       Passos.Em(Of Quitacao.FormQui001)(Sub(f) Passos.Clica(f, "F9Button")))
+        End Sub
+
         <Fact>
         Public Sub VendasDoClienteAparecemNaTelaDeQuitacao()
             Dim iLinhas As Integer = -1
