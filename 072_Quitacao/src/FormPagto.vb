@@ -6,7 +6,7 @@ Public Class FormPagto
     Inherits System.Windows.Forms.Form
 
     Public oDados As TorneRia.Publicas.Venda
-    Friend WithEvents PagamentosDataGridView As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False}
+    Friend WithEvents PagamentosDataGridView As New DataGridView With {.Name = "PagamentosDataGridView", .Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False}
 
     Public Sub New()
         Me.Controls.Add(PagamentosDataGridView)

@@ -6,7 +6,7 @@ Public Class FormReport
     Inherits System.Windows.Forms.Form
 
     Public _dtDados As New DataTable
-    Friend WithEvents RelatorioReportViewer As New Microsoft.Reporting.WinForms.ReportViewer With {.Dock = DockStyle.Fill}
+    Friend WithEvents RelatorioReportViewer As New Microsoft.Reporting.WinForms.ReportViewer With {.Name = "RelatorioReportViewer", .Dock = DockStyle.Fill}
 
     Public Sub New()
         Me.Controls.Add(RelatorioReportViewer)

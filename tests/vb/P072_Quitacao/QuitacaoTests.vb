@@ -234,6 +234,23 @@ Namespace P072
         End Sub
 
         <Fact>
+        Public Sub F1MostraOsPagamentosDaVenda()
+            Dim dt As DataTable = Nothing
+            Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
+                                                             Dim dg As DataGridView = Passos.Controle(Of DataGridView)(f, "vendaDataGridView")
+                                                             dg.CurrentCell = dg.Rows(1).Cells("coluna1")
+                                                             Passos.Tecla(dg, Keys.F1)
+                                                         End Sub),
+                       Passos.Em(Of Quitacao.FormPagto)(Sub(f)
+                                                            dt = CType(Passos.Controle(Of DataGridView)(f, "PagamentosDataGridView").DataSource, DataTable)
+                                                            f.Close()
+                                                        End Sub),
+                       Passos.Em(Of Quitacao.FormQui001)(Sub(f) Passos.Clica(f, "F9Button")))
+            Assert.Equal(1, dt.Rows.Count)
+            Assert.Equal(20D, CDec(dt.Rows(0)("VLR_PAGAMENTO")))
+        End Sub
+
+        <Fact>
         Public Sub VendasDoClienteAparecemNaTelaDeQuitacao()
             Dim iLinhas As Integer = -1
             Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
