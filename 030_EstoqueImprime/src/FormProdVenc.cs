@@ -5,7 +5,7 @@ using Microsoft.Reporting.WinForms;
 using Auxiliares;
 using TorneRia;
 using Almevik;
-using Conexao.ADOSeven;
+using static Conexao.ADOSeven;
 using Conexao;
 using Sel001;
 
