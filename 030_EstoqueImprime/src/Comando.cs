@@ -96,7 +96,7 @@ namespace Estoque_Imprime
             // the existing condition. Any other text containing "WHERE" would be rewritten too.
             StringConexao.RetornaSelecao(ref strSEL, strSel, false); sSql += strSEL.Replace("WHERE", "AND");
             sSql = sSql +
-                   " ORDER BY PB.COD_LINHA_PRODUTO, DSC_PRODUTO, CURVA_ABCQ " +
+                   " ORDER BY TB_PRODUTO_BASICO.COD_LINHA_PRODUTO, DSC_PRODUTO, CURVA_ABCQ " +
                    " ";
             return sSql;
         }

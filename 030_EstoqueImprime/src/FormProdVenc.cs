@@ -207,7 +207,7 @@ namespace Estoque_Imprime
                         parametros[1] = new ReportParameter("iCasasQtd", Almevik.ProPublicas.iCasasQtd.ToString(), false);
 
                         parametros[2] = new ReportParameter("DtaInicial", Dat001.sDtInicio, false);
-                        parametros[3] = new ReportParameter("DtaFinal", oData.CToS(Dat001.sDtFinal), false);
+                        parametros[3] = new ReportParameter("DtaFinal", Dat001.sDtFinal, false);
                         parametros[4] = new ReportParameter("DtaAtual", oData.DToST(DateTime.Now, false), false);
                         // The data source name must match the dataset name inside PbmReport.rdlc,
                         // or the report cannot bind its data.
