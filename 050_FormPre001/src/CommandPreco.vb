@@ -5,7 +5,7 @@ Imports System.Globalization
 ''' screen come from CommandPromocao.
 ''' </summary>
 Public Class CommandPreco
-    Inherits CommandPromocao
+    Inherits FormPrm001.CommandPromocao
 
     ''' <summary>The store's products with the prices, margin and pack size the new prices are set against.</summary>
     Public Shared Function Produtos(ByVal sCodLoja As String) As String
