@@ -54,6 +54,7 @@ namespace Tests.P030
 
         public void Dispose()
         {
+            (GenericCommand.GenericConnection as IDisposable)?.Dispose();
             Directory.SetCurrentDirectory(sAnterior);
             Thread.CurrentThread.CurrentCulture = oCultura;
             oPasta.Dispose();
