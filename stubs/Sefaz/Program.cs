@@ -10,6 +10,8 @@
 // - distDFeInt with consChNFe (NFeDistribuicaoDFe): the NF-e must be held (137) and name the asking
 //   CNPJ as its recipient (640). Until that recipient has registered an event for it, the answer is
 //   the summary (resNFe); after, the whole nfeProc, gzip and base64 as docZip (138).
+// - distDFeInt with distNSU (NFeDistribuicaoDFe): the NF-e held whose recipient is the asking CNPJ, each at
+//   its NSU (its place among the data folder's files, by name) after ultNSU, as above (138), or none (137).
 // Any other message answers a SOAP fault.
 using System;
 using System.Collections.Generic;
@@ -103,13 +105,38 @@ namespace SefazStandIn
             Func<string, string, string, string> ret = (cStat, xMotivo, lote) => "<retDistDFeInt xmlns=\"" + NFe + "\" versao=\"1.01\"><tpAmb>" + amb +
                 "</tpAmb><verAplic>STANDIN</verAplic><cStat>" + cStat + "</cStat><xMotivo>" + xMotivo + "</xMotivo><dhResp>" + Agora() + "</dhResp><ultNSU>" +
                 Nsu.ToString("000000000000000") + "</ultNSU><maxNSU>" + Nsu.ToString("000000000000000") + "</maxNSU>" + lote + "</retDistDFeInt>";
-            if (dist.GetElementsByTagName("consChNFe", NFe).Count == 0) throw new InvalidOperationException("Consulta nao suportada: somente consChNFe");
+            if (dist.GetElementsByTagName("distNSU", NFe).Count > 0)
+            {
+                var lote = new StringBuilder();
+                string[] arquivos = Directory.GetFiles(Pasta, "*.xml").OrderBy(a => a, StringComparer.Ordinal).ToArray();
+                long ult = long.Parse(Texto(dist, "ultNSU")), nsu = ult;
+                for (long i = ult + 1; i <= arquivos.Length; i++)
+                {
+                    var nota = new XmlDocument();
+                    try { nota.Load(arquivos[i - 1]); } catch (XmlException) { continue; }
+                    if (Texto((XmlElement)nota.GetElementsByTagName("dest", NFe)[0], "CNPJ") != cnpj) continue;
+                    lote.Append(DocZip(nota, arquivos[i - 1], cnpj, nsu = i));
+                }
+                return "<retDistDFeInt xmlns=\"" + NFe + "\" versao=\"1.01\"><tpAmb>" + amb + "</tpAmb><verAplic>STANDIN</verAplic><cStat>" + (lote.Length > 0 ? "138</cStat><xMotivo>Documento localizado" : "137</cStat><xMotivo>Nenhum documento localizado") +
+                    "</xMotivo><dhResp>" + Agora() + "</dhResp><ultNSU>" + (lote.Length > 0 ? nsu : arquivos.Length).ToString("000000000000000") + "</ultNSU><maxNSU>" + arquivos.Length.ToString("000000000000000") + "</maxNSU>" +
+                    (lote.Length > 0 ? "<loteDistDFeInt>" + lote + "</loteDistDFeInt>" : "") + "</retDistDFeInt>";
+            }
+            if (dist.GetElementsByTagName("consChNFe", NFe).Count == 0) throw new InvalidOperationException("Consulta nao suportada: somente consChNFe e distNSU");
             string arquivo = Achar(ch);
             if (arquivo == null) return ret("137", "Nenhum documento localizado", "");
             var nfe = new XmlDocument();
             nfe.Load(arquivo);
             var dest = (XmlElement)nfe.GetElementsByTagName("dest", NFe)[0];
             if (dest == null || Texto(dest, "CNPJ") != cnpj) return ret("640", "Rejeicao: CNPJ/CPF do interessado nao possui permissao para consultar esta NF-e", "");
+            Nsu++;
+            return ret("138", "Documento localizado", "<loteDistDFeInt>" + DocZip(nfe, arquivo, cnpj, Nsu) + "</loteDistDFeInt>");
+        }
+
+        // The NF-e as the recipient may have it: the summary until it registered an event, then the whole nfeProc.
+        static string DocZip(XmlDocument nfe, string arquivo, string cnpj, long nsu)
+        {
+            string ch = Texto(nfe.DocumentElement, "chNFe");
+            if (ch == "") ch = ((XmlElement)nfe.GetElementsByTagName("infNFe", NFe)[0]).GetAttribute("Id").Substring(3);
             string schema, xml;
             if (Manifestadas.Contains(cnpj + "|" + ch)) { schema = "procNFe_v4.00.xsd"; xml = File.ReadAllText(arquivo, Encoding.UTF8); }
             else
@@ -119,10 +146,9 @@ namespace SefazStandIn
                 xml = "<resNFe xmlns=\"" + NFe + "\" versao=\"1.01\"><chNFe>" + ch + "</chNFe><CNPJ>" + Texto(emit, "CNPJ") + "</CNPJ><xNome>" + WebUtility.HtmlEncode(Texto(emit, "xNome")) +
                     "</xNome><dhEmi>" + Texto(nfe.DocumentElement, "dhEmi") + "</dhEmi><vNF>" + Texto(nfe.DocumentElement, "vNF") + "</vNF><cSitNFe>1</cSitNFe></resNFe>";
             }
-            Nsu++;
             var mem = new MemoryStream();
             using (var zip = new GZipStream(mem, CompressionMode.Compress)) { byte[] b = Encoding.UTF8.GetBytes(xml); zip.Write(b, 0, b.Length); }
-            return ret("138", "Documento localizado", "<loteDistDFeInt><docZip NSU=\"" + Nsu.ToString("000000000000000") + "\" schema=\"" + schema + "\">" + Convert.ToBase64String(mem.ToArray()) + "</docZip></loteDistDFeInt>");
+            return "<docZip NSU=\"" + nsu.ToString("000000000000000") + "\" schema=\"" + schema + "\">" + Convert.ToBase64String(mem.ToArray()) + "</docZip>";
         }
 
         // The NF-e file held for the key: its protocol's chNFe, or the Id of its infNFe.

@@ -20,7 +20,7 @@ namespace Tests.P027
 
         // A certificate file as the program receives it: PKCS#12 in Base64 (a self-signed test
         // key made for these tests), with its password.
-        const string Pfx =
+        internal const string Pfx =
             "MIIGKQIBAzCCBe8GCSqGSIb3DQEHAaCCBeAEggXcMIIF2DCCAtcGCSqGSIb3DQEHBqCCAsgwggLEAgEAMIICvQYJKoZIhvcN"
             + "AQcBMBwGCiqGSIb3DQEMAQMwDgQIMvNmxO52yVICAggAgIICkE7KoHM+p/a7TcA96F5Xrd4/j49YLY5TK0pgnnuKlidUyH70"
             + "ib+jPZwfBqZGh9rixaVmNQpkcEisZUKOTAU5TQ4jex/uJRX0pgbCB3nkVCyKOosnRqVYnc+Y1IwJ+2xpWbUW9YcUtY4KWr0U"
