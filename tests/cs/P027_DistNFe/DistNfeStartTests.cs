@@ -35,7 +35,7 @@ namespace Tests.P027
 
         int Rodar(string sArgumento, out string sErro)
         {
-            var oInfo = new ProcessStartInfo("mono", "\"" + typeof(Certificado).Assembly.Location + "\" " + sArgumento)
+            var oInfo = new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DistNfe.exe") + "\" " + sArgumento)
             { UseShellExecute = false, WorkingDirectory = sPasta, RedirectStandardError = true, RedirectStandardOutput = true };
             using (var oExe = Process.Start(oInfo))
             {
