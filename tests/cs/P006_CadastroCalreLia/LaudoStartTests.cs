@@ -1,8 +1,6 @@
 using System;
 using System.Diagnostics;
 using System.IO;
-using System.Net;
-using System.Net.Sockets;
 using CadastroCalreLia;
 using Xunit;
 
@@ -46,20 +44,9 @@ namespace Tests.P006
         [Fact]
         public void Laudo_ComparaOsProdutosComOServico()
         {
-            var oLivre = new TcpListener(IPAddress.Loopback, 0);
-            oLivre.Start();
-            int iPorta = ((IPEndPoint)oLivre.LocalEndpoint).Port;
-            oLivre.Stop();
-            string sDir = AppDomain.CurrentDomain.BaseDirectory, sDll = null;
-            while (sDir != null && sDll == null)
-            {
-                if (File.Exists(Path.Combine(sDir, "stubs", "Calrelia", "bin", "Calrelia.dll"))) sDll = Path.Combine(sDir, "stubs", "Calrelia", "bin", "Calrelia.dll");
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar));
-            }
             File.WriteAllText(Path.Combine(sPasta, "calrelia.xml"), "<Calrelia><Cliente CNPJ=\"12345678000190\"/>"
                 + "<Produto EAN=\"7891234567895\" NCM=\"30049099\" CST=\"060\" pICMS=\"0\" CSTPISCOFINSEntrada=\"70\" CSTPISCOFINSSaida=\"04\"/></Calrelia>");
-            oCalrelia = Process.Start(new ProcessStartInfo("dotnet", "\"" + sDll + "\" " + iPorta + " \"" + Path.Combine(sPasta, "calrelia.xml") + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
-            Assert.Contains("listening", oCalrelia.StandardOutput.ReadLine());
+            oCalrelia = Tests.P027.DistNfeStartTests.Servico("Calrelia", Path.Combine(sPasta, "calrelia.xml"), out int iPorta);
             File.WriteAllText(Path.Combine(sPasta, "CadastroCalreLia.exe.config"), File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CadastroCalreLia.exe") + ".config").Replace("127.0.0.1:8795", "127.0.0.1:" + iPorta));
             string sArquivo = Path.Combine(sPasta, "Calrelia", "Produto.xml");
             File.WriteAllText(sArquivo, "<?xml version=\"1.0\" standalone=\"yes\"?>\n<EnvioDados>\n<Cabecalho>\n<CNPJ>12345678000190</CNPJ>\n<UF>SP</UF>\n<CRT>3</CRT>\n<tpConsulta>2</tpConsulta>\n<versao>2.0</versao>\n</Cabecalho>\n"

@@ -46,23 +46,30 @@ namespace Tests.P027
             }
         }
 
+        /// <summary>A stand-in of stubs/ (its bin/NAME.dll) started on a free loopback port with its data.</summary>
+        internal static Process Servico(string sNome, string sDados, out int iPorta)
+        {
+            var oLivre = new TcpListener(IPAddress.Loopback, 0);
+            oLivre.Start();
+            iPorta = ((IPEndPoint)oLivre.LocalEndpoint).Port;
+            oLivre.Stop();
+            string sDir = AppDomain.CurrentDomain.BaseDirectory, sDll = null;
+            while (sDir != null && sDll == null)
+            {
+                if (File.Exists(Path.Combine(sDir, "stubs", sNome, "bin", sNome + ".dll"))) sDll = Path.Combine(sDir, "stubs", sNome, "bin", sNome + ".dll");
+                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar));
+            }
+            var oProcesso = Process.Start(new ProcessStartInfo("dotnet", "\"" + sDll + "\" " + iPorta + " \"" + sDados + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
+            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine());
+            return oProcesso;
+        }
+
         // Job: with Entidade.xml (the store's CNPJ, folder and A1 certificate) it takes the NF-e issued to the store
         // from the distribution, confirms their receipt and saves each under <folder>\yyyy\MM\<key>-nfeProc.xml.
         [Fact]
         public void EntidadeXml_BaixaAsNotasDaLoja()
         {
-            var oLivre = new TcpListener(IPAddress.Loopback, 0);
-            oLivre.Start();
-            int iPorta = ((IPEndPoint)oLivre.LocalEndpoint).Port;
-            oLivre.Stop();
-            string sDir = AppDomain.CurrentDomain.BaseDirectory, sDll = null;
-            while (sDir != null && sDll == null)
-            {
-                if (File.Exists(Path.Combine(sDir, "stubs", "Sefaz", "bin", "Sefaz.dll"))) sDll = Path.Combine(sDir, "stubs", "Sefaz", "bin", "Sefaz.dll");
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar));
-            }
-            oSefaz = Process.Start(new ProcessStartInfo("dotnet", "\"" + sDll + "\" " + iPorta + " \"" + sNotas + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
-            Assert.Contains("listening", oSefaz.StandardOutput.ReadLine());
+            oSefaz = Servico("Sefaz", sNotas, out int iPorta);
             string sMinha = "35240411222333000181550010000012341000000019", sOutra = "35240411222333000181550010000012351000000024";
             File.WriteAllText(Path.Combine(sNotas, sMinha + ".xml"), Nota(sMinha, Cnpj));
             File.WriteAllText(Path.Combine(sNotas, sOutra + ".xml"), Nota(sOutra, "99888777000166"));
