@@ -448,7 +448,7 @@ Partial Public Class ComandoTxt
             Return selectStringReturn
         End Get
     End Property
-    Public Shared Function Setor(ByVal sTipo As String) As String
+    Public Shared Function Setor(Optional ByVal sTipo As String = "") As String
         Try
             Dim SelectTxt As String
             SelectTxt = "SELECT " & vbNewLine & _
@@ -494,7 +494,7 @@ Partial Public Class ComandoTxt
             Return String.Empty
         End Try
     End Function
-    Public Shared Function Tipo_Contato(ByVal sTipo As String) As String
+    Public Shared Function Tipo_Contato(Optional ByVal sTipo As String = "") As String
         Try
             Dim SelectTxt As String
             SelectTxt = "SELECT " & vbNewLine & _
@@ -538,7 +538,7 @@ Partial Public Class ComandoTxt
             Return String.Empty
         End Try
     End Function
-    Public Shared Function Tipo_Documento(ByVal stipo As String) As String
+    Public Shared Function Tipo_Documento(Optional ByVal stipo As String = "") As String
         Try
             Dim SelectTxt As String
             SelectTxt = " SELECT " & vbNewLine & _

@@ -128,7 +128,7 @@ Partial Public Class ComandoTxt
     ''' </param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function UF(ByVal sTipo As String) As String
+    Public Shared Function UF(Optional ByVal sTipo As String = "") As String
         Dim sSql As String
 
         Try

@@ -234,7 +234,7 @@ Partial Public Class ComandoTxt
 
     End Function
 
-    Public Shared Function Grupo(ByVal sTipo As String) As String
+    Public Shared Function Grupo(Optional ByVal sTipo As String = "") As String
 
         Try
 

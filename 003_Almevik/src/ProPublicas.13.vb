@@ -471,6 +471,16 @@ Sai:
         Empresa = Apotheke
         ChaveSimples = Apotheke
         Usuario = Apotheke
+        ' The customer identification (056) reads its settings under these names
+        tpStr = Apotheke
+        tpNumerico = Apotheke
+        ConfiguracaoCodLoja = Apotheke
+        Tipo = Apotheke
+        VARCHAR = Apotheke
+        FlagOnOff = Apotheke
+        Configuração_do_Sistema = Apotheke
+        ConfigRegEditAtendLocal = Apotheke
+        ConfigRegEditLocal = Apotheke
         [Texto] = Apotheke
         Grava = Apotheke
         DiretorioCmd = Apotheke

@@ -45,6 +45,12 @@ Public Class Auxiliar
         OracleManagedDataAccess = Local
         ' The volume labels read their printer setting under this name.
         tc_None = Local
+        ' The customer identification (056): Clien.ini OnLine picks the web database, else the store's.
+        tcONLINE = ShopDono
+        ConexaoRemota = ShopDono
+        tcOFFLINE = Local
+        ConexaoLocal = Local
+        Server = Local
         ' The note maintenance reads its tax settings under this name.
         MySql = Local
         ' The benefit programs open the store's database under this name.
@@ -429,6 +435,32 @@ Public Class Auxiliar
         lojaFaturamento = 8
         FundoFixo = 9
         FundoRotativo = 10
+        ' The customer identification (056) names the seeded types so: the plain consumer (no block or
+        ' limit check, milhagem), the credit customer, the agreement customer who must pick a dependant,
+        ' and the agreement used on-line only (identified without a limit check).
+        ConsumidorNormal = Normal
+        clientePessoaFisica = Normal
+        CONSUMIDOR_PRINCIPAL = Normal
+        Credito = Crediario
+        ConsumidorConvenio = Convenio
+        ConsumidorUsoExclusivoConvenio = ConvenioOnLine
+        ' Inferred, no seed or script holds them: types a store registers beyond the seeds, each a code
+        ' of its own, as the screens test them apart (same meaning, same code: employee, company).
+        ConsumidorVIP = 11
+        ConsumidorComXCB = 12
+        CredMutuario = 13
+        ValePres = 14
+        diversos = 15
+        ClienteEmpresa = 16
+        PESSOAJURIDICA = ClienteEmpresa
+        Empregado = 17
+        Funcionario = Empregado
+        Filial = 18
+        Dependente = 19
+        PECULIAB = 20
+        ENT_PALM = 21
+        Rede = 22
+        Prospeccao = 23
     End Enum
 
     ''' <summary>

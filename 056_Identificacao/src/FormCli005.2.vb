@@ -27,7 +27,7 @@ Partial Public Class FormCli005
     '-----------------------------------------------------------------------------------
     Private Sub f5Button_Click(sender As Object, e As EventArgs) Handles f5Button.Click
         'Form Clientes-ACP-Formas de Acompanhar
-        Dim frmAcomp001 As New FormAcomp001()
+        Dim frmAcomp001 As New FormAcomp002()
         Try
             ' This button has no Enabled guard, unlike f3Button and F6Button.
             frmAcomp001.ShowDialog(Me)

@@ -76,7 +76,7 @@ Partial Public Class FormCli010
                 ' always marked Nao_Contribuinte. Longer values are treated as a CNPJ. Masked
                 ' input with punctuation counts toward the length.
                 If nr_cfcpfTextBox.Text.Trim.Count <= 11 Then
-                    SetSelectedValue(Of enumindIEDest)(ComboBoxFlagindIEDest, enumindIEDest.Nao_Contribuinte)
+                    SetSelectedValue(Of enumindIEDest)(ComboBoxFlagindIEDest, enumindIEDest.NFeNaoContribuinteISENTO)
                 Else
                     ' An empty second document, or one containing "isento" in any letter case,
                     ' means no state registration. The state list at the next line then decides
@@ -86,14 +86,14 @@ Partial Public Class FormCli010
                         ' from a listed state with no registration is marked Nao_Contribuinte
                         ' instead of Isento.
                         If objSTR.InList(sUFSigla, sUFsContribIsentos, ";") Then
-                            SetSelectedValue(Of enumindIEDest)(ComboBoxFlagindIEDest, enumindIEDest.Nao_Contribuinte)
+                            SetSelectedValue(Of enumindIEDest)(ComboBoxFlagindIEDest, enumindIEDest.NFeNaoContribuinteISENTO)
                         Else
-                            SetSelectedValue(Of enumindIEDest)(ComboBoxFlagindIEDest, enumindIEDest.Isento)
+                            SetSelectedValue(Of enumindIEDest)(ComboBoxFlagindIEDest, enumindIEDest.NFeContribuinteISENTO)
                         End If
                     Else
                         ' Any other text in the second document counts as a registration, so the
                         ' flag becomes Conrtibuinte.
-                        SetSelectedValue(Of enumindIEDest)(ComboBoxFlagindIEDest, enumindIEDest.Conrtibuinte)
+                        SetSelectedValue(Of enumindIEDest)(ComboBoxFlagindIEDest, enumindIEDest.NFeContribuinteICMS)
                     End If
                 End If
             End If

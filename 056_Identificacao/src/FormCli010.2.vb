@@ -23,7 +23,7 @@ Partial Public Class FormCli010
     Private _frmMilhas As New FormPremio
     Dim oPub As New publica
     Dim _bNota As Boolean = False 'apenas avisar que a nota está sendo aberta
-    Dim _bSair As Boolean = False
+    Public _bSair As Boolean = False
     Dim sIniOnline As String = "S"
     Dim sSaldo As New String(String.Empty)
 
@@ -35,8 +35,8 @@ Partial Public Class FormCli010
     Dim dMilhas As Decimal = Decimal.MinusOne
     Dim _sEnderecoDependente As String = "N"
 
-    Dim _sChamada As String = ""
-    Dim _sOnline As New String(String.Empty)
+    Public _sChamada As String = ""
+    Public _sOnline As New String(String.Empty)
     Dim sUFsContribIsentos As New String(String.Empty)
 #End Region
 

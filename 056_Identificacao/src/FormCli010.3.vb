@@ -43,7 +43,7 @@ Partial Public Class FormCli010
     End Sub
 
     Private Sub f5Button_Click(sender As Object, e As EventArgs) Handles f5Button.Click
-        Dim oForm As New FormAcomp001
+        Dim oForm As New FormAcomp002
         Try
             oForm.ShowDialog(Me)
         Catch ex As Exception

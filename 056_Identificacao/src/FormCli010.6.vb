@@ -223,7 +223,6 @@ Partial Public Class FormCli010
         Dim bConsultaSpc As Boolean
         Dim bOk As Boolean
         Dim sTpAutoriz As String
-        Dim objFrmNome As New FormNome
         Dim auto As Boolean
         Try
 

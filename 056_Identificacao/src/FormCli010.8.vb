@@ -161,11 +161,11 @@ Partial Public Class FormCli010
                         End If
 
                         ' The stored flag is used only when it is non-null and names a member of
-                        ' enumindIEDest. Anything else selects CO_D001_NaoOperadaAinda.
+                        ' enumindIEDest. Anything else selects NaoInformado.
                         If objDataRow("flag_indIEDest") IsNot DBNull.Value AndAlso IsEnumValue(Of Auxiliares.clsEnumeradores.enumindIEDest)(objDataRow("flag_indIEDest").ToString.Trim) <> -1 Then
                             SetSelectedValue(Me.ComboBoxFlagindIEDest, ToEnumFromString(Of Auxiliares.clsEnumeradores.enumindIEDest)(objDataRow("flag_indIEDest").ToString.Trim))
                         Else
-                            SetSelectedValue(Me.ComboBoxFlagindIEDest, Auxiliares.clsEnumeradores.enumindIEDest.CO_D001_NaoOperadaAinda)
+                            SetSelectedValue(Me.ComboBoxFlagindIEDest, Auxiliares.clsEnumeradores.enumindIEDest.NaoInformado)
                         End If
 
 

@@ -249,7 +249,6 @@ Partial Public Class FormCli005
         Dim sSetores As String = New String("")
         Dim sSetoresSql As String = New String("")
         Dim sForcaCadast As String = New String("")
-        Dim frmNome As New FormNome
         Dim bRest As Boolean
 
         Try

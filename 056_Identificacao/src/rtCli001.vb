@@ -7,7 +7,7 @@ Imports TorneRia
 Public Class rtCli001
     Inherits Form
 
-    Private _oADO As New Conexao.BraneRo.GenericSql()
+    Private _oADO As New Conexao.ADOSeven.GenericSql()
     Private _oFuncao As New TorneRia.SFuncoes()
     Private _oData As New Auxiliares.Data()
 
@@ -121,7 +121,7 @@ Public Class rtCli001
                     ElseIf TorneRia.publica.oCliDataRow IsNot Nothing AndAlso TorneRia.publica.oDepDataRow IsNot Nothing Then
                         Dim _oGenericCmd As New Conexao.GenericCommand
                         Dim _oDtaTable As New DataTable
-                        Dim _oGenericSQl As New Conexao.BraneRo.GenericSql
+                        Dim _oGenericSQl As New Conexao.ADOSeven.GenericSql
 
                         _oGenericCmd.Connection = Conexao.GenericCommand.GenericConnection
                         _oGenericCmd.CommandText = "Select * From TB_CONSUMIDOR_SEC Where COD_CLIENTE='" & Replace(TorneRia.publica.oCliDataRow.Item("COD_CLIENTE").ToString, "'", "''") & "' " & _

@@ -1,0 +1,107 @@
+Imports System.Globalization
+Imports System.Threading
+Imports Tests.P043
+Imports Xunit
+
+Namespace P056
+
+    ''' <summary>
+    ''' Customer identification at the point of sale: FormCli010 as the sale (004) opens it, against
+    ''' the SQL Server stand-in.
+    ''' </summary>
+    Public Class IdentificacaoTests
+        Implements IClassFixture(Of P021Banco.StandIn), IDisposable
+
+        Private ReadOnly oLoja As P042.Loja
+        Private ReadOnly oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Private ReadOnly oLog As New Text.StringBuilder
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            oLoja = New P042.Loja(oFixture)
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
+            oLoja.Executa(Auxiliares.Script.Alimenta_Tabelas(False), "@CODLOJA", "0001")
+            oLoja.Executa("DELETE FROM TB_CONSUMIDOR_SEC WHERE COD_CLIENTE LIKE '56%' DELETE FROM TB_CLIENTE WHERE COD_CLIENTE LIKE '56%'")
+            ' The store's server only: Clien.ini OnLine "N" connects the screen to the local database.
+            Auxiliares.Publicas.objINI.VarIni("Geral", "OnLine", "N", IO.Path.Combine(oLoja.Pasta, "Clien.ini"), "W")
+            TorneRia.publica.oCliDataRow = Nothing
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Thread.CurrentThread.CurrentCulture = oCultura
+            oLoja.Dispose()
+        End Sub
+
+        Private Sub Cliente(ByVal sCodigo As String, ByVal sNome As String, ByVal iTipo As Integer, ByVal sStatus As String)
+            oLoja.Executa("INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, COD_TIPO_CLIENTE, DTA_INCLUSAO, STATUS_CLIENTE, FLAG_LIMITE_CREDITO, FLAG_MILHAGEM, FLAG_GERA_COD_DEPENDENTE, SENHA) " &
+                          "VALUES (@C, @N, @N, @T, '20240101', @S, 'N', 'N', 'N', '')", "@C", sCodigo, "@N", sNome, "@T", iTipo, "@S", sStatus)
+        End Sub
+
+        ''' <summary>
+        ''' Opens FormCli010 as 004 FormAtendimento.Cliente does ("I" call, _sOnline handed in) and plays
+        ''' aPassos on it; message boxes and other dialogs go to naTela (else closed, a message box
+        ''' answered with its first button).
+        ''' </summary>
+        Private Function Identifica(ByVal naTela As Func(Of Form, Boolean), ByVal ParamArray aPassos() As Func(Of FormWrap, Boolean)) As Identificacao.FormCli010
+            Dim oTela As New Identificacao.FormCli010
+            Dim iPasso As Integer = 0
+            oTela._sChamada = "I"
+            oTela._sOnline = "0"
+            P003.Tela.Durante(Function() oTela.ShowDialog(),
+                              Sub(f)
+                                  oLog.AppendLine(f.GetType().Name & " | " & f.Text & " | " & Passos.Mensagem(f))
+                                  If f Is oTela Then
+                                      If iPasso >= aPassos.Length Then
+                                          f.Close()
+                                      ElseIf aPassos(iPasso)(New FormWrap(f)) Then
+                                          iPasso += 1
+                                      End If
+                                  ElseIf naTela Is Nothing OrElse Not naTela(f) Then
+                                      If Passos.Mensagem(f) IsNot Nothing Then f.Controls.OfType(Of Button).First.PerformClick() Else f.Close()
+                                  End If
+                              End Sub)
+            Assert.True(iPasso = aPassos.Length, oLog.ToString)
+            Return oTela
+        End Function
+
+        ''' <summary>The screen a step acts on.</summary>
+        Public NotInheritable Class FormWrap
+            Public ReadOnly Tela As Form
+            Public Sub New(ByVal f As Form)
+                Tela = f
+            End Sub
+            Public Function Campo(ByVal sNome As String) As Control
+                Return Passos.Controle(Of Control)(Tela, sNome)
+            End Function
+        End Class
+
+        ''' <summary>Types sCodigo in the customer field and presses Enter.</summary>
+        Private Shared Function Digita(ByVal sCodigo As String) As Func(Of FormWrap, Boolean)
+            Return Function(w)
+                       If Not w.Campo("clienteTextBox").Enabled Then Return False
+                       w.Campo("clienteTextBox").Text = sCodigo
+                       Passos.Tecla(w.Campo("clienteTextBox"), Keys.Enter)
+                       Return True
+                   End Function
+        End Function
+
+        Private Shared Function Clica(ByVal sBotao As String) As Func(Of FormWrap, Boolean)
+            Return Function(w)
+                       If Not w.Campo(sBotao).Enabled Then Return False
+                       Passos.Clica(w.Tela, sBotao)
+                       Return True
+                   End Function
+        End Function
+
+        <Fact>
+        Public Sub ClienteIdentificadoParaAVenda()
+            Cliente("5601", "MARIA IDENTIFICADA", 1, "A")
+            Dim oTela = Identifica(Nothing, Digita("5601"), Clica("f12Button"))
+            ' What 004 reads back: the customer row, and no "leave" (F9).
+            Assert.False(oTela._bSair, oLog.ToString)
+            Assert.True(TorneRia.publica.oCliDataRow IsNot Nothing, oLog.ToString)
+            Assert.Equal("5601", TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString.Trim)
+        End Sub
+
+    End Class
+
+End Namespace
