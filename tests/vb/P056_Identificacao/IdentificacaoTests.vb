@@ -102,6 +102,76 @@ Namespace P056
             Assert.Equal("5601", TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString.Trim)
         End Sub
 
+        <Fact>
+        Public Sub ClienteBloqueadoRecusadoNaoEIdentificado()
+            Cliente("5602", "JOAO BLOQUEADO", 2, "B")
+            Dim sPergunta As String = Nothing
+            Dim bLiberado As Boolean = True
+            Identifica(Function(f)
+                           ' The operator refuses the blocked customer.
+                           If Passos.Mensagem(f) <> "Cliente Bloqueado, Autoriza?" Then Return False
+                           sPergunta = Passos.Mensagem(f)
+                           P003.Tela.Botao(f, DialogResult.No).PerformClick()
+                           Return True
+                       End Function,
+                       Digita("5602"),
+                       Function(w)
+                           If sPergunta Is Nothing OrElse Not w.Campo("clienteTextBox").Enabled Then Return False
+                           bLiberado = TorneRia.publica.oCliDataRow IsNot Nothing AndAlso Not w.Campo("dependTextBox").Enabled AndAlso w.Campo("f7Button").Enabled
+                           Return True
+                       End Function)
+            Assert.Equal("Cliente Bloqueado, Autoriza?", sPergunta)
+            Assert.False(bLiberado, oLog.ToString)
+        End Sub
+
+        <Fact>
+        Public Sub CpfInvalidoAvisadoNaIdentificacao()
+            Cliente("5603", "ANA CPF", 1, "A")
+            Dim lsAvisos As New List(Of String)
+            Identifica(Function(f)
+                           If Passos.Mensagem(f) Is Nothing Then Return False
+                           lsAvisos.Add(Passos.Mensagem(f))
+                           f.Controls.OfType(Of Button).First.PerformClick()
+                           Return True
+                       End Function,
+                       Digita("5603"),
+                       Function(w)
+                           If Not w.Campo("nr_cfcpfTextBox").Enabled Then Return False
+                           ' A CPF whose check digits fail, then one that passes.
+                           For Each sCpf As String In {"12345678900", "52998224725"}
+                               w.Campo("nr_cfcpfTextBox").Text = sCpf
+                               GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w.Campo("nr_cfcpfTextBox"), {EventArgs.Empty})
+                           Next
+                           Return True
+                       End Function)
+            Assert.Equal({"CPF\CNPJ Inválido."}, lsAvisos.ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub ClienteDoHistoricoDeVendas()
+            ' FormCli005 as 059 FormOperacao (Histórico de Vendas) opens it: _sOnline = False, then
+            ' it reads _bSair and the customer row back for the sale's NF-e.
+            Cliente("5604", "CARLOS HISTORICO", 1, "A")
+            Dim oTela As New Identificacao.FormCli005
+            Dim iPasso As Integer = 0
+            Dim aPassos() As Func(Of FormWrap, Boolean) = {Digita("5604"), Clica("f12Button")}
+            oTela._sOnline = False
+            P003.Tela.Durante(Function() oTela.ShowDialog(),
+                              Sub(f)
+                                  oLog.AppendLine(f.GetType().Name & " | " & f.Text & " | " & Passos.Mensagem(f))
+                                  If f IsNot oTela Then
+                                      f.Close()
+                                  ElseIf iPasso >= aPassos.Length Then
+                                      f.Close()
+                                  ElseIf aPassos(iPasso)(New FormWrap(f)) Then
+                                      iPasso += 1
+                                  End If
+                              End Sub)
+            Assert.False(oTela._bSair, oLog.ToString)
+            Assert.True(TorneRia.publica.oCliDataRow IsNot Nothing, oLog.ToString)
+            Assert.Equal("5604", TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString.Trim)
+        End Sub
+
     End Class
 
 End Namespace
