@@ -45,12 +45,13 @@ Public Class Auxiliar
         OracleManagedDataAccess = Local
         ' The volume labels read their printer setting under this name.
         tc_None = Local
-        ' The customer identification (056): Clien.ini OnLine picks the web database, else the store's.
+        ' The customer identification (056): Clien.ini OnLine picks the on-line database (the sale's
+        ' Remoto, where limits are checked and customers registered), else the terminal's own.
         tcONLINE = ShopDono
         ConexaoRemota = ShopDono
+        Server = ShopDono
         tcOFFLINE = Local
         ConexaoLocal = Local
-        Server = Local
         ' The note maintenance reads its tax settings under this name.
         MySql = Local
         ' The benefit programs open the store's database under this name.

@@ -172,6 +172,40 @@ Namespace P056
             Assert.Equal("5604", TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString.Trim)
         End Sub
 
+        <Fact>
+        Public Sub ClienteDaVendaAPrazoNoPagamento()
+            ' rtCli001 as 004 FormPagamentoPix opens it for a credit sale: the connection, the sale's
+            ' value and the cashier handed in; the customer row read back once it closes.
+            Cliente("5605", "PAULA PRAZO", 1, "A")
+            Dim oTela As New Identificacao.rtCli001
+            Dim iPasso As Integer = 0
+            Dim aPassos() As Func(Of FormWrap, Boolean) = {
+                Function(w)
+                    If Not w.Campo("cliTextBox").Enabled Then Return False
+                    w.Campo("cliTextBox").Text = "5605"
+                    w.Tela.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w.Campo("cliTextBox"), {New KeyPressEventArgs(Chr(13))})))
+                    Return True
+                End Function,
+                Clica("f12Button")}
+            oTela._tpConexao = Auxiliares.Auxiliar.TipoConexao.Remoto
+            oTela._oDadosVda.valorVendaPRZ = 10D
+            oTela._sCaixa = "ADMIN"
+            P003.Tela.Durante(Function() oTela.ShowDialog(),
+                              Sub(f)
+                                  oLog.AppendLine(f.GetType().Name & " | " & f.Text & " | " & Passos.Mensagem(f))
+                                  If f IsNot oTela Then
+                                      f.Close()
+                                  ElseIf iPasso >= aPassos.Length Then
+                                      f.Close()
+                                  ElseIf aPassos(iPasso)(New FormWrap(f)) Then
+                                      iPasso += 1
+                                  End If
+                              End Sub)
+            Assert.True(iPasso = aPassos.Length, oLog.ToString)
+            Assert.True(TorneRia.publica.oCliDataRow IsNot Nothing, oLog.ToString)
+            Assert.Equal("5605", TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString.Trim)
+        End Sub
+
     End Class
 
 End Namespace
