@@ -206,6 +206,38 @@ Namespace P056
             Assert.Equal("5605", TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString.Trim)
         End Sub
 
+        <Fact>
+        Public Sub TelefoneECpfAlteradosGravadosNoF12()
+            Cliente("5606", "RITA ALTERA", 1, "A")
+            Identifica(Nothing, Digita("5606"),
+                       Function(w)
+                           If Not w.Campo("nr_foneTextBox").Enabled Then Return False
+                           w.Campo("nr_foneTextBox").Text = "33334444"
+                           w.Campo("nr_cfcpfTextBox").Text = "52998224725"
+                           Return True
+                       End Function,
+                       Clica("f12Button"))
+            Dim dr As DataRow = oLoja.Ler("SELECT NRO_FONE, CNPJ_CPF FROM TB_CLIENTE WHERE COD_CLIENTE = '5606'").Rows(0)
+            Assert.True("33334444" = dr("NRO_FONE").ToString.Trim, oLog.ToString)
+            Assert.Equal("52998224725", dr("CNPJ_CPF").ToString.Trim)
+        End Sub
+
+        <Fact>
+        Public Sub BuscaVaziaPerguntaAntesEDesistindoNaoPesquisa()
+            Cliente("5607", "NAO ACHADO", 1, "A")
+            Dim sPergunta As String = Nothing
+            Identifica(Function(f)
+                           If Passos.Mensagem(f) Is Nothing Then Return False
+                           sPergunta = Passos.Mensagem(f)
+                           P003.Tela.Botao(f, DialogResult.No).PerformClick()
+                           Return True
+                       End Function,
+                       Digita(""),
+                       Function(w) sPergunta IsNot Nothing AndAlso w.Campo("clienteTextBox").Enabled)
+            Assert.Equal("ESTA OPERAÇÃO PODE DEMORAR ALGUNS MINUTOS. DESEJA EXECUTA-LÁ ASSIM MESMO ?", sPergunta)
+            Assert.True(TorneRia.publica.oCliDataRow Is Nothing, oLog.ToString)
+        End Sub
+
     End Class
 
 End Namespace
