@@ -28,6 +28,10 @@ Namespace P056
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Thread.CurrentThread.CurrentCulture = oCultura
+            ' The identified customer is the program's shared state: later screens would take it up.
+            TorneRia.publica.oCliDataRow = Nothing
+            TorneRia.publica.oDepDataRow = Nothing
+            TorneRia.publica.oDepDepDataRow = Nothing
             oLoja.Dispose()
         End Sub
 
