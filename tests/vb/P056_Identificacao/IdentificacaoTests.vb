@@ -242,6 +242,25 @@ Namespace P056
             Assert.True(TorneRia.publica.oCliDataRow Is Nothing, oLog.ToString)
         End Sub
 
+        <Fact>
+        Public Sub ClienteComMilhagemVeOsPontosNosPremios()
+            Cliente("5608", "LUIZA PONTOS", 1, "A")
+            oLoja.Executa("UPDATE TB_CLIENTE SET FLAG_MILHAGEM = 'S' WHERE COD_CLIENTE = '5608' DELETE FROM TB_BRINDE WHERE COD_CLIENTE = '5608' " &
+                          "INSERT INTO TB_BRINDE (COD_CLIENTE, COD_CONSUMIDOR, QTD_PONTO) VALUES ('5608', '', 150)")
+            Dim sPontos As String = Nothing
+            Identifica(Function(f)
+                           If f.GetType().Name <> "FormPremio" Then Return False
+                           ' The prizes screen (milhagem) shows the customer's points from TB_BRINDE.
+                           sPontos = Passos.Controle(Of Label)(f, "LabelMsg").Text
+                           f.Close()
+                           Return True
+                       End Function,
+                       Digita("5608"),
+                       Function(w) sPontos IsNot Nothing)
+            Assert.True(sPontos IsNot Nothing, oLog.ToString)
+            Assert.StartsWith("Você Possui 150", sPontos)
+        End Sub
+
     End Class
 
 End Namespace
