@@ -157,6 +157,8 @@ Namespace P002
                                 f.Close()
                                 Return True
                             End Function)
+            ' The identified customer is shared by every screen: the next test starts without one.
+            publica.oCliDataRow = Nothing
 
             ' The report file goes beside the program, as every report does.
             File.Delete(Path.Combine(Application.StartupPath, "TKTDBCLIV1.TXT"))
