@@ -102,6 +102,17 @@ Namespace P053
                   End Sub)
         End Sub
 
+        ''' <summary>With the line forced (the store's default), a product without one is refused and not saved.</summary>
+        <Fact>
+        Public Sub SemLinhaNaoGrava()
+            Dim sCodigo As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            Abrir(Novo(sCodigo, "").Concat({
+                      Roteiro.Aviso("Obrigatório Informar Linha !"),
+                      Tela(Sub(f) f.Close()),
+                      Roteiro.Aviso("Permitir Desconto na Venda ?", "No")}).ToArray,
+                  Sub(oPrograma) Assert.Equal(0, oPrograma.Executar("SELECT COD_PRODUTO FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD", "@PROD", sCodigo).Rows.Count))
+        End Sub
+
     End Class
 
 End Namespace
