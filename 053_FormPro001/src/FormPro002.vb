@@ -20,6 +20,7 @@ Public Class FormPro002
 
     Private Sub FormPro002_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
+            _oComando.Connection = GenericCommand.GenericConnection
             If _arrLoja.Count = 0 Then _arrLoja.Add(ProPublicas.sCodLoja)
             _oComando.CommandText = StringConexao.CodigoAlternativo(_sCodigo, _arrLoja(0).ToString)
             _oAdo.GenericReadSql(_dtAlternativo, _oComando, "Alternativo", Nothing, True)

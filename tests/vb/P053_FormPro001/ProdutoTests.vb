@@ -15,13 +15,14 @@ Namespace P053
 
         Private ReadOnly oBanco As StandIn
         Private ReadOnly sLoja As String = "P" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
+        Private bAtivacao As Boolean = True
 
         Public Sub New(ByVal oFixture As StandIn)
             oBanco = oFixture
         End Sub
 
         ''' <summary>Opens the register with the menu's flags, plays aPassos and hands the program to verificar.</summary>
-        Private Sub Abrir(ByVal aPassos() As Roteiro.Passo, Optional ByVal verificar As Action(Of Programa) = Nothing)
+        Private Sub Abrir(ByVal aPassos() As Roteiro.Passo, Optional ByVal verificar As Action(Of Programa) = Nothing, Optional ByVal preparar As Action(Of Programa) = Nothing)
             Using oPrograma As New Programa(oBanco, sLoja)
                 ProPublicas.bMultiloja = False
                 ProPublicas.sUser = "00001"
@@ -31,10 +32,11 @@ Namespace P053
                                    "DTA_FATURAMENTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, COD_RAMO) " &
                                    "VALUES (@LOJA, 'LOJA TESTE', 'LOJA TESTE', 'SP', '11222333000181', '3', 'N', 'N', GETDATE(), 2, 2, 'F')", "@LOJA", sLoja)
                 Auxiliares.Publicas.drEmpresa = oPrograma.Executar(StringConexao.Empresas(sLoja)).Rows(0)
+                If preparar IsNot Nothing Then preparar(oPrograma)
                 Dim oForm As New FormPro001.FormPro001
                 oForm._bAdmin = True
                 oForm._bTotal = False
-                oForm._bAtivacao = True
+                oForm._bAtivacao = bAtivacao
                 Roteiro.Durante(Function() oForm.ShowDialog(), aPassos)
                 If verificar IsNot Nothing Then verificar(oPrograma)
             End Using
@@ -111,6 +113,36 @@ Namespace P053
                       Tela(Sub(f) f.Close()),
                       Roteiro.Aviso("Permitir Desconto na Venda ?", "No")}).ToArray,
                   Sub(oPrograma) Assert.Equal(0, oPrograma.Executar("SELECT COD_PRODUTO FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD", "@PROD", sCodigo).Rows.Count))
+        End Sub
+
+        ''' <summary>
+        ''' F6 on a product of the store opens its alternate codes (FormPro002): a supplier's code listed
+        ''' with F3 and saved with F12 is kept for the product in the store.
+        ''' </summary>
+        <Fact>
+        Public Sub CodigoAlternativoGravadoNaLoja()
+            Dim sCodigo As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            bAtivacao = False
+            Abrir(Entrada.Concat({
+                      Tela(Sub(f) Roteiro.Controle(Of Button)(f, "F6Button").PerformClick()),
+                      Roteiro.Na(Of FormPro001.FormPro002)(Sub(f)
+                                                               Texto(f, "CodigoTextBox", "ALT53")
+                                                               Texto(f, "FornecedorTextBox", "530")
+                                                               Roteiro.Controle(Of Button)(f, "F3Button").PerformClick()
+                                                               Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                           End Sub),
+                      Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                      Tela(Sub(f) f.Close()),
+                      Roteiro.Aviso("Permitir Desconto na Venda ?", "No")}).ToArray,
+                  Sub(oPrograma) Assert.Equal(1, oPrograma.Executar("SELECT COD_PRODUTO FROM TB_CODIGO_ALTERNATIVO WHERE RTRIM(COD_PRODUTO) = @PROD AND COD_ALTERNATIVO = 'ALT53' " &
+                                                                    "AND COD_FABRICANTE = '530' AND COD_LOJA = @LOJA", "@PROD", sCodigo, "@LOJA", sLoja).Rows.Count),
+                  Sub(oPrograma)
+                      oPrograma.Executar("IF NOT EXISTS (SELECT 1 FROM TB_FABRICANTE WHERE COD_FABRICANTE = '530') " &
+                                         "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('530', 'DISTRIBUIDORA 53', 'DISTRIBUIDORA 53 LTDA', 'A', 'F')")
+                      oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_LINHA_PRODUTO) VALUES (@PROD, 'CREME TESTE', '53')", "@PROD", sCodigo)
+                      oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, FLG_MARGEM, STATUS_PRODUTO) " &
+                                         "VALUES (@LOJA, @PROD, 10, 50, 15, 1, 'S', 'A')", "@LOJA", sLoja, "@PROD", sCodigo)
+                  End Sub)
         End Sub
 
     End Class
