@@ -86,11 +86,11 @@ Namespace P053
         End Sub
 
         ''' <summary>
-        ''' Typing the EAN and Enter asks the service: the NCM's classification gets the answer's sale
-        ''' operation (taxed 18%, CST 000) and its PIS/COFINS codes, and the screen shows the NCM.
+        ''' Opens the register of a store with that CNPJ, whose fiscal source is the web service, types the
+        ''' EAN with Enter, plays aResposta on what the lookup leaves on top, and closes the register.
+        ''' Gives the NCM the screen shows and the classification's sale operations.
         ''' </summary>
-        <Fact>
-        Public Sub EanDigitadoTrazDadosFiscais()
+        Private Function Consultar(ByVal sCnpj As String, ByVal ParamArray aResposta() As Roteiro.Passo) As (Ncm As String, Operacoes As DataTable)
             Dim sNcmTela As String = Nothing
             Using oPrograma As New Programa(oBanco, sLoja)
                 ProPublicas.bMultiloja = False
@@ -98,12 +98,16 @@ Namespace P053
                 oPrograma.Executar(Auxiliares.Script.Alimenta_Tabelas(False), "@CODLOJA", sLoja)
                 oPrograma.Executar("INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, DSC_FANTASIA, UF, NRO_CNPJ, COD_REGIME, FLG_FISCAL, FLG_CODIGO_PRODUTO, " &
                                    "DTA_FATURAMENTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, COD_RAMO) " &
-                                   "VALUES (@LOJA, 'LOJA TESTE', 'LOJA TESTE', 'SP', '11222333000181', '3', 'I', 'N', GETDATE(), 2, 2, 'F')", "@LOJA", sLoja)
-                Dim sClasse As String = CStr(oPrograma.Executar(StringConexao.CodClassfis()).Rows(0)("Codigo"))
-                oPrograma.Executar("INSERT INTO TB_CLASSIFICACAO (COD_CLASSIFICACAO, DSC_CLASSIFICACAO, DTA_ULT_ALTERACAO) VALUES (@COD, @NCM, GETDATE())", "@COD", sClasse, "@NCM", Ncm)
+                                   "VALUES (@LOJA, 'LOJA TESTE', 'LOJA TESTE', 'SP', @CNPJ, '3', 'I', 'N', GETDATE(), 2, 2, 'F')", "@LOJA", sLoja, "@CNPJ", sCnpj)
+                If oPrograma.Executar("SELECT 1 FROM TB_CLASSIFICACAO WHERE DSC_CLASSIFICACAO = @NCM", "@NCM", Ncm).Rows.Count = 0 Then
+                    oPrograma.Executar("INSERT INTO TB_CLASSIFICACAO (COD_CLASSIFICACAO, DSC_CLASSIFICACAO, DTA_ULT_ALTERACAO) VALUES (@COD, @NCM, GETDATE())",
+                                       "@COD", CStr(oPrograma.Executar(StringConexao.CodClassfis()).Rows(0)("Codigo")), "@NCM", Ncm)
+                End If
+                Dim sClasse As String = CStr(oPrograma.Executar("SELECT COD_CLASSIFICACAO FROM TB_CLASSIFICACAO WHERE DSC_CLASSIFICACAO = @NCM", "@NCM", Ncm).Rows(0)(0))
                 Auxiliares.Publicas.drEmpresa = oPrograma.Executar(StringConexao.Empresas(sLoja)).Rows(0)
                 Dim oForm As New FormPro001.FormPro001 With {._bAdmin = True, ._bTotal = False, ._bAtivacao = True}
                 Roteiro.Durante(Function() oForm.ShowDialog(),
+                                New Roteiro.Passo() {
                                 Roteiro.Na(Of Sel001.FrmSel001)(Sub(f) Roteiro.Tecla(f, Keys.F12)),
                                 Roteiro.Na(Of Formsl001)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
                                 Roteiro.Aviso("Cadastrar Novo Produto ?", "Yes"),
@@ -112,21 +116,38 @@ Namespace P053
                                 Roteiro.Na(Of FormPro001.FormPro001)(Sub(f)
                                                                          Roteiro.Controle(Of Control)(f, "CodigoTextBox").Text = Ean
                                                                          Roteiro.Tecla(Roteiro.Controle(Of Control)(f, "CodigoTextBox"), Keys.Enter)
-                                                                     End Sub),
+                                                                     End Sub)}.Concat(aResposta).Concat({
                                 Roteiro.Na(Of FormPro001.FormPro001)(Sub(f)
                                                                          sNcmTela = Roteiro.Controle(Of Control)(f, "ClassificacaoTextBox").Text
                                                                          f.Close()
                                                                      End Sub),
-                                Roteiro.Aviso("Permitir Desconto na Venda ?", "No"))
-                Assert.Equal(Ncm, sNcmTela)
-                Dim dt As DataTable = oPrograma.Executar("SELECT COD_TRIBUTACAO, PER_TRIBUTACAO, COD_SITUACAO, COD_PIS, COD_COFINS FROM TB_OPERACAO_FISCAL " &
-                                                         "WHERE COD_CLASSIFICACAO = @COD AND COD_LOJA = @LOJA AND FLG_TIPO_OPERACAO = 'V'", "@COD", sClasse, "@LOJA", sLoja)
-                Assert.Equal(1, dt.Rows.Count)
-                Assert.Equal("T", dt.Rows(0)("COD_TRIBUTACAO").ToString.Trim)
-                Assert.Equal(18D, CDec(dt.Rows(0)("PER_TRIBUTACAO")))
-                Assert.Equal("000", dt.Rows(0)("COD_SITUACAO").ToString.Trim)
-                Assert.Equal("01", dt.Rows(0)("COD_PIS").ToString.Trim)
+                                Roteiro.Aviso("Permitir Desconto na Venda ?", "No")}).ToArray)
+                Return (sNcmTela, oPrograma.Executar("SELECT COD_TRIBUTACAO, PER_TRIBUTACAO, COD_SITUACAO, COD_PIS, COD_COFINS FROM TB_OPERACAO_FISCAL " &
+                                                     "WHERE COD_CLASSIFICACAO = @COD AND COD_LOJA = @LOJA AND FLG_TIPO_OPERACAO = 'V'", "@COD", sClasse, "@LOJA", sLoja))
             End Using
+        End Function
+
+        ''' <summary>
+        ''' Typing the EAN and Enter asks the service: the NCM's classification gets the answer's sale
+        ''' operation (taxed 18%, CST 000) and its PIS/COFINS codes, and the screen shows the NCM.
+        ''' </summary>
+        <Fact>
+        Public Sub EanDigitadoTrazDadosFiscais()
+            Dim oRet = Consultar("11222333000181")
+            Assert.Equal(Ncm, oRet.Ncm)
+            Assert.Equal(1, oRet.Operacoes.Rows.Count)
+            Assert.Equal("T", oRet.Operacoes.Rows(0)("COD_TRIBUTACAO").ToString.Trim)
+            Assert.Equal(18D, CDec(oRet.Operacoes.Rows(0)("PER_TRIBUTACAO")))
+            Assert.Equal("000", oRet.Operacoes.Rows(0)("COD_SITUACAO").ToString.Trim)
+            Assert.Equal("01", oRet.Operacoes.Rows(0)("COD_PIS").ToString.Trim)
+        End Sub
+
+        ''' <summary>A store whose CNPJ the service does not serve is shown its refusal, and nothing is registered.</summary>
+        <Fact>
+        Public Sub CnpjNaoAtendidoMostraRecusa()
+            Dim oRet = Consultar("99888777000166", Roteiro.Aviso("CNPJ não cadastrado: 99888777000166"))
+            Assert.Equal(String.Empty, oRet.Ncm)
+            Assert.Equal(0, oRet.Operacoes.Rows.Count)
         End Sub
 
     End Class
