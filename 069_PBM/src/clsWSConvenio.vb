@@ -887,7 +887,17 @@ Public Class clsWSConvenio
                 .MaxReceivedMessageSize = Integer.MaxValue, .SendTimeout = TimeSpan.FromMinutes(1), .ReceiveTimeout = TimeSpan.FromMinutes(2)}
             oFabrica = New ServiceModel.ChannelFactory(Of wsWSConvenio.wsconvenioSoap)(oBinding, New ServiceModel.EndpointAddress(sUrl))
 
-            Dim sRetorno As String = fChamada(oFabrica.CreateChannel(), sXml)
+            ' The call blocks the screen's thread until the answer; Mono's WCF client hands parts of
+            ' its work back to the current synchronization context, which the blocked screen never
+            ' runs, so the call goes without it and only times out when the service does not answer.
+            Dim oContexto As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+            Dim sRetorno As String
+            Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+            Try
+                sRetorno = fChamada(oFabrica.CreateChannel(), sXml)
+            Finally
+                Threading.SynchronizationContext.SetSynchronizationContext(oContexto)
+            End Try
 
             oAguarde.sTpMsg = "4"
             oAguarde.Display("Verificando Retorno do WSConvenio")

@@ -100,8 +100,6 @@ namespace WSConvenioStandIn
                 }
                 byte[] dados = Encoding.UTF8.GetBytes(corpo);
                 ctx.Response.StatusCode = codigo;
-                // One request a connection: a connection the client keeps open can stall its next call.
-                ctx.Response.KeepAlive = false;
                 ctx.Response.ContentType = "text/xml; charset=utf-8";
                 ctx.Response.ContentLength64 = dados.Length;
                 ctx.Response.OutputStream.Write(dados, 0, dados.Length);
