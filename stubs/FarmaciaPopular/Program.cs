@@ -73,12 +73,14 @@ namespace FarmaciaPopularStandIn
         }
 
         // A new key and self-signed certificate for 127.0.0.1 and localhost (also as a DNS name, which
-        // Mono's name check reads for an address); its public part in PEM goes to sArquivo.
+        // Mono's name check reads for an address); its public part in PEM goes to sArquivo. Its subject
+        // is its own: Mono's user store files a root under the hash of its subject, so two stand-ins
+        // running at once with one subject would take each other's place there.
         static X509Certificate2 Certificado(string sArquivo)
         {
             using (RSA rsa = RSA.Create(2048))
             {
-                var req = new CertificateRequest("CN=127.0.0.1", rsa, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1);
+                var req = new CertificateRequest("CN=127.0.0.1, OU=" + Guid.NewGuid().ToString("N"), rsa, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1);
                 var nomes = new SubjectAlternativeNameBuilder();
                 nomes.AddIpAddress(IPAddress.Loopback);
                 nomes.AddDnsName("127.0.0.1");
