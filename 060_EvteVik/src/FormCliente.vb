@@ -1,9 +1,73 @@
 Public Class FormCliente
-    ''' <summary>Written in FormCliente.040.vb, which opens part 040's screen; the keys call it here too.</summary>
-    Partial Private Sub ClienteButton_Click(sender As Object, e As EventArgs)
-    End Sub
 
     Public _bTotal As Boolean
+
+    Private Sub bt_Cobranca_Click(sender As Object, e As EventArgs) Handles bt_CobrancaRedim.Click
+        Try
+            If Conexao.Permissao.Autoriza_Modulo_Funcao(421, Almevik.ProPublicas.sUser, Almevik.ProPublicas.sCodLoja, Conexao.GenericCommand.GenericConnection, False) = True Then
+                Dim Clientes_Cobranca As New Clientes_Cobranca.FormEscolha
+                ' This gives the collections choice dialog a reference back to this form.
+                Clientes_Cobranca._oTela = Me
+                Clientes_Cobranca.ShowDialog(Me)
+            Else
+                MessageBox.Show("Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Erro bt_Cobranca_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    Private Sub ClienteButton_Click(sender As Object, e As EventArgs) Handles ClienteButtonRedim.Click
+        Dim FormCli001 As New Formcli001.FormCli001
+        Dim Formrelcli As New TorneRia.Formrelcli
+        Try
+            If Conexao.Permissao.Autoriza_Modulo_Funcao(420, Almevik.ProPublicas.sUser, Almevik.ProPublicas.sCodLoja, Conexao.GenericCommand.GenericConnection, False) = True Then
+                Formrelcli.ShowDialog()
+                ' The customer form opens only if the report dialog closed without bF9 set.
+                If Formrelcli.bF9 = False Then
+                    FormCli001.sCdUser = Almevik.ProPublicas.sUser
+                    FormCli001.TopMost = True
+                    Tela(True, Me)
+                    FormCli001.ShowDialog()
+
+                End If
+                ' This runs whether or not the customer form was shown.
+                Tela(False, Me)
+
+            Else
+                MessageBox.Show("Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Erro ClienteButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.Visible = True
+        End Try
+    End Sub
+
+    Private Sub FechamentoButton_Click(sender As Object, e As EventArgs) Handles FechamentoButtonRedim.Click
+        Dim FormQui001 As New Quitacao.FormQui001
+        Dim FormSl003 As New Quitacao.FormSl003
+        Try
+            ' Settlement and collections both check function 421, while the customer register
+            ' checks 420.
+            If Conexao.Permissao.Autoriza_Modulo_Funcao(421, Almevik.ProPublicas.sUser, Almevik.ProPublicas.sCodLoja, Conexao.GenericCommand.GenericConnection, False) = True Then
+                ' The settlement screen opens only when the store choice is confirmed with OK. The
+                ' store code is trimmed before it is handed over.
+                If FormSl003.ShowDialog() = DialogResult.OK Then
+                    FormQui001.sLoja = Trim(FormSl003.LojaTextBox.Text)
+                    ' This public flag is passed on unchanged to the settlement screen.
+                    FormQui001._bTotal = _bTotal
+                    Tela(True, Me)
+                    FormQui001.ShowDialog(Me)
+                    Tela(False, Me)
+                End If
+            Else
+                MessageBox.Show("Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Erro BancoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.Visible = True
+        End Try
+    End Sub
 
     Private Sub F9Button_Click(sender As Object, e As EventArgs) Handles F9Button.Click
         Try

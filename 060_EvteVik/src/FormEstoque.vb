@@ -46,6 +46,23 @@ Public Class FormEstoque
         End Try
     End Sub
 
+    Private Sub ImprimeButton_Click(sender As Object, e As EventArgs) Handles ImprimeButtonRedim.Click
+        Dim objform As New Estoque_Imprime.FrmEscolha
+        Try
+            If Autoriza_Modulo_Funcao(ModFun.eImprime, sUser, sCodLoja, Conexao.GenericCommand.GenericConnection) Then
+                Call Tela(True, Me)
+                objform.ShowDialog()
+                Call Tela(False, Me)
+            Else
+                MessageBox.Show("Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Erro PrecoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.Visible = True
+            Exit Sub
+        End Try
+    End Sub
+
     Private Sub InventarioButton_Click(sender As Object, e As EventArgs) Handles InventarioButtonRedim.Click
         Dim objform As New FormCat001.FormCat001
         Dim bInventario As Boolean = False

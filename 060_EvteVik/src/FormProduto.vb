@@ -9,15 +9,6 @@ Imports System.ServiceModel
 Imports System.IO
 
 Public Class FormProduto
-    ''' <summary>Written in FormProduto.053.vb, which opens part 053's screen; the keys call it here too.</summary>
-    Partial Private Sub ProdutoButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-    End Sub
-    ''' <summary>Written in FormProduto.050.vb, which opens part 050's screen; the keys call it here too.</summary>
-    Partial Private Sub PrecoButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-    End Sub
-    ''' <summary>Written in FormProduto.052.vb, which opens part 052's screen; the keys call it here too.</summary>
-    Partial Private Sub PromocaoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-    End Sub
     Dim _oAdo As New GenericSql()
     Dim _oData As New Auxiliares.Data
     Dim _oMsg As New FrmShowAlert
@@ -199,6 +190,67 @@ Public Class FormProduto
             MessageBox.Show(Ex.Message, "Erro PadraoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
+    End Sub
+    Private Sub ProdutoButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProdutoButtonRedim.Click
+        Dim bRetorno As Boolean
+        Dim bPessoa As Boolean
+        Try
+            bRetorno = Permissao.Autoriza_Modulo_Funcao(410, ProPublicas.sUser, ProPublicas.sCodLoja, GenericCommand.GenericConnection, False, "", False)
+
+            If Not bRetorno Then
+                bRetorno = Permissao.Autoriza_Modulo_Funcao(409, ProPublicas.sUser, ProPublicas.sCodLoja, GenericCommand.GenericConnection, False, "", False)
+                bPessoa = bRetorno
+            End If
+
+            If bRetorno Then
+                Dim oForm As New FormPro001.FormPro001
+                ClassSevAux.Tela(True, Me)
+                oForm._bAdmin = _bAdmin
+                oForm._bTotal = _bTotal
+                oForm._bAtivacao = bPessoa
+                oForm.ShowDialog()
+                ClassSevAux.Tela(False, Me)
+            Else
+                MessageBox.Show("Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+        Catch Ex As Exception
+            MessageBox.Show(Ex.Message, "Erro ProdutoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+    Private Sub PrecoButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrecoButtonRedim.Click
+        Try
+            If Permissao.Autoriza_Modulo_Funcao(412, ProPublicas.sUser, ProPublicas.sCodLoja, GenericCommand.GenericConnection, False, "", False) Then
+                Dim oform As New FormPre001.FormPre001
+
+                ClassSevAux.Tela(True, Me)
+                oform.ShowDialog()
+                ClassSevAux.Tela(False, Me)
+            Else
+                MessageBox.Show("Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+        Catch Ex As Exception
+            MessageBox.Show(Ex.Message, "Erro PrecoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+    Private Sub PromocaoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PromocaoButtonRedim.Click
+        Try
+            If Permissao.Autoriza_Modulo_Funcao(407, ProPublicas.sUser, ProPublicas.sCodLoja, GenericCommand.GenericConnection, False, "", False) Then
+                Dim oForm As New FormPrm001.FormPrm001
+
+                ClassSevAux.Tela(True, Me)
+
+                oForm.ShowDialog()
+
+                ClassSevAux.Tela(False, Me)
+            Else
+                MessageBox.Show("Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+        Catch Ex As Exception
+            MessageBox.Show(Ex.Message, "Erro PromocaoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
     Private Sub F9Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles F9Button.Click
         Me.Close()

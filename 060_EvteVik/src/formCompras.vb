@@ -121,6 +121,33 @@ Public Class FormCompras
 
     End Sub
 
+    Private Sub TransferenciaButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TransferenciaButtonRedim.Click
+
+        Dim frmComTela As New FormTrans001.Transferencia
+
+        Try
+
+            If Autoriza_Modulo_Funcao(461, sUser, sCodLoja, GenericConnection, False) = True Then
+
+                Tela(True, Me)
+                frmComTela.Inicializa(Me)
+                Tela(False, Me)
+
+            Else
+                MessageBox.Show("Usuário Não Autorizado !",
+                                "Atenção",
+                                MessageBoxButtons.OK,
+                                MessageBoxIcon.Information)
+            End If
+
+        Catch oExcept As Exception
+            MessageBox.Show(oExcept.Message, "Erro TransferenciaButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+
+            Visible = True
+        End Try
+
+    End Sub
+
     Private Sub FormCompras_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' _lstButtons is the same list that FormCompras_Resize lays out against Label5Redim's left

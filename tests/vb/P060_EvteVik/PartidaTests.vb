@@ -22,7 +22,7 @@ Namespace P060
             Abrir(Botao("ProdutoButton"),
                   Passos.Responde("Não Existem Dados Para o Banco Configurado !", "OK"),
                   Passos.Em(Of EvteVik.FormContratoWeb)(Sub(oContrato) Passos.Tecla(oContrato, Keys.F9)),
-                  Passos.Em(Of EvteVik.FormOnline)(
+                  Passos.Em(Of OnDados.FormOnline)(
                       Sub(oOnline)
                           For Each sSufixo As String In {"", "off"}
                               Passos.Controle(Of TextBox)(oOnline, "Ip" & sSufixo & "TextBox").Text = "127.0.0.1," & oBanco.Porta
