@@ -1,0 +1,50 @@
+Imports Tests.P043
+Imports Xunit
+
+Namespace P060
+
+    ''' <summary>The sub-menus' buttons that open the other parts' screens, clicked as the user does behind the licence check.</summary>
+    Public Class MenusTests
+        Inherits Programa
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            MyBase.New(oFixture, True)
+        End Sub
+
+        ''' <summary>The menu's sMenu opens the sub-menu T, whose sBotao is clicked; the screens follow, each closed as the user does.</summary>
+        Private Sub Abre(Of T As Form)(ByVal sMenu As String, ByVal sBotao As String, ByVal ParamArray aTela() As Func(Of Form, Boolean))
+            Abrir({Liberado(), Botao(sMenu), Pronta(Of T)(Sub(f) Passos.Clica(f, sBotao))}.
+                  Concat(aTela).Concat({Pronta(Of T)(Sub(f) f.Close()), Sair()}).ToArray)
+        End Sub
+
+        Private Shared Function Fechada(Of T As Form)() As Func(Of Form, Boolean)
+            Return Pronta(Of T)(Sub(f) f.Close())
+        End Function
+
+        ''' <summary>Clientes, Cobrança: the collections' choice (011).</summary>
+        <Fact>
+        Public Sub CobrancaAbreAEscolha()
+            Abre(Of EvteVik.FormCliente)("ClienteButton", "bt_CobrancaRedim", Fechada(Of Clientes_Cobranca.FormEscolha)())
+        End Sub
+
+        ''' <summary>Clientes, Fechamento: the settlement's store choice (072).</summary>
+        <Fact>
+        Public Sub FechamentoAbreAQuitacao()
+            Abre(Of EvteVik.FormCliente)("ClienteButton", "FechamentoButtonRedim", Fechada(Of Quitacao.FormSl003)())
+        End Sub
+
+        ''' <summary>Compras, Transferência: the stores' choice that the transfer starts with (055).</summary>
+        <Fact>
+        Public Sub TransferenciaAbreAEscolhaDeLojas()
+            Abre(Of EvteVik.FormCompras)("ComprasButton", "TransferenciaButtonRedim", Pronta(Of Almevik.FormLoja)(Sub(f) Passos.Clica(f, "F9Button")))
+        End Sub
+
+        ''' <summary>Estoque, Impressão: the stock reports' picker (030).</summary>
+        <Fact>
+        Public Sub ImpressaoAbreOsRelatorios()
+            Abre(Of EvteVik.FormEstoque)("EstoqueButton", "ImprimeButtonRedim", Fechada(Of Estoque_Imprime.FrmEscolha)())
+        End Sub
+
+    End Class
+
+End Namespace
