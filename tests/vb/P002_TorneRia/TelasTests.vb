@@ -144,6 +144,8 @@ Namespace P002
                                 Passos.Responde("Não Há Cliente Para Esta Seleção !", "OK"))
             End Using
             Assert.Equal("Masculino", Formrelcli.sSexo)
+            ' The filter is shared and carries over to the next customer screen: the next test starts without it.
+            Formrelcli.sSexo = String.Empty
         End Sub
 
         <Fact>
