@@ -22,6 +22,9 @@ Namespace P040
             ' The store's tables as the program's start fills them (customer, document and note types).
             oLoja.Executa(Auxiliares.Script.Alimenta_Tabelas(False), "@CODLOJA", "0001")
             oLoja.Executa("DELETE FROM TB_CLI_OBS WHERE COD_CLIENTE LIKE '40%' DELETE FROM TB_ENDERECOS WHERE COD_CLIENTE LIKE '40%' DELETE FROM TB_CLIENTE WHERE COD_CLIENTE LIKE '40%'")
+            ' No customer filter chosen (002's Formrelcli keeps the last one shared), as the menu opens the register.
+            TorneRia.Formrelcli.sGrupo = String.Empty : TorneRia.Formrelcli.sSetor = String.Empty
+            TorneRia.Formrelcli.sTipo = String.Empty : TorneRia.Formrelcli.sSexo = String.Empty
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
