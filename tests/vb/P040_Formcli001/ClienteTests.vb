@@ -22,12 +22,21 @@ Namespace P040
             ' The store's tables as the program's start fills them (customer, document and note types).
             oLoja.Executa(Auxiliares.Script.Alimenta_Tabelas(False), "@CODLOJA", "0001")
             oLoja.Executa("DELETE FROM TB_CLI_OBS WHERE COD_CLIENTE LIKE '40%' DELETE FROM TB_ENDERECOS WHERE COD_CLIENTE LIKE '40%' DELETE FROM TB_CLIENTE WHERE COD_CLIENTE LIKE '40%'")
-            ' No customer filter chosen (002's Formrelcli keeps the last one shared), as the menu opens the register.
+            SemFiltro()
+        End Sub
+
+        ''' <summary>
+        ''' No customer filter chosen: 002's Formrelcli keeps its last choice (and the reports' flags) shared,
+        ''' so each test starts, and leaves, as the menu opens the register.
+        ''' </summary>
+        Private Shared Sub SemFiltro()
             TorneRia.Formrelcli.sGrupo = String.Empty : TorneRia.Formrelcli.sSetor = String.Empty
             TorneRia.Formrelcli.sTipo = String.Empty : TorneRia.Formrelcli.sSexo = String.Empty
+            TorneRia.Formrelcli.F9 = False : TorneRia.Formrelcli.relatorio = False
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
+            SemFiltro()
             Thread.CurrentThread.CurrentCulture = oCultura
             oLoja.Dispose()
         End Sub
