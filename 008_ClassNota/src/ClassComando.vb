@@ -1197,14 +1197,14 @@ Public Class ClassComando
     End Function
 
     ''' <summary>
-    ''' Returns the iQtRegistros newest notes of a store issued within the last iDias days.
-    ''' iQtRegistros must be 0 or more, and 0 returns no rows. Subtracting an integer from GETDATE()
+    ''' Returns the iQtRegistros newest notes of a store issued within the last iDias days, or all
+    ''' of them when iQtRegistros is 0 (as the DANFE reprint asks). Subtracting an integer from GETDATE()
     ''' counts days, so 30 means from the same time of day 30 days ago.
     ''' </summary>
     Public Shared Function SelectNotaEmitidas(iQtRegistros As Integer, iDias As Integer, sCodLoja As String) As String
         Dim sTxtSql As String = ""
 
-        sTxtSql &= " select top " & iQtRegistros.ToString() & vbCrLf &
+        sTxtSql &= " select " & If(iQtRegistros > 0, "top " & iQtRegistros.ToString(), "") & vbCrLf &
                        "       dta_emissao, " & vbCrLf &
                        "       nro_nota, " & vbCrLf &
                        "       key_eletronica, " & vbCrLf &

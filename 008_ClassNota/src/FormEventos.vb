@@ -103,6 +103,8 @@ Public Class FormEventos
             End With
 
             Me._strEnvio.oEnvio = oEVento
+            ' XMLCCe names the note by the number it is handed.
+            Me._strEnvio.sNumeroInicial = Me.NotaTextBox.Text.Trim
 
             ' Enviar Evento          
             Me.Hide()

@@ -498,65 +498,65 @@ Namespace NFeSefaz
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeIdeTpEmis
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
-        <XmlEnum("7")> Item7
-        <XmlEnum("9")> Item9
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
+        <XmlEnum("7")> Item7 = 7
+        <XmlEnum("9")> Item9 = 9
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeEmitCRT
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeTranspModFrete
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("9")> Item9
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("9")> Item9 = 9
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TMod
-        <XmlEnum("55")> Item55
-        <XmlEnum("65")> Item65
+        <XmlEnum("55")> Item55 = 55
+        <XmlEnum("65")> Item65 = 65
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TFinNFe
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum Torig
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
-        <XmlEnum("7")> Item7
-        <XmlEnum("8")> Item8
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
+        <XmlEnum("7")> Item7 = 7
+        <XmlEnum("8")> Item8 = 8
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeIdeTpNF
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -613,314 +613,314 @@ Namespace NFeSefaz
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS00CST
-        <XmlEnum("00")> Item00
+        <XmlEnum("00")> Item00 = 0
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS10CST
-        <XmlEnum("10")> Item10
+        <XmlEnum("10")> Item10 = 10
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS20CST
-        <XmlEnum("20")> Item20
+        <XmlEnum("20")> Item20 = 20
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS30CST
-        <XmlEnum("30")> Item30
+        <XmlEnum("30")> Item30 = 30
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS40CST
-        <XmlEnum("40")> Item40
-        <XmlEnum("41")> Item41
-        <XmlEnum("50")> Item50
+        <XmlEnum("40")> Item40 = 40
+        <XmlEnum("41")> Item41 = 41
+        <XmlEnum("50")> Item50 = 50
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS51CST
-        <XmlEnum("51")> Item51
+        <XmlEnum("51")> Item51 = 51
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS60CST
-        <XmlEnum("60")> Item60
+        <XmlEnum("60")> Item60 = 60
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS70CST
-        <XmlEnum("70")> Item70
+        <XmlEnum("70")> Item70 = 70
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS90CST
-        <XmlEnum("90")> Item90
+        <XmlEnum("90")> Item90 = 90
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN101CSOSN
-        <XmlEnum("101")> Item101
+        <XmlEnum("101")> Item101 = 101
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN102CSOSN
-        <XmlEnum("102")> Item102
-        <XmlEnum("103")> Item103
-        <XmlEnum("300")> Item300
-        <XmlEnum("400")> Item400
+        <XmlEnum("102")> Item102 = 102
+        <XmlEnum("103")> Item103 = 103
+        <XmlEnum("300")> Item300 = 300
+        <XmlEnum("400")> Item400 = 400
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN201CSOSN
-        <XmlEnum("201")> Item201
+        <XmlEnum("201")> Item201 = 201
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN202CSOSN
-        <XmlEnum("202")> Item202
-        <XmlEnum("203")> Item203
+        <XmlEnum("202")> Item202 = 202
+        <XmlEnum("203")> Item203 = 203
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN500CSOSN
-        <XmlEnum("500")> Item500
+        <XmlEnum("500")> Item500 = 500
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN900CSOSN
-        <XmlEnum("900")> Item900
+        <XmlEnum("900")> Item900 = 900
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS00ModBC
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS10ModBC
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS10ModBCST
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS20ModBC
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS30ModBCST
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS51ModBC
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS70ModBC
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS70ModBCST
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS90ModBC
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMS90ModBCST
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN201ModBCST
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN202ModBCST
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN900ModBC
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN900ModBCST
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoPISPISAliqCST
-        <XmlEnum("01")> Item01
-        <XmlEnum("02")> Item02
+        <XmlEnum("01")> Item01 = 1
+        <XmlEnum("02")> Item02 = 2
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoPISPISNTCST
-        <XmlEnum("04")> Item04
-        <XmlEnum("05")> Item05
-        <XmlEnum("06")> Item06
-        <XmlEnum("07")> Item07
-        <XmlEnum("08")> Item08
-        <XmlEnum("09")> Item09
+        <XmlEnum("04")> Item04 = 4
+        <XmlEnum("05")> Item05 = 5
+        <XmlEnum("06")> Item06 = 6
+        <XmlEnum("07")> Item07 = 7
+        <XmlEnum("08")> Item08 = 8
+        <XmlEnum("09")> Item09 = 9
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoPISPISOutrCST
-        <XmlEnum("49")> Item49
-        <XmlEnum("50")> Item50
-        <XmlEnum("51")> Item51
-        <XmlEnum("52")> Item52
-        <XmlEnum("53")> Item53
-        <XmlEnum("54")> Item54
-        <XmlEnum("55")> Item55
-        <XmlEnum("56")> Item56
-        <XmlEnum("60")> Item60
-        <XmlEnum("61")> Item61
-        <XmlEnum("62")> Item62
-        <XmlEnum("63")> Item63
-        <XmlEnum("64")> Item64
-        <XmlEnum("65")> Item65
-        <XmlEnum("66")> Item66
-        <XmlEnum("67")> Item67
-        <XmlEnum("70")> Item70
-        <XmlEnum("71")> Item71
-        <XmlEnum("72")> Item72
-        <XmlEnum("73")> Item73
-        <XmlEnum("74")> Item74
-        <XmlEnum("75")> Item75
-        <XmlEnum("98")> Item98
-        <XmlEnum("99")> Item99
+        <XmlEnum("49")> Item49 = 49
+        <XmlEnum("50")> Item50 = 50
+        <XmlEnum("51")> Item51 = 51
+        <XmlEnum("52")> Item52 = 52
+        <XmlEnum("53")> Item53 = 53
+        <XmlEnum("54")> Item54 = 54
+        <XmlEnum("55")> Item55 = 55
+        <XmlEnum("56")> Item56 = 56
+        <XmlEnum("60")> Item60 = 60
+        <XmlEnum("61")> Item61 = 61
+        <XmlEnum("62")> Item62 = 62
+        <XmlEnum("63")> Item63 = 63
+        <XmlEnum("64")> Item64 = 64
+        <XmlEnum("65")> Item65 = 65
+        <XmlEnum("66")> Item66 = 66
+        <XmlEnum("67")> Item67 = 67
+        <XmlEnum("70")> Item70 = 70
+        <XmlEnum("71")> Item71 = 71
+        <XmlEnum("72")> Item72 = 72
+        <XmlEnum("73")> Item73 = 73
+        <XmlEnum("74")> Item74 = 74
+        <XmlEnum("75")> Item75 = 75
+        <XmlEnum("98")> Item98 = 98
+        <XmlEnum("99")> Item99 = 99
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoPISPISQtdeCST
-        <XmlEnum("03")> Item03
+        <XmlEnum("03")> Item03 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoCOFINSCOFINSAliqCST
-        <XmlEnum("01")> Item01
-        <XmlEnum("02")> Item02
+        <XmlEnum("01")> Item01 = 1
+        <XmlEnum("02")> Item02 = 2
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoCOFINSCOFINSNTCST
-        <XmlEnum("04")> Item04
-        <XmlEnum("05")> Item05
-        <XmlEnum("06")> Item06
-        <XmlEnum("07")> Item07
-        <XmlEnum("08")> Item08
-        <XmlEnum("09")> Item09
+        <XmlEnum("04")> Item04 = 4
+        <XmlEnum("05")> Item05 = 5
+        <XmlEnum("06")> Item06 = 6
+        <XmlEnum("07")> Item07 = 7
+        <XmlEnum("08")> Item08 = 8
+        <XmlEnum("09")> Item09 = 9
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST
-        <XmlEnum("49")> Item49
-        <XmlEnum("50")> Item50
-        <XmlEnum("51")> Item51
-        <XmlEnum("52")> Item52
-        <XmlEnum("53")> Item53
-        <XmlEnum("54")> Item54
-        <XmlEnum("55")> Item55
-        <XmlEnum("56")> Item56
-        <XmlEnum("60")> Item60
-        <XmlEnum("61")> Item61
-        <XmlEnum("62")> Item62
-        <XmlEnum("63")> Item63
-        <XmlEnum("64")> Item64
-        <XmlEnum("65")> Item65
-        <XmlEnum("66")> Item66
-        <XmlEnum("67")> Item67
-        <XmlEnum("70")> Item70
-        <XmlEnum("71")> Item71
-        <XmlEnum("72")> Item72
-        <XmlEnum("73")> Item73
-        <XmlEnum("74")> Item74
-        <XmlEnum("75")> Item75
-        <XmlEnum("98")> Item98
-        <XmlEnum("99")> Item99
+        <XmlEnum("49")> Item49 = 49
+        <XmlEnum("50")> Item50 = 50
+        <XmlEnum("51")> Item51 = 51
+        <XmlEnum("52")> Item52 = 52
+        <XmlEnum("53")> Item53 = 53
+        <XmlEnum("54")> Item54 = 54
+        <XmlEnum("55")> Item55 = 55
+        <XmlEnum("56")> Item56 = 56
+        <XmlEnum("60")> Item60 = 60
+        <XmlEnum("61")> Item61 = 61
+        <XmlEnum("62")> Item62 = 62
+        <XmlEnum("63")> Item63 = 63
+        <XmlEnum("64")> Item64 = 64
+        <XmlEnum("65")> Item65 = 65
+        <XmlEnum("66")> Item66 = 66
+        <XmlEnum("67")> Item67 = 67
+        <XmlEnum("70")> Item70 = 70
+        <XmlEnum("71")> Item71 = 71
+        <XmlEnum("72")> Item72 = 72
+        <XmlEnum("73")> Item73 = 73
+        <XmlEnum("74")> Item74 = 74
+        <XmlEnum("75")> Item75 = 75
+        <XmlEnum("98")> Item98 = 98
+        <XmlEnum("99")> Item99 = 99
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum TNFeInfNFeDetImpostoCOFINSCOFINSQtdeCST
-        <XmlEnum("03")> Item03
+        <XmlEnum("03")> Item03 = 3
     End Enum
 
 End Namespace

@@ -416,7 +416,8 @@ Sair:
         End Try
         If Not bConectado AndAlso Not ProPublicas.VerDadosInicial(_oTela, New Server, oCommand.Connection, False, False, sCodLoja, True, False, False, tpConexao, False) Then Return False
         dt = New DataTable
-        Return New GenericSql().GenericReadSql(dt, oCommand, sTabela)
+        _exResult = Nothing
+        Return New GenericSql().GenericReadSql(dt, oCommand, sTabela, _exResult)
     End Function
 
     ''' <summary>

@@ -369,7 +369,7 @@ Public Class NotaParceiros
                                 .xBairro = strLoja.sBairro
                                 .cMun = strLoja.cMunFg
                                 .xMun = strLoja.sMunicipio
-                                .UF = strLoja.sUF
+                                .UF = clsEnum.ToEnumFromString(Of Invoicy.EnvioEmitEnderEmitUF)(strLoja.sUF)
                                 .CEP = strLoja.sNroCep
                                 .fone = strLoja.sNroDDD & strLoja.sNroTel
                                 .Email = strLoja.sEmail
@@ -410,7 +410,7 @@ Public Class NotaParceiros
                                 .xBairro_dest = strCliente.sBairro
                                 .cMun_dest = strCliente.cMunFg
                                 .xMun_dest = strCliente.sMunicipio
-                                .UF_dest = strCliente.sUF
+                                .UF_dest = clsEnum.ToEnumFromString(Of Invoicy.EnvioDestEnderDestUF_dest)(strCliente.sUF)
                                 .CEP_dest = strCliente.sNroCep
                                 .fone_dest = strCliente.sNroDDD & strCliente.sNroTel
                                 .cPais_dest = "1058"
@@ -459,7 +459,7 @@ Public Class NotaParceiros
                                 End If
 
                                 .transporta.IE_transp = strTrans.sInscricao
-                                .transporta.UF_transp = strTrans.sUf
+                                .transporta.UF_transp = clsEnum.ToEnumFromString(Of Invoicy.EnvioTranspTransportaUF_transp)(strTrans.sUf)
                                 .transporta.xEnder = strTrans.sEndereco
                                 .transporta.xMun_transp = strTrans.sMunicipio
                                 .transporta.xNome_transp = strTrans.sRazao
@@ -471,7 +471,7 @@ Public Class NotaParceiros
                                     .veicTransp = New Invoicy.EnvioTranspVeicTransp
                                     .veicTransp.placa = strTrans.strTranspVeiculo.sPlaca
                                     .veicTransp.RNTC = strTrans.strTranspVeiculo.srNTC
-                                    .veicTransp.UF_veictransp = strTrans.strTranspVeiculo.sUF
+                                    .veicTransp.UF_veictransp = clsEnum.ToEnumFromString(Of Invoicy.EnvioTranspVeicTranspUF_veictransp)(strTrans.strTranspVeiculo.sUF)
                                 End If
 
                                 ' At most one volume is sent, and only when its quantity is above

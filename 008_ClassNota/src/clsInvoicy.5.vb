@@ -248,7 +248,8 @@ Partial Public Class clsInvoicy
             'START
             oAguarde.Display("Iniciando Serviço (" & _sDscInt & ")")
             If WS.IniciarWS(oAguarde) Then
-                bRet = XMLCCe(oAguarde, strEnvio, strRetorno)
+                ' Without the event made by its caller, the operator gives it on the events screen.
+                bRet = If(strEnvio.oEnvio Is Nothing, IniciarEventos(oAguarde, strEnvio, strRetorno), XMLCCe(oAguarde, strEnvio, strRetorno))
             Else
                 strRetorno.Status = "-777"
                 strRetorno.Msg = "Erro [IniciarWC]"

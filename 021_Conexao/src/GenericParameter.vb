@@ -9,7 +9,8 @@ Public Class GenericParameter
     Public Sub AddWithValue(ByVal ParamName As String, ByVal ParamValue As Object)
 
         ListOfParameters.Add(ParamName)
-        ListOfValues.Add(ParamValue)
+        ' A value never set (Nothing) goes to the database as NULL, as SqlClient does not send Nothing.
+        ListOfValues.Add(If(ParamValue, DBNull.Value))
 
 
     End Sub

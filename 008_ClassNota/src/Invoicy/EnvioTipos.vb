@@ -155,189 +155,189 @@ Namespace Invoicy
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeCUF
-        <XmlEnum("11")> Item11
-        <XmlEnum("12")> Item12
-        <XmlEnum("13")> Item13
-        <XmlEnum("14")> Item14
-        <XmlEnum("15")> Item15
-        <XmlEnum("16")> Item16
-        <XmlEnum("17")> Item17
-        <XmlEnum("21")> Item21
-        <XmlEnum("22")> Item22
-        <XmlEnum("23")> Item23
-        <XmlEnum("24")> Item24
-        <XmlEnum("25")> Item25
-        <XmlEnum("26")> Item26
-        <XmlEnum("27")> Item27
-        <XmlEnum("28")> Item28
-        <XmlEnum("29")> Item29
-        <XmlEnum("31")> Item31
-        <XmlEnum("32")> Item32
-        <XmlEnum("33")> Item33
-        <XmlEnum("35")> Item35
-        <XmlEnum("41")> Item41
-        <XmlEnum("42")> Item42
-        <XmlEnum("43")> Item43
-        <XmlEnum("50")> Item50
-        <XmlEnum("51")> Item51
-        <XmlEnum("52")> Item52
-        <XmlEnum("53")> Item53
+        <XmlEnum("11")> Item11 = 11
+        <XmlEnum("12")> Item12 = 12
+        <XmlEnum("13")> Item13 = 13
+        <XmlEnum("14")> Item14 = 14
+        <XmlEnum("15")> Item15 = 15
+        <XmlEnum("16")> Item16 = 16
+        <XmlEnum("17")> Item17 = 17
+        <XmlEnum("21")> Item21 = 21
+        <XmlEnum("22")> Item22 = 22
+        <XmlEnum("23")> Item23 = 23
+        <XmlEnum("24")> Item24 = 24
+        <XmlEnum("25")> Item25 = 25
+        <XmlEnum("26")> Item26 = 26
+        <XmlEnum("27")> Item27 = 27
+        <XmlEnum("28")> Item28 = 28
+        <XmlEnum("29")> Item29 = 29
+        <XmlEnum("31")> Item31 = 31
+        <XmlEnum("32")> Item32 = 32
+        <XmlEnum("33")> Item33 = 33
+        <XmlEnum("35")> Item35 = 35
+        <XmlEnum("41")> Item41 = 41
+        <XmlEnum("42")> Item42 = 42
+        <XmlEnum("43")> Item43 = 43
+        <XmlEnum("50")> Item50 = 50
+        <XmlEnum("51")> Item51 = 51
+        <XmlEnum("52")> Item52 = 52
+        <XmlEnum("53")> Item53 = 53
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeMod
-        <XmlEnum("55")> Item55
-        <XmlEnum("65")> Item65
+        <XmlEnum("55")> Item55 = 55
+        <XmlEnum("65")> Item65 = 65
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeTpNf
-        <XmlEnum("0")> Entrada
-        <XmlEnum("1")> Saida
+        <XmlEnum("0")> Entrada = 0
+        <XmlEnum("1")> Saida = 1
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeIdDest
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeIndFinal
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeIndPres
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("9")> Item9
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("9")> Item9 = 9
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeIndIntermed
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeTpImp
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeTpEmis
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
-        <XmlEnum("7")> Item7
-        <XmlEnum("9")> Item9
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
+        <XmlEnum("7")> Item7 = 7
+        <XmlEnum("9")> Item9 = 9
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeTpAmb
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeFinNFe
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioEmitCRT
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDestIndIEDest
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("9")> Item9
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("9")> Item9 = 9
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioTranspModFrete
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("9")> Item9
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("9")> Item9 = 9
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioPagItemTPag
-        <XmlEnum("01")> Item01
-        <XmlEnum("02")> Item02
-        <XmlEnum("03")> Item03
-        <XmlEnum("04")> Item04
-        <XmlEnum("05")> Item05
-        <XmlEnum("10")> Item10
-        <XmlEnum("11")> Item11
-        <XmlEnum("12")> Item12
-        <XmlEnum("13")> Item13
-        <XmlEnum("15")> Item15
-        <XmlEnum("16")> Item16
-        <XmlEnum("17")> Item17
-        <XmlEnum("18")> Item18
-        <XmlEnum("19")> Item19
-        <XmlEnum("20")> Item20
-        <XmlEnum("90")> Item90
-        <XmlEnum("99")> Item99
+        <XmlEnum("01")> Item01 = 1
+        <XmlEnum("02")> Item02 = 2
+        <XmlEnum("03")> Item03 = 3
+        <XmlEnum("04")> Item04 = 4
+        <XmlEnum("05")> Item05 = 5
+        <XmlEnum("10")> Item10 = 10
+        <XmlEnum("11")> Item11 = 11
+        <XmlEnum("12")> Item12 = 12
+        <XmlEnum("13")> Item13 = 13
+        <XmlEnum("15")> Item15 = 15
+        <XmlEnum("16")> Item16 = 16
+        <XmlEnum("17")> Item17 = 17
+        <XmlEnum("18")> Item18 = 18
+        <XmlEnum("19")> Item19 = 19
+        <XmlEnum("20")> Item20 = 20
+        <XmlEnum("90")> Item90 = 90
+        <XmlEnum("99")> Item99 = 99
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioPagItemIndPag_pag
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioPagItemCardTBand
-        <XmlEnum("01")> Item01
-        <XmlEnum("02")> Item02
-        <XmlEnum("03")> Item03
-        <XmlEnum("04")> Item04
-        <XmlEnum("05")> Item05
-        <XmlEnum("06")> Item06
-        <XmlEnum("07")> Item07
-        <XmlEnum("08")> Item08
-        <XmlEnum("09")> Item09
-        <XmlEnum("99")> Item99
+        <XmlEnum("01")> Item01 = 1
+        <XmlEnum("02")> Item02 = 2
+        <XmlEnum("03")> Item03 = 3
+        <XmlEnum("04")> Item04 = 4
+        <XmlEnum("05")> Item05 = 5
+        <XmlEnum("06")> Item06 = 6
+        <XmlEnum("07")> Item07 = 7
+        <XmlEnum("08")> Item08 = 8
+        <XmlEnum("09")> Item09 = 9
+        <XmlEnum("99")> Item99 = 99
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemProdDProd
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemProdIndTot
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -348,56 +348,56 @@ Namespace Invoicy
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemProdNTipoItem
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioTotalISSQNtotCRegTrib
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeNFRefItemMod_refNFE
-        <XmlEnum("01")> Item01
-        <XmlEnum("02")> Item02
+        <XmlEnum("01")> Item01 = 1
+        <XmlEnum("02")> Item02 = 2
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioIdeNFRefItemCUF_refNFE
-        <XmlEnum("11")> Item11
-        <XmlEnum("12")> Item12
-        <XmlEnum("13")> Item13
-        <XmlEnum("14")> Item14
-        <XmlEnum("15")> Item15
-        <XmlEnum("16")> Item16
-        <XmlEnum("17")> Item17
-        <XmlEnum("21")> Item21
-        <XmlEnum("22")> Item22
-        <XmlEnum("23")> Item23
-        <XmlEnum("24")> Item24
-        <XmlEnum("25")> Item25
-        <XmlEnum("26")> Item26
-        <XmlEnum("27")> Item27
-        <XmlEnum("28")> Item28
-        <XmlEnum("29")> Item29
-        <XmlEnum("31")> Item31
-        <XmlEnum("32")> Item32
-        <XmlEnum("33")> Item33
-        <XmlEnum("35")> Item35
-        <XmlEnum("41")> Item41
-        <XmlEnum("42")> Item42
-        <XmlEnum("43")> Item43
-        <XmlEnum("50")> Item50
-        <XmlEnum("51")> Item51
-        <XmlEnum("52")> Item52
-        <XmlEnum("53")> Item53
+        <XmlEnum("11")> Item11 = 11
+        <XmlEnum("12")> Item12 = 12
+        <XmlEnum("13")> Item13 = 13
+        <XmlEnum("14")> Item14 = 14
+        <XmlEnum("15")> Item15 = 15
+        <XmlEnum("16")> Item16 = 16
+        <XmlEnum("17")> Item17 = 17
+        <XmlEnum("21")> Item21 = 21
+        <XmlEnum("22")> Item22 = 22
+        <XmlEnum("23")> Item23 = 23
+        <XmlEnum("24")> Item24 = 24
+        <XmlEnum("25")> Item25 = 25
+        <XmlEnum("26")> Item26 = 26
+        <XmlEnum("27")> Item27 = 27
+        <XmlEnum("28")> Item28 = 28
+        <XmlEnum("29")> Item29 = 29
+        <XmlEnum("31")> Item31 = 31
+        <XmlEnum("32")> Item32 = 32
+        <XmlEnum("33")> Item33 = 33
+        <XmlEnum("35")> Item35 = 35
+        <XmlEnum("41")> Item41 = 41
+        <XmlEnum("42")> Item42 = 42
+        <XmlEnum("43")> Item43 = 43
+        <XmlEnum("50")> Item50 = 50
+        <XmlEnum("51")> Item51 = 51
+        <XmlEnum("52")> Item52 = 52
+        <XmlEnum("53")> Item53 = 53
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -409,50 +409,50 @@ Namespace Invoicy
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemProdDetDIItemTpViaTransp
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
-        <XmlEnum("7")> Item7
-        <XmlEnum("8")> Item8
-        <XmlEnum("9")> Item9
-        <XmlEnum("10")> Item10
-        <XmlEnum("11")> Item11
-        <XmlEnum("12")> Item12
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
+        <XmlEnum("7")> Item7 = 7
+        <XmlEnum("8")> Item8 = 8
+        <XmlEnum("9")> Item9 = 9
+        <XmlEnum("10")> Item10 = 10
+        <XmlEnum("11")> Item11 = 11
+        <XmlEnum("12")> Item12 = 12
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemProdDetDIItemTpIntermedio
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemProdVeicProdTpOp
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemProdVeicProdCondVeic
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemProdVeicProdTpRest
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("9")> Item9
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("9")> Item9 = 9
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -463,8 +463,8 @@ Namespace Invoicy
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemProdArmaArmaItemTpArma
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -857,29 +857,29 @@ Namespace Invoicy
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioTranspRetTranspCFOP_transp
-        <XmlEnum("5351")> Item5351
-        <XmlEnum("5352")> Item5352
-        <XmlEnum("5353")> Item5353
-        <XmlEnum("5354")> Item5354
-        <XmlEnum("5355")> Item5355
-        <XmlEnum("5356")> Item5356
-        <XmlEnum("5357")> Item5357
-        <XmlEnum("5359")> Item5359
-        <XmlEnum("5360")> Item5360
-        <XmlEnum("5931")> Item5931
-        <XmlEnum("5932")> Item5932
-        <XmlEnum("6351")> Item6351
-        <XmlEnum("6352")> Item6352
-        <XmlEnum("6353")> Item6353
-        <XmlEnum("6354")> Item6354
-        <XmlEnum("6355")> Item6355
-        <XmlEnum("6356")> Item6356
-        <XmlEnum("6357")> Item6357
-        <XmlEnum("6359")> Item6359
-        <XmlEnum("6360")> Item6360
-        <XmlEnum("6931")> Item6931
-        <XmlEnum("6932")> Item6932
-        <XmlEnum("7358")> Item7358
+        <XmlEnum("5351")> Item5351 = 5351
+        <XmlEnum("5352")> Item5352 = 5352
+        <XmlEnum("5353")> Item5353 = 5353
+        <XmlEnum("5354")> Item5354 = 5354
+        <XmlEnum("5355")> Item5355 = 5355
+        <XmlEnum("5356")> Item5356 = 5356
+        <XmlEnum("5357")> Item5357 = 5357
+        <XmlEnum("5359")> Item5359 = 5359
+        <XmlEnum("5360")> Item5360 = 5360
+        <XmlEnum("5931")> Item5931 = 5931
+        <XmlEnum("5932")> Item5932 = 5932
+        <XmlEnum("6351")> Item6351 = 6351
+        <XmlEnum("6352")> Item6352 = 6352
+        <XmlEnum("6353")> Item6353 = 6353
+        <XmlEnum("6354")> Item6354 = 6354
+        <XmlEnum("6355")> Item6355 = 6355
+        <XmlEnum("6356")> Item6356 = 6356
+        <XmlEnum("6357")> Item6357 = 6357
+        <XmlEnum("6359")> Item6359 = 6359
+        <XmlEnum("6360")> Item6360 = 6360
+        <XmlEnum("6931")> Item6931 = 6931
+        <XmlEnum("6932")> Item6932 = 6932
+        <XmlEnum("7358")> Item7358 = 7358
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -912,155 +912,155 @@ Namespace Invoicy
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemImpostoICMSCST
-        <XmlEnum("00")> Item00
-        <XmlEnum("10")> Item10
-        <XmlEnum("20")> Item20
-        <XmlEnum("30")> Item30
-        <XmlEnum("40")> Item40
-        <XmlEnum("41")> Item41
-        <XmlEnum("50")> Item50
-        <XmlEnum("51")> Item51
-        <XmlEnum("60")> Item60
-        <XmlEnum("70")> Item70
-        <XmlEnum("90")> Item90
-        <XmlEnum("101")> Item101
-        <XmlEnum("102")> Item102
-        <XmlEnum("103")> Item103
-        <XmlEnum("201")> Item201
-        <XmlEnum("202")> Item202
-        <XmlEnum("203")> Item203
-        <XmlEnum("300")> Item300
-        <XmlEnum("400")> Item400
-        <XmlEnum("500")> Item500
-        <XmlEnum("900")> Item900
+        <XmlEnum("00")> Item00 = 0
+        <XmlEnum("10")> Item10 = 10
+        <XmlEnum("20")> Item20 = 20
+        <XmlEnum("30")> Item30 = 30
+        <XmlEnum("40")> Item40 = 40
+        <XmlEnum("41")> Item41 = 41
+        <XmlEnum("50")> Item50 = 50
+        <XmlEnum("51")> Item51 = 51
+        <XmlEnum("60")> Item60 = 60
+        <XmlEnum("70")> Item70 = 70
+        <XmlEnum("90")> Item90 = 90
+        <XmlEnum("101")> Item101 = 101
+        <XmlEnum("102")> Item102 = 102
+        <XmlEnum("103")> Item103 = 103
+        <XmlEnum("201")> Item201 = 201
+        <XmlEnum("202")> Item202 = 202
+        <XmlEnum("203")> Item203 = 203
+        <XmlEnum("300")> Item300 = 300
+        <XmlEnum("400")> Item400 = 400
+        <XmlEnum("500")> Item500 = 500
+        <XmlEnum("900")> Item900 = 900
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemImpostoICMSModBC
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemImpostoICMSModBCST
-        <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
+        <XmlEnum("0")> Item0 = 0
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("2")> Item2 = 2
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemImpostoICMSMotDesICMS
-        <XmlEnum("1")> Item1
-        <XmlEnum("3")> Item3
-        <XmlEnum("4")> Item4
-        <XmlEnum("5")> Item5
-        <XmlEnum("6")> Item6
-        <XmlEnum("7")> Item7
-        <XmlEnum("8")> Item8
-        <XmlEnum("9")> Item9
-        <XmlEnum("10")> Item10
-        <XmlEnum("11")> Item11
-        <XmlEnum("12")> Item12
-        <XmlEnum("16")> Item16
-        <XmlEnum("90")> Item90
+        <XmlEnum("1")> Item1 = 1
+        <XmlEnum("3")> Item3 = 3
+        <XmlEnum("4")> Item4 = 4
+        <XmlEnum("5")> Item5 = 5
+        <XmlEnum("6")> Item6 = 6
+        <XmlEnum("7")> Item7 = 7
+        <XmlEnum("8")> Item8 = 8
+        <XmlEnum("9")> Item9 = 9
+        <XmlEnum("10")> Item10 = 10
+        <XmlEnum("11")> Item11 = 11
+        <XmlEnum("12")> Item12 = 12
+        <XmlEnum("16")> Item16 = 16
+        <XmlEnum("90")> Item90 = 90
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemImpostoIPICSTIPICST_IPI
-        <XmlEnum("00")> Item00
-        <XmlEnum("01")> Item01
-        <XmlEnum("02")> Item02
-        <XmlEnum("03")> Item03
-        <XmlEnum("04")> Item04
-        <XmlEnum("05")> Item05
-        <XmlEnum("49")> Item49
-        <XmlEnum("50")> Item50
-        <XmlEnum("51")> Item51
-        <XmlEnum("52")> Item52
-        <XmlEnum("53")> Item53
-        <XmlEnum("54")> Item54
-        <XmlEnum("55")> Item55
-        <XmlEnum("99")> Item99
+        <XmlEnum("00")> Item00 = 0
+        <XmlEnum("01")> Item01 = 1
+        <XmlEnum("02")> Item02 = 2
+        <XmlEnum("03")> Item03 = 3
+        <XmlEnum("04")> Item04 = 4
+        <XmlEnum("05")> Item05 = 5
+        <XmlEnum("49")> Item49 = 49
+        <XmlEnum("50")> Item50 = 50
+        <XmlEnum("51")> Item51 = 51
+        <XmlEnum("52")> Item52 = 52
+        <XmlEnum("53")> Item53 = 53
+        <XmlEnum("54")> Item54 = 54
+        <XmlEnum("55")> Item55 = 55
+        <XmlEnum("99")> Item99 = 99
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemImpostoPISCST_pis
-        <XmlEnum("01")> Item01
-        <XmlEnum("02")> Item02
-        <XmlEnum("03")> Item03
-        <XmlEnum("04")> Item04
-        <XmlEnum("05")> Item05
-        <XmlEnum("06")> Item06
-        <XmlEnum("07")> Item07
-        <XmlEnum("08")> Item08
-        <XmlEnum("09")> Item09
-        <XmlEnum("49")> Item49
-        <XmlEnum("50")> Item50
-        <XmlEnum("51")> Item51
-        <XmlEnum("52")> Item52
-        <XmlEnum("53")> Item53
-        <XmlEnum("54")> Item54
-        <XmlEnum("55")> Item55
-        <XmlEnum("56")> Item56
-        <XmlEnum("60")> Item60
-        <XmlEnum("61")> Item61
-        <XmlEnum("62")> Item62
-        <XmlEnum("63")> Item63
-        <XmlEnum("64")> Item64
-        <XmlEnum("65")> Item65
-        <XmlEnum("66")> Item66
-        <XmlEnum("67")> Item67
-        <XmlEnum("70")> Item70
-        <XmlEnum("71")> Item71
-        <XmlEnum("72")> Item72
-        <XmlEnum("73")> Item73
-        <XmlEnum("74")> Item74
-        <XmlEnum("75")> Item75
-        <XmlEnum("98")> Item98
-        <XmlEnum("99")> Item99
+        <XmlEnum("01")> Item01 = 1
+        <XmlEnum("02")> Item02 = 2
+        <XmlEnum("03")> Item03 = 3
+        <XmlEnum("04")> Item04 = 4
+        <XmlEnum("05")> Item05 = 5
+        <XmlEnum("06")> Item06 = 6
+        <XmlEnum("07")> Item07 = 7
+        <XmlEnum("08")> Item08 = 8
+        <XmlEnum("09")> Item09 = 9
+        <XmlEnum("49")> Item49 = 49
+        <XmlEnum("50")> Item50 = 50
+        <XmlEnum("51")> Item51 = 51
+        <XmlEnum("52")> Item52 = 52
+        <XmlEnum("53")> Item53 = 53
+        <XmlEnum("54")> Item54 = 54
+        <XmlEnum("55")> Item55 = 55
+        <XmlEnum("56")> Item56 = 56
+        <XmlEnum("60")> Item60 = 60
+        <XmlEnum("61")> Item61 = 61
+        <XmlEnum("62")> Item62 = 62
+        <XmlEnum("63")> Item63 = 63
+        <XmlEnum("64")> Item64 = 64
+        <XmlEnum("65")> Item65 = 65
+        <XmlEnum("66")> Item66 = 66
+        <XmlEnum("67")> Item67 = 67
+        <XmlEnum("70")> Item70 = 70
+        <XmlEnum("71")> Item71 = 71
+        <XmlEnum("72")> Item72 = 72
+        <XmlEnum("73")> Item73 = 73
+        <XmlEnum("74")> Item74 = 74
+        <XmlEnum("75")> Item75 = 75
+        <XmlEnum("98")> Item98 = 98
+        <XmlEnum("99")> Item99 = 99
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Enum EnvioDetItemImpostoCOFINSCST_cofins
-        <XmlEnum("01")> Item01
-        <XmlEnum("02")> Item02
-        <XmlEnum("03")> Item03
-        <XmlEnum("04")> Item04
-        <XmlEnum("05")> Item05
-        <XmlEnum("06")> Item06
-        <XmlEnum("07")> Item07
-        <XmlEnum("08")> Item08
-        <XmlEnum("09")> Item09
-        <XmlEnum("49")> Item49
-        <XmlEnum("50")> Item50
-        <XmlEnum("51")> Item51
-        <XmlEnum("52")> Item52
-        <XmlEnum("53")> Item53
-        <XmlEnum("54")> Item54
-        <XmlEnum("55")> Item55
-        <XmlEnum("56")> Item56
-        <XmlEnum("60")> Item60
-        <XmlEnum("61")> Item61
-        <XmlEnum("62")> Item62
-        <XmlEnum("63")> Item63
-        <XmlEnum("64")> Item64
-        <XmlEnum("65")> Item65
-        <XmlEnum("66")> Item66
-        <XmlEnum("67")> Item67
-        <XmlEnum("70")> Item70
-        <XmlEnum("71")> Item71
-        <XmlEnum("72")> Item72
-        <XmlEnum("73")> Item73
-        <XmlEnum("74")> Item74
-        <XmlEnum("75")> Item75
-        <XmlEnum("98")> Item98
-        <XmlEnum("99")> Item99
+        <XmlEnum("01")> Item01 = 1
+        <XmlEnum("02")> Item02 = 2
+        <XmlEnum("03")> Item03 = 3
+        <XmlEnum("04")> Item04 = 4
+        <XmlEnum("05")> Item05 = 5
+        <XmlEnum("06")> Item06 = 6
+        <XmlEnum("07")> Item07 = 7
+        <XmlEnum("08")> Item08 = 8
+        <XmlEnum("09")> Item09 = 9
+        <XmlEnum("49")> Item49 = 49
+        <XmlEnum("50")> Item50 = 50
+        <XmlEnum("51")> Item51 = 51
+        <XmlEnum("52")> Item52 = 52
+        <XmlEnum("53")> Item53 = 53
+        <XmlEnum("54")> Item54 = 54
+        <XmlEnum("55")> Item55 = 55
+        <XmlEnum("56")> Item56 = 56
+        <XmlEnum("60")> Item60 = 60
+        <XmlEnum("61")> Item61 = 61
+        <XmlEnum("62")> Item62 = 62
+        <XmlEnum("63")> Item63 = 63
+        <XmlEnum("64")> Item64 = 64
+        <XmlEnum("65")> Item65 = 65
+        <XmlEnum("66")> Item66 = 66
+        <XmlEnum("67")> Item67 = 67
+        <XmlEnum("70")> Item70 = 70
+        <XmlEnum("71")> Item71 = 71
+        <XmlEnum("72")> Item72 = 72
+        <XmlEnum("73")> Item73 = 73
+        <XmlEnum("74")> Item74 = 74
+        <XmlEnum("75")> Item75 = 75
+        <XmlEnum("98")> Item98 = 98
+        <XmlEnum("99")> Item99 = 99
     End Enum
 End Namespace
 
