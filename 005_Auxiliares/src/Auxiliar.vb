@@ -58,6 +58,8 @@ Public Class Auxiliar
         BancoLocal = Local
         ExGestaoBDLocal = Local
         NaoDefinido = Local
+        ' The automatic purchase order reads its settings under this name.
+        Read = Local
         Principal = Local
         PadrãoSite = Local
         Nuvem = ShopDono

@@ -296,7 +296,7 @@ Partial Public Class FormCpa002
                     .Clear()
                     .AddWithValue("@NROPEDIDO", sNumeroPEDIDO)
                     .AddWithValue("@CODRELACIONA", _drFabricante("cod_fabricante"))
-                    .AddWithValue("@CODUSER", sUser)
+                    .AddWithValue("@CODUSER", ProPublicas.sUser)
                     .AddWithValue("@DTAEMISSAO", sData)
                     .AddWithValue("@DSCCABECARIO", "COMPRA")
                     ' The delivery date is always left null when the order is created.

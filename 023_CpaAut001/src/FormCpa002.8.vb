@@ -12,7 +12,7 @@ Partial Public Class FormCpa002
     Private Function InsertProdMult(ByVal sLoja As String) As Boolean
 
         Dim dtProduto As New DataTable
-        Dim sbSql As New Text.StringBuilder
+        Dim sbSql As New StringBuilder
 
         Try
             _oMsg = New Auxiliares.FrmShowAlert
@@ -186,7 +186,7 @@ Partial Public Class FormCpa002
                     Return False
                 End If
 
-                _oComando.CommandText = Almevik.StringConexao.Pedido(_drFabricante("COD_FABRICANTE"), "F", sUnif)
+                _oComando.CommandText = Almevik.StringConexao.Pedido(_drFabricante("COD_FABRICANTE"), "F", sUnif, String.Empty, False)
                 _oComando.CommandText &= " AND NRO_PEDIDO = @NROPEDIDO "
 
                 dt = New DataTable
@@ -300,7 +300,7 @@ Partial Public Class FormCpa002
 
             If _oAdo.GenericExecSqlNonQuery(_oComando) Then
 
-                _oComando.CommandText = Almevik.StringConexao.Trans
+                _oComando.CommandText = Almevik.StringConexao.Trans(True)
                 _oComando.CommandText = _oComando.CommandText.Replace(" ORDER BY DTA_PEDIDO ", "")
                 _oComando.CommandText &= " AND COD_LOJA_DESTINO =@CODLOJADESTINO"
                 _oComando.CommandText &= " AND  DTA_PEDIDO = @DTAPEDIDO"

@@ -45,7 +45,7 @@ Partial Public Class FormCpa002
 
                                 Preencher_Loja(False, sCodProduto, 0)
 
-                                Grid_Loja()
+                                Grid_Loja(True, False)
 
                             End If
 
@@ -89,7 +89,7 @@ Partial Public Class FormCpa002
                     VerificaPosicao(CStr(Me.ProdutosDataGridView.Rows(0).Cells("Posição").Value))
 
                     ' Grid_Loja runs again so the grid layout follows the sort.
-                    Grid_Loja()
+                    Grid_Loja(True, False)
 
                 End If
             Else
@@ -101,7 +101,7 @@ Partial Public Class FormCpa002
 
                         Me.ProdutosDataGridView.Sort(Me.ProdutosDataGridView.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
 
-                        Grid_Loja()
+                        Grid_Loja(True, False)
 
                     End If
                 End If

@@ -503,6 +503,8 @@ Public Class TEditData
         Data = DiaMesAno
         ' The product screen's validity date.
         Caracter = DiaMesAno
+        ' The purchase order's delivery date.
+        D = DiaMesAno
     End Enum
     Private _InputType As _ITipo
 
