@@ -86,7 +86,7 @@ Partial Public Class FormCpa002
                     Me.ProdutosDataGridView.Sort(Me.ProdutosDataGridView.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
 
                     Me.ProdutosDataGridView.CurrentCell = Me.ProdutosDataGridView.Rows(0).Cells(7)
-                    VerificaPosicao(CStr(Me.ProdutosDataGridView.Rows(0).Cells("Posição").Value))
+                    VerificaPosicao(CStr(Me.ProdutosDataGridView.Rows(0).Cells("CODIGO").Value))
 
                     ' Grid_Loja runs again so the grid layout follows the sort.
                     Grid_Loja(True, False)

@@ -1,0 +1,113 @@
+Imports Almevik
+Imports Sel001
+Imports Tests.P021Banco
+Imports Tests.P074
+Imports Xunit
+
+Namespace P023
+
+    ''' <summary>
+    ''' The automatic purchase order as 060's formCompras opens it (New CpaAut001.Automatica,
+    ''' Inicializa): the purchase selection, then the screen's suggestion from minimum stock, saved as an
+    ''' order to the supplier picked.
+    ''' </summary>
+    Public Class PedidoTests
+        Implements IClassFixture(Of StandIn)
+
+        Private Const Produto As String = "2300001"
+        Private ReadOnly oBanco As StandIn
+
+        Public Sub New(ByVal oFixture As StandIn)
+            oBanco = oFixture
+        End Sub
+
+        ''' <summary>Store 231 holds 2 units of the product, whose minimum stock is 10; supplier 2301 sells it.</summary>
+        Private Sub Abrir(ParamArray aPassos() As Roteiro.Passo)
+            ProPublicas.bMultiloja = False
+            ProPublicas.sUser = "00023"
+            Using oProg As New Programa(oBanco, "231")
+                oProg.Executar("DELETE FROM TB_PEDIDO_PRODUTO WHERE COD_PRODUTO = @PROD DELETE FROM TB_PEDIDO WHERE COD_LOJA = '231' " &
+                               "DELETE FROM TB_EMPRESAS WHERE COD_LOJA = '231' " &
+                               "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF, DTA_FATURAMENTO) VALUES ('231', 'CENTRO', 'M', 'SP', '20240320') " &
+                               "DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = '2301' " &
+                               "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('2301', 'FORNECEDOR CPA', 'FORNECEDOR CPA LTDA', 'A', 'F') " &
+                               "DELETE FROM TB_PRODUTO_FORNECEDOR WHERE COD_PRODUTO = @PROD INSERT INTO TB_PRODUTO_FORNECEDOR (COD_PRODUTO, COD_FABRICANTE, COD_LOJA, STATUS_PROFAB) VALUES (@PROD, '2301', '231', 'A') " &
+                               "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD " &
+                               "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_FABRICANTE) VALUES (@PROD, 'COMPRA PRODUTO', 'UN', '2301') " &
+                               "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_ESTOQUE_MINIMO, QTA_DEMANDA_CALCULADA, QTA_DEMANDA_INFORMADA, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO) " &
+                               "VALUES ('231', @PROD, 2, 10, 0, 0, 1, 5, 5, 9, 'A')",
+                               "@PROD", Produto)
+                Roteiro.Durante(Function()
+                                    Call New CpaAut001.Automatica().Inicializa(Nothing)
+                                    Return True
+                                End Function, aPassos)
+            End Using
+        End Sub
+
+        ''' <summary>The purchase selection: the product by its description.</summary>
+        Private Shared Function Selecao() As Roteiro.Passo
+            Return Roteiro.Na(Of FrmSel001)(Sub(f)
+                                                Roteiro.Controle(Of Control)(f, "DescricaodeTextBox").Text = "COMPRA PRODUTO"
+                                                Roteiro.Controle(Of Control)(f, "descricaoateTextBox").Text = "COMPRA PRODUTO"
+                                                Roteiro.Tecla(f, Keys.F12)
+                                            End Sub)
+        End Function
+
+        ''' <summary>
+        ''' A step on the order screen once its grid holds the suggestion. Mono's grid raises
+        ''' SelectionChanged inside Rows.Add before the row's values are set, so the screen's fill of its
+        ''' labels may fail as it opens (Shown then fills them from the row): the three steps answer that
+        ''' notice, act once, then pass on.
+        ''' </summary>
+        Private Shared Function Tela(ByVal acao As Action(Of Form)) As Roteiro.Passo()
+            Dim bFeito As Boolean = False
+            Dim oAviso As Roteiro.Passo = Roteiro.Aviso("Object reference not set to an instance of an object")
+            Return Enumerable.Range(0, 3).Select(
+                Function(i) New Roteiro.Passo With {
+                    .Quando = Function(f) bFeito OrElse oAviso.Quando(f) OrElse (TypeOf f Is CpaAut001.FormCpa002 AndAlso Grade(f).Rows.Count > 0),
+                    .Faz = Sub(f)
+                               If TypeOf f Is CpaAut001.FormCpa002 AndAlso Not bFeito Then
+                                   bFeito = True
+                                   acao(f)
+                               ElseIf Not bFeito Then
+                                   oAviso.Faz(f)
+                               End If
+                           End Sub}).ToArray
+        End Function
+
+        Private Shared Function Grade(ByVal oForm As Form) As DataGridView
+            Return Roteiro.Controle(Of DataGridView)(oForm, "ProdutosDataGridView")
+        End Function
+
+        <Fact>
+        Public Sub PedidoSugeridoPeloEstoqueMinimoEGravado()
+            Dim sSugestao As String = Nothing
+            Abrir({Selecao()}.Concat(Tela(Sub(f)
+                           With Grade(f).Rows(0)
+                               sSugestao = String.Join("|", .Cells("CODIGO").Value, CDbl(.Cells("COMPRA").Value))
+                           End With
+                           Roteiro.Tecla(f, Keys.F12)
+                       End Sub)).Concat({
+                  Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
+                                                          Roteiro.Controle(Of Control)(f, "TEditData").Text = "30/03/2024"
+                                                          Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                      End Sub),
+                  Roteiro.Na(Of FormCpa005)(Sub(f)
+                                                Dim oFab As Control = Roteiro.Controle(Of Control)(f, "FabricanteTextBox")
+                                                oFab.Text = "2301"
+                                                Roteiro.Tecla(oFab, Keys.Enter)
+                                            End Sub),
+                  Roteiro.Aviso("Pedido 1 Gerado !")}).ToArray)
+            Assert.Equal(Produto & "|8", sSugestao)
+            Using oProg As New Programa(oBanco, "231")
+                Dim dtPedido As DataTable = oProg.Executar("SELECT P.NRO_PEDIDO, P.COD_RELACIONA, P.DTA_PRAZO_ENTREGA, I.QTA_PEDIDA FROM TB_PEDIDO P " &
+                                                           "INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO WHERE P.COD_LOJA = '231' AND I.COD_PRODUTO = @PROD", "@PROD", Produto)
+                Assert.Equal(1, dtPedido.Rows.Count)
+                Assert.Equal("1|2301|8", String.Join("|", CStr(dtPedido.Rows(0)("NRO_PEDIDO")).Trim, dtPedido.Rows(0)("COD_RELACIONA"), CDbl(dtPedido.Rows(0)("QTA_PEDIDA"))))
+                Assert.Equal(New Date(2024, 3, 30), CDate(dtPedido.Rows(0)("DTA_PRAZO_ENTREGA")).Date)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
