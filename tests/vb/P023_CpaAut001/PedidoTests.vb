@@ -108,6 +108,28 @@ Namespace P023
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The delivery date is checked: an empty one is refused ("Data Inválida !"); the order left
+        ''' without a supplier is not written ("Selecione Fábricante !"), and the screen is abandoned.
+        ''' </summary>
+        <Fact>
+        Public Sub SemDataNemFornecedorNadaGrava()
+            Abrir({Selecao()}.Concat(Tela(Sub(f) Roteiro.Tecla(f, Keys.F12))).Concat({
+                  Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
+                                                          Roteiro.Controle(Of Control)(f, "TEditData").Text = String.Empty
+                                                          Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                      End Sub),
+                  Roteiro.Aviso("Data Inválida !"),
+                  Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f) Roteiro.Controle(Of Button)(f, "F9Button").PerformClick()),
+                  Roteiro.Na(Of FormCpa005)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                  Roteiro.Aviso("Selecione Fábricante !"),
+                  Roteiro.Na(Of CpaAut001.FormCpa002)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                  Roteiro.Aviso("Confirma Abandono da Manutenção de Pedido ?", "Yes")}).ToArray)
+            Using oProg As New Programa(oBanco, "231")
+                Assert.Equal(0, oProg.Executar("SELECT NRO_PEDIDO FROM TB_PEDIDO WHERE COD_LOJA = '231'").Rows.Count)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
