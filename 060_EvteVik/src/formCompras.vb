@@ -12,9 +12,6 @@ Public Class FormCompras
     ''' <summary>Written in formCompras.024.vb, which opens part 024's screen; the keys call it here too.</summary>
     Partial Private Sub ManutençãoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
-    ''' <summary>Written in formCompras.023.vb, which opens part 023's screen; the keys call it here too.</summary>
-    Partial Private Sub PedidoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-    End Sub
     ''' <summary>Written in formCompras.025.vb, which opens part 025's screen; the keys call it here too.</summary>
     Partial Private Sub RecepcaoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
@@ -102,6 +99,35 @@ Public Class FormCompras
 
         Catch oExcept As Exception
             MessageBox.Show(oExcept.Message, "Erro CondicaoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+
+            Visible = True
+        End Try
+
+    End Sub
+
+    Private Sub PedidoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PedidoButtonRedim.Click
+
+        Dim frmComTela As New CpaAut001.Automatica
+
+        Try
+
+            If Autoriza_Modulo_Funcao(460, sUser, sCodLoja, GenericConnection, False) = True Then
+
+                Tela(True, Me)
+                ' Orders and transfers are opened through Inicializa with this form rather than
+                ' ShowDialog.
+                frmComTela.Inicializa(Me)
+                Tela(False, Me)
+
+            Else
+                MessageBox.Show("Usuário Não Autorizado !",
+                                "Atenção",
+                                MessageBoxButtons.OK,
+                                MessageBoxIcon.Information)
+            End If
+
+        Catch oExcept As Exception
+            MessageBox.Show(oExcept.Message, "Erro PedidoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Visible = True
         End Try
