@@ -441,7 +441,7 @@ Public Class FormLogSql
                                 If _sVerSenha.ToUpper = "N" Then
                                     F12Button_Click(sender, New System.EventArgs)
                                 Else
-                                    SenhaTextBox.Select()
+                                    SenhaTextBox.Focus()
                                 End If
                             Else
                                 MessageBox.Show(Me, "Usuário Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -451,7 +451,7 @@ Public Class FormLogSql
                         Case "SenhaTextBox"
                             If Senha() Then
                                 If NovaTextBox.Enabled Then
-                                    NovaTextBox.Select()
+                                    NovaTextBox.Focus()
                                 Else
                                     F12Button_Click(sender, New System.EventArgs)
                                 End If
@@ -516,7 +516,7 @@ Public Class FormLogSql
                     Case "UsuarioTextBox"
                         If User() Then
                             SenhaTextBox.SelectAll()
-                            SenhaTextBox.Select()
+                            SenhaTextBox.Focus()
                         Else
                             MessageBox.Show(Me, "Usuário Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             UsuarioTextBox.Text = String.Empty
@@ -525,7 +525,7 @@ Public Class FormLogSql
                     Case "SenhaTextBox"
                         If Senha() Then
                             If NovaTextBox.Enabled Then
-                                NovaTextBox.Select()
+                                NovaTextBox.Focus()
                             Else
                                 F12Button_Click(sender, New System.EventArgs)
                             End If
