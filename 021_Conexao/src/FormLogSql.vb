@@ -441,7 +441,7 @@ Public Class FormLogSql
                                 If _sVerSenha.ToUpper = "N" Then
                                     F12Button_Click(sender, New System.EventArgs)
                                 Else
-                                    SenhaTextBox.Focus()
+                                    SenhaTextBox.Select()
                                 End If
                             Else
                                 MessageBox.Show(Me, "Usuário Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -451,7 +451,7 @@ Public Class FormLogSql
                         Case "SenhaTextBox"
                             If Senha() Then
                                 If NovaTextBox.Enabled Then
-                                    NovaTextBox.Focus()
+                                    NovaTextBox.Select()
                                 Else
                                     F12Button_Click(sender, New System.EventArgs)
                                 End If
