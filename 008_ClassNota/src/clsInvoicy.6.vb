@@ -463,7 +463,15 @@ Partial Public Class clsInvoicy
                     ' ''' forcando o TLS 1.2 
                     System.Net.ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
-                    oREspInvoicy = _ws.Execute(oEnvio)
+                    ' Mono's WCF client hands parts of its work back to the current synchronization
+                    ' context, which the screen's thread, blocked in this call, never runs.
+                    Dim oContexto As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+                    Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+                    Try
+                        oREspInvoicy = _ws.Execute(oEnvio)
+                    Finally
+                        Threading.SynchronizationContext.SetSynchronizationContext(oContexto)
+                    End Try
 
                 End If
 

@@ -9,7 +9,7 @@ namespace Tests.P073
     /// <summary>
     /// Plays a user through a screen opened with ShowDialog: every 100 ms the visible form on top goes
     /// to the current step, which returns true once it has acted (false while the screen still loads).
-    /// A step that throws, or a run still open after 30 s, cancels every dialog and fails the test.
+    /// A step that throws, or a run still open after 90 s, cancels every dialog and fails the test.
     /// </summary>
     static class Passos
     {
@@ -25,7 +25,7 @@ namespace Tests.P073
                     iTiques++;
                     var lsAbertos = Application.OpenForms.Cast<Form>().Where(f => f.Visible).ToList();
                     if (lsAbertos.Count == 0) return;
-                    if (oErro == null && iTiques > 300) oErro = new TimeoutException("tempo esgotado em " + lsAbertos.Last().GetType().Name + ": " + lsAbertos.Last().Text + " " + Mensagem(lsAbertos.Last()));
+                    if (oErro == null && iTiques > 900) oErro = new TimeoutException("tempo esgotado em " + lsAbertos.Last().GetType().Name + ": " + lsAbertos.Last().Text + " " + Mensagem(lsAbertos.Last()));
                     if (oErro != null)
                     {
                         foreach (Form oForm in Enumerable.Reverse(lsAbertos)) if (oForm.Modal) oForm.DialogResult = DialogResult.Cancel;

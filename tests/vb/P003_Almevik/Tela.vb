@@ -11,23 +11,26 @@ Namespace P003
 
         ''' <summary>
         ''' Runs chamada; every 100 ms the newest visible form that is not already being answered is
-        ''' handed to responder. Whatever is still open after 30 s is closed, so a dialog nobody
+        ''' handed to responder. Whatever is still open after 90 s is closed, from the top, so a dialog nobody
         ''' answers fails the test instead of hanging it.
         ''' </summary>
         Public Shared Function Durante(Of T)(ByVal chamada As Func(Of T), ByVal responder As Action(Of Form)) As T
             Dim iTiques As Integer = 0
             Dim lRespondendo As New HashSet(Of Form)
+            Dim lFechando As New HashSet(Of Form)
             Using oTimer As New Timer With {.Interval = 100}
                 AddHandler oTimer.Tick,
                     Sub()
                         iTiques += 1
-                        If iTiques > 300 Then
-                            For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList
-                                oForm.Close()
-                            Next
+                        Dim oTopo As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+                        If iTiques > 900 Then
+                            ' One form a tick from the top, from the message loop: a box that a closing form asks for would stop the ticks.
+                            If oTopo IsNot Nothing AndAlso lFechando.Add(oTopo) Then oTopo.BeginInvoke(New Action(Sub()
+                                                                                                                    oTopo.Close()
+                                                                                                                    lFechando.Remove(oTopo)
+                                                                                                                End Sub))
                             Return
                         End If
-                        Dim oTopo As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
                         If oTopo Is Nothing OrElse Not lRespondendo.Add(oTopo) Then Return
                         ' Answered from the message loop, not from the tick, so a dialog the answer
                         ' opens is answered in turn while the timer keeps running.

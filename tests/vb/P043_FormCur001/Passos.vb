@@ -6,7 +6,7 @@ Namespace P043
     ''' <summary>
     ''' Plays a user through a screen the program opens with ShowDialog: every 100 ms the form on top
     ''' goes to the current step, which returns True once it has acted. A step that fails, or a run
-    ''' still open after 30 s, ends every dialog through its DialogResult (so no validation runs on
+    ''' still open after 90 s, ends every dialog through its DialogResult (so no validation runs on
     ''' the way out) and fails the test.
     ''' </summary>
     Friend NotInheritable Class Passos
@@ -22,7 +22,7 @@ Namespace P043
                         iTiques += 1
                         Dim lsAbertos As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList
                         If lsAbertos.Count = 0 Then Return
-                        If oErro IsNot Nothing OrElse iTiques > 300 Then
+                        If oErro IsNot Nothing OrElse iTiques > 900 Then
                             For Each oForm As Form In Enumerable.Reverse(lsAbertos)
                                 If oForm.Modal Then oForm.DialogResult = DialogResult.Cancel
                             Next

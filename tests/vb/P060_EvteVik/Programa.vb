@@ -60,6 +60,7 @@ Namespace P060
             If TypeOf GenericCommand.GenericConnection Is Data.SqlClient.SqlConnection Then oSql.GenericDisconnect(GenericCommand.GenericConnection)
             drEmpresa = Nothing
             ProPublicas.sCodLoja = String.Empty
+            Util.oUsuarioLogado = New UsuarioLogado
             Environment.CurrentDirectory = sAnterior
             Threading.Thread.CurrentThread.CurrentCulture = oCultura
             Try

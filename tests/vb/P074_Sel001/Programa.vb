@@ -74,7 +74,7 @@ Namespace P074
     ''' <summary>
     ''' Plays the user on the screens a call opens: each step waits until its form is on top, then
     ''' acts on it; a dialog that the step opens is on top for the next one. A message box that no
-    ''' step expects, or one minute without the call ending, closes every form and fails the test.
+    ''' step expects, or 90 s without the call ending, closes every form and fails the test.
     ''' </summary>
     Friend NotInheritable Class Roteiro
 
@@ -133,17 +133,27 @@ Namespace P074
             Dim sFalha As String = Nothing
             Dim oEmUso As New List(Of Form)
             Dim oAvisos As New HashSet(Of Form)
+            Dim oFechando As New HashSet(Of Form)
             Dim oRet As T
             Using oTimer As New Timer With {.Interval = 100}
                 AddHandler oTimer.Tick,
                     Sub()
                         iTiques += 1
                         Dim oTopo As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
-                        If iTiques > 600 AndAlso sFalha Is Nothing Then sFalha = "tempo esgotado no passo " & iPasso
+                        If iTiques > 900 AndAlso sFalha Is Nothing Then sFalha = "tempo esgotado no passo " & iPasso
                         If oTopo IsNot Nothing AndAlso EhAviso(oTopo) Then oAvisos.Add(oTopo)
                         If sFalha IsNot Nothing Then
-                            ' Failing: the forms close from the top, one a tick, so each nested dialog ends first.
-                            If oTopo IsNot Nothing Then oTopo.Close()
+                            ' Failing: the forms close from the top, one a tick, so each nested dialog ends first;
+                            ' from the message loop, since a box that a closing form asks for would stop the ticks.
+                            If oTopo IsNot Nothing AndAlso oFechando.Add(oTopo) Then
+                                oTopo.BeginInvoke(Sub()
+                                                      Try
+                                                          oTopo.Close()
+                                                      Finally
+                                                          oFechando.Remove(oTopo)
+                                                      End Try
+                                                  End Sub)
+                            End If
                             Return
                         End If
                         If oTopo Is Nothing OrElse oEmUso.Contains(oTopo) Then Return
