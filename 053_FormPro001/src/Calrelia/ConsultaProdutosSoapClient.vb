@@ -46,7 +46,15 @@ Partial Public Class ConsultaProdutosSoapClient
     End Function
     
     Public Function MetodoConsultaProdutoXML(ByVal xml As String) As String Implements Global.FormPro001.Calrelia.ConsultaProdutosSoap.MetodoConsultaProdutoXML
-        Return MyBase.Channel.MetodoConsultaProdutoXML(xml)
+        ' Mono's WCF client hands parts of its work back to the current synchronization context,
+        ' which the screen's thread, blocked in this call, never runs.
+        Dim oContexto As System.Threading.SynchronizationContext = System.Threading.SynchronizationContext.Current
+        System.Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+        Try
+            Return MyBase.Channel.MetodoConsultaProdutoXML(xml)
+        Finally
+            System.Threading.SynchronizationContext.SetSynchronizationContext(oContexto)
+        End Try
     End Function
     
     Public Function EnviaRecebeDados(ByVal nomeServico As String, ByVal dados As String) As String Implements Global.FormPro001.Calrelia.ConsultaProdutosSoap.EnviaRecebeDados
