@@ -45,6 +45,13 @@ Namespace P060
             Abre(Of EvteVik.FormEstoque)("EstoqueButton", "ImprimeButtonRedim", Fechada(Of Estoque_Imprime.FrmEscolha)())
         End Sub
 
+        ''' <summary>Produtos, Cadastro: the products' register (053), which opens on its selection; leaving that closes it.</summary>
+        <Fact>
+        Public Sub ProdutoAbreOCadastro()
+            Abre(Of EvteVik.FormProduto)("ProdutoButton", "ProdutoButtonRedim",
+                 Pronta(Of Sel001.FrmSel001)(Sub(f) Passos.Tecla(f, Keys.F9)), Passos.Responde("Permitir Desconto na Venda ?", "No"))
+        End Sub
+
     End Class
 
 End Namespace
