@@ -52,6 +52,18 @@ Namespace P060
                  Pronta(Of Sel001.FrmSel001)(Sub(f) Passos.Tecla(f, Keys.F9)), Passos.Responde("Permitir Desconto na Venda ?", "No"))
         End Sub
 
+        ''' <summary>Produtos, Preço Comunicação: the price communication (050), which on a database with no supplier set up says so and closes.</summary>
+        <Fact>
+        Public Sub PrecoAbreAComunicacao()
+            Abre(Of EvteVik.FormProduto)("ProdutoButton", "PrecoButtonRedim", Passos.Responde("A Função Comunicação Não Está Configurada !", "OK"))
+        End Sub
+
+        ''' <summary>Produtos, Promoção: the promotions' screen (052).</summary>
+        <Fact>
+        Public Sub PromocaoAbreAPromocao()
+            Abre(Of EvteVik.FormProduto)("ProdutoButton", "PromocaoButtonRedim", Fechada(Of FormPrm001.FormPrm001)())
+        End Sub
+
     End Class
 
 End Namespace
