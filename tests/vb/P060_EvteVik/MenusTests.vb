@@ -64,6 +64,15 @@ Namespace P060
             Abre(Of EvteVik.FormProduto)("ProdutoButton", "PromocaoButtonRedim", Fechada(Of FormPrm001.FormPrm001)())
         End Sub
 
+        ''' <summary>Clientes, Cadastro: the customers' filter (002), confirmed with no filter, then the register (040) on its search, left with F9 and its question answered.</summary>
+        <Fact>
+        Public Sub ClienteAbreOCadastro()
+            Abre(Of EvteVik.FormCliente)("ClienteButton", "ClienteButtonRedim",
+                 Pronta(Of TorneRia.Formrelcli)(Sub(f) Passos.Clica(f, "F12Button")),
+                 Pronta(Of TorneRia.Formsl004)(Sub(f) Passos.Tecla(f, Keys.F9)),
+                 Pronta(Of Formcli001.FormCli001)(Sub(f) Passos.Clica(f, "F9Button")), Passos.Responde("Permite Desconto na Venda ?", "No"))
+        End Sub
+
     End Class
 
 End Namespace
