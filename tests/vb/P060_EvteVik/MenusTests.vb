@@ -73,6 +73,16 @@ Namespace P060
                  Pronta(Of Formcli001.FormCli001)(Sub(f) Passos.Clica(f, "F9Button")), Passos.Responde("Permite Desconto na Venda ?", "No"))
         End Sub
 
+        ''' <summary>Manutenção, Sistema, Configurar NFe: with the NF-e service active for the store, its settings screen (008).</summary>
+        <Fact>
+        Public Sub SistemaAbreAConfiguracaoNFe()
+            Executa("DELETE FROM TB_NFE_CAD WHERE COD_LOJA = '0001' INSERT INTO TB_NFE_CAD (COD_NFE, DSC_NFE, STATUS_NFE, DSC_DESCRICAO, DTA_ULT_ALTERACAO, COD_LOJA) VALUES ('I', 'Invoicy WS', 'A', '', GETDATE(), '0001')")
+            Abre(Of EvteVik.FormManutencao)("ConfiguracaoButton", "SistemaButtonRedim",
+                 Pronta(Of EvteVik.FormSistema)(Sub(f) f.BeginInvoke(New Action(Sub() GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Passos.Controle(Of LinkLabel)(f, "llblConfigurarNFe"), {New LinkLabelLinkClickedEventArgs(Nothing)})))),
+                 Pronta(Of ClassNota.FormConfigNFe)(Sub(f) Passos.Clica(f, "F9Button")),
+                 Fecha(Of EvteVik.FormSistema)())
+        End Sub
+
     End Class
 
 End Namespace
