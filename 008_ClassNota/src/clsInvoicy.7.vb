@@ -193,7 +193,7 @@ Partial Public Class clsInvoicy
         ''' <summary>
         ''' Updates strResposta ByRef when it accepts a result through the voiding path.
         ''' </summary>
-        Public Shared Function RetornoOk(ByRef strResposta As ClassPublicas.strResposta)
+        Public Shared Function RetornoOk(ByRef strResposta As ClassPublicas.strResposta) As Boolean
 
             Dim bRet As Boolean = False
             If Not String.IsNullOrEmpty(strResposta.CodigoInvoicy) Then

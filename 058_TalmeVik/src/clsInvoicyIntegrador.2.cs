@@ -141,7 +141,7 @@ partial class clsInvoicyIntegrador
 
                         bool bResult = false;
 
-                        bResult_Ret = clsInvoicy.Executar_FuncoesPadrao(formTela, clsEnum.ToDescriptionFromEnum(clsInvoicy.enumFuncoesPadroes.Substituicao), "1", ref pStruct, ref pRetorno);
+                        bResult_Ret = clsInvoicy.Executar_FuncoesPadrao(formTela, clsEnum.ToDescriptionFromEnum(clsInvoicy.enumFuncoesPadroes.EnviarNFe), "1", ref pStruct, ref pRetorno);
                         // Success needs both the call and a good status in the reply; the
                         // short-circuit skips RetornoOk when the call failed.
                         bResult_Ret = bResult_Ret && clsInvoicy.WS.RetornoOk(ref pRetorno);
@@ -275,7 +275,7 @@ partial class clsInvoicyIntegrador
 
                     SMessages oSms = new SMessages();
 
-                    bResult_Ret = clsInvoicy.Executar_ADM(formTela, clsEnum.ToDescriptionFromEnum(clsInvoicy.enum_ADM.NFeInutilizar), "1", ref pStruct, ref pRetorno);
+                    bResult_Ret = clsInvoicy.Executar_ADM(formTela, clsEnum.ToDescriptionFromEnum(clsInvoicy.enum_ADM.Inutilizacao), "1", ref pStruct, ref pRetorno);
                     bResult_Ret = bResult_Ret && clsInvoicy.WS.RetornoOk(ref pRetorno);
 
 

@@ -230,9 +230,9 @@ partial class clsInvoicyIntegrador
                             // left until it is reassigned.
                             sAux1 = (sAux2.Split('|')[1] ?? "").Trim();
                             if (sAux1.Count() <= 11)
-                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).emit.ItemElementName = ClassNota.Invoicy.ItemChoiceType.CPF;
+                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).emit.ItemElementName = ClassNota.Invoicy.ItemChoiceType.CPF_emit;
                             else
-                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).emit.ItemElementName = ClassNota.Invoicy.ItemChoiceType.CNPJ;
+                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).emit.ItemElementName = ClassNota.Invoicy.ItemChoiceType.CNPJ_emit;
 
                             ((ClassNota.Invoicy.Envio)strEnv.oEnvio).emit.Item = sAux1;
                             // An empty field 1 has length 0 and is sent as an empty CPF.
@@ -291,9 +291,9 @@ partial class clsInvoicyIntegrador
                         case "E03":
                             sAux1 = (sAux2.Split('|')[1] ?? "").Trim();
                             if (sAux1.Count() <= 11)
-                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).dest.ItemElementName = ClassNota.Invoicy.ItemChoiceType1.CPF;
+                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).dest.ItemElementName = ClassNota.Invoicy.ItemChoiceType1.CPF_dest;
                             else
-                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).dest.ItemElementName = ClassNota.Invoicy.ItemChoiceType1.CNPJ;
+                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).dest.ItemElementName = ClassNota.Invoicy.ItemChoiceType1.CNPJ_dest;
 
                             ((ClassNota.Invoicy.Envio)strEnv.oEnvio).dest.Item = sAux1;
 
@@ -1179,9 +1179,9 @@ partial class clsInvoicyIntegrador
                             // punctuation.
                             sAux1 = (sAux2.Split('|')[1] ?? "").Replace(".", "").Replace("-", "").Replace("/", "").Trim();
                             if (sAux1.Count() <= 11)
-                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).transp.transporta.ItemElementName = ClassNota.Invoicy.ItemChoiceType6.CPF;
+                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).transp.transporta.ItemElementName = ClassNota.Invoicy.ItemChoiceType6.CPF_transp;
                             else
-                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).transp.transporta.ItemElementName = ClassNota.Invoicy.ItemChoiceType6.CNPJ;
+                                ((ClassNota.Invoicy.Envio)strEnv.oEnvio).transp.transporta.ItemElementName = ClassNota.Invoicy.ItemChoiceType6.CNPJ_transp;
 
                             ((ClassNota.Invoicy.Envio)strEnv.oEnvio).transp.transporta.Item = sAux1;
 
@@ -1276,7 +1276,7 @@ partial class clsInvoicyIntegrador
                                 sAux1 = (sAux2.Split('|')[5] ?? "").Trim();
                                 // An empty or unknown card brand falls back to "99", so a brand
                                 // missing from the enum does not throw.
-                                if (sAux1 == string.Empty || !MyExtensions.ContainEnumFromXmlAttrName<ClassNota.Invoicy.EnvioPagItemCardTBand>(sAux1))
+                                if (sAux1 == string.Empty || !clsEnum.ContainsFromXmlAttrName<ClassNota.Invoicy.EnvioPagItemCardTBand>(sAux1))
                                     sAux1 = "99";
                                 _objDetPag[_objDetPag.Count() - 1].card.tBand = clsEnum.ToEnumFromXmlAttrName<ClassNota.Invoicy.EnvioPagItemCardTBand>(sAux1);
                                 _objDetPag[_objDetPag.Count() - 1].card.cAut = (sAux2.Split('|')[6] ?? "").Trim();
@@ -1353,11 +1353,11 @@ partial class clsInvoicyIntegrador
                             _objAutXML[_objAutXML.Count() - 1] = new ClassNota.Invoicy.EnvioAutXMLItem();
                             sAux1 = (sAux2.Split('|')[1] ?? "").Trim();
                             if (sAux1 != string.Empty)
-                                _objAutXML[_objAutXML.Count() - 1].ItemElementName = ClassNota.Invoicy.ItemChoiceType4.CNPJ;
+                                _objAutXML[_objAutXML.Count() - 1].ItemElementName = ClassNota.Invoicy.ItemChoiceType4.CNPJ_aut;
                             else
                             {
                                 sAux1 = (sAux2.Split('|')[2] ?? "").Trim();
-                                _objAutXML[_objAutXML.Count() - 1].ItemElementName = ClassNota.Invoicy.ItemChoiceType4.CPF;
+                                _objAutXML[_objAutXML.Count() - 1].ItemElementName = ClassNota.Invoicy.ItemChoiceType4.CPF_aut;
                             }
 
                             _objAutXML[_objAutXML.Count() - 1].Item = sAux1;
@@ -1395,7 +1395,7 @@ partial class clsInvoicyIntegrador
                     bPDFFound = false;
                     // Under the Invoicy integration the review screen is always shown, whatever
                     // the configuration says. This also overwrites the shared ttDAD setting.
-                    if (enumTpIntegracao == ClassNota.clsInvoicy.enumIntegracao.Invoicy)
+                    if (enumTpIntegracao == ClassNota.clsInvoicy.enumIntegracao.InvoicyWS)
                         ttDAD.sExibirDadosNFedeEnvio = "S";
 
                     // The review form gets the finished request object itself.
@@ -1407,7 +1407,7 @@ partial class clsInvoicyIntegrador
                         x._oXMLEnvio = (ClassNota.Invoicy.Envio)strEnv.oEnvio;
                         // The F9 button is turned off under the Invoicy integration and left on
                         // for the others.
-                        x.F9Button.Enabled = !(enumTpIntegracao == ClassNota.clsInvoicy.enumIntegracao.Invoicy);
+                        x.F9Button.Enabled = !(enumTpIntegracao == ClassNota.clsInvoicy.enumIntegracao.InvoicyWS);
                         // Closing the review in any way other than OK leaves bOkExecute false.
                         // Nothing is sent, and RespostaAC later reports the failure.
                         bOkExecute = (x.ShowDialog(formTela) == DialogResult.OK);
@@ -1418,7 +1418,7 @@ partial class clsInvoicyIntegrador
                     // The && short-circuits. A cancelled review skips the send, and a failed send
                     // skips the return check. strEnv and strReturn are passed by ref, so the send
                     // can fill both.
-                    bOkExecute = (bOkExecute && ClassNota.clsInvoicy.Executar_FuncoesPadrao(formTela, clsEnum.ToDescriptionFromEnum(ClassNota.clsInvoicy.enumFuncoesPadroes.NFeAutorizar), "1", ref strEnv, ref strReturn));
+                    bOkExecute = (bOkExecute && ClassNota.clsInvoicy.Executar_FuncoesPadrao(formTela, clsEnum.ToDescriptionFromEnum(ClassNota.clsInvoicy.enumFuncoesPadroes.EnviarNFe), "1", ref strEnv, ref strReturn));
                     // Even an accepted call counts as failed unless RetornoOk approves the
                     // returned data.
                     bOkExecute = (bOkExecute && ClassNota.clsInvoicy.WS.RetornoOk(ref strReturn));

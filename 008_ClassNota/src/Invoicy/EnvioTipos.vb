@@ -12,7 +12,16 @@ Namespace Invoicy
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Class EnvioDetItemImpostoCOFINS
         Public Property CST_cofins As EnvioDetItemImpostoCOFINSCST_cofins
+        Public Property vBC_cofins As Decimal
+        <XmlIgnore()> Public Property vBC_cofinsSpecified As Boolean
         Public Property pCOFINS As Decimal
+        <XmlIgnore()> Public Property pCOFINSSpecified As Boolean = True
+        Public Property qBCProd_cofins As Decimal
+        <XmlIgnore()> Public Property qBCProd_cofinsSpecified As Boolean
+        Public Property vAliqProd_cofins As Decimal
+        <XmlIgnore()> Public Property vAliqProd_cofinsSpecified As Boolean
+        Public Property vCOFINS As Decimal
+        <XmlIgnore()> Public Property vCOFINSSpecified As Boolean
     End Class
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -25,6 +34,7 @@ Namespace Invoicy
         Public Property IPIDevol As EnvioDetItemImpostoDevolIPIDevol
     End Class
 
+    ' The flags of the values this part always filled start True, so its notes keep them; 058 sets each from its value.
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Class EnvioDetItemImpostoICMS
         Public Property orig As String
@@ -32,26 +42,74 @@ Namespace Invoicy
         Public Property modBC As EnvioDetItemImpostoICMSModBC
         <XmlIgnore()> Public Property modBCSpecified As Boolean
         Public Property vBC As Decimal
+        <XmlIgnore()> Public Property vBCSpecified As Boolean = True
         Public Property pRedBC As Decimal
+        <XmlIgnore()> Public Property pRedBCSpecified As Boolean = True
         Public Property pICMS As Decimal
+        <XmlIgnore()> Public Property pICMSSpecified As Boolean = True
         Public Property vICMS_icms As Decimal
+        <XmlIgnore()> Public Property vICMS_icmsSpecified As Boolean = True
         Public Property pFCP As Decimal
+        <XmlIgnore()> Public Property pFCPSpecified As Boolean = True
         Public Property vFCP As Decimal
+        <XmlIgnore()> Public Property vFCPSpecified As Boolean = True
         Public Property modBCST As EnvioDetItemImpostoICMSModBCST
+        <XmlIgnore()> Public Property modBCSTSpecified As Boolean = True
         Public Property pMVAST As Decimal
+        <XmlIgnore()> Public Property pMVASTSpecified As Boolean = True
         Public Property pRedBCST As Decimal
+        <XmlIgnore()> Public Property pRedBCSTSpecified As Boolean = True
         Public Property vBCST As Decimal
+        <XmlIgnore()> Public Property vBCSTSpecified As Boolean = True
         Public Property pICMSST As Decimal
+        <XmlIgnore()> Public Property pICMSSTSpecified As Boolean = True
         Public Property vICMSST_icms As Decimal
+        <XmlIgnore()> Public Property vICMSST_icmsSpecified As Boolean = True
         Public Property vBCFCPST As Decimal
+        <XmlIgnore()> Public Property vBCFCPSTSpecified As Boolean = True
         Public Property pFCPST As Decimal
+        <XmlIgnore()> Public Property pFCPSTSpecified As Boolean = True
         Public Property vFCPST As Decimal
+        <XmlIgnore()> Public Property vFCPSTSpecified As Boolean = True
         Public Property vBCSTRet As Decimal
         Public Property vICMSDeson As Decimal
+        <XmlIgnore()> Public Property vICMSDesonSpecified As Boolean = True
         Public Property motDesICMS As EnvioDetItemImpostoICMSMotDesICMS
         <XmlIgnore()> Public Property motDesICMSSpecified As Boolean
         Public Property pCredSN As Decimal
+        <XmlIgnore()> Public Property pCredSNSpecified As Boolean = True
         Public Property vCredICMSSN As Decimal
+        <XmlIgnore()> Public Property vCredICMSSNSpecified As Boolean = True
+        Public Property vBCFCP As Decimal
+        <XmlIgnore()> Public Property vBCFCPSpecified As Boolean
+        Public Property vICMSOp As Decimal
+        <XmlIgnore()> Public Property vICMSOpSpecified As Boolean
+        Public Property pDif As Decimal
+        <XmlIgnore()> Public Property pDifSpecified As Boolean
+        Public Property vICMSDif As Decimal
+        <XmlIgnore()> Public Property vICMSDifSpecified As Boolean
+        Public Property pRedBCEfet As Decimal
+        <XmlIgnore()> Public Property pRedBCEfetSpecified As Boolean
+        Public Property vBCEfet As Decimal
+        <XmlIgnore()> Public Property vBCEfetSpecified As Boolean
+        Public Property pICMSEfet As Decimal
+        <XmlIgnore()> Public Property pICMSEfetSpecified As Boolean
+        Public Property vICMSEfet As Decimal
+        <XmlIgnore()> Public Property vICMSEfetSpecified As Boolean
+        Public Property vICMSSubstituto As Decimal
+        <XmlIgnore()> Public Property vICMSSubstitutoSpecified As Boolean
+        Public Property pST As Decimal
+        <XmlIgnore()> Public Property pSTSpecified As Boolean
+        Public Property vBCFCPSTRet As Decimal
+        <XmlIgnore()> Public Property vBCFCPSTRetSpecified As Boolean
+        Public Property pFCPSTRet As Decimal
+        <XmlIgnore()> Public Property pFCPSTRetSpecified As Boolean
+        Public Property vFCPSTRet As Decimal
+        <XmlIgnore()> Public Property vFCPSTRetSpecified As Boolean
+        Public Property pBCOp As Decimal
+        <XmlIgnore()> Public Property pBCOpSpecified As Boolean
+        Public Property GerarICMSST As EnvioDetItemImpostoICMSGerarICMSST
+        <XmlIgnore()> Public Property GerarICMSSTSpecified As Boolean
     End Class
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -64,6 +122,8 @@ Namespace Invoicy
         Public Property vFCPUFDest As Decimal
         Public Property vICMSUFDest As Decimal
         Public Property vICMSUFRemet As Decimal
+        Public Property vBCFCPUFDest As Decimal
+        <XmlIgnore()> Public Property vBCFCPUFDestSpecified As Boolean
     End Class
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -82,7 +142,16 @@ Namespace Invoicy
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Class EnvioDetItemImpostoPIS
         Public Property CST_pis As EnvioDetItemImpostoPISCST_pis
+        Public Property vBC_pis As Decimal
+        <XmlIgnore()> Public Property vBC_pisSpecified As Boolean
         Public Property pPIS As Decimal
+        <XmlIgnore()> Public Property pPISSpecified As Boolean = True
+        Public Property qBCprod_pis As Decimal
+        <XmlIgnore()> Public Property qBCprod_pisSpecified As Boolean
+        Public Property vAliqProd_pis As Decimal
+        <XmlIgnore()> Public Property vAliqProd_pisSpecified As Boolean
+        Public Property vPIS As Decimal
+        <XmlIgnore()> Public Property vPISSpecified As Boolean
     End Class
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -108,6 +177,7 @@ Namespace Invoicy
         Public Property qLote As Decimal
         <XmlElement(DataType:="date")> Public Property dFab As Date
         <XmlElement(DataType:="date")> Public Property dVal As Date
+        Public Property cAgreg As String
     End Class
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -133,6 +203,8 @@ Namespace Invoicy
 
     <Serializable(), XmlType(AnonymousType:=True)>
     Public Class EnvioInfIntermed
+        Public Property CNPJ_int As String
+        Public Property idCadIntTran As String
     End Class
 
     <Serializable(), XmlType(AnonymousType:=True)>
@@ -941,6 +1013,11 @@ Namespace Invoicy
         <XmlEnum("1")> Item1 = 1
         <XmlEnum("2")> Item2 = 2
         <XmlEnum("3")> Item3 = 3
+    End Enum
+
+    <Serializable(), XmlType(AnonymousType:=True)>
+    Public Enum EnvioDetItemImpostoICMSGerarICMSST
+        <XmlEnum("0")> _0 = 0
     End Enum
 
     <Serializable(), XmlType(AnonymousType:=True)>
