@@ -94,7 +94,7 @@ namespace Tests.P058
 
         /// <summary>
         /// Drops the export file (unless aLinhas is null), runs the window until the response file is written (answering the print
-        /// prompt with Cancelar) or 60 s pass, and returns the window's log.
+        /// prompt and the review with Cancelar) or 60 s pass, and returns the window's log.
         /// </summary>
         string Rodar(string sArquivo, string[] aLinhas, Func<bool> fPronto = null)
         {
@@ -112,7 +112,7 @@ namespace Tests.P058
                     DateTime dLimite = DateTime.Now.AddSeconds(60);
                     oTimer.Tick += (s, e) =>
                     {
-                        foreach (Form oAberto in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible && f.Text == "Atenção").ToList())
+                        foreach (Form oAberto in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible && (f.Text == "Atenção" || f is TelteVo.Forms.FormExibirDadosNFe)).ToList())
                         {
                             Button oCancelar = oAberto.Controls.Cast<Control>().SelectMany(c => c.Controls.OfType<Button>()).First(b => b.Text == "Cancelar");
                             oAberto.Text = "";
@@ -184,6 +184,17 @@ namespace Tests.P058
             Assert.True(aNfe[5] == "2" && aNfe[6] == "P", sLog + "\n" + string.Join("\n", aResposta));
             Assert.Equal("102", aNfe[7]);
             Assert.Equal("ERR||", aResposta.Last());
+        }
+
+        // The NF-e shown before it is sent (setting S) and the review cancelled: nothing is sent, the response gives "6|N".
+        [Fact]
+        public void RevisaoCancelada_NaoEnvia()
+        {
+            File.AppendAllText(Path.Combine(sPasta, "kprnfeintegrador.ini"), "Exibir Dados NFe de Envio=S\r\n");
+            Rodar("NFE000500.TXT", Nota("500"));
+            string[] aNfe = Campos(Resposta("NFE000500.TXT"), "NFE");
+            Assert.Equal(new[] { "", "0001", "000000000", "000", "6", "N" }, aNfe.Skip(1).Take(6));
+            Assert.False(Directory.Exists(sXml) && Directory.GetFiles(sXml).Any());
         }
 
         // A record shorter than its layout: nothing is sent, the response gives "6|N" and the error with the line.
