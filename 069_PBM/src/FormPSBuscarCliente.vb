@@ -81,11 +81,10 @@ Public Class FormPSBuscarCliente
                     oBeneficiario = clsElloMais.JSONBuscarCliente(_oAguarde, TextBoxBeneficiario.Text.Trim.ToUpper, 1, strMsgErro)
                     If oBeneficiario IsNot Nothing Then
                         If oBeneficiario.clientes IsNot Nothing AndAlso oBeneficiario.clientes.Count > 0 Then
-                            Dim x As New FormPSBuscarClienteExibir
+                            Dim x As New FormBuscarClienteExibir With {._oCLIENTES = oBeneficiario.clientes}
                             If x.ShowDialog(Me) = DialogResult.OK Then
-                                ' The plan is picked by position, so the dialog's combo must list
-                                ' entries in the same order as clientes.
-                                _oBeneficiario = oBeneficiario.clientes(x.ComboBoxPlanos.SelectedIndex)
+                                ' The customer is picked by position: the dialog's combo lists clientes in order.
+                                _oBeneficiario = oBeneficiario.clientes(x.ComboBoxConveniado.SelectedIndex)
                                 Beneficiario = True
                             Else
                                 oBeneficiario = Nothing

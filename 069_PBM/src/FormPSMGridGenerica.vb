@@ -192,7 +192,7 @@ Public Class FormPSMGridGenerica
                         dgvGrupos.Rows(_Index).Cells(7).Value = objAUX.FormatDec(CStr(_oAutorizacao.itens.Item(_Index).pmc), 2, True).Replace(".", ",")
                         dgvGrupos.Rows(_Index).Cells(8).Value = objAUX.FormatDec(CStr(_oAutorizacao.itens.Item(_Index).precoVenda), 2, True).Replace(".", ",")
                         dgvGrupos.Rows(_Index).Cells(9).Value = objAUX.FormatDec(CStr(_oAutorizacao.itens.Item(_Index).valorAPagarBeneficiario), 2, True).Replace(".", ",")
-                        dgvGrupos.Rows(_Index).Cells(10).Value = _oAutorizacao.mensagens
+                        dgvGrupos.Rows(_Index).Cells(10).Value = _oAutorizacao.mensagens?.mensagem
 
                     Next
 

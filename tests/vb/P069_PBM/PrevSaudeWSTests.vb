@@ -211,7 +211,7 @@ Namespace P069
         ''' <summary>
         ''' A sale is closed once; its items come back through the administrative function as 001
         ''' FormAdm runs it, never more than were sold, and not from an authorisation without a sale;
-        ''' the authorisation is shown with its items.
+        ''' the authorisation is shown with its items and the service's message.
         ''' </summary>
         <Fact>
         Public Sub VendaFechadaUmaVezEDevolvidaNoQueFoiVendido()
@@ -252,10 +252,11 @@ Namespace P069
                                  P043.Passos.Em(Of FormPSMGridGenerica)(Sub(f)
                                                                             Dim oGrid = P043.Passos.Controle(Of DataGridView)(f, "dgvGrupos")
                                                                             lsLinha.AddRange(oGrid.Rows(0).Cells.Cast(Of DataGridViewCell).Take(6).Select(Function(c) CStr(c.Value)))
+                                                                            lsLinha.Add(CStr(oGrid.Rows(0).Cells("mensagem").Value))
                                                                             P043.Passos.Clica(f, "F9Button")
                                                                         End Sub))
             Assert.True(oConsulta.bTrnOk, oConsulta.sMsg)
-            Assert.Equal({oAut.sNroAutorizacao, "MARIA DA SILVA", PrevSaudeWS.Coberto, "DIPIRONA 500MG", "2,00", "2,00"}, lsLinha)
+            Assert.Equal({oAut.sNroAutorizacao, "MARIA DA SILVA", PrevSaudeWS.Coberto, "DIPIRONA 500MG", "2,00", "2,00", "Autorização " & oAut.sNroAutorizacao & " CONFIRMADA"}, lsLinha)
         End Sub
 
     End Class
