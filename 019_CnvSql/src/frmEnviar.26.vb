@@ -62,7 +62,7 @@ Partial Public Class frmEnviar
                                     If _sqlAdapter.GenericReadSql(dtDados, oComando, "Nota", Nothing, False) AndAlso dtDados.Rows.Count = 0 Then
                                         spMovimento.AppendLine(ClassCommand.InserirNota(.strNota))
                                     End If
-                                    spMovimento.AppendLine(ClassCommand.InsertNota(.strNota))
+                                    spMovimento.AppendLine(CommandCnvsql.InsertNota(.strNota.sCOD_LOJA, .strNota.sCOD_RELACIONA, .strNota.sDTA_HRA_NOTA, .strNota.sNRO_CNPJ, .strNota.sNRO_NOTA, .strNota.sFLAG_RELACIONA))
                                     dtDados = New DataTable
                                     oComando.CommandText = ClassCommand.SelecionaVenda(.strVenda.sCOD_LOJA, .strVenda.sNRO_VENDA, .strVenda.sDTA_HRA_VENDA)
                                     If _sqlAdapter.GenericReadSql(dtDados, oComando, "Venda", Nothing, False) AndAlso dtDados.Rows.Count > 0 Then

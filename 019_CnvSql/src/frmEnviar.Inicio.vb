@@ -279,6 +279,45 @@ Partial Public Class frmEnviar
         End Try
     End Function
 
+    ''' <summary>
+    ''' Copies the product lines into TB_LINHA_PRODUTO, updating a line it already holds: tabdiv.dbf keeps
+    ''' them under the product's field name cd_linpr, as it keeps units under cd_unva.
+    ''' </summary>
+    Private Function Linha() As Boolean
+        Dim dtLinha As DataTable
+        Dim dtTem As DataTable
+        Try
+            MostrarNatela("Linha")
+            dtLinha = ClassDbf.BuscaTabdiv("cd_linpr", String.Empty)
+            For I As Integer = 0 To dtLinha.Rows.Count - 1
+                MostrarNatela("Linha", dtLinha.Rows.Count - 1, I)
+                Try
+                    dtTem = New DataTable
+                    oComando.CommandText = CommandCnvsql.SelectLinpr
+                    oComando.Parameters.Clear()
+                    oComando.Parameters.AddWithValue("@CODLINHAPRODUTO", Trim(dtLinha.Rows(I).Item("tp_tab")))
+                    If _sqlAdapter.GenericReadSql(dtTem, oComando, "Linha") AndAlso dtTem.Rows.Count > 0 Then
+                        oComando.CommandText = CommandCnvsql.UpdateLinpr
+                    Else
+                        oComando.CommandText = CommandCnvsql.InsertLinpr
+                    End If
+                    ' As for the MVA rates, the record's two auxiliary fields carry the line's discount rate and flag.
+                    With oComando.Parameters
+                        .AddWithValue("@DSCLINHAPRODUTO", Trim(dtLinha.Rows(I).Item("ds_tab")))
+                        .AddWithValue("@PERDESCONTO", Val(dtLinha.Rows(I).Item("cd_aux1")))
+                        .AddWithValue("@FLAGDESCONTO", Trim(dtLinha.Rows(I).Item("cd_aux2")))
+                    End With
+                    Linha = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
+                Catch ex As Exception
+                    Mensagem("LINHA -->" & vbNewLine & "Linha = " & Trim(dtLinha.Rows(I).Item("tp_tab")) & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+                End Try
+            Next
+        Catch ex As Exception
+            Mensagem("ERRO LINHA -->" & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+            Return False
+        End Try
+    End Function
+
 #Region "Etapas sem conversão nestes arquivos"
 
     ''' <summary>A step the list offers whose conversion no file of this part holds: the log says so and nothing is sent.</summary>
@@ -291,9 +330,6 @@ Partial Public Class frmEnviar
         Return EtapaAusente("Vendas")
     End Function
 
-    Private Function Linha() As Boolean
-        Return EtapaAusente("Linhas de Produtos")
-    End Function
 
     Private Function Gavetas() As Boolean
         Return EtapaAusente("Gavetas")

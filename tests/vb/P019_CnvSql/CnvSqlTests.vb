@@ -203,6 +203,20 @@ Namespace P019
         End Sub
 
         <Fact>
+        Public Sub LinhasDoTabdivEntramNaBaseEAsExistentesSaoAtualizadas()
+            Executa("DELETE FROM TB_LINHA_PRODUTO WHERE COD_LINHA_PRODUTO IN ('L1', 'L2', 'U1') " &
+                    "INSERT INTO TB_LINHA_PRODUTO (COD_LINHA_PRODUTO, DSC_LINHA_PRODUTO) VALUES ('L1', 'VELHA')")
+            ' tabdiv.dbf holds other tables too (here a unit), under another field name.
+            Dbf.Grava(Path.Combine(sDbf, "TABDIV.dbf"), {"CD_TAB,C,10", "TP_TAB,C,5", "DS_TAB,C,30", "CD_AUX1,C,10", "CD_AUX2,C,10"},
+                      {"cd_linpr", "L1", "GENERICOS", "12.5", "S"}, {"cd_linpr", "L2", "PERFUMARIA", "", "N"}, {"cd_unva", "U1", "CAIXA", "", ""})
+            Dim sLog As String = Converte({11})
+            Assert.False(sLog.Contains("LINHA"), sLog)
+            Dim dt = Le("SELECT COD_LINHA_PRODUTO, DSC_LINHA_PRODUTO, PER_DESCONTO, FLAG_DESCONTO FROM TB_LINHA_PRODUTO WHERE COD_LINHA_PRODUTO IN ('L1', 'L2', 'U1') ORDER BY COD_LINHA_PRODUTO")
+            Assert.Equal({"L1|GENERICOS|12,5|S", "L2|PERFUMARIA|0|N"},
+                         dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1) & "|" & CDec(r(2)).ToString("0.##") & "|" & r(3)).ToArray)
+        End Sub
+
+        <Fact>
         Public Sub TitulosDoDbfEntramNoFinanceiroEOJaGravadoSoMudaDeStatus()
             Executa("INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, COD_RELACIONADO, COD_LOJA, DTA_TITULO_FINANCEIRO, NRO_PARCELA_ATUAL, STS_TITULO_FINANCEIRO, VLR_TITULO) " &
                     "VALUES ('T1', 'C01', '0001', '20240301', 1, 'X', 99)")
