@@ -1,8 +1,5 @@
-Imports System.Configuration
 Imports System.Diagnostics
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Xml.Linq
 Imports Almevik
 Imports Tests.P021Banco
@@ -12,25 +9,20 @@ Imports Xunit
 Namespace P053
 
     ''' <summary>
-    ''' A product's tax data fetched from the Calrelia stand-in (stubs/Calrelia) when its EAN is typed
-    ''' in the register of a store whose fiscal source is the web service (FLG_FISCAL "I"). The stand-in
-    ''' runs on a free loopback port with a product list of its own; the program's configuration
-    ''' endpoint for Calrelia.ConsultaProdutosSoap points at it for the test and is taken back after.
+    ''' The Calrelia stand-in (stubs/Calrelia) with a product list of its own, started once for the tests
+    ''' on the port that the test program's configuration (tests/vb/App.config) gives the endpoint
+    ''' Calrelia.ConsultaProdutosSoap, as the program's own configuration points it at the service.
     ''' </summary>
-    Public Class CalreliaTests
-        Implements IClassFixture(Of StandIn), IDisposable
+    Public NotInheritable Class ServicoCalrelia
+        Implements IDisposable
 
-        Private Const Ean As String = "7891234567895"
-        Private Const Ncm As String = "33051000"
-        Private ReadOnly oBanco As StandIn
-        Private ReadOnly sLoja As String = "C" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
+        Public Const Porta As Integer = 18795
+        Public Const Ean As String = "7891234567895"
+        Public Const Ncm As String = "33051000"
         Private ReadOnly sPasta As String = Path.Combine(Path.GetTempPath(), "calrelia_" & Guid.NewGuid.ToString("N"))
-        Private ReadOnly sConfig As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
-        Private ReadOnly sConfigAnterior As String
         Private ReadOnly oProcesso As Process
 
-        Public Sub New(ByVal oFixture As StandIn)
-            oBanco = oFixture
+        Public Sub New()
             Directory.CreateDirectory(sPasta)
             Dim sDados As String = Path.Combine(sPasta, "calrelia.xml")
             Call New XElement("Calrelia", New XElement("Cliente", New XAttribute("CNPJ", "11222333000181")),
@@ -38,10 +30,6 @@ Namespace P053
                                            New XAttribute("CST", "000"), New XAttribute("simbPDV", "T"), New XAttribute("pICMSPDV", "18.00"),
                                            New XAttribute("CFOPVenda", "5102"), New XAttribute("pIPI", "0"),
                                            New XAttribute("CSTPISCOFINSEntrada", "50"), New XAttribute("CSTPISCOFINSSaida", "01"))).Save(sDados)
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
             Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
             Dim sDll As String = Nothing
             While sDir IsNot Nothing AndAlso sDll Is Nothing
@@ -49,40 +37,36 @@ Namespace P053
                 sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
             End While
             Assert.NotNull(sDll)
-            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & iPorta & " """ & sDados & """") With {
+            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & Porta & " """ & sDados & """") With {
                 .UseShellExecute = False, .RedirectStandardOutput = True})
             Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
-            ' The endpoint as the program's configuration carries it, in the running configuration file.
-            sConfigAnterior = File.ReadAllText(sConfig)
-            Dim oConfig As XDocument = XDocument.Parse(sConfigAnterior)
-            oConfig.Root.Elements("system.serviceModel").Remove()
-            oConfig.Root.Add(New XElement("system.serviceModel", New XElement("client",
-                             New XElement("endpoint", New XAttribute("address", "http://127.0.0.1:" & iPorta & "/ConsultaProdutos.asmx"),
-                                          New XAttribute("binding", "basicHttpBinding"), New XAttribute("contract", "Calrelia.ConsultaProdutosSoap"),
-                                          New XAttribute("name", "ConsultaProdutosSoap")))))
-            oConfig.Save(sConfig)
-            Recarregar()
-        End Sub
-
-        ''' <summary>
-        ''' The configuration read again from its file: RefreshSection, and on Mono, whose client
-        ''' configuration keeps the file it first read, that cache emptied.
-        ''' </summary>
-        Private Shared Sub Recarregar()
-            ConfigurationManager.RefreshSection("system.serviceModel/client")
-            Dim oSistema As Object = GetType(ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.GetValue(Nothing)
-            oSistema?.GetType.GetField("cfg", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.SetValue(oSistema, Nothing)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            File.WriteAllText(sConfig, sConfigAnterior)
-            Recarregar()
             Try
                 oProcesso.Kill()
                 oProcesso.WaitForExit(5000)
             Catch ex As InvalidOperationException
             End Try
             Directory.Delete(sPasta, True)
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    ''' A product's tax data fetched from the Calrelia stand-in when its EAN is typed in the register of
+    ''' a store whose fiscal source is the web service (FLG_FISCAL "I").
+    ''' </summary>
+    Public Class CalreliaTests
+        Implements IClassFixture(Of StandIn), IClassFixture(Of ServicoCalrelia)
+
+        Private Const Ean As String = ServicoCalrelia.Ean
+        Private Const Ncm As String = ServicoCalrelia.Ncm
+        Private ReadOnly oBanco As StandIn
+        Private ReadOnly sLoja As String = "C" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
+
+        Public Sub New(ByVal oFixture As StandIn, ByVal oServico As ServicoCalrelia)
+            oBanco = oFixture
         End Sub
 
         ''' <summary>
