@@ -797,8 +797,10 @@ Public Class FormInativa
             If ProdutoDataGridView.RowCount > 0 Then
                 Call Grid(iLinha)
                 ' Column 4 is the Sel checkbox. The current cell moves to it on the row Grid just
-                ' read.
-                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iLinha).Cells(4)
+                ' read; only when it is elsewhere, as Mono raises SelectionChanged again for the move.
+                If ProdutoDataGridView.CurrentCell IsNot ProdutoDataGridView.Rows(iLinha).Cells(4) Then
+                    ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iLinha).Cells(4)
+                End If
             End If
 
 

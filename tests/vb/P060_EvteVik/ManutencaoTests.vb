@@ -42,6 +42,34 @@ Namespace P060
             Abre("ConciliacaoButtonRedim", Fecha(Of EvteVik.FormAcerto)())
         End Sub
 
+        ''' <summary>
+        ''' Inativação: a product without stock that the selection picks comes listed and marked;
+        ''' F12 leaves it excluded from the store's stock.
+        ''' </summary>
+        <Fact>
+        Public Sub InativacaoExcluiOsProdutosMarcados()
+            Dim sProduto As String = "I60" & Guid.NewGuid.ToString("N").Substring(0, 9)
+            Executa("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO) VALUES (@PROD, 'INATIVO TESTE') " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('0001', @PROD, 0, 'A')", "@PROD", sProduto)
+            Try
+                Abre("InativaButtonRedim",
+                     Passos.Em(Of Sel001.FrmSel001)(Sub(f)
+                                                        Passos.Controle(Of Control)(f, "DescricaodeTextBox").Text = "INATIVO TESTE"
+                                                        Passos.Controle(Of Control)(f, "DiasNVdaTextBox").Text = "30"
+                                                        Passos.Controle(Of Control)(f, "DiasCpaTextBox").Text = "30"
+                                                        Passos.Tecla(f, Keys.F12)
+                                                    End Sub),
+                     Pronta(Of EvteVik.FormInativa)(Sub(oTela)
+                                                        Dim oGrade As DataGridView = Passos.Controle(Of DataGridView)(oTela, "ProdutoDataGridView")
+                                                        Assert.Equal({sProduto}, oGrade.Rows.Cast(Of DataGridViewRow).Select(Function(l) CStr(l.Cells(0).Value)))
+                                                        Passos.Clica(oTela, "F12Button")
+                                                    End Sub))
+                Assert.Equal("E", Ler("SELECT STATUS_PRODUTO FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '0001' AND COD_PRODUTO = '" & sProduto & "'").Rows(0)(0).ToString)
+            Finally
+                Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD", "@PROD", sProduto)
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
