@@ -208,7 +208,8 @@ Namespace P039
                                                           sRelatorio = P043.Passos.Controle(Of Control)(f, "TermoReportViewer").Controls.OfType(Of TextBox).First.Text
                                                           f.Close()
                                                       End Sub),
-                  P043.Passos.Em(Of FormRegInventario)(Sub(f) P043.Passos.Tecla(f, Keys.F9))}).ToArray)
+                  P043.Passos.Em(Of FormRegInventario)(Sub(f) P043.Passos.Tecla(f, Keys.F9)),
+                  P043.Passos.Em(Of FormCat001.FormCat001)(Sub(f) f.DialogResult = DialogResult.Cancel)}).ToArray)
 
             Assert.Contains(Produto, sRelatorio)
             Assert.Contains(Outro, sRelatorio)
@@ -284,7 +285,8 @@ Namespace P039
                                                           f.Close()
                                                       End Sub),
                   P043.Passos.Em(Of FormTermo)(Sub(f) P043.Passos.Tecla(f, Keys.F9)),
-                  P043.Passos.Em(Of FormRegInventario)(Sub(f) P043.Passos.Tecla(f, Keys.F9))}).ToArray)
+                  P043.Passos.Em(Of FormRegInventario)(Sub(f) P043.Passos.Tecla(f, Keys.F9)),
+                  P043.Passos.Em(Of FormCat001.FormCat001)(Sub(f) f.DialogResult = DialogResult.Cancel)}).ToArray)
 
             Assert.Contains("DROGARIA CENTRO LTDA", sRelatorio)
             Assert.Contains("11222333000181", sRelatorio)
