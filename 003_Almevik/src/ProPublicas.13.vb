@@ -525,6 +525,11 @@ Sai:
         Codigo = Apotheke
         Numerico = Apotheke
         CadSetor = Apotheke
+        ' The store synchroniser (077 OBDALIN) keeps its timer and closing settings as its own type, as 059 writes the closing date
+        ConfiguracaoInt = Obdalin
+        Data = Obdalin
+        cfgGeral = Apotheke
+        Registro = Apotheke
 
     End Enum
 

@@ -123,6 +123,9 @@ Public Class Auxiliar
         ' The settlement (072) reads its settings under these names.
         Geral = Local
         traz_setor = Local
+        ' The store synchroniser (077) reads its billing-date setting and runs the e-commerce worker on the store's database under these.
+        Cliente = Local
+        ECommerce_Local = Local
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>

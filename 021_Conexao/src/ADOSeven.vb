@@ -1522,7 +1522,7 @@ Public Class ADOSeven
     ''' <summary>
     ''' Emulador ADO 3.0 Para SQL SERVER
     ''' </summary>
-    Private Class SQL
+    Public Class SQL
 
 
         Private objStr As New Auxiliares.SStrings

@@ -695,6 +695,14 @@ Public Class ClassIntegracoes
         Cancelada = 900
         [Stop] = 995
         Stoped = 999
+        ' The names OBDALIN (077) gives the same states when it pauses, resumes and stops the thread.
+        AtZero = Start
+        ReviveuIntegracao = Started
+        JaSuspendeuIntegracao = Pausada
+        SolicitaSuspenderIntegracao = Pausar
+        SolicitaTerminarIntegracao = [Stop]
+        FimIntegracao = Stoped
+        InicioIntegracao = Stoped
     End Enum
 
     Public Enum enumIntegracao

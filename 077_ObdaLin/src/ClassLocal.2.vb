@@ -21,7 +21,7 @@ Partial Public Class ClassLocal
                 _oComandoIxrovel.Connection = _oConexaoIxrovel
                 _oComandoIxrovel.CommandText = CommandSql.UpdateCliente()
 
-                With _oComandoIxrovel.Parameters()
+                With _oComandoIxrovel.Parameters
                     .Clear()
                     .AddWithValue("@CODCLIENTE", strCliente.sCOD_CLIENTE)
                     .AddWithValue("@BAIRRO", strCliente.sBAIRRO)
@@ -162,7 +162,7 @@ Partial Public Class ClassLocal
 
                 _oComandoIxrovel.Connection = _oConexaoIxrovel
                 _oComandoIxrovel.CommandText = CommandSql.UpdateCodigoAlternativo()
-                With _oComandoIxrovel.Parameters()
+                With _oComandoIxrovel.Parameters
                     .Clear()
                     .AddWithValue("@CODPRODUTO", strAlter.sCOD_PRODUTO)
                     .AddWithValue("@CODALTERNATIVO", strAlter.sCOD_ALTERNATIVO)
@@ -255,7 +255,7 @@ Partial Public Class ClassLocal
 
                 _oComandoIxrovel.Connection = _oConexaoIxrovel
                 _oComandoIxrovel.CommandText = CommandSql.UpdateConsultaCheque()
-                With _oComandoIxrovel.Parameters()
+                With _oComandoIxrovel.Parameters
                     .Clear()
                     .AddWithValue("@CODCONSULTACHEQUE", strConsulta.sCOD_CONSULTA_CHEQUE)
                     .AddWithValue("@DSCCONSULTACHEQUE", IIf(strConsulta.sDSC_CONSULTA_CHEQUE <> String.Empty, strConsulta.sDSC_CONSULTA_CHEQUE, DBNull.Value))

@@ -474,7 +474,7 @@ Partial Public Class CommandSql
     ''' filter here, so matching rows are re-stamped on every call.
     ''' </summary>
     Public Shared Function Update_Deletado(ByVal sCodLoja As String, ByVal sDtDeletado As String, ByVal sFlgDeletado As String, _
-                                            ByVal sCodDeletado As String, ByVal sCodAuxiliar As String) As String
+                                            ByVal sCodDeletado As String, Optional ByVal sCodAuxiliar As String = "") As String
         Dim sReturn As String
         Try
             sCodLoja = Replace(sCodLoja, "'", "''")

@@ -438,4 +438,46 @@ Partial Public Class CommandSql
     End Function
 
 
+    ''' <summary>
+    ''' Upsert of one store's stock row from the online one. The values go as parameters of the local command
+    ''' (ClassLocal._oComandoIxrovel, which VerificaPrdEstoque runs); the stock quantity is written only with
+    ''' bGravaEst (rows under reconciliation), else the local count stays.
+    ''' </summary>
+    Public Shared Function UpdatePrdEstoque(ByVal strPrdEst As ClassEstrutura.TB_PRODUTO_ESTOQUE, ByVal bGravaEst As Boolean) As String
+        Dim aCampos As New List(Of KeyValuePair(Of String, Object))
+        Dim fTexto = Sub(sCampo As String, sValor As String) aCampos.Add(New KeyValuePair(Of String, Object)(sCampo, If(String.IsNullOrEmpty(sValor), DBNull.Value, CObj(sValor))))
+        Dim fNumero = Sub(sCampo As String, sValor As String) aCampos.Add(New KeyValuePair(Of String, Object)(sCampo, If(String.IsNullOrEmpty(sValor), DBNull.Value, CObj(CDec(sValor)))))
+        With strPrdEst
+            fTexto("COD_LOJA", .sCOD_LOJA) : fTexto("COD_LOTE", .sCOD_LOTE) : fTexto("COD_ENDERECO_PRODUTO", .sCOD_ENDERECO_PRODUTO)
+            fTexto("CURVA_ABCQ", .sCURVA_ABCQ) : fTexto("CURVA_ABCV", .sCURVA_ABCV) : fTexto("CURVA_RANKQ", .sCURVA_RANKQ) : fTexto("CURVA_RANKV", .sCURVA_RANKV)
+            fTexto("FLAG_KIT", .sFLAG_KIT) : fTexto("DTA_ATUAL", .sDTA_ATUAL) : fTexto("DTA_COMPRA", .sDTA_COMPRA) : fTexto("DTA_ALTERACAO_VALOR", .sDTA_ALTERACAO_VALOR)
+            fTexto("DTA_VALIDADE", .sDTA_VALIDADE) : fTexto("DTA_ESTOQUE_ZERADO", .sDTA_ESTOQUE_ZERADO) : fTexto("DTA_ULTIMA_COMPRA", .sDTA_ULTIMA_COMPRA)
+            fTexto("DTA_ULTIMA_ENTRADA", .sDTA_ULTIMA_ENTRADA) : fTexto("DTA_ULTIMA_VENDA", .sDTA_ULTIMA_VENDA) : fTexto("FLAG_CONTROLE", .sFLAG_CONTROLE)
+            fTexto("FLAG_ENDERECO", .sFLAG_ENDERECO) : fTexto("FLAG_ETIQUETA", .sFLAG_ETIQUETA) : fTexto("FLAG_MAXIMO", .sFLAG_MAXIMO) : fTexto("FLG_CONCILIACAO", .sFLG_CONCILIACAO)
+            fTexto("FLG_MARGEM", .sFLG_MARGEM) : fTexto("STATUS_PRODUTO", .sSTATUS_PRODUTO) : fTexto("FLAG_FIDELIDADE", .sFLAG_FIDELIDADE)
+            fNumero("PER_CONVERSOR", .dPER_CONVERSOR) : fNumero("QTA_EMBALAGEM", .dQTA_EMBALAGEM) : fNumero("DESCONTO_MAXIMO", .dDESCONTO_MAXIMO)
+            fNumero("PORCENTO_DESCONTO", .dPORCENTO_DESCONTO) : fNumero("QTA_DEMANDA_INFORMADA", .dQTA_DEMANDA_INFORMADA) : fNumero("QTA_DEMANDA_CALCULADA", .dQTA_DEMANDA_CALCULADA)
+            fNumero("QTA_EMPE", .dQTA_EMPE) : fNumero("QTA_ESTOQUE_MINIMO", .dQTA_ESTOQUE_MINIMO) : fNumero("QTA_FALTA", .dQTA_FALTA) : fNumero("QTA_PENDENTE", .dQTA_PENDENTE)
+            fNumero("VALOR_COMPRA", .dVALOR_COMPRA) : fNumero("VALOR_PMU", .dVALOR_PMU) : fNumero("VALOR_PRECO_ANTERIOR", .dVALOR_PRECO_ANTERIOR) : fNumero("VALOR_VENDA", .dVALOR_VENDA)
+            fNumero("VALOR_DESCONTO_1", .dVALOR_DESCONTO_1) : fNumero("PER_MARGEM", .dPER_MARGEM) : fNumero("VALOR_SUBSTITUICAO_RETIDA", .dVALOR_SUBSTITUICAO_RETIDA)
+            fNumero("VALOR_ICMS_SUBSTITUTO", .dVALOR_ICMS_SUBSTITUTO)
+            If bGravaEst Then fNumero("QTA_ESTOQUE", .dQTA_ESTOQUE)
+        End With
+
+        With ClassLocal._oComandoIxrovel.Parameters
+            .Clear()
+            .AddWithValue("@COD_PRODUTO", strPrdEst.sCOD_PRODUTO)
+            For Each oCampo In aCampos
+                .AddWithValue("@" & oCampo.Key, oCampo.Value)
+            Next
+        End With
+
+        Return " IF EXISTS(SELECT COD_PRODUTO FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @COD_PRODUTO AND COD_LOJA = @COD_LOJA)" & vbCrLf &
+               "     UPDATE TB_PRODUTO_ESTOQUE SET " & String.Join(", ", aCampos.Select(Function(o) o.Key & " = @" & o.Key)) & ", DTA_ULT_ALTERACAO = GETDATE()" & vbCrLf &
+               "      WHERE COD_PRODUTO = @COD_PRODUTO AND COD_LOJA = @COD_LOJA" & vbCrLf &
+               " ELSE" & vbCrLf &
+               "     INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, " & String.Join(", ", aCampos.Select(Function(o) o.Key)) & ", DTA_ULT_ALTERACAO)" & vbCrLf &
+               "     VALUES (@COD_PRODUTO, " & String.Join(", ", aCampos.Select(Function(o) "@" & o.Key)) & ", GETDATE())" & vbCrLf
+    End Function
+
 End Class

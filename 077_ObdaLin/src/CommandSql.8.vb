@@ -260,14 +260,14 @@ TB_ECOMMERCE_CONFIG
             dqtde = Val(objSTR.RetString(sLinha, "|", 2).ToString.Replace(".", "")) / 1000
             sTipo = objSTR.RetString(sLinha, "|", 3)
             sDtaFaturamento = String.Empty
-            Configuracao(Nothing, "Data Atual", "Faturamento", sDtaFaturamento, ConfiguracaoEnum.Data, String.Empty, sCodLoja, Auxiliares.Auxiliar.TipoConexao.Cliente, "RW")
+            Almevik.ProPublicas.Configuracao(Nothing, "Data Atual", "Faturamento", sDtaFaturamento, ConfiguracaoEnum.Data, String.Empty, sCodLoja, Auxiliares.Auxiliar.TipoConexao.Cliente, "RW")
 
             ' When the store's DTA_FATURAMENTO differs from the stored "Data Atual"/"Faturamento"
             ' setting, the setting is rewritten and bUpdateData marks this line as the first one
             ' of a new billing date.
             If _objData.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False) <> sDtaFaturamento Then
                 sDtaFaturamento = _objData.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False)
-                Configuracao(Nothing, "Data Atual", "Faturamento", sDtaFaturamento, ConfiguracaoEnum.Data, String.Empty, sCodLoja, Auxiliares.Auxiliar.TipoConexao.Cliente, "W")
+                Almevik.ProPublicas.Configuracao(Nothing, "Data Atual", "Faturamento", sDtaFaturamento, ConfiguracaoEnum.Data, String.Empty, sCodLoja, Auxiliares.Auxiliar.TipoConexao.Cliente, "W")
                 bUpdateData = True
             End If
 
@@ -314,7 +314,7 @@ TB_ECOMMERCE_CONFIG
             ' rewritten, an empty date is written, so the next call sees a mismatch and resets
             ' QTA_EMPE again.
             If bUpdateData = True Then
-                Configuracao(Nothing, "Data Atual", "Faturamento", sDtOri, ConfiguracaoEnum.Data, String.Empty, sCodLoja, Auxiliares.Auxiliar.TipoConexao.Cliente, "W")
+                Almevik.ProPublicas.Configuracao(Nothing, "Data Atual", "Faturamento", sDtOri, ConfiguracaoEnum.Data, String.Empty, sCodLoja, Auxiliares.Auxiliar.TipoConexao.Cliente, "W")
             End If
         End Try
     End Function

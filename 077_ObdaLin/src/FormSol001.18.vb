@@ -22,7 +22,7 @@ Partial Public Class FormSol001
   ''' Runs the update on the UI thread through Invoke when called from a worker. bAviso wins over
   ''' bTranf: warnings are appended to the text box, while the two labels are overwritten.
   ''' </summary>
-  Private Sub Mensagem(ByVal smsg As String, ByVal bAviso As Boolean, ByVal bTranf As Boolean)
+  Private Sub Mensagem(ByVal smsg As String, Optional ByVal bAviso As Boolean = False, Optional ByVal bTranf As Boolean = False)
     Dim del As _MSG = Nothing
     Try
       If Me.InvokeRequired Then

@@ -397,7 +397,7 @@ Partial Public Class FormSol001
 
                 If _oLogin._bAcesso OrElse _oLogin._bTotal OrElse _oLogin._bMaster Then
                     'Registrando Saida Do Usuario
-                    Registra_Ocor("Usuario " & _oLogin.UsuarioTextBox.Text & " Saiu Do ObdaLin.", _oData.DToST(Publicas.drEmpresa.Item("DTA_FATURAMENTO"), False), Trim(Publicas.drEmpresa.Item("COD_LOJA").ToString), "S", "", sUser, Nothing)
+                    Registra_Ocor("Usuario " & _oLogin.UsuarioTextBox.Text & " Saiu Do ObdaLin.", _oData.DToST(Publicas.drEmpresa.Item("DTA_FATURAMENTO"), False), Trim(Publicas.drEmpresa.Item("COD_LOJA").ToString), "S", "", ProPublicas.sUser, Nothing)
 
                     VerificaUsuario = True
                 ElseIf Not _oLogin._bF9 Then
