@@ -119,6 +119,36 @@ Namespace P077
             Assert.Equal("ANTIGO", Local("7701"))
         End Sub
 
+        ''' <summary>
+        ''' The window pauses, resumes and stops 057's integration thread (as at its closing, Reinicia and the data
+        ''' update), each call waiting until the thread reports the state asked for.
+        ''' </summary>
+        <Fact>
+        Public Sub PausaRetomaEParaAThreadDeIntegracoes()
+            Dim oIntegracoes As New Integracao.ClassIntegracoes(oForm, Auxiliares.Auxiliar.TipoConexao.Local)
+            Dim thIntegracoes As New Threading.Thread(AddressOf oIntegracoes.Executar) With {.IsBackground = True}
+            GetType(ObdaLin.FormSol001).GetField("_oIntegracoes", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(oForm, oIntegracoes)
+            GetType(ObdaLin.FormSol001).GetField("_thIntegracoes", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(oForm, thIntegracoes)
+            thIntegracoes.Start("D")
+            Try
+                Dim oEstado As Action(Of String) =
+                    Sub(sEstado)
+                        Dim oPedido = Threading.Tasks.Task.Run(Sub() GetType(ObdaLin.FormSol001).GetMethod("PauseResumeStopOutrasTH", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(oForm, {sEstado}))
+                        Assert.True(oPedido.Wait(15000), sEstado)
+                    End Sub
+                oEstado("P")
+                Assert.Equal(Integracao.ClassIntegracoes.ThreadStatus.Pausada, oIntegracoes.tsStatus)
+                oEstado("R")
+                Assert.Equal(Integracao.ClassIntegracoes.ThreadStatus.Started, oIntegracoes.tsStatus)
+                oEstado("S")
+                Assert.True(thIntegracoes.Join(5000))
+                Assert.Equal(Integracao.ClassIntegracoes.ThreadStatus.Stoped, oIntegracoes.tsStatus)
+            Finally
+                oIntegracoes.tsStatus = Integracao.ClassIntegracoes.ThreadStatus.Stop
+                thIntegracoes.Join(5000)
+            End Try
+        End Sub
+
         Public Sub Dispose() Implements IDisposable.Dispose
             oForm.Dispose()
             ClassLocal_Conexao = New Object
