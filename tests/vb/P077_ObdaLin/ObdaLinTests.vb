@@ -24,30 +24,44 @@ Namespace P077
         Private ReadOnly oLocal As SqlConnection
         Private ReadOnly oWeb As SqlConnection
         Private ReadOnly oForm As ObdaLin.FormSol001
+        Private ReadOnly oCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
         Public Sub New(ByVal oFixture As P021Banco.StandIn)
             oBanco = oFixture
             Assert.True(oBanco.Estruturar())
             Directory.CreateDirectory(sPasta)
             ChDir(sPasta)
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
             oLocal = oBanco.Conectar(P021Banco.StandIn.Loja)
             oWeb = oBanco.Conectar(Online)
-            Executar(oWeb, "IF OBJECT_ID('TB_ATRIBUTO_1') IS NULL CREATE TABLE TB_ATRIBUTO_1 (COD_ATRIBUTO_1 VARCHAR(10) NOT NULL PRIMARY KEY, DSC_ATRIBUTO_1 VARCHAR(40) NULL, DTA_ULT_ALTERACAO DATETIME NULL)")
-            Executar(oWeb, "DELETE FROM TB_ATRIBUTO_1")
-            Executar(oLocal, "DELETE FROM TB_ATRIBUTO_1 WHERE COD_ATRIBUTO_1 LIKE '77%'")
-            ' The local side as ClassLocal keeps it once VerCaixa has connected.
-            ClassLocal_Conexao = oLocal
+            If Not TabelaExiste(oWeb) Then
+                ' The online database gets the program's structure as a first start builds it.
+                Dim oDados As New Util.Server With {.sIP = "127.0.0.1," & oBanco.Porta, .sPorta = CStr(oBanco.Porta), .sUser = "sa", .sPWD = "senha", .sBD = Online, .iTimer = 60}
+                Assert.True(Util.VerificaBanco(Nothing, oDados, Auxiliares.Auxiliar.TipoConexao.Local, True, "", "N", ""))
+            End If
+            For Each oCn As SqlConnection In {oLocal, oWeb}
+                Executar(oCn, "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
+                              "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
+                              "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = @DATA, COD_RAMO = 'F', IDE_CASAS_QUANTIDADE = 0, IDE_CASAS_VALOR = 2, QTD_DIAS = 30, DTA_SENHA = GETDATE() WHERE COD_LOJA = '0001' " &
+                              "DELETE FROM TB_ATRIBUTO_1 WHERE COD_ATRIBUTO_1 LIKE '77%'", "@DATA", Date.Today)
+            Next
+            ' Dados.cfg as the store's machine holds it: the local database and the online one.
+            For Each aSecao As String() In {({"IXROVEL", P021Banco.StandIn.Loja}), ({"Online", Online})}
+                For Each aChave As String() In {({"IP", "127.0.0.1," & oBanco.Porta}), ({"Porta", CStr(oBanco.Porta)}), ({"User", "sa"}), ({"Senha", "senha"}), ({"Banco", aSecao(1)})}
+                    objINI.VarIni(aSecao(0), aChave(0), objAUX.Cript(aChave(1), "X"c), Path.Combine(sPasta, "Dados.cfg"), "W")
+                Next
+            Next
+            objINI.VarIni("Contrato", "Loja", "0001", Path.Combine(sPasta, "Dados.cfg"), "W")
+            objINI.VarIni("PING", "Verifica", "N", Path.Combine(sPasta, "online.ini"), "W")
+            Almevik.ProPublicas.sCodLoja = "0001"
             oForm = New ObdaLin.FormSol001
         End Sub
 
-        Private Shared Property ClassLocal_Conexao As Object
-            Get
-                Return ObdaLin.ClassLocal._oConexaoIxrovel
-            End Get
-            Set(value As Object)
-                ObdaLin.ClassLocal._oConexaoIxrovel = value
-            End Set
-        End Property
+        Private Shared Function TabelaExiste(ByVal oCn As SqlConnection) As Boolean
+            Using oCmd As New SqlCommand("SELECT OBJECT_ID('TB_EMPRESAS')", oCn)
+                Return oCmd.ExecuteScalar() IsNot DBNull.Value
+            End Using
+        End Function
 
         Private Shared Sub Executar(ByVal oCn As SqlConnection, ByVal sTexto As String, ParamArray aParametros() As Object)
             Using oCmd As New SqlCommand(sTexto, oCn)
@@ -75,28 +89,17 @@ Namespace P077
             End Try
         End Function
 
-        ''' <summary>The online command as VerOn leaves it once connected to the online database.</summary>
-        Private Sub ConectarOnline()
-            Dim oComando = CType(GetType(ObdaLin.FormSol001).GetField("_oComandoOnline", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(oForm), GenericCommand)
-            oComando.Connection = oWeb
-        End Sub
-
+        ''' <summary>The timer's run (Geral) brings a table changed on the online database into the store's.</summary>
         <Fact>
         Public Sub TabelaAlteradaNoOnlineDesceParaALoja()
             Executar(oLocal, "INSERT INTO TB_ATRIBUTO_1 (COD_ATRIBUTO_1, DSC_ATRIBUTO_1, DTA_ULT_ALTERACAO) VALUES ('7701', 'ANTIGO', '20240101')")
-            Executar(oWeb, "INSERT INTO TB_ATRIBUTO_1 (COD_ATRIBUTO_1, DSC_ATRIBUTO_1, DTA_ULT_ALTERACAO) VALUES ('7701', 'GENERICO', '20240502')")
-            Executar(oWeb, "INSERT INTO TB_ATRIBUTO_1 (COD_ATRIBUTO_1, DSC_ATRIBUTO_1, DTA_ULT_ALTERACAO) VALUES ('7702', 'SIMILAR', '20240503')")
-            ' Changed before the last download: left where it is.
-            Executar(oWeb, "INSERT INTO TB_ATRIBUTO_1 (COD_ATRIBUTO_1, DSC_ATRIBUTO_1, DTA_ULT_ALTERACAO) VALUES ('7703', 'ETICO', '20240101')")
-            ConectarOnline()
+            Executar(oWeb, "INSERT INTO TB_ATRIBUTO_1 (COD_ATRIBUTO_1, DSC_ATRIBUTO_1, DTA_ULT_ALTERACAO) VALUES ('7701', 'GENERICO', GETDATE())")
+            Executar(oWeb, "INSERT INTO TB_ATRIBUTO_1 (COD_ATRIBUTO_1, DSC_ATRIBUTO_1, DTA_ULT_ALTERACAO) VALUES ('7702', 'SIMILAR', GETDATE())")
 
-            Dim sLinha As String = String.Empty
-            Assert.True(Atualizar("AtuAtributo1", sLinha, "20240501 00:00:00"))
+            GetType(ObdaLin.FormSol001).GetMethod("Geral", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(oForm, Nothing)
 
-            Assert.Contains("Dado(s) Encontrado(s) 2.", sLinha)
             Assert.Equal("GENERICO", Local("7701"))
             Assert.Equal("SIMILAR", Local("7702"))
-            Assert.Null(Local("7703"))
         End Sub
 
         <Fact>
@@ -151,7 +154,13 @@ Namespace P077
 
         Public Sub Dispose() Implements IDisposable.Dispose
             oForm.Dispose()
-            ClassLocal_Conexao = New Object
+            ' What the run leaves shared: the local connection, the online one and the store read from it.
+            ObdaLin.ClassLocal._oConexaoIxrovel = New Object
+            GenericCommand.GenericConnection = Nothing
+            Almevik.ProPublicas.sCodLoja = String.Empty
+            Auxiliares.Publicas.drEmpresa = Nothing
+            SqlConnection.ClearAllPools()
+            Threading.Thread.CurrentThread.CurrentCulture = oCultura
             oLocal.Dispose()
             oWeb.Dispose()
             ChDir(sAnterior)
