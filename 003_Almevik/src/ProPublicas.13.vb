@@ -486,6 +486,14 @@ Sai:
         DiretorioCmd = Apotheke
         ' The profitability screen (073) reads its settings under this name
         Variavel = Apotheke
+        ' The upload program (078): its own settings, the commission rules, the web machine's
+        ' settings and the NF-e send date under these names
+        cfgStr = Valnevik
+        Fronte = Valnevik
+        Inteiro = Comissao
+        TabelaMemoria = Comissao
+        USUARIO_MAQUINA = Online
+        Alfa = Apotheke
         ' The card payment part (018) reads the TEF folders and URL that 060 FormConfigTEF writes as type 2
         Arquivo = SeteShop
         Estacao = SeteShop

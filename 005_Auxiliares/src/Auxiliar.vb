@@ -78,6 +78,11 @@ Public Class Auxiliar
         BancoNuvem = ShopDono
         ExGestaoBDNuvem = ShopDono
         Remoto = ShopDono
+        ' The upload program (078) reads the store's database and writes the web one under these.
+        ModuloAtu = Local
+        tcWin = Local
+        ADOSeven = Local
+        ADOAuto = ShopDono
         Insumo = ShopDono
         ' The price-checker export (032) reads the store's products and settings under this name.
         OracleNativo = Local

@@ -104,6 +104,18 @@ Public Class Data
         Return DToST(dRet)
     End Function
 
+    ''' <summary>yyyyMMdd (or a date value) as yyyy-MM-dd, as the product API takes it; anything else gives "".</summary>
+    Public Function SToM(ByVal oData As Object) As String
+        Dim dData As Date = SToD(oData)
+        If dData = Date.MinValue Then Return String.Empty
+        Return DToM(dData)
+    End Function
+
+    ''' <summary>The date as yyyy-MM-dd.</summary>
+    Public Function DToM(ByVal dData As Date) As String
+        Return dData.ToString("yyyy-MM-dd", _oCultura)
+    End Function
+
     ''' <summary>The time of dData as HH:mm:ss.</summary>
     Public Function DToHS(ByVal dData As Date) As String
         Return dData.ToString("HH:mm:ss", _oCultura)

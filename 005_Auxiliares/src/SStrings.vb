@@ -12,6 +12,14 @@ Public Class SStrings
         Return """" & sTexto & """"
     End Function
 
+    ''' <summary>QuotedStr undone: the text without its enclosing quotes, single quotes undoubled with bSimples.</summary>
+    Public Function RetQuotedStr(ByVal sTexto As String, Optional ByVal bSimples As Boolean = True) As String
+        Dim sAspas As String = If(bSimples, "'", ControlChars.Quote)
+        sTexto = "" & sTexto
+        If sTexto.Length >= 2 AndAlso sTexto.StartsWith(sAspas) AndAlso sTexto.EndsWith(sAspas) Then sTexto = sTexto.Substring(1, sTexto.Length - 2)
+        Return If(bSimples, sTexto.Replace("''", "'"), sTexto)
+    End Function
+
     ''' <summary>
     ''' The digits of a CPF (11) as 000.000.000-00 or of a CNPJ (14) as 00.000.000/0000-00; any
     ''' other text comes back as it is.

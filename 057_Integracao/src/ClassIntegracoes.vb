@@ -695,6 +695,14 @@ Public Class ClassIntegracoes
         Cancelada = 900
         [Stop] = 995
         Stoped = 999
+        ' The upload program (078) names the same states so.
+        On_Line = Start
+        Sincronizado = Started
+        Supenso_Offline = Pausada
+        Off_Line = Pausar
+        Evento_Executando = Cancelada
+        Finalizando_Programa = [Stop]
+        Programa_Finalizado = Stoped
     End Enum
 
     Public Enum enumIntegracao

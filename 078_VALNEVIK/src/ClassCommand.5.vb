@@ -2,13 +2,6 @@ Imports System.Data.SqlClient
 
 Partial Public Class ClassCommand
 
-    Private Shared Function SqlTexto(ByVal valor As String) As String
-        If valor Is Nothing Then
-            Return valor
-        End If
-        Return valor.Replace("'", "''")
-    End Function
-
 #Region "Encomendas"
 
 #Region "Insert"

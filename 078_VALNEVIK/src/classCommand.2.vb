@@ -674,14 +674,4 @@ Partial Public Class ClassCommand
 
     End Function
 
-    ''' <summary>
-    ''' Doubles every single quote so the value stays inside its '...' literal; for example, D'AGUA
-    ''' becomes D''AGUA. Nothing is returned unchanged, and the &amp; operator turns it into empty
-    ''' text, so a Nothing argument ends up as ''.
-    ''' </summary>
-    Private Shared Function EscapaTexto(ByVal sValor As String) As String
-        If sValor Is Nothing Then Return sValor
-        Return sValor.Replace("'", "''")
-    End Function
-
 End Class
