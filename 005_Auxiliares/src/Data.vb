@@ -89,10 +89,10 @@ Public Class Data
         End Select
     End Sub
 
-    ''' <summary>yyyyMMdd HH:mm:ss, as DToST writes it (or HH:mm), to a date with its time; anything else gives Date.MinValue.</summary>
+    ''' <summary>yyyyMMdd HH:mm:ss, as DToST writes it (or HH:mm, or the day alone at midnight), to a date with its time; anything else gives Date.MinValue.</summary>
     Public Function SToDT(ByVal sData As String) As Date
         Dim dRet As Date
-        If Date.TryParseExact(("" & sData).Trim, {"yyyyMMdd HH:mm:ss", "yyyyMMdd HH:mm"}, _oCultura, DateTimeStyles.None, dRet) Then Return dRet
+        If Date.TryParseExact(("" & sData).Trim, {"yyyyMMdd HH:mm:ss", "yyyyMMdd HH:mm", "yyyyMMdd"}, _oCultura, DateTimeStyles.None, dRet) Then Return dRet
         Return Date.MinValue
     End Function
 

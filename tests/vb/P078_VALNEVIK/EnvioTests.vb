@@ -1,0 +1,141 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports Almevik
+Imports Auxiliares.Publicas
+Imports Conexao
+Imports Tests.P074
+Imports VALNEVIK
+Imports Xunit
+
+Namespace P078
+
+    ''' <summary>
+    ''' The upload program as it starts (FormVALNEVIK, its send timer and threads): the store's day on
+    ''' the local database (LOJA) goes up to the online one (WEB, named by Dados.cfg [Online]), both on
+    ''' the stand-in; and an online database that can't be reached.
+    ''' </summary>
+    Public Class EnvioTests
+        Implements IClassFixture(Of P021Banco.StandIn)
+
+        Private ReadOnly oBanco As P021Banco.StandIn
+        Private Const Web As String = "WEB"
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            oBanco = oFixture
+        End Sub
+
+        Private Shared Function Cifra(ByVal sTexto As String) As String
+            Return objAUX.Cript(sTexto, "X"c)
+        End Function
+
+        Private Sub Executa(ByVal sBanco As String, ByVal sTexto As String)
+            Using oCn = oBanco.Conectar(sBanco)
+                Assert.True(New ADOSeven.GenericSql().GenericExecSqlNonQuery(New GenericCommand(sTexto, oCn), False, False, True, False), sTexto)
+            End Using
+        End Sub
+
+        Private Function Ler(ByVal sBanco As String, ByVal sTexto As String) As DataTable
+            Dim dt As New DataTable
+            Using oCn = oBanco.Conectar(sBanco)
+                Assert.True(New ADOSeven.GenericSql().GenericReadSql(dt, New GenericCommand(sTexto, oCn), "Tabela"), sTexto)
+            End Using
+            Return dt
+        End Function
+
+        ''' <summary>
+        ''' Runs the program from a working folder whose Dados.cfg names LOJA as the store's database and
+        ''' sOnline (host,port and database) as the online one, until its messages hold sFim or the send's error; then stops
+        ''' its timers and threads as closing does, and puts the shared state back.
+        ''' </summary>
+        Private Function Rodar(ByVal sIpOnline As String, ByVal sBancoOnline As String, ByVal sFim As String) As String
+            Dim sAnterior As String = CurDir()
+            Dim oCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Dim sPasta As String = Path.Combine(Path.GetTempPath(), "valnevik_" & Guid.NewGuid.ToString("N"))
+            Dim sMensagens As String = String.Empty
+            Directory.CreateDirectory(sPasta)
+            Dim aLocal = {"IP=" & Cifra("127.0.0.1," & oBanco.Porta), "Porta=" & Cifra(CStr(oBanco.Porta)), "Banco=" & Cifra(P021Banco.StandIn.Loja), "User=" & Cifra("sa"), "Senha=" & Cifra("senha")}
+            Dim aOnline = {"IP=" & Cifra(sIpOnline), "Porta=" & Cifra(sIpOnline.Split(","c)(1)), "Banco=" & Cifra(sBancoOnline), "User=" & Cifra("sa"), "Senha=" & Cifra("senha")}
+            File.WriteAllLines(Path.Combine(sPasta, "Dados.cfg"), {"[IXROVEL]"}.Concat(aLocal).Concat({"[Online]"}).Concat(aOnline).Concat({"[Contrato]", "Loja=0001"}))
+            File.WriteAllLines(Path.Combine(sPasta, "online.ini"), {"[PING]", "Verifica=N"})
+            ChDir(sPasta)
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
+            Try
+                Using oForm As New FormVALNEVIK
+                    Dim oTexto As RichTextBox = Roteiro.Controle(Of RichTextBox)(oForm, "InfoRichTextBox")
+                    Roteiro.Durante(Function() oForm.ShowDialog(),
+                                    New Roteiro.Passo With {.Quando = Function(f) f Is oForm AndAlso (oTexto.Text.Contains(sFim) OrElse oTexto.Text.Contains("Erro EnviaArquivo")),
+                                                            .Faz = Sub(f)
+                                                                       sMensagens = oTexto.Text
+                                                                       GetType(FormVALNEVIK).GetMethod("StopThreads", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {True})
+                                                                       f.DialogResult = DialogResult.Cancel
+                                                                   End Sub})
+                End Using
+            Finally
+                Call New ADOSeven.GenericSql().GenericDisconnect(GenericCommand.GenericConnection)
+                GenericCommand.GenericConnection = Nothing
+                ProPublicas.sCodLoja = String.Empty
+                drEmpresa = Nothing
+                ChDir(sAnterior)
+                Threading.Thread.CurrentThread.CurrentCulture = oCultura
+                Try
+                    Directory.Delete(sPasta, True)
+                Catch ex As IOException
+                End Try
+            End Try
+            Return sMensagens
+        End Function
+
+        ''' <summary>
+        ''' A day of store 0001 (29/04/2024): a sale of two items paid in cash and a title settled that
+        ''' day. The program waits for the first sale, runs the demand and the monthly curves, then
+        ''' sends the day: the online database holds the sale, its items, its payment and the title.
+        ''' </summary>
+        <Fact>
+        Public Sub DiaEnviadoAoBancoOnline()
+            Assert.True(oBanco.Estruturar())
+            Dim drAnterior As DataRow = drEmpresa
+            drEmpresa = Nothing
+            Assert.True(Util.VerificaBanco(Nothing, New Util.Server With {.sIP = "127.0.0.1," & oBanco.Porta, .sPorta = CStr(oBanco.Porta), .sUser = "sa", .sPWD = "senha", .sBD = Web, .iTimer = 60},
+                                           Auxiliares.Auxiliar.TipoConexao.Local, True, "", "N", ""))
+            drEmpresa = drAnterior
+            For Each sBanco As String In {P021Banco.StandIn.Loja, Web}
+                Executa(sBanco, "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
+                                "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
+                                "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = '20240429', DTA_FATURAMENTO_ANTERIOR = '20240428' WHERE COD_LOJA = '0001'")
+            Next
+            Executa(P021Banco.StandIn.Loja,
+                    "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA, COD_CAIXA, COD_TERMINAL, PER_FATURA, PER_DSC_CAIXA) VALUES ('000501', '20240429 10:15:00', '0001', 'A', 30, '01', '01', 0, 0) " &
+                    "INSERT INTO TB_ITENS_MOVIMENTACAO (NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_LOJA, COD_PRODUTO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, STS_ITEM_MOVIMENTACAO, FLG_MOVIMENTACAO, QTD_EMBALAGEM, DIA_DURACAO) VALUES " &
+                    "('000501', '20240429 10:15:00', '0001', '7890000000011', 1, 1, 10, 'A', 'V', 1, 0), ('000501', '20240429 10:15:00', '0001', '7890000000028', 2, 2, 10, 'A', 'V', 1, 0) " &
+                    "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, COD_LOJA, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, STS_PAGAMENTO, IDE_SEQFIS) VALUES ('000501', '20240429 10:15:00', '0001', '01', 30, 'Q', 1) " &
+                    "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, DTA_TITULO_FINANCEIRO, COD_RELACIONADO, VLR_TITULO, VLR_PAGAMENTO, VLR_DESCONTO, VLR_ACRESCIMO, VLR_JUROS, STS_TITULO_FINANCEIRO, FLG_TITULO_FINANCEIRO, COD_LOJA, NRO_PARCELA_ATUAL, DTA_PAGAMENTO) " &
+                    "VALUES ('77', '20240401', '000123', 50, 50, 0, 0, 0, 'Q', 'C', '0001', 1, '20240429 11:00:00')")
+            Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, Web, "Envio de Venda Finalizado.")
+            Assert.Contains("Envio de Venda Finalizado.", sMensagens)
+            With Ler(Web, "SELECT NRO_VENDA, VLR_VENDA FROM TB_VENDAS WHERE COD_LOJA = '0001'")
+                Assert.Equal(1, .Rows.Count)
+                Assert.Equal("000501", .Rows(0)("NRO_VENDA").ToString.Trim)
+                Assert.Equal(30D, CDec(.Rows(0)("VLR_VENDA")))
+            End With
+            Assert.Equal(2, Ler(Web, "SELECT COD_PRODUTO FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '000501'").Rows.Count)
+            Assert.Equal(30D, CDec(Ler(Web, "SELECT VLR_PAGAMENTO FROM TB_PAGAMENTOS WHERE NRO_PAGAMENTO = '000501'").Rows(0)(0)))
+            Assert.Equal("Q", Ler(Web, "SELECT STS_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO = '77'").Rows(0)(0).ToString)
+        End Sub
+
+        ''' <summary>The online database can't be reached (nothing listens on its port): the cycle ends in its error, naming the connection, and sends nothing.</summary>
+        <Fact>
+        Public Sub BancoOnlineInacessivel()
+            Assert.True(oBanco.Estruturar())
+            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
+            oLivre.Start()
+            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
+            oLivre.Stop()
+            Dim sMensagens As String = Rodar("127.0.0.1," & iPorta, Web, "Erro EnviaArquivo")
+            Assert.Contains("VerDadosInicial(Online)", sMensagens)
+            Assert.DoesNotContain("Iniciando Envio de Venda", sMensagens)
+        End Sub
+
+    End Class
+
+End Namespace
