@@ -89,10 +89,10 @@ Public Class Data
         End Select
     End Sub
 
-    ''' <summary>yyyyMMdd HH:mm:ss, as DToST writes it (or HH:mm), to a date with its time; anything else gives Date.MinValue.</summary>
+    ''' <summary>yyyyMMdd HH:mm:ss, as DToST writes it (or HH:mm, or the day alone at midnight), to a date with its time; anything else gives Date.MinValue.</summary>
     Public Function SToDT(ByVal sData As String) As Date
         Dim dRet As Date
-        If Date.TryParseExact(("" & sData).Trim, {"yyyyMMdd HH:mm:ss", "yyyyMMdd HH:mm"}, _oCultura, DateTimeStyles.None, dRet) Then Return dRet
+        If Date.TryParseExact(("" & sData).Trim, {"yyyyMMdd HH:mm:ss", "yyyyMMdd HH:mm", "yyyyMMdd"}, _oCultura, DateTimeStyles.None, dRet) Then Return dRet
         Return Date.MinValue
     End Function
 
@@ -102,6 +102,18 @@ Public Class Data
         If TypeOf oData Is Date Then Return DToST(CDate(oData))
         If Not Date.TryParseExact(("" & oData).Trim, {"d/M/yyyy H:mm:ss", "d/M/yyyy H:mm", "d/M/yyyy"}, _oCultura, DateTimeStyles.None, dRet) Then Return String.Empty
         Return DToST(dRet)
+    End Function
+
+    ''' <summary>yyyyMMdd (or a date value) as yyyy-MM-dd, as the product API takes it; anything else gives "".</summary>
+    Public Function SToM(ByVal oData As Object) As String
+        Dim dData As Date = SToD(oData)
+        If dData = Date.MinValue Then Return String.Empty
+        Return DToM(dData)
+    End Function
+
+    ''' <summary>The date as yyyy-MM-dd.</summary>
+    Public Function DToM(ByVal dData As Date) As String
+        Return dData.ToString("yyyy-MM-dd", _oCultura)
     End Function
 
     ''' <summary>The time of dData as HH:mm:ss.</summary>
