@@ -491,6 +491,8 @@ Sai:
         Estacao = SeteShop
         ' The integrations (057) read the TLS protocol of the product API under this name
         yandeh_Protocolo = Apotheke
+        ' The stock movements (048) read their settings under this name
+        SolnoviaString = Apotheke
         ' The notes (008) read and write their settings under these names
         Loja = Apotheke
         sConfig = Apotheke

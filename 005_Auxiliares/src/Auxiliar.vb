@@ -108,6 +108,11 @@ Public Class Auxiliar
         LerRegistro = Local
         LerArqINI = Local
         CONEXAO_ONLINE = ShopDono
+        ' The stock movements (048) open the store's database under these names.
+        BdMovel = Local
+        DefaultX64 = Local
+        Conexao = Local
+        GenericConnection = Local
         ' The PIX settings of the card payment part (018) are read from the store's database under this name.
         cnSQL = Local
         ' The integrations (057) read the store's database under these; the products screen's File mode only shows.

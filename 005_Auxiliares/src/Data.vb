@@ -46,8 +46,8 @@ Public Class Data
         Return DToS(dData)
     End Function
 
-    ''' <summary>yyyyMMdd (or a date value) to dd/MM/yyyy; anything else gives "".</summary>
-    Public Function SToC(ByVal oData As Object) As String
+    ''' <summary>yyyyMMdd (or a date value) to dd/MM/yyyy; anything else gives "". Callers that pass bBarras ask for that same slashed form.</summary>
+    Public Function SToC(ByVal oData As Object, Optional ByVal bBarras As Boolean = True) As String
         Dim dData As Date = SToD(oData)
         If dData = Date.MinValue Then Return String.Empty
         Return DToC(dData)

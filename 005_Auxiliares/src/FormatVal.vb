@@ -248,8 +248,8 @@ Public Class FormatVal
         End Try
     End Sub
 
-    ''' <summary>The same, on a text kept outside a text box (a label's).</summary>
-    Public Shared Sub Valor(ByRef e As System.Windows.Forms.KeyPressEventArgs, ByRef sValor As String, ByVal bfocus As Boolean, Optional ByVal casas As Integer = 2)
+    ''' <summary>The same, on a text kept outside a text box (a label's); with no bfocus, as on leaving the box.</summary>
+    Public Shared Sub Valor(ByRef e As System.Windows.Forms.KeyPressEventArgs, ByRef sValor As String, Optional ByVal bfocus As Boolean = True, Optional ByVal casas As Integer = 2)
         Using oTexto As New System.Windows.Forms.TextBox
             oTexto.Text = sValor
             Valor(e, oTexto, bfocus, casas)

@@ -2159,6 +2159,13 @@ Public Class ADOSeven
 #Region "           * CONSTRUTORES *"
         Sub New()
         End Sub
+
+        ''' <summary>The program's open connection to the store's database (GenericCommand.GenericConnection).</summary>
+        Public ReadOnly Property DBS() As Object
+            Get
+                Return GenericCommand.GenericConnection
+            End Get
+        End Property
 #End Region 'Fim - Construtores
 
 #Region "           * MÉTODOS *"

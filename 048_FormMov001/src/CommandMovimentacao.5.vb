@@ -380,12 +380,6 @@ Partial Public Class CommandMovimentacao
     ''' Doubles every single quote so the value stays inside the surrounding '...' literal. For
     ''' example, D'AGUA becomes D''AGUA. Nothing becomes an empty literal.
     ''' </summary>
-    Private Shared Function TextoSql(ByVal sValor As String) As String
-        ' Returning an empty string here keeps the concatenation from failing and produces the
-        ' literal ''.
-        If sValor Is Nothing Then Return String.Empty
-        Return sValor.Replace("'", "''")
-    End Function
 
 
 End Class

@@ -668,10 +668,6 @@ Partial Public Class CommandMovimentacao
     ''' Doubles single quotes so the value can sit inside a '...' literal; for example, it's becomes
     ''' it''s. Nothing is returned as Nothing, which concatenates as empty text.
     ''' </summary>
-    Private Shared Function TextoSql(ByVal sValor As String) As String
-        If sValor Is Nothing Then Return sValor
-        Return sValor.Replace("'", "''")
-    End Function
 
 
 End Class

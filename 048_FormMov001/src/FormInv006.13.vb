@@ -350,14 +350,14 @@ Proximo:
             _bLote = False
             _bNfe = False
             _bClien = False
-            Call Configuracao(Me, "Geral", "Informa Lote", sLote, ProPublicas.ConfiguracaoEnum.SolnoviaString, String.Empty, ProPublicas.sCodLoja, TipoConexao.DefaultX64, "RW")
+            Call ProPublicas.Configuracao(Me, "Geral", "Informa Lote", sLote, ProPublicas.ConfiguracaoEnum.SolnoviaString, String.Empty, ProPublicas.sCodLoja, TipoConexao.DefaultX64, "RW")
 
-            Call Configuracao(Me, "Arquivo Texto", "Principal", sArqPrinc, ProPublicas.ConfiguracaoEnum.SolnoviaString, String.Empty, ProPublicas.sCodLoja, TipoConexao.DefaultX64, "RW")
+            Call ProPublicas.Configuracao(Me, "Arquivo Texto", "Principal", sArqPrinc, ProPublicas.ConfiguracaoEnum.SolnoviaString, String.Empty, ProPublicas.sCodLoja, TipoConexao.DefaultX64, "RW")
 
-            Call Configuracao(Me, "Geral", "Modulo de Clientes", sClientes, ProPublicas.ConfiguracaoEnum.SolnoviaString, String.Empty, ProPublicas.sCodLoja, TipoConexao.DefaultX64, "RW")
+            Call ProPublicas.Configuracao(Me, "Geral", "Modulo de Clientes", sClientes, ProPublicas.ConfiguracaoEnum.SolnoviaString, String.Empty, ProPublicas.sCodLoja, TipoConexao.DefaultX64, "RW")
 
             sTecnica = "N"
-            Configuracao(Me, "GERAL", "Descricao Tecnica", sTecnica, ConfiguracaoEnum.SolnoviaString, Nothing, ProPublicas.sCodLoja, TipoConexao.DefaultX64, "R")
+            ProPublicas.Configuracao(Me, "GERAL", "Descricao Tecnica", sTecnica, ConfiguracaoEnum.SolnoviaString, Nothing, ProPublicas.sCodLoja, TipoConexao.DefaultX64, "R")
             _bTecnica = sTecnica.ToUpper = "S"
             _bLote = Trim(sLote).ToString.ToUpper = "S"
             _bNfe = sArqPrinc.ToUpper.IndexOf("SHPNFe") >= 0

@@ -295,7 +295,7 @@ Partial Public Class FormInv006
                         nfeEnv.sJustificativa = "Cancelado pelo Usuario " & Almevik.ProPublicas.sUser & " em Movimentacao Estoque"
                         nfeRet.Status = ""
                         nfeRet.Msg = ""
-                        If ClassNota.clsInvoicy.Executar_ADM(Me, clsEnum.ToDescriptionFromEnum(ClassNota.clsInvoicy.enum_ADM.CancelaNota), 3, nfeEnv, nfeRet) Then
+                        If ClassNota.clsInvoicy.Executar_ADM(Me, clsEnum.ToDescriptionFromEnum(ClassNota.clsInvoicy.enum_ADM.Cancelamento), 3, nfeEnv, nfeRet) Then
                             ' The note is marked cancelled only after the service has accepted the
                             ' request, so bRet stays False when it refuses.
                             bRet = ClassNota.Nota.UpdateNota(_sLoja, _drNota("IDE_NOTA"), "C", _oComando.Connection, Auxiliares.Auxiliar.TipoConexao.SQL)
@@ -390,7 +390,7 @@ Partial Public Class FormInv006
                         nfeEnv.sJustificativa = "Inutilizado pelo Usuario " & Almevik.ProPublicas.sUser & " em Movimentacao Estoque"
                         nfeRet.Status = ""
                         nfeRet.Msg = ""
-                        CancelaNfe = ClassNota.clsInvoicy.Executar_ADM(Me, clsEnum.ToDescriptionFromEnum(ClassNota.clsInvoicy.enum_ADM.InutilizaNota), 3, nfeEnv, nfeRet)
+                        CancelaNfe = ClassNota.clsInvoicy.Executar_ADM(Me, clsEnum.ToDescriptionFromEnum(ClassNota.clsInvoicy.enum_ADM.Inutilizacao), 3, nfeEnv, nfeRet)
                         If CancelaNfe Then
                             CancelaNfe = False
                             CancelaNfe = ClassNota.Nota.GravarNFeAdmExt(Me, _drNfe IsNot Nothing, _sLoja, nfeEnv.sSerie, nfeEnv.sModelo, nfeEnv.sNumeroInicial, "I", _oComando.Connection, Auxiliares.Auxiliar.TipoConexao.SQL)

@@ -59,7 +59,7 @@ Partial Public Class FormInv006
                     Exit Function
                 Else
                     sNroMov = TabelaX.Rows(0).Item("NRO_MOVIMENTACAO").ToString
-                    sDtMov = _oData.DToST(PegaData, False)
+                    sDtMov = _oData.DToST(Util.PegaData, False)
                     _oMsg.lblMSG.Text = "Gravando Dados Movimentação !"
                     _oMsg.Refresh()
                     _oMsg.lblMSG.Refresh()
@@ -199,7 +199,7 @@ Tenta10:
                                         VerDadosInicial(Me, _Server, _oComando.Connection, False, False, sCodLoja, True, True, False, Auxiliar.TipoConexao.SqlServer, False)
                                         TotErro += 1
                                         If TotErro > 3 Then
-                                            Registra_Ocor("Erro ao Gravar Movimentacao (reconectando " & TotErro & ") " & sNroMov & " Data " & sDtMov & " Loja " & _sLoja & " Ocorrencia " & _drOcor("COD_OCORRENCIA_ESTOQUE").ToString.ToUpper &
+                                            Util.Registra_Ocor("Erro ao Gravar Movimentacao (reconectando " & TotErro & ") " & sNroMov & " Data " & sDtMov & " Loja " & _sLoja & " Ocorrencia " & _drOcor("COD_OCORRENCIA_ESTOQUE").ToString.ToUpper &
                           " - " & _drOcor("DSC_OCORRENCIA_ESTOQUE").ToString.ToUpper & " Tipo Operação " & _drOcor("FLAG_OPERACAO").ToString.ToUpper & vbNewLine _
                                & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), _sLoja, "O", _sLoja, sUser, Nothing)
                                             MessageBox.Show(Me, ex.Message, "Erro Gravação", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -226,7 +226,7 @@ Tenta10:
                 End If
             Else
                 MessageBox.Show(Me, "Não Foi Possível Pegar um Numero Para a Movimentacao!", "Erro GravaMovimentacao", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Registra_Ocor("Erro ao Gravar Movimentacao " & " Data " & sDtMov & " Loja " & _sLoja & " Ocorrencia " & _drOcor("COD_OCORRENCIA_ESTOQUE").ToString.ToUpper &
+                Util.Registra_Ocor("Erro ao Gravar Movimentacao " & " Data " & sDtMov & " Loja " & _sLoja & " Ocorrencia " & _drOcor("COD_OCORRENCIA_ESTOQUE").ToString.ToUpper &
                 " - " & _drOcor("DSC_OCORRENCIA_ESTOQUE").ToString.ToUpper & " Tipo Operação " & _drOcor("FLAG_OPERACAO").ToString.ToUpper & vbNewLine _
                      & "Não Foi Possível Pegar um Numero Para a movimentacao!", _oData.DToS(drEmpresa("DTA_FATURAMENTO")), _sLoja, "O", _sLoja, sUser, Nothing)
                 Exit Function
@@ -240,7 +240,7 @@ Tenta10:
 
                 _oComando.CommandText = CommandMovimentacao.DelMovimentacao(sNroMov, _sLoja, sDtMov)
                 _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True)
-                Registra_Ocor("Erro ao Gravar Movimentacao " & sNroMov & " Data " & sDtMov & " Loja " & _sLoja & " Ocorrencia " & _drOcor("COD_OCORRENCIA_ESTOQUE").ToString.ToUpper &
+                Util.Registra_Ocor("Erro ao Gravar Movimentacao " & sNroMov & " Data " & sDtMov & " Loja " & _sLoja & " Ocorrencia " & _drOcor("COD_OCORRENCIA_ESTOQUE").ToString.ToUpper &
                 " - " & _drOcor("DSC_OCORRENCIA_ESTOQUE").ToString.ToUpper & " Tipo Operação " & _drOcor("FLAG_OPERACAO").ToString.ToUpper & vbNewLine _
                      & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), _sLoja, "O", _sLoja, sUser, Nothing)
             End If
@@ -273,7 +273,7 @@ Tenta10:
                     Exit Function
                 Else
                     sNroMov = TabelaX.Rows(0).Item("NRO_MOVIMENTACAO").ToString
-                    sDtMov = _oData.DToST(PegaData, False)
+                    sDtMov = _oData.DToST(Util.PegaData, False)
                     _oMsg.lblMSG.Text = "Gravando Dados Movimentação !"
                     _oMsg.Refresh()
                     _oMsg.lblMSG.Refresh()
@@ -295,7 +295,7 @@ Tenta10:
                 End If
             Else
                 MessageBox.Show(Me, "Não Foi Possível Pegar um Numero Para a Movimentacao!", "Erro GravaMovimentacao", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Registra_Ocor("Erro ao Gravar MovTrans " & " Data " & sDtMov & " Loja " & _sLoja & " Ocorrencia " & _drOcor("COD_OCORRENCIA_ESTOQUE").ToString.ToUpper &
+                Util.Registra_Ocor("Erro ao Gravar MovTrans " & " Data " & sDtMov & " Loja " & _sLoja & " Ocorrencia " & _drOcor("COD_OCORRENCIA_ESTOQUE").ToString.ToUpper &
                 " - " & _drOcor("DSC_OCORRENCIA_ESTOQUE").ToString.ToUpper & " Tipo Operação " & _drOcor("FLAG_OPERACAO").ToString.ToUpper & vbNewLine _
                      & "Não Foi Possível Pegar um Numero Para a movimentacao!", _oData.DToS(drEmpresa("DTA_FATURAMENTO")), _sLoja, "O", _sLoja, sUser, Nothing)
                 Exit Function
@@ -309,7 +309,7 @@ Tenta10:
 
                 _oComando.CommandText = CommandMovimentacao.DelMovimentacao(sNroMov, _sLoja, sDtMov)
                 _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True)
-                Registra_Ocor("Erro ao Gravar MovTrans " & sNroMov & " Data " & sDtMov & " Loja " & _sLoja & " Ocorrencia " & _drOcor("COD_OCORRENCIA_ESTOQUE").ToString.ToUpper &
+                Util.Registra_Ocor("Erro ao Gravar MovTrans " & sNroMov & " Data " & sDtMov & " Loja " & _sLoja & " Ocorrencia " & _drOcor("COD_OCORRENCIA_ESTOQUE").ToString.ToUpper &
                 " - " & _drOcor("DSC_OCORRENCIA_ESTOQUE").ToString.ToUpper & " Tipo Operação " & _drOcor("FLAG_OPERACAO").ToString.ToUpper & vbNewLine _
                      & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), _sLoja, "O", _sLoja, sUser, Nothing)
             End If
