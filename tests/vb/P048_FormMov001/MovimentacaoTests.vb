@@ -1,0 +1,169 @@
+Imports System.Reflection
+Imports Almevik
+Imports FormMov001
+Imports Tests.P021Banco
+Imports Tests.P074
+Imports Xunit
+
+Namespace P048
+
+    ''' <summary>
+    ''' Stock movements as 060's FormEstoque opens them (FormInv006 with the user's four rights, ShowDialog):
+    ''' an occurrence picked, products typed, F12 writes the movement into the stand-in.
+    ''' </summary>
+    Public Class MovimentacaoTests
+        Implements IClassFixture(Of StandIn)
+
+        Private ReadOnly oBanco As StandIn
+        Private ReadOnly sLoja As String = "V" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
+        Private ReadOnly sProd As String = "48" & New Random().Next(10000000, 99999999).ToString
+
+        Public Sub New(ByVal oFixture As StandIn)
+            oBanco = oFixture
+        End Sub
+
+        Private Sub Abrir(ByVal bPermite As Boolean, ByVal aPassos() As Roteiro.Passo, ByVal verificar As Action(Of Programa))
+            Using oPrograma As New Programa(oBanco, sLoja)
+                ProPublicas.bMultiloja = False
+                ProPublicas.sUser = "00001"
+                Dim aAntes() As Object = {ProPublicas.sCodLoja, Auxiliares.Publicas.drEmpresa, ProPublicas.iCasasQtd, ProPublicas.iCasasVlr}
+                Try
+                    oPrograma.Executar("INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF, DTA_FATURAMENTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, NRO_CNPJ) VALUES (@LOJA, 'CENTRO', 'M', 'SP', '20240320', 3, 2, '11222333000181')", "@LOJA", sLoja)
+                    oPrograma.Executar("INSERT INTO TB_OCORRENCIA_ESTOQUE (COD_OCORRENCIA_ESTOQUE, DSC_OCORRENCIA_ESTOQUE, TIP_OCORRENCIA_ESTOQUE, FLAG_OPERACAO, FLAG_PSICO) " &
+                                       "VALUES (@C1, @D1, 'S', 'M', 'N'), (@C2, @D2, 'E', 'M', 'N')", "@C1", sLoja & "S", "@D1", "SAIDA " & sLoja, "@C2", sLoja & "E", "@D2", "ENTRADA " & sLoja)
+                    oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'DIPIRONA 500MG', 'UN')", "@PROD", sProd)
+                    oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES (@LOJA, @PROD, 10, 10, 15, 1, 30, 'A')",
+                                       "@LOJA", sLoja, "@PROD", sProd)
+                    Using oForm As New FormInv006
+                        oForm._strPermis.bEntrada = bPermite
+                        oForm._strPermis.bSaida = bPermite
+                        oForm._strPermis.bMovimentacao = bPermite
+                        oForm._strPermis.bTransferencia = bPermite
+                        Roteiro.Durante(Function() oForm.ShowDialog(), aPassos)
+                    End Using
+                    verificar(oPrograma)
+                Finally
+                    ProPublicas.sUser = String.Empty
+                    ProPublicas.sCodLoja = CStr(aAntes(0))
+                    Auxiliares.Publicas.drEmpresa = CType(aAntes(1), DataRow)
+                    ProPublicas.iCasasQtd = CInt(aAntes(2))
+                    ProPublicas.iCasasVlr = CInt(aAntes(3))
+                    ProPublicas.bMultiloja = False
+                    oPrograma.Executar("DELETE FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA DELETE FROM TB_MOVIMENTACAO WHERE COD_LOJA = @LOJA DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = @LOJA " &
+                                       "DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD DELETE FROM TB_OCORRENCIA_ESTOQUE WHERE COD_OCORRENCIA_ESTOQUE LIKE @LOJA + '%'",
+                                       "@LOJA", sLoja, "@PROD", sProd)
+                End Try
+            End Using
+        End Sub
+
+        ''' <summary>A private handler of the screen, called as its event calls it.</summary>
+        Private Shared Sub Evento(ByVal oForm As Form, ByVal sMetodo As String, ByVal oControle As Object)
+            oForm.GetType.GetMethod(sMetodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, {oControle, EventArgs.Empty})
+        End Sub
+
+        ''' <summary>The occurrence chosen in the list and left (its Validated event).</summary>
+        Private Shared Sub Ocorrencia(ByVal f As Form, ByVal sDsc As String)
+            Dim oCombo As ComboBox = Roteiro.Controle(Of ComboBox)(f, "OcorrenciaComboBox")
+            oCombo.Text = sDsc
+            Evento(f, "OcorrenciaComboBox_Validated", oCombo)
+        End Sub
+
+        Private Shared Function Tela(ByVal acao As Action(Of Form)) As Roteiro.Passo
+            Return New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormInv006 AndAlso Roteiro.Controle(Of ComboBox)(f, "OcorrenciaComboBox").Items.Count > 0, .Faz = acao}
+        End Function
+
+        ''' <summary>The occurrence, a history, the product by its code and its quantity typed, each field left with Enter up to the grid.</summary>
+        Private Sub Lancar(ByVal f As Form, ByVal sOcorrencia As String, ByVal sQtde As String)
+            Ocorrencia(f, sOcorrencia)
+            Historico(f)
+            Roteiro.Controle(Of TextBox)(f, "DescricaoTextBox").Text = sProd
+            Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, "DescricaoTextBox"), Keys.Enter)
+            Roteiro.Controle(Of TextBox)(f, "QtdeTextBox").Text = sQtde
+            For Each sCampo In {"QtdeTextBox", "LoteTextBox", "PrecoTextBox", "DescontoTextBox", "AliquotaTextBox", "IndiceFiscalTextBox", "DespesasTextBox", "BaseSTTextBox"}
+                Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, sCampo), Keys.Enter)
+            Next
+        End Sub
+
+        ''' <summary>The history typed and left: the product fields open.</summary>
+        Private Shared Sub Historico(ByVal f As Form)
+            Dim oHist As TextBox = Roteiro.Controle(Of TextBox)(f, "HistoricoTextBox")
+            oHist.Text = "AVARIA"
+            Evento(f, "HistoricoTextBox_Validated", oHist)
+        End Sub
+
+        Private Shared Function Grade(ByVal f As Form) As DataGridView
+            Return Roteiro.Controle(Of DataGridView)(f, "ProdMovDataGridView")
+        End Function
+
+        ''' <summary>The screen, emptied after a save, left.</summary>
+        Private Shared ReadOnly Fechar As New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormInv006 AndAlso Grade(f).Rows.Count = 0, .Faz = Sub(f) f.DialogResult = DialogResult.Cancel}
+
+        Private Function Estoque(ByVal p As Programa) As Decimal
+            Return CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD", "@LOJA", sLoja, "@PROD", sProd).Rows(0)(0))
+        End Function
+
+        ''' <summary>An exit by occurrence: 5 of the 30 in stock leave, the movement and its item are written.</summary>
+        <Fact>
+        Public Sub SaidaBaixaOEstoque()
+            Abrir(True, {Tela(Sub(f)
+                                  Lancar(f, "SAIDA " & sLoja, "5")
+                                  Assert.Equal(1, Grade(f).Rows.Count)
+                                  Roteiro.Tecla(f, Keys.F12)
+                              End Sub),
+                         Roteiro.Aviso("Confirma Movimentação ?", "Yes"),
+                         Fechar},
+                  Sub(p)
+                      Assert.Equal(25D, Estoque(p))
+                      With p.Executar("SELECT QTD_PEDIDO, QTD_ESTOQUE_ANTERIOR, FLG_OPERACAO, FLG_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD", "@LOJA", sLoja, "@PROD", sProd).Rows(0)
+                          Assert.Equal(5D, CDec(.Item("QTD_PEDIDO")))
+                          Assert.Equal(30D, CDec(.Item("QTD_ESTOQUE_ANTERIOR")))
+                          Assert.Equal("S", .Item("FLG_OPERACAO"))
+                          Assert.Equal("M", .Item("FLG_MOVIMENTACAO"))
+                      End With
+                      With p.Executar("SELECT DSC_MOVIMENTACAO, COD_USUARIO, COD_OCORRENCIA_ESTOQUE FROM TB_MOVIMENTACAO WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)
+                          Assert.Equal("AVARIA", .Item("DSC_MOVIMENTACAO"))
+                          Assert.Equal("00001", .Item("COD_USUARIO"))
+                          Assert.Equal(sLoja & "S", .Item("COD_OCORRENCIA_ESTOQUE"))
+                      End With
+                  End Sub)
+        End Sub
+
+        ''' <summary>An entry by occurrence: 4 units come in on top of the 30.</summary>
+        <Fact>
+        Public Sub EntradaSobeOEstoque()
+            Abrir(True, {Tela(Sub(f)
+                                  Lancar(f, "ENTRADA " & sLoja, "4")
+                                  Roteiro.Tecla(f, Keys.F12)
+                              End Sub),
+                         Roteiro.Aviso("Confirma Movimentação ?", "Yes"),
+                         Fechar},
+                  Sub(p)
+                      Assert.Equal(34D, Estoque(p))
+                      Assert.Equal("E", p.Executar("SELECT FLG_OPERACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD", "@LOJA", sLoja, "@PROD", sProd).Rows(0)(0))
+                  End Sub)
+        End Sub
+
+        ''' <summary>The screen left as it stands.</summary>
+        Private Shared ReadOnly Sair As Roteiro.Passo = Tela(Sub(f) f.DialogResult = DialogResult.Cancel)
+
+        Private Sub NadaGravado(ByVal p As Programa)
+            Assert.Equal(30D, Estoque(p))
+            Assert.Equal(0, p.Executar("SELECT NRO_MOVIMENTACAO FROM TB_MOVIMENTACAO WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows.Count)
+        End Sub
+
+        ''' <summary>F12 with no product in the grid asks for one; nothing is written.</summary>
+        <Fact>
+        Public Sub SemProdutoNaoGrava()
+            Abrir(True, {Tela(Sub(f)
+                                  Ocorrencia(f, "SAIDA " & sLoja)
+                                  Historico(f)
+                                  Roteiro.Tecla(f, Keys.F12)
+                              End Sub),
+                         Roteiro.Aviso("Não Há Produto Informado !"),
+                         Sair},
+                  AddressOf NadaGravado)
+        End Sub
+
+    End Class
+
+End Namespace
