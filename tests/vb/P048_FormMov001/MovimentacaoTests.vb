@@ -28,11 +28,11 @@ Namespace P048
                 ProPublicas.sUser = "00001"
                 Dim aAntes() As Object = {ProPublicas.sCodLoja, Auxiliares.Publicas.drEmpresa, ProPublicas.iCasasQtd, ProPublicas.iCasasVlr}
                 Try
-                    oPrograma.Executar("INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF, DTA_FATURAMENTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, NRO_CNPJ) VALUES (@LOJA, 'CENTRO', 'M', 'SP', '20240320', 3, 2, '11222333000181')", "@LOJA", sLoja)
+                    oPrograma.Executar("INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF, DTA_FATURAMENTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, NRO_CNPJ) VALUES (@LOJA, 'CENTRO', 'M', 'SP', '20240320', 3, 2, '11222333000181'), (@LOJA + 'D', 'BAIRRO ' + @LOJA, 'F', 'SP', '20240320', 3, 2, '11222333000262')", "@LOJA", sLoja)
                     oPrograma.Executar("INSERT INTO TB_OCORRENCIA_ESTOQUE (COD_OCORRENCIA_ESTOQUE, DSC_OCORRENCIA_ESTOQUE, TIP_OCORRENCIA_ESTOQUE, FLAG_OPERACAO, FLAG_PSICO) " &
-                                       "VALUES (@C1, @D1, 'S', 'M', 'N'), (@C2, @D2, 'E', 'M', 'N')", "@C1", sLoja & "S", "@D1", "SAIDA " & sLoja, "@C2", sLoja & "E", "@D2", "ENTRADA " & sLoja)
+                                       "VALUES (@C1, @D1, 'S', 'M', 'N'), (@C2, @D2, 'E', 'M', 'N'), (@C1 + 'T', 'TRANSF ' + @D1, 'S', 'T', 'N')", "@C1", sLoja & "S", "@D1", "SAIDA " & sLoja, "@C2", sLoja & "E", "@D2", "ENTRADA " & sLoja)
                     oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'DIPIRONA 500MG', 'UN')", "@PROD", sProd)
-                    oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES (@LOJA, @PROD, 10, 10, 15, 1, 30, 'A')",
+                    oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES (@LOJA, @PROD, 10, 10, 15, 1, 30, 'A'), (@LOJA + 'D', @PROD, 10, 10, 15, 1, 0, 'A')",
                                        "@LOJA", sLoja, "@PROD", sProd)
                     Using oForm As New FormInv006
                         oForm._strPermis.bEntrada = bPermite
@@ -49,7 +49,7 @@ Namespace P048
                     ProPublicas.iCasasQtd = CInt(aAntes(2))
                     ProPublicas.iCasasVlr = CInt(aAntes(3))
                     ProPublicas.bMultiloja = False
-                    oPrograma.Executar("DELETE FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA DELETE FROM TB_MOVIMENTACAO WHERE COD_LOJA = @LOJA DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = @LOJA " &
+                    oPrograma.Executar("DELETE FROM TB_EMPRESAS WHERE COD_LOJA IN (@LOJA, @LOJA + 'D') DELETE FROM TB_TRANSLOJA WHERE COD_LOJA_ORIGEM = @LOJA DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA DELETE FROM TB_MOVIMENTACAO WHERE COD_LOJA = @LOJA DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD " &
                                        "DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD DELETE FROM TB_OCORRENCIA_ESTOQUE WHERE COD_OCORRENCIA_ESTOQUE LIKE @LOJA + '%'",
                                        "@LOJA", sLoja, "@PROD", sProd)
                 End Try
@@ -76,11 +76,15 @@ Namespace P048
         Private Sub Lancar(ByVal f As Form, ByVal sOcorrencia As String, ByVal sQtde As String)
             Ocorrencia(f, sOcorrencia)
             Historico(f)
+            Produto(f, sQtde)
+        End Sub
+
+        Private Sub Produto(ByVal f As Form, ByVal sQtde As String)
             Roteiro.Controle(Of TextBox)(f, "DescricaoTextBox").Text = sProd
             Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, "DescricaoTextBox"), Keys.Enter)
             Roteiro.Controle(Of TextBox)(f, "QtdeTextBox").Text = sQtde
             For Each sCampo In {"QtdeTextBox", "LoteTextBox", "PrecoTextBox", "DescontoTextBox", "AliquotaTextBox", "IndiceFiscalTextBox", "DespesasTextBox", "BaseSTTextBox"}
-                Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, sCampo), Keys.Enter)
+                If Roteiro.Controle(Of TextBox)(f, sCampo).Enabled Then Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, sCampo), Keys.Enter)
             Next
         End Sub
 
@@ -140,6 +144,35 @@ Namespace P048
                   Sub(p)
                       Assert.Equal(34D, Estoque(p))
                       Assert.Equal("E", p.Executar("SELECT FLG_OPERACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD", "@LOJA", sLoja, "@PROD", sProd).Rows(0)(0))
+                  End Sub)
+        End Sub
+
+        ''' <summary>A transfer to another store: the store picked from the list, 5 units leave this one's stock as a transfer item.</summary>
+        <Fact>
+        Public Sub TransferenciaParaOutraLoja()
+            Abrir(True, {Tela(Sub(f)
+                                  ' Mono validates the store field when the store list takes the focus, which Windows doesn't do.
+                                  Roteiro.Controle(Of TextBox)(f, "CodigoTextBox").CausesValidation = False
+                                  f.AutoValidate = AutoValidate.Disable
+                                  Ocorrencia(f, "TRANSF SAIDA " & sLoja)
+                                  Historico(f)
+                                  Roteiro.Controle(Of TextBox)(f, "CodigoTextBox").Text = "BAIRRO " & sLoja
+                                  Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, "CodigoTextBox"), Keys.Enter)
+                              End Sub),
+                         Roteiro.Na(Of FormbrowsePrd)(Sub(f) Roteiro.Tecla(Roteiro.Controle(Of DataGridView)(f, "DataGrid"), Keys.Enter)),
+                         Tela(Sub(f)
+                                  Produto(f, "5")
+                                  Roteiro.Tecla(f, Keys.F12)
+                              End Sub),
+                         Roteiro.Aviso("Confirma Movimentação ?", "Yes"),
+                         Fechar},
+                  Sub(p)
+                      Assert.Equal(25D, Estoque(p))
+                      With p.Executar("SELECT QTD_PEDIDO, FLG_MOVIMENTACAO, FLG_OPERACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD", "@LOJA", sLoja, "@PROD", sProd).Rows(0)
+                          Assert.Equal(5D, CDec(.Item("QTD_PEDIDO")))
+                          Assert.Equal("T", .Item("FLG_MOVIMENTACAO"))
+                          Assert.Equal("S", .Item("FLG_OPERACAO"))
+                      End With
                   End Sub)
         End Sub
 
