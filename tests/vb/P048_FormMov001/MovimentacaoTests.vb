@@ -197,6 +197,29 @@ Namespace P048
                   AddressOf NadaGravado)
         End Sub
 
+        ''' <summary>A product sold by the unit can't move less than one: zero is refused and nothing reaches the grid.</summary>
+        <Fact>
+        Public Sub QuantidadeMenorQueUmaUnidadeRecusada()
+            Dim iLinhas As Integer = -1
+            Abrir(True, {Tela(Sub(f)
+                                  Ocorrencia(f, "SAIDA " & sLoja)
+                                  Historico(f)
+                                  Roteiro.Controle(Of TextBox)(f, "DescricaoTextBox").Text = sProd
+                                  Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, "DescricaoTextBox"), Keys.Enter)
+                                  Roteiro.Controle(Of TextBox)(f, "QtdeTextBox").Text = "0,000"
+                                  Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, "QtdeTextBox"), Keys.Enter)
+                              End Sub),
+                         Roteiro.Aviso("Quantidade Inválida."),
+                         Tela(Sub(f)
+                                  iLinhas = Grade(f).Rows.Count
+                                  f.DialogResult = DialogResult.Cancel
+                              End Sub)},
+                  Sub(p)
+                      Assert.Equal(0, iLinhas)
+                      NadaGravado(p)
+                  End Sub)
+        End Sub
+
     End Class
 
 End Namespace
