@@ -857,7 +857,7 @@ Public Class FormAdm
                         Dim _iTela As Nota.enum_TELA
                         ' Sale mode when the form was opened for a specific terminal,
                         ' administrative mode otherwise.
-                        _iTela = IIf(_bAdmin = False, Nota.enum_TELA.Venda, Nota.enum_TELA.Administrativo)
+                        _iTela = IIf(_bAdmin = False, Nota.enum_TELA.CheckOut, Nota.enum_TELA.Administrativo)
                         Dim pStrEnvioConfirmacao As New ClassNota.ClassPublicas.strEnvio
                         Dim pStrRetornoConfirmacao As New ClassNota.ClassPublicas.strResposta
 
@@ -940,7 +940,7 @@ Public Class FormAdm
                         Case Sat.Ativar
                             sTipo = ClassSAT.SAT.TipoSat.AtivarSat.ToString
                         Case Sat.Atualizar
-                            sTipo = ClassSAT.SAT.TipoSat.Atualizar.ToString
+                            sTipo = ClassSAT.SAT.TipoSat.AtualizarSoftwareSAT.ToString
                         Case Sat.Bloquear
                             sTipo = ClassSAT.SAT.TipoSat.BloquearSat.ToString
                         Case Sat.Cancelamento
@@ -950,7 +950,7 @@ Public Class FormAdm
 
                             strRet = frmCFE._strSat
                             If strRet.sChAcesso IsNot Nothing AndAlso strRet.sChAcesso <> String.Empty Then
-                                sTipo = ClassSAT.SAT.TipoSat.Cancelar.ToString
+                                sTipo = ClassSAT.SAT.TipoSat.CancelarUltimaVenda.ToString
                             End If
                         Case Sat.CFeComplementar
                             Dim frmConf As New FormCFeComplementar
@@ -959,7 +959,7 @@ Public Class FormAdm
                             Dim frmConf As New FormConfiguracaoSat
                             frmConf.ShowDialog(Me)
                         Case Sat.Consultar
-                            sTipo = ClassSAT.SAT.TipoSat.Consultar.ToString
+                            sTipo = ClassSAT.SAT.TipoSat.ConsultarSAT.ToString
                         Case Sat.ConsultarStatusOperacional
                             sTipo = ClassSAT.SAT.TipoSat.ConsultarStatusOperacional.ToString
                         Case Sat.Desbloquear
@@ -974,12 +974,12 @@ Public Class FormAdm
 
                             strRet = frmCFE._strSat
                             If strRet.sChAcesso IsNot Nothing AndAlso strRet.sChAcesso <> String.Empty Then
-                                sTipo = ClassSAT.SAT.TipoSat.Reimprimir.ToString
+                                sTipo = ClassSAT.SAT.TipoSat.ReimprimirComprovante.ToString
                             End If
                         Case Sat.TesteFimaFim
-                            sTipo = ClassSAT.SAT.TipoSat.TesteFimaFImSefaz.ToString
+                            sTipo = ClassSAT.SAT.TipoSat.TesteFimAFim.ToString
                         Case 13
-                            sTipo = ClassSAT.SAT.TipoSatOutras.TefDisc.ToString
+                            sTipo = ClassSAT.SAT.TipoSatOutras.ExportarXMLs.ToString
                     End Select
 
                     ' sTipo stays empty when FormCfe returns no access key, and for
@@ -992,7 +992,7 @@ Public Class FormAdm
                         If ToCodEnumFromString(Of ClassSAT.SAT.TipoSatOutras)(sTipo) > -1 Then
                             ClassSAT.SAT.GenericoOutras(Me, ToEnumFromString(Of ClassSAT.SAT.TipoSatOutras)(sTipo))
                         Else
-                            If ToEnumFromString(Of ClassSAT.SAT.TipoSat)(sTipo) = ClassSAT.SAT.TipoSat.Cancelar Then
+                            If ToEnumFromString(Of ClassSAT.SAT.TipoSat)(sTipo) = ClassSAT.SAT.TipoSat.CancelarUltimaVenda Then
                                 bCancSat = False
                                 ' Cancellation needs two Yes answers, and both questions default
                                 ' to No. AndAlso means the second warning is asked only after the
@@ -1010,7 +1010,7 @@ Public Class FormAdm
                             ' _bRealizou reports as done, because AndAlso keeps Registra_Ocor from
                             ' running otherwise. strVdaSat.sNroVda is still the empty value set
                             ' above.
-                            If ToEnumFromString(Of ClassSAT.SAT.TipoSat)(sTipo) = ClassSAT.SAT.TipoSat.Cancelar AndAlso ClassSAT.SAT._bRealizou = True AndAlso Util.Registra_Ocor("Usuário " & sUser & " Confirmou Cancelamento SAT Pela Administração (" & ClassSAT.SAT._strRetorno.sChAcesso & ").", objDATA.DToST(Util.PegaData(), False), sCodLoja, "K", strVdaSat.sNroVda, sUser, _oComando.Connection) = False Then
+                            If ToEnumFromString(Of ClassSAT.SAT.TipoSat)(sTipo) = ClassSAT.SAT.TipoSat.CancelarUltimaVenda AndAlso ClassSAT.SAT._bRealizou = True AndAlso Util.Registra_Ocor("Usuário " & sUser & " Confirmou Cancelamento SAT Pela Administração (" & ClassSAT.SAT._strRetorno.sChAcesso & ").", objDATA.DToST(Util.PegaData(), False), sCodLoja, "K", strVdaSat.sNroVda, sUser, _oComando.Connection) = False Then
                                 MessageBox.Show(Me, "Erro ao Gravar Ocorrência.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End If
                         End If

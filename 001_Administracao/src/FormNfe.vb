@@ -218,7 +218,7 @@ Public Class FormNfe
                                     dtBusca.Rows(0).Item("flag_situacao") = String.Empty
                                     dtBusca.Rows(0).Item("dta_hra_nota") = Date.Now
                                     dtBusca.Rows(0).Item("ide_nota") = -999999
-                                    Registra_Ocor("Usuário Confirmou Cancelamento da Nota " & TEditNroNota.Text.Trim & " - Serie " & sSerie & " (Não Localizada no Sistema)", vDatas.DToS(CDate(drEmpresa.Item("DTA_FATURAMENTO"))), sCodLoja, "7", sCodLoja, sUser, .Connection)
+                                    Registra_Ocor("Usuário Confirmou Cancelamento da Nota " & TEditNroNota.Text.Trim & " - Serie " & sSerie & " (Não Localizada no Sistema)", vDatas.DToS(CDate(drEmpresa.Item("DTA_FATURAMENTO"))), sCodLoja, "7", sCodLoja, ProPublicas.sUser, .Connection)
                                 Else
                                     dtBusca = Nothing
                                 End If
@@ -260,7 +260,7 @@ Public Class FormNfe
                                     bCancela = (MessageBox.Show(Me, "Cancelamento não irá Retornar Valores de " & vbCrLf & "Caixa, Títulos ou Estoque !" & vbCrLf & "Confirma mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes)
                                 End If
                                 If bCancela Then
-                                    oNotaAux.sUsuario = sUser
+                                    oNotaAux.sUsuario = ProPublicas.sUser
                                     oNotaAux.sCodOperacao = _sOperacao
                                     oNotaAux.sCodMaq = _sTerminal
                                     oNotaAux.sIdePedido = String.Empty
@@ -319,7 +319,7 @@ Public Class FormNfe
                         End If
 ' Reached by falling through after a range is confirmed, or by GoTo from the single-number checks.
 Inutilizar:
-                        oNotaAux.sUsuario = sUser
+                        oNotaAux.sUsuario = ProPublicas.sUser
                         oNotaAux.sCodOperacao = "X"
                         oNotaAux.sIdePedido = String.Empty
                         oNotaAux.sNroSerie = sSerie

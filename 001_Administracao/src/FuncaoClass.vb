@@ -83,7 +83,7 @@ Public Class FuncaoClass
             ocmd = New GenericCommand
             Conectar(wMe, ocmd, TipoConexao.Caixa)
 
-            Dim sUsuario As String = sUser
+            Dim sUsuario As String = ProPublicas.sUser
 
             clsResult._NSU = If(clsResult._NSU, "").Trim
             clsResult._TEFCodigoAutorizacao = If(clsResult._TEFCodigoAutorizacao, "").Trim
@@ -130,7 +130,7 @@ Public Class FuncaoClass
                     ' PadRight(200) guarantees at least 14 characters so Substring(0, 14) cannot
                     ' throw on a short or empty code. For example, "AB12" is padded, cut to 14 and
                     ' trimmed back to "AB12", while a 20-character code keeps only its first 14.
-                    Registra_Ocor("Transação TEF (" & If(dResult = DialogResult.Yes, "Confirmada", "Anulada") & "): " & clsResult._TEFCodigoControle & ". Autorizado Por: " & drUsuario.Item("cod_usuario_sistema").ToString.Trim & " - " & drUsuario.Item("dsc_usuario_sistema").ToString.Trim, objDATA.DToS(drEmpresa.Item("DTA_FATURAMENTO")), sCodLoja, "K", clsResult._TEFCodigoAutorizacao.PadRight(200).Substring(0, 14).Trim, sUser, Nothing)
+                    Registra_Ocor("Transação TEF (" & If(dResult = DialogResult.Yes, "Confirmada", "Anulada") & "): " & clsResult._TEFCodigoControle & ". Autorizado Por: " & drUsuario.Item("cod_usuario_sistema").ToString.Trim & " - " & drUsuario.Item("dsc_usuario_sistema").ToString.Trim, objDATA.DToS(drEmpresa.Item("DTA_FATURAMENTO")), sCodLoja, "K", clsResult._TEFCodigoAutorizacao.PadRight(200).Substring(0, 14).Trim, ProPublicas.sUser, Nothing)
 
                 Catch ex As Exception
 
@@ -229,7 +229,7 @@ Public Class FuncaoClass
                 VerTEFPendente(wMe, drTerminal.Item("COD_TERMINAL").ToString.Trim, drTerminal)
             Else
                 'Realiza Desfaz ou Confirmação do TEF
-                For index = (lstTEF.Count - 1) To 0 Step -1
+                For index As Integer = (lstTEF.Count - 1) To 0 Step -1
                     If lstTEF(index)._RequerConfirmacao AndAlso _
                                                            Not lstTEF(index)._TrnFinalizado Then
                         ' True is passed because reaching this point means every receipt printed.
@@ -323,7 +323,7 @@ Public Class FuncaoClass
                             If bPrimNfce Then
                                 bPrimNfce = False
 
-                                For index = 1 To 3
+                                For index As Integer = 1 To 3
                                     Application.DoEvents()
                                     Threading.Thread.Sleep(1000)
                                 Next

@@ -468,6 +468,9 @@ Sai:
         ConfigTabela = Apotheke
         Vendedor = Apotheke
         TB_CONFIGURACAO = Apotheke
+        ' The administration's NF-e screens (001) read the office series under these names
+        Convenio = Apotheke
+        PorComputador = Apotheke
         Empresa = Apotheke
         ChaveSimples = Apotheke
         Usuario = Apotheke

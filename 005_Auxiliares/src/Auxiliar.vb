@@ -18,6 +18,9 @@ Public Class Auxiliar
         Online = ShopDono
         oOnline = ShopDono
         tcShopOnLine = ShopDono
+        ' The administration (001): the office database and the till's own.
+        Escritorio = ShopDono
+        Caixa = Local
         ' The partner ERP integration reads and writes the web database under these.
         Remota = ShopDono
         EmThread = ShopDono

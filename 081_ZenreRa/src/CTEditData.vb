@@ -501,6 +501,8 @@ Public Class TEditData
         Numerico = DiaMesAno
         ' The note screens' dates (008).
         Data = DiaMesAno
+        ' The administration's NF-e screen (001).
+        TData = DiaMesAno
         ' The product screen's validity date.
         Caracter = DiaMesAno
         ' The purchase order's delivery date.

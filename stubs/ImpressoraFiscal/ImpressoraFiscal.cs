@@ -1,8 +1,13 @@
 // Stand-in for the fiscal printer (ECF) library ImpressoraFiscal, which drives the printer
-// vendors' Windows DLLs on a device this machine does not have. It holds only what 068's
-// fiscal menu and ECF data screen call. No printer is attached here: every reading or file
-// request fails, leaving the reason in _sbErro, which the callers show through their own paths.
+// vendors' Windows DLLs on a device this machine does not have, and its NFC-e printer and
+// framework. It holds only what 068's fiscal menu and ECF data screen, 001's administration and
+// 004's point of sale call. No printer is attached here: every reading, printing or file
+// request fails, leaving the reason in _sbErro, which the callers show through their own paths;
+// the NFC-e framework is not activated, so the callers take their own NFC-e path.
+using System.ComponentModel;
 using System.Text;
+using System.Windows.Forms;
+using System.Xml.Serialization;
 
 namespace ImpressoraFiscal
 {
@@ -15,6 +20,30 @@ namespace ImpressoraFiscal
             public string sTerminal = "";
             public string sTipo = "";
             public string sNroSerie = "";
+        }
+
+        /// <summary>The document numbers of the last closed receipt or report.</summary>
+        public class DadosCupom
+        {
+            public string sCOO = "";
+            public string sCCF = "";
+            public string sGNF = "";
+            public string sGRG = "";
+            public string sCDC = "";
+        }
+
+        /// <summary>The payment a linked card voucher (CCD) prints against.</summary>
+        public class Tef
+        {
+            public string sCOO = "";
+            public string sValor = "";
+            public string sFormaPgto = "";
+        }
+
+        /// <summary>Shows the caller's message and the printer's last error.</summary>
+        public static void ExibirMensagemErro(string sMsg = "")
+        {
+            MessageBox.Show((sMsg + "\n" + _sbErro).Trim(), "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error);
         }
 
         private static bool SemEcf()
@@ -38,8 +67,106 @@ namespace ImpressoraFiscal
         public static bool DataSb(string sTipo, ref string sData) { return SemEcf(); }
         public static bool NumeroECF(string sTipo, ref string sNumero) { return SemEcf(); }
         public static bool NumeroCaixa(string sTipo, ref string sNumero) { return SemEcf(); }
+        public static bool AbrirTef(string sTipo, Tef oTef, string sTerminal) { return SemEcf(); }
+        public static bool EnviaTextoTef(string sTipo, string sTexto, string sTerminal) { return SemEcf(); }
+        public static bool FechaTef(string sTipo, string sTerminal, ref DadosCupom oCupom) { return SemEcf(); }
+        public static bool EnviaTextoRelatorio(string sTipo, string sTexto, string sSeparador, string sTerminal) { return SemEcf(); }
+        public static bool FechaRelatorio(string sTipo, string sTerminal, ref DadosCupom oCupom) { return SemEcf(); }
     }
+
+    /// <summary>The NFC-e printer: no printer here, every call fails with its reason in sMsg.</summary>
+    public static class Nfce
+    {
+        public static object oTela;
+        public static string _sTerminal = "";
+        public static string _sNumSerie = "";
+
+        private static bool SemImpressora(ref string sMsg)
+        {
+            sMsg = "Impressora Não Encontrada !";
+            return false;
+        }
+
+        public static bool TextoLivre(string sTexto, ref string sMsg, string sPorta) { return SemImpressora(ref sMsg); }
+        public static bool CancelaCupomAberto(ref string sMsg) { return SemImpressora(ref sMsg); }
+        public static bool CancelaCupom(object oNfce, ref string sMsg) { return SemImpressora(ref sMsg); }
+        public static bool InutilizarCupom(string sSerie, string sInicio, string sFim, string sJustificativa, ref string sMsg) { return SemImpressora(ref sMsg); }
+        public static bool Reimprimir(object oNfce, ref string sMsg) { return SemImpressora(ref sMsg); }
+        /// <summary>Sends the contingency notes: with no printer there are none.</summary>
+        public static void CtgValidade(object oTela, bool bAutomatico, string sTerminal) { }
+    }
+
+    /// <summary>The cancellation or voiding event the NFC-e framework sends.</summary>
+    public class NFCeEventos
+    {
+        public string Justificativa = "";
+        public string nNFI = "";
+        public string nNFF = "";
+        public string serie = "";
+        public string mod = "";
+        public string tpEvento = "";
+    }
+
+    /// <summary>The NFC-e framework; not activated here, so no action of it runs.</summary>
+    public static class NFCeInvoicyFrameWork
+    {
+        public enum enum_ADM
+        {
+            [Description("Cancelamento")] CancelamentoNfe,
+            [Description("Configurar Terminal")] ConfigurarTerminal,
+            [Description("Inutilização")] Inutilizacao,
+            [Description("Reimprimir")] Reimprimir
+        }
+
+        public class DadosNfce
+        {
+            public string sNumModelo = "";
+            public string sNumSerie = "";
+        }
+
+        public class Dados
+        {
+            public DadosNfce oNfce = new DadosNfce();
+            public NFCeEventos oEventos;
+        }
+
+        public static Dados _oNFCeDados = new Dados();
+        public static object _oTela;
+        public static object _tpConexao;
+        public static string _sTerminal = "";
+        public static string _sMensagem = "NFC-e Não Ativada !";
+
+        public static bool Ativado(object oTela) { return false; }
+        public static bool Configurado(bool bMensagem) { return false; }
+        public static string GetSerieMaquina() { return ""; }
+        public static bool NFCeCancelar() { return false; }
+        public static bool NFCeInutilizar() { return false; }
+        public static void NFCeConfigurar() { }
+        public static void GravarNFCeEventos() { }
+    }
+
+    /// <summary>The NFC-e printer's terminal set-up screen: with no printer, it says so.</summary>
+    public class FormConfiguracao : Form
+    {
+        public FormConfiguracao()
+        {
+            Text = "Configurar Terminal";
+            Controls.Add(new Label { Text = "Impressora Não Encontrada !", Dock = DockStyle.Fill, TextAlign = System.Drawing.ContentAlignment.MiddleCenter });
+        }
+    }
+
+    /// <summary>The framework's DANFE reprint screen, which only an activated framework opens.</summary>
+    public class FormReimprimirDanfe : Form { }
 
     /// <summary>The vendor DLL's declarations; 068 FormBlocoX imports it and calls nothing in it.</summary>
     public static class BemaFI32 { }
+}
+
+namespace ImpressoraFiscal.Migrate
+{
+    public enum EnvioIdeMod
+    {
+        [XmlEnum("55")] _55_NF_e_Nota_Fiscal_Eletronica = 55,
+        [XmlEnum("65")] _65_NFC_e_Nota_Fiscal_de_Consumidor_Eletronci = 65
+    }
 }

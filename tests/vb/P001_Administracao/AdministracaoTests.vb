@@ -1,0 +1,98 @@
+Imports System.IO
+Imports Administracao
+Imports Auxiliares.Publicas
+Imports Tests.P043
+Imports Xunit
+
+Namespace P001
+
+    ''' <summary>
+    ''' The point of sale's administration (FormAdm, as 059 Operação → Adm and 004's F5 open it) and
+    ''' the receipt printing that 004 calls (FuncaoClass.ImprimirTexto), on a store in the SQL
+    ''' Server stand-in.
+    ''' </summary>
+    Public Class AdministracaoTests
+        Implements IClassFixture(Of P021Banco.StandIn), IDisposable
+
+        Private ReadOnly oLoja As P042.Loja
+        Private ReadOnly sWindirAnterior As String = Environment.GetEnvironmentVariable("WINDIR")
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            oLoja = New P042.Loja(oFixture)
+            oLoja.Executa("DELETE FROM TB_TERMINAL")
+            Environment.SetEnvironmentVariable("WINDIR", oLoja.Pasta)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("WINDIR", sWindirAnterior)
+            drEmpresa = Nothing
+            oLoja.Dispose()
+        End Sub
+
+        Private Function Terminal(ByVal sImpressora As String, ByVal sTipo As String) As DataRow
+            oLoja.Executa("INSERT INTO TB_TERMINAL (COD_LOJA, COD_TERMINAL, DSC_TERMINAL, COD_IMPRESSORA_FISCAL, FLG_TIPO_TERMINAL, NRO_SERIE, NRO_MODELO, IDE_PORTA, QTD_VIAS_CUPOM) " &
+                          "VALUES ('0001', '01', 'CAIXA 1', @I, @T, '001', '59', '1', 1)", "@I", sImpressora, "@T", sTipo)
+            Return oLoja.Ler("SELECT * FROM TB_TERMINAL WHERE COD_TERMINAL = '01'").Rows(0)
+        End Function
+
+        <Fact>
+        Public Sub SatListaSuasFuncoesEConfiguraAsPastasDoIntegrador()
+            Terminal("0", "S")
+            Dim lsFuncoes As New List(Of String)
+            Passos.Executar(Sub() Call New FormAdm().ShowDialog(),
+                            Passos.Em(Of FormAdm)(Sub(f)
+                                                      Assert.Equal("SAT", Passos.Controle(Of ComboBox)(f, "AdmComboBox").Text)
+                                                      Dim oLista = Passos.Controle(Of ListBox)(f, "AdmListBox")
+                                                      lsFuncoes.AddRange(oLista.Items.Cast(Of String))
+                                                      oLista.SelectedIndex = FormAdm.Sat.ConfigurarTerminal
+                                                      Passos.Clica(f, "F12Button")
+                                                  End Sub),
+                            Passos.Em(Of FormConfiguracaoSat)(Sub(f)
+                                                                  Passos.Controle(Of TextBox)(f, "ENVIOTextBox").Text = "C:\SAT\Req"
+                                                                  Passos.Controle(Of TextBox)(f, "RESPOSTATextBox").Text = "C:\SAT\Resp"
+                                                                  Passos.Tecla(f, Keys.F12)
+                                                              End Sub),
+                            Passos.Em(Of FormAdm)(Sub(f) f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))))
+            Assert.Equal(14, lsFuncoes.Count)
+            Assert.Equal("Configurar Terminal", lsFuncoes(FormAdm.Sat.ConfigurarTerminal))
+            Assert.Equal("Exportar XMLs", lsFuncoes(FormAdm.Sat.ExportarXMLs))
+            Dim sEnvio As String = String.Empty
+            objINI.VarIni("SAT", "ENVIO", sEnvio, Path.Combine(oLoja.Pasta, "7shop.ini"), "R")
+            Assert.Equal("C:\SAT\Req", sEnvio)
+        End Sub
+
+        <Fact>
+        Public Sub SemTerminalCadastradoAAdministracaoAvisaEFecha()
+            Passos.Executar(Sub() Call New FormAdm().ShowDialog(),
+                            Passos.Responde("Não Existem Terminais Cadastrados, Verifique !", "OK"))
+        End Sub
+
+        ''' <summary>The TEF receipt as 004's checkout hands it over: shown on the screen ("M"), it counts as printed.</summary>
+        <Fact>
+        Public Sub ComprovanteMostradoNaTelaContaComoImpresso()
+            Dim drTerminal As DataRow = Terminal("M", "")
+            Dim sTexto As String = Nothing
+            Dim bImpresso As Boolean
+            Passos.Executar(Sub() bImpresso = FuncaoClass.ImprimirTexto(Nothing, drTerminal, "TEF", New List(Of String) From {"VIA CLIENTE", "VALOR 10,00"}, False, "", 10D, "", Nothing),
+                            Passos.Em(Of Almevik.FormObs)(Sub(f)
+                                                              sTexto = f.ObsTextBox.Text
+                                                              f.BeginInvoke(New Action(Sub() f.Close()))
+                                                          End Sub))
+            Assert.True(bImpresso)
+            Assert.Equal("VIA CLIENTE" & vbNewLine & "VALOR 10,00" & vbNewLine, sTexto)
+        End Sub
+
+        ''' <summary>On a fiscal printer that isn't there the report fails, says why and, when no retry is asked, is not printed.</summary>
+        <Fact>
+        Public Sub SemImpressoraFiscalOComprovanteNaoEImpresso()
+            Dim drTerminal As DataRow = Terminal("B", "")
+            Dim bImpresso As Boolean = True
+            Passos.Executar(Sub() bImpresso = FuncaoClass.ImprimirTexto(Nothing, drTerminal, "TEF", New List(Of String) From {"VIA CLIENTE"}, False, "", 10D, "", Nothing),
+                            Passos.Responde("Impressora Fiscal Não Encontrada !", "OK"),
+                            Passos.Responde("Erro ao Imprimir Comprovante" & vbCr & "Tentar Novamente ?", "No"))
+            Assert.False(bImpresso)
+        End Sub
+
+    End Class
+
+End Namespace
