@@ -85,14 +85,6 @@ Partial Public Class ComandoClass
     End Function
 
     ''' <summary>
-    ''' Doubles single quotes so a value stays inside its SQL literal. For example, D'AGUA becomes
-    ''' D''AGUA. Nothing gives null.
-    ''' </summary>
-    Private Shared Function TextoSql(sValor As String) As String
-        Return If(sValor, String.Empty).Replace("'", "''")
-    End Function
-
-    ''' <summary>
     ''' Returns the text unchanged once it parses as a plain invariant-culture number, so it can be
     ''' written unquoted into the SQL. NumberStyles.Float accepts a sign, a dot decimal and an
     ''' exponent, but no group separators.

@@ -411,7 +411,7 @@ Partial Public Class FormAtendimento
                 ' the items.
                 LimpaTela(False, True)
                 If sVend <> String.Empty Then
-                    If Vendedor(sVend, _oComandoLocal, _drVendedor, False, _bF7) Then
+                    If FuncoesClass.Vendedor(sVend, _oComandoLocal, _drVendedor, False, _bF7) Then
                         F7Button.Enabled = _bF7
                         VendedorTextBox.Text = _drVendedor("COD_USUARIO_SISTEMA").ToString.Trim
                         DscVendedorLabel.Text = _drVendedor("DSC_USUARIO_SISTEMA").ToString.Trim
@@ -524,7 +524,7 @@ Partial Public Class FormAtendimento
                 Next
                 LimpaTela(False, True)
                 If sVend <> String.Empty Then
-                    If Vendedor(sVend, _oComandoLocal, _drVendedor, False, _bF7) Then
+                    If FuncoesClass.Vendedor(sVend, _oComandoLocal, _drVendedor, False, _bF7) Then
                         F7Button.Enabled = _bF7
                         VendedorTextBox.Text = _drVendedor("COD_USUARIO_SISTEMA").ToString.Trim
                         DscVendedorLabel.Text = _drVendedor("DSC_USUARIO_SISTEMA").ToString.Trim

@@ -157,7 +157,7 @@ Partial Public Class FormAtendimento
 
                 If _drVendedor Is Nothing Then
                     If _strOrcamento.sCOD_ATENDENTE <> String.Empty Then
-                        If Vendedor(Trim(_strOrcamento.sCOD_ATENDENTE), _oComandoLocal, _drVendedor, , _bF7) Then
+                        If FuncoesClass.Vendedor(Trim(_strOrcamento.sCOD_ATENDENTE), _oComandoLocal, _drVendedor, , _bF7) Then
                             F7Button.Enabled = _bF7
                             VendedorTextBox.Text = DirectCast(_drVendedor.Item("COD_USUARIO_SISTEMA").ToString, String).Trim
                             DscVendedorLabel.Text = DirectCast(_drVendedor.Item("DSC_USUARIO_SISTEMA").ToString, String).Trim

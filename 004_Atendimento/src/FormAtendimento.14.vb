@@ -32,14 +32,7 @@ Imports clsBalanca
 Partial Public Class FormAtendimento
     Inherits System.Windows.Forms.Form
 
-    Dim _bReceitaIde,
-        _bTroca,
-        _bSemEstoque,
-        _bSemEstPsi,
-        _bTecnica,
-        _bAlteracaoValor,
-        _bAutori,
-        _bAltProdVen As Boolean
+    Dim _bReceitaIde As Boolean
     Private Function PreencheProdutoGridF3(ByVal drItens As DataRow, ByRef dgvAux As DataGridView, ByRef iSeq As String, Optional ByVal bReceita As Boolean = True) As Boolean
         Dim strVlr As String = String.Empty
         Dim iVlr As Decimal = 0

@@ -131,7 +131,7 @@ Partial Public Class FormAtendimento
                         ' The recalculation starts from the table price in VlrVenda, not from the
                         ' value shown in the row.
                         _cOrcValor = CDec(_drProdGrid.Cells(VlrVenda).Value) 'Pego o Valor de Tabela
-                        _cOrcValor = CDec(Publicas.objAUX.FormatDec(_cOrcValor, iCasasVlr, True))
+                        _cOrcValor = CDec(Auxiliares.Publicas.objAUX.FormatDec(_cOrcValor, iCasasVlr, True))
                         ' Rows marked "T" end up negative or zero. Surcharge, freight and
                         ' insurance are added to the table price, the sign is forced negative, and
                         ' the result is multiplied by the absolute quantity. For example, 10.00
@@ -155,7 +155,7 @@ Partial Public Class FormAtendimento
                         ' The typed value is replaced only when it differs from the recalculated
                         ' one. Rounding below is applied either way.
                         If _cOrcValor <> _cVlrDigit Then
-                            _drProdGrid.Cells(ValorColumn).Value = (Publicas.objAUX.FormatDec(_cOrcValor, 2, False))
+                            _drProdGrid.Cells(ValorColumn).Value = (Auxiliares.Publicas.objAUX.FormatDec(_cOrcValor, 2, False))
                         End If
                         _drProdGrid.Cells(ValorColumn).Value = Arredondar("V", CDec(_drProdGrid.Cells(ValorColumn).Value), 1, "", "S"c)
 
@@ -187,12 +187,12 @@ Partial Public Class FormAtendimento
                 If _bRet Then
 
                     'Exibe o desconto total na tela
-                    PerDescTotTextBox.Text = Publicas.objAUX.FormatDec("0", 2, True)
+                    PerDescTotTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec("0", 2, True)
                     Me.Refresh()
                     'Verifica se o vendedor atual possui liberacao para desconto
 
-                    If ((Publicas.objAUX.TestNumero(_drVendedor("LIM_DESC_DIGITADO")) AndAlso _drVendedor("LIM_DESC_DIGITADO") > 0)) OrElse _
-                    (Not TorneRia.publica.oCliDataRow Is Nothing AndAlso TorneRia.publica.oCliDataRow("DESCONTO") IsNot DBNull.Value AndAlso (Publicas.objAUX.TestNumero(CStr(TorneRia.publica.oCliDataRow("DESCONTO")))) _
+                    If ((Auxiliares.Publicas.objAUX.TestNumero(_drVendedor("LIM_DESC_DIGITADO")) AndAlso _drVendedor("LIM_DESC_DIGITADO") > 0)) OrElse _
+                    (Not TorneRia.publica.oCliDataRow Is Nothing AndAlso TorneRia.publica.oCliDataRow("DESCONTO") IsNot DBNull.Value AndAlso (Auxiliares.Publicas.objAUX.TestNumero(CStr(TorneRia.publica.oCliDataRow("DESCONTO")))) _
                      AndAlso Convert.ToDecimal(TorneRia.publica.oCliDataRow("DESCONTO")) > 0) Then
                         'Habilita o Desconto Total
                         PerDescTotTextBox.Enabled = True
@@ -209,7 +209,7 @@ Partial Public Class FormAtendimento
                             ' it are not looked at.
                             For Each oWrkRow As DataGridViewRow In ProdutoDataGridView.Rows
                                 If oWrkRow.Cells(PerDesc).Value > 0 Then
-                                    PerDescTotTextBox.Text = Publicas.objAUX.FormatDec(oWrkRow.Cells(PerDesc).Value, 2, True)
+                                    PerDescTotTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(oWrkRow.Cells(PerDesc).Value, 2, True)
                                     PerDescTotTextBox.Select()
                                     PerDescTotTextBox.SelectAll()
                                     Exit For

@@ -39,8 +39,8 @@ Partial Public Class FormCheckOut
                 If (Trim(publica.oCliDataRow.Item("COD_TIPO_DESCONTO").ToString) <> String.Empty) Then
                     Me._EnumTipoDesconto = CInt(Trim(publica.oCliDataRow.Item("COD_TIPO_DESCONTO").ToString))
                 Else
-                    If (Publicas.drEmpresa.Item("COD_DESCONTO_VENDEDOR").ToString.Trim <> String.Empty) Then
-                        Me._EnumTipoDesconto = CInt(Publicas.drEmpresa.Item("COD_DESCONTO_VENDEDOR").ToString.Trim)
+                    If (Auxiliares.Publicas.drEmpresa.Item("COD_DESCONTO_VENDEDOR").ToString.Trim <> String.Empty) Then
+                        Me._EnumTipoDesconto = CInt(Auxiliares.Publicas.drEmpresa.Item("COD_DESCONTO_VENDEDOR").ToString.Trim)
                     Else
                         Me._EnumTipoDesconto = 1
                     End If
@@ -49,8 +49,8 @@ Partial Public Class FormCheckOut
             Else
                 Me._bSobrepoeDescCli = False
                 Me._bFixaPromo = False
-                If (Publicas.drEmpresa.Item("COD_DESCONTO_VENDEDOR").ToString.Trim <> String.Empty) Then
-                    Me._EnumTipoDesconto = CInt(Publicas.drEmpresa.Item("COD_DESCONTO_VENDEDOR").ToString.Trim)
+                If (Auxiliares.Publicas.drEmpresa.Item("COD_DESCONTO_VENDEDOR").ToString.Trim <> String.Empty) Then
+                    Me._EnumTipoDesconto = CInt(Auxiliares.Publicas.drEmpresa.Item("COD_DESCONTO_VENDEDOR").ToString.Trim)
                 Else
                     Me._EnumTipoDesconto = 1
                 End If
@@ -183,7 +183,7 @@ Partial Public Class FormCheckOut
             dQtdItem = drProdto.Item("QTD_PEDIDO")
             ' The duration check runs only for the "M" business type. Any other type returns False
             ' with an empty DtLote.
-            If Trim(Publicas.drEmpresa.Item("COD_RAMO").ToString.ToUpper) = "M" Then
+            If Trim(Auxiliares.Publicas.drEmpresa.Item("COD_RAMO").ToString.ToUpper) = "M" Then
                 If Not Me._strPbmAut.sCodPbm Is Nothing Then
                     If Me._strPbmAut.sCodPbm <> String.Empty Then
                         ' Lots are limited to one unless the authorized PBM code is "T".

@@ -180,7 +180,7 @@ Partial Public Class FormCheckOut
                     ' user, loading goes on and the event is only logged. The user code is the
                     ' first space-separated token of sCodNomeUsuario.
                     If sSTS.ToUpper = "C" AndAlso objSTR.RetString(sCodNomeUsuario, " ", 1).Trim = _drCaixa.Item("COD_USUARIO_SISTEMA").ToString Then
-                        Registra_Ocor("Usuário " & sUser & " Abriu Orcamento " & _strOrcamento.sNRO_ORCAMENTO & " Data " & _strOrcamento.sDTA_ORCAMENTO & " ! Modulo " & sDscModulo & " Usuario " & sCodNomeUsuario, _oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), sCodLoja, "k", _strOrcamento.sNRO_ORCAMENTO, _drCaixa.Item("COD_USUARIO_SISTEMA").ToString, _oComandoLocal.Connection)
+                        Registra_Ocor("Usuário " & ProPublicas.sUser & " Abriu Orcamento " & _strOrcamento.sNRO_ORCAMENTO & " Data " & _strOrcamento.sDTA_ORCAMENTO & " ! Modulo " & sDscModulo & " Usuario " & sCodNomeUsuario, _oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), sCodLoja, "k", _strOrcamento.sNRO_ORCAMENTO, _drCaixa.Item("COD_USUARIO_SISTEMA").ToString, _oComandoLocal.Connection)
                     Else
                         If sSTS <> String.Empty Then
                             sMsg = "Orçamento em Uso no Módulo " & sDscModulo & " pelo Usuário" & vbNewLine & sCodNomeUsuario & " !"

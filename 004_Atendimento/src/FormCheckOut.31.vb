@@ -79,7 +79,7 @@ Partial Public Class FormCheckOut
                             ' authorization number before the quote is updated.
                             strOrcamento.sNRO_AUTORIZACAO = strConfirm.sNroAutorizacao
                             ' Update
-                            _oComandoLocal.CommandText = ClassComando.UpdateAutorizacaoOrcamento(strOrcamento.sNRO_AUTORIZACAO, _
+                            _oComandoLocal.CommandText = PBM.ClassComando.UpdateAutorizacaoOrcamento(strOrcamento.sNRO_AUTORIZACAO, _
                                                                                                  strOrcamento.sNRO_ORCAMENTO, _
                                                                                                  strOrcamento.sDTA_ORCAMENTO, _
                                                                                                  strOrcamento.sCOD_LOJA, _
@@ -172,7 +172,7 @@ Partial Public Class FormCheckOut
                         CancelaPBM = True
                         _strOrcamento.sNRO_AUTORIZACAO = strConfirm.sNroAutorizacao
                         ' Update
-                        _oComandoLocal.CommandText = ClassComando.UpdateAutorizacaoOrcamento(_strOrcamento.sNRO_AUTORIZACAO, _
+                        _oComandoLocal.CommandText = PBM.ClassComando.UpdateAutorizacaoOrcamento(_strOrcamento.sNRO_AUTORIZACAO, _
                                                                                             _strOrcamento.sNRO_ORCAMENTO, _
                                                                                             _strOrcamento.sDTA_ORCAMENTO, _
                                                                                             _strOrcamento.sCOD_LOJA, _
@@ -230,7 +230,7 @@ CancelaMedive:           ' Cancelamento autorizações Medive
                 CancelaPBM = True
                 Dim bResult As Boolean
                 ' Update
-                _oComandoLocal.CommandText = ClassComando.UpdateAutorizacaoOrcamento(_strOrcamento.sNRO_AUTORIZACAO, _
+                _oComandoLocal.CommandText = PBM.ClassComando.UpdateAutorizacaoOrcamento(_strOrcamento.sNRO_AUTORIZACAO, _
                                                                                     _strOrcamento.sNRO_ORCAMENTO, _
                                                                                     _strOrcamento.sDTA_ORCAMENTO, _
                                                                                     _strOrcamento.sCOD_LOJA, _

@@ -398,7 +398,7 @@ Partial Public Class FormCheckOut
                                                                         sCodLoja,
                                           "K",
                                           sCodLoja,
-                                          sUser,
+                                          ProPublicas.sUser,
                                                                         _oComandoLocal.Connection)
 
                         Else
@@ -416,7 +416,7 @@ Partial Public Class FormCheckOut
                                              sCodLoja,
                                              "K",
                                              sCodLoja,
-                                             sUser,
+                                             ProPublicas.sUser,
                                                                         _oComandoLocal.Connection)
 
                             Else
@@ -462,7 +462,7 @@ Partial Public Class FormCheckOut
                                                     sCodLoja,
                                                     "K",
                                                     sCodLoja,
-                                                    sUser,
+                                                    ProPublicas.sUser,
                                                     _oComandoLocal.Connection)
 
                                 ' The result becomes True once any row completes. A later failing
@@ -489,7 +489,7 @@ Partial Public Class FormCheckOut
                              sCodLoja,
                              "K",
                              sCodLoja,
-                             sUser,
+                             ProPublicas.sUser,
                              _oComandoLocal.Connection)
 
             Throw New Exception("Erro VerificaPbm" & ex.Message & vbNewLine)
@@ -557,7 +557,7 @@ Partial Public Class FormCheckOut
                                         sCodLoja,
                                         "K",
                                         sCodLoja,
-                                        sUser,
+                                        ProPublicas.sUser,
                                         _oComandoLocal.Connection)
 
                     End If

@@ -305,7 +305,7 @@ Partial Public Class FormCheckOut
 						sMsg &= "Cupom Gerencial" & vbNewLine
 						Call CupomGerencialNfce("P", lstFPGeral.dTotalPrazo, String.Empty, 0)
 					ElseIf Not GravaNfce Then
-						Registra_Ocor("Não Foi Possível GravaNfce!", _oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), sCodLoja, "K", NroVendaTextBox.Text, sUser, _oComandoLocal.Connection)
+						Registra_Ocor("Não Foi Possível GravaNfce!", _oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), sCodLoja, "K", NroVendaTextBox.Text, ProPublicas.sUser, _oComandoLocal.Connection)
 					End If
 				End If
 			End With
@@ -325,7 +325,7 @@ Partial Public Class FormCheckOut
 			sMsg &= Ex.Message
 			' A failure while recording the occurrence must not escape the Catch block.
 			Try
-				Registra_Ocor("Erro GravaNfce" & vbNewLine & sMsg & vbNewLine & Ex.Message, _oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), sCodLoja, "K", NroVendaTextBox.Text, sUser, _oComandoLocal.Connection)
+				Registra_Ocor("Erro GravaNfce" & vbNewLine & sMsg & vbNewLine & Ex.Message, _oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), sCodLoja, "K", NroVendaTextBox.Text, ProPublicas.sUser, _oComandoLocal.Connection)
 			Catch Ex2 As Exception
 
 			End Try

@@ -73,7 +73,7 @@ Partial Public Class FormCheckOut
                 strCliOrigem.sUF = oDepDataRow.Item("UF").ToString
 
                 If oDepDataRow.Table.Columns.Contains("NRO_CELULAR") Then
-                    strCliOrigem.sNroCelular = GetValueDBNull(oDepDataRow.Item("NRO_CELULAR").ToString, "")
+                    strCliOrigem.sNroCelular = objAUX.GetValueDBNull(oDepDataRow.Item("NRO_CELULAR").ToString, "")
                 End If
 
             Else
@@ -108,17 +108,17 @@ Partial Public Class FormCheckOut
                 strCliOrigem.sUF = oCliDataRow("UF").ToString
 
                 If oCliDataRow.Table.Columns.Contains("NRO_CELULAR") Then
-                    strCliOrigem.sNroCelular = GetValueDBNull(oCliDataRow("NRO_CELULAR").ToString, "")
+                    strCliOrigem.sNroCelular = objAUX.GetValueDBNull(oCliDataRow("NRO_CELULAR").ToString, "")
                 End If
 
             End If
 
             If oCliDataRow.Table.Columns.Contains("COD_SUFRAMA") Then
-                strCliOrigem.sCodSuframa = GetValueDBNull(oCliDataRow("COD_SUFRAMA"), "")
+                strCliOrigem.sCodSuframa = objAUX.GetValueDBNull(oCliDataRow("COD_SUFRAMA"), "")
             End If
 
             If oCliDataRow.Table.Columns.Contains("FLAG_INDIEDEST") Then
-                strCliOrigem.indIEDest = GetValueDBNull(oCliDataRow("FLAG_INDIEDEST"), "")
+                strCliOrigem.indIEDest = objAUX.GetValueDBNull(oCliDataRow("FLAG_INDIEDEST"), "")
             End If
 
             'adiciona dados da transportadora
@@ -320,7 +320,7 @@ Partial Public Class FormCheckOut
                 If Not bRet Then
                     Registra_Ocor("Erro GravaNota Não Foi Possivel GravaNota (Manual)!",
                                   _oData.DToS(drEmpresa.Item("DTA_FATURAMENTO")), sCodLoja, "K", _strVenda.sNRO_VENDA,
-                                  sUser, _oComandoLocal.Connection)
+                                  ProPublicas.sUser, _oComandoLocal.Connection)
                 End If
             Else
                 'demais pontos
@@ -370,7 +370,7 @@ Partial Public Class FormCheckOut
                 If Not bRet Then
                     Registra_Ocor("Erro GravaNota Não Foi Possivel GravaNota!",
                            _oData.DToS(drEmpresa.Item("DTA_FATURAMENTO")), sCodLoja, "K",
-                           If(_strVenda.sNRO_VENDA, If(_strOrcamento.sNRO_ORCAMENTO, sCodLoja)), sUser, _oComandoLocal.Connection)
+                           If(_strVenda.sNRO_VENDA, If(_strOrcamento.sNRO_ORCAMENTO, sCodLoja)), ProPublicas.sUser, _oComandoLocal.Connection)
                 Else
                     'pega os arquivos da Nfe para imprimir
                     ClassNota.Nota.GetFilesNFe(Me, lstArquivosNFe, strDadosNota, Auxiliares.Auxiliar.TipoConexao.Flexibilizado)
@@ -381,7 +381,7 @@ Partial Public Class FormCheckOut
             ' The message is appended, so earlier text in sError is kept.
             sError = sError & "Erro GravaNota -" & ex.Message & ControlChars.CrLf
             Registra_Ocor("Erro GravaNota" & ControlChars.CrLf & ex.Message, _oData.DToS(drEmpresa.Item("DTA_FATURAMENTO")),
-                          sCodLoja, "K", If(_strVenda.sNRO_VENDA, If(_strOrcamento.sNRO_ORCAMENTO, sCodLoja)), sUser, _oComandoLocal.Connection)
+                          sCodLoja, "K", If(_strVenda.sNRO_VENDA, If(_strOrcamento.sNRO_ORCAMENTO, sCodLoja)), ProPublicas.sUser, _oComandoLocal.Connection)
         End Try
 
         Return bRet
@@ -453,7 +453,7 @@ Partial Public Class FormCheckOut
             MessageBox.Show(Me, ex.Message, "Erro AlimentaProdutosSat", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Registra_Ocor("Erro AlimentaProdutosSat" & ControlChars.CrLf & ex.Message,
                                  _oData.DToS(drEmpresa.Item("DTA_FATURAMENTO")), sCodLoja, "K", NroVendaTextBox.Text,
-                                 sUser, _oComandoLocal.Connection)
+                                 ProPublicas.sUser, _oComandoLocal.Connection)
         End Try
         Return bRet
     End Function

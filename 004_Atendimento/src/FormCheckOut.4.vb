@@ -270,7 +270,7 @@ Partial Public Class FormCheckOut : Inherits System.Windows.Forms.Form
 
         Catch ex As Exception
             ' The failure is logged with the sale number before the message is shown.
-            Registra_Ocor("F12Button_Click (" & NroVendaTextBox.Text & ")=> " & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", NroVendaTextBox.Text, sUser, _oComandoLocal.Connection)
+            Registra_Ocor("F12Button_Click (" & NroVendaTextBox.Text & ")=> " & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", NroVendaTextBox.Text, ProPublicas.sUser, _oComandoLocal.Connection)
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             F12Button.Enabled = True
         End Try

@@ -832,7 +832,7 @@ Partial Public Class FormCheckOut
 
             If bLogErro Then
 
-                Util.Registra_Ocor("Enter_KeyDown (" & NroVendaTextBox.Text & ")=> " & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", NroVendaTextBox.Text, sUser, _oComandoLocal.Connection)
+                Util.Registra_Ocor("Enter_KeyDown (" & NroVendaTextBox.Text & ")=> " & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", NroVendaTextBox.Text, ProPublicas.sUser, _oComandoLocal.Connection)
 
             End If
 

@@ -445,10 +445,10 @@ Partial Public Class FormCheckOut
                         Case "F"
                             'somente subst.
                             _strItensMov.dVLR_ICMS = 0
-                            _strItensMov.dVLR_SUBSTITUICAO = Publicas.objAUX.FormatDec((.dVLR_BASE * .dPER_TRIBUTACAO / 100), iCasasVlr)
+                            _strItensMov.dVLR_SUBSTITUICAO = Auxiliares.Publicas.objAUX.FormatDec((.dVLR_BASE * .dPER_TRIBUTACAO / 100), iCasasVlr)
                         Case "T"
                             'somente icms proprio
-                            _strItensMov.dVLR_ICMS = Publicas.objAUX.FormatDec((.dVLR_BASE * .dPER_TRIBUTACAO / 100), iCasasVlr)
+                            _strItensMov.dVLR_ICMS = Auxiliares.Publicas.objAUX.FormatDec((.dVLR_BASE * .dPER_TRIBUTACAO / 100), iCasasVlr)
                             _strItensMov.dVLR_SUBSTITUICAO = 0
                         Case Else
                             'icms substituido ou isentos ou nao tributado

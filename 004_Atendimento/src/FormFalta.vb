@@ -12,7 +12,7 @@ Public Class FormFalta
     Public _bEncomenda As Boolean = False
     Public _sDep As String
     Public _drCliente As DataRow
-    Public _drUsuario As Data.DataRow
+    Public _drUsuario As DataRow
 
     Private Sub EncomendaRadioButton_CheckedChanged(sender As Object, e As EventArgs) Handles EncomendaRadioButton.CheckedChanged
         Try

@@ -7,9 +7,6 @@ Imports Auxiliares.Publicas
 Partial Public Class FormPagamentoPix
     Inherits System.Windows.Forms.Form
 
-    Public _dArred As Decimal
-    Public _dRecal As Decimal
-
     Private Sub AtualizaRecebido(dtPagto As DataTable)
         Dim dVlrPago As Decimal
         Try

@@ -243,7 +243,7 @@ Partial Public Class FormPosicao
             ' On any error the user is warned, the occurrence is logged with the billing date, and
             ' False is returned.
             MessageBox.Show(Me, ex.Message, "Erro ImpSangriaNfcE", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Registra_Ocor("Erro na Tentativa de Gravar Informações de sangria NFCE !" & ControlChars.NewLine & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", sCodLoja, sUser, _oComando.Connection)
+            Registra_Ocor("Erro na Tentativa de Gravar Informações de sangria NFCE !" & ControlChars.NewLine & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", sCodLoja, ProPublicas.sUser, _oComando.Connection)
             ImpSangriaNfcE = False
         Finally
 

@@ -172,7 +172,7 @@ Partial Public Class FormPosicao
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro ImpSangriaSAT", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Registra_Ocor("Erro na Tentativa de Gravar Informações de sangria SAT !" & vbCrLf & ex.Message, _oData.DToS(Auxiliares.Publicas.drEmpresa.Item("DTA_FATURAMENTO")), sCodLoja, "K", sCodLoja, sUser, _oComando.Connection)
+            Registra_Ocor("Erro na Tentativa de Gravar Informações de sangria SAT !" & vbCrLf & ex.Message, _oData.DToS(Auxiliares.Publicas.drEmpresa.Item("DTA_FATURAMENTO")), sCodLoja, "K", sCodLoja, ProPublicas.sUser, _oComando.Connection)
             bOK = False
         End Try
 

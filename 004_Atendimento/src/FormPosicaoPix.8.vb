@@ -201,7 +201,7 @@ Partial Public Class FormPosicaoPix
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro ImpSangriaNfcE", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
-            Registra_Ocor("Erro na Tentativa de Gravar Informações de sangria NFCE !" & vbCrLf & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", sCodLoja, sUser, _oComando.Connection)
+            Registra_Ocor("Erro na Tentativa de Gravar Informações de sangria NFCE !" & vbCrLf & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", sCodLoja, ProPublicas.sUser, _oComando.Connection)
 
             ImpSangriaNfcE = False
         End Try

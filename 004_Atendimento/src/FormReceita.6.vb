@@ -266,14 +266,14 @@ Partial Public Class FormReceita
             ' An empty date skips every check, so leaving it blank is accepted here.
             If Trim(PrescricaoMaskedTextBox.Text.Replace("/", "")) <> String.Empty Then
 
-                If Publicas.objAUX.TestData(PrescricaoMaskedTextBox.Text) = False Then
+                If Auxiliares.Publicas.objAUX.TestData(PrescricaoMaskedTextBox.Text) = False Then
                     MessageBox.Show(Me, "Informe uma Data Válida .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     PrescricaoMaskedTextBox.Focus()
                 Else
                     ' A prescription dated after the company's billing date is allowed only after
                     ' confirmation; answering No returns focus to the date but does not cancel
                     ' validation.
-                    If _oData.CToDT(PrescricaoMaskedTextBox.Text) > Publicas.drEmpresa("DTA_FATURAMENTO") Then
+                    If _oData.CToDT(PrescricaoMaskedTextBox.Text) > Auxiliares.Publicas.drEmpresa("DTA_FATURAMENTO") Then
                         If MessageBox.Show(Me, "Data da Prescrição Maior que Data do Faturamento ." & vbCrLf & "Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then PrescricaoMaskedTextBox.Focus()
                     End If
                 End If

@@ -69,7 +69,7 @@ Partial Public Class FuncoesClass
                     ' Duration is only worked out when cell 71 is numeric and above zero, which
                     ' also keeps the division below from dividing by zero. Otherwise iDIA_DURACAO
                     ' stays 0.
-                    If Publicas.objAUX.TestNumero(.Cells(71).Value) AndAlso .Cells(71).Value > 0 Then
+                    If Auxiliares.Publicas.objAUX.TestNumero(.Cells(71).Value) AndAlso .Cells(71).Value > 0 Then
                         dQtdCalculo = .Cells(71).Value
 
                         Call PBM.ClassPBM.VerificaQtdCaixa(strItensOrc.sCOD_PRODUTO, dQtdCaixa, VadePack)
@@ -82,7 +82,7 @@ Partial Public Class FuncoesClass
                         ' Days of treatment are total units divided by the daily amount, formatted
                         ' to 0 decimals. Example: 60 units at 2 a day give 30 days. With VadePack
                         ' a daily value of 40 becomes 2 and also gives 30 days.
-                        strItensOrc.iDIA_DURACAO = Publicas.objAUX.FormatDec(dQtdCaixa / dQtdCalculo, 0, False)
+                        strItensOrc.iDIA_DURACAO = Auxiliares.Publicas.objAUX.FormatDec(dQtdCaixa / dQtdCalculo, 0, False)
                     End If
                 ElseIf Convert.ToString(.Cells(7).Value).Trim() = "T" AndAlso .Cells(14).Value.ToString() <> String.Empty Then
                     strItensOrc.dQTD_ATENDIDO = Convert.ToDecimal(.Cells(14).Value)
@@ -92,7 +92,7 @@ Partial Public Class FuncoesClass
                 cUltimoCampo = "DTA_DURACAO"
                 ' The end date counts from the company's billing date, not the quote date. With 0
                 ' days it equals the billing date.
-                strItensOrc.sDTA_DURACAO = _oData.DToST(DateAdd(DateInterval.Day, strItensOrc.iDIA_DURACAO, Publicas.drEmpresa.Item("DTA_FATURAMENTO")), False) 'OK
+                strItensOrc.sDTA_DURACAO = _oData.DToST(DateAdd(DateInterval.Day, strItensOrc.iDIA_DURACAO, Auxiliares.Publicas.drEmpresa.Item("DTA_FATURAMENTO")), False) 'OK
 
                 cUltimoCampo = "DTA_ORCAMENTO"
                 strItensOrc.sDTA_ORCAMENTO = strOrcamento.sDTA_ORCAMENTO

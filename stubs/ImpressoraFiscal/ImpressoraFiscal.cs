@@ -15,35 +15,107 @@ namespace ImpressoraFiscal
     {
         public static StringBuilder _sbErro = new StringBuilder();
 
-        public class Terminal
+        public struct Terminal
         {
-            public string sTerminal = "";
-            public string sTipo = "";
-            public string sNroSerie = "";
+            public string sTerminal;
+            public string sTipo;
+            public string sNroSerie;
+            public string sImpressora;
+            public string sPorta;
+            public string sTexto;
+            public int iVias;
         }
 
-        /// <summary>The document numbers of the last closed receipt or report.</summary>
-        public class DadosCupom
+        /// <summary>A payment of the receipt.</summary>
+        public struct Pagamento
         {
-            public string sCOO = "";
-            public string sCCF = "";
-            public string sGNF = "";
-            public string sGRG = "";
-            public string sCDC = "";
+            public string sPagamento;
+            public string sValor;
+            public decimal dValor;
+            public int iCdFPSis;
+        }
+
+        /// <summary>An item of the receipt, as the sale sends it.</summary>
+        public struct Item
+        {
+            public string sCodigo;
+            public string sDescricao;
+            public string sQuantidade;
+            public string sUnitario;
+            public string sUnidade;
+            public string sTributacao;
+            public string sCodTributacao;
+            public string sTipoDesconto;
+            public string sVlDesconto;
+            public string sVlAcrescimo;
+            public string sFlgArredondamento;
+            public int iSisCsDcQt;
+        }
+
+        /// <summary>What the printer answers for a printed item.</summary>
+        public struct EstProduto
+        {
+            public string sCodigo;
+            public string sLiquido;
+            public string sSeqFis;
+        }
+
+        /// <summary>The buyer printed on the receipt.</summary>
+        public struct Identificacao
+        {
+            public string sCpfCnpj;
+            public string sNome;
+            public string sEndereco;
+        }
+
+        /// <summary>What the printer answers when a receipt opens.</summary>
+        public struct EstAbreCupom
+        {
+            public string sCoo;
+            public string sCcf;
+        }
+
+        /// <summary>The closing of a receipt.</summary>
+        public struct EncerraCupom
+        {
+            public bool bAdicional;
+            public string sMensagem;
+        }
+
+        /// <summary>The discount or surcharge on the receipt's total.</summary>
+        public struct Desconto
+        {
+            public string sFlag;
+            public string sTipo;
+            public string sValor;
+        }
+
+        public static System.Collections.Generic.List<string> _lsMsgPromocional = new System.Collections.Generic.List<string>();
+        public static System.Collections.Generic.List<string> _lsMsgContribuinte = new System.Collections.Generic.List<string>();
+
+        /// <summary>The document numbers of the last closed receipt or report.</summary>
+        public struct DadosCupom
+        {
+            public string sCOO;
+            public string sCCF;
+            public string sGNF;
+            public string sGRG;
+            public string sCDC;
         }
 
         /// <summary>The payment a linked card voucher (CCD) prints against.</summary>
-        public class Tef
+        public struct Tef
         {
-            public string sCOO = "";
-            public string sValor = "";
-            public string sFormaPgto = "";
+            public string sCOO;
+            public string sValor;
+            public string sFormaPgto;
         }
 
         /// <summary>Shows the caller's message and the printer's last error.</summary>
         public static void ExibirMensagemErro(string sMsg = "")
         {
-            MessageBox.Show((sMsg + "\n" + _sbErro).Trim(), "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error);
+            string sTexto = (sMsg + "\n" + _sbErro).Trim();
+            if (sTexto != "") MessageBox.Show(sTexto, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error);
         }
 
         private static bool SemEcf()
@@ -72,6 +144,19 @@ namespace ImpressoraFiscal
         public static bool FechaTef(string sTipo, string sTerminal, ref DadosCupom oCupom) { return SemEcf(); }
         public static bool EnviaTextoRelatorio(string sTipo, string sTexto, string sSeparador, string sTerminal) { return SemEcf(); }
         public static bool FechaRelatorio(string sTipo, string sTerminal, ref DadosCupom oCupom) { return SemEcf(); }
+        public static bool VerificaImpressora(string sTipo) { return SemEcf(); }
+        public static bool CupomFechado(string sTipo) { return SemEcf(); }
+        public static string COO(string sTipo, string sTerminal) { SemEcf(); return ""; }
+        public static bool DataHora(string sTipo, ref string sDataHora) { return SemEcf(); }
+        public static bool AbrirGaveta(string sTipo) { return SemEcf(); }
+        public static bool AbrirGaveta(string sTipo, ref string sMsg) { SemEcf(); sMsg = _sbErro.ToString(); return false; }
+        public static bool AbrirCupom(string sTipo, ref Identificacao oIde, ref EstAbreCupom oEst, string sCodSitTrib, string sTerminal) { return SemEcf(); }
+        public static bool ItemCupom(string sTipo, ref Item oItem, ref EstProduto oEst, bool bAdicional, string sTerminal) { return SemEcf(); }
+        public static bool CancelaItemCupom(string sTipo, string sTerminal, ref string sMsg, int iItem) { SemEcf(); sMsg = _sbErro.ToString(); return false; }
+        public static bool TotalizaCupom(string sTipo, bool bAdicional, Desconto oDesconto, string sTerminal) { return SemEcf(); }
+        public static bool PagamentoCupom(string sTipo, System.Collections.Generic.List<Pagamento> lsPagamentos, bool bAdicional, string sTerminal) { return SemEcf(); }
+        public static bool EncerrarCupom(string sTipo, EncerraCupom oEncerra, ref string sMsg, string sTerminal, bool bAdicional) { SemEcf(); sMsg = _sbErro.ToString(); return false; }
+        public static bool CancelaCupom(string sTipo, string sTerminal, ref string sMsg, ref DadosCupom oCupom, string sRet = "") { SemEcf(); sMsg = _sbErro.ToString(); return false; }
     }
 
     /// <summary>The NFC-e printer: no printer here, every call fails with its reason in sMsg.</summary>
@@ -87,7 +172,43 @@ namespace ImpressoraFiscal
             return false;
         }
 
+        /// <summary>A payment of the NFC-e.</summary>
+        public struct PagamentoNFCe
+        {
+            public string sTpPgto;
+            public string sVlrPgto;
+            public decimal dValor;
+            public string sCNPJ;
+            public string sBandeira;
+            public string sAutorizacao;
+            public string sTipoIntegracao;
+        }
+
+        /// <summary>An item of the NFC-e.</summary>
+        public struct ProdutoNfcE
+        {
+            public string sCodPrd, sDscPrd, sNcm, sCEST, sCfop, sUnidade, sQtd, sVlrUnitario, sVlrDesconto;
+            public string sOrigem, sCodSitIcms, sIcms, sPerIcms, sCodPis, sPerPis, sCodCofins, sPerCofins;
+        }
+
+        /// <summary>The card brand's code in the NFC-e layout (tBand); 99 for any other.</summary>
+        public static string RetCodBandeiraCA(string sCartao)
+        {
+            string s = (sCartao ?? "").ToUpperInvariant();
+            string[][] aBandeiras = {
+                new[] { "VISA", "01" }, new[] { "MASTER", "02" }, new[] { "AMERICAN", "03" }, new[] { "AMEX", "03" },
+                new[] { "SOROCRED", "04" }, new[] { "DINERS", "05" }, new[] { "ELO", "06" }, new[] { "HIPER", "07" },
+                new[] { "AURA", "08" }, new[] { "CABAL", "09" } };
+            foreach (string[] a in aBandeiras)
+                if (s.Contains(a[0])) return a[1];
+            return "99";
+        }
+
         public static bool TextoLivre(string sTexto, ref string sMsg, string sPorta) { return SemImpressora(ref sMsg); }
+        public static bool VerificaImpressora(ref string sMsg, bool bMensagem) { return SemImpressora(ref sMsg); }
+        public static bool AbrirGaveta() { return false; }
+        /// <summary>Cancels the NFC-e being issued: with no printer none was issued.</summary>
+        public static bool CancelaCupomAtual(string sOrigem, object oNfce, object oVenda = null, object oVendaAtual = null) { return false; }
         public static bool CancelaCupomAberto(ref string sMsg) { return SemImpressora(ref sMsg); }
         public static bool CancelaCupom(object oNfce, ref string sMsg) { return SemImpressora(ref sMsg); }
         public static bool InutilizarCupom(string sSerie, string sInicio, string sFim, string sJustificativa, ref string sMsg) { return SemImpressora(ref sMsg); }
