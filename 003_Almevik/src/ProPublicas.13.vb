@@ -471,6 +471,22 @@ Sai:
         ' The administration's NF-e screens (001) read the office series under these names
         Convenio = Apotheke
         PorComputador = Apotheke
+        ' The point of sale (004) reads and writes its settings under these names
+        Acesso = Apotheke
+        BANCO = Apotheke
+        [BOOLEAN] = Apotheke
+        Computador = Apotheke
+        ConfigAll = Apotheke
+        DefinirValor = Apotheke
+        GeralLoja = Apotheke
+        HD = Apotheke
+        INI = Apotheke
+        LojaMaquina = Apotheke
+        ManutencaoDeDados = Apotheke
+        Parametro = Apotheke
+        SISTEMA_PDV_EMPRESA = Apotheke
+        ServidorLocal = Apotheke
+        SimNao = Apotheke
         Empresa = Apotheke
         ChaveSimples = Apotheke
         Usuario = Apotheke

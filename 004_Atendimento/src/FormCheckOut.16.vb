@@ -544,7 +544,7 @@ Partial Public Class FormCheckOut
 
             ' The time comes from the database connection, not the local clock. The date is the
             ' company's billing date.
-            DataLabel.Text = _oData.DToC(drEmpresa("DTA_FATURAMENTO")) & " " & _oData.DToHS(PegaData(_oComandoLocal.Connection))
+            DataLabel.Text = _oData.DToC(drEmpresa("DTA_FATURAMENTO")) & " " & _oData.DToHS(Conexao.Util.PegaData(_oComandoLocal.Connection))
 
             IdentificaCPFButton.ForeColor = Color.Black
             F10Button.ForeColor = Color.Black

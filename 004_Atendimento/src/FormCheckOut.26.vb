@@ -100,10 +100,10 @@ Partial Public Class FormCheckOut
                 .sDSC_OBSERVACAO = oTitulo.observacao
                 ' The stored date is the company's billing date, not today, combined with the time
                 ' from PegaData on the local connection.
-                .sDTA_EMISSAO = _oData.DToS(CDate(drEmpresa.Item("DTA_FATURAMENTO"))) + " " + _oData.DToHS(PegaData(_oComandoLocal.Connection))
+                .sDTA_EMISSAO = _oData.DToS(CDate(drEmpresa.Item("DTA_FATURAMENTO"))) + " " + _oData.DToHS(Conexao.Util.PegaData(_oComandoLocal.Connection))
                 .sDTA_TITULO_FINANCEIRO = oTitulo.dtaGeracao
                 .sDTA_VENCIMENTO = oTitulo.dtaVenc
-                .sDTA_PAGAMENTO = _oData.DToS(CDate(drEmpresa.Item("DTA_FATURAMENTO"))) + " " + _oData.DToHS(PegaData(_oComandoLocal.Connection))
+                .sDTA_PAGAMENTO = _oData.DToS(CDate(drEmpresa.Item("DTA_FATURAMENTO"))) + " " + _oData.DToHS(Conexao.Util.PegaData(_oComandoLocal.Connection))
                 .sFLG_CTA = "R"
                 .sFLG_PAGAMENTO = "N"
                 .sFLG_TITULO_FINANCEIRO = "C"
@@ -162,7 +162,7 @@ Partial Public Class FormCheckOut
                     .sCOD_LOJA = sCodLoja
                     .sCOD_MEIO_PAGAMENTO = dtPagamento.Rows(nI).Item("COD_MEIO_PAGAMENTO")
                     .sDSC_MOVCAIXA = "Quitação"
-                    .sDTA_HRA_MOVCAIXA = _oData.DToS(CDate(drEmpresa.Item("DTA_FATURAMENTO"))) + " " + _oData.DToHS(PegaData(_oComandoLocal.Connection))
+                    .sDTA_HRA_MOVCAIXA = _oData.DToS(CDate(drEmpresa.Item("DTA_FATURAMENTO"))) + " " + _oData.DToHS(Conexao.Util.PegaData(_oComandoLocal.Connection))
                     .sDTA_HRA_VENDA = oTitulo.dtaGeracao
                     .sNRO_MOVCAIXA = CStr(oTitulo.nroTitulo)
                     .sTIPO_MOVCAIXA = "Q"

@@ -292,7 +292,7 @@ Partial Public Class FormCheckOut
         Dim mStreamReader As IO.StreamReader = Nothing
         Dim sb, sbRet As New System.Text.StringBuilder
         Dim aArq() As String
-        Dim strCli As Comunicacao = New Comunicacao
+        Dim strCli As ClassFranchisingBrasil.Comunicacao = New ClassFranchisingBrasil.Comunicacao
         Dim ds As DataSet = New DataSet
         Try
 

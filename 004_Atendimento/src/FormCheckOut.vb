@@ -99,6 +99,8 @@ Partial Public Class FormCheckOut
     Private _oMsg As New FrmShowAlert
     Private _ReadFileImprimir As StreamReader
     Private oVendas As Auxiliares.Vendas
+    ' The customer and dependants of the sale, as TorneRia.publica holds them.
+    Private oPublica As TorneRia.publica
     ''' <summary>
     ''' Dim at class level is Private. The list is Nothing until a List is assigned.
     ''' </summary>

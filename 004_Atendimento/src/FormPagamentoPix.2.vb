@@ -101,33 +101,33 @@ Partial Public Class FormPagamentoPix
     Private Sub AlimentaCxDevolucao(ByVal sMeioPgt As String, ByVal dValor As Decimal, ByRef strVlrCaixa As TB_DADOS_CAIXA)
         Try
             Select Case sMeioPgt
-                Case CStr(TipoPagamento.CARTAO)
+                Case CStr(MeioPagamento.Cartao)
                     strVlrCaixa.dVLR_CARTAO_DEVOLUCAO += dValor
-                Case CStr(TipoPagamento.CHEQUE)
+                Case CStr(MeioPagamento.Cheque)
                     strVlrCaixa.dVLR_CHEQUE_DEVOLUCAO += dValor
-                Case CStr(TipoPagamento.CORRENTE)
+                Case CStr(MeioPagamento.ContaCorrente)
                     strVlrCaixa.dVLR_CORRENTE_DEVOLUCAO += dValor
-                Case CStr(TipoPagamento.CONVENIO)
+                Case CStr(MeioPagamento.Convenio)
                     strVlrCaixa.dVLR_CONVENIO_DEVOLUCAO += dValor
                 ' Change is taken out of cash when FLG_TROCO is not "O", and out of Outros when it
                 ' is "O". It is never taken from both. Example: dValor 50 with dTroco 8 adds 42.
-                Case CStr(TipoPagamento.DINHEIRO)
+                Case CStr(MeioPagamento.Dinheiro)
                     If drEmpresa("FLG_TROCO").ToString <> "O" Then
                         strVlrCaixa.dVLR_DINHEIRO_DEVOLUCAO += dValor - _strPgto.dTroco
                     Else
                         strVlrCaixa.dVLR_DINHEIRO_DEVOLUCAO += dValor
                     End If
-                Case CStr(TipoPagamento.OUTROS)
+                Case CStr(MeioPagamento.Outros)
                     If drEmpresa("FLG_TROCO").ToString = "O" Then
                         strVlrCaixa.dVLR_OUTROS_DEVOLUCAO += dValor - _strPgto.dTroco
                     Else
                         strVlrCaixa.dVLR_OUTROS_DEVOLUCAO += dValor
                     End If
-                Case CStr(TipoPagamento.CLIENTE)
+                Case CStr(MeioPagamento.Prazo)
                     strVlrCaixa.dVLR_CLIENTE_DEVOLUCAO += dValor
-                Case CStr(TipoPagamento.CARTAOON)
+                Case CStr(MeioPagamento.TEF)
                     strVlrCaixa.dVLR_CARTAOON_DEVOLUCAO += dValor
-                Case CStr(TipoPagamento.PIX)
+                Case CStr(MeioPagamento.PIX)
                     strVlrCaixa.dVLR_PIX_DEVOLUCAO += dValor
             End Select
         Catch ex As Exception
@@ -144,33 +144,33 @@ Partial Public Class FormPagamentoPix
     Private Sub AlimentaCxQuitacao(ByVal sMeioPgt As String, ByVal dValor As Decimal, ByRef strVlrCaixa As TB_DADOS_CAIXA)
         Try
             Select Case sMeioPgt
-                Case CStr(TipoPagamento.CARTAO)
+                Case CStr(MeioPagamento.Cartao)
                     strVlrCaixa.dVLR_CARTAO_ENTRADA += dValor
-                Case CStr(TipoPagamento.CHEQUE)
+                Case CStr(MeioPagamento.Cheque)
                     strVlrCaixa.dVLR_CHEQUE_ENTRADA += dValor
-                Case CStr(TipoPagamento.CORRENTE)
+                Case CStr(MeioPagamento.ContaCorrente)
                     strVlrCaixa.dVLR_CORRENTE_ENTRADA += dValor
-                Case CStr(TipoPagamento.CONVENIO)
+                Case CStr(MeioPagamento.Convenio)
                     strVlrCaixa.dVLR_CONVENIO_ENTRADA += dValor
                 ' Change is taken from cash or Outros according to FLG_TROCO, the same way as for
                 ' returns.
-                Case CStr(TipoPagamento.DINHEIRO)
+                Case CStr(MeioPagamento.Dinheiro)
                     If drEmpresa("FLG_TROCO").ToString <> "O" Then
                         strVlrCaixa.dVLR_DINHEIRO_ENTRADA += dValor - _strPgto.dTroco
                     Else
                         strVlrCaixa.dVLR_DINHEIRO_ENTRADA += dValor
                     End If
-                Case CStr(TipoPagamento.OUTROS)
+                Case CStr(MeioPagamento.Outros)
                     If drEmpresa("FLG_TROCO").ToString = "O" Then
                         strVlrCaixa.dVLR_OUTROS_ENTRADA += dValor - _strPgto.dTroco
                     Else
                         strVlrCaixa.dVLR_OUTROS_ENTRADA += dValor
                     End If
-                Case CStr(TipoPagamento.CLIENTE)
+                Case CStr(MeioPagamento.Prazo)
                     strVlrCaixa.dVLR_CLIENTE_ENTRADA += dValor
-                Case CStr(TipoPagamento.CARTAOON)
+                Case CStr(MeioPagamento.TEF)
                     strVlrCaixa.dVLR_CARTAOON_ENTRADA += dValor
-                Case CStr(TipoPagamento.PIX)
+                Case CStr(MeioPagamento.PIX)
                     strVlrCaixa.dVLR_PIX_ENTRADA += dValor
             End Select
         Catch ex As Exception
@@ -184,33 +184,33 @@ Partial Public Class FormPagamentoPix
     Private Sub AlimentaCxVenda(ByVal sMeioPgt As String, ByVal dValor As Decimal, ByRef strVlrCaixa As TB_DADOS_CAIXA)
         Try
             Select Case sMeioPgt
-                Case CStr(TipoPagamento.CARTAO)
+                Case CStr(MeioPagamento.Cartao)
                     strVlrCaixa.dVLR_CARTAO_VENDAS += dValor
-                Case CStr(TipoPagamento.CHEQUE)
+                Case CStr(MeioPagamento.Cheque)
                     strVlrCaixa.dVLR_CHEQUE_VENDAS += dValor
-                Case CStr(TipoPagamento.CORRENTE)
+                Case CStr(MeioPagamento.ContaCorrente)
                     strVlrCaixa.dVLR_CORRENTE_VENDAS += dValor
-                Case CStr(TipoPagamento.CONVENIO)
+                Case CStr(MeioPagamento.Convenio)
                     strVlrCaixa.dVLR_CONVENIO_VENDAS += dValor
                 ' Change is taken from cash or Outros according to FLG_TROCO, the same way as for
                 ' returns.
-                Case CStr(TipoPagamento.DINHEIRO)
+                Case CStr(MeioPagamento.Dinheiro)
                     If drEmpresa("FLG_TROCO").ToString <> "O" Then
                         strVlrCaixa.dVLR_DINHEIRO_VENDAS += dValor - _strPgto.dTroco
                     Else
                         strVlrCaixa.dVLR_DINHEIRO_VENDAS += dValor
                     End If
-                Case CStr(TipoPagamento.OUTROS)
+                Case CStr(MeioPagamento.Outros)
                     If drEmpresa("FLG_TROCO").ToString = "O" Then
                         strVlrCaixa.dVLR_OUTROS_VENDAS += dValor - _strPgto.dTroco
                     Else
                         strVlrCaixa.dVLR_OUTROS_VENDAS += dValor
                     End If
-                Case CStr(TipoPagamento.CLIENTE)
+                Case CStr(MeioPagamento.Prazo)
                     strVlrCaixa.dVLR_CLIENTE_VENDAS += dValor
-                Case CStr(TipoPagamento.CARTAOON)
+                Case CStr(MeioPagamento.TEF)
                     strVlrCaixa.dVLR_CARTAOON_VENDAS += dValor
-                Case CStr(TipoPagamento.PIX)
+                Case CStr(MeioPagamento.PIX)
                     strVlrCaixa.dVLR_PIX_VENDAS += dValor
             End Select
         Catch ex As Exception

@@ -56,7 +56,7 @@ Partial Public Class FormPosicao
                                                    MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
                     ' The attempt is logged before any withdrawal, so the log shows it even when
                     ' the closing later stops.
-                    Registra_Ocor("Usuário " & _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim &
+                    Conexao.Util.Registra_Ocor("Usuário " & _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim &
                     " Fechou CaiXA ! Autorizacao: " & _bVisualiza, _oData.DToST(PegaData), sCodLoja, "K",
                     _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim, _sUsuarioAutoriza, _oComando.Connection)
 
@@ -331,7 +331,7 @@ Partial Public Class FormPosicao
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F3Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Registra_Ocor("Usuário " & _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim &
+            Conexao.Util.Registra_Ocor("Usuário " & _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim &
             " Erro Fechando Caixx Autorizacao: " & _bVisualiza & vbCrLf & ex.Message, _oData.DToST(PegaData), sCodLoja, "K",
             _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim, _sUsuarioAutoriza, _oComando.Connection)
         Finally
@@ -386,7 +386,7 @@ Partial Public Class FormPosicao
                 If sResposta = True Then
 
                     ' Both the authorizing user and the till user are written to the log.
-                    Registra_Ocor("Usuário " & sCoduser &
+                    Conexao.Util.Registra_Ocor("Usuário " & sCoduser &
                                   " Autorizou Acesso ao Parametro do Caixa - " &
                                   _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim,
                                    _oData.DToST(PegaData), sCodLoja, "K",
@@ -417,7 +417,7 @@ Partial Public Class FormPosicao
                 F5Button.Enabled = False
 
 
-                bResp = Autoriza_Modulo_Funcao(324, _drCaixa("COD_USUARIO_SISTEMA"), sCodLoja, _oComando.Connection)
+                bResp = Conexao.Permissao.Autoriza_Modulo_Funcao(324, _drCaixa("COD_USUARIO_SISTEMA"), sCodLoja, _oComando.Connection)
                 If bResp = False Then
                     ' Yes is the default here, unlike the closing prompt.
                     If MessageBox.Show(Me, "Usuário Não Autorizado. Autoriza ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
@@ -475,7 +475,7 @@ Partial Public Class FormPosicao
         Try
             If F6Button.Enabled = True Then
                 F6Button.Enabled = False
-                bResp = Autoriza_Modulo_Funcao(353, _drCaixa("COD_USUARIO_SISTEMA"), sCodLoja, _oComando.Connection)
+                bResp = Conexao.Permissao.Autoriza_Modulo_Funcao(353, _drCaixa("COD_USUARIO_SISTEMA"), sCodLoja, _oComando.Connection)
 
                 ' Cleared so that an authorizer from an earlier action is not carried into this
                 ' adjustment.
@@ -566,7 +566,7 @@ Partial Public Class FormPosicao
 
                 F8Button.Enabled = False
 
-                bResp = Autoriza_Modulo_Funcao(343, _drCaixa("COD_USUARIO_SISTEMA"), sCodLoja, _oComando.Connection)
+                bResp = Conexao.Permissao.Autoriza_Modulo_Funcao(343, _drCaixa("COD_USUARIO_SISTEMA"), sCodLoja, _oComando.Connection)
                 If bResp = False Then
                     If MessageBox.Show(Me, "Usuário Não Autorizado a Efetuar Sangria !" & vbCrLf & "Autoriza ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                         bResp = Autoriza(343)
@@ -592,11 +592,11 @@ Partial Public Class FormPosicao
                             ' failure and True a print failure.
                             If bTemVale = False Then
                                 MessageBox.Show(Me, "Erro na Tentativa de Gravar Informações !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                Registra_Ocor("Erro na Tentativa de Gravar Informações de sangria Tipo " & dt.Rows(0)("COD_MEIO_PAGTO").ToString &
+                                Conexao.Util.Registra_Ocor("Erro na Tentativa de Gravar Informações de sangria Tipo " & dt.Rows(0)("COD_MEIO_PAGTO").ToString &
                                     " Valor " & dt.Rows(0)("VLR_OPERACAO") & " !", _oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), sCodLoja, "K", sCodLoja, sUser, _oComando.Connection)
                             Else
                                 MessageBox.Show(Me, "Impressão Não Realizada !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                Registra_Ocor("Erro na Tentativa de Imprimir sangria Tipo " & dt.Rows(0)("COD_MEIO_PAGTO").ToString &
+                                Conexao.Util.Registra_Ocor("Erro na Tentativa de Imprimir sangria Tipo " & dt.Rows(0)("COD_MEIO_PAGTO").ToString &
                                     " Valor " & dt.Rows(0)("VLR_OPERACAO") & " !", _oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), sCodLoja, "K", sCodLoja, sUser, _oComando.Connection)
                             End If
                         Else
@@ -617,7 +617,7 @@ Partial Public Class FormPosicao
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F8Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Registra_Ocor("Erro F8Button_Click" & vbCrLf & ex.Message, _oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), sCodLoja, "K", sCodLoja, sUser, _oComando.Connection)
+            Conexao.Util.Registra_Ocor("Erro F8Button_Click" & vbCrLf & ex.Message, _oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), sCodLoja, "K", sCodLoja, sUser, _oComando.Connection)
             F8Button.Enabled = True
         End Try
 

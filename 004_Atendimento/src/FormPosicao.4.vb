@@ -159,7 +159,7 @@ Partial Public Class FormPosicao
 
                                 ' The change is logged only after the update succeeds. The entry
                                 ' records the authorizing user and every saved setting.
-                                Registra_Ocor("Usuário" + _sUsuarioAutoriza + " Gravou Parâmetros do Caixa " & _
+                                Conexao.Util.Registra_Ocor("Usuário" + _sUsuarioAutoriza + " Gravou Parâmetros do Caixa " & _
                                               CStr(_drCaixa("COD_USUARIO_SISTEMA")) + " -> " + _
                                               " | Terminal:" + sTerminal + _
                                               " | Desconto:" + IIf(DescontoCheckBox.Checked, "Sim", "Não") + _

@@ -77,7 +77,7 @@ Partial Public Class FormPosicao
                                 ' The printer is queried only when the serial number from the file
                                 ' is accepted.
                                 If Verificaserie(_strTerminal.sNroSerie) Then
-                                    bRet = VerificaImpressora(_strTerminal.sTipo)
+                                    bRet = Fiscal.VerificaImpressora(_strTerminal.sTipo)
                                 End If
 
                                 ' sMsg takes whatever the printer checks left in _sbErro, even

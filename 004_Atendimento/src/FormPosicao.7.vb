@@ -252,7 +252,7 @@ Partial Public Class FormPosicao
                     ' 18:00:00 is only the starting value handed to Configuracao for the
                     ' configured reduction time.
                     sHorario = "18:00:00"
-                    Configuracao(Me, "CHECK-OUT", "HORARIO REDUCAO Z", sHorario, 2, _drCaixa("COD_TERMINAL").ToString, sCodLoja, 0, "RW")
+                    ProPublicas.Configuracao(Me, "CHECK-OUT", "HORARIO REDUCAO Z", sHorario, 2, _drCaixa("COD_TERMINAL").ToString, sCodLoja, 0, "RW")
                     ' The times are compared as strings, so ordering holds only while both are
                     ' zero-padded 24-hour HH:mm:ss.
                     If Me._oData.DToHS(Date.Now) >= sHorario Then

@@ -312,37 +312,37 @@ Partial Public Class FormPosicao
 
                     'Filtra o que foi vendido 
                     drAux = Nothing
-                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & TipoPag.CARTAO_DEB & " AND DATA='" & sPorta & "'")
+                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Cartao & " AND DATA='" & sPorta & "'")
                     ' Payment methods are summarised in this fixed order, each filtered to the
                     ' current date.
                     MontaExtratoSat(drAux, "Cartao OFF Line", nTotLinhaSat, nTotCancSat, nTotDevSat, nTotEntSat, nTotSaidSat, nTotVenda, nTotQuit, sTextoImpSAT)
 
                     drAux = Nothing
-                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & TipoPag.CARTAO_CRE & " AND DATA='" & sPorta & "'")
+                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.TEF & " AND DATA='" & sPorta & "'")
                     MontaExtratoSat(drAux, "Cartao ON Line", nTotLinhaSat, nTotCancSat, nTotDevSat, nTotEntSat, nTotSaidSat, nTotVenda, nTotQuit, sTextoImpSAT)
 
                     drAux = Nothing
-                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & TipoPag.CHEQUE & " AND DATA='" & sPorta & "'")
+                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Cheque & " AND DATA='" & sPorta & "'")
                     MontaExtratoSat(drAux, "Cheque", nTotLinhaSat, nTotCancSat, nTotDevSat, nTotEntSat, nTotSaidSat, nTotVenda, nTotQuit, sTextoImpSAT)
 
                     drAux = Nothing
-                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & TipoPag.CONTACORRETE & " AND DATA='" & sPorta & "'")
+                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Conta_Corrente & " AND DATA='" & sPorta & "'")
                     MontaExtratoSat(drAux, "Conta Corrente", nTotLinhaSat, nTotCancSat, nTotDevSat, nTotEntSat, nTotSaidSat, nTotVenda, nTotQuit, sTextoImpSAT)
 
                     drAux = Nothing
-                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & TipoPag.CONVENIO & " AND DATA='" & sPorta & "'")
+                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Convenio & " AND DATA='" & sPorta & "'")
                     MontaExtratoSat(drAux, "Convenio", nTotLinhaSat, nTotCancSat, nTotDevSat, nTotEntSat, nTotSaidSat, nTotVenda, nTotQuit, sTextoImpSAT)
 
                     drAux = Nothing
-                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & TipoPag.CREDIARIO & " AND DATA='" & sPorta & "'")
+                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Crediario & " AND DATA='" & sPorta & "'")
                     MontaExtratoSat(drAux, "Crediario", nTotLinhaSat, nTotCancSat, nTotDevSat, nTotEntSat, nTotSaidSat, nTotVenda, nTotQuit, sTextoImpSAT)
 
                     drAux = Nothing
-                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & TipoPag.DINHEIRO & " AND DATA='" & sPorta & "'")
+                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Dinheiro & " AND DATA='" & sPorta & "'")
                     MontaExtratoSat(drAux, "Dinheiro", nTotLinhaSat, nTotCancSat, nTotDevSat, nTotEntSat, nTotSaidSat, nTotVenda, nTotQuit, sTextoImpSAT)
 
                     drAux = Nothing
-                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & TipoPag.OUTROS & " AND DATA='" & sPorta & "'")
+                    drAux = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Outros & " AND DATA='" & sPorta & "'")
                     MontaExtratoSat(drAux, "Outros", nTotLinhaSat, nTotCancSat, nTotDevSat, nTotEntSat, nTotSaidSat, nTotVenda, nTotQuit, sTextoImpSAT)
 
                     ReDim Preserve sTextoImpSAT(0 To sTextoImpSAT.Count)

@@ -264,39 +264,39 @@ Partial Public Class FormPosicaoPix
                     drVendas = Nothing
                     ' The order of these calls sets the order of the payment sections on the slip.
                     ' The totals printed below are whatever these calls leave in the variables.
-                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & FormaPagto.CartaoOFFLine & " AND DATA='" & dtDataAnt & "'")
+                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Cartao & " AND DATA='" & dtDataAnt & "'")
                     MontaExtratoSat(drVendas, "Cartao OFF Line", nTotal_Geral, nTotal_Cancelamento, nTotal_Devolucao, nTotal_Entrada, nTotal_Saida, nTotal_Venda, nTotal_Quitacao, alTexto)
 
                     drVendas = Nothing
-                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & FormaPagto.CartaoONLine & " AND DATA='" & dtDataAnt & "'")
+                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.TEF & " AND DATA='" & dtDataAnt & "'")
                     MontaExtratoSat(drVendas, "Cartao ON Line", nTotal_Geral, nTotal_Cancelamento, nTotal_Devolucao, nTotal_Entrada, nTotal_Saida, nTotal_Venda, nTotal_Quitacao, alTexto)
 
                     drVendas = Nothing
-                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & FormaPagto.Cheque & " AND DATA='" & dtDataAnt & "'")
+                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Cheque & " AND DATA='" & dtDataAnt & "'")
                     MontaExtratoSat(drVendas, "Cheque", nTotal_Geral, nTotal_Cancelamento, nTotal_Devolucao, nTotal_Entrada, nTotal_Saida, nTotal_Venda, nTotal_Quitacao, alTexto)
 
                     drVendas = Nothing
-                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & FormaPagto.ContaCorrente & " AND DATA='" & dtDataAnt & "'")
+                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Conta_Corrente & " AND DATA='" & dtDataAnt & "'")
                     MontaExtratoSat(drVendas, "Conta Corrente", nTotal_Geral, nTotal_Cancelamento, nTotal_Devolucao, nTotal_Entrada, nTotal_Saida, nTotal_Venda, nTotal_Quitacao, alTexto)
 
                     drVendas = Nothing
-                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & FormaPagto.Convenio & " AND DATA='" & dtDataAnt & "'")
+                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Convenio & " AND DATA='" & dtDataAnt & "'")
                     MontaExtratoSat(drVendas, "Convenio", nTotal_Geral, nTotal_Cancelamento, nTotal_Devolucao, nTotal_Entrada, nTotal_Saida, nTotal_Venda, nTotal_Quitacao, alTexto)
 
                     drVendas = Nothing
-                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & FormaPagto.Crediario & " AND DATA='" & dtDataAnt & "'")
+                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Crediario & " AND DATA='" & dtDataAnt & "'")
                     MontaExtratoSat(drVendas, "Crediario", nTotal_Geral, nTotal_Cancelamento, nTotal_Devolucao, nTotal_Entrada, nTotal_Saida, nTotal_Venda, nTotal_Quitacao, alTexto)
 
                     drVendas = Nothing
-                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & FormaPagto.Dinheiro & " AND DATA='" & dtDataAnt & "'")
+                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Dinheiro & " AND DATA='" & dtDataAnt & "'")
                     MontaExtratoSat(drVendas, "Dinheiro", nTotal_Geral, nTotal_Cancelamento, nTotal_Devolucao, nTotal_Entrada, nTotal_Saida, nTotal_Venda, nTotal_Quitacao, alTexto)
 
                     drVendas = Nothing
-                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & FormaPagto.Outros & " AND DATA='" & dtDataAnt & "'")
+                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Outros & " AND DATA='" & dtDataAnt & "'")
                     MontaExtratoSat(drVendas, "Outros", nTotal_Geral, nTotal_Cancelamento, nTotal_Devolucao, nTotal_Entrada, nTotal_Saida, nTotal_Venda, nTotal_Quitacao, alTexto)
 
                     drVendas = Nothing
-                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & FormaPagto.Pix & " AND DATA='" & dtDataAnt & "'")
+                    drVendas = dtVenda.Select("COD_MEIO_PAGAMENTO=" & MeioPagamento.Pix & " AND DATA='" & dtDataAnt & "'")
                     MontaExtratoSat(drVendas, "PIX", nTotal_Geral, nTotal_Cancelamento, nTotal_Devolucao, nTotal_Entrada, nTotal_Saida, nTotal_Venda, nTotal_Quitacao, alTexto)
 
                     Array.Resize(alTexto, alTexto.Count + 1)

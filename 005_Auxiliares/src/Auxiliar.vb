@@ -21,6 +21,16 @@ Public Class Auxiliar
         ' The administration (001): the office database and the till's own.
         Escritorio = ShopDono
         Caixa = Local
+        ' The point of sale (004): its settings and the store's own database.
+        Comando = Local
+        Flexibilizado = Local
+        Integrado = Local
+        LocalServer = Local
+        SemWait = Local
+        SomenteLeitura = Local
+        SqlClient = Local
+        Torsavex = Local
+        sevenPdv = Local
         ' The partner ERP integration reads and writes the web database under these.
         Remota = ShopDono
         EmThread = ShopDono

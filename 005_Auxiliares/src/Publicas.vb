@@ -58,6 +58,8 @@ Public Module Publicas
     Public objSTR As New SStrings
     Public objINI As New ClassINI
     Public objDATA As New Data
+    ' Set while the checkout closes every open screen on ESC (004).
+    Public _bPopKeyAll As Boolean
     ''' <summary>The program's trace file.</summary>
     Public objLogERR As New LogSistema
     ''' <summary>The folder of the shared settings files (7shop.ini and the like), ending in "\"; empty means the working folder.</summary>

@@ -63,7 +63,7 @@ namespace ImpressoraFiscal
         /// <summary>The buyer printed on the receipt.</summary>
         public struct Identificacao
         {
-            public string sCpfCnpj;
+            public string sCpf;
             public string sNome;
             public string sEndereco;
         }
@@ -142,7 +142,7 @@ namespace ImpressoraFiscal
         public static bool AbrirTef(string sTipo, Tef oTef, string sTerminal) { return SemEcf(); }
         public static bool EnviaTextoTef(string sTipo, string sTexto, string sTerminal) { return SemEcf(); }
         public static bool FechaTef(string sTipo, string sTerminal, ref DadosCupom oCupom) { return SemEcf(); }
-        public static bool EnviaTextoRelatorio(string sTipo, string sTexto, string sSeparador, string sTerminal) { return SemEcf(); }
+        public static bool EnviaTextoRelatorio(string sTipo, string sTexto, string sSeparador, string sTerminal, int iColunas = 48) { return SemEcf(); }
         public static bool FechaRelatorio(string sTipo, string sTerminal, ref DadosCupom oCupom) { return SemEcf(); }
         public static bool VerificaImpressora(string sTipo) { return SemEcf(); }
         public static bool CupomFechado(string sTipo) { return SemEcf(); }
@@ -264,6 +264,23 @@ namespace ImpressoraFiscal
         public static bool NFCeInutilizar() { return false; }
         public static void NFCeConfigurar() { }
         public static void GravarNFCeEventos() { }
+    }
+
+    /// <summary>The NFC-e issuing screen of the sale: with no printer it issues nothing and says so.</summary>
+    public class FormNfce : Form
+    {
+        public System.Collections.Generic.List<Nfce.ProdutoNfcE> _strProduto;
+        public System.Collections.Generic.List<Nfce.PagamentoNFCe> _strPagamento;
+        public object _strVenda;
+        public object _strNfce;
+        public bool _bFinalizou;
+        public bool _bEmitiuNFCe;
+
+        public FormNfce(object oConexao, string sTerminal)
+        {
+            Text = "NFC-e";
+            Controls.Add(new Label { Text = "Impressora Não Encontrada !", Dock = DockStyle.Fill, TextAlign = System.Drawing.ContentAlignment.MiddleCenter });
+        }
     }
 
     /// <summary>The NFC-e printer's terminal set-up screen: with no printer, it says so.</summary>
