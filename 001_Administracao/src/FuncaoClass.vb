@@ -416,7 +416,8 @@ Public Class FuncaoClass
 
         ' Every code except the "Desfeito" description counts as pending and leads to the
         ' authorization prompt.
-        If sCdTef = clsEnum.ToDescriptionFromEnum(Publicas.enumTEF.Desfeito) Then
+        ' enumTEF lists the TEF providers the structure inserts and holds no "Desfeito": its name stands here.
+        If sCdTef = "Desfeito" Then
 
             bExisteTransacao = False
 

@@ -335,7 +335,7 @@ Partial Public Class FormCheckOut
 
                     _strPbmAut.dValorVenda = frmPag._strPgto.dLiquido
 
-                    If Not ClassPBM.IniciarPagamento(Me, _strPbmAut) Then
+                    If Not PBM.ClassPBM.IniciarPagamento(Me, _strPbmAut) Then
 
                         bRet = False
                         Exit Try

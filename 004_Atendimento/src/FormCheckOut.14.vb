@@ -113,7 +113,7 @@ Partial Public Class FormCheckOut
             _bMesmoBco = ProPublicas.VerBancos
 
             'todo o codigo abaixo é padrao no load det/sub/chec...
-            If drEmpresa IsNot Nothing AndAlso ProPublicas._bPaf AndAlso Not Permite.Funcao("CHECKOUT", "F3") Then
+            If drEmpresa IsNot Nothing AndAlso ProPublicas._bPaf AndAlso Not GeraPaf.Permite.Funcao("CHECKOUT", "F3") Then
                 F3Button.Visible = False
             End If
 

@@ -161,7 +161,7 @@ Partial Public Class FormCheckOut
             MessageBox.Show(Me, sMsg & vbCrLf & ex.Message, "Erro JuntaOrcamentos", MessageBoxButtons.OK, MessageBoxIcon.Error)
             JuntaOrcamentos = False
         Finally
-            Auxiliar.FechaShow(_oMsg)
+            Auxiliares.Auxiliar.FechaShow(_oMsg)
         End Try
     End Function
 
@@ -302,7 +302,7 @@ Partial Public Class FormCheckOut
             MessageBox.Show(Me, sMsg & vbCrLf & ex.Message, "Erro JuntaOrcamentosNovo", MessageBoxButtons.OK, MessageBoxIcon.Error)
             JuntaOrcamentosNovo = False
         Finally
-            Auxiliar.FechaShow(_oMsg)
+            Auxiliares.Auxiliar.FechaShow(_oMsg)
         End Try
     End Function
 
@@ -417,8 +417,8 @@ Partial Public Class FormCheckOut
 
                 If _bEcf Then
 
-                    If VerificaImpressora(sCaixa) Then
-                        If Not CupomFechado(sCaixa) Then
+                    If ImpressoraFiscal.Fiscal.VerificaImpressora(sCaixa) Then
+                        If Not ImpressoraFiscal.Fiscal.CupomFechado(sCaixa) Then
                             Me.CancelaCupom(sCaixa, String.Empty, String.Empty, Decimal.Zero)
                         End If
                     End If
@@ -463,7 +463,7 @@ Partial Public Class FormCheckOut
 
             ' Closed before _oMsg is replaced with a new instance below, so the old alert is not
             ' left open.
-            Auxiliar.FechaShow(_oMsg)
+            Auxiliares.Auxiliar.FechaShow(_oMsg)
 
             If bLimpaTudo Then
                 _drCgCpf = Nothing

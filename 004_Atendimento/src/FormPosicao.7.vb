@@ -346,7 +346,7 @@ Partial Public Class FormPosicao
 
         Try
             bRetorno = False
-            bconexao = VerificaImpressora(stipoImp)
+            bconexao = ImpressoraFiscal.Fiscal.VerificaImpressora(stipoImp)
             sErro = ImpressoraFiscal.Fiscal._sbErro.ToString
             If bconexao = False Then
                 If sErro = String.Empty Then

@@ -39,8 +39,8 @@ Partial Public Class FuncoesClass
 
             Select Case sFuncao
                 Case "0" 'MD-5
-                    Dim oKp As ClassFuncoes.DadosKuiper = New ClassFuncoes.DadosKuiper
-                    ClassFuncoes.AlimentaKuiper(oKp)
+                    Dim oKp As GeraPaf.ClassFuncoes.DadosKuiper = New GeraPaf.ClassFuncoes.DadosKuiper
+                    GeraPaf.ClassFuncoes.AlimentaKuiper(oKp)
 
                     ' With PAF on, the stored checksum is printed. Otherwise it is hashed from the
                     ' main executable. If that file is missing, sMd5 stays Nothing and the line

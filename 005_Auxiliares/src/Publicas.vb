@@ -12,8 +12,6 @@ Public Module Publicas
         <Description("P")> VPOSPIX
         ' The settings screen's card provider that keeps only its service address.
         <Description("M")> Mercadopago
-        ' 001 asks before undoing a pending transaction of any other TEF; no settings code is this name.
-        Desfeito
     End Enum
 
     ''' <summary>Platform codes of TB_ECOMMERCE_CONFIG; each member's description is its COD_ECOMMERCE.</summary>
