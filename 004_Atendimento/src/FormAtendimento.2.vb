@@ -83,7 +83,7 @@ Partial Public Class FormAtendimento
                         If MessageBox.Show(Me, "Usuário Não Autorizado a Executar a Função Tabelas." + ControlChars.CrLf + "Autoriza?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                             ' Without permission for function 562, the user may request an
                             ' authorization tied to the current sale number.
-                            bAutoriza = AlmeVik.FuncoesClass.Autoriza(562, False, _oComandoLocal, NroVendaTextBox.Text.Trim(), "")
+                            bAutoriza = FuncoesClass.Autoriza(562, False, _oComandoLocal, NroVendaTextBox.Text.Trim(), "")
                         End If
                     End If
 
@@ -91,7 +91,7 @@ Partial Public Class FormAtendimento
                         ' The row is cleared first, so a search that returns Nothing leaves
                         ' _drPromocao empty and the label unchanged.
                         _drPromocao = Nothing
-                        _drPromocao = AlmeVik.FuncoesClass.PesquisaPromocao(String.Empty, _oComandoLocal)
+                        _drPromocao = FuncoesClass.PesquisaPromocao(String.Empty, _oComandoLocal)
                         If _drPromocao IsNot Nothing Then
 
                             If Padroes.oCliDataRow Is Nothing Then
@@ -359,7 +359,7 @@ Partial Public Class FormAtendimento
                     Troca(_strOrcamento.dVLR_TROCA)
                     VerificaGrid(False, Nothing, True)
                     ' After recalculation, the grid is saved back into the quote structures.
-                    AlmeVik.FuncoesClass.AtualizaOrcamento(ProdutoDataGridView, _strOrcamento, _strItensOrc, _strItensRec, _oComandoLocal, _strPbmAut, _strOrcPbm, -1, _sComanda, "", True)
+                    FuncoesClass.AtualizaOrcamento(ProdutoDataGridView, _strOrcamento, _strItensOrc, _strItensRec, _oComandoLocal, _strPbmAut, _strOrcPbm, -1, _sComanda, "", True)
 
                 End If
 

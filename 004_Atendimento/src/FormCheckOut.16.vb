@@ -25,7 +25,7 @@ Partial Public Class FormCheckOut
 
         Try
 
-            _oMsg = New FrmShowAlert
+            _oMsg = New Auxiliares.FrmShowAlert
             _oMsg.lblMSG.Text = "Realizando Junção de Vendas Aguarde. . ."
             _oMsg.Show(Me)
             _oMsg.lblMSG.Refresh()
@@ -180,7 +180,7 @@ Partial Public Class FormCheckOut
 
         Try
 
-            _oMsg = New FrmShowAlert
+            _oMsg = New Auxiliares.FrmShowAlert
             _oMsg.lblMSG.Text = "Realizando Junção de Vendas Aguarde. . ."
             _oMsg.Show(Me)
             _oMsg.lblMSG.Refresh()
@@ -506,7 +506,7 @@ Partial Public Class FormCheckOut
             _strVendaCfe = Nothing
             _oTEF = Nothing
             _lstTEFRET = Nothing
-            _oMsg = New FrmShowAlert
+            _oMsg = New Auxiliares.FrmShowAlert
             _dPDescCaixa = Nothing
             _dVDescCaixa = Nothing
             _dDescEcf = Nothing
