@@ -368,7 +368,7 @@ Partial Public Class FormCheckOut
 
             ' Adds the timestamp right-aligned as the last line.
             If Not String.IsNullOrEmpty(sMsg) Then
-                sMsg = sMsg & objSTR.PadL(_oData.DToCT(_oData.PegaData), iTamCol, " ") & "|"
+                sMsg = sMsg & objSTR.PadL(_oData.DToCT(Conexao.Util.PegaData), iTamCol, " ") & "|"
             End If
 
             ' "P" uses _iVias. "T" uses iViasAux when it is above 0, then QTD_VIAS_CUPOM when that
@@ -432,7 +432,7 @@ Partial Public Class FormCheckOut
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, $"Erro {NameOf(CupomGerencialNfce)}", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' Records the error with type "K" under the billing date and sale number.
-            _oData.Registra_Ocor($"Erro {NameOf(CupomGerencialNfce)}{vbCrLf}{ex.Message}", _oData.DToS(drEmpresa("DTA_FATURAMENTO")), ProPublicas.sCodLoja, "K", NroVendaTextBox.Text, ProPublicas.sUser, _oComandoLocal.Connection)
+            Conexao.Util.Registra_Ocor($"Erro {NameOf(CupomGerencialNfce)}{vbCrLf}{ex.Message}", _oData.DToS(drEmpresa("DTA_FATURAMENTO")), ProPublicas.sCodLoja, "K", NroVendaTextBox.Text, ProPublicas.sUser, _oComandoLocal.Connection)
             CupomGerencialNfce = False
         Finally
             ' Closes the alert on every path, including the early Return.

@@ -542,7 +542,7 @@ Public Class FormFatura
     Private Sub DesenharTela()
         ' ResumeDrawing sits in the Finally block, so the grid is redrawn again even when building
         ' fails.
-        ZenreRa.clsDrawingControl.SuspendDrawing(DataGridViewParcelas)
+        clsDrawingControl.SuspendDrawing(DataGridViewParcelas)
 
         Try
             dTotalFatura = oFatura.ValorTituloTotal
@@ -617,7 +617,7 @@ Public Class FormFatura
         Catch ex As Exception
             Throw New Exception("DesenharTela: " & vbNewLine & ex.Message)
         Finally
-            ZenreRa.clsDrawingControl.ResumeDrawing(DataGridViewParcelas)
+            clsDrawingControl.ResumeDrawing(DataGridViewParcelas)
         End Try
     End Sub
 

@@ -57,6 +57,31 @@ Public Class SStrings
         Return sTexto.PadLeft(sTexto.Length + (iTamanho - sTexto.Length) \ 2, cCaracter).PadRight(iTamanho, cCaracter)
     End Function
 
+    ''' <summary>PadR for text whose filling is a string (an HTML "&amp;nbsp"): each sPreenche counts as one position.</summary>
+    Public Function PadRw(ByVal sTexto As String, ByVal iTamanho As Integer, ByVal sPreenche As String) As String
+        sTexto = "" & sTexto
+        If sTexto.Length >= iTamanho Then Return sTexto.Substring(0, iTamanho)
+        Return sTexto & String.Concat(Enumerable.Repeat(sPreenche, iTamanho - sTexto.Length))
+    End Function
+
+    ''' <summary>PadC for text whose filling is a string: each sPreenche counts as one position.</summary>
+    Public Function PadCw(ByVal sTexto As String, ByVal iTamanho As Integer, ByVal sPreenche As String) As String
+        sTexto = "" & sTexto
+        If sTexto.Length >= iTamanho Then Return sTexto.Substring(0, iTamanho)
+        Dim iEsquerda As Integer = (iTamanho - sTexto.Length) \ 2
+        Return String.Concat(Enumerable.Repeat(sPreenche, iEsquerda)) & sTexto & String.Concat(Enumerable.Repeat(sPreenche, iTamanho - sTexto.Length - iEsquerda))
+    End Function
+
+    ''' <summary>The position (from 1) of the iVez-th sProcura in sTexto, or 0 when it stands fewer times.</summary>
+    Public Function At(ByVal sProcura As String, ByVal sTexto As String, Optional ByVal iVez As Integer = 1) As Integer
+        Dim iPos As Integer = -1
+        For i As Integer = 1 To iVez
+            iPos = ("" & sTexto).IndexOf(sProcura, iPos + 1, StringComparison.Ordinal)
+            If iPos < 0 Then Return 0
+        Next
+        Return iPos + 1
+    End Function
+
     ''' <summary>sTexto with the accents and the cedilla taken off the letters.</summary>
     Public Function SemAcento(ByVal sTexto As String) As String
         Dim sDecomposto As String = ("" & sTexto).Normalize(System.Text.NormalizationForm.FormD)

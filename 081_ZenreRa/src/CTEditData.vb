@@ -503,6 +503,8 @@ Public Class TEditData
         Data = DiaMesAno
         ' The administration's NF-e screen (001).
         TData = DiaMesAno
+        ' The point of sale's reference screen (004): a full date.
+        AMD = DiaMesAno
         ' The product screen's validity date.
         Caracter = DiaMesAno
         ' The purchase order's delivery date.

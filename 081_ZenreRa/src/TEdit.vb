@@ -30,6 +30,8 @@ Partial Public Class TEdit
         ' The note screens' fields (008): free text takes no restriction, the others the ones above.
         Texto = 3
         iTexto = Texto
+        ' The point of sale's instalment grid (004): free text.
+        GERAL = Texto
         Telefone = SomenteNumero
         Numero = SomenteNumero
         Numeros = SomenteNumero
