@@ -65,7 +65,7 @@ Partial Public Class FormAtendimento
 
     End Sub
     'ATENÇÃO: Você pode alterar o que estiver aqui dentro, porém com enorme cuidado!
-    Private Sub LimpaTela(bLimpaTudo As Boolean, bOrcamento As Boolean)
+    Private Sub LimpaTela(bLimpaTudo As Boolean, Optional bOrcamento As Boolean = True)
         'faz a limpeza de todos os componetes para um novo atendimento
         Try
             ' Runs before _strOrcamento is set to Nothing below, because the quote number and date

@@ -395,7 +395,7 @@ Partial Public Class FormAtendimento
 #Region "Encerra Tela de Pedido"
 
     Private Sub EncerraTelaOrcamento(ByVal bFinalizou As Boolean, _
-                                             ByVal bOrcamento As Boolean)
+                                             Optional ByVal bOrcamento As Boolean = False)
 
         Try
 

@@ -481,7 +481,7 @@ Partial Public Class FormCheckOut
             MessageBox.Show(Me, "TEF(s) Já Confirmado(s)." & Chr(13) & "Utilize Função Administrativa Para Cancelar a(s) Transação(ões)", sTitulo, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
     End Sub
-    Private Function FinalizaOrc(bAbandona As Boolean) As Boolean
+    Private Function FinalizaOrc(Optional bAbandona As Boolean = False) As Boolean
 
         Try
             FinalizaOrc = False

@@ -530,7 +530,7 @@ Partial Public Class FormCheckOut
 
     End Function
 
-    Private Function IniciaTelaCheck(ByVal bInicia As Boolean, ByVal bCliente As Boolean) As Boolean
+    Private Function IniciaTelaCheck(ByVal bInicia As Boolean, Optional ByVal bCliente As Boolean = False) As Boolean
         Dim oForm As FormCartaoOrcamento
         Dim drOrcamento As DataRow
         Dim eE As New System.EventArgs

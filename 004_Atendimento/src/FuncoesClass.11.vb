@@ -72,7 +72,7 @@ Partial Public Class FuncoesClass
                     If Auxiliares.Publicas.objAUX.TestNumero(.Cells(71).Value) AndAlso .Cells(71).Value > 0 Then
                         dQtdCalculo = .Cells(71).Value
 
-                        Call PBM.ClassPBM.VerificaQtdCaixa(strItensOrc.sCOD_PRODUTO, dQtdCaixa, VadePack)
+                        Call Global.PBM.ClassPBM.VerificaQtdCaixa(strItensOrc.sCOD_PRODUTO, dQtdCaixa, VadePack)
 
                         ' From here dQtdCaixa holds the total units of the order, not units per
                         ' box. Example: 2 boxes of 30 units give 60.

@@ -468,8 +468,8 @@ Partial Public Class FuncoesClass
                                       ByVal sDTA_MOVIMENTACAO As String, ByVal iCOO As Integer,
                                       ByVal iCCF As Integer, ByVal iCDC As Integer,
                                       ByVal iGRG As Integer, ByVal iGNF As Integer,
-                                      ByVal sFLG_ESTORNO As String, ByVal dVLR_ESTORNO As Decimal,
-                                      ByVal dVLR_PAGAMENTO As Decimal) As Boolean
+                                      Optional ByVal sFLG_ESTORNO As String = "N", Optional ByVal dVLR_ESTORNO As Decimal = 0,
+                                      Optional ByVal dVLR_PAGAMENTO As Decimal = 0) As Boolean
         Dim oComando As New GenericCommand
         Try
             'Grava Cupon
@@ -496,7 +496,7 @@ Partial Public Class FuncoesClass
     ''' directory change. bCheck chooses between the checkout and counter files. Errors are shown
     ''' but not thrown.
     ''' </summary>
-    Public Shared Sub GravaDebug(ByRef sLog As String, ByVal bCheck As Boolean)
+    Public Shared Sub GravaDebug(ByRef sLog As String, Optional ByVal bCheck As Boolean = True)
         Dim oEcclusao As IO.StreamWriter = Nothing
         Dim sLocal As String = New String(Chr(0), 0)
         Dim lArqName As String = New String(Chr(0), 0)

@@ -30,7 +30,7 @@ Partial Public Class FuncoesClass
     ''' 0, 1, 4 and 6 to 10 print nothing. Any error is rethrown with the code in the text, and only
     ''' the original message is kept.
     ''' </summary>
-    Public Shared Sub MsgGeralPromocional(ByVal sFuncao As String, ByVal drDados As DataRow, ByVal drDados2 As DataRow, ByVal sAux As String, Optional sTipoCupom As String = "F")
+    Public Shared Sub MsgGeralPromocional(ByVal sFuncao As String, Optional ByVal drDados As DataRow = Nothing, Optional ByVal drDados2 As DataRow = Nothing, Optional ByVal sAux As String = "", Optional sTipoCupom As String = "F")
         Dim sMd5 As String
         Dim sVlr2 As String
         Dim sEst As String
