@@ -104,7 +104,7 @@ Partial Public Class ProPublicas
 
     End Function
 
-    Public Shared Function VerificaBarra(ByVal sEan As String, ByRef strBarra As Barra, ByVal tpConexao As Auxiliares.Auxiliar.TipoConexao) As Boolean
+    Public Shared Function VerificaBarra(ByVal sEan As String, ByRef strBarra As Barra, Optional ByVal tpConexao As Auxiliares.Auxiliar.TipoConexao = Auxiliares.Auxiliar.TipoConexao.Local) As Boolean
         Dim sPrefixo As String = String.Empty
         Dim sConteudo As String = String.Empty
         Dim cmCommand As New GenericCommand

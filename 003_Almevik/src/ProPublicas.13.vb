@@ -487,6 +487,7 @@ Sai:
         SISTEMA_PDV_EMPRESA = Apotheke
         ServidorLocal = Apotheke
         SimNao = Apotheke
+        ClassDll = Apotheke
         Empresa = Apotheke
         ChaveSimples = Apotheke
         Usuario = Apotheke

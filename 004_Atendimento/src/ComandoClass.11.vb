@@ -226,7 +226,7 @@ Partial Public Class ComandoClass
 
 #Region "Produto"
 
-    Public Shared Function UpdateEstoque(ByVal dQtdPed As String, ByVal sCodPrd As String, ByVal sOperacao As String, ByVal sDtUltVenda As String) As String
+    Public Shared Function UpdateEstoque(ByVal dQtdPed As String, ByVal sCodPrd As String, ByVal sOperacao As String, Optional ByVal sDtUltVenda As String = "") As String
 
         Dim sCMD As String
         Try
@@ -304,7 +304,7 @@ Partial Public Class ComandoClass
         Return sCMD
     End Function
 
-    Public Shared Function UpdateLoteSaida(ByVal dQtaMov As Decimal, ByVal strlote As ClassEstrutura.TB_LOTE, ByVal sStsLote As String) As String
+    Public Shared Function UpdateLoteSaida(ByVal dQtaMov As Decimal, ByVal strlote As ClassEstrutura.TB_LOTE, Optional ByVal sStsLote As String = "") As String
 
         Dim sCmd As String
         Try

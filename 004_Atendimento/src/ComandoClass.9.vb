@@ -56,7 +56,7 @@ Partial Public Class ComandoClass
 
     End Function
 
-    Public Shared Function SelectCartao(sCartao As String, dValor As String) As String
+    Public Shared Function SelectCartao(sCartao As String, Optional dValor As String = "0") As String
         Try
             If sCartao = String.Empty Then
                 SelectCartao = "     SELECT COD_BANCO, DSC_BANCO" & vbCrLf & _

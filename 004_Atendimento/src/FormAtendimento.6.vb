@@ -517,7 +517,7 @@ Partial Public Class FormAtendimento
     End Sub
 
 
-    Private Sub Cliente(sChamada As String)
+    Private Sub Cliente(Optional sChamada As String = "")
 
         Try
             _oIdeCliente = New Identificacao.FormCli010()

@@ -212,7 +212,7 @@ Partial Public Class FormCheckOut
 #End Region
 
 #Region "Encerra Tela"
-    Private Function EncerraTelaCheck(bFinalizou As Boolean) As Boolean
+    Private Function EncerraTelaCheck(Optional bFinalizou As Boolean = False) As Boolean
         Dim bRetorno As Boolean
         Try
             bRetorno = True

@@ -311,7 +311,7 @@ Partial Public Class FormCheckOut
     ''' deletes the file. Any other value does nothing. Every error is swallowed, so logging never
     ''' interrupts the sale.
     ''' </summary>
-    Private Sub LogVendaControle(ByVal sFuncao As String, ByVal sString As String)
+    Private Sub LogVendaControle(ByVal sFuncao As String, Optional ByVal sString As String = "")
         Dim sDestino As String = Nothing
         Dim sDestArq As String = ""
         Try
@@ -404,7 +404,7 @@ Partial Public Class FormCheckOut
     ''' bVerTerminal first cancels any open fiscal document. bLimpaTudo also clears the customer,
     ''' card data and comanda. Everything else is reset on every call.
     ''' </summary>
-    Private Sub LimpaTela1(ByVal bLimpaTudo As Boolean, ByVal bVerTerminal As Boolean)
+    Private Sub LimpaTela1(ByVal bLimpaTudo As Boolean, Optional ByVal bVerTerminal As Boolean = False)
         Dim sCaixa As String = New String(String.Empty)
 
         Try

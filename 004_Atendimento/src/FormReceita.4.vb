@@ -295,7 +295,7 @@ Partial Public Class FormReceita
     ''' With btudo False, the name, issuing body, document type and prescription number are kept,
     ''' and only the address, contact and document fields are cleared.
     ''' </summary>
-    Private Sub LimpaComprador(btudo As Boolean)
+    Private Sub LimpaComprador(Optional btudo As Boolean = True)
 
         Try
 

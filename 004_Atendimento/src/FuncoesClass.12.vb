@@ -441,7 +441,7 @@ Partial Public Class FuncoesClass
     ''' <summary>
     ''' Returns the scale result. The message is shown only when sExibirMsg is exactly S.
     ''' </summary>
-    Public Shared Function BuscarPesoBalanca(sCodBalanca As String, sDscBalanca As String, sEnviarPreco As String, sPort As String, sFoxCfg As String, sTerminal As String, sValorProduto As String, sExibirMsg As String) As Boolean
+    Public Shared Function BuscarPesoBalanca(sCodBalanca As String, sDscBalanca As String, sEnviarPreco As String, sPort As String, sFoxCfg As String, sTerminal As String, sValorProduto As String, Optional sExibirMsg As String = "S") As Boolean
         Dim bContinua As Boolean = False
         Try
             '
@@ -538,7 +538,7 @@ Partial Public Class FuncoesClass
             Auxiliar.FechaShow(frmShow)
         End Try
     End Function
-    Public Shared Function ConectarRemoto(ByRef oComando As GenericCommand, ByRef bOnline As Boolean) As Boolean
+    Public Shared Function ConectarRemoto(ByRef oComando As GenericCommand, Optional ByRef bOnline As Boolean = False) As Boolean
         Dim oServerLocal As Server = Nothing
         Dim frmShow As New FrmShowAlert
         Dim sTipoBanco As String = New String(CStr(String.Empty))

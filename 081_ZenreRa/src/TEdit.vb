@@ -32,6 +32,8 @@ Partial Public Class TEdit
         iTexto = Texto
         ' The point of sale's instalment grid (004): free text.
         GERAL = Texto
+        ' The point of sale's exchange screen (004): digits.
+        Numerico = SomenteNumero
         Telefone = SomenteNumero
         Numero = SomenteNumero
         Numeros = SomenteNumero
