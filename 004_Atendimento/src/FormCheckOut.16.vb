@@ -25,7 +25,7 @@ Partial Public Class FormCheckOut
 
         Try
 
-            _oMsg = New FrmShowAlert
+            _oMsg = New Auxiliares.FrmShowAlert
             _oMsg.lblMSG.Text = "Realizando Junção de Vendas Aguarde. . ."
             _oMsg.Show(Me)
             _oMsg.lblMSG.Refresh()
@@ -161,7 +161,7 @@ Partial Public Class FormCheckOut
             MessageBox.Show(Me, sMsg & vbCrLf & ex.Message, "Erro JuntaOrcamentos", MessageBoxButtons.OK, MessageBoxIcon.Error)
             JuntaOrcamentos = False
         Finally
-            Auxiliar.FechaShow(_oMsg)
+            Auxiliares.Auxiliar.FechaShow(_oMsg)
         End Try
     End Function
 
@@ -180,7 +180,7 @@ Partial Public Class FormCheckOut
 
         Try
 
-            _oMsg = New FrmShowAlert
+            _oMsg = New Auxiliares.FrmShowAlert
             _oMsg.lblMSG.Text = "Realizando Junção de Vendas Aguarde. . ."
             _oMsg.Show(Me)
             _oMsg.lblMSG.Refresh()
@@ -302,7 +302,7 @@ Partial Public Class FormCheckOut
             MessageBox.Show(Me, sMsg & vbCrLf & ex.Message, "Erro JuntaOrcamentosNovo", MessageBoxButtons.OK, MessageBoxIcon.Error)
             JuntaOrcamentosNovo = False
         Finally
-            Auxiliar.FechaShow(_oMsg)
+            Auxiliares.Auxiliar.FechaShow(_oMsg)
         End Try
     End Function
 
@@ -311,7 +311,7 @@ Partial Public Class FormCheckOut
     ''' deletes the file. Any other value does nothing. Every error is swallowed, so logging never
     ''' interrupts the sale.
     ''' </summary>
-    Private Sub LogVendaControle(ByVal sFuncao As String, ByVal sString As String)
+    Private Sub LogVendaControle(ByVal sFuncao As String, Optional ByVal sString As String = "")
         Dim sDestino As String = Nothing
         Dim sDestArq As String = ""
         Try
@@ -404,7 +404,7 @@ Partial Public Class FormCheckOut
     ''' bVerTerminal first cancels any open fiscal document. bLimpaTudo also clears the customer,
     ''' card data and comanda. Everything else is reset on every call.
     ''' </summary>
-    Private Sub LimpaTela1(ByVal bLimpaTudo As Boolean, ByVal bVerTerminal As Boolean)
+    Private Sub LimpaTela1(ByVal bLimpaTudo As Boolean, Optional ByVal bVerTerminal As Boolean = False)
         Dim sCaixa As String = New String(String.Empty)
 
         Try
@@ -417,8 +417,8 @@ Partial Public Class FormCheckOut
 
                 If _bEcf Then
 
-                    If VerificaImpressora(sCaixa) Then
-                        If Not CupomFechado(sCaixa) Then
+                    If ImpressoraFiscal.Fiscal.VerificaImpressora(sCaixa) Then
+                        If Not ImpressoraFiscal.Fiscal.CupomFechado(sCaixa) Then
                             Me.CancelaCupom(sCaixa, String.Empty, String.Empty, Decimal.Zero)
                         End If
                     End If
@@ -463,7 +463,7 @@ Partial Public Class FormCheckOut
 
             ' Closed before _oMsg is replaced with a new instance below, so the old alert is not
             ' left open.
-            Auxiliar.FechaShow(_oMsg)
+            Auxiliares.Auxiliar.FechaShow(_oMsg)
 
             If bLimpaTudo Then
                 _drCgCpf = Nothing
@@ -506,7 +506,7 @@ Partial Public Class FormCheckOut
             _strVendaCfe = Nothing
             _oTEF = Nothing
             _lstTEFRET = Nothing
-            _oMsg = New FrmShowAlert
+            _oMsg = New Auxiliares.FrmShowAlert
             _dPDescCaixa = Nothing
             _dVDescCaixa = Nothing
             _dDescEcf = Nothing
@@ -544,7 +544,7 @@ Partial Public Class FormCheckOut
 
             ' The time comes from the database connection, not the local clock. The date is the
             ' company's billing date.
-            DataLabel.Text = _oData.DToC(drEmpresa("DTA_FATURAMENTO")) & " " & _oData.DToHS(PegaData(_oComandoLocal.Connection))
+            DataLabel.Text = _oData.DToC(drEmpresa("DTA_FATURAMENTO")) & " " & _oData.DToHS(Conexao.Util.PegaData(_oComandoLocal.Connection))
 
             IdentificaCPFButton.ForeColor = Color.Black
             F10Button.ForeColor = Color.Black

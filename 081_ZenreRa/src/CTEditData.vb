@@ -501,6 +501,10 @@ Public Class TEditData
         Numerico = DiaMesAno
         ' The note screens' dates (008).
         Data = DiaMesAno
+        ' The administration's NF-e screen (001).
+        TData = DiaMesAno
+        ' The point of sale's reference screen (004): a full date.
+        AMD = DiaMesAno
         ' The product screen's validity date.
         Caracter = DiaMesAno
         ' The purchase order's delivery date.

@@ -1,8 +1,13 @@
 // Stand-in for the fiscal printer (ECF) library ImpressoraFiscal, which drives the printer
-// vendors' Windows DLLs on a device this machine does not have. It holds only what 068's
-// fiscal menu and ECF data screen call. No printer is attached here: every reading or file
-// request fails, leaving the reason in _sbErro, which the callers show through their own paths.
+// vendors' Windows DLLs on a device this machine does not have, and its NFC-e printer and
+// framework. It holds only what 068's fiscal menu and ECF data screen, 001's administration and
+// 004's point of sale call. No printer is attached here: every reading, printing or file
+// request fails, leaving the reason in _sbErro, which the callers show through their own paths;
+// the NFC-e framework is not activated, so the callers take their own NFC-e path.
+using System.ComponentModel;
 using System.Text;
+using System.Windows.Forms;
+using System.Xml.Serialization;
 
 namespace ImpressoraFiscal
 {
@@ -10,11 +15,107 @@ namespace ImpressoraFiscal
     {
         public static StringBuilder _sbErro = new StringBuilder();
 
-        public class Terminal
+        public struct Terminal
         {
-            public string sTerminal = "";
-            public string sTipo = "";
-            public string sNroSerie = "";
+            public string sTerminal;
+            public string sTipo;
+            public string sNroSerie;
+            public string sImpressora;
+            public string sPorta;
+            public string sTexto;
+            public int iVias;
+        }
+
+        /// <summary>A payment of the receipt.</summary>
+        public struct Pagamento
+        {
+            public string sPagamento;
+            public string sValor;
+            public decimal dValor;
+            public int iCdFPSis;
+        }
+
+        /// <summary>An item of the receipt, as the sale sends it.</summary>
+        public struct Item
+        {
+            public string sCodigo;
+            public string sDescricao;
+            public string sQuantidade;
+            public string sUnitario;
+            public string sUnidade;
+            public string sTributacao;
+            public string sCodTributacao;
+            public string sTipoDesconto;
+            public string sVlDesconto;
+            public string sVlAcrescimo;
+            public string sFlgArredondamento;
+            public int iSisCsDcQt;
+        }
+
+        /// <summary>What the printer answers for a printed item.</summary>
+        public struct EstProduto
+        {
+            public string sCodigo;
+            public string sLiquido;
+            public string sSeqFis;
+        }
+
+        /// <summary>The buyer printed on the receipt.</summary>
+        public struct Identificacao
+        {
+            public string sCpf;
+            public string sNome;
+            public string sEndereco;
+        }
+
+        /// <summary>What the printer answers when a receipt opens.</summary>
+        public struct EstAbreCupom
+        {
+            public string sCoo;
+            public string sCcf;
+        }
+
+        /// <summary>The closing of a receipt.</summary>
+        public struct EncerraCupom
+        {
+            public bool bAdicional;
+            public string sMensagem;
+        }
+
+        /// <summary>The discount or surcharge on the receipt's total.</summary>
+        public struct Desconto
+        {
+            public string sFlag;
+            public string sTipo;
+            public string sValor;
+        }
+
+        public static System.Collections.Generic.List<string> _lsMsgPromocional = new System.Collections.Generic.List<string>();
+        public static System.Collections.Generic.List<string> _lsMsgContribuinte = new System.Collections.Generic.List<string>();
+
+        /// <summary>The document numbers of the last closed receipt or report.</summary>
+        public struct DadosCupom
+        {
+            public string sCOO;
+            public string sCCF;
+            public string sGNF;
+            public string sGRG;
+            public string sCDC;
+        }
+
+        /// <summary>The payment a linked card voucher (CCD) prints against.</summary>
+        public struct Tef
+        {
+            public string sCOO;
+            public string sValor;
+            public string sFormaPgto;
+        }
+
+        /// <summary>Shows the caller's message and the printer's last error.</summary>
+        public static void ExibirMensagemErro(string sMsg = "")
+        {
+            string sTexto = (sMsg + "\n" + _sbErro).Trim();
+            if (sTexto != "") MessageBox.Show(sTexto, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error);
         }
 
         private static bool SemEcf()
@@ -38,8 +139,172 @@ namespace ImpressoraFiscal
         public static bool DataSb(string sTipo, ref string sData) { return SemEcf(); }
         public static bool NumeroECF(string sTipo, ref string sNumero) { return SemEcf(); }
         public static bool NumeroCaixa(string sTipo, ref string sNumero) { return SemEcf(); }
+        public static bool AbrirTef(string sTipo, Tef oTef, string sTerminal) { return SemEcf(); }
+        public static bool EnviaTextoTef(string sTipo, string sTexto, string sTerminal) { return SemEcf(); }
+        public static bool FechaTef(string sTipo, string sTerminal, ref DadosCupom oCupom) { return SemEcf(); }
+        public static bool EnviaTextoRelatorio(string sTipo, string sTexto, string sSeparador, string sTerminal, int iColunas = 48) { return SemEcf(); }
+        public static bool FechaRelatorio(string sTipo, string sTerminal, ref DadosCupom oCupom) { return SemEcf(); }
+        public static bool VerificaImpressora(string sTipo) { return SemEcf(); }
+        public static bool CupomFechado(string sTipo) { return SemEcf(); }
+        public static string COO(string sTipo, string sTerminal) { SemEcf(); return ""; }
+        public static bool DataHora(string sTipo, ref string sDataHora) { return SemEcf(); }
+        public static bool AbrirGaveta(string sTipo) { return SemEcf(); }
+        public static bool AbrirGaveta(string sTipo, ref string sMsg) { SemEcf(); sMsg = _sbErro.ToString(); return false; }
+        public static bool AbrirCupom(string sTipo, ref Identificacao oIde, ref EstAbreCupom oEst, string sCodSitTrib, string sTerminal) { return SemEcf(); }
+        public static bool ItemCupom(string sTipo, ref Item oItem, ref EstProduto oEst, bool bAdicional, string sTerminal) { return SemEcf(); }
+        public static bool CancelaItemCupom(string sTipo, string sTerminal, ref string sMsg, int iItem) { SemEcf(); sMsg = _sbErro.ToString(); return false; }
+        public static bool TotalizaCupom(string sTipo, bool bAdicional, Desconto oDesconto, string sTerminal) { return SemEcf(); }
+        public static bool PagamentoCupom(string sTipo, System.Collections.Generic.List<Pagamento> lsPagamentos, bool bAdicional, string sTerminal) { return SemEcf(); }
+        public static bool EncerrarCupom(string sTipo, EncerraCupom oEncerra, ref string sMsg, string sTerminal, bool bAdicional) { SemEcf(); sMsg = _sbErro.ToString(); return false; }
+        public static bool CancelaCupom(string sTipo, string sTerminal, ref string sMsg, ref DadosCupom oCupom, string sRet = "") { SemEcf(); sMsg = _sbErro.ToString(); return false; }
     }
+
+    /// <summary>The NFC-e printer: no printer here, every call fails with its reason in sMsg.</summary>
+    public static class Nfce
+    {
+        public static object oTela;
+        public static string _sTerminal = "";
+        public static string _sNumSerie = "";
+
+        private static bool SemImpressora(ref string sMsg)
+        {
+            sMsg = "Impressora Não Encontrada !";
+            return false;
+        }
+
+        /// <summary>A payment of the NFC-e.</summary>
+        public struct PagamentoNFCe
+        {
+            public string sTpPgto;
+            public string sVlrPgto;
+            public decimal dValor;
+            public string sCNPJ;
+            public string sBandeira;
+            public string sAutorizacao;
+            public string sTipoIntegracao;
+        }
+
+        /// <summary>An item of the NFC-e.</summary>
+        public struct ProdutoNfcE
+        {
+            public string sCodPrd, sDscPrd, sNcm, sCEST, sCfop, sUnidade, sQtd, sVlrUnitario, sVlrDesconto;
+            public string sOrigem, sCodSitIcms, sIcms, sPerIcms, sCodPis, sPerPis, sCodCofins, sPerCofins;
+        }
+
+        /// <summary>The card brand's code in the NFC-e layout (tBand); 99 for any other.</summary>
+        public static string RetCodBandeiraCA(string sCartao)
+        {
+            string s = (sCartao ?? "").ToUpperInvariant();
+            string[][] aBandeiras = {
+                new[] { "VISA", "01" }, new[] { "MASTER", "02" }, new[] { "AMERICAN", "03" }, new[] { "AMEX", "03" },
+                new[] { "SOROCRED", "04" }, new[] { "DINERS", "05" }, new[] { "ELO", "06" }, new[] { "HIPER", "07" },
+                new[] { "AURA", "08" }, new[] { "CABAL", "09" } };
+            foreach (string[] a in aBandeiras)
+                if (s.Contains(a[0])) return a[1];
+            return "99";
+        }
+
+        public static bool TextoLivre(string sTexto, ref string sMsg, string sPorta) { return SemImpressora(ref sMsg); }
+        public static bool VerificaImpressora(ref string sMsg, bool bMensagem) { return SemImpressora(ref sMsg); }
+        public static bool AbrirGaveta() { return false; }
+        /// <summary>Cancels the NFC-e being issued: with no printer none was issued.</summary>
+        public static bool CancelaCupomAtual(string sOrigem, object oNfce, object oVenda = null, object oVendaAtual = null) { return false; }
+        public static bool CancelaCupomAberto(ref string sMsg) { return SemImpressora(ref sMsg); }
+        public static bool CancelaCupom(object oNfce, ref string sMsg) { return SemImpressora(ref sMsg); }
+        public static bool InutilizarCupom(string sSerie, string sInicio, string sFim, string sJustificativa, ref string sMsg) { return SemImpressora(ref sMsg); }
+        public static bool Reimprimir(object oNfce, ref string sMsg) { return SemImpressora(ref sMsg); }
+        /// <summary>Sends the contingency notes: with no printer there are none.</summary>
+        public static void CtgValidade(object oTela, bool bAutomatico, string sTerminal) { }
+    }
+
+    /// <summary>The cancellation or voiding event the NFC-e framework sends.</summary>
+    public class NFCeEventos
+    {
+        public string Justificativa = "";
+        public string nNFI = "";
+        public string nNFF = "";
+        public string serie = "";
+        public string mod = "";
+        public string tpEvento = "";
+    }
+
+    /// <summary>The NFC-e framework; not activated here, so no action of it runs.</summary>
+    public static class NFCeInvoicyFrameWork
+    {
+        public enum enum_ADM
+        {
+            [Description("Cancelamento")] CancelamentoNfe,
+            [Description("Configurar Terminal")] ConfigurarTerminal,
+            [Description("Inutilização")] Inutilizacao,
+            [Description("Reimprimir")] Reimprimir
+        }
+
+        public class DadosNfce
+        {
+            public string sNumModelo = "";
+            public string sNumSerie = "";
+        }
+
+        public class Dados
+        {
+            public DadosNfce oNfce = new DadosNfce();
+            public NFCeEventos oEventos;
+        }
+
+        public static Dados _oNFCeDados = new Dados();
+        public static object _oTela;
+        public static object _tpConexao;
+        public static string _sTerminal = "";
+        public static string _sMensagem = "NFC-e Não Ativada !";
+
+        public static bool Ativado(object oTela) { return false; }
+        public static bool Configurado(bool bMensagem) { return false; }
+        public static string GetSerieMaquina() { return ""; }
+        public static bool NFCeCancelar() { return false; }
+        public static bool NFCeInutilizar() { return false; }
+        public static void NFCeConfigurar() { }
+        public static void GravarNFCeEventos() { }
+    }
+
+    /// <summary>The NFC-e issuing screen of the sale: with no printer it issues nothing and says so.</summary>
+    public class FormNfce : Form
+    {
+        public System.Collections.Generic.List<Nfce.ProdutoNfcE> _strProduto;
+        public System.Collections.Generic.List<Nfce.PagamentoNFCe> _strPagamento;
+        public object _strVenda;
+        public object _strNfce;
+        public bool _bFinalizou;
+        public bool _bEmitiuNFCe;
+
+        public FormNfce(object oConexao, string sTerminal)
+        {
+            Text = "NFC-e";
+            Controls.Add(new Label { Text = "Impressora Não Encontrada !", Dock = DockStyle.Fill, TextAlign = System.Drawing.ContentAlignment.MiddleCenter });
+        }
+    }
+
+    /// <summary>The NFC-e printer's terminal set-up screen: with no printer, it says so.</summary>
+    public class FormConfiguracao : Form
+    {
+        public FormConfiguracao()
+        {
+            Text = "Configurar Terminal";
+            Controls.Add(new Label { Text = "Impressora Não Encontrada !", Dock = DockStyle.Fill, TextAlign = System.Drawing.ContentAlignment.MiddleCenter });
+        }
+    }
+
+    /// <summary>The framework's DANFE reprint screen, which only an activated framework opens.</summary>
+    public class FormReimprimirDanfe : Form { }
 
     /// <summary>The vendor DLL's declarations; 068 FormBlocoX imports it and calls nothing in it.</summary>
     public static class BemaFI32 { }
+}
+
+namespace ImpressoraFiscal.Migrate
+{
+    public enum EnvioIdeMod
+    {
+        [XmlEnum("55")] _55_NF_e_Nota_Fiscal_Eletronica = 55,
+        [XmlEnum("65")] _65_NFC_e_Nota_Fiscal_de_Consumidor_Eletronci = 65
+    }
 }
