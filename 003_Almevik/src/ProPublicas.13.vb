@@ -525,6 +525,8 @@ Sai:
         Codigo = Apotheke
         Numerico = Apotheke
         CadSetor = Apotheke
+        ' The order maintenance (024) reads its settings under this name
+        Registro = Apotheke
 
     End Enum
 

@@ -123,6 +123,9 @@ Public Class Auxiliar
         ' The settlement (072) reads its settings under these names.
         Geral = Local
         traz_setor = Local
+        ' The order maintenance (024) reads its settings under Cpa and its cost's tax settings under CLOUD.
+        Cpa = Local
+        CLOUD = ShopDono
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>

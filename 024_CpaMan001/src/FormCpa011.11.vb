@@ -198,7 +198,7 @@ dv:
                     sSql = String.Empty
                     For i = 0 To dsLote.Tables(iTab).Rows.Count - 1
                         dj = New DataTable
-                        oComando.CommandText = Lote1()
+                        oComando.CommandText = StringConexao.Lote1()
 
                         oComando.CommandText += " AND NRO_LOTE=@NROLOTE AND DTA_VENCIMENTO = @DTAVENCIMENTO "
 
@@ -212,10 +212,10 @@ dv:
                             .AddWithValue("@NROMOVIMENTACAO", drPedido("NRO_NOTA").ToString)
                         End With
                         If _adoSql.GenericReadSql(dj, oComando, "Lote", Nothing, True) = False AndAlso dj.Rows.Count = 0 Then
-                            sSql += InsertLote(dsLote.Tables(iTab).Rows(i)("LOTE"), Trim(sCodProd), "A", dsLote.Tables(iTab).Rows(i)("QTD"), oData.CToDT(dsLote.Tables(iTab).Rows(i)("VENCIMENTO")), _
+                            sSql += StringConexao.InsertLote(dsLote.Tables(iTab).Rows(i)("LOTE"), Trim(sCodProd), "A", dsLote.Tables(iTab).Rows(i)("QTD"), oData.CToDT(dsLote.Tables(iTab).Rows(i)("VENCIMENTO")), _
                                                   oData.CToDT(dsLote.Tables(iTab).Rows(i)("FABRICACAO")), sCodLoja, Trim(NotaTextBox.Text), sDtNota, CStr(iTab) & CStr(i), True)
                         ElseIf dj.Rows.Count > 0 Then
-                            sSql += UpdateQtdLote(dsLote.Tables(iTab).Rows(i)("QTD"), Trim(sCodProd), dsLote.Tables(iTab).Rows(i)("LOTE"), sCodLoja, oData.CToDT(dsLote.Tables(iTab).Rows(i)("VENCIMENTO")), oData.CToDT(dsLote.Tables(iTab).Rows(i)("FABRICACAO")), "")
+                            sSql += StringConexao.UpdateQtdLote(dsLote.Tables(iTab).Rows(i)("QTD"), Trim(sCodProd), dsLote.Tables(iTab).Rows(i)("LOTE"), sCodLoja, oData.CToDT(dsLote.Tables(iTab).Rows(i)("VENCIMENTO")), oData.CToDT(dsLote.Tables(iTab).Rows(i)("FABRICACAO")), "")
                         End If
                     Next
                     oComando.CommandText = sSql

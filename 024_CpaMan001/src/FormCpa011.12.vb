@@ -122,6 +122,11 @@ Partial Public Class FormCpa011
         End Try
     End Sub
 
+    ''' <summary>Whether the note's products (dtNotaProd, read when a finalized order loads) hold any line.</summary>
+    Private Function ExisteTb(ByVal sTabela As String) As Boolean
+        Return dtNotaProd IsNot Nothing AndAlso dtNotaProd.Rows.Count > 0
+    End Function
+
     Private Sub CpaTabControl_Selected(sender As Object, e As TabControlEventArgs) Handles CpaTabControl.Selected
         Try
 

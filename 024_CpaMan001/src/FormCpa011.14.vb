@@ -306,7 +306,7 @@ Partial Public Class FormCpa011
                 dtNotaProd = New DataTable
                 ' The query text depends on COD_RELACIONA, and all three parameters are
                 ' trimmed before use.
-                oComando.CommandText = ProdutoNota(drPedido.Item("COD_RELACIONA").ToString)
+                oComando.CommandText = CommandManutencao.ProdutoNota(drPedido.Item("COD_RELACIONA").ToString)
                 With oComando.Parameters
                     .Clear()
                     .AddWithValue("@CODLOJA", sCodLoja.Trim)
@@ -424,11 +424,11 @@ Partial Public Class FormCpa011
                                 ' is logged as an exit.
                                 If CBool(CDec(ProdutoNotaDataGridView.Rows(iLin).Cells("RECEBIDO").Value > dtNotaProd.Rows(iLin1).Item("QTD_PEDIDO"))) Then
                                     Registra_Ocor("Usuário Efetuou Entrada na Nota do Produto " & ProdutoNotaDataGridView.Rows(iLin).Cells("CODIGO").Value,
-                                     drEmpresa("DTA_FATURAMENTO"), sCodLoja, "I", ProdutoNotaDataGridView.Rows(iLin).Cells("CODIGO").Value, sUser, Nothing)
+                                     drEmpresa("DTA_FATURAMENTO"), sCodLoja, "I", ProdutoNotaDataGridView.Rows(iLin).Cells("CODIGO").Value, Almevik.ProPublicas.sUser, Nothing)
                                     Exit For
                                 ElseIf CBool(CDec(ProdutoNotaDataGridView.Rows(iLin).Cells("RECEBIDO").Value < dtNotaProd.Rows(iLin1).Item("QTD_PEDIDO"))) Then
                                     Registra_Ocor("Usuário Efetuou Saída na Nota do Produto " & ProdutoNotaDataGridView.Rows(iLin).Cells("CODIGO").Value,
-                                      drEmpresa("DTA_FATURAMENTO"), sCodLoja, "I", ProdutoNotaDataGridView.Rows(iLin).Cells("CODIGO").Value, sUser, Nothing)
+                                      drEmpresa("DTA_FATURAMENTO"), sCodLoja, "I", ProdutoNotaDataGridView.Rows(iLin).Cells("CODIGO").Value, Almevik.ProPublicas.sUser, Nothing)
                                     Exit For
                                 End If
                                 Exit For
@@ -436,7 +436,7 @@ Partial Public Class FormCpa011
                         Next
                     ElseIf ProdutoNotaDataGridView.Rows(iLin).Cells("FLAGPROD").Value = "N" Then
                         Registra_Ocor("Usuário Adicionou Novo Item a Nota, Efetuando Assim Uma Entrada do Produto " &
-                                      ProdutoNotaDataGridView.Rows(iLin).Cells("CODIGO").Value, drEmpresa("DTA_FATURAMENTO"), sCodLoja, "I", ProdutoNotaDataGridView.Rows(iLin).Cells("CODIGO").Value, sUser, Nothing)
+                                      ProdutoNotaDataGridView.Rows(iLin).Cells("CODIGO").Value, drEmpresa("DTA_FATURAMENTO"), sCodLoja, "I", ProdutoNotaDataGridView.Rows(iLin).Cells("CODIGO").Value, Almevik.ProPublicas.sUser, Nothing)
 
                     End If
                 Next

@@ -16,7 +16,7 @@ Partial Public Class FormCpa011
         Try
             _cnpj = String.Empty
 
-            oComando.CommandText = CommandManutencao.Fabricante() & vbNewLine
+            oComando.CommandText = CommandManutencao.Fabricante(False) & vbNewLine
             With oComando.Parameters
                 ' oComando is shared by the form, so earlier parameters are cleared before this
                 ' query.
@@ -469,7 +469,7 @@ Partial Public Class FormCpa011
                         'Verifica Se Sender é Menor Que o Valor Original
                         dAliquota = Val(BaseTextBox.Text.Replace(".", "").Replace(",", "."))
 
-                        FormatVal.Valor(e, sender.text, 10, 3)
+                        FormatVal.Valor(e, CType(sender, TextBox), 10, 3)
 
 
                         If Val(BaseTextBox.Text.Replace(".", "").Replace(",", ".")) > dAliquota Then
@@ -490,7 +490,7 @@ Partial Public Class FormCpa011
                         'Verifica Se Sender é Menor Que o Valor Original
                         dAliquota = Val(IPITextBox.Text.Replace(".", "").Replace(",", "."))
 
-                        FormatVal.Valor(e, sender.text, 10, 3)
+                        FormatVal.Valor(e, CType(sender, TextBox), 10, 3)
 
 
                         If Val(IPITextBox.Text.Replace(".", "").Replace(",", ".")) > dAliquota Then

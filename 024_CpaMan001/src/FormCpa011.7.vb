@@ -211,7 +211,7 @@ Partial Public Class FormCpa011
                 .Clear()
                 .AddWithValue("@NROPEDIDO", sNroPedido)
                 .AddWithValue("@CODRELACIONA", Me.drFabricante("cod_fabricante"))
-                .AddWithValue("@CODUSER", sUser)
+                .AddWithValue("@CODUSER", Almevik.ProPublicas.sUser)
                 .AddWithValue("@DTAEMISSAO", sDSC)
                 ' This condition must stay identical to the one that set _differs. Otherwise the
                 ' header text would not match the insert or update path.

@@ -9,9 +9,6 @@ Imports Almevik.ProPublicas
 ''' function code.
 ''' </summary>
 Public Class FormCompras
-    ''' <summary>Written in formCompras.024.vb, which opens part 024's screen; the keys call it here too.</summary>
-    Partial Private Sub ManutençãoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-    End Sub
     ''' <summary>Written in formCompras.025.vb, which opens part 025's screen; the keys call it here too.</summary>
     Partial Private Sub RecepcaoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
@@ -99,6 +96,39 @@ Public Class FormCompras
 
         Catch oExcept As Exception
             MessageBox.Show(oExcept.Message, "Erro CondicaoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+
+            Visible = True
+        End Try
+
+    End Sub
+
+    Private Sub ManutençãoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManutençãoButtonRedim.Click
+
+        Dim frmComTela As New CpaMan001.FormCpa010
+
+        Try
+
+            If Autoriza_Modulo_Funcao(462, sUser, sCodLoja, GenericConnection, False) = True Then
+
+                Tela(True, Me)
+
+                ' Both flags are set by whoever opens this form. They must be copied before
+                ' ShowDialog and are forwarded only to the maintenance screen.
+                frmComTela._bAdmin = _bAdmin
+                frmComTela._bTotal = _bTotal
+
+                frmComTela.ShowDialog(Me)
+                Tela(False, Me)
+
+            Else
+                MessageBox.Show("Usuário Não Autorizado !",
+                                "Atenção",
+                                MessageBoxButtons.OK,
+                                MessageBoxIcon.Information)
+            End If
+
+        Catch oExcept As Exception
+            MessageBox.Show(oExcept.Message, "Erro ManutençãoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Visible = True
         End Try
