@@ -1,0 +1,119 @@
+Imports Almevik
+Imports Tests.P021Banco
+Imports Tests.P074
+Imports Xunit
+
+Namespace P024
+
+    ''' <summary>
+    ''' The order maintenance as 060's formCompras opens it (New CpaMan001.FormCpa010, ShowDialog):
+    ''' the store's orders listed, merged, deleted, edited in FormCpa011 and printed or e-mailed
+    ''' through FormManure.
+    ''' </summary>
+    Public Class ManutencaoTests
+        Implements IClassFixture(Of StandIn)
+
+        Private Const Loja As String = "241"
+        Private ReadOnly oBanco As StandIn
+
+        Public Sub New(ByVal oFixture As StandIn)
+            oBanco = oFixture
+        End Sub
+
+        ''' <summary>
+        ''' Store 241 with supplier 2401 (and 2402) and two products; each order given as
+        ''' "number|supplier|product:quantity,...", generated (G) on 15/03/2024 at the products' cost.
+        ''' </summary>
+        Private Sub Abrir(ByVal aPedidos As String(), ParamArray aPassos() As Roteiro.Passo)
+            ProPublicas.bMultiloja = False
+            ProPublicas.sUser = "00024"
+            Using oProg As New Programa(oBanco, Loja)
+                oProg.Executar("DELETE FROM TB_PEDIDO_PRODUTO WHERE COD_LOJA = @LOJA DELETE FROM TB_PEDIDO WHERE COD_LOJA = @LOJA " &
+                               "DELETE FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA " &
+                               "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, DSC_FANTASIA, FLAG_EMPRESA, UF, DTA_FATURAMENTO) VALUES (@LOJA, 'CENTRO', 'LOJA CENTRO', 'M', 'SP', '20240320') " &
+                               "DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE IN ('2401', '2402') " &
+                               "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, STATUS_FABRICANTE, COD_TIPO_FABRICANTE, DSC_EMAIL) VALUES ('2401', 'FORNECEDOR MAN', 'FORNECEDOR MAN LTDA', 'A', 'F', 'vendas@fornecedor.test') " &
+                               "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('2402', 'OUTRO FORNECEDOR', 'OUTRO LTDA', 'A', 'F') " &
+                               "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = @LOJA DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('2400001', '2400002') " &
+                               "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_FABRICANTE) VALUES ('2400001', 'PRODUTO UM', 'UN', '2401') " &
+                               "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_FABRICANTE) VALUES ('2400002', 'PRODUTO DOIS', 'UN', '2401') " &
+                               "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_EMBALAGEM, QTA_PENDENTE, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO) VALUES (@LOJA, '2400001', 4, 1, 0, 5, 5, 9, 'A') " &
+                               "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_EMBALAGEM, QTA_PENDENTE, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO) VALUES (@LOJA, '2400002', 1, 1, 0, 2.5, 2.5, 4, 'A')",
+                               "@LOJA", Loja)
+                For Each sPedido As String In aPedidos
+                    Dim aCampos As String() = sPedido.Split("|"c)
+                    Dim dTotal As Decimal = 0
+                    oProg.Executar("INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, COD_USER, DTA_EMISSAO, DSC_CABECARIO, FLAG_TAB, STATUS_PEDIDO, FLAG_PEDIDO, FLAG_RELACIONA, NRO_PEDIDO, VLR_BRUTO, VLR_LIQUIDO) " &
+                                   "VALUES (@LOJA, @FAB, '00024', '20240315', 'COMPRAS', 'G', 'G', 'G', 'F', @NRO, 0, 0)",
+                                   "@LOJA", Loja, "@FAB", aCampos(1), "@NRO", aCampos(0))
+                    For Each sItem As String In aCampos(2).Split(","c)
+                        Dim aItem As String() = sItem.Split(":"c)
+                        oProg.Executar("INSERT INTO TB_PEDIDO_PRODUTO (COD_PRODUTO, DSC_PRODUTO, NRO_LINDT, IDE_PEDIDO, QTA_ATENDIDA, QTA_EMBALAGEM, QTA_PEDIDA, QTA_PENDENTE, STATUS_PEDIDO_PRODUTO, VLR_DESC1, VLR_DESC2, VLR_DESC3, VLR_VENDA, NRO_PEDIDO, COD_LOJA, NRO_CFOP) " &
+                                       "SELECT @PROD, B.DSC_PRODUTO, '001', P.IDE_PEDIDO, 0, 1, @QTD, @QTD, 'G', 0, 0, 0, E.VALOR_COMPRA, @NRO, @LOJA, '1102' " &
+                                       "FROM TB_PEDIDO P, TB_PRODUTO_BASICO B, TB_PRODUTO_ESTOQUE E WHERE P.COD_LOJA = @LOJA AND P.NRO_PEDIDO = @NRO AND P.COD_RELACIONA = @FAB " &
+                                       "AND B.COD_PRODUTO = @PROD AND E.COD_PRODUTO = @PROD AND E.COD_LOJA = @LOJA " &
+                                       "UPDATE TB_PEDIDO SET VLR_BRUTO = VLR_BRUTO + @QTD * (SELECT VALOR_COMPRA FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD), " &
+                                       "VLR_LIQUIDO = VLR_LIQUIDO + @QTD * (SELECT VALOR_COMPRA FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD) " &
+                                       "WHERE COD_LOJA = @LOJA AND NRO_PEDIDO = @NRO AND COD_RELACIONA = @FAB",
+                                       "@LOJA", Loja, "@FAB", aCampos(1), "@NRO", aCampos(0), "@PROD", aItem(0), "@QTD", CDec(aItem(1)))
+                    Next
+                Next
+                Roteiro.Durante(Function() New CpaMan001.FormCpa010().ShowDialog(), aPassos)
+            End Using
+        End Sub
+
+        ''' <summary>The store's orders now: "number|supplier|status|product:quantity,..." by number.</summary>
+        Private Function Pedidos() As String()
+            Using oProg As New Programa(oBanco, Loja)
+                Dim dt As DataTable = oProg.Executar("SELECT P.NRO_PEDIDO, P.COD_RELACIONA, P.STATUS_PEDIDO, I.COD_PRODUTO, I.QTA_PEDIDA FROM TB_PEDIDO P " &
+                                                     "LEFT OUTER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO WHERE P.COD_LOJA = @LOJA ORDER BY P.NRO_PEDIDO, I.COD_PRODUTO", "@LOJA", Loja)
+                Return dt.Rows.Cast(Of DataRow).GroupBy(Function(r) String.Join("|", CStr(r("NRO_PEDIDO")).Trim, r("COD_RELACIONA"), r("STATUS_PEDIDO"))).
+                    Select(Function(g) g.Key & "|" & String.Join(",", g.Where(Function(r) Not IsDBNull(r("COD_PRODUTO"))).Select(Function(r) r("COD_PRODUTO") & ":" & CDbl(r("QTA_PEDIDA"))))).ToArray
+            End Using
+        End Function
+
+        Private Shared Function Grade(ByVal oForm As Form) As DataGridView
+            Return Roteiro.Controle(Of DataGridView)(oForm, "NotaDataGridView")
+        End Function
+
+        ''' <summary>A step on the list: the row of that order made current, then the key pressed on the grid.</summary>
+        Private Shared Function Lista(ByVal sPedido As String, ByVal eTecla As Keys) As Roteiro.Passo
+            ' The list is filled while the screen loads: the step waits for its rows.
+            Return New Roteiro.Passo With {
+                .Quando = Function(f) TypeOf f Is CpaMan001.FormCpa010 AndAlso Grade(f).Rows.Count > 0,
+                .Faz = Sub(f)
+                    Dim oGrade As DataGridView = Grade(f)
+                    If sPedido IsNot Nothing Then
+                        oGrade.CurrentCell = oGrade.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("pedido").Value).Trim = sPedido).Cells(0)
+                    End If
+                    Roteiro.Tecla(oGrade, eTecla)
+                End Sub}
+        End Function
+
+        Private Shared Function Sair() As Roteiro.Passo
+            Return Lista(Nothing, Keys.Escape)
+        End Function
+
+        <Fact>
+        Public Sub PedidosDoFornecedorUnificadosNumNovo()
+            Abrir({"11|2401|2400001:3,2400002:2", "12|2401|2400001:4"},
+                  Lista(Nothing, Keys.F6),
+                  Lista(Nothing, Keys.F2),
+                  Roteiro.Aviso("Confirma Unificação dos Pedidos Selecionados ?", "Yes"),
+                  Roteiro.Aviso("Pedido Número: 13 Gerado."),
+                  Sair())
+            Assert.Equal({"13|2401|G|2400001:7,2400002:2"}, Pedidos())
+        End Sub
+
+        <Fact>
+        Public Sub PedidoSemNotaExcluido()
+            Abrir({"21|2401|2400001:3", "22|2401|2400002:1"},
+                  Lista("21", Keys.F8),
+                  Roteiro.Aviso("Confirma Exclusão do Pedido 21", "Yes"),
+                  Sair())
+            Assert.Equal({"22|2401|G|2400002:1"}, Pedidos())
+        End Sub
+
+    End Class
+
+End Namespace
