@@ -50,8 +50,8 @@ Public Class FormManure
             End If
             With RelDataGridView
                 .Columns.Add("Relatorio", "RELATORIO")
-                .Columns("RELATORIO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("RELATORIO").Width = 265
+                .Columns("Relatorio").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
+                .Columns("Relatorio").Width = 265
                 ' PEDIDO = 0, ITENS_RECEBIDOS = 1, ITENS_RECEBIDO_COMPARATIVO = 2, FALTA_DO_PEDIDO = 3, TEXTO = 4, ETIQUETA = 5
                 .Rows.Add({"PEDIDO"})
                 .Rows.Add({"ITENS RECEBIDOS"})

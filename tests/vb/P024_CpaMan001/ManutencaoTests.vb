@@ -1,4 +1,6 @@
 Imports Almevik
+Imports Microsoft.Reporting.WinForms
+Imports netDumbster.smtp
 Imports Tests.P021Banco
 Imports Tests.P074
 Imports Xunit
@@ -24,12 +26,17 @@ Namespace P024
         ''' Store 241 with supplier 2401 (and 2402) and two products; each order given as
         ''' "number|supplier|product:quantity,...", generated (G) on 15/03/2024 at the products' cost.
         ''' </summary>
-        Private Sub Abrir(ByVal aPedidos As String(), ParamArray aPassos() As Roteiro.Passo)
+        Private Sub Abrir(ByVal aPedidos As String(), ParamArray aPassos() As Object)
+            Abrir(aPedidos, String.Empty, aPassos)
+        End Sub
+
+        ''' <summary>The same, with sLoja run on the store's database once the orders stand.</summary>
+        Private Sub Abrir(ByVal aPedidos As String(), ByVal sLoja As String, ParamArray aPassos() As Object)
             ProPublicas.bMultiloja = False
             ProPublicas.sUser = "00024"
             Using oProg As New Programa(oBanco, Loja)
                 oProg.Executar("DELETE FROM TB_PEDIDO_PRODUTO WHERE COD_LOJA = @LOJA DELETE FROM TB_PEDIDO WHERE COD_LOJA = @LOJA " &
-                               "DELETE FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA " &
+                               "DELETE FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA DELETE FROM TB_CONFIGURACAO WHERE COD_LOJA = @LOJA " &
                                "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, DSC_FANTASIA, FLAG_EMPRESA, UF, DTA_FATURAMENTO) VALUES (@LOJA, 'CENTRO', 'LOJA CENTRO', 'M', 'SP', '20240320') " &
                                "DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE IN ('2401', '2402') " &
                                "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, STATUS_FABRICANTE, COD_TIPO_FABRICANTE, DSC_EMAIL) VALUES ('2401', 'FORNECEDOR MAN', 'FORNECEDOR MAN LTDA', 'A', 'F', 'vendas@fornecedor.test') " &
@@ -58,7 +65,18 @@ Namespace P024
                                        "@LOJA", Loja, "@FAB", aCampos(1), "@NRO", aCampos(0), "@PROD", aItem(0), "@QTD", CDec(aItem(1)))
                     Next
                 Next
-                Roteiro.Durante(Function() New CpaMan001.FormCpa010().ShowDialog(), aPassos)
+                If sLoja <> String.Empty Then oProg.Executar(sLoja, "@LOJA", Loja)
+                ' The store's row, as the program's start reads it; the one before is put back.
+                Dim drAntes As DataRow = Auxiliares.Publicas.drEmpresa
+                Auxiliares.Publicas.drEmpresa = oProg.Executar("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA", "@LOJA", Loja).Rows(0)
+                Try
+                    Using New Vigia("Por Favor Prencheer o Campo ")
+                        Roteiro.Durante(Function() New CpaMan001.FormCpa010().ShowDialog(),
+                                        aPassos.SelectMany(Function(o) If(TypeOf o Is Roteiro.Passo, {CType(o, Roteiro.Passo)}, CType(o, Roteiro.Passo()))).ToArray)
+                    End Using
+                Finally
+                    Auxiliares.Publicas.drEmpresa = drAntes
+                End Try
             End Using
         End Sub
 
@@ -112,6 +130,124 @@ Namespace P024
                   Roteiro.Aviso("Confirma Exclusão do Pedido 21", "Yes"),
                   Sair())
             Assert.Equal({"22|2401|G|2400002:1"}, Pedidos())
+        End Sub
+
+        ''' <summary>
+        ''' A step on the open order (FormCpa011) once its products are listed. Mono's grid raises
+        ''' SelectionChanged inside Rows.Add before the row's values are set, so the screen's fill of
+        ''' its labels may fail as it opens: the two steps answer that notice, act once, then pass on.
+        ''' </summary>
+        Private Shared Function Pedido(ByVal acao As Action(Of Form)) As Roteiro.Passo()
+            Dim bFeito As Boolean = False
+            Dim oAviso As Roteiro.Passo = Roteiro.Aviso("Object reference not set to an instance of an object")
+            Return Enumerable.Range(0, 2).Select(
+                Function(i) New Roteiro.Passo With {
+                    .Quando = Function(f) bFeito OrElse oAviso.Quando(f) OrElse (TypeOf f Is CpaMan001.FormCpa011 AndAlso Roteiro.Controle(Of DataGridView)(f, "ProdutosDataGridView").Rows.Count > 0),
+                    .Faz = Sub(f)
+                               If TypeOf f Is CpaMan001.FormCpa011 AndAlso Not bFeito Then
+                                   bFeito = True
+                                   ' On Mono the note tab's fields take the focus though their tab is
+                                   ' hidden, and each one checks, as the focus leaves it, that it was
+                                   ' filled: they are filled, as the note of an order not yet received
+                                   ' is neither read nor written here.
+                                   For Each aCampo As String() In {({"NotaTextBox", "1"}), ({"ModeloTextBox", "55"}), ({"SerieTextBox", "1"}), ({"DataMaskedTextBox", "20/03/24"}), ({"CnpjTextBox", "11222333000181"})}
+                                       Roteiro.Controle(Of Control)(f, aCampo(0)).Text = aCampo(1)
+                                   Next
+                                   acao(f)
+                               ElseIf Not bFeito Then
+                                   oAviso.Faz(f)
+                               End If
+                           End Sub}).ToArray
+        End Function
+
+        <Fact>
+        Public Sub PedidoEditadoGuardaAQuantidadeNova()
+            Abrir({"41|2401|2400001:3,2400002:2"},
+                  Lista("41", Keys.Enter),
+                  Pedido(Sub(f)
+                             Roteiro.Tecla(f, Keys.F8)
+                             Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "ProdutosDataGridView")
+                             Dim oLinha As DataGridViewRow = oGrade.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("CODIGO").Value).Trim = "2400001")
+                             oGrade.CurrentCell = oLinha.Cells("Compra")
+                             oLinha.Cells("Compra").Value = "5"
+                             oGrade.CurrentCell = oLinha.Cells("Unitario")
+                             Roteiro.Tecla(f, Keys.F12)
+                         End Sub),
+                  Roteiro.Na(Of FormCpa005)(Sub(f)
+                                                Dim oFab As Control = Roteiro.Controle(Of Control)(f, "FabricanteTextBox")
+                                                oFab.Text = "2401"
+                                                Roteiro.Tecla(oFab, Keys.Enter)
+                                            End Sub),
+                  Roteiro.Aviso("O Número do Novo Pedido é 41"),
+                  Sair())
+            Assert.Equal({"41|2401|G|2400001:5,2400002:2"}, Pedidos())
+        End Sub
+
+        ''' <summary>
+        ''' The order's text file (FormManure's ARQUIVO TEXTO) previewed in ReportPedido.rdlc, as the
+        ''' store's setting asks, then e-mailed to the supplier through the SMTP server the store names
+        ''' (a local one that keeps what it receives).
+        ''' </summary>
+        <Fact>
+        Public Sub PedidoImpressoEEnviadoPorEmail()
+            Dim sRelatorio As String = Nothing
+            Using oSmtp As SimpleSmtpServer = SimpleSmtpServer.Start()
+                Abrir({"51|2401|2400001:3,2400002:2"},
+                      "INSERT INTO TB_CONFIGURACAO (COD_LOJA, DSC_SECAO, DSC_CHAVE, FLG_TIPO, COD_USUARIO_SISTEMA, DSC_VALOR, COD_TERMINAL) VALUES (@LOJA, 'COMPRA', 'RELATORIO ARQUIVO TEXTO', 1, '00024', 'S', '') " &
+                      "UPDATE TB_EMPRESAS SET SMTP_EMAIL = '127.0.0.1', NRO_PORTA = " & oSmtp.Configuration.Port & ", DSC_EMAIL = 'compras@loja.test', PWD_EMAIL = CONVERT(VARBINARY(50), 'segredo') WHERE COD_LOJA = @LOJA",
+                      Lista("51", Keys.Enter),
+                      Pedido(Sub(f) Roteiro.Tecla(f, Keys.F7)),
+                      Roteiro.Na(Of CpaMan001.FormManure)(Sub(f)
+                                                              Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "RelDataGridView")
+                                                              oGrade.CurrentCell = oGrade.Rows(CpaMan001.FormManure.Relatorios.ARQUIVO_TEXTO).Cells(0)
+                                                              Roteiro.Tecla(f, Keys.F12)
+                                                          End Sub),
+                      Roteiro.Na(Of CpaMan001.FormReport)(Sub(f)
+                                                              sRelatorio = Roteiro.Controle(Of ReportViewer)(f, "RelatorioReportViewer").Controls(0).Text
+                                                              f.Close()
+                                                          End Sub),
+                      Roteiro.Aviso("Confirma Envio Por Email ?", "No"),
+                      Pedido(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                      Roteiro.Aviso("Deseja Sair da Manutenção do Pedido?", "Yes"),
+                      Sair())
+                Assert.Contains("PRODUTO UM", sRelatorio)
+            End Using
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    ''' Answers OK, from another thread, to the message boxes holding sTexto. A failing Roteiro
+    ''' closes the open screens from its timer's tick; closing the order screen checks its note
+    ''' fields and shows their notices there, where no tick comes to answer them, so the run would
+    ''' hang instead of failing.
+    ''' </summary>
+    Friend NotInheritable Class Vigia
+        Implements IDisposable
+
+        Private bAtivo As Boolean = True
+
+        Public Sub New(ByVal sTexto As String)
+            Dim oVigia As New Threading.Thread(
+                Sub()
+                    While bAtivo
+                        Threading.Thread.Sleep(200)
+                        Try
+                            For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList
+                                If oForm.Visible AndAlso Roteiro.TextoDe(oForm).Contains(sTexto) Then
+                                    oForm.BeginInvoke(Sub() P003.Tela.Botao(oForm, DialogResult.OK).PerformClick())
+                                    Threading.Thread.Sleep(500)
+                                End If
+                            Next
+                        Catch ex As InvalidOperationException
+                        End Try
+                    End While
+                End Sub) With {.IsBackground = True}
+            oVigia.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            bAtivo = False
         End Sub
 
     End Class
