@@ -1,6 +1,5 @@
 Imports Almevik
 Imports Microsoft.Reporting.WinForms
-Imports netDumbster.smtp
 Imports Tests.P021Banco
 Imports Tests.P074
 Imports Xunit
@@ -185,16 +184,16 @@ Namespace P024
 
         ''' <summary>
         ''' The order's text file (FormManure's ARQUIVO TEXTO) previewed in ReportPedido.rdlc, as the
-        ''' store's setting asks, then e-mailed to the supplier through the SMTP server the store names
-        ''' (a local one that keeps what it receives).
+        ''' store's setting asks, then e-mailed to the supplier through the mail server the store names
+        ''' (stubs/Smtp, which keeps what it receives).
         ''' </summary>
         <Fact>
         Public Sub PedidoImpressoEEnviadoPorEmail()
             Dim sRelatorio As String = Nothing
-            Using oSmtp As SimpleSmtpServer = SimpleSmtpServer.Start()
+            Using oCorreio As New Correio
                 Abrir({"51|2401|2400001:3,2400002:2"},
                       "INSERT INTO TB_CONFIGURACAO (COD_LOJA, DSC_SECAO, DSC_CHAVE, FLG_TIPO, COD_USUARIO_SISTEMA, DSC_VALOR, COD_TERMINAL) VALUES (@LOJA, 'COMPRA', 'RELATORIO ARQUIVO TEXTO', 1, '00024', 'S', '') " &
-                      "UPDATE TB_EMPRESAS SET SMTP_EMAIL = '127.0.0.1', NRO_PORTA = " & oSmtp.Configuration.Port & ", DSC_EMAIL = 'compras@loja.test', PWD_EMAIL = CONVERT(VARBINARY(50), 'segredo') WHERE COD_LOJA = @LOJA",
+                      "UPDATE TB_EMPRESAS SET SMTP_EMAIL = '127.0.0.1', NRO_PORTA = " & oCorreio.Porta & ", DSC_EMAIL = 'compras@loja.test', PWD_EMAIL = CONVERT(VARBINARY(50), 'segredo') WHERE COD_LOJA = @LOJA",
                       Lista("51", Keys.Enter),
                       Pedido(Sub(f) Roteiro.Tecla(f, Keys.F7)),
                       Roteiro.Na(Of CpaMan001.FormManure)(Sub(f)
@@ -206,12 +205,66 @@ Namespace P024
                                                               sRelatorio = Roteiro.Controle(Of ReportViewer)(f, "RelatorioReportViewer").Controls(0).Text
                                                               f.Close()
                                                           End Sub),
-                      Roteiro.Aviso("Confirma Envio Por Email ?", "No"),
+                      Roteiro.Aviso("Confirma Envio Por Email ?", "Yes"),
+                      Roteiro.Na(Of FormEmail)(Sub(f)
+                                                   Roteiro.Controle(Of Control)(f, "AssuntoTextBox").Text = "Pedido 51"
+                                                   Roteiro.Controle(Of Control)(f, "MsgTextBox").Text = "Segue o pedido."
+                                                   Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                               End Sub),
+                      Roteiro.Aviso("Enviado Com Sucesso !"),
                       Pedido(Sub(f) Roteiro.Tecla(f, Keys.F9)),
                       Roteiro.Aviso("Deseja Sair da Manutenção do Pedido?", "Yes"),
                       Sair())
                 Assert.Contains("PRODUTO UM", sRelatorio)
+                Dim aRecebidos As String() = oCorreio.Recebidos()
+                Assert.Equal(1, aRecebidos.Length)
+                Assert.Contains("X-Envelope-To: vendas@fornecedor.test, compras@loja.test", aRecebidos(0))
+                Assert.Contains("Subject: Pedido 51", aRecebidos(0))
+                Assert.Contains("filename=P51.TXT", aRecebidos(0))
             End Using
+        End Sub
+
+    End Class
+
+    ''' <summary>Starts the mail server stand-in (stubs/Smtp) on a free loopback port, keeping its messages in a folder of its own.</summary>
+    Friend NotInheritable Class Correio
+        Implements IDisposable
+
+        Public ReadOnly Porta As Integer
+        Private ReadOnly sPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), "correio_" & Guid.NewGuid.ToString("N"))
+        Private ReadOnly oProcesso As Process
+
+        Public Sub New()
+            Dim oLivre As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            oLivre.Start()
+            Porta = CType(oLivre.LocalEndpoint, Net.IPEndPoint).Port
+            oLivre.Stop()
+            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+            Dim sDll As String = Nothing
+            While sDir IsNot Nothing AndAlso sDll Is Nothing
+                If IO.File.Exists(IO.Path.Combine(sDir, "stubs", "Smtp", "bin", "Smtp.dll")) Then sDll = IO.Path.Combine(sDir, "stubs", "Smtp", "bin", "Smtp.dll")
+                sDir = IO.Path.GetDirectoryName(sDir.TrimEnd(IO.Path.DirectorySeparatorChar))
+            End While
+            Assert.NotNull(sDll)
+            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & Porta & " """ & sPasta & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+        End Sub
+
+        ''' <summary>The messages received, in order.</summary>
+        Public Function Recebidos() As String()
+            Return IO.Directory.GetFiles(sPasta, "*.eml").OrderBy(Function(s) CInt(IO.Path.GetFileNameWithoutExtension(s))).Select(Function(s) IO.File.ReadAllText(s)).ToArray
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Try
+                oProcesso.Kill()
+                oProcesso.WaitForExit(5000)
+            Catch ex As InvalidOperationException
+            End Try
+            Try
+                IO.Directory.Delete(sPasta, True)
+            Catch ex As IO.IOException
+            End Try
         End Sub
 
     End Class
