@@ -131,6 +131,43 @@ Namespace P024
             Assert.Equal({"22|2401|G|2400002:1"}, Pedidos())
         End Sub
 
+        ''' <summary>F3's search (FormPsqNota) by supplier lists only that supplier's orders.</summary>
+        <Fact>
+        Public Sub PesquisaPorFornecedorListaSoOsSeusPedidos()
+            Dim aLista As String() = Nothing
+            Abrir({"31|2401|2400001:3", "32|2402|2400002:1"},
+                  Lista(Nothing, Keys.F3),
+                  Roteiro.Na(Of CpaMan001.FormPsqNota)(Sub(f)
+                                                           Dim oFornecedor As Control = Roteiro.Controle(Of Control)(f, "FornecedorTextBox")
+                                                           oFornecedor.Text = "OUTRO FORNECEDOR"
+                                                           Roteiro.Tecla(oFornecedor, Keys.Enter)
+                                                           Roteiro.Tecla(f, Keys.F12)
+                                                       End Sub),
+                  Roteiro.Na(Of CpaMan001.FormCpa010)(Sub(f) aLista = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("pedido").Value).Trim & "|" & CStr(r.Cells("fornecedor").Value)).ToArray),
+                  Sair())
+            Assert.Equal({"32|OUTRO FORNECEDOR"}, aLista)
+        End Sub
+
+        ''' <summary>
+        ''' Only generated orders of one supplier merge: orders of two suppliers are refused, and so is
+        ''' a single marked order; nothing changes.
+        ''' </summary>
+        <Fact>
+        Public Sub UnificacaoRecusadaComOutroFornecedorOuUmSoPedido()
+            Abrir({"61|2401|2400001:3", "62|2402|2400002:1"},
+                  Lista(Nothing, Keys.F6),
+                  Lista(Nothing, Keys.F2),
+                  Roteiro.Aviso("Confirma Unificação dos Pedidos Selecionados ?", "Yes"),
+                  Roteiro.Aviso("Somente de um Unico Fornecedor"),
+                  Lista(Nothing, Keys.F6),
+                  Lista("61", Keys.F5),
+                  Lista(Nothing, Keys.F2),
+                  Roteiro.Aviso("Confirma Unificação dos Pedidos Selecionados ?", "Yes"),
+                  Roteiro.Aviso("Mais Que Um Pedido Gerado"),
+                  Sair())
+            Assert.Equal({"61|2401|G|2400001:3", "62|2402|G|2400002:1"}, Pedidos())
+        End Sub
+
         ''' <summary>
         ''' A step on the open order (FormCpa011) once its products are listed. Mono's grid raises
         ''' SelectionChanged inside Rows.Add before the row's values are set, so the screen's fill of
