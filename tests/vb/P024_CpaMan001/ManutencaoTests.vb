@@ -12,13 +12,25 @@ Namespace P024
     ''' through FormManure.
     ''' </summary>
     Public Class ManutencaoTests
-        Implements IClassFixture(Of StandIn)
+        Implements IClassFixture(Of StandIn), IDisposable
 
         Private Const Loja As String = "241"
         Private ReadOnly oBanco As StandIn
+        ' The user, store and store row the tests set, put back when each ends.
+        Private ReadOnly sUser As String = ProPublicas.sUser
+        Private ReadOnly bMultiloja As Boolean = ProPublicas.bMultiloja
+        Private ReadOnly sCodLoja As String = ProPublicas.sCodLoja
+        Private ReadOnly drEmpresa As DataRow = Auxiliares.Publicas.drEmpresa
 
         Public Sub New(ByVal oFixture As StandIn)
             oBanco = oFixture
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            ProPublicas.sUser = sUser
+            ProPublicas.bMultiloja = bMultiloja
+            ProPublicas.sCodLoja = sCodLoja
+            Auxiliares.Publicas.drEmpresa = drEmpresa
         End Sub
 
         ''' <summary>
@@ -48,7 +60,6 @@ Namespace P024
                                "@LOJA", Loja)
                 For Each sPedido As String In aPedidos
                     Dim aCampos As String() = sPedido.Split("|"c)
-                    Dim dTotal As Decimal = 0
                     oProg.Executar("INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, COD_USER, DTA_EMISSAO, DSC_CABECARIO, FLAG_TAB, STATUS_PEDIDO, FLAG_PEDIDO, FLAG_RELACIONA, NRO_PEDIDO, VLR_BRUTO, VLR_LIQUIDO) " &
                                    "VALUES (@LOJA, @FAB, '00024', '20240315', 'COMPRAS', 'G', 'G', 'G', 'F', @NRO, 0, 0)",
                                    "@LOJA", Loja, "@FAB", aCampos(1), "@NRO", aCampos(0))
@@ -65,17 +76,12 @@ Namespace P024
                     Next
                 Next
                 If sLoja <> String.Empty Then oProg.Executar(sLoja, "@LOJA", Loja)
-                ' The store's row, as the program's start reads it; the one before is put back.
-                Dim drAntes As DataRow = Auxiliares.Publicas.drEmpresa
+                ' The store's row, as the program's start reads it.
                 Auxiliares.Publicas.drEmpresa = oProg.Executar("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA", "@LOJA", Loja).Rows(0)
-                Try
-                    Using New Vigia("Por Favor Prencheer o Campo ")
-                        Roteiro.Durante(Function() New CpaMan001.FormCpa010().ShowDialog(),
-                                        aPassos.SelectMany(Function(o) If(TypeOf o Is Roteiro.Passo, {CType(o, Roteiro.Passo)}, CType(o, Roteiro.Passo()))).ToArray)
-                    End Using
-                Finally
-                    Auxiliares.Publicas.drEmpresa = drAntes
-                End Try
+                Using New Vigia("Por Favor Prencheer o Campo ")
+                    Roteiro.Durante(Function() New CpaMan001.FormCpa010().ShowDialog(),
+                                    aPassos.SelectMany(Function(o) If(TypeOf o Is Roteiro.Passo, {CType(o, Roteiro.Passo)}, CType(o, Roteiro.Passo()))).ToArray)
+                End Using
             End Using
         End Sub
 
