@@ -559,6 +559,7 @@ Sai:
         ConfiguracaoInt = Obdalin
         Data = Obdalin
         cfgGeral = Apotheke
+        ' The order maintenance (024) reads its settings under this name
         Registro = Apotheke
 
     End Enum

@@ -149,6 +149,9 @@ Public Class Auxiliar
         ' The store synchroniser (077) reads its billing-date setting and runs the e-commerce worker on the store's database under these.
         Cliente = Local
         ECommerce_Local = Local
+        ' The order maintenance (024) reads its settings under Cpa and its cost's tax settings under CLOUD.
+        Cpa = Local
+        CLOUD = ShopDono
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>

@@ -46,11 +46,11 @@ Public Class Data
         Return DToS(dData)
     End Function
 
-    ''' <summary>yyyyMMdd (or a date value) to dd/MM/yyyy; anything else gives "". Callers that pass bBarras ask for that same slashed form.</summary>
-    Public Function SToC(ByVal oData As Object, Optional ByVal bBarras As Boolean = True) As String
+    ''' <summary>yyyyMMdd (or a date value) to dd/MM/yyyy, or dd/MM/yy when bAnoCurto; anything else gives "".</summary>
+    Public Function SToC(ByVal oData As Object, Optional ByVal bAnoCurto As Boolean = False) As String
         Dim dData As Date = SToD(oData)
         If dData = Date.MinValue Then Return String.Empty
-        Return DToC(dData)
+        Return DToC(dData, bAnoCurto)
     End Function
 
     ''' <summary>yyyyMMdd (a time after it is dropped) to a date; a date value is taken as it is, and anything else gives Date.MinValue.</summary>
