@@ -176,9 +176,9 @@ Public Class Auxiliar
         System.Diagnostics.Trace.WriteLine(If(bData, Date.Now.ToString("dd/MM/yyyy HH:mm:ss") & " ", "") & sTipo & ": " & sTexto)
     End Sub
 
-    ''' <summary>True when sData is a date written dd/MM/yyyy, with or without its time (as a date value with a time reads as text).</summary>
+    ''' <summary>True when sData is a date written dd/MM/yyyy (or dd/MM/yy), with or without its time (as a date value with a time reads as text).</summary>
     Public Function TestData(ByVal sData As String) As Boolean
-        Return New Data().CToDT(sData) <> Date.MinValue
+        Return New Data().CToD(sData) <> Date.MinValue OrElse New Data().CToDT(sData) <> Date.MinValue
     End Function
 
     ''' <summary>True when sTexto is a number: digits, with decimals after one comma as amounts are typed (10,00); callers that must refuse the comma test for it first.</summary>
