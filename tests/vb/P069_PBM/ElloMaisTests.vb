@@ -102,7 +102,7 @@ Namespace P069
             Assert.Equal({20D, 4D, 16D}, {oItem.dDescontoPercentual, oItem.dDescontoValor, oItem.dVlrPrdLiq})
         End Sub
 
-        ''' <summary>A name nobody holds: the search says so and stays open; leaving it abandons the sale.</summary>
+        ''' <summary>A name nobody holds: the search says so and stays open; leaving it abandons the sale, as the operator is told.</summary>
         <Fact>
         Public Sub NomeSemClienteDizQueNaoAchou()
             Dim lsMsg As New List(Of String)
@@ -111,8 +111,12 @@ Namespace P069
                                                                     lsMsg.Add(f.rtMensagem.Text)
                                                                     f.DialogResult = DialogResult.OK
                                                                 End Sub),
-                                     P043.Passos.Em(Of FormPSBuscarCliente)(Sub(f) P043.Passos.Clica(f, "F9Button")))
-            Assert.Equal("Nenhum Beneficiário Localizado !", lsMsg.Single)
+                                     P043.Passos.Em(Of FormPSBuscarCliente)(Sub(f) P043.Passos.Clica(f, "F9Button")),
+                                     P043.Passos.Em(Of FormMsg)(Sub(f)
+                                                                    lsMsg.Add(f.rtMensagem.Text)
+                                                                    f.DialogResult = DialogResult.OK
+                                                                End Sub))
+            Assert.Equal({"Nenhum Beneficiário Localizado !", "-2 - Abandonado Pelo Usuário"}, lsMsg)
             Assert.False(strAut.bTrnOk)
             Assert.Equal("-2 - Abandonado Pelo Usuário", strAut.sMsg)
         End Sub
