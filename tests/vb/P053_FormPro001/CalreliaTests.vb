@@ -1,3 +1,4 @@
+Imports System.Configuration
 Imports System.Diagnostics
 Imports System.IO
 Imports System.Xml.Linq
@@ -58,15 +59,29 @@ Namespace P053
     ''' a store whose fiscal source is the web service (FLG_FISCAL "I").
     ''' </summary>
     Public Class CalreliaTests
-        Implements IClassFixture(Of StandIn), IClassFixture(Of ServicoCalrelia)
+        Implements IClassFixture(Of StandIn), IClassFixture(Of ServicoCalrelia), IDisposable
 
         Private Const Ean As String = ServicoCalrelia.Ean
         Private Const Ncm As String = ServicoCalrelia.Ncm
         Private ReadOnly oBanco As StandIn
         Private ReadOnly sLoja As String = "C" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
+        Private Shared ReadOnly oSistema As Reflection.FieldInfo = GetType(ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Private ReadOnly oSistemaAnterior As Object = oSistema?.GetValue(Nothing)
 
+        ''' <summary>
+        ''' Once a JSON serializer has read its settings (earlier tests of 005, 057 and 069 use one), Mono
+        ''' reads the configuration through System.Web's system, which leaves out the test program's file:
+        ''' the client one is put back while the lookup runs, as a program that has used none holds it.
+        ''' </summary>
         Public Sub New(ByVal oFixture As StandIn, ByVal oServico As ServicoCalrelia)
             oBanco = oFixture
+            If oSistemaAnterior IsNot Nothing AndAlso oSistemaAnterior.GetType.Name <> "ClientConfigurationSystem" Then
+                oSistema.SetValue(Nothing, Activator.CreateInstance(GetType(ConfigurationManager).Assembly.GetType("System.Configuration.ClientConfigurationSystem"), True))
+            End If
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            oSistema?.SetValue(Nothing, oSistemaAnterior)
         End Sub
 
         ''' <summary>
