@@ -323,7 +323,7 @@ Public Class CalcImposto
                                , ByVal dOutros As Decimal _
                                , ByVal dMva As Decimal _
                                , ByVal dVlrFCP As Decimal _
-                               , ByVal tpConexao As Auxiliar.TipoConexao) As Decimal
+                               , Optional ByVal tpConexao As Auxiliar.TipoConexao = Auxiliar.TipoConexao.Local) As Decimal
 
         Dim dPmu As Decimal = 0
         Dim dTotalEntrada As Decimal = 0

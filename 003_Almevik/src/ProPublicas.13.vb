@@ -468,6 +468,12 @@ Sai:
         ConfigTabela = Apotheke
         Vendedor = Apotheke
         TB_CONFIGURACAO = Apotheke
+        ' The receiving screen (025) reads its settings under these names
+        StringConf = Apotheke
+        BoolConf = Apotheke
+        Str1 = Apotheke
+        MultiLoja = Apotheke
+        ADICIONAR = Apotheke
         Empresa = Apotheke
         ChaveSimples = Apotheke
         Usuario = Apotheke

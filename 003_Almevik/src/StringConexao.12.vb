@@ -306,7 +306,7 @@ Partial Public Class StringConexao
         End Try
     End Function
 
-    Public Shared Function Pedido(ByVal sCodFab As String, ByVal sFlagRelaciona As String, ByVal sCodLoja As String, sStatus As String, bOrdenar As Boolean) As String
+    Public Shared Function Pedido(ByVal sCodFab As String, ByVal sFlagRelaciona As String, ByVal sCodLoja As String, sStatus As String, Optional bOrdenar As Boolean = False) As String
         Try
             Dim sSQL As String = " SELECT " & vbCrLf &
                                  " TB_PEDIDO.IDE_PEDIDO, " & vbCrLf &

@@ -318,7 +318,7 @@ Partial Public Class StringConexao
                     " (SELECT TOP 1 COD_CLASSIFICACAO FROM TB_OPERACAO_FISCAL WHERE COD_CLASSIFICACAO = TB_CLASSIFICACAO.COD_CLASSIFICACAO) IS NULL AND" & vbCrLf &
                     " (SELECT TOP 1 COD_CLASSIFICACAO FROM TB_DADOS_OPERACAO WHERE COD_CLASSIFICACAO = TB_CLASSIFICACAO.COD_CLASSIFICACAO) IS NULL" & vbCrLf
     End Function
-    Public Shared Function Loja(ByVal sLoja As String) As String
+    Public Shared Function Loja(Optional ByVal sLoja As String = "") As String
         Try
             Loja = " SELECT " & vbCrLf & _
                                      " E.COD_LOJA, " & vbCrLf & _

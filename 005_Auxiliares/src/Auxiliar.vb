@@ -25,6 +25,8 @@ Public Class Auxiliar
         Descarga = ShopDono
         ' The store's own database, as the reports name it.
         Comercial = Local
+        ' The management database, as the receiving screen (025) reads its settings.
+        Gerencial = Local
         SqlServer = Local
         Sql = Local
         ' The store's settings database, as the supplier register reads it.

@@ -53,6 +53,13 @@ Public Class Data
         Return DToC(dData)
     End Function
 
+    ''' <summary>yyyyMMdd (or a date value) as dd/MM/yy when bAnoCurto, else as dd/MM/yyyy; anything else gives "".</summary>
+    Public Function SToC(ByVal oData As Object, ByVal bAnoCurto As Boolean) As String
+        Dim dData As Date = SToD(oData)
+        If dData = Date.MinValue Then Return String.Empty
+        Return DToC(dData, bAnoCurto)
+    End Function
+
     ''' <summary>yyyyMMdd (a time after it is dropped) to a date; a date value is taken as it is, and anything else gives Date.MinValue.</summary>
     Public Function SToD(ByVal oData As Object) As Date
         If TypeOf oData Is Date Then Return CDate(oData)

@@ -80,7 +80,7 @@ Partial Public Class FormRecPen
       If bAux Then
         cServerPreco = "203.0.113.10"
 
-        Configuracao(Me, "Preco", "IP", cServerPreco, ConfiguracaoEnum.ADICIONAR, String.Empty, ProPublicas.sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
+        ProPublicas.Configuracao(Me, "Preco", "IP", cServerPreco, ConfiguracaoEnum.ADICIONAR, String.Empty, ProPublicas.sCodLoja, Auxiliar.TipoConexao.SqlServer, "RW")
         If cServerPreco.Trim = String.Empty Then
           Exit Try
         End If
@@ -144,7 +144,7 @@ Partial Public Class FormRecPen
       End If
     End Try
   End Function
-  Private Sub habilita(ByVal bStatus As Boolean, ByVal bF8 As Boolean)
+  Private Sub habilita(ByVal bStatus As Boolean, Optional ByVal bF8 As Boolean = False)
     Try
       ProdutoTextBox.Enabled = bStatus
       RecebidoTextBox.Enabled = bStatus

@@ -342,7 +342,7 @@ Partial Public Class FormRecPen
                         .dPerReducao = 0
                         ' Inserts are only appended to sCommand; nothing is executed here, so the
                         ' caller runs the whole batch.
-                        sCommand = sCommand & InsertNotaProduto(.sNroCnpj, .sNroNota, .sNroCFOP, .sCodProd, .dQtaPed, .dVlrItem, .dVlrDesc, .dVlrBase, .dVlrSubst, .dVLrIPI, .dTributa, .sCodTrib, .sDscProd, .sCodUni, .sCodSit, .dVlrIPIL, .dVlrICMS, .dVlrMVA, .sCodLoja, .sDtNota, .sFlgMov, .sIdeSeqFis, .dQtaEst, .dQtaEstAnt, .sFlgOpe, .dVlrPMU, .dQtaEmb, .sFlgPrim, .sFlgControl, .sDscClasfis, String.Empty, Decimal.Zero, Decimal.Zero, .dVlrBaseRet, .dVlrBaseST, .dPerFcp, .dVlrFCP, .dPerReducao, .dBaseRetida, .dIcmsRetido, .dIcmsSubstituto)
+                        sCommand = sCommand & ClassComando.InsertNotaProduto(.sNroCnpj, .sNroNota, .sNroCFOP, .sCodProd, .dQtaPed, .dVlrItem, .dVlrDesc, .dVlrBase, .dVlrSubst, .dVLrIPI, .dTributa, .sCodTrib, .sDscProd, .sCodUni, .sCodSit, .dVlrIPIL, .dVlrICMS, .dVlrMVA, .sCodLoja, .sDtNota, .sFlgMov, .sIdeSeqFis, .dQtaEst, .dQtaEstAnt, .sFlgOpe, .dVlrPMU, .dQtaEmb, .sFlgPrim, .sFlgControl, .sDscClasfis, String.Empty, Decimal.Zero, Decimal.Zero, .dVlrBaseRet, .dVlrBaseST, .dPerFcp, .dVlrFCP, .dPerReducao, .dBaseRetida, .dIcmsRetido, .dIcmsSubstituto)
 
                     End With
 
@@ -450,9 +450,9 @@ Partial Public Class FormRecPen
             itemI = False
             Dim F As DataTable
 
-            If IO.File.Exists(sPathArq & "CPM" & sUser) = True Then
+            If IO.File.Exists(sPathArq & "CPM" & ProPublicas.sUser) = True Then
 
-                IO.File.Delete(sPathArq & "CPM" & sUser)
+                IO.File.Delete(sPathArq & "CPM" & ProPublicas.sUser)
                 itemI = True
             Else
                 ' A missing file also counts as success; False is returned only when the check or
@@ -502,7 +502,7 @@ Partial Public Class FormRecPen
                 ' store's billing date rather than the invoice date.
                 If bst = True Then
 
-                    Registra_Ocor("Produto " & sCodProd & "Ativo na Recepção." & msgEsc & " Nota: " & NotaTextBox.Text & " Fornecedor " & _drFabricante.Item("COD_FABRICANTE").ToString, _oData.DToST(CDate(drEmpresa.Item("DTA_FATURAMENTO")), False), _sCodLoja, "G", sCodProd, sUser, Nothing)
+                    Registra_Ocor("Produto " & sCodProd & "Ativo na Recepção." & msgEsc & " Nota: " & NotaTextBox.Text & " Fornecedor " & _drFabricante.Item("COD_FABRICANTE").ToString, _oData.DToST(CDate(drEmpresa.Item("DTA_FATURAMENTO")), False), _sCodLoja, "G", sCodProd, ProPublicas.sUser, Nothing)
 
                 End If
 

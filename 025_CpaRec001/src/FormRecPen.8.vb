@@ -138,7 +138,7 @@ Partial Public Class FormRecPen
                     _LogMod &= "ICMS RETIDA: " & dRetidoICMS & " "
                     _LogMod &= "ICMS SUBSTITUTO: " & dIcmsSubs & " "
 
-                    Registra_Ocor("Produto Atualizado Retido na Recepção  " & _LogMod & " Nota: " & NotaTextBox.Text, _oData.DToS(drEmpresa.Item("DTA_FATURAMENTO")), _sCodLoja, "G", Trim(ProdutosDataGridView.Rows(i).Cells("CODIGO").Value), sUser, Nothing)
+                    Registra_Ocor("Produto Atualizado Retido na Recepção  " & _LogMod & " Nota: " & NotaTextBox.Text, _oData.DToS(drEmpresa.Item("DTA_FATURAMENTO")), _sCodLoja, "G", Trim(ProdutosDataGridView.Rows(i).Cells("CODIGO").Value), ProPublicas.sUser, Nothing)
 
                 End If
             Next
