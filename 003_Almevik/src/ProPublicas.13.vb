@@ -488,6 +488,12 @@ Sai:
         ServidorLocal = Apotheke
         SimNao = Apotheke
         ClassDll = Apotheke
+        ' The receiving screen (025) reads its settings under these names
+        StringConf = Apotheke
+        BoolConf = Apotheke
+        Str1 = Apotheke
+        MultiLoja = Apotheke
+        ADICIONAR = Apotheke
         Empresa = Apotheke
         ChaveSimples = Apotheke
         Usuario = Apotheke
