@@ -506,9 +506,6 @@ Public Class NotaParceiros
                             End If
                         End With
 
-                        'Pagamento
-                        clsInvoicy.PutDadosPagamentosFromStruct(CType(strEnvio.oEnvio, Invoicy.Envio), lstPagamento, strDadosNota)
-
                         ' The totals start empty here. MontaProdutosNFeExt adds to them later, so
                         ' they must exist before that call.
                         .total = New Invoicy.EnvioTotal
@@ -555,6 +552,8 @@ Public Class NotaParceiros
                                                                                         DirectCast(strEnvio.oEnvio, Invoicy.Envio).total.ICMStot.vII_ttlnfe + DirectCast(strEnvio.oEnvio, Invoicy.Envio).total.ICMStot.vIPI_ttlnfe + DirectCast(strEnvio.oEnvio, Invoicy.Envio).total.ICMStot.vIPIDevol_ttlnfe -
                                                                                         (DirectCast(strEnvio.oEnvio, Invoicy.Envio).total.ICMStot.vDesc_ttlnfe + DirectCast(strEnvio.oEnvio, Invoicy.Envio).total.ICMStot.vICMSDeson_ttlnfe)
 
+                    ' The payments go once the total is known: with none, the one entry "90" carries vNF.
+                    clsInvoicy.PutDadosPagamentosFromStruct(CType(strEnvio.oEnvio, Invoicy.Envio), lstPagamento, strDadosNota)
                     DirectCast(strEnvio.oEnvio, Invoicy.Envio).infAdic = New Invoicy.EnvioInfAdic
                     ' CR is dropped and LF becomes a space, so a CRLF pair turns into a single
                     ' space.

@@ -4,7 +4,7 @@
 // start, writing its public part to <folder>/invoicy.pem; the setting URL of the section InvoicyWS
 // (the NF-e settings screen) points the program at https://127.0.0.1:<port>/.
 //   dotnet Invoicy.dll [port] [folder] [partner key] [CNPJ:company key ...]
-//   (default 8795, the current folder, PARCEIRO01 and 11222333000181:CHAVE01)
+//   (default 8796, the current folder, PARCEIRO01 and 11222333000181:CHAVE01)
 // Every request carries the partner key (EmpPK) and EmpCK, the MD5 of the company's key followed by
 // the document; the company is the issuer CNPJ the document names. Wrong partner key (code 201), an
 // unknown company (202) or a wrong hash (203) refuse the message; a document it cannot read or does
@@ -61,7 +61,7 @@ namespace InvoicyStandIn
 
         static void Main(string[] args)
         {
-            int porta = args.Length > 0 ? int.Parse(args[0]) : 8795;
+            int porta = args.Length > 0 ? int.Parse(args[0]) : 8796;
             string pasta = args.Length > 1 ? args[1] : Directory.GetCurrentDirectory();
             if (args.Length > 2) Parceiro = args[2];
             foreach (string e in args.Length > 3 ? args.Skip(3) : new[] { "11222333000181:CHAVE01" })
@@ -79,11 +79,12 @@ namespace InvoicyStandIn
         }
 
         // A new key and self-signed certificate for 127.0.0.1 and localhost; its public part in PEM goes to sArquivo.
+        // Its subject is its own, as Mono's user store files a root under the hash of its subject.
         static X509Certificate2 Certificado(string sArquivo)
         {
             using (RSA rsa = RSA.Create(2048))
             {
-                var req = new CertificateRequest("CN=127.0.0.1", rsa, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1);
+                var req = new CertificateRequest("CN=127.0.0.1, OU=" + Guid.NewGuid().ToString("N"), rsa, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1);
                 var nomes = new SubjectAlternativeNameBuilder();
                 nomes.AddIpAddress(IPAddress.Loopback);
                 nomes.AddDnsName("127.0.0.1");
