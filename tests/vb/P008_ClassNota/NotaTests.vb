@@ -56,7 +56,7 @@ Namespace P008
 
         Public Sub Dispose() Implements IDisposable.Dispose
             ClassPublicas._sININTFG = sNotasIni
-            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'INVOICYWS%' OR DSC_SECAO = 'ESTOQUE' DELETE FROM TB_NFE_CAD")
+            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'INVOICYWS%' OR DSC_SECAO IN ('ESTOQUE', 'XML') DELETE FROM TB_NFE_CAD")
             oLoja.Dispose()
         End Sub
 
@@ -177,6 +177,31 @@ Namespace P008
             Assert.Contains("256 -    Uma NF-e da faixa já está inutilizada", sMsg)
         End Sub
 
+
+        ''' <summary>
+        ''' 035's FormDown as the purchase reception (025) and the stock movements (048) open it: the
+        ''' service option, a note's key, F5 downloads its XML into the store's XML folder and hands
+        ''' the file back.
+        ''' </summary>
+        <Fact>
+        Public Sub XmlBaixadoPelaTelaDeDownload()
+            Dim oNota As Nota.DadosNota
+            Assert.True(Emite(oNota, NaoImprime))
+            Dim sChave As String = CStr(oLoja.Ler("SELECT KEY_ELETRONICA FROM TB_NOTA WHERE NRO_NOTA = @N", "@N", oNota.sNrNfe).Rows(0)(0)).Trim
+            Dim sPasta As String = Path.Combine(oLoja.Pasta, "XML")
+            ProPublicas.Configuracao(Nothing, "XML", "PATH", sPasta, ProPublicas.ConfiguracaoEnum.ConexaoSistema, "", ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.ConnSISTEMA, "W")
+            Using oTela As New XmlDown.FormDown
+                P043.Passos.Executar(Sub() oTela.ShowDialog(),
+                    P043.Passos.Em(Of XmlDown.FormDown)(Sub(f)
+                                                            P043.Passos.Controle(Of RadioButton)(f, "MigrateRadioButton").PerformClick()
+                                                            P043.Passos.Controle(Of TextBox)(f, "ChaveTextBox").Text = sChave
+                                                            P043.Passos.Clica(f, "F5Button")
+                                                        End Sub))
+                Assert.Equal(Path.Combine(sPasta, sChave & "-nfeProc.xml"), oTela._sPath.Replace("\", "/"))
+            End Using
+            Assert.Contains("<chNFe>" & sChave & "</chNFe>", File.ReadAllText(Path.Combine(sPasta, sChave & "-nfeProc.xml")))
+        End Sub
+
         ''' <summary>The service's refusals reach the operator: another company key, an access key whose check digit is wrong.</summary>
         <Fact>
         Public Sub RecusasDoServico()
@@ -184,6 +209,16 @@ Namespace P008
             oServico.Configura("OUTRA")
             Assert.False(Adm(clsInvoicy.enum_ADM.Inutilizacao, Envio("20", "20", "Inutilizado pelo Usuario ADMIN em Movimentacao Estoque"), sMsg))
             Assert.Contains("203 -    Chave da empresa inválida", sMsg)
+
+            oServico.Configura("CHAVE01")
+            Dim bBaixou As Boolean = True
+            P043.Passos.Executar(Sub() bBaixou = Nota.DownLoadXMLNFe(Nothing, clsInvoicy.WS._sSecaoCfg, "35240411222333000181550010000000011000000010"),
+                                 P043.Passos.Em(Of FormMsg)(Sub(f)
+                                                                sMsg = f.rtMensagem.Text
+                                                                f.BeginInvoke(New Action(AddressOf f.Close))
+                                                            End Sub))
+            Assert.False(bBaixou)
+            Assert.Contains("236 -    Chave de Acesso inválida", sMsg)
         End Sub
 
     End Class
