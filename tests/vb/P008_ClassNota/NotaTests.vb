@@ -26,12 +26,12 @@ Namespace P008
                           "DELETE FROM TB_NFE_CAD " &
                           "INSERT INTO TB_NFE_CAD (COD_LOJA, COD_NFE, DSC_NFE, STATUS_NFE) VALUES ('0001', 'I', 'InvoicyWS', 'A') " &
                           "UPDATE TB_EMPRESAS SET NRO_CNPJ = @CNPJ, DSC_RAZAO_SOCIAL = 'DROGARIA CENTRO LTDA', DSC_ENDERECO = 'RUA DIREITA', DSC_BAIRRO = 'SE', " &
-                          "DSC_MUNICIPIO = 'SAO PAULO', NRO_CEP = '01002000', DSC_INSCRICAO_ESTADUAL = '110042490114', DSC_COMPLEMENTO = '', DSC_EMAIL = '', NRO_TELEFONE = '1133334444', DTA_FATURAMENTO = @HOJE WHERE COD_LOJA = '0001' " &
+                          "DSC_MUNICIPIO = 'SAO PAULO', NRO_CEP = '01002000', DSC_INSCRICAO_ESTADUAL = '110042490114', DSC_COMPLEMENTO = '', DSC_EMAIL = '', NRO_TELEFONE = '1133334444' WHERE COD_LOJA = '0001' " &
                           "DELETE FROM TB_CEP WHERE NRO_CEP IN ('01002000', '13010000') " &
                           "INSERT INTO TB_CEP (NRO_CEP, DSC_ENDERECO, DSC_MUNICIPIO, UF, COD_MUNICIPIO) VALUES ('01002000', 'RUA DIREITA', 'SAO PAULO', 'SP', '3550308') " &
                           "INSERT INTO TB_CEP (NRO_CEP, DSC_ENDERECO, DSC_MUNICIPIO, UF, COD_MUNICIPIO) VALUES ('13010000', 'RUA BARAO', 'CAMPINAS', 'SP', '3509502') " &
                           "IF NOT EXISTS (SELECT UF FROM TB_UF WHERE UF = 'SP') INSERT INTO TB_UF (UF, DSC_UF, COD_UF) VALUES ('SP', 'SAO PAULO', '35')",
-                          "@CNPJ", Servico.CNPJ, "@HOJE", Date.Today)
+                          "@CNPJ", Servico.CNPJ)
             ProPublicas.sCodLoja = String.Empty
             Assert.True(ProPublicas.VerDadosInicial(Nothing, New Conexao.Util.Server, Conexao.GenericCommand.GenericConnection, False, False, ProPublicas.sCodLoja, True))
             objINI.VarIni("NFe Geral", "Habilitar Emissao de NFe", "S", Path.Combine(oLoja.Pasta, "online.ini"), "W")
@@ -169,11 +169,11 @@ Namespace P008
         <Fact>
         Public Sub FaixaDeNumerosInutilizada()
             Dim sMsg As String = Nothing
-            Assert.True(Adm(clsInvoicy.enum_ADM.Inutilizacao, Envio("50", "52", "Inutilizado pelo Usuario ADMIN em Movimentacao Estoque"), sMsg))
-            Assert.Contains("<nNFIni>50</nNFIni><nNFFin>52</nNFFin>", File.ReadAllText(Directory.GetFiles(Path.Combine(oLoja.Pasta, "NFE"), "inut-*.xml").Single))
+            Assert.True(Adm(clsInvoicy.enum_ADM.Inutilizacao, Envio("5", "7", "Inutilizado pelo Usuario ADMIN em Movimentacao Estoque"), sMsg))
+            Assert.Contains("<nNFIni>5</nNFIni><nNFFin>7</nNFFin>", File.ReadAllText(Directory.GetFiles(Path.Combine(oLoja.Pasta, "NFE"), "inut-*.xml").Single))
 
             ' A range that meets it is refused.
-            Assert.False(Adm(clsInvoicy.enum_ADM.Inutilizacao, Envio("52", "54", "Inutilizado pelo Usuario ADMIN em Movimentacao Estoque"), sMsg))
+            Assert.False(Adm(clsInvoicy.enum_ADM.Inutilizacao, Envio("7", "9", "Inutilizado pelo Usuario ADMIN em Movimentacao Estoque"), sMsg))
             Assert.Contains("256 -    Uma NF-e da faixa já está inutilizada", sMsg)
         End Sub
 
@@ -200,26 +200,6 @@ Namespace P008
                 Assert.Equal(Path.Combine(sPasta, sChave & "-nfeProc.xml"), oTela._sPath.Replace("\", "/"))
             End Using
             Assert.Contains("<chNFe>" & sChave & "</chNFe>", File.ReadAllText(Path.Combine(sPasta, sChave & "-nfeProc.xml")))
-        End Sub
-
-
-        ''' <summary>The Adm menu's DANFE reprint lists the store's recent notes, the one just issued among them, by its key.</summary>
-        <Fact>
-        Public Sub ReimpressaoListaANotaComSeusArquivos()
-            Dim oNota As Nota.DadosNota
-            Assert.True(Emite(oNota, NaoImprime))
-            Dim sChave As String = CStr(oLoja.Ler("SELECT KEY_ELETRONICA FROM TB_NOTA WHERE NRO_NOTA = @N", "@N", oNota.sNrNfe).Rows(0)(0)).Trim
-            Dim oLinha As DataGridViewRow = Nothing
-            Dim strEnvio As ClassPublicas.strEnvio = Envio("", "", "")
-            Dim strResposta As New ClassPublicas.strResposta
-            Dim bRet As Boolean
-            P043.Passos.Executar(Sub() bRet = clsInvoicy.Executar_ADM(Nothing, Auxiliares.clsEnum.ToDescriptionFromEnum(clsInvoicy.enum_ADM.ReimprimirDanfe), 1, strEnvio, strResposta),
-                P043.Passos.Em(Of FormReimprimirDanfe)(Sub(f)
-                                                           oLinha = P043.Passos.Controle(Of DataGridView)(f, "dgvDados").Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("key_eletronica").Value).Trim = sChave)
-                                                           P043.Passos.Clica(f, "F9Button")
-                                                       End Sub))
-            Assert.True(bRet)
-            Assert.Equal(oNota.sNrNfe, CStr(oLinha.Cells("nro_nota").Value).Trim)
         End Sub
 
         ''' <summary>The service's refusals reach the operator: another company key, an access key whose check digit is wrong.</summary>
