@@ -236,12 +236,12 @@ Public Class NotaParceiros
 
             End If
 
+            If String.IsNullOrEmpty(strDadosNota.sNroSerie) Then Throw New Exception("Número de Série Não Preenchido.")
+            If String.IsNullOrEmpty(strDadosNota.sNroModelo) Then Throw New Exception("Número de Modelo Não Preenchido.")
             ' On success the text is normalised. Example: "001" comes back as "1".
             Int32.TryParse(strDadosNota.sNroModelo, strDadosNota.sNroModelo)
             Int32.TryParse(strDadosNota.sNroSerie, strDadosNota.sNroSerie)
 
-            If String.IsNullOrEmpty(strDadosNota.sNroSerie) Then Throw New Exception("Número de Série Não Preenchido.")
-            If String.IsNullOrEmpty(strDadosNota.sNroModelo) Then Throw New Exception("Número de Modelo Não Preenchido.")
             ' Without a date, the company's billing date is used.
             If String.IsNullOrEmpty(strDadosNota.sData) Then strDadosNota.sData = objDATA.DToS(drEmpresa.Item("DTA_FATURAMENTO").ToString)
 

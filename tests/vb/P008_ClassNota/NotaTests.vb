@@ -64,7 +64,7 @@ Namespace P008
         ''' The settlement's note of one sale of two boxes at 10,00 less 0,50 each: issuer from the
         ''' store's row, customer from its register, items with the fiscal data of the product query.
         ''' </summary>
-        Private Function Emite(ByRef oNota As Nota.DadosNota, ByVal ParamArray aPassos() As Func(Of Form, Boolean)) As Boolean
+        Private Function Emite(ByRef oNota As Nota.DadosNota, ByVal sSerie As String, ByVal sMunicipio As String, ByVal ParamArray aPassos() As Func(Of Form, Boolean)) As Boolean
             Dim dr As DataRow = drEmpresa
             Dim Emitente As New Nota.NotaCliente With {
                 .sCodCliente = "0001", .sBairro = dr("DSC_BAIRRO").ToString, .sComplemento = "", .sDscEndereco = dr("DSC_ENDERECO").ToString,
@@ -73,7 +73,7 @@ Namespace P008
                 .sNroDDD = "", .sNroImovel = "", .sNroTel = dr("NRO_TELEFONE").ToString, .sUF = dr("UF").ToString}
             Dim Destinatario As New Nota.NotaCliente With {
                 .sCodCliente = "000072", .sBairro = "CENTRO", .sComplemento = "", .sDscEndereco = "RUA BARAO", .sDscEstadual = "ISENTO",
-                .sDscRazao = "PADARIA SOL LTDA", .sEmail = "", .sMunicipio = "CAMPINAS", .sNroCep = "13010000", .sNroCnpj = "11444777000161",
+                .sDscRazao = "PADARIA SOL LTDA", .sEmail = "", .sMunicipio = sMunicipio, .sNroCep = "13010000", .sNroCnpj = "11444777000161",
                 .sNroDDD = "19", .sNroImovel = "10", .sNroTel = "32323232", .sUF = "SP", .sFlagCliente = "C", .sCodSuframa = ""}
             Dim oItem As New Nota.NotaProduto With {
                 .iSeqFis = 1, .dDesc1 = 0.5D, .dDesc2 = 0D, .dDesc3 = 0D, .dDescCx = 0D, .dQtde = 2D, .sCodProduto = "7891000000017",
@@ -82,7 +82,7 @@ Namespace P008
                 .dVlrIpi = 0D, .sCodTipoProduto = "1", .sCodBarra = "7891000000017", .sCodClassificacao = "30049099", .sCodSituacao = "0",
                 .sTributado = "T", .dTributacao = 18D, .sCdOrigem = "0", .sCdPis = "01", .sCdCofins = "01", .dPerPis = 1.65D, .dPerCofins = 7.6D,
                 .sDscClassificacao = "", .sCfop = "5929", .sDscCfop = "VENDA", .sCdUnidade = "CX", .dProdUf = 19D, .dIcmsUf = 0D, .dInterEst = 0D}
-            oNota = New Nota.DadosNota With {.sUsuario = "ADMIN", .sCodOperacao = "V", .sIdePedido = "", .sNroSerie = "1", .sNroModelo = "55",
+            oNota = New Nota.DadosNota With {.sUsuario = "ADMIN", .sCodOperacao = "V", .sIdePedido = "", .sNroSerie = sSerie, .sNroModelo = "55",
                                              .sNroNota = "", .sNrNfe = "", .sData = "", .sOperacao = "S", .sChave = "", .sMsg = ""}
             Dim bRet As Boolean
             Dim oDados As Nota.DadosNota = oNota
@@ -95,7 +95,7 @@ Namespace P008
         <Fact>
         Public Sub NotaDaVendaAutorizadaEGravada()
             Dim oNota As Nota.DadosNota
-            Assert.True(Emite(oNota, NaoImprime))
+            Assert.True(Emite(oNota, "1", "CAMPINAS", NaoImprime))
             Dim sChave As String = CStr(oLoja.Ler("SELECT KEY_ELETRONICA FROM TB_NOTA WHERE NRO_NOTA = @N", "@N", oNota.sNrNfe).Rows(0)(0)).Trim
             Assert.Equal(44, sChave.Length)
             Dim sXml As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "NFE", sChave & "-nfeProc.xml"))
@@ -134,7 +134,7 @@ Namespace P008
         <Fact>
         Public Sub NotaCanceladaUmaSoVez()
             Dim oNota As Nota.DadosNota
-            Assert.True(Emite(oNota, NaoImprime))
+            Assert.True(Emite(oNota, "1", "CAMPINAS", NaoImprime))
             Dim sMsg As String = Nothing
             Assert.True(Adm(clsInvoicy.enum_ADM.Cancelamento, Envio(oNota.sNrNfe, "", "Cancelado pelo Usuario ADMIN em Movimentacao Estoque"), sMsg))
             Assert.Null(sMsg)
@@ -147,7 +147,7 @@ Namespace P008
         <Fact>
         Public Sub CartaDeCorrecaoRegistradaNaNota()
             Dim oNota As Nota.DadosNota
-            Assert.True(Emite(oNota, NaoImprime))
+            Assert.True(Emite(oNota, "1", "CAMPINAS", NaoImprime))
             ' The event as the events screen (FormEventos) fills it.
             Dim oEvento As New Invoicy.EnvioEvento
             oEvento.Evento.EveInf.EveTp = "110110"
@@ -186,7 +186,7 @@ Namespace P008
         <Fact>
         Public Sub XmlBaixadoPelaTelaDeDownload()
             Dim oNota As Nota.DadosNota
-            Assert.True(Emite(oNota, NaoImprime))
+            Assert.True(Emite(oNota, "1", "CAMPINAS", NaoImprime))
             Dim sChave As String = CStr(oLoja.Ler("SELECT KEY_ELETRONICA FROM TB_NOTA WHERE NRO_NOTA = @N", "@N", oNota.sNrNfe).Rows(0)(0)).Trim
             Dim sPasta As String = Path.Combine(oLoja.Pasta, "XML")
             ProPublicas.Configuracao(Nothing, "XML", "PATH", sPasta, ProPublicas.ConfiguracaoEnum.ConexaoSistema, "", ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.ConnSISTEMA, "W")
@@ -219,6 +219,27 @@ Namespace P008
                                                             End Sub))
             Assert.False(bBaixou)
             Assert.Contains("236 -    Chave de Acesso inválida", sMsg)
+        End Sub
+
+        ''' <summary>The code's own checks before anything is sent: a note without series, a customer whose town has no IBGE code, a download without key.</summary>
+        <Fact>
+        Public Sub ConferenciasAntesDoEnvio()
+            Dim sMsg As String = Nothing
+            Dim oAviso As Func(Of Form, Boolean) =
+                Function(f)
+                    sMsg = If(P043.Passos.Mensagem(f), If(TypeOf f Is FormMsg, CType(f, FormMsg).rtMensagem.Text, Nothing))
+                    If sMsg Is Nothing Then Return False
+                    f.BeginInvoke(New Action(AddressOf f.Close))
+                    Return True
+                End Function
+            Dim oNota As Nota.DadosNota
+            Assert.Contains("Número de Série Não Preenchido", Assert.ThrowsAny(Of Exception)(Function() Emite(oNota, "", "CAMPINAS")).Message)
+            Assert.False(Emite(oNota, "1", "VILA SEM CODIGO", oAviso))
+            Assert.Contains("Não Existe Código IBGE Cadastrado para o Município-Cliente", sMsg)
+            Dim bBaixou As Boolean = True
+            P043.Passos.Executar(Sub() bBaixou = Nota.DownLoadXMLNFe(Nothing, clsInvoicy.WS._sSecaoCfg, ""), oAviso)
+            Assert.False(bBaixou)
+            Assert.Equal("Necessário Informar a Chave da NFe ", sMsg)
         End Sub
 
     End Class
