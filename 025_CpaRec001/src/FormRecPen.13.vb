@@ -265,11 +265,9 @@ Saida:
                 Me.ActiveControl.Select()
             End If
         Else
-            ' On later activations, a visible form whose controls have all lost focus is brought
-            ' forward again. A form is never Focused while one of its boxes holds focus, and on Mono
-            ' Me.Focus() then takes it from the box, whose Validated (CNPJ) opens a box, whose close
-            ' activates the form again: the move is made only when no control holds focus.
-            If Not Me.ContainsFocus Then
+            ' On later activations, a form that is visible but not focused is brought forward
+            ' again.
+            If Not Me.Focused Then
                 If Me.Visible Then
                     Activate()
                     Me.Focus()
