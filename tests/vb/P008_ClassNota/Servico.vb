@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports Almevik
 Imports ClassNota
 Imports Xunit
@@ -24,20 +22,9 @@ Namespace P008
         Private ReadOnly oCertificado As Object
 
         Public Sub New()
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
+            Dim iPorta As Integer = P021Banco.StandIn.PortaLivre()
             Directory.CreateDirectory(sPasta)
-            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            Dim sDll As String = Nothing
-            While sDir IsNot Nothing AndAlso sDll Is Nothing
-                If File.Exists(Path.Combine(sDir, "stubs", "Invoicy", "bin", "Invoicy.dll")) Then sDll = Path.Combine(sDir, "stubs", "Invoicy", "bin", "Invoicy.dll")
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
-            End While
-            Assert.NotNull(sDll)
-            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & iPorta & " """ & sPasta & """ PARCEIRO01 " & CNPJ & ":CHAVE01") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+            oProcesso = P021Banco.StandIn.Iniciar("Invoicy", iPorta & " """ & sPasta & """ PARCEIRO01 " & CNPJ & ":CHAVE01")
             Dim oAsm As Reflection.Assembly = Reflection.Assembly.Load("Mono.Security, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756")
             Dim aCertificado As Byte() = New System.Security.Cryptography.X509Certificates.X509Certificate2(Path.Combine(sPasta, "invoicy.pem")).RawData
             oCertificado = Activator.CreateInstance(oAsm.GetType("Mono.Security.X509.X509Certificate"), New Object() {aCertificado})

@@ -22,24 +22,37 @@ Namespace P021Banco
         Private ReadOnly oProcesso As Process
 
         Public Sub New()
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Porta = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
+            Porta = PortaLivre()
             sPasta = Path.Combine(Path.GetTempPath(), "sqlstandin_" & Guid.NewGuid.ToString("N"))
             Directory.CreateDirectory(sPasta)
+            oProcesso = Iniciar("SqlServer", Porta & " """ & sPasta & """")
+        End Sub
+
+        ''' <summary>A loopback port that no one listens on.</summary>
+        Public Shared Function PortaLivre() As Integer
+            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
+            oLivre.Start()
+            PortaLivre = CType(oLivre.LocalEndpoint, IPEndPoint).Port
+            oLivre.Stop()
+        End Function
+
+        ''' <summary>
+        ''' Starts the stand-in stubs/sNome (its bin/sNome.dll, found in a folder above the tests) with
+        ''' these arguments, and returns once it says it is listening.
+        ''' </summary>
+        Public Shared Function Iniciar(ByVal sNome As String, ByVal sArgumentos As String) As Process
             Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
             Dim sDll As String = Nothing
             While sDir IsNot Nothing AndAlso sDll Is Nothing
-                If File.Exists(Path.Combine(sDir, "stubs", "SqlServer", "bin", "SqlServer.dll")) Then sDll = Path.Combine(sDir, "stubs", "SqlServer", "bin", "SqlServer.dll")
+                If File.Exists(Path.Combine(sDir, "stubs", sNome, "bin", sNome & ".dll")) Then sDll = Path.Combine(sDir, "stubs", sNome, "bin", sNome & ".dll")
                 sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
             End While
             Assert.NotNull(sDll)
-            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & Porta & " """ & sPasta & """") With {
+            Dim oProcesso As Process = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & sArgumentos) With {
                 .UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim sLinha As String = oProcesso.StandardOutput.ReadLine()
-            Assert.Contains("listening", sLinha)
-        End Sub
+            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+            Return oProcesso
+        End Function
 
         ''' <summary>A new connection to the database, opened by GenericConnect with the host and port as the settings give them.</summary>
         Public Function Conectar(ByVal sBanco As String) As SqlConnection

@@ -278,19 +278,8 @@ Namespace P024
         Private ReadOnly oProcesso As Process
 
         Public Sub New()
-            Dim oLivre As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-            oLivre.Start()
-            Porta = CType(oLivre.LocalEndpoint, Net.IPEndPoint).Port
-            oLivre.Stop()
-            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            Dim sDll As String = Nothing
-            While sDir IsNot Nothing AndAlso sDll Is Nothing
-                If IO.File.Exists(IO.Path.Combine(sDir, "stubs", "Smtp", "bin", "Smtp.dll")) Then sDll = IO.Path.Combine(sDir, "stubs", "Smtp", "bin", "Smtp.dll")
-                sDir = IO.Path.GetDirectoryName(sDir.TrimEnd(IO.Path.DirectorySeparatorChar))
-            End While
-            Assert.NotNull(sDll)
-            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & Porta & " """ & sPasta & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+            Porta = StandIn.PortaLivre()
+            oProcesso = StandIn.Iniciar("Smtp", Porta & " """ & sPasta & """")
         End Sub
 
         ''' <summary>The messages received, in order.</summary>

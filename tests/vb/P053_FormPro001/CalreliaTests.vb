@@ -31,16 +31,7 @@ Namespace P053
                                            New XAttribute("CST", "000"), New XAttribute("simbPDV", "T"), New XAttribute("pICMSPDV", "18.00"),
                                            New XAttribute("CFOPVenda", "5102"), New XAttribute("pIPI", "0"),
                                            New XAttribute("CSTPISCOFINSEntrada", "50"), New XAttribute("CSTPISCOFINSSaida", "01"))).Save(sDados)
-            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            Dim sDll As String = Nothing
-            While sDir IsNot Nothing AndAlso sDll Is Nothing
-                If File.Exists(Path.Combine(sDir, "stubs", "Calrelia", "bin", "Calrelia.dll")) Then sDll = Path.Combine(sDir, "stubs", "Calrelia", "bin", "Calrelia.dll")
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
-            End While
-            Assert.NotNull(sDll)
-            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & Porta & " """ & sDados & """") With {
-                .UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+            oProcesso = StandIn.Iniciar("Calrelia", Porta & " """ & sDados & """")
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports Almevik
 Imports PBM
 Imports Xunit
@@ -22,23 +20,12 @@ Namespace P069
 
         Public Sub New(ByVal oFixture As P021Banco.StandIn)
             oLoja = New P042.Loja(oFixture)
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
+            Dim iPorta As Integer = P021Banco.StandIn.PortaLivre()
             File.WriteAllText(sPrograma, "{""clientes"":[{""nome"":""ANA SILVA"",""numero_cartao"":""5000001"",""cpf"":""52998224725"",""telefone"":"""",""endereco"":""""}," &
                               "{""nome"":""JOSE DA SILVA"",""numero_cartao"":""5000002"",""cpf"":""11144477735"",""telefone"":""1133334444"",""endereco"":""RUA A, 1""}," &
                               "{""nome"":""PEDRO SOUZA"",""numero_cartao"":""5000003"",""cpf"":""39053344705"",""telefone"":"""",""endereco"":""""}]," &
                               """produtos"":[{""ean"":""" & COBERTO & """,""desconto"":20}]}")
-            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            Dim sDll As String = Nothing
-            While sDir IsNot Nothing AndAlso sDll Is Nothing
-                If File.Exists(Path.Combine(sDir, "stubs", "ElloMais", "bin", "ElloMais.dll")) Then sDll = Path.Combine(sDir, "stubs", "ElloMais", "bin", "ElloMais.dll")
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
-            End While
-            Assert.NotNull(sDll)
-            oServico = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & iPorta & " tk-ello """ & sPrograma & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.Contains("listening", oServico.StandardOutput.ReadLine())
+            oServico = P021Banco.StandIn.Iniciar("ElloMais", iPorta & " tk-ello """ & sPrograma & """")
 
             ' As the settings screen (FormConfigPBM) saves them.
             Grava("URL", "http://127.0.0.1:" & iPorta & "/")
