@@ -318,16 +318,86 @@ Partial Public Class frmEnviar
         End Try
     End Function
 
+    ''' <summary>
+    ''' Sends the sales of each day from Venda de to Venda até. The day's cash movements (cxm) name
+    ''' each sale by its document number; its record (vdae), invoice (db_notas), items (vdre, with
+    ''' their products from prdbas/prdest) and each movement's payment fill one ClassEstrutura.Dados
+    ''' through Venda, PreencheItens and Pagamento. A cancellation or return is a movement of its own
+    ''' and takes the date of the sale before it. The day's sales go through VerificaComissao into GravaDados.
+    ''' </summary>
+    Private Function EnviaArquivo() As Boolean
+        Dim strVda() As ClassEstrutura.Dados
+        Dim dtCxm, dtVdae, dtVdre, dtProd, dtTabdiv As DataTable
+        Dim dtKit As DataTable = Nothing
+        Dim drVdae As DataRow
+        Dim sDtVenda, sNroVda, sStsVda, sDtCanc As String
+        Dim sVdaErro As String = String.Empty
+        Dim sDtaErro As String = String.Empty
+        Dim sMsgDebug As String = String.Empty
+        Dim iDias As Integer = DateDiff(DateInterval.Day, oData.CToD(VendadeMaskedTextBox.Text), oData.CToD(VendaAteMaskedTextBox.Text)) + 1
+
+        EnviaArquivo = True
+        For iDia As Integer = 0 To iDias - 1
+            sDtVenda = oData.DToS(oData.CToD(VendadeMaskedTextBox.Text).AddDays(iDia))
+            Try
+                MostrarNatela("Vendas " & sDtVenda)
+                strVda = Nothing
+                dtCxm = ClassCaixa.BuscaCxm(sDtVenda, String.Empty)
+                dtVdae = ClassCaixa.BuscaVdae(String.Empty, sDtVenda)
+                dtVdre = ClassCaixa.BuscaVdre(String.Empty, sDtVenda)
+                dtProd = ClassCaixa.PesqProduto(dtVdre, dtKit, sDtVenda, sMsgDebug)
+                dtTabdiv = ClassCaixa.BuscaTabdiv("cd_clasfis", String.Empty)
+                For Each drCxm As DataRow In dtCxm.Rows
+                    sNroVda = drCxm("nr_doc").ToString.Trim
+                    drVdae = dtVdae.Rows.Cast(Of DataRow).FirstOrDefault(Function(r) r("NR_VDA").ToString.Trim = sNroVda)
+                    sStsVda = VerificaStatus(drCxm("tp_opcx").ToString.Trim, drCxm("st_reg").ToString.Trim, drCxm("tp_mvcx").ToString.Trim, drCxm("ds_hist").ToString.Trim)
+                    If sNroVda = String.Empty OrElse drVdae Is Nothing OrElse sStsVda = String.Empty Then Continue For
+                    Try
+                        ' A sale paid in several ways has one movement per payment, all on the same element.
+                        If strVda Is Nothing OrElse strVda(strVda.Length - 1).strVenda.sNRO_VENDA <> sNroVda OrElse
+                           ((sStsVda = "C" OrElse sStsVda = "D") AndAlso strVda(strVda.Length - 1).strVenda.sSTS_VENDA <> sStsVda) Then
+                            sDtCanc = If(strVda Is Nothing, String.Empty, strVda(strVda.Length - 1).strVenda.sDTA_HRA_VENDA)
+                            ReDim Preserve strVda(If(strVda Is Nothing, 0, strVda.Length))
+                            If Not Venda(drCxm, sStsVda, strVda, drVdae, ClassCaixa.Nota_Venda(sNroVda, drVdae("DT_EMIS").ToString.Trim), sDtVenda, sDtCanc, sCodLoja) Then
+                                strVda = If(strVda.Length = 1, Nothing, strVda.Take(strVda.Length - 1).ToArray)
+                                Continue For
+                            End If
+                            With strVda(strVda.Length - 1)
+                                For Each drVdre As DataRow In dtVdre.Rows.Cast(Of DataRow).Where(Function(r) r("NR_VDA").ToString.Trim = sNroVda)
+                                    Dim drItem As DataRow = dtProd.Rows.Cast(Of DataRow).FirstOrDefault(Function(r) r("cd_prd").ToString.Trim = drVdre("CD_PRD").ToString.Trim)
+                                    PreencheItens(.strVenda.sDTA_HRA_VENDA, drVdre, .strVenda.sSTS_VENDA, drVdae("CD_NATF").ToString.Trim, drVdae("NR_CGCPF").ToString.Trim, drVdae("TP_PGT").ToString.Trim,
+                                                  CInt(Val(drVdae("CD_MAQ"))), Val(drVdae("VL_DSCCX")), Val(drVdae("PC_DSCF")), drVdae("ID_ACUCLI").ToString.Trim, .strItens, drItem,
+                                                  If(drItem Is Nothing, Nothing, dtKit.Select("cd_kit = '" & drItem("cd_prd").ToString.Replace("'", "''") & "'")), dtTabdiv)
+                                Next
+                            End With
+                        End If
+                        Pagamento(drCxm("cd_user").ToString.Trim, drCxm("tp_opcx").ToString.Trim, Val(drCxm("vl_mvcx")), drCxm("tp_mvcx").ToString.Trim, drCxm("hr_stamp").ToString.Trim, strVda(strVda.Length - 1))
+                    Catch ex As Exception
+                        ' A sale that can't be read whole is left out of the day's send.
+                        If strVda IsNot Nothing AndAlso strVda(strVda.Length - 1).strVenda.sNRO_VENDA = sNroVda Then strVda = If(strVda.Length = 1, Nothing, strVda.Take(strVda.Length - 1).ToArray)
+                        Mensagem("VENDAS -->" & vbNewLine & "Venda = " & sNroVda & " e Data = " & sDtVenda & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+                    End Try
+                Next
+                If strVda IsNot Nothing Then
+                    VerificaComissao(strVda)
+                    If Not GravaDados(strVda, True, sVdaErro, sDtaErro, sDtVenda) Then
+                        Mensagem("VENDAS --> " & sDtVenda & " Não Foi Possível Gravar Todas as Vendas.", False)
+                        EnviaArquivo = False
+                    End If
+                End If
+            Catch ex As Exception
+                Mensagem("ERRO VENDAS -->" & vbNewLine & "Data = " & sDtVenda & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine)
+                EnviaArquivo = False
+            End Try
+        Next
+    End Function
+
 #Region "Etapas sem conversão nestes arquivos"
 
     ''' <summary>A step the list offers whose conversion no file of this part holds: the log says so and nothing is sent.</summary>
     Private Function EtapaAusente(ByVal sEtapa As String) As Boolean
         Mensagem(sEtapa & " --> Conversão não disponível nesta versão.", False)
         Return False
-    End Function
-
-    Private Function EnviaArquivo() As Boolean
-        Return EtapaAusente("Vendas")
     End Function
 
 

@@ -24,6 +24,8 @@ Namespace P019
         Private ReadOnly oSql As New ADOSeven.GenericSql
         ''' <summary>The date typed on the screen, from which titles and customers are converted.</summary>
         Private sDataConversao As String = String.Empty
+        ''' <summary>The sales range typed on the screen (Venda de and até).</summary>
+        Private sVendas As String = String.Empty
 
         Public Sub New(ByVal oFixture As P021Banco.StandIn)
             oBanco = oFixture
@@ -82,6 +84,8 @@ Namespace P019
                 Passos.Em(Of CnvSql.frmEnviar)(Sub(f)
                                                    Passos.Controle(Of TextBox)(f, "CaminhoTextBox").Text = sDbf
                                                    Passos.Controle(Of MaskedTextBox)(f, "DataMaskedTextBox").Text = sDataConversao
+                                                   Passos.Controle(Of MaskedTextBox)(f, "VendadeMaskedTextBox").Text = sVendas
+                                                   Passos.Controle(Of MaskedTextBox)(f, "VendaAteMaskedTextBox").Text = sVendas
                                                    For Each iItem As Integer In aItens
                                                        Passos.Controle(Of CheckedListBox)(f, "chkLstTabelas").SetItemChecked(iItem, True)
                                                    Next
@@ -231,6 +235,38 @@ Namespace P019
             Dim dt = Le("SELECT NRO_TITULO_FINANCEIRO, COD_RELACIONADO, STS_TITULO_FINANCEIRO, VLR_TITULO, VLR_PAGAMENTO, FLG_SERVICO FROM TB_TITULO_FINANCEIRO ORDER BY NRO_TITULO_FINANCEIRO")
             Assert.Equal({"T1|C01|A|99|", "T2|C02|Q|50|50"},
                          dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1) & "|" & r(2) & "|" & CDec(r(3)).ToString("0.##") & "|" & If(IsDBNull(r(4)), "", CDec(r(4)).ToString("0.##"))).ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub VendasDoDiaEntramComItensPagamentoENota()
+            Executa("DELETE FROM TB_VENDAS DELETE FROM TB_ITENS_MOVIMENTACAO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_NOTA DELETE FROM TB_DADOS_VENDAS")
+            ' A past day (10/03/2024, the 70th of the year) is read from the store's daily archives in
+            ' the program's folder; products and invoices from the DBF folder.
+            sVendas = "10/03/2024"
+            Dbf.Grava(Path.Combine(sPasta, "CXME0001.070"), {"CD_USER,C,20", "NR_DOC,C,20", "ST_REG,C,1", "TP_MVCX,C,1", "TP_OPCX,C,2", "VL_MVCX,N,15,2", "DS_HIST,C,10", "HR_STAMP,C,6"},
+                      {"CX1", "123", "A", "E", "DN", "20", "VENDA", ""}, {"CX1", "", "A", "E", "DN", "50", "SUPRIMENTO", ""},
+                      {"CX1", "124", "A", "E", "DN", "10", "VENDA", ""}, {"CX1", "125", "A", "E", "DN", "10", "VENDA", ""}, {"CX1", "125", "A", "D", "DN", "10", "Cancelamen", ""})
+            Dbf.Grava(Path.Combine(sPasta, "VDAE0001.070"), {"NR_VDA,C,7", "DT_EMIS,D,8", "HR_MOV,C,8", "CD_USER2,C,20", "ST_REG,C,1", "TP_PGT,C,2", "VL_DSCCX,N,10", "PC_DSCF,N,6", "CD_MAQ,N,3", "NR_CGCPF,C,14", "ID_ACUCLI,C,1"},
+                      {"    123", "20240310", "10:15:00", "CX1", "Q", "DN", "0", "0", "1", "", "1"}, {"    124", "20240310", "10:20:00", "CX1", "Q", "DN", "0", "0", "1", "", "1"},
+                      {"    125", "20240310", "10:30:00", "CX1", "Q", "DN", "0", "0", "1", "", "1"})
+            ' Sale 124's item can't be read: that sale is logged and left out, the others still go in.
+            Dbf.Grava(Path.Combine(sPasta, "VDRE0001.070"), {"NR_VDA,C,7", "CD_PRD,C,13", "ID_SEQFIS,N,3", "CD_USER,C,20", "ST_REG,C,1", "VL_VDA,N,10,2", "VL_LIQ,N,10,2", "QT_ATEN,N,8,3"},
+                      {"    123", "100", "1", "V1", "Q", "10", "10", "2"}, {"    124", "100", "X", "V1", "Q", "10", "10", "1"}, {"    125", "100", "1", "V1", "Q", "10", "10", "1"})
+            Dbf.Grava(Path.Combine(sPasta, "PRDESTD.070"), {"CD_PRD,C,13", "QT_EST,N,8", "QT_PEND,N,8"}, {"          100", "5", "0"})
+            Dbf.Grava(Path.Combine(sDbf, "PRDBAS.dbf"), {"ST_REG,C,1", "CD_PRD,C,13", "DS_PRD,C,30", "PC_MARK,N,6"}, {"A", "          100", "DIPIRONA", "0"})
+            Dbf.Grava(Path.Combine(sDbf, "DB_NOTAS.dbf"), {"NR_VDA,C,7", "DT_EMIS,D,8", "NR_NOTA,C,9", "QT_ITENS,N,3", "QT_PRD,N,8", "VL_BRT,N,10", "VL_DSC,N,10", "VL_LIQ,N,10", "VL_DESP,N,10",
+                                                       "VL_FRET,N,10", "VL_SEGU,N,10", "VL_PARC,N,10", "QT_PARC,N,3", "NR_PERIO,N,3"},
+                      {"    123", "20240310", "555", "1", "2", "20", "0", "20", "0", "0", "0", "0", "0", "0"})
+            Dim sLog As String = Converte({48})
+            Assert.Contains("Venda = 124", sLog)
+            ' Sale 125 was cancelled later the same day: the cancellation takes the sale's date and marks it.
+            Assert.Equal({"123|Q|10/03/2024 10:15|CX1", "125|C|10/03/2024 10:30|CX1"}, Le("SELECT NRO_VENDA, STS_VENDA, DTA_HRA_VENDA, COD_CAIXA FROM TB_VENDAS WHERE COD_LOJA = '0001' ORDER BY NRO_VENDA").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & r(1) & "|" & CDate(r(2)).ToString("dd/MM/yyyy HH:mm") & "|" & r(3)).ToArray)
+            Assert.Equal({"123|100|2|V1|Q", "125|100|1|V1|C"}, Le("SELECT NRO_MOVIMENTACAO, COD_PRODUTO, QTD_PEDIDO, COD_VENDEDOR, STS_ITEM_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO ORDER BY NRO_MOVIMENTACAO").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & r(1) & "|" & CDec(r(2)).ToString("0.###") & "|" & r(3) & "|" & r(4)).ToArray)
+            Assert.Equal({"123|1|20|Q", "125|1|10|C"}, Le("SELECT NRO_PAGAMENTO, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, STS_PAGAMENTO FROM TB_PAGAMENTOS ORDER BY NRO_PAGAMENTO").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & r(1) & "|" & CDec(r(2)).ToString("0.##") & "|" & r(3)).ToArray)
+            Assert.Equal(1, Le("SELECT NRO_NOTA FROM TB_NOTA WHERE NRO_NOTA = '555' AND COD_LOJA = '0001'").Rows.Count)
         End Sub
 
         <Fact>
