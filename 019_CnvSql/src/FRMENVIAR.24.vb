@@ -373,7 +373,7 @@ Partial Public Class frmEnviar
             ' Quotes are doubled because DataTable.Select filters use '...' string literals too.
             If Not sCodClasfis = String.Empty Then
                 'Classificacao Fiscal
-                drTabdiv = dtTabDiv.Select("cd_tab = 'cd_clasfis' and tb_tab = '" & sCodClasfis.Replace("'", "''") & "'")
+                drTabdiv = dtTabDiv.Select("cd_tab = 'cd_clasfis' and tp_tab = '" & sCodClasfis.Replace("'", "''") & "'")
 
                 ' With no matching row the string outputs keep whatever the caller passed in.
                 If drTabdiv.Length = 0 Then Exit Sub

@@ -253,7 +253,9 @@ Namespace P019
             Dbf.Grava(Path.Combine(sPasta, "VDRE0001.070"), {"NR_VDA,C,7", "CD_PRD,C,13", "ID_SEQFIS,N,3", "CD_USER,C,20", "ST_REG,C,1", "VL_VDA,N,10,2", "VL_LIQ,N,10,2", "QT_ATEN,N,8,3"},
                       {"    123", "100", "1", "V1", "Q", "10", "10", "2"}, {"    124", "100", "X", "V1", "Q", "10", "10", "1"}, {"    125", "100", "1", "V1", "Q", "10", "10", "1"})
             Dbf.Grava(Path.Combine(sPasta, "PRDESTD.070"), {"CD_PRD,C,13", "QT_EST,N,8", "QT_PEND,N,8"}, {"          100", "5", "0"})
-            Dbf.Grava(Path.Combine(sDbf, "PRDBAS.dbf"), {"ST_REG,C,1", "CD_PRD,C,13", "DS_PRD,C,30", "PC_MARK,N,6"}, {"A", "          100", "DIPIRONA", "0"})
+            Dbf.Grava(Path.Combine(sDbf, "PRDBAS.dbf"), {"ST_REG,C,1", "CD_PRD,C,13", "DS_PRD,C,30", "PC_MARK,N,6", "CD_CLASFIS,C,5"}, {"A", "          100", "DIPIRONA", "0", "01"})
+            ' The product's fiscal class in tabdiv.dbf gives the item its PIS and COFINS codes and CFOP.
+            Dbf.Grava(Path.Combine(sDbf, "TABDIV.dbf"), {"CD_TAB,C,10", "TP_TAB,C,5", "DS_TAB,C,30", "CD_AUX1,C,10", "CD_AUX2,C,20"}, {"cd_clasfis", "01", "MEDICAMENTO", "5102/5405", "S;01;02"})
             Dbf.Grava(Path.Combine(sDbf, "DB_NOTAS.dbf"), {"NR_VDA,C,7", "DT_EMIS,D,8", "NR_NOTA,C,9", "QT_ITENS,N,3", "QT_PRD,N,8", "VL_BRT,N,10", "VL_DSC,N,10", "VL_LIQ,N,10", "VL_DESP,N,10",
                                                        "VL_FRET,N,10", "VL_SEGU,N,10", "VL_PARC,N,10", "QT_PARC,N,3", "NR_PERIO,N,3"},
                       {"    123", "20240310", "555", "1", "2", "20", "0", "20", "0", "0", "0", "0", "0", "0"})
@@ -262,8 +264,8 @@ Namespace P019
             ' Sale 125 was cancelled later the same day: the cancellation takes the sale's date and marks it.
             Assert.Equal({"123|Q|10/03/2024 10:15|CX1", "125|C|10/03/2024 10:30|CX1"}, Le("SELECT NRO_VENDA, STS_VENDA, DTA_HRA_VENDA, COD_CAIXA FROM TB_VENDAS WHERE COD_LOJA = '0001' ORDER BY NRO_VENDA").Rows.Cast(Of DataRow).
                          Select(Function(r) r(0) & "|" & r(1) & "|" & CDate(r(2)).ToString("dd/MM/yyyy HH:mm") & "|" & r(3)).ToArray)
-            Assert.Equal({"123|100|2|V1|Q", "125|100|1|V1|C"}, Le("SELECT NRO_MOVIMENTACAO, COD_PRODUTO, QTD_PEDIDO, COD_VENDEDOR, STS_ITEM_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO ORDER BY NRO_MOVIMENTACAO").Rows.Cast(Of DataRow).
-                         Select(Function(r) r(0) & "|" & r(1) & "|" & CDec(r(2)).ToString("0.###") & "|" & r(3) & "|" & r(4)).ToArray)
+            Assert.Equal({"123|100|2|V1|Q|01|02|5102", "125|100|1|V1|C|01|02|5102"}, Le("SELECT NRO_MOVIMENTACAO, COD_PRODUTO, QTD_PEDIDO, COD_VENDEDOR, STS_ITEM_MOVIMENTACAO, COD_PIS, COD_COFINS, NRO_CFOP FROM TB_ITENS_MOVIMENTACAO ORDER BY NRO_MOVIMENTACAO").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & r(1) & "|" & CDec(r(2)).ToString("0.###") & "|" & r(3) & "|" & r(4) & "|" & r(5) & "|" & r(6) & "|" & r(7)).ToArray)
             Assert.Equal({"123|1|20|Q", "125|1|10|C"}, Le("SELECT NRO_PAGAMENTO, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, STS_PAGAMENTO FROM TB_PAGAMENTOS ORDER BY NRO_PAGAMENTO").Rows.Cast(Of DataRow).
                          Select(Function(r) r(0) & "|" & r(1) & "|" & CDec(r(2)).ToString("0.##") & "|" & r(3)).ToArray)
             Assert.Equal(1, Le("SELECT NRO_NOTA FROM TB_NOTA WHERE NRO_NOTA = '555' AND COD_LOJA = '0001'").Rows.Count)
