@@ -86,6 +86,9 @@ Public Class FormAdm
         PrevSaudeWS
         eCommerce
         Omega
+        Nada
+        Unifacil2
+        Ecf
     End Enum
 
     ''' <summary>

@@ -285,7 +285,7 @@ Partial Public Class ComandoClass
         ByVal sOperacao As String,
         ByVal sPlanoConta As String,
         ByVal sFlgRel As String,
-        ByVal bOnlyPrincipal As Boolean) As String
+        Optional ByVal bOnlyPrincipal As Boolean = True) As String
 
         Dim sSql As String
         Try

@@ -257,6 +257,19 @@ Partial Public Class ComandoClass
 
     End Function
 
+    ''' <summary>
+    ''' Closes the user's till (status F) and writes its zero-value 'FECHAMENTO' movement, the
+    ''' counterpart of the 'ABERTURA' one that UpdateDadosCaixa("A") writes.
+    ''' </summary>
+    Public Shared Function FechaParcial(ByVal sCodLoja As String, ByVal sCodUsuario As String) As String
+        sCodLoja = Replace(sCodLoja, "'", "''")
+        sCodUsuario = Replace(sCodUsuario, "'", "''")
+        Return "UPDATE TB_DADOS_CAIXA SET STS_CAIXA='F', DTA_FECHAMENTO=GETDATE(), DTA_ULT_ALTERACAO=GETDATE()" & vbCrLf &
+               " WHERE COD_LOJA='" & sCodLoja & "' AND COD_USUARIO_SISTEMA='" & sCodUsuario & "'" & vbCrLf &
+               "INSERT INTO TB_CAIXA (COD_LOJA, DTA_HRA_VENDA, DTA_HRA_MOVCAIXA, COD_CAIXA, DSC_MOVCAIXA, TIPO_MOVCAIXA, VLR_MOVCAIXA, COD_MEIO_PAGAMENTO, DTA_ULT_ALTERACAO)" & vbCrLf &
+               " VALUES ('" & sCodLoja & "', GETDATE(), GETDATE(), '" & sCodUsuario & "', 'FECHAMENTO', 'S', 0, 1, GETDATE())" & vbCrLf
+    End Function
+
     Public Shared Function UpdateDadosCaixa(ByVal sTipo As String) As String
         Dim sSQL As String
 

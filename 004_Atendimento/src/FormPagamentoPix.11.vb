@@ -80,6 +80,11 @@ Partial Public Class FormPagamentoPix
         Public sCodPBM As String
         Public dValorPbm As Decimal
     End Structure
+    ''' <summary>
+    ''' The payment names the screen shows beside each amount field.
+    ''' </summary>
+    Private Const tbDinheiro As String = "Dinheiro", tbCheque As String = "Cheque", tbCartao As String = "Cartão", tbCartaoOn As String = "Cartão TEF",
+                  tbPrazo As String = "Prazo", tbOutros As String = "Outros", tbPix As String = "Pix"
 Public Class clsTextBox
         Public oText As TextBox
         Public sMeioPgto As String

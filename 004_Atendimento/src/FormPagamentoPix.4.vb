@@ -383,7 +383,7 @@ Partial Public Class FormPagamentoPix
         Catch ex As Exception
             ' Reached by failures in Confirma on the PBM path or in the inner error handling
             ' itself.
-            MessageBox.Show(Me, "AtualizarFPAtendimento: " & vbCrLf & ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            System.Windows.Forms.MessageBox.Show(Me, "AtualizarFPAtendimento: " & vbCrLf & ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub

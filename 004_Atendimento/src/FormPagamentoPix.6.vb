@@ -21,7 +21,7 @@ Partial Public Class FormPagamentoPix
                     New clsTextBox With {.oText = DinheiroTextBox, .sMeioPgto = MeioPagamento.Dinheiro, .sPagtoTela = tbDinheiro},
                     New clsTextBox With {.oText = ChequeTextBox, .sMeioPgto = MeioPagamento.Cheque, .sPagtoTela = tbCheque},
                     New clsTextBox With {.oText = CartaoTextBox, .sMeioPgto = MeioPagamento.Cartao, .sPagtoTela = tbCartao},
-                    New clsTextBox With {.oText = CartaoOnTextBox, .sMeioPgto = MeioPagamento.CartaoOn, .sPagtoTela = tbCartaoOn},
+                    New clsTextBox With {.oText = CartaoOnTextBox, .sMeioPgto = MeioPagamento.TEF, .sPagtoTela = tbCartaoOn},
                     New clsTextBox With {.oText = PrazoTextBox, .sMeioPgto = MeioPagamento.Prazo, .sPagtoTela = tbPrazo},
                     New clsTextBox With {.oText = OutrosTextBox, .sMeioPgto = MeioPagamento.Outros, .sPagtoTela = tbOutros},
                     New clsTextBox With {.oText = PixTextBox, .sMeioPgto = MeioPagamento.Pix, .sPagtoTela = tbPix}}

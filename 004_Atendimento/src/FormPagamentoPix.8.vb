@@ -27,7 +27,7 @@ Partial Public Class FormPagamentoPix
             If dFalta > 0 Then
 
                 If iPos < 0 Then
-                    iPos = oTextBoxes2.FindIndex(Function(f) f.oTextBox Is sender)
+                    iPos = oTextBoxes2.FindIndex(Function(f) f.oText Is sender)
                     ' This index is the one the walk below uses, so sender must be in oTextBoxes.
                     ' If it is not found, iPos stays -1 and nothing moves.
                     iPos = oTextBoxes.FindIndex(Function(f) f Is sender)

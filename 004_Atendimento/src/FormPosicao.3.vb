@@ -57,7 +57,7 @@ Partial Public Class FormPosicao
                     ' The attempt is logged before any withdrawal, so the log shows it even when
                     ' the closing later stops.
                     Conexao.Util.Registra_Ocor("Usuário " & _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim &
-                    " Fechou CaiXA ! Autorizacao: " & _bVisualiza, _oData.DToST(PegaData), sCodLoja, "K",
+                    " Fechou CaiXA ! Autorizacao: " & _bVisualiza, _oData.DToST(Util.PegaData), sCodLoja, "K",
                     _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim, _sUsuarioAutoriza, _oComando.Connection)
 
                     Call VerificaEntrega()
@@ -332,7 +332,7 @@ Partial Public Class FormPosicao
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F3Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Conexao.Util.Registra_Ocor("Usuário " & _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim &
-            " Erro Fechando Caixx Autorizacao: " & _bVisualiza & vbCrLf & ex.Message, _oData.DToST(PegaData), sCodLoja, "K",
+            " Erro Fechando Caixx Autorizacao: " & _bVisualiza & vbCrLf & ex.Message, _oData.DToST(Util.PegaData), sCodLoja, "K",
             _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim, _sUsuarioAutoriza, _oComando.Connection)
         Finally
             If F3Button.Enabled = False Then F3Button.Enabled = True
@@ -389,7 +389,7 @@ Partial Public Class FormPosicao
                     Conexao.Util.Registra_Ocor("Usuário " & sCoduser &
                                   " Autorizou Acesso ao Parametro do Caixa - " &
                                   _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim,
-                                   _oData.DToST(PegaData), sCodLoja, "K",
+                                   _oData.DToST(Util.PegaData), sCodLoja, "K",
                                   _drCaixa("COD_USUARIO_SISTEMA").ToString.Trim, _sUsuarioAutoriza, _oComando.Connection)
 
                     Parametros(True)

@@ -173,7 +173,7 @@ Partial Public Class FormPosicao
                                               " | Alt. Vendedor:" + IIf(VendedorCheckBox.Checked, "Sim", "Não") + _
                                               " | Digita Qtd.:" + IIf(SimQtdRadioButton.Checked, "Sim", "Não") + _
                                               " | Imprime:" + IIf(SimImpRadioButton.Checked, "Sim", "Não"),
-                                              _oData.DToST(PegaData), sCodLoja, "K", CStr(_drCaixa("COD_USUARIO_SISTEMA")), _
+                                              _oData.DToST(Util.PegaData), sCodLoja, "K", CStr(_drCaixa("COD_USUARIO_SISTEMA")), _
                                               _sUsuarioAutoriza, _oComando.Connection)
 
                             End If

@@ -77,7 +77,7 @@ Partial Public Class FormPosicao
                                 ' The printer is queried only when the serial number from the file
                                 ' is accepted.
                                 If Verificaserie(_strTerminal.sNroSerie) Then
-                                    bRet = Fiscal.VerificaImpressora(_strTerminal.sTipo)
+                                    bRet = ImpressoraFiscal.Fiscal.VerificaImpressora(_strTerminal.sTipo)
                                 End If
 
                                 ' sMsg takes whatever the printer checks left in _sbErro, even
@@ -319,7 +319,7 @@ Partial Public Class FormPosicao
         Dim oDataSet As DataSet = New DataSet
 
         Try
-            If VerificaPerfil(drEmpresa("UF").ToString.ToUpper, 1) Then
+            If GeraPaf.ClassFuncoes.VerificaPerfil(drEmpresa("UF").ToString.ToUpper, 1) Then
                 ' "R" reads the setting into sTxt. The same call with "W" below writes it back.
                 Configuracao(Me, "PAF", "MANUTENCAO", sTxt, ProPublicas.ConfiguracaoEnum.loja, "99", ProPublicas.sCodLoja, TipoConexao.sevenPdv, "R")
 

@@ -80,8 +80,8 @@ Partial Public Class FormPosicao
 
                     ' Right keeps at most the last 6 characters before left-padding with zeros.
                     ' For example, "1234567" becomes "234567" and "89" becomes "000089".
-                    tbEcf.sCOO_INICIAL = objSTR.PadL(Right(tbEcf.sCOO_INICIAL.Trim, 6), 6, "0"c)
-                    tbEcf.sCOO_FINAL = objSTR.PadL(Right(tbEcf.sCOO_FINAL.Trim, 6), 6, "0"c)
+                    tbEcf.sCOO_INICIAL = objSTR.PadL(Strings.Right(tbEcf.sCOO_INICIAL.Trim, 6), 6, "0"c)
+                    tbEcf.sCOO_FINAL = objSTR.PadL(Strings.Right(tbEcf.sCOO_FINAL.Trim, 6), 6, "0"c)
 
                     tbEcf.sCCF_INICIAL = .Item("CCF_INICIAL").ToString.Trim
                     tbEcf.sCCF_FINAL = .Item("CCF_FINAL").ToString.Trim
@@ -376,7 +376,7 @@ Partial Public Class FormPosicao
                 ' The drawer opens before the withdrawal is printed, whatever Sangria then
                 ' returns.
                 ImpressoraFiscal.Fiscal.AbrirGaveta(stipoImp, "")
-                bRetorno = Sangria(stipoImp, _drCaixa("COD_TERMINAL").ToString, sValor, bSaida, DadosFiscais, sErro, sMsg)
+                bRetorno = ImpressoraFiscal.Fiscal.Sangria(stipoImp, _drCaixa("COD_TERMINAL").ToString, sValor, bSaida, DadosFiscais, sErro, sMsg)
 
                 ' The record is written whenever a COO came back, even if Sangria returned False.
                 ' sValor must convert to Decimal, or the exception reaches the catch and False is
@@ -415,7 +415,7 @@ Partial Public Class FormPosicao
         Try
             bRetorno = True
             del_oComando.Connection = GenericCommand.GenericConnection
-            del_oComando.CommandText = ComandoClass.ECF(sCodLoja, sDtFatat)
+            del_oComando.CommandText = GeraPaf.ClassComando.ECF(sCodLoja, sDtFatat)
             If oAux.GenericReadSql(dtAux, del_oComando, "ECF", Nothing, True) Then
                 If dtAux.Rows.Count > 0 Then
                     bRetorno = dtAux.Rows.Count = 1

@@ -168,7 +168,7 @@ Partial Public Class FormPosicao
                 AbrirGaveta(Me, objImpresoraSat)
             End If
 
-            bOK = Sangria(Me, objImpresoraSat, sTexto)
+            bOK = ClassSAT.SAT.Sangria(Me, objImpresoraSat, sTexto)
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro ImpSangriaSAT", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -361,7 +361,7 @@ Partial Public Class FormPosicaoPix
                 ' returns.
                 AbrirGaveta(stipoImp, "")
 
-                bRetorno = Sangria(stipoImp, _drCaixa("COD_TERMINAL").ToString, sValor, bSaida, strCupom, sErro, sMeio)
+                bRetorno = ImpressoraFiscal.Fiscal.Sangria(stipoImp, _drCaixa("COD_TERMINAL").ToString, sValor, bSaida, strCupom, sErro, sMeio)
 
                 ' The receipt is recorded whenever a COO came back, even if Sangria returned
                 ' False. Convert.ToDecimal uses the current culture.
@@ -400,7 +400,7 @@ Partial Public Class FormPosicaoPix
         Try
             bRetorno = True
             oComando.Connection = GenericCommand.GenericConnection
-            oComando.CommandText = CStr(ComandoClass.ECF(sCodLoja, sDtFatat))
+            oComando.CommandText = CStr(GeraPaf.ClassComando.ECF(sCodLoja, sDtFatat))
 
             If oAdo.GenericReadSql(dt, oComando, "ECF", Nothing, True) AndAlso dt.Rows.Count > 0 Then
                 bRetorno = (dt.Rows.Count = 1)

@@ -485,10 +485,10 @@ Public Class FormSangriaFornecedor
             ' Entries return True and leave _bVda as it is.
             If rbSaida.Checked = True Then
                 If EspecieComboBox.SelectedIndex = SEl.Cartao Then
-                    Cartao._iTipo = MovimentoClass.TipoMov.Saida_Cartao
+                    Cartao._iTipo = MeioPagamento.Cartao
                     bMostra = Not _bVda
                 ElseIf EspecieComboBox.SelectedIndex = SEl.Cartao_TEF Then
-                    Cartao._iTipo = MovimentoClass.TipoMov.Saida_Cartao_TEF
+                    Cartao._iTipo = MeioPagamento.TEF
                     bMostra = Not _bVda
                 Else
                     ' Any other species forgets an earlier card selection.
@@ -711,9 +711,9 @@ PlanoContaComboBox.KeyDown, rbEntrada.KeyDown, EspecieComboBox.KeyDown
                                 ' 2 is SEl.Cartao, and every other card species here is Cartão
                                 ' TEF.
                                 If EspecieComboBox.SelectedIndex = 2 Then
-                                    Cartao._iTipo = MovimentoClass.TipoMov.Saida_Cartao
+                                    Cartao._iTipo = MeioPagamento.Cartao
                                 Else
-                                    Cartao._iTipo = MovimentoClass.TipoMov.Saida_Cartao_TEF
+                                    Cartao._iTipo = MeioPagamento.TEF
                                 End If
                                 Cartao.ShowDialog(Me)
                                 If Cartao._bF9 = False Then

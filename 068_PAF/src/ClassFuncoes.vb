@@ -194,6 +194,10 @@ Public Class ClassFuncoes
         Throw New Exception("Função Não Desenvolvida !")
     End Function
 
+    Public Shared Function VerificaPerfil(ByVal sUf As String, ByVal iPerfil As Integer) As Boolean
+        Throw New Exception("Função Não Desenvolvida !")
+    End Function
+
     Public Shared Function RegistroPaf(ByVal oTela As IWin32Window, ByVal sTipo As String, ByVal sCodLoja As String, ByVal sTerminal As String, ByVal sDtInicio As String, ByVal sDtFinal As String,
                                        ByVal sCodProd As String, ByVal sDataAtual As String, ByVal bEstoque As Boolean, ByVal bAssina As Boolean, ByVal bArquivo As Boolean) As Boolean
         Throw New Exception("Função Não Desenvolvida !")

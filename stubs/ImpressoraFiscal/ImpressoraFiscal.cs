@@ -4,13 +4,16 @@
 // 004's point of sale call. No printer is attached here: every reading, printing or file
 // request fails, leaving the reason in _sbErro, which the callers show through their own paths;
 // the NFC-e framework is not activated, so the callers take their own NFC-e path.
+// Fiscal is the library's module: its members are reached by name wherever ImpressoraFiscal is imported.
 using System.ComponentModel;
+using System.Data;
 using System.Text;
 using System.Windows.Forms;
 using System.Xml.Serialization;
 
 namespace ImpressoraFiscal
 {
+    [Microsoft.VisualBasic.CompilerServices.StandardModule]
     public static class Fiscal
     {
         public static StringBuilder _sbErro = new StringBuilder();
@@ -157,6 +160,36 @@ namespace ImpressoraFiscal
         public static bool PagamentoCupom(string sTipo, System.Collections.Generic.List<Pagamento> lsPagamentos, bool bAdicional, string sTerminal) { return SemEcf(); }
         public static bool EncerrarCupom(string sTipo, EncerraCupom oEncerra, ref string sMsg, string sTerminal, bool bAdicional) { SemEcf(); sMsg = _sbErro.ToString(); return false; }
         public static bool CancelaCupom(string sTipo, string sTerminal, ref string sMsg, ref DadosCupom oCupom, string sRet = "") { SemEcf(); sMsg = _sbErro.ToString(); return false; }
+        public static bool ReducaoZ(string sTipo, string sData, string sHora, string sTerminal) { return SemEcf(); }
+        public static bool DadosReducaoZ(string sTipo, ref DataTable dtDadosEcf, ref DataTable dtEcf, string sTerminal) { return SemEcf(); }
+        public static bool DadosAntesReducaoZ(string sTipo, ref DataTable dtEcf) { return SemEcf(); }
+        public static bool ValidaNumerodeSerie(string sTipo, string sTerminal, string sNroSerie) { return SemEcf(); }
+        public static bool GravarTagInfoIni_SN(string sTipo, string sTag, string sChave) { return SemEcf(); }
+        /// <summary>Reads the printer's tax rates: with no printer there are none to read.</summary>
+        public static void VerificaImposto() { SemEcf(); }
+        public static bool Sangria(string sTipo, string sTerminal, string sValor, bool bSaida, ref DadosCupom oCupom, ref string sErro, string sMeio) { SemEcf(); sErro = _sbErro.ToString(); return false; }
+
+        /// <summary>True when a counter the printer gave is missing: null, blank or not above zero.</summary>
+        public static bool NullOrEmptyOrPositiveVal(string sValor)
+        {
+            decimal d;
+            return string.IsNullOrWhiteSpace(sValor) || !decimal.TryParse(sValor.Trim(), out d) || d <= 0;
+        }
+
+        /// <summary>Carries the counters read before the Z reduction into the row read after it, where that row has none.</summary>
+        public static void TransfereDadosAntesdaZ(DataTable dtAntes, DataTable dtEcf)
+        {
+            DataRow drAntes = dtAntes.Rows[0], drEcf = dtEcf.Rows[0];
+            foreach (DataColumn oColuna in dtAntes.Columns)
+                if (dtEcf.Columns.Contains(oColuna.ColumnName) && NullOrEmptyOrPositiveVal(drEcf[oColuna.ColumnName].ToString()))
+                    drEcf[oColuna.ColumnName] = drAntes[oColuna];
+        }
+
+        /// <summary>Appends the lines of sbLog to the terminal's ECF log in the working folder.</summary>
+        public static void GravaLog(string sTipo, StringBuilder sbLog, string sTerminal)
+        {
+            System.IO.File.AppendAllText("ECF" + sTerminal + ".LOG", System.DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + " [" + sTipo + "] " + sbLog + System.Environment.NewLine);
+        }
     }
 
     /// <summary>The NFC-e printer: no printer here, every call fails with its reason in sMsg.</summary>
