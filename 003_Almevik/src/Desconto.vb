@@ -16,6 +16,18 @@ Public Class Desconto
         SobreTodos = 1
         SobreItensMenores = 2
         SobreZeros = 3
+        ' The sale screens (004) name the types otherwise. With no setting they fall back to
+        ' 1, as FormCheckOut does; the larger discount without summing is SobreItensMenores.
+        PorDepartamento = SobreTodos
+        Preco_Base = SobreTodos
+        DescontoMaiorNaoSomaValores = SobreItensMenores
+        ' Codes TB_TIPO_DESCONTO does not hold (the registers write 1 to 3 only).
+        QUANTIDADE = 4
+        Valor = 5
+        Misto = 6
+        FixoBruto = 7
+        Promocional = 8
+        Promo_Pesquisa = 9
     End Enum
 
     ''' <summary>

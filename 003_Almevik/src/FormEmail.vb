@@ -4,6 +4,14 @@
 ''' </summary>
 Public Class FormEmail
 
+    ' False where a standard message is set (the sale's e-mail, 004): the text box stays hidden.
+    Public _bMsg As Boolean = True
+
+    Private Sub FormEmail_Load(sender As Object, e As EventArgs) Handles Me.Load
+        MsgLabel.Visible = _bMsg
+        MsgTextBox.Visible = _bMsg
+    End Sub
+
     Private Sub F12Button_Click(sender As Object, e As EventArgs) Handles F12Button.Click
         Close()
     End Sub

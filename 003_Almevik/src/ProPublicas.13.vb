@@ -822,6 +822,8 @@ Sai:
         Dim sEstAte As String
         Dim sDtNovo As String
         Dim bFiltraStatus As Boolean
+        ' The empty selection, with no filter, that the till's product searches use (004).
+        Public Shared ReadOnly PadraoTerminal As PadraoSelecao
 
     End Structure
 
@@ -909,6 +911,14 @@ Sai:
         Atualiza = 1
         Grava = 2
         Verifica = 3
+        ' The same three under the names the sale screen (004) gives them: releasing the
+        ' user's module clears it, locking or marking it in use records it.
+        Libera = Atualiza
+        Uso_Libera = Atualiza
+        FECHAMENTO = Atualiza
+        Fechamento_Tela = Atualiza
+        Bloqueia = Grava
+        Usando = Grava
     End Enum
 
 End Class

@@ -229,7 +229,7 @@ Partial Public Class ProPublicas
     End Sub
 
     Public Shared Function DadosUso(oConexao As Object, iTipo As Uso, ByVal sUsuario As String, ByVal sIdModulo As String,
-                             ByVal sLoja As String, iConexao As Auxiliares.Auxiliar.TipoConexao) As Boolean
+                             ByVal sLoja As String, Optional iConexao As Auxiliares.Auxiliar.TipoConexao = Auxiliares.Auxiliar.TipoConexao.Local) As Boolean
         Dim objGeneric As New Conexao.ADOSeven.GenericSql
         Dim objGenCommand As New Conexao.GenericCommand
         Dim dTable As New DataTable

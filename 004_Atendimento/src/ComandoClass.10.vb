@@ -87,7 +87,7 @@ Partial Public Class ComandoClass
         Return sSql
     End Function
 
-    Public Shared Function SelectVenda(ByVal sCodLoja As String, bNotEcf As Boolean, ByVal sNroVenda As String, ByVal bData As String, Optional ByVal sDtaHraVenda As String = "") As String
+    Public Shared Function SelectVenda(ByVal sCodLoja As String, bNotEcf As Boolean, ByVal sNroVenda As String, Optional ByVal bData As String = "True", Optional ByVal sDtaHraVenda As String = "") As String
         Dim sSql As String
 
         Try

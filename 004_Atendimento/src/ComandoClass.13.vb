@@ -303,7 +303,7 @@ Partial Public Class ComandoClass
             ByVal bF3 As Boolean,
             ByVal sPbm As String,
             ByVal bPbm As Boolean,
-            ByVal bAberto As Boolean) As String
+            Optional ByVal bAberto As Boolean = True) As String
 
         Try
             PesquisaOrcamento = " SELECT " + vbCrLf

@@ -9,7 +9,7 @@ Imports Integracao.Entidades
 
 Partial Public Class ComandoClass
 
-    Public Shared Function SelectItensOrc(ByVal sCodLoja As String, ByVal sOrcamento As String, ByVal sDtOrcamento As String, ByVal sUFDest As String, ByVal bTroca As Boolean) As String
+    Public Shared Function SelectItensOrc(ByVal sCodLoja As String, ByVal sOrcamento As String, ByVal sDtOrcamento As String, ByVal sUFDest As String, Optional ByVal bTroca As Boolean = False) As String
         Dim sSql As String
 
         Try

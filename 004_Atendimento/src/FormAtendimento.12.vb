@@ -175,13 +175,13 @@ Partial Public Class FormAtendimento
                     oCmd2seven.CommandText = SelectCliente(.Item("COD_CLIENTE").trim)
                     If _oAdo.GenericReadSql(dtOrcament, oCmd2seven, "TB_CLIENTE") AndAlso dtOrcament.Rows.Count > 0 Then
 
-                        Cliente.oCliDataRow = dtOrcament.Rows(0)
+                        publica.oCliDataRow = dtOrcament.Rows(0)
                         DadosCliente()
 
                         If .Item("COD_CONSUMIDOR").ToString.Trim <> String.Empty Then
                             oCmd2seven.CommandText = SelectDependente(.Item("COD_CLIENTE").trim, .Item("COD_CONSUMIDOR").trim)
                             If _oAdo.GenericReadSql(dtPrincipal, oCmd2seven, "TB_CONSUMIDOR_PRINC") AndAlso dtPrincipal.Rows.Count > 0 Then
-                                Cliente.oDepDataRow = dtPrincipal.Rows(0)
+                                publica.oDepDataRow = dtPrincipal.Rows(0)
                             End If
                         End If
 

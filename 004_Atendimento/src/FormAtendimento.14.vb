@@ -128,7 +128,7 @@ Partial Public Class FormAtendimento
                         If _drVendedor.Item("FLG_CONTROLADOS_SEM_RECEITA").ToString.Trim <> "S" Then
                             ' strMsg is reused here for the PSICO/CONTROLE setting; the promotion
                             ' code it held was already passed to PromocaoProduto.
-                            ConfiguracaoSistema(Me, "PSICO", "CONTROLE", strMsg)
+                            ProPublicas.Configuracao(Me, "PSICO", "CONTROLE", strMsg)
                             If strMsg.ToUpper.Trim <> "N" Then
                                 If _bReceitaIde Then
                                     ' The most recent prescription row is used. An empty

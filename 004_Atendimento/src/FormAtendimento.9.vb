@@ -123,7 +123,7 @@ Partial Public Class FormAtendimento
             If Not (x_form._strInfo.drTerminal Is Nothing) Then
                 ' The first terminal row is used only when the dialog returns at least one;
                 ' otherwise _drTerminal keeps its previous value.
-                If x_form._strInfo.drTerminal.Count > 0 Then _drTerminal = x_form._strInfo.drTerminal.Item(0)
+                If x_form._strInfo.drTerminal.Count > 0 Then _drTerminal = x_form._strInfo.drTerminal(0)
             End If
 
             strLocal = "ATIVA BOTÃO"

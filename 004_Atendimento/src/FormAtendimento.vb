@@ -143,6 +143,15 @@ Partial Public Class FormAtendimento
     Dim _dTroco As Decimal
 
     Dim _EnumTipoDesconto As Almevik.Desconto.TipoDesconto
+    ' The item grid's columns (FuncoesClass.Desenhar) under the names the quote's closing reads.
+    Private Const FaturarReceita As Integer = 7
+    Private Const VlrVenda As Integer = Almevik.ProProdutos.TabOrcamento.Venda
+    Private Const Quanti As Integer = Almevik.ProProdutos.TabOrcamento.Qtd
+    Private Const ValorColumn As Integer = Almevik.ProProdutos.TabOrcamento.VlrTotal
+    Private Const PerDesc As Integer = Almevik.ProProdutos.TabOrcamento.PerDescT
+    Private Const ColVlrAcresc As String = "VLR_ACRESCIMO"
+    Private Const ColVlrFrete As String = "VLR_FRETE"
+    Private Const ColVlrSeguro As String = "VLR_SEGURO"
     Dim _strPbmAut As New PBM.ClassPBM.ConfirmacaoAutorizacao
     Dim _frmPag As New FormPagamentoPix
     Dim _oLogin As New Conexao.FormLogSql

@@ -300,7 +300,7 @@ Partial Public Class FormCheckOut
                                 dVlrUnitario = Convert.ToDecimal(.Cells(12).Value)
                                 dQuantidade = Convert.ToDecimal(.Cells(14).Value)
 
-                                dVlrUnitario = Arredondar("V", dVlrUnitario, dQuantidade, "", "S")
+                                dVlrUnitario = ProPublicas.Arredondar("V", dVlrUnitario, dQuantidade, "", "S")
 
                                 dVlrSubTotal = objAUX.FormatDec(CStr(dVlrUnitario - Convert.ToDecimal(.Cells(21).Value)), iCasasVlr, drEmpresa("FLG_ARREDONDAMENTO").ToString.ToUpper = "S")
 

@@ -79,7 +79,7 @@ Partial Public Class FormCheckOut : Inherits System.Windows.Forms.Form
                 ' True when a delivery address already existed before the delivery screen runs.
                 _bAcres = Not (_strEntrega.sDSC_ENDERECO Is Nothing OrElse _strEntrega.sDSC_ENDERECO.ToString.Trim = String.Empty)
 
-                Entrega(Me, _strOrcamento, _strEntrega, _bAltEntrega, _sOnline, _bTela, _bRemFoco, _oComandoLocal, True)
+                FuncoesClass.Entrega(Me, _strOrcamento, _strEntrega, _bAltEntrega, _sOnline, _bTela, _bRemFoco, _oComandoLocal, True)
 
                 ' The surcharge dialog gets authorization from delivery entry only when the
                 ' address was not already set beforehand.

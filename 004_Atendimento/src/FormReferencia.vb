@@ -68,7 +68,7 @@ Public Class FormReferencia
 
         Try
             ' If the connection fails, the form stays open so F9 can still skip.
-            If VerDadosInicial(Me, objServer, _oComando.Connection, sCodLoja:=sCodLoja, bControle:=True, bFechar:=False) = False Then
+            If VerDadosInicial(Me, objServer, _oComando.Connection, sCodLoja:=sCodLoja) = False Then
                 MessageBox.Show(Me, "Não Foi Possível Conectar ao Banco Local!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
                 VendaTextBox.Select()

@@ -651,6 +651,13 @@ Partial Public Class FuncoesClass
                     .Columns("VALOR_ICMS_SUBSTITUTO").SortMode = DataGridViewColumnSortMode.NotSortable
                     .Columns("VALOR_ICMS_SUBSTITUTO").ValueType = GetType(String)
 
+                    ' The item's surcharge, freight and insurance, which the quote's closing
+                    ' (FormAtendimento) adds to the table price; no item row fills them.
+                    For Each sColuna As String In {"VLR_ACRESCIMO", "VLR_FRETE", "VLR_SEGURO"}
+                        .Columns.Add(sColuna, sColuna)
+                        .Columns(sColuna).Visible = False
+                    Next
+
                     ' The grid color is set only on the first build, together with the columns.
                     ' Later calls do not reapply it.
                     .GridColor = Color.White

@@ -342,7 +342,7 @@ Partial Public Class FuncoesClass
     ''' Returns True only when the user exists for the store and this module. drVendedor is assigned
     ''' only then, and is left as it was when no row is found.
     ''' </summary>
-    Public Shared Function Vendedor(ByRef sCodUsuario As String, oComando As Conexao.GenericCommand, ByRef drVendedor As DataRow, bCheck As Boolean, Optional ByRef bF7 As Boolean = False) As Boolean
+    Public Shared Function Vendedor(ByRef sCodUsuario As String, oComando As Conexao.GenericCommand, ByRef drVendedor As DataRow, Optional bCheck As Boolean = False, Optional ByRef bF7 As Boolean = False) As Boolean
 
         Dim dtVendedor As New DataTable
         Try
@@ -381,7 +381,7 @@ Partial Public Class FuncoesClass
     ''' Once bAutori is True, every later call returns True without asking, so one authorization
     ''' covers the rest of the caller's flow.
     ''' </summary>
-    Public Shared Function VerificaEstoque(ByVal dQtd As Decimal, ByVal sUser As String, ByVal sNroVenda As String, drProd As DataRow, oComando As Conexao.GenericCommand, bCheck As Boolean, bSemEstPsico As Boolean, ByRef bAutori As Boolean) As Boolean
+    Public Shared Function VerificaEstoque(ByVal dQtd As Decimal, ByVal sUser As String, ByVal sNroVenda As String, drProd As DataRow, oComando As Conexao.GenericCommand, Optional bCheck As Boolean = False, Optional bSemEstPsico As Boolean = False, Optional ByRef bAutori As Boolean = False) As Boolean
         Try
             VerificaEstoque = False
 

@@ -61,7 +61,7 @@ Partial Public Class FuncoesClass
                     sSts = strOrcamento.sSTS_ORCAMENTO
                 ElseIf strOrcamento.sSTS_ORCAMENTO = "Q" Then
                     ' This runs with the parameters above, so the sale is matched by quote number,
-                    ' date, store and comanda.
+                    ' date and store; the comanda is only the update's.
                     Comando.CommandText = ComandoClass.VerificaVenda()
                     ' A failed read counts the same as no sale, so a "Q" quote then goes back to
                     ' "V".

@@ -495,6 +495,7 @@ Public Class Auxiliar
         ENT_PALM = 21
         Rede = 22
         Prospeccao = 23
+        FIDELIZADO = 24
     End Enum
 
     ''' <summary>
@@ -598,6 +599,11 @@ Public Class Auxiliar
     ''' <summary>The point of sale's module in TB_ACESSOS, as the e-commerce part checks a default salesman.</summary>
     Public Enum ATENDIMENTO
         ID_MODULO
+        ' The sale screens' modules of TB_MODULOS_IXROVEL (004): attendance, changing the
+        ' salesperson (F7) and selling without stock.
+        PdvNovoApoVenda = 560
+        VendaF7 = 563
+        ProdutoNaoemUso = 354
     End Enum
 
     ''' <summary>The JSON text as a DataSet read from DesmontaJson's XML: each member of the top object is a table of that name (an array gives one row per item).</summary>

@@ -6,9 +6,15 @@ Imports System.IO
 ''' </summary>
 Public Class LogSistema
 
-    ''' <summary>Appends sTexto to the day's log; a log that cannot be written is let go.</summary>
+    ''' <summary>The terminal, cashier, sale, quote and card the entries belong to (set by 004's checkout).</summary>
+    Public Terminal, Caixa, NroVenda, NroOrcamento, Comanda As String
+
+    ''' <summary>Appends sTexto to the day's log, after those of the identifiers that are set; a log that cannot be written is let go.</summary>
     Public Sub LogSimples(ByVal sTexto As String)
         Try
+            For Each sIdent As String In {Comanda, NroOrcamento, NroVenda, Caixa, Terminal}
+                If Not String.IsNullOrEmpty(sIdent) Then sTexto = sIdent & " " & sTexto
+            Next
             Dim sPasta As String = Path.Combine(CurDir(), "Log")
             Directory.CreateDirectory(sPasta)
             File.AppendAllText(Path.Combine(sPasta, Date.Now.ToString("yyyyMMdd") & ".log"),

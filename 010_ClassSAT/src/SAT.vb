@@ -26,6 +26,8 @@ Public Class SAT
         TextoSangria
         TextoLivre
         AcionarGaveta
+        ' The checkout (004) names the sale's sending so.
+        GerarVenda = EnviarDadosVenda
     End Enum
 
     Public Enum TipoSatOutras

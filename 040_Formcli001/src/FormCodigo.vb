@@ -2,6 +2,17 @@ Public Class FormCodigo
 
     Public _sCodigo As String = String.Empty
     Private _bFecha As Boolean = False
+    ' The kind of code the caller asks for (004's prescription screen sets "F").
+    Public _sTipo As String = String.Empty
+
+    ''' <summary>
+    ''' Whether Escape or F9 closed the dialog, under the name 004's screens read.
+    ''' </summary>
+    Public ReadOnly Property _bClose As Boolean
+        Get
+            Return _bFecha
+        End Get
+    End Property
 
     ''' <summary>
     ''' Enter keeps the typed text and tries to close; Escape and F9 set _bFecha so the dialog can

@@ -22,7 +22,7 @@ Partial Public Class FormCli010
     Private _oMsg As New Auxiliares.FrmShowAlert
     Private _frmMilhas As New FormPremio
     Dim oPub As New publica
-    Dim _bNota As Boolean = False 'apenas avisar que a nota está sendo aberta
+    Public _bNota As Boolean = False 'apenas avisar que a nota está sendo aberta
     Public _bSair As Boolean = False
     Dim sIniOnline As String = "S"
     Dim sSaldo As New String(String.Empty)

@@ -114,6 +114,11 @@ Public Class ClassPBM
         Public strItemPopular As FPopular.MedicamentoF       'FP
         Public strItemVidaLink As VidaLink.Medicamento4      'Vida Link
         Public strItemPrevSaude As PrevSaude.MedicamentoE
+
+        ''' <summary>Whether oItem is this product: the match strItem.FindIndex takes (004's checkout).</summary>
+        Public Function FindIndex(oItem As Medicamento) As Boolean
+            Return oItem.sCodPrd = sCodPrd
+        End Function
     End Structure
 
     ''' <summary>

@@ -29,6 +29,11 @@ namespace PDVVUF
             return "";
         }
 
-        public string GetRetorno(eFuncao funcao, string uf, string parametro) => Executar(funcao, uf, parametro);
+        public string GetRetorno(eFuncao funcao, string uf, string parametro) { ultimaUf = uf; return Executar(funcao, uf, parametro); }
+
+        private string ultimaUf = "";
+
+        // The state's note message (fUF) of the last state asked, which the point of sale shows once its terminal passes.
+        public string MensagemObrigatoria => Executar(eFuncao.fUF, ultimaUf, "");
     }
 }
