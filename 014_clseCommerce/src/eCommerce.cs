@@ -106,6 +106,7 @@ namespace clseCommerce
             switch (eCommerce)
             {
                 case Publicas.enumeCommerce.NAPP: clsNAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.VTEX: clsVTEX.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
             }
             return iIndex;
         }
@@ -119,6 +120,7 @@ namespace clseCommerce
             switch (eCommerce)
             {
                 case Publicas.enumeCommerce.NAPP: clsNAPP.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.VTEX: clsVTEX.DefaultDadosConfiguracao(Ativos[iIndex]); break;
             }
             return iIndex;
         }
@@ -139,6 +141,7 @@ namespace clseCommerce
             switch (eCommerce)
             {
                 case Publicas.enumeCommerce.NAPP: emTipo = typeof(clsNAPP.enumNAPP_ADM); break;
+                case Publicas.enumeCommerce.VTEX: emTipo = typeof(clsVTEX.enumVTEX_ADM); break;
                 default: emTipo = null; break;
             }
             return emTipo != null;
@@ -155,13 +158,22 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.NAPP:
                     new clsNAPP { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsNAPP.enumNAPP_ADM.RastreioEntrega, Ativos[iIndex]);
                     break;
+                case Publicas.enumeCommerce.VTEX:
+                    new clsVTEX { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsVTEX.enumVTEX_ADM.Correios, Ativos[iIndex]);
+                    break;
             }
         }
 
         /// <summary>The platform's carriers, for the carriers' settings screen.</summary>
         public List<DadosTransportador> GetTransportador(Publicas.enumeCommerce eCommerce)
         {
-            return new List<DadosTransportador>();
+            int iIndex = IndiceAtivo(eCommerce);
+            List<DadosTransportador> lsRetorno = null;
+            switch (iIndex < 0 ? Publicas.enumeCommerce.eNaoInformado : eCommerce)
+            {
+                case Publicas.enumeCommerce.VTEX: lsRetorno = new clsVTEX { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.GetTransportador(); break;
+            }
+            return lsRetorno ?? new List<DadosTransportador>();
         }
 
         /// <summary>
@@ -215,6 +227,10 @@ namespace clseCommerce
                     case Publicas.enumeCommerce.NAPP:
                         clsNAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
                         new clsNAPP { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.VTEX:
+                        clsVTEX.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsVTEX { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
                         break;
                 }
             }
@@ -373,7 +389,7 @@ namespace clseCommerce
             public class DadosProdutosMD5
             {
                 public string EAN;
-                public string MD;
+                public string MD5;
                 public string Status;
 
                 public DadosProdutosMD5()
@@ -383,7 +399,7 @@ namespace clseCommerce
                 public DadosProdutosMD5(string sEAN, string sMD, string sStatus)
                 {
                     EAN = sEAN;
-                    MD = sMD;
+                    MD5 = sMD;
                     Status = sStatus;
                 }
             }

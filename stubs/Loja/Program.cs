@@ -1,6 +1,6 @@
-// Stand-in for the NAPP marketplace API whose orders 014 (clsNAPP, through the eCommerce facade)
-// downloads, for this project's tests and runs. It is no marketplace: it takes no payment and
-// holds only the orders put in its data folder. It listens on 127.0.0.1 (port from the command
+// Stand-in for the shop platforms' APIs whose orders 014 (clsNAPP, clsVTEX, ... through the eCommerce
+// facade) downloads and to which it sends stock, for this project's tests and runs. It is no
+// marketplace: it takes no payment and holds only the orders and products put in its data folder. It listens on 127.0.0.1 (port from the command
 // line, default 8790); the store's NAPP/URL setting points the program at http://127.0.0.1:<port>/v2/.
 //   dotnet Loja.dll [port] [data folder] [token]
 // Each <order id>.json in the data folder is an order as the order detail gives it (code, date,
@@ -11,12 +11,29 @@
 // - GET  .../orders/<order id>   : the order file (404 when there is none).
 // - PUT  .../orders/feed/commit  : body [{"id": event}, ...]; those events leave the feed (204);
 //   an unknown event answers 400 and commits nothing.
+// VTEX, under /vtex/ (the store's VTEX/URL setting is http://127.0.0.1:<port>/vtex/api/): the data
+// folder's vtex/<orderId>.json files are orders as the order detail gives them (orderId, sequence,
+// status, creationDate, value, totals, items, clientProfileData, shippingData), and vtex/catalogo.json
+// is the catalog, [{"RefId": code, "Id": product id, "SkuId": sku id}, ...]. Every request must carry
+// the header x-vtex-api-appToken with the token, else it answers 401.
+// - GET  .../oms/pvt/orders?f_status=S&page=P : the orders whose status is S, 15 a page, as
+//   {list: [{orderId, status, affiliateId}], paging: {total, pages, currentPage}}.
+// - GET  .../oms/pvt/orders/<orderId>          : the order, with its current status (404 when none).
+// - POST .../oms/pvt/orders/<orderId>/start-handling : a ready-for-handling order becomes
+//   handling ("true"); any other status answers 409.
+// - GET  .../catalog_system/pvt/products/productgetbyrefid/<code> : {Id, RefId}; "null" when none.
+// - GET  .../catalog_system/pvt/sku/stockkeepingunitByProductId/<id> : [{Id, ProductId}].
+// - PUT  .../logistics/pvt/inventory/skus/<sku>/warehouses/<warehouse> : body {quantity, ...};
+//   the SKU's stock in that warehouse ("true"); an unknown SKU answers 404.
+// - GET  .../logistics/pvt/inventory/skus/<sku> : {skuId, balance: [{warehouseId, totalQuantity}]}.
 // Anything else answers 404.
 using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Net;
+using System.Net.Sockets;
+using System.Threading;
 using System.Text;
 using System.Text.Json;
 using System.Text.Json.Nodes;
@@ -36,33 +53,51 @@ namespace LojaStandIn
             Pasta = args.Length > 1 ? args[1] : Path.Combine(AppContext.BaseDirectory, "data");
             Token = args.Length > 2 ? args[2] : "token";
             Directory.CreateDirectory(Pasta);
-            var listener = new HttpListener();
-            listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
+            // A plain HTTP/1.1 server: the program's POSTs without a body carry no Content-Length.
+            var listener = new TcpListener(IPAddress.Loopback, port);
             listener.Start();
-            Console.WriteLine("NAPP stand-in listening on 127.0.0.1:" + port);
+            Console.WriteLine("Shop stand-in listening on 127.0.0.1:" + port);
             while (true)
             {
-                var ctx = listener.GetContext();
-                int status;
-                string resposta;
-                try { status = Atender(ctx.Request, out resposta); }
-                catch (Exception ex) { status = 500; resposta = Mensagem(ex.Message); }
-                byte[] corpo = Encoding.UTF8.GetBytes(resposta ?? "");
-                ctx.Response.StatusCode = status;
-                ctx.Response.ContentType = "application/json; charset=utf-8";
-                if (status != 204)
-                {
-                    ctx.Response.ContentLength64 = corpo.Length;
-                    ctx.Response.OutputStream.Write(corpo, 0, corpo.Length);
-                }
-                ctx.Response.Close();
+                TcpClient cliente = listener.AcceptTcpClient();
+                new Thread(() => Conversar(cliente)) { IsBackground = true }.Start();
             }
         }
 
-        static int Atender(HttpListenerRequest req, out string resposta)
+        /// <summary>Answers the connection's requests, one after the other, until the client closes it.</summary>
+        static void Conversar(TcpClient cliente)
+        {
+            using (cliente)
+            using (NetworkStream s = cliente.GetStream())
+                try
+                {
+                    Pedido req;
+                    while ((req = Pedido.Ler(s)) != null)
+                    {
+                        int status;
+                        string resposta;
+                        try { status = Atender(req, out resposta); }
+                        catch (Exception ex) { status = 500; resposta = Mensagem(ex.Message); }
+                        byte[] corpo = Encoding.UTF8.GetBytes(status == 204 ? "" : resposta ?? "");
+                        byte[] cab = Encoding.ASCII.GetBytes("HTTP/1.1 " + status + " " + ((HttpStatusCode)status) +
+                            "\r\nContent-Type: application/json; charset=utf-8\r\nContent-Length: " + corpo.Length + "\r\n\r\n");
+                        s.Write(cab, 0, cab.Length);
+                        s.Write(corpo, 0, corpo.Length);
+                        s.Flush();
+                    }
+                }
+                catch (IOException)
+                {
+                }
+        }
+
+        static int Atender(Pedido req, out string resposta)
         {
             resposta = null;
-            if (req.Headers["integration-token"] != Token)
+            if (req.Url.AbsolutePath.StartsWith("/vtex/"))
+                lock (Eventos)
+                    return Vtex.Atender(req, Pasta, Token, out resposta);
+            if (req["integration-token"] != Token)
             {
                 resposta = Mensagem("invalid integration-token");
                 return 401;
@@ -97,7 +132,7 @@ namespace LojaStandIn
                 }
                 if (req.HttpMethod == "PUT" && resto.Length == 2 && resto[0] == "feed" && resto[1] == "commit")
                 {
-                    string corpo = new StreamReader(req.InputStream, Encoding.UTF8).ReadToEnd();
+                    string corpo = req.Corpo;
                     var ids = JsonNode.Parse(corpo).AsArray().Select(n => (int)n["id"]).ToList();
                     int desconhecido = ids.FirstOrDefault(id => !Eventos.ContainsValue(id));
                     if (ids.Count == 0 || desconhecido != 0)
@@ -124,9 +159,53 @@ namespace LojaStandIn
             return 404;
         }
 
-        static string Mensagem(string texto)
+        internal static string Mensagem(string texto)
         {
             return new JsonObject { ["message"] = texto }.ToJsonString();
         }
+    }
+
+    /// <summary>A request as the handlers read it: method, URL, headers and body.</summary>
+    class Pedido
+    {
+        public string HttpMethod;
+        public Uri Url;
+        public System.Collections.Specialized.NameValueCollection QueryString;
+        public readonly Dictionary<string, string> Headers = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        public string Corpo = "";
+
+        /// <summary>The next request on the connection; null when the client closed it.</summary>
+        public static Pedido Ler(Stream s)
+        {
+            string linha = Linha(s);
+            if (string.IsNullOrEmpty(linha))
+                return null;
+            string[] partes = linha.Split(' ');
+            var req = new Pedido { HttpMethod = partes[0], Url = new Uri("http://127.0.0.1" + partes[1]) };
+            req.QueryString = System.Web.HttpUtility.ParseQueryString(req.Url.Query);
+            while (!string.IsNullOrEmpty(linha = Linha(s)))
+            {
+                int i = linha.IndexOf(':');
+                if (i > 0)
+                    req.Headers[linha.Substring(0, i).Trim()] = linha.Substring(i + 1).Trim();
+            }
+            int tamanho = req.Headers.TryGetValue("Content-Length", out string t) ? int.Parse(t) : 0;
+            byte[] dados = new byte[tamanho];
+            for (int lidos = 0, n; lidos < tamanho && (n = s.Read(dados, lidos, tamanho - lidos)) > 0; lidos += n) { }
+            req.Corpo = Encoding.UTF8.GetString(dados);
+            return req;
+        }
+
+        static string Linha(Stream s)
+        {
+            var sb = new StringBuilder();
+            int b;
+            while ((b = s.ReadByte()) >= 0 && b != '\n')
+                if (b != '\r')
+                    sb.Append((char)b);
+            return b < 0 && sb.Length == 0 ? null : sb.ToString();
+        }
+
+        public string this[string nome] => Headers.TryGetValue(nome, out string v) ? v : null;
     }
 }

@@ -1,6 +1,6 @@
 namespace clseCommerce.Classes
 {
-    /// <summary>The SQL texts with which the settings screen checks a platform's default contact type and salesman.</summary>
+    /// <summary>The SQL texts with which the settings screen checks a platform's default contact type and salesman, and the platforms read the products they send.</summary>
     class ClassComando
     {
         public static string SelectVerificaTipoContato()
@@ -18,6 +18,29 @@ namespace clseCommerce.Classes
                    "          WHERE COD_USUARIO_SISTEMA = @CODUSUARIOSISTEMA AND COD_LOJA = @CODLOJA AND ID_MODULO = @IDMODULO) AS MODULO \n" +
                    "   FROM TB_USUARIO_SISTEMA \n" +
                    "  WHERE COD_USUARIO_SISTEMA = @CODUSUARIOSISTEMA AND ST_REG = 'A' \n";
+        }
+
+        /// <summary>
+        /// The products of the e-commerce promotions (FLAG_ECOMMERCE 'S') active for @CODLOJA on the
+        /// billing date @DTFATAT, with the store's stock and prices: each product once, the promotion's
+        /// final price as VALOR_PROMOCAO.
+        /// </summary>
+        public static string SelectProdutosPromocao()
+        {
+            return " SELECT PE.COD_LOJA, PP.COD_PRODUTO, PB.DSC_PRODUTO, ISNULL(PB.DSC_TECNICO, PB.DSC_PRODUTO) AS DSC_TECNICO, PB.COD_UNIDADE, \n" +
+                   "        ISNULL(PE.QTA_ESTOQUE, 0) AS QTA_ESTOQUE, ISNULL(PE.VALOR_VENDA, 0) AS VALOR_VENDA, \n" +
+                   "        MIN(ISNULL(PP.VLR_FINAL, 0)) AS VALOR_PROMOCAO, ISNULL(PE.VALOR_PMU, 0) AS VALOR_PMU_UNIT, \n" +
+                   "        MIN(P.DTA_INIVAL) AS DTA_INIVAL, MAX(P.DTA_FIMVAL) AS DTA_FIMVAL \n" +
+                   "   FROM TB_PROMOCAO P \n" +
+                   "  INNER JOIN TB_PROMO_PRODUTO PP ON PP.COD_PROMOCAO = P.COD_PROMOCAO \n" +
+                   "   LEFT OUTER JOIN TB_PROMO_LOJA PL ON PL.COD_PROMOCAO = P.COD_PROMOCAO AND PL.COD_LOJA = @CODLOJA \n" +
+                   "  INNER JOIN TB_PRODUTO_BASICO PB ON PB.COD_PRODUTO = PP.COD_PRODUTO \n" +
+                   "  INNER JOIN TB_PRODUTO_ESTOQUE PE ON PE.COD_PRODUTO = PP.COD_PRODUTO AND PE.COD_LOJA = @CODLOJA \n" +
+                   "  WHERE ISNULL(P.FLAG_ECOMMERCE, 'N') = 'S' AND ISNULL(P.STATUS_PROMOCAO, '') = 'A' \n" +
+                   "    AND (PL.COD_LOJA IS NOT NULL OR P.FLAG_SHARE = 'M') AND ISNULL(PP.STATUS_PRODUTO, 'A') = 'A' \n" +
+                   "    AND (P.DTA_INIVAL <= @DTFATAT OR P.DTA_INIVAL IS NULL) AND (P.DTA_FIMVAL >= @DTFATAT OR P.DTA_FIMVAL IS NULL) \n" +
+                   "  GROUP BY PE.COD_LOJA, PP.COD_PRODUTO, PB.DSC_PRODUTO, PB.DSC_TECNICO, PB.COD_UNIDADE, PE.QTA_ESTOQUE, PE.VALOR_VENDA, PE.VALOR_PMU \n" +
+                   "  ORDER BY PP.COD_PRODUTO \n";
         }
     }
 }

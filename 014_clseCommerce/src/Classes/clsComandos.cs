@@ -1502,7 +1502,7 @@ namespace clseCommerce.Classes {
          return sSql;
       }
 
-      public static string SelectVendasCorreios(string sNro_Track, string sSts_track, string sIde_plp) {
+      public static string SelectVendasCorreios(string sNro_Track, string sSts_track, string sIde_plp = "") {
          string sSql = "";
          sSql +=
 "" +

@@ -186,7 +186,7 @@ namespace clseCommerce.Classes
 			return oBuilder.ConnectionString;
 		}
 
-		public static bool ConectarBancoDados(eCommerce oeComm, Auxiliar.TipoConexao tpConexao)
+		public static bool ConectarBancoDados(eCommerce oeComm, Auxiliar.TipoConexao tpConexao = Auxiliar.TipoConexao.Local)
 		{
 			Object oConn = null;
 			GenericCommand oComando = null;
@@ -518,7 +518,7 @@ namespace clseCommerce.Classes
 			return dtDados;
 		}
 
-		public static void DesconectarBancoDados(Auxiliar.TipoConexao tpConexao)
+		public static void DesconectarBancoDados(Auxiliar.TipoConexao tpConexao = Auxiliar.TipoConexao.Local)
 		{
 			try
 			{

@@ -2267,55 +2267,55 @@ namespace clseCommerce.Classes
                 var vxx = Publicas.EnumDescription(Publicas.enumeCommerce.VTEX);
                 var sTemp = "";
                 //URL
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "URL", ref oAtivos.URL, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "URL", ref oAtivos.URL, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 //Chave
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Chave", ref oAtivos.Chave, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Chave", ref oAtivos.Chave, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 //Token
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "TOKEN", ref oAtivos.Token, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "TOKEN", ref oAtivos.Token, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 //Usuario
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "AccountName", ref oAtivos.Usuario, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "AccountName", ref oAtivos.Usuario, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 //Vendedor Padrao
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Vendedor Padrao", ref oAtivos.VendedorPadrao, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Vendedor Padrao", ref oAtivos.VendedorPadrao, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 //BrandId (Marca)
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "BrandId Marca", ref oAtivos.BrandId_Marca, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "BrandId Marca", ref oAtivos.BrandId_Marca, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
 
                 //Cadastrar
                 sTemp = !oAtivos.Cadastrar ? "N" : "S";
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Cadastrar", ref sTemp, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Cadastrar", ref sTemp, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 oAtivos.Cadastrar = sTemp == "S";
 
                 //Preco
                 sTemp = !oAtivos.Preco ? "N" : "S";
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Preco", ref sTemp, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Preco", ref sTemp, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 oAtivos.Preco = sTemp == "S";
 
                 //Estoque
                 sTemp = !oAtivos.Estoque ? "N" : "S";
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Estoque", ref sTemp, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Estoque", ref sTemp, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 oAtivos.Estoque = sTemp == "S";
 
                 //Venda
                 sTemp = !oAtivos.Venda ? "N" : "S";
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Venda", ref sTemp, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Venda", ref sTemp, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 oAtivos.Venda = sTemp == "S";
 
 
                 //Correio
                 sTemp = !oAtivos.Correio ? "N" : "S";
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correio", ref sTemp, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correio", ref sTemp, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 oAtivos.Correio = sTemp == "S";
 
                 if (oAtivos.oDadosCorreio == null)
                     oAtivos.oDadosCorreio = new eCommerce.eCommerceAtivos.Correios();
 
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_URL", ref oAtivos.oDadosCorreio.URL, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_CartaoPostagem", ref oAtivos.oDadosCorreio.CartaoPostagem, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_CodigoAdministrativo", ref oAtivos.oDadosCorreio.CodigoAdministrativo, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_IdContrato", ref oAtivos.oDadosCorreio.IdContrato, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_Usuario", ref oAtivos.oDadosCorreio.Usuario, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_Senha", ref oAtivos.oDadosCorreio.Senha, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_NumeroDiretoria", ref oAtivos.oDadosCorreio.NumeroDiretoria, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
-                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_DimensoesEmbalagem", ref oAtivos.oDadosCorreio.DimensoesEmbalagem, VariaveisAmbiente: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sGravarLer: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_URL", ref oAtivos.oDadosCorreio.URL, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_CartaoPostagem", ref oAtivos.oDadosCorreio.CartaoPostagem, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_CodigoAdministrativo", ref oAtivos.oDadosCorreio.CodigoAdministrativo, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_IdContrato", ref oAtivos.oDadosCorreio.IdContrato, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_Usuario", ref oAtivos.oDadosCorreio.Usuario, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_Senha", ref oAtivos.oDadosCorreio.Senha, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_NumeroDiretoria", ref oAtivos.oDadosCorreio.NumeroDiretoria, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_DimensoesEmbalagem", ref oAtivos.oDadosCorreio.DimensoesEmbalagem, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
 
                 eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
                 eCommerce._sbLog.AppendLine(" \t\t\tURL       : " + oAtivos.URL);

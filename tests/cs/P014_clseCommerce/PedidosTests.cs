@@ -21,73 +21,22 @@ namespace Tests.P014
     /// store's active platforms from TB_ECOMMERCE_CONFIG and runs NAPP's download against the NAPP
     /// stand-in (stubs/Loja), whose orders each test writes into its data folder, into the database stand-in.
     /// </summary>
-    public class PedidosTests : IClassFixture<StandIn>, IDisposable
+    public class PedidosTests : Canal
     {
-        const string Token = "token-teste";
-        readonly StandIn oBanco;
-        readonly string sAnterior = Environment.CurrentDirectory;
-        readonly string sPasta = Path.Combine(Path.GetTempPath(), "ecommerce_" + Guid.NewGuid().ToString("N"));
-        readonly string sPedidos;
-        readonly int iPorta;
-        readonly Process oLoja;
-        readonly List<string> lMensagens = new List<string>();
-        readonly eCommerce oeCommerce;
-
-        public PedidosTests(StandIn oFixture)
+        public PedidosTests(StandIn oFixture) : base(oFixture, Publicas.enumeCommerce.NAPP)
         {
-            oBanco = oFixture;
-            Assert.True(oBanco.Estruturar());
-            sPedidos = Path.Combine(sPasta, "pedidos");
-            Directory.CreateDirectory(sPedidos);
-            Environment.CurrentDirectory = sPasta;
-            string sDados = Path.Combine(sPasta, "Dados.cfg");
-            foreach (string sSecao in new[] { "IXROVEL", "Online" })
-                foreach (string[] aChave in new[] { new[] { "IP", "127.0.0.1," + oBanco.Porta }, new[] { "Porta", oBanco.Porta.ToString() }, new[] { "User", "sa" }, new[] { "Senha", "senha" }, new[] { "Banco", StandIn.Loja } })
-                {
-                    string sValor = Publicas.objAUX.Cript(aChave[1], 'X');
-                    Publicas.objINI.VarIni(sSecao, aChave[0], ref sValor, sDados, "W");
-                }
-            string sLoja = "0001", sVerifica = "N";
-            Publicas.objINI.VarIni("Contrato", "Loja", ref sLoja, sDados, "W");
-            Publicas.objINI.VarIni("PING", "Verifica", ref sVerifica, Path.Combine(sPasta, "online.ini"), "W");
-            ProPublicas.sUser = "ADMIN";
-            ProPublicas.sCodLoja = "";
-            Executa("IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " +
-                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " +
-                    "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = GETDATE(), IDE_CASAS_QUANTIDADE = 0, IDE_CASAS_VALOR = 2, QTD_DIAS = 30, DTA_SENHA = GETDATE() WHERE COD_LOJA = '0001' " +
-                    "DELETE FROM TB_ECOMMERCE_CONFIG WHERE COD_LOJA = '0001' " +
-                    "INSERT INTO TB_ECOMMERCE_CONFIG (COD_ECOMMERCE, DSC_ECOMMERCE, STATUS_ECOMMERCE, COD_LOJA, DTA_ULT_ALTERACAO) VALUES (@COD, 'NAPP', 'A', '0001', GETDATE())",
-                    "@COD", Publicas.EnumDescription(Publicas.enumeCommerce.NAPP));
-
-            TcpListener oLivre = new TcpListener(IPAddress.Loopback, 0);
-            oLivre.Start();
-            iPorta = ((IPEndPoint)oLivre.LocalEndpoint).Port;
-            oLivre.Stop();
-            string sDll = null;
-            for (string sDir = AppDomain.CurrentDomain.BaseDirectory; sDir != null && sDll == null; sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar)))
-                if (File.Exists(Path.Combine(sDir, "stubs", "Loja", "bin", "Loja.dll")))
-                    sDll = Path.Combine(sDir, "stubs", "Loja", "bin", "Loja.dll");
-            Assert.NotNull(sDll);
-            oLoja = Process.Start(new ProcessStartInfo("dotnet", "\"" + sDll + "\" " + iPorta + " \"" + sPedidos + "\" " + Token) { UseShellExecute = false, RedirectStandardOutput = true });
-            Assert.Contains("listening", oLoja.StandardOutput.ReadLine());
-
-            oeCommerce = new eCommerce { ConectarEm = Auxiliar.TipoConexao.Local };
-            oeCommerce.DisplayMessage += (sTexto, bErro) => { lock (lMensagens) lMensagens.Add((bErro ? "ERRO " : "") + sTexto); };
         }
 
-        /// <summary>NAPP's settings as its settings screen writes them, and the store's active platforms read back.</summary>
+        /// <summary>NAPP's settings as its settings screen writes them.</summary>
         void Configurar(string sToken, string sVendedor)
         {
-            Assert.True(oeCommerce.Ativo());
-            int i = oeCommerce.DadosConfiguracao(Publicas.enumeCommerce.NAPP, "R");
-            Assert.True(i >= 0);
-            oeCommerce.Ativos[i].URL = "http://127.0.0.1:" + iPorta + "/v2/";
-            oeCommerce.Ativos[i].Token = sToken;
-            oeCommerce.Ativos[i].VendedorPadrao = sVendedor;
-            oeCommerce.Ativos[i].ContatoPadrao = "1";
-            oeCommerce.Ativos[i].Venda = true;
-            oeCommerce.DadosConfiguracao(Publicas.enumeCommerce.NAPP, "W");
-            Assert.True(oeCommerce.Ativo());
+            Configurar("/v2/", oAtivo =>
+            {
+                oAtivo.Token = sToken;
+                oAtivo.VendedorPadrao = sVendedor;
+                oAtivo.ContatoPadrao = "1";
+                oAtivo.Venda = true;
+            });
         }
 
         /// <summary>An order as NAPP's order detail gives it: each item is (EAN, quantity, unit price).</summary>
@@ -112,18 +61,9 @@ namespace Tests.P014
                 iPedido, DateTime.Now, sStatus, dDesconto, dItens, dItens - dDesconto, string.Join(",", sItens)));
         }
 
-        /// <summary>Runs the worker's download ("D", as 077 starts it) until bAte holds or a minute passes, then stops it as the services do.</summary>
         void Baixar(Func<bool> bAte)
         {
-            Thread oThread = new Thread(oeCommerce.Executar) { IsBackground = true };
-            oThread.Start("D");
-            Stopwatch oTempo = Stopwatch.StartNew();
-            while (!bAte() && oTempo.Elapsed < TimeSpan.FromSeconds(60))
-                Thread.Sleep(500);
-            eCommerce.bTerminar = true;
-            Assert.True(oThread.Join(30000));
-            eCommerce.bTerminar = false;
-            Assert.Equal(eCommerce.ThreadStatus.TerminateZero, oeCommerce._tsStatus);
+            Executar("D", bAte);
         }
 
         string Feed(string sToken)
@@ -134,34 +74,6 @@ namespace Tests.P014
                 return oWeb.DownloadString("http://127.0.0.1:" + iPorta + "/v2/orders/feed?limit=10");
             }
         }
-
-        DataTable Ler(string sTexto, string sPedido)
-        {
-            DataTable dt = new DataTable();
-            using (SqlConnection oCn = oBanco.Conectar(StandIn.Loja))
-            {
-                GenericCommand oCmd = new GenericCommand(sTexto, oCn);
-                oCmd.Parameters.AddWithValue("@PEDIDO", sPedido);
-                Exception oErro = null;
-                new ADOSeven.GenericSql().GenericReadSql(ref dt, oCmd, "Tabela", ref oErro, true);
-                Assert.Null(oErro);
-            }
-            return dt;
-        }
-
-        void Executa(string sTexto, params object[] aParametros)
-        {
-            using (SqlConnection oCn = oBanco.Conectar(StandIn.Loja))
-            {
-                GenericCommand oCmd = new GenericCommand(sTexto, oCn);
-                for (int i = 0; i < aParametros.Length; i += 2)
-                    oCmd.Parameters.AddWithValue((string)aParametros[i], aParametros[i + 1]);
-                Assert.True(new ADOSeven.GenericSql().GenericExecSqlNonQuery(oCmd, false, false, true, false), sTexto);
-            }
-        }
-
-        const string SqlVenda = "SELECT C.NRO_ORCAMENTO, C.VLR_VENDA, C.IDE_PEDIDO, O.COD_CLIENTE, O.COD_ATENDENTE FROM TB_ECOMC C INNER JOIN TB_ORCAMENTOS O ON O.COD_LOJA = C.COD_LOJA AND O.NRO_ORCAMENTO = C.NRO_ORCAMENTO AND O.DTA_ORCAMENTO = C.DTA_ORCAMENTO WHERE C.NRO_ECOMMERCE = @PEDIDO";
-        const string SqlItens = "SELECT I.COD_PRODUTO, I.QTD_PEDIDO, I.VLR_LIQUIDO FROM TB_ITENS_ORCAMENTO I INNER JOIN TB_ECOMC C ON I.COD_LOJA = C.COD_LOJA AND I.NRO_ORCAMENTO = C.NRO_ORCAMENTO AND I.DTA_ORCAMENTO = C.DTA_ORCAMENTO WHERE C.NRO_ECOMMERCE = @PEDIDO ORDER BY I.COD_PRODUTO";
 
         [Fact]
         public void PedidoPagoDaLojaEntraNoBancoEConfirma()
@@ -218,7 +130,7 @@ namespace Tests.P014
             Configurar(Token, "");
             Pedido(1004, "PAYMENT_APPROVED", 0, "7891000100103", 1, 10.50m);
 
-            Baixar(() => { lock (lMensagens) return lMensagens.Exists(m => m.Contains("Vendedor Padrao nao Cadastrado")); });
+            Baixar(() => Mensagem("Vendedor Padrao nao Cadastrado"));
 
             Assert.Contains(lMensagens, m => m.StartsWith("ERRO ") && m.Contains("Vendedor Padrao nao Cadastrado"));
             Assert.Contains("\"order_id\":1004", Feed(Token));
@@ -264,27 +176,6 @@ namespace Tests.P014
 
             Assert.False(oeCommerce.Ativo());
             Assert.Empty(oeCommerce.Ativos);
-        }
-
-        public void Dispose()
-        {
-            eCommerce.bTerminar = false;
-            try
-            {
-                oLoja.Kill();
-                oLoja.WaitForExit(5000);
-            }
-            catch (InvalidOperationException)
-            {
-            }
-            Environment.CurrentDirectory = sAnterior;
-            try
-            {
-                Directory.Delete(sPasta, true);
-            }
-            catch (IOException)
-            {
-            }
         }
     }
 }

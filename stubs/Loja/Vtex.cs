@@ -1,0 +1,127 @@
+// The VTEX routes of the shop stand-in (see Program.cs): orders by status and their detail, the
+// start of an order's handling, the catalog's product and SKU by code, and the SKUs' stock.
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Text;
+using System.Text.Json.Nodes;
+
+namespace LojaStandIn
+{
+    static class Vtex
+    {
+        const int PorPagina = 15;
+        /// <summary>Each order's status once the program changed it.</summary>
+        static readonly Dictionary<string, string> Status = new Dictionary<string, string>();
+        /// <summary>Each SKU's stock by warehouse, as the program sent it.</summary>
+        static readonly Dictionary<string, JsonObject> Estoques = new Dictionary<string, JsonObject>();
+
+        internal static int Atender(Pedido req, string sPasta, string sToken, out string resposta)
+        {
+            resposta = null;
+            if (req["x-vtex-api-appToken"] != sToken)
+            {
+                resposta = Program.Mensagem("invalid appToken");
+                return 401;
+            }
+            string sDados = Path.Combine(sPasta, "vtex");
+            string[] p = req.Url.AbsolutePath.Trim('/').Split('/').Skip(2).ToArray();
+            string sRota = string.Join("/", p.Take(3));
+            if (sRota == "oms/pvt/orders")
+            {
+                if (req.HttpMethod == "GET" && p.Length == 3)
+                {
+                    int iPagina = int.TryParse(req.QueryString["page"], out int n) && n > 0 ? n : 1;
+                    var lista = Pedidos(sDados).Where(o => (string)o["status"] == req.QueryString["f_status"]).ToList();
+                    resposta = new JsonObject
+                    {
+                        ["list"] = new JsonArray(lista.Skip((iPagina - 1) * PorPagina).Take(PorPagina)
+                            .Select(o => (JsonNode)new JsonObject { ["orderId"] = (string)o["orderId"], ["status"] = (string)o["status"], ["affiliateId"] = o["affiliateId"]?.DeepClone() ?? "" }).ToArray()),
+                        ["paging"] = new JsonObject { ["total"] = lista.Count, ["pages"] = (lista.Count + PorPagina - 1) / PorPagina, ["currentPage"] = iPagina }
+                    }.ToJsonString();
+                    return 200;
+                }
+                JsonObject oPedido = p.Length > 3 ? Pedidos(sDados).FirstOrDefault(o => (string)o["orderId"] == p[3]) : null;
+                if (oPedido == null)
+                {
+                    resposta = Program.Mensagem("order not found");
+                    return 404;
+                }
+                if (req.HttpMethod == "GET" && p.Length == 4)
+                {
+                    resposta = oPedido.ToJsonString();
+                    return 200;
+                }
+                if (req.HttpMethod == "POST" && p.Length == 5 && p[4] == "start-handling")
+                {
+                    if ((string)oPedido["status"] != "ready-for-handling")
+                    {
+                        resposta = Program.Mensagem("order " + p[3] + " is " + oPedido["status"]);
+                        return 409;
+                    }
+                    Status[p[3]] = "handling";
+                    resposta = "true";
+                    return 200;
+                }
+            }
+            JsonArray aCatalogo = File.Exists(Path.Combine(sDados, "catalogo.json")) ? JsonNode.Parse(File.ReadAllText(Path.Combine(sDados, "catalogo.json"))).AsArray() : new JsonArray();
+            if (req.HttpMethod == "GET" && p.Length == 5 && sRota == "catalog_system/pvt/products" && p[3].ToLower() == "productgetbyrefid")
+            {
+                JsonNode oProduto = aCatalogo.FirstOrDefault(o => (string)o["RefId"] == p[4]);
+                resposta = oProduto == null ? "null" : new JsonObject { ["Id"] = (int)oProduto["Id"], ["RefId"] = p[4] }.ToJsonString();
+                return 200;
+            }
+            if (req.HttpMethod == "GET" && p.Length == 5 && sRota == "catalog_system/pvt/sku" && p[3].ToLower() == "stockkeepingunitbyproductid")
+            {
+                resposta = new JsonArray(aCatalogo.Where(o => ((int)o["Id"]).ToString() == p[4])
+                    .Select(o => (JsonNode)new JsonObject { ["Id"] = (int)o["SkuId"], ["ProductId"] = (int)o["Id"] }).ToArray()).ToJsonString();
+                return 200;
+            }
+            if (sRota == "logistics/pvt/inventory" && p.Length >= 5 && p[3] == "skus")
+            {
+                if (!aCatalogo.Any(o => ((int)o["SkuId"]).ToString() == p[4]))
+                {
+                    resposta = Program.Mensagem("sku " + p[4] + " not found");
+                    return 404;
+                }
+                if (!Estoques.TryGetValue(p[4], out JsonObject oEstoque))
+                    Estoques[p[4]] = oEstoque = new JsonObject();
+                if (req.HttpMethod == "PUT" && p.Length == 7 && p[5] == "warehouses")
+                {
+                    JsonNode oCorpo = JsonNode.Parse(req.Corpo);
+                    oEstoque[p[6]] = (int)oCorpo["quantity"];
+                    resposta = "true";
+                    return 200;
+                }
+                if (req.HttpMethod == "GET" && p.Length == 5)
+                {
+                    resposta = new JsonObject
+                    {
+                        ["skuId"] = p[4],
+                        ["balance"] = new JsonArray(oEstoque.Select(e => (JsonNode)new JsonObject { ["warehouseId"] = e.Key, ["totalQuantity"] = (int)e.Value }).ToArray())
+                    }.ToJsonString();
+                    return 200;
+                }
+            }
+            resposta = Program.Mensagem("no such resource: " + req.HttpMethod + " " + req.Url.AbsolutePath);
+            return 404;
+        }
+
+        /// <summary>The orders of the data folder, each with its current status.</summary>
+        static List<JsonObject> Pedidos(string sDados)
+        {
+            var lista = new List<JsonObject>();
+            if (Directory.Exists(sDados))
+                foreach (string arquivo in Directory.GetFiles(sDados, "*.json").Where(a => Path.GetFileName(a) != "catalogo.json").OrderBy(a => a, StringComparer.Ordinal))
+                {
+                    JsonObject o = JsonNode.Parse(File.ReadAllText(arquivo)).AsObject();
+                    if (Status.TryGetValue((string)o["orderId"], out string s))
+                        o["status"] = s;
+                    lista.Add(o);
+                }
+            return lista;
+        }
+    }
+}
