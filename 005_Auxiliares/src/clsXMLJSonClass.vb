@@ -11,6 +11,21 @@ Public Class clsXMLJSonClass
         Return New JavaScriptSerializer With {.MaxJsonLength = Integer.MaxValue}.Serialize(oObjeto)
     End Function
 
+    ''' <summary>oObjeto as JSON text; with bSemNulos the members that hold Nothing are left out.</summary>
+    Public Function GerarClassToJSON(Of T)(ByVal oObjeto As T, ByVal bSemNulos As Boolean) As String
+        Dim oSerializador As New JavaScriptSerializer With {.MaxJsonLength = Integer.MaxValue}
+        If Not bSemNulos Then Return oSerializador.Serialize(oObjeto)
+        Return oSerializador.Serialize(SemNulos(oSerializador.DeserializeObject(oSerializador.Serialize(oObjeto))))
+    End Function
+
+    Private Shared Function SemNulos(ByVal oValor As Object) As Object
+        Dim oMembros = TryCast(oValor, IDictionary(Of String, Object))
+        If oMembros IsNot Nothing Then Return oMembros.Where(Function(p) p.Value IsNot Nothing).ToDictionary(Function(p) p.Key, Function(p) SemNulos(p.Value))
+        Dim aLista = TryCast(oValor, Object())
+        If aLista IsNot Nothing Then Return aLista.Select(AddressOf SemNulos).ToArray()
+        Return oValor
+    End Function
+
     ''' <summary>The JSON text read into a new T; text that is no JSON throws.</summary>
     Public Function GerarJSonToClass(Of T)(ByVal sJSON As String) As T
         Return New JavaScriptSerializer With {.MaxJsonLength = Integer.MaxValue}.Deserialize(Of T)(sJSON)

@@ -50,7 +50,7 @@ namespace clseCommerce
         /// <summary>The store's active platforms, filled by Ativo.</summary>
         public List<eCommerceAtivos> Ativos;
 
-        public void onDisplayMessage(string sTexto, bool bErro)
+        public void onDisplayMessage(string sTexto, bool bErro = false)
         {
             DisplayMessage?.Invoke(sTexto, bErro);
         }
@@ -107,6 +107,7 @@ namespace clseCommerce
             {
                 case Publicas.enumeCommerce.NAPP: clsNAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.VTEX: clsVTEX.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
             }
             return iIndex;
         }
@@ -121,6 +122,7 @@ namespace clseCommerce
             {
                 case Publicas.enumeCommerce.NAPP: clsNAPP.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.VTEX: clsVTEX.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DefaultDadosConfiguracao(Ativos[iIndex]); break;
             }
             return iIndex;
         }
@@ -142,6 +144,7 @@ namespace clseCommerce
             {
                 case Publicas.enumeCommerce.NAPP: emTipo = typeof(clsNAPP.enumNAPP_ADM); break;
                 case Publicas.enumeCommerce.VTEX: emTipo = typeof(clsVTEX.enumVTEX_ADM); break;
+                case Publicas.enumeCommerce.FarmaciaAPP: emTipo = typeof(clsFarmaciaAPP.enumFarmaciaAPP_ADM); break;
                 default: emTipo = null; break;
             }
             return emTipo != null;
@@ -161,6 +164,9 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.VTEX:
                     new clsVTEX { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsVTEX.enumVTEX_ADM.Correios, Ativos[iIndex]);
                     break;
+                case Publicas.enumeCommerce.FarmaciaAPP:
+                    new clsFarmaciaAPP { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsFarmaciaAPP.enumFarmaciaAPP_ADM.Correios, Ativos[iIndex]);
+                    break;
             }
         }
 
@@ -172,6 +178,7 @@ namespace clseCommerce
             switch (iIndex < 0 ? Publicas.enumeCommerce.eNaoInformado : eCommerce)
             {
                 case Publicas.enumeCommerce.VTEX: lsRetorno = new clsVTEX { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.GetTransportador(); break;
+                case Publicas.enumeCommerce.FarmaciaAPP: lsRetorno = new clsFarmaciaAPP { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.GetTransportador(); break;
             }
             return lsRetorno ?? new List<DadosTransportador>();
         }
@@ -231,6 +238,10 @@ namespace clseCommerce
                     case Publicas.enumeCommerce.VTEX:
                         clsVTEX.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
                         new clsVTEX { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.FarmaciaAPP:
+                        clsFarmaciaAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsFarmaciaAPP { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
                         break;
                 }
             }

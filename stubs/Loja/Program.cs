@@ -26,6 +26,15 @@
 // - PUT  .../logistics/pvt/inventory/skus/<sku>/warehouses/<warehouse> : body {quantity, ...};
 //   the SKU's stock in that warehouse ("true"); an unknown SKU answers 404.
 // - GET  .../logistics/pvt/inventory/skus/<sku> : {skuId, balance: [{warehouseId, totalQuantity}]}.
+// FarmaciaAPP, under /fapp/ (URL setting http://127.0.0.1:<port>/fapp/partner/v1/, URL Token
+// http://127.0.0.1:<port>/fapp/oauth2/token): the orders are the data folder's fapp/<orderId>.json, with
+// VTEX's order routes under .../partner/v1/. Every other request must carry "Authorization: Bearer"
+// with a token the token route gave.
+// - POST /fapp/oauth2/token : form body grant_type=client_credentials&...&client_secret=<token>;
+//   {access_token, token_type, expires_in}; another secret answers 401.
+// - GET  .../settings/reset-offers : the offers are emptied.
+// - PUT  .../offer/ean : body [{ean, sku, available, price, price_original}, ...]; {updated: n}.
+// - GET  .../offer/ean/<ean> : the offer as last sent (404 when none).
 // Anything else answers 404.
 using System;
 using System.Collections.Generic;
@@ -94,7 +103,7 @@ namespace LojaStandIn
         static int Atender(Pedido req, out string resposta)
         {
             resposta = null;
-            if (req.Url.AbsolutePath.StartsWith("/vtex/"))
+            if (req.Url.AbsolutePath.StartsWith("/vtex/") || req.Url.AbsolutePath.StartsWith("/fapp/"))
                 lock (Eventos)
                     return Vtex.Atender(req, Pasta, Token, out resposta);
             if (req["integration-token"] != Token)

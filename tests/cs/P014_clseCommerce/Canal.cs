@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
 using System.Diagnostics;
+using System.Globalization;
 using System.IO;
 using System.Threading;
 using Almevik;
@@ -90,6 +91,51 @@ namespace Tests.P014
             Assert.True(oThread.Join(30000));
             eCommerce.bTerminar = false;
             Assert.Equal(eCommerce.ThreadStatus.TerminateZero, oeCommerce._tsStatus);
+        }
+
+        /// <summary>An e-commerce promotion shared by every store, holding the products (code, stock, price, promotion price).</summary>
+        protected void Promocao(params object[] aProdutos)
+        {
+            Executa("DELETE FROM TB_PROMO_PRODUTO WHERE COD_PROMOCAO = 'EC1' DELETE FROM TB_PROMOCAO WHERE COD_PROMOCAO = 'EC1' " +
+                    "INSERT INTO TB_PROMOCAO (COD_PROMOCAO, DSC_PROMOCAO, DTA_INIVAL, DTA_FIMVAL, STATUS_PROMOCAO, FLAG_TABELA, FLAG_SHARE, FLAG_ECOMMERCE, COD_ECOMMERCE) " +
+                    "VALUES ('EC1', 'SITE', @INI, @FIM, 'A', 'P', 'M', 'S', @CANAL)",
+                    "@INI", DateTime.Today.AddDays(-1), "@FIM", DateTime.Today.AddDays(2), "@CANAL", Publicas.EnumDescription(eCanal));
+            for (int i = 0; i < aProdutos.Length; i += 4)
+                Executa("DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @COD DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @COD " +
+                        "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, DSC_TECNICO) VALUES (@COD, 'PRODUTO ' + @COD, 'Produto ' + @COD) " +
+                        "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, QTA_ESTOQUE, VALOR_VENDA) VALUES (@COD, '0001', @QTD, @PRECO) " +
+                        "INSERT INTO TB_PROMO_PRODUTO (COD_PRODUTO, COD_PROMOCAO, VLR_FINAL, STATUS_PRODUTO, QTD_COMPRE, QTD_PAGUE) VALUES (@COD, 'EC1', @PROMO, 'A', 0, 0)",
+                        "@COD", aProdutos[i], "@QTD", Convert.ToDecimal(aProdutos[i + 1]), "@PRECO", Convert.ToDecimal(aProdutos[i + 2]), "@PROMO", Convert.ToDecimal(aProdutos[i + 3]));
+        }
+
+        /// <summary>A ready-for-handling order as the order management API (VTEX's, FarmaciaAPP's) gives it: 2 x 10.50 and 1 x 5.00, values in cents.</summary>
+        protected void PedidoOms(string sCanal, string sPedido, string sSequencia)
+        {
+            Directory.CreateDirectory(Path.Combine(sPedidos, sCanal));
+            File.WriteAllText(Path.Combine(sPedidos, sCanal, sPedido + ".json"), string.Format(CultureInfo.InvariantCulture,
+                "{{\"orderId\":\"{1}\",\"sequence\":\"{2}\",\"status\":\"ready-for-handling\",\"creationDate\":\"{0:yyyy-MM-ddTHH:mm:ss}-03:00\",\"value\":2600," +
+                "\"totals\":[{{\"id\":\"Items\",\"value\":2600}},{{\"id\":\"Discounts\",\"value\":0}},{{\"id\":\"Shipping\",\"value\":0}}]," +
+                "\"items\":[{{\"id\":\"1\",\"refId\":\"7891000100103\",\"ean\":\"7891000100103\",\"name\":\"Produto A\",\"quantity\":2,\"price\":1050,\"listPrice\":1050,\"sellingPrice\":1050}}," +
+                "{{\"id\":\"2\",\"refId\":\"7891000100202\",\"ean\":\"7891000100202\",\"name\":\"Produto B\",\"quantity\":1,\"price\":500,\"listPrice\":500,\"sellingPrice\":500}}]," +
+                "\"clientProfileData\":{{\"firstName\":\"Maria\",\"lastName\":\"da Silva\",\"document\":\"12345678909\",\"phone\":\"+5511988887777\"}}," +
+                "\"shippingData\":{{\"address\":{{\"receiverName\":\"Maria\",\"postalCode\":\"01001000\",\"city\":\"Sao Paulo\",\"state\":\"SP\",\"street\":\"Rua A\",\"number\":\"10\",\"neighborhood\":\"Centro\"}}," +
+                "\"logisticsInfo\":[{{\"itemIndex\":0,\"sellingPrice\":0,\"deliveryIds\":[{{\"courierId\":\"1\",\"courierName\":\"Correios\"}}]}}]}}}}",
+                DateTime.Now, sPedido, sSequencia));
+        }
+
+        /// <summary>The order PedidoOms wrote, as the download must leave it in TB_ECOMC, TB_ORCAMENTOS and TB_ITENS_ORCAMENTO.</summary>
+        protected void ConferirVendaOms(string sPedido, string sSequencia)
+        {
+            DataTable dtVenda = Ler(SqlVenda, sPedido);
+            Assert.True(dtVenda.Rows.Count == 1, string.Join("\n", lMensagens));
+            Assert.Equal(26m, Convert.ToDecimal(dtVenda.Rows[0]["VLR_VENDA"]));
+            Assert.Equal(sSequencia, dtVenda.Rows[0]["IDE_PEDIDO"].ToString().Trim());
+            Assert.Equal("22", dtVenda.Rows[0]["COD_ATENDENTE"].ToString().Trim());
+            DataTable dtItens = Ler(SqlItens, sPedido);
+            Assert.Equal(2, dtItens.Rows.Count);
+            Assert.Equal("7891000100103", dtItens.Rows[0]["COD_PRODUTO"].ToString().Trim());
+            Assert.Equal(2m, Convert.ToDecimal(dtItens.Rows[0]["QTD_PEDIDO"]));
+            Assert.Equal(21m, Convert.ToDecimal(dtItens.Rows[0]["VLR_LIQUIDO"]));
         }
 
         protected bool Mensagem(string sTexto)
