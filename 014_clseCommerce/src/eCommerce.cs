@@ -108,6 +108,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.NAPP: clsNAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.VTEX: clsVTEX.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
             }
             return iIndex;
         }
@@ -123,6 +124,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.NAPP: clsNAPP.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.VTEX: clsVTEX.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DefaultDadosConfiguracao(Ativos[iIndex]); break;
             }
             return iIndex;
         }
@@ -242,6 +244,10 @@ namespace clseCommerce
                     case Publicas.enumeCommerce.FarmaciaAPP:
                         clsFarmaciaAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
                         new clsFarmaciaAPP { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.WEBFarmas:
+                        clsWEBFARMAS.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsWEBFARMAS { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
                         break;
                 }
             }

@@ -35,6 +35,12 @@
 // - GET  .../settings/reset-offers : the offers are emptied.
 // - PUT  .../offer/ean : body [{ean, sku, available, price, price_original}, ...]; {updated: n}.
 // - GET  .../offer/ean/<ean> : the offer as last sent (404 when none).
+// WEBFARMAS, under /webfarmas/ (URL setting http://127.0.0.1:<port>/webfarmas/):
+// - GET  .../user/syncToken?email=E&password=P : {meta: {code}, response: {token}}; P must be the token,
+//   else 401 with meta.code 401.
+// - POST .../advertiser/syncProducts : "Authorization: Basic <token>", a multipart body whose file
+//   holds code|name|stock|price|promotion price lines; the file is kept as webfarmas/produtos.txt in
+//   the data folder ({meta: {code: 200}, response: {url, mime}}); a line of another shape answers 400.
 // Anything else answers 404.
 using System;
 using System.Collections.Generic;
@@ -55,6 +61,7 @@ namespace LojaStandIn
         static readonly HashSet<int> Confirmados = new HashSet<int>();
         static string Pasta;
         static string Token;
+        static string TokenWebFarmas;
 
         static void Main(string[] args)
         {
@@ -103,6 +110,8 @@ namespace LojaStandIn
         static int Atender(Pedido req, out string resposta)
         {
             resposta = null;
+            if (req.Url.AbsolutePath.StartsWith("/webfarmas/"))
+                return WebFarmas(req, out resposta);
             if (req.Url.AbsolutePath.StartsWith("/vtex/") || req.Url.AbsolutePath.StartsWith("/fapp/"))
                 lock (Eventos)
                     return Vtex.Atender(req, Pasta, Token, out resposta);
@@ -168,6 +177,52 @@ namespace LojaStandIn
             return 404;
         }
 
+        /// <summary>WEBFARMAS: the login that gives a token, and the product file the token sends.</summary>
+        static int WebFarmas(Pedido req, out string resposta)
+        {
+            string sRota = req.Url.AbsolutePath.Substring("/webfarmas/".Length);
+            if (req.HttpMethod == "GET" && sRota == "user/syncToken")
+            {
+                bool bAceito = req.QueryString["password"] == Token;
+                if (bAceito)
+                    lock (Eventos)
+                        TokenWebFarmas = Guid.NewGuid().ToString("N");
+                resposta = new JsonObject
+                {
+                    ["meta"] = new JsonObject { ["code"] = bAceito ? 200 : 401, ["description"] = bAceito ? "OK" : "invalid email or password" },
+                    ["response"] = new JsonObject { ["token"] = bAceito ? TokenWebFarmas : null }
+                }.ToJsonString();
+                return bAceito ? 200 : 401;
+            }
+            if (req.HttpMethod == "POST" && sRota == "advertiser/syncProducts")
+            {
+                if (TokenWebFarmas == null || req["Authorization"] != "Basic " + TokenWebFarmas)
+                {
+                    resposta = Mensagem("not authorized");
+                    return 401;
+                }
+                // The multipart body's first part is the file: code|name|stock|price|promotion price a line.
+                string sLimite = "--" + req["Content-Type"].Split("boundary=")[1].Trim('"');
+                string sParte = req.Corpo.Split(sLimite)[1];
+                string sArquivo = sParte.Substring(sParte.IndexOf("\r\n\r\n") + 4).TrimEnd('\r', '\n');
+                if (sArquivo.Split('\n').Any(l => l.Trim().Split('|').Length != 5))
+                {
+                    resposta = new JsonObject { ["meta"] = new JsonObject { ["code"] = 400, ["description"] = "each line must be code|name|stock|price|promotion" } }.ToJsonString();
+                    return 400;
+                }
+                Directory.CreateDirectory(Path.Combine(Pasta, "webfarmas"));
+                File.WriteAllText(Path.Combine(Pasta, "webfarmas", "produtos.txt"), sArquivo);
+                resposta = new JsonObject
+                {
+                    ["meta"] = new JsonObject { ["code"] = 200, ["description"] = "OK" },
+                    ["response"] = new JsonObject { ["url"] = "/webfarmas/produtos.txt", ["mime"] = "text/plain" }
+                }.ToJsonString();
+                return 200;
+            }
+            resposta = Mensagem("no such resource: " + req.HttpMethod + " " + req.Url.AbsolutePath);
+            return 404;
+        }
+
         internal static string Mensagem(string texto)
         {
             return new JsonObject { ["message"] = texto }.ToJsonString();
@@ -198,6 +253,8 @@ namespace LojaStandIn
                 if (i > 0)
                     req.Headers[linha.Substring(0, i).Trim()] = linha.Substring(i + 1).Trim();
             }
+            if (req["Expect"] == "100-continue")
+                s.Write(Encoding.ASCII.GetBytes("HTTP/1.1 100 Continue\r\n\r\n"));
             int tamanho = req.Headers.TryGetValue("Content-Length", out string t) ? int.Parse(t) : 0;
             byte[] dados = new byte[tamanho];
             for (int lidos = 0, n; lidos < tamanho && (n = s.Read(dados, lidos, tamanho - lidos)) > 0; lidos += n) { }

@@ -79,13 +79,13 @@ namespace Tests.P014
             Assert.True(oeCommerce.Ativo());
         }
 
-        /// <summary>Runs the worker ("D" downloads, as 077 starts it; "U" uploads) until bAte holds or a minute passes, then stops it as the services do.</summary>
-        protected void Executar(string sIntegracao, Func<bool> bAte)
+        /// <summary>Runs the worker ("D" downloads, as 077 starts it; "U" uploads) until bAte holds or iSegundos pass, then stops it as the services do.</summary>
+        protected void Executar(string sIntegracao, Func<bool> bAte, int iSegundos = 60)
         {
             Thread oThread = new Thread(oeCommerce.Executar) { IsBackground = true };
             oThread.Start(sIntegracao);
             Stopwatch oTempo = Stopwatch.StartNew();
-            while (!bAte() && oTempo.Elapsed < TimeSpan.FromSeconds(60))
+            while (!bAte() && oTempo.Elapsed < TimeSpan.FromSeconds(iSegundos))
                 Thread.Sleep(500);
             eCommerce.bTerminar = true;
             Assert.True(oThread.Join(30000));
