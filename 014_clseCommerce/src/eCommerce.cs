@@ -109,6 +109,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.VTEX: clsVTEX.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.RAPPI: clsRAPPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
             }
             return iIndex;
         }
@@ -125,6 +126,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.VTEX: clsVTEX.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.RAPPI: clsRAPPI.DefaultDadosConfiguracao(Ativos[iIndex]); break;
             }
             return iIndex;
         }
@@ -248,6 +250,10 @@ namespace clseCommerce
                     case Publicas.enumeCommerce.WEBFarmas:
                         clsWEBFARMAS.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
                         new clsWEBFARMAS { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.RAPPI:
+                        clsRAPPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsRAPPI { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
                         break;
                 }
             }

@@ -35,6 +35,10 @@
 // - GET  .../settings/reset-offers : the offers are emptied.
 // - PUT  .../offer/ean : body [{ean, sku, available, price, price_original}, ...]; {updated: n}.
 // - GET  .../offer/ean/<ean> : the offer as last sent (404 when none).
+// RAPPI (URL setting http://127.0.0.1:<port>/rappi/datasets):
+// - POST /rappi/datasets : header api_key with the token (else 401), body {type, records: [{store_id,
+//   id, ean, name, price, discount_price, stock, ...}]}; the batch is kept as rappi/dataset.json in
+//   the data folder and answered {job_id, status} (201); a record without id, store_id or price, 400.
 // WEBFARMAS, under /webfarmas/ (URL setting http://127.0.0.1:<port>/webfarmas/):
 // - GET  .../user/syncToken?email=E&password=P : {meta: {code}, response: {token}}; P must be the token,
 //   else 401 with meta.code 401.
@@ -110,6 +114,8 @@ namespace LojaStandIn
         static int Atender(Pedido req, out string resposta)
         {
             resposta = null;
+            if (req.Url.AbsolutePath == "/rappi/datasets")
+                return Rappi(req, out resposta);
             if (req.Url.AbsolutePath.StartsWith("/webfarmas/"))
                 return WebFarmas(req, out resposta);
             if (req.Url.AbsolutePath.StartsWith("/vtex/") || req.Url.AbsolutePath.StartsWith("/fapp/"))
@@ -221,6 +227,32 @@ namespace LojaStandIn
             }
             resposta = Mensagem("no such resource: " + req.HttpMethod + " " + req.Url.AbsolutePath);
             return 404;
+        }
+
+        /// <summary>RAPPI: a batch of the store's products, kept as rappi/dataset.json in the data folder.</summary>
+        static int Rappi(Pedido req, out string resposta)
+        {
+            if (req.HttpMethod != "POST")
+            {
+                resposta = Mensagem("no such resource: " + req.HttpMethod + " " + req.Url.AbsolutePath);
+                return 404;
+            }
+            if (req["api_key"] != Token)
+            {
+                resposta = Mensagem("invalid api_key");
+                return 401;
+            }
+            JsonNode oLote = JsonNode.Parse(req.Corpo);
+            JsonNode oErrado = oLote["records"]?.AsArray().FirstOrDefault(r => string.IsNullOrEmpty((string)r["id"]) || string.IsNullOrEmpty((string)r["store_id"]) || (double)r["price"] <= 0);
+            if (oLote["records"] == null || oErrado != null)
+            {
+                resposta = new JsonObject { ["status"] = "rejected", ["field"] = "records", ["row_id"] = (string)oErrado?["id"], ["message"] = "each record needs id, store_id and a price" }.ToJsonString();
+                return 400;
+            }
+            Directory.CreateDirectory(Path.Combine(Pasta, "rappi"));
+            File.WriteAllText(Path.Combine(Pasta, "rappi", "dataset.json"), req.Corpo);
+            resposta = new JsonObject { ["job_id"] = Guid.NewGuid().ToString("N"), ["status"] = "accepted", ["created_at"] = DateTime.UtcNow.ToString("s") }.ToJsonString();
+            return 201;
         }
 
         internal static string Mensagem(string texto)

@@ -1,5 +1,4 @@
 using Auxiliares;
-using Auxiliares.Modelos;
 using System;
 using System.Collections.Generic;
 using System.Text;
