@@ -110,6 +110,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.RAPPI: clsRAPPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.EComPlus: clsEComPlus.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
             }
             return iIndex;
         }
@@ -127,6 +128,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.RAPPI: clsRAPPI.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.EComPlus: clsEComPlus.DefaultDadosConfiguracao(Ativos[iIndex]); break;
             }
             return iIndex;
         }
@@ -149,6 +151,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.NAPP: emTipo = typeof(clsNAPP.enumNAPP_ADM); break;
                 case Publicas.enumeCommerce.VTEX: emTipo = typeof(clsVTEX.enumVTEX_ADM); break;
                 case Publicas.enumeCommerce.FarmaciaAPP: emTipo = typeof(clsFarmaciaAPP.enumFarmaciaAPP_ADM); break;
+                case Publicas.enumeCommerce.EComPlus: emTipo = typeof(clsEComPlus.enumEComPlus_ADM); break;
                 default: emTipo = null; break;
             }
             return emTipo != null;
@@ -170,6 +173,9 @@ namespace clseCommerce
                     break;
                 case Publicas.enumeCommerce.FarmaciaAPP:
                     new clsFarmaciaAPP { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsFarmaciaAPP.enumFarmaciaAPP_ADM.Correios, Ativos[iIndex]);
+                    break;
+                case Publicas.enumeCommerce.EComPlus:
+                    new clsEComPlus { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsEComPlus.enumEComPlus_ADM.Correios, Ativos[iIndex]);
                     break;
             }
         }
@@ -254,6 +260,10 @@ namespace clseCommerce
                     case Publicas.enumeCommerce.RAPPI:
                         clsRAPPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
                         new clsRAPPI { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.EComPlus:
+                        clsEComPlus.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsEComPlus { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
                         break;
                 }
             }

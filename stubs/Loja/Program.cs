@@ -35,6 +35,19 @@
 // - GET  .../settings/reset-offers : the offers are emptied.
 // - PUT  .../offer/ean : body [{ean, sku, available, price, price_original}, ...]; {updated: n}.
 // - GET  .../offer/ean/<ean> : the offer as last sent (404 when none).
+// E-Com Plus, under /ecomplus/ (URL setting http://127.0.0.1:<port>/ecomplus/): every request carries
+// X-Store-ID; the data folder's ecomplus/<_id>.json files are orders as the order detail gives them
+// (_id, number, financial_status.current, amount, buyers, items, shipping_lines, payments_history) and
+// ecomplus/produtos.json the catalog ([{_id, sku, name, base_price, price, quantity}]).
+// - POST .../_authenticate.json : body {_id, api_key}; the key must be the token (else 401);
+//   {my_id, access_token, expires}. Writes and the order routes need X-Access-Token with that token.
+// - GET  .../orders.json?financial_status.current=S&hidden_metafields.value!=V : the orders of that
+//   financial status that don't bear the mark V, as {result: [{_id, number, financial_status}]}.
+// - GET  .../orders/<_id>.json : the order, with the marks left on it as hidden_metafields.
+// - POST .../orders/<_id>/hidden_metafields.json : body {value}; the order bears the mark (201).
+// - GET  .../products.json : {result: [{_id, sku}]};  GET .../products/<_id>.json : the product.
+// - POST .../products.json : a new product ({_id}, 201; a SKU already there, 409);
+//   PATCH .../products/<_id>.json : the fields sent replace the product's (204).
 // RAPPI (URL setting http://127.0.0.1:<port>/rappi/datasets):
 // - POST /rappi/datasets : header api_key with the token (else 401), body {type, records: [{store_id,
 //   id, ean, name, price, discount_price, stock, ...}]}; the batch is kept as rappi/dataset.json in
@@ -114,6 +127,9 @@ namespace LojaStandIn
         static int Atender(Pedido req, out string resposta)
         {
             resposta = null;
+            if (req.Url.AbsolutePath.StartsWith("/ecomplus/"))
+                lock (Eventos)
+                    return EComPlus.Atender(req, Pasta, Token, out resposta);
             if (req.Url.AbsolutePath == "/rappi/datasets")
                 return Rappi(req, out resposta);
             if (req.Url.AbsolutePath.StartsWith("/webfarmas/"))

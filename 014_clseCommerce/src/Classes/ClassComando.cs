@@ -27,6 +27,17 @@ namespace clseCommerce.Classes
         /// </summary>
         public static string SelectProdutosPromocao()
         {
+            return ProdutosPromocao("");
+        }
+
+        /// <summary>As SelectProdutosPromocao, of the promotions made for the platform @CODECOMMERCE only.</summary>
+        public static string SelectProdutosPromocaoPorCodigoECommerce()
+        {
+            return ProdutosPromocao("    AND P.COD_ECOMMERCE = @CODECOMMERCE \n");
+        }
+
+        static string ProdutosPromocao(string sFiltro)
+        {
             return " SELECT PE.COD_LOJA, PP.COD_PRODUTO, PB.DSC_PRODUTO, ISNULL(PB.DSC_TECNICO, PB.DSC_PRODUTO) AS DSC_TECNICO, PB.COD_UNIDADE, \n" +
                    "        ISNULL(PE.QTA_ESTOQUE, 0) AS QTA_ESTOQUE, ISNULL(PE.VALOR_VENDA, 0) AS VALOR_VENDA, \n" +
                    "        MIN(ISNULL(PP.VLR_FINAL, 0)) AS VALOR_PROMOCAO, ISNULL(PE.VALOR_PMU, 0) AS VALOR_PMU_UNIT, \n" +
@@ -38,7 +49,7 @@ namespace clseCommerce.Classes
                    "  INNER JOIN TB_PRODUTO_ESTOQUE PE ON PE.COD_PRODUTO = PP.COD_PRODUTO AND PE.COD_LOJA = @CODLOJA \n" +
                    "  WHERE ISNULL(P.FLAG_ECOMMERCE, 'N') = 'S' AND ISNULL(P.STATUS_PROMOCAO, '') = 'A' \n" +
                    "    AND (PL.COD_LOJA IS NOT NULL OR P.FLAG_SHARE = 'M') AND ISNULL(PP.STATUS_PRODUTO, 'A') = 'A' \n" +
-                   "    AND (P.DTA_INIVAL <= @DTFATAT OR P.DTA_INIVAL IS NULL) AND (P.DTA_FIMVAL >= @DTFATAT OR P.DTA_FIMVAL IS NULL) \n" +
+                   "    AND (P.DTA_INIVAL <= @DTFATAT OR P.DTA_INIVAL IS NULL) AND (P.DTA_FIMVAL >= @DTFATAT OR P.DTA_FIMVAL IS NULL) \n" + sFiltro +
                    "  GROUP BY PE.COD_LOJA, PP.COD_PRODUTO, PB.DSC_PRODUTO, PB.DSC_TECNICO, PB.COD_UNIDADE, PE.QTA_ESTOQUE, PE.VALOR_VENDA, PE.VALOR_PMU \n" +
                    "  ORDER BY PP.COD_PRODUTO \n";
         }

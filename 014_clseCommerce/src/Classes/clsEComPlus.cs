@@ -18,10 +18,9 @@ namespace clseCommerce.Classes
     using Almevik;
     using clsBarrasQrCode;
     using clseCommerce;
-    using clseCommerce.Classes.XML.clsA7EstoqueExport;
+    using static clseCommerce.Classes.XML.clsA7EstoqueExport;
     using clseCommerce.DTO;
     using clseCommerce.Forms;
-    using Correios;
     using AllProductssKu = clseCommerce.Classes.JSON.ECOMPLUS_AllProductssKu.AllProductssKu;
     using AllProductssKuResult = clseCommerce.Classes.JSON.ECOMPLUS_AllProductssKu.Result;
     using Autenticacao_Envio = clseCommerce.Classes.JSON.ECOMPLUS_Autenticacao_Envio.Autenticacao_Envio;
