@@ -453,6 +453,7 @@ Sai:
         Ambos = Apotheke
         AppConfig = Apotheke
         CharBox = Apotheke
+        CharBox1 = Apotheke
         Configurar = Apotheke
         IP = Apotheke
         Senha = Apotheke

@@ -111,6 +111,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.RAPPI: clsRAPPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.EComPlus: clsEComPlus.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
             }
             return iIndex;
         }
@@ -129,6 +130,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.RAPPI: clsRAPPI.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.EComPlus: clsEComPlus.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DefaultDadosConfiguracao(Ativos[iIndex]); break;
             }
             return iIndex;
         }
@@ -152,6 +154,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.VTEX: emTipo = typeof(clsVTEX.enumVTEX_ADM); break;
                 case Publicas.enumeCommerce.FarmaciaAPP: emTipo = typeof(clsFarmaciaAPP.enumFarmaciaAPP_ADM); break;
                 case Publicas.enumeCommerce.EComPlus: emTipo = typeof(clsEComPlus.enumEComPlus_ADM); break;
+                case Publicas.enumeCommerce.iFoodMercado: emTipo = typeof(clsiFoodMercado.enumiFoodMercado_ADM); break;
                 default: emTipo = null; break;
             }
             return emTipo != null;
@@ -177,6 +180,9 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.EComPlus:
                     new clsEComPlus { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsEComPlus.enumEComPlus_ADM.Correios, Ativos[iIndex]);
                     break;
+                case Publicas.enumeCommerce.iFoodMercado:
+                    new clsiFoodMercado { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsiFoodMercado.enumiFoodMercado_ADM.Correios, Ativos[iIndex]);
+                    break;
             }
         }
 
@@ -189,6 +195,7 @@ namespace clseCommerce
             {
                 case Publicas.enumeCommerce.VTEX: lsRetorno = new clsVTEX { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.GetTransportador(); break;
                 case Publicas.enumeCommerce.FarmaciaAPP: lsRetorno = new clsFarmaciaAPP { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.GetTransportador(); break;
+                case Publicas.enumeCommerce.iFoodMercado: lsRetorno = new clsiFoodMercado { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.GetTransportador(); break;
             }
             return lsRetorno ?? new List<DadosTransportador>();
         }
@@ -264,6 +271,10 @@ namespace clseCommerce
                     case Publicas.enumeCommerce.EComPlus:
                         clsEComPlus.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
                         new clsEComPlus { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.iFoodMercado:
+                        clsiFoodMercado.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsiFoodMercado { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
                         break;
                 }
             }

@@ -48,6 +48,16 @@
 // - GET  .../products.json : {result: [{_id, sku}]};  GET .../products/<_id>.json : the product.
 // - POST .../products.json : a new product ({_id}, 201; a SKU already there, 409);
 //   PATCH .../products/<_id>.json : the fields sent replace the product's (204).
+// iFood Mercado, under /ifood/ (URL setting http://127.0.0.1:<port>/ifood/): the data folder's
+// ifood/<codigo>.json files are orders as the order detail gives them, with the event's id, status
+// and idLoja beside; ifood/lojas.json, when there, the stores ([{id, cnpj}]).
+// - POST .../api/v1/oauth/token : body {client_id, client_secret}; the secret must be the token (else
+//   401); {access_token, token_type, expires_in}. The other routes need "Authorization: Bearer".
+// - GET  .../api/v1/loja/ : the stores.  GET .../api/v1/pedido/eventos/<idLoja> : that store's orders
+//   as [{id, codigoPedido, status, idLoja}].  GET .../api/v1/pedido/<codigo> : the order.
+// - POST .../api/v1/produtointegracao?reset=R : body [{idLoja, codigoBarra, nome, valor,
+//   valorPromocao, quantidadeEstoqueAtual, ativo, ...}]; kept as ifood/produtos.json in the data
+//   folder, [{success: true}]; a product without codigoBarra or idLoja, [{success: false}].
 // RAPPI (URL setting http://127.0.0.1:<port>/rappi/datasets):
 // - POST /rappi/datasets : header api_key with the token (else 401), body {type, records: [{store_id,
 //   id, ean, name, price, discount_price, stock, ...}]}; the batch is kept as rappi/dataset.json in
@@ -127,6 +137,9 @@ namespace LojaStandIn
         static int Atender(Pedido req, out string resposta)
         {
             resposta = null;
+            if (req.Url.AbsolutePath.StartsWith("/ifood/"))
+                lock (Eventos)
+                    return IFoodMercado.Atender(req, Pasta, Token, out resposta);
             if (req.Url.AbsolutePath.StartsWith("/ecomplus/"))
                 lock (Eventos)
                     return EComPlus.Atender(req, Pasta, Token, out resposta);
