@@ -112,6 +112,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.RAPPI: clsRAPPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.EComPlus: clsEComPlus.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.ePadoca: clsePadoca.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
             }
             return iIndex;
         }
@@ -131,6 +132,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.RAPPI: clsRAPPI.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.EComPlus: clsEComPlus.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.ePadoca: clsePadoca.DefaultDadosConfiguracao(Ativos[iIndex]); break;
             }
             return iIndex;
         }
@@ -155,6 +157,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.FarmaciaAPP: emTipo = typeof(clsFarmaciaAPP.enumFarmaciaAPP_ADM); break;
                 case Publicas.enumeCommerce.EComPlus: emTipo = typeof(clsEComPlus.enumEComPlus_ADM); break;
                 case Publicas.enumeCommerce.iFoodMercado: emTipo = typeof(clsiFoodMercado.enumiFoodMercado_ADM); break;
+                case Publicas.enumeCommerce.ePadoca: emTipo = typeof(clsePadoca.enumePadoca_ADM); break;
                 default: emTipo = null; break;
             }
             return emTipo != null;
@@ -182,6 +185,9 @@ namespace clseCommerce
                     break;
                 case Publicas.enumeCommerce.iFoodMercado:
                     new clsiFoodMercado { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsiFoodMercado.enumiFoodMercado_ADM.Correios, Ativos[iIndex]);
+                    break;
+                case Publicas.enumeCommerce.ePadoca:
+                    new clsePadoca { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsePadoca.enumePadoca_ADM.Correios, Ativos[iIndex]);
                     break;
             }
         }
@@ -275,6 +281,10 @@ namespace clseCommerce
                     case Publicas.enumeCommerce.iFoodMercado:
                         clsiFoodMercado.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
                         new clsiFoodMercado { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.ePadoca:
+                        clsePadoca.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsePadoca { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
                         break;
                 }
             }

@@ -5,7 +5,7 @@ public static class MyExtensions
 			sTexto = SubstituirParametro(sTexto, "@" + sParam, "NULL");
 		} else if ( oConteudo.GetType() == typeof(string) || oConteudo.GetType() == typeof(char) ) {
 			if ( bSemAspas )
-				sTexto = SubstituirParametro(sTexto, "@" + sParam, oConteudo.ToString());
+				sTexto = SubstituirParametro(sTexto, "@" + sParam, oConteudo.ToString(), true);
 			else
 				sTexto = SubstituirParametro(sTexto, "@" + sParam, Auxiliares.Publicas.objSTR.QuotedStr(oConteudo.ToString(), true));
 		} else if ( oConteudo.GetType() == typeof(System.DateTime) ) {
@@ -22,7 +22,8 @@ public static class MyExtensions
 		return sTexto;
 	}
 
-	private static string SubstituirParametro(string sTexto, string sMarcador, string sValor) {
+	// bNosLiterais: the marker stands inside a quoted text too, as the value unquoted (bSemAspas) is meant to be, e.g. '%@nomecontato%'.
+	private static string SubstituirParametro(string sTexto, string sMarcador, string sValor, bool bNosLiterais = false) {
 		System.Text.StringBuilder sb = new System.Text.StringBuilder(sTexto.Length);
 		bool bEmLiteral = false;
 		int i = 0;
@@ -30,7 +31,7 @@ public static class MyExtensions
 			char c = sTexto[i];
 			if ( c == '\'' ) {
 				bEmLiteral = !bEmLiteral;
-			} else if ( !bEmLiteral && string.CompareOrdinal(sTexto, i, sMarcador, 0, sMarcador.Length) == 0 ) {
+			} else if ( ( !bEmLiteral || bNosLiterais ) && string.CompareOrdinal(sTexto, i, sMarcador, 0, sMarcador.Length) == 0 ) {
 				int iFim = i + sMarcador.Length;
 				if ( iFim >= sTexto.Length || !( char.IsLetterOrDigit(sTexto[iFim]) || sTexto[iFim] == '_' ) ) {
 					sb.Append(sValor);

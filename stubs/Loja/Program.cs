@@ -58,6 +58,14 @@
 // - POST .../api/v1/produtointegracao?reset=R : body [{idLoja, codigoBarra, nome, valor,
 //   valorPromocao, quantidadeEstoqueAtual, ativo, ...}]; kept as ifood/produtos.json in the data
 //   folder, [{success: true}]; a product without codigoBarra or idLoja, [{success: false}].
+// ePadoca, under /epadoca/ (URL setting http://127.0.0.1:<port>/epadoca/): the data folder's
+// epadoca/<guid>.json files are the open orders as the service gives them (guid, numero, tipoPedido,
+// tipoEntrega, dataCadastro, customer and address fields, values as text, produtoL).
+// - POST .../token : form body username=U&password=P&grant_type=password; P must be the token, else
+//   400; {access_token, token_type, expires_in}. The other routes need "Authorization: Bearer".
+// - GET  .../manager/padaria/Get : the one bakery, [{guid: "padaria-0001", isOnline: true}].
+// - GET  .../manager/pedido/total/aberto/<guid>?tipo=T1,T2 : how many open orders are of those kinds;
+//   .../manager/pedido/completo/aberto/<guid>?tipo=T1,T2 : those orders.
 // RAPPI (URL setting http://127.0.0.1:<port>/rappi/datasets):
 // - POST /rappi/datasets : header api_key with the token (else 401), body {type, records: [{store_id,
 //   id, ean, name, price, discount_price, stock, ...}]}; the batch is kept as rappi/dataset.json in
@@ -137,6 +145,9 @@ namespace LojaStandIn
         static int Atender(Pedido req, out string resposta)
         {
             resposta = null;
+            if (req.Url.AbsolutePath.StartsWith("/epadoca/"))
+                lock (Eventos)
+                    return EPadoca.Atender(req, Pasta, Token, out resposta);
             if (req.Url.AbsolutePath.StartsWith("/ifood/"))
                 lock (Eventos)
                     return IFoodMercado.Atender(req, Pasta, Token, out resposta);

@@ -6,7 +6,7 @@ using clseCommerce.Classes.JSON.ePadoca_Pedidos_Retorno;
 using static clseCommerce.Classes.JSON.ePadoca_Token_Retorno;
 using static clseCommerce.Classes.JSON.RetornoHTTP;
 using clseCommerce.Classes.XML;
-using clseCommerce.Classes.XML.clsA7EstoqueExport;
+using static clseCommerce.Classes.XML.clsA7EstoqueExport;
 using clseCommerce.DTO;
 using clseCommerce.Forms;
 using System;

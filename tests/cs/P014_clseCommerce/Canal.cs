@@ -79,10 +79,11 @@ namespace Tests.P014
             Assert.True(oeCommerce.Ativo());
         }
 
-        /// <summary>Runs the worker ("D" downloads, as 077 starts it; "U" uploads) until bAte holds or iSegundos pass, then stops it as the services do.</summary>
+        /// <summary>Runs the worker ("D" downloads, as 077 starts it; "U" uploads) on a thread of its own until bAte holds or iSegundos pass, then stops it as the services do.</summary>
         protected void Executar(string sIntegracao, Func<bool> bAte, int iSegundos = 60)
         {
-            Thread oThread = new Thread(oeCommerce.Executar) { IsBackground = true };
+            // The services run in a pt-BR process, and the platforms read decimals written with a comma so.
+            Thread oThread = new Thread(oeCommerce.Executar) { IsBackground = true, CurrentCulture = new CultureInfo("pt-BR") };
             oThread.Start(sIntegracao);
             Stopwatch oTempo = Stopwatch.StartNew();
             while (!bAte() && oTempo.Elapsed < TimeSpan.FromSeconds(iSegundos))
