@@ -113,6 +113,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.EComPlus: clsEComPlus.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.ePadoca: clsePadoca.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.MagentoAPI: clsMagentoAPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
             }
             return iIndex;
         }
@@ -133,6 +134,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.EComPlus: clsEComPlus.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.ePadoca: clsePadoca.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.MagentoAPI: clsMagentoAPI.DefaultDadosConfiguracao(Ativos[iIndex]); break;
             }
             return iIndex;
         }
@@ -158,6 +160,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.EComPlus: emTipo = typeof(clsEComPlus.enumEComPlus_ADM); break;
                 case Publicas.enumeCommerce.iFoodMercado: emTipo = typeof(clsiFoodMercado.enumiFoodMercado_ADM); break;
                 case Publicas.enumeCommerce.ePadoca: emTipo = typeof(clsePadoca.enumePadoca_ADM); break;
+                case Publicas.enumeCommerce.MagentoAPI: emTipo = typeof(clsMagentoAPI.enumMagentoAPI_ADM); break;
                 default: emTipo = null; break;
             }
             return emTipo != null;
@@ -188,6 +191,9 @@ namespace clseCommerce
                     break;
                 case Publicas.enumeCommerce.ePadoca:
                     new clsePadoca { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsePadoca.enumePadoca_ADM.Correios, Ativos[iIndex]);
+                    break;
+                case Publicas.enumeCommerce.MagentoAPI:
+                    new clsMagentoAPI { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsMagentoAPI.enumMagentoAPI_ADM.Correios, Ativos[iIndex]);
                     break;
             }
         }
@@ -285,6 +291,10 @@ namespace clseCommerce
                     case Publicas.enumeCommerce.ePadoca:
                         clsePadoca.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
                         new clsePadoca { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.MagentoAPI:
+                        clsMagentoAPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsMagentoAPI { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
                         break;
                 }
             }

@@ -66,6 +66,12 @@
 // - GET  .../manager/padaria/Get : the one bakery, [{guid: "padaria-0001", isOnline: true}].
 // - GET  .../manager/pedido/total/aberto/<guid>?tipo=T1,T2 : how many open orders are of those kinds;
 //   .../manager/pedido/completo/aberto/<guid>?tipo=T1,T2 : those orders.
+// Magento REST, under /magento/ (URL setting http://127.0.0.1:<port>/magento/):
+// - POST .../rest/V1/integration/admin/token : body {username, password}; the password must be the
+//   token (else 401 {message}); the admin token as a JSON string. The other routes need "Bearer".
+// - PUT  .../rest/V1/products/<sku> : body {product: {price, extension_attributes: {stock_item:
+//   {qty}}}}; the fields replace the product's, which is answered.  GET .../rest/V1/products/<sku> :
+//   the product as last sent (404 when none). Any other route answers 404 {message}.
 // RAPPI (URL setting http://127.0.0.1:<port>/rappi/datasets):
 // - POST /rappi/datasets : header api_key with the token (else 401), body {type, records: [{store_id,
 //   id, ean, name, price, discount_price, stock, ...}]}; the batch is kept as rappi/dataset.json in
@@ -145,6 +151,9 @@ namespace LojaStandIn
         static int Atender(Pedido req, out string resposta)
         {
             resposta = null;
+            if (req.Url.AbsolutePath.StartsWith("/magento/"))
+                lock (Eventos)
+                    return Magento.Atender(req, Token, out resposta);
             if (req.Url.AbsolutePath.StartsWith("/epadoca/"))
                 lock (Eventos)
                     return EPadoca.Atender(req, Pasta, Token, out resposta);

@@ -11,7 +11,7 @@ using System.Windows.Forms;
 using Auxiliares;
 using static clseCommerce.Classes.JSON.RetornoHTTP;
 using static clseCommerce.Classes.JSON.Transportadora_Retorno;
-using clseCommerce.Classes.JSON.Pedidos_Retorno02;
+using static clseCommerce.Classes.JSON.Pedidos_Retorno02;
 using static clseCommerce.Classes.JSON.Pedidos_Invoice_envio;
 using static clseCommerce.Classes.JSON.Pedidos_Invoice_Retorno;
 using static clseCommerce.Classes.JSON.Pedidos_Tracking_Envio;
