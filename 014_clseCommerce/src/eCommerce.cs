@@ -50,7 +50,7 @@ namespace clseCommerce
         /// <summary>The store's active platforms, filled by Ativo.</summary>
         public List<eCommerceAtivos> Ativos;
 
-        public void onDisplayMessage(string sTexto, bool bErro)
+        public void onDisplayMessage(string sTexto, bool bErro = false)
         {
             DisplayMessage?.Invoke(sTexto, bErro);
         }
@@ -106,6 +106,14 @@ namespace clseCommerce
             switch (eCommerce)
             {
                 case Publicas.enumeCommerce.NAPP: clsNAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.VTEX: clsVTEX.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.RAPPI: clsRAPPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.EComPlus: clsEComPlus.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.ePadoca: clsePadoca.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.MagentoAPI: clsMagentoAPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
             }
             return iIndex;
         }
@@ -119,6 +127,14 @@ namespace clseCommerce
             switch (eCommerce)
             {
                 case Publicas.enumeCommerce.NAPP: clsNAPP.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.VTEX: clsVTEX.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.RAPPI: clsRAPPI.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.EComPlus: clsEComPlus.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.ePadoca: clsePadoca.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.MagentoAPI: clsMagentoAPI.DefaultDadosConfiguracao(Ativos[iIndex]); break;
             }
             return iIndex;
         }
@@ -139,6 +155,12 @@ namespace clseCommerce
             switch (eCommerce)
             {
                 case Publicas.enumeCommerce.NAPP: emTipo = typeof(clsNAPP.enumNAPP_ADM); break;
+                case Publicas.enumeCommerce.VTEX: emTipo = typeof(clsVTEX.enumVTEX_ADM); break;
+                case Publicas.enumeCommerce.FarmaciaAPP: emTipo = typeof(clsFarmaciaAPP.enumFarmaciaAPP_ADM); break;
+                case Publicas.enumeCommerce.EComPlus: emTipo = typeof(clsEComPlus.enumEComPlus_ADM); break;
+                case Publicas.enumeCommerce.iFoodMercado: emTipo = typeof(clsiFoodMercado.enumiFoodMercado_ADM); break;
+                case Publicas.enumeCommerce.ePadoca: emTipo = typeof(clsePadoca.enumePadoca_ADM); break;
+                case Publicas.enumeCommerce.MagentoAPI: emTipo = typeof(clsMagentoAPI.enumMagentoAPI_ADM); break;
                 default: emTipo = null; break;
             }
             return emTipo != null;
@@ -155,13 +177,39 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.NAPP:
                     new clsNAPP { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsNAPP.enumNAPP_ADM.RastreioEntrega, Ativos[iIndex]);
                     break;
+                case Publicas.enumeCommerce.VTEX:
+                    new clsVTEX { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsVTEX.enumVTEX_ADM.Correios, Ativos[iIndex]);
+                    break;
+                case Publicas.enumeCommerce.FarmaciaAPP:
+                    new clsFarmaciaAPP { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsFarmaciaAPP.enumFarmaciaAPP_ADM.Correios, Ativos[iIndex]);
+                    break;
+                case Publicas.enumeCommerce.EComPlus:
+                    new clsEComPlus { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsEComPlus.enumEComPlus_ADM.Correios, Ativos[iIndex]);
+                    break;
+                case Publicas.enumeCommerce.iFoodMercado:
+                    new clsiFoodMercado { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsiFoodMercado.enumiFoodMercado_ADM.Correios, Ativos[iIndex]);
+                    break;
+                case Publicas.enumeCommerce.ePadoca:
+                    new clsePadoca { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsePadoca.enumePadoca_ADM.Correios, Ativos[iIndex]);
+                    break;
+                case Publicas.enumeCommerce.MagentoAPI:
+                    new clsMagentoAPI { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.FuncaoAdministrativa(clsMagentoAPI.enumMagentoAPI_ADM.Correios, Ativos[iIndex]);
+                    break;
             }
         }
 
         /// <summary>The platform's carriers, for the carriers' settings screen.</summary>
         public List<DadosTransportador> GetTransportador(Publicas.enumeCommerce eCommerce)
         {
-            return new List<DadosTransportador>();
+            int iIndex = IndiceAtivo(eCommerce);
+            List<DadosTransportador> lsRetorno = null;
+            switch (iIndex < 0 ? Publicas.enumeCommerce.eNaoInformado : eCommerce)
+            {
+                case Publicas.enumeCommerce.VTEX: lsRetorno = new clsVTEX { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.GetTransportador(); break;
+                case Publicas.enumeCommerce.FarmaciaAPP: lsRetorno = new clsFarmaciaAPP { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.GetTransportador(); break;
+                case Publicas.enumeCommerce.iFoodMercado: lsRetorno = new clsiFoodMercado { oeComm = this, oDadoseCommerce = Ativos[iIndex] }.GetTransportador(); break;
+            }
+            return lsRetorno ?? new List<DadosTransportador>();
         }
 
         /// <summary>
@@ -215,6 +263,38 @@ namespace clseCommerce
                     case Publicas.enumeCommerce.NAPP:
                         clsNAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
                         new clsNAPP { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.VTEX:
+                        clsVTEX.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsVTEX { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.FarmaciaAPP:
+                        clsFarmaciaAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsFarmaciaAPP { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.WEBFarmas:
+                        clsWEBFARMAS.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsWEBFARMAS { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.RAPPI:
+                        clsRAPPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsRAPPI { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.EComPlus:
+                        clsEComPlus.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsEComPlus { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.iFoodMercado:
+                        clsiFoodMercado.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsiFoodMercado { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.ePadoca:
+                        clsePadoca.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsePadoca { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.MagentoAPI:
+                        clsMagentoAPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsMagentoAPI { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
                         break;
                 }
             }
@@ -373,7 +453,7 @@ namespace clseCommerce
             public class DadosProdutosMD5
             {
                 public string EAN;
-                public string MD;
+                public string MD5;
                 public string Status;
 
                 public DadosProdutosMD5()
@@ -383,7 +463,7 @@ namespace clseCommerce
                 public DadosProdutosMD5(string sEAN, string sMD, string sStatus)
                 {
                     EAN = sEAN;
-                    MD = sMD;
+                    MD5 = sMD;
                     Status = sStatus;
                 }
             }
