@@ -1,3 +1,4 @@
+Imports System.IO
 Imports Tests.P043
 Imports Xunit
 
@@ -67,6 +68,36 @@ Namespace P060
                 Assert.Equal("E", Ler("SELECT STATUS_PRODUTO FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '0001' AND COD_PRODUTO = '" & sProduto & "'").Rows(0)(0).ToString)
             Finally
                 Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD", "@PROD", sProduto)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Exportar: the FEBRAFAR file for the day, written in the working folder, holds the store's sale
+        ''' of that day: its line begins with the store (no customer) and the product sold.
+        ''' </summary>
+        <Fact>
+        Public Sub ExportarGravaOArquivoDaVenda()
+            Dim sVenda As String = "X" & New Random().Next(100000, 999999)
+            Dim sDia As String = Date.Today.ToString("yyyyMMdd")
+            Executa("INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, NRO_ORCAMENTO, DTA_ORCAMENTO) VALUES (@VENDA, @DATA, '0001', 'A', @VENDA, @DATA) " &
+                    "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, DSC_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, STS_ITEM_MOVIMENTACAO) " &
+                    "VALUES ('0001', @VENDA, 'EXPORTA TESTE', @VENDA, 'V', @DATA, 1, 3, 5, 15, 'A')", "@VENDA", sVenda, "@DATA", Date.Today.AddHours(10))
+            Try
+                Abre("ExportarButtonRedim",
+                     Pronta(Of EvteVik.FormExportar)(Sub(oTela)
+                                                         Passos.Controle(Of ComboBox)(oTela, "TipoComboBox").SelectedItem = "FEBRAFAR"
+                                                         Passos.Tecla(oTela, Keys.F12)
+                                                     End Sub),
+                     Passos.Em(Of Almevik.FormDat002)(Sub(oData)
+                                                          oData.InicioMaskedTextBox.Text = Date.Today.ToString("dd/MM/yyyy")
+                                                          oData.FinalMaskedTextBox.Text = Date.Today.ToString("dd/MM/yyyy")
+                                                          Passos.Tecla(oData.FinalMaskedTextBox, Keys.Enter)
+                                                      End Sub),
+                     Passos.Responde("Arquivo Gerado:" & vbNewLine & Arquivo("FEBRAFAR_0001_" & sDia & "_" & sDia & ".txt"), "OK"),
+                     Fecha(Of EvteVik.FormExportar)())
+                Assert.Contains("0001;" & sVenda & ";EXPORTA TESTE;", File.ReadAllLines(Arquivo("FEBRAFAR_0001_" & sDia & "_" & sDia & ".txt")).Single)
+            Finally
+                Executa("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = @VENDA DELETE FROM TB_VENDAS WHERE NRO_VENDA = @VENDA", "@VENDA", sVenda)
             End Try
         End Sub
 
