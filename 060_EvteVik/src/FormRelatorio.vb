@@ -1316,12 +1316,11 @@ Public Class FormRelatorio
                 sPeriodoAtual = oMensal._sDtData
                 Dim datax As DateTime
                 datax = _oData.SToD(sPeriodoAtual)
-                ' When the chosen month and year are those of DTA_FATURAMENTO, the first two
-                ' characters of the chosen date are replaced by the day of DTA_FATURAMENTO, and
-                ' the rest of the string is kept.
+                ' When the chosen month and year are those of DTA_FATURAMENTO, the day of the
+                ' chosen date (yyyyMMdd) is replaced by the day of DTA_FATURAMENTO.
                 If datax.Month = _oData.DToDT(Publicas.drEmpresa.Item("DTA_FATURAMENTO")).Month AndAlso _
                     datax.Year = _oData.DToDT(Publicas.drEmpresa.Item("DTA_FATURAMENTO")).Year Then
-                    sPeriodoAtual = _oData.DToDT(Publicas.drEmpresa.Item("DTA_FATURAMENTO")).Day & sPeriodoAtual.Substring(2, 6)
+                    sPeriodoAtual = sPeriodoAtual.Substring(0, 6) & _oData.DToDT(Publicas.drEmpresa.Item("DTA_FATURAMENTO")).Day.ToString("00")
                 End If
                 ' The start is taken from the date as chosen, before the day replacement above:
                 ' one day earlier, one year back. AddYears turns 29 February into 28 February.

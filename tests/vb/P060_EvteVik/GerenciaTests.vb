@@ -60,6 +60,44 @@ Namespace P060
         End Sub
 
         ''' <summary>
+        ''' Relatórios, Venda Mensal: the current month (up to the billing day) gives the product's sales
+        ''' of the month under its short title, through the monthly sales layout.
+        ''' </summary>
+        <Fact>
+        Public Sub VendaMensalMostraAVendaDoMes()
+            Dim sProduto As String = "M60" & Guid.NewGuid.ToString("N").Substring(0, 9)
+            Executa("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO) VALUES (@PROD, 'VENDA MENSAL TESTE') " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, STATUS_PRODUTO, QTA_EMBALAGEM) VALUES ('0001', @PROD, 'A', 1) " &
+                    "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, STS_ITEM_MOVIMENTACAO) " &
+                    "VALUES ('0001', @PROD, 'M60', 'V', @DATA, 1, 2, 20, 40, 'A')", "@PROD", sProduto, "@DATA", Date.Today.AddHours(10))
+            Dim sRelatorio As String = Nothing
+            Try
+                Abre("RelatorioButton",
+                     Pronta(Of EvteVik.FormRelatorio)(Sub(oTela)
+                                                          Dim oGrade As DataGridView = Passos.Controle(Of DataGridView)(oTela, "RelatorioDataGrid")
+                                                          oGrade.CurrentCell = oGrade.Rows(4).Cells(0)
+                                                          Passos.Tecla(oTela, Keys.Enter)
+                                                      End Sub),
+                     Passos.Em(Of Sel001.FrmSel001)(Sub(f)
+                                                        Passos.Controle(Of Control)(f, "DescricaodeTextBox").Text = "VENDA MENSAL TESTE"
+                                                        Passos.Tecla(f, Keys.F12)
+                                                    End Sub),
+                     Passos.Em(Of Almevik.FormDat003)(Sub(oMes)
+                                                          oMes.DataMaskedTextBox.Text = Date.Today.ToString("MM/yyyy")
+                                                          Passos.Tecla(oMes.DataMaskedTextBox, Keys.Enter)
+                                                      End Sub),
+                     Pronta(Of EvteVik.FormReport)(Sub(oTela)
+                                                       sRelatorio = Passos.Controle(Of Microsoft.Reporting.WinForms.ReportViewer)(oTela, "ReportViewer1").Controls(0).Text
+                                                       oTela.Close()
+                                                   End Sub))
+            Finally
+                Executa("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD", "@PROD", sProduto)
+            End Try
+            Dim sLinha As String = sRelatorio.Split({vbLf}, StringSplitOptions.None).Single(Function(l) l.StartsWith("0001 | CENTRO | " & sProduto & " | VENDA MENSAL TESTE | "))
+            Assert.Contains(" | 2,0000 | 40,0000", sLinha)
+        End Sub
+
+        ''' <summary>
         ''' Lucratividade: the period and the selection give the product's sales, all marked; F4 shows
         ''' their totals (sale, average cost, gross profit).
         ''' </summary>
