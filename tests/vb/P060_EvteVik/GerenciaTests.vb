@@ -22,6 +22,12 @@ Namespace P060
             Abre("RelatorioButton", Fecha(Of EvteVik.FormRelatorio)())
         End Sub
 
+        ''' <summary>Rentabilidade: the profitability (073) starts on its product selection.</summary>
+        <Fact>
+        Public Sub RentabilidadeAbreASelecao()
+            Abre("RentabilidadeButtonRedim", Fechada(Of Sel001.FrmSel001)())
+        End Sub
+
         ''' <summary>
         ''' Relatórios, Alteração de Preço: the products picked in the selection whose sale price
         ''' changed in the period reach the report viewer through the report's layout.

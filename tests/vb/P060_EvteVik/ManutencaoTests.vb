@@ -31,6 +31,34 @@ Namespace P060
             Assert.Equal("45", Ler("SELECT DSC_VALOR FROM TB_CONFIGURACAO WHERE COD_LOJA = '0001' AND DSC_SECAO = 'GERAL' AND DSC_CHAVE = 'DURACAO TELA LOGIN' AND FLG_TIPO = '1'").Rows(0)(0).ToString)
         End Sub
 
+        ''' <summary>Banco de Dados: the connection settings (038).</summary>
+        <Fact>
+        Public Sub BancoDeDadosAbreAsConfiguracoes()
+            Abre("DadosButtonRedim", Pronta(Of OnDados.FormOnline)(Sub(f) Passos.Clica(f, "F9Button")))
+        End Sub
+
+        ''' <summary>Lojas: the stores' register (061).</summary>
+        <Fact>
+        Public Sub LojasAbre()
+            Abre("LojaButtonRedim", Fechada(Of Lojas.FormLojas)())
+        End Sub
+
+        ''' <summary>Parâmetros: the parameters' screen (049).</summary>
+        <Fact>
+        Public Sub ParametrosAbre()
+            Abre("ParametroButtonRedim", Fechada(Of Configuracao_Parametro.FormPar001)())
+        End Sub
+
+        ''' <summary>Sistema, Configurar NFe: with the NF-e service active for the store, its settings screen (008).</summary>
+        <Fact>
+        Public Sub SistemaAbreAConfiguracaoNFe()
+            Executa("DELETE FROM TB_NFE_CAD WHERE COD_LOJA = '0001' INSERT INTO TB_NFE_CAD (COD_NFE, DSC_NFE, STATUS_NFE, DSC_DESCRICAO, DTA_ULT_ALTERACAO, COD_LOJA) VALUES ('I', 'Invoicy WS', 'A', '', GETDATE(), '0001')")
+            Abre("SistemaButtonRedim",
+                 Pronta(Of EvteVik.FormSistema)(Sub(f) f.BeginInvoke(New Action(Sub() GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Passos.Controle(Of LinkLabel)(f, "llblConfigurarNFe"), {New LinkLabelLinkClickedEventArgs(Nothing)})))),
+                 Pronta(Of ClassNota.FormConfigNFe)(Sub(f) Passos.Clica(f, "F9Button")),
+                 Fecha(Of EvteVik.FormSistema)())
+        End Sub
+
         ''' <summary>Limpeza opens on the store it cleans.</summary>
         <Fact>
         Public Sub LimpezaAbreNaLoja()

@@ -49,7 +49,7 @@ Namespace P060
             End If
             Executa("IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
                     "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
-                    "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = @DATA, QTD_DIAS = 30, DTA_SENHA = GETDATE() WHERE COD_LOJA = '0001' " &
+                    "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = @DATA, DTA_FATURAMENTO_ANTERIOR = DATEADD(DAY, -1, @DATA), QTD_DIAS = 30, DTA_SENHA = GETDATE() WHERE COD_LOJA = '0001' " &
                     "IF NOT EXISTS (SELECT COD_USUARIO_SISTEMA FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = @USU) " &
                     "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES (@USU, 'TESTE', @SENHA, 'A', 'S') " &
                     EvteVik.LandeZaOn.GravaConfig("0001", "GERAL", "DURACAO TELA LOGIN", "1", "", "30", Usuario),
@@ -135,6 +135,25 @@ Namespace P060
                        If oTopo.Text = "Erro IsConnectedToInternet" Then oTopo.Controls.OfType(Of Button).First.PerformClick()
                        Return Menu(Sub(oMenu) GetType(EvteVik.FormEvteVik).GetField("_bBloqueado", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oMenu, False))(oTopo)
                    End Function
+        End Function
+
+        ''' <summary>The menu's sMenu opens the sub-menu T, whose sBotao is clicked; the screens follow, each closed as the user does, then the sub-menu and the menu.</summary>
+        Protected Sub AbreItem(Of T As Form)(ByVal sMenu As String, ByVal sBotao As String, ByVal ParamArray aTela() As Func(Of Form, Boolean))
+            Abrir({Liberado(), Botao(sMenu), Pronta(Of T)(Sub(f) Passos.Clica(f, sBotao))}.
+                  Concat(aTela).Concat({Fechada(Of T)(), Sair()}).ToArray)
+        End Sub
+
+        ''' <summary>The screen of type T, once loaded, checked and then closed from its title bar.</summary>
+        Protected Shared Function Fechada(Of T As Form)(Optional ByVal verifica As Action(Of T) = Nothing) As Func(Of Form, Boolean)
+            Return Pronta(Of T)(Sub(oTela)
+                                    If verifica IsNot Nothing Then verifica(oTela)
+                                    oTela.Close()
+                                End Sub)
+        End Function
+
+        ''' <summary>The program's own choice box (SMessages.SvMsgBox) answered with the button captioned sBotao.</summary>
+        Protected Shared Function Escolhe(ByVal sBotao As String) As Func(Of Form, Boolean)
+            Return Passos.Em(Of Auxiliares.FormMessage)(Sub(f) f.Controls.OfType(Of FlowLayoutPanel).First.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = sBotao).PerformClick())
         End Function
 
         ''' <summary>The menu closed through its Sair button.</summary>
