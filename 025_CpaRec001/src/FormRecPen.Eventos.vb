@@ -232,7 +232,7 @@ Partial Public Class FormRecPen
     End Sub
 
     ''' <summary>
-    ''' Saves the note: the difference with the items is authorised, titles and fiscal data are
+    ''' Saves the note: the difference with the items is authorised, the titles are
     ''' checked, then the order's products, the note and its items, the order and the stock go in one
     ''' batch, the payables after it, and the screen starts over.
     ''' </summary>
@@ -250,7 +250,6 @@ Partial Public Class FormRecPen
             TotalNota()
             _dDif = Dec(DifLabel)
             If _dDif <> 0 AndAlso Not AutorizaDif() Then Return
-            If Not VerificaFiscal() Then Return
             If VerificaDuplicata(sDuplicata) Then
                 MessageBox.Show(Me, "Título(s) Já Cadastrado(s): " & sDuplicata, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return
