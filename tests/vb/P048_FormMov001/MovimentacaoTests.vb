@@ -15,7 +15,9 @@ Namespace P048
         Implements IClassFixture(Of StandIn)
 
         Private ReadOnly oBanco As StandIn
-        Private ReadOnly sLoja As String = "V" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
+        ' A store code of four characters at most (the other store adds D) that begins with a digit, as the
+        ' program reads one: a code led by a letter is searched as a name.
+        Private ReadOnly sLoja As String = "4" & Guid.NewGuid.GetHashCode.ToString("X8").Substring(0, 2)
         Private ReadOnly sProd As String = "48" & New Random().Next(10000000, 99999999).ToString
 
         Public Sub New(ByVal oFixture As StandIn)
@@ -30,10 +32,11 @@ Namespace P048
                 Try
                     oPrograma.Executar("INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF, DTA_FATURAMENTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, NRO_CNPJ) VALUES (@LOJA, 'CENTRO', 'M', 'SP', '20240320', 3, 2, '11222333000181'), (@LOJA + 'D', 'BAIRRO ' + @LOJA, 'F', 'SP', '20240320', 3, 2, '11222333000262')", "@LOJA", sLoja)
                     oPrograma.Executar("INSERT INTO TB_OCORRENCIA_ESTOQUE (COD_OCORRENCIA_ESTOQUE, DSC_OCORRENCIA_ESTOQUE, TIP_OCORRENCIA_ESTOQUE, FLAG_OPERACAO, FLAG_PSICO) " &
-                                       "VALUES (@C1, @D1, 'S', 'M', 'N'), (@C2, @D2, 'E', 'M', 'N'), (@C1 + 'T', 'TRANSF ' + @D1, 'S', 'T', 'N')", "@C1", sLoja & "S", "@D1", "SAIDA " & sLoja, "@C2", sLoja & "E", "@D2", "ENTRADA " & sLoja)
+                                       "VALUES (@C1, @D1, 'S', 'M', 'N'), (@C2, @D2, 'E', 'M', 'N'), (@C1 + 'T', 'TRANSF ' + @D1, 'S', 'T', 'N'), (@C2 + 'T', 'TRANSF ' + @D2, 'E', 'T', 'N')", "@C1", sLoja & "S", "@D1", "SAIDA " & sLoja, "@C2", sLoja & "E", "@D2", "ENTRADA " & sLoja)
                     oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'DIPIRONA 500MG', 'UN')", "@PROD", sProd)
                     oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES (@LOJA, @PROD, 10, 10, 15, 1, 30, 'A'), (@LOJA + 'D', @PROD, 10, 10, 15, 1, 0, 'A')",
                                        "@LOJA", sLoja, "@PROD", sProd)
+                    Auxiliares.Publicas.drEmpresa = oPrograma.Executar("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)
                     Using oForm As New FormInv006
                         oForm._strPermis.bEntrada = bPermite
                         oForm._strPermis.bSaida = bPermite
@@ -218,6 +221,52 @@ Namespace P048
                       Assert.Equal(0, iLinhas)
                       NadaGravado(p)
                   End Sub)
+        End Sub
+
+        ''' <summary>
+        ''' A transfer entry from the other store's NF-e: "Entrada Via Xml?", the file handed through 035's
+        ''' FormDown and read (issuer a store of the chain, recipient this one), its item listed with the
+        ''' note's quantity as received, F12: 3 units come in on top of the 30.
+        ''' </summary>
+        <Fact>
+        Public Sub EntradaPeloXmlDaOutraLoja()
+            Dim sXml As String = IO.Path.Combine(IO.Path.GetTempPath(), "nfe048_" & Guid.NewGuid.ToString("N") & ".xml")
+            IO.File.WriteAllText(sXml, "<nfeProc><NFe><infNFe Id=""NFe35240311222333000262550010000004561000004567""><ide><mod>55</mod><serie>1</serie><nNF>456</nNF><dhEmi>2024-03-19T10:00:00-03:00</dhEmi></ide>" &
+                "<emit><CNPJ>11222333000262</CNPJ><xNome>BAIRRO</xNome></emit><dest><CNPJ>11222333000181</CNPJ><xNome>CENTRO</xNome></dest>" &
+                "<det nItem=""1""><prod><cProd>" & sProd & "</cProd><cEAN>" & sProd & "</cEAN><xProd>DIPIRONA 500MG</xProd><NCM>30049099</NCM><CFOP>5152</CFOP><uCom>UN</uCom><qCom>3.0000</qCom><vUnCom>10.00</vUnCom><vProd>30.00</vProd></prod>" &
+                "<imposto><ICMS><ICMS00><orig>0</orig><CST>00</CST><vBC>30.00</vBC><pICMS>18.00</pICMS><vICMS>5.40</vICMS></ICMS00></ICMS></imposto></det>" &
+                "<total><ICMSTot><vBC>30.00</vBC><vICMS>5.40</vICMS><vProd>30.00</vProd><vNF>30.00</vNF></ICMSTot></total></infNFe></NFe>" &
+                "<protNFe><infProt><chNFe>35240311222333000262550010000004561000004567</chNFe><cStat>100</cStat></infProt></protNFe></nfeProc>")
+            Try
+                Abrir(True, {Tela(Sub(f)
+                                      ' The occurrence picked and left for the history, as the user does: the XML step that its
+                                      ' check opens moves the focus on, which would check a list still holding it once more.
+                                      Roteiro.Controle(Of ComboBox)(f, "OcorrenciaComboBox").Select()
+                                      Roteiro.Controle(Of ComboBox)(f, "OcorrenciaComboBox").Text = "TRANSF ENTRADA " & sLoja
+                                      Roteiro.Controle(Of TextBox)(f, "HistoricoTextBox").Select()
+                                  End Sub),
+                             Roteiro.Aviso("Entrada Via Xml?", "Yes"),
+                             Roteiro.Na(Of XmlDown.FormDown)(Sub(f)
+                                                                 Roteiro.Controle(Of TextBox)(f, "PesquisaTextBox").Text = sXml
+                                                                 Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                             End Sub),
+                             Tela(Sub(f)
+                                      Assert.Equal(1, Grade(f).Rows.Count)
+                                      Roteiro.Tecla(f, Keys.F12)
+                                  End Sub),
+                             Roteiro.Aviso("Confirma Movimentação de Entrada", "Yes"),
+                             Fechar},
+                      Sub(p)
+                          Assert.Equal(33D, Estoque(p))
+                          With p.Executar("SELECT QTD_PEDIDO, FLG_MOVIMENTACAO, FLG_OPERACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD", "@LOJA", sLoja, "@PROD", sProd).Rows(0)
+                              Assert.Equal(3D, CDec(.Item("QTD_PEDIDO")))
+                              Assert.Equal("T", .Item("FLG_MOVIMENTACAO"))
+                              Assert.Equal("E", .Item("FLG_OPERACAO"))
+                          End With
+                      End Sub)
+            Finally
+                IO.File.Delete(sXml)
+            End Try
         End Sub
 
     End Class
