@@ -33,6 +33,7 @@ Namespace P048
                     oPrograma.Executar("INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF, DTA_FATURAMENTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, NRO_CNPJ) VALUES (@LOJA, 'CENTRO', 'M', 'SP', '20240320', 3, 2, '11222333000181'), (@LOJA + 'D', 'BAIRRO ' + @LOJA, 'F', 'SP', '20240320', 3, 2, '11222333000262')", "@LOJA", sLoja)
                     oPrograma.Executar("INSERT INTO TB_OCORRENCIA_ESTOQUE (COD_OCORRENCIA_ESTOQUE, DSC_OCORRENCIA_ESTOQUE, TIP_OCORRENCIA_ESTOQUE, FLAG_OPERACAO, FLAG_PSICO) " &
                                        "VALUES (@C1, @D1, 'S', 'M', 'N'), (@C2, @D2, 'E', 'M', 'N'), (@C1 + 'T', 'TRANSF ' + @D1, 'S', 'T', 'N'), (@C2 + 'T', 'TRANSF ' + @D2, 'E', 'T', 'N')", "@C1", sLoja & "S", "@D1", "SAIDA " & sLoja, "@C2", sLoja & "E", "@D2", "ENTRADA " & sLoja)
+                    oPrograma.Executar("IF NOT EXISTS (SELECT 1 FROM TB_LINHA_PRODUTO WHERE COD_LINHA_PRODUTO = '48') INSERT INTO TB_LINHA_PRODUTO (COD_LINHA_PRODUTO, DSC_LINHA_PRODUTO) VALUES ('48', 'MEDICAMENTOS')")
                     oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'DIPIRONA 500MG', 'UN')", "@PROD", sProd)
                     oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES (@LOJA, @PROD, 10, 10, 15, 1, 30, 'A'), (@LOJA + 'D', @PROD, 10, 10, 15, 1, 0, 'A')",
                                        "@LOJA", sLoja, "@PROD", sProd)
@@ -223,46 +224,99 @@ Namespace P048
                   End Sub)
         End Sub
 
-        ''' <summary>
-        ''' A transfer entry from the other store's NF-e: "Entrada Via Xml?", the file handed through 035's
-        ''' FormDown and read (issuer a store of the chain, recipient this one), its item listed with the
-        ''' note's quantity as received, F12: 3 units come in on top of the 30.
-        ''' </summary>
-        <Fact>
-        Public Sub EntradaPeloXmlDaOutraLoja()
+        ''' <summary>The other store's NF-e of 3 units of an item at 10,00 to this one, written to a file of its own.</summary>
+        Private Shared Function XmlDaOutraLoja(ByVal sCodigo As String, ByVal sDescricao As String) As String
             Dim sXml As String = IO.Path.Combine(IO.Path.GetTempPath(), "nfe048_" & Guid.NewGuid.ToString("N") & ".xml")
             IO.File.WriteAllText(sXml, "<nfeProc><NFe><infNFe Id=""NFe35240311222333000262550010000004561000004567""><ide><mod>55</mod><serie>1</serie><nNF>456</nNF><dhEmi>2024-03-19T10:00:00-03:00</dhEmi></ide>" &
                 "<emit><CNPJ>11222333000262</CNPJ><xNome>BAIRRO</xNome></emit><dest><CNPJ>11222333000181</CNPJ><xNome>CENTRO</xNome></dest>" &
-                "<det nItem=""1""><prod><cProd>" & sProd & "</cProd><cEAN>" & sProd & "</cEAN><xProd>DIPIRONA 500MG</xProd><NCM>30049099</NCM><CFOP>5152</CFOP><uCom>UN</uCom><qCom>3.0000</qCom><vUnCom>10.00</vUnCom><vProd>30.00</vProd></prod>" &
+                "<det nItem=""1""><prod><cProd>" & sCodigo & "</cProd><cEAN>" & sCodigo & "</cEAN><xProd>" & sDescricao & "</xProd><NCM>30049099</NCM><CFOP>5152</CFOP><uCom>UN</uCom><qCom>3.0000</qCom><vUnCom>10.00</vUnCom><vProd>30.00</vProd></prod>" &
                 "<imposto><ICMS><ICMS00><orig>0</orig><CST>00</CST><vBC>30.00</vBC><pICMS>18.00</pICMS><vICMS>5.40</vICMS></ICMS00></ICMS></imposto></det>" &
                 "<total><ICMSTot><vBC>30.00</vBC><vICMS>5.40</vICMS><vProd>30.00</vProd><vNF>30.00</vNF></ICMSTot></total></infNFe></NFe>" &
                 "<protNFe><infProt><chNFe>35240311222333000262550010000004561000004567</chNFe><cStat>100</cStat></infProt></protNFe></nfeProc>")
+            Return sXml
+        End Function
+
+        ''' <summary>
+        ''' The transfer entry picked and left for the history, as the user does (the XML step that its check
+        ''' opens moves the focus on, which would check a list still holding it once more), "Entrada Via
+        ''' Xml?" answered Yes and the file handed through 035's FormDown.
+        ''' </summary>
+        Private Function PeloXml(ByVal sXml As String) As Roteiro.Passo()
+            Return {Tela(Sub(f)
+                             Roteiro.Controle(Of ComboBox)(f, "OcorrenciaComboBox").Select()
+                             Roteiro.Controle(Of ComboBox)(f, "OcorrenciaComboBox").Text = "TRANSF ENTRADA " & sLoja
+                             Roteiro.Controle(Of TextBox)(f, "HistoricoTextBox").Select()
+                         End Sub),
+                    Roteiro.Aviso("Entrada Via Xml?", "Yes"),
+                    Roteiro.Na(Of XmlDown.FormDown)(Sub(f)
+                                                        Roteiro.Controle(Of TextBox)(f, "PesquisaTextBox").Text = sXml
+                                                        Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                    End Sub)}
+        End Function
+
+        ''' <summary>The item listed with the note's quantity as received, F12 and its confirmation.</summary>
+        Private Shared ReadOnly Receber As Roteiro.Passo() = {
+            Tela(Sub(f)
+                     Assert.Equal(1, Grade(f).Rows.Count)
+                     Roteiro.Tecla(f, Keys.F12)
+                 End Sub),
+            Roteiro.Aviso("Confirma Movimentação de Entrada", "Yes"),
+            Fechar}
+
+        ''' <summary>The item's transfer entry written: 3 units, entry of a transfer.</summary>
+        Private Sub EntradaGravada(ByVal p As Programa, ByVal sCodigo As String)
+            With p.Executar("SELECT QTD_PEDIDO, FLG_MOVIMENTACAO, FLG_OPERACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD", "@LOJA", sLoja, "@PROD", sCodigo).Rows(0)
+                Assert.Equal(3D, CDec(.Item("QTD_PEDIDO")))
+                Assert.Equal("T", .Item("FLG_MOVIMENTACAO"))
+                Assert.Equal("E", .Item("FLG_OPERACAO"))
+            End With
+        End Sub
+
+        ''' <summary>
+        ''' A transfer entry from the other store's NF-e (issuer a store of the chain, recipient this one):
+        ''' 3 units come in on top of the 30.
+        ''' </summary>
+        <Fact>
+        Public Sub EntradaPeloXmlDaOutraLoja()
+            Dim sXml As String = XmlDaOutraLoja(sProd, "DIPIRONA 500MG")
             Try
-                Abrir(True, {Tela(Sub(f)
-                                      ' The occurrence picked and left for the history, as the user does: the XML step that its
-                                      ' check opens moves the focus on, which would check a list still holding it once more.
-                                      Roteiro.Controle(Of ComboBox)(f, "OcorrenciaComboBox").Select()
-                                      Roteiro.Controle(Of ComboBox)(f, "OcorrenciaComboBox").Text = "TRANSF ENTRADA " & sLoja
-                                      Roteiro.Controle(Of TextBox)(f, "HistoricoTextBox").Select()
-                                  End Sub),
-                             Roteiro.Aviso("Entrada Via Xml?", "Yes"),
-                             Roteiro.Na(Of XmlDown.FormDown)(Sub(f)
-                                                                 Roteiro.Controle(Of TextBox)(f, "PesquisaTextBox").Text = sXml
-                                                                 Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
-                                                             End Sub),
-                             Tela(Sub(f)
-                                      Assert.Equal(1, Grade(f).Rows.Count)
-                                      Roteiro.Tecla(f, Keys.F12)
-                                  End Sub),
-                             Roteiro.Aviso("Confirma Movimentação de Entrada", "Yes"),
-                             Fechar},
+                Abrir(True, PeloXml(sXml).Concat(Receber).ToArray,
                       Sub(p)
                           Assert.Equal(33D, Estoque(p))
-                          With p.Executar("SELECT QTD_PEDIDO, FLG_MOVIMENTACAO, FLG_OPERACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD", "@LOJA", sLoja, "@PROD", sProd).Rows(0)
-                              Assert.Equal(3D, CDec(.Item("QTD_PEDIDO")))
-                              Assert.Equal("T", .Item("FLG_MOVIMENTACAO"))
-                              Assert.Equal("E", .Item("FLG_OPERACAO"))
+                          EntradaGravada(p, sProd)
+                      End Sub)
+            Finally
+                IO.File.Delete(sXml)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' An item of the note that the store doesn't have: the master user is offered its register, 053's
+        ''' FormPro001 opens with the note's code, description and cost (CadastroRecepcao); with its line
+        ''' given, F12 saves it, and the note's item is read again and received.
+        ''' </summary>
+        <Fact>
+        Public Sub ItemDesconhecidoCadastradoNaEntrada()
+            Const sNovo As String = "7890480000019"
+            Dim sXml As String = XmlDaOutraLoja(sNovo, "PARACETAMOL 750MG")
+            Try
+                Abrir(True, {Tela(Sub(f) ProPublicas.sUser = "ADMIN")}.Concat(PeloXml(sXml)).Concat({
+                             Roteiro.Aviso("Não Localizado. " & vbNewLine & "Cadastra ?", "Yes"),
+                             New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormPro001.FormPro001 AndAlso Roteiro.Controle(Of TextBox)(f, "CodigoTextBox").Text.Trim = sNovo,
+                                                     .Faz = Sub(f)
+                                                                Roteiro.Controle(Of Control)(f, "LinhaComboBox").Text = "MEDICAMENTOS"
+                                                                Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                            End Sub},
+                             Roteiro.Aviso("Campo Embalagem Esteja Informado Corretamente!", "OK"),
+                             Roteiro.Na(Of FormPro001.FormPro001)(Sub(f) Roteiro.Controle(Of Button)(f, "F9Button").PerformClick()),
+                             Roteiro.Aviso("Permitir Desconto na Venda ?", "No")}).Concat(Receber).ToArray,
+                      Sub(p)
+                          With p.Executar("SELECT B.DSC_PRODUTO, E.VALOR_COMPRA, E.QTA_ESTOQUE FROM TB_PRODUTO_BASICO B JOIN TB_PRODUTO_ESTOQUE E ON E.COD_PRODUTO = B.COD_PRODUTO WHERE B.COD_PRODUTO = @PROD AND E.COD_LOJA = @LOJA", "@PROD", sNovo, "@LOJA", sLoja).Rows(0)
+                              Assert.Equal("PARACETAMOL 750MG", .Item("DSC_PRODUTO").ToString.Trim)
+                              Assert.Equal(10D, CDec(.Item("VALOR_COMPRA")))
+                              Assert.Equal(3D, CDec(.Item("QTA_ESTOQUE")))
                           End With
+                          EntradaGravada(p, sNovo)
                       End Sub)
             Finally
                 IO.File.Delete(sXml)
