@@ -323,6 +323,36 @@ Namespace P048
             End Try
         End Sub
 
+        ''' <summary>
+        ''' The collector's file through F6 (007's FormColetor for this store): in the store's entry layout
+        ''' (0) its count of 4 is listed, and F12 there adds it to the 30 in stock.
+        ''' </summary>
+        <Fact>
+        Public Sub ColetorSomaAContagemAoEstoque()
+            Dim sArquivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "coletor048_" & Guid.NewGuid.ToString("N") & ".txt")
+            ' Code (13), date (5), history (10), quantity (11, with the store's three decimals), inventory (8), flag A at 47.
+            IO.File.WriteAllText(sArquivo, sProd.PadRight(13) & "01/05" & "BALANCO".PadRight(10) & "00000004000" & Space(8) & "A" & vbCrLf)
+            Try
+                Abrir(True, {Tela(Sub(f)
+                                      ProPublicas.Configuracao(Nothing, "COLETOR", "LayOut Entrada", "0", ProPublicas.ConfiguracaoEnum.ConfiguraçãoLocal,
+                                                               String.Empty, sLoja, Auxiliares.Auxiliar.TipoConexao.ViaArquivoIni, "W")
+                                      Roteiro.Tecla(f, Keys.F6)
+                                  End Sub),
+                             Roteiro.Na(Of CColetor.FormColetor)(Sub(f)
+                                                                     Roteiro.Controle(Of TextBox)(f, "PesquisaTextBox").Text = sArquivo
+                                                                     Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                                 End Sub),
+                             Roteiro.Na(Of CColetor.FormVisualiza)(Sub(f) Roteiro.Tecla(f, Keys.F12)),
+                             Roteiro.Aviso("Confirma Alteração de Estoque ?", "Yes"),
+                             Roteiro.Aviso("Movimentação Efetuada Com Sucesso !"),
+                             Roteiro.Na(Of CColetor.FormColetor)(Sub(f) f.Close()),
+                             Sair},
+                      Sub(p) Assert.Equal(34D, Estoque(p)))
+            Finally
+                IO.File.Delete(sArquivo)
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
