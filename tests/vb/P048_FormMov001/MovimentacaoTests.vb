@@ -353,6 +353,23 @@ Namespace P048
             End Try
         End Sub
 
+        ''' <summary>
+        ''' A user without the entry right picks an entry and leaves it for the history: refused once, and
+        ''' nothing is written. (Called straight, the list's check leaves the list holding the focus, so the
+        ''' check's own move to the history checks it again inside itself, and the refusal comes twice.)
+        ''' </summary>
+        <Fact>
+        Public Sub EntradaSemPermissaoRecusada()
+            Abrir(False, {Tela(Sub(f)
+                                   Roteiro.Controle(Of ComboBox)(f, "OcorrenciaComboBox").Select()
+                                   Roteiro.Controle(Of ComboBox)(f, "OcorrenciaComboBox").Text = "ENTRADA " & sLoja
+                                   Roteiro.Controle(Of TextBox)(f, "HistoricoTextBox").Select()
+                               End Sub),
+                          Roteiro.Aviso("Não Tem Permissão Para Fazer Entrada"),
+                          Sair},
+                  AddressOf NadaGravado)
+        End Sub
+
     End Class
 
 End Namespace
