@@ -259,15 +259,19 @@ Partial Public Class ComandoClass
 
     ''' <summary>
     ''' Closes the user's till (status F) and writes its zero-value 'FECHAMENTO' movement, the
-    ''' counterpart of the 'ABERTURA' one that UpdateDadosCaixa("A") writes.
+    ''' counterpart of the 'ABERTURA' one that UpdateDadosCaixa("A") writes. The store and the user
+    ''' go into oComando's parameters @CODLOJA and @CODUSUARIOSISTEMA.
     ''' </summary>
-    Public Shared Function FechaParcial(ByVal sCodLoja As String, ByVal sCodUsuario As String) As String
-        sCodLoja = Replace(sCodLoja, "'", "''")
-        sCodUsuario = Replace(sCodUsuario, "'", "''")
+    Public Shared Function FechaParcial(ByVal oComando As Conexao.GenericCommand, ByVal sCodLoja As String, ByVal sCodUsuario As String) As String
+        With oComando.Parameters
+            .Clear()
+            .AddWithValue("@CODLOJA", sCodLoja)
+            .AddWithValue("@CODUSUARIOSISTEMA", sCodUsuario)
+        End With
         Return "UPDATE TB_DADOS_CAIXA SET STS_CAIXA='F', DTA_FECHAMENTO=GETDATE(), DTA_ULT_ALTERACAO=GETDATE()" & vbCrLf &
-               " WHERE COD_LOJA='" & sCodLoja & "' AND COD_USUARIO_SISTEMA='" & sCodUsuario & "'" & vbCrLf &
+               " WHERE COD_LOJA=@CODLOJA AND COD_USUARIO_SISTEMA=@CODUSUARIOSISTEMA" & vbCrLf &
                "INSERT INTO TB_CAIXA (COD_LOJA, DTA_HRA_VENDA, DTA_HRA_MOVCAIXA, COD_CAIXA, DSC_MOVCAIXA, TIPO_MOVCAIXA, VLR_MOVCAIXA, COD_MEIO_PAGAMENTO, DTA_ULT_ALTERACAO)" & vbCrLf &
-               " VALUES ('" & sCodLoja & "', GETDATE(), GETDATE(), '" & sCodUsuario & "', 'FECHAMENTO', 'S', 0, 1, GETDATE())" & vbCrLf
+               " VALUES (@CODLOJA, GETDATE(), GETDATE(), @CODUSUARIOSISTEMA, 'FECHAMENTO', 'S', 0, 1, GETDATE())" & vbCrLf
     End Function
 
     Public Shared Function UpdateDadosCaixa(ByVal sTipo As String) As String

@@ -723,6 +723,7 @@ Partial Public Class FormCheckOut
                             .AddWithValue("@DTAORCAMENTO", _strOrcamento.sDTA_ORCAMENTO)
                             .AddWithValue("@CODLOJA", _strVenda.sCOD_LOJA)
                             .AddWithValue("@CODUSUARIOSISTEMA", Trim(Me.VendedorTextBox.Text))
+                            For iRec As Integer = 0 To _oParReceita.Count - 1 : .AddWithValue(_oParReceita.ItemName(iRec), _oParReceita(iRec)) : Next
                             ' The consumer is taken from oDepDepDataRow first, then oDepDataRow,
                             ' else DBNull.
                             If Not oPublica.oCliDataRow Is Nothing Then

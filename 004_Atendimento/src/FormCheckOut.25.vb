@@ -9,7 +9,8 @@ Partial Public Class FormCheckOut
     Inherits System.Windows.Forms.Form
 
 #Region "Declaração de Variaveis"
-
+    ' The prescriptions' values that StringFinalizaVenda's text names, for the sale's command.
+    Private _oParReceita As New Conexao.GenericParameter
 #End Region
 
 #Region "STRING finaliza venda"
@@ -71,6 +72,7 @@ Partial Public Class FormCheckOut
             _strProdutoNota = New List(Of ClassNota.Nota.NotaProduto)
             _strProdutoSat = New List(Of ClassSAT.SAT.ProdutoSat)
             _strProdutoNfcE = New List(Of ImpressoraFiscal.Nfce.ProdutoNfcE)
+            _oParReceita.Clear()
 
             ' Any value other than "D" is treated as "Q".
             If _sVenda = "D" Then
@@ -421,7 +423,7 @@ Partial Public Class FormCheckOut
                     End If
 
                     sComando = sComando & ComandoClass.UpdateOrcamentoItem(_strItensOrc)
-                    sComando = sComando & ComandoClass.UpdateReceitaItem(_strItensRec)
+                    sComando = sComando & ComandoClass.UpdateReceitaItem(_strItensRec, _oParReceita)
                     ' A Nothing date also compares equal to String.Empty in Visual Basic, so it
                     ' skips the insert as well.
                     If _strItensCtrl.sDTA_RECEITA <> String.Empty Then

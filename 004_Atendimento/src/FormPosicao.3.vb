@@ -300,7 +300,7 @@ Partial Public Class FormPosicao
                     End If
 
                     'testa se o caixa realmente fechou
-                    _oComando.CommandText = ComandoClass.FechaParcial(sCodLoja, _drCaixa("COD_USUARIO_SISTEMA"))
+                    _oComando.CommandText = ComandoClass.FechaParcial(_oComando, sCodLoja, _drCaixa("COD_USUARIO_SISTEMA"))
                     ' Sair runs only when the partial closing is recorded. On failure the screen
                     ' stays open and the withdrawals already made remain.
                     If _oAdo.GenericExecSqlNonQuery(_oComando, , , True) = False Then

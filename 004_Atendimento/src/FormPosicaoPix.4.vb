@@ -286,7 +286,7 @@ Partial Public Class FormPosicaoPix
                     End If
 
                     ' Fecha o Caixa Parcialmente
-                    _oComando.CommandText = ComandoClass.FechaParcial(sCodLoja, _drCaixa("COD_USUARIO_SISTEMA"))
+                    _oComando.CommandText = ComandoClass.FechaParcial(_oComando, sCodLoja, _drCaixa("COD_USUARIO_SISTEMA"))
                     ' If the partial close fails, the form stays open and the till stays as the
                     ' sweeps left it.
                     If Not _oAdo.GenericExecSqlNonQuery(_oComando, False, False, True, True) Then

@@ -163,7 +163,7 @@ Partial Public Class FuncoesClass
                             If AlimentaStructItemOrcamento(icount, dvgAux, strOrcamento, strItensOrc, strPbm) Then
                                 oComando.CommandText = ComandoClass.UpdateOrcamentoItem(strItensOrc) & vbNewLine
                                 If AlimentaStructItemReceita(icount, dvgAux, strItensOrc, strItensRec) Then
-                                    oComando.CommandText &= ComandoClass.UpdateReceitaItem(strItensRec) & vbNewLine
+                                    oComando.CommandText &= ComandoClass.UpdateReceitaItem(strItensRec, oComando.Parameters) & vbNewLine
                                 End If
                                 AtualizaOrcamento = _oAdo.GenericExecSqlNonQuery(oComando, False, False, True, True)
                             End If
@@ -183,7 +183,7 @@ Partial Public Class FuncoesClass
                         If AlimentaStructItemOrcamento(icount, dvgAux, strOrcamento, strItensOrc, strPbm) Then
                             oComando.CommandText = ComandoClass.UpdateOrcamentoItem(strItensOrc) & vbNewLine
                             If AlimentaStructItemReceita(icount, dvgAux, strItensOrc, strItensRec) Then
-                                oComando.CommandText &= ComandoClass.UpdateReceitaItem(strItensRec) & vbNewLine
+                                oComando.CommandText &= ComandoClass.UpdateReceitaItem(strItensRec, oComando.Parameters) & vbNewLine
                             End If
                             AtualizaOrcamento = _oAdo.GenericExecSqlNonQuery(oComando, False, False, True, True)
                         End If
