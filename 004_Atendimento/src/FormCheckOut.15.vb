@@ -198,7 +198,7 @@ Partial Public Class FormCheckOut
     ''' records each Button's previous Enabled state. Called with Nothing, it puts back the recorded
     ''' states.
     ''' </summary>
-    Private Sub HabilitarControles(ByVal oControls As System.Windows.Forms.Form.ControlCollection, ByVal bEnabled As Boolean)
+    Private Sub HabilitarControles(ByVal oControls As System.Windows.Forms.Control.ControlCollection, ByVal bEnabled As Boolean)
         Dim oControl As System.Windows.Forms.Control
 
         If (oControls IsNot Nothing) Then

@@ -6,7 +6,7 @@ Public Module clsDrawingControl
     ''' <summary>
     ''' The Boolean wParam is sent as 1 or 0, the on/off flag WM_SETREDRAW expects.
     ''' </summary>
-    Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessage" (ByVal hWnd As IntPtr, ByVal Msg As Int32, _
+    Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal Msg As Int32, _
                                                                         ByVal wParam As Boolean, ByVal lParam As IntPtr) As Int32
     Private Const WM_SETREDRAW As Int32 = 11
 #End Region

@@ -1,0 +1,179 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports Auxiliares.Publicas
+Imports Tests.P074.Roteiro
+Imports Xunit
+
+Namespace P004
+
+    ''' <summary>
+    ''' The point of sale as 059's FormCaixa opens it (Atendimento.Inicio): store 0001 in the SQL
+    ''' Server stand-in, billing today, salesperson and cashier V1 with an open till on terminal 01,
+    ''' a SAT terminal whose integrator folders (7shop.ini [SAT]) the test plays, and product 400
+    ''' (10,00, 5 in stock, ICMS 18%).
+    ''' </summary>
+    Public Class AtendimentoTests
+        Implements IClassFixture(Of P021Banco.StandIn), IDisposable
+
+        Private ReadOnly oLoja As P042.Loja
+        Private ReadOnly oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Private ReadOnly sWindirAnterior As String = Environment.GetEnvironmentVariable("WINDIR")
+        Private ReadOnly sEnvio As String
+        Private ReadOnly sResposta As String
+        Private ReadOnly oLatin As Text.Encoding = Text.Encoding.GetEncoding("ISO-8859-1")
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
+            oLoja = New P042.Loja(oFixture)
+            oLoja.Executa(Auxiliares.Script.Alimenta_Tabelas(False), "@CODLOJA", "0001")
+            oLoja.Executa(Auxiliares.Script.Alimenta_MeioPagto)
+            oLoja.Executa("DELETE FROM TB_VENDAS DELETE FROM TB_ITENS_MOVIMENTACAO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_CFEC DELETE FROM TB_CAIXA " &
+                          "DELETE FROM TB_ORCAMENTOS DELETE FROM TB_ITENS_ORCAMENTO DELETE FROM TB_TERMINAL DELETE FROM TB_DADOS_CAIXA " &
+                          "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA = 'V1' DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'V1' " &
+                          "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG, MASTER, LIM_DESC_DIGITADO) VALUES ('V1', 'VENDEDOR UM', 'A', 'S', 10) " &
+                          "UPDATE TB_EMPRESAS SET COD_USUARIO = 'V1', COD_RAMO = 'M', FLG_CODIGO_ORCAMENTO = 'S', FLG_SOBRE_DESCONTO = 'N', DTA_FATURAMENTO = @D WHERE COD_LOJA = '0001' " &
+                          "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '400' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '400' " &
+                          "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_CLASSIFICACAO) VALUES ('400', 'DIPIRONA 500MG', 'UN', '40') " &
+                          "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, VALOR_VENDA, QTA_ESTOQUE, STATUS_PRODUTO, PORCENTO_DESCONTO, VALOR_DESCONTO_1) VALUES ('400', '0001', 10, 5, 'A', 0, 0) " &
+                          "DELETE FROM TB_OPERACAO_FISCAL DELETE FROM TB_CLASSIFICACAO WHERE COD_CLASSIFICACAO = '40' " &
+                          "INSERT INTO TB_CLASSIFICACAO (COD_CLASSIFICACAO, DSC_CLASSIFICACAO, DTA_ULT_ALTERACAO) VALUES ('40', '30049099', GETDATE()) " &
+                          "INSERT INTO TB_OPERACAO_FISCAL (COD_CLASSIFICACAO, IDE_CFOP, COD_TRIBUTACAO, PER_TRIBUTACAO, COD_SITUACAO, PER_SITUACAO, FLG_TIPO_OPERACAO, FLG_OPERACAO, FLG_CGCPF, FLG_ESTADO, " &
+                          "COD_LOJA, VLR_IPI, DSC_OPERACAO, FLG_DEFAULT, FLG_PRINCIPAL, PER_DESONERADO, FLG_DESONERADO, DTA_ULT_ALTERACAO) " &
+                          "SELECT '40', IDE_CFOP, 'T', 18, '000', 0, 'V', 'S', 'N', 'D', '0001', 0, 'VENDA CONSUMIDOR', 'N', 'N', 0, '0', GETDATE() FROM TB_CFOP WHERE COD_CFOP = '5102' " &
+                          "INSERT INTO TB_TERMINAL (COD_LOJA, COD_TERMINAL, DSC_TERMINAL, COD_IMPRESSORA_FISCAL, FLG_TIPO_TERMINAL, NRO_SERIE, NRO_MODELO, IDE_PORTA, QTD_VIAS_CUPOM) " &
+                          "VALUES ('0001', '01', 'CAIXA 1', '0', 'S', '001', '59', '1', 1) " &
+                          "INSERT INTO TB_DADOS_CAIXA (COD_LOJA, COD_USUARIO_SISTEMA, COD_TERMINAL, STS_CAIXA, DTA_ABERTURA, FLG_DINHEIRO, FLG_DESCONTO, FLG_IMPRIME, FLG_ALTERA_VENDEDOR, PER_DESCONTO_MAXIMO, VLR_DINHEIRO_VENDAS) " &
+                          "VALUES ('0001', 'V1', '01', 'A', @D, 'S', 'S', 'N', 'N', 10, 50)", "@D", Date.Today)
+            Faturamento(Date.Today)
+            ' The shared settings (7shop.ini, ellevan.ini) sit in the Windows folder: here the test's own.
+            Environment.SetEnvironmentVariable("WINDIR", oLoja.Pasta)
+            sWinDir = String.Empty
+            sEnvio = Path.Combine(oLoja.Pasta, "Req")
+            sResposta = Path.Combine(oLoja.Pasta, "Resp")
+            objINI.VarIni("SAT", "ENVIO", sEnvio, Path.Combine(oLoja.Pasta, "7shop.ini"), "W")
+            objINI.VarIni("SAT", "RESPOSTA", sResposta, Path.Combine(oLoja.Pasta, "7shop.ini"), "W")
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("WINDIR", sWindirAnterior)
+            sWinDir = String.Empty
+            sINISHP = String.Empty
+            drEmpresa = Nothing
+            TorneRia.publica.oCliDataRow = Nothing
+            Thread.CurrentThread.CurrentCulture = oCultura
+            oLoja.Dispose()
+        End Sub
+
+        ''' <summary>Sets the store's billing date and reads the store's row back as the program's start does.</summary>
+        Private Sub Faturamento(ByVal dData As Date)
+            oLoja.Executa("UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = @D WHERE COD_LOJA = '0001'", "@D", dData)
+            Almevik.ProPublicas.sCodLoja = String.Empty
+            Assert.True(Almevik.ProPublicas.VerDadosInicial(Nothing, New Conexao.Util.Server, Conexao.GenericCommand.GenericConnection, False, False, Almevik.ProPublicas.sCodLoja, True))
+        End Sub
+
+        ''' <summary>Opens the point of sale as FormCaixa does: "A" the counter sale, "C" the checkout of cashier V1.</summary>
+        Private Sub Abre(ByVal sTipo As String, ByVal ParamArray aPassos() As Passo)
+            Dim oInicio As New Atendimento.Inicio With {._sTipo = sTipo, ._bTotal = True,
+                                                        ._drUsuario = oLoja.Ler("SELECT * FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)}
+            Durante(Function()
+                        oInicio.AbreTela(Nothing)
+                        Return True
+                    End Function, aPassos)
+        End Sub
+
+        ''' <summary>A step on form TForm once condicao holds for it and no screen holds the keys (_bPopKeyAll).</summary>
+        Private Shared Function Quando(Of TForm As Form)(ByVal condicao As Func(Of Form, Boolean), ByVal acao As Action(Of Form)) As Passo
+            Return New Passo With {.Quando = Function(f) TypeOf f Is TForm AndAlso Not _bPopKeyAll AndAlso condicao(f), .Faz = acao}
+        End Function
+
+        Private Shared Function Linhas(ByVal f As Form) As Integer
+            Return Controle(Of DataGridView)(f, "ProdutoDataGridView").Rows.Count
+        End Function
+
+        Private Shared Function Ativo(ByVal f As Form, ByVal sNome As String) As Boolean
+            Return f.ActiveControl IsNot Nothing AndAlso f.ActiveControl.Name = sNome
+        End Function
+
+        ''' <summary>The sale screen once its start (FormInfo, the salesperson, a new quote number) is over.</summary>
+        Private Shared Function Pronta(ByVal f As Form) As Boolean
+            Return Controle(Of Control)(f, "NroVendaTextBox").Text <> String.Empty AndAlso Controle(Of Control)(f, "DscVendedorLabel").Text <> String.Empty
+        End Function
+
+        ''' <summary>
+        ''' The SAT integrator: waits for the terminal's request (intpos.001) and answers that the
+        ''' receipt was issued; gives the request's lines.
+        ''' </summary>
+        Private Function Integrador() As Task(Of String())
+            Return Task.Run(Function()
+                                Dim sPedido As String = Path.Combine(sEnvio, "intpos.001")
+                                Dim sTexto As String = String.Empty
+                                Dim dFim As Date = Now.AddSeconds(60)
+                                Do Until sTexto.Contains("91|") OrElse Now > dFim
+                                    Thread.Sleep(100)
+                                    If File.Exists(sPedido) Then sTexto = File.ReadAllText(sPedido, oLatin)
+                                Loop
+                                Dim aLinhas As String() = sTexto.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                                Dim sTemp As String = Path.Combine(oLoja.Pasta, "resposta.tmp")
+                                File.WriteAllText(sTemp, If(aLinhas.Length = 0, "09|0|" & vbCrLf & "30|sem pedido|",
+                                                            aLinhas(0) & vbCrLf & "09|1|" & vbCrLf & "30|Emitido com sucesso|" & vbCrLf & "71|12345678909|" & vbCrLf &
+                                                            "72|000123|" & vbCrLf & "73|CFe35241212345678000195590000012340001234567890|" & vbCrLf & "79|59|" & vbCrLf & "80|1|" & vbCrLf), oLatin)
+                                Directory.CreateDirectory(sResposta)
+                                File.Move(sTemp, Path.Combine(sResposta, "intpos.001"))
+                                Return aLinhas
+                            End Function)
+        End Function
+
+        <Fact>
+        Public Sub VendaNoBalcaoPagaEmDinheiroNoCheckOut()
+            ' The counter: product 400 typed, F12 and Enter on the total discount save the quote.
+            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                              Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
+                                                                              Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Aviso("Gerada com Sucesso!"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+            Dim dtOrcamento As DataTable = oLoja.Ler("SELECT O.NRO_ORCAMENTO, O.VLR_ORCAMENTO, I.COD_PRODUTO, I.QTD_PEDIDO FROM TB_ORCAMENTOS O JOIN TB_ITENS_ORCAMENTO I ON I.NRO_ORCAMENTO = O.NRO_ORCAMENTO AND I.COD_LOJA = O.COD_LOJA")
+            Assert.Equal(1, dtOrcamento.Rows.Count)
+            Assert.Equal(10D, CDec(dtOrcamento.Rows(0)("VLR_ORCAMENTO")))
+            Dim sOrcamento As String = dtOrcamento.Rows(0)("NRO_ORCAMENTO").ToString
+
+            ' The checkout: the till's position (F9), the quote through F3, F12 and the discounts, then cash.
+            Dim oSat = Integrador()
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F3)),
+                 Aviso("Value was either too large or too small for a Decimal."),
+                 Na(Of Almevik.Formbrowser)(Sub(f) Tecla(Controle(Of Control)(f, "DataGrid"), Keys.Enter)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+
+            ' The receipt went through the SAT: one item at 18% and the cash payment.
+            Dim aPedido As String() = oSat.Result
+            Assert.StartsWith("10|1|T1800|1.0000|10.000|D$|0.00|400|30049099|5102|UN|DIPIRONA 500MG|", aPedido.First(Function(l) l.StartsWith("10|")))
+            Assert.Equal("14|01|10.00|", aPedido.First(Function(l) l.StartsWith("14|")))
+            Dim drVenda As DataRow = oLoja.Ler("SELECT * FROM TB_VENDAS").Rows(0)
+            Assert.Equal(sOrcamento, drVenda("NRO_ORCAMENTO").ToString)
+            Assert.Equal(10D, CDec(drVenda("VLR_VENDA")))
+            Dim sVenda As String = drVenda("NRO_VENDA").ToString
+            Dim drItem As DataRow = oLoja.Ler("SELECT * FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = @V AND FLG_MOVIMENTACAO = 'V'", "@V", sVenda).Rows(0)
+            Assert.Equal("400", drItem("COD_PRODUTO").ToString.Trim)
+            Assert.Equal(1D, CDec(drItem("QTD_PEDIDO")))
+            Dim drPagamento As DataRow = oLoja.Ler("SELECT * FROM TB_PAGAMENTOS WHERE NRO_PAGAMENTO = @V", "@V", sVenda).Rows(0)
+            Assert.Equal(1, CInt(drPagamento("COD_MEIO_PAGAMENTO")))
+            Assert.Equal(10D, CDec(drPagamento("VLR_PAGAMENTO")))
+            Assert.Equal("000123", oLoja.Ler("SELECT NRO_CONTROLE FROM TB_CFEC WHERE NRO_VENDA = @V", "@V", sVenda).Rows(0)(0).ToString.Trim)
+            Assert.Equal(4D, CDec(oLoja.Ler("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '400'").Rows(0)(0)))
+        End Sub
+
+    End Class
+
+End Namespace
