@@ -174,6 +174,19 @@ Namespace P004
             Assert.Equal(4D, CDec(oLoja.Ler("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '400'").Rows(0)(0)))
         End Sub
 
+        ''' <summary>
+        ''' A billing date other than the server's day blocks the checkout: the cash position refuses
+        ''' F12, puts the till back as it found it, and the checkout does not open.
+        ''' </summary>
+        <Fact>
+        Public Sub DataDeFaturamentoDiferenteBloqueiaOCheckOut()
+            Faturamento(Date.Today.AddDays(-1))
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F12)),
+                 Aviso("Utilização do Check-Out Bloqueada, Verifique Fechamento !"))
+            Dim drCaixa As DataRow = oLoja.Ler("SELECT STS_CAIXA FROM TB_DADOS_CAIXA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)
+            Assert.Equal("A", drCaixa("STS_CAIXA").ToString)
+        End Sub
+
     End Class
 
 End Namespace
