@@ -43,8 +43,8 @@ Namespace P004
                           "SELECT '40', IDE_CFOP, 'T', 18, '000', 0, 'V', 'S', 'N', 'D', '0001', 0, 'VENDA CONSUMIDOR', 'N', 'N', 0, '0', GETDATE() FROM TB_CFOP WHERE COD_CFOP = '5102' " &
                           "INSERT INTO TB_TERMINAL (COD_LOJA, COD_TERMINAL, DSC_TERMINAL, COD_IMPRESSORA_FISCAL, FLG_TIPO_TERMINAL, NRO_SERIE, NRO_MODELO, IDE_PORTA, QTD_VIAS_CUPOM) " &
                           "VALUES ('0001', '01', 'CAIXA 1', '0', 'S', '001', '59', '1', 1) " &
-                          "INSERT INTO TB_DADOS_CAIXA (COD_LOJA, COD_USUARIO_SISTEMA, COD_TERMINAL, STS_CAIXA, DTA_ABERTURA, FLG_DINHEIRO, FLG_DESCONTO, FLG_IMPRIME, FLG_ALTERA_VENDEDOR, PER_DESCONTO_MAXIMO, VLR_DINHEIRO_VENDAS) " &
-                          "VALUES ('0001', 'V1', '01', 'A', @D, 'S', 'S', 'N', 'N', 10, 50)", "@D", Date.Today)
+                          "INSERT INTO TB_DADOS_CAIXA (COD_LOJA, COD_USUARIO_SISTEMA, COD_TERMINAL, STS_CAIXA, DTA_ABERTURA, FLG_DINHEIRO, FLG_DESCONTO, FLG_IMPRIME, FLG_ALTERA_VENDEDOR, PER_DESCONTO_MAXIMO, VLR_SALDO, VLR_DINHEIRO_VENDAS, VLR_DINHEIRO_ENTRADA, VLR_DINHEIRO_SAIDA, VLR_DINHEIRO_DEVOLUCAO) " &
+                          "VALUES ('0001', 'V1', '01', 'A', @D, 'S', 'S', 'N', 'N', 10, 50, 50, 0, 0, 0)", "@D", Date.Today)
             Faturamento(Date.Today)
             ' The shared settings (7shop.ini, ellevan.ini) sit in the Windows folder: here the test's own.
             Environment.SetEnvironmentVariable("WINDIR", oLoja.Pasta)
@@ -185,6 +185,42 @@ Namespace P004
                  Aviso("Utilização do Check-Out Bloqueada, Verifique Fechamento !"))
             Dim drCaixa As DataRow = oLoja.Ler("SELECT STS_CAIXA FROM TB_DADOS_CAIXA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)
             Assert.Equal("A", drCaixa("STS_CAIXA").ToString)
+        End Sub
+
+        ''' <summary>
+        ''' The cash position that opens the checkout: a cash withdrawal (F8) of 20,00 from the 50,00 the
+        ''' till holds is recorded, its slip goes to the SAT as free text (the operator confirms the SAT's
+        ''' screen) and the position shows what is left.
+        ''' </summary>
+        <Fact>
+        Public Sub PosicaoDoCaixaRegistraSangria()
+            Dim lsSaldo As New List(Of String)
+            Dim oSat = Integrador()
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f)
+                                                            lsSaldo.Add(Controle(Of Control)(f, "SaldoDinheiroLabel").Text)
+                                                            Tecla(f, Keys.F8)
+                                                        End Sub),
+                 Na(Of Atendimento.FormSangriaFornecedor)(Sub(f)
+                                                              Controle(Of RadioButton)(f, "rbSaida").PerformClick()
+                                                              Controle(Of Control)(f, "ValorTextBox").Text = "20,00"
+                                                              Tecla(Controle(Of Control)(f, "VencimentoMaskedTextBox"), Keys.Enter)
+                                                          End Sub),
+                 Aviso("DN - DINHEIRO ?", "Yes"),
+                 Quando(Of ClassSAT.FormSat)(Function(f) Controle(Of Control)(f, "OkButton").Visible, Sub(f) Controle(Of Button)(f, "OkButton").PerformClick()),
+                 Na(Of Atendimento.FormPosicaoPix)(Sub(f)
+                                                       lsSaldo.Add(Controle(Of Control)(f, "SaldoDinheiroLabel").Text)
+                                                       Tecla(f, Keys.F9)
+                                                   End Sub),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Assert.Equal({"50,00", "30,00"}, lsSaldo)
+            Dim drMov As DataRow = oLoja.Ler("SELECT * FROM TB_CAIXA WHERE COD_CAIXA = 'V1'").Rows(0)
+            Assert.Equal("S", drMov("TIPO_MOVCAIXA").ToString)
+            Assert.Equal(1, CInt(drMov("COD_MEIO_PAGAMENTO")))
+            Assert.Equal(20D, CDec(drMov("VLR_MOVCAIXA")))
+            Assert.Equal(20D, CDec(oLoja.Ler("SELECT VLR_DINHEIRO_SAIDA FROM TB_DADOS_CAIXA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)(0)))
+            Assert.Contains("** NAO E DOCUMENTO FISCAL **", String.Join(vbLf, oSat.Result))
+            Assert.Contains(oSat.Result, Function(l) l.StartsWith("82|""Valor      : 20,00"))
         End Sub
 
     End Class
