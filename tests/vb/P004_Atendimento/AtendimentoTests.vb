@@ -19,6 +19,7 @@ Namespace P004
         Private ReadOnly oLoja As P042.Loja
         Private ReadOnly oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
         Private ReadOnly sWindirAnterior As String = Environment.GetEnvironmentVariable("WINDIR")
+        Private ReadOnly sUsuarioAnterior As String = Almevik.ProPublicas.sUser
         Private ReadOnly sEnvio As String
         Private ReadOnly sResposta As String
         Private ReadOnly oLatin As Text.Encoding = Text.Encoding.GetEncoding("ISO-8859-1")
@@ -61,6 +62,8 @@ Namespace P004
             sINISHP = String.Empty
             drEmpresa = Nothing
             TorneRia.publica.oCliDataRow = Nothing
+            ' The sale screen makes its salesperson the program's user.
+            Almevik.ProPublicas.sUser = sUsuarioAnterior
             Thread.CurrentThread.CurrentCulture = oCultura
             oLoja.Dispose()
         End Sub
