@@ -294,7 +294,7 @@ Partial Public Class ProPublicas
 
 #Region "Indexacao"
 
-    Public Shared Sub VerificaIndexacao(ByVal wTela As System.Windows.Forms.IWin32Window, ByVal oTipo As Auxiliares.Auxiliar.TipoConexao)
+    Public Shared Sub VerificaIndexacao(ByVal wTela As System.Windows.Forms.IWin32Window, Optional ByVal oTipo As Auxiliares.Auxiliar.TipoConexao = Auxiliares.Auxiliar.TipoConexao.Local)
         Dim Show As FrmShowAlert : Show = Nothing
         Dim cmCommand As New GenericCommand
         Dim sqlSql As New GenericSql

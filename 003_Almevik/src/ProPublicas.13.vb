@@ -567,6 +567,9 @@ Sai:
         cfgGeral = Apotheke
         ' The order maintenance (024) reads its settings under this name
         Registro = Apotheke
+        ' The point of sale's office screens (059): the shipping settings and the note number
+        Participante = Apotheke
+        Numero = Apotheke
 
     End Enum
 

@@ -154,10 +154,18 @@ Public Class Auxiliar
         ' The order maintenance (024) reads its settings under Cpa and its cost's tax settings under CLOUD.
         Cpa = Local
         CLOUD = ShopDono
+        ' The point of sale's office screens (059) name the store's database so.
+        oldAccess = Local
     End Enum
 
     ''' <summary>Command timeout in seconds for the timed commands; 0 takes the connection's.</summary>
     Public Shared _iTimer As Integer
+
+    ''' <summary>True when SQL Server runs on this computer (its process, sqlservr), where the backup,
+    ''' the restore and the daily closing are meant to run (059 Operação).</summary>
+    Public Shared Function VerificaSql() As Boolean
+        Return Process.GetProcessesByName("sqlservr").Length > 0
+    End Function
 
     ''' <summary>
     ''' Type "X" mirrors each printable character within the range space to tilde (space and tilde

@@ -131,7 +131,8 @@ Public Class FormSelecionar
             ' Fill order does not matter here (Hashtable order is unspecified) because the sort
             ' decides what is shown. The first sorted row is preselected so Enter works at once.
             If dgvSelecao.Rows.Count > 0 Then
-                If _Ordenar <> enumOrdenar.Original Then dgvSelecao.Sort(dgvSelecao.Columns(_Ordenar.ToString()), System.ComponentModel.ListSortDirection.Ascending)
+                ' The columns are named in lower case; Mono finds a column by its exact name.
+                If _Ordenar <> enumOrdenar.Original Then dgvSelecao.Sort(dgvSelecao.Columns(_Ordenar.ToString().ToLower()), System.ComponentModel.ListSortDirection.Ascending)
                 dgvSelecao.ClearSelection()
                 dgvSelecao.Rows(0).Selected = True
                 dgvSelecao.CurrentCell = dgvSelecao.Rows(0).Cells("descricao")

@@ -50,5 +50,11 @@ Public Class GenericCommand
         End Set
     End Property
 
+    ''' <summary>Closes the connection this command was given, unless it is the shared one.</summary>
+    Public Sub Dispose()
+        If TypeOf Cn Is IDisposable AndAlso Cn IsNot GenConnection Then CType(Cn, IDisposable).Dispose()
+        Cn = Nothing
+    End Sub
+
 
 End Class

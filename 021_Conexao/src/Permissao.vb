@@ -188,3 +188,9 @@ Public Class Permissao
 #End Region
 
 End Class
+
+''' <summary>The module codes (TB_MODULOS_IXROVEL) that the point of sale's menu (059) checks by name.</summary>
+Public Enum Modules
+    Caixa = 300
+    Check_Out = 301
+End Enum

@@ -2,7 +2,6 @@ Imports System.Windows.Forms
 Imports Administracao
 Imports Almevik
 Imports Almevik.ProPublicas
-Imports TorneRia
 Imports Auxiliares
 Imports Auxiliares.Publicas
 Imports Conexao
@@ -205,7 +204,7 @@ Public Class FormOperacao
                     MessageBox.Show(Me, "VALNEVIK Não Localizado Neste Computador, Para Executar o Fechamento o VALNEVIK Deve Ser Fechado no Computador em que Estiver Ativo !", "Atenção",
                                     MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-                    Registra_Ocor("VALNEVIK Não Estava Ativo Na Maquina Onde foi feito o Fechamento " & My.Computer.Name, oData.DToS(Publicas.drEmpresa("DTA_FATURAMENTO")), sCodLoja, "A", sCodLoja, sUser, Nothing)
+                    Registra_Ocor("VALNEVIK Não Estava Ativo Na Maquina Onde foi feito o Fechamento " & My.Computer.Name, oData.DToS(Publicas.drEmpresa("DTA_FATURAMENTO")), sCodLoja, "A", sCodLoja, ProPublicas.sUser, Nothing)
                 End If
             End If
 
@@ -254,7 +253,7 @@ Public Class FormOperacao
                 Else
                     MessageBox.Show(Me, "OBDALIN Não Localizado Neste Computador, Para Executar o Fechamento o OBDALIN Deve Ser Fechado no Computador em que Estiver Ativo !", "Atenção",
                                     MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    Registra_Ocor("OBDALIN Não Estava Ativo Na Maquina Onde foi feito o Fechamento " & My.Computer.Name, oData.DToS(Publicas.drEmpresa("DTA_FATURAMENTO")), sCodLoja, "A", sCodLoja, sUser, Nothing)
+                    Registra_Ocor("OBDALIN Não Estava Ativo Na Maquina Onde foi feito o Fechamento " & My.Computer.Name, oData.DToS(Publicas.drEmpresa("DTA_FATURAMENTO")), sCodLoja, "A", sCodLoja, ProPublicas.sUser, Nothing)
                 End If
 
             End If
@@ -318,11 +317,11 @@ Public Class FormOperacao
                     ' Declining, or a setting other than "P" or "S", is logged together with the
                     ' setting value.
                     Registra_Ocor("Usuário " & Almevik.ProPublicas.sUser & " Não Ativou o VALNEVIK e OBDALIN (" & sAtivaIxrovel & ")",
-                                        oData.DToS(Publicas.drEmpresa("DTA_FATURAMENTO")), sCodLoja, "A", sCodLoja, sUser, Nothing)
+                                        oData.DToS(Publicas.drEmpresa("DTA_FATURAMENTO")), sCodLoja, "A", sCodLoja, ProPublicas.sUser, Nothing)
                 End If
             Else
                 Registra_Ocor("Usuário " & Almevik.ProPublicas.sUser & " Não Ativou o VALNEVIK e OBDALIN (MESMO BANCO)",
-                                        oData.DToS(Publicas.drEmpresa("DTA_FATURAMENTO")), sCodLoja, "A", sCodLoja, sUser, Nothing)
+                                        oData.DToS(Publicas.drEmpresa("DTA_FATURAMENTO")), sCodLoja, "A", sCodLoja, ProPublicas.sUser, Nothing)
             End If
 
             FechamentoButtonRedim.Enabled = True

@@ -1,0 +1,122 @@
+Imports FenreLix
+Imports Tests.P043
+Imports Xunit
+
+Namespace P059
+
+    ''' <summary>
+    ''' The point of sale's Operação screen (FormOperacao, as FormCaixa opens it for a user with the
+    ''' Caixa module) and the screens its buttons reach, on a store in the SQL Server stand-in.
+    ''' </summary>
+    Public Class OperacaoTests
+        Implements IClassFixture(Of P021Banco.StandIn), IDisposable
+
+        Private ReadOnly oLoja As P042.Loja
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            oLoja = New P042.Loja(oFixture)
+            oLoja.Executa("DELETE FROM TB_TERMINAL")
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Auxiliares.Publicas.drEmpresa = Nothing
+            TorneRia.publica.oCliDataRow = Nothing
+            oLoja.Dispose()
+        End Sub
+
+        ''' <summary>Operação opens, sBotao is clicked, the screens it opens follow; then Operação is left with F9.</summary>
+        Private Shared Sub Opera(ByVal sBotao As String, ByVal ParamArray aTela() As Func(Of Form, Boolean))
+            Passos.Executar(Sub() Call New FormOperacao().ShowDialog(),
+                            {Passos.Em(Of FormOperacao)(Sub(f) Passos.Clica(f, sBotao))}.Concat(aTela).
+                            Concat({Passos.Em(Of FormOperacao)(Sub(f) Passos.Clica(f, "F9Button"))}).ToArray)
+        End Sub
+
+        Private Shared Function Fecha(Of T As Form)() As Func(Of Form, Boolean)
+            Return Passos.Em(Of T)(Sub(f) f.BeginInvoke(New Action(Sub() f.Close())))
+        End Function
+
+        ''' <summary>The NF-e button's choice: the row iLinha of the list, confirmed with Enter.</summary>
+        Private Shared Function Escolhe(ByVal iLinha As Integer) As Func(Of Form, Boolean)
+            Return Passos.Em(Of Auxiliares.FormSelecionar)(
+                Sub(f)
+                    Dim oGrade = Passos.Controle(Of DataGridView)(f, "dgvSelecao")
+                    oGrade.CurrentCell = oGrade.Rows(iLinha).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+                    oGrade.Rows(iLinha).Selected = True
+                    Passos.Tecla(oGrade, Keys.Enter)
+                End Sub)
+        End Function
+
+        <Fact>
+        Public Sub AdmAbreAAdministracao()
+            Opera("AdmButtonRedim", Passos.Responde("Não Existem Terminais Cadastrados, Verifique !", "OK"))
+        End Sub
+
+        <Fact>
+        Public Sub TerminaisAbreOCadastroDeTerminais()
+            Opera("TerminaisButtonRedim", Passos.Em(Of TerminalFiscal.FormImp001)(Sub(f) Passos.Tecla(f, Keys.F9)),
+                  Passos.Responde("Deseja Abandonar o Cadastro do Terminal?", "Yes"),
+                  Passos.Responde("Por Favor Informe um Número de Terminal?", "OK"))
+        End Sub
+
+        <Fact>
+        Public Sub LiberarAbreALiberacao()
+            Opera("LiberarButtonRedim", Fecha(Of FormLiberar)())
+        End Sub
+
+        ''' <summary>
+        ''' Histórico de Vendas: the period, the store's sale in it, and, for a sale with no customer,
+        ''' the customer's identification (056) for its NF-e; leaving it names no customer and ends.
+        ''' </summary>
+        <Fact>
+        Public Sub HistoricoDeVendasIdentificaOCliente()
+            oLoja.Executa("DELETE FROM TB_VENDAS WHERE COD_LOJA = '0001' " &
+                          "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('5901', '20240410 10:00:00', '0001', 'A', 25)")
+            TorneRia.publica.oCliDataRow = Nothing
+            Opera("NfeButtonRedim", Escolhe(0),
+                  Passos.Em(Of Almevik.FormDat002)(Sub(f)
+                                                       Passos.Controle(Of Control)(f, "InicioMaskedTextBox").Text = "01/04/2024"
+                                                       Passos.Controle(Of Control)(f, "FinalMaskedTextBox").Text = "30/04/2024"
+                                                       Passos.Tecla(Passos.Controle(Of Control)(f, "FinalMaskedTextBox"), Keys.Enter)
+                                                   End Sub),
+                  Passos.Em(Of Almevik.FormbrowsePrd)(Sub(f) Passos.Tecla(Passos.Controle(Of DataGridView)(f, "DataGrid"), Keys.Enter)),
+                  Passos.Responde("Venda Sem Cliente Identificado! Continue?", "Yes"),
+                  Passos.Em(Of Identificacao.FormCli005)(Sub(f) Passos.Tecla(f, Keys.F9)),
+                  Passos.Responde("Cliente Não Identificado!", "OK"))
+        End Sub
+
+        ''' <summary>Relatórios: the quotes of the period not yet sold, read into the report.</summary>
+        <Fact>
+        Public Sub RelatorioDeOrcamentos()
+            Dim dtRelatorio As DataTable = Nothing
+            oLoja.Executa("DELETE FROM TB_ORCAMENTOS WHERE COD_LOJA = '0001' " &
+                          "INSERT INTO TB_ORCAMENTOS (COD_LOJA, NRO_ORCAMENTO, DTA_ORCAMENTO, STS_ORCAMENTO, VLR_ORCAMENTO, COD_ATENDENTE) VALUES ('0001', '0005901', @DATA, 'O', 42, 'ADMIN')",
+                          "@DATA", Date.Today.AddHours(10))
+            Opera("RelatoriosButtonRedim",
+                  Passos.Em(Of FormRelatorio)(Sub(f)
+                                                  Passos.Controle(Of ComboBox)(f, "RelatorioComboBox").SelectedIndex = FormRelatorio.Relatorio.Orcamento
+                                                  Passos.Tecla(f, Keys.F12)
+                                              End Sub),
+                  Passos.Em(Of FormReport)(Sub(f)
+                                               dtRelatorio = f._dtReport
+                                               f.BeginInvoke(New Action(Sub() f.Close()))
+                                           End Sub),
+                  Fecha(Of FormRelatorio)())
+            Assert.Equal({"0005901"}, dtRelatorio.Rows.Cast(Of DataRow).Select(Function(r) r("NRO_ORCAMENTO").ToString.Trim).ToArray)
+        End Sub
+
+        ''' <summary>
+        ''' Fechamento, off the database server and with neither VALNEVIK nor OBDALIN running: both
+        ''' are reported, the billing date is kept as the closing date and the daily closing opens.
+        ''' </summary>
+        <Fact>
+        Public Sub FechamentoAbreOFechamentoDiario()
+            Opera("FechamentoButtonRedim",
+                  Passos.Responde("Essa Função deve ser Executada Somente no " & vbNewLine & "Servidor do Banco de Dados !" & vbNewLine & "Continuar ?", "Yes"),
+                  Passos.Responde("VALNEVIK Não Localizado Neste Computador, Para Executar o Fechamento o VALNEVIK Deve Ser Fechado no Computador em que Estiver Ativo !", "OK"),
+                  Passos.Responde("OBDALIN Não Localizado Neste Computador, Para Executar o Fechamento o OBDALIN Deve Ser Fechado no Computador em que Estiver Ativo !", "OK"),
+                  Passos.Em(Of Almevik.FormFechamentoDiario)(Sub(f) Passos.Tecla(f, Keys.F9)))
+        End Sub
+
+    End Class
+
+End Namespace
