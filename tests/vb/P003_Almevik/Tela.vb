@@ -10,9 +10,9 @@ Namespace P003
     Friend NotInheritable Class Tela
 
         ''' <summary>
-        ''' Runs chamada; every 100 ms the newest visible form that is not already being answered is
-        ''' handed to responder. Whatever is still open after 90 s is closed, from the top, so a dialog nobody
-        ''' answers fails the test instead of hanging it.
+        ''' Runs chamada; every 100 ms the newest visible form that is not already being answered, nor busy
+        ''' with a click or key that P043.Passos posted, is handed to responder. Whatever is still open
+        ''' after 90 s is closed, from the top, so a dialog nobody answers fails the test instead of hanging it.
         ''' </summary>
         Public Shared Function Durante(Of T)(ByVal chamada As Func(Of T), ByVal responder As Action(Of Form)) As T
             Dim iTiques As Integer = 0
@@ -31,7 +31,8 @@ Namespace P003
                                                                                                                 End Sub))
                             Return
                         End If
-                        If oTopo Is Nothing OrElse Not lRespondendo.Add(oTopo) Then Return
+                        ' A form whose posted click or key (P043.Passos) is still running waits for it, as a user waits for the screen.
+                        If oTopo Is Nothing OrElse P043.Passos.Ocupada(oTopo) OrElse Not lRespondendo.Add(oTopo) Then Return
                         ' Answered from the message loop, not from the tick, so a dialog the answer
                         ' opens is answered in turn while the timer keeps running.
                         oTopo.BeginInvoke(New Action(Sub()

@@ -11,6 +11,14 @@ Namespace P043
     ''' </summary>
     Friend NotInheritable Class Passos
 
+        ''' <summary>
+        ''' Forms whose click or key, posted by Clica or Tecla, has not returned yet. The screen's handler
+        ''' may pump messages while it works (THGenericExecSqlNonQuery waits with DoEvents), and the next
+        ''' step must not act on that form before it returns, as a user waits for the screen; a dialog the
+        ''' handler opens is on top and goes to the next step.
+        ''' </summary>
+        Private Shared ReadOnly lsOcupados As New HashSet(Of Form)
+
         Public Shared Sub Executar(ByVal chamada As Action, ByVal ParamArray aPassos() As Func(Of Form, Boolean))
             Dim iPasso As Integer = 0
             Dim iTiques As Integer = 0
@@ -26,7 +34,7 @@ Namespace P043
                             For Each oForm As Form In Enumerable.Reverse(lsAbertos)
                                 If oForm.Modal Then oForm.DialogResult = DialogResult.Cancel
                             Next
-                        ElseIf Not bOcupado AndAlso iPasso < aPassos.Length Then
+                        ElseIf Not bOcupado AndAlso iPasso < aPassos.Length AndAlso Not Ocupada(lsAbertos.Last) Then
                             bOcupado = True
                             Try
                                 If aPassos(iPasso)(lsAbertos.Last) Then iPasso += 1
@@ -38,7 +46,11 @@ Namespace P043
                         End If
                     End Sub
                 oTimer.Start()
-                chamada()
+                Try
+                    chamada()
+                Finally
+                    lsOcupados.Clear()
+                End Try
             End Using
             If oErro IsNot Nothing Then Throw New Exception("Passo " & (iPasso + 1) & ": " & oErro.Message, oErro)
             Assert.Equal(aPassos.Length, iPasso)
@@ -76,12 +88,30 @@ Namespace P043
 
         ''' <summary>Clicks the button once the step has returned, so a dialog it opens goes to the next step.</summary>
         Public Shared Sub Clica(ByVal oForm As Form, ByVal sBotao As String)
-            oForm.BeginInvoke(New Action(Sub() Controle(Of Button)(oForm, sBotao).PerformClick()))
+            Ocupado(oForm, Sub() Controle(Of Button)(oForm, sBotao).PerformClick())
         End Sub
 
         ''' <summary>The key pressed on the control, through its own key handling, once the step has returned.</summary>
         Public Shared Sub Tecla(ByVal oControle As Control, ByVal eTecla As Keys)
-            oControle.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oControle, {New KeyEventArgs(eTecla)})))
+            Ocupado(oControle, Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oControle, {New KeyEventArgs(eTecla)}))
+        End Sub
+
+        ''' <summary>True while a click or key posted to the form by Clica or Tecla has not returned.</summary>
+        Public Shared Function Ocupada(ByVal oForm As Form) As Boolean
+            Return lsOcupados.Contains(oForm)
+        End Function
+
+        ''' <summary>Posts the action to the control's form, which counts as busy until the action returns.</summary>
+        Private Shared Sub Ocupado(ByVal oControle As Control, ByVal acao As Action)
+            Dim oForm As Form = oControle.FindForm()
+            lsOcupados.Add(oForm)
+            oControle.BeginInvoke(New Action(Sub()
+                                                 Try
+                                                     acao()
+                                                 Finally
+                                                     lsOcupados.Remove(oForm)
+                                                 End Try
+                                             End Sub))
         End Sub
 
     End Class
