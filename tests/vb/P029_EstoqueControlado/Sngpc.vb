@@ -19,19 +19,8 @@ Namespace P029
         Private ReadOnly sEndereco As String
 
         Public Sub New()
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
-            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            Dim sDll As String = Nothing
-            While sDir IsNot Nothing AndAlso sDll Is Nothing
-                If File.Exists(Path.Combine(sDir, "stubs", "Sngpc", "bin", "Sngpc.dll")) Then sDll = Path.Combine(sDir, "stubs", "Sngpc", "bin", "Sngpc.dll")
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
-            End While
-            Assert.NotNull(sDll)
-            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & iPorta & " " & Email & ":" & Senha) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+            Dim iPorta As Integer = P021Banco.StandIn.PortaLivre()
+            oProcesso = P021Banco.StandIn.Iniciar("Sngpc", iPorta & " " & Email & ":" & Senha)
             oConfig = CType(GetType(Estoque_Controlado.Gerar_XML).Assembly.GetType("Estoque_Controlado.My.MySettings").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
             sEndereco = CStr(oConfig("Estoque_Controlado_wsSNGPC_sngpc"))
             oConfig("Estoque_Controlado_wsSNGPC_sngpc") = "http://127.0.0.1:" & iPorta & "/sngpc.asmx"

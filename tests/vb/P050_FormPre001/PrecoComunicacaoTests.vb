@@ -338,8 +338,8 @@ Namespace P050
 
         Public Const Usuario As String = "loja"
         Public Const Senha As String = "preco50"
-        Public ReadOnly PortaFtp As Integer = PortaLivre()
-        Public ReadOnly PortaHttp As Integer = PortaLivre()
+        Public ReadOnly PortaFtp As Integer = P021Banco.StandIn.PortaLivre()
+        Public ReadOnly PortaHttp As Integer = P021Banco.StandIn.PortaLivre()
         Public ReadOnly Pasta As String = Path.Combine(Path.GetTempPath(), "fornecedor_" & Guid.NewGuid.ToString("N"))
         Private ReadOnly oProcesso As Diagnostics.Process
 
@@ -349,23 +349,8 @@ Namespace P050
                               "[{""EAN"":""7891000000011"",""NOME"":""DIPIRONA"",""PF_18"":8.5,""PMC_18"":14.75}," &
                               "{""EAN"":""7891000000028"",""NOME"":""PARACETAMOL"",""PF_18"":3.1,""PMC_18"":5.2}," &
                               "{""EAN"":""7891000000035"",""NOME"":""IBUPROFENO"",""PF_18"":4,""PMC_18"":7}]")
-            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            While sDir IsNot Nothing AndAlso Not File.Exists(Path.Combine(sDir, "stubs", "Fornecedor", "bin", "Fornecedor.dll"))
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
-            End While
-            Assert.NotNull(sDir)
-            oProcesso = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("dotnet", """" & Path.Combine(sDir, "stubs", "Fornecedor", "bin", "Fornecedor.dll") & """ " &
-                                                  PortaFtp & " " & PortaHttp & " " & Usuario & " " & Senha & " """ & Pasta & """") With {
-                                                  .UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+            oProcesso = P021Banco.StandIn.Iniciar("Fornecedor", PortaFtp & " " & PortaHttp & " " & Usuario & " " & Senha & " """ & Pasta & """")
         End Sub
-
-        Private Shared Function PortaLivre() As Integer
-            Dim oLivre As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-            oLivre.Start()
-            PortaLivre = CType(oLivre.LocalEndpoint, Net.IPEndPoint).Port
-            oLivre.Stop()
-        End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
             oProcesso.Kill()

@@ -20,19 +20,8 @@ Namespace P057
         Private ReadOnly oProcesso As Process
 
         Public Sub New()
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
-            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            Dim sDll As String = Nothing
-            While sDir IsNot Nothing AndAlso sDll Is Nothing
-                If File.Exists(Path.Combine(sDir, "stubs", "LocApp", "bin", "LocApp.dll")) Then sDll = Path.Combine(sDir, "stubs", "LocApp", "bin", "LocApp.dll")
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
-            End While
-            Assert.NotNull(sDll)
-            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & iPorta) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+            Dim iPorta As Integer = P021Banco.StandIn.PortaLivre()
+            oProcesso = P021Banco.StandIn.Iniciar("LocApp", CStr(iPorta))
             sEndereco = "http://127.0.0.1:" & iPorta & "/api/"
         End Sub
 

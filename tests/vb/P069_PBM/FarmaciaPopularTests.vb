@@ -271,20 +271,9 @@ Namespace P069
         Private ReadOnly oCertificado As Object
 
         Public Sub New()
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
+            Dim iPorta As Integer = P021Banco.StandIn.PortaLivre()
             Directory.CreateDirectory(sPasta)
-            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            Dim sDll As String = Nothing
-            While sDir IsNot Nothing AndAlso sDll Is Nothing
-                If File.Exists(Path.Combine(sDir, "stubs", "FarmaciaPopular", "bin", "FarmaciaPopular.dll")) Then sDll = Path.Combine(sDir, "stubs", "FarmaciaPopular", "bin", "FarmaciaPopular.dll")
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
-            End While
-            Assert.NotNull(sDll)
-            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & iPorta & " """ & sPasta & """ farmacia01:segredo") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+            oProcesso = P021Banco.StandIn.Iniciar("FarmaciaPopular", iPorta & " """ & sPasta & """ farmacia01:segredo")
             ' Mono's TLS layer checks a server's chain against the user store in new-certs, which
             ' Mono's own store classes fill.
             Dim oAsm As Reflection.Assembly = Reflection.Assembly.Load("Mono.Security, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756")

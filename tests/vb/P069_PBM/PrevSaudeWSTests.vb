@@ -21,24 +21,13 @@ Namespace P069
         Private ReadOnly oProcesso As Process
 
         Public Sub New()
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
+            Dim iPorta As Integer = P021Banco.StandIn.PortaLivre()
             Directory.CreateDirectory(sPasta)
             Dim sPlanos As String = Path.Combine(sPasta, "planos.json")
             File.WriteAllText(sPlanos, "{""planos"":[{""codigo"":10,""nome"":""PLANO EMPRESA"",""carteirinha"":"""",""comunicado"":""Apresentar carteirinha"",""descontoFolha"":true," &
                               """beneficiarios"":[{""nome"":""MARIA DA SILVA"",""cartao"":""900123"",""cpf"":""52998224725"",""nascimento"":""19801225""}]," &
                               """produtos"":[{""ean"":" & Coberto & ",""descricao"":""DIPIRONA 500MG"",""desconto"":30,""qtdeMaxima"":2,""receita"":false}]}]}")
-            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            Dim sDll As String = Nothing
-            While sDir IsNot Nothing AndAlso sDll Is Nothing
-                If File.Exists(Path.Combine(sDir, "stubs", "PrevSaudeWS", "bin", "PrevSaudeWS.dll")) Then sDll = Path.Combine(sDir, "stubs", "PrevSaudeWS", "bin", "PrevSaudeWS.dll")
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
-            End While
-            Assert.NotNull(sDll)
-            oProcesso = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & iPorta & " " & Usuario & " " & Senha & " " & Token & " """ & sPlanos & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.Contains("listening", oProcesso.StandardOutput.ReadLine())
+            oProcesso = P021Banco.StandIn.Iniciar("PrevSaudeWS", iPorta & " " & Usuario & " " & Senha & " " & Token & " """ & sPlanos & """")
             sEndereco = "http://127.0.0.1:" & iPorta & "/"
         End Sub
 

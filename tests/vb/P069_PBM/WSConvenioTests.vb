@@ -23,19 +23,8 @@ Namespace P069
             oLoja = New P042.Loja(oFixture)
             oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'WSCONVENIO%'")
 
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
-            Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            Dim sDll As String = Nothing
-            While sDir IsNot Nothing AndAlso sDll Is Nothing
-                If File.Exists(Path.Combine(sDir, "stubs", "WSConvenio", "bin", "WSConvenio.dll")) Then sDll = Path.Combine(sDir, "stubs", "WSConvenio", "bin", "WSConvenio.dll")
-                sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
-            End While
-            Assert.NotNull(sDll)
-            oServico = Process.Start(New ProcessStartInfo("dotnet", """" & sDll & """ " & iPorta & " LOJA01:segredo") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.Contains("listening", oServico.StandardOutput.ReadLine())
+            Dim iPorta As Integer = P021Banco.StandIn.PortaLivre()
+            oServico = P021Banco.StandIn.Iniciar("WSConvenio", iPorta & " LOJA01:segredo")
 
             ' As the settings screen (FormConfigPBM) saves them.
             Grava("URL", "http://127.0.0.1:" & iPorta & "/")
