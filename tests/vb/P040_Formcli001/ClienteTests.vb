@@ -72,6 +72,8 @@ Namespace P040
                                       ElseIf aPassos(iPasso)(f) Then
                                           iPasso += 1
                                       End If
+                                  ElseIf f Is oTela Then
+                                      ' Before its first search, which the register opens itself, it is left alone.
                                   ElseIf naTela Is Nothing OrElse Not naTela(f) Then
                                       f.Close()
                                   End If
