@@ -52,7 +52,9 @@ Namespace P040
             Dim oTela As New Formcli001.FormCli001
             Dim iPasso As Integer = 0
             Dim bBusca As Boolean = False
+            Dim bMostrado As Boolean = False
             oTela.sCdUser = "ADMIN"
+            AddHandler oTela.Shown, Sub() bMostrado = True
             P003.Tela.Durante(Function() oTela.ShowDialog(),
                               Sub(f)
                                   Dim sMsg As String = Passos.Mensagem(f)
@@ -66,12 +68,16 @@ Namespace P040
                                       If sCodigo Is Nothing Then P003.Tela.Tecla(f, Keys.F9) Else Busca(f, sCodigo)
                                   ElseIf f.GetType().Name = "browseForm" AndAlso sCodigo IsNot Nothing Then
                                       Escolhe(f, sCodigo)
-                                  ElseIf f Is oTela AndAlso bBusca Then
+                                  ElseIf f Is oTela AndAlso bBusca AndAlso bMostrado Then
                                       If iPasso >= aPassos.Length Then
                                           f.Close()
                                       ElseIf aPassos(iPasso)(f) Then
                                           iPasso += 1
                                       End If
+                                  ElseIf f Is oTela Then
+                                      ' Still in its Load, which shows it and pumps messages while it reads
+                                      ' its settings: the register is left alone until Load has opened the
+                                      ' search and the register is shown.
                                   ElseIf naTela Is Nothing OrElse Not naTela(f) Then
                                       f.Close()
                                   End If
