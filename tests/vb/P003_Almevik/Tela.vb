@@ -47,6 +47,15 @@ Namespace P003
             End Using
         End Function
 
+        ''' <summary>
+        ''' True while the form's own Load handler runs beneath this call: a screen is visible during its
+        ''' Load, and its settings reads pump messages (ProPublicas.VerDadosInicial), so a tick can reach it
+        ''' before Load has filled it. A responder leaves it for a later tick.
+        ''' </summary>
+        Public Shared Function Carregando(ByVal oForm As Form) As Boolean
+            Return New Diagnostics.StackTrace().GetFrames().Any(Function(q) q.GetMethod().Name = oForm.GetType().Name & "_Load")
+        End Function
+
         ''' <summary>The control of that name on the form.</summary>
         Public Shared Function Controle(Of T As Control)(ByVal oForm As Form, ByVal sNome As String) As T
             Return CType(oForm.Controls.Find(sNome, True)(0), T)

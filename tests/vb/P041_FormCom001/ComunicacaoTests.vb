@@ -87,6 +87,7 @@ Namespace P041
             Dim oForm As New FormCom001.FormCom001
             P003.Tela.Durante(Function() oForm.ShowDialog(),
                               Sub(f)
+                                  If P003.Tela.Carregando(f) Then Return
                                   If TypeOf f Is FormCom001.FormCom001 Then
                                       If lVistos.Add(f) Then
                                           Dim oGrade = P003.Tela.Controle(Of DataGridView)(f, "FornecedorDataGridView")
@@ -146,6 +147,7 @@ Namespace P041
                 ._sNroPedido = "123"}
             P003.Tela.Durante(Function() oForm.ShowDialog(),
                               Sub(f)
+                                  If P003.Tela.Carregando(f) Then Return
                                   If TypeOf f Is FormCom001.FormTabela Then
                                       P003.Tela.Controle(Of TextBox)(f, "ArquivoTextBox").Text = "COMPRA.TXT"
                                       f.BeginInvoke(New Action(Sub() P003.Tela.Tecla(f, Keys.F12)))
