@@ -66,6 +66,7 @@ Namespace P033
             Dim oForm As New FormAva001.FormAva001
             P003.Tela.Durante(Function() oForm.ShowDialog(),
                               Sub(f)
+                                  If P003.Tela.Carregando(f) Then Return
                                   If TypeOf f Is FormDat002 Then
                                       Dim oData As FormDat002 = CType(f, FormDat002)
                                       oData.InicioMaskedTextBox.Text = "01/04/2024"
