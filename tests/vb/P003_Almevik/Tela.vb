@@ -37,7 +37,7 @@ Namespace P003
                         ' opens is answered in turn while the timer keeps running.
                         oTopo.BeginInvoke(New Action(Sub()
                                                          Try
-                                                             If Not oTopo.IsDisposed Then responder(oTopo)
+                                                             If Not oTopo.IsDisposed AndAlso Not Carregando(oTopo) Then responder(oTopo)
                                                          Finally
                                                              lRespondendo.Remove(oTopo)
                                                          End Try
@@ -46,6 +46,15 @@ Namespace P003
                 oTimer.Start()
                 Return chamada()
             End Using
+        End Function
+
+        ''' <summary>
+        ''' True while the form's own Load handler runs beneath this call: a screen is visible during its
+        ''' Load, and its settings reads pump messages (ProPublicas.VerDadosInicial), so a tick can reach it
+        ''' before Load has filled it. Durante and P043.Passos leave it for a later tick.
+        ''' </summary>
+        Public Shared Function Carregando(ByVal oForm As Form) As Boolean
+            Return New Diagnostics.StackTrace().GetFrames().Any(Function(q) String.Equals(q.GetMethod().Name, oForm.GetType().Name & "_Load", StringComparison.OrdinalIgnoreCase))
         End Function
 
         ''' <summary>The control of that name on the form.</summary>

@@ -34,7 +34,7 @@ Namespace P043
                             For Each oForm As Form In Enumerable.Reverse(lsAbertos)
                                 If oForm.Modal Then oForm.DialogResult = DialogResult.Cancel
                             Next
-                        ElseIf Not bOcupado AndAlso iPasso < aPassos.Length AndAlso Not Ocupada(lsAbertos.Last) Then
+                        ElseIf Not bOcupado AndAlso iPasso < aPassos.Length AndAlso Not Ocupada(lsAbertos.Last) AndAlso Not P003.Tela.Carregando(lsAbertos.Last) Then
                             bOcupado = True
                             Try
                                 If aPassos(iPasso)(lsAbertos.Last) Then iPasso += 1
