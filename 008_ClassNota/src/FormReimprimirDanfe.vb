@@ -214,10 +214,8 @@ Public Class FormReimprimirDanfe
             Me.dgvDados.Rows(iRow).Cells("flg_xml").Value = System.IO.File.Exists(dgvDados.Rows(iRow).Cells("file_xml").Value)
             Me.dgvDados.Rows(iRow).Cells("flg_pdf").Value = System.IO.File.Exists(dgvDados.Rows(iRow).Cells("file_pdf").Value)
 
-            ' The cell is replaced before its value is set, so the key lands in the new link cell.
-            ' TrackVisitedState then marks keys already opened.
-            Me.dgvDados.Rows(iRow).Cells("key_eletronica") = New DataGridViewLinkCell()
-
+            ' The link column's own cell takes the key (a new cell set in its place is inserted by
+            ' Mono, which shifts the row's later cells); TrackVisitedState marks keys already opened.
             CType(Me.dgvDados.Rows(iRow).Cells("key_eletronica"), DataGridViewLinkCell).TrackVisitedState = True
 
             Me.dgvDados.Rows(iRow).Cells("key_eletronica").Value = Me._dtDados.Rows(iRow).Item("key_eletronica").ToString()
@@ -295,8 +293,6 @@ Public Class FormReimprimirDanfe
             ' exists is not checked.
             Me.dgvDados.Rows(iRow).Cells("flg_xml").Value = (Me.dgvDados.Rows(iRow).Cells("file_xml").Value <> String.Empty)
             Me.dgvDados.Rows(iRow).Cells("flg_pdf").Value = (Me.dgvDados.Rows(iRow).Cells("file_pdf").Value <> String.Empty)
-
-            Me.dgvDados.Rows(iRow).Cells("key_eletronica") = New DataGridViewLinkCell()
 
             CType(Me.dgvDados.Rows(iRow).Cells("key_eletronica"), DataGridViewLinkCell).TrackVisitedState = True
 

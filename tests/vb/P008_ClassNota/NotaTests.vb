@@ -26,12 +26,12 @@ Namespace P008
                           "DELETE FROM TB_NFE_CAD " &
                           "INSERT INTO TB_NFE_CAD (COD_LOJA, COD_NFE, DSC_NFE, STATUS_NFE) VALUES ('0001', 'I', 'InvoicyWS', 'A') " &
                           "UPDATE TB_EMPRESAS SET NRO_CNPJ = @CNPJ, DSC_RAZAO_SOCIAL = 'DROGARIA CENTRO LTDA', DSC_ENDERECO = 'RUA DIREITA', DSC_BAIRRO = 'SE', " &
-                          "DSC_MUNICIPIO = 'SAO PAULO', NRO_CEP = '01002000', DSC_INSCRICAO_ESTADUAL = '110042490114', DSC_COMPLEMENTO = '', DSC_EMAIL = '', NRO_TELEFONE = '1133334444' WHERE COD_LOJA = '0001' " &
+                          "DSC_MUNICIPIO = 'SAO PAULO', NRO_CEP = '01002000', DSC_INSCRICAO_ESTADUAL = '110042490114', DSC_COMPLEMENTO = '', DSC_EMAIL = '', NRO_TELEFONE = '1133334444', DTA_FATURAMENTO = @HOJE WHERE COD_LOJA = '0001' " &
                           "DELETE FROM TB_CEP WHERE NRO_CEP IN ('01002000', '13010000') " &
                           "INSERT INTO TB_CEP (NRO_CEP, DSC_ENDERECO, DSC_MUNICIPIO, UF, COD_MUNICIPIO) VALUES ('01002000', 'RUA DIREITA', 'SAO PAULO', 'SP', '3550308') " &
                           "INSERT INTO TB_CEP (NRO_CEP, DSC_ENDERECO, DSC_MUNICIPIO, UF, COD_MUNICIPIO) VALUES ('13010000', 'RUA BARAO', 'CAMPINAS', 'SP', '3509502') " &
                           "IF NOT EXISTS (SELECT UF FROM TB_UF WHERE UF = 'SP') INSERT INTO TB_UF (UF, DSC_UF, COD_UF) VALUES ('SP', 'SAO PAULO', '35')",
-                          "@CNPJ", Servico.CNPJ)
+                          "@CNPJ", Servico.CNPJ, "@HOJE", Date.Today)
             ProPublicas.sCodLoja = String.Empty
             Assert.True(ProPublicas.VerDadosInicial(Nothing, New Conexao.Util.Server, Conexao.GenericCommand.GenericConnection, False, False, ProPublicas.sCodLoja, True))
             objINI.VarIni("NFe Geral", "Habilitar Emissao de NFe", "S", Path.Combine(oLoja.Pasta, "online.ini"), "W")
@@ -169,11 +169,11 @@ Namespace P008
         <Fact>
         Public Sub FaixaDeNumerosInutilizada()
             Dim sMsg As String = Nothing
-            Assert.True(Adm(clsInvoicy.enum_ADM.Inutilizacao, Envio("5", "7", "Inutilizado pelo Usuario ADMIN em Movimentacao Estoque"), sMsg))
-            Assert.Contains("<nNFIni>5</nNFIni><nNFFin>7</nNFFin>", File.ReadAllText(Directory.GetFiles(Path.Combine(oLoja.Pasta, "NFE"), "inut-*.xml").Single))
+            Assert.True(Adm(clsInvoicy.enum_ADM.Inutilizacao, Envio("50", "52", "Inutilizado pelo Usuario ADMIN em Movimentacao Estoque"), sMsg))
+            Assert.Contains("<nNFIni>50</nNFIni><nNFFin>52</nNFFin>", File.ReadAllText(Directory.GetFiles(Path.Combine(oLoja.Pasta, "NFE"), "inut-*.xml").Single))
 
             ' A range that meets it is refused.
-            Assert.False(Adm(clsInvoicy.enum_ADM.Inutilizacao, Envio("7", "9", "Inutilizado pelo Usuario ADMIN em Movimentacao Estoque"), sMsg))
+            Assert.False(Adm(clsInvoicy.enum_ADM.Inutilizacao, Envio("52", "54", "Inutilizado pelo Usuario ADMIN em Movimentacao Estoque"), sMsg))
             Assert.Contains("256 -    Uma NF-e da faixa já está inutilizada", sMsg)
         End Sub
 
@@ -200,6 +200,62 @@ Namespace P008
                 Assert.Equal(Path.Combine(sPasta, sChave & "-nfeProc.xml"), oTela._sPath.Replace("\", "/"))
             End Using
             Assert.Contains("<chNFe>" & sChave & "</chNFe>", File.ReadAllText(Path.Combine(sPasta, sChave & "-nfeProc.xml")))
+        End Sub
+
+        ''' <summary>
+        ''' The Adm menu's DANFE reprint (FormReimprimirDanfe): the store's notes of the last 180 days, the one just
+        ''' issued among them; its key's link offers the XML and the PDF, and the PDF it hands on is the DANFE
+        ''' written when the note was authorised. The screen closes only through F9, so every way out of the
+        ''' steps presses it.
+        ''' </summary>
+        <Fact>
+        Public Sub ReimpressaoDaDanfe()
+            Dim oNota As Nota.DadosNota
+            Assert.True(Emite(oNota, "1", "CAMPINAS", NaoImprime))
+            Dim sChave As String = CStr(oLoja.Ler("SELECT KEY_ELETRONICA FROM TB_NOTA WHERE NRO_NOTA = @N", "@N", oNota.sNrNfe).Rows(0)(0)).Trim
+            Dim sPdf As String = Nothing
+            Dim sOpcoes As String = Nothing
+            Dim oSai As Action(Of Form) = Sub(f) P043.Passos.Clica(f, "F9Button")
+            ' The screen is visible while its Load still pumps messages: the step waits for the note's row.
+            Dim oTela As Func(Of Form, Boolean) =
+                Function(f)
+                    If Not TypeOf f Is FormReimprimirDanfe Then Return False
+                    Try
+                        Dim oGrade As DataGridView = P043.Passos.Controle(Of DataGridView)(f, "dgvDados")
+                        Dim oLinha As DataGridViewRow = oGrade.Rows.Cast(Of DataGridViewRow).SingleOrDefault(Function(r) CStr(r.Cells("key_eletronica").Value) = sChave)
+                        If oLinha Is Nothing Then Return False
+                        Assert.Equal(oNota.sNrNfe, CStr(oLinha.Cells("nro_nota").Value).Trim)
+                        sPdf = CStr(oLinha.Cells("file_pdf").Value)
+                        oGrade.CurrentCell = oLinha.Cells("key_eletronica")
+                        P043.Passos.Tecla(f, Keys.Enter)
+                        Return True
+                    Catch
+                        oSai(f)
+                        Throw
+                    End Try
+                End Function
+            Dim oEscolha As Func(Of Form, Boolean) =
+                P043.Passos.Em(Of Auxiliares.FormMessage)(
+                    Sub(f)
+                        sOpcoes = String.Join(";", f.Controls.OfType(Of FlowLayoutPanel).Single.Controls.OfType(Of Button).Reverse.Select(Function(b) b.Text))
+                        f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))
+                    End Sub)
+            Dim strResposta As New ClassPublicas.strResposta
+            Dim bRet As Boolean
+            ' Past the steps' own time limit, whose way out the screen refuses, F9 ends it.
+            Dim oRelogio As Stopwatch = Stopwatch.StartNew
+            Using oGuarda As New Timer With {.Interval = 1000}
+                AddHandler oGuarda.Tick, Sub() If oRelogio.Elapsed.TotalSeconds > 120 Then Application.OpenForms.OfType(Of FormReimprimirDanfe).ToList.ForEach(oSai)
+                oGuarda.Start()
+                P043.Passos.Executar(Sub() bRet = clsInvoicy.Executar_ADM(Nothing, Auxiliares.clsEnum.ToDescriptionFromEnum(clsInvoicy.enum_ADM.ReimprimirDanfe), 1, Envio("", "", ""), strResposta),
+                                     oTela, oEscolha, P043.Passos.Em(Of FormReimprimirDanfe)(oSai))
+            End Using
+            Assert.True(bRet)
+            Assert.Equal("XML;PDF;Cancelar", sOpcoes)
+            Assert.Equal(Path.Combine("NFE", sChave & ".pdf"), sPdf)
+            Dim sDanfe As String = File.ReadAllText(Path.Combine(oLoja.Pasta, sPdf))
+            Assert.StartsWith("%PDF", sDanfe)
+            Assert.Contains(sChave, sDanfe)
         End Sub
 
         ''' <summary>The service's refusals reach the operator: another company key, an access key whose check digit is wrong.</summary>
