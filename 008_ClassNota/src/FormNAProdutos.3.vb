@@ -165,7 +165,7 @@ Partial Public Class FormNAProdutos
                 End If
 
                 ' The current item's tax is written before AlterarCSTs runs on the other items.
-                GravarImposto(_oProdutos(_iPosProduto).imposto, objSTR.RetString(TextBoxSituacaoTributaria.Text, " - ", "").Trim())
+                GravarImposto(_oProdutos(_iPosProduto).imposto, objSTR.RetString(TextBoxSituacaoTributaria.Text, " - ", 1).Trim())
 
                 If sCSTs <> String.Empty Then
                     AlterarCSTs(sCSTs)

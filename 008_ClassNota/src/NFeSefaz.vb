@@ -423,19 +423,21 @@ Namespace NFeSefaz
         Public Property xNome As String
         Public Property enderEmit As TEnderEmi
         Public Property IE As String
-        Public Property CRT As TNFeInfNFeEmitCRT
+        Public Property CRT As TNFeInfNFeEmitCRT = TNFeInfNFeEmitCRT.Item1
     End Class
 
+    ' Its model and emission type, and the issuer's CRT, start at their first code, as the schema's own
+    ' classes do: a note the screens build without them serialises.
     <Serializable(), XmlType(AnonymousType:=True, [Namespace]:="http://www.portalfiscal.inf.br/nfe")>
     Public Class TNFeInfNFeIde
         Public Property cUF As String
         Public Property natOp As String
-        Public Property [mod] As TMod
+        Public Property [mod] As TMod = TMod.Item55
         Public Property serie As String
         Public Property nNF As String
         Public Property dhEmi As String
         Public Property tpNF As TNFeInfNFeIdeTpNF
-        Public Property tpEmis As TNFeInfNFeIdeTpEmis
+        Public Property tpEmis As TNFeInfNFeIdeTpEmis = TNFeInfNFeIdeTpEmis.Item1
         Public Property finNFe As TFinNFe
         <XmlElement("NFref")> Public Property NFref As TNFeInfNFeIdeNFref()
     End Class

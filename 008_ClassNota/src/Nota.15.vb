@@ -14,7 +14,7 @@ Partial Public Class Nota
     ''' strProduto, and accumulates the note totals on strNota. iDescricao is ByVal, so the value
     ''' read from the ini affects only this call.
     ''' </summary>
-    Private Shared Sub MontaProdutosAvulsas(ByRef sArquivo As String, ByRef oXML As TNFe, ByRef strProduto As List(Of NotaProduto), ByVal iDescricao As Integer, ByVal sUsuario As String, ByRef oMsg As Auxiliares.FrmShowAlert, ByRef strNota As Db_Nota, sOperacao As String)
+    Friend Shared Sub MontaProdutosAvulsas(ByRef sArquivo As String, ByRef oXML As TNFe, ByRef strProduto As List(Of NotaProduto), ByVal iDescricao As Integer, ByVal sUsuario As String, ByRef oMsg As Auxiliares.FrmShowAlert, ByRef strNota As Db_Nota, sOperacao As String)
         Dim start As System.Text.StringBuilder = New StringBuilder()
 
         Dim strProdutoAvulsa As NotaProduto

@@ -840,6 +840,8 @@ Public Class NotaParceiros
                     ' Only the first item's CFOP is stored on the note.
                     sCfop = oXML.infNFe.det(0).prod.CFOP
                     clsInvoicy.PutDadosProdutosFromXML(CType(strEnvio.oEnvio, Invoicy.Envio), oXML, strCfgAdicionais, strProdutos, strDadosNota, oNota, strTrans, dblValorFrete)
+                    ' That fills the envelope only: the item list the note is recorded from is built as the layout path builds it.
+                    Nota.MontaProdutosAvulsas("", oXML, strProdutos, 30, strDadosNota.sUsuario, Nothing, New Nota.Db_Nota, strDadosNota.sOperacao)
                 End If
 
                 ' The note totals are taken from the XML even when no Invoicy envelope is built.

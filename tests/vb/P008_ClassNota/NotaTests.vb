@@ -12,7 +12,7 @@ Namespace P008
     ''' (001 FormAdm) runs on it through clsInvoicy.Executar_ADM. Store 0001 issues in SP (CNPJ
     ''' 11222333000181, series 1, model 55) to a customer in Campinas.
     ''' </summary>
-    Public Class NotaTests
+    Partial Public Class NotaTests
         Implements IClassFixture(Of P021Banco.StandIn), IClassFixture(Of Servico), IDisposable
 
         Private ReadOnly oLoja As P042.Loja
