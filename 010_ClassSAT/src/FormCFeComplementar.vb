@@ -893,16 +893,17 @@ Public Class FormCFeComplementar
 
     Private Sub Sair(bF12 As Boolean)
 
-        ' F9 discards the loaded document and returns Cancel. Setting DialogResult closes a form
-        ' shown with ShowDialog.
+        ' Set first: the DialogResult below closes the form (on Mono at once), and FormClosing
+        ' refuses any close before it.
+        bClose = True
+
+        ' F9 discards the loaded document and returns Cancel.
         If bF12 = False Then
             oXMLOrigem = Nothing
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Else
             Me.DialogResult = Windows.Forms.DialogResult.OK
         End If
-
-        bClose = True
 
     End Sub
 
