@@ -27,15 +27,23 @@ Namespace P008
             Dim strEnvio As New ClassPublicas.strEnvio With {.sCodInt = "I", .sDscInt = clsInvoicy.WS._sSecaoCfg, .tpConexao = Auxiliares.Auxiliar.TipoConexao.Local}
             Dim strResposta As New ClassPublicas.strResposta
             P043.Passos.Executar(Sub() Assert.True(clsInvoicy.Executar_Configuracao(Nothing, "1", strEnvio, strResposta)),
-                P043.Passos.Em(Of FormConfigNFe)(
-                    Sub(f)
-                        P043.Passos.Controle(Of TextBox)(f, "TextBox001").Text = "https://127.0.0.1:8795/"
-                        P043.Passos.Controle(Of TextBox)(f, "TextBox002").Text = "PARCEIRO01"
-                        P043.Passos.Controle(Of TextBox)(f, "TextBox003").Text = "CHAVE-EMPRESA"
-                        P043.Passos.Controle(Of TextBox)(f, "TextBox004").Text = "2"
-                        P043.Passos.Clica(f, "F12Button")
-                    End Sub),
-                P043.Passos.Em(Of FormConfigNFe)(Sub(f) P043.Passos.Clica(f, "F9Button")))
+                Function(f)
+                    ' Visible while its Load still reads the settings (which would overwrite what is typed, and F9
+                    ' then asks about changes): ready once it has kept what it shows.
+                    If Not TypeOf f Is FormConfigNFe OrElse CStr(f.GetType.GetField("_sGuardaDados", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)) = "" Then Return False
+                    P043.Passos.Controle(Of TextBox)(f, "TextBox001").Text = "https://127.0.0.1:8795/"
+                    P043.Passos.Controle(Of TextBox)(f, "TextBox002").Text = "PARCEIRO01"
+                    P043.Passos.Controle(Of TextBox)(f, "TextBox003").Text = "CHAVE-EMPRESA"
+                    P043.Passos.Controle(Of TextBox)(f, "TextBox004").Text = "2"
+                    P043.Passos.Clica(f, "F12Button")
+                    Return True
+                End Function,
+                Function(f)
+                    ' F9 once the save is over: while F12 runs both keys are disabled, and F9 is ignored.
+                    If Not TypeOf f Is FormConfigNFe OrElse Not P043.Passos.Controle(Of Button)(f, "F12Button").Enabled Then Return False
+                    P043.Passos.Clica(f, "F9Button")
+                    Return True
+                End Function)
 
             Dim strCfg As New clsInvoicy.WS.WSCfg
             clsInvoicy.WS.BuscarDadosWS(Nothing, strCfg, clsInvoicy.WS._sSecaoCfg, Auxiliares.Auxiliar.TipoConexao.Local, "R")
