@@ -1,7 +1,9 @@
-// The Magento REST routes of the shop stand-in (see Program.cs): the admin token, and the catalog's
-// products by SKU, changed and read.
+// The Magento REST routes of the shop stand-in (see Program.cs): the admin token, the catalog's
+// products by SKU, changed and read, and the orders of the data folder's magento/ (searched by status, read by id).
 using System;
 using System.Collections.Generic;
+using System.IO;
+using System.Linq;
 using System.Text.Json.Nodes;
 
 namespace LojaStandIn
@@ -11,9 +13,9 @@ namespace LojaStandIn
         static readonly HashSet<string> Tokens = new HashSet<string>();
         static readonly Dictionary<string, JsonObject> Produtos = new Dictionary<string, JsonObject>();
 
-        internal static int Atender(Pedido req, string sToken, out string resposta)
+        internal static int Atender(Pedido req, string sPasta, string sToken, out string resposta)
         {
-            string sRota = req.Url.AbsolutePath.Substring("/magento/".Length).TrimStart('/');
+            string sRota = req.Url.AbsolutePath.StartsWith("/magento/") ? req.Url.AbsolutePath.Substring("/magento/".Length).TrimStart('/') : req.Url.AbsolutePath.TrimStart('/');
             if (req.HttpMethod == "POST" && sRota == "rest/V1/integration/admin/token")
             {
                 JsonNode oLogin = JsonNode.Parse(req.Corpo);
@@ -52,6 +54,30 @@ namespace LojaStandIn
             {
                 bool bExiste = Produtos.TryGetValue(p[3], out JsonObject oProduto);
                 resposta = bExiste ? oProduto.ToJsonString() : Program.Mensagem("The product that was requested doesn't exist. Verify the product and try again.");
+                return bExiste ? 200 : 404;
+            }
+            if (req.HttpMethod == "GET" && sRota.TrimEnd('/') == "rest/V1/orders")
+            {
+                // One filter, field = value (conditionType eq), as searchCriteria[filterGroups][0][filters][0] gives it.
+                string sFiltro = "searchCriteria[filterGroups][0][filters][0]";
+                string sCampo = req.QueryString[sFiltro + "[field]"], sValor = req.QueryString[sFiltro + "[value]"];
+                var aPedidos = new JsonArray();
+                string sDir = Path.Combine(sPasta, "magento");
+                if (Directory.Exists(sDir))
+                    foreach (string sArquivo in Directory.GetFiles(sDir, "*.json").OrderBy(a => a, StringComparer.Ordinal))
+                    {
+                        JsonNode oPedido = JsonNode.Parse(File.ReadAllText(sArquivo));
+                        if (sCampo == null || (string)oPedido[sCampo] == sValor)
+                            aPedidos.Add(oPedido);
+                    }
+                resposta = new JsonObject { ["items"] = aPedidos, ["total_count"] = aPedidos.Count }.ToJsonString();
+                return 200;
+            }
+            if (req.HttpMethod == "GET" && p.Length == 4 && p[2] == "orders")
+            {
+                string sArquivo = Path.Combine(sPasta, "magento", Path.GetFileName(p[3]) + ".json");
+                bool bExiste = File.Exists(sArquivo);
+                resposta = bExiste ? File.ReadAllText(sArquivo) : Program.Mensagem("The entity that was requested doesn't exist. Verify the entity and try again.");
                 return bExiste ? 200 : 404;
             }
             resposta = Program.Mensagem("Request does not match any route.");

@@ -72,6 +72,10 @@
 // - PUT  .../rest/V1/products/<sku> : body {product: {price, extension_attributes: {stock_item:
 //   {qty}}}}; the fields replace the product's, which is answered.  GET .../rest/V1/products/<sku> :
 //   the product as last sent (404 when none). Any other route answers 404 {message}.
+// - GET  /rest/V1/orders/?searchCriteria[filterGroups][0][filters][0][field]=F&...[value]=V : the
+//   data folder's magento/<entity_id>.json orders (increment_id, status, created_at, totals,
+//   customer, billing_address, items, extension_attributes) whose F is V, as {items, total_count};
+//   from the host's root, where the program's order path leads.  GET .../rest/V1/orders/<entity_id> : the order.
 // RAPPI (URL setting http://127.0.0.1:<port>/rappi/datasets):
 // - POST /rappi/datasets : header api_key with the token (else 401), body {type, records: [{store_id,
 //   id, ean, name, price, discount_price, stock, ...}]}; the batch is kept as rappi/dataset.json in
@@ -151,9 +155,9 @@ namespace LojaStandIn
         static int Atender(Pedido req, out string resposta)
         {
             resposta = null;
-            if (req.Url.AbsolutePath.StartsWith("/magento/"))
+            if (req.Url.AbsolutePath.StartsWith("/magento/") || req.Url.AbsolutePath.StartsWith("/rest/V1/orders"))
                 lock (Eventos)
-                    return Magento.Atender(req, Token, out resposta);
+                    return Magento.Atender(req, Pasta, Token, out resposta);
             if (req.Url.AbsolutePath.StartsWith("/epadoca/"))
                 lock (Eventos)
                     return EPadoca.Atender(req, Pasta, Token, out resposta);

@@ -1047,6 +1047,31 @@ namespace clseCommerce.Classes
                             string sCodCliente = "";
                             sCodCliente = BD_Cliente(oJSON2, ref oENT);
 
+                            // The order as BD_Venda reads it, values in cents.
+                            oPedidos = new JSON.Pedidos_Retorno02.Rootobject
+                            {
+                                orderId = oJSON2.increment_id,
+                                sequence = itemListaPedido.items[0].order_id.ToString(),
+                                creationDate = DateTimeOffset.Parse(oJSON2.created_at),
+                                value = (int)Math.Round(oJSON2.grand_total * 100),
+                                totals = new[]
+                                {
+                                    new JSON.Pedidos_Retorno02.Total { id = "Items", value = (int)Math.Round(oJSON2.subtotal * 100) },
+                                    new JSON.Pedidos_Retorno02.Total { id = "Discounts", value = (int)Math.Round(oJSON2.discount_amount * 100) },
+                                    new JSON.Pedidos_Retorno02.Total { id = "Shipping", value = (int)Math.Round(oJSON2.shipping_amount * 100) }
+                                },
+                                items = oJSON2.items.Select(oItem => new JSON.Pedidos_Retorno02.Item1
+                                {
+                                    id = oItem.item_id.ToString(),
+                                    refId = oItem.sku,
+                                    name = oItem.name,
+                                    quantity = (int)oItem.qty_ordered,
+                                    listPrice = (int)Math.Round(oItem.original_price * 100),
+                                    price = (int)Math.Round(oItem.price * 100),
+                                    sellingPrice = (int)Math.Round((oItem.price - oItem.discount_amount / oItem.qty_ordered) * 100)
+                                }).ToArray()
+                            };
+
                             if (sCodCliente != "ERRO" && BD_Venda(oPedidos, sCodCliente, oENT))
                             {
                                 JSONPostPedidosProntoParaManuseio(oPedidos.orderId);

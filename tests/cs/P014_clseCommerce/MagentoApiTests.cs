@@ -1,3 +1,5 @@
+using System;
+using System.IO;
 using System.Net;
 using Auxiliares;
 using Tests.P021Banco;
@@ -6,8 +8,9 @@ using Xunit;
 namespace Tests.P014
 {
     /// <summary>
-    /// Magento (REST) through the facade's worker: with the admin token, the store's promotion products
-    /// for this platform sent as price and stock changes by SKU, against the shop stand-in's Magento routes.
+    /// Magento (REST) through the facade's worker: with the admin token, its complete orders downloaded into
+    /// the sale tables, and the store's promotion products for this platform sent as price and stock changes
+    /// by SKU, against the shop stand-in's Magento routes.
     /// </summary>
     public class MagentoApiTests : Canal
     {
@@ -15,7 +18,7 @@ namespace Tests.P014
         {
         }
 
-        void Configurar(string sSenha)
+        void Configurar(string sSenha, bool bVenda = false)
         {
             Configurar("/magento/", oAtivo =>
             {
@@ -24,7 +27,7 @@ namespace Tests.P014
                 oAtivo.Token = "";
                 oAtivo.VendedorPadrao = "22";
                 oAtivo.ContatoPadrao = "1";
-                oAtivo.Venda = false;
+                oAtivo.Venda = bVenda;
                 oAtivo.Preco = true;
                 oAtivo.Estoque = true;
             });
@@ -48,6 +51,23 @@ namespace Tests.P014
                     return null;
                 }
             }
+        }
+
+        [Fact]
+        public void PedidoCompletoEntraNoBanco()
+        {
+            Configurar(Token, true);
+            Directory.CreateDirectory(Path.Combine(sPedidos, "magento"));
+            File.WriteAllText(Path.Combine(sPedidos, "magento", "501.json"), "{\"entity_id\":501,\"increment_id\":\"000000501\",\"status\":\"complete\"," +
+                "\"created_at\":\"" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "\",\"grand_total\":26,\"subtotal\":26,\"discount_amount\":0,\"shipping_amount\":0," +
+                "\"customer_email\":\"maria@exemplo.com\",\"customer_firstname\":\"Maria\",\"customer_lastname\":\"da Silva\",\"customer_taxvat\":\"12345678909\"," +
+                "\"billing_address\":{\"street\":[\"Rua A\",\"10\",\"\",\"Centro\"],\"city\":\"Sao Paulo\",\"region\":\"Sao Paulo\",\"region_code\":\"SP\",\"postcode\":\"01001000\",\"telephone\":\"11988887777\"}," +
+                "\"items\":[{\"item_id\":1,\"order_id\":501,\"sku\":\"7891000100103\",\"name\":\"Produto A\",\"qty_ordered\":2,\"price\":10.5,\"original_price\":10.5,\"discount_amount\":0}," +
+                "{\"item_id\":2,\"order_id\":501,\"sku\":\"7891000100202\",\"name\":\"Produto B\",\"qty_ordered\":1,\"price\":5,\"original_price\":5,\"discount_amount\":0}]}");
+
+            Executar("D", () => Ler(SqlVenda, "000000501").Rows.Count > 0);
+
+            ConferirVendaOms("000000501", "501");
         }
 
         [Fact]

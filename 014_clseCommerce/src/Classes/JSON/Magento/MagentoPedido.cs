@@ -1,10 +1,14 @@
 namespace clseCommerce.Classes.JSON.Magento
 {
-    /// <summary>An order's detail as the Magento REST API gives it: the buyer, the billing and delivery addresses and the items.</summary>
+    /// <summary>An order's detail as the Magento REST API gives it: the buyer, the billing and delivery addresses, the totals and the items.</summary>
     public class MagentoPedido
     {
         public string increment_id { get; set; }
         public string created_at { get; set; }
+        public decimal grand_total { get; set; }
+        public decimal subtotal { get; set; }
+        public decimal discount_amount { get; set; }
+        public decimal shipping_amount { get; set; }
         public string customer_email { get; set; }
         public string customer_firstname { get; set; }
         public string customer_lastname { get; set; }
@@ -14,10 +18,17 @@ namespace clseCommerce.Classes.JSON.Magento
         public ItemsPedidos[] items { get; set; }
     }
 
-    /// <summary>An order item, with the order it belongs to.</summary>
+    /// <summary>An order item, with the order it belongs to: the product's SKU, the quantity, the unit and list prices and the line's discount.</summary>
     public class ItemsPedidos
     {
         public int order_id { get; set; }
+        public int item_id { get; set; }
+        public string sku { get; set; }
+        public string name { get; set; }
+        public decimal qty_ordered { get; set; }
+        public decimal price { get; set; }
+        public decimal original_price { get; set; }
+        public decimal discount_amount { get; set; }
     }
 
     /// <summary>An address: street lines (street, number, complement, district), city, state and postcode.</summary>
