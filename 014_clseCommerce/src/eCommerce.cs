@@ -114,6 +114,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.ePadoca: clsePadoca.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.MagentoAPI: clsMagentoAPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.Magento: clsMagento.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
             }
             return iIndex;
         }
@@ -135,6 +136,7 @@ namespace clseCommerce
                 case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.ePadoca: clsePadoca.DefaultDadosConfiguracao(Ativos[iIndex]); break;
                 case Publicas.enumeCommerce.MagentoAPI: clsMagentoAPI.DefaultDadosConfiguracao(Ativos[iIndex]); break;
+                case Publicas.enumeCommerce.Magento: clsMagento.DefaultDadosConfiguracao(Ativos[iIndex]); break;
             }
             return iIndex;
         }
@@ -295,6 +297,10 @@ namespace clseCommerce
                     case Publicas.enumeCommerce.MagentoAPI:
                         clsMagentoAPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
                         new clsMagentoAPI { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
+                        break;
+                    case Publicas.enumeCommerce.Magento:
+                        clsMagento.DadosConfiguracao(Tela, oAtivo, ConectarEm, "R");
+                        new clsMagento { oeComm = this, oDadoseCommerce = oAtivo }.Executar(sIntegracao);
                         break;
                 }
             }

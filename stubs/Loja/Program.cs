@@ -2,6 +2,8 @@
 // facade) downloads and to which it sends stock, for this project's tests and runs. It is no
 // marketplace: it takes no payment and holds only the orders and products put in its data folder. It listens on 127.0.0.1 (port from the command
 // line, default 8790); the store's NAPP/URL setting points the program at http://127.0.0.1:<port>/v2/.
+// A client whose first byte opens a TLS handshake is answered over HTTPS on the same port, with a
+// self-signed certificate for 127.0.0.1 made then, its public part written to <data folder>/loja.pem.
 //   dotnet Loja.dll [port] [data folder] [token]
 // Each <order id>.json in the data folder is an order as the order detail gives it (code, date,
 // status, values_amount, shipping, customer, items, ...). Every request must carry the header
@@ -76,6 +78,11 @@
 //   data folder's magento/<entity_id>.json orders (increment_id, status, created_at, totals,
 //   customer, billing_address, items, extension_attributes) whose F is V, as {items, total_count};
 //   from the host's root, where the program's order path leads.  GET .../rest/V1/orders/<entity_id> : the order.
+// Magento SOAP (URL setting https://127.0.0.1:<port>/magento/api/v2_soap/): POST a SOAP 1.1 envelope.
+// login(username, apiKey: the token) gives a session (else fault 2); endSession, catalogProductCreate
+// (a SKU already held: fault 1, "... must be unique") and catalogProductUpdate (by SKU or id; unknown:
+// fault 101) need one (else fault 5). The products are the REST routes' catalog, productData's fields
+// kept as JSON (repeated elements as arrays).
 // RAPPI (URL setting http://127.0.0.1:<port>/rappi/datasets):
 // - POST /rappi/datasets : header api_key with the token (else 401), body {type, records: [{store_id,
 //   id, ean, name, price, discount_price, stock, ...}]}; the batch is kept as rappi/dataset.json in
@@ -92,7 +99,10 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Net;
+using System.Net.Security;
 using System.Net.Sockets;
+using System.Security.Cryptography;
+using System.Security.Cryptography.X509Certificates;
 using System.Threading;
 using System.Text;
 using System.Text.Json;
@@ -129,9 +139,9 @@ namespace LojaStandIn
         static void Conversar(TcpClient cliente)
         {
             using (cliente)
-            using (NetworkStream s = cliente.GetStream())
                 try
                 {
+                    using Stream s = Aberta(cliente);
                     Pedido req;
                     while ((req = Pedido.Ler(s)) != null)
                     {
@@ -140,17 +150,48 @@ namespace LojaStandIn
                         try { status = Atender(req, out resposta); }
                         catch (Exception ex) { status = 500; resposta = Mensagem(ex.Message); }
                         byte[] corpo = Encoding.UTF8.GetBytes(status == 204 ? "" : resposta ?? "");
-                        byte[] cab = Encoding.ASCII.GetBytes("HTTP/1.1 " + status + " " + ((HttpStatusCode)status) +
-                            "\r\nContent-Type: application/json; charset=utf-8\r\nContent-Length: " + corpo.Length + "\r\n\r\n");
+                        byte[] cab = Encoding.ASCII.GetBytes("HTTP/1.1 " + status + " " + ((HttpStatusCode)status) + "\r\nContent-Type: " +
+                            (resposta != null && resposta.StartsWith("<") ? "text/xml" : "application/json") + "; charset=utf-8\r\nContent-Length: " + corpo.Length + "\r\n\r\n");
                         s.Write(cab, 0, cab.Length);
                         s.Write(corpo, 0, corpo.Length);
                         s.Flush();
                     }
                 }
-                catch (IOException)
+                catch (Exception ex) when (ex is IOException || ex is System.Security.Authentication.AuthenticationException || ex is SocketException)
                 {
                 }
         }
+
+        /// <summary>The connection's stream: over TLS, with the certificate of loja.pem, when the client's first byte opens a handshake.</summary>
+        static Stream Aberta(TcpClient cliente)
+        {
+            byte[] b = new byte[1];
+            if (cliente.Client.Receive(b, SocketFlags.Peek) == 0 || b[0] != 0x16)
+                return cliente.GetStream();
+            var ssl = new SslStream(cliente.GetStream());
+            ssl.AuthenticateAsServer(Certificado.Value);
+            return ssl;
+        }
+
+        // A key and self-signed certificate for 127.0.0.1 made at the first TLS connection; its public part in PEM
+        // is the data folder's loja.pem. Its subject is its own, as Mono's user store files a root under its subject's hash.
+        static readonly Lazy<X509Certificate2> Certificado = new Lazy<X509Certificate2>(() =>
+        {
+            using (RSA rsa = RSA.Create(2048))
+            {
+                var req = new CertificateRequest("CN=127.0.0.1, OU=" + Guid.NewGuid().ToString("N"), rsa, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1);
+                var nomes = new SubjectAlternativeNameBuilder();
+                nomes.AddIpAddress(IPAddress.Loopback);
+                nomes.AddDnsName("127.0.0.1");
+                req.CertificateExtensions.Add(nomes.Build());
+                req.CertificateExtensions.Add(new X509BasicConstraintsExtension(true, false, 0, true));
+                using (X509Certificate2 c = req.CreateSelfSigned(DateTimeOffset.Now.AddDays(-1), DateTimeOffset.Now.AddYears(1)))
+                {
+                    File.WriteAllText(Path.Combine(Pasta, "loja.pem"), c.ExportCertificatePem() + "\n");
+                    return X509CertificateLoader.LoadPkcs12(c.Export(X509ContentType.Pfx), null);
+                }
+            }
+        });
 
         static int Atender(Pedido req, out string resposta)
         {

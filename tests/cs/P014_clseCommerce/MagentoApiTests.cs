@@ -34,8 +34,8 @@ namespace Tests.P014
             Promocao("7891000900101", 7, 15m, 12.90m);
         }
 
-        /// <summary>The product as the stand-in holds it, read with a token of its own; null when it has none.</summary>
-        string Produto(string sSku)
+        /// <summary>The product as the stand-in on iPorta holds it (after sCorpo, when given, is put), read with a token of its own; null when it has none.</summary>
+        internal static string Produto(int iPorta, string sSku, string sCorpo = null)
         {
             using (WebClient oWeb = new WebClient())
             {
@@ -44,6 +44,8 @@ namespace Tests.P014
                 oWeb.Headers.Add("Authorization", "Bearer " + sToken);
                 try
                 {
+                    if (sCorpo != null)
+                        oWeb.UploadString("http://127.0.0.1:" + iPorta + "/magento/rest/V1/products/" + sSku, "PUT", sCorpo);
                     return oWeb.DownloadString("http://127.0.0.1:" + iPorta + "/magento/rest/V1/products/" + sSku);
                 }
                 catch (WebException ex) when ((ex.Response as HttpWebResponse)?.StatusCode == HttpStatusCode.NotFound)
@@ -75,9 +77,9 @@ namespace Tests.P014
         {
             Configurar(Token);
 
-            Executar("U", () => Produto("7891000900101") != null);
+            Executar("U", () => Produto(iPorta, "7891000900101") != null);
 
-            string sProduto = Produto("7891000900101");
+            string sProduto = Produto(iPorta, "7891000900101");
             Assert.True(sProduto != null, string.Join("\n", lMensagens));
             Assert.Contains("\"price\":12.9", sProduto);
             Assert.Contains("\"stock_item\":{\"qty\":7}", sProduto);
@@ -91,7 +93,7 @@ namespace Tests.P014
             Executar("U", () => Mensagem("sign-in was incorrect"));
 
             Assert.True(Mensagem("sign-in was incorrect"), string.Join("\n", lMensagens));
-            Assert.Null(Produto("7891000900101"));
+            Assert.Null(Produto(iPorta, "7891000900101"));
         }
     }
 }
