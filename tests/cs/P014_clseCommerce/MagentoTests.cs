@@ -19,7 +19,7 @@ namespace Tests.P014
 
         public MagentoTests(StandIn oFixture) : base(oFixture, Publicas.enumeCommerce.Magento)
         {
-            ServicePointManager.ServerCertificateValidationCallback = (s, oCertificado, c, e) =>
+            ServicePointManager.ServerCertificateValidationCallback = (s, oCertificado, c, e) => e == System.Net.Security.SslPolicyErrors.None ||
                 new X509Certificate2(Path.Combine(sPedidos, "loja.pem")).Thumbprint == new X509Certificate2(oCertificado).Thumbprint;
         }
 
