@@ -441,7 +441,7 @@ Partial Public Class Nota
                     .AddWithValue("@VLRICMS", strProduto(loopProduto).dTributacao)
                     .AddWithValue("@VLRMVA", 0)
                     .AddWithValue("@CODLOJA", sCodLoja)
-                    .AddWithValue("@DTAHRANOTA", sDtaSaida)
+                    .AddWithValue("@DTAHRANOTA", strDadosNota.sData)
                     .AddWithValue("@FLGMOVIMENTACAO", "N")
                     .AddWithValue("@IDESEQFIS", loopProduto + 1)
                     .AddWithValue("@QTDESTOQUE", DBNull.Value)

@@ -174,6 +174,7 @@ Partial Public Class CommandMovimentacao
                                  & " ISNULL(TB_OPERACAO_FISCAL.PER_TRIBUTACAO,0) AS PER_TRIBUTACAO, " & vbCrLf _
                                  & " ISNULL(TB_OPERACAO_FISCAL.VLR_IPI,0) AS VLR_IPI, " & vbCrLf _
                                  & " TB_OPERACAO_FISCAL.COD_ORIGEM, " & vbCrLf _
+                                 & " TB_OPERACAO_FISCAL.COD_PIS, TB_OPERACAO_FISCAL.COD_COFINS, " & vbCrLf _
                                  & " TB_OPERACAO_FISCAL.DSC_OPERACAO " & vbCrLf _
                                  & " FROM TB_CLASSIFICACAO " & vbCrLf _
                                  & " LEFT OUTER JOIN TB_OPERACAO_FISCAL ON " & vbCrLf _

@@ -28,7 +28,7 @@ Public Class FormMovPrint
                 .Columns("Descricao").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
                 .Columns("Descricao").Width = 250
 
-                .Columns.Add("Codigo", "Código")
+                .Columns.Add("CODIGO", "Código")
                 .Columns("CODIGO").Visible = False
 
                 .Columns.Add("FLAG_OPERACAO", "OPERAÇÃO")
@@ -699,6 +699,8 @@ Public Class FormMovPrint
                                             prdNota.dVlrIpi = CDec(drAux("VLR_IPI"))
                                             prdNota.sCodSituacao = drAux("COD_SITUACAO").ToString
                                             prdNota.sCdOrigem = drAux("COD_ORIGEM").ToString
+                                            prdNota.sCdPis = drAux("COD_PIS").ToString
+                                            prdNota.sCdCofins = drAux("COD_COFINS").ToString
                                             prdNota.sCdUnidade = dtMovimentacao.Rows(iMP)("COD_UNIDADE").ToString
                                             If prdNota.sDscClassificacao = String.Empty Then prdNota.sDscClassificacao = "Movimentação"
                                             prdNota.dDespesas = CDec(dtMovimentacao.Rows(iMP)("VLR_DESPESAS"))
@@ -802,14 +804,14 @@ Public Class FormMovPrint
                         Application.DoEvents()
 
                         '** Atualizar Dados na Movimentação ********************************************
-                        If Nota_Outras AndAlso sFab <> String.Empty AndAlso sChave <> String.Empty Then
+                        If Nota_Outras AndAlso strDadosNota.sNrNfe <> String.Empty AndAlso strDadosNota.sData <> String.Empty Then
                             ' Every selected movement is stamped with the same note number and
                             ' date.
                             For i As Integer = 0 To dtMov.Rows.Count - 1 Step 1
                                 oComando.Parameters.Clear()
-                                oComando.Parameters.AddWithValue("@NRONOTA", sFab)
+                                oComando.Parameters.AddWithValue("@NRONOTA", strDadosNota.sNrNfe)
                                 oComando.Parameters.AddWithValue("@CODLOJA", _sLoja)
-                                oComando.Parameters.AddWithValue("@DTAHRANOTA", sChave)
+                                oComando.Parameters.AddWithValue("@DTAHRANOTA", strDadosNota.sData)
                                 oComando.Parameters.AddWithValue("@NROMOVIMENTACAO", dtMov.Rows(i)("NRO_MOVIMENTACAO").ToString)
                                 If strDadosNota.sNrNfe IsNot Nothing AndAlso strDadosNota.sNrNfe.Trim <> String.Empty Then
                                     oComando.Parameters.AddWithValue("@NRONFE", strDadosNota.sNrNfe.Trim)

@@ -12,19 +12,21 @@ Namespace P048
     ''' an occurrence picked, products typed, F12 writes the movement into the stand-in.
     ''' </summary>
     Public Class MovimentacaoTests
-        Implements IClassFixture(Of StandIn)
+        Implements IClassFixture(Of StandIn), IClassFixture(Of P008.Servico)
 
         Private ReadOnly oBanco As StandIn
+        Private ReadOnly oServico As P008.Servico
         ' A store code of four characters at most (the other store adds D) that begins with a digit, as the
         ' program reads one: a code led by a letter is searched as a name.
         Private ReadOnly sLoja As String = "4" & Guid.NewGuid.GetHashCode.ToString("X8").Substring(0, 2)
         Private ReadOnly sProd As String = "48" & New Random().Next(10000000, 99999999).ToString
 
-        Public Sub New(ByVal oFixture As StandIn)
+        Public Sub New(ByVal oFixture As StandIn, ByVal oServicoNFe As P008.Servico)
             oBanco = oFixture
+            oServico = oServicoNFe
         End Sub
 
-        Private Sub Abrir(ByVal bPermite As Boolean, ByVal aPassos() As Roteiro.Passo, ByVal verificar As Action(Of Programa))
+        Private Sub Abrir(ByVal bPermite As Boolean, ByVal aPassos() As Roteiro.Passo, ByVal verificar As Action(Of Programa), Optional ByVal preparar As Action(Of Programa) = Nothing)
             Using oPrograma As New Programa(oBanco, sLoja)
                 ProPublicas.bMultiloja = False
                 ProPublicas.sUser = "00001"
@@ -37,6 +39,7 @@ Namespace P048
                     oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'DIPIRONA 500MG', 'UN')", "@PROD", sProd)
                     oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES (@LOJA, @PROD, 10, 10, 15, 1, 30, 'A'), (@LOJA + 'D', @PROD, 10, 10, 15, 1, 0, 'A')",
                                        "@LOJA", sLoja, "@PROD", sProd)
+                    If preparar IsNot Nothing Then preparar(oPrograma)
                     Auxiliares.Publicas.drEmpresa = oPrograma.Executar("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)
                     Using oForm As New FormInv006
                         oForm._strPermis.bEntrada = bPermite
@@ -54,7 +57,8 @@ Namespace P048
                     ProPublicas.iCasasVlr = CInt(aAntes(3))
                     ProPublicas.bMultiloja = False
                     oPrograma.Executar("DELETE FROM TB_EMPRESAS WHERE COD_LOJA IN (@LOJA, @LOJA + 'D') DELETE FROM TB_TRANSLOJA WHERE COD_LOJA_ORIGEM = @LOJA DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA DELETE FROM TB_MOVIMENTACAO WHERE COD_LOJA = @LOJA DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD " &
-                                       "DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD DELETE FROM TB_OCORRENCIA_ESTOQUE WHERE COD_OCORRENCIA_ESTOQUE LIKE @LOJA + '%'",
+                                       "DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD DELETE FROM TB_OCORRENCIA_ESTOQUE WHERE COD_OCORRENCIA_ESTOQUE LIKE @LOJA + '%' " &
+                                       "DELETE FROM TB_NFE_CAD WHERE COD_LOJA = @LOJA DELETE FROM TB_OPERACAO_FISCAL WHERE COD_LOJA = @LOJA DELETE FROM TB_NOTA WHERE COD_LOJA = @LOJA DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'INVOICYWS%' OR DSC_SECAO = 'ESTOQUE'",
                                        "@LOJA", sLoja, "@PROD", sProd)
                 End Try
             End Using
@@ -224,15 +228,17 @@ Namespace P048
                   End Sub)
         End Sub
 
+        Private Const ChaveDaOutraLoja As String = "35240311222333000262550010000004561000004567"
+
         ''' <summary>The other store's NF-e of 3 units of an item at 10,00 to this one, written to a file of its own.</summary>
         Private Shared Function XmlDaOutraLoja(ByVal sCodigo As String, ByVal sDescricao As String) As String
             Dim sXml As String = IO.Path.Combine(IO.Path.GetTempPath(), "nfe048_" & Guid.NewGuid.ToString("N") & ".xml")
-            IO.File.WriteAllText(sXml, "<nfeProc><NFe><infNFe Id=""NFe35240311222333000262550010000004561000004567""><ide><mod>55</mod><serie>1</serie><nNF>456</nNF><dhEmi>2024-03-19T10:00:00-03:00</dhEmi></ide>" &
+            IO.File.WriteAllText(sXml, "<nfeProc><NFe><infNFe Id=""NFe" & ChaveDaOutraLoja & """><ide><mod>55</mod><serie>1</serie><nNF>456</nNF><dhEmi>2024-03-19T10:00:00-03:00</dhEmi></ide>" &
                 "<emit><CNPJ>11222333000262</CNPJ><xNome>BAIRRO</xNome></emit><dest><CNPJ>11222333000181</CNPJ><xNome>CENTRO</xNome></dest>" &
                 "<det nItem=""1""><prod><cProd>" & sCodigo & "</cProd><cEAN>" & sCodigo & "</cEAN><xProd>" & sDescricao & "</xProd><NCM>30049099</NCM><CFOP>5152</CFOP><uCom>UN</uCom><qCom>3.0000</qCom><vUnCom>10.00</vUnCom><vProd>30.00</vProd></prod>" &
                 "<imposto><ICMS><ICMS00><orig>0</orig><CST>00</CST><vBC>30.00</vBC><pICMS>18.00</pICMS><vICMS>5.40</vICMS></ICMS00></ICMS></imposto></det>" &
                 "<total><ICMSTot><vBC>30.00</vBC><vICMS>5.40</vICMS><vProd>30.00</vProd><vNF>30.00</vNF></ICMSTot></total></infNFe></NFe>" &
-                "<protNFe><infProt><chNFe>35240311222333000262550010000004561000004567</chNFe><cStat>100</cStat></infProt></protNFe></nfeProc>")
+                "<protNFe><infProt><chNFe>" & ChaveDaOutraLoja & "</chNFe><cStat>100</cStat></infProt></protNFe></nfeProc>")
             Return sXml
         End Function
 
@@ -368,6 +374,136 @@ Namespace P048
                           Roteiro.Aviso("Não Tem Permissão Para Fazer Entrada"),
                           Sair},
                   AddressOf NadaGravado)
+        End Sub
+
+        ''' <summary>
+        ''' The store set to issue its NF-e through the service stand-in, as P008's notes are: addresses of
+        ''' both stores, today's billing, the service's settings, the series sSerie; an exit occurrence
+        ''' with no flag (FormMovPrint's "other" note), a cancelling one, and the product's fiscal
+        ''' operation, a return (CFOP 5202 of type D) with its PIS/COFINS CST.
+        ''' </summary>
+        Private Function ComNFe(ByVal sSerie As String) As Action(Of Programa)
+            Return Sub(p)
+                       p.Executar("UPDATE TB_EMPRESAS SET DSC_RAZAO_SOCIAL = DSC_LOJA + ' LTDA', DSC_ENDERECO = 'RUA DIREITA', DSC_BAIRRO = 'SE', DSC_MUNICIPIO = 'SAO PAULO', NRO_CEP = '01002000', " &
+                                  "DSC_INSCRICAO_ESTADUAL = '110042490114', DSC_COMPLEMENTO = '', NRO_TELEFONE = '1133334444', DTA_FATURAMENTO = @HOJE WHERE COD_LOJA IN (@LOJA, @LOJA + 'D') " &
+                                  "UPDATE TB_EMPRESAS SET DSC_MUNICIPIO = 'CAMPINAS', NRO_CEP = '13010000', DSC_INSCRICAO_ESTADUAL = 'ISENTO' WHERE COD_LOJA = @LOJA + 'D' " &
+                                  "INSERT INTO TB_NFE_CAD (COD_LOJA, COD_NFE, DSC_NFE, STATUS_NFE) VALUES (@LOJA, 'I', 'InvoicyWS', 'A') " &
+                                  "IF NOT EXISTS (SELECT NRO_CEP FROM TB_CEP WHERE NRO_CEP = '01002000') INSERT INTO TB_CEP (NRO_CEP, DSC_ENDERECO, DSC_MUNICIPIO, UF, COD_MUNICIPIO) VALUES ('01002000', 'RUA DIREITA', 'SAO PAULO', 'SP', '3550308') " &
+                                  "IF NOT EXISTS (SELECT NRO_CEP FROM TB_CEP WHERE NRO_CEP = '13010000') INSERT INTO TB_CEP (NRO_CEP, DSC_ENDERECO, DSC_MUNICIPIO, UF, COD_MUNICIPIO) VALUES ('13010000', 'RUA BARAO', 'CAMPINAS', 'SP', '3509502') " &
+                                  "IF NOT EXISTS (SELECT UF FROM TB_UF WHERE UF = 'SP') INSERT INTO TB_UF (UF, DSC_UF, COD_UF) VALUES ('SP', 'SAO PAULO', '35') " &
+                                  "IF NOT EXISTS (SELECT COD_CFOP FROM TB_CFOP WHERE COD_CFOP = '5202') INSERT INTO TB_CFOP (COD_CFOP, DSC_CFOP, TIP_CFOP, FLAG_CFOP) VALUES ('5202', 'DEVOLUCAO', 'D', 'S') " &
+                                  "IF NOT EXISTS (SELECT COD_CLASSIFICACAO FROM TB_CLASSIFICACAO WHERE COD_CLASSIFICACAO = 'M8') INSERT INTO TB_CLASSIFICACAO (COD_CLASSIFICACAO, DSC_CLASSIFICACAO) VALUES ('M8', '30049099') " &
+                                  "INSERT INTO TB_OPERACAO_FISCAL (COD_CLASSIFICACAO, IDE_CFOP, COD_TRIBUTACAO, PER_TRIBUTACAO, COD_SITUACAO, PER_SITUACAO, FLG_TIPO_OPERACAO, FLG_OPERACAO, FLG_CGCPF, FLG_ESTADO, COD_ORIGEM, COD_LOJA, VLR_IPI, DSC_OPERACAO, COD_PIS, COD_COFINS) " &
+                                  "SELECT 'M8', IDE_CFOP, 'T', 18, '000', 0, 'M', 'S', 'S', 'D', '0', @LOJA, 0, 'DEVOLUCAO', '49', '49' FROM TB_CFOP WHERE COD_CFOP = '5202' " &
+                                  "UPDATE TB_PRODUTO_BASICO SET COD_CLASSIFICACAO = 'M8' WHERE COD_PRODUTO = @PROD " &
+                                  "INSERT INTO TB_OCORRENCIA_ESTOQUE (COD_OCORRENCIA_ESTOQUE, DSC_OCORRENCIA_ESTOQUE, TIP_OCORRENCIA_ESTOQUE, FLAG_OPERACAO, FLAG_PSICO) VALUES (@LOJA + 'O', 'DEVOLUCAO ' + @LOJA, 'S', '', 'N'), (@LOJA + 'C', 'CANCELA ' + @LOJA, 'S', 'C', 'N')",
+                                  "@LOJA", sLoja, "@PROD", sProd, "@HOJE", Date.Today)
+                       ProPublicas.Configuracao(Nothing, "CONVENIO", "SERIE", sSerie, ProPublicas.ConfiguracaoEnum.Loja, , sLoja, Auxiliares.Auxiliar.TipoConexao.Local, "W")
+                       ProPublicas.Configuracao(Nothing, "CONVENIO", "MODELO", "55", ProPublicas.ConfiguracaoEnum.Loja, , sLoja, Auxiliares.Auxiliar.TipoConexao.Local, "W")
+                       ' The store values its stock movements at the sale price.
+                       ProPublicas.Configuracao(Nothing, "ESTOQUE", "TIPO DE VALOR NA MOVIMENTACAO", "V", , String.Empty, sLoja, Auxiliares.Auxiliar.TipoConexao.Geral, "W")
+                       Auxiliares.Publicas.objINI.VarIni("NFe Geral", "Habilitar Emissao de NFe", "S", IO.Path.Combine(CurDir(), "online.ini"), "W")
+                       Auxiliares.Publicas.objINI.VarIni("NFe Emitente DSV", "CRT", "3", IO.Path.Combine(CurDir(), "online.ini"), "W")
+                       oServico.Configura("CHAVE01")
+                       ClassNota.ClassPublicas._sININTFG = IO.Path.Combine(CurDir(), "NOTAS.INI")
+                   End Sub
+        End Function
+
+        ''' <summary>
+        ''' 5 units leave by the unflagged exit occurrence; F7 opens its note screen (FormMovPrint), where
+        ''' the occurrence's Nota is asked for the other store (FormPesquisa), for any period (F9 in
+        ''' FormDat002), the returned note is referenced (FormReferencia) and 008's GravaNotaFiscal has it
+        ''' authorised; the DANFE is not printed.
+        ''' </summary>
+        Private Function NotaDaSaida() As Roteiro.Passo()
+            Return {Tela(Sub(f)
+                             Lancar(f, "DEVOLUCAO " & sLoja, "5")
+                             Roteiro.Tecla(f, Keys.F12)
+                         End Sub),
+                    Roteiro.Aviso("Confirma Movimentação ?", "Yes"),
+                    New Roteiro.Passo With {.Quando = Fechar.Quando, .Faz = Sub(f) Roteiro.Tecla(f, Keys.F7)},
+                    Roteiro.Na(Of FormMovPrint)(Sub(f)
+                                                    Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "OcorDataGridView")
+                                                    oGrade.CurrentCell = oGrade.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("CODIGO").Value) = sLoja & "O").Cells(0)
+                                                    Roteiro.Tecla(oGrade, Keys.Enter)
+                                                End Sub),
+                    Roteiro.Aviso("Movimento De Estoque", "Yes"),
+                    Roteiro.Na(Of FormPesquisa)(Sub(f)
+                                                    Roteiro.Controle(Of RadioButton)(f, "LojaRadioButton").Checked = True
+                                                    Roteiro.Controle(Of TextBox)(f, "DescricaoTextBox").Text = "BAIRRO " & sLoja
+                                                    Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, "DescricaoTextBox"), Keys.Enter)
+                                                End Sub),
+                    Roteiro.Na(Of FormDat002)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                    Roteiro.Na(Of FormReferencia)(Sub(f)
+                                                      Roteiro.Controle(Of TextBox)(f, "NotaTextBox").Text = "456"
+                                                      Roteiro.Controle(Of TextBox)(f, "SerieTextBox").Text = "1"
+                                                      Roteiro.Controle(Of MaskedTextBox)(f, "EmissaoMaskedTextBox").Text = "19/03/2024"
+                                                      Roteiro.Controle(Of MaskedTextBox)(f, "ChaveMaskedTextBox").Text = ChaveDaOutraLoja
+                                                      Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                  End Sub),
+                    Roteiro.Aviso("Autorizado o uso da NF-e", "Cancel")}
+        End Function
+
+        ''' <summary>The note's row: number, key and situation.</summary>
+        Private Function NotaEmitida(ByVal p As Programa) As DataRow
+            Return p.Executar("SELECT NRO_NOTA, KEY_ELETRONICA, FLAG_SITUACAO FROM TB_NOTA WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)
+        End Function
+
+        ''' <summary>The return's NF-e authorised by the service, its XML kept, and the movement stamped with its number.</summary>
+        <Fact>
+        Public Sub NotaDeDevolucaoAutorizada()
+            Dim sNotasIni As String = ClassNota.ClassPublicas._sININTFG
+            Try
+                Abrir(True, NotaDaSaida().Concat({Sair}).ToArray,
+                      Sub(p)
+                          Assert.Equal(25D, Estoque(p))
+                          Dim sChave As String = NotaEmitida(p)("KEY_ELETRONICA").ToString.Trim
+                          Assert.Equal(44, sChave.Length)
+                          Dim sXml As String = IO.File.ReadAllText(IO.Path.Combine(CurDir(), "NFE", sChave & "-nfeProc.xml"))
+                          Assert.Contains("<cStat>100</cStat>", sXml)
+                          Assert.Contains("<CFOP>5202</CFOP>", sXml)
+                          Assert.Contains("<finNFe>4</finNFe>", sXml)
+                          Assert.Equal(NotaEmitida(p)("NRO_NOTA").ToString.Trim, p.Executar("SELECT NRO_NOTA FROM TB_MOVIMENTACAO WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)(0).ToString.Trim)
+                      End Sub, ComNFe("2"))
+            Finally
+                ClassNota.ClassPublicas._sININTFG = sNotasIni
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' That note cancelled from the movement screen, as 048 does it: the cancelling occurrence, the
+        ''' note's number and Enter, confirmed without a stock return; the service
+        ''' (clsInvoicy.Executar_ADM) registers the cancellation, the note is marked cancelled and the
+        ''' stock stays as the exit left it.
+        ''' </summary>
+        <Fact>
+        Public Sub NotaDaMovimentacaoCancelada()
+            Dim sNotasIni As String = ClassNota.ClassPublicas._sININTFG
+            Dim sNota As String = Nothing
+            Try
+                Abrir(True, NotaDaSaida().Concat({
+                      Tela(Sub(f)
+                               Using oCmd As New SqlClient.SqlCommand("SELECT NRO_NOTA FROM TB_NOTA WHERE COD_LOJA = @LOJA", CType(Conexao.GenericCommand.GenericConnection, SqlClient.SqlConnection))
+                                   oCmd.Parameters.AddWithValue("@LOJA", sLoja)
+                                   sNota = CStr(oCmd.ExecuteScalar).Trim
+                               End Using
+                               Ocorrencia(f, "CANCELA " & sLoja)
+                               Historico(f)
+                               Roteiro.Controle(Of TextBox)(f, "CodigoTextBox").Text = sNota
+                               Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, "CodigoTextBox"), Keys.Enter)
+                           End Sub),
+                      Roteiro.Aviso("Cancelamento de Nota SEM Movimentação de Estoque ?", "Yes"),
+                      Roteiro.Aviso("Confirma Mesmo Assim ?", "Yes"),
+                      Roteiro.Aviso("OBS: Cancelamento sem Baixa de Estoque !"),
+                      Sair}).ToArray,
+                      Sub(p)
+                          Assert.Equal("C", NotaEmitida(p)("FLAG_SITUACAO").ToString)
+                          Assert.Equal(25D, Estoque(p))
+                          Assert.Contains("<tpEvento>110111</tpEvento>", IO.File.ReadAllText(IO.Directory.GetFiles(IO.Path.Combine(CurDir(), "NFE"), "canc-*.xml").Single))
+                      End Sub, ComNFe("3"))
+            Finally
+                ClassNota.ClassPublicas._sININTFG = sNotasIni
+            End Try
         End Sub
 
     End Class
