@@ -30,7 +30,7 @@ Namespace P004
             oLoja.Executa(Auxiliares.Script.Alimenta_Tabelas(False), "@CODLOJA", "0001")
             oLoja.Executa(Auxiliares.Script.Alimenta_MeioPagto)
             oLoja.Executa("DELETE FROM TB_VENDAS DELETE FROM TB_ITENS_MOVIMENTACAO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_CFEC DELETE FROM TB_CAIXA " &
-                          "DELETE FROM TB_ORCAMENTOS DELETE FROM TB_ITENS_ORCAMENTO DELETE FROM TB_TERMINAL DELETE FROM TB_DADOS_CAIXA " &
+                          "DELETE FROM TB_ORCAMENTOS DELETE FROM TB_ITENS_ORCAMENTO DELETE FROM TB_TEF DELETE FROM TB_TERMINAL DELETE FROM TB_DADOS_CAIXA " &
                           "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA = 'V1' DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'V1' " &
                           "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG, MASTER, LIM_DESC_DIGITADO) VALUES ('V1', 'VENDEDOR UM', 'A', 'S', 10) " &
                           "UPDATE TB_EMPRESAS SET COD_USUARIO = 'V1', COD_RAMO = 'M', FLG_CODIGO_ORCAMENTO = 'S', FLG_SOBRE_DESCONTO = 'N', DTA_FATURAMENTO = @D WHERE COD_LOJA = '0001' " &
@@ -62,6 +62,7 @@ Namespace P004
             sINISHP = String.Empty
             drEmpresa = Nothing
             TorneRia.publica.oCliDataRow = Nothing
+            Atendimento.FormCheckOut._lstTEFRET = Nothing
             ' The sale screen makes its salesperson the program's user.
             Almevik.ProPublicas.sUser = sUsuarioAnterior
             Thread.CurrentThread.CurrentCulture = oCultura
@@ -107,23 +108,30 @@ Namespace P004
         ''' The SAT integrator: waits for the terminal's request (intpos.001) and answers that the
         ''' receipt was issued; gives the request's lines.
         ''' </summary>
-        Private Function Integrador() As Task(Of String())
+        Private Function Integrador(Optional ByVal iPedidos As Integer = 1) As Task(Of String())
             Return Task.Run(Function()
                                 Dim sPedido As String = Path.Combine(sEnvio, "intpos.001")
-                                Dim sTexto As String = String.Empty
+                                Dim lsLinhas As New List(Of String)
+                                Dim sAnterior As String = String.Empty
                                 Dim dFim As Date = Now.AddSeconds(60)
-                                Do Until sTexto.Contains("91|") OrElse Now > dFim
-                                    Thread.Sleep(100)
-                                    If File.Exists(sPedido) Then sTexto = File.ReadAllText(sPedido, oLatin)
-                                Loop
-                                Dim aLinhas As String() = sTexto.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                                Dim sTemp As String = Path.Combine(oLoja.Pasta, "resposta.tmp")
-                                File.WriteAllText(sTemp, If(aLinhas.Length = 0, "09|0|" & vbCrLf & "30|sem pedido|",
-                                                            aLinhas(0) & vbCrLf & "09|1|" & vbCrLf & "30|Emitido com sucesso|" & vbCrLf & "71|12345678909|" & vbCrLf &
-                                                            "72|000123|" & vbCrLf & "73|CFe35241212345678000195590000012340001234567890|" & vbCrLf & "79|59|" & vbCrLf & "80|1|" & vbCrLf), oLatin)
-                                Directory.CreateDirectory(sResposta)
-                                File.Move(sTemp, Path.Combine(sResposta, "intpos.001"))
-                                Return aLinhas
+                                For i As Integer = 1 To iPedidos
+                                    ' The next request is the one whose text differs from the one answered.
+                                    Dim sTexto As String = sAnterior
+                                    Do Until (sTexto.Contains("91|") AndAlso sTexto <> sAnterior) OrElse Now > dFim
+                                        Thread.Sleep(100)
+                                        If File.Exists(sPedido) Then sTexto = File.ReadAllText(sPedido, oLatin)
+                                    Loop
+                                    sAnterior = sTexto
+                                    Dim aLinhas As String() = sTexto.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                                    Dim sTemp As String = Path.Combine(oLoja.Pasta, "resposta.tmp")
+                                    File.WriteAllText(sTemp, If(aLinhas.Length = 0, "09|0|" & vbCrLf & "30|sem pedido|",
+                                                                aLinhas(0) & vbCrLf & "09|1|" & vbCrLf & "30|Emitido com sucesso|" & vbCrLf & "71|12345678909|" & vbCrLf &
+                                                                "72|000123|" & vbCrLf & "73|CFe35241212345678000195590000012340001234567890|" & vbCrLf & "79|59|" & vbCrLf & "80|1|" & vbCrLf), oLatin)
+                                    Directory.CreateDirectory(sResposta)
+                                    File.Move(sTemp, Path.Combine(sResposta, "intpos.001"))
+                                    lsLinhas.AddRange(aLinhas)
+                                Next
+                                Return lsLinhas.ToArray
                             End Function)
         End Function
 
@@ -175,6 +183,80 @@ Namespace P004
             Assert.Equal(10D, CDec(drPagamento("VLR_PAGAMENTO")))
             Assert.Equal("000123", oLoja.Ler("SELECT NRO_CONTROLE FROM TB_CFEC WHERE NRO_VENDA = @V", "@V", sVenda).Rows(0)(0).ToString.Trim)
             Assert.Equal(4D, CDec(oLoja.Ler("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '400'").Rows(0)(0)))
+        End Sub
+
+        ''' <summary>The store's TEF as 060 FormConfigTEF sets it: DIAL, exchanging files with the TEF client stand-in in the test's folder.</summary>
+        Private Function ClienteTef(ByVal lLimite As Long) As TefCliente.Cliente
+            oLoja.Executa("INSERT INTO TB_TEF (COD_LOJA, COD_TEF, DSC_TEF, STATUS_TEF, DSC_DESCRICAO, DTA_ULT_ALTERACAO) VALUES ('0001', 'D', 'DIAL', 'A', 'REDE TESTE', GETDATE())")
+            Dim sReq As String = Path.Combine(oLoja.Pasta, "tefreq"), sResp As String = Path.Combine(oLoja.Pasta, "tefresp")
+            For Each aChave As String() In {({"REQ", sReq & Path.DirectorySeparatorChar}), ({"RESP", sResp & Path.DirectorySeparatorChar}), ({"ARQUIVO", "intpos.001"}), ({"TIMER", "10"})}
+                Almevik.ProPublicas.Configuracao(Nothing, "TEF DIAL", aChave(0), aChave(1), Almevik.ProPublicas.ConfiguracaoEnum.SeteShop, "", "0001", Auxiliares.Auxiliar.TipoConexao.Local, "W")
+            Next
+            Return New TefCliente.Cliente(sReq, sResp, lLimite)
+        End Function
+
+        ''' <summary>The checkout of product 400 typed at the till, up to its payment screen.</summary>
+        Private Shared Function AtePagamento() As Passo()
+            Return {Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                    Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f)
+                                                                             Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
+                                                                             Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                         End Sub),
+                    Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                    Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                    Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter))}
+        End Function
+
+        ''' <summary>
+        ''' The card paid through the TEF: the client approves 10,00, the CF-e goes to the SAT with the
+        ''' card, the card slip is printed on the SAT as free text and the transaction is confirmed.
+        ''' </summary>
+        <Fact>
+        Public Sub CartaoAprovadoPeloTefNoCheckOut()
+            Using oTef As TefCliente.Cliente = ClienteTef(100000)
+                Dim oSat = Integrador(2)
+                Abre("C", AtePagamento.Concat({
+                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "CartaoOnTextBox").Text = "10,00"
+                                                                                  Tecla(Controle(Of Control)(f, "CartaoOnTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Na(Of wfrmMsgRetorno.frmMsgDisplay)(Sub(f) Tecla(f, Keys.Escape)),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+                Assert.Equal({"000001"}, oTef.Confirmadas)
+                Dim sPedidos As String = String.Join(vbLf, oSat.Result)
+                Assert.Contains(vbLf & "14|03|10.00|", sPedidos)
+                Assert.Contains("NSU 000001", sPedidos)
+                Dim drPagamento As DataRow = oLoja.Ler("SELECT * FROM TB_PAGAMENTOS").Rows(0)
+                Assert.Equal(10D, CDec(drPagamento("VLR_PAGAMENTO")))
+            End Using
+        End Sub
+
+        ''' <summary>The TEF client refuses a card above its limit: the operator sees why, no card payment is kept and the sale is paid in cash.</summary>
+        <Fact>
+        Public Sub CartaoRecusadoPeloTefFicaForaDoPagamento()
+            Dim sMensagem As String = String.Empty
+            Using oTef As TefCliente.Cliente = ClienteTef(500)
+                Dim oSat = Integrador()
+                Abre("C", AtePagamento.Concat({
+                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "CartaoOnTextBox").Text = "10,00"
+                                                                                  Tecla(Controle(Of Control)(f, "CartaoOnTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Na(Of wfrmMsgRetorno.frmMsgDisplay)(Sub(f)
+                                                             sMensagem = Controle(Of Control)(f, "rtbMsg").Text
+                                                             Tecla(f, Keys.Escape)
+                                                         End Sub),
+                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                     Aviso("Confirma Pagamento ?", "Yes"),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+                Assert.Empty(oTef.Confirmadas)
+                Assert.Contains("14|01|10.00|", oSat.Result)
+            End Using
+            Assert.Contains("TRANSACAO NEGADA - SALDO INSUFICIENTE", sMensagem)
+            Dim dtPagamentos As DataTable = oLoja.Ler("SELECT COD_MEIO_PAGAMENTO FROM TB_PAGAMENTOS")
+            Assert.Equal(1, CInt(Assert.Single(dtPagamentos.Rows.Cast(Of DataRow))(0)))
         End Sub
 
         ''' <summary>
