@@ -260,6 +260,68 @@ Namespace P004
         End Sub
 
         ''' <summary>
+        ''' The partial closing (F3) at the cash position: the 50,00 the till holds is swept out (its slip
+        ''' on the SAT), cashier V1's till is closed with its closing move, and the checkout does not open.
+        ''' </summary>
+        <Fact>
+        Public Sub FechamentoParcialFechaOCaixa()
+            Dim oSat = Integrador()
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F3)),
+                 Aviso("Confirma Fechamento de Caixa ?", "Yes"),
+                 Quando(Of ClassSAT.FormSat)(Function(f) Controle(Of Control)(f, "OkButton").Visible, Sub(f) Controle(Of Button)(f, "OkButton").PerformClick()))
+            Assert.Equal("F", oLoja.Ler("SELECT STS_CAIXA FROM TB_DADOS_CAIXA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)(0).ToString)
+            Dim dtMov As DataTable = oLoja.Ler("SELECT DSC_MOVCAIXA, TIPO_MOVCAIXA, VLR_MOVCAIXA, COD_MEIO_PAGAMENTO FROM TB_CAIXA WHERE COD_CAIXA = 'V1' ORDER BY VLR_MOVCAIXA DESC")
+            Assert.Equal({"DINHEIRO|S|50|1", "FECHAMENTO|S|0|1"}, dtMov.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "|" & r(1).ToString & "|" & CDec(r(2)).ToString("0.##") & "|" & CInt(r(3))))
+            Assert.Contains(oSat.Result, Function(l) l.StartsWith("82|""Valor      : 50,00"))
+        End Sub
+
+        ''' <summary>A product code that no product has, typed at the counter: the operator is told and no item enters the sale.</summary>
+        <Fact>
+        Public Sub ProdutoDesconhecidoNaoEntraNaVenda()
+            Dim iLinhas As Integer = -1
+            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                              Controle(Of TextBox)(f, "ProdutoTextBox").Text = "987654"
+                                                                              Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Aviso("Produto Não Localizado No Cadastro Ativo."),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) True, Sub(f)
+                                                                              iLinhas = Linhas(f)
+                                                                              Tecla(f, Keys.F9)
+                                                                          End Sub),
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+            Assert.Equal(0, iLinhas)
+        End Sub
+
+        ''' <summary>
+        ''' Cash below the total at the checkout: 5,00 of the 10,00 leaves the payment open, with nothing to
+        ''' confirm; the second 5,00 completes it and the sale closes on one cash payment of 10,00.
+        ''' </summary>
+        <Fact>
+        Public Sub PagamentoAbaixoDoTotalNaoFechaAVenda()
+            Dim lsRecebido As New List(Of String)
+            Dim oSat = Integrador()
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              Controle(Of TextBox)(f, "DinheiroTextBox").Text = "5,00"
+                                                                              Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              lsRecebido.Add(Controle(Of Control)(f, "RecebidoLabel").Text)
+                                                                              lsRecebido.Add(CStr(oLoja.Ler("SELECT COUNT(*) FROM TB_VENDAS").Rows(0)(0)))
+                                                                              Controle(Of TextBox)(f, "DinheiroTextBox").Text = "5,00"
+                                                                              Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Assert.Equal({"5,00", "0"}, lsRecebido)
+            Assert.Contains("14|01|10.00|", oSat.Result)
+            Dim drPagamento As DataRow = Assert.Single(oLoja.Ler("SELECT COD_MEIO_PAGAMENTO, VLR_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))
+            Assert.Equal(10D, CDec(drPagamento("VLR_PAGAMENTO")))
+        End Sub
+
+        ''' <summary>
         ''' A billing date other than the server's day blocks the checkout: the cash position refuses
         ''' F12, puts the till back as it found it, and the checkout does not open.
         ''' </summary>
