@@ -478,18 +478,18 @@ Public Class Auxiliar
         FundoFixo = 9
         FundoRotativo = 10
         ' The customer identification (056) names the seeded types so: the plain consumer (no block or
-        ' limit check, milhagem), the credit customer, the agreement customer who must pick a dependant,
+        ' limit check, milhagem), the credit customer and the agreement customer, who must pick a dependant,
         ' and the agreement used on-line only (identified without a limit check).
         ConsumidorNormal = Normal
         clientePessoaFisica = Normal
         CONSUMIDOR_PRINCIPAL = Normal
         Credito = Crediario
+        ConsumidorComXCB = Crediario
         ConsumidorConvenio = Convenio
         ConsumidorUsoExclusivoConvenio = ConvenioOnLine
         ' Inferred, no seed or script holds them: types a store registers beyond the seeds, each a code
         ' of its own, as the screens test them apart (same meaning, same code: employee, company).
         ConsumidorVIP = 11
-        ConsumidorComXCB = 12
         CredMutuario = 13
         ValePres = 14
         diversos = 15

@@ -62,6 +62,8 @@ Namespace P004
             sINISHP = String.Empty
             drEmpresa = Nothing
             TorneRia.publica.oCliDataRow = Nothing
+            TorneRia.publica.oDepDataRow = Nothing
+            TorneRia.publica.oDepDepDataRow = Nothing
             Atendimento.FormCheckOut._lstTEFRET = Nothing
             ' The sale screen makes its salesperson the program's user.
             Almevik.ProPublicas.sUser = sUsuarioAnterior
@@ -319,6 +321,56 @@ Namespace P004
             Assert.Contains("14|01|10.00|", oSat.Result)
             Dim drPagamento As DataRow = Assert.Single(oLoja.Ler("SELECT COD_MEIO_PAGAMENTO, VLR_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))
             Assert.Equal(10D, CDec(drPagamento("VLR_PAGAMENTO")))
+        End Sub
+
+        ''' <summary>The customer identification that the credit field opens: the code typed in sCampo once it is enabled, and Enter.</summary>
+        Private Shared Function Identifica(ByVal sCampo As String, ByVal sCodigo As String) As Passo
+            Return New Passo With {.Quando = Function(f) TypeOf f Is Identificacao.rtCli001 AndAlso Controle(Of Control)(f, sCampo).Enabled,
+                                   .Faz = Sub(f)
+                                              Controle(Of Control)(f, sCampo).Text = sCodigo
+                                              GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Controle(Of Control)(f, sCampo), {New KeyPressEventArgs(Chr(13))})
+                                          End Sub}
+        End Function
+
+        ''' <summary>
+        ''' A store-credit sale: the credit field identifies customer 4001 (a crediário account) and its
+        ''' dependant 1, the plan
+        ''' of two monthly instalments is picked (FormCrediario) and its instalments confirmed (FormFatura);
+        ''' the sale records the credit payment and one receivable title an instalment.
+        ''' </summary>
+        <Fact>
+        Public Sub VendaNoCrediarioGeraAsParcelasDoCliente()
+            oLoja.Executa("DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = '4001' DELETE FROM TB_CONSUMIDOR_PRINC WHERE COD_CLIENTE = '4001' DELETE FROM TB_CONSUMIDOR_SEC WHERE COD_CLIENTE = '4001' " &
+                          "DELETE FROM TB_CREDIARIO DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_TITULO_VENDA " &
+                          "INSERT INTO TB_CONSUMIDOR_PRINC (COD_CLIENTE, COD_CONSUMIDOR) VALUES ('4001', '1') " &
+                          "INSERT INTO TB_CONSUMIDOR_SEC (COD_CLIENTE, COD_CONSUMIDOR, COD_CONSUMIDOR_RELAC, NOME_CONSUMIDOR, COD_TIPO_CONSUMIDOR, VLR_LIMITE, FLAG_BLOQUEIO, COD_DEPENDENTE) " &
+                          "VALUES ('4001', '1', '1', 'ANA CREDIARIO', 'T', 100, 'A', '1') " &
+                          "INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, COD_TIPO_CLIENTE, DTA_INCLUSAO, STATUS_CLIENTE, FLAG_LIMITE_CREDITO, FLAG_MILHAGEM, FLAG_GERA_COD_DEPENDENTE, FLAG_DEBITO_CUPOM, SENHA) " &
+                          "VALUES ('4001', 'ANA CREDIARIO', 'ANA CREDIARIO', 2, '20240101', 'A', 'N', 'N', 'N', 'N', '') " &
+                          "INSERT INTO TB_CREDIARIO (COD_CREDIARIO, COD_LOJA, COD_USUARIO, QTD_PARCELAS, QTD_PERIODO, NRO_INICIAL, PER_JUROS, VLR_MINIMO) VALUES (1, '0001', 'V1', 2, 30, 30, 0, 0)")
+            Dim oSat = Integrador()
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              Controle(Of TextBox)(f, "PrazoTextBox").Text = "10,00"
+                                                                              Tecla(Controle(Of Control)(f, "PrazoTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Identifica("cliTextBox", "4001"),
+                 Identifica("depTextBox", "1"),
+                 New Passo With {.Quando = Function(f) TypeOf f Is Identificacao.rtCli001 AndAlso Controle(Of Control)(f, "f12Button").Enabled,
+                                 .Faz = Sub(f) Controle(Of Button)(f, "f12Button").PerformClick()},
+                 Na(Of Atendimento.FormCrediario)(Sub(f) Tecla(f, Keys.F12)),
+                 Na(Of Atendimento.FormFatura)(Sub(f) Tecla(f, Keys.F12)),
+                 Aviso("Confirma Parcelas ?", "Yes"),
+                 Aviso("Confirma Geração de Títulos ?", "Yes"),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Dim drPagamento As DataRow = oLoja.Ler("SELECT * FROM TB_PAGAMENTOS").Rows(0)
+            Assert.Equal(Atendimento.FormPagamentoPix.MeioPagamento.Crediario, CType(CInt(drPagamento("COD_MEIO_PAGAMENTO")), Atendimento.FormPagamentoPix.MeioPagamento))
+            Dim dtTitulos As DataTable = oLoja.Ler("SELECT VLR_TITULO, DTA_VENCIMENTO FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = '4001' ORDER BY DTA_VENCIMENTO")
+            Assert.Equal({5D, 5D}, dtTitulos.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))))
+            Assert.Equal(Date.Today.AddDays(30), CDate(dtTitulos.Rows(0)(1)).Date)
+            Assert.Contains(oSat.Result, Function(l) l.StartsWith("14|05|10.00|"))
         End Sub
 
         ''' <summary>
