@@ -30,7 +30,7 @@ Namespace P004
             oLoja.Executa(Auxiliares.Script.Alimenta_Tabelas(False), "@CODLOJA", "0001")
             oLoja.Executa(Auxiliares.Script.Alimenta_MeioPagto)
             oLoja.Executa("DELETE FROM TB_VENDAS DELETE FROM TB_ITENS_MOVIMENTACAO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_CFEC DELETE FROM TB_CAIXA " &
-                          "DELETE FROM TB_ORCAMENTOS DELETE FROM TB_ITENS_ORCAMENTO DELETE FROM TB_TERMINAL DELETE FROM TB_DADOS_CAIXA " &
+                          "DELETE FROM TB_ORCAMENTOS DELETE FROM TB_ITENS_ORCAMENTO DELETE FROM TB_TEF DELETE FROM TB_TERMINAL DELETE FROM TB_DADOS_CAIXA " &
                           "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA = 'V1' DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'V1' " &
                           "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG, MASTER, LIM_DESC_DIGITADO) VALUES ('V1', 'VENDEDOR UM', 'A', 'S', 10) " &
                           "UPDATE TB_EMPRESAS SET COD_USUARIO = 'V1', COD_RAMO = 'M', FLG_CODIGO_ORCAMENTO = 'S', FLG_SOBRE_DESCONTO = 'N', DTA_FATURAMENTO = @D WHERE COD_LOJA = '0001' " &
@@ -62,6 +62,9 @@ Namespace P004
             sINISHP = String.Empty
             drEmpresa = Nothing
             TorneRia.publica.oCliDataRow = Nothing
+            TorneRia.publica.oDepDataRow = Nothing
+            TorneRia.publica.oDepDepDataRow = Nothing
+            Atendimento.FormCheckOut._lstTEFRET = Nothing
             ' The sale screen makes its salesperson the program's user.
             Almevik.ProPublicas.sUser = sUsuarioAnterior
             Thread.CurrentThread.CurrentCulture = oCultura
@@ -107,23 +110,30 @@ Namespace P004
         ''' The SAT integrator: waits for the terminal's request (intpos.001) and answers that the
         ''' receipt was issued; gives the request's lines.
         ''' </summary>
-        Private Function Integrador() As Task(Of String())
+        Private Function Integrador(Optional ByVal iPedidos As Integer = 1) As Task(Of String())
             Return Task.Run(Function()
                                 Dim sPedido As String = Path.Combine(sEnvio, "intpos.001")
-                                Dim sTexto As String = String.Empty
+                                Dim lsLinhas As New List(Of String)
+                                Dim sAnterior As String = String.Empty
                                 Dim dFim As Date = Now.AddSeconds(60)
-                                Do Until sTexto.Contains("91|") OrElse Now > dFim
-                                    Thread.Sleep(100)
-                                    If File.Exists(sPedido) Then sTexto = File.ReadAllText(sPedido, oLatin)
-                                Loop
-                                Dim aLinhas As String() = sTexto.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                                Dim sTemp As String = Path.Combine(oLoja.Pasta, "resposta.tmp")
-                                File.WriteAllText(sTemp, If(aLinhas.Length = 0, "09|0|" & vbCrLf & "30|sem pedido|",
-                                                            aLinhas(0) & vbCrLf & "09|1|" & vbCrLf & "30|Emitido com sucesso|" & vbCrLf & "71|12345678909|" & vbCrLf &
-                                                            "72|000123|" & vbCrLf & "73|CFe35241212345678000195590000012340001234567890|" & vbCrLf & "79|59|" & vbCrLf & "80|1|" & vbCrLf), oLatin)
-                                Directory.CreateDirectory(sResposta)
-                                File.Move(sTemp, Path.Combine(sResposta, "intpos.001"))
-                                Return aLinhas
+                                For i As Integer = 1 To iPedidos
+                                    ' The next request is the one whose text differs from the one answered.
+                                    Dim sTexto As String = sAnterior
+                                    Do Until (sTexto.Contains("91|") AndAlso sTexto <> sAnterior) OrElse Now > dFim
+                                        Thread.Sleep(100)
+                                        If File.Exists(sPedido) Then sTexto = File.ReadAllText(sPedido, oLatin)
+                                    Loop
+                                    sAnterior = sTexto
+                                    Dim aLinhas As String() = sTexto.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                                    Dim sTemp As String = Path.Combine(oLoja.Pasta, "resposta.tmp")
+                                    File.WriteAllText(sTemp, If(aLinhas.Length = 0, "09|0|" & vbCrLf & "30|sem pedido|",
+                                                                aLinhas(0) & vbCrLf & "09|1|" & vbCrLf & "30|Emitido com sucesso|" & vbCrLf & "71|12345678909|" & vbCrLf &
+                                                                "72|000123|" & vbCrLf & "73|CFe35241212345678000195590000012340001234567890|" & vbCrLf & "79|59|" & vbCrLf & "80|1|" & vbCrLf), oLatin)
+                                    Directory.CreateDirectory(sResposta)
+                                    File.Move(sTemp, Path.Combine(sResposta, "intpos.001"))
+                                    lsLinhas.AddRange(aLinhas)
+                                Next
+                                Return lsLinhas.ToArray
                             End Function)
         End Function
 
@@ -175,6 +185,192 @@ Namespace P004
             Assert.Equal(10D, CDec(drPagamento("VLR_PAGAMENTO")))
             Assert.Equal("000123", oLoja.Ler("SELECT NRO_CONTROLE FROM TB_CFEC WHERE NRO_VENDA = @V", "@V", sVenda).Rows(0)(0).ToString.Trim)
             Assert.Equal(4D, CDec(oLoja.Ler("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '400'").Rows(0)(0)))
+        End Sub
+
+        ''' <summary>The store's TEF as 060 FormConfigTEF sets it: DIAL, exchanging files with the TEF client stand-in in the test's folder.</summary>
+        Private Function ClienteTef(ByVal lLimite As Long) As TefCliente.Cliente
+            oLoja.Executa("INSERT INTO TB_TEF (COD_LOJA, COD_TEF, DSC_TEF, STATUS_TEF, DSC_DESCRICAO, DTA_ULT_ALTERACAO) VALUES ('0001', 'D', 'DIAL', 'A', 'REDE TESTE', GETDATE())")
+            Dim sReq As String = Path.Combine(oLoja.Pasta, "tefreq"), sResp As String = Path.Combine(oLoja.Pasta, "tefresp")
+            For Each aChave As String() In {({"REQ", sReq & Path.DirectorySeparatorChar}), ({"RESP", sResp & Path.DirectorySeparatorChar}), ({"ARQUIVO", "intpos.001"}), ({"TIMER", "10"})}
+                Almevik.ProPublicas.Configuracao(Nothing, "TEF DIAL", aChave(0), aChave(1), Almevik.ProPublicas.ConfiguracaoEnum.SeteShop, "", "0001", Auxiliares.Auxiliar.TipoConexao.Local, "W")
+            Next
+            Return New TefCliente.Cliente(sReq, sResp, lLimite)
+        End Function
+
+        ''' <summary>The checkout of product 400 typed at the till, up to its payment screen.</summary>
+        Private Shared Function AtePagamento() As Passo()
+            Return {Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                    Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f)
+                                                                             Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
+                                                                             Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                         End Sub),
+                    Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                    Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                    Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter))}
+        End Function
+
+        ''' <summary>
+        ''' The card paid through the TEF: the client approves 10,00, the CF-e goes to the SAT with the
+        ''' card, the card slip is printed on the SAT as free text and the transaction is confirmed.
+        ''' </summary>
+        <Fact>
+        Public Sub CartaoAprovadoPeloTefNoCheckOut()
+            Using oTef As TefCliente.Cliente = ClienteTef(100000)
+                Dim oSat = Integrador(2)
+                Abre("C", AtePagamento.Concat({
+                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "CartaoOnTextBox").Text = "10,00"
+                                                                                  Tecla(Controle(Of Control)(f, "CartaoOnTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Na(Of wfrmMsgRetorno.frmMsgDisplay)(Sub(f) Tecla(f, Keys.Escape)),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+                Assert.Equal({"000001"}, oTef.Confirmadas)
+                Dim sPedidos As String = String.Join(vbLf, oSat.Result)
+                Assert.Contains(vbLf & "14|03|10.00|", sPedidos)
+                Assert.Contains("NSU 000001", sPedidos)
+                Dim drPagamento As DataRow = oLoja.Ler("SELECT * FROM TB_PAGAMENTOS").Rows(0)
+                Assert.Equal(10D, CDec(drPagamento("VLR_PAGAMENTO")))
+            End Using
+        End Sub
+
+        ''' <summary>The TEF client refuses a card above its limit: the operator sees why, no card payment is kept and the sale is paid in cash.</summary>
+        <Fact>
+        Public Sub CartaoRecusadoPeloTefFicaForaDoPagamento()
+            Dim sMensagem As String = String.Empty
+            Using oTef As TefCliente.Cliente = ClienteTef(500)
+                Dim oSat = Integrador()
+                Abre("C", AtePagamento.Concat({
+                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "CartaoOnTextBox").Text = "10,00"
+                                                                                  Tecla(Controle(Of Control)(f, "CartaoOnTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Na(Of wfrmMsgRetorno.frmMsgDisplay)(Sub(f)
+                                                             sMensagem = Controle(Of Control)(f, "rtbMsg").Text
+                                                             Tecla(f, Keys.Escape)
+                                                         End Sub),
+                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                     Aviso("Confirma Pagamento ?", "Yes"),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+                Assert.Empty(oTef.Confirmadas)
+                Assert.Contains("14|01|10.00|", oSat.Result)
+            End Using
+            Assert.Contains("TRANSACAO NEGADA - SALDO INSUFICIENTE", sMensagem)
+            Dim dtPagamentos As DataTable = oLoja.Ler("SELECT COD_MEIO_PAGAMENTO FROM TB_PAGAMENTOS")
+            Assert.Equal(1, CInt(Assert.Single(dtPagamentos.Rows.Cast(Of DataRow))(0)))
+        End Sub
+
+        ''' <summary>
+        ''' The partial closing (F3) at the cash position: the 50,00 the till holds is swept out (its slip
+        ''' on the SAT), cashier V1's till is closed with its closing move, and the checkout does not open.
+        ''' </summary>
+        <Fact>
+        Public Sub FechamentoParcialFechaOCaixa()
+            Dim oSat = Integrador()
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F3)),
+                 Aviso("Confirma Fechamento de Caixa ?", "Yes"),
+                 Quando(Of ClassSAT.FormSat)(Function(f) Controle(Of Control)(f, "OkButton").Visible, Sub(f) Controle(Of Button)(f, "OkButton").PerformClick()))
+            Assert.Equal("F", oLoja.Ler("SELECT STS_CAIXA FROM TB_DADOS_CAIXA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)(0).ToString)
+            Dim dtMov As DataTable = oLoja.Ler("SELECT DSC_MOVCAIXA, TIPO_MOVCAIXA, VLR_MOVCAIXA, COD_MEIO_PAGAMENTO FROM TB_CAIXA WHERE COD_CAIXA = 'V1' ORDER BY VLR_MOVCAIXA DESC")
+            Assert.Equal({"DINHEIRO|S|50|1", "FECHAMENTO|S|0|1"}, dtMov.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "|" & r(1).ToString & "|" & CDec(r(2)).ToString("0.##") & "|" & CInt(r(3))))
+            Assert.Contains(oSat.Result, Function(l) l.StartsWith("82|""Valor      : 50,00"))
+        End Sub
+
+        ''' <summary>A product code that no product has, typed at the counter: the operator is told and no item enters the sale.</summary>
+        <Fact>
+        Public Sub ProdutoDesconhecidoNaoEntraNaVenda()
+            Dim iLinhas As Integer = -1
+            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                              Controle(Of TextBox)(f, "ProdutoTextBox").Text = "987654"
+                                                                              Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Aviso("Produto Não Localizado No Cadastro Ativo."),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) True, Sub(f)
+                                                                              iLinhas = Linhas(f)
+                                                                              Tecla(f, Keys.F9)
+                                                                          End Sub),
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+            Assert.Equal(0, iLinhas)
+        End Sub
+
+        ''' <summary>
+        ''' Cash below the total at the checkout: 5,00 of the 10,00 leaves the payment open, with nothing to
+        ''' confirm; the second 5,00 completes it and the sale closes on one cash payment of 10,00.
+        ''' </summary>
+        <Fact>
+        Public Sub PagamentoAbaixoDoTotalNaoFechaAVenda()
+            Dim lsRecebido As New List(Of String)
+            Dim oSat = Integrador()
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              Controle(Of TextBox)(f, "DinheiroTextBox").Text = "5,00"
+                                                                              Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              lsRecebido.Add(Controle(Of Control)(f, "RecebidoLabel").Text)
+                                                                              lsRecebido.Add(CStr(oLoja.Ler("SELECT COUNT(*) FROM TB_VENDAS").Rows(0)(0)))
+                                                                              Controle(Of TextBox)(f, "DinheiroTextBox").Text = "5,00"
+                                                                              Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Assert.Equal({"5,00", "0"}, lsRecebido)
+            Assert.Contains("14|01|10.00|", oSat.Result)
+            Dim drPagamento As DataRow = Assert.Single(oLoja.Ler("SELECT COD_MEIO_PAGAMENTO, VLR_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))
+            Assert.Equal(10D, CDec(drPagamento("VLR_PAGAMENTO")))
+        End Sub
+
+        ''' <summary>The customer identification that the credit field opens: the code typed in sCampo once it is enabled, and Enter.</summary>
+        Private Shared Function Identifica(ByVal sCampo As String, ByVal sCodigo As String) As Passo
+            Return New Passo With {.Quando = Function(f) TypeOf f Is Identificacao.rtCli001 AndAlso Controle(Of Control)(f, sCampo).Enabled,
+                                   .Faz = Sub(f)
+                                              Controle(Of Control)(f, sCampo).Text = sCodigo
+                                              GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Controle(Of Control)(f, sCampo), {New KeyPressEventArgs(Chr(13))})
+                                          End Sub}
+        End Function
+
+        ''' <summary>
+        ''' A store-credit sale: the credit field identifies customer 4001 (a crediário account) and its
+        ''' dependant 1, the plan
+        ''' of two monthly instalments is picked (FormCrediario) and its instalments confirmed (FormFatura);
+        ''' the sale records the credit payment and one receivable title an instalment.
+        ''' </summary>
+        <Fact>
+        Public Sub VendaNoCrediarioGeraAsParcelasDoCliente()
+            oLoja.Executa("DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = '4001' DELETE FROM TB_CONSUMIDOR_PRINC WHERE COD_CLIENTE = '4001' DELETE FROM TB_CONSUMIDOR_SEC WHERE COD_CLIENTE = '4001' " &
+                          "DELETE FROM TB_CREDIARIO DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_TITULO_VENDA " &
+                          "INSERT INTO TB_CONSUMIDOR_PRINC (COD_CLIENTE, COD_CONSUMIDOR) VALUES ('4001', '1') " &
+                          "INSERT INTO TB_CONSUMIDOR_SEC (COD_CLIENTE, COD_CONSUMIDOR, COD_CONSUMIDOR_RELAC, NOME_CONSUMIDOR, COD_TIPO_CONSUMIDOR, VLR_LIMITE, FLAG_BLOQUEIO, COD_DEPENDENTE) " &
+                          "VALUES ('4001', '1', '1', 'ANA CREDIARIO', 'T', 100, 'A', '1') " &
+                          "INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, COD_TIPO_CLIENTE, DTA_INCLUSAO, STATUS_CLIENTE, FLAG_LIMITE_CREDITO, FLAG_MILHAGEM, FLAG_GERA_COD_DEPENDENTE, FLAG_DEBITO_CUPOM, SENHA) " &
+                          "VALUES ('4001', 'ANA CREDIARIO', 'ANA CREDIARIO', 2, '20240101', 'A', 'N', 'N', 'N', 'N', '') " &
+                          "INSERT INTO TB_CREDIARIO (COD_CREDIARIO, COD_LOJA, COD_USUARIO, QTD_PARCELAS, QTD_PERIODO, NRO_INICIAL, PER_JUROS, VLR_MINIMO) VALUES (1, '0001', 'V1', 2, 30, 30, 0, 0)")
+            Dim oSat = Integrador()
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              Controle(Of TextBox)(f, "PrazoTextBox").Text = "10,00"
+                                                                              Tecla(Controle(Of Control)(f, "PrazoTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Identifica("cliTextBox", "4001"),
+                 Identifica("depTextBox", "1"),
+                 New Passo With {.Quando = Function(f) TypeOf f Is Identificacao.rtCli001 AndAlso Controle(Of Control)(f, "f12Button").Enabled,
+                                 .Faz = Sub(f) Controle(Of Button)(f, "f12Button").PerformClick()},
+                 Na(Of Atendimento.FormCrediario)(Sub(f) Tecla(f, Keys.F12)),
+                 Na(Of Atendimento.FormFatura)(Sub(f) Tecla(f, Keys.F12)),
+                 Aviso("Confirma Parcelas ?", "Yes"),
+                 Aviso("Confirma Geração de Títulos ?", "Yes"),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Dim drPagamento As DataRow = oLoja.Ler("SELECT * FROM TB_PAGAMENTOS").Rows(0)
+            Assert.Equal(Atendimento.FormPagamentoPix.MeioPagamento.Crediario, CType(CInt(drPagamento("COD_MEIO_PAGAMENTO")), Atendimento.FormPagamentoPix.MeioPagamento))
+            Dim dtTitulos As DataTable = oLoja.Ler("SELECT VLR_TITULO, DTA_VENCIMENTO FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = '4001' ORDER BY DTA_VENCIMENTO")
+            Assert.Equal({5D, 5D}, dtTitulos.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))))
+            Assert.Equal(Date.Today.AddDays(30), CDate(dtTitulos.Rows(0)(1)).Date)
+            Assert.Contains(oSat.Result, Function(l) l.StartsWith("14|05|10.00|"))
         End Sub
 
         ''' <summary>
