@@ -33,6 +33,18 @@ Namespace P060
                  Escolhe("Sair"))
         End Sub
 
+        ''' <summary>Movimentação Controlados: in a pharmacy (the store's COD_RAMO M) the controlled drugs' movements (029).</summary>
+        <Fact>
+        Public Sub ControladosAbreNaFarmacia()
+            Executa("UPDATE TB_EMPRESAS SET COD_RAMO = 'M' WHERE COD_LOJA = '0001'")
+            Try
+                AbreItem(Of EvteVik.FormEstoque)("EstoqueButton", "MovControladoButtonRedim",
+                     Fechada(Of Estoque_Controlado.FormMovimentacao)())
+            Finally
+                Executa("UPDATE TB_EMPRESAS SET COD_RAMO = NULL WHERE COD_LOJA = '0001'")
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
