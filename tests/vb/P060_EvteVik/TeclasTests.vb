@@ -1,0 +1,89 @@
+Imports System.Reflection
+Imports Tests.P043
+Imports Xunit
+
+Namespace P060
+
+    ''' <summary>The menu's keyboard tools, pressed on the menu behind the licence check.</summary>
+    Public Class TeclasTests
+        Inherits Programa
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            MyBase.New(oFixture, True)
+        End Sub
+
+        ''' <summary>
+        ''' The key pressed on the menu with its modifiers held, as the menu reads them: the key from
+        ''' KeyValue (on Windows the key code alone; Mono's KeyValue would carry the modifiers too) and
+        ''' the modifiers from Control.ModifierKeys, which Mono takes from its X11 keyboard's state, so
+        ''' they are held there until the menu has read them (a user lets go of Ctrl after the key).
+        ''' </summary>
+        Private Shared Function Atalho(ByVal eTecla As Keys) As Func(Of Form, Boolean)
+            Return Menu(Sub(oMenu)
+                            Segura(eTecla And Keys.Modifiers)
+                            Passos.Tecla(oMenu, eTecla And Keys.KeyCode)
+                            oMenu.BeginInvoke(New Action(Sub() Segura(Keys.None)))
+                        End Sub)
+        End Function
+
+        ''' <summary>Holds the modifiers (Shift, Ctrl, Alt) in Mono's keyboard state, and lets go of the others.</summary>
+        Private Shared Sub Segura(ByVal eModificadores As Keys)
+            Dim oTeclado As Object = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+            Dim aEstado As Byte() = CType(oTeclado.GetType.GetField("key_state_table", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oTeclado), Byte())
+            aEstado(&H10) = If((eModificadores And Keys.Shift) = Keys.Shift, CByte(&H80), CByte(0))
+            aEstado(&H11) = If((eModificadores And Keys.Control) = Keys.Control, CByte(&H80), CByte(0))
+            aEstado(&H12) = If((eModificadores And Keys.Alt) = Keys.Alt, CByte(&H80), CByte(0))
+        End Sub
+
+        ''' <summary>
+        ''' Ctrl+C (the IBGE check), Ctrl+I (indexing), Ctrl+N, Ctrl+P and Ctrl+W (the Napp, PgFarma and
+        ''' WebDecisor scripts) each ask for the database's master login first; F9 leaves it (Mono
+        ''' checks the empty user on the way out).
+        ''' </summary>
+        <Fact>
+        Public Sub TeclasDoBancoPedemOLoginMaster()
+            Dim lPassos As New List(Of Func(Of Form, Boolean)) From {Liberado()}
+            For Each eTecla As Keys In {Keys.C, Keys.I, Keys.N, Keys.P, Keys.W}
+                lPassos.Add(Atalho(Keys.Control Or eTecla))
+                lPassos.Add(Fecha(Of Conexao.FormLogSql)())
+                lPassos.Add(Passos.Responde("Usuário Inválido !", "OK"))
+            Next
+            lPassos.Add(Sair())
+            Abrir(lPassos.ToArray)
+        End Sub
+
+        ''' <summary>
+        ''' Ctrl+A opens the files' screen, Ctrl+Alt+M the connection settings (038) and Alt+E, for the
+        ''' user logged in a moment ago, the deliveries (028).
+        ''' </summary>
+        <Fact>
+        Public Sub TeclasAbremAsTelas()
+            Abrir(Liberado(),
+                  Atalho(Keys.Control Or Keys.A), Fecha(Of EvteVik.FormArquivo)(),
+                  Atalho(Keys.Control Or Keys.Alt Or Keys.M), Pronta(Of OnDados.FormOnline)(Sub(f) Passos.Clica(f, "F9Button")),
+                  Atalho(Keys.Alt Or Keys.E), Fecha(Of Entregas.FormEntregas)(),
+                  Sair())
+        End Sub
+
+        ''' <summary>
+        ''' Ctrl+F1 shows the database the menu is connected to; F5 paints the buttons with the
+        ''' colours of ONLINE.INI [TELA]; Ctrl+S checks the licence again, which the stand-in's
+        ''' network refuses, so the modules are blocked again.
+        ''' </summary>
+        <Fact>
+        Public Sub TeclasMostramOBancoPintamEVerificamALicenca()
+            Auxiliares.Publicas.objINI.VarIni("TELA", "LETRA", "Red", Arquivo("ONLINE.INI"), "W")
+            Abrir(Liberado(),
+                  Atalho(Keys.Control Or Keys.F1),
+                  Passos.Responde(" Ip: 127.0.0.1," & oBanco.Porta & vbNewLine & " BANCO: " & P021Banco.StandIn.Loja & vbNewLine & " Usuário: sa" & vbNewLine & " Versão: VERSÃO 2.0", "OK"),
+                  Atalho(Keys.F5),
+                  Menu(Sub(oMenu) Assert.Equal(Drawing.Color.Red, Passos.Controle(Of Button)(oMenu, "ProdutoButton").ForeColor)),
+                  Atalho(Keys.Control Or Keys.S),
+                  Function(oTopo) oTopo.Text = "Erro IsConnectedToInternet" AndAlso Passos.Em(Of Form)(Sub(f) f.Controls.OfType(Of Button).First.PerformClick())(oTopo),
+                  Menu(Sub(oMenu) Assert.True(Campo(Of Boolean)(oMenu, "_bBloqueado"))),
+                  Sair())
+        End Sub
+
+    End Class
+
+End Namespace
