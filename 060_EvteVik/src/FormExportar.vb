@@ -6,8 +6,9 @@ Imports Almevik
 ''' <summary>
 ''' Manutenção, Exportar: the store's file of the type picked (CloseUp, FEBRAFAR, IMS Health or
 ''' LinkedFarma) for the period asked on F12, from ClassExportar's queries. Each query gives one file
-''' in the folder typed on the screen, one line per row with the columns in the query's order
-''' separated by ";", its result sets one after the other.
+''' in the folder that the store's settings (FormSistema) give it, else in the folder typed on the
+''' screen, one line per row with the columns in the query's order separated by ";", its result sets
+''' one after the other.
 ''' </summary>
 Public Class FormExportar
     Private _oComando As GenericCommand = New GenericCommand
@@ -33,6 +34,17 @@ Public Class FormExportar
         End Select
         Return dArquivos
     End Function
+
+    ''' <summary>The file's destination folder in the settings, as FormSistema saves them: section and key.</summary>
+    Private Shared ReadOnly dPastas As New Dictionary(Of String, String()) From {
+        {"FEBRAFAR", {"FEBRAFAR", "DIRETORIO DESTINO DO ARQUIVO GERADO"}},
+        {"IMS_PRODUTO", {"IMSHEALTH", "Diretorio Arquivo Produto"}},
+        {"IMS_CLIENTE", {"IMSHEALTH", "Diretorio Arquivo Cliente"}},
+        {"IMS_VENDA", {"IMSHEALTH", "Diretorio Arquivo Venda"}},
+        {"IMS_ESTOQUE", {"IMSHEALTH", "Diretorio Arquivo Estoque"}},
+        {"IMS_PEDIDO", {"IMSHEALTH", "Diretorio Arquivo Pedido"}},
+        {"IMS_ENTRADA", {"IMSHEALTH", "Diretorio Arquivo Entrada"}},
+        {"LINKEDFARMA", {"LINKEDFARMA", "PATH"}}}
 
     Private Sub FormExportar_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
@@ -63,7 +75,10 @@ Public Class FormExportar
                     Next
                 Next
                 If lLinhas.Count > 0 Then
-                    lGerados.Add(Path.Combine(PastaTextBox.Text, oArquivo.Key & "_" & ProPublicas.sCodLoja & "_" & oPeriodo.sDtInicio & "_" & oPeriodo.sDtFinal & ".txt"))
+                    Dim sPasta As String = String.Empty
+                    If dPastas.ContainsKey(oArquivo.Key) Then ProPublicas.Configuracao(Me, dPastas(oArquivo.Key)(0), dPastas(oArquivo.Key)(1), sPasta, ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, ProPublicas.sCodLoja)
+                    If sPasta = String.Empty Then sPasta = PastaTextBox.Text
+                    lGerados.Add(Path.Combine(sPasta, oArquivo.Key & "_" & ProPublicas.sCodLoja & "_" & oPeriodo.sDtInicio & "_" & oPeriodo.sDtFinal & ".txt"))
                     File.WriteAllLines(lGerados.Last, lLinhas)
                 End If
             Next

@@ -100,8 +100,8 @@ Namespace P060
         End Sub
 
         ''' <summary>
-        ''' Exportar: the FEBRAFAR file for the day, written in the working folder, holds the store's sale
-        ''' of that day: its line begins with the store (no customer) and the product sold.
+        ''' Exportar: the FEBRAFAR file for the day, written in the folder of the store's FEBRAFAR setting,
+        ''' holds the store's sale of that day: its line begins with the store (no customer) and the product sold.
         ''' </summary>
         <Fact>
         Public Sub ExportarGravaOArquivoDaVenda()
@@ -109,7 +109,11 @@ Namespace P060
             Dim sDia As String = Date.Today.ToString("yyyyMMdd")
             Executa("INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, NRO_ORCAMENTO, DTA_ORCAMENTO) VALUES (@VENDA, @DATA, '0001', 'A', @VENDA, @DATA) " &
                     "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, DSC_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, STS_ITEM_MOVIMENTACAO) " &
-                    "VALUES ('0001', @VENDA, 'EXPORTA TESTE', @VENDA, 'V', @DATA, 1, 3, 5, 15, 'A')", "@VENDA", sVenda, "@DATA", Date.Today.AddHours(10))
+                    "VALUES ('0001', @VENDA, 'EXPORTA TESTE', @VENDA, 'V', @DATA, 1, 3, 5, 15, 'A') " &
+                    EvteVik.LandeZaOn.GravaConfig("0001", "FEBRAFAR", "DIRETORIO DESTINO DO ARQUIVO GERADO", "1", "", Arquivo("febrafar"), Usuario),
+                    "@VENDA", sVenda, "@DATA", Date.Today.AddHours(10))
+            Dim sGerado As String = Path.Combine(Arquivo("febrafar"), "FEBRAFAR_0001_" & sDia & "_" & sDia & ".txt")
+            Directory.CreateDirectory(Arquivo("febrafar"))
             Try
                 Abre("ExportarButtonRedim",
                      Pronta(Of EvteVik.FormExportar)(Sub(oTela)
@@ -121,11 +125,11 @@ Namespace P060
                                                           oData.FinalMaskedTextBox.Text = Date.Today.ToString("dd/MM/yyyy")
                                                           Passos.Tecla(oData.FinalMaskedTextBox, Keys.Enter)
                                                       End Sub),
-                     Passos.Responde("Arquivo Gerado:" & vbNewLine & Arquivo("FEBRAFAR_0001_" & sDia & "_" & sDia & ".txt"), "OK"),
+                     Passos.Responde("Arquivo Gerado:" & vbNewLine & sGerado, "OK"),
                      Fecha(Of EvteVik.FormExportar)())
-                Assert.Contains("0001;" & sVenda & ";EXPORTA TESTE;", File.ReadAllLines(Arquivo("FEBRAFAR_0001_" & sDia & "_" & sDia & ".txt")).Single)
+                Assert.Contains("0001;" & sVenda & ";EXPORTA TESTE;", File.ReadAllLines(sGerado).Single)
             Finally
-                Executa("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = @VENDA DELETE FROM TB_VENDAS WHERE NRO_VENDA = @VENDA", "@VENDA", sVenda)
+                Executa("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = @VENDA DELETE FROM TB_VENDAS WHERE NRO_VENDA = @VENDA DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'FEBRAFAR'", "@VENDA", sVenda)
             End Try
         End Sub
 
