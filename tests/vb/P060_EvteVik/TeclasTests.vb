@@ -53,16 +53,26 @@ Namespace P060
         End Sub
 
         ''' <summary>
-        ''' Ctrl+A opens the files' screen, Ctrl+Alt+M the connection settings (038) and Alt+E, for the
-        ''' user logged in a moment ago, the deliveries (028).
+        ''' Ctrl+A opens the files' screen, Ctrl+Alt+M the connection settings (038), Alt+E, for the user
+        ''' logged in a moment ago, the deliveries (028), and Alt+F, where the store's state has the
+        ''' PAF-ECF, its fiscal menu (068), which finds no fiscal terminal here and closes.
         ''' </summary>
         <Fact>
         Public Sub TeclasAbremAsTelas()
-            Abrir(Liberado(),
-                  Atalho(Keys.Control Or Keys.A), Fecha(Of EvteVik.FormArquivo)(),
-                  Atalho(Keys.Control Or Keys.Alt Or Keys.M), Pronta(Of OnDados.FormOnline)(Sub(f) Passos.Clica(f, "F9Button")),
-                  Atalho(Keys.Alt Or Keys.E), Fecha(Of Entregas.FormEntregas)(),
-                  Sair())
+            Dim bPaf As Boolean = Almevik.ProPublicas._bPaf
+            Almevik.ProPublicas._bPaf = True
+            Try
+                Abrir(Liberado(),
+                      Atalho(Keys.Control Or Keys.A), Fecha(Of EvteVik.FormArquivo)(),
+                      Atalho(Keys.Control Or Keys.Alt Or Keys.M), Pronta(Of OnDados.FormOnline)(Sub(f) Passos.Clica(f, "F9Button")),
+                      Atalho(Keys.Alt Or Keys.E), Fecha(Of Entregas.FormEntregas)(),
+                      Atalho(Keys.Alt Or Keys.F),
+                      Passos.Responde("Não Existe Terminal Configurado.", "OK"),
+                      Passos.Responde("Terminal Fiscal Não Encontrado !", "OK"),
+                      Sair())
+            Finally
+                Almevik.ProPublicas._bPaf = bPaf
+            End Try
         End Sub
 
         ''' <summary>
