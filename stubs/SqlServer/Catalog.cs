@@ -124,6 +124,8 @@ CREATE TABLE IF NOT EXISTS __key(obj INTEGER, pos INTEGER, col TEXT COLLATE TSQL
              @"SELECT o.parent, o.id, k.pos, (SELECT colid FROM __col WHERE obj = o.parent AND name = k.col), k.pos, 0, 0 FROM __obj o JOIN __key k ON k.obj = o.id WHERE o.type IN ('PK','UQ','IX')"),
             ("sys.databases", "name sysname, database_id int, create_date datetime, compatibility_level tinyint, collation_name sysname, state tinyint, state_desc nvarchar(60), recovery_model_desc nvarchar(60)",
              "SELECT name, id, NULL, 150, 'SQL_Latin1_General_CP1_CI_AS', 0, 'ONLINE', 'SIMPLE' FROM temp.__dbs"),
+            ("sys.sysprocesses", "spid smallint, dbid smallint, loginame nchar(128)",
+             "SELECT spid, (SELECT id FROM temp.__dbs WHERE name = db), login FROM temp.__procs"),
             ("sys.sysobjects", "name sysname, id int, xtype char(2), uid smallint, parent_obj int, crdate datetime, type char(2)",
              @"SELECT name, id, type, 1, ifnull(parent,0), created, type FROM __obj WHERE type <> 'IX'"),
             ("sys.syscolumns", "name sysname, id int, xtype tinyint, length smallint, colid smallint, prec smallint, scale int, isnullable int",
@@ -178,7 +180,7 @@ CREATE TABLE IF NOT EXISTS __key(obj INTEGER, pos INTEGER, col TEXT COLLATE TSQL
         public static void Prepare(SqliteConnection cn)
         {
             Exec(cn, "PRAGMA journal_mode=WAL; PRAGMA synchronous=NORMAL; PRAGMA busy_timeout=30000;" + Schema +
-                "CREATE TEMP TABLE __dbs(id INTEGER, name TEXT COLLATE TSQL);");
+                "CREATE TEMP TABLE __dbs(id INTEGER, name TEXT COLLATE TSQL); CREATE TEMP TABLE __procs(spid INTEGER, db TEXT COLLATE TSQL, login TEXT);");
             foreach (var v in Views)
             {
                 var names = string.Join(", ", v.Cols.Split(',').Select(c => "\"" + c.Trim().Split(' ')[0] + "\""));
@@ -192,6 +194,9 @@ CREATE TABLE IF NOT EXISTS __key(obj INTEGER, pos INTEGER, col TEXT COLLATE TSQL
             var names = Db.Names();
             foreach (var n in new[] { "master", "tempdb", "model", "msdb" }.Concat(names.Where(n => !new[] { "master", "tempdb", "model", "msdb" }.Contains(n, StringComparer.OrdinalIgnoreCase))).Select((n, i) => (n, i)))
                 Exec(cn, "INSERT INTO temp.__dbs VALUES (" + (n.i + 1) + ", '" + n.n.Replace("'", "''") + "')");
+            Exec(cn, "DELETE FROM temp.__procs");
+            foreach (var s in Session.Live().Where(s => s.DbName != null))
+                Exec(cn, "INSERT INTO temp.__procs VALUES (@s, @d, @l)", ("@s", s.Spid), ("@d", s.DbName), ("@l", s.Login));
         }
 
         public static void Exec(SqliteConnection cn, string sql, params (string, object)[] ps)

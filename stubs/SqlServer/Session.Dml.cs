@@ -306,6 +306,7 @@ namespace SqlServerStandIn
                         switch (name.ToLowerInvariant())
                         {
                             case "sp_executesql": ExecuteSql(args); break;
+                            case "sp_sqlexec": RunDynamic(args.Count == 0 ? "" : Conv.ToText(Eval(args[0].ParameterValue, out var xt), xt) ?? "", null, null); break;
                             case "sp_rename":
                                 {
                                     var vals = args.Select(a => Conv.ToText(Eval(a.ParameterValue, out var t), t)).ToList();

@@ -53,7 +53,7 @@ namespace SqlServerStandIn
         bool inProc;
         static readonly TSql160Parser parser = new TSql160Parser(true);
 
-        public Session() { tx = new Translator(this); }
+        public Session() { tx = new Translator(this); lock (live) live.Add(this); }
 
         public void Open(string name)
         {
@@ -70,8 +70,10 @@ namespace SqlServerStandIn
 
         public void Dispose()
         {
+            lock (live) live.Remove(this);
             try { if (TranCount > 0) Exec("ROLLBACK"); } catch { }
             cn?.Dispose();
+            ended.Set();
         }
 
         // ---------- requests ----------
@@ -84,7 +86,7 @@ namespace SqlServerStandIn
             if (ps != null) foreach (var p in ps) vars[p.Name.StartsWith("@") ? p.Name : "@" + p.Name] = new Var(p.Type, p.Value);
             try
             {
-                if (text.IndexOf("databases", StringComparison.OrdinalIgnoreCase) >= 0 || text.IndexOf("DB_ID", StringComparison.OrdinalIgnoreCase) >= 0)
+                if (text.IndexOf("databases", StringComparison.OrdinalIgnoreCase) >= 0 || text.IndexOf("DB_ID", StringComparison.OrdinalIgnoreCase) >= 0 || text.IndexOf("sysprocesses", StringComparison.OrdinalIgnoreCase) >= 0)
                     Catalog.RefreshDatabases(cn);
                 RunText(text);
             }
@@ -261,6 +263,9 @@ namespace SqlServerStandIn
                 case AlterViewStatement av: CreateView(av.SchemaObjectName, av.Columns, av.SelectStatement, true, st); break;
                 case DropViewStatement dv: foreach (var o in dv.Objects) DropObject(o, "V", dv.IsIfExists); break;
                 case ExecuteStatement ex: Execute(ex.ExecuteSpecification); break;
+                case BackupDatabaseStatement bd: Backup(bd); break;
+                case RestoreStatement rs: Restore(rs); break;
+                case KillStatement ks: KillSession(ks); break;
                 case PrintStatement pr: w.Info(0, Conv.ToText(Eval(pr.Expression, out var pt), pt) ?? "", 0); break;
                 case BeginTransactionStatement:
                     if (TranCount == 0) { Exec("BEGIN"); TranId = System.Threading.Interlocked.Increment(ref tranIds); w.EnvTran(8, TranId); }

@@ -276,7 +276,8 @@ namespace SqlServerStandIn
         readonly Dictionary<int, (MemoryStream buf, uint recv, uint sent, int type, bool reset)> sessions = new Dictionary<int, (MemoryStream, uint, uint, int, bool)>();
         readonly object sendLock = new object();
 
-        public TdsConnection(TcpClient c) { client = c; net = c.GetStream(); }
+        // KILL resets the connection, as the client pool then finds it dead.
+        public TdsConnection(TcpClient c) { client = c; net = c.GetStream(); session.Kill = () => { client.LingerState = new LingerOption(true, 0); client.Close(); }; }
 
         public void Run()
         {
@@ -304,6 +305,7 @@ namespace SqlServerStandIn
             }
             catch (IOException) { }
             catch (SocketException) { }
+            catch (ObjectDisposedException) { }
             catch (Exception ex) { Console.Error.WriteLine(ex); }
         }
 

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports FenreLix
 Imports Tests.P043
 Imports Xunit
@@ -44,6 +45,20 @@ Namespace P059
                     oGrade.Rows(iLinha).Selected = True
                     Passos.Tecla(oGrade, Keys.Enter)
                 End Sub)
+        End Function
+
+        ''' <summary>The program's file dialog (Mono's own form): sArquivo typed as the file name and confirmed.</summary>
+        Private Shared Function Arquivo(ByVal sArquivo As String) As Func(Of Form, Boolean)
+            Return Function(oTopo)
+                       Dim oDono As FieldInfo = oTopo.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
+                       Dim oDialogo As FileDialog = TryCast(oDono?.GetValue(oTopo), FileDialog)
+                       If oDialogo Is Nothing Then Return False
+                       Dim oCampo = Function(sNome As String) GetType(FileDialog).GetField(sNome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oDialogo)
+                       CType(oCampo("fileNameComboBox"), ComboBox).Text = sArquivo
+                       Dim oBotao As Button = CType(oCampo("openSaveButton"), Button)
+                       oTopo.BeginInvoke(New Action(Sub() oBotao.PerformClick()))
+                       Return True
+                   End Function
         End Function
 
         <Fact>
@@ -115,6 +130,48 @@ Namespace P059
                   Passos.Responde("VALNEVIK Não Localizado Neste Computador, Para Executar o Fechamento o VALNEVIK Deve Ser Fechado no Computador em que Estiver Ativo !", "OK"),
                   Passos.Responde("OBDALIN Não Localizado Neste Computador, Para Executar o Fechamento o OBDALIN Deve Ser Fechado no Computador em que Estiver Ativo !", "OK"),
                   Passos.Em(Of Almevik.FormFechamentoDiario)(Sub(f) Passos.Tecla(f, Keys.F9)))
+        End Sub
+
+        ''' <summary>
+        ''' Backup writes the store's database to the file chosen; a sale deleted afterwards is back
+        ''' once Restauração reads that file in again through the master connection.
+        ''' </summary>
+        <Fact>
+        Public Sub BackupERestauracaoDevolvemOBanco()
+            Dim sArquivo As String = IO.Path.Combine(oLoja.Pasta, "copia.bak")
+            Dim sDados As String = IO.Path.Combine(oLoja.Pasta, "Dados.cfg")
+            Auxiliares.Publicas.objINI.VarIni("IXROVEL", "UserMaster", Auxiliares.Publicas.objAUX.Cript("sa", "X"c), sDados, "W")
+            Auxiliares.Publicas.objINI.VarIni("IXROVEL", "SenhaMaster", Auxiliares.Publicas.objAUX.Cript("senha", "X"c), sDados, "W")
+            oLoja.Executa("DELETE FROM TB_ITENS_MOVIMENTACAO DELETE FROM TB_VENDAS WHERE NRO_VENDA = '5902' " &
+                          "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('5902', '20240428 10:00:00', '0001', 'A', 25) " &
+                          "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO_ANTERIOR = '20240428' WHERE COD_LOJA = '0001'")
+            Const sServidor As String = "Esta Função deve ser Executada Somente no Servidor do Banco De Dados !" & vbNewLine & "Continuar ?"
+            Opera("BackupButtonRedim", Passos.Responde(sServidor, "Yes"),
+                  Passos.Responde("Somente será Efetuado Backup do Banco de Dados Local !" & vbCrLf & "Continuar ?", "Yes"),
+                  Arquivo(sArquivo))
+            Assert.True(IO.File.Exists(sArquivo))
+
+            oLoja.Executa("DELETE FROM TB_VENDAS WHERE NRO_VENDA = '5902'")
+            Opera("RestauracaoButtonRedim", Passos.Responde(sServidor, "Yes"),
+                  Passos.Responde("Esta Função SOBREPÕE a Data do Sistema." & vbNewLine & "Certifique-se da Necessidade de Executá-la !", "OK"),
+                  Passos.Responde("Confirma RESTAURAÇÃO ?" & vbNewLine & "O uso Indevido desta Função Causa Dados Irreversíveis.", "Yes"),
+                  Passos.Responde("Para esta Função o Usuário do Banco tem que ter" & vbCrLf & "Acesso ao Banco Master !" & vbCrLf & "Continuar ?", "Yes"),
+                  Passos.Responde("Você Perderá todas as Informações Efetuadas após esse Backup !" & vbCrLf & "Continuar ?", "Yes"),
+                  Passos.Responde("Somente será Restaurado o Backup do Banco de Dados Local !" & vbCrLf & "Continuar ?", "Yes"),
+                  Arquivo(sArquivo))
+            Assert.Equal(1, oLoja.Ler("SELECT NRO_VENDA FROM TB_VENDAS WHERE NRO_VENDA = '5902'").Rows.Count)
+        End Sub
+
+        ''' <summary>A user the store does not know is refused the backup, and no file is written.</summary>
+        <Fact>
+        Public Sub BackupRecusadoSemPermissao()
+            Almevik.ProPublicas.sUser = "NINGUEM"
+            Try
+                Opera("BackupButtonRedim", Passos.Responde("Usuário Não Autorizado !", "OK"))
+            Finally
+                Almevik.ProPublicas.sUser = "ADMIN"
+            End Try
+            Assert.Empty(IO.Directory.GetFiles(oLoja.Pasta, "*.bak"))
         End Sub
 
     End Class
