@@ -47,12 +47,16 @@ Namespace P059
                 End Sub)
         End Function
 
-        ''' <summary>The program's file dialog (Mono's own form): sArquivo typed as the file name and confirmed.</summary>
-        Private Shared Function Arquivo(ByVal sArquivo As String) As Func(Of Form, Boolean)
+        ''' <summary>
+        ''' The program's file dialog (Mono's own form): sArquivo typed as the file name and confirmed. The
+        ''' form goes into lsDialogos, for the test to dispose, since nothing in the program does.
+        ''' </summary>
+        Private Shared Function Arquivo(ByVal sArquivo As String, ByVal lsDialogos As List(Of Form)) As Func(Of Form, Boolean)
             Return Function(oTopo)
                        Dim oDono As FieldInfo = oTopo.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
                        Dim oDialogo As FileDialog = TryCast(oDono?.GetValue(oTopo), FileDialog)
                        If oDialogo Is Nothing Then Return False
+                       lsDialogos.Add(oTopo)
                        Dim oCampo = Function(sNome As String) GetType(FileDialog).GetField(sNome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oDialogo)
                        CType(oCampo("fileNameComboBox"), ComboBox).Text = sArquivo
                        Dim oBotao As Button = CType(oCampo("openSaveButton"), Button)
@@ -145,20 +149,25 @@ Namespace P059
             oLoja.Executa("DELETE FROM TB_ITENS_MOVIMENTACAO DELETE FROM TB_VENDAS WHERE NRO_VENDA = '5902' " &
                           "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('5902', '20240428 10:00:00', '0001', 'A', 25) " &
                           "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO_ANTERIOR = '20240428' WHERE COD_LOJA = '0001'")
+            Dim lsDialogos As New List(Of Form)
             Const sServidor As String = "Esta Função deve ser Executada Somente no Servidor do Banco De Dados !" & vbNewLine & "Continuar ?"
-            Opera("BackupButtonRedim", Passos.Responde(sServidor, "Yes"),
-                  Passos.Responde("Somente será Efetuado Backup do Banco de Dados Local !" & vbCrLf & "Continuar ?", "Yes"),
-                  Arquivo(sArquivo))
-            Assert.True(IO.File.Exists(sArquivo))
+            Try
+                Opera("BackupButtonRedim", Passos.Responde(sServidor, "Yes"),
+                      Passos.Responde("Somente será Efetuado Backup do Banco de Dados Local !" & vbCrLf & "Continuar ?", "Yes"),
+                      Arquivo(sArquivo, lsDialogos))
+                Assert.True(IO.File.Exists(sArquivo))
 
-            oLoja.Executa("DELETE FROM TB_VENDAS WHERE NRO_VENDA = '5902'")
-            Opera("RestauracaoButtonRedim", Passos.Responde(sServidor, "Yes"),
-                  Passos.Responde("Esta Função SOBREPÕE a Data do Sistema." & vbNewLine & "Certifique-se da Necessidade de Executá-la !", "OK"),
-                  Passos.Responde("Confirma RESTAURAÇÃO ?" & vbNewLine & "O uso Indevido desta Função Causa Dados Irreversíveis.", "Yes"),
-                  Passos.Responde("Para esta Função o Usuário do Banco tem que ter" & vbCrLf & "Acesso ao Banco Master !" & vbCrLf & "Continuar ?", "Yes"),
-                  Passos.Responde("Você Perderá todas as Informações Efetuadas após esse Backup !" & vbCrLf & "Continuar ?", "Yes"),
-                  Passos.Responde("Somente será Restaurado o Backup do Banco de Dados Local !" & vbCrLf & "Continuar ?", "Yes"),
-                  Arquivo(sArquivo))
+                oLoja.Executa("DELETE FROM TB_VENDAS WHERE NRO_VENDA = '5902'")
+                Opera("RestauracaoButtonRedim", Passos.Responde(sServidor, "Yes"),
+                      Passos.Responde("Esta Função SOBREPÕE a Data do Sistema." & vbNewLine & "Certifique-se da Necessidade de Executá-la !", "OK"),
+                      Passos.Responde("Confirma RESTAURAÇÃO ?" & vbNewLine & "O uso Indevido desta Função Causa Dados Irreversíveis.", "Yes"),
+                      Passos.Responde("Para esta Função o Usuário do Banco tem que ter" & vbCrLf & "Acesso ao Banco Master !" & vbCrLf & "Continuar ?", "Yes"),
+                      Passos.Responde("Você Perderá todas as Informações Efetuadas após esse Backup !" & vbCrLf & "Continuar ?", "Yes"),
+                      Passos.Responde("Somente será Restaurado o Backup do Banco de Dados Local !" & vbCrLf & "Continuar ?", "Yes"),
+                      Arquivo(sArquivo, lsDialogos))
+            Finally
+                lsDialogos.ForEach(Sub(f) f.Dispose())
+            End Try
             Assert.Equal(1, oLoja.Ler("SELECT NRO_VENDA FROM TB_VENDAS WHERE NRO_VENDA = '5902'").Rows.Count)
         End Sub
 
