@@ -14,11 +14,11 @@ Namespace P008
 
         Public Sub New(ByVal oFixture As P021Banco.StandIn)
             oLoja = New P042.Loja(oFixture)
-            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'INVOICYWS%'")
+            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'INVOICYWS%' OR DSC_SECAO = 'NFE'")
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'INVOICYWS%'")
+            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'INVOICYWS%' OR DSC_SECAO = 'NFE'")
             oLoja.Dispose()
         End Sub
 
@@ -51,6 +51,32 @@ Namespace P008
             Assert.Equal("PARCEIRO01", strCfg.sEmpPK)
             Assert.Equal("CHAVE-EMPRESA", strCfg.sEmpCA)
             Assert.Equal("2", strCfg.sTpAmb)
+        End Sub
+
+        ''' <summary>The additional NF-e settings (060 FormSistema → Executar_ConfiguracaoAdicionais), kept per terminal.</summary>
+        <Fact>
+        Public Sub AdicionaisGravadosERelidos()
+            Dim strEnvio As New ClassPublicas.strEnvio With {.sCodInt = "I", .sDscInt = clsInvoicy.WS._sSecaoCfg, .sCodTerminal = "001", .tpConexao = Auxiliares.Auxiliar.TipoConexao.Local}
+            P043.Passos.Executar(Sub() Assert.True(clsInvoicy.Executar_ConfiguracaoAdicionais(Nothing, "0", strEnvio, New ClassPublicas.strResposta)),
+                Function(f)
+                    If Not TypeOf f Is FormConfigNFeAdicionais OrElse CStr(f.GetType.GetField("_sGuardaDados", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)) = "" Then Return False
+                    P043.Passos.Controle(Of TextBox)(f, "TextBoxTransportador").Text = "S"
+                    P043.Passos.Controle(Of TextBox)(f, "TextBoxFaturamento").Text = "N"
+                    P043.Passos.Controle(Of TextBox)(f, "TextBoxDataEmiEntSai").Text = "A"
+                    P043.Passos.Clica(f, "F12Button")
+                    Return True
+                End Function,
+                Function(f)
+                    If Not TypeOf f Is FormConfigNFeAdicionais OrElse Not P043.Passos.Controle(Of Button)(f, "F12Button").Enabled Then Return False
+                    P043.Passos.Clica(f, "F9Button")
+                    Return True
+                End Function)
+
+            Dim stDadosAdic As New NotaParceiros.strCfgAdicionais
+            ClassPublicas.BuscarCfgAdicionais(Nothing, stDadosAdic, "NFE", "001", Auxiliares.Auxiliar.TipoConexao.Local, "R")
+            Assert.Equal("S", stDadosAdic.sTransportadora)
+            Assert.Equal("N", stDadosAdic.sFaturamento)
+            Assert.Equal("A", stDadosAdic.sDataEmiEntSai)
         End Sub
 
     End Class
