@@ -109,8 +109,8 @@ Namespace ClassNota
 
     Public Class envCFeCFeInfCFeDetImpostoPISPISOutr
         Public Property CST As String
-        <XmlElement("pPIS", GetType(String)), XmlElement("qBCProd", GetType(String)), XmlElement("vAliqProd", GetType(String)), XmlElement("vBC", GetType(String)), XmlChoiceIdentifier("ItemsElementName")> Public Property Items As System.Collections.Generic.List(Of String)
-        <XmlIgnore()> Public Property ItemsElementName As System.Collections.Generic.List(Of ItemsChoiceType)
+        <XmlElement("pPIS", GetType(String)), XmlElement("qBCProd", GetType(String)), XmlElement("vAliqProd", GetType(String)), XmlElement("vBC", GetType(String)), XmlChoiceIdentifier("ItemsElementName")> Public Property Items As String()
+        <XmlIgnore()> Public Property ItemsElementName As ItemsChoiceType()
         Public Property vPIS As String
     End Class
 
@@ -145,7 +145,6 @@ Namespace ClassNota
     End Class
 
     Public Class envCFeCFeInfCFeTotalDescAcrEntr
-        <XmlElement("vAcresSubtot", GetType(String)), XmlElement("vDescSubtot", GetType(String))> Public Property Item As String
     End Class
 
     <XmlType(IncludeInSchema:=False)>

@@ -16,6 +16,7 @@ Namespace ClassNota
         ''' Holds a single COFINS group typed as Object; nothing in this class limits which type is
         ''' assigned.
         ''' </summary>
+        <XmlElement("COFINSAliq", GetType(envCFeCFeInfCFeDetImpostoCOFINSCOFINSAliq)), XmlElement("COFINSNT", GetType(envCFeCFeInfCFeDetImpostoCOFINSCOFINSNT)), XmlElement("COFINSOutr", GetType(envCFeCFeInfCFeDetImpostoCOFINSCOFINSOutr)), XmlElement("COFINSQtde", GetType(envCFeCFeInfCFeDetImpostoCOFINSCOFINSQtde)), XmlElement("COFINSSN", GetType(envCFeCFeInfCFeDetImpostoCOFINSCOFINSSN))>
         Public Property Item() As Object
             Get
                 Return Me.itemField

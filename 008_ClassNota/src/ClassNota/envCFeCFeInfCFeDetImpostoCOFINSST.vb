@@ -9,17 +9,17 @@ Namespace ClassNota
     Public Class envCFeCFeInfCFeDetImpostoCOFINSST
         Inherits System.Object
 
-        Private itemsField As System.Collections.Generic.List(Of String)
+        Private itemsField As String()
 
-        Private itemsElementNameField As System.Collections.Generic.List(Of ItemsChoiceType3)
+        Private itemsElementNameField As ItemsChoiceType3()
 
         Private vCOFINSField As String
 
         Public Sub New()
             MyBase.New
-            ' Both lists start empty, so callers can call Add without checking for null.
-            Me.itemsElementNameField = New System.Collections.Generic.List(Of ItemsChoiceType3)
-            Me.itemsField = New System.Collections.Generic.List(Of String)
+            ' Both start empty, so callers need not check for null.
+            Me.itemsElementNameField = New ItemsChoiceType3() {}
+            Me.itemsField = New String() {}
         End Sub
 
 
@@ -27,8 +27,8 @@ Namespace ClassNota
         ''' The serializer writes Items(i) under the element name at ItemsElementName(i), so the two
         ''' lists must have the same length and the same order.
         ''' </summary>
-        <System.Xml.Serialization.XmlChoiceIdentifierAttribute("ItemsElementName")>
-        Public Property Items() As System.Collections.Generic.List(Of String)
+        <XmlElement("pCOFINS", GetType(String)), XmlElement("qBCProd", GetType(String)), XmlElement("vAliqProd", GetType(String)), XmlElement("vBC", GetType(String)), System.Xml.Serialization.XmlChoiceIdentifierAttribute("ItemsElementName")>
+        Public Property Items() As String()
             Get
                 Return Me.itemsField
             End Get
@@ -43,7 +43,7 @@ Namespace ClassNota
         ''' Items.
         ''' </summary>
         <System.Xml.Serialization.XmlIgnoreAttribute()>
-        Public Property ItemsElementName() As System.Collections.Generic.List(Of ItemsChoiceType3)
+        Public Property ItemsElementName() As ItemsChoiceType3()
             Get
                 Return Me.itemsElementNameField
             End Get

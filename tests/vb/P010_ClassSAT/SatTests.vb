@@ -51,12 +51,12 @@ Namespace P010
         End Sub
 
         ''' <summary>
-        ''' The integrator: waits for the terminal's request (intpos.001), answers with the lines that
-        ''' resposta makes of it, and gives the request's lines.
+        ''' The integrator: waits for the terminal's request (intpos.001, or sArquivo), answers with the lines
+        ''' that resposta makes of it, and gives the request's lines.
         ''' </summary>
-        Private Function Integrador(ByVal resposta As Func(Of String(), String)) As Task(Of String())
+        Private Function Integrador(ByVal resposta As Func(Of String(), String), Optional ByVal sArquivo As String = "intpos.001") As Task(Of String())
             Return Task.Run(Function()
-                                Dim sPedido As String = Path.Combine(sEnvio, "intpos.001")
+                                Dim sPedido As String = Path.Combine(sEnvio, sArquivo)
                                 Dim sTexto As String = String.Empty
                                 Dim dFim As Date = Now.AddSeconds(30)
                                 Do Until sTexto.Contains("91|") OrElse Now > dFim
@@ -67,7 +67,7 @@ Namespace P010
                                 Dim sTemp As String = Path.Combine(oLoja.Pasta, "resposta.tmp")
                                 ' With no request the answer is a refusal, so the screen never waits on.
                                 File.WriteAllText(sTemp, If(aLinhas.Length = 0, "09|0|" & vbCrLf & "30|sem pedido|", resposta(aLinhas)), oLatin)
-                                File.Move(sTemp, Path.Combine(sResposta, "intpos.001"))
+                                File.Move(sTemp, Path.Combine(sResposta, sArquivo))
                                 Return aLinhas
                             End Function)
         End Function
@@ -156,6 +156,69 @@ Namespace P010
             Assert.Contains("Rejeicao: 1999", sMensagem)
             Assert.False(SAT._bEmitiuSAT)
             Assert.Equal(0, Cupom("1002").Rows.Count)
+        End Sub
+
+        ''' <summary>
+        ''' The complementary CF-e (FormCFeComplementar, 001 FormAdm's SAT menu): a receipt's XML picked from the SAT
+        ''' XML folder, one of its two items chosen, and F12 sends that item with the receipt's taxes as a new sale
+        ''' to the SAT, quoting the receipt it completes.
+        ''' </summary>
+        <Fact>
+        Public Sub CupomComplementarDoXmlDeOrigem()
+            Const Nova As String = "CFe35240412345678000195590000012350001234567891"
+            oLoja.Executa("UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = @H WHERE COD_LOJA = '0001'", "@H", Date.Today)
+            drEmpresa = oLoja.Ler("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = '0001'").Rows(0)
+            Dim sXml As String = Path.Combine(oLoja.Pasta, "SAT", "XML", "origem.xml")
+            Directory.CreateDirectory(Path.GetDirectoryName(sXml))
+            Dim sItem As String = "<det nItem=""{0}""><prod><cProd>{1}</cProd><cEAN>{2}</cEAN><xProd>{3}</xProd><NCM>30049099</NCM><CFOP>5405</CFOP><uCom>UN</uCom>" &
+                "<qCom>2.0000</qCom><vUnCom>5.00</vUnCom><vProd>10.00</vProd><indRegra>A</indRegra><vDesc>0.50</vDesc><vItem>9.50</vItem></prod>" &
+                "<imposto><ICMS><ICMS00><Orig>0</Orig><CST>00</CST><pICMS>18.00</pICMS></ICMS00></ICMS><PIS><PISAliq><CST>01</CST><pPIS>0.0165</pPIS></PISAliq></PIS>" &
+                "<COFINS><COFINSAliq><CST>01</CST><pCOFINS>0.0760</pCOFINS></COFINSAliq></COFINS></imposto></det>"
+            File.WriteAllText(sXml, "<CFe><infCFe Id=""" & Chave & """><ide><nCFe>000123</nCFe></ide>" &
+                              String.Format(sItem, 1, "101", "7891000100103", "DIPIRONA 500MG") & String.Format(sItem, 2, "102", "", "PARACETAMOL 750MG") & "</infCFe></CFe>")
+            Dim oSat As Task(Of String()) = Nothing
+            Using oTela As New FormCFeComplementar
+                Dim oDialogo As FileDialog = CType(GetType(FormCFeComplementar).GetField("_OpenFileDialog1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oTela), FileDialog)
+                ' Past the steps' own time limit, whose way out the screen refuses, F9 ends it.
+                Dim oRelogio As Stopwatch = Stopwatch.StartNew
+                Using oGuarda As New Windows.Forms.Timer With {.Interval = 1000}
+                    AddHandler oGuarda.Tick, Sub() If oRelogio.Elapsed.TotalSeconds > 100 AndAlso oTela.Visible Then Passos.Clica(oTela, "F9Button")
+                    oGuarda.Start()
+                    Passos.Executar(Sub() oTela.ShowDialog(),
+                        Passos.Em(Of FormCFeComplementar)(Sub(f) Passos.Clica(f, "ButtonXML")),
+                        Function(f)
+                            ' The file dialog (Mono's own form): the receipt's path typed and Open pressed.
+                            If f.GetType.Name <> "DialogForm" Then Return False
+                            Dim oCampo As Func(Of String, Object) = Function(sNome) GetType(FileDialog).GetField(sNome, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oDialogo)
+                            CType(oCampo("fileNameComboBox"), ComboBox).Text = sXml
+                            Dim oAbrir As Button = CType(oCampo("openSaveButton"), Button)
+                            f.BeginInvoke(New Action(Sub() oAbrir.PerformClick()))
+                            Return True
+                        End Function,
+                        Passos.Em(Of ClassNota.FormGridCheckBox)(Sub(f) Passos.Clica(f, "F5Button")),
+                        Passos.Em(Of ClassNota.FormGridCheckBox)(Sub(f) Passos.Clica(f, "F12Button")),
+                        Passos.Responde("Confirma Seleção ?", "Yes"),
+                        Function(f)
+                            If Not TypeOf f Is FormCFeComplementar Then Return False
+                            Assert.Equal(Chave.Substring(3), Passos.Controle(Of TextBox)(f, "TextBoxChave").Text)
+                            oSat = Integrador(Function(a) a(0) & vbCrLf & "09|1|" & vbCrLf & "30|Emitido com sucesso|" & vbCrLf & "71|12345678909|" & vbCrLf &
+                                                          "72|000124|" & vbCrLf & "73|" & Nova & "|" & vbCrLf & "79|59|" & vbCrLf & "80|1|" & vbCrLf, "intpos.999")
+                            Passos.Clica(f, "F12Button")
+                            Return True
+                        End Function,
+                        Passos.Responde("Venda Enviada com Sucesso !", "OK"),
+                        Passos.Em(Of FormCFeComplementar)(Sub(f) Passos.Clica(f, "F9Button")))
+                End Using
+            End Using
+
+            Dim aPedido As String() = oSat.Result
+            ' The chosen item: its code the EAN, the receipt's ICMS, and the value it had.
+            Assert.StartsWith("10|1|T1800|0.0000|0.000|D$|0.50|7891000100103|30049099|5405|UN|DIPIRONA 500MG||0|000|0|01|", aPedido(2))
+            Assert.EndsWith("|9.50|", aPedido(2))
+            Assert.StartsWith("12|", aPedido(3))
+            Assert.Equal("14|01|9.50|", aPedido(4))
+            Assert.Contains(aPedido, Function(l) l.StartsWith("16|Cupom de Origem - 000123"))
+            Assert.Equal(1, oLoja.Ler("SELECT STS_CFEC FROM TB_CFEC WHERE KEY_ACESSO = @K", "@K", Nova).Rows.Count)
         End Sub
 
     End Class
