@@ -1237,6 +1237,7 @@ Public Class ClassComando
         sTxtSql &= " select " & vbCrLf &
                    "       ntf.dta_emissao, " & vbCrLf &
                    "       ntf.nro_nota, " & vbCrLf &
+                   "       ntf.nro_serie, " & vbCrLf &
                    "       isnull(ntf.key_eletronica, '') as key_eletronica, " & vbCrLf &
                    "       case when isnull(cdt.razao_social, '') <> '' " & vbCrLf &
                    "          then " & vbCrLf &

@@ -24,6 +24,11 @@
 //  - Consulta by access key: 44 digits with a valid check digit else 236; not held 217; else the
 //    note's situation (100 or 101) with its XML and/or PDF as ParametrosConsulta asks.
 // All is kept in memory for as long as it runs.
+// The connector (clsInvoicy's files path): dotnet Invoicy.dll conector <Envio> <Retorno> <XML> <PDF> [partner key]
+// [CNPJ:company key ...] watches Envio for each request <id>.xml (the document, with its keys ChaveParceiro and
+// ChaveAcesso inside, then its parameters) and does the same work on it: the answer goes to Retorno/<id>-ret.xml,
+// the note's XML and DANFE to <XML>/<id>.xml and <PDF>/<id>.pdf (the connector's Arquivos\XML and Arquivos\PDF);
+// a refused message to Envio/Erro/<id>/ (the request and Erro.log).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -61,12 +66,15 @@ namespace InvoicyStandIn
 
         static void Main(string[] args)
         {
-            int porta = args.Length > 0 ? int.Parse(args[0]) : 8796;
-            string pasta = args.Length > 1 ? args[1] : Directory.GetCurrentDirectory();
-            if (args.Length > 2) Parceiro = args[2];
-            foreach (string e in args.Length > 3 ? args.Skip(3) : new[] { "11222333000181:CHAVE01" })
+            // The connector's three more folders come before the keys.
+            int k = args.Length > 4 && args[0] == "conector" ? 3 : 0;
+            if (args.Length > 2 + k) Parceiro = args[2 + k];
+            foreach (string e in args.Length > 3 + k ? args.Skip(3 + k) : new[] { "11222333000181:CHAVE01" })
                 Empresas[e.Split(':')[0]] = e.Substring(e.IndexOf(':') + 1);
             Protocolos = long.Parse(DateTime.Now.ToString("yyMMdd", Inv)) * 1000000;
+            if (k > 0) Conector(args[1], args[2], args[3], args[4]);
+            int porta = args.Length > 0 ? int.Parse(args[0]) : 8796;
+            string pasta = args.Length > 1 ? args[1] : Directory.GetCurrentDirectory();
             X509Certificate2 cert = Certificado(Path.Combine(pasta, "invoicy.pem"));
             var listener = new TcpListener(IPAddress.Loopback, porta);
             listener.Start();
@@ -138,6 +146,62 @@ namespace InvoicyStandIn
                 }
             }
             catch (Exception ex) { Console.Error.WriteLine(ex.Message); }
+        }
+
+        static void Conector(string envio, string retorno, string pastaXml, string pastaPdf)
+        {
+            Directory.CreateDirectory(envio);
+            Directory.CreateDirectory(retorno);
+            Console.WriteLine("Invoicy connector stand-in listening on the folder " + envio);
+            while (true)
+            {
+                System.Threading.Thread.Sleep(100);
+                foreach (string arq in Directory.GetFiles(envio, "*.xml"))
+                {
+                    string id = Path.GetFileNameWithoutExtension(arq), texto;
+                    try { texto = File.ReadAllText(arq); File.Delete(arq); } catch (IOException) { continue; }
+                    try
+                    {
+                        var leitor = System.Xml.XmlReader.Create(new StringReader(texto), new System.Xml.XmlReaderSettings { ConformanceLevel = System.Xml.ConformanceLevel.Fragment });
+                        XElement doc, par = null;
+                        try
+                        {
+                            leitor.MoveToContent();
+                            doc = (XElement)XNode.ReadFrom(leitor);
+                            if (leitor.MoveToContent() == System.Xml.XmlNodeType.Element) par = (XElement)XNode.ReadFrom(leitor);
+                        }
+                        catch (System.Xml.XmlException) { throw new Recusa(204, "Documento não é um XML válido"); }
+                        if (Valor(doc, "ChaveParceiro") != Parceiro) throw new Recusa(201, "Chave do parceiro inválida");
+                        string cnpj = Emissor(doc);
+                        if (!Empresas.TryGetValue(cnpj, out string chave)) throw new Recusa(202, "Empresa não cadastrada: " + cnpj);
+                        if (Valor(doc, "ChaveAcesso") != chave) throw new Recusa(203, "Chave da empresa inválida");
+                        XElement resp;
+                        lock (Notas) resp = Documento(doc, cnpj, par);
+                        string xml = Valor(resp, "DocXMLBase64"), pdf = Valor(resp, "DocPDFBase64");
+                        var caminhos = new XElement("CaminhoArquivos");
+                        if (xml != "") caminhos.Add(new XElement("CaminhoXML", Gravar(Path.Combine(pastaXml, id + ".xml"), xml)));
+                        if (pdf != "") caminhos.Add(new XElement("CaminhoPDF", Gravar(Path.Combine(pastaPdf, id + ".pdf"), pdf)));
+                        if (caminhos.HasElements) resp.Add(caminhos);
+                        File.WriteAllText(Path.Combine(retorno, id + ".tmp"), resp.ToString(SaveOptions.DisableFormatting));
+                        File.Move(Path.Combine(retorno, id + ".tmp"), Path.Combine(retorno, id + "-ret.xml"));
+                    }
+                    catch (Recusa r)
+                    {
+                        string erro = Path.Combine(envio, "Erro", id);
+                        Directory.CreateDirectory(erro);
+                        File.WriteAllText(Path.Combine(erro, id + ".xml"), texto);
+                        File.WriteAllText(Path.Combine(erro, "Erro.log"), r.Codigo + " - " + r.Message);
+                    }
+                }
+            }
+        }
+
+        // A Base64 content written to its file; the file's path.
+        static string Gravar(string sArquivo, string sBase64)
+        {
+            Directory.CreateDirectory(Path.GetDirectoryName(sArquivo));
+            File.WriteAllBytes(sArquivo, Convert.FromBase64String(sBase64));
+            return sArquivo;
         }
 
         static string Linha(Stream s)
