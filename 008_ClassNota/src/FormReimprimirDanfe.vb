@@ -300,7 +300,7 @@ Public Class FormReimprimirDanfe
 
         Next
 
-        Dim iColumnCount As Integer = dgvDados.Columns.GetColumnCount(DataGridViewElementStates.Visible)
+        Dim iColumnCount As Integer = dgvDados.Columns.Cast(Of DataGridViewColumn).Count(Function(c) c.Visible)
 
         ' With the 5 visible columns and a RowHeadersWidth of 40, this gives 40 / 5 / 2 = 4.
         Dim iVerticalBorderWitdh As Decimal = (dgvDados.RowHeadersWidth / iColumnCount) / 2
