@@ -1,0 +1,125 @@
+Imports FenreLix
+Imports Tests.P043
+Imports Xunit
+
+Namespace P059
+
+    ''' <summary>
+    ''' Expedição (FormExpedicao, as FormCaixa opens it): a counter quote, as the sale screen saves it
+    ''' (status "O", expedition "V"), checked item by item against a batch in stock and shipped.
+    ''' </summary>
+    Partial Public Class OperacaoTests
+
+        ''' <summary>Quote 0005903 of 20 April 2024: two of product 5903 at 5,00; batch L59 holds 10 of it.</summary>
+        Private Sub OrcamentoDoBalcao()
+            oLoja.Executa("DELETE FROM TB_ORCAMENTOS DELETE FROM TB_ITENS_ORCAMENTO DELETE FROM TB_LOTE WHERE COD_PRODUTO = '5903' " &
+                          "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '5903' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '5903' " &
+                          "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES ('5903', 'PARACETAMOL 750MG', 'UN') " &
+                          "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, VALOR_VENDA, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('5903', '0001', 5, 10, 'A') " &
+                          "INSERT INTO TB_LOTE (COD_LOJA, COD_PRODUTO, NRO_LOTE, QTA_LOTE, STATUS_LOTE, DTA_FABRICACAO, DTA_VENCIMENTO) VALUES ('0001', '5903', 'L59', 10, 'A', '20240101', '20260101') " &
+                          "INSERT INTO TB_ORCAMENTOS (NRO_ORCAMENTO, DTA_ORCAMENTO, COD_LOJA, STS_ORCAMENTO, COD_ATENDENTE, VLR_ORCAMENTO, DTA_ULT_ALTERACAO, FLG_EXPEDICAO) " &
+                          "VALUES ('0005903', @D, '0001', 'O', 'ADMIN', 10, @D, 'V') " &
+                          "INSERT INTO TB_ITENS_ORCAMENTO (NRO_ORCAMENTO, DTA_ORCAMENTO, COD_LOJA, COD_PRODUTO, IDE_SEQFIS, DSC_PRODUTO, PER_DESC_1, PER_DESC_2, PER_DESC_3, VLR_DESC_1, VLR_DESC_2, VLR_DESC_3, " &
+                          "COD_VENDEDOR, VLR_LIQUIDO, VLR_ITEM, STS_ITEM_ORCAMENTO, QTD_ATENDIDO, QTD_PEDIDO) " &
+                          "VALUES ('0005903', @D, '0001', '5903', 1, 'PARACETAMOL 750MG', 0, 0, 0, 0, 0, 0, 'ADMIN', 10, 5, 'O', 0, 2)",
+                          "@D", New Date(2024, 4, 20, 10, 0, 0))
+        End Sub
+
+        ''' <summary>
+        ''' Expedição opens, loads quote 0005903 and takes each scan of product 5903 (one unit each,
+        ''' from batch L59 in the batch picker); then the steps given, and F9 leaves. Every form the
+        ''' screen opened is disposed at the end.
+        ''' </summary>
+        Private Sub Expede(ByVal iLeituras As Integer, ByVal ParamArray aPassos() As Func(Of Form, Boolean))
+            Dim lsTelas As New List(Of Form)
+            Dim Guarda = Function(f As Form) As Form
+                             If Not lsTelas.Contains(f) Then lsTelas.Add(f)
+                             Return f
+                         End Function
+            Dim lsPassos As New List(Of Func(Of Form, Boolean)) From {
+                Passos.Em(Of FormExpedicao)(Sub(f)
+                                                Guarda(f)
+                                                Passos.Controle(Of TextBox)(f, "OrcamentoTextBox").Text = "5903"
+                                                Passos.Tecla(Passos.Controle(Of TextBox)(f, "OrcamentoTextBox"), Keys.Enter)
+                                            End Sub)}
+            For i As Integer = 1 To iLeituras
+                lsPassos.Add(Passos.Em(Of FormExpedicao)(Sub(f)
+                                                             Passos.Controle(Of TextBox)(f, "ProdutoTextBox").Text = "5903"
+                                                             Passos.Tecla(Passos.Controle(Of TextBox)(f, "ProdutoTextBox"), Keys.Enter)
+                                                         End Sub))
+                lsPassos.Add(Passos.Em(Of FormLote)(Sub(f)
+                                                        Guarda(f)
+                                                        Passos.Controle(Of DataGridView)(f, "LoteDataGridView").Rows(0).Cells("QTD_ATENDIDO").Value = 1D
+                                                        Passos.Tecla(f, Keys.F12)
+                                                    End Sub))
+            Next
+            lsPassos.AddRange(aPassos.Select(Function(p) New Func(Of Form, Boolean)(Function(f) p(Guarda(f)))))
+            ' The store's own number format (pt-BR), in which the weights are typed.
+            Dim oCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
+            Try
+                Passos.Executar(Sub() Call New FormExpedicao().ShowDialog(), lsPassos.ToArray)
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = oCultura
+                lsTelas.ForEach(Sub(f) f.Dispose())
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Both units checked from batch L59; F7 prints the dispatch report of the quote and marks it
+        ''' printed; F12 confirms: the volumes typed are kept on the quote, which is marked as checked
+        ''' ("C"), and the item records its batch and quantity met.
+        ''' </summary>
+        <Fact>
+        Public Sub ExpedicaoConfereOOrcamentoComLoteEVolumes()
+            Dim dtRelatorio As DataTable = Nothing
+            OrcamentoDoBalcao()
+            Expede(2, Passos.Em(Of FormExpedicao)(Sub(f) Passos.Tecla(f, Keys.F7)),
+                   Passos.Em(Of FormReport)(Sub(f)
+                                                dtRelatorio = f._dtReport
+                                                f.BeginInvoke(New Action(Sub() f.Close()))
+                                            End Sub),
+                   Passos.Em(Of FormExpedicao)(Sub(f) Passos.Tecla(f, Keys.F12)),
+                   Passos.Em(Of FormTRAVolumeInfo)(Sub(f)
+                                                       Passos.Controle(Of TextBox)(f, "QvolTextBox").Text = "3"
+                                                       Passos.Controle(Of TextBox)(f, "NvolTextBox").Text = "1-3"
+                                                       Passos.Controle(Of TextBox)(f, "PesoBTextBox").Text = "1,5"
+                                                       Passos.Controle(Of TextBox)(f, "PesoLTextBox").Text = "1,2"
+                                                       Passos.Tecla(f, Keys.F12)
+                                                   End Sub),
+                   Passos.Em(Of FormExpedicao)(Sub(f) Passos.Tecla(f, Keys.F9)))
+            Assert.Equal({"5903"}, dtRelatorio.Rows.Cast(Of DataRow).Select(Function(r) r("COD_PRODUTO").ToString.Trim).ToArray)
+            Dim drOrc As DataRow = oLoja.Ler("SELECT * FROM TB_ORCAMENTOS WHERE NRO_ORCAMENTO = '0005903'").Rows(0)
+            Assert.Equal("S", drOrc("FLG_IMPRESSAO").ToString)
+            Assert.Equal("C", drOrc("FLG_EXPEDICAO").ToString)
+            Assert.Equal(3L, CLng(drOrc("TRA_QVOL")))
+            Assert.Equal("1-3", drOrc("TRA_NVOL").ToString)
+            Assert.Equal(1.5D, CDec(drOrc("TRA_PESOB")))
+            Assert.Equal(1.2D, CDec(drOrc("TRA_PESOL")))
+            Dim drItem As DataRow = oLoja.Ler("SELECT * FROM TB_ITENS_ORCAMENTO WHERE NRO_ORCAMENTO = '0005903'").Rows(0)
+            Assert.Equal(2D, CDec(drItem("QTD_ATENDIDO")))
+            Assert.Equal("L59", drItem("NRO_LOTE").ToString.Trim)
+            Assert.Equal(New Date(2026, 1, 1), CDate(drItem("DTA_VENCIMENTO")))
+        End Sub
+
+        ''' <summary>
+        ''' One unit of the two checked: F12 is refused, naming the item short, and leaving without
+        ''' saving keeps the quote waiting for expedition ("V") with nothing met.
+        ''' </summary>
+        <Fact>
+        Public Sub ExpedicaoRecusaOrcamentoComQuantidadeFaltando()
+            OrcamentoDoBalcao()
+            Expede(1, Passos.Em(Of FormExpedicao)(Sub(f) Passos.Tecla(f, Keys.F12)),
+                   Passos.Responde("Existe Produto Com Quantidades Diferentes!" & vbCrLf & "PARACETAMOL 750MG Pedido:     2 Atendido: 1" & vbCrLf, "OK"),
+                   Passos.Em(Of FormExpedicao)(Sub(f) Passos.Tecla(f, Keys.F9)),
+                   Passos.Responde("Abandonar Conferência ?", "Yes"),
+                   Passos.Responde("Grava as Alterações ?", "No"),
+                   Passos.Em(Of FormExpedicao)(Sub(f) Passos.Tecla(f, Keys.F9)))
+            Dim dtOrc As DataTable = oLoja.Ler("SELECT O.FLG_EXPEDICAO, I.QTD_ATENDIDO FROM TB_ORCAMENTOS O JOIN TB_ITENS_ORCAMENTO I ON I.NRO_ORCAMENTO = O.NRO_ORCAMENTO")
+            Assert.Equal("V", dtOrc.Rows(0)("FLG_EXPEDICAO").ToString)
+            Assert.Equal(0D, CDec(dtOrc.Rows(0)("QTD_ATENDIDO")))
+        End Sub
+
+    End Class
+
+End Namespace
