@@ -618,7 +618,7 @@ Public Class FormExpedicao
     ''' Disables every button except F7 and F9, so an invoiced quote can only print labels or be
     ''' left. It recurses into child controls first.
     ''' </summary>
-    Private Sub HabilitarControles(ByVal oControls As Form.ControlCollection, ByVal bEnabled As Boolean)
+    Private Sub HabilitarControles(ByVal oControls As Control.ControlCollection, ByVal bEnabled As Boolean)
         For Each oControl As Control In oControls
             If TypeOf oControl.Controls Is Form.ControlCollection AndAlso oControl.Controls.Count > 0 Then
                 HabilitarControles(oControl.Controls, bEnabled)

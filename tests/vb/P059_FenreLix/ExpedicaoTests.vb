@@ -10,7 +10,7 @@ Namespace P059
     ''' </summary>
     Partial Public Class OperacaoTests
 
-        ''' <summary>Quote 0005903 of 20 April 2024: two of product 5903 at 5,00; batch L59 holds 10 of it.</summary>
+        ''' <summary>Quote 0005903 of 25 April 2024: two of product 5903 at 5,00; batch L59 holds 10 of it.</summary>
         Private Sub OrcamentoDoBalcao()
             oLoja.Executa("DELETE FROM TB_ORCAMENTOS DELETE FROM TB_ITENS_ORCAMENTO DELETE FROM TB_LOTE WHERE COD_PRODUTO = '5903' " &
                           "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '5903' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '5903' " &
@@ -22,7 +22,7 @@ Namespace P059
                           "INSERT INTO TB_ITENS_ORCAMENTO (NRO_ORCAMENTO, DTA_ORCAMENTO, COD_LOJA, COD_PRODUTO, IDE_SEQFIS, DSC_PRODUTO, PER_DESC_1, PER_DESC_2, PER_DESC_3, VLR_DESC_1, VLR_DESC_2, VLR_DESC_3, " &
                           "COD_VENDEDOR, VLR_LIQUIDO, VLR_ITEM, STS_ITEM_ORCAMENTO, QTD_ATENDIDO, QTD_PEDIDO) " &
                           "VALUES ('0005903', @D, '0001', '5903', 1, 'PARACETAMOL 750MG', 0, 0, 0, 0, 0, 0, 'ADMIN', 10, 5, 'O', 0, 2)",
-                          "@D", New Date(2024, 4, 20, 10, 0, 0))
+                          "@D", New Date(2024, 4, 25, 10, 0, 0))
         End Sub
 
         ''' <summary>
@@ -118,6 +118,35 @@ Namespace P059
             Dim dtOrc As DataTable = oLoja.Ler("SELECT O.FLG_EXPEDICAO, I.QTD_ATENDIDO FROM TB_ORCAMENTOS O JOIN TB_ITENS_ORCAMENTO I ON I.NRO_ORCAMENTO = O.NRO_ORCAMENTO")
             Assert.Equal("V", dtOrc.Rows(0)("FLG_EXPEDICAO").ToString)
             Assert.Equal(0D, CDec(dtOrc.Rows(0)("QTD_ATENDIDO")))
+        End Sub
+
+        ''' <summary>
+        ''' The quote once sold with an NF-e (status "Q", its sale pointing at note 4567 carried by
+        ''' RAPIDO SUL in 3 volumes): Expedição shows it read-only, and F7 opens the note's volume
+        ''' labels (002) with the carrier and the volumes of the note.
+        ''' </summary>
+        <Fact>
+        Public Sub ExpedicaoDeOrcamentoComNotaAbreAsEtiquetasDeVolume()
+            OrcamentoDoBalcao()
+            oLoja.Executa("DELETE FROM TB_VENDAS WHERE COD_LOJA = '0001' DELETE FROM TB_NOTA WHERE COD_LOJA = '0001' " &
+                          "UPDATE TB_ORCAMENTOS SET STS_ORCAMENTO = 'Q' " &
+                          "INSERT INTO TB_NOTA (COD_LOJA, COD_RELACIONA, DTA_HRA_NOTA, NRO_CNPJ, NRO_NOTA, DSC_FANTASIA_TRANS, QTA_TRANS, DTA_EMISSAO) VALUES ('0001', '1', '20240425', '1', '4567', 'RAPIDO SUL', 3, '20240425') " &
+                          "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA, DTA_ORCAMENTO, IDE_NOTA) " &
+                          "SELECT '0005903', '20240425 11:00:00', '0001', 'A', 10, @D, IDE_NOTA FROM TB_NOTA WHERE NRO_NOTA = '4567'",
+                          "@D", New Date(2024, 4, 25, 10, 0, 0))
+            Expede(0, Passos.Em(Of FormExpedicao)(Sub(f)
+                                                      Assert.False(Passos.Controle(Of Button)(f, "F12Button").Enabled)
+                                                      Passos.Tecla(f, Keys.F7)
+                                                  End Sub),
+                   Passos.Em(Of TorneRia.FormImpEtqNFeVolume)(Sub(f)
+                                                                  Assert.Equal("RAPIDO SUL", Passos.Controle(Of TextBox)(f, "TextBoxTransportador").Text)
+                                                                  Assert.Equal("3", Passos.Controle(Of Control)(f, "EditTotalVolume").Text)
+                                                                  Passos.Clica(f, "F9Button")
+                                                              End Sub),
+                   Passos.Responde("Confirma Abandono ?", "Yes"),
+                   Passos.Em(Of FormExpedicao)(Sub(f) Passos.Tecla(f, Keys.F9)),
+                   Passos.Responde("Abandonar Operação ?", "Yes"),
+                   Passos.Em(Of FormExpedicao)(Sub(f) Passos.Tecla(f, Keys.F9)))
         End Sub
 
     End Class
