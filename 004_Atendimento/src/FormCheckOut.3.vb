@@ -117,7 +117,7 @@ Partial Public Class FormCheckOut
                         ' and restarted instead of being ended.
                         If FuncoesClass.AutorizaAbandono(True, Trim(_drCaixa("COD_USUARIO_SISTEMA").ToString), _oComandoLocal, Trim(NroVendaTextBox.Text)) Then
                             FinalizaOrc(True)
-                            EncerraTelaCheck()
+                            EncerraTelaCheck(True)
                         Else
                             _bCancelClose = True
                             FinalizaOrc()

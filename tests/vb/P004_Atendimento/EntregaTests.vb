@@ -1,0 +1,91 @@
+Imports System.IO
+Imports Auxiliares.Publicas
+Imports Tests.P074.Roteiro
+Imports Xunit
+
+Namespace P004
+
+    Partial Public Class AtendimentoTests
+
+        ''' <summary>
+        ''' A counter sale marked for delivery (FormInfo): on saving the quote the delivery screen
+        ''' identifies customer 4101 and takes its address, and the quote's delivery is recorded.
+        ''' </summary>
+        <Fact>
+        Public Sub VendaParaEntregaGravaAEntrega()
+            oLoja.Executa("DELETE FROM TB_ENTREGAS DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = '4101' " &
+                          "INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, COD_TIPO_CLIENTE, DTA_INCLUSAO, STATUS_CLIENTE, FLAG_LIMITE_CREDITO, FLAG_MILHAGEM, FLAG_GERA_COD_DEPENDENTE, FLAG_DEBITO_CUPOM, SENHA, " &
+                          "NOME_LOGRADOURO, NRO_IMOVEL, BAIRRO, MUNICIPIO, UF, NRO_CEP) " &
+                          "VALUES ('4101', 'BRUNO ENTREGA', 'BRUNO ENTREGA', 2, '20240101', 'A', 'N', 'N', 'N', 'N', '', 'RUA DAS FLORES', '12', 'CENTRO', 'SAO PAULO', 'SP', '01001000')")
+            ' The store's own base only: no online base to look the customer up in.
+            objINI.VarIni("Geral", "OnLine", "N", Path.Combine(oLoja.Pasta, "Clien.ini"), "W")
+            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f)
+                                                      Controle(Of RadioButton)(f, "SimEntregaRadioButton").Checked = True
+                                                      Tecla(f, Keys.F12)
+                                                  End Sub),
+                 Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                              Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
+                                                                              Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Na(Of Atendimento.FormEntrega)(Sub(f)
+                                                    Controle(Of TextBox)(f, "ClienteTextBox").Text = "4101"
+                                                    Tecla(Controle(Of Control)(f, "ClienteTextBox"), Keys.Enter)
+                                                    Tecla(f, Keys.F12)
+                                                End Sub),
+                 Aviso("Confirma Entrega?", "Yes"),
+                 Aviso("Cliente 4101 - BRUNO ENTREGA Identificado."),
+                 Aviso("Gerada com Sucesso!"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+            Dim drEntrega As DataRow = Assert.Single(oLoja.Ler("SELECT E.*, O.NRO_ORCAMENTO AS ORCAMENTO FROM TB_ENTREGAS E LEFT JOIN TB_ORCAMENTOS O ON O.NRO_ORCAMENTO = E.NRO_ORCAMENTO AND O.COD_LOJA = E.COD_LOJA").Rows.Cast(Of DataRow))
+            Assert.Equal(drEntrega("NRO_ORCAMENTO").ToString, drEntrega("ORCAMENTO").ToString)
+            Assert.Equal({"RUA DAS FLORES", "12", "CENTRO", "SAO PAULO"}, {"DSC_ENDERECO", "NRO_IMOVEL", "DSC_BAIRRO", "DSC_MUNICIPIO"}.Select(Function(c) drEntrega(c).ToString.Trim))
+        End Sub
+
+        ''' <summary>F9 on a sale at the checkout, abandoned with Yes: the items leave the screen and F9 then offers to leave the checkout.</summary>
+        <Fact>
+        Public Sub VendaAbandonadaComF9EsvaziaOCheckOut()
+            Dim iLinhas As Integer = -1
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f)
+                                                                          Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
+                                                                          Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                      End Sub),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Abandona Venda ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) True, Sub(f)
+                                                                          iLinhas = Linhas(f)
+                                                                          Tecla(f, Keys.F9)
+                                                                      End Sub),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Assert.Equal(0, iLinhas)
+        End Sub
+
+        ''' <summary>The cash position's total link: the analytic report reads the day's sale of cashier V1 into its data.</summary>
+        <Fact>
+        Public Sub RelatorioAnaliticoLeAsVendasDoDia()
+            Dim dtRelatorio As DataTable = Nothing
+            oLoja.Executa("INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, COD_CAIXA, STS_VENDA, VLR_VENDA) VALUES ('4201', @D, '0001', 'V1', 'A', 10) " &
+                          "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, COD_LOJA, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, STS_PAGAMENTO) VALUES ('4201', @D, '0001', 1, 1, 10, 'A')",
+                          "@D", Date.Today.AddHours(10))
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f)
+                                                            Dim oLink As LinkLabel = Controle(Of LinkLabel)(f, "TotalLink")
+                                                            GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oLink, {New LinkLabelLinkClickedEventArgs(oLink.Links(0))})
+                                                        End Sub),
+                 Na(Of Atendimento.FormReport)(Sub(f)
+                                                   Dim oFonte = Controle(Of Microsoft.Reporting.WinForms.ReportViewer)(f, "AnaliticoReportViewer").LocalReport.DataSources.Single(Function(d) d.Name = "AnaliticoDataSet")
+                                                   dtRelatorio = CType(CType(oFonte.Value, BindingSource).DataSource, DataTable)
+                                                   f.BeginInvoke(New Action(Sub() f.Close()))
+                                               End Sub),
+                 Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Dim drVenda As DataRow = Assert.Single(dtRelatorio.Rows.Cast(Of DataRow), Function(r) r("NRO_VENDA").ToString = "4201")
+            Assert.Equal({"VENDA", "+", "10,00"}, {drVenda("DSC_TIPO").ToString, drVenda("FLG_OPERACAO").ToString, drVenda("VLR_MOVIMENTACAO").ToString})
+        End Sub
+
+    End Class
+
+End Namespace
