@@ -48,18 +48,15 @@ Namespace P004
         <Fact>
         Public Sub VendaAbandonadaComF9EsvaziaOCheckOut()
             Dim iLinhas As Integer = -1
-            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
-                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f)
-                                                                          Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
-                                                                          Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                      End Sub),
+            ' Product 400 typed at the till, as on the way to the payment.
+            Abre("C", AtePagamento.Take(2).Concat({
                  Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F9)),
                  Aviso("Abandona Venda ?", "Yes"),
                  Quando(Of Atendimento.FormCheckOut)(Function(f) True, Sub(f)
                                                                           iLinhas = Linhas(f)
                                                                           Tecla(f, Keys.F9)
                                                                       End Sub),
-                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
             Assert.Equal(0, iLinhas)
         End Sub
 
@@ -67,6 +64,7 @@ Namespace P004
         <Fact>
         Public Sub RelatorioAnaliticoLeAsVendasDoDia()
             Dim dtRelatorio As DataTable = Nothing
+            Dim sRelatorio As String = Nothing
             oLoja.Executa("INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, COD_CAIXA, STS_VENDA, VLR_VENDA) VALUES ('4201', @D, '0001', 'V1', 'A', 10) " &
                           "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, COD_LOJA, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, STS_PAGAMENTO) VALUES ('4201', @D, '0001', 1, 1, 10, 'A')",
                           "@D", Date.Today.AddHours(10))
@@ -75,7 +73,9 @@ Namespace P004
                                                             GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oLink, {New LinkLabelLinkClickedEventArgs(oLink.Links(0))})
                                                         End Sub),
                  Na(Of Atendimento.FormReport)(Sub(f)
-                                                   Dim oFonte = Controle(Of Microsoft.Reporting.WinForms.ReportViewer)(f, "AnaliticoReportViewer").LocalReport.DataSources.Single(Function(d) d.Name = "AnaliticoDataSet")
+                                                   Dim oViewer = Controle(Of Microsoft.Reporting.WinForms.ReportViewer)(f, "AnaliticoReportViewer")
+                                                   Dim oFonte = oViewer.LocalReport.DataSources.Single(Function(d) d.Name = "AnaliticoDataSet")
+                                                   sRelatorio = Controles(oViewer).OfType(Of TextBox).Single.Text
                                                    dtRelatorio = CType(CType(oFonte.Value, BindingSource).DataSource, DataTable)
                                                    f.BeginInvoke(New Action(Sub() f.Close()))
                                                End Sub),
@@ -83,6 +83,7 @@ Namespace P004
                  Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F9)),
                  Aviso("Confirma Abandono do Check-Out ?", "Yes"))
             Dim drVenda As DataRow = Assert.Single(dtRelatorio.Rows.Cast(Of DataRow), Function(r) r("NRO_VENDA").ToString = "4201")
+            Assert.Contains("VENDA |  |  | + | 4201 |", sRelatorio)
             Assert.Equal({"VENDA", "+", "10,00"}, {drVenda("DSC_TIPO").ToString, drVenda("FLG_OPERACAO").ToString, drVenda("VLR_MOVIMENTACAO").ToString})
         End Sub
 
