@@ -957,6 +957,10 @@ Public Class FormOperacao
 
                                             Exit Sub
                                         End If
+                                        oNotaProduto.sCdPis = dtProdutoDados.Rows(0)("COD_PIS").ToString.Trim
+                                        oNotaProduto.sCdCofins = dtProdutoDados.Rows(0)("COD_COFINS").ToString.Trim
+                                        oNotaProduto.dPerPis = dtProdutoDados.Rows(0)("PER_PIS")
+                                        oNotaProduto.dPerCofins = dtProdutoDados.Rows(0)("PER_COFINS")
                                         oNotaProduto.sDscClassificacao = Trim(dtProdutoDados.Rows(0)("DSC_CLASSIFICACAO").ToString)
                                         oNotaProduto.sCfop = Trim(dtProdutoDados.Rows(0)("COD_CFOP").ToString)
                                         oNotaProduto.sCdUnidade = Trim(dtProdutoDados.Rows(0)("COD_UNIDADE").ToString)
