@@ -6,6 +6,18 @@ Namespace P059
 
     Partial Public Class OperacaoTests
 
+        ''' <summary>Histórico de Vendas up to the customer's identification: April 2024, its first sale, which has no customer.</summary>
+        Private Shared Function AteOCliente() As Func(Of Form, Boolean)()
+            Return {Escolhe(0),
+                    Passos.Em(Of Almevik.FormDat002)(Sub(f)
+                                                         Passos.Controle(Of Control)(f, "InicioMaskedTextBox").Text = "01/04/2024"
+                                                         Passos.Controle(Of Control)(f, "FinalMaskedTextBox").Text = "30/04/2024"
+                                                         Passos.Tecla(Passos.Controle(Of Control)(f, "FinalMaskedTextBox"), Keys.Enter)
+                                                     End Sub),
+                    Passos.Em(Of Almevik.FormbrowsePrd)(Sub(f) Passos.Tecla(Passos.Controle(Of DataGridView)(f, "DataGrid"), Keys.Enter)),
+                    Passos.Responde("Venda Sem Cliente Identificado! Continue?", "Yes")}
+        End Function
+
         ''' <summary>
         ''' Histórico de Vendas through to the note: a sale of April 2024 with no customer, customer 5904
         ''' (a company in Campinas) identified in 056's FormCli005, and the sale's two boxes issued as an
@@ -54,14 +66,7 @@ Namespace P059
                     ClassNota.ClassPublicas._sININTFG = IO.Path.Combine(oLoja.Pasta, "NOTAS.INI")
                     TorneRia.publica.oCliDataRow = Nothing
 
-                    Opera("NfeButtonRedim", Escolhe(0),
-                          Passos.Em(Of Almevik.FormDat002)(Sub(f)
-                                                               Passos.Controle(Of Control)(f, "InicioMaskedTextBox").Text = "01/04/2024"
-                                                               Passos.Controle(Of Control)(f, "FinalMaskedTextBox").Text = "30/04/2024"
-                                                               Passos.Tecla(Passos.Controle(Of Control)(f, "FinalMaskedTextBox"), Keys.Enter)
-                                                           End Sub),
-                          Passos.Em(Of Almevik.FormbrowsePrd)(Sub(f) Passos.Tecla(Passos.Controle(Of DataGridView)(f, "DataGrid"), Keys.Enter)),
-                          Passos.Responde("Venda Sem Cliente Identificado! Continue?", "Yes"),
+                    Opera("NfeButtonRedim", AteOCliente.Concat({
                           Function(f)
                               ' The field opens once the screen's Shown has connected.
                               If Not TypeOf f Is Identificacao.FormCli005 OrElse Not Passos.Controle(Of Control)(f, "clienteTextBox").Enabled Then Return False
@@ -74,7 +79,7 @@ Namespace P059
                               Passos.Clica(f, "f12Button")
                               Return True
                           End Function,
-                          Passos.Em(Of Auxiliares.FormMessage)(Sub(f) f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))))
+                          Passos.Em(Of Auxiliares.FormMessage)(Sub(f) f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel)))}).ToArray)
                     Dim drNota As DataRow = oLoja.Ler("SELECT NRO_NOTA, KEY_ELETRONICA, COD_RELACIONA FROM TB_NOTA").Rows(0)
                     Dim sChave As String = drNota("KEY_ELETRONICA").ToString.Trim
                     Assert.Equal("5904", drNota("COD_RELACIONA").ToString.Trim)

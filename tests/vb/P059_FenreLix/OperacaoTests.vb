@@ -91,16 +91,9 @@ Namespace P059
             oLoja.Executa("DELETE FROM TB_VENDAS WHERE COD_LOJA = '0001' " &
                           "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('5901', '20240410 10:00:00', '0001', 'A', 25)")
             TorneRia.publica.oCliDataRow = Nothing
-            Opera("NfeButtonRedim", Escolhe(0),
-                  Passos.Em(Of Almevik.FormDat002)(Sub(f)
-                                                       Passos.Controle(Of Control)(f, "InicioMaskedTextBox").Text = "01/04/2024"
-                                                       Passos.Controle(Of Control)(f, "FinalMaskedTextBox").Text = "30/04/2024"
-                                                       Passos.Tecla(Passos.Controle(Of Control)(f, "FinalMaskedTextBox"), Keys.Enter)
-                                                   End Sub),
-                  Passos.Em(Of Almevik.FormbrowsePrd)(Sub(f) Passos.Tecla(Passos.Controle(Of DataGridView)(f, "DataGrid"), Keys.Enter)),
-                  Passos.Responde("Venda Sem Cliente Identificado! Continue?", "Yes"),
+            Opera("NfeButtonRedim", AteOCliente.Concat({
                   Passos.Em(Of Identificacao.FormCli005)(Sub(f) Passos.Tecla(f, Keys.F9)),
-                  Passos.Responde("Cliente Não Identificado!", "OK"))
+                  Passos.Responde("Cliente Não Identificado!", "OK")}).ToArray)
         End Sub
 
         ''' <summary>Relatórios: the quotes of the period not yet sold, read into the report.</summary>
