@@ -270,6 +270,8 @@ Partial Public Class FormRecPen
                 oLinha.Cells("UNITARIO").Value = Valor(oDet, "prod/vUnCom")
                 oLinha.Cells("IPI").Value = Valor(oDet, "imposto/IPI/IPITrib/vIPI")
                 oLinha.Cells("SUBSTITUICAO").Value = Valor(oDet, "imposto/ICMS/vICMSST")
+                ' On the unit value, as Preco leaves it, so that Calcula_Digitado prices the row anew.
+                ProdutosDataGridView.CurrentCell = oLinha.Cells("UNITARIO")
                 _bMudou = True
                 Calcula_Digitado()
             Next

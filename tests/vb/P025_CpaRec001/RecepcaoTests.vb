@@ -18,19 +18,32 @@ Namespace P025
             oBanco = oFixture
         End Sub
 
-        ''' <summary>Store 251, a pharmacy (COD_RAMO F), as the screen reads it from drEmpresa.</summary>
+        ''' <summary>
+        ''' Store 251, a pharmacy (COD_RAMO F), as the screen reads it from drEmpresa, with its decimals
+        ''' taken from that row as the program's start takes them (an earlier screen may have left 0).
+        ''' </summary>
         Private Sub Abrir(ParamArray aPassos() As Roteiro.Passo)
+            Abrir(Nothing, Nothing, aPassos)
+        End Sub
+
+        ''' <summary>With the store's data prepared first, and what the screen wrote checked after it closes.</summary>
+        Private Sub Abrir(ByVal preparar As Action(Of Programa), ByVal verificar As Action(Of Programa), ParamArray aPassos() As Roteiro.Passo)
             Dim bMultiloja As Boolean = ProPublicas.bMultiloja
             Dim sUser As String = ProPublicas.sUser
             Dim sCodLoja As String = ProPublicas.sCodLoja
             Dim drEmpresa As DataRow = Auxiliares.Publicas.drEmpresa
+            Dim iCasasQtd As Integer = ProPublicas.iCasasQtd
+            Dim iCasasVlr As Integer = ProPublicas.iCasasVlr
             ProPublicas.bMultiloja = False
             ProPublicas.sUser = "00025"
             Try
                 Using oProg As New Programa(oBanco, "251")
                     oProg.Executar("DELETE FROM TB_EMPRESAS WHERE COD_LOJA = '251' " &
-                                   "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, COD_RAMO, UF, DTA_FATURAMENTO) VALUES ('251', 'CENTRO', 'M', 'F', 'SP', '20240320')")
+                                   "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, COD_RAMO, UF, DTA_FATURAMENTO, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR) VALUES ('251', 'CENTRO', 'M', 'F', 'SP', '20240320', 2, 2)")
                     Auxiliares.Publicas.drEmpresa = oProg.Executar("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = '251'").Rows(0)
+                    ProPublicas.iCasasQtd = CInt(Auxiliares.Publicas.drEmpresa("IDE_CASAS_QUANTIDADE"))
+                    ProPublicas.iCasasVlr = CInt(Auxiliares.Publicas.drEmpresa("IDE_CASAS_VALOR"))
+                    If preparar IsNot Nothing Then preparar(oProg)
                     ' The steps wait for the screen's first showing: Mono shows it before its Load ends, and a key
                     ' pressed then would meet the fields that Load is still clearing.
                     Dim oTela As New CpaRec001.FormRecPen()
@@ -38,12 +51,15 @@ Namespace P025
                     AddHandler oTela.Shown, Sub() bMostrada = True
                     Roteiro.Durante(Function() oTela.ShowDialog(), {New Roteiro.Passo With {.Quando = Function(f) bMostrada, .Faz = Sub(f)
                                                                                                                                   End Sub}}.Concat(aPassos).ToArray())
+                    If verificar IsNot Nothing Then verificar(oProg)
                 End Using
             Finally
                 ProPublicas.bMultiloja = bMultiloja
                 ProPublicas.sUser = sUser
                 ProPublicas.sCodLoja = sCodLoja
                 Auxiliares.Publicas.drEmpresa = drEmpresa
+                ProPublicas.iCasasQtd = iCasasQtd
+                ProPublicas.iCasasVlr = iCasasVlr
             End Try
         End Sub
 
@@ -64,6 +80,81 @@ Namespace P025
                   Roteiro.Aviso("Selecione um Fornecedor !"),
                   Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
                   Roteiro.Aviso("Cnpj/Cpf Inválido", "Yes"))
+        End Sub
+
+        ''' <summary>The note, its item, the stock (10 + 4), the order finished and attended, the payable of its installment.</summary>
+        Private Shared Sub NotaGravada(ByVal p As Programa)
+            Assert.Equal(14D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000251'").Rows(0)(0)))
+            With p.Executar("SELECT NRO_NOTA, COD_RELACIONA, KEY_ELETRONICA FROM TB_NOTA WHERE COD_LOJA = '251'").Rows(0)
+                Assert.Equal("1234", .Item("NRO_NOTA").ToString.Trim)
+                Assert.Equal("F251", .Item("COD_RELACIONA").ToString.Trim)
+                Assert.Equal("35240344555666000181550010000012341000012345", .Item("KEY_ELETRONICA").ToString.Trim)
+            End With
+            With p.Executar("SELECT QTD_PEDIDO, VLR_ITEM, FLG_OPERACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000251'").Rows(0)
+                Assert.Equal(4D, CDec(.Item("QTD_PEDIDO")))
+                Assert.Equal(2.5D, CDec(.Item("VLR_ITEM")))
+                Assert.Equal("E", .Item("FLG_OPERACAO").ToString)
+            End With
+            Assert.Equal("F", p.Executar("SELECT STATUS_PEDIDO FROM TB_PEDIDO WHERE COD_LOJA = '251'").Rows(0)(0))
+            ' The order held none of the product: the 4 received are over it, and nothing is left pending (never less than 0).
+            With p.Executar("SELECT QTA_ATENDIDA, QTA_PENDENTE FROM TB_PEDIDO_PRODUTO WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000251'").Rows(0)
+                Assert.Equal(4D, CDec(.Item("QTA_ATENDIDA")))
+                Assert.Equal(0D, CDec(.Item("QTA_PENDENTE")))
+            End With
+            With p.Executar("SELECT NRO_TITULO_FINANCEIRO, VLR_TITULO, FLG_CTA, DTA_VENCIMENTO FROM TB_TITULO_FINANCEIRO WHERE COD_LOJA = '251' AND COD_RELACIONADO = 'F251'").Rows(0)
+                Assert.Equal("1234", .Item("NRO_TITULO_FINANCEIRO").ToString.Trim)
+                Assert.Equal(10D, CDec(.Item("VLR_TITULO")))
+                Assert.Equal("P", .Item("FLG_CTA").ToString)
+                Assert.Equal(New Date(2024, 4, 18), CDate(.Item("DTA_VENCIMENTO")).Date)
+            End With
+        End Sub
+
+        ''' <summary>
+        ''' The supplier's note received against its order: the supplier, the order picked in FormPedido,
+        ''' the supplier's XML (one item, 4 units at 2,50 where the product cost 2,00, one installment)
+        ''' handed through 035's FormDown and read into the note, its item valued at the note's price,
+        ''' then F12: the note, its item, the order, the stock and the payable.
+        ''' </summary>
+        <Fact>
+        Public Sub NotaDoFornecedorRecebida()
+            Dim sXml As String = IO.Path.Combine(IO.Path.GetTempPath(), "nfe025_" & Guid.NewGuid.ToString("N") & ".xml")
+            IO.File.WriteAllText(sXml, "<nfeProc><NFe><infNFe Id=""NFe35240344555666000181550010000012341000012345""><ide><mod>55</mod><serie>1</serie><nNF>1234</nNF><dhEmi>2024-03-18T10:00:00-03:00</dhEmi></ide>" &
+                "<emit><CNPJ>44555666000181</CNPJ><xNome>DISTRIBUIDORA</xNome><IE>111222333</IE><enderEmit><UF>SP</UF></enderEmit></emit><dest><CNPJ>11222333000181</CNPJ><xNome>CENTRO</xNome></dest>" &
+                "<det nItem=""1""><prod><cProd>A1</cProd><cEAN>7890000000251</cEAN><CFOP>1102</CFOP><qCom>4.0000</qCom><vUnCom>2.50</vUnCom></prod><imposto><ICMS/></imposto></det>" &
+                "<total><ICMSTot><vProd>10.00</vProd><vDesc>0</vDesc><vST>0</vST><vIPI>0</vIPI><vFrete>0</vFrete><vOutro>0</vOutro></ICMSTot></total>" &
+                "<cobr><dup><nDup>001</nDup><dVenc>2024-04-18</dVenc><vDup>10.00</vDup></dup></cobr></infNFe></NFe></nfeProc>")
+            Try
+                Abrir(Sub(p) p.Executar("DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = 'F251' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '7890000000251' DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7890000000251' DELETE FROM TB_PEDIDO WHERE COD_LOJA = '251' " &
+                                        "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, CNPJCPF, INSCRICAO_ESTADUAL, UF, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('F251', 'DISTRIBUIDORA', 'DISTRIBUIDORA LTDA', '44555666000181', '111222333', 'SP', 'A', 'F') " &
+                                        "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES ('7890000000251', 'DIPIRONA 500MG', 'UN') " &
+                                        "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('251', '7890000000251', 2, 2, 5, 1, 10, 'A') " &
+                                        "INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, FLAG_RELACIONA, NRO_PEDIDO, STATUS_PEDIDO, DTA_EMISSAO, VLR_BRUTO, VLR_LIQUIDO) VALUES ('251', 'F251', 'F', '25001', 'G', '20240315', 10, 10)"),
+                      AddressOf NotaGravada,
+                      Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f)
+                                                            Campo(f, "FabricanteTextBox").Text = "DISTRIB"
+                                                            Roteiro.Tecla(Campo(f, "FabricanteTextBox"), Keys.Enter)
+                                                        End Sub),
+                      Roteiro.Aviso("Informa Valores de Cadastro ?", "No"),
+                      Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f) Roteiro.Tecla(Campo(f, "InscricaoTextBox"), Keys.Enter)),
+                      Roteiro.Na(Of CpaRec001.FormPedido)(Sub(f)
+                                                              Roteiro.Controle(Of DataGridView)(f, "PedidosDataGridView").Rows(0).Cells("Marca").Value = True
+                                                              Roteiro.Tecla(f, Keys.F12)
+                                                          End Sub),
+                      Roteiro.Na(Of XmlDown.FormDown)(Sub(f)
+                                                          Campo(f, "PesquisaTextBox").Text = sXml
+                                                          Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                      End Sub),
+                      Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f)
+                                                              ' The XML leaves the screen on its financial tab: F6 goes back to the note, whose F12 saves.
+                                                              Roteiro.Tecla(f, Keys.F6)
+                                                              Roteiro.Tecla(f, Keys.F12)
+                                                          End Sub),
+                      Roteiro.Aviso("Nota Gravada !"),
+                      Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                      Roteiro.Aviso("Cnpj/Cpf Inválido", "Yes"))
+            Finally
+                IO.File.Delete(sXml)
+            End Try
         End Sub
 
     End Class
