@@ -191,9 +191,9 @@ Public Class Auxiliar
         Return New Data().CToD(sData) <> Date.MinValue OrElse New Data().CToDT(sData) <> Date.MinValue
     End Function
 
-    ''' <summary>True when sTexto is a number: digits, with decimals after one comma as amounts are typed (10,00); callers that must refuse the comma test for it first.</summary>
+    ''' <summary>True when sTexto is a number: digits, with decimals after one comma as amounts are typed (10,00), and a leading minus as a returned item's quantity and value carry it; callers that must refuse the comma test for it first.</summary>
     Public Function TestNumero(ByVal sTexto As String) As Boolean
-        Dim aPartes() As String = ("" & sTexto).Trim.Split(","c)
+        Dim aPartes() As String = System.Text.RegularExpressions.Regex.Replace(("" & sTexto).Trim, "^-", "").Split(","c)
         Return aPartes.Length <= 2 AndAlso aPartes.All(Function(p) p <> String.Empty AndAlso p.All(Function(c) Char.IsDigit(c)))
     End Function
 

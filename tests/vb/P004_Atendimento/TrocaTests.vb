@@ -1,0 +1,124 @@
+Imports Tests.P074.Roteiro
+Imports Xunit
+
+Namespace P004
+
+    Partial Public Class AtendimentoTests
+
+        ''' <summary>
+        ''' An exchange at the counter: the unit of product 400 bought for 4,00 in sale 900 is picked in
+        ''' FormTroca (its browser), another unit is sold, and the checkout takes the 4,00 as credit:
+        ''' 6,00 is paid, the returned unit goes back into stock and sale 900's item is marked exchanged.
+        ''' </summary>
+        <Fact>
+        Public Sub TrocaDeItemDeVendaAnteriorAbateNaNovaVenda()
+            oLoja.Executa("INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('900', @D, '0001', 'A', 4) " &
+                          "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, FLG_OPERACAO, STS_ITEM_MOVIMENTACAO, " &
+                          "QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, COD_VENDEDOR) VALUES ('0001', '400', '900', 'V', @D, 1, 'S', 'A', 1, 4, 4, 'V1')", "@D", Date.Today.AddDays(-5).AddHours(10))
+            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "TrocaButton").PerformClick()),
+                 Na(Of Atendimento.FormTroca)(Sub(f) Tecla(f, Keys.F12)),
+                 Aviso("Confirma Dados Informados ?", "Yes"),
+                 Aviso("Value was either too large or too small for a Decimal."),
+                 Na(Of Almevik.Formbrowser)(Sub(f)
+                                                Tecla(Controle(Of Control)(f, "DataGrid"), Keys.F5)
+                                                Tecla(f, Keys.F12)
+                                            End Sub),
+                 Aviso("Confirma Itens para Troca ?", "Yes"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f)
+                                                                                       Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
+                                                                                       Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                                   End Sub),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 2, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Aviso("Gerada com Sucesso!"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+            Dim oSat = Integrador()
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F3)),
+                 Aviso("Value was either too large or too small for a Decimal."),
+                 Na(Of Almevik.Formbrowser)(Sub(f) Tecla(Controle(Of Control)(f, "DataGrid"), Keys.Enter)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) >= 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Assert.Contains("14|01|6.00|", oSat.Result)
+            Dim sVenda As String = oLoja.Ler("SELECT NRO_VENDA FROM TB_VENDAS WHERE NRO_VENDA <> '900'").Rows(0)(0).ToString
+            Assert.Equal(6D, CDec(Assert.Single(oLoja.Ler("SELECT VLR_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))(0)))
+            ' The new sale: the unit sold with the 4,00 credit as its discount, and the returned unit.
+            Dim dtItens As DataTable = oLoja.Ler("SELECT QTD_PEDIDO, VLR_LIQUIDO, VLR_DESC_TOTAL, FLG_TROCA FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = @V ORDER BY QTD_PEDIDO", "@V", sVenda)
+            Assert.Equal({"-1|0|0|S", "1|6|4|N"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", CDec(r(0)).ToString("0.##"), CDec(r(1)).ToString("0.##"), CDec(r(2)).ToString("0.##"), r(3).ToString.Trim)))
+            Assert.Equal("S", oLoja.Ler("SELECT FLG_TROCA FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '900'").Rows(0)(0).ToString)
+            ' One unit sold and one back: the stock stays at 5.
+            Assert.Equal(5D, CDec(oLoja.Ler("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '400'").Rows(0)(0)))
+        End Sub
+
+        ''' <summary>FormCheque as FormPagamentoPix opens it for the cheque field: agency, number and date typed in its one row, then F12.</summary>
+        Private Shared Function Cheque(ByVal sData As String) As Passo
+            Return Na(Of Atendimento.FormCheque)(Sub(f)
+                                                     With Controle(Of DataGridView)(f, "ChequeDataGridView").Rows(0)
+                                                         .Cells(Atendimento.FormCheque.Cheque.NRO_AGENCIA).Value = "1234"
+                                                         .Cells(Atendimento.FormCheque.Cheque.NRO_CHEQUE).Value = "000777"
+                                                         .Cells(Atendimento.FormCheque.Cheque.DTA_CHEQUE).Value = sData
+                                                     End With
+                                                     Tecla(f, Keys.F12)
+                                                 End Sub)
+        End Function
+
+        ''' <summary>
+        ''' A sale paid by cheque at the checkout: the cheque screen takes the 10,00, the sale records
+        ''' the cheque payment and the cheque's own title (bank agency, number, settled on the day).
+        ''' </summary>
+        <Fact>
+        Public Sub VendaPagaEmChequeGravaOCheque()
+            oLoja.Executa("DELETE FROM TB_TITULO_FINANCEIRO")
+            Dim oSat = Integrador()
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              Controle(Of TextBox)(f, "ChequeTextBox").Text = "10,00"
+                                                                              Tecla(Controle(Of Control)(f, "ChequeTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Cheque(Date.Today.ToString("dd/MM/yyyy")),
+                 Aviso("Confirma Cheque(s) Informado(s) ?", "Yes"),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Assert.Contains("14|02|10.00|", oSat.Result)
+            Dim drPagamento As DataRow = Assert.Single(oLoja.Ler("SELECT COD_MEIO_PAGAMENTO, VLR_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))
+            Assert.Equal(Atendimento.FormPagamentoPix.MeioPagamento.Cheque, CType(CInt(drPagamento(0)), Atendimento.FormPagamentoPix.MeioPagamento))
+            Assert.Equal(10D, CDec(drPagamento(1)))
+            Dim drTitulo As DataRow = Assert.Single(oLoja.Ler("SELECT * FROM TB_TITULO_FINANCEIRO").Rows.Cast(Of DataRow))
+            Assert.Equal({"CH", "1234", "000777", "Q"}, {"FLG_SERVICO", "NRO_AGENCIA", "NRO_CHEQUE", "STS_TITULO_FINANCEIRO"}.Select(Function(c) drTitulo(c).ToString.Trim))
+            Assert.Equal(10D, CDec(drTitulo("VLR_TITULO")))
+        End Sub
+
+        ''' <summary>A cheque dated before the billing date is refused at F12 and the screen stays open; abandoned, the sale is paid in cash with no cheque title.</summary>
+        <Fact>
+        Public Sub ChequeComDataAnteriorAoFaturamentoERecusado()
+            oLoja.Executa("DELETE FROM TB_TITULO_FINANCEIRO")
+            Dim oSat = Integrador()
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              Controle(Of TextBox)(f, "ChequeTextBox").Text = "10,00"
+                                                                              Tecla(Controle(Of Control)(f, "ChequeTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Cheque(Date.Today.AddDays(-1).ToString("dd/MM/yyyy")),
+                 Aviso("Confirma Cheque(s) Informado(s) ?", "Yes"),
+                 Aviso("Data Inválida Verifique !"),
+                 Na(Of Atendimento.FormCheque)(Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono ?", "Yes"),
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Assert.Contains("14|01|10.00|", oSat.Result)
+            Assert.Equal(Atendimento.FormPagamentoPix.MeioPagamento.Dinheiro, CType(CInt(Assert.Single(oLoja.Ler("SELECT COD_MEIO_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))(0)), Atendimento.FormPagamentoPix.MeioPagamento))
+            Assert.Empty(oLoja.Ler("SELECT * FROM TB_TITULO_FINANCEIRO").Rows)
+        End Sub
+
+    End Class
+
+End Namespace
