@@ -69,30 +69,56 @@ Namespace P004
         End Function
 
         ''' <summary>
-        ''' A sale paid by cheque at the checkout: the cheque screen takes the 10,00, the sale records
-        ''' the cheque payment and the cheque's own title (bank agency, number, settled on the day).
+        ''' A sale paid by cheque at the checkout, the cheque of a new customer: the CPF typed on the cheque
+        ''' finds no customer, FormClienCheque registers one, and the sale records the cheque payment and
+        ''' the cheque's own title (agency, number, the customer, settled on the day).
         ''' </summary>
         <Fact>
         Public Sub VendaPagaEmChequeGravaOCheque()
-            oLoja.Executa("DELETE FROM TB_TITULO_FINANCEIRO")
+            Const sCpf As String = "11144477735"
+            Dim sApaga As String = "DELETE FROM TB_CONSUMIDOR_SEC WHERE COD_CLIENTE IN (SELECT COD_CLIENTE FROM TB_CLIENTE WHERE CNPJ_CPF = @C) " &
+                                   "DELETE FROM TB_CONSUMIDOR_PRINC WHERE COD_CLIENTE IN (SELECT COD_CLIENTE FROM TB_CLIENTE WHERE CNPJ_CPF = @C) DELETE FROM TB_CLIENTE WHERE CNPJ_CPF = @C"
+            oLoja.Executa("DELETE FROM TB_TITULO_FINANCEIRO " & sApaga, "@C", sCpf)
             Dim oSat = Integrador()
-            Abre("C", AtePagamento.Concat({
-                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
-                                                                              Controle(Of TextBox)(f, "ChequeTextBox").Text = "10,00"
-                                                                              Tecla(Controle(Of Control)(f, "ChequeTextBox"), Keys.Enter)
-                                                                          End Sub),
-                 Cheque(Date.Today.ToString("dd/MM/yyyy")),
-                 Aviso("Confirma Cheque(s) Informado(s) ?", "Yes"),
-                 Aviso("Confirma Pagamento ?", "Yes"),
-                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
-            Assert.Contains("14|02|10.00|", oSat.Result)
-            Dim drPagamento As DataRow = Assert.Single(oLoja.Ler("SELECT COD_MEIO_PAGAMENTO, VLR_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))
-            Assert.Equal(Atendimento.FormPagamentoPix.MeioPagamento.Cheque, CType(CInt(drPagamento(0)), Atendimento.FormPagamentoPix.MeioPagamento))
-            Assert.Equal(10D, CDec(drPagamento(1)))
-            Dim drTitulo As DataRow = Assert.Single(oLoja.Ler("SELECT * FROM TB_TITULO_FINANCEIRO").Rows.Cast(Of DataRow))
-            Assert.Equal({"CH", "1234", "000777", "Q"}, {"FLG_SERVICO", "NRO_AGENCIA", "NRO_CHEQUE", "STS_TITULO_FINANCEIRO"}.Select(Function(c) drTitulo(c).ToString.Trim))
-            Assert.Equal(10D, CDec(drTitulo("VLR_TITULO")))
+            Try
+                Abre("C", AtePagamento.Concat({
+                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "ChequeTextBox").Text = "10,00"
+                                                                                  Tecla(Controle(Of Control)(f, "ChequeTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Na(Of Atendimento.FormCheque)(Sub(f)
+                                                       ' The CPF typed in its cell and validated as on leaving it: Mono's grid, moving on, does not bring the form's check to the CPF cell.
+                                                       Dim oGrade = Controle(Of DataGridView)(f, "ChequeDataGridView")
+                                                       oGrade.CurrentCell = oGrade.Rows(0).Cells(Atendimento.FormCheque.Cheque.NRO_CPFCNPJ)
+                                                       oGrade.CurrentCell.Value = sCpf
+                                                       GetType(DataGridView).GetMethod("OnCellValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oGrade, {New DataGridViewCellEventArgs(Atendimento.FormCheque.Cheque.NRO_CPFCNPJ, 0)})
+                                                   End Sub),
+                     Aviso("Cliente Não Localizado, Cadastrar?", "Yes"),
+                     Na(Of Atendimento.FormClienCheque)(Sub(f)
+                                                            Controle(Of Control)(f, "NomeTextBox").Text = "JOSE DO CHEQUE"
+                                                            Controle(Of Control)(f, "DDDTextBox").Text = "11"
+                                                            Controle(Of Control)(f, "FoneTextBox").Text = "33334444"
+                                                            Tecla(f, Keys.F12)
+                                                        End Sub),
+                     Aviso("Confirma Dados ?", "Yes"),
+                     Cheque(Date.Today.ToString("dd/MM/yyyy")),
+                     Aviso("Confirma Cheque(s) Informado(s) ?", "Yes"),
+                     Aviso("Confirma Pagamento ?", "Yes"),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+                Assert.Contains("14|02|10.00|", oSat.Result)
+                Dim drCliente As DataRow = oLoja.Ler("SELECT COD_CLIENTE, NOME_FANTASIA, NRO_FONE FROM TB_CLIENTE WHERE CNPJ_CPF = @C", "@C", sCpf).Rows(0)
+                Assert.Equal({"JOSE DO CHEQUE", "33334444"}, {drCliente(1).ToString.Trim, drCliente(2).ToString.Trim})
+                Dim drPagamento As DataRow = Assert.Single(oLoja.Ler("SELECT COD_MEIO_PAGAMENTO, VLR_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))
+                Assert.Equal(Atendimento.FormPagamentoPix.MeioPagamento.Cheque, CType(CInt(drPagamento(0)), Atendimento.FormPagamentoPix.MeioPagamento))
+                Assert.Equal(10D, CDec(drPagamento(1)))
+                Dim drTitulo As DataRow = Assert.Single(oLoja.Ler("SELECT * FROM TB_TITULO_FINANCEIRO").Rows.Cast(Of DataRow))
+                Assert.Equal({"CH", "1234", "000777", sCpf, drCliente(0).ToString.Trim, "Q"},
+                             {"FLG_SERVICO", "NRO_AGENCIA", "NRO_CHEQUE", "NRO_CGCPF", "COD_RELACIONADO", "STS_TITULO_FINANCEIRO"}.Select(Function(c) drTitulo(c).ToString.Trim))
+                Assert.Equal(10D, CDec(drTitulo("VLR_TITULO")))
+            Finally
+                oLoja.Executa(sApaga, "@C", sCpf)
+            End Try
         End Sub
 
         ''' <summary>A cheque dated before the billing date is refused at F12 and the screen stays open; abandoned, the sale is paid in cash with no cheque title.</summary>
