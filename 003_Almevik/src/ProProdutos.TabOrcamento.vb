@@ -21,7 +21,7 @@ Partial Public Class ProProdutos
         PermiteDescGrupo = 55
         PermiteDesc = 58
         Controlado = 60
-        CodReceita = 62
+        CodReceita = 91
         GrupoProduto = 63
         CodigoBarra = 103
     End Enum

@@ -75,6 +75,42 @@ Namespace P004
             End Try
         End Sub
 
+
+        ''' <summary>
+        ''' The counter: a controlled product typed opens the prescription (F10); once it is filled in,
+        ''' the product enters the quote tied to it, and the quote (F12) saves the item's prescription.
+        ''' </summary>
+        <Fact>
+        Public Sub ControladoComReceitaNoBalcaoGravaOOrcamento()
+            Controlado()
+            Try
+                Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                     Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "ProdutoTextBox").Text = "401"
+                                                                                  Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Aviso("CONTROLADO, " & vbCrLf & "Sem Identificação de Cliente e/ou Receita !"),
+                     Na(Of Atendimento.FormReceita)(Sub(f)
+                                                        PreencheReceita(f, "5544")
+                                                        Tecla(f, Keys.F12)
+                                                    End Sub),
+                     Aviso("Confirma Dados?", "Yes"),
+                     Na(Of Atendimento.FormDuracao)(Sub(f) Tecla(f, Keys.F12)),
+                     Aviso("Confirma Dados Informados?", "Yes"),
+                     Aviso("Produto CONTROLADO Confirma Lote Em Branco ?", "Yes"),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                     Aviso("Gerada com Sucesso!"),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+                Dim drReceita As DataRow = Assert.Single(oLoja.Ler("SELECT R.* FROM TB_ITENS_RECEITA R JOIN TB_ORCAMENTOS O ON O.NRO_ORCAMENTO = R.NRO_ORCAMENTO").Rows.Cast(Of DataRow))
+                Assert.Equal({"401", "5544", "MARIA COMPRADORA", "SP1234567"},
+                             {"COD_PRODUTO", "NRO_CRM", "DSC_COMPRADOR", "DSC_NOTIFICACAO"}.Select(Function(c) drReceita(c).ToString.Trim))
+            Finally
+                Controlado(False)
+            End Try
+        End Sub
+
         ''' <summary>
         ''' The prescription confirmed without the prescriber's registration (CR) is refused and the
         ''' screen stays open; abandoned, the controlled product does not enter the sale.
