@@ -32,6 +32,20 @@ Namespace P004
             Controle(Of TextBox)(f, "NotificacaoTextBox").Text = "SP1234567"
         End Sub
 
+        ''' <summary>The checkout up to the prescription that controlled product 401 opens, filled in with sCrm as the prescriber's registration and confirmed (F12).</summary>
+        Private Shared Function ReceitaNoCheckOut(ByVal sCrm As String) As Passo()
+            Return {Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                    Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f)
+                                                                             Controle(Of TextBox)(f, "ProdutoTextBox").Text = "401"
+                                                                             Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                         End Sub),
+                    Aviso("Controlado SEM Identificação de Cliente e/ou Receita !"),
+                    Na(Of Atendimento.FormReceita)(Sub(f)
+                                                       PreencheReceita(f, sCrm)
+                                                       Tecla(f, Keys.F12)
+                                                   End Sub)}
+        End Function
+
         ''' <summary>
         ''' A controlled product typed at the checkout opens the prescription (F10); filled in and
         ''' confirmed, the sale is paid in cash and the item's prescription and its controlled
@@ -42,16 +56,7 @@ Namespace P004
             Controlado()
             Try
                 Dim oSat = Integrador()
-                Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
-                     Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f)
-                                                                              Controle(Of TextBox)(f, "ProdutoTextBox").Text = "401"
-                                                                              Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                          End Sub),
-                     Aviso("Controlado SEM Identificação de Cliente e/ou Receita !"),
-                     Na(Of Atendimento.FormReceita)(Sub(f)
-                                                        PreencheReceita(f, "5544")
-                                                        Tecla(f, Keys.F12)
-                                                    End Sub),
+                Abre("C", ReceitaNoCheckOut("5544").Concat({
                      Aviso("Confirma Dados?", "Yes"),
                      Na(Of Atendimento.FormDuracao)(Sub(f) Tecla(f, Keys.F12)),
                      Aviso("Confirma Dados Informados?", "Yes"),
@@ -62,7 +67,7 @@ Namespace P004
                      Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
                      Aviso("Confirma Pagamento ?", "Yes"),
                      Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                     Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
                 Assert.Contains("14|01|10.00|", oSat.Result)
                 Dim drReceita As DataRow = Assert.Single(oLoja.Ler("SELECT * FROM TB_ITENS_RECEITA").Rows.Cast(Of DataRow))
                 Assert.Equal({"401", "5544", "MARIA COMPRADORA", "123456789", "SP1234567", "JOSE PACIENTE"},
@@ -120,16 +125,7 @@ Namespace P004
             Controlado()
             Try
                 Dim iLinhas As Integer = -1
-                Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
-                     Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f)
-                                                                              Controle(Of TextBox)(f, "ProdutoTextBox").Text = "401"
-                                                                              Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                          End Sub),
-                     Aviso("Controlado SEM Identificação de Cliente e/ou Receita !"),
-                     Na(Of Atendimento.FormReceita)(Sub(f)
-                                                        PreencheReceita(f, String.Empty)
-                                                        Tecla(f, Keys.F12)
-                                                    End Sub),
+                Abre("C", ReceitaNoCheckOut(String.Empty).Concat({
                      Aviso("Informe o Registro/CR ."),
                      Na(Of Atendimento.FormReceita)(Sub(f) Tecla(f, Keys.F9)),
                      Aviso("Confirma Abandono ?", "Yes"),
@@ -137,7 +133,7 @@ Namespace P004
                                                                               iLinhas = Linhas(f)
                                                                               Tecla(f, Keys.F9)
                                                                           End Sub),
-                     Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
                 Assert.Equal(0, iLinhas)
                 Assert.Equal(0, CInt(oLoja.Ler("SELECT COUNT(*) FROM TB_ITENS_RECEITA").Rows(0)(0)))
             Finally
