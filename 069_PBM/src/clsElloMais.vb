@@ -1152,7 +1152,7 @@ Public Class clsElloMais
 
                         ' With no cupom, or an empty one, the comprovante is left empty.
                         If (.cupom IsNot Nothing AndAlso .cupom.Count > 0) Then
-                            strRetorno.sComprovante = .cupom.ToString
+                            strRetorno.sComprovante = String.Join(vbCrLf, .cupom)
                         Else
                             strRetorno.sComprovante = ""
                         End If

@@ -14,6 +14,9 @@
 //                             authorisation number.
 //   POST autorizar_venda      the open sale's products: one of the program gets its discount (none
 //                             with sem_desconto, paid on credit), one outside it is refused.
+//   POST fechar_venda         closes the authorised sale of that customer (cpf), once: its receipt
+//                             lines (cupom) list the authorisation, customer and products.
+//   POST confirmar_venda      confirms a closed sale, once, with the document it went out on.
 // Any other method answers 404.
 using System;
 using System.Collections.Generic;
@@ -30,6 +33,8 @@ namespace ElloMaisStandIn
     {
         static JsonArray Clientes, Produtos;
         static readonly Dictionary<int, JsonNode> Vendas = new Dictionary<int, JsonNode>();
+        static readonly Dictionary<int, JsonArray> Autorizadas = new Dictionary<int, JsonArray>();
+        static readonly HashSet<int> Fechadas = new HashSet<int>(), Confirmadas = new HashSet<int>();
         static int ProximaVenda = 7001;
         static string Token;
         static readonly JsonSerializerOptions Json = new JsonSerializerOptions { Encoder = System.Text.Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping };
@@ -79,6 +84,8 @@ namespace ElloMaisStandIn
                     case "POST consultar_clientes": resposta = ConsultarClientes(corpo); return 200;
                     case "POST iniciar_venda": resposta = IniciarVenda(corpo); return 200;
                     case "POST autorizar_venda": resposta = AutorizarVenda(corpo); return 200;
+                    case "POST fechar_venda": resposta = FecharVenda(corpo); return 200;
+                    case "POST confirmar_venda": resposta = ConfirmarVenda(corpo); return 200;
                 }
             }
             resposta = new JsonObject { ["status"] = 404, ["msg"] = req.HttpMethod + " " + req.Url.AbsolutePath + " não existe." };
@@ -135,8 +142,29 @@ namespace ElloMaisStandIn
                     ["valor_desconto"] = desconto, ["preco_liquido"] = bruto - desconto
                 });
             }
+            Autorizadas[autorizacao] = produtos;
             return new JsonObject { ["status"] = 0, ["msg"] = "", ["nomecliente"] = Texto(cliente["nome"]), ["cpf"] = Texto(cliente["cpf"]),
-                                    ["cartao"] = Texto(cliente["numero_cartao"]), ["autorizacao"] = autorizacao.ToString(), ["produtos"] = produtos };
+                                    ["cartao"] = Texto(cliente["numero_cartao"]), ["autorizacao"] = autorizacao.ToString(), ["produtos"] = produtos.DeepClone() };
+        }
+
+        static JsonNode FecharVenda(JsonNode corpo)
+        {
+            int autorizacao = (int)corpo["autorizacao"];
+            if (!Autorizadas.TryGetValue(autorizacao, out JsonArray produtos) || Texto(Vendas[autorizacao]["cpf"]) != Texto(corpo["cpf"]))
+                return new JsonObject { ["status"] = 3, ["msg"] = "Venda " + autorizacao + " não autorizada." };
+            if (!Fechadas.Add(autorizacao)) return new JsonObject { ["status"] = 4, ["msg"] = "Venda " + autorizacao + " já fechada." };
+            var cupom = new JsonArray("ELLOMAIS", "AUTORIZACAO: " + autorizacao, "CLIENTE: " + Texto(Vendas[autorizacao]["nome"]));
+            foreach (JsonNode p in produtos.Where(x => (int)x["status"] == 0))
+                cupom.Add(Texto(p["ean"]) + " " + Texto(p["descricao"]) + " " + (int)p["quantidade"] + " x " + ((decimal)p["preco_liquido"]).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture));
+            return new JsonObject { ["status"] = 0, ["msg"] = "", ["nomecliente"] = Texto(Vendas[autorizacao]["nome"]), ["cupom"] = cupom };
+        }
+
+        static JsonNode ConfirmarVenda(JsonNode corpo)
+        {
+            int autorizacao = (int)corpo["autorizacao"];
+            if (!Fechadas.Contains(autorizacao)) return new JsonObject { ["status"] = 5, ["msg"] = "Venda " + autorizacao + " não fechada." };
+            if (!Confirmadas.Add(autorizacao)) return new JsonObject { ["status"] = 6, ["msg"] = "Venda " + autorizacao + " já confirmada." };
+            return new JsonObject { ["status"] = 0, ["msg"] = "" };
         }
     }
 }
