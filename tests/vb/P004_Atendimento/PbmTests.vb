@@ -99,6 +99,52 @@ Namespace P004
             Assert.Equal({20D, 2D, 8D}, {CDec(drItem("PER_DESC_3")), CDec(drItem("VLR_DESC_3")), CDec(drItem("VLR_LIQUIDO"))})
         End Sub
 
+        ''' <summary>
+        ''' The ElloMais authorisation abandoned at the counter (the name searched holds no customer): the
+        ''' operator is told, and the quote is saved at the full price with no program on it or its item.
+        ''' </summary>
+        <Fact>
+        Public Sub AutorizacaoPbmAbandonadaDeixaAVendaSemDesconto()
+            Dim sPrograma As String = Path.Combine(oLoja.Pasta, "ellomais.json")
+            Dim oServico As Process = ElloMais(sPrograma)
+            Dim lsMsg As New List(Of String)
+            Dim Responde As Action(Of Form) = Sub(f)
+                                                  lsMsg.Add(CType(f, PBM.FormMsg).rtMensagem.Text)
+                                                  f.DialogResult = DialogResult.OK
+                                              End Sub
+            Try
+                Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                     Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
+                                                                                  Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
+                     Na(Of Atendimento.FormPBM)(Sub(f)
+                                                    Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"
+                                                    Tecla(f, Keys.F12)
+                                                End Sub),
+                     Na(Of PBM.FormPSBuscarCliente)(Sub(f)
+                                                        Controle(Of TextBox)(f, "TextBoxBeneficiario").Text = "oliveira"
+                                                        Controle(Of Button)(f, "F12Button").PerformClick()
+                                                    End Sub),
+                     Na(Of PBM.FormMsg)(Responde),
+                     Na(Of PBM.FormPSBuscarCliente)(Sub(f) Controle(Of Button)(f, "F9Button").PerformClick()),
+                     Na(Of PBM.FormMsg)(Responde),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Controle(Of Control)(f, "PbmButton").Enabled, Sub(f) Tecla(f, Keys.F12)),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                     Aviso("Gerada com Sucesso!"),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+            Finally
+                FimElloMais(oServico, sPrograma)
+            End Try
+            Assert.Equal({"Nenhum Beneficiário Localizado !", "-2 - Abandonado Pelo Usuário"}, lsMsg)
+            Dim drOrcamento As DataRow = oLoja.Ler("SELECT * FROM TB_ORCAMENTOS WHERE VLR_ORCAMENTO > 0").Rows(0)
+            Assert.Equal({"", "", "10"}, {drOrcamento("COD_PBM").ToString.Trim, drOrcamento("NRO_AUTORIZACAO").ToString.Trim, CDec(drOrcamento("VLR_ORCAMENTO")).ToString("0.##")})
+            Dim drItem As DataRow = oLoja.Ler("SELECT * FROM TB_ITENS_ORCAMENTO WHERE COD_PRODUTO = '400'").Rows(0)
+            Assert.Equal({"", "0"}, {drItem("COD_ADMINISTRADOR").ToString.Trim, CDec(drItem("VLR_DESC_3")).ToString("0.##")})
+        End Sub
+
     End Class
 
 End Namespace
