@@ -9,7 +9,7 @@ Namespace P059
     ''' The point of sale's Operação screen (FormOperacao, as FormCaixa opens it for a user with the
     ''' Caixa module) and the screens its buttons reach, on a store in the SQL Server stand-in.
     ''' </summary>
-    Public Class OperacaoTests
+    Partial Public Class OperacaoTests
         Implements IClassFixture(Of P021Banco.StandIn), IDisposable
 
         Private ReadOnly oLoja As P042.Loja
