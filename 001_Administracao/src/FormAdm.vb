@@ -275,7 +275,7 @@ Public Class FormAdm
                     AdmListBox.SelectedIndex = 0
                     CarregaTerminais(String.Empty, _sTerminal)
                 Case Adm.WSConvenio.ToString.Trim.ToUpper
-                    For Each enumerador As PBM.clsWSConvenio.enumWSConvenio_ADM In [Enum].GetValues(GetType(PBM.clsWSConvenio.enumWSConvenio_ADM))
+                    For Each enumerador As PBM.clsWSConvenio.enumWSConvenio_ADM In [Enum].GetValues(GetType(PBM.clsWSConvenio.enumWSConvenio_ADM)).Cast(Of PBM.clsWSConvenio.enumWSConvenio_ADM).Distinct
                         AdmListBox.Items.Add(PBM.ClassPBM.GetEnumDescription(enumerador))
                     Next
                     AdmListBox.SelectedIndex = 0

@@ -1543,7 +1543,8 @@ Public Class ClassPBM
     ''' Returns the Description attribute of an enum member, or the member name when it has none.
     ''' </summary>
     Public Shared Function GetEnumDescription(value As [Enum]) As String
-        Dim fieldInfo = value.GetType().GetField(value.ToString())
+        ' Of a value with two names (WSConvenio's functions), the name that carries the Description.
+        Dim fieldInfo = value.GetType().GetFields().Where(Function(f) f.IsLiteral AndAlso f.GetValue(Nothing).Equals(value)).OrderByDescending(Function(f) f.IsDefined(GetType(DescriptionAttribute), False)).First()
         Dim attributes = DirectCast(fieldInfo.GetCustomAttributes(GetType(DescriptionAttribute), False), DescriptionAttribute())
         If attributes.Length > 0 Then
             Return attributes(0).Description

@@ -61,6 +61,27 @@ Namespace P001
             Assert.Equal("C:\SAT\Req", sEnvio)
         End Sub
 
+        ''' <summary>A pharmacy's WSConvenio lists each of its functions once, though the enum carries two spellings of each.</summary>
+        <Fact>
+        Public Sub WSConvenioListaCadaFuncaoUmaVez()
+            Terminal("0", "S")
+            oLoja.Executa("UPDATE TB_EMPRESAS SET COD_RAMO = 'M' WHERE COD_LOJA = '0001' DELETE FROM TB_PBM WHERE COD_PBM = 'B' " &
+                          "INSERT INTO TB_PBM (COD_PBM, DSC_PBM, STATUS_PBM, DTA_ULT_ALTERACAO) VALUES ('B', 'WSCONVENIO', 'A', GETDATE())")
+            drEmpresa = oLoja.Ler("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = '0001'").Rows(0)
+            Dim lsFuncoes As New List(Of String)
+            Try
+                Passos.Executar(Sub() Call New FormAdm().ShowDialog(),
+                                Passos.Em(Of FormAdm)(Sub(f)
+                                                          Passos.Controle(Of ComboBox)(f, "AdmComboBox").SelectedItem = "WSCONVENIO"
+                                                          lsFuncoes.AddRange(Passos.Controle(Of ListBox)(f, "AdmListBox").Items.Cast(Of String))
+                                                          f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))
+                                                      End Sub))
+            Finally
+                oLoja.Executa("DELETE FROM TB_PBM WHERE COD_PBM = 'B' UPDATE TB_EMPRESAS SET COD_RAMO = NULL WHERE COD_LOJA = '0001'")
+            End Try
+            Assert.Equal({"Cancelamento TOTAL", "Cancelamento PARCIAL", "Consultar Transação", "Transações Pendentes", "Pagamentos Realizados", "Grupos de Produtos"}, lsFuncoes)
+        End Sub
+
         <Fact>
         Public Sub SemTerminalCadastradoAAdministracaoAvisaEFecha()
             Passos.Executar(Sub() Call New FormAdm().ShowDialog(),
