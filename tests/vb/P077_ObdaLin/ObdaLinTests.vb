@@ -35,7 +35,9 @@ Namespace P077
             oLocal = oBanco.Conectar(P021Banco.StandIn.Loja)
             oWeb = oBanco.Conectar(Online)
             If Not TabelaExiste(oWeb) Then
-                ' The online database gets the program's structure as a first start builds it.
+                ' The online database gets the program's structure as a first start builds it, with no company row
+                ' read yet (TB_REDUCAO's script reads the state from one an earlier test may have left without it).
+                Auxiliares.Publicas.drEmpresa = Nothing
                 Dim oDados As New Util.Server With {.sIP = "127.0.0.1," & oBanco.Porta, .sPorta = CStr(oBanco.Porta), .sUser = "sa", .sPWD = "senha", .sBD = Online, .iTimer = 60}
                 Assert.True(Util.VerificaBanco(Nothing, oDados, Auxiliares.Auxiliar.TipoConexao.Local, True, "", "N", ""))
             End If
