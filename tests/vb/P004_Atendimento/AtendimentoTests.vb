@@ -106,6 +106,14 @@ Namespace P004
             Return Controle(Of Control)(f, "NroVendaTextBox").Text <> String.Empty AndAlso Controle(Of Control)(f, "DscVendedorLabel").Text <> String.Empty
         End Function
 
+        ''' <summary>Product 400 typed on TForm, its code and Enter, once condicao holds.</summary>
+        Private Shared Function Produto400(Of TForm As Form)(ByVal condicao As Func(Of Form, Boolean)) As Passo
+            Return Quando(Of TForm)(condicao, Sub(f)
+                                                  Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
+                                                  Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                              End Sub)
+        End Function
+
         ''' <summary>
         ''' The SAT integrator: waits for the terminal's request (intpos.001) and answers that the
         ''' receipt was issued; gives the request's lines.
@@ -141,10 +149,7 @@ Namespace P004
         Public Sub VendaNoBalcaoPagaEmDinheiroNoCheckOut()
             ' The counter: product 400 typed, F12 and Enter on the total discount save the quote.
             Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
-                 Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
-                                                                              Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
-                                                                              Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                          End Sub),
+                 Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
                  Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
                  Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
                  Aviso("Gerada com Sucesso!"),
@@ -200,10 +205,7 @@ Namespace P004
         ''' <summary>The checkout of product 400 typed at the till, up to its payment screen.</summary>
         Private Shared Function AtePagamento() As Passo()
             Return {Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
-                    Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f)
-                                                                             Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
-                                                                             Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                         End Sub),
+                    Produto400(Of Atendimento.FormCheckOut)(AddressOf Pronta),
                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
                     Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
                     Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter))}

@@ -23,10 +23,7 @@ Namespace P004
                                                       Controle(Of RadioButton)(f, "SimEntregaRadioButton").Checked = True
                                                       Tecla(f, Keys.F12)
                                                   End Sub),
-                 Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
-                                                                              Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
-                                                                              Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                          End Sub),
+                 Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
                  Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
                  Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
                  Na(Of Atendimento.FormEntrega)(Sub(f)

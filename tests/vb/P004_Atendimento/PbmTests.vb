@@ -49,10 +49,7 @@ Namespace P004
             Dim oSat As Task(Of String()) = Nothing
             Try
                 Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
-                     Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
-                                                                                  Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
-                                                                                  Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                              End Sub),
+                     Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
                      Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
                      Na(Of Atendimento.FormPBM)(Sub(f)
                                                     Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"
@@ -114,10 +111,7 @@ Namespace P004
                                               End Sub
             Try
                 Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
-                     Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
-                                                                                  Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
-                                                                                  Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                              End Sub),
+                     Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
                      Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
                      Na(Of Atendimento.FormPBM)(Sub(f)
                                                     Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"

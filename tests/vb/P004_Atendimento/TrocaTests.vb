@@ -25,10 +25,7 @@ Namespace P004
                                                 Tecla(f, Keys.F12)
                                             End Sub),
                  Aviso("Confirma Itens para Troca ?", "Yes"),
-                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f)
-                                                                                       Controle(Of TextBox)(f, "ProdutoTextBox").Text = "400"
-                                                                                       Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                                   End Sub),
+                 Produto400(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1),
                  Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 2, Sub(f) Tecla(f, Keys.F12)),
                  Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
                  Aviso("Gerada com Sucesso!"),
