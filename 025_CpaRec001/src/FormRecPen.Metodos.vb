@@ -265,8 +265,9 @@ Partial Public Class FormRecPen
                 If _drProduto Is Nothing Then Continue For
                 RecebidoTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(Valor(oDet, "prod/qCom"), iCasasQtd, True)
                 Enter_KeyDown(RecebidoTextBox, New KeyEventArgs(Keys.Enter))
-                Dim oLinha As DataGridViewRow = ProdutosDataGridView.CurrentRow
-                If oLinha Is Nothing Then Continue For
+                ' The item's own row: the one Enter_KeyDown has just added, last in the grid.
+                If ProdutosDataGridView.RowCount = 0 Then Continue For
+                Dim oLinha As DataGridViewRow = ProdutosDataGridView.Rows(ProdutosDataGridView.RowCount - 1)
                 oLinha.Cells("UNITARIO").Value = Valor(oDet, "prod/vUnCom")
                 oLinha.Cells("IPI").Value = Valor(oDet, "imposto/IPI/IPITrib/vIPI")
                 oLinha.Cells("SUBSTITUICAO").Value = Valor(oDet, "imposto/ICMS/vICMSST")

@@ -82,9 +82,10 @@ Namespace P025
                   Roteiro.Aviso("Cnpj/Cpf Inválido", "Yes"))
         End Sub
 
-        ''' <summary>The note, its item, the stock (10 + 4), the order finished and attended, the payable of its installment.</summary>
+        ''' <summary>The note, each item at its own price, the stock (10 + 4, 6 + 3), the order finished and attended, the payable of its installment.</summary>
         Private Shared Sub NotaGravada(ByVal p As Programa)
             Assert.Equal(14D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000251'").Rows(0)(0)))
+            Assert.Equal(9D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000252'").Rows(0)(0)))
             With p.Executar("SELECT NRO_NOTA, COD_RELACIONA, KEY_ELETRONICA FROM TB_NOTA WHERE COD_LOJA = '251'").Rows(0)
                 Assert.Equal("1234", .Item("NRO_NOTA").ToString.Trim)
                 Assert.Equal("F251", .Item("COD_RELACIONA").ToString.Trim)
@@ -95,6 +96,10 @@ Namespace P025
                 Assert.Equal(2.5D, CDec(.Item("VLR_ITEM")))
                 Assert.Equal("E", .Item("FLG_OPERACAO").ToString)
             End With
+            With p.Executar("SELECT QTD_PEDIDO, VLR_ITEM FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000252'").Rows(0)
+                Assert.Equal(3D, CDec(.Item("QTD_PEDIDO")))
+                Assert.Equal(4.5D, CDec(.Item("VLR_ITEM")))
+            End With
             Assert.Equal("F", p.Executar("SELECT STATUS_PEDIDO FROM TB_PEDIDO WHERE COD_LOJA = '251'").Rows(0)(0))
             ' The order held none of the product: the 4 received are over it, and nothing is left pending (never less than 0).
             With p.Executar("SELECT QTA_ATENDIDA, QTA_PENDENTE FROM TB_PEDIDO_PRODUTO WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000251'").Rows(0)
@@ -103,7 +108,7 @@ Namespace P025
             End With
             With p.Executar("SELECT NRO_TITULO_FINANCEIRO, VLR_TITULO, FLG_CTA, DTA_VENCIMENTO FROM TB_TITULO_FINANCEIRO WHERE COD_LOJA = '251' AND COD_RELACIONADO = 'F251'").Rows(0)
                 Assert.Equal("1234", .Item("NRO_TITULO_FINANCEIRO").ToString.Trim)
-                Assert.Equal(10D, CDec(.Item("VLR_TITULO")))
+                Assert.Equal(23.5D, CDec(.Item("VLR_TITULO")))
                 Assert.Equal("P", .Item("FLG_CTA").ToString)
                 Assert.Equal(New Date(2024, 4, 18), CDate(.Item("DTA_VENCIMENTO")).Date)
             End With
@@ -111,9 +116,10 @@ Namespace P025
 
         ''' <summary>
         ''' The supplier's note received against its order: the supplier, the order picked in FormPedido,
-        ''' the supplier's XML (one item, 4 units at 2,50 where the product cost 2,00, one installment)
-        ''' handed through 035's FormDown and read into the note, its item valued at the note's price,
-        ''' then F12: the note, its item, the order, the stock and the payable.
+        ''' the supplier's XML (two items, 4 units at 2,50 where the product cost 2,00 and 3 at 4,50 where
+        ''' it cost 4,00, one installment) handed through 035's FormDown and read into the note, each item
+        ''' valued on its own row at the note's price, then F12: the note, its items, the order, the stock
+        ''' and the payable.
         ''' </summary>
         <Fact>
         Public Sub NotaDoFornecedorRecebida()
@@ -121,14 +127,15 @@ Namespace P025
             IO.File.WriteAllText(sXml, "<nfeProc><NFe><infNFe Id=""NFe35240344555666000181550010000012341000012345""><ide><mod>55</mod><serie>1</serie><nNF>1234</nNF><dhEmi>2024-03-18T10:00:00-03:00</dhEmi></ide>" &
                 "<emit><CNPJ>44555666000181</CNPJ><xNome>DISTRIBUIDORA</xNome><IE>111222333</IE><enderEmit><UF>SP</UF></enderEmit></emit><dest><CNPJ>11222333000181</CNPJ><xNome>CENTRO</xNome></dest>" &
                 "<det nItem=""1""><prod><cProd>A1</cProd><cEAN>7890000000251</cEAN><CFOP>1102</CFOP><qCom>4.0000</qCom><vUnCom>2.50</vUnCom></prod><imposto><ICMS/></imposto></det>" &
-                "<total><ICMSTot><vProd>10.00</vProd><vDesc>0</vDesc><vST>0</vST><vIPI>0</vIPI><vFrete>0</vFrete><vOutro>0</vOutro></ICMSTot></total>" &
-                "<cobr><dup><nDup>001</nDup><dVenc>2024-04-18</dVenc><vDup>10.00</vDup></dup></cobr></infNFe></NFe></nfeProc>")
+                "<det nItem=""2""><prod><cProd>A2</cProd><cEAN>7890000000252</cEAN><CFOP>1102</CFOP><qCom>3.0000</qCom><vUnCom>4.50</vUnCom></prod><imposto><ICMS/></imposto></det>" &
+                "<total><ICMSTot><vProd>23.50</vProd><vDesc>0</vDesc><vST>0</vST><vIPI>0</vIPI><vFrete>0</vFrete><vOutro>0</vOutro></ICMSTot></total>" &
+                "<cobr><dup><nDup>001</nDup><dVenc>2024-04-18</dVenc><vDup>23.50</vDup></dup></cobr></infNFe></NFe></nfeProc>")
             Try
-                Abrir(Sub(p) p.Executar("DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = 'F251' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '7890000000251' DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7890000000251' DELETE FROM TB_PEDIDO WHERE COD_LOJA = '251' " &
+                Abrir(Sub(p) p.Executar("DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = 'F251' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PEDIDO WHERE COD_LOJA = '251' " &
                                         "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, CNPJCPF, INSCRICAO_ESTADUAL, UF, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('F251', 'DISTRIBUIDORA', 'DISTRIBUIDORA LTDA', '44555666000181', '111222333', 'SP', 'A', 'F') " &
-                                        "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES ('7890000000251', 'DIPIRONA 500MG', 'UN') " &
-                                        "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('251', '7890000000251', 2, 2, 5, 1, 10, 'A') " &
-                                        "INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, FLAG_RELACIONA, NRO_PEDIDO, STATUS_PEDIDO, DTA_EMISSAO, VLR_BRUTO, VLR_LIQUIDO) VALUES ('251', 'F251', 'F', '25001', 'G', '20240315', 10, 10)"),
+                                        "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES ('7890000000251', 'DIPIRONA 500MG', 'UN'), ('7890000000252', 'PARACETAMOL 750MG', 'UN') " &
+                                        "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('251', '7890000000251', 2, 2, 5, 1, 10, 'A'), ('251', '7890000000252', 4, 4, 7.25, 1, 6, 'A') " &
+                                        "INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, FLAG_RELACIONA, NRO_PEDIDO, STATUS_PEDIDO, DTA_EMISSAO, VLR_BRUTO, VLR_LIQUIDO) VALUES ('251', 'F251', 'F', '25001', 'G', '20240315', 23.5, 23.5)"),
                       AddressOf NotaGravada,
                       Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f)
                                                             Campo(f, "FabricanteTextBox").Text = "DISTRIB"
