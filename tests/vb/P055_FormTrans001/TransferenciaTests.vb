@@ -9,12 +9,16 @@ Namespace P055
     ''' <summary>
     ''' The transfer between stores as 060's formCompras opens it (New FormTrans001.Transferencia,
     ''' Inicializa): the two stores picked, the transfer selection (30 days of stock, 60 without sales),
-    ''' then the screen's suggestion from the store with too much stock to the store that lacks it.
+    ''' then the screen's suggestion from the store with too much stock to the store that lacks it. The
+    ''' stores hold what a store's register and sales give them: stock, minimum and the last sale (the
+    ''' selection takes a product only where its last sale is older than the days without sales), no
+    ''' demand.
     ''' </summary>
     Public Class TransferenciaTests
         Implements IClassFixture(Of StandIn)
 
-        Private Const Produto As String = "5500001"
+        Private Const Dipirona As String = "5500001"
+        Private Const Paracetamol As String = "5500002"
         Private ReadOnly oBanco As StandIn
 
         Public Sub New(ByVal oFixture As StandIn)
@@ -22,19 +26,21 @@ Namespace P055
         End Sub
 
         ''' <summary>
-        ''' Store 551 holds dEstoque551 units selling 0,2 a day (6 in 30 days: with 20, 14 too many); store
-        ''' 552 holds none and sells 1 a day (it lacks 30). Neither sold it in the last 60 days.
+        ''' Store 551 holds dEstoque551 units of each product, with minimums 10 (DIPIRONA) and 5
+        ''' (PARACETAMOL): with 30, 20 and 25 too many. Store 552 holds 5 and 0 against minimums 20 and 40:
+        ''' it lacks 15 and 40. Neither sold them in the last 60 days.
         ''' </summary>
         Private Sub Abrir(ByVal dEstoque551 As Decimal, ParamArray aPassos() As Roteiro.Passo)
             Using oProg As New Programa(oBanco, "551")
-                oProg.Executar("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = @PROD DELETE FROM TB_TRANSLOJA " &
+                oProg.Executar("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO IN (@DIP, @PAR) DELETE FROM TB_TRANSLOJA " &
                                "DELETE FROM TB_EMPRESAS WHERE COD_LOJA IN ('551', '552') " &
                                "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF, DTA_FATURAMENTO) VALUES ('551', 'CENTRO', 'M', 'SP', '20240320'), ('552', 'BAIRRO', 'F', 'SP', '20240320') " &
-                               "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD " &
-                               "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'TRANSF PRODUTO', 'UN') " &
-                               "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_DEMANDA_CALCULADA, QTA_DEMANDA_INFORMADA, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO, DTA_ULTIMA_VENDA) " &
-                               "VALUES ('551', @PROD, @EST, 0.2, 0, 1, 8, 8, 12, 'A', '20200101'), ('552', @PROD, 0, 1, 0, 1, 8, 8, 12, 'A', '20200101')",
-                               "@PROD", Produto, "@EST", dEstoque551)
+                               "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN (@DIP, @PAR) DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN (@DIP, @PAR) " &
+                               "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@DIP, 'TRANSF DIPIRONA', 'UN'), (@PAR, 'TRANSF PARACETAMOL', 'UN') " &
+                               "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_ESTOQUE_MINIMO, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO, DTA_ULTIMA_VENDA) " &
+                               "VALUES ('551', @DIP, @EST, 10, 1, 10, 10, 15, 'A', '20200101'), ('552', @DIP, 5, 20, 1, 10, 10, 15, 'A', '20200101'), " &
+                               "('551', @PAR, @EST, 5, 1, 4, 4, 7.25, 'A', '20200101'), ('552', @PAR, 0, 40, 1, 4, 4, 7.25, 'A', '20200101')",
+                               "@DIP", Dipirona, "@PAR", Paracetamol, "@EST", dEstoque551)
                 Roteiro.Durante(Function()
                                     Call New FormTrans001.Transferencia().Inicializa(Nothing)
                                     Return True
@@ -52,10 +58,10 @@ Namespace P055
                                            End Sub)
         End Function
 
-        ''' <summary>The transfer selection: the product by its description, 30 days of stock, 60 and 90 days without sales and purchases.</summary>
+        ''' <summary>The transfer selection: the products by their description, 30 days of stock, 60 and 90 days without sales and purchases.</summary>
         Private Shared Function Selecao() As Roteiro.Passo
             Return Roteiro.Na(Of FrmSel001)(Sub(f)
-                                                For Each aCampo In {({"DescricaodeTextBox", "TRANSF PRODUTO"}), ({"descricaoateTextBox", "TRANSF PRODUTO"}),
+                                                For Each aCampo In {({"DescricaodeTextBox", "TRANSF DIPIRONA"}), ({"descricaoateTextBox", "TRANSF PARACETAMOL"}),
                                                                     ({"DiaTextBox", "30"}), ({"DiasNVdaTextBox", "60"}), ({"DiasCpaTextBox", "90"})}
                                                     Roteiro.Controle(Of Control)(f, aCampo(0)).Text = aCampo(1)
                                                 Next
@@ -82,46 +88,47 @@ Namespace P055
 
         Private Function Ler(ByVal sSql As String) As DataTable
             Using oCn As New Programa(oBanco, "551")
-                Return oCn.Executar(sSql, "@PROD", Produto)
+                Return oCn.Executar(sSql, "@DIP", Dipirona, "@PAR", Paracetamol)
             End Using
         End Function
 
         ''' <summary>
-        ''' The store lacking more than the other has too much gets the whole excess (14), marked; the rest
-        ''' (0) goes to discard/promotion. F12 writes the order: its header from 552 to 551 and its item.
+        ''' Store 552 gets what it lacks of DIPIRONA (15 of the 20 too many; 5 go to discard/promotion) and
+        ''' the whole excess of PARACETAMOL (25, less than the 40 it lacks), marked. F12 writes the order:
+        ''' its header from 552 to 551 and its two items.
         ''' </summary>
         <Fact>
         Public Sub PedidoDeTransferenciaEntreDuasLojas()
             Dim aSugestao As String() = Nothing
-            Abrir(20D, Lojas(), Selecao(), AvisoDoMono(),
+            Abrir(30D, Lojas(), Selecao(), AvisoDoMono(),
                   Tela(Sub(f)
                            aSugestao = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("LOJAOR").Value, r.Cells("LOJADEST").Value, CDbl(r.Cells("QTD_PEDIDO").Value), r.Cells("Sel").Value)).ToArray
                            Roteiro.Tecla(f, Keys.F12)
                        End Sub),
                   Roteiro.Aviso("Confirma Geração de Pedido ?", "Yes"),
                   Roteiro.Aviso("Pedido de Transferência Gerado com Sucesso !"))
-            Assert.Equal({"552|551|14|True", "Descarte/Promoção|551|0|False"}, aSugestao)
+            Assert.Equal({"552|551|15|True", "Descarte/Promoção|551|5|False", "552|551|25|True", "Descarte/Promoção|551|0|False"}, aSugestao)
             Dim dtTrans As DataTable = Ler("SELECT NRO_TRANSLOJA, COD_LOJA_ORIGEM, COD_LOJA_DESTINO, FLAG_TRANSLOJA FROM TB_TRANSLOJA")
             Assert.Equal(1, dtTrans.Rows.Count)
             Assert.Equal("552|551|P", String.Join("|", dtTrans.Rows(0)("COD_LOJA_ORIGEM"), dtTrans.Rows(0)("COD_LOJA_DESTINO"), dtTrans.Rows(0)("FLAG_TRANSLOJA")))
-            Dim dtItem As DataTable = Ler("SELECT NRO_MOVIMENTACAO, COD_LOJA, QTD_PEDIDO, FLG_MOVIMENTACAO, FLG_OPERACAO, IDE_SEQFIS, VLR_COMPRA FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = @PROD")
-            Assert.Equal(1, dtItem.Rows.Count)
-            With dtItem.Rows(0)
-                Assert.Equal(dtTrans.Rows(0)("NRO_TRANSLOJA").ToString, .Item("NRO_MOVIMENTACAO").ToString)
-                Assert.Equal("552|T|P|1", String.Join("|", .Item("COD_LOJA"), .Item("FLG_MOVIMENTACAO"), .Item("FLG_OPERACAO"), .Item("IDE_SEQFIS")))
-                Assert.Equal(14D, CDec(.Item("QTD_PEDIDO")))
-                Assert.Equal(8D, CDec(.Item("VLR_COMPRA")))
-            End With
+            Dim dtItem As DataTable = Ler("SELECT NRO_MOVIMENTACAO, COD_LOJA, COD_PRODUTO, QTD_PEDIDO, FLG_MOVIMENTACAO, FLG_OPERACAO, IDE_SEQFIS, VLR_COMPRA FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO IN (@DIP, @PAR) ORDER BY IDE_SEQFIS")
+            Assert.Equal(2, dtItem.Rows.Count)
+            For Each oItem As DataRow In dtItem.Rows
+                Assert.Equal(dtTrans.Rows(0)("NRO_TRANSLOJA").ToString, oItem("NRO_MOVIMENTACAO").ToString)
+                Assert.Equal("552|T|P", String.Join("|", oItem("COD_LOJA"), oItem("FLG_MOVIMENTACAO"), oItem("FLG_OPERACAO")))
+            Next
+            Assert.Equal({Dipirona & "|1|15|10", Paracetamol & "|2|25|4"},
+                         dtItem.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r("COD_PRODUTO").ToString.Trim, r("IDE_SEQFIS"), CDbl(r("QTD_PEDIDO")), CDbl(r("VLR_COMPRA")))).ToArray)
         End Sub
 
         ''' <summary>
         ''' F7 with one store's report and the discard rows left out: EXC002, the excesses report, lists the
-        ''' product the store 551 sends to 552 under the selection's days.
+        ''' products the store 551 sends to 552 under the selection's days.
         ''' </summary>
         <Fact>
         Public Sub RelatorioDeExcessosDaLoja()
             Dim sRelatorio As String = Nothing
-            Abrir(20D, Lojas(), Selecao(), AvisoDoMono(),
+            Abrir(30D, Lojas(), Selecao(), AvisoDoMono(),
                   Tela(Sub(f) Roteiro.Tecla(f, Keys.F7)),
                   Roteiro.Aviso("Relatório de Remanejamento:", "&Loja"),
                   Roteiro.Aviso("Ignora Descarte/Promoção?", "Yes"),
@@ -137,23 +144,23 @@ Namespace P055
             Assert.StartsWith("551", aLinhas(0))
             Assert.Contains("EXC002 - Excessos", aLinhas(1))
             Assert.Contains("30 Dias / Não Vendidos a 60 Dias", aLinhas(1))
-            Dim aProduto As String() = aLinhas.Where(Function(l) l.Contains("TRANSF PRODUTO")).ToArray
-            Assert.Single(aProduto)
-            Assert.StartsWith("551  TRANSF PRODUTO", aProduto(0))
-            Assert.EndsWith("552", aProduto(0).TrimEnd)
+            Dim aProduto As String() = aLinhas.Where(Function(l) l.Contains("TRANSF ")).ToArray
+            Assert.Equal(2, aProduto.Length)
+            Assert.StartsWith("551  TRANSF DIPIRONA", aProduto(0))
+            Assert.StartsWith("551  TRANSF PARACETAMOL", aProduto(1))
+            Assert.All(aProduto, Sub(l) Assert.EndsWith("552", l.TrimEnd))
             Assert.Equal(0, Ler("SELECT NRO_TRANSLOJA FROM TB_TRANSLOJA").Rows.Count)
         End Sub
 
-        ''' <summary>No store with stock to spare: the screen says so and closes. With the suggestion unmarked, F12 writes nothing.</summary>
+        ''' <summary>No store with stock above its minimum: the screen says so and closes. With the suggestion unmarked (F6, all), F12 writes nothing.</summary>
         <Fact>
         Public Sub SemExcessoOuSemItemMarcadoNadaEGerado()
             Abrir(5D, Lojas(), Selecao(), Roteiro.Aviso("Não Há Dados Para Essa Seleção!"))
-            Abrir(20D, Lojas(), Selecao(), AvisoDoMono(),
+            Abrir(30D, Lojas(), Selecao(), AvisoDoMono(),
                   Tela(Sub(f)
                            Roteiro.Tecla(f, Keys.F8)
-                           Grade(f).CurrentCell = Grade(f).Rows(0).Cells("Sel")
-                           Roteiro.Tecla(Grade(f), Keys.F5)
-                           Assert.False(CBool(Grade(f).Rows(0).Cells("Sel").Value))
+                           Roteiro.Tecla(Grade(f), Keys.F6)
+                           Assert.DoesNotContain(True, Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) CBool(r.Cells("Sel").Value)))
                            Roteiro.Tecla(f, Keys.F12)
                        End Sub),
                   Roteiro.Aviso("Confirma Geração de Pedido ?", "Yes"),
