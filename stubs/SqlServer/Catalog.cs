@@ -126,6 +126,15 @@ CREATE TABLE IF NOT EXISTS __key(obj INTEGER, pos INTEGER, col TEXT COLLATE TSQL
              "SELECT name, id, NULL, 150, 'SQL_Latin1_General_CP1_CI_AS', 0, 'ONLINE', 'SIMPLE' FROM temp.__dbs"),
             ("sys.sysprocesses", "spid smallint, dbid smallint, loginame nchar(128)",
              "SELECT spid, (SELECT id FROM temp.__dbs WHERE name = db), login FROM temp.__procs"),
+            ("sys.database_files", "file_id int, type tinyint, type_desc nvarchar(60), data_space_id int, name sysname, physical_name nvarchar(260), state tinyint, state_desc nvarchar(60), size int, max_size int, growth int",
+             @"SELECT 1, 0, 'ROWS', 1, tsql_db(), tsql_dbfile(), 0, 'ONLINE', (SELECT page_count * page_size / 8192 FROM pragma_page_count, pragma_page_size), -1, 1
+               UNION ALL SELECT 2, 1, 'LOG', 0, tsql_db() || '_log', tsql_dbfile() || '-wal', 0, 'ONLINE', tsql_filesize(tsql_dbfile() || '-wal') / 8192, -1, 1"),
+            ("sys.sysfiles", "fileid smallint, groupid smallint, size int, maxsize int, growth int, status int, perf int, name sysname, filename nvarchar(260)",
+             @"SELECT file_id, data_space_id, size, max_size, growth, CASE type WHEN 1 THEN 66 ELSE 2 END, 0, name, physical_name FROM temp.""sys.database_files"""),
+            // Read through the function sys.dm_db_index_physical_stats(database, object, index, partition, mode).
+            ("sys.dm_db_index_physical_stats", "database_id smallint, object_id int, index_id int, partition_number int, index_type_desc nvarchar(60), avg_fragmentation_in_percent float, page_count bigint",
+             @"SELECT (SELECT id FROM temp.__dbs WHERE name = tsql_db()), o.parent, o.id, 1, 'NONCLUSTERED INDEX', 0.0, ifnull(p.pages, 0)
+               FROM __obj o LEFT JOIN temp.__pages p ON p.name = CASE o.type WHEN 'IX' THEN '__i_' || o.parent || '_' || o.name ELSE '__k_' || o.name END WHERE o.type IN ('PK','UQ','IX')"),
             ("sys.sysobjects", "name sysname, id int, xtype char(2), uid smallint, parent_obj int, crdate datetime, type char(2)",
              @"SELECT name, id, type, 1, ifnull(parent,0), created, type FROM __obj WHERE type <> 'IX'"),
             ("sys.syscolumns", "name sysname, id int, xtype tinyint, length smallint, colid smallint, prec smallint, scale int, isnullable int",
@@ -180,7 +189,7 @@ CREATE TABLE IF NOT EXISTS __key(obj INTEGER, pos INTEGER, col TEXT COLLATE TSQL
         public static void Prepare(SqliteConnection cn)
         {
             Exec(cn, "PRAGMA journal_mode=WAL; PRAGMA synchronous=NORMAL; PRAGMA busy_timeout=30000;" + Schema +
-                "CREATE TEMP TABLE __dbs(id INTEGER, name TEXT COLLATE TSQL); CREATE TEMP TABLE __procs(spid INTEGER, db TEXT COLLATE TSQL, login TEXT);");
+                "CREATE TEMP TABLE __dbs(id INTEGER, name TEXT COLLATE TSQL); CREATE TEMP TABLE __procs(spid INTEGER, db TEXT COLLATE TSQL, login TEXT); CREATE TEMP TABLE __pages(name TEXT, pages INTEGER);");
             foreach (var v in Views)
             {
                 var names = string.Join(", ", v.Cols.Split(',').Select(c => "\"" + c.Trim().Split(' ')[0] + "\""));

@@ -165,7 +165,7 @@ namespace SqlServerStandIn
         {
             if (TranCount > 0) { try { Exec("ROLLBACK"); } catch { } TranCount = 0; db.Version++; }
             foreach (var t in temps.Keys.ToList()) { try { Exec("DROP TABLE IF EXISTS temp." + Q(t)); } catch { } }
-            temps.Clear(); identityInsert.Clear(); noCount = false; dateFormat = "dmy";
+            temps.Clear(); identityInsert.Clear(); cursors.Clear(); noCount = false; dateFormat = "dmy";
             if (!DbName.Equals(LoginDb, StringComparison.OrdinalIgnoreCase)) Open(LoginDb);
         }
 
@@ -316,6 +316,10 @@ namespace SqlServerStandIn
                     System.Threading.Thread.Sleep(TimeSpan.Parse(Conv.ToText(Eval(wf.Parameter, out var wt), wt), CultureInfo.InvariantCulture));
                     break;
                 case RaiseErrorStatement re: RaiseError(re); break;
+                case DeclareCursorStatement dc: DeclareCursor(dc); break;
+                case CursorStatement cs: CursorStatement(cs); break;
+                case AlterIndexStatement ai: AlterIndex(ai); break;
+                case DbccStatement dbcc: Dbcc(dbcc); break;
                 case ThrowStatement th:
                     if (th.ErrorNumber == null) throw lastError ?? new TsqlException(10704, "To rethrow an error, a THROW statement must be used inside a CATCH block. Insert the THROW statement inside a CATCH block, or add error parameters to the THROW statement.");
                     throw new TsqlException((int)Conv.ToDecimal(Eval(th.ErrorNumber, out _)), Conv.ToText(Eval(th.Message, out var mt), mt), 16, (byte)Conv.ToDecimal(Eval(th.State, out _)));
@@ -366,7 +370,7 @@ namespace SqlServerStandIn
                 case "@@LANGID": val = dateFormat == "mdy" ? 0L : 7L; t = new SqlType("smallint"); break;
                 case "@@LANGUAGE": val = dateFormat == "mdy" ? "us_english" : "Português"; t = SqlType.SysName; break;
                 case "@@DATEFIRST": val = 7L; t = new SqlType("tinyint"); break;
-                case "@@FETCH_STATUS": val = -1L; break;
+                case "@@FETCH_STATUS": val = fetchStatus; break;
                 case "ERROR_MESSAGE": case "ERROR_NUMBER":
                     if (vars.TryGetValue(n, out var ev)) return new X(ParamName(n), ev.Type);
                     return new X("NULL", n == "ERROR_NUMBER" ? SqlType.Int : SqlType.NVarChar);
@@ -389,7 +393,7 @@ namespace SqlServerStandIn
             return Convert.ToInt64(QueryScalar(sql)) == 1;
         }
 
-        object Eval(ScalarExpression e, out SqlType t)
+        public object Eval(ScalarExpression e, out SqlType t)
         {
             var x = tx.Expr(e, new Scope(null));
             t = x.T;

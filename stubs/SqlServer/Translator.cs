@@ -226,6 +226,15 @@ namespace SqlServerStandIn
                         sc.Srcs.Add(new Src { Alias = alias, T = new TableInfo { Name = alias, Cols = names.Select((n, i) => new ColInfo(n, q.Cols[i].Type) { Sql = "(SELECT " + Q(n) + " FROM (" + inner + ") LIMIT 1)" }).ToList() } });
                         return ap.UnqualifiedJoinType == UnqualifiedJoinType.CrossApply ? left + " JOIN (SELECT 1) AS " + Q("__" + alias) + " ON EXISTS (" + q.Sql + ")" : left;
                     }
+                case SchemaObjectFunctionTableReference fr when fr.SchemaObject.BaseIdentifier.Value.Equals("dm_db_index_physical_stats", StringComparison.OrdinalIgnoreCase):
+                    {
+                        if (fr.Parameters.Count != 5) throw new TsqlException(216, "Parameters supplied for object 'sys.dm_db_index_physical_stats' which is not a function. If the parameters are intended as a table hint, a WITH keyword is required.");
+                        s.CountPages(s.Eval(fr.Parameters[0], out _));
+                        var ti = Catalog.View("sys", "dm_db_index_physical_stats");
+                        string alias = fr.Alias?.Value ?? "dm_db_index_physical_stats", obj = Expr(fr.Parameters[1], sc).S, idx = Expr(fr.Parameters[2], sc).S;
+                        sc.Srcs.Add(new Src { Alias = alias, T = ti });
+                        return "(SELECT * FROM " + ti.SqlName + " WHERE (" + obj + " IS NULL OR object_id = " + obj + ") AND (" + idx + " IS NULL OR " + idx + " = -1 OR index_id = " + idx + ")) AS " + Q(alias);
+                    }
                 case JoinParenthesisTableReference jp:
                     return "(" + From(jp.Join, sc) + ")";
                 case QueryDerivedTable dt:
