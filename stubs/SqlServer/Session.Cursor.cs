@@ -55,10 +55,10 @@ namespace SqlServerStandIn
                         if (f.FetchType != null && f.FetchType.Orientation != FetchOrientation.None && f.FetchType.Orientation != FetchOrientation.Next)
                             throw NotSupported("FETCH " + f.FetchType.Orientation.ToString().ToUpperInvariant());
                         if (f.IntoVariables.Count == 0) throw NotSupported("FETCH without INTO");
-                        if (c.Rows == null) throw new TsqlException(16917, "Cursor is not open.");
-                        if (f.IntoVariables.Count != c.Cols.Count) throw new TsqlException(16924, "Cursorfetch: The number of variables declared in the INTO list must match that of selected columns.");
                         foreach (var v in f.IntoVariables)
                             if (!vars.ContainsKey(v.Name)) throw new TsqlException(137, "Must declare the scalar variable \"" + v.Name + "\".");
+                        if (c.Rows == null) throw new TsqlException(16917, "Cursor is not open.");
+                        if (f.IntoVariables.Count != c.Cols.Count) throw new TsqlException(16924, "Cursorfetch: The number of variables declared in the INTO list must match that of selected columns.");
                         if (c.Next >= c.Rows.Count) { fetchStatus = -1; break; }
                         var row = c.Rows[c.Next++];
                         for (int i = 0; i < row.Length; i++)

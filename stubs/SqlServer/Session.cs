@@ -562,6 +562,7 @@ namespace SqlServerStandIn
                 return null;
             }
             var view = Catalog.View(schema, name);
+            if (view?.Name == "sys.dm_db_index_physical_stats") throw new TsqlException(216, "Parameters were not supplied for the function 'sys.dm_db_index_physical_stats'.");
             if (view != null) return view;
             if (dbn != null && !dbn.Equals(DbName, StringComparison.OrdinalIgnoreCase))
                 throw new TsqlException(40515, "Reference to database and/or server name in '" + dbn + "." + (schema ?? "") + "." + name + "' is not supported in this version of SQL Server.");

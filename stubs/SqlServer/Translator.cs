@@ -228,7 +228,8 @@ namespace SqlServerStandIn
                     }
                 case SchemaObjectFunctionTableReference fr when fr.SchemaObject.BaseIdentifier.Value.Equals("dm_db_index_physical_stats", StringComparison.OrdinalIgnoreCase):
                     {
-                        if (fr.Parameters.Count != 5) throw new TsqlException(216, "Parameters supplied for object 'sys.dm_db_index_physical_stats' which is not a function. If the parameters are intended as a table hint, a WITH keyword is required.");
+                        if (fr.Parameters.Count < 5) throw new TsqlException(216, "Parameters were not supplied for the function 'sys.dm_db_index_physical_stats'.");
+                        if (fr.Parameters.Count > 5) throw new TsqlException(8144, "Procedure or function dm_db_index_physical_stats has too many arguments specified.");
                         s.CountPages(s.Eval(fr.Parameters[0], out _));
                         var ti = Catalog.View("sys", "dm_db_index_physical_stats");
                         string alias = fr.Alias?.Value ?? "dm_db_index_physical_stats", obj = Expr(fr.Parameters[1], sc).S, idx = Expr(fr.Parameters[2], sc).S;
