@@ -324,7 +324,7 @@ END
                                                 "			 COD_TIPO_OCORRENCIA VARCHAR(2) NOT NULL," & vbNewLine &
                                                 "			 COD_RELACIONADO VARCHAR(14) NULL," & vbNewLine &
                                                 "			 DTA_ULT_ALTERACAO DATETIME NULL, " & vbNewLine &
-                                                "         COD_USUARIO VARCHAR(5) NULL ) " & vbNewLine &
+                                                "         COD_USUARIO VARCHAR(10) NULL ) " & vbNewLine &
                                        " " & vbNewLine &
                                        "END " & vbNewLine &
                                        "ELSE " & vbNewLine &
@@ -399,7 +399,7 @@ END
                                        "						  NAME = 'COD_USUARIO') " & vbNewLine &
                                        "		BEGIN   " & vbNewLine &
                                        "			ALTER TABLE  TB_OCORRENCIA" & vbNewLine &
-                                       "				ADD  COD_USUARIO VARCHAR(5) NULL " & vbNewLine &
+                                       "				ADD  COD_USUARIO VARCHAR(10) NULL " & vbNewLine &
                                        " " & vbNewLine &
                                        "		END   " & vbNewLine &
                                        " " & vbNewLine &
@@ -414,6 +414,8 @@ END
             strSql += "      ALTER TABLE TB_OCORRENCIA " & vbNewLine
             strSql += "	      ADD CONSTRAINT TB_OCORRENCIA_PK PRIMARY KEY (COD_OCORRENCIA)  " & vbNewLine
             strSql += " END " & vbNewLine
+            ' The background programs record their occurrences as user "OBDALIN" or "VALNEVIK".
+            strSql += AlterColumnName.AlterarTamanhoColuna("TB_OCORRENCIA", New List(Of AlterColumnName) From {New AlterColumnName("cod_usuario", "varchar(10)", "", "", 5, 0)})
 
             Return strSql
         Catch ex As Exception

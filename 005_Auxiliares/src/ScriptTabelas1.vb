@@ -329,9 +329,11 @@ Partial Public Class Script
                 ListScript.Add(New CreateTableDefault("dta_" & sGrupo.ToLower, "datetime"))
             Next
             ListScript.Add(New CreateTableDefault("flg_nfe", "varchar(1)"))
-            ListScript.Add(New CreateTableDefault("inf_versao", "varchar(20)"))
+            ' The version text 077 writes ("VERSÃO 2.0 01/04/2024") is longer than the 20 first given.
+            ListScript.Add(New CreateTableDefault("inf_versao", "varchar(30)"))
 
-            Return CreateTableDefault.StringCreate("TB_DOWN", "COD_LOJA", ListScript)
+            Return CreateTableDefault.StringCreate("TB_DOWN", "COD_LOJA", ListScript) &
+                   AlterColumnName.AlterarTamanhoColuna("TB_DOWN", New List(Of AlterColumnName) From {New AlterColumnName("inf_versao", "varchar(30)", "", "", 20, 0)})
         Catch ex As Exception
             Return String.Empty
         End Try
