@@ -327,8 +327,9 @@ namespace clseCommerce
         /// <summary>An active platform of the store and its settings.</summary>
         public class eCommerceAtivos
         {
-            public string Codigo;
-            public string Descricao;
+            // Properties: the settings screen's list binds to them (ValueMember, DisplayMember).
+            public string Codigo { get; set; }
+            public string Descricao { get; set; }
             public string Status;
             public string URL = "";
             public string URLToken = "";
@@ -364,6 +365,12 @@ namespace clseCommerce
                 Codigo = sCodigo;
                 Descricao = sDescricao;
                 Status = sStatus;
+            }
+
+            /// <summary>The platform's name, as the settings screen's list shows it before its DisplayMember is set.</summary>
+            public override string ToString()
+            {
+                return Descricao;
             }
 
             /// <summary>The post office contract the platform's labels are requested with.</summary>
