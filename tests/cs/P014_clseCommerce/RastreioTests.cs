@@ -16,7 +16,7 @@ namespace Tests.P014
         }
 
         // Job: a paid, sold order of the platform is listed; F5 opens its tracking data (FormDadosRastreio), F9 leaves
-        // it without sending.
+        // it without sending, and F9 closes the list.
         [Fact]
         public void FuncaoAdministrativa_ListaOPedidoEAbreSeuRastreio()
         {
@@ -27,7 +27,7 @@ namespace Tests.P014
                     "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, NRO_ORCAMENTO, DTA_ORCAMENTO) VALUES (@ORC, GETDATE(), '0001', 'A', @ORC, @DIA)",
                     "@ORC", sOrcamento, "@DIA", DateTime.Today, "@CANAL", Publicas.EnumDescription(Publicas.enumeCommerce.NAPP));
             string sLista = null, sDespacho = null;
-            int iPasso = 0, iTiques = 0;
+            int iPasso = 0, iTiques = 0, iEspera = 0;
             // Each key goes in after the tick has returned, so the dialog it opens runs its own loop and the timer goes on.
             using (var oTimer = new Timer { Interval = 200 })
             {
@@ -53,11 +53,11 @@ namespace Tests.P014
                         sDespacho = oTopo.Controls.Find("MaskedTextBoxDataHoraDespacho", true)[0].Text;
                         oTopo.BeginInvoke(new Action(() => Teclado.Tecla(oTopo, "F9")));
                     }
-                    else if (iPasso == 2 && oTopo is FormRastreioEntrega)
+                    else if (iPasso == 2 && oTopo is FormRastreioEntrega && ++iEspera > 5)
                     {
+                        // The list, back on top once the data's screen has closed, is left with F9.
                         iPasso = 3;
-                        // The list then ends as a dialog ends from its title bar: its F9 and Sair button, pressed at this point, left it open.
-                        oTopo.DialogResult = DialogResult.Cancel;
+                        oTopo.BeginInvoke(new Action(() => Teclado.Tecla(oTopo, "F9")));
                     }
                 };
                 oTimer.Start();
