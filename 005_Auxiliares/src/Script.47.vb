@@ -324,7 +324,7 @@ END
                                                 "			 COD_TIPO_OCORRENCIA VARCHAR(2) NOT NULL," & vbNewLine &
                                                 "			 COD_RELACIONADO VARCHAR(14) NULL," & vbNewLine &
                                                 "			 DTA_ULT_ALTERACAO DATETIME NULL, " & vbNewLine &
-                                                "         COD_USUARIO VARCHAR(10) NULL ) " & vbNewLine &
+                                                "         COD_USUARIO VARCHAR(5) NULL ) " & vbNewLine &
                                        " " & vbNewLine &
                                        "END " & vbNewLine &
                                        "ELSE " & vbNewLine &
@@ -399,7 +399,7 @@ END
                                        "						  NAME = 'COD_USUARIO') " & vbNewLine &
                                        "		BEGIN   " & vbNewLine &
                                        "			ALTER TABLE  TB_OCORRENCIA" & vbNewLine &
-                                       "				ADD  COD_USUARIO VARCHAR(10) NULL " & vbNewLine &
+                                       "				ADD  COD_USUARIO VARCHAR(5) NULL " & vbNewLine &
                                        " " & vbNewLine &
                                        "		END   " & vbNewLine &
                                        " " & vbNewLine &
