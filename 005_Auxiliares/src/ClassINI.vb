@@ -2,7 +2,8 @@ Imports System.IO
 
 ''' <summary>
 ''' Reads and writes the settings files (Dados.cfg, online.ini): [Section] lines followed by
-''' Key=Value lines. Sections and keys are matched without regard to case.
+''' Key=Value lines. Sections and keys are matched without regard to case, and so is the file's name,
+''' as the Windows profile functions find it: the code names one file in several cases.
 ''' </summary>
 Public Class ClassINI
 
@@ -17,6 +18,7 @@ Public Class ClassINI
         Dim iFim As Integer
         Dim sLinha As String
 
+        sArquivo = Existente(sArquivo)
         If File.Exists(sArquivo) Then lLinhas.AddRange(File.ReadAllLines(sArquivo))
 
         For i As Integer = 0 To lLinhas.Count - 1
@@ -67,6 +69,7 @@ Public Class ClassINI
             ' No key reads the names of the section's keys, each ended by a null character.
             Dim sLista As String = String.Empty
             Dim bSecao As Boolean = False
+            FileName = Existente(FileName)
             If File.Exists(FileName) Then
                 For Each sLinha As String In File.ReadAllLines(FileName)
                     sLinha = sLinha.Trim
@@ -93,6 +96,7 @@ Public Class ClassINI
 
     ''' <summary>Takes the key out of its section; the rest of the file stays as it was.</summary>
     Public Sub DelChave(ByVal sSecao As String, ByVal sChave As String, ByVal sArquivo As String)
+        sArquivo = Existente(sArquivo)
         If Not File.Exists(sArquivo) Then Return
         Dim lLinhas As New List(Of String)(File.ReadAllLines(sArquivo))
         Dim bSecao As Boolean = False
@@ -112,6 +116,7 @@ Public Class ClassINI
 
     ''' <summary>Takes the section out with all its keys; the rest of the file stays as it was.</summary>
     Public Sub DelSecao(ByVal sSecao As String, ByVal sArquivo As String)
+        sArquivo = Existente(sArquivo)
         If Not File.Exists(sArquivo) Then Return
         Dim lLinhas As New List(Of String)
         Dim bSecao As Boolean = False
@@ -133,6 +138,7 @@ Public Class ClassINI
         Dim bAchou As Boolean = False
         Dim sLinha As String
         If bLimpar Then aLinhas.Clear()
+        sArquivo = Existente(sArquivo)
         If Not File.Exists(sArquivo) Then Return False
         For Each sOriginal As String In File.ReadAllLines(sArquivo)
             sLinha = sOriginal.Trim
@@ -145,6 +151,14 @@ Public Class ClassINI
             End If
         Next
         Return bAchou
+    End Function
+
+    ''' <summary>sArquivo, or where it doesn't stand, the file of its folder whose name differs from it only in case.</summary>
+    Private Shared Function Existente(ByVal sArquivo As String) As String
+        If String.IsNullOrEmpty(sArquivo) OrElse File.Exists(sArquivo) Then Return sArquivo
+        Dim sPasta As String = Path.GetDirectoryName(Path.GetFullPath(sArquivo))
+        If Not Directory.Exists(sPasta) Then Return sArquivo
+        Return If(Directory.GetFiles(sPasta).FirstOrDefault(Function(s) String.Equals(Path.GetFileName(s), Path.GetFileName(sArquivo), StringComparison.OrdinalIgnoreCase)), sArquivo)
     End Function
 
     ''' <summary>DelSecao under the name the layout screens call.</summary>

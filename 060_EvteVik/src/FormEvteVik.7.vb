@@ -20,9 +20,9 @@ Partial Public Class FormEvteVik
         Dim oComando As New GenericCommand
         Dim oOnline As New FormOnline
         Try
-            ' KeyValue holds only the key code, so each Case matches whatever modifiers are held.
+            ' KeyCode holds only the key code, so each Case matches whatever modifiers are held.
             ' Modifiers are checked separately through Control.ModifierKeys.
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case Keys.A
                     ' Nothing converts to Keys.None here, so this guard skips the inner check only
                     ' when no modifier is held.
