@@ -14,19 +14,15 @@ Namespace P060
         End Sub
 
         ''' <summary>
-        ''' The licence check on a new database: the licence server can't be reached (the network
-        ''' check Mono lacks reports its error), so every module is refused, while Manutenção, where the
-        ''' settings are, still opens.
+        ''' The licence check on a new database: the licence server holds no contract for the store, so
+        ''' every module is refused, while Manutenção, where the settings are, still opens.
         ''' </summary>
         <Fact>
         Public Sub LicencaRecusadaBloqueiaOsModulosMenosAManutencao()
-            Abrir(Function(oTopo)
-                      If oTopo.Text = "Erro IsConnectedToInternet" Then oTopo.Controls.OfType(Of Button).First.PerformClick()
-                      Return Menu(Sub(oMenu)
-                                      Assert.True(Campo(Of Boolean)(oMenu, "_bBloqueado"))
-                                      Assert.Equal("Contrato: 0001", Passos.Controle(Of Label)(oMenu, "ContratoLabel").Text)
-                                  End Sub)(oTopo)
-                  End Function,
+            Abrir(Menu(Sub(oMenu)
+                           Assert.True(Campo(Of Boolean)(oMenu, "_bBloqueado"))
+                           Assert.Equal("Contrato: 0001", Passos.Controle(Of Label)(oMenu, "ContratoLabel").Text)
+                       End Sub),
                   Botao("ProdutoButton"),
                   Passos.Responde("Sistema Com Acesso Bloqueado!", "OK"),
                   Botao("ConfiguracaoButton"),
@@ -45,15 +41,12 @@ Namespace P060
             oLinha.SetValue(oAplicacao, New ReadOnlyCollection(Of String)({sArgumento}))
             Try
                 Dim iTopoProduto As Integer
-                Abrir(Function(oTopo)
-                          If oTopo.Text = "Erro IsConnectedToInternet" Then oTopo.Controls.OfType(Of Button).First.PerformClick()
-                          Return Menu(Sub(oMenu)
-                                          Assert.False(Passos.Controle(Of Button)(oMenu, sEscondido).Visible)
-                                          Assert.True(Passos.Controle(Of Button)(oMenu, sVisivel).Visible)
-                                          iTopoProduto = Passos.Controle(Of Button)(oMenu, "ProdutoButton").Top
-                                          If sArgumento = "c" Then Assert.Equal("Sistema Welsarel - Caixa", oMenu.Text)
-                                      End Sub)(oTopo)
-                      End Function,
+                Abrir(Menu(Sub(oMenu)
+                               Assert.False(Passos.Controle(Of Button)(oMenu, sEscondido).Visible)
+                               Assert.True(Passos.Controle(Of Button)(oMenu, sVisivel).Visible)
+                               iTopoProduto = Passos.Controle(Of Button)(oMenu, "ProdutoButton").Top
+                               If sArgumento = "c" Then Assert.Equal("Sistema Welsarel - Caixa", oMenu.Text)
+                           End Sub),
                       Sair())
                 Dim iTopoDesenho As Integer
                 Using oDesenho As New EvteVik.FormEvteVik

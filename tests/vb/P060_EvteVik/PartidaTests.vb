@@ -22,20 +22,7 @@ Namespace P060
             Abrir(Botao("ProdutoButton"),
                   Passos.Responde("Não Existem Dados Para o Banco Configurado !", "OK"),
                   Passos.Em(Of EvteVik.FormContratoWeb)(Sub(oContrato) Passos.Tecla(oContrato, Keys.F9)),
-                  Passos.Em(Of OnDados.FormOnline)(
-                      Sub(oOnline)
-                          For Each sSufixo As String In {"", "off"}
-                              Passos.Controle(Of TextBox)(oOnline, "Ip" & sSufixo & "TextBox").Text = "127.0.0.1," & oBanco.Porta
-                              Passos.Controle(Of TextBox)(oOnline, "Porta" & sSufixo & "TextBox").Text = CStr(oBanco.Porta)
-                              Passos.Controle(Of TextBox)(oOnline, "Banco" & sSufixo & "TextBox").Text = P021Banco.StandIn.Loja
-                              Passos.Controle(Of TextBox)(oOnline, "Usuario" & sSufixo & "TextBox").Text = "sa"
-                              Passos.Controle(Of TextBox)(oOnline, "Senha" & sSufixo & "TextBox").Text = "senha"
-                          Next
-                          Passos.Controle(Of TextBox)(oOnline, "TimeTextBox").Text = "30"
-                          Passos.Controle(Of TextBox)(oOnline, "TimeConexaoTextBox").Text = "30"
-                          Passos.Controle(Of TextBox)(oOnline, "ContratoTextBox").Text = "0001"
-                          Passos.Clica(oOnline, "F12Button")
-                      End Sub),
+                  Online("0001"),
                   Fecha(Of EvteVik.FormProduto)(),
                   Sair())
             Dim sLido As String = Nothing

@@ -11,7 +11,8 @@ Namespace P060
     ''' <summary>
     ''' The program as a user meets it: the back-office menu FormEvteVik opened from a working folder of
     ''' its own, against the SQL Server stand-in, where the store 0001 and a master user T60 exist.
-    ''' With bConfigurado the folder holds Dados.cfg pointing at the stand-in, as after a first start.
+    ''' With bConfigurado the folder holds Dados.cfg pointing at the stand-in, as after a first start; with
+    ''' bVazio the database is empty and the folder holds only what the README's start writes there.
     ''' </summary>
     Public MustInherit Class Programa
         Implements IClassFixture(Of P021Banco.StandIn), IDisposable
@@ -24,7 +25,7 @@ Namespace P060
         Private ReadOnly oSql As New ADOSeven.GenericSql
         Private ReadOnly oCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
-        Protected Sub New(ByVal oFixture As P021Banco.StandIn, ByVal bConfigurado As Boolean)
+        Protected Sub New(ByVal oFixture As P021Banco.StandIn, ByVal bConfigurado As Boolean, Optional ByVal bVazio As Boolean = False)
             oBanco = oFixture
             ' The program runs with Brazilian number formats (README: LANG=pt_BR.UTF-8).
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
@@ -33,12 +34,21 @@ Namespace P060
             ' The user logged in a moment ago: the modules' logins check the session without the
             ' login screen while it lasts (the settings' DURACAO TELA LOGIN, in minutes).
             Util.oUsuarioLogado = New UsuarioLogado With {.Codigo = Usuario, .Nome = "TESTE", .Senha = Senha, .DataLogIn = Date.Now}
-            Assert.True(oBanco.Estruturar())
+            If Not bVazio Then Assert.True(oBanco.Estruturar())
+            ' The runner loads the assemblies from a shadow copy, where Mono looks for the wininet stand-in.
+            Dim sCopia As String = Path.Combine(Path.GetDirectoryName(GetType(ADOSeven).Assembly.Location), "libwininet.so")
+            If Not File.Exists(sCopia) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "libwininet.so"), sCopia)
+            ' The licence server that ONLINE.INI [CONTRATO] IP names below: its CADCLI holds no contract, so it refuses every store.
+            Using oCn = oBanco.Conectar("ralraro")
+                Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand("IF OBJECT_ID('CADCLI') IS NULL CREATE TABLE CADCLI (CONTRATO VARCHAR(10), DS_FANTA VARCHAR(60), " &
+                    "RZ_SOCIAL VARCHAR(60), STATUS VARCHAR(1), CGC VARCHAR(18), INSCRI VARCHAR(20), ESTADO VARCHAR(2), MODELO VARCHAR(10), LIBERADO VARCHAR(1), PRI_VEZ VARCHAR(1))", oCn), False, False, True, False))
+            End Using
             sPasta = Path.Combine(Path.GetTempPath(), "evtevik_" & Guid.NewGuid.ToString("N"))
             Directory.CreateDirectory(sPasta)
             Environment.CurrentDirectory = sPasta
-            objINI.VarIni("PING", "Verifica", "N", Arquivo("online.ini"), "W")
             objINI.VarIni("CONTRATO", "IP", "127.0.0.1," & oBanco.Porta, Arquivo("online.ini"), "W")
+            If bVazio Then Return
+            objINI.VarIni("PING", "Verifica", "N", Arquivo("online.ini"), "W")
             If bConfigurado Then
                 For Each sSecao As String In {"IXROVEL", "Online"}
                     For Each aChave As String() In {({"IP", "127.0.0.1," & oBanco.Porta}), ({"Porta", CStr(oBanco.Porta)}), ({"User", "sa"}), ({"Senha", "senha"}), ({"Banco", P021Banco.StandIn.Loja})}
@@ -103,6 +113,32 @@ Namespace P060
             Return Function(oTopo) TypeOf oTopo Is EvteVik.FormEvteVik AndAlso Passos.Controle(Of Button)(oTopo, "SairButton").Enabled AndAlso Passos.Em(acao)(oTopo)
         End Function
 
+        ''' <summary>
+        ''' Keys pressed on the menu through the display, in xdotool's names ("alt+e"), once the step has
+        ''' returned, so that the screen they open goes to the next steps.
+        ''' </summary>
+        Protected Shared Function Teclas(ByVal sTeclas As String) As Func(Of Form, Boolean)
+            Return Menu(Sub(oMenu) oMenu.BeginInvoke(New Action(Sub() Teclado.Tecla(oMenu, sTeclas))))
+        End Function
+
+        ''' <summary>038's FormOnline given the stand-in on both tabs, and sContrato as the store, then saved with F12.</summary>
+        Protected Function Online(ByVal sContrato As String) As Func(Of Form, Boolean)
+            Return Passos.Em(Of OnDados.FormOnline)(
+                Sub(oOnline)
+                    For Each sSufixo As String In {"", "off"}
+                        Passos.Controle(Of TextBox)(oOnline, "Ip" & sSufixo & "TextBox").Text = "127.0.0.1," & oBanco.Porta
+                        Passos.Controle(Of TextBox)(oOnline, "Porta" & sSufixo & "TextBox").Text = CStr(oBanco.Porta)
+                        Passos.Controle(Of TextBox)(oOnline, "Banco" & sSufixo & "TextBox").Text = P021Banco.StandIn.Loja
+                        Passos.Controle(Of TextBox)(oOnline, "Usuario" & sSufixo & "TextBox").Text = "sa"
+                        Passos.Controle(Of TextBox)(oOnline, "Senha" & sSufixo & "TextBox").Text = "senha"
+                    Next
+                    Passos.Controle(Of TextBox)(oOnline, "TimeTextBox").Text = "30"
+                    Passos.Controle(Of TextBox)(oOnline, "TimeConexaoTextBox").Text = "30"
+                    Passos.Controle(Of TextBox)(oOnline, "ContratoTextBox").Text = sContrato
+                    Passos.Clica(oOnline, "F12Button")
+                End Sub)
+        End Function
+
         ''' <summary>The menu's button clicked, as the user does.</summary>
         Protected Shared Function Botao(ByVal sBotao As String) As Func(Of Form, Boolean)
             Return Menu(Sub(oMenu) Passos.Clica(oMenu, sBotao))
@@ -131,10 +167,7 @@ Namespace P060
 
         ''' <summary>The menu with its licence found in force: the tests of the modules begin behind the check.</summary>
         Protected Shared Function Liberado() As Func(Of Form, Boolean)
-            Return Function(oTopo)
-                       If oTopo.Text = "Erro IsConnectedToInternet" Then oTopo.Controls.OfType(Of Button).First.PerformClick()
-                       Return Menu(Sub(oMenu) GetType(EvteVik.FormEvteVik).GetField("_bBloqueado", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oMenu, False))(oTopo)
-                   End Function
+            Return Menu(Sub(oMenu) GetType(EvteVik.FormEvteVik).GetField("_bBloqueado", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oMenu, False))
         End Function
 
         ''' <summary>The menu's sMenu opens the sub-menu T, whose sBotao is clicked; the screens follow, each closed as the user does, then the sub-menu and the menu.</summary>
@@ -159,6 +192,15 @@ Namespace P060
         ''' <summary>The menu closed through its Sair button.</summary>
         Protected Shared Function Sair() As Func(Of Form, Boolean)
             Return Botao("SairButton")
+        End Function
+
+        ''' <summary>
+        ''' The menu closed through its Sair button whatever is above it: after a screen opened from keys pressed on
+        ''' the display has closed, Mono still shows here a form that the keys' handler closed (not so when the same
+        ''' keys are pressed by hand).
+        ''' </summary>
+        Protected Shared Function SairSob() As Func(Of Form, Boolean)
+            Return Passos.Em(Of Form)(Sub(f) Passos.Clica(Application.OpenForms.OfType(Of EvteVik.FormEvteVik).First(), "SairButton"))
         End Function
 
         ''' <summary>A private field of the menu (the start's state), read as the program holds it.</summary>

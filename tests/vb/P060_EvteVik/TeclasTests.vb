@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports Conexao
 Imports Tests.P043
 Imports Xunit
 
@@ -14,8 +15,7 @@ Namespace P060
 
         ''' <summary>
         ''' The key pressed on the menu with its modifiers held, as the menu reads them: the key from
-        ''' KeyValue (on Windows the key code alone; Mono's KeyValue would carry the modifiers too) and
-        ''' the modifiers from Control.ModifierKeys, which Mono takes from its X11 keyboard's state, so
+        ''' KeyCode and the modifiers from Control.ModifierKeys, which Mono takes from its X11 keyboard's state, so
         ''' they are held there until the menu has read them (a user lets go of Ctrl after the key).
         ''' </summary>
         Private Shared Function Atalho(ByVal eTecla As Keys) As Func(Of Form, Boolean)
@@ -53,9 +53,8 @@ Namespace P060
         End Sub
 
         ''' <summary>
-        ''' Ctrl+A opens the files' screen, Ctrl+Alt+M the connection settings (038), Alt+E, for the user
-        ''' logged in a moment ago, the deliveries (028), and Alt+F, where the store's state has the
-        ''' PAF-ECF, its fiscal menu (068), which finds no fiscal terminal here and closes.
+        ''' Ctrl+A opens the files' screen, Ctrl+Alt+M the connection settings (038), and Alt+F, where the
+        ''' store's state has the PAF-ECF, its fiscal menu (068), which finds no fiscal terminal here and closes.
         ''' </summary>
         <Fact>
         Public Sub TeclasAbremAsTelas()
@@ -65,7 +64,6 @@ Namespace P060
                 Abrir(Liberado(),
                       Atalho(Keys.Control Or Keys.A), Fecha(Of EvteVik.FormArquivo)(),
                       Atalho(Keys.Control Or Keys.Alt Or Keys.M), Pronta(Of OnDados.FormOnline)(Sub(f) Passos.Clica(f, "F9Button")),
-                      Atalho(Keys.Alt Or Keys.E), Fecha(Of Entregas.FormEntregas)(),
                       Atalho(Keys.Alt Or Keys.F),
                       Passos.Responde("Não Existe Terminal Configurado.", "OK"),
                       Passos.Responde("Terminal Fiscal Não Encontrado !", "OK"),
@@ -76,9 +74,28 @@ Namespace P060
         End Sub
 
         ''' <summary>
+        ''' Alt+E pressed on the display, as a user presses it, asks for the login of the deliveries (028), which
+        ''' then open: no button opens them.
+        ''' </summary>
+        <Fact>
+        Public Sub AltEAbreAsEntregas()
+            Util.oUsuarioLogado = New UsuarioLogado
+            Abrir(Liberado(),
+                  Teclas("alt+e"),
+                  Passos.Em(Of FormLogSql)(Sub(oLogin)
+                                               Teclado.Digita(oLogin, Usuario)
+                                               Teclado.Tecla(oLogin, "Return")
+                                               Teclado.Digita(oLogin, Senha)
+                                               Teclado.Tecla(oLogin, "Return", "F12")
+                                           End Sub),
+                  Fecha(Of Entregas.FormEntregas)(),
+                  SairSob())
+        End Sub
+
+        ''' <summary>
         ''' Ctrl+F1 shows the database the menu is connected to; F5 paints the buttons with the
-        ''' colours of ONLINE.INI [TELA]; Ctrl+S checks the licence again, which the stand-in's
-        ''' network refuses, so the modules are blocked again.
+        ''' colours of ONLINE.INI [TELA]; Ctrl+S checks the licence again, which the licence server
+        ''' refuses, so the modules are blocked again.
         ''' </summary>
         <Fact>
         Public Sub TeclasMostramOBancoPintamEVerificamALicenca()
@@ -89,7 +106,6 @@ Namespace P060
                   Atalho(Keys.F5),
                   Menu(Sub(oMenu) Assert.Equal(Drawing.Color.Red, Passos.Controle(Of Button)(oMenu, "ProdutoButton").ForeColor)),
                   Atalho(Keys.Control Or Keys.S),
-                  Function(oTopo) oTopo.Text = "Erro IsConnectedToInternet" AndAlso Passos.Em(Of Form)(Sub(f) f.Controls.OfType(Of Button).First.PerformClick())(oTopo),
                   Menu(Sub(oMenu) Assert.True(Campo(Of Boolean)(oMenu, "_bBloqueado"))),
                   Sair())
         End Sub
