@@ -222,14 +222,25 @@ Public Class Auxiliar
         Next
     End Sub
 
-    ''' <summary>A number as the data files write it, with a point for decimals; blank is zero.</summary>
+    ''' <summary>
+    ''' The number at the start of sValor as the program writes it in a box (10,50 or 1.234,56: a comma for
+    ''' decimals, points for thousands) or as the data files and the XML write it (12.50: one point and no
+    ''' comma, the decimal point); blank is zero.
+    ''' </summary>
     Public Function IXROVELStrToFloat(ByVal sValor As String) As Decimal
-        Return CDec(Val(("" & sValor).Trim))
+        Return CDec(Val(PontoDecimal(sValor)))
     End Function
 
-    ''' <summary>The whole number at the start of sValor; blank is zero.</summary>
+    ''' <summary>The whole part of the number in sValor, read as IXROVELStrToFloat reads it; blank is zero.</summary>
     Public Function IXROVELStrToInt(ByVal sValor As String) As Integer
-        Return CInt(Fix(Val(("" & sValor).Trim)))
+        Return CInt(Fix(Val(PontoDecimal(sValor))))
+    End Function
+
+    ''' <summary>sValor with a point for decimals and no thousands marks, as IXROVELStrToFloat reads it.</summary>
+    Friend Shared Function PontoDecimal(ByVal sValor As String) As String
+        sValor = ("" & sValor).Trim
+        If sValor.Contains(",") OrElse sValor.IndexOf("."c) <> sValor.LastIndexOf("."c) Then Return sValor.Replace(".", "").Replace(",", ".")
+        Return sValor
     End Function
 
     ''' <summary>Closes the notice form, if any.</summary>
@@ -244,14 +255,14 @@ Public Class Auxiliar
     End Sub
 
     ''' <summary>
-    ''' sNumero with exactly iCasas decimals (2 when not given), cut toward zero when bTrunca, else rounded; "," and "."
-    ''' are both read as the decimal point, and the result uses the current culture's. Text that is
-    ''' no number comes back unchanged.
+    ''' sNumero with exactly iCasas decimals (2 when not given), cut toward zero when bTrunca, else rounded; sNumero
+    ''' is read as IXROVELStrToFloat reads it, and the result uses the current culture's decimal mark. Text that
+    ''' is no number comes back unchanged.
     ''' </summary>
     Public Function FormatDec(ByVal sNumero As String, Optional ByVal iCasas As Integer = 2, Optional ByVal bTrunca As Boolean = True) As String
         Dim sDefault As String = sNumero
         Try
-            sNumero = ("" & sNumero).Replace(",", ".")
+            sNumero = PontoDecimal(sNumero)
             Dim sMascara As String = "0." & New String("0"c, Math.Max(iCasas, 0))
             If bTrunca Then Return Trim(Format(Trunca(CDec(Val(sNumero)), iCasas), sMascara))
             Return Trim(Format(Val(sNumero), sMascara))
@@ -549,9 +560,9 @@ Public Class Auxiliar
         End Using
     End Function
 
-    ''' <summary>The whole number at the start of sValor, as a Long; blank is zero.</summary>
+    ''' <summary>The whole part of the number in sValor, as a Long, read as IXROVELStrToFloat reads it; blank is zero.</summary>
     Public Function IXROVELStrToInt64(ByVal sValor As String) As Long
-        Return CLng(Fix(Val(("" & sValor).Trim)))
+        Return CLng(Fix(Val(PontoDecimal(sValor))))
     End Function
 
     ''' <summary>oValor, or oDefault when it is Nothing or a database null.</summary>

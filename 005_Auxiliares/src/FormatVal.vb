@@ -5,7 +5,7 @@
 ''' </summary>
 Public Class FormatVal
 
-    Public Shared Sub Valor(ByRef e As System.Windows.Forms.KeyPressEventArgs, ByRef ValorTextBox As System.Windows.Forms.TextBox, ByVal bfocus As Boolean, Optional ByVal casas As Integer = 2)
+    Public Shared Sub Valor(ByRef e As System.Windows.Forms.KeyPressEventArgs, ByRef ValorTextBox As System.Windows.Forms.TextBox, Optional ByVal bfocus As Boolean = False, Optional ByVal casas As Integer = 2)
 
         Dim sInicio As String = String.Empty
         Dim sFinal As String = String.Empty
@@ -248,13 +248,29 @@ Public Class FormatVal
         End Try
     End Sub
 
-    ''' <summary>The same, on a text kept outside a text box (a label's); with no bfocus, as on leaving the box.</summary>
-    Public Shared Sub Valor(ByRef e As System.Windows.Forms.KeyPressEventArgs, ByRef sValor As String, Optional ByVal bfocus As Boolean = True, Optional ByVal casas As Integer = 2)
-        Using oTexto As New System.Windows.Forms.TextBox
-            oTexto.Text = sValor
-            Valor(e, oTexto, bfocus, casas)
-            sValor = oTexto.Text
-        End Using
+    ''' <summary>
+    ''' The same on a text kept outside a text box, which the caller writes back. A key edits it as on a till,
+    ''' as 002's SFuncoes.Valor of the same arguments does: each digit enters at the right and pushes the others
+    ''' left ("0,00" then 1, 0, 5, 0 gives 0,01, 0,10, 1,05, 10,50), up to iTamanho digits (0: no limit);
+    ''' Backspace takes the last digit off; other characters are refused. With no key (e Nothing) the text is
+    ''' completed as on leaving the box.
+    ''' </summary>
+    Public Shared Sub Valor(ByRef e As System.Windows.Forms.KeyPressEventArgs, ByRef sValor As String, Optional ByVal iTamanho As Integer = 0, Optional ByVal casas As Integer = 2)
+        If e Is Nothing Then
+            Using oTexto As New System.Windows.Forms.TextBox With {.Text = sValor}
+                Valor(e, oTexto, True, casas)
+                sValor = oTexto.Text
+            End Using
+            Return
+        End If
+        Dim sTexto As String = ("" & sValor).Trim
+        Dim iVirgula As Integer = sTexto.IndexOf(Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
+        If iVirgula >= 0 AndAlso sTexto.Length - iVirgula - 1 > casas Then sTexto = sTexto.Substring(0, iVirgula + 1 + Math.Max(casas, 0))
+        Dim sDigitos As String = New String(sTexto.Where(Function(c) Char.IsDigit(c)).ToArray).TrimStart("0"c)
+        If Char.IsDigit(e.KeyChar) AndAlso (iTamanho <= 0 OrElse sDigitos.Length < iTamanho) Then sDigitos &= e.KeyChar
+        If e.KeyChar = ControlChars.Back AndAlso sDigitos <> String.Empty Then sDigitos = sDigitos.Remove(sDigitos.Length - 1)
+        sValor = (CDec("0" & sDigitos) / CDec(10 ^ Math.Max(casas, 0))).ToString("N" & Math.Max(casas, 0))
+        e.Handled = True
     End Sub
 
 End Class

@@ -116,11 +116,11 @@ Public Class SStrings
     End Function
 
     ''' <summary>
-    ''' The number in sValor (comma or point for decimals) with iCasas decimals and a point as the
-    ''' separator, as the data files take it; with iTamanho above 0, filled on the left with cCaracter.
+    ''' The number in sValor (read as Auxiliar.IXROVELStrToFloat reads it) with iCasas decimals and a point as
+    ''' the separator, as the data files take it; with iTamanho above 0, filled on the left with cCaracter.
     ''' </summary>
     Public Function SetPoint(ByVal sValor As String, ByVal iCasas As Integer, ByVal iTamanho As Integer, ByVal cCaracter As Char) As String
-        Dim sRet As String = CDec(Val(("" & sValor).Trim.Replace(",", "."))).ToString("F" & Math.Max(iCasas, 0), Globalization.CultureInfo.InvariantCulture)
+        Dim sRet As String = CDec(Val(Auxiliar.PontoDecimal(sValor))).ToString("F" & Math.Max(iCasas, 0), Globalization.CultureInfo.InvariantCulture)
         If iTamanho > 0 Then sRet = sRet.PadLeft(iTamanho, cCaracter)
         Return sRet
     End Function

@@ -260,6 +260,43 @@ Namespace P072
             Assert.Equal(2, iLinhas)
         End Sub
 
+        ''' <summary>Clicks the middle of the control through the display, as the user's mouse does.</summary>
+        Private Shared Sub Clique(ByVal oControle As Control)
+            Dim oPonto As Drawing.Point = oControle.PointToScreen(New Drawing.Point(oControle.Width \ 2, oControle.Height \ 2))
+            Using oXdo As Process = Process.Start("xdotool", "mousemove --sync " & oPonto.X & " " & oPonto.Y & " click 1")
+                While Not oXdo.WaitForExit(10)
+                    Application.DoEvents()
+                End While
+            End Using
+            Application.DoEvents()
+        End Sub
+
+        <Fact>
+        Public Sub DescontoComCentavosDigitadoNaTelaEQuitado()
+            oLoja.Executa("UPDATE TB_USUARIO_SISTEMA SET LIM_DESC_DIGITADO = 15 WHERE COD_USUARIO_SISTEMA = 'Q1'")
+            Dim sDigitado As String = Nothing
+            ' The discount box shows 0,00; the user clicks it and types 1050, the amount entering from the right.
+            Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
+                                                             Clique(Passos.Controle(Of TextBox)(f, "DescontoTextBox"))
+                                                             Teclado.Digita(f, "1050")
+                                                         End Sub),
+                       Passos.Em(Of Quitacao.FormQui001)(Sub(f)
+                                                             sDigitado = Passos.Controle(Of TextBox)(f, "DescontoTextBox").Text
+                                                             Teclado.Tecla(f, "Return")
+                                                         End Sub),
+                       Passos.Em(Of Quitacao.FormQui001)(Sub(f) Passos.Clica(f, "f12Button")),
+                       Passos.Responde("Confirma Fechamento de Conta ?", "Yes"),
+                       Passos.Em(Of Quitacao.FormDatPgt)(Sub(f)
+                                                             Passos.Controle(Of MaskedTextBox)(f, "maskVencTit").Text = "31/05/2024"
+                                                             Passos.Tecla(Passos.Controle(Of MaskedTextBox)(f, "maskVencTit"), Keys.Enter)
+                                                         End Sub),
+                       Passos.Em(Of Quitacao.FormDatPgt)(Sub(f) Passos.Tecla(Passos.Controle(Of MaskedTextBox)(f, "maskProFec"), Keys.Enter)))
+            Assert.Equal("10,50", sDigitado)
+            Dim dr As DataRow = Titulo()
+            Assert.Equal(5.25D, CDec(dr("VLR_DESCONTO")))
+            Assert.Equal(44.75D, CDec(dr("VLR_PAGAMENTO")))
+        End Sub
+
     End Class
 
 End Namespace
