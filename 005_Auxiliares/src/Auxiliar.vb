@@ -571,10 +571,10 @@ Public Class Auxiliar
         Return oValor
     End Function
 
-    ''' <summary>oValor read as a number in the Brazilian form (comma for decimals), or dDefault when it isn't one.</summary>
+    ''' <summary>oValor read as a number as IXROVELStrToFloat reads it (a box's 1.234,56, a DBF field's 12.50), or dDefault when it isn't one.</summary>
     Public Function GetValueDecimal(ByVal oValor As Object, ByVal dDefault As Decimal) As Decimal
         Dim dRet As Decimal
-        If Decimal.TryParse(("" & Convert.ToString(oValor)).Trim, Globalization.NumberStyles.Number, New Globalization.CultureInfo("pt-BR"), dRet) Then Return dRet
+        If Decimal.TryParse(PontoDecimal(Convert.ToString(oValor)), Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, dRet) Then Return dRet
         Return dDefault
     End Function
 

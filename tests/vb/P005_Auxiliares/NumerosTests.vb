@@ -8,7 +8,7 @@ Namespace P005
     ''' <summary>
     ''' Numbers read as the callers hand them to Auxiliar: their boxes' text as the program writes it (a comma
     ''' for decimals, points for thousands), and the data files' and the NF-e XML's (one point for decimals),
-    ''' which 021's DBF fields and 008's notes pass on.
+    ''' which 019's and 021's DBF fields and 008's notes pass on.
     ''' </summary>
     Public Class NumerosTests
 
@@ -20,6 +20,7 @@ Namespace P005
             Assert.Equal(1234567D, oAux.IXROVELStrToFloat("1.234.567"))
             Assert.Equal(0D, oAux.IXROVELStrToFloat(""))
             Assert.Equal(12.5D, oAux.IXROVELStrToFloat("12.50"))
+            Assert.Equal(12.5D, oAux.GetValueDecimal("12.50", -1D))
             Assert.Equal(1234, oAux.IXROVELStrToInt("1.234,99"))
             Dim oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
             Try
