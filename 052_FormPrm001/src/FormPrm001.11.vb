@@ -205,6 +205,12 @@ SAI:
         End Try
     End Sub
 
+    ' The grid is edited through KeyPress alone (EditProgrammatically, and nothing calls BeginEdit):
+    ' Mono opens an editing box on a typed key all the same, which would take the keys after the first.
+    Private Sub ProdutoDataGridView_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles ProdutoDataGridView.CellBeginEdit
+        e.Cancel = True
+    End Sub
+
     Private Sub Campos_GotFocus(sender As Object, e As System.EventArgs) Handles PercTextBox.GotFocus, DescricaoTextBox.GotFocus, InicioMaskedTextBox.GotFocus, FinalMaskedTextBox.GotFocus, Tabela1TextBox.GotFocus, Tabela2TextBox.GotFocus
         Try
             ' sender is typed as Object, so BackColor is resolved at run time through late

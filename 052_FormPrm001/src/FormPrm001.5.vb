@@ -63,6 +63,10 @@ Partial Public Class FormPrm001
                 Application.DoEvents()
                 _bWin = True
             End If
+            ' The grid back to its first column while a row stands: the radios below (a line table's) and
+            ' LimpaGrid clear its columns, and Mono's grid, scrolled sideways by F4, would then paint the
+            ' columns before the first one shown, which are gone.
+            If ProdutoDataGridView.RowCount > 0 Then ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(0)
             CompraRadioButton.Checked = False
             NormalRadioButton.Checked = True
             PrecoFixoRadioButton.Checked = False
@@ -147,6 +151,8 @@ Partial Public Class FormPrm001
                 Tabela1TextBox.Enabled = True
                 Tabela1TextBox.Text = String.Empty
                 Tabela2TextBox.Text = String.Empty
+                ' Back to the first column while a row stands, as in IniciarTela.
+                If ProdutoDataGridView.RowCount > 0 Then ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(0)
                 ProdutoDataGridView.Rows.Clear()
                 _drPromo = Nothing
                 _dtProduto = New DataTable

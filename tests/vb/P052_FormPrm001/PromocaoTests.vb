@@ -41,7 +41,11 @@ Namespace P052
                 Try
                     Roteiro.Durante(Function()
                                         Using oForm As New FormPrm001.FormPrm001
-                                            AddHandler oForm.Shown, Sub() oMostrados.Add(oForm)
+                                            AddHandler oForm.Shown, Sub()
+                                                                        ' A grid narrow enough that F4 scrolls it to its far columns, whatever the machine's fonts.
+                                                                        Grade(oForm).Width = 400
+                                                                        oMostrados.Add(oForm)
+                                                                    End Sub
                                             Return oForm.ShowDialog()
                                         End Using
                                     End Function, aPassos)
@@ -142,18 +146,22 @@ Namespace P052
                   Tela(Sub(f)
                            Assert.Equal(1, Grade(f).Rows.Count)
                            Cabecalho(f)
-                           Roteiro.Tecla(f, Keys.F4)
-                           Grade(f).CurrentCell.Value = 10D
-                           Roteiro.Tecla(f, Keys.F5)
-                           Roteiro.Tecla(Grade(f), Keys.Enter)
-                           Assert.Equal(13.5D, CDec(Grade(f).CurrentRow.Cells("Final").Value))
-                           Roteiro.Tecla(f, Keys.F12)
-                       End Sub),
-                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
-                  Tela(Sub(f)
+                           Teclado.Tecla(f, "F4")
+                           Assert.True(Grade(f).HorizontalScrollingOffset > 0)
+                           Teclado.Digita(f, "50")
+                           Teclado.Tecla(f, "Return")
+                           Assert.Equal(50D, CDec(Grade(f).CurrentRow.Cells("Desconto").Value))
+                           Assert.Equal(7.5D, CDec(Grade(f).CurrentRow.Cells("Final").Value))
+                           Teclado.Tecla(f, "F5", "F12")
+                           ' Saved, and the screen still open, cleared for the next table. (Checked in this step: the
+                           ' save's "Aguarde" notices stay on top, as Mono closes no form while a modal one has the focus.)
+                           Assert.False(f.IsDisposed)
+                           Assert.True(f.Visible)
                            Assert.Equal("", Roteiro.Controle(Of Control)(f, "Tabela1TextBox").Text)
-                           Roteiro.Tecla(f, Keys.Escape)
-                       End Sub)}).ToArray)
+                           Assert.True(Roteiro.Controle(Of Control)(f, "Tabela1TextBox").Enabled)
+                           f.Close()
+                       End Sub),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes")}).ToArray)
             Dim dtPromo As DataTable = Ler("SELECT DSC_PROMOCAO, STATUS_PROMOCAO, FLAG_TABELA, FLAG_PROMOCAO, FLAG_SHARE, DTA_INIVAL, DTA_FIMVAL FROM TB_PROMOCAO WHERE COD_PROMOCAO = '521'")
             Dim dtProd As DataTable = Ler("SELECT COD_PRODUTO, NRO_DESCONTO, VLR_FINAL, STATUS_PRODUTO FROM TB_PROMO_PRODUTO WHERE COD_PROMOCAO = '521'")
             Assert.Equal(1, dtPromo.Rows.Count)
@@ -165,8 +173,8 @@ Namespace P052
             End With
             Assert.Equal(1, dtProd.Rows.Count)
             Assert.Equal(Produto, dtProd.Rows(0).Item("COD_PRODUTO"))
-            Assert.Equal(10D, CDec(dtProd.Rows(0).Item("NRO_DESCONTO")))
-            Assert.Equal(13.5D, CDec(dtProd.Rows(0).Item("VLR_FINAL")))
+            Assert.Equal(50D, CDec(dtProd.Rows(0).Item("NRO_DESCONTO")))
+            Assert.Equal(7.5D, CDec(dtProd.Rows(0).Item("VLR_FINAL")))
             Assert.Equal(Loja, Ler("SELECT COD_LOJA FROM TB_PROMO_LOJA WHERE COD_PROMOCAO = '521'").Rows(0).Item(0))
         End Sub
 
@@ -266,8 +274,6 @@ Namespace P052
                            Assert.Equal(10D, CDec(Grade(f).Rows(0).Cells("Final").Value))
                            Assert.Equal(30D, CDec(Grade(f).Rows(0).Cells("Final_visual").Value))
                            Roteiro.Tecla(f, Keys.F5)
-                           ' Back to the first column: Mono's grid, scrolled sideways, fails to paint once F12 clears its columns.
-                           Grade(f).CurrentCell = Grade(f).Rows(0).Cells(0)
                            Roteiro.Tecla(f, Keys.F12)
                        End Sub),
                   Roteiro.Aviso("Confirma Alterações ?", "Yes"),
