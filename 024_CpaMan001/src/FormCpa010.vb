@@ -1098,7 +1098,7 @@ Public Class FormCpa010
                 _oMsg.lblMSG.Text = "Carregando Pedido(s) !"
                 Preenchegrid()
                 If NotaDataGridView.SortOrder <> SortOrder.None Then
-                    NotaDataGridView.Sort(NotaDataGridView.Columns("DATA"), ComponentModel.ListSortDirection.Ascending)
+                    NotaDataGridView.Sort(NotaDataGridView.Columns("Data"), ComponentModel.ListSortDirection.Ascending)
                 End If
             Else
                 If NotaDataGridView.Rows.Count > 0 Then

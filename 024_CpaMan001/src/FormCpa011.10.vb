@@ -70,8 +70,8 @@ Partial Public Class FormCpa011
                             ' The log entry is written only after the update succeeds, and it
                             ' records old and new values for both fields.
                             Conexao.Util.Registra_Ocor("Alterações efetuadas: Estoque Minimo de " & CStr(oForm._strSugestao.dEstMinAnt) & " Para " & CStr(oForm._strSugestao.dEstMin) & " Demanda Informada de " & CStr(oForm._strSugestao.dDemInfAnt) & " Para " & CStr(oForm._strSugestao.dDemInf) & " No Modulo de Pedido Automatico.", _oData.DToST(Conexao.Util.PegaData(), False), oForm._strSugestao.sCodLoja, "P", oForm._strSugestao.sCodProd, ProPublicas.sUser, Nothing)
-                            iCompraC = .Columns("COMPRA").Index
-                            iEstMinC = .Columns("ESTOQUEMINIMO").Index
+                            iCompraC = .Columns("Compra").Index
+                            iEstMinC = .Columns("EstoqueMinimo").Index
                             iDemInfC = .Columns("DemandaInformada").Index
                             iDemInfDiaC = .Columns("DemandaInformadadia").Index
                             iDiasC = .Columns("dias").Index

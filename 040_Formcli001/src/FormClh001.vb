@@ -150,9 +150,8 @@ Public Class FormClh001
                 ' Preenche.
                 .Columns.Add(cbMARCAR_Col)
 
-                ' Column names are matched without regard to case, so "Linha" finds "LINHA". The
-                ' widths 282 + 18 fit the 320-wide grid.
-                .Columns("Linha").Width = 282
+                ' The widths 282 + 18 fit the 320-wide grid.
+                .Columns("LINHA").Width = 282
                 .Columns("MARCAR").Width = 18
             End With
         Catch ex As Exception

@@ -43,7 +43,7 @@ Public Class Browse
             PesquisaDataGridView.Columns.Clear()
             With PesquisaDataGridView
                 .Columns.Add("Codigo", "Código")
-                .Columns.Item("CODIGO").Width = 150
+                .Columns.Item("Codigo").Width = 150
                 .Columns.Add("Descricao", "Descrição")
                 .Columns.Item("Descricao").Width = 270
                 .Columns.Add("Tributacao", "Trib.")

@@ -117,7 +117,7 @@ Public Class FormPremio
                 ' Later lookups use "CODIGO", "PONTOS" and "CHK". DataGridView column names are
                 ' matched without regard to case.
                 .Columns.Add("Codigo", "Código") : .Columns("Codigo").Visible = False
-                .Columns.Add("Descricao", "Descrição") : .Columns("descricao").Width = 250
+                .Columns.Add("Descricao", "Descrição") : .Columns("Descricao").Width = 250
                 .Columns.Add("Pontos", "Pontos") : .Columns("Pontos").Width = 80
                 .Columns.Add(cCheck)
             End With

@@ -83,9 +83,7 @@ Public Class produtosForm
                 .Columns.Clear()
                 .Columns.Add("coluna1", "Data")
                 .Columns("coluna1").Width = 85
-                ' Column names are matched without regard to case, so "COLUNA1" refers to the
-                ' "coluna1" column.
-                .Columns("COLUNA1").ValueType = Type.GetType("Date")
+                .Columns("coluna1").ValueType = Type.GetType("Date")
                 .Columns("coluna1").DefaultCellStyle.Font = renderFont
                 .Columns("coluna1").HeaderCell.Style.Font = renderFont
                 .Columns.Add("coluna2", "Descrição")

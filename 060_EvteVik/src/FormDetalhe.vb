@@ -167,9 +167,8 @@ Public Class FormDetalhe
                 .Columns.Add("VLR_PMU", "Custo")
                 .Columns.Item("VLR_PMU").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_PMU").Width = 70
-                ' Lookup by column name ignores case, so this still reaches the VLR_PMU column.
-                .Columns.Item("VLR_pmu").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_pmu").DefaultCellStyle.Font = FontDefault
+                .Columns.Item("VLR_PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
+                .Columns.Item("VLR_PMU").DefaultCellStyle.Font = FontDefault
 
                 .Columns.Add("VLR_LUCRO_BRUTO", "Bruto")
                 .Columns.Item("VLR_LUCRO_BRUTO").ValueType = GetType(Decimal)

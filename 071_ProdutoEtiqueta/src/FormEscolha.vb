@@ -29,11 +29,9 @@ Public Class FormEscolha
             With RelDataGridView
                 .Columns.Add("Relatorio", "RELATORIO")
 
-                ' The column was added with the name "Relatorio"; the lookup by name ignores case,
-                ' so "RELATORIO" finds it.
-                .Columns("RELATORIO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
+                .Columns("Relatorio").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
 
-                .Columns("RELATORIO").Width = 265
+                .Columns("Relatorio").Width = 265
 
                 ' These rows must stay in the same order as the Relatorios values.
                 .Rows.Add("ETIQUETA INDIVIDUAL")

@@ -144,6 +144,44 @@ Namespace P060
             Assert.Equal({"VENDA=40,00", "PMU=16,00", "LUCRO BRUTO=24,00"}, lTotais.Take(3))
         End Sub
 
+        ''' <summary>
+        ''' Lucratividade, F2 as typed: the current product's sales in the detail screen, under its
+        ''' columns (the cost column was read under another case than it is added with, which Mono's
+        ''' grid doesn't find).
+        ''' </summary>
+        <Fact>
+        Public Sub LucratividadeF2MostraODetalheDoProduto()
+            Dim sProduto As String = "D60" & Guid.NewGuid.ToString("N").Substring(0, 9)
+            Executa("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO) VALUES (@PROD, 'DETALHE TESTE') " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_VENDA, VALOR_COMPRA, QTA_EMBALAGEM, STATUS_PRODUTO) VALUES ('0001', @PROD, 20, 8, 1, 'A') " &
+                    "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, VLR_PMU, VLR_DESC_TOTAL) " &
+                    "VALUES ('0001', @PROD, @PROD, 'V', @DATA, 1, 2, 20, 40, 8, 0)", "@PROD", sProduto, "@DATA", Date.Today.AddHours(10))
+            Dim sDetalhe As String = Nothing
+            Try
+                Abre("LucratividadeButton",
+                     Passos.Em(Of Almevik.FormDat002)(Sub(oData)
+                                                          oData.InicioMaskedTextBox.Text = Date.Today.ToString("dd/MM/yyyy")
+                                                          oData.FinalMaskedTextBox.Text = Date.Today.ToString("dd/MM/yyyy")
+                                                          Passos.Tecla(oData.FinalMaskedTextBox, Keys.Enter)
+                                                      End Sub),
+                     Passos.Em(Of Sel001.FrmSel001)(Sub(f)
+                                                        Passos.Controle(Of Control)(f, "DescricaodeTextBox").Text = "DETALHE TESTE"
+                                                        Passos.Tecla(f, Keys.F12)
+                                                    End Sub),
+                     Pronta(Of EvteVik.FormLucratividade)(Sub(oTela) oTela.BeginInvoke(New Action(Sub() Teclado.Tecla(oTela, "F2")))),
+                     Pronta(Of EvteVik.FormDetalhe)(Sub(oTela)
+                                                        Dim oGrade As DataGridView = Passos.Controle(Of DataGridView)(oTela, "ProdutoDataGridView")
+                                                        sDetalhe = oGrade.RowCount & "|" & String.Join(";", {"COD_PRODUTO", "QTD_PEDIDO", "VLR_VENDA", "VLR_PMU"}.Select(Function(c) CStr(oGrade.Rows(0).Cells(c).Value)))
+                                                        oTela.Close()
+                                                    End Sub),
+                     Fecha(Of EvteVik.FormLucratividade)(),
+                     Passos.Responde("Confirma Abandono ?", "Yes"))
+            Finally
+                Executa("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD", "@PROD", sProduto)
+            End Try
+            Assert.Equal("1|" & sProduto & ";2;40;16", sDetalhe)
+        End Sub
+
     End Class
 
 End Namespace
