@@ -13,6 +13,9 @@ Public Class FormCur001
     ''' Result of the last total check made by Valited. F12Button_Click reads it after moving focus.
     ''' </summary>
     Private _bAux As Boolean
+    ' True while Valited sends the focus back to its box: on the way Mono validates the box the focus
+    ' had gone to, which must not check the total again.
+    Private _bVolta As Boolean
     Private _oAdo As New GenericSql
     Private _oCommand As New GenericCommand
     ''' <summary>
@@ -830,6 +833,7 @@ jQtdTextBox.KeyDown, jVlrTextBox.KeyDown
     Private Sub Valited(ByVal sender As Object, ByVal e As System.EventArgs) Handles iVlrTextBox.Validated, jVlrTextBox.Validated, hVlrTextBox.Validated, gVlrTextBox.Validated, fVlrTextBox.Validated, eVlrTextBox.Validated, dVlrTextBox.Validated, cVlrTextBox.Validated, bVlrTextBox.Validated, aVlrTextBox.Validated, iQtdTextBox.Validated, jQtdTextBox.Validated, hQtdTextBox.Validated, gQtdTextBox.Validated, fQtdTextBox.Validated, eQtdTextBox.Validated, dQtdTextBox.Validated, cQtdTextBox.Validated, bQtdTextBox.Validated, aQtdTextBox.Validated
 
         Try
+            If _bVolta Then Exit Sub
 
             ' Cleared first so that an exception below also leaves it False, which blocks a
             ' pending F12 save.
@@ -846,7 +850,7 @@ jQtdTextBox.KeyDown, jVlrTextBox.KeyDown
 
             ' Focus goes back to the box that pushed the total over 100, so the user has to
             ' correct it before moving on.
-            If _bAux = False Then sender.select()
+            If _bAux = False Then _bVolta = True : sender.select() : _bVolta = False
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Valited", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -136,6 +136,34 @@ Namespace P043
             Assert.True(Bandas().Values.All(Function(d) d = 0D))
         End Sub
 
+        ''' <summary>
+        ''' Bands over 100 % typed as a user does (A 70, Enter, B 40, Enter): the warning shows once and
+        ''' the focus goes back to B, the total staying at what was accepted.
+        ''' </summary>
+        <Fact>
+        Public Sub CentoEDezPorCentoDigitadoRecusadoUmaVez()
+            Abrir(Passos.Em(Of FormCur001.FormCur001)(
+                      Sub(oForm)
+                          Passos.Controle(Of RadioButton)(oForm, "ValorRadioButton").Checked = True
+                          Caixa(oForm, "aVlrTextBox").Select()
+                          oForm.BeginInvoke(New Action(Sub()
+                                                           Teclado.Digita(oForm, "70")
+                                                           Teclado.Tecla(oForm, "Return")
+                                                           Teclado.Digita(oForm, "40")
+                                                           Teclado.Tecla(oForm, "Return")
+                                                       End Sub))
+                      End Sub),
+                  Passos.Responde("O Valor Supera 100% !", "OK"),
+                  Passos.Em(Of FormCur001.FormCur001)(
+                      Sub(oForm)
+                          Assert.Equal("bVlrTextBox", oForm.ActiveControl.Name)
+                          Assert.Equal("70,00", Passos.Controle(Of Label)(oForm, "PerVlrLabel").Text)
+                          oForm.DialogResult = DialogResult.Cancel
+                      End Sub))
+
+            Assert.True(Bandas().Values.All(Function(d) d = 0D))
+        End Sub
+
     End Class
 
 End Namespace
