@@ -109,19 +109,19 @@ Partial Public Class FormCpa002
 
                                 If bMultiloja Then
 
-                                    iCol = ProdutosDataGridView.Columns("COMPRA" & oFrmMin._strSugestao.sCodLoja).Index
-                                    iColMin = ProdutosDataGridView.Columns("MINIMO" & oFrmMin._strSugestao.sCodLoja).Index
+                                    iCol = ProdutosDataGridView.Columns("Compra" & oFrmMin._strSugestao.sCodLoja).Index
+                                    iColMin = ProdutosDataGridView.Columns("Minimo" & oFrmMin._strSugestao.sCodLoja).Index
                                     iColDemInf = ProdutosDataGridView.Columns("Informada" & oFrmMin._strSugestao.sCodLoja).Index
                                     iColDemInfDia = ProdutosDataGridView.Columns("Informada" & oFrmMin._strSugestao.sCodLoja & "dia").Index
-                                    iColQtdMinAnt = ProdutosDataGridView.Columns("qtaestoqueminimo" & oFrmMin._strSugestao.sCodLoja).Index
+                                    iColQtdMinAnt = ProdutosDataGridView.Columns("QTAESTOQUEMINIMO" & oFrmMin._strSugestao.sCodLoja).Index
 
                                 Else
 
-                                    iCol = ProdutosDataGridView.Columns("COMPRA").Index
-                                    iColMin = ProdutosDataGridView.Columns("ESTOQUEMINIMO").Index
+                                    iCol = ProdutosDataGridView.Columns("Compra").Index
+                                    iColMin = ProdutosDataGridView.Columns("EstoqueMinimo").Index
                                     iColDemInf = ProdutosDataGridView.Columns("DemandaInformada").Index
                                     iColDemInfDia = ProdutosDataGridView.Columns("DemandaInformadadia").Index
-                                    iColQtdMinAnt = ProdutosDataGridView.Columns("qtaestoqueminimo").Index
+                                    iColQtdMinAnt = ProdutosDataGridView.Columns("QTAESTOQUEMINIMO").Index
 
                                 End If
 

@@ -547,7 +547,7 @@ Public Class FormVisualiza
 
                     ' A missing column returns Nothing, which IndexOf does not find, so that label
                     ' keeps the previous product's text. A DBNull value shows as an empty string.
-                    If DadosDataGridView.Columns.IndexOf(DadosDataGridView.Columns("Fabricante")) >= 0 Then FabricanteLabel.Text = .Cells("FABRICANTE").Value.ToString
+                    If DadosDataGridView.Columns.IndexOf(DadosDataGridView.Columns("FABRICANTE")) >= 0 Then FabricanteLabel.Text = .Cells("FABRICANTE").Value.ToString
                     If DadosDataGridView.Columns.IndexOf(DadosDataGridView.Columns("ATRIBUTO1")) >= 0 Then Atributo1Label.Text = .Cells("ATRIBUTO1").Value.ToString
                     If DadosDataGridView.Columns.IndexOf(DadosDataGridView.Columns("ATRIBUTO2")) >= 0 Then Atributo2Label.Text = .Cells("ATRIBUTO2").Value.ToString
                     If DadosDataGridView.Columns.IndexOf(DadosDataGridView.Columns("LINHA")) >= 0 Then LinhaLabel.Text = .Cells("LINHA").Value.ToString
