@@ -1,0 +1,41 @@
+Imports Tests.P074.Roteiro
+Imports Xunit
+
+Namespace P004
+
+    Partial Public Class AtendimentoTests
+
+        ''' <summary>
+        ''' The cash position on the screen, built as Atendimento.Inicio builds it for cashier V1 (the
+        ''' form FormCaixa's Check-Out opens, and the one without Pix beside it): every control laid out
+        ''' inside the window, the till's 50,00 in cash in its row, and F9 typed on the keyboard leaves it
+        ''' with the till still open for the checkout.
+        ''' </summary>
+        <Theory>
+        <InlineData(GetType(Atendimento.FormPosicaoPix))>
+        <InlineData(GetType(Atendimento.FormPosicao))>
+        Public Sub PosicaoDoCaixaNaTelaSaiPeloTeclado(ByVal oTipo As Type)
+            Dim oPosicao As Object = Activator.CreateInstance(oTipo)
+            oPosicao._drUsuario = oLoja.Ler("SELECT * FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)
+            oPosicao._sCaixa = "V1"
+            oPosicao._bFaturamento = True
+            Dim sSaldo As String = Nothing
+            Dim oFalha As Exception = Nothing
+            Durante(Function() CType(oPosicao, Form).ShowDialog(),
+                    Na(CType(oPosicao, Form), Sub(f)
+                                                  Try
+                                                      Leiaute.Verifica(f)
+                                                  Catch ex As Exception
+                                                      oFalha = ex
+                                                  End Try
+                                                  sSaldo = Controle(Of Control)(f, "SaldoDinheiroLabel").Text
+                                                  Teclado.Tecla(f, "F9")
+                                              End Sub))
+            If oFalha IsNot Nothing Then Throw oFalha
+            Assert.Equal("50,00", sSaldo)
+            Assert.Equal("A", oPosicao._drCaixa("STS_CAIXA").ToString)
+        End Sub
+
+    End Class
+
+End Namespace
