@@ -747,8 +747,9 @@ Public Class FormPbmItens
                     MsgLabel.Text = "Selecione os Produtos Farmácia Popular"
             End Select
 
-            Me.WindowState = FormWindowState.Maximized
+            ' Shown before it is maximized: on Mono, showing again a window maximized while hidden hangs.
             Me.Show()
+            Me.WindowState = FormWindowState.Maximized
 
             Select Case _sTipo
                 Case strTipoFuncao.AUTORIZACAO
