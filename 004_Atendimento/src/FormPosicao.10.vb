@@ -19,6 +19,8 @@ Partial Public Class FormPosicao
             _bVisualiza = Conexao.Permissao.Autoriza_Modulo_Funcao(340, _drCaixa("COD_USUARIO_SISTEMA"), sCodLoja, _oComando.Connection)
             PreencheDadosCaixa(_bVisualiza)
             Parametros(False)
+            ' From here on a terminal typed in its box is looked up when the box is left; F9 stops it.
+            _bVerEcf = True
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro FormPosicao_Load", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -359,6 +359,13 @@ Public Class FormCaixa
                         oTela._sTipo = "C"
                         oTela._bTotal = _oLogin._bTotal
                         oTela._bManual = _bManual
+                        ' A cashier's first checkout registers the till (as the daily closing does the store's) that the cash position opens.
+                        _oComando.Connection = GenericCommand.GenericConnection
+                        _oComando.Parameters.Clear()
+                        _oComando.Parameters.AddWithValue("@LOJA", sCodLoja)
+                        _oComando.Parameters.AddWithValue("@USUARIO", oTela._drUsuario("COD_USUARIO_SISTEMA"))
+                        _oComando.CommandText = "IF NOT EXISTS (SELECT 1 FROM TB_DADOS_CAIXA WHERE COD_LOJA = @LOJA AND COD_USUARIO_SISTEMA = @USUARIO) BEGIN " & Almevik.CommandFechamentoDiario.InsertCaixa(sCodLoja, oTela._drUsuario("COD_USUARIO_SISTEMA")) & " END"
+                        _oAdo.GenericExecSqlNonQuery(_oComando)
                         If Not _frmPrincipal Is Nothing Then
                             _frmPrincipal.Hide()
                         End If

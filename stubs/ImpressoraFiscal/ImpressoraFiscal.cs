@@ -135,7 +135,8 @@ namespace ImpressoraFiscal
         public static bool ArquivoMFD(string sTipo, bool bData, string sInicio, string sFinal, string sArquivo) { return SemEcf(); }
         public static bool ArquivoAC1704(string sTipo, bool bData, string sInicio, string sFinal, string sArquivo, string sChvPrivada, string sChvPublica) { return SemEcf(); }
         public static bool EspelhoMFD(string sTipo, bool bData, string sInicio, string sFinal, string sChvPublica, string sChvPrivada, string sArquivo) { return SemEcf(); }
-        public static bool ArquivoEcf(Terminal oTerminal) { return SemEcf(); }
+        // A terminal that drives no fiscal printer (SAT "0", SAT homologation "M", NF-e "N") has no ECF settings to load.
+        public static bool ArquivoEcf(Terminal oTerminal) { return System.Array.IndexOf(new[] { "0", "M", "N" }, (oTerminal.sTipo ?? "").Trim()) >= 0 || SemEcf(); }
         public static bool VersaoDll(string sTipo, StringBuilder sbVersao) { return SemEcf(); }
         public static bool ModeloEcf(string sTipo, ref string sModelo, ref string sMarca, ref string sNroSerie, ref string sCodNacional, ref string sTipoEcf) { return SemEcf(); }
         public static bool VersaoSb(string sTipo, ref string sVersao) { return SemEcf(); }

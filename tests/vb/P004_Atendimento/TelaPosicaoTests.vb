@@ -36,6 +36,26 @@ Namespace P004
             Assert.Equal("A", oPosicao._drCaixa("STS_CAIXA").ToString)
         End Sub
 
+        ''' <summary>
+        ''' A closed till opened from the cash position on the keyboard: the terminal typed into the box that
+        ''' holds the focus is looked up when Enter leaves it, and F12 opens the till on that NF-e terminal
+        ''' (its ECF file installed) before the checkout opens.
+        ''' </summary>
+        <Fact>
+        Public Sub CaixaFechadoAbertoNoTerminalDigitado()
+            oLoja.Executa("UPDATE TB_DADOS_CAIXA SET STS_CAIXA = 'F', COD_TERMINAL = NULL WHERE COD_USUARIO_SISTEMA = 'V1' " &
+                          "UPDATE TB_TERMINAL SET COD_IMPRESSORA_FISCAL = 'N' WHERE COD_TERMINAL = '01'")
+            IO.File.WriteAllText(IO.Path.Combine(oLoja.Pasta, "ECF0001.001"), "")
+            Abre("C", Quando(Of Atendimento.FormPosicaoPix)(Function(f) Ativo(f, "TerminalTextBox"), Sub(f)
+                                                                                                       Teclado.Digita(f, "01")
+                                                                                                       Teclado.Tecla(f, "Return", "F12")
+                                                                                                   End Sub),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Dim drCaixa As DataRow = oLoja.Ler("SELECT * FROM TB_DADOS_CAIXA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)
+            Assert.Equal({"A", "01"}, {drCaixa("STS_CAIXA").ToString, drCaixa("COD_TERMINAL").ToString.Trim})
+        End Sub
+
     End Class
 
 End Namespace
