@@ -48,8 +48,9 @@ Namespace P004
             IO.File.WriteAllText(IO.Path.Combine(oLoja.Pasta, "ECF0001.001"), "")
             Abre("C", Quando(Of Atendimento.FormPosicaoPix)(Function(f) Ativo(f, "TerminalTextBox"), Sub(f)
                                                                                                        Teclado.Digita(f, "01")
-                                                                                                       Teclado.Tecla(f, "Return", "F12")
+                                                                                                       Teclado.Tecla(f, "Return")
                                                                                                    End Sub),
+                 Quando(Of Atendimento.FormPosicaoPix)(Function(f) Controle(Of Control)(f, "DscTerminalLabel").Text = "CAIXA 1", Sub(f) Teclado.Tecla(f, "F12")),
                  Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F9)),
                  Aviso("Confirma Abandono do Check-Out ?", "Yes"))
             Dim drCaixa As DataRow = oLoja.Ler("SELECT * FROM TB_DADOS_CAIXA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)
