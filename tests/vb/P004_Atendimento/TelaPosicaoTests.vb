@@ -1,0 +1,62 @@
+Imports Tests.P074.Roteiro
+Imports Xunit
+
+Namespace P004
+
+    Partial Public Class AtendimentoTests
+
+        ''' <summary>
+        ''' The cash position on the screen, built as Atendimento.Inicio builds it for cashier V1 (the
+        ''' form FormCaixa's Check-Out opens, and the one without Pix beside it): every control laid out
+        ''' inside the window, the till's 50,00 in cash in its row, and F9 typed on the keyboard leaves it
+        ''' with the till still open for the checkout.
+        ''' </summary>
+        <Theory>
+        <InlineData(GetType(Atendimento.FormPosicaoPix))>
+        <InlineData(GetType(Atendimento.FormPosicao))>
+        Public Sub PosicaoDoCaixaNaTelaSaiPeloTeclado(ByVal oTipo As Type)
+            Dim oPosicao As Object = Activator.CreateInstance(oTipo)
+            oPosicao._drUsuario = oLoja.Ler("SELECT * FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)
+            oPosicao._sCaixa = "V1"
+            oPosicao._bFaturamento = True
+            Dim sSaldo As String = Nothing
+            Dim oFalha As Exception = Nothing
+            Durante(Function() CType(oPosicao, Form).ShowDialog(),
+                    Na(CType(oPosicao, Form), Sub(f)
+                                                  Try
+                                                      Leiaute.Verifica(f)
+                                                  Catch ex As Exception
+                                                      oFalha = ex
+                                                  End Try
+                                                  sSaldo = Controle(Of Control)(f, "SaldoDinheiroLabel").Text
+                                                  Teclado.Tecla(f, "F9")
+                                              End Sub))
+            If oFalha IsNot Nothing Then Throw oFalha
+            Assert.Equal("50,00", sSaldo)
+            Assert.Equal("A", oPosicao._drCaixa("STS_CAIXA").ToString)
+        End Sub
+
+        ''' <summary>
+        ''' A closed till opened from the cash position on the keyboard: the terminal typed into the box that
+        ''' holds the focus is looked up when Enter leaves it, and F12 opens the till on that NF-e terminal
+        ''' (its ECF file installed) before the checkout opens.
+        ''' </summary>
+        <Fact>
+        Public Sub CaixaFechadoAbertoNoTerminalDigitado()
+            oLoja.Executa("UPDATE TB_DADOS_CAIXA SET STS_CAIXA = 'F', COD_TERMINAL = NULL WHERE COD_USUARIO_SISTEMA = 'V1' " &
+                          "UPDATE TB_TERMINAL SET COD_IMPRESSORA_FISCAL = 'N' WHERE COD_TERMINAL = '01'")
+            IO.File.WriteAllText(IO.Path.Combine(oLoja.Pasta, "ECF0001.001"), "")
+            Abre("C", Quando(Of Atendimento.FormPosicaoPix)(Function(f) Ativo(f, "TerminalTextBox"), Sub(f)
+                                                                                                       Teclado.Digita(f, "01")
+                                                                                                       Teclado.Tecla(f, "Return")
+                                                                                                   End Sub),
+                 Quando(Of Atendimento.FormPosicaoPix)(Function(f) Controle(Of Control)(f, "DscTerminalLabel").Text = "CAIXA 1", Sub(f) Teclado.Tecla(f, "F12")),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Dim drCaixa As DataRow = oLoja.Ler("SELECT * FROM TB_DADOS_CAIXA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)
+            Assert.Equal({"A", "01"}, {drCaixa("STS_CAIXA").ToString, drCaixa("COD_TERMINAL").ToString.Trim})
+        End Sub
+
+    End Class
+
+End Namespace
