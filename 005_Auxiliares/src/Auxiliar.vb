@@ -232,9 +232,15 @@ Public Class Auxiliar
         Return CInt(Fix(Val(("" & sValor).Trim)))
     End Function
 
-    ''' <summary>Closes the notice form, if any.</summary>
+    ''' <summary>
+    ''' Closes the notice form, if any. Mono leaves a modeless form open while another, modal one is
+    ''' active (the screen that shows the notice), so one still open is disposed; and the keyboard the
+    ''' notice took goes back to the active screen, which Mono leaves deaf to keys otherwise.
+    ''' </summary>
     Public Shared Sub FechaShow(ByVal oForm As Form)
         If oForm IsNot Nothing AndAlso Not oForm.IsDisposed Then oForm.Close()
+        If oForm IsNot Nothing AndAlso Not oForm.IsDisposed AndAlso Not oForm.Modal Then oForm.Dispose()
+        If Form.ActiveForm IsNot Nothing AndAlso Not Form.ActiveForm.ContainsFocus Then Form.ActiveForm.Focus()
     End Sub
 
     ''' <summary>Closes the notice form, if any, and clears the caller's reference.</summary>
