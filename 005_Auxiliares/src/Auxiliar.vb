@@ -235,12 +235,14 @@ Public Class Auxiliar
     ''' <summary>
     ''' Closes the notice form, if any. Mono leaves a modeless form open while another, modal one is
     ''' active (the screen that shows the notice), so one still open is disposed; and the keyboard the
-    ''' notice took goes back to the active screen, which Mono leaves deaf to keys otherwise.
+    ''' notice took goes back to the active screen (else the last one open), which Mono leaves deaf to
+    ''' keys otherwise.
     ''' </summary>
     Public Shared Sub FechaShow(ByVal oForm As Form)
         If oForm IsNot Nothing AndAlso Not oForm.IsDisposed Then oForm.Close()
         If oForm IsNot Nothing AndAlso Not oForm.IsDisposed AndAlso Not oForm.Modal Then oForm.Dispose()
-        If Form.ActiveForm IsNot Nothing AndAlso Not Form.ActiveForm.ContainsFocus Then Form.ActiveForm.Focus()
+        Dim oTela As Form = If(Form.ActiveForm, Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f IsNot oForm))
+        If oTela IsNot Nothing AndAlso Not oTela.ContainsFocus Then oTela.Focus()
     End Sub
 
     ''' <summary>Closes the notice form, if any, and clears the caller's reference.</summary>
@@ -513,14 +515,16 @@ Public Class Auxiliar
     End Enum
 
     ''' <summary>
-    ''' The Windows folder and its system folder, each ending in "\"; empty where the machine has
-    ''' none, so that the settings files kept there are looked for in the working folder.
+    ''' The Windows folder and its system folder, each ending in "\"; where the machine has none,
+    ''' the working folder (".\") and no system folder, so that the settings files kept there are
+    ''' looked for in the working folder.
     ''' </summary>
     Public Sub GetWindowsDir(ByRef sWinDir As String, Optional ByRef sSysDir As String = "")
         sWinDir = "" & Environment.GetEnvironmentVariable("WINDIR")
-        If sWinDir <> String.Empty Then AjeitaPath(sWinDir)
         sSysDir = If(sWinDir = String.Empty, String.Empty, Environment.SystemDirectory)
         If sSysDir <> String.Empty Then AjeitaPath(sSysDir)
+        If sWinDir = String.Empty Then sWinDir = "."
+        AjeitaPath(sWinDir)
     End Sub
 
     ''' <summary>Digits only, as callers that name a mode ("C": each character) and a flag ask for it.</summary>
