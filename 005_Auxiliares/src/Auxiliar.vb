@@ -234,15 +234,16 @@ Public Class Auxiliar
 
     ''' <summary>
     ''' Closes the notice form, if any. Mono leaves a modeless form open while another, modal one is
-    ''' active (the screen that shows the notice), so one still open is disposed; and the keyboard the
-    ''' notice took goes back to the active screen (else the last one open), which Mono leaves deaf to
-    ''' keys otherwise.
+    ''' active (the screen that shows the notice), so one still open is disposed; and the keyboard that
+    ''' the notice took on showing goes back to the screen under it, which Mono leaves deaf to keys.
     ''' </summary>
     Public Shared Sub FechaShow(ByVal oForm As Form)
-        If oForm IsNot Nothing AndAlso Not oForm.IsDisposed Then oForm.Close()
-        If oForm IsNot Nothing AndAlso Not oForm.IsDisposed AndAlso Not oForm.Modal Then oForm.Dispose()
-        Dim oTela As Form = If(Form.ActiveForm, Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f IsNot oForm))
-        If oTela IsNot Nothing AndAlso Not oTela.ContainsFocus Then oTela.Focus()
+        If oForm Is Nothing OrElse oForm.IsDisposed Then Return
+        Dim bTeclado As Boolean = oForm.ContainsFocus
+        oForm.Close()
+        If Not oForm.IsDisposed AndAlso Not oForm.Modal Then oForm.Dispose()
+        Dim oTela As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
+        If bTeclado AndAlso oTela IsNot Nothing AndAlso Not oTela.ContainsFocus Then oTela.Focus()
     End Sub
 
     ''' <summary>Closes the notice form, if any, and clears the caller's reference.</summary>

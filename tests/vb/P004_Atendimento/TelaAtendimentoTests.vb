@@ -28,20 +28,20 @@ Namespace P004
         End Sub
 
         ''' <summary>
-        ''' The counter as the keyboard works it: product 400 typed into whatever holds the focus when
-        ''' the screen opens, Enter, F12 and Enter on the total discount save the quote with the item.
+        ''' The counter as the keyboard works it: product 400 typed through the display into whatever holds
+        ''' the focus when the screen opens, and Enter; then F12 and Enter on the total discount save the quote.
         ''' </summary>
         <Fact>
         Public Sub ProdutoDigitadoAoAbrirOBalcaoEntraNoOrcamento()
-            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Teclado.Tecla(f, "F12")),
+            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
                  Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
                                                                              Teclado.Digita(f, "400")
                                                                              Teclado.Tecla(f, "Return")
                                                                          End Sub),
-                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Teclado.Tecla(f, "F12")),
-                 Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Teclado.Tecla(f, "Return")),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
                  Aviso("Gerada com Sucesso!"),
-                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Teclado.Tecla(f, "F9")),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
                  Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
             Dim drItem As DataRow = oLoja.Ler("SELECT O.VLR_ORCAMENTO, I.COD_PRODUTO FROM TB_ORCAMENTOS O JOIN TB_ITENS_ORCAMENTO I ON I.NRO_ORCAMENTO = O.NRO_ORCAMENTO AND I.COD_LOJA = O.COD_LOJA").Rows(0)
             Assert.Equal("400", drItem("COD_PRODUTO").ToString.Trim)
