@@ -63,12 +63,14 @@ Namespace P008
                     P043.Passos.Controle(Of TextBox)(f, "TextBoxTransportador").Text = "S"
                     P043.Passos.Controle(Of TextBox)(f, "TextBoxFaturamento").Text = "N"
                     P043.Passos.Controle(Of TextBox)(f, "TextBoxDataEmiEntSai").Text = "A"
-                    P043.Passos.Clica(f, "F12Button")
+                    ' The keys, as the user presses them: a button's PerformClick does nothing on Mono while the
+                    ' screen can't take the focus, which left the edits unsaved and F9 asking about them.
+                    P043.Passos.Tecla(f, Keys.F12)
                     Return True
                 End Function,
                 Function(f)
                     If Not TypeOf f Is FormConfigNFeAdicionais OrElse Not P043.Passos.Controle(Of Button)(f, "F12Button").Enabled Then Return False
-                    P043.Passos.Clica(f, "F9Button")
+                    P043.Passos.Tecla(f, Keys.F9)
                     Return True
                 End Function)
 
