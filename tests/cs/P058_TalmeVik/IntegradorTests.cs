@@ -25,12 +25,9 @@ namespace Tests.P058
         readonly string sEnvio, sResposta, sXml;
         readonly Process oInvoicy;
         readonly object oCertificado;
-        readonly string sRaizes = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".mono", "new-certs");
-        readonly bool bRaizes;
 
         public IntegradorTests()
         {
-            bRaizes = Directory.Exists(sRaizes);
             sEnvio = Path.Combine(sPasta, "ENVIO");
             sResposta = Path.Combine(sPasta, "RESPOSTA");
             sXml = Path.Combine(sPasta, "XML");
@@ -65,7 +62,7 @@ namespace Tests.P058
         public void Dispose()
         {
             Raizes().GetType().GetMethod("Remove", new[] { oCertificado.GetType() }).Invoke(Raizes(), new[] { oCertificado });
-            if (!bRaizes) Directory.Delete(sRaizes, true);
+            // Only its own certificate: the store's folder may hold another test run's, side by side.
             try { oInvoicy.Kill(); oInvoicy.WaitForExit(5000); } catch (InvalidOperationException) { }
             Directory.Delete(sPasta, true);
         }

@@ -17,8 +17,6 @@ Namespace P008
         Public ReadOnly Url As String
         Private ReadOnly oProcesso As Process
         Private ReadOnly sPasta As String = Path.Combine(Path.GetTempPath(), "invoicy_" & Guid.NewGuid.ToString("N"))
-        Private ReadOnly sRaizes As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".mono", "new-certs")
-        Private ReadOnly bRaizes As Boolean = Directory.Exists(sRaizes)
         Private ReadOnly oCertificado As Object
 
         Public Sub New()
@@ -47,7 +45,7 @@ Namespace P008
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Raizes().Remove(oCertificado)
-            If Not bRaizes Then Directory.Delete(sRaizes, True)
+            ' Only its own certificate: the store's folder may hold another test run's, side by side.
             Try
                 oProcesso.Kill()
                 oProcesso.WaitForExit(5000)

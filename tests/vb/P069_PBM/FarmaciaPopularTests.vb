@@ -266,8 +266,6 @@ Namespace P069
         Public ReadOnly Url As String
         Private ReadOnly oProcesso As Process
         Private ReadOnly sPasta As String = Path.Combine(Path.GetTempPath(), "fpopular_" & Guid.NewGuid.ToString("N"))
-        Private ReadOnly sRaizes As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".mono", "new-certs")
-        Private ReadOnly bRaizes As Boolean = Directory.Exists(sRaizes)
         Private ReadOnly oCertificado As Object
 
         Public Sub New()
@@ -292,7 +290,7 @@ Namespace P069
         Public Sub Dispose() Implements IDisposable.Dispose
             FPopular.WSFP.fpPopular = Nothing
             Raizes().Remove(oCertificado)
-            If Not bRaizes Then Directory.Delete(sRaizes, True)
+            ' Only its own certificate: the store's folder may hold another test run's, side by side.
             Try
                 oProcesso.Kill()
                 oProcesso.WaitForExit(5000)
