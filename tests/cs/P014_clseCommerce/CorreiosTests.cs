@@ -71,7 +71,6 @@ namespace Tests.P014
                             if (!Passos.Controle<LinkLabel>(f, "llbl001").Visible)
                                 return false;
                             sCartao = Passos.Controle<TextBox>(f, "TextBox002").Text;
-                            // Mono draws no right-aligned link (nor one lower than its font) and takes no click on it: the link is followed through its handler.
                             LinkLabel oLink = Passos.Controle<LinkLabel>(f, "llbl001");
                             f.BeginInvoke(new Action(() => typeof(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(oLink, new object[] { new LinkLabelLinkClickedEventArgs(null) })));
                             return true;
