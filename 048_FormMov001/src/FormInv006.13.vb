@@ -316,9 +316,9 @@ Proximo:
                                 sVencimento = .Cells("DTA_VENCIMENTO").Value
                                 sLote = .Cells("LOTE").Value
                                 dQtdMovLote = 0
-                                If ProdMovDataGridView.Columns.IndexOf(ProdMovDataGridView.Columns("QTD")) >= 0 Then
+                                If ProdMovDataGridView.Columns.IndexOf(ProdMovDataGridView.Columns("Qtd")) >= 0 Then
                                     dQtdMovLote = .Cells("QTD").Value
-                                ElseIf ProdMovDataGridView.Columns.IndexOf(ProdMovDataGridView.Columns("QTDE")) >= 0 Then
+                                ElseIf ProdMovDataGridView.Columns.IndexOf(ProdMovDataGridView.Columns("Qtde")) >= 0 Then
                                     dQtdMovLote = .Cells("QTDE").Value
                                 ElseIf ProdMovDataGridView.Columns.IndexOf(ProdMovDataGridView.Columns("RECEBIDO")) >= 0 Then
                                     dQtdMovLote = .Cells("RECEBIDO").Value

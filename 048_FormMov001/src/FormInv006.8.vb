@@ -123,11 +123,11 @@ Partial Public Class FormInv006
                                     BuscaCfop(.Cells("CODIGO").Value.ToString)
 
                                     Try
-                                        If ProdMovDataGridView.Columns.IndexOf(ProdMovDataGridView.Columns("desc")) >= 0 Then
+                                        If ProdMovDataGridView.Columns.IndexOf(ProdMovDataGridView.Columns("DESC")) >= 0 Then
                                             dDesc = .Cells("DESC").Value
                                         ElseIf ProdMovDataGridView.Columns.IndexOf(ProdMovDataGridView.Columns("DescVlr")) >= 0 Then
                                             dDesc = .Cells("DescVlr").Value
-                                        ElseIf ProdMovDataGridView.Columns.IndexOf(ProdMovDataGridView.Columns("DESCONTO")) >= 0 Then
+                                        ElseIf ProdMovDataGridView.Columns.IndexOf(ProdMovDataGridView.Columns("Desconto")) >= 0 Then
                                             dDesc = .Cells("DESCONTO").Value
                                         End If
 

@@ -184,6 +184,43 @@ Namespace P048
                   End Sub)
         End Sub
 
+        ''' <summary>
+        ''' A return of a received note (operation D), typed on the display once the screen is shown: the history, the
+        ''' note's number, the product and 5 of its 10 units, Enter through the item's fields, F12. The return's item
+        ''' keeps the note item's discount of 2,00, which the save reads from the return layout's column DESC (Mono
+        ''' finds a grid column by name only in the case it was added with).
+        ''' </summary>
+        <Fact>
+        Public Sub DevolucaoDaNotaLevaODesconto()
+            Abrir(True, {New Roteiro.Passo With {
+                             .Quando = Function(f) Tela(Nothing).Quando(f) AndAlso CBool(GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)),
+                             .Faz = Sub(f)
+                                        Ocorrencia(f, "DEVOLVE " & sLoja)
+                                        Teclado.Tecla(f, "Return")
+                                        Teclado.Digita(f, "AVARIA")
+                                        Teclado.Tecla(f, "Return")
+                                        Teclado.Digita(f, "789")
+                                        Teclado.Tecla(f, "Return")
+                                        Teclado.Digita(f, sProd)
+                                        Teclado.Tecla(f, "Return")
+                                        Teclado.Digita(f, "5")
+                                        Teclado.Tecla(f, "Return", "Return", "Return", "Return", "Return", "Return", "Return", "Return")
+                                        Teclado.Tecla(f, "F12")
+                                    End Sub},
+                         Roteiro.Aviso("Confirma Movimentação ?", "Yes"),
+                         Fechar},
+                  Sub(p)
+                      With p.Executar("SELECT QTD_PEDIDO, VLR_DESC_TOTAL FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA AND FLG_MOVIMENTACAO = 'M'", "@LOJA", sLoja).Rows(0)
+                          Assert.Equal(5D, CDec(.Item("QTD_PEDIDO")))
+                          Assert.Equal(2D, CDec(.Item("VLR_DESC_TOTAL")))
+                      End With
+                  End Sub,
+                  Sub(p) p.Executar("INSERT INTO TB_OCORRENCIA_ESTOQUE (COD_OCORRENCIA_ESTOQUE, DSC_OCORRENCIA_ESTOQUE, TIP_OCORRENCIA_ESTOQUE, FLAG_OPERACAO, FLAG_PSICO) VALUES (@LOJA + 'V', 'DEVOLVE ' + @LOJA, 'S', 'D', 'N') " &
+                                    "INSERT INTO TB_NOTA (COD_LOJA, COD_RELACIONA, DTA_HRA_NOTA, NRO_CNPJ, NRO_NOTA, FLAG_SITUACAO) VALUES (@LOJA, 'F48', '20240319 10:00:00', '11222333000262', '789', 'F') " &
+                                    "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, DSC_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_DESC_TOTAL) " &
+                                    "VALUES (@LOJA, @PROD, '789', 'R', '20240319 10:00:00', 1, 'DIPIRONA 500MG', 10, 10, 2)", "@LOJA", sLoja, "@PROD", sProd))
+        End Sub
+
         ''' <summary>The screen left as it stands.</summary>
         Private Shared ReadOnly Sair As Roteiro.Passo = Tela(Sub(f) f.DialogResult = DialogResult.Cancel)
 
