@@ -123,17 +123,19 @@ Namespace P078
             Assert.Equal("Q", Ler(Web, "SELECT STS_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO = '77'").Rows(0)(0).ToString)
         End Sub
 
-        ''' <summary>The online database can't be reached (nothing listens on its port): the cycle ends in its error, naming the connection, and sends nothing.</summary>
+        ''' <summary>
+        ''' The online database can't be reached (nothing listens on its port, held bound for the test so that no server
+        ''' started beside it takes it): the cycle ends in its error, naming the connection, and sends nothing.
+        ''' </summary>
         <Fact>
         Public Sub BancoOnlineInacessivel()
             Assert.True(oBanco.Estruturar())
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
-            Dim sMensagens As String = Rodar("127.0.0.1," & iPorta, Web, "Erro EnviaArquivo")
-            Assert.Contains("VerDadosInicial(Online)", sMensagens)
-            Assert.DoesNotContain("Iniciando Envio de Venda", sMensagens)
+            Using oReservada As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+                oReservada.Bind(New IPEndPoint(IPAddress.Loopback, 0))
+                Dim sMensagens As String = Rodar("127.0.0.1," & CType(oReservada.LocalEndPoint, IPEndPoint).Port, Web, "Erro EnviaArquivo")
+                Assert.Contains("VerDadosInicial(Online)", sMensagens)
+                Assert.DoesNotContain("Iniciando Envio de Venda", sMensagens)
+            End Using
         End Sub
 
     End Class
