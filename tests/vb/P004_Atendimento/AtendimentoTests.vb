@@ -103,12 +103,10 @@ Namespace P004
 
         ''' <summary>
         ''' The sale screen once its start (FormInfo, the salesperson, a new quote number) is over and it is on the display:
-        ''' the salesperson's check pumps messages inside Load, before the window is mapped and the focus is on the product
-        ''' (Mono raises Shown, and sets this flag, once Load has ended).
+        ''' the salesperson's check pumps messages inside Load, before the window is mapped and the focus is on the product.
         ''' </summary>
         Private Shared Function Pronta(ByVal f As Form) As Boolean
-            Return CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)) AndAlso
-                Controle(Of Control)(f, "NroVendaTextBox").Text <> String.Empty AndAlso Controle(Of Control)(f, "DscVendedorLabel").Text <> String.Empty
+            Return Mostrada(f) AndAlso Controle(Of Control)(f, "NroVendaTextBox").Text <> String.Empty AndAlso Controle(Of Control)(f, "DscVendedorLabel").Text <> String.Empty
         End Function
 
         ''' <summary>Product 400 typed on TForm, its code and Enter, once condicao holds.</summary>

@@ -193,7 +193,7 @@ Namespace P048
         <Fact>
         Public Sub DevolucaoDaNotaLevaODesconto()
             Abrir(True, {New Roteiro.Passo With {
-                             .Quando = Function(f) Tela(Nothing).Quando(f) AndAlso CBool(GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)),
+                             .Quando = Function(f) Tela(Nothing).Quando(f) AndAlso Roteiro.Mostrada(f),
                              .Faz = Sub(f)
                                         Ocorrencia(f, "DEVOLVE " & sLoja)
                                         Teclado.Tecla(f, "Return")

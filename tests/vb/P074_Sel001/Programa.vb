@@ -110,6 +110,14 @@ Namespace P074
             Return String.Join(" ", Controles(oForm).OfType(Of Label).Select(Function(l) l.Text))
         End Function
 
+        ''' <summary>
+        ''' The form is on the display: its Load has ended and Shown was raised (Mono's flag). A form whose Load pumps
+        ''' messages is on top before then, with its window not yet mapped, so keys typed there are lost.
+        ''' </summary>
+        Public Shared Function Mostrada(ByVal oForm As Form) As Boolean
+            Return CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm))
+        End Function
+
         Public Shared Function Controles(ByVal oPai As Control) As IEnumerable(Of Control)
             Return oPai.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Controles(c)))
         End Function
