@@ -50,6 +50,10 @@ namespace SqlServerStandIn
             }
         }
 
+        // SQL Server's log of a database made without file names is <name>_log.ldf, and the program
+        // finds the log by that ending: the stand-in's log, SQLite's write-ahead log, stands there as a link.
+        public string LogPath => System.IO.Path.ChangeExtension(Path, null) + "_log.ldf";
+
         public static List<string> Names() => Directory.GetFiles(Folder, "*.db").Select(f => System.IO.Path.GetFileNameWithoutExtension(f)).OrderBy(n => n).ToList();
     }
 
@@ -128,7 +132,7 @@ CREATE TABLE IF NOT EXISTS __key(obj INTEGER, pos INTEGER, col TEXT COLLATE TSQL
              "SELECT spid, (SELECT id FROM temp.__dbs WHERE name = db), login FROM temp.__procs"),
             ("sys.database_files", "file_id int, type tinyint, type_desc nvarchar(60), data_space_id int, name sysname, physical_name nvarchar(260), state tinyint, state_desc nvarchar(60), size int, max_size int, growth int",
              @"SELECT 1, 0, 'ROWS', 1, tsql_db(), tsql_dbfile(), 0, 'ONLINE', (SELECT page_count * page_size / 8192 FROM pragma_page_count, pragma_page_size), -1, 1
-               UNION ALL SELECT 2, 1, 'LOG', 0, tsql_db() || '_log', tsql_dbfile() || '-wal', 0, 'ONLINE', tsql_filesize(tsql_dbfile() || '-wal') / 8192, -1, 1"),
+               UNION ALL SELECT 2, 1, 'LOG', 0, tsql_db() || '_log', tsql_logfile(), 0, 'ONLINE', tsql_filesize(tsql_dbfile() || '-wal') / 8192, -1, 1"),
             ("sys.sysfiles", "fileid smallint, groupid smallint, size int, maxsize int, growth int, status int, perf int, name sysname, filename nvarchar(260)",
              @"SELECT file_id, data_space_id, size, max_size, growth, CASE type WHEN 1 THEN 66 ELSE 2 END, 0, name, physical_name FROM temp.""sys.database_files"""),
             // Read through the function sys.dm_db_index_physical_stats(database, object, index, partition, mode).

@@ -50,6 +50,7 @@ namespace SqlServerStandIn
             cn.CreateFunction("tsql_utcnow", () => Conv.DateText(DateTime.UtcNow), false);
             cn.CreateFunction("tsql_db", () => s.DbName, false);
             cn.CreateFunction("tsql_dbfile", () => s.DbPath, false);
+            cn.CreateFunction("tsql_logfile", () => s.LogPath, false);
             F1("tsql_filesize", p => p != null && System.IO.File.Exists(Str(p)) ? new System.IO.FileInfo(Str(p)).Length : 0L);
             F1("tsql_nz", b => b != null && Conv.ToDouble(b) == 0 ? throw new TsqlException(8134, "Divide by zero error encountered.") : b);
             F2("tsql_left", (a, n) => a == null || n == null ? null : Sub((string)Str(a), 0, Len(n, "left")));

@@ -116,6 +116,7 @@ namespace SqlServerStandIn
         }
 
         public string DbPath => db.Path;
+        public string LogPath => db.LogPath;
 
         // The pages of each index, for sys.dm_db_index_physical_stats: the b-tree from its root page,
         // read in a copy of the database (the file itself may still have its latest pages in the log).

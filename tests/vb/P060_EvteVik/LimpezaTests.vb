@@ -14,7 +14,8 @@ Namespace P060
         ''' <summary>
         ''' With 90 days of backup, F12 and three Yes index the database (003's cursor over the indexes'
         ''' statistics, 060's rebuild of every table), delete what is dated before the limit and keep what
-        ''' is newer, and clear the monthly inventory: of last month's two counts only the first stays.
+        ''' is newer, clear the monthly inventory (of last month's two counts only the first stays) and shrink the
+        ''' database and its log.
         ''' </summary>
         <Fact>
         Public Sub LimpezaApagaOQueAntecedeOLimite()
@@ -43,6 +44,7 @@ Namespace P060
             Assert.EndsWith(" FIM", sLista.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)(0))
             Assert.DoesNotContain("** Erro", sLista)
             Assert.DoesNotContain("Erro Indexar", sLista)
+            Assert.DoesNotContain("Erro ao Limpar Banco", sLista)
             Assert.Equal({"NOVA"}, Ler("SELECT DSC_OCORRENCIA FROM TB_OCORRENCIA WHERE DSC_OCORRENCIA IN ('VELHA', 'NOVA')").Rows.Cast(Of DataRow).Select(Function(l) CStr(l(0))))
             Assert.Equal({"M1", "N1"}, Ler("SELECT NRO_INVENTARIO FROM TB_INVENTARIO ORDER BY NRO_INVENTARIO").Rows.Cast(Of DataRow).Select(Function(l) CStr(l(0))))
             Assert.Equal({"M1", "N1"}, Ler("SELECT NRO_INVENTARIO FROM TB_INVENTARIO_PRODUTO ORDER BY NRO_INVENTARIO").Rows.Cast(Of DataRow).Select(Function(l) CStr(l(0))))
