@@ -106,10 +106,13 @@ namespace clseCommerce
             switch (eCommerce)
             {
                 case Publicas.enumeCommerce.NAPP: clsNAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                // The settings screen's eLinxAtatacado and eMagento2 fields are VTEX's and EComPlus's settings, key for key.
+                case Publicas.enumeCommerce.eLinxAtatacado:
                 case Publicas.enumeCommerce.VTEX: clsVTEX.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.FarmaciaAPP: clsFarmaciaAPP.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.WEBFarmas: clsWEBFARMAS.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.RAPPI: clsRAPPI.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
+                case Publicas.enumeCommerce.eMagento2:
                 case Publicas.enumeCommerce.EComPlus: clsEComPlus.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.iFoodMercado: clsiFoodMercado.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;
                 case Publicas.enumeCommerce.ePadoca: clsePadoca.DadosConfiguracao(Tela, oAtivo, ConectarEm, sGravarLer); break;

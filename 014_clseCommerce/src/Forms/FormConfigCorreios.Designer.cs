@@ -249,6 +249,8 @@ namespace clseCommerce.Forms
             // 
             // llbl001
             // 
+            // Sized to its text: Mono draws no link in a box lower than its font or aligned to the right, and takes no click on it.
+            this.llbl001.AutoSize = true;
             this.llbl001.Location = new System.Drawing.Point(228, 223);
             this.llbl001.Name = "llbl001";
             this.llbl001.Size = new System.Drawing.Size(217, 13);

@@ -9,7 +9,7 @@ namespace Tests.P013
 {
     /// <summary>
     /// A one-address SOAP host on 127.0.0.1 for the tests: it keeps the last request body and
-    /// answers every call with the body (or fault) the test gives it.
+    /// answers every call with the body (or fault) the test gives it, or that Responder gives for the request.
     /// </summary>
     sealed class SoapHost : IDisposable
     {
@@ -17,6 +17,7 @@ namespace Tests.P013
         public string Url { get; }
         public string LastRequest { get; private set; }
         public string Reply = "";
+        public Func<string, string> Responder;
         public int Status = 200;
 
         public SoapHost()
@@ -41,7 +42,7 @@ namespace Tests.P013
                     LastRequest = reader.ReadToEnd();
                 var body = Encoding.UTF8.GetBytes(
                     "<?xml version=\"1.0\" encoding=\"utf-8\"?><soap:Envelope xmlns:soap=\"http://schemas.xmlsoap.org/soap/envelope/\"><soap:Body>"
-                    + Reply + "</soap:Body></soap:Envelope>");
+                    + (Responder == null ? Reply : Responder(LastRequest)) + "</soap:Body></soap:Envelope>");
                 ctx.Response.StatusCode = Status;
                 ctx.Response.ContentType = "text/xml; charset=utf-8";
                 ctx.Response.ContentLength64 = body.Length;

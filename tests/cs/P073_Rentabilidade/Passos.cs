@@ -1,6 +1,7 @@
 using System;
 using System.Linq;
 using System.Reflection;
+using System.Threading;
 using System.Windows.Forms;
 using Xunit;
 
@@ -10,6 +11,9 @@ namespace Tests.P073
     /// Plays a user through a screen opened with ShowDialog: every 100 ms the visible form on top goes
     /// to the current step, which returns true once it has acted (false while the screen still loads).
     /// A step that throws, or a run still open after 90 s, cancels every dialog and fails the test.
+    /// The screens' awaits go on on this thread, as on the program's main thread: Mono's
+    /// WindowsFormsSynchronizationContext posts through one control, made by the first thread that used it,
+    /// and a control of this thread takes that role for the run.
     /// </summary>
     static class Passos
     {
@@ -18,8 +22,15 @@ namespace Tests.P073
             int iPasso = 0, iTiques = 0;
             bool bOcupado = false;
             Exception oErro = null;
-            using (var oTimer = new Timer { Interval = 100 })
+            SynchronizationContext oAnterior = SynchronizationContext.Current;
+            FieldInfo oInvoke = typeof(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.NonPublic | BindingFlags.Static);
+            object oInvokeAnterior = oInvoke.GetValue(null);
+            using (var oMarshal = new Control())
+            using (var oTimer = new System.Windows.Forms.Timer { Interval = 100 })
             {
+                oMarshal.CreateControl();
+                oInvoke.SetValue(null, oMarshal);
+                SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
                 oTimer.Tick += (s, e) =>
                 {
                     iTiques++;
@@ -39,7 +50,12 @@ namespace Tests.P073
                     }
                 };
                 oTimer.Start();
-                chamada();
+                try { chamada(); }
+                finally
+                {
+                    SynchronizationContext.SetSynchronizationContext(oAnterior);
+                    oInvoke.SetValue(null, oInvokeAnterior);
+                }
             }
             if (oErro != null) throw new Exception("Passo " + (iPasso + 1) + ": " + oErro.Message, oErro);
             Assert.Equal(aPassos.Length, iPasso);
