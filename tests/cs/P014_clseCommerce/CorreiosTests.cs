@@ -48,12 +48,14 @@ namespace Tests.P014
                 Publicas.drEmpresa = Ler("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = '0001'", "").Rows[0];
                 string sCartao = null;
                 List<string> lsServicos = null;
-                bool bSalvo = false;
                 try
                 {
                     Passos.Executar(() => oeCommerce.Configurar(),
                         Passos.Em<FormConfigeCommerce>(f =>
                         {
+                            // Its Load reads the settings while pumping messages: F12 waits until the screen is shown.
+                            if (!P074.Roteiro.Mostrada(f))
+                                return false;
                             Passos.Tecla(f, Keys.F12);
                             return true;
                         }),
@@ -68,7 +70,7 @@ namespace Tests.P014
                         Passos.Em<FormConfigCorreios>(f =>
                         {
                             // The screen reads its settings while the user waits: the link shows once they are read.
-                            if (!Passos.Controle<LinkLabel>(f, "llbl001").Visible)
+                            if (!P074.Roteiro.Mostrada(f) || !Passos.Controle<LinkLabel>(f, "llbl001").Visible)
                                 return false;
                             sCartao = Passos.Controle<TextBox>(f, "TextBox002").Text;
                             LinkLabel oLink = Passos.Controle<LinkLabel>(f, "llbl001");
@@ -77,6 +79,8 @@ namespace Tests.P014
                         }),
                         Passos.Em<FormConfigTransportador>(f =>
                         {
+                            if (!P074.Roteiro.Mostrada(f))
+                                return false;
                             lsServicos = Passos.Controle<DataGridView>(f, "dgvTransportador").Rows.Cast<DataGridViewRow>().Select(r => r.Cells["Codigo"].Value + " " + r.Cells["Descricao"].Value).ToList();
                             Passos.Tecla(f, Keys.F9);
                             return true;
@@ -88,15 +92,14 @@ namespace Tests.P014
                         }),
                         Passos.Em<FormConfigeCommerce>(f =>
                         {
-                            // Back in view mode F9 closes the screen; still in edit mode, F12 saves first.
+                            // Back in view mode F9 closes the screen; still in edit mode, F12 saves first (clicked again
+                            // on the next tick while the screen, still busy after the Correios box, drops it).
                             if (Passos.Controle<ComboBox>(f, "ComboBoxSelecionar").Enabled)
                             {
                                 Passos.Tecla(f, Keys.F9);
                                 return true;
                             }
-                            if (!bSalvo)
-                                Passos.Tecla(f, Keys.F12);
-                            bSalvo = true;
+                            Passos.Controle<Button>(f, "F12Button").PerformClick();
                             return false;
                         }));
                 }
@@ -144,7 +147,7 @@ namespace Tests.P014
                 Passos.Em<FormGerarEtiquetas>(f =>
                 {
                     iColunasEtiquetas = Passos.Controle<ListView>(f, "listViewPedidos").Columns.Count;
-                    if (iColunasEtiquetas == 0)
+                    if (iColunasEtiquetas == 0 || !P074.Roteiro.Mostrada(f))
                         return false;
                     Button oBotao = Passos.Controle<Button>(f, "buttonImprimirPLP");
                     f.BeginInvoke(new Action(oBotao.PerformClick));
@@ -153,7 +156,7 @@ namespace Tests.P014
                 Passos.Em<FormImprimirPLPs>(f =>
                 {
                     ListView oLista = Passos.Controle<ListView>(f, "listViewPLPs");
-                    if (oLista.Columns.Count == 0)
+                    if (oLista.Columns.Count == 0 || !P074.Roteiro.Mostrada(f))
                         return false;
                     sColunasPlp = string.Join(";", oLista.Columns.Cast<ColumnHeader>().Select(c => c.Text));
                     Passos.Tecla(f, Keys.F9);

@@ -76,7 +76,7 @@ Namespace P074
     ''' acts on it; a dialog that the step opens is on top for the next one. A message box that no
     ''' step expects, or 90 s without the call ending, closes every form and fails the test.
     ''' </summary>
-    Friend NotInheritable Class Roteiro
+    Public NotInheritable Class Roteiro
 
         Public Class Passo
             Public Quando As Func(Of Form, Boolean)
