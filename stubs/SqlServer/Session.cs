@@ -61,7 +61,7 @@ namespace SqlServerStandIn
             var d = Db.Get(name);
             var c = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = d.Path, Pooling = false }.ToString());
             c.Open();
-            if (!File.Exists(d.LogPath) && new FileInfo(d.LogPath).LinkTarget == null) File.CreateSymbolicLink(d.LogPath, System.IO.Path.GetFileName(d.Path) + "-wal");
+            if (!File.Exists(d.LogPath)) File.CreateSymbolicLink(d.LogPath, System.IO.Path.GetFileName(d.Path) + "-wal");
             Functions.Register(c, this);
             Catalog.Prepare(c);
             cn?.Dispose();
