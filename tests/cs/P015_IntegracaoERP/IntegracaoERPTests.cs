@@ -308,6 +308,41 @@ namespace Tests.P015
             Assert.Equal("S", sEnviada);
         }
 
+        // Job: the menu's background task (DadosGerais) runs the watching thread, which starts the
+        // saved active partner's workers, one a job, with its settings: the partner's product comes
+        // down and the store's sale goes up; with the settings gone, the workers end.
+        [Fact]
+        public void DadosGerais_RunsTheSavedPartnersWorkers()
+        {
+            ProdutosNoParceiro();
+            Loja(dVenda.Date);
+            Venda("000123", dVenda, "Q", true);
+            File.Delete(Path.Combine(Environment.CurrentDirectory, "TXT", "IntegracaoERP.ini"));
+            var b = h.DadosPg();
+            foreach (var p in new Dictionary<string, string> { { "ATIVO", "S" }, { "PRODUTOS", "S" }, { "VENDAS", "S" }, { "TIMEOUTPRODUTOS", "60000" },
+                { "TIMEOUTVENDAS", "60000" }, { "BDHOST", b.sHost }, { "BDPORTA", b.sPorta }, { "BDBANCO", b.sBanco }, { "BDSCHEMA", b.sSchema },
+                { "BDUSUARIO", b.sUsuario }, { "BDSENHA", b.sSenha } })
+                Configuracao("Nexus_Integracao_ERP", p.Key, p.Value);
+            var oApi = new ClassAPIFuncoes();
+            var oTarefas = (System.Collections.IDictionary)typeof(ClassAPIFuncoes).GetField("oTarefas", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(oApi);
+            var th = new Thread(() => oApi.DadosGerais(0)) { IsBackground = true };
+            th.Start();
+            Func<Func<bool>, bool> Esperar = f => { for (int i = 0; i < 120 && !f(); i++) Thread.Sleep(500); return f(); };
+            try
+            {
+                Assert.True(Esperar(() => h.LerPg("select 1 from sysemp.plataforma_pedidos").Rows.Count == 1
+                    && h.LerSql("select 1 from tb_produto_estoque where cod_produto = '7891000000017'").Rows.Count == 1));
+                Assert.Equal("FATURADO", Pedido("000123202403101020300")["status"]);
+                Assert.StartsWith("DIPIRONA 500MG|", Produto("7891000000017"));
+            }
+            finally
+            {
+                h.Sql("delete from tb_configuracao");
+                Assert.True(Esperar(() => oTarefas.Count == 0));
+                th.Abort();
+            }
+        }
+
         // The processing day moves on only when every sale of it was sent; a sale without items
         // waits, a cancelled sale goes up as its own order, and sending again updates the order.
         [Fact]
