@@ -234,14 +234,14 @@ Partial Public Class FormRecPen
     ''' <summary>
     ''' Saves the note: the difference with the items is authorised, the titles are
     ''' checked, then the order's products, the note and its items, the order and the stock go in one
-    ''' batch, the payables after it, and the screen starts over.
+    ''' batch, the payables after it, then the order of what is missing, and the screen starts over.
     ''' </summary>
     Private Sub F12Button_Click(sender As Object, e As EventArgs) Handles F12Button.Click
         Dim sData As String, sDuplicata As String = String.Empty
         If Not F12Button.Enabled Then Return
         F12Button.Enabled = False
         Try
-            If _drFabricante Is Nothing OrElse _drPedido Is Nothing OrElse ProdutosDataGridView.Rows.Count = 0 Then
+            If _drFabricante Is Nothing OrElse ProdutosDataGridView.Rows.Count = 0 Then
                 MessageBox.Show(Me, "Nenhum Produto Recebido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return
             End If
@@ -258,8 +258,13 @@ Partial Public Class FormRecPen
             PedPen(False, sData)
             _sAux = String.Empty
             _slote = String.Empty
-            If InsertProdPed(False) AndAlso AtualizaPedido(_drPedido("NRO_PEDIDO").ToString, _drPedido("IDE_PEDIDO").ToString) AndAlso AtualizaEstoque(sData, True) Then
+            ' A note without an order makes its own ("RECEPÇÃO") first.
+            If (_drPedido IsNot Nothing OrElse InsertPedido(False)) AndAlso InsertProdPed(False) AndAlso AtualizaPedido(_drPedido("NRO_PEDIDO").ToString, _drPedido("IDE_PEDIDO").ToString) AndAlso AtualizaEstoque(sData, True) Then
                 GravaFinanceiro(sData)
+                ' What the order's lines lack is ordered anew ("AUTOMÁTICO"), its lines in a batch of their own.
+                _sAux = String.Empty
+                _slote = String.Empty
+                If InsertPedido(True) AndAlso InsertProdPed(True) Then AtualizaEstoque(sData, False)
                 ApagaArq()
                 MessageBox.Show(Me, "Nota Gravada !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 NovaNota()

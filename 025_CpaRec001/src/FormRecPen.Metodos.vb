@@ -82,11 +82,32 @@ Partial Public Class FormRecPen
                                MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes
     End Function
 
-    ''' <summary>The chosen order's number shows on the screen.</summary>
+    ''' <summary>
+    ''' The chosen order's number shows on the screen, and its lines come into the grid, each of its
+    ''' ordered quantity with nothing received yet, so that each product received meets its line and
+    ''' the save updates the order's lines (_bProd) instead of adding them.
+    ''' </summary>
     Private Sub VerificaPedido()
         If _drPedido IsNot Nothing Then
             _sNroPed = _drPedido("NRO_PEDIDO").ToString
             PedLabel.Text = _sNroPed
+            Dim dtItens As New DataTable
+            _oComando.CommandText = Almevik.StringConexao.PedidoProduto()
+            _oComando.Parameters.Clear()
+            _oComando.Parameters.AddWithValue("@NROPEDIDO", _drPedido("NRO_PEDIDO"))
+            _oComando.Parameters.AddWithValue("@IDEPEDIDO", _drPedido("IDE_PEDIDO"))
+            If Not _oAdo.GenericReadSql(dtItens, _oComando, "PedidoProduto", Nothing, True) Then Return
+            For Each drItem As DataRow In dtItens.Rows
+                PsqProduto(Trim(drItem("COD_PRODUTO")), _drFabricante("COD_FABRICANTE"), "A", _oComando, _drProduto, _sCodLoja, 1, False, _bTecnica, "P", False, False)
+                If _drProduto Is Nothing Then Continue For
+                _drOperacao = Nothing
+                RecebidoTextBox.Text = "0"
+                PreencheDados(False, Nothing)
+                ProdutosDataGridView.Rows(ProdutosDataGridView.RowCount - 1).Cells("PEDIDO").Value = CDec(drItem("QTA_PEDIDA"))
+                _bProd = True
+            Next
+            ' Only the lines that receive something are counted.
+            _dQtde = 0
         End If
     End Sub
 
@@ -263,11 +284,14 @@ Partial Public Class FormRecPen
                 ProdutoTextBox.Text = sCodigo
                 Enter_KeyDown(ProdutoTextBox, New KeyEventArgs(Keys.Enter))
                 If _drProduto Is Nothing Then Continue For
+                Dim sCodProd As String = Trim(_drProduto("COD_PRODUTO"))
                 RecebidoTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(Valor(oDet, "prod/qCom"), iCasasQtd, True)
                 Enter_KeyDown(RecebidoTextBox, New KeyEventArgs(Keys.Enter))
-                ' The item's own row: the one Enter_KeyDown has just added, last in the grid.
-                If ProdutosDataGridView.RowCount = 0 Then Continue For
-                Dim oLinha As DataGridViewRow = ProdutosDataGridView.Rows(ProdutosDataGridView.RowCount - 1)
+                ' The item's own row: the order's line of the product, or the one Enter_KeyDown has just added, last in the grid.
+                Dim oLinha As DataGridViewRow = ProdutosDataGridView.Rows.Cast(Of DataGridViewRow).LastOrDefault(Function(oRow) Trim(oRow.Cells("CODIGO").Value) = sCodProd)
+                If oLinha Is Nothing Then Continue For
+                ' An order's line came in before the note's CFOP was known.
+                If Trim(oLinha.Cells("CFOP").Value) = String.Empty Then oLinha.Cells("CFOP").Value = Trim(CfopTextBox.Text)
                 oLinha.Cells("UNITARIO").Value = Valor(oDet, "prod/vUnCom")
                 oLinha.Cells("IPI").Value = Valor(oDet, "imposto/IPI/IPITrib/vIPI")
                 oLinha.Cells("SUBSTITUICAO").Value = Valor(oDet, "imposto/ICMS/vICMSST")

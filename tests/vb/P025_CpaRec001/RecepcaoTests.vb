@@ -82,7 +82,7 @@ Namespace P025
                   Roteiro.Aviso("Cnpj/Cpf Inválido", "Yes"))
         End Sub
 
-        ''' <summary>The note, each item at its own price, the stock (10 + 4, 6 + 3), the order finished and attended, the payable of its installment.</summary>
+        ''' <summary>The note, each item at its own price, the stock (10 + 4, 6 + 3), the order finished and attended, the payable of its installment, of that order.</summary>
         Private Shared Sub NotaGravada(ByVal p As Programa)
             Assert.Equal(14D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000251'").Rows(0)(0)))
             Assert.Equal(9D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000252'").Rows(0)(0)))
@@ -106,37 +106,47 @@ Namespace P025
                 Assert.Equal(4D, CDec(.Item("QTA_ATENDIDA")))
                 Assert.Equal(0D, CDec(.Item("QTA_PENDENTE")))
             End With
-            With p.Executar("SELECT NRO_TITULO_FINANCEIRO, VLR_TITULO, FLG_CTA, DTA_VENCIMENTO FROM TB_TITULO_FINANCEIRO WHERE COD_LOJA = '251' AND COD_RELACIONADO = 'F251'").Rows(0)
+            With p.Executar("SELECT NRO_TITULO_FINANCEIRO, VLR_TITULO, FLG_CTA, DTA_VENCIMENTO, NRO_DOCUMENTO_PAGO FROM TB_TITULO_FINANCEIRO WHERE COD_LOJA = '251' AND COD_RELACIONADO = 'F251'").Rows(0)
                 Assert.Equal("1234", .Item("NRO_TITULO_FINANCEIRO").ToString.Trim)
                 Assert.Equal(23.5D, CDec(.Item("VLR_TITULO")))
                 Assert.Equal("P", .Item("FLG_CTA").ToString)
                 Assert.Equal(New Date(2024, 4, 18), CDate(.Item("DTA_VENCIMENTO")).Date)
+                Assert.Equal(p.Executar("SELECT NRO_PEDIDO FROM TB_PEDIDO WHERE COD_LOJA = '251'").Rows(0)(0).ToString.Trim, .Item("NRO_DOCUMENTO_PAGO").ToString.Trim)
             End With
         End Sub
 
         ''' <summary>
-        ''' The supplier's note received against its order: the supplier, the order picked in FormPedido,
-        ''' the supplier's XML (two items, 4 units at 2,50 where the product cost 2,00 and 3 at 4,50 where
-        ''' it cost 4,00, one installment) handed through 035's FormDown and read into the note, each item
-        ''' valued on its own row at the note's price, then F12: the note, its items, the order, the stock
-        ''' and the payable.
+        ''' The supplier's note received: the supplier, its order 25001 (of the lines given, product:quantity)
+        ''' ticked in FormPedido or none, the supplier's XML of the items given (product:quantity:unit value,
+        ''' one installment of their total) handed through 035's FormDown and read into the note, then F12.
         ''' </summary>
-        <Fact>
-        Public Sub NotaDoFornecedorRecebida()
+        Private Sub Receber(ByVal bPedido As Boolean, ByVal aLinhas As String(), ByVal aItens As String(), ByVal verificar As Action(Of Programa))
             Dim sXml As String = IO.Path.Combine(IO.Path.GetTempPath(), "nfe025_" & Guid.NewGuid.ToString("N") & ".xml")
+            Dim sDets As String = String.Empty, dTotal As Decimal = 0
+            For Each sItem As String In aItens
+                Dim a As String() = sItem.Split(":"c)
+                sDets &= "<det><prod><cProd>A</cProd><cEAN>" & a(0) & "</cEAN><CFOP>1102</CFOP><qCom>" & a(1) & "</qCom><vUnCom>" & a(2) & "</vUnCom></prod><imposto><ICMS/></imposto></det>"
+                dTotal += Decimal.Parse(a(1), Globalization.CultureInfo.InvariantCulture) * Decimal.Parse(a(2), Globalization.CultureInfo.InvariantCulture)
+            Next
+            Dim sTotal As String = dTotal.ToString("0.00", Globalization.CultureInfo.InvariantCulture)
             IO.File.WriteAllText(sXml, "<nfeProc><NFe><infNFe Id=""NFe35240344555666000181550010000012341000012345""><ide><mod>55</mod><serie>1</serie><nNF>1234</nNF><dhEmi>2024-03-18T10:00:00-03:00</dhEmi></ide>" &
-                "<emit><CNPJ>44555666000181</CNPJ><xNome>DISTRIBUIDORA</xNome><IE>111222333</IE><enderEmit><UF>SP</UF></enderEmit></emit><dest><CNPJ>11222333000181</CNPJ><xNome>CENTRO</xNome></dest>" &
-                "<det nItem=""1""><prod><cProd>A1</cProd><cEAN>7890000000251</cEAN><CFOP>1102</CFOP><qCom>4.0000</qCom><vUnCom>2.50</vUnCom></prod><imposto><ICMS/></imposto></det>" &
-                "<det nItem=""2""><prod><cProd>A2</cProd><cEAN>7890000000252</cEAN><CFOP>1102</CFOP><qCom>3.0000</qCom><vUnCom>4.50</vUnCom></prod><imposto><ICMS/></imposto></det>" &
-                "<total><ICMSTot><vProd>23.50</vProd><vDesc>0</vDesc><vST>0</vST><vIPI>0</vIPI><vFrete>0</vFrete><vOutro>0</vOutro></ICMSTot></total>" &
-                "<cobr><dup><nDup>001</nDup><dVenc>2024-04-18</dVenc><vDup>23.50</vDup></dup></cobr></infNFe></NFe></nfeProc>")
+                "<emit><CNPJ>44555666000181</CNPJ><xNome>DISTRIBUIDORA</xNome><IE>111222333</IE><enderEmit><UF>SP</UF></enderEmit></emit><dest><CNPJ>11222333000181</CNPJ><xNome>CENTRO</xNome></dest>" & sDets &
+                "<total><ICMSTot><vProd>" & sTotal & "</vProd><vDesc>0</vDesc><vST>0</vST><vIPI>0</vIPI><vFrete>0</vFrete><vOutro>0</vOutro></ICMSTot></total>" &
+                "<cobr><dup><nDup>001</nDup><dVenc>2024-04-18</dVenc><vDup>" & sTotal & "</vDup></dup></cobr></infNFe></NFe></nfeProc>")
             Try
-                Abrir(Sub(p) p.Executar("DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = 'F251' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PEDIDO WHERE COD_LOJA = '251' " &
-                                        "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, CNPJCPF, INSCRICAO_ESTADUAL, UF, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('F251', 'DISTRIBUIDORA', 'DISTRIBUIDORA LTDA', '44555666000181', '111222333', 'SP', 'A', 'F') " &
-                                        "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES ('7890000000251', 'DIPIRONA 500MG', 'UN'), ('7890000000252', 'PARACETAMOL 750MG', 'UN') " &
-                                        "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('251', '7890000000251', 2, 2, 5, 1, 10, 'A'), ('251', '7890000000252', 4, 4, 7.25, 1, 6, 'A') " &
-                                        "INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, FLAG_RELACIONA, NRO_PEDIDO, STATUS_PEDIDO, DTA_EMISSAO, VLR_BRUTO, VLR_LIQUIDO) VALUES ('251', 'F251', 'F', '25001', 'G', '20240315', 23.5, 23.5)"),
-                      AddressOf NotaGravada,
+                Abrir(Sub(p)
+                          p.Executar("DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = 'F251' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PEDIDO WHERE COD_LOJA = '251' DELETE FROM TB_PEDIDO_PRODUTO WHERE COD_LOJA = '251' " &
+                                     "DELETE FROM TB_NOTA WHERE COD_LOJA = '251' DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = '251' DELETE FROM TB_TITULO_FINANCEIRO WHERE COD_LOJA = '251' " &
+                                     "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, CNPJCPF, INSCRICAO_ESTADUAL, UF, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('F251', 'DISTRIBUIDORA', 'DISTRIBUIDORA LTDA', '44555666000181', '111222333', 'SP', 'A', 'F') " &
+                                     "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES ('7890000000251', 'DIPIRONA 500MG', 'UN'), ('7890000000252', 'PARACETAMOL 750MG', 'UN') " &
+                                     "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('251', '7890000000251', 2, 2, 5, 1, 10, 'A'), ('251', '7890000000252', 4, 4, 7.25, 1, 6, 'A') " &
+                                     "INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, FLAG_RELACIONA, NRO_PEDIDO, STATUS_PEDIDO, DTA_EMISSAO, VLR_BRUTO, VLR_LIQUIDO) VALUES ('251', 'F251', 'F', '25001', 'G', '20240315', 23.5, 23.5)")
+                          For Each sLinha As String In aLinhas
+                              p.Executar("INSERT INTO TB_PEDIDO_PRODUTO (COD_PRODUTO, DSC_PRODUTO, NRO_LINDT, IDE_PEDIDO, QTA_ATENDIDA, QTA_EMBALAGEM, QTA_PEDIDA, QTA_PENDENTE, STATUS_PEDIDO_PRODUTO, VLR_DESC1, VLR_DESC2, VLR_DESC3, VLR_VENDA, NRO_PEDIDO, COD_LOJA, NRO_CFOP) " &
+                                         "SELECT @PROD, 'PRODUTO', '001', IDE_PEDIDO, 0, 1, @QTD, @QTD, 'G', 0, 0, 0, 2, '25001', '251', '1102' FROM TB_PEDIDO WHERE COD_LOJA = '251'", "@PROD", sLinha.Split(":"c)(0), "@QTD", CDec(sLinha.Split(":"c)(1)))
+                          Next
+                      End Sub,
+                      verificar,
                       Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f)
                                                             Campo(f, "FabricanteTextBox").Text = "DISTRIB"
                                                             Roteiro.Tecla(Campo(f, "FabricanteTextBox"), Keys.Enter)
@@ -144,7 +154,7 @@ Namespace P025
                       Roteiro.Aviso("Informa Valores de Cadastro ?", "No"),
                       Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f) Roteiro.Tecla(Campo(f, "InscricaoTextBox"), Keys.Enter)),
                       Roteiro.Na(Of CpaRec001.FormPedido)(Sub(f)
-                                                              Roteiro.Controle(Of DataGridView)(f, "PedidosDataGridView").Rows(0).Cells("Marca").Value = True
+                                                              Roteiro.Controle(Of DataGridView)(f, "PedidosDataGridView").Rows(0).Cells("Marca").Value = bPedido
                                                               Roteiro.Tecla(f, Keys.F12)
                                                           End Sub),
                       Roteiro.Na(Of XmlDown.FormDown)(Sub(f)
@@ -162,6 +172,46 @@ Namespace P025
             Finally
                 IO.File.Delete(sXml)
             End Try
+        End Sub
+
+        ''' <summary>
+        ''' Against an order of no lines: two items, 4 units at 2,50 where the product cost 2,00 and 3 at
+        ''' 4,50 where it cost 4,00, each valued on its own row at the note's price; F12 saves the note, its
+        ''' items, the order's lines, the stock and the payable.
+        ''' </summary>
+        <Fact>
+        Public Sub NotaDoFornecedorRecebida()
+            Receber(True, {}, {"7890000000251:4.0000:2.50", "7890000000252:3.0000:4.50"}, AddressOf NotaGravada)
+        End Sub
+
+        ''' <summary>The same note with no order chosen: its own order, headed "RECEPÇÃO", is made and finished with it.</summary>
+        <Fact>
+        Public Sub NotaSemPedidoGravada()
+            Receber(False, {}, {"7890000000251:4.0000:2.50", "7890000000252:3.0000:4.50"},
+                    Sub(p)
+                        p.Executar("DELETE FROM TB_PEDIDO WHERE NRO_PEDIDO = '25001'")
+                        NotaGravada(p)
+                        Assert.Equal("RECEPÇÃO", p.Executar("SELECT DSC_CABECARIO FROM TB_PEDIDO WHERE COD_LOJA = '251'").Rows(0)(0).ToString.Trim)
+                    End Sub)
+        End Sub
+
+        ''' <summary>
+        ''' Order 25001 of 20 DIPIRONA and 15 PARACETAMOL received in part (20 and 10): its lines keep what
+        ''' was ordered, with what came and what is pending, and the 5 missing are ordered anew, "AUTOMÁTICO".
+        ''' </summary>
+        <Fact>
+        Public Sub PedidoRecebidoEmParte()
+            Receber(True, {"7890000000251:20", "7890000000252:15"}, {"7890000000251:20.0000:2.50", "7890000000252:10.0000:4.50"},
+                    Sub(p)
+                        Assert.Equal(30D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000251'").Rows(0)(0)))
+                        Assert.Equal(16D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000252'").Rows(0)(0)))
+                        Dim dtLinhas As DataTable = p.Executar("SELECT QTA_PEDIDA, QTA_ATENDIDA, QTA_PENDENTE FROM TB_PEDIDO_PRODUTO WHERE NRO_PEDIDO = '25001' ORDER BY COD_PRODUTO")
+                        Assert.Equal({20D, 20D, 0D, 15D, 10D, 5D}, dtLinhas.Rows.Cast(Of DataRow).SelectMany(Function(r) r.ItemArray.Select(Function(o) CDec(o))).ToArray())
+                        With p.Executar("SELECT P.DSC_CABECARIO, P.STATUS_PEDIDO, I.COD_PRODUTO, I.QTA_PEDIDA, I.STATUS_PEDIDO_PRODUTO FROM TB_PEDIDO P INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO WHERE P.COD_LOJA = '251' AND P.NRO_PEDIDO <> '25001'")
+                            Assert.Equal(1, .Rows.Count)
+                            Assert.Equal({"AUTOMÁTICO", "G", "7890000000252", "5", "G"}, .Rows(0).ItemArray.Select(Function(o) If(TypeOf o Is String, o.ToString.Trim, CDec(o).ToString("0"))).ToArray())
+                        End With
+                    End Sub)
         End Sub
 
     End Class
