@@ -245,6 +245,10 @@ Partial Public Class FormRecPen
                 MessageBox.Show(Me, "Nenhum Produto Recebido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return
             End If
+            ' An order's lines came in before the note's CFOP was known: they take it.
+            For Each oLinha As DataGridViewRow In ProdutosDataGridView.Rows
+                If Trim(oLinha.Cells("CFOP").Value) = String.Empty Then oLinha.Cells("CFOP").Value = Trim(CfopTextBox.Text)
+            Next
             _bMudou = True
             Calcula_Digitado()
             TotalNota()

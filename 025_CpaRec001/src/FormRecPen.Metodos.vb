@@ -103,7 +103,10 @@ Partial Public Class FormRecPen
                 _drOperacao = Nothing
                 RecebidoTextBox.Text = "0"
                 PreencheDados(False, Nothing)
-                ProdutosDataGridView.Rows(ProdutosDataGridView.RowCount - 1).Cells("PEDIDO").Value = CDec(drItem("QTA_PEDIDA"))
+                With ProdutosDataGridView.Rows(ProdutosDataGridView.RowCount - 1)
+                    .Cells("PEDIDO").Value = CDec(drItem("QTA_PEDIDA"))
+                    .Cells("FALTAS").Value = .Cells("PEDIDO").Value
+                End With
                 _bProd = True
             Next
             ' Only the lines that receive something are counted.
@@ -290,8 +293,6 @@ Partial Public Class FormRecPen
                 ' The item's own row: the order's line of the product, or the one Enter_KeyDown has just added, last in the grid.
                 Dim oLinha As DataGridViewRow = ProdutosDataGridView.Rows.Cast(Of DataGridViewRow).LastOrDefault(Function(oRow) Trim(oRow.Cells("CODIGO").Value) = sCodProd)
                 If oLinha Is Nothing Then Continue For
-                ' An order's line came in before the note's CFOP was known.
-                If Trim(oLinha.Cells("CFOP").Value) = String.Empty Then oLinha.Cells("CFOP").Value = Trim(CfopTextBox.Text)
                 oLinha.Cells("UNITARIO").Value = Valor(oDet, "prod/vUnCom")
                 oLinha.Cells("IPI").Value = Valor(oDet, "imposto/IPI/IPITrib/vIPI")
                 oLinha.Cells("SUBSTITUICAO").Value = Valor(oDet, "imposto/ICMS/vICMSST")

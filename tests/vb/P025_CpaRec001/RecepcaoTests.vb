@@ -205,6 +205,8 @@ Namespace P025
                     Sub(p)
                         Assert.Equal(30D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000251'").Rows(0)(0)))
                         Assert.Equal(16D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000252'").Rows(0)(0)))
+                        ' The order's lines came in before the note: its items take the note's CFOP.
+                        Assert.Equal({"1102"}, p.Executar("SELECT DISTINCT NRO_CFOP FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = '251'").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString.Trim).ToArray())
                         Dim dtLinhas As DataTable = p.Executar("SELECT QTA_PEDIDA, QTA_ATENDIDA, QTA_PENDENTE FROM TB_PEDIDO_PRODUTO WHERE NRO_PEDIDO = '25001' ORDER BY COD_PRODUTO")
                         Assert.Equal({20D, 20D, 0D, 15D, 10D, 5D}, dtLinhas.Rows.Cast(Of DataRow).SelectMany(Function(r) r.ItemArray.Select(Function(o) CDec(o))).ToArray())
                         With p.Executar("SELECT P.DSC_CABECARIO, P.STATUS_PEDIDO, I.COD_PRODUTO, I.QTA_PEDIDA, I.STATUS_PEDIDO_PRODUTO FROM TB_PEDIDO P INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO WHERE P.COD_LOJA = '251' AND P.NRO_PEDIDO <> '25001'")
