@@ -410,9 +410,10 @@ Partial Public Class FuncoesClass
             Dim bVersao As Boolean = drItens IsNot Nothing AndAlso drItens.Table.Columns.IndexOf("DSC_NFE_MENSAGEM") > -1
 
             With drItens
-                ' Both price columns use vlrLista, the line-total column uses vlrBase and
-                ' vlrBaseAux starts from vlrLista, all as they stand after the AcertaValoresItem
-                ' call. Any change to that call changes every price this row shows.
+                ' Both price columns use vlrBase (the unit price), the line-total column uses
+                ' vlrLista (the line total) and vlrBaseAux starts from vlrLista, all as they stand
+                ' after the AcertaValoresItem call. Any change to that call changes every price
+                ' this row shows.
                 Dim vlrLista As Decimal = 0, vlrBase As Decimal = CDec(.Item("VALOR_VENDA")), dQtd As Decimal = CDec(.Item("QTD_PEDIDO"))
                 AcertaValoresItem(vlrBase, dQtd, vlrLista, Nothing, "S")
                 ' DBNull.ToString is empty, so a missing prescription date leaves sDtaRecAux
@@ -448,10 +449,10 @@ Partial Public Class FuncoesClass
                                     .Item("QTA_EMBALAGEM"),
                                     .Item("VALOR_PMU"),
                                     .Item("VALOR_COMPRA"),
-                                    objAUX.FormatDec(vlrLista, ProPublicas.iCasasVlr, True),
-                                    objAUX.FormatDec(vlrLista, ProPublicas.iCasasVlr, True),
+                                    objAUX.FormatDec(vlrBase, ProPublicas.iCasasVlr, True),
+                                    objAUX.FormatDec(vlrBase, ProPublicas.iCasasVlr, True),
                                     objAUX.FormatDec(dQtd, ProPublicas.iCasasQtd, True),
-                                    objAUX.FormatDec(vlrBase, 2, True),
+                                    objAUX.FormatDec(vlrLista, 2, True),
                                     IIf(.Item("VLR_DESC_3") > 0, "*", String.Empty),
                                     .Item("COD_PROMOCAO").ToString.Trim,
                                     .Item("FLAG_TABELA").ToString.Trim,
@@ -574,10 +575,10 @@ Partial Public Class FuncoesClass
                                     .Item("QTA_EMBALAGEM"),
                                     .Item("VALOR_PMU"),
                                     .Item("VALOR_COMPRA"),
-                                    objAUX.FormatDec(vlrLista, ProPublicas.iCasasVlr, True),
-                                    objAUX.FormatDec(vlrLista, ProPublicas.iCasasVlr, True),
+                                    objAUX.FormatDec(vlrBase, ProPublicas.iCasasVlr, True),
+                                    objAUX.FormatDec(vlrBase, ProPublicas.iCasasVlr, True),
                                     objAUX.FormatDec(dQtd, ProPublicas.iCasasQtd, True),
-                                    objAUX.FormatDec(vlrBase, 2, True),
+                                    objAUX.FormatDec(vlrLista, 2, True),
                                      IIf(.Item("VLR_DESC_3") > 0, "*", String.Empty),
                                      .Item("COD_PROMOCAO").ToString.Trim,
                                      .Item("FLAG_TABELA").ToString.Trim,

@@ -1,0 +1,83 @@
+Imports System.IO
+Imports Tests.P074.Roteiro
+Imports Xunit
+
+Namespace P004
+
+    Partial Public Class AtendimentoTests
+
+        ''' <summary>
+        ''' A counter sale of product 400 × 2 (10,00) and 401 × 3 (7,50), saved as a quote, picked up
+        ''' with F3 at the checkout and paid with 50,00 in cash: each line keeps its unit price and its
+        ''' total, the checkout charges the quote's 42,50 and gives 7,50 change, and the sale's items
+        ''' and the SAT request carry the unit prices.
+        ''' </summary>
+        <Fact>
+        Public Sub OrcamentoComQuantidadesPagoNoCheckOut()
+            oLoja.Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '401' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '401' " &
+                          "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_CLASSIFICACAO) VALUES ('401', 'PARACETAMOL 750MG', 'UN', '40') " &
+                          "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, VALOR_VENDA, QTA_ESTOQUE, STATUS_PRODUTO, PORCENTO_DESCONTO, VALOR_DESCONTO_1) VALUES ('401', '0001', 7.5, 5, 'A', 0, 0)")
+            ' At the counter F4 asks for the quantity of the next product.
+            Dim Item = Function(sProduto As String, sQtd As String, iLinhas As Integer) As Passo()
+                           Return {Quando(Of Atendimento.FormAtendimento)(Function(f) Pronta(f) AndAlso Linhas(f) = iLinhas AndAlso Ativo(f, "ProdutoTextBox"), Sub(f) Tecla(f, Keys.F4)),
+                                   Quando(Of Atendimento.FormAtendimento)(Function(f) Controle(Of Control)(f, "QtdTextBox").Enabled, Sub(f)
+                                                                                                                                        Controle(Of TextBox)(f, "ProdutoTextBox").Text = sProduto
+                                                                                                                                        Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                                                                                    End Sub),
+                                   Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "QtdTextBox"), Sub(f)
+                                                                                                                  Controle(Of TextBox)(f, "QtdTextBox").Text = sQtd
+                                                                                                                  Tecla(f.ActiveControl, Keys.Enter)
+                                                                                                              End Sub)}
+                       End Function
+            Abre("A", {Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12))}.Concat(Item("400", "2", 0)).Concat(Item("401", "3", 1)).Concat({
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 2, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Aviso("Gerada com Sucesso!"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes")}).ToArray)
+            Assert.Equal(42.5D, CDec(oLoja.Ler("SELECT VLR_ORCAMENTO FROM TB_ORCAMENTOS").Rows(0)(0)))
+
+            Dim lsLinhas As New List(Of String)
+            Dim aPagamento As String() = Nothing
+            Dim oSat = Integrador()
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F3)),
+                 Aviso("Value was either too large or too small for a Decimal."),
+                 Na(Of Almevik.Formbrowser)(Sub(f) Tecla(Controle(Of Control)(f, "DataGrid"), Keys.Enter)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 2, Sub(f)
+                                                                                    For Each oLinha As DataGridViewRow In Controle(Of DataGridView)(f, "ProdutoDataGridView").Rows
+                                                                                        lsLinhas.Add(String.Join("|", {2, 12, 13, 14, 15}.Select(Function(i) CDec(oLinha.Cells(i).Value).ToString("0.00"))))
+                                                                                    Next
+                                                                                    Tecla(f, Keys.F12)
+                                                                                End Sub),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              Controle(Of TextBox)(f, "DinheiroTextBox").Text = "50,00"
+                                                                              Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 New Passo With {.Quando = Aviso("Confirma Pagamento ?", "Yes").Quando,
+                                 .Faz = Sub(f)
+                                            Dim oPagamento As Atendimento.FormPagamentoPix = Application.OpenForms.OfType(Of Atendimento.FormPagamentoPix).First
+                                            aPagamento = {oPagamento.VlrSubTotalLabel.Text, Controle(Of Control)(oPagamento, "RecebidoLabel").Text, Controle(Of Control)(oPagamento, "TrocoLabel").Text}
+                                            Aviso("Confirma Pagamento ?", "Yes").Faz(f)
+                                        End Sub},
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+
+            ' Code, list and base unit prices, quantity, line total: as the counter puts them.
+            Assert.Equal({"401,00|7,50|7,50|3,00|22,50", "400,00|10,00|10,00|2,00|20,00"}, lsLinhas)
+            Assert.Equal({"42,50", "50,00", "7,50"}, aPagamento)
+            Dim aPedido As String() = oSat.Result
+            Assert.Equal({"400|2.0000|10.000", "401|3.0000|7.500"},
+                         aPedido.Where(Function(l) l.StartsWith("10|")).Select(Function(l) l.Split("|"c)).Select(Function(a) a(7) & "|" & a(3) & "|" & a(4)).OrderBy(Function(s) s))
+            Assert.Equal("14|01|50.00|", aPedido.First(Function(l) l.StartsWith("14|")))
+            Dim drVenda As DataRow = oLoja.Ler("SELECT * FROM TB_VENDAS").Rows(0)
+            Assert.Equal(42.5D, CDec(drVenda("VLR_VENDA")))
+            Dim dtItens As DataTable = oLoja.Ler("SELECT COD_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = @V AND FLG_MOVIMENTACAO = 'V' ORDER BY COD_PRODUTO", "@V", drVenda("NRO_VENDA"))
+            Assert.Equal({"400|2|10|20", "401|3|7,5|22,5"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r(0).ToString.Trim, CDec(r(1)).ToString("0.##"), CDec(r(2)).ToString("0.##"), CDec(r(3)).ToString("0.##"))))
+        End Sub
+
+    End Class
+
+End Namespace
