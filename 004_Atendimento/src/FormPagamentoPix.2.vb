@@ -123,7 +123,7 @@ Partial Public Class FormPagamentoPix
                     Else
                         strVlrCaixa.dVLR_OUTROS_DEVOLUCAO += dValor
                     End If
-                Case CStr(MeioPagamento.Prazo)
+                Case CStr(MeioPagamento.Prazo), CStr(MeioPagamento.Crediario)
                     strVlrCaixa.dVLR_CLIENTE_DEVOLUCAO += dValor
                 Case CStr(MeioPagamento.TEF)
                     strVlrCaixa.dVLR_CARTAOON_DEVOLUCAO += dValor
@@ -166,7 +166,7 @@ Partial Public Class FormPagamentoPix
                     Else
                         strVlrCaixa.dVLR_OUTROS_ENTRADA += dValor
                     End If
-                Case CStr(MeioPagamento.Prazo)
+                Case CStr(MeioPagamento.Prazo), CStr(MeioPagamento.Crediario)
                     strVlrCaixa.dVLR_CLIENTE_ENTRADA += dValor
                 Case CStr(MeioPagamento.TEF)
                     strVlrCaixa.dVLR_CARTAOON_ENTRADA += dValor
@@ -206,7 +206,7 @@ Partial Public Class FormPagamentoPix
                     Else
                         strVlrCaixa.dVLR_OUTROS_VENDAS += dValor
                     End If
-                Case CStr(MeioPagamento.Prazo)
+                Case CStr(MeioPagamento.Prazo), CStr(MeioPagamento.Crediario)
                     strVlrCaixa.dVLR_CLIENTE_VENDAS += dValor
                 Case CStr(MeioPagamento.TEF)
                     strVlrCaixa.dVLR_CARTAOON_VENDAS += dValor

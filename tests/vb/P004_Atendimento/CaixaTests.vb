@@ -78,6 +78,33 @@ Namespace P004
             Assert.Equal({"400|2|10|20", "401|3|7,5|22,5"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r(0).ToString.Trim, CDec(r(1)).ToString("0.##"), CDec(r(2)).ToString("0.##"), CDec(r(3)).ToString("0.##"))))
         End Sub
 
+        ''' <summary>
+        ''' The store-credit sale of 10,00 (VendaNoCrediarioGeraAsParcelasDoCliente) in the till's customer
+        ''' column: the cash position shows it beside the 50,00 in cash, and the partial closing (F3) sweeps
+        ''' the cash and closes the till with the customer's total kept in its row.
+        ''' </summary>
+        <Fact>
+        Public Sub VendaNoCrediarioNoTotalDoClienteDoCaixa()
+            ' The till as the program opens it, each column at zero.
+            oLoja.Executa("UPDATE TB_DADOS_CAIXA SET VLR_CLIENTE_VENDAS = 0, VLR_CLIENTE_ENTRADA = 0, VLR_CLIENTE_SAIDA = 0, VLR_CLIENTE_DEVOLUCAO = 0")
+            VendaNoCrediarioGeraAsParcelasDoCliente()
+            Dim aPosicao As String() = Nothing
+            Dim oSat = Integrador()
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f)
+                                                            aPosicao = {"VendaClienteLabel", "SaldoClienteLabel", "SaldoDinheiroLabel", "SaldoTotalLabel"}.Select(Function(s) Controle(Of Control)(f, s).Text).ToArray
+                                                            Tecla(f, Keys.F3)
+                                                        End Sub),
+                 Aviso("Confirma Fechamento de Caixa ?", "Yes"),
+                 Quando(Of ClassSAT.FormSat)(Function(f) Controle(Of Control)(f, "OkButton").Visible, Sub(f) Controle(Of Button)(f, "OkButton").PerformClick()))
+            Assert.Equal({"10,00", "10,00", "50,00", "60,00"}, aPosicao)
+            Dim drCaixa As DataRow = oLoja.Ler("SELECT STS_CAIXA, VLR_CLIENTE_VENDAS FROM TB_DADOS_CAIXA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)
+            Assert.Equal("F", drCaixa("STS_CAIXA").ToString)
+            Assert.Equal(10D, CDec(drCaixa("VLR_CLIENTE_VENDAS")))
+            Dim dtMov As DataTable = oLoja.Ler("SELECT DSC_MOVCAIXA, VLR_MOVCAIXA FROM TB_CAIXA WHERE COD_CAIXA = 'V1' ORDER BY VLR_MOVCAIXA DESC")
+            Assert.Equal({"DINHEIRO|50", "FECHAMENTO|0"}, dtMov.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "|" & CDec(r(1)).ToString("0.##")))
+            Assert.Contains(oSat.Result, Function(l) l.StartsWith("82|""Valor      : 50,00"))
+        End Sub
+
     End Class
 
 End Namespace
