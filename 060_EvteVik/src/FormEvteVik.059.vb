@@ -14,6 +14,7 @@ Partial Class FormEvteVik
     Private Sub AtendimentoButton_Click(sender As System.Object, e As System.EventArgs) Handles AtendimentoButton.Click
         Dim oFormC As New FenreLix.FormCaixa
         Try
+            If VerificaBloqueio() Then Exit Sub
             ' The button is disabled while its module runs, so a second click during that time is
             ' ignored. The Catch enables it again so an error does not leave it dead.
             If AtendimentoButton.Enabled = True Then
@@ -44,6 +45,7 @@ Partial Class FormEvteVik
     Private Sub CheckoutButton_Click(sender As System.Object, e As System.EventArgs) Handles CheckoutButton.Click
         Dim oFormC As New FormCaixa
         Try
+            If VerificaBloqueio() Then Exit Sub
             If CheckoutButton.Enabled Then
                 CheckoutButton.Enabled = False
 
@@ -70,6 +72,7 @@ Partial Class FormEvteVik
 
         Dim oFormC As New FormCaixa
         Try
+            If VerificaBloqueio() Then Exit Sub
             If ConsultaButton.Enabled Then
                 ConsultaButton.Enabled = False
 
@@ -97,6 +100,7 @@ Partial Class FormEvteVik
 
         Dim oFormC As New FormCaixa
         Try
+            If VerificaBloqueio() Then Exit Sub
             If ExpedicaoButton.Enabled Then
                 ExpedicaoButton.Enabled = False
 
@@ -121,6 +125,7 @@ Partial Class FormEvteVik
 
         Dim oFormC As New FormCaixa
         Try
+            If VerificaBloqueio() Then Exit Sub
             If OperacaoButton.Enabled = True Then
                 OperacaoButton.Enabled = False
 
@@ -146,6 +151,7 @@ Partial Class FormEvteVik
         Dim oFormC As New FormCaixa
         Try
 
+            If VerificaBloqueio() Then Exit Sub
             If PontoButton.Enabled = True Then
                 PontoButton.Enabled = False
 

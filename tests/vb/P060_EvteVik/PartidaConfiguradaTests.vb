@@ -30,6 +30,14 @@ Namespace P060
                   Sair())
         End Sub
 
+        ''' <summary>The point-of-sale buttons on that store: each answers as the other modules do, and opens nothing.</summary>
+        <Fact>
+        Public Sub LicencaRecusadaBloqueiaOPontoDeVenda()
+            Dim aBotoes As String() = {"CheckoutButton", "AtendimentoButton", "OperacaoButton", "ConsultaButton", "PontoButton", "ExpedicaoButton"}
+            Abrir(aBotoes.SelectMany(Function(b) {Botao(b), Passos.Responde("Sistema Com Acesso Bloqueado!", "OK")}).Concat({
+                  Menu(Sub(oMenu) Assert.All(aBotoes, Sub(b) Assert.True(Passos.Controle(Of Button)(oMenu, b).Enabled))), Sair()}).ToArray)
+        End Sub
+
         ''' <summary>The first argument picks the layout: A without the web modules, C the checkout's, E the office's.</summary>
         <Theory>
         <InlineData("A", "FinanceiroButton", "ProdutoButton")>
