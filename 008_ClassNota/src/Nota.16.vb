@@ -259,6 +259,16 @@ Partial Public Class Nota
 
     End Function
 
+    ''' <summary>
+    ''' The form GravarNFeAdmExt calls for a number not yet in TB_NFE: records sNfe with its status
+    ''' sStsNfe on a connection of type eOnline, as GetnNFe above records an externally authorised
+    ''' number, and tells whether it was recorded. sAux is not read.
+    ''' </summary>
+    Friend Shared Function GetnNFe(sCodloja As String, sNroSerie As String, sNroModelo As String, eOnline As Auxiliares.Auxiliar.TipoConexao,
+                                   sStsNfe As String, sNfe As String, sAux As String) As Boolean
+        Return GetnNFe(sCodloja, sNroSerie, sNroModelo, Nothing, eOnline, sStsNfe, sNfe) = sNfe
+    End Function
+
     Friend Shared Function NFe_Range(sStsNfe As String, sCodLoja As String, strDadosNFe As DadosNota,
                                      oConexao As Object, eOnline As Auxiliares.Auxiliar.TipoConexao) As Boolean
 
