@@ -155,8 +155,8 @@ Partial Public Class FormVALNEVIK
                 End If
             End If
             PauseResumeStopOutrasTH("")
-            If _theCommerce IsNot Nothing AndAlso Not _theCommerce.IsAlive Then _theCommerce.Start("D")
-            If _thIntegracoes IsNot Nothing AndAlso Not _thIntegracoes.IsAlive Then _thIntegracoes.Start("D")
+            If _theCommerce IsNot Nothing AndAlso Not _theCommerce.IsAlive Then _theCommerce.Start("U")
+            If _thIntegracoes IsNot Nothing AndAlso Not _thIntegracoes.IsAlive Then _thIntegracoes.Start("U")
         Catch ex As Exception
             GravaMsg(ex.Message & " --> IniciarOutrasTH", False, True)
         End Try

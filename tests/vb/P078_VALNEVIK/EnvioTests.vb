@@ -45,10 +45,10 @@ Namespace P078
 
         ''' <summary>
         ''' Runs the program from a working folder whose Dados.cfg names LOJA as the store's database and
-        ''' sOnline (host,port and database) as the online one, until its messages hold sFim or the send's error; then stops
-        ''' its timers and threads as closing does, and puts the shared state back.
+        ''' sOnline (host,port and database) as the online one, until bFim holds for its messages or they hold the send's
+        ''' error; then stops its timers and threads as closing does, and puts the shared state back.
         ''' </summary>
-        Private Function Rodar(ByVal sIpOnline As String, ByVal sBancoOnline As String, ByVal sFim As String) As String
+        Private Function Rodar(ByVal sIpOnline As String, ByVal sBancoOnline As String, ByVal bFim As Func(Of String, Boolean)) As String
             Dim sAnterior As String = CurDir()
             Dim oCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
             Dim sPasta As String = Path.Combine(Path.GetTempPath(), "valnevik_" & Guid.NewGuid.ToString("N"))
@@ -64,10 +64,11 @@ Namespace P078
                 Using oForm As New FormVALNEVIK
                     Dim oTexto As RichTextBox = Roteiro.Controle(Of RichTextBox)(oForm, "InfoRichTextBox")
                     Roteiro.Durante(Function() oForm.ShowDialog(),
-                                    New Roteiro.Passo With {.Quando = Function(f) f Is oForm AndAlso (oTexto.Text.Contains(sFim) OrElse oTexto.Text.Contains("Erro EnviaArquivo")),
+                                    New Roteiro.Passo With {.Quando = Function(f) f Is oForm AndAlso (bFim(oTexto.Text) OrElse oTexto.Text.Contains("Erro EnviaArquivo")),
                                                             .Faz = Sub(f)
                                                                        sMensagens = oTexto.Text
                                                                        GetType(FormVALNEVIK).GetMethod("StopThreads", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {True})
+                                                                       GetType(FormVALNEVIK).GetMethod("PauseResumeStopOutrasTH", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {"S"})
                                                                        f.DialogResult = DialogResult.Cancel
                                                                    End Sub})
                 End Using
@@ -111,7 +112,7 @@ Namespace P078
                     "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, COD_LOJA, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, STS_PAGAMENTO, IDE_SEQFIS) VALUES ('000501', '20240429 10:15:00', '0001', '01', 30, 'Q', 1) " &
                     "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, DTA_TITULO_FINANCEIRO, COD_RELACIONADO, VLR_TITULO, VLR_PAGAMENTO, VLR_DESCONTO, VLR_ACRESCIMO, VLR_JUROS, STS_TITULO_FINANCEIRO, FLG_TITULO_FINANCEIRO, COD_LOJA, NRO_PARCELA_ATUAL, DTA_PAGAMENTO) " &
                     "VALUES ('77', '20240401', '000123', 50, 50, 0, 0, 0, 'Q', 'C', '0001', 1, '20240429 11:00:00')")
-            Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, Web, "Envio de Venda Finalizado.")
+            Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, Web, Function(s) s.Contains("Envio de Venda Finalizado."))
             Assert.Contains("Envio de Venda Finalizado.", sMensagens)
             With Ler(Web, "SELECT NRO_VENDA, VLR_VENDA FROM TB_VENDAS WHERE COD_LOJA = '0001'")
                 Assert.Equal(1, .Rows.Count)
@@ -132,9 +133,37 @@ Namespace P078
             Assert.True(oBanco.Estruturar())
             Using oReservada As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
                 oReservada.Bind(New IPEndPoint(IPAddress.Loopback, 0))
-                Dim sMensagens As String = Rodar("127.0.0.1," & CType(oReservada.LocalEndPoint, IPEndPoint).Port, Web, "Erro EnviaArquivo")
+                Dim sMensagens As String = Rodar("127.0.0.1," & CType(oReservada.LocalEndPoint, IPEndPoint).Port, Web, Function(s) False)
                 Assert.Contains("VerDadosInicial(Online)", sMensagens)
                 Assert.DoesNotContain("Iniciando Envio de Venda", sMensagens)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' LocAPP active in the store's settings (the same database on both sides): the program's integrations
+        ''' thread sends the store's customer up to the LocAPP service (stubs/LocApp).
+        ''' </summary>
+        <Fact>
+        Public Sub ClienteEnviadoAoLocApp()
+            Assert.True(oBanco.Estruturar())
+            Using oApi As New P057.LocApp
+                Dim sCpf As String = (Environment.TickCount And &H7FFFFFFF).ToString("00000000000").Substring(0, 11)
+                Executa(P021Banco.StandIn.Loja,
+                        "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
+                        "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
+                        "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = '20240429', NRO_CNPJ = '" & P057.LocAppTests.Cnpj & "' WHERE COD_LOJA = '0001' " &
+                        "INSERT INTO TB_CONFIGURACAO (COD_LOJA, DSC_SECAO, FLG_TIPO, COD_TERMINAL, DSC_CHAVE, DSC_VALOR) VALUES ('0001', 'INTEGRACOESOUTRAS_LOCAPP', '1', '', 'URL', '" & oApi.sEndereco & "'), " &
+                        "('0001', 'INTEGRACOESOUTRAS_LOCAPP', '1', '', 'CHAVE', 'segredo'), ('0001', 'INTEGRACOESOUTRAS_LOCAPP', '1', '', 'STATUS', 'A'), ('0001', 'INTEGRACOESOUTRAS_LOCAPP', '1', '', 'TIMEOUTUP', '60') " &
+                        "INSERT INTO TB_CLIENTE (COD_CLIENTE, RAZAO_SOCIAL, NOME_FANTASIA, STATUS_CLIENTE, CNPJ_CPF, NOME_LOGRADOURO, NRO_IMOVEL, COMPLEMENTO, BAIRRO, NRO_CEP, MUNICIPIO, UF, " &
+                        "VLR_LIMITE_CREDITO, NRO_DDD, NRO_FONE, NRO_CELULAR, DTA_ALTERACAO, DTA_INCLUSAO, COD_TIPO_CLIENTE, SENHA, FLAG_GERA_COD_DEPENDENTE) VALUES " &
+                        "('V" & sCpf.Substring(5) & "', 'JOSE DA SILVA', 'JOSE', 'A', '" & sCpf & "', 'RUA DAS FLORES', '10', 'CASA 2', 'CENTRO', '1310100', 'SAO PAULO', 'SP', 0, '11', '33334444', '', GETDATE(), GETDATE(), 1, '', 'N')")
+                Try
+                    Dim fEnviado As Func(Of String, Boolean) = Function(s) oApi.Chamar("GET", "ApiPessoa/Get", Nothing, "cpfcnpj", sCpf).Contains("""Nome"":""JOSE DA SILVA""")
+                    Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, P021Banco.StandIn.Loja, fEnviado)
+                    Assert.True(fEnviado(""), sMensagens)
+                Finally
+                    Executa(P021Banco.StandIn.Loja, "DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'INTEGRACOESOUTRAS_LOCAPP'")
+                End Try
             End Using
         End Sub
 
