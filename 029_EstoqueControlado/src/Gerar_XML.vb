@@ -87,7 +87,7 @@ Public Class Gerar_XML
         End If
 
         ' Substituir "@" por QUebra de linha
-        oReturn = sMensagem.Replace("@", vbNewLine & "-".PadRight(15, "-"c) & vbNewLine)
+        oReturn = (sMensagem & "").Replace("@", vbNewLine & "-".PadRight(15, "-"c) & vbNewLine)
 
         Return oReturn
     End Function

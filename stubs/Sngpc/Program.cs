@@ -1,8 +1,8 @@
 // Stand-in for the Anvisa SNGPC web service (controlled-drug bookkeeping) that 029 Gerar_XML calls
 // through its SOAP client wsSNGPC.sngpc, for this project's tests and runs. It is no Anvisa: it
 // keeps what it receives in memory only. It listens on 127.0.0.1 (port from the command line,
-// default 8788); the part's setting Estoque_Controlado_wsSNGPC_sngpc points the program at
-// http://127.0.0.1:<port>/sngpc.asmx.
+// default 8789, beside the SEFAZ stand-in's 8788); the part's setting Estoque_Controlado_wsSNGPC_sngpc
+// points the program at http://127.0.0.1:<port>/sngpc.asmx, by default at this port.
 //   dotnet Sngpc.dll [port] [email:senha ...]
 // Logins: the pairs given on the command line; with none, any well-formed e-mail with a password.
 // SOAP 1.1 document/literal operations (namespace urn:sngpc):
@@ -43,7 +43,7 @@ namespace SngpcStandIn
 
         static void Main(string[] args)
         {
-            int port = args.Length > 0 ? int.Parse(args[0]) : 8788;
+            int port = args.Length > 0 ? int.Parse(args[0]) : 8789;
             foreach (var par in args.Skip(1))
             {
                 int i = par.IndexOf(':');

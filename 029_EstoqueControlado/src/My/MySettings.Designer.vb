@@ -21,7 +21,7 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://webservice.example/sngpc/sngpc.asmx")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8789/sngpc.asmx")>  _
         Public ReadOnly Property Estoque_Controlado_wsSNGPC_sngpc() As String
             Get
                 Return CType(Me("Estoque_Controlado_wsSNGPC_sngpc"),String)

@@ -111,6 +111,13 @@ Namespace P029
             Dim sEnviados As String = File.ReadAllText(Path.Combine(Pasta(), "enviados.json"))
             Assert.Contains("""Enviado"":""S""", sEnviados)
             Assert.Contains("""Tipo"":""MV""", sEnviados)
+
+            ' The query (Alt+C) of the accepted file: the service has no validation message for it,
+            ' the file is shown with its period and marked valid.
+            Dim lConsulta As List(Of String) = Gerar("C", AddressOf Transmite)
+            Dim sHash As String = Text.RegularExpressions.Regex.Match(sEnviados, """Hash"":""(\w+)""").Groups(1).Value
+            Assert.True(lConsulta.Count = 1 AndAlso sHash <> "" AndAlso lConsulta(0).Contains(sHash) AndAlso lConsulta(0).Contains("01/04/2024"), String.Join(vbLf, lConsulta))
+            Assert.Contains("""Enviado"":""V""", File.ReadAllText(Path.Combine(Pasta(), "enviados.json")))
         End Sub
 
         <Fact>
