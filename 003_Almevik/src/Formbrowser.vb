@@ -1888,7 +1888,9 @@ Public Class Formbrowser
             End Select
 
             'ajusta largura do grid de acordo com o total de colunas
-            tamanhoDeTodasColunas = DataGrid.Columns.GetColumnCount(DataGridViewElementStates.Visible)
+            ' Counted and summed over the columns themselves: Mono's GetColumnCount/GetColumnsWidth
+            ' with the Visible state answer 0 although columns are visible.
+            tamanhoDeTodasColunas = DataGrid.Columns.Cast(Of DataGridViewColumn).Count(Function(c) c.Visible)
 
             ' Slack for the fitted width: half the row-header width spread over the visible
             ' columns. For example, a 40-pixel row header and 4 visible columns give 40 / 4 / 2 =
@@ -1911,7 +1913,7 @@ Public Class Formbrowser
             ' Fitted width is the visible column widths plus the scroll bar, the slack and 2 for
             ' the border. For type "A" with no scroll bar and 5 of slack, that is 150 + 440 + 0 +
             ' 5 + 2 = 597.
-            DataGrid.Width = Convert.ToInt32(DataGrid.Columns.GetColumnsWidth(DataGridViewElementStates.Visible) + iScroll + dColWidth + 2)
+            DataGrid.Width = Convert.ToInt32(DataGrid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Sum(Function(c) c.Width) + iScroll + dColWidth + 2)
             ' The form gets the same margin on both sides as the grid's left offset, so 597 + 2 ×
             ' 9 = 615. The form's MinimumSize still applies, so a narrow list does not shrink the
             ' form below it.
