@@ -354,8 +354,9 @@ Partial Public Class FormCpa002
                 End Try
 
                 ' Grid_Loja reloads only when the row really changed and _bProd is not set. _iRow
-                ' is updated afterwards so the next change compares against this row.
-                If Not _bProd AndAlso _iRow <> Me.ProdutosDataGridView.CurrentCell.RowIndex Then
+                ' is updated afterwards so the next change compares against this row. Mono raises
+                ' SelectionChanged inside Rows.Add before the row's values are set: they are waited for.
+                If Not _bProd AndAlso _iRow <> Me.ProdutosDataGridView.CurrentCell.RowIndex AndAlso Me.ProdutosDataGridView.CurrentRow.Cells("CODIGO").Value IsNot Nothing Then
                     Call Grid_Loja(False, False)
                     _iRow = Me.ProdutosDataGridView.CurrentCell.RowIndex
                 End If

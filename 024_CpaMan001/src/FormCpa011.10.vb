@@ -424,6 +424,8 @@ Partial Public Class FormCpa011
             If iRow = ProdutosDataGridView.CurrentCell.RowIndex Then
                 Exit Sub
             End If
+            ' Mono raises SelectionChanged inside Rows.Add before the row's values are set.
+            If ProdutosDataGridView.CurrentRow.Cells("CODIGO").Value Is Nothing Then Exit Sub
 
             ' Scrolls one row at a time to keep the current row in view. Scrolling errors are
             ' ignored so the refresh below still runs.

@@ -164,6 +164,8 @@ Partial Public Class FormTrans001
             ' Nothing is refreshed while the grid is empty or disabled.
             If ProdutosDataGridView.Rows.Count = 0 Then Exit Sub
             If ProdutosDataGridView.Enabled = False Then Exit Sub
+            ' Mono raises SelectionChanged inside Rows.Add before the row's values are set.
+            If ProdutosDataGridView.CurrentRow.Cells("CODIGO").Value Is Nothing Then Exit Sub
 
             iLinha = ProdutosDataGridView.CurrentRow.Index
 

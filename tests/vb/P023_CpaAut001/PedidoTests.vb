@@ -53,26 +53,9 @@ Namespace P023
                                             End Sub)
         End Function
 
-        ''' <summary>
-        ''' A step on the order screen once its grid holds the suggestion. Mono's grid raises
-        ''' SelectionChanged inside Rows.Add before the row's values are set, so the screen's fill of its
-        ''' labels may fail as it opens (Shown then fills them from the row): the three steps answer that
-        ''' notice, act once, then pass on.
-        ''' </summary>
-        Private Shared Function Tela(ByVal acao As Action(Of Form)) As Roteiro.Passo()
-            Dim bFeito As Boolean = False
-            Dim oAviso As Roteiro.Passo = Roteiro.Aviso("Object reference not set to an instance of an object")
-            Return Enumerable.Range(0, 3).Select(
-                Function(i) New Roteiro.Passo With {
-                    .Quando = Function(f) bFeito OrElse oAviso.Quando(f) OrElse (TypeOf f Is CpaAut001.FormCpa002 AndAlso Grade(f).Rows.Count > 0),
-                    .Faz = Sub(f)
-                               If TypeOf f Is CpaAut001.FormCpa002 AndAlso Not bFeito Then
-                                   bFeito = True
-                                   acao(f)
-                               ElseIf Not bFeito Then
-                                   oAviso.Faz(f)
-                               End If
-                           End Sub}).ToArray
+        ''' <summary>A step on the order screen once its grid holds the suggestion.</summary>
+        Private Shared Function Tela(ByVal acao As Action(Of Form)) As Roteiro.Passo
+            Return New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is CpaAut001.FormCpa002 AndAlso Grade(f).Rows.Count > 0, .Faz = acao}
         End Function
 
         Private Shared Function Grade(ByVal oForm As Form) As DataGridView
@@ -82,12 +65,12 @@ Namespace P023
         <Fact>
         Public Sub PedidoSugeridoPeloEstoqueMinimoEGravado()
             Dim sSugestao As String = Nothing
-            Abrir({Selecao()}.Concat(Tela(Sub(f)
+            Abrir(Selecao(), Tela(Sub(f)
                            With Grade(f).Rows(0)
                                sSugestao = String.Join("|", .Cells("CODIGO").Value, CDbl(.Cells("COMPRA").Value))
                            End With
                            Roteiro.Tecla(f, Keys.F12)
-                       End Sub)).Concat({
+                       End Sub),
                   Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
                                                           Roteiro.Controle(Of Control)(f, "TEditData").Text = "30/03/2024"
                                                           Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
@@ -97,7 +80,7 @@ Namespace P023
                                                 oFab.Text = "2301"
                                                 Roteiro.Tecla(oFab, Keys.Enter)
                                             End Sub),
-                  Roteiro.Aviso("Pedido 1 Gerado !")}).ToArray)
+                  Roteiro.Aviso("Pedido 1 Gerado !"))
             Assert.Equal(Produto & "|8", sSugestao)
             Using oProg As New Programa(oBanco, "231")
                 Dim dtPedido As DataTable = oProg.Executar("SELECT P.NRO_PEDIDO, P.COD_RELACIONA, P.DTA_PRAZO_ENTREGA, I.QTA_PEDIDA FROM TB_PEDIDO P " &
@@ -114,7 +97,7 @@ Namespace P023
         ''' </summary>
         <Fact>
         Public Sub SemDataNemFornecedorNadaGrava()
-            Abrir({Selecao()}.Concat(Tela(Sub(f) Roteiro.Tecla(f, Keys.F12))).Concat({
+            Abrir(Selecao(), Tela(Sub(f) Roteiro.Tecla(f, Keys.F12)),
                   Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
                                                           Roteiro.Controle(Of Control)(f, "TEditData").Text = String.Empty
                                                           Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
@@ -124,7 +107,7 @@ Namespace P023
                   Roteiro.Na(Of FormCpa005)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
                   Roteiro.Aviso("Selecione Fábricante !"),
                   Roteiro.Na(Of CpaAut001.FormCpa002)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
-                  Roteiro.Aviso("Confirma Abandono da Manutenção de Pedido ?", "Yes")}).ToArray)
+                  Roteiro.Aviso("Confirma Abandono da Manutenção de Pedido ?", "Yes"))
             Using oProg As New Programa(oBanco, "231")
                 Assert.Equal(0, oProg.Executar("SELECT NRO_PEDIDO FROM TB_PEDIDO WHERE COD_LOJA = '231'").Rows.Count)
             End Using

@@ -37,12 +37,12 @@ Namespace P024
         ''' Store 241 with supplier 2401 (and 2402) and two products; each order given as
         ''' "number|supplier|product:quantity,...", generated (G) on 15/03/2024 at the products' cost.
         ''' </summary>
-        Private Sub Abrir(ByVal aPedidos As String(), ParamArray aPassos() As Object)
+        Private Sub Abrir(ByVal aPedidos As String(), ParamArray aPassos() As Roteiro.Passo)
             Abrir(aPedidos, String.Empty, aPassos)
         End Sub
 
         ''' <summary>The same, with sLoja run on the store's database once the orders stand.</summary>
-        Private Sub Abrir(ByVal aPedidos As String(), ByVal sLoja As String, ParamArray aPassos() As Object)
+        Private Sub Abrir(ByVal aPedidos As String(), ByVal sLoja As String, ParamArray aPassos() As Roteiro.Passo)
             ProPublicas.bMultiloja = False
             ProPublicas.sUser = "00024"
             Using oProg As New Programa(oBanco, Loja)
@@ -79,8 +79,7 @@ Namespace P024
                 ' The store's row, as the program's start reads it.
                 Auxiliares.Publicas.drEmpresa = oProg.Executar("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA", "@LOJA", Loja).Rows(0)
                 Using New Vigia("Por Favor Prencheer o Campo ")
-                    Roteiro.Durante(Function() New CpaMan001.FormCpa010().ShowDialog(),
-                                    aPassos.SelectMany(Function(o) If(TypeOf o Is Roteiro.Passo, {CType(o, Roteiro.Passo)}, CType(o, Roteiro.Passo()))).ToArray)
+                    Roteiro.Durante(Function() New CpaMan001.FormCpa010().ShowDialog(), aPassos)
                 End Using
             End Using
         End Sub
@@ -174,32 +173,20 @@ Namespace P024
             Assert.Equal({"61|2401|G|2400001:3", "62|2402|G|2400002:1"}, Pedidos())
         End Sub
 
-        ''' <summary>
-        ''' A step on the open order (FormCpa011) once its products are listed. Mono's grid raises
-        ''' SelectionChanged inside Rows.Add before the row's values are set, so the screen's fill of
-        ''' its labels may fail as it opens: the two steps answer that notice, act once, then pass on.
-        ''' </summary>
-        Private Shared Function Pedido(ByVal acao As Action(Of Form)) As Roteiro.Passo()
-            Dim bFeito As Boolean = False
-            Dim oAviso As Roteiro.Passo = Roteiro.Aviso("Object reference not set to an instance of an object")
-            Return Enumerable.Range(0, 2).Select(
-                Function(i) New Roteiro.Passo With {
-                    .Quando = Function(f) bFeito OrElse oAviso.Quando(f) OrElse (TypeOf f Is CpaMan001.FormCpa011 AndAlso Roteiro.Controle(Of DataGridView)(f, "ProdutosDataGridView").Rows.Count > 0),
-                    .Faz = Sub(f)
-                               If TypeOf f Is CpaMan001.FormCpa011 AndAlso Not bFeito Then
-                                   bFeito = True
-                                   ' On Mono the note tab's fields take the focus though their tab is
-                                   ' hidden, and each one checks, as the focus leaves it, that it was
-                                   ' filled: they are filled, as the note of an order not yet received
-                                   ' is neither read nor written here.
-                                   For Each aCampo As String() In {({"NotaTextBox", "1"}), ({"ModeloTextBox", "55"}), ({"SerieTextBox", "1"}), ({"DataMaskedTextBox", "20/03/24"}), ({"CnpjTextBox", "11222333000181"})}
-                                       Roteiro.Controle(Of Control)(f, aCampo(0)).Text = aCampo(1)
-                                   Next
-                                   acao(f)
-                               ElseIf Not bFeito Then
-                                   oAviso.Faz(f)
-                               End If
-                           End Sub}).ToArray
+        ''' <summary>A step on the open order (FormCpa011) once its products are listed.</summary>
+        Private Shared Function Pedido(ByVal acao As Action(Of Form)) As Roteiro.Passo
+            Return New Roteiro.Passo With {
+                .Quando = Function(f) TypeOf f Is CpaMan001.FormCpa011 AndAlso Roteiro.Controle(Of DataGridView)(f, "ProdutosDataGridView").Rows.Count > 0,
+                .Faz = Sub(f)
+                           ' On Mono the note tab's fields take the focus though their tab is
+                           ' hidden, and each one checks, as the focus leaves it, that it was
+                           ' filled: they are filled, as the note of an order not yet received
+                           ' is neither read nor written here.
+                           For Each aCampo As String() In {({"NotaTextBox", "1"}), ({"ModeloTextBox", "55"}), ({"SerieTextBox", "1"}), ({"DataMaskedTextBox", "20/03/24"}), ({"CnpjTextBox", "11222333000181"})}
+                               Roteiro.Controle(Of Control)(f, aCampo(0)).Text = aCampo(1)
+                           Next
+                           acao(f)
+                       End Sub}
         End Function
 
         <Fact>

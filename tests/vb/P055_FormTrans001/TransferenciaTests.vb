@@ -69,14 +69,6 @@ Namespace P055
                                             End Sub)
         End Function
 
-        ''' <summary>
-        ''' Mono's grid raises SelectionChanged inside Rows.Add before the row's values are set, so the
-        ''' screen's first fill of its labels fails once as it opens (Shown then fills them from the row).
-        ''' </summary>
-        Private Shared Function AvisoDoMono() As Roteiro.Passo
-            Return Roteiro.Aviso("Object reference not set to an instance of an object")
-        End Function
-
         ''' <summary>A step on the transfer screen once its grid holds the suggestion.</summary>
         Private Shared Function Tela(ByVal acao As Action(Of Form)) As Roteiro.Passo
             Return New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormTrans001.FormTrans001 AndAlso Grade(f).Rows.Count > 0, .Faz = acao}
@@ -100,7 +92,7 @@ Namespace P055
         <Fact>
         Public Sub PedidoDeTransferenciaEntreDuasLojas()
             Dim aSugestao As String() = Nothing
-            Abrir(30D, Lojas(), Selecao(), AvisoDoMono(),
+            Abrir(30D, Lojas(), Selecao(),
                   Tela(Sub(f)
                            aSugestao = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("LOJAOR").Value, r.Cells("LOJADEST").Value, CDbl(r.Cells("QTD_PEDIDO").Value), r.Cells("Sel").Value)).ToArray
                            Roteiro.Tecla(f, Keys.F12)
@@ -128,7 +120,7 @@ Namespace P055
         <Fact>
         Public Sub RelatorioDeExcessosDaLoja()
             Dim sRelatorio As String = Nothing
-            Abrir(30D, Lojas(), Selecao(), AvisoDoMono(),
+            Abrir(30D, Lojas(), Selecao(),
                   Tela(Sub(f) Roteiro.Tecla(f, Keys.F7)),
                   Roteiro.Aviso("Relatório de Remanejamento:", "&Loja"),
                   Roteiro.Aviso("Ignora Descarte/Promoção?", "Yes"),
@@ -136,10 +128,9 @@ Namespace P055
                                           .Faz = Sub(f)
                                                      sRelatorio = Roteiro.Controle(Of Control)(f, "RelatorioTextBox").Text
                                                      Roteiro.Tecla(f, Keys.F9)
-                                                     ' The screen hid itself to print; Mono keeps a hidden dialog open where .NET ends it,
-                                                     ' and as it closes, its label fill fails once more on Mono.
+                                                     ' The screen hid itself to print; Mono keeps a hidden dialog open where .NET ends it.
                                                      Application.OpenForms.OfType(Of FormTrans001.FormTrans001).First.Close()
-                                                 End Sub}, AvisoDoMono())
+                                                 End Sub})
             Dim aLinhas As String() = sRelatorio.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
             Assert.StartsWith("551", aLinhas(0))
             Assert.Contains("EXC002 - Excessos", aLinhas(1))
@@ -156,7 +147,7 @@ Namespace P055
         <Fact>
         Public Sub SemExcessoOuSemItemMarcadoNadaEGerado()
             Abrir(5D, Lojas(), Selecao(), Roteiro.Aviso("Não Há Dados Para Essa Seleção!"))
-            Abrir(30D, Lojas(), Selecao(), AvisoDoMono(),
+            Abrir(30D, Lojas(), Selecao(),
                   Tela(Sub(f)
                            Roteiro.Tecla(f, Keys.F8)
                            Roteiro.Tecla(Grade(f), Keys.F6)
