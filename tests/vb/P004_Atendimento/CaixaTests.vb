@@ -42,7 +42,6 @@ Namespace P004
             Dim oSat = Integrador()
             Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
                  Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F3)),
-                 Aviso("Value was either too large or too small for a Decimal."),
                  Na(Of Almevik.Formbrowser)(Sub(f) Tecla(Controle(Of Control)(f, "DataGrid"), Keys.Enter)),
                  Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 2, Sub(f)
                                                                                     For Each oLinha As DataGridViewRow In Controle(Of DataGridView)(f, "ProdutoDataGridView").Rows
