@@ -36,20 +36,59 @@ namespace Tests.P026
             oDig.Executar();
         }
 
-        // Job: login by fingerprint. The model picks the reader; without one attached, its code and
-        // message reach the login screen and the status is not OK, so it falls back to the password.
+        // Job: login by fingerprint. The model picks the reader; with nothing enrolled (Control iD) or
+        // no finger on the reader (NITGEN), its code and message reach the login screen and the status
+        // is not OK, so it falls back to the password.
         [Theory]
-        [InlineData("CONTROLID", "-2", "Nenhum Leitor Digital Encontrado !")]
-        [InlineData("nitgen", "257", "Leitor biométrico não encontrado")]
-        public void Executar_DispatchesByModel_AndReportsReader(string sModelo, string sCd, string sMsg)
+        [InlineData("CONTROLID", "-50", "[clsControliD.Identificar] \nNenhuma Digital Cadastrada", clsPublicas.eStatus.NaoCadastrado)]
+        [InlineData("nitgen", "513", "Nenhum dedo no leitor", clsPublicas.eStatus.None)]
+        public void Executar_DispatchesByModel_AndReportsReader(string sModelo, string sCd, string sMsg, clsPublicas.eStatus eStatus)
         {
             Digital oDig = NovoDigital("[Digitalizador]\r\nModelo=" + sModelo + "\r\n");
             Assert.True(oDig.Ativo);
             Identificar(oDig);
             Assert.Equal(sCd, oDig.CdStatus);
             Assert.Equal(sMsg, oDig.MsgErro);
-            Assert.Equal(clsPublicas.eStatus.None, oDig.Status);
+            Assert.Equal(eStatus, oDig.Status);
             Assert.Equal("", oDig.Usuario);
+        }
+
+        // Job: enrolment and login over the NITGEN reader (064): the finger on the reader is enrolled
+        // under the user's code, identified back to it, and a finger not enrolled is refused.
+        [Fact]
+        public void Nitgen_EnrolsAndIdentifiesTheFinger()
+        {
+            string sDedo = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NBioBSP.dedo");
+            string sPasta = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
+            Directory.CreateDirectory(sPasta);
+            try
+            {
+                File.WriteAllText(sDedo, "polegar direito");
+                Digital oDig = NovoDigital("[Digitalizador]\r\nModelo=NITGEN\r\n");
+                oDig.Funcao = clsPublicas.eFuncoes.Cadastrar.ToString();
+                oDig.FileDB = Path.Combine(sPasta, "Digitais.fdb");
+                oDig.Usuario = "42";
+                oDig.Executar();
+                Assert.Equal("", oDig.MsgErro);
+
+                oDig.Funcao = clsPublicas.eFuncoes.Identificar.ToString();
+                oDig.Usuario = "";
+                oDig.Executar();
+                Assert.Equal(clsPublicas.eStatus.OK, oDig.Status);
+                Assert.Equal("42", oDig.Usuario);
+
+                File.WriteAllText(sDedo, "indicador esquerdo");
+                oDig.Usuario = "";
+                oDig.Executar();
+                Assert.Equal(clsPublicas.eStatus.None, oDig.Status);
+                Assert.Equal("", oDig.Usuario);
+                Assert.Equal("Digital não encontrada", oDig.MsgErro);
+            }
+            finally
+            {
+                File.Delete(sDedo);
+                Directory.Delete(sPasta, true);
+            }
         }
 
         [Fact]

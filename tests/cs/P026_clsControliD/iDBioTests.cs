@@ -9,18 +9,6 @@ namespace Tests.P026
 {
     public class iDBioTests
     {
-        // Job: identifying a finger. Without a reader it fails with the reader's own message.
-        [Fact]
-        public void Identificar_WithoutReader_ReportsNoReader()
-        {
-            var bio = new iDBio { Usuario = "12" };
-            Assert.False(bio.Identificar());
-            Assert.Equal("-2", bio.CdStatus);
-            Assert.Equal("Nenhum Leitor Digital Encontrado !", bio.MsgErro);
-            Assert.Equal("12", bio.Usuario);
-            Assert.Equal(clsPublicas.eStatus.None, clsPublicas._Status);
-        }
-
         // Job: enrolment. The user must be a positive number before the reader is tried.
         [Fact]
         public void Cadastrar_RefusesInvalidUser()
@@ -31,16 +19,15 @@ namespace Tests.P026
             Assert.Equal("Usuário tem que ser um Numero e Maior do que ZERO", bio.MsgErro);
         }
 
-        // Job: deleting every fingerprint. A failed delete on the reader keeps the id file.
+        // Job: deleting every fingerprint (Ctrl+Del on the maintenance screen). The reader is emptied
+        // and the id file beside the base is deleted, not left empty.
         [Fact]
-        public void Excluir_FailedOnReader_KeepsIdFile()
+        public void Excluir_EmptiesReader_AndDeletesIdFile()
         {
             string file = Path.GetTempFileName();
             var bio = new iDBio { FileDB = file };
-            Assert.False(bio.Excluir('N'));
-            Assert.Equal("-2", bio.CdStatus);
-            Assert.True(File.Exists(file));
-            File.Delete(file);
+            Assert.True(bio.Excluir('N'));
+            Assert.False(File.Exists(file));
         }
 
         [Fact]

@@ -7,9 +7,9 @@ namespace Tests.P064
 {
     public class clsNETGINTests
     {
-        // Job: identifying a finger. Without a reader it fails with the SDK's "code|text".
+        // Job: identifying a finger. With no finger on the reader it fails with the SDK's "code|text".
         [Fact]
-        public void Identificar_WithoutReader_FailsWithCodeAndText()
+        public void Identificar_WithoutFinger_FailsWithCodeAndText()
         {
             var dig = new clsNETGIN { FileDB = Path.Combine(Path.GetTempPath(), "digitais.fdb"), Dados = "42" };
             Assert.False(dig.Identificar());

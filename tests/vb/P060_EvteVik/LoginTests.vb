@@ -41,6 +41,56 @@ Namespace P060
             Assert.Equal(Usuario, Util.oUsuarioLogado.Codigo)
         End Sub
 
+        ''' <summary>
+        ''' Fingerprint login over the Control iD reader (026; online.ini [Digitalizador] Modelo, the finger on the
+        ''' reader in ControliD.dedo beside the program): with nothing enrolled the login says so; the user's code and
+        ''' password with F4 (Manutenção Digitais) open the fingers' screen, where Enter enrols the finger on the reader
+        ''' under the user's code (leaving the login, Mono checks the emptied user); the next login identifies it and
+        ''' opens the module; a finger not enrolled is refused, and the password is asked instead.
+        ''' </summary>
+        <Fact>
+        Public Sub DigitalCadastradaEntraENaoCadastradaRecusada()
+            Dim sDedo As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ControliD.dedo")
+            Dim sDigitais As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ControliD.digitais")
+            Executa("IF NOT EXISTS (SELECT COD_USUARIO_SISTEMA FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = '60') " &
+                    "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES ('60', 'DIGITAL', @SENHA, 'A', 'S')",
+                    "@SENHA", Auxiliares.Publicas.objSTR.PadL(Trim(Auxiliares.Publicas.objAUX.Cript(Auxiliares.Publicas.objSTR.PadL(Senha, 5, " "c), "X"c)), 5, " "c))
+            Auxiliares.Publicas.objINI.VarIni("Digitalizador", "Modelo", "CONTROLID", Arquivo("online.ini"), "W")
+            IO.File.Delete(sDigitais)
+            IO.File.WriteAllText(sDedo, "polegar direito")
+            Try
+                Abrir(Liberado(), Botao("ClienteButton"),
+                      Passos.Responde("Nenhuma Digital Cadastrada. Utilize a Opção" & vbCr & "[Manutenção Digitais] na Tela de Login", "OK"),
+                      Digita("60"), Digita(Senha),
+                      Pronta(Of FormLogSql)(Sub(f) Passos.Tecla(f, Keys.F4)),
+                      Digita(""),
+                      Pronta(Of clsControliD.FormDigitais)(Sub(f)
+                                                               Dim oLista As ListBox = Passos.Controle(Of ListBox)(f, "listBoxDedos")
+                                                               oLista.SelectedIndex = 1
+                                                               Passos.Tecla(oLista, Keys.Enter)
+                                                           End Sub),
+                      Pronta(Of clsControliD.FormDigitais)(Sub(f)
+                                                               Assert.Equal(" 1", Passos.Controle(Of ListBox)(f, "listBoxDedos").Items(1).ToString)
+                                                               f.Close()
+                                                           End Sub),
+                      Passos.Responde("Usuário Inválido !", "OK"),
+                      Botao("ClienteButton"),
+                      Pronta(Of EvteVik.FormCliente)(Sub(f) f.Close()),
+                      Menu(Sub(oMenu)
+                               Assert.Equal("60", Util.oUsuarioLogado.Codigo)
+                               Util.oUsuarioLogado = New UsuarioLogado
+                               IO.File.WriteAllText(sDedo, "indicador esquerdo")
+                           End Sub),
+                      Botao("ClienteButton"),
+                      Passos.Responde("(-18) Digital Nao Cadastrada !" & vbCr & "Tenta Novamente ?", "No"),
+                      Fecha(Of FormLogSql)(), Passos.Responde("Usuário Inválido !", "OK"), Sair())
+                Assert.Equal("", Util.oUsuarioLogado.Codigo)
+            Finally
+                IO.File.Delete(sDedo)
+                IO.File.Delete(sDigitais)
+            End Try
+        End Sub
+
         ''' <summary>A wrong password is refused and the module stays closed.</summary>
         <Fact>
         Public Sub SenhaErradaRecusada()
