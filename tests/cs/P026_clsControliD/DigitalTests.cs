@@ -5,6 +5,8 @@ using Xunit;
 
 namespace Tests.P026
 {
+    // The readers' files beside the program are shared: these classes run one after the other.
+    [Collection("Leitores")]
     public class DigitalTests
     {
         // Digital reads its model from online.ini in the working folder when it is created, as the

@@ -7,6 +7,8 @@ using Xunit;
 
 namespace Tests.P026
 {
+    // The readers' files beside the program are shared: these classes run one after the other.
+    [Collection("Leitores")]
     public class iDBioTests
     {
         // Job: enrolment. The user must be a positive number before the reader is tried.

@@ -5,6 +5,8 @@ using ZENDABEX;
 
 namespace Tests.P064
 {
+    // The readers' files beside the program are shared: these classes run one after the other.
+    [Collection("Leitores")]
     public class clsNETGINTests
     {
         // Job: identifying a finger. With no finger on the reader it fails with the SDK's "code|text".
