@@ -367,6 +367,12 @@ Partial Public Class FormCpa002
         End Try
     End Sub
 
+    ' The grid is edited through KeyPress alone (EditProgrammatically, and nothing calls BeginEdit):
+    ' Mono opens an editing box on a typed key all the same, which would take the keys after the first.
+    Private Sub ProdutosDataGridView_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles ProdutosDataGridView.CellBeginEdit
+        e.Cancel = True
+    End Sub
+
     Private Sub ProdutoTextBox_GotFocus(sender As Object, e As EventArgs) Handles ProdutoTextBox.GotFocus
         Try
             ' Highlights the product box while it has focus. Validating restores white.

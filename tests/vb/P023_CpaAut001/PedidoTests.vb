@@ -53,9 +53,13 @@ Namespace P023
                                             End Sub)
         End Function
 
-        ''' <summary>A step on the order screen once its grid holds the suggestion.</summary>
+        ''' <summary>
+        ''' A step on the order screen once its grid holds the suggestion and has the keyboard on the quantity
+        ''' cell, and Shown's F8 (which pumps messages while F8 is disabled) has ended.
+        ''' </summary>
         Private Shared Function Tela(ByVal acao As Action(Of Form)) As Roteiro.Passo
-            Return New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is CpaAut001.FormCpa002 AndAlso Grade(f).Rows.Count > 0, .Faz = acao}
+            Return New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is CpaAut001.FormCpa002 AndAlso Grade(f).Rows.Count > 0 AndAlso Grade(f).Focused AndAlso
+                                               Grade(f).CurrentCell.ColumnIndex = 7 AndAlso Roteiro.Controle(Of Control)(f, "F8Button").Enabled, .Faz = acao}
         End Function
 
         Private Shared Function Grade(ByVal oForm As Form) As DataGridView
@@ -69,6 +73,8 @@ Namespace P023
                            With Grade(f).Rows(0)
                                sSugestao = String.Join("|", .Cells("CODIGO").Value, CDbl(.Cells("COMPRA").Value))
                            End With
+                           ' The quantity typed over the suggestion, as a user does: every digit reaches the grid.
+                           Teclado.Digita(f, "15")
                            Roteiro.Tecla(f, Keys.F12)
                        End Sub),
                   Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
@@ -76,9 +82,8 @@ Namespace P023
                                                           Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
                                                       End Sub),
                   Roteiro.Na(Of FormCpa005)(Sub(f)
-                                                Dim oFab As Control = Roteiro.Controle(Of Control)(f, "FabricanteTextBox")
-                                                oFab.Text = "2301"
-                                                Roteiro.Tecla(oFab, Keys.Enter)
+                                                Teclado.Digita(f, "2301")
+                                                Teclado.Tecla(f, "Return")
                                             End Sub),
                   Roteiro.Aviso("Pedido 1 Gerado !"))
             Assert.Equal(Produto & "|8", sSugestao)
@@ -86,7 +91,7 @@ Namespace P023
                 Dim dtPedido As DataTable = oProg.Executar("SELECT P.NRO_PEDIDO, P.COD_RELACIONA, P.DTA_PRAZO_ENTREGA, I.QTA_PEDIDA FROM TB_PEDIDO P " &
                                                            "INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO WHERE P.COD_LOJA = '231' AND I.COD_PRODUTO = @PROD", "@PROD", Produto)
                 Assert.Equal(1, dtPedido.Rows.Count)
-                Assert.Equal("1|2301|8", String.Join("|", CStr(dtPedido.Rows(0)("NRO_PEDIDO")).Trim, dtPedido.Rows(0)("COD_RELACIONA"), CDbl(dtPedido.Rows(0)("QTA_PEDIDA"))))
+                Assert.Equal("1|2301|15", String.Join("|", CStr(dtPedido.Rows(0)("NRO_PEDIDO")).Trim, dtPedido.Rows(0)("COD_RELACIONA"), CDbl(dtPedido.Rows(0)("QTA_PEDIDA"))))
                 Assert.Equal(New Date(2024, 3, 30), CDate(dtPedido.Rows(0)("DTA_PRAZO_ENTREGA")).Date)
             End Using
         End Sub
