@@ -75,7 +75,7 @@ Namespace P041
         End Sub
 
         ''' <summary>
-        ''' Opens the supplier list as the menu does and plays the user: picks the supplier, ticks
+        ''' Opens the supplier list as the menu does and plays the user: clicks the supplier and presses Enter, ticks
         ''' every order and presses F12, names the file PEDIDO.TXT with supplier code 12345, and
         ''' answers the yes/no boxes with aRespostas in turn (Yes once they run out); naTabela sees
         ''' the file window first. Gives the captions of the boxes.
@@ -88,10 +88,11 @@ Namespace P041
             P003.Tela.Durante(Function() oForm.ShowDialog(),
                               Sub(f)
                                   If TypeOf f Is FormCom001.FormCom001 Then
-                                      If lVistos.Add(f) Then
+                                      ' The supplier's row clicked and Enter, through the display once the list is on it.
+                                      If P074.Roteiro.Mostrada(f) AndAlso lVistos.Add(f) Then
                                           Dim oGrade = P003.Tela.Controle(Of DataGridView)(f, "FornecedorDataGridView")
-                                          oGrade.CurrentCell = oGrade.Rows(0).Cells("Descricao")
-                                          f.BeginInvoke(New Action(Sub() P003.Tela.Tecla(oGrade, Keys.Enter)))
+                                          Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns("Descricao").Index, 0, False))
+                                          Teclado.Tecla(f, "Return")
                                       End If
                                   ElseIf TypeOf f Is FormCom001.FormCom002 Then
                                       If lVistos.Add(f) Then
