@@ -14,6 +14,9 @@ Partial Public Class FormPrm001
         Dim sVal As String = String.Empty
 
         Try
+            ' Mono raises KeyPress for the Enter that has just moved the grid to the next row: no typed value, and it
+            ' would use up the new cell's first-key state (_bSel, _bTrocou) that CellLeave has just set.
+            If e.KeyChar = ChrW(Keys.Enter) Then Exit Sub
             iCol = ProdutoDataGridView.CurrentCell.ColumnIndex
             ' Routing: discount or price columns (10 and 11, or 2 for product-line tables) go to
             ' price handling. Everything else goes to quantity handling, which also rejects keys
@@ -339,7 +342,10 @@ SAI:
 
     End Sub
 
-    Private Sub ProdutoDataGridView_CellValidated(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ProdutoDataGridView.CellValidated
+    ' Runs as the current cell or the grid is left, where .NET raises CellValidated. Mono raises CellValidated only when
+    ' an edit is committed, which this grid never has: as the current cell moves (by Enter, a click or code) it raises
+    ' CellLeave, and as the focus goes (F12 and F4 select their buttons) only Leave.
+    Private Sub ProdutoDataGridView_CellValidated(sender As Object, e As System.EventArgs) Handles ProdutoDataGridView.CellLeave, ProdutoDataGridView.Leave
         Dim _iLinha As Integer = -1
         Dim _iColuna As Integer = -1
         Dim msk As TextBox = New TextBox()

@@ -82,6 +82,9 @@ Partial Public Class FormPrm001
             ' sees the cleared state.
             LimpaTela(bInicio)
             LimpaGrid()
+            ' Out of navigation mode, as the form opens: a table saved from the grid left it on, and F4 on the next
+            ' table then turned it off instead of into the grid.
+            ProdutoDataGridView.Enabled = False
             Habilita()
             Tabela1TextBox.Focus()
             Tabela1TextBox.Select()

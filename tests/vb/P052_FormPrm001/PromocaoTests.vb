@@ -31,7 +31,7 @@ Namespace P052
                 oPrograma.Executar("DELETE FROM TB_PROMO_PRODUTO DELETE FROM TB_PROMO_LINHA DELETE FROM TB_PROMO_LOJA WHERE COD_PROMOCAO <> '0' DELETE FROM TB_PROMOCAO WHERE COD_PROMOCAO <> '0' " &
                                    "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA) INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES (@LOJA, 'PROMO', 'M', 'SP') " &
                                    "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = '20240320', IDE_CASAS_QUANTIDADE = 0, IDE_CASAS_VALOR = 2, QTD_DIAS = 30, DTA_SENHA = GETDATE() WHERE COD_LOJA = @LOJA " &
-                                   "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD " &
+                                   "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN (@PROD, '5200002') DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN (@PROD, '5200002') " &
                                    "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_LINHA_PRODUTO) VALUES (@PROD, 'PROMO PRODUTO', '52') " &
                                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) " &
                                    "VALUES (@LOJA, @PROD, 10, 10, 50, 15, 1, 4, 'A')", "@PROD", Produto, "@LOJA", Loja)
@@ -140,25 +140,34 @@ Namespace P052
 
         <Fact>
         Public Sub PromocaoPorProdutoGravadaComDescontoNaLoja()
-            Abrir(Nothing,
+            Dim aCodigos() As String = Nothing
+            ' A second product of the same description and price, so the selection brings both.
+            Abrir(Sub(p) p.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_LINHA_PRODUTO) VALUES ('5200002', 'PROMO PRODUTO', '52') " &
+                                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) " &
+                                    "VALUES (@LOJA, '5200002', 10, 10, 50, 15, 1, 4, 'A')", "@LOJA", Loja),
                   NovaTabela("521").Concat({
                   Selecao(),
                   Tela(Sub(f)
-                           Assert.Equal(1, Grade(f).Rows.Count)
+                           Assert.Equal(2, Grade(f).Rows.Count)
+                           aCodigos = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Codigo").Value).Trim).ToArray
                            Cabecalho(f)
+                           ' Each row's discount typed and Enter, the second row's after the grid moved to it.
                            Teclado.Tecla(f, "F4")
                            Assert.True(Grade(f).HorizontalScrollingOffset > 0)
                            Teclado.Digita(f, "50")
                            Teclado.Tecla(f, "Return")
-                           Assert.Equal(50D, CDec(Grade(f).CurrentRow.Cells("Desconto").Value))
-                           Assert.Equal(7.5D, CDec(Grade(f).CurrentRow.Cells("Final").Value))
-                           Teclado.Tecla(f, "F5", "F12")
+                           Teclado.Digita(f, "20")
+                           Teclado.Tecla(f, "Return")
+                           Assert.Equal({50D, 20D}, Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) CDec(r.Cells("Desconto").Value)))
+                           Teclado.Tecla(f, "F12")
                            ' Saved, and the screen still open, cleared for the next table. (Checked in this step: the
                            ' save's "Aguarde" notices stay on top, as Mono closes no form while a modal one has the focus.)
                            Assert.False(f.IsDisposed)
                            Assert.True(f.Visible)
                            Assert.Equal("", Roteiro.Controle(Of Control)(f, "Tabela1TextBox").Text)
                            Assert.True(Roteiro.Controle(Of Control)(f, "Tabela1TextBox").Enabled)
+                           ' The grid out of navigation mode, so F4 on the next table enters it.
+                           Assert.False(Grade(f).Enabled)
                            f.Close()
                        End Sub),
                   Roteiro.Aviso("Confirma Alterações ?", "Yes")}).ToArray)
@@ -171,10 +180,10 @@ Namespace P052
                 Assert.Equal(New Date(2024, 3, 1), CDate(.Item("DTA_INIVAL")).Date)
                 Assert.Equal(New Date(2024, 3, 31), CDate(.Item("DTA_FIMVAL")).Date)
             End With
-            Assert.Equal(1, dtProd.Rows.Count)
-            Assert.Equal(Produto, dtProd.Rows(0).Item("COD_PRODUTO"))
-            Assert.Equal(50D, CDec(dtProd.Rows(0).Item("NRO_DESCONTO")))
-            Assert.Equal(7.5D, CDec(dtProd.Rows(0).Item("VLR_FINAL")))
+            ' Both rows saved with their discounts, without F5 marking them.
+            Assert.Equal(2, dtProd.Rows.Count)
+            Assert.Equal({50D, 20D}, aCodigos.Select(Function(c) CDec(dtProd.Select("COD_PRODUTO = '" & c & "'")(0)("NRO_DESCONTO"))))
+            Assert.Equal({7.5D, 12D}, aCodigos.Select(Function(c) CDec(dtProd.Select("COD_PRODUTO = '" & c & "'")(0)("VLR_FINAL"))))
             Assert.Equal(Loja, Ler("SELECT COD_LOJA FROM TB_PROMO_LOJA WHERE COD_PROMOCAO = '521'").Rows(0).Item(0))
         End Sub
 
