@@ -108,15 +108,16 @@ Partial Public Class FormQui001
 
 
     ''' <summary>
-    ''' Toggles the mark on the selected product row. Nothing happens on an empty grid.
+    ''' Toggles the mark on the current product row, the one clicked (Mono raises CellClick before it moves the
+    ''' selection there). Nothing happens on an empty grid.
     ''' </summary>
     Private Sub MarcaProduto()
         Try
             If produtoDataGridView.RowCount > 0 Then
-                If produtoDataGridView.SelectedRows(0).Cells("MARCARPRD").Value = True Then
-                    produtoDataGridView.SelectedRows(0).Cells("MARCARPRD").Value = False
+                If produtoDataGridView.CurrentRow.Cells("MARCARPRD").Value = True Then
+                    produtoDataGridView.CurrentRow.Cells("MARCARPRD").Value = False
                 Else
-                    produtoDataGridView.SelectedRows(0).Cells("MARCARPRD").Value = True
+                    produtoDataGridView.CurrentRow.Cells("MARCARPRD").Value = True
                 End If
             End If
         Catch ex As Exception
@@ -125,8 +126,8 @@ Partial Public Class FormQui001
     End Sub
 
     ''' <summary>
-    ''' Toggles a sale only when the current cell is in the MARCAR column, then recomputes totals
-    ''' without the checks used by Pagamento.
+    ''' Toggles the current sale, the one clicked (as for MarcaProduto), only when the current cell is in the MARCAR
+    ''' column, then recomputes totals without the checks used by Pagamento.
     ''' </summary>
     Private Sub MarcaVenda()
 
@@ -136,10 +137,10 @@ Partial Public Class FormQui001
 
             If vendaDataGridView.Columns("MARCAR").Index = iCol Then
 
-                If vendaDataGridView.SelectedRows(0).Cells("MARCAR").Value = True Then
-                    vendaDataGridView.SelectedRows(0).Cells("MARCAR").Value = False
+                If vendaDataGridView.CurrentRow.Cells("MARCAR").Value = True Then
+                    vendaDataGridView.CurrentRow.Cells("MARCAR").Value = False
                 Else
-                    vendaDataGridView.SelectedRows(0).Cells("MARCAR").Value = True
+                    vendaDataGridView.CurrentRow.Cells("MARCAR").Value = True
                 End If
 
                 PreencheValoresTextBox()

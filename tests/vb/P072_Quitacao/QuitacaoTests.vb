@@ -206,20 +206,19 @@ Namespace P072
             Assert.Equal(DialogResult.Cancel, eResultado)
         End Sub
 
-        ''' <summary>Toggles the mark of the sale on row i as the grid's click on its MARCAR cell does.</summary>
-        Private Shared Sub Marca(ByVal f As Form, ByVal i As Integer)
+        ''' <summary>The user's click on the MARCAR box of the sale on row i; gives the sales' marks after it.</summary>
+        Private Shared Function Marca(ByVal f As Form, ByVal i As Integer) As Boolean()
             Dim dg As DataGridView = Passos.Controle(Of DataGridView)(f, "vendaDataGridView")
-            dg.CurrentCell = dg.Rows(i).Cells("MARCAR")
-            dg.ClearSelection()
-            dg.Rows(i).Selected = True
-            f.GetType.GetMethod("vendaDataGridView_CellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {dg, New DataGridViewCellEventArgs(dg.Columns("MARCAR").Index, i)})
-        End Sub
+            Teclado.Clica(dg, dg.GetCellDisplayRectangle(dg.Columns("MARCAR").Index, i, False))
+            Return dg.Rows.Cast(Of DataGridViewRow).Select(Function(r) CBool(r.Cells("MARCAR").Value)).ToArray
+        End Function
 
         <Fact>
         Public Sub NotaFiscalSemVendaMarcadaNaoEGerada()
             Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
-                                                             Marca(f, 0)
-                                                             Marca(f, 1)
+                                                             ' Both sales come marked; each click, the second's after the first's, takes off the sale clicked.
+                                                             Assert.Equal({False, True}, Marca(f, 0))
+                                                             Assert.Equal({False, False}, Marca(f, 1))
                                                              Passos.Clica(f, "F7Button")
                                                          End Sub),
                        Passos.Em(Of Quitacao.formRelatorio)(Sub(f)
@@ -260,24 +259,14 @@ Namespace P072
             Assert.Equal(2, iLinhas)
         End Sub
 
-        ''' <summary>Clicks the middle of the control through the display, as the user's mouse does.</summary>
-        Private Shared Sub Clique(ByVal oControle As Control)
-            Dim oPonto As Drawing.Point = oControle.PointToScreen(New Drawing.Point(oControle.Width \ 2, oControle.Height \ 2))
-            Using oXdo As Process = Process.Start("xdotool", "mousemove --sync " & oPonto.X & " " & oPonto.Y & " click 1")
-                While Not oXdo.WaitForExit(10)
-                    Application.DoEvents()
-                End While
-            End Using
-            Application.DoEvents()
-        End Sub
-
         <Fact>
         Public Sub DescontoComCentavosDigitadoNaTelaEQuitado()
             oLoja.Executa("UPDATE TB_USUARIO_SISTEMA SET LIM_DESC_DIGITADO = 15 WHERE COD_USUARIO_SISTEMA = 'Q1'")
             Dim sDigitado As String = Nothing
             ' The discount box shows 0,00; the user clicks it and types 1050, the amount entering from the right.
             Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
-                                                             Clique(Passos.Controle(Of TextBox)(f, "DescontoTextBox"))
+                                                             Dim oDesconto As TextBox = Passos.Controle(Of TextBox)(f, "DescontoTextBox")
+                                                             Teclado.Clica(oDesconto, oDesconto.ClientRectangle)
                                                              Teclado.Digita(f, "1050")
                                                          End Sub),
                        Passos.Em(Of Quitacao.FormQui001)(Sub(f)
