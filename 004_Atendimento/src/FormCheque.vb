@@ -670,7 +670,10 @@ Public Class FormCheque
 
     End Sub
 
-    Private Sub ChequeDataGridView_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles ChequeDataGridView.CellValidated
+    ' Runs as an edit of the current cell ends and as the current cell is left, where .NET raises CellValidated. Mono
+    ' raises CellValidated only inside an edit's commit, before the cell takes the typed value, and never as the
+    ' current cell moves (by ProximaColuna, Enter or a click); CellEndEdit and CellLeave come with the value in place.
+    Private Sub ChequeDataGridView_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles ChequeDataGridView.CellEndEdit, ChequeDataGridView.CellLeave
 
         Dim iColIdx As Integer = Nothing
         Dim iRowIdx As Integer = Nothing

@@ -53,6 +53,16 @@ Namespace P004
             Assert.Equal(5D, CDec(oLoja.Ler("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '400'").Rows(0)(0)))
         End Sub
 
+        ''' <summary>A step on TForm once it is on the display, its Load (and the registration FormClienCheque's runs) over.</summary>
+        Private Shared Function NaTela(Of TForm As Form)(ByVal acao As Action(Of Form)) As Passo
+            Return New Passo With {.Quando = Function(f) TypeOf f Is TForm AndAlso Mostrada(f), .Faz = acao}
+        End Function
+
+        ''' <summary>The keys of sTexto's digits, then Enter.</summary>
+        Private Shared Function Teclas(ByVal sTexto As String) As String()
+            Return sTexto.Select(Function(c) c.ToString).Concat({"Return"}).ToArray
+        End Function
+
         ''' <summary>FormCheque as FormPagamentoPix opens it for the cheque field: agency, number and date typed in its one row, then F12.</summary>
         Private Shared Function Cheque(ByVal sData As String) As Passo
             Return Na(Of Atendimento.FormCheque)(Sub(f)
@@ -66,9 +76,9 @@ Namespace P004
         End Function
 
         ''' <summary>
-        ''' A sale paid by cheque at the checkout, the cheque of a new customer: the CPF typed on the cheque
-        ''' finds no customer, FormClienCheque registers one, and the sale records the cheque payment and
-        ''' the cheque's own title (agency, number, the customer, settled on the day).
+        ''' A sale paid by cheque at the checkout, the cheque of a new customer: an invalid CPF typed on the cheque
+        ''' is refused and cleared, the customer's CPF typed then finds no customer, FormClienCheque registers one,
+        ''' and the sale records the cheque payment and the cheque's own title (agency, number, the customer, settled on the day).
         ''' </summary>
         <Fact>
         Public Sub VendaPagaEmChequeGravaOCheque()
@@ -83,19 +93,21 @@ Namespace P004
                                                                                   Controle(Of TextBox)(f, "ChequeTextBox").Text = "10,00"
                                                                                   Tecla(Controle(Of Control)(f, "ChequeTextBox"), Keys.Enter)
                                                                               End Sub),
+                     NaTela(Of Atendimento.FormCheque)(Sub(f)
+                                                           ' Enter on the quantity goes to the CPF cell, where an invalid CPF is typed and Enter.
+                                                           Teclado.Envia(f, {"Return"}.Concat(Teclas("12345678900")).ToArray)
+                                                       End Sub),
+                     Aviso("CPF/CNPJ Inválido ."),
                      Na(Of Atendimento.FormCheque)(Sub(f)
-                                                       ' The CPF typed in its cell and validated as on leaving it: Mono's grid, moving on, does not bring the form's check to the CPF cell.
-                                                       Dim oGrade = Controle(Of DataGridView)(f, "ChequeDataGridView")
-                                                       oGrade.CurrentCell = oGrade.Rows(0).Cells(Atendimento.FormCheque.Cheque.NRO_CPFCNPJ)
-                                                       oGrade.CurrentCell.Value = sCpf
-                                                       GetType(DataGridView).GetMethod("OnCellValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oGrade, {New DataGridViewCellEventArgs(Atendimento.FormCheque.Cheque.NRO_CPFCNPJ, 0)})
+                                                       Assert.Equal("", Controle(Of DataGridView)(f, "ChequeDataGridView").Rows(0).Cells(Atendimento.FormCheque.Cheque.NRO_CPFCNPJ).Value)
+                                                       Teclado.Envia(f, Teclas(sCpf))
                                                    End Sub),
                      Aviso("Cliente Não Localizado, Cadastrar?", "Yes"),
-                     Na(Of Atendimento.FormClienCheque)(Sub(f)
+                     NaTela(Of Atendimento.FormClienCheque)(Sub(f)
                                                             Controle(Of Control)(f, "NomeTextBox").Text = "JOSE DO CHEQUE"
                                                             Controle(Of Control)(f, "DDDTextBox").Text = "11"
                                                             Controle(Of Control)(f, "FoneTextBox").Text = "33334444"
-                                                            Tecla(f, Keys.F12)
+                                                            Teclado.Envia(f, "F12")
                                                         End Sub),
                      Aviso("Confirma Dados ?", "Yes"),
                      Cheque(Date.Today.ToString("dd/MM/yyyy")),
