@@ -320,7 +320,7 @@ Public Class FormReimprimirDanfe
         Me.dgvDados.Anchor = AnchorStyles.Top Or AnchorStyles.Left
         ' The visible widths are 88+78+245+78+285 = 774. Adding scrollbar, border and 2 px keeps
         ' the last column from being clipped.
-        Me.dgvDados.Width = dgvDados.Columns.GetColumnsWidth(DataGridViewElementStates.Visible) + iColumnCount + iVerticalBorderWitdh + 2
+        Me.dgvDados.Width = dgvDados.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Sum(Function(c) c.Width) + iColumnCount + iVerticalBorderWitdh + 2
 
         ' The grid's left margin is repeated on the right. With Left = 21, the form is 42 px wider
         ' than the grid.

@@ -88,6 +88,9 @@ Public Class FormBrowseControlados
             If objDaDos.Rows.Count > 0 Then
                 Me.DGMovProdControl.Font = oNormal
                 Me.DGMovProdControl.Columns.Clear()
+                ' The grid's window is made first: Mono binds a grid again when its window is made, as the
+                ' form is shown, and the columns laid out below would be made anew, all visible.
+                Me.DGMovProdControl.Handle.ToString()
                 ' The grid is bound to a copy, so column and row changes in the grid do not touch
                 ' the caller's table.
                 Me.DGMovProdControl.DataSource = objDaDos.Copy
@@ -322,11 +325,13 @@ Public Class FormBrowseControlados
         Dim decExtraSpace As Decimal
         Dim iScrollWidth As Integer = 0
 
-        iNewGridWidth = Me.DGMovProdControl.Columns.GetColumnsWidth(DataGridViewElementStates.Visible)
+        ' Counted and summed over the columns themselves: Mono's GetColumnCount/GetColumnsWidth
+        ' with the Visible state answer 0 although columns are visible.
+        iNewGridWidth = Me.DGMovProdControl.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Sum(Function(c) c.Width)
 
         'Guardar numero total de colunas visiveis no grid
         Dim iCnt As Integer
-        iCnt = Me.DGMovProdControl.Columns.GetColumnCount(DataGridViewElementStates.Visible)
+        iCnt = Me.DGMovProdControl.Columns.Cast(Of DataGridViewColumn).Count(Function(c) c.Visible)
 
         'Calcular diferença de largura entre colunas
         If (Me.DGMovProdControl.RowHeadersVisible) Then
@@ -358,7 +363,7 @@ Public Class FormBrowseControlados
         Me.DGMovProdControl.Top = 0
 
         'Change the form client width
-        Me.DGMovProdControl.Width = CInt(Me.DGMovProdControl.Columns.GetColumnsWidth(DataGridViewElementStates.Visible) + iScrollWidth + decExtraPixels + 2)
+        Me.DGMovProdControl.Width = CInt(Me.DGMovProdControl.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Sum(Function(c) c.Width) + iScrollWidth + decExtraPixels + 2)
         ' With the columns shown by BrowseTable, the widths sum to 810. With no scroll bar this
         ' gives 810 + 0 + 2 + 2 = 814, and the form's client width becomes 814 because Left is 0.
         Me.ClientSize = New System.Drawing.Size(Me.DGMovProdControl.Width + (Me.DGMovProdControl.Left * 2), Me.ClientSize.Height)

@@ -33,16 +33,37 @@ Namespace P060
                  Escolhe("Sair"))
         End Sub
 
-        ''' <summary>Movimentação Controlados: in a pharmacy (the store's COD_RAMO M) the controlled drugs' movements (029).</summary>
+        ''' <summary>
+        ''' Movimentação Controlados: in a pharmacy (the store's COD_RAMO M) the controlled drugs' movements (029);
+        ''' a date typed and Enter list that day's movements, in the columns the list lays out, the grid as wide as
+        ''' they are; Escape leaves it.
+        ''' </summary>
         <Fact>
         Public Sub ControladosAbreNaFarmacia()
-            Executa("UPDATE TB_EMPRESAS SET COD_RAMO = 'M' WHERE COD_LOJA = '0001'")
+            Executa("UPDATE TB_EMPRESAS SET COD_RAMO = 'M' WHERE COD_LOJA = '0001' DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = '0001' AND NRO_MOVIMENTACAO = '6001' " &
+                    "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_PRODUTO, DSC_PRODUTO, IDE_SEQFIS, FLG_MOVIMENTACAO, FLG_OPERACAO, QTD_PEDIDO, NRO_LOTE, FLG_CONTROLE) " &
+                    "VALUES ('0001', '6001', '20240517', '7891000000608', 'CLONAZEPAM 2MG', 1, 'R', 'E', 2, 'L6001', 'S')")
+            Dim sColunas As String = Nothing
+            Dim aLarguras() As Integer = Nothing
             Try
                 AbreItem(Of EvteVik.FormEstoque)("EstoqueButton", "MovControladoButtonRedim",
+                     Pronta(Of Estoque_Controlado.FormMovimentacao)(Sub(f) f.BeginInvoke(New Action(Sub()
+                                                                                                      Teclado.Digita(f, "17052024")
+                                                                                                      Teclado.Tecla(f, "Return")
+                                                                                                  End Sub))),
+                     Pronta(Of Estoque_Controlado.FormBrowseControlados)(Sub(f)
+                                                                            Dim oGrade = Passos.Controle(Of DataGridView)(f, "DGMovProdControl")
+                                                                            Dim aVisiveis = oGrade.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible)
+                                                                            sColunas = String.Join("|", aVisiveis.Select(Function(c) c.HeaderText))
+                                                                            aLarguras = {aVisiveis.Sum(Function(c) c.Width), oGrade.Width}
+                                                                            f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "Escape")))
+                                                                        End Sub),
                      Fechada(Of Estoque_Controlado.FormMovimentacao)())
             Finally
-                Executa("UPDATE TB_EMPRESAS SET COD_RAMO = NULL WHERE COD_LOJA = '0001'")
+                Executa("UPDATE TB_EMPRESAS SET COD_RAMO = NULL WHERE COD_LOJA = '0001' DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = '0001' AND NRO_MOVIMENTACAO = '6001'")
             End Try
+            Assert.Equal("Movim.|Código|Produto|Tipo|Lote|I|S|DOC|Nr DOC|PBM|C", sColunas)
+            Assert.InRange(aLarguras(1), aLarguras(0), aLarguras(0) + 40)
         End Sub
 
     End Class
