@@ -285,6 +285,12 @@ Partial Public Class FormCpa002
         End Try
     End Sub
 
+    ' Leaving the grid for another control (F12 pressed in the quantity cell) leaves its current cell, as on .NET;
+    ' Mono's DataGridView raises no CellLeave then, and the row's total kept the suggested quantity.
+    Private Sub ProdutosDataGridView_Leave(sender As Object, e As EventArgs) Handles ProdutosDataGridView.Leave
+        ProdutosDataGridView_CellLeave(ProdutosDataGridView, Nothing)
+    End Sub
+
     Private Sub ProdutosDataGridView_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles ProdutosDataGridView.CellMouseClick
         Try
             If e.ColumnIndex > -1 Then

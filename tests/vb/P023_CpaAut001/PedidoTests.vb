@@ -88,10 +88,11 @@ Namespace P023
                   Roteiro.Aviso("Pedido 1 Gerado !"))
             Assert.Equal(Produto & "|8", sSugestao)
             Using oProg As New Programa(oBanco, "231")
-                Dim dtPedido As DataTable = oProg.Executar("SELECT P.NRO_PEDIDO, P.COD_RELACIONA, P.DTA_PRAZO_ENTREGA, I.QTA_PEDIDA FROM TB_PEDIDO P " &
+                Dim dtPedido As DataTable = oProg.Executar("SELECT P.NRO_PEDIDO, P.COD_RELACIONA, P.DTA_PRAZO_ENTREGA, P.VLR_BRUTO, I.QTA_PEDIDA FROM TB_PEDIDO P " &
                                                            "INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO WHERE P.COD_LOJA = '231' AND I.COD_PRODUTO = @PROD", "@PROD", Produto)
                 Assert.Equal(1, dtPedido.Rows.Count)
-                Assert.Equal("1|2301|15", String.Join("|", CStr(dtPedido.Rows(0)("NRO_PEDIDO")).Trim, dtPedido.Rows(0)("COD_RELACIONA"), CDbl(dtPedido.Rows(0)("QTA_PEDIDA"))))
+                ' The order's value is the typed quantity's: 15 at 5.
+                Assert.Equal("1|2301|15|75", String.Join("|", CStr(dtPedido.Rows(0)("NRO_PEDIDO")).Trim, dtPedido.Rows(0)("COD_RELACIONA"), CDbl(dtPedido.Rows(0)("QTA_PEDIDA")), CDbl(dtPedido.Rows(0)("VLR_BRUTO"))))
                 Assert.Equal(New Date(2024, 3, 30), CDate(dtPedido.Rows(0)("DTA_PRAZO_ENTREGA")).Date)
             End Using
         End Sub
