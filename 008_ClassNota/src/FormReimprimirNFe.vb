@@ -203,8 +203,9 @@ Public Class FormReimprimirNFe
     Private Sub GetIntegracaoNFe()
         Dim sIntegracao As String = ""
 
-        ' Read from 7Shop.ini in the Windows folder, section "NFe Migrate", key "Exe Integrador".
-        objINI.VarInis("NFe Migrate", "Exe Integrador", sIntegracao, Path.Combine(Environment.GetEnvironmentVariable("SystemRoot"), "7Shop.ini"), "R")
+        ' Read from 7Shop.ini in the Windows folder, section "NFe Migrate", key "Exe Integrador" (the working folder
+        ' where SystemRoot is unset, as off Windows).
+        objINI.VarInis("NFe Migrate", "Exe Integrador", sIntegracao, Path.Combine("" & Environment.GetEnvironmentVariable("SystemRoot"), "7Shop.ini"), "R")
 
         sIntegracao = (sIntegracao & "").Trim
 

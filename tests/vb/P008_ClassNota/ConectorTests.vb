@@ -8,7 +8,7 @@ Namespace P008
     Partial Public Class NotaTests
 
         ''' <summary>
-        ''' A store whose integrator is the connector (Windows folder's 7Shop.ini, kprnfeintegrador.ini beside the
+        ''' A store whose integrator is the connector (7Shop.ini in the Windows folder, off Windows the working folder; kprnfeintegrador.ini beside the
         ''' program): the note is dropped as a file into the connector's request folder and its answer awaited as
         ''' -ret.xml; the Adm menu's NF-e reprint (FormReimprimirNFe) then finds its XML and DANFE among the
         ''' connector's files (c:\ConectorInvoicy\Arquivos, here in the working folder, which the stand-in shares).
@@ -18,7 +18,6 @@ Namespace P008
             Dim sConector As String = Path.Combine(oLoja.Pasta, "conector")
             Dim sArquivos As String = "c:\ConectorInvoicy\Arquivos\"
             Dim sIni As String = Path.Combine(oLoja.Pasta, "kprnfeintegrador.ini")
-            Dim sSystemRoot As String = Environment.GetEnvironmentVariable("SystemRoot")
             Dim oCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
             oLoja.Executa("DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = '000072' " &
                           "INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, COD_TIPO_CLIENTE, DTA_INCLUSAO, FLAG_GERA_COD_DEPENDENTE, SENHA, STATUS_CLIENTE, CNPJ_CPF) " &
@@ -31,7 +30,6 @@ Namespace P008
             Next
             Dim oProcesso As Process = P021Banco.StandIn.Iniciar("Invoicy", "conector """ & Path.Combine(sConector, "Envio") & """ """ & Path.Combine(sConector, "Retorno") & """ """ &
                                                                  Path.Combine(sArquivos, "XML") & """ """ & Path.Combine(sArquivos, "PDF") & """ PARCEIRO01 " & Servico.CNPJ & ":CHAVE01")
-            Environment.SetEnvironmentVariable("SystemRoot", oLoja.Pasta)
             Dim sXml As String = Nothing
             Dim sPdf As String = Nothing
             Try
@@ -73,7 +71,6 @@ Namespace P008
                 Assert.Equal(Path.Combine(sArquivos, "PDF", sId & ".pdf"), sPdf)
             Finally
                 Threading.Thread.CurrentThread.CurrentCulture = oCultura
-                Environment.SetEnvironmentVariable("SystemRoot", sSystemRoot)
                 clsInvoicy._enumTipoIntegracao = clsInvoicy.enumIntegracao.InvoicyWS
                 oProcesso.Kill()
                 oProcesso.WaitForExit(5000)
