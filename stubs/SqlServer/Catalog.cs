@@ -64,7 +64,13 @@ CREATE TABLE IF NOT EXISTS __obj(id INTEGER PRIMARY KEY, name TEXT COLLATE TSQL,
 CREATE TABLE IF NOT EXISTS __col(obj INTEGER, colid INTEGER, name TEXT COLLATE TSQL, type TEXT, sysid INTEGER, maxlen INTEGER, prec INTEGER, scale INTEGER,
   nullable INTEGER, ident INTEGER, seed INTEGER, incr INTEGER, dflt INTEGER, PRIMARY KEY(obj, colid));
 CREATE TABLE IF NOT EXISTS __key(obj INTEGER, pos INTEGER, col TEXT COLLATE TSQL, refcol TEXT COLLATE TSQL);
+CREATE TABLE IF NOT EXISTS __user(name TEXT COLLATE TSQL PRIMARY KEY, login TEXT COLLATE TSQL, created TEXT);
+CREATE TABLE IF NOT EXISTS __role(role TEXT COLLATE TSQL, member TEXT COLLATE TSQL, PRIMARY KEY(role, member));
 ";
+
+        // The server's logins (SQL logins: the password's SHA-256), kept in master's file, which every other
+        // database's connection attaches as srv.
+        const string Logins = "CREATE TABLE IF NOT EXISTS srv.__login(name TEXT COLLATE TSQL PRIMARY KEY, hash TEXT, dbname TEXT, language TEXT, created TEXT);";
 
         static readonly string[] TypeNames = { "image:34", "text:35", "uniqueidentifier:36", "date:40", "time:41", "datetime2:42", "datetimeoffset:43",
             "tinyint:48", "smallint:52", "int:56", "smalldatetime:58", "real:59", "money:60", "datetime:61", "float:62", "sql_variant:98", "ntext:99",
@@ -143,6 +149,11 @@ CREATE TABLE IF NOT EXISTS __key(obj INTEGER, pos INTEGER, col TEXT COLLATE TSQL
              @"SELECT name, id, type, 1, ifnull(parent,0), created, type FROM __obj WHERE type <> 'IX'"),
             ("sys.syscolumns", "name sysname, id int, xtype tinyint, length smallint, colid smallint, prec smallint, scale int, isnullable int",
              @"SELECT name, obj, sysid, maxlen, colid, prec, scale, nullable FROM __col"),
+            ("sys.sql_logins", "name sysname, principal_id int, type char(1), type_desc nvarchar(60), is_disabled bit, create_date datetime, modify_date datetime, default_database_name sysname, default_language_name sysname, is_policy_checked bit, is_expiration_checked bit",
+             "SELECT name, 256 + rowid, 'S', 'SQL_LOGIN', 0, created, created, dbname, language, 0, 0 FROM srv.__login"),
+            // Database users: dbo, then those made by CREATE USER; roles aren't listed.
+            ("sys.sysusers", "uid smallint, name sysname, createdate datetime, updatedate datetime, hasdbaccess int, islogin int, issqluser int, issqlrole int",
+             "SELECT 1, 'dbo', NULL, NULL, 1, 1, 1, 0 UNION ALL SELECT 4 + rowid, name, created, created, 1, 1, 1, 0 FROM __user"),
             ("INFORMATION_SCHEMA.TABLES", "TABLE_CATALOG nvarchar(128), TABLE_SCHEMA nvarchar(128), TABLE_NAME sysname, TABLE_TYPE varchar(10)",
              @"SELECT tsql_db(), 'dbo', name, CASE type WHEN 'U' THEN 'BASE TABLE' ELSE 'VIEW' END FROM __obj WHERE type IN ('U','V')"),
             ("INFORMATION_SCHEMA.COLUMNS", "TABLE_CATALOG nvarchar(128), TABLE_SCHEMA nvarchar(128), TABLE_NAME sysname, COLUMN_NAME sysname, ORDINAL_POSITION int, COLUMN_DEFAULT nvarchar(4000), IS_NULLABLE varchar(3), DATA_TYPE nvarchar(128), CHARACTER_MAXIMUM_LENGTH int, CHARACTER_OCTET_LENGTH int, NUMERIC_PRECISION tinyint, NUMERIC_SCALE int, DATETIME_PRECISION smallint, COLLATION_NAME sysname",
@@ -188,16 +199,20 @@ CREATE TABLE IF NOT EXISTS __key(obj INTEGER, pos INTEGER, col TEXT COLLATE TSQL
             return viewInfo.TryGetValue(schema + "." + name, out var t) ? t : null;
         }
 
-        // Sets up a fresh SQLite connection: catalog tables, catalog views (temporary, so they are
-        // never stored in the file) and the list of databases.
-        public static void Prepare(SqliteConnection cn)
+        // Sets up a fresh SQLite connection: master's logins, catalog tables, catalog views (temporary,
+        // so they are never stored in the file) and the list of databases.
+        public static void Prepare(SqliteConnection cn, string name)
         {
-            Exec(cn, "PRAGMA journal_mode=WAL; PRAGMA synchronous=NORMAL; PRAGMA busy_timeout=30000;" + Schema +
+            // Master's own connection finds the logins in its main file.
+            bool master = name.Equals("master", StringComparison.OrdinalIgnoreCase);
+            if (!master) Exec(cn, "ATTACH DATABASE @f AS srv", ("@f", Db.Get("master").Path));
+            string Srv(string sql) => master ? sql.Replace("srv.__login", "main.__login") : sql;
+            Exec(cn, "PRAGMA journal_mode=WAL; PRAGMA synchronous=NORMAL; PRAGMA busy_timeout=30000;" + Schema + Srv(Logins) +
                 "CREATE TEMP TABLE __dbs(id INTEGER, name TEXT COLLATE TSQL); CREATE TEMP TABLE __procs(spid INTEGER, db TEXT COLLATE TSQL, login TEXT); CREATE TEMP TABLE __pages(name TEXT, pages INTEGER);");
             foreach (var v in Views)
             {
                 var names = string.Join(", ", v.Cols.Split(',').Select(c => "\"" + c.Trim().Split(' ')[0] + "\""));
-                Exec(cn, $"CREATE TEMP VIEW \"{v.Name}\"({names}) AS {v.Sql}");
+                Exec(cn, $"CREATE TEMP VIEW \"{v.Name}\"({names}) AS {Srv(v.Sql)}");
             }
         }
 

@@ -307,6 +307,7 @@ namespace SqlServerStandIn
                         {
                             case "sp_executesql": ExecuteSql(args); break;
                             case "sp_sqlexec": RunDynamic(args.Count == 0 ? "" : Conv.ToText(Eval(args[0].ParameterValue, out var xt), xt) ?? "", null, null); break;
+                            case "sp_addrolemember": AddRoleMember(args); break;
                             case "sp_rename":
                                 {
                                     var vals = args.Select(a => Conv.ToText(Eval(a.ParameterValue, out var t), t)).ToList();

@@ -63,7 +63,7 @@ namespace SqlServerStandIn
             c.Open();
             if (!File.Exists(d.LogPath)) File.CreateSymbolicLink(d.LogPath, System.IO.Path.GetFileName(d.Path) + "-wal");
             Functions.Register(c, this);
-            Catalog.Prepare(c);
+            Catalog.Prepare(c, d.Name);
             cn?.Dispose();
             cn = c; db = d; DbName = d.Name;
             cache.Clear(); temps.Clear(); cacheVersion = -1;
@@ -284,14 +284,17 @@ namespace SqlServerStandIn
                 case UseStatement us:
                     if (!Db.Names().Contains(us.DatabaseName.Value, StringComparer.OrdinalIgnoreCase) && !us.DatabaseName.Value.Equals("master", StringComparison.OrdinalIgnoreCase))
                         throw new TsqlException(911, "Database '" + us.DatabaseName.Value + "' does not exist. Make sure that the name is entered correctly.");
-                    Open(us.DatabaseName.Value);
+                    // The database already open keeps its connection, and with it an open transaction.
+                    if (!us.DatabaseName.Value.Equals(DbName, StringComparison.OrdinalIgnoreCase)) Open(us.DatabaseName.Value);
                     w.EnvDatabase(DbName);
                     break;
+                case CreateLoginStatement cl: CreateLogin(cl); break;
+                case CreateUserStatement cu: CreateUser(cu); break;
                 case CreateDatabaseStatement cd:
                     {
                         string n = cd.DatabaseName.Value;
                         if (Db.Names().Contains(n, StringComparer.OrdinalIgnoreCase)) throw new TsqlException(1801, "Database '" + n + "' already exists. Choose a different database name.");
-                        using (var c = new SqliteConnection("Data Source=" + Db.Get(n).Path + ";Pooling=False")) { c.Open(); Functions.Register(c, this); Catalog.Prepare(c); }
+                        using (var c = new SqliteConnection("Data Source=" + Db.Get(n).Path + ";Pooling=False")) { c.Open(); Functions.Register(c, this); Catalog.Prepare(c, n); }
                         break;
                     }
                 case PredicateSetStatement ps:

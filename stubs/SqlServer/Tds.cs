@@ -463,12 +463,27 @@ namespace SqlServerStandIn
             return len == 0 ? "" : Encoding.Unicode.GetString(p, off, len * 2);
         }
 
+        // LOGIN7's password: each byte XORed with 0xA5 and its halves swapped back.
+        static string Password(byte[] p)
+        {
+            int off = BitConverter.ToUInt16(p, 44), len = BitConverter.ToUInt16(p, 46) * 2;
+            var b = new byte[len];
+            for (int i = 0; i < len; i++) { int x = p[off + i] ^ 0xA5; b[i] = (byte)((x << 4 | x >> 4) & 0xFF); }
+            return Encoding.Unicode.GetString(b);
+        }
+
         void Login(byte[] p, TokenWriter w)
         {
             int size = BitConverter.ToInt32(p, 8);
-            session.Host = Str(p, 36); session.Login = Str(p, 40); session.App = Str(p, 48);
+            session.Host = Str(p, 36); session.App = Str(p, 48);
             string db = Str(p, 68);
-            try { session.Open(db); }
+            try { session.SignIn(Str(p, 40), Password(p), db); }
+            catch (TsqlException ex)
+            {
+                w.Error(ex.Number, ex.Message, ex.Severity, ex.State);
+                w.Done(TokenWriter.DoneError, 0, 0, TokenWriter.DoneToken, false);
+                return;
+            }
             catch (Exception ex)
             {
                 w.Error(4060, "Cannot open database \"" + db + "\" requested by the login. The login failed. " + ex.Message, 11, 1);

@@ -52,6 +52,58 @@ Namespace P060
             Abrir(lPassos.ToArray)
         End Sub
 
+        ''' <summary>The database's master login typed on the display, as Ctrl+I, Ctrl+N, Ctrl+P and Ctrl+W ask for it.</summary>
+        Private Shared Function LoginMaster() As Func(Of Form, Boolean)
+            Return Passos.Em(Of FormLogSql)(Sub(oLogin)
+                                                Teclado.Digita(oLogin, Usuario)
+                                                Teclado.Tecla(oLogin, "Return")
+                                                Teclado.Digita(oLogin, Senha)
+                                                Teclado.Tecla(oLogin, "Return", "F12")
+                                            End Sub)
+        End Function
+
+        ''' <summary>The key's work on the menu run to its end (its handler returned) with no message box on the way.</summary>
+        Private Shared Function SemErroAteOFim() As Func(Of Form, Boolean)
+            Return Function(oTopo)
+                       Assert.Null(Passos.Mensagem(oTopo))
+                       Return Not Passos.Ocupada(Application.OpenForms.OfType(Of EvteVik.FormEvteVik).First())
+                   End Function
+        End Function
+
+        ''' <summary>
+        ''' Ctrl+I indexes each table of the database: 060's batch (USE of the database, its own transaction around
+        ''' the rebuild of the table's indexes) runs inside the program's transaction and commits, table after table.
+        ''' </summary>
+        <Fact>
+        Public Sub CtrlIIndexaCadaTabelaNaTransacaoDoPrograma()
+            Util.oUsuarioLogado = New UsuarioLogado
+            Abrir(Liberado(), Atalho(Keys.Control Or Keys.I), LoginMaster(),
+                  Passos.Responde("Deseja Indexar Base de Dados ?", "Yes"), SemErroAteOFim(), SairSob())
+        End Sub
+
+        ''' <summary>
+        ''' Ctrl+N, twice: Napp's views, then its login and database user (read-only) made once, the second run finding
+        ''' them; the new login, with its password, reads the views.
+        ''' </summary>
+        <Fact>
+        Public Sub CtrlNCriaOLoginDaNappQueLeAsViews()
+            Util.oUsuarioLogado = New UsuarioLogado
+            Abrir(Liberado(), Atalho(Keys.Control Or Keys.N), LoginMaster(), SemErroAteOFim(),
+                  Atalho(Keys.Control Or Keys.N), LoginMaster(), SemErroAteOFim(), SairSob())
+            Assert.Equal(1, Ler("SELECT name FROM sys.sql_logins WHERE name = 'IntegracaoNapp'").Rows.Count)
+            Assert.Equal(1, Ler("SELECT name FROM sys.sysusers WHERE name = 'IntegracaoNapp'").Rows.Count)
+            Dim oSql As New ADOSeven.GenericSql
+            Dim oCn As Object = Nothing
+            Assert.True(oSql.GenericConnect(oCn, "127.0.0.1," & oBanco.Porta, oBanco.Porta, "IntegracaoNapp", "IntegracaoNapp", P021Banco.StandIn.Loja, 30, False))
+            Using oNapp As Data.SqlClient.SqlConnection = CType(oCn, Data.SqlClient.SqlConnection)
+                For Each sView As String In {"DADOSDAVENDA", "ITENSDAVENDA", "CATALOGO"}
+                    Dim dt As New DataTable
+                    oSql.GenericReadSql(dt, New GenericCommand("SELECT * FROM " & sView, oNapp), sView)
+                    Assert.True(dt.Columns.Count > 0, sView)
+                Next
+            End Using
+        End Sub
+
         ''' <summary>
         ''' Ctrl+A opens the files' screen, Ctrl+Alt+M the connection settings (038), and Alt+F, where the
         ''' store's state has the PAF-ECF, its fiscal menu (068), which finds no fiscal terminal here and closes.
