@@ -82,6 +82,43 @@ Namespace P001
             Assert.Equal({"Cancelamento TOTAL", "Cancelamento PARCIAL", "Consultar Transação", "Transações Pendentes", "Pagamentos Realizados", "Grupos de Produtos"}, lsFuncoes)
         End Sub
 
+        ''' <summary>
+        ''' TEF → Administrativo, F12 clicked on the display: 018's waiting window sends the pending check and the
+        ''' administrative request to the store's TEF client (stubs/TefCliente), whose answer is shown.
+        ''' </summary>
+        <Fact>
+        Public Sub TefAdministrativoChegaAoClienteTEF()
+            Terminal("0", "S")
+            oLoja.Executa("DELETE FROM TB_TEF INSERT INTO TB_TEF (COD_LOJA, COD_TEF, DSC_TEF, STATUS_TEF, DSC_DESCRICAO, DTA_ULT_ALTERACAO) VALUES ('0001', 'D', 'DIAL', 'A', 'REDE TESTE', GETDATE())")
+            Dim sReq As String = Path.Combine(oLoja.Pasta, "tefreq"), sResp As String = Path.Combine(oLoja.Pasta, "tefresp")
+            For Each aChave As String() In {({"REQ", sReq & Path.DirectorySeparatorChar}), ({"RESP", sResp & Path.DirectorySeparatorChar}), ({"ARQUIVO", "intpos.001"}), ({"TIMER", "10"})}
+                Almevik.ProPublicas.Configuracao(Nothing, "TEF DIAL", aChave(0), aChave(1), Almevik.ProPublicas.ConfiguracaoEnum.SeteShop, "", "0001", Auxiliares.Auxiliar.TipoConexao.Local, "W")
+            Next
+            Dim sMostrada As String = Nothing
+            Try
+                Using New TefCliente.Cliente(sReq, sResp, 10000)
+                    Passos.Executar(Sub() Call New FormAdm().ShowDialog(),
+                                    Passos.Em(Of FormAdm)(Sub(f)
+                                                              Passos.Controle(Of ComboBox)(f, "AdmComboBox").SelectedItem = "TEF"
+                                                              Passos.Controle(Of ListBox)(f, "AdmListBox").SelectedIndex = 0
+                                                              ' The click goes through the display and the screen's own message loop, as the user's mouse does.
+                                                              Dim oBotao As Button = Passos.Controle(Of Button)(f, "F12Button")
+                                                              Dim oPonto As Drawing.Point = oBotao.PointToScreen(New Drawing.Point(oBotao.Width \ 2, oBotao.Height \ 2))
+                                                              Diagnostics.Process.Start("xdotool", "mousemove --sync " & oPonto.X & " " & oPonto.Y & " click 1").Dispose()
+                                                          End Sub),
+                                    Passos.Em(Of wfrmMsgRetorno.frmMsgDisplay)(Sub(f)
+                                                                                   sMostrada = Passos.Controle(Of RichTextBox)(f, "rtbMsg").Text.Trim
+                                                                                   f.BeginInvoke(New Action(Sub() f.Close()))
+                                                                               End Sub),
+                                    Passos.Em(Of FormAdm)(Sub(f) f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))))
+                End Using
+            Finally
+                oLoja.Executa("DELETE FROM TB_TEF DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'TEF DIAL'")
+            End Try
+            ' The client takes no administrative function: its refusal is the answer shown.
+            Assert.Equal("5 - FUNCAO NAO SUPORTADA", sMostrada)
+        End Sub
+
         <Fact>
         Public Sub SemTerminalCadastradoAAdministracaoAvisaEFecha()
             Passos.Executar(Sub() Call New FormAdm().ShowDialog(),
