@@ -90,6 +90,12 @@ Public Class FormLogSql
         End Try
     End Sub
 
+    ' Mono validates every field as the form closes (WM_CLOSE), so leaving the login with the user emptied
+    ' answered "Usuário Inválido !"; .NET validates none as a dialog closes.
+    Public Overrides Function ValidateChildren() As Boolean
+        Return True
+    End Function
+
     Private Sub FormLogSql_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             _bConectado = False

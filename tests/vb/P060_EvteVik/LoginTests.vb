@@ -45,7 +45,7 @@ Namespace P060
         ''' Fingerprint login over the Control iD reader (026; online.ini [Digitalizador] Modelo, the finger on the
         ''' reader in ControliD.dedo beside the program): with nothing enrolled the login says so; the user's code and
         ''' password with F4 (Manutenção Digitais) open the fingers' screen, where Enter enrols the finger on the reader
-        ''' under the user's code (leaving the login, Mono checks the emptied user); the next login identifies it and
+        ''' under the user's code and the login closes with no message; the next login identifies it and
         ''' opens the module; a finger not enrolled is refused, and the password is asked instead.
         ''' </summary>
         <Fact>
@@ -73,7 +73,6 @@ Namespace P060
                                                                Assert.Equal(" 1", Passos.Controle(Of ListBox)(f, "listBoxDedos").Items(1).ToString)
                                                                f.Close()
                                                            End Sub),
-                      Passos.Responde("Usuário Inválido !", "OK"),
                       Botao("ClienteButton"),
                       Pronta(Of EvteVik.FormCliente)(Sub(f) f.Close()),
                       Menu(Sub(oMenu)
@@ -83,12 +82,20 @@ Namespace P060
                            End Sub),
                       Botao("ClienteButton"),
                       Passos.Responde("(-18) Digital Nao Cadastrada !" & vbCr & "Tenta Novamente ?", "No"),
-                      Fecha(Of FormLogSql)(), Passos.Responde("Usuário Inválido !", "OK"), Sair())
+                      Fecha(Of FormLogSql)(), Sair())
                 Assert.Equal("", Util.oUsuarioLogado.Codigo)
             Finally
                 IO.File.Delete(sDedo)
                 IO.File.Delete(sDigitais)
             End Try
+        End Sub
+
+        ''' <summary>A user not registered is refused and emptied; F9 then leaves the login with no message.</summary>
+        <Fact>
+        Public Sub UsuarioErradoRecusado()
+            Abrir(Liberado(), Botao("ClienteButton"), Digita("XYZ"), Passos.Responde("Usuário Inválido !", "OK"),
+                  Fecha(Of FormLogSql)(Sub(f) Assert.Equal("", f.UsuarioTextBox.Text)), Sair())
+            Assert.Equal("", Util.oUsuarioLogado.Codigo)
         End Sub
 
         ''' <summary>A wrong password is refused and the module stays closed.</summary>

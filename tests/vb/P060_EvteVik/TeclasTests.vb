@@ -37,8 +37,7 @@ Namespace P060
 
         ''' <summary>
         ''' Ctrl+C (the IBGE check), Ctrl+I (indexing), Ctrl+N, Ctrl+P and Ctrl+W (the Napp, PgFarma and
-        ''' WebDecisor scripts) each ask for the database's master login first; F9 leaves it (Mono
-        ''' checks the empty user on the way out).
+        ''' WebDecisor scripts) each ask for the database's master login first; F9 leaves it with no message.
         ''' </summary>
         <Fact>
         Public Sub TeclasDoBancoPedemOLoginMaster()
@@ -46,7 +45,6 @@ Namespace P060
             For Each eTecla As Keys In {Keys.C, Keys.I, Keys.N, Keys.P, Keys.W}
                 lPassos.Add(Atalho(Keys.Control Or eTecla))
                 lPassos.Add(Fecha(Of Conexao.FormLogSql)())
-                lPassos.Add(Passos.Responde("Usuário Inválido !", "OK"))
             Next
             lPassos.Add(Sair())
             Abrir(lPassos.ToArray)
