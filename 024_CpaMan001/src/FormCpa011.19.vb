@@ -41,6 +41,12 @@ Partial Public Class FormCpa011
     End Sub
 #End Region
 
+    ' Mono validates every field as the form closes (WM_CLOSE), so leaving the order with F9 answered
+    ' "Por Favor Prencheer o Campo" for each empty field of the Nota tab; .NET validates none as a dialog closes.
+    Public Overrides Function ValidateChildren() As Boolean
+        Return True
+    End Function
+
     ''' <summary>
     ''' Member order gives the column index, so reordering shifts every column lookup.
     ''' </summary>

@@ -78,9 +78,7 @@ Namespace P024
                 If sLoja <> String.Empty Then oProg.Executar(sLoja, "@LOJA", Loja)
                 ' The store's row, as the program's start reads it.
                 Auxiliares.Publicas.drEmpresa = oProg.Executar("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA", "@LOJA", Loja).Rows(0)
-                Using New Vigia("Por Favor Prencheer o Campo ")
-                    Roteiro.Durante(Function() New CpaMan001.FormCpa010().ShowDialog(), aPassos)
-                End Using
+                Roteiro.Durante(Function() New CpaMan001.FormCpa010().ShowDialog(), aPassos)
             End Using
         End Sub
 
@@ -177,16 +175,7 @@ Namespace P024
         Private Shared Function Pedido(ByVal acao As Action(Of Form)) As Roteiro.Passo
             Return New Roteiro.Passo With {
                 .Quando = Function(f) TypeOf f Is CpaMan001.FormCpa011 AndAlso Roteiro.Controle(Of DataGridView)(f, "ProdutosDataGridView").Rows.Count > 0,
-                .Faz = Sub(f)
-                           ' On Mono the note tab's fields take the focus though their tab is
-                           ' hidden, and each one checks, as the focus leaves it, that it was
-                           ' filled: they are filled, as the note of an order not yet received
-                           ' is neither read nor written here.
-                           For Each aCampo As String() In {({"NotaTextBox", "1"}), ({"ModeloTextBox", "55"}), ({"SerieTextBox", "1"}), ({"DataMaskedTextBox", "20/03/24"}), ({"CnpjTextBox", "11222333000181"})}
-                               Roteiro.Controle(Of Control)(f, aCampo(0)).Text = aCampo(1)
-                           Next
-                           acao(f)
-                       End Sub}
+                .Faz = acao}
         End Function
 
         <Fact>
@@ -284,42 +273,6 @@ Namespace P024
                 IO.Directory.Delete(sPasta, True)
             Catch ex As IO.IOException
             End Try
-        End Sub
-
-    End Class
-
-    ''' <summary>
-    ''' Answers OK, from another thread, to the message boxes holding sTexto. A failing Roteiro
-    ''' closes the open screens from its timer's tick; closing the order screen checks its note
-    ''' fields and shows their notices there, where no tick comes to answer them, so the run would
-    ''' hang instead of failing.
-    ''' </summary>
-    Friend NotInheritable Class Vigia
-        Implements IDisposable
-
-        Private bAtivo As Boolean = True
-
-        Public Sub New(ByVal sTexto As String)
-            Dim oVigia As New Threading.Thread(
-                Sub()
-                    While bAtivo
-                        Threading.Thread.Sleep(200)
-                        Try
-                            For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList
-                                If oForm.Visible AndAlso Roteiro.TextoDe(oForm).Contains(sTexto) Then
-                                    oForm.BeginInvoke(Sub() P003.Tela.Botao(oForm, DialogResult.OK).PerformClick())
-                                    Threading.Thread.Sleep(500)
-                                End If
-                            Next
-                        Catch ex As InvalidOperationException
-                        End Try
-                    End While
-                End Sub) With {.IsBackground = True}
-            oVigia.Start()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            bAtivo = False
         End Sub
 
     End Class
