@@ -96,7 +96,7 @@ Public Class FormPrazo
 
     Private Sub DiaTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DiaTextBox.KeyPress
         Try
-            Call FormatVal.Valor(e, sender)
+            Call FormatVal.Valor(e, sender, False, 0)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro DiaTextBox_KeyPress", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -104,7 +104,7 @@ Public Class FormPrazo
 
     Private Sub DiaTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles DiaTextBox.Validated
         Try
-            Call FormatVal.Valor(Nothing, sender, True)
+            Call FormatVal.Valor(Nothing, sender, True, 0)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro DiaTextBox_Validated", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
