@@ -199,14 +199,17 @@ CREATE TABLE IF NOT EXISTS __role(role TEXT COLLATE TSQL, member TEXT COLLATE TS
             return viewInfo.TryGetValue(schema + "." + name, out var t) ? t : null;
         }
 
+        // The logins' table as a connection to database db names it: master's own connection finds it in its main
+        // file, the others in master's file attached as srv.
+        public static string LoginTable(string db) => (db.Equals("master", StringComparison.OrdinalIgnoreCase) ? "main" : "srv") + ".__login";
+
         // Sets up a fresh SQLite connection: master's logins, catalog tables, catalog views (temporary,
         // so they are never stored in the file) and the list of databases.
         public static void Prepare(SqliteConnection cn, string name)
         {
-            // Master's own connection finds the logins in its main file.
-            bool master = name.Equals("master", StringComparison.OrdinalIgnoreCase);
-            if (!master) Exec(cn, "ATTACH DATABASE @f AS srv", ("@f", Db.Get("master").Path));
-            string Srv(string sql) => master ? sql.Replace("srv.__login", "main.__login") : sql;
+            // Every other database's connection attaches master's file as srv, where the logins are.
+            if (!name.Equals("master", StringComparison.OrdinalIgnoreCase)) Exec(cn, "ATTACH DATABASE @f AS srv", ("@f", Db.Get("master").Path));
+            string Srv(string sql) => sql.Replace("srv.__login", LoginTable(name));
             Exec(cn, "PRAGMA journal_mode=WAL; PRAGMA synchronous=NORMAL; PRAGMA busy_timeout=30000;" + Schema + Srv(Logins) +
                 "CREATE TEMP TABLE __dbs(id INTEGER, name TEXT COLLATE TSQL); CREATE TEMP TABLE __procs(spid INTEGER, db TEXT COLLATE TSQL, login TEXT); CREATE TEMP TABLE __pages(name TEXT, pages INTEGER);");
             foreach (var v in Views)

@@ -17,8 +17,7 @@ namespace SqlServerStandIn
         static readonly string[] FixedRoles = { "db_owner", "db_accessadmin", "db_securityadmin", "db_ddladmin", "db_backupoperator",
             "db_datareader", "db_datawriter", "db_denydatareader", "db_denydatawriter" };
 
-        // Master's own connection holds the logins in its main file; the others attach it as srv.
-        string Logins => (DbName.Equals("master", StringComparison.OrdinalIgnoreCase) ? "main" : "srv") + ".__login";
+        string Logins => Catalog.LoginTable(DbName);
 
         static string Hash(string password) => Convert.ToHexString(SHA256.HashData(Encoding.Unicode.GetBytes(password)));
 
