@@ -36,13 +36,14 @@ namespace Tests.P006
 
     public class NegociosTests
     {
+        // Bound and never listening: a connection is refused, and no other test's server takes the port meanwhile.
+        private static Socket oFechada;
+
         private static int PortaFechada()
         {
-            var l = new TcpListener(IPAddress.Loopback, 0);
-            l.Start();
-            int porta = ((IPEndPoint)l.LocalEndpoint).Port;
-            l.Stop();
-            return porta;
+            oFechada = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
+            oFechada.Bind(new IPEndPoint(IPAddress.Loopback, 0));
+            return ((IPEndPoint)oFechada.LocalEndPoint).Port;
         }
 
         // A database failure reaches the caller as a plain Exception with the wrapper's text.
@@ -59,6 +60,7 @@ namespace Tests.P006
             Assert.StartsWith("Não foi possível executar comando. Detalhe: ", e1.Message);
             var e2 = Assert.Throws<Exception>(() => neg.ExecultaComandoSQL("DELETE FROM PRODUTO"));
             Assert.StartsWith("Não foi possível executar comando SQL. Detalhe: ", e2.Message);
+            oFechada.Close();
         }
     }
 }

@@ -94,16 +94,17 @@ namespace Tests.P027
         [Fact]
         public void Dados_UnreachableServer_FailsWithPlainException()
         {
-            var probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            int port = ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
+            // Bound and never listening: refused, and no other test's server takes the port meanwhile.
+            var probe = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
+            probe.Bind(new IPEndPoint(IPAddress.Loopback, 0));
+            int port = ((IPEndPoint)probe.LocalEndPoint).Port;
             ConexaoDB.conexao = "Host=127.0.0.1;Port=" + port + ";Username=u;Password=p;Database=d;Timeout=3";
 
             var dados = new Dados();
             var ex = Assert.Throws<Exception>(() => dados.ExecutaSelect("select 1"));
             Assert.False(string.IsNullOrEmpty(ex.Message));
             Assert.Throws<Exception>(() => dados.ExecutaComando("delete from nfe"));
+            probe.Close();
         }
     }
 }

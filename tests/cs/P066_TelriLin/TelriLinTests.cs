@@ -82,16 +82,17 @@ namespace Tests.P066
                 Assert.Equal("Status=1" + Environment.NewLine + "Retorno=Produto Nao Localizado", Rodar(oPasta, "E 7890000000999"));
                 Assert.Equal("Status=1" + Environment.NewLine + "Retorno=Parametros Invalidos: {PBM} {EAN}", Rodar(oPasta, ""));
             }
-            var oLivre = new TcpListener(IPAddress.Loopback, 0);
-            oLivre.Start();
-            int iPorta = ((IPEndPoint)oLivre.LocalEndpoint).Port;
-            oLivre.Stop();
+            // Bound and never listening: refused, and no other test's server takes the port meanwhile.
+            var oFechada = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
+            oFechada.Bind(new IPEndPoint(IPAddress.Loopback, 0));
+            int iPorta = ((IPEndPoint)oFechada.LocalEndPoint).Port;
             using (var oPasta = new Pasta(oBanco, "066", iPorta))
             {
                 string[] aLinhas = Rodar(oPasta, "V4 7890000000661").Split(new[] { Environment.NewLine }, StringSplitOptions.None);
                 Assert.Equal("Status=1", aLinhas[0]);
                 Assert.Contains("GenericConnect", aLinhas[1]);
             }
+            oFechada.Close();
         }
     }
 }

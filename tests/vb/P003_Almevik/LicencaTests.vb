@@ -14,20 +14,21 @@ Namespace P003
 
         Private ReadOnly oConfig As System.Configuration.ApplicationSettingsBase
         Private ReadOnly sEndereco As String
+        ' Bound and never listening: refused, and no other test's server takes the port meanwhile.
+        Private ReadOnly oFechada As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
 
         Public Sub New()
             ' The service address is the part's setting; here it points at a closed port of this machine.
             oConfig = CType(GetType(ProPublicas).Assembly.GetType("Almevik.My.MySettings").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
             sEndereco = CStr(oConfig("Senha"))
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iPorta As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
+            oFechada.Bind(New IPEndPoint(IPAddress.Loopback, 0))
+            Dim iPorta As Integer = CType(oFechada.LocalEndPoint, IPEndPoint).Port
             oConfig("Senha") = "http://127.0.0.1:" & iPorta & "/ws/WSV/service.asmx"
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
             oConfig("Senha") = sEndereco
+            oFechada.Close()
         End Sub
 
         <Fact>

@@ -108,10 +108,10 @@ Namespace P038
         ''' </summary>
         <Fact>
         Public Sub TesteDeConexao()
-            Dim oLivre As New TcpListener(IPAddress.Loopback, 0)
-            oLivre.Start()
-            Dim iFechada As Integer = CType(oLivre.LocalEndpoint, IPEndPoint).Port
-            oLivre.Stop()
+            ' Bound and never listening: refused, and no other test's server takes the port meanwhile.
+            Dim oFechada As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+            oFechada.Bind(New IPEndPoint(IPAddress.Loopback, 0))
+            Dim iFechada As Integer = CType(oFechada.LocalEndPoint, IPEndPoint).Port
             Dim oTestar As Action(Of Form) = Sub(f) Roteiro.Controle(Of Button)(f, "ConexaoButton").PerformClick()
             Roteiro.Durante(Function() New FormOnline().ShowDialog(),
                             Tela(Sub(f)
@@ -131,6 +131,7 @@ Namespace P038
                                  End Sub),
                             New Roteiro.Passo With {.Quando = Function(f) f.Text = "Erro ConexaoButton_Click", .Faz = Sub(f) Roteiro.Controles(f).OfType(Of Button).First.PerformClick()},
                             Tela(Sub(f) Roteiro.Tecla(f, Keys.F9)))
+            oFechada.Close()
         End Sub
 
     End Class
