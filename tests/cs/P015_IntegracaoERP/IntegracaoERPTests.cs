@@ -62,16 +62,16 @@ namespace Tests.P015
 
         static void Clicar(Form f, string sBotao) => ((Button)f.Controls.Find(sBotao, true)[0]).PerformClick();
 
-        // Job: the configuration link opens the screen with the stored settings; F12 saves what
-        // was typed, the screen keeps the keyboard once the save's notice closes, F9 closes, and
-        // the settings read back as typed.
+        // Job: the configuration link opens the screen with the stored settings, the keyboard on
+        // its first box; F12 saves what was typed, the screen keeps the keyboard once the save's
+        // notice closes, F9 closes, and the settings read back as typed.
         [Fact]
         public void ConfigurarIntegracaoERP_ShowsSavesAndReadsBackTheSettings()
         {
             Configuracao("Nexus_Integracao_ERP", "TIMEOUTVENDAS", "7000");
             string sMostrado = null;
             Exception oErro = null;
-            bool bTeclado = false;
+            string sTeclado = null;
             var th = new Thread(() =>
             {
                 // Mono's WindowsFormsSynchronizationContext posts every continuation through one
@@ -99,7 +99,7 @@ namespace Tests.P015
                     }
                     else if (iPasso == 1 && Application.OpenForms.Count == 2 && (int)h.LerSql("select count(*) from tb_configuracao").Rows[0][0] == 13 && ++iEspera > 2)
                     {
-                        bTeclado = f.ContainsFocus;
+                        sTeclado = f.ContainsFocus ? f.ActiveControl.Name : null;
                         Clicar(f, "F9Button");
                         iPasso = 2;
                     }
@@ -120,7 +120,7 @@ namespace Tests.P015
             Assert.True(th.Join(90000));
             Assert.Null(oErro);
             Assert.Equal("7000", sMostrado);
-            Assert.True(bTeclado);
+            Assert.Equal("TextBox_NX_Produtos", sTeclado);
 
             var dt = h.LerSql("select dsc_secao, flg_tipo, cod_usuario_sistema from tb_configuracao where dsc_chave = 'BDSENHA'");
             Assert.Equal("Nexus_Integracao_ERP|1|1", string.Join("|", dt.Rows[0].ItemArray));

@@ -44,6 +44,9 @@ namespace clsIntegracoes.Forms
             // Lets the form's KeyDown and KeyPress handlers see keys before the focused control.
             // The Enter, F9/F12 and S/N handling relies on this.
             this.KeyPreview = true;
+            // Mono with no window manager raises no Activated as the window shows, so Shown runs
+            // the first activation's focus.
+            this.Shown += FormConfigIntegracoesERP_Activated;
 
             this.MinimizeBox = true;
             this.ShowIcon = false;
