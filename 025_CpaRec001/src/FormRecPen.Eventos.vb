@@ -226,6 +226,7 @@ Partial Public Class FormRecPen
         ResetBoolean()
         _drFabricante = Nothing
         _drPedido = Nothing
+        PedLabel.Text = String.Empty
         _dDigitado = 0
         RecTabControl.SelectedTab = NotaTabPage
         FabricanteTextBox.Select()
@@ -252,14 +253,16 @@ Partial Public Class FormRecPen
             _bMudou = True
             Calcula_Digitado()
             TotalNota()
+            ' The note's values, which the difference's authorisation shows, against the items'.
+            sData = _oData.CToS(DataMaskedTextBox.Text)
+            PedPen(False, sData)
             _dDif = Dec(DifLabel)
+            _ProdDig = DigitadoLabel.Text
             If _dDif <> 0 AndAlso Not AutorizaDif() Then Return
             If VerificaDuplicata(sDuplicata) Then
                 MessageBox.Show(Me, "Título(s) Já Cadastrado(s): " & sDuplicata, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return
             End If
-            sData = _oData.CToS(DataMaskedTextBox.Text)
-            PedPen(False, sData)
             _sAux = String.Empty
             _slote = String.Empty
             ' A note without an order makes its own ("RECEPÇÃO") first.
