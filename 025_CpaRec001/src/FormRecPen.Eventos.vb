@@ -159,7 +159,8 @@ Partial Public Class FormRecPen
         If e.TabPage Is FinanceiroTabPage Then
             FabTextBox.Text = FabricanteTextBox.Text
             TotalNota()
-            BrutoTextBox.Select()
+            ' Once the tab shows: Mono raises Selected before, when the box can't take the focus yet.
+            BeginInvoke(New Action(AddressOf BrutoTextBox.Select))
         End If
     End Sub
 
