@@ -104,8 +104,8 @@ Partial Public Class FormRecPen
                 RecebidoTextBox.Text = "0"
                 PreencheDados(False, Nothing)
                 With ProdutosDataGridView.Rows(ProdutosDataGridView.RowCount - 1)
-                    .Cells("PEDIDO").Value = Convert.ToDecimal(Auxiliares.Publicas.objAUX.FormatDec(drItem("QTA_PEDIDA"), iCasasQtd))
-                    .Cells("FALTAS").Value = .Cells("PEDIDO").Value
+                    .Cells("PEDIDO").Value = CDec(drItem("QTA_PEDIDA"))
+                    .Cells("FALTAS").Value = Convert.ToDecimal(Auxiliares.Publicas.objAUX.FormatDec(.Cells("PEDIDO").Value, iCasasQtd))
                 End With
                 _bProd = True
             Next
