@@ -105,7 +105,7 @@ Partial Public Class FormRecPen
                 PreencheDados(False, Nothing)
                 With ProdutosDataGridView.Rows(ProdutosDataGridView.RowCount - 1)
                     .Cells("PEDIDO").Value = CDec(drItem("QTA_PEDIDA"))
-                    .Cells("FALTAS").Value = .Cells("PEDIDO").Value
+                    .Cells("FALTAS").Value = Convert.ToDecimal(Auxiliares.Publicas.objAUX.FormatDec(.Cells("PEDIDO").Value, iCasasQtd))
                 End With
                 _bProd = True
             Next
