@@ -283,7 +283,7 @@ Partial Public Class FormCpa002
                     Preencher_Multiloja(True, String.Empty)
                     Grid_Multiloja()
                 End If
-                ProdutosDataGridView.Sort(ProdutosDataGridView.Columns("DESCRICAO"), System.ComponentModel.ListSortDirection.Ascending)
+                ProdutosDataGridView.Sort(ProdutosDataGridView.Columns("Descricao"), System.ComponentModel.ListSortDirection.Ascending)
                 ProdutosDataGridView.Refresh()
                 F8Button_Click(New Object, New System.EventArgs)
                 VerificaPosicao(_drProduto("cod_produto"))

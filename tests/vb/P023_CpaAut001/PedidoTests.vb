@@ -98,6 +98,33 @@ Namespace P023
         End Sub
 
         ''' <summary>
+        ''' A product outside the selection joins the order by its description: F8 leaves the grid for the product
+        ''' box, and Enter there adds the product's row and sorts the grid by description, with no error box.
+        ''' </summary>
+        <Fact>
+        Public Sub ProdutoIncluidoPelaDescricao()
+            Dim sLinhas As String = Nothing
+            Using oProg As New Programa(oBanco, "231")
+                oProg.Executar("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '2300002' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '2300002' " &
+                               "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_FABRICANTE) VALUES ('2300002', 'AVULSO CPA', 'UN', '2301') " &
+                               "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_ESTOQUE_MINIMO, QTA_DEMANDA_CALCULADA, QTA_DEMANDA_INFORMADA, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO) " &
+                               "VALUES ('231', '2300002', 0, 0, 0, 0, 1, 3, 3, 6, 'A')")
+            End Using
+            Abrir(Selecao(), Tela(Sub(f)
+                                      Teclado.Tecla(f, "F8")
+                                      Teclado.Digita(f, "AVULSO CPA")
+                                      Teclado.Envia(f, "Return")
+                                  End Sub),
+                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is CpaAut001.FormCpa002 AndAlso Grade(f).Rows.Count = 2 AndAlso Grade(f).Focused,
+                                          .Faz = Sub(f)
+                                                     sLinhas = String.Join("|", Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("CODIGO").Value))
+                                                     Roteiro.Tecla(f, Keys.F9)
+                                                 End Sub},
+                  Roteiro.Aviso("Confirma Abandono da Manutenção de Pedido ?", "Yes"))
+            Assert.Equal("2300002|" & Produto, sLinhas)
+        End Sub
+
+        ''' <summary>
         ''' The delivery date is checked: an empty one is refused ("Data Inválida !"); the order left
         ''' without a supplier is not written ("Selecione Fábricante !"), and the screen is abandoned.
         ''' </summary>
