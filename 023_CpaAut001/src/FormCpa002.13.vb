@@ -349,7 +349,7 @@ Partial Public Class FormCpa002
     Private Sub FormCpa002_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
 
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case Keys.F3
 
                     If Me.ActiveControl Is ProdutosDataGridView AndAlso ProdutosDataGridView.CurrentCell IsNot Nothing AndAlso ProdutosDataGridView.CurrentCell.RowIndex > -1 Then

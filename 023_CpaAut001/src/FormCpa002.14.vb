@@ -7,7 +7,7 @@ Partial Public Class FormCpa002
 
     Private Sub ProdutosDataGridView_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles ProdutosDataGridView.KeyDown
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case Keys.Enter
                     Dim iRow As Integer = Me.ProdutosDataGridView.CurrentCell.RowIndex
                     Dim iColuna As Integer = Me.ProdutosDataGridView.CurrentCell.ColumnIndex

@@ -125,6 +125,45 @@ Namespace P023
         End Sub
 
         ''' <summary>
+        ''' Ctrl+M on the quantity opens the product's minimum stock: 20 saved there makes the suggestion 18 (20 less
+        ''' the 2 in stock), and the store's minimum is written.
+        ''' </summary>
+        <Fact>
+        Public Sub MinimoAlteradoRefazASugestao()
+            Dim sLinha As String = Nothing
+            Abrir(Selecao(), Tela(Sub(f)
+                                      Teclado.Tecla(f, "ctrl+m")
+                                      sLinha = String.Join("|", CDbl(Grade(f).Rows(0).Cells("Compra").Value), CDbl(Grade(f).Rows(0).Cells("Total").Value))
+                                      Roteiro.Tecla(f, Keys.F9)
+                                  End Sub),
+                  Roteiro.Na(Of FormMin001)(Sub(f)
+                                                Teclado.Digita(f, "20")
+                                                Teclado.Tecla(f, "F12")
+                                            End Sub),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                  Roteiro.Aviso("Confirma Abandono da Manutenção de Pedido ?", "Yes"))
+            Assert.Equal("18|90", sLinha)
+            Using oProg As New Programa(oBanco, "231")
+                Assert.Equal(20.0, CDbl(oProg.Executar("SELECT QTA_ESTOQUE_MINIMO FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '231' AND COD_PRODUTO = @PROD", "@PROD", Produto).Rows(0)(0)))
+            End Using
+        End Sub
+
+        ''' <summary>Alt+S, confirmed, takes the products whose quantity was typed down to 0 out of the order.</summary>
+        <Fact>
+        Public Sub LimpezaTiraOsProdutosZerados()
+            Dim iLinhas As Integer = -1
+            Abrir(Selecao(), Tela(Sub(f)
+                                      Teclado.Digita(f, "0")
+                                      Teclado.Tecla(f, "alt+s")
+                                      iLinhas = Grade(f).Rows.Count
+                                      Roteiro.Tecla(f, Keys.F9)
+                                  End Sub),
+                  Roteiro.Aviso("Confirma Limpeza dos Produtos com Quantidade para Compra Zerada?", "Yes"),
+                  Roteiro.Aviso("Confirma Abandono da Manutenção de Pedido ?", "Yes"))
+            Assert.Equal(0, iLinhas)
+        End Sub
+
+        ''' <summary>
         ''' The delivery date is checked: an empty one is refused ("Data Inválida !"); the order left
         ''' without a supplier is not written ("Selecione Fábricante !"), and the screen is abandoned.
         ''' </summary>
