@@ -48,24 +48,22 @@ Partial Public Class FormCpa002
                 With ProdutosDataGridView
 
 
-                    If CBool(.Item("SEL", i).Value) AndAlso CBool(.Item("COMPRA" & sLoja, i).Value) Then
+                    If CBool(.Item("Sel", i).Value) AndAlso CBool(.Item("Compra" & sLoja, i).Value) Then
 
                         _oComando.CommandText = String.Empty
                         dtProduto = New DataTable
 
                         _oComando.CommandText = Almevik.StringConexao.SelecionaPedidoProduto(sLoja, Trim(.Item("CODIGO", i).Value), _drPedidoNew("IDE_PEDIDO"), _drPedidoNew("NRO_PEDIDO"), "1102")
 
-                        If _oAdo.GenericReadSql(dtProduto, _oComando, "PedProd") Then
-                            If dtProduto.Rows.Count >= 0 Then
-                                sbSql.AppendLine(Almevik.StringConexao.AtualizaPedidoProduo(sLoja, Trim(.Item("DESCRICAO", i).Value), Auxiliares.Publicas.objSTR.PadL(.Item("SEQ", i).Value, 3, "0"), 0, CDec(.Item("EMBALAGEM" & sLoja, i).Value), _
-                                                                                               CDec(.Item("COMPRA" & sLoja, i).Value), CDec(.Item("COMPRA" & sLoja, i).Value), "G", 0, 0, 0, CDec(.Item("UNITARIO" & sLoja, i).Value), Trim(.Item("CODIGO", i).Value), _drPedidoNew("IDE_PEDIDO"), _drPedidoNew("NRO_PEDIDO"), "1102"))
+                        If _oAdo.GenericReadSql(dtProduto, _oComando, "PedProd") AndAlso dtProduto.Rows.Count >= 0 Then
+                                sbSql.AppendLine(Almevik.StringConexao.AtualizaPedidoProduo(sLoja, Trim(.Item("Descricao", i).Value), Auxiliares.Publicas.objSTR.PadL(.Item("SEQ", i).Value, 3, "0"), 0, CDec(.Item("Embalagem" & sLoja, i).Value), _
+                                                                                               CDec(.Item("Compra" & sLoja, i).Value), CDec(.Item("Compra" & sLoja, i).Value), "G", 0, 0, 0, CDec(.Item("Unitario" & sLoja, i).Value), Trim(.Item("CODIGO", i).Value), _drPedidoNew("IDE_PEDIDO"), _drPedidoNew("NRO_PEDIDO"), "1102"))
                             Else
-                                sbSql.AppendLine(Almevik.StringConexao.InserirPedidoProduto(sLoja, Trim(.Item("DESCRICAO", i).Value), Auxiliares.Publicas.objSTR.PadL(.Item("SEQ", i).Value, 3, "0"), 0, CDec(.Item("EMBALAGEM" & sLoja, i).Value), _
-                                                                                               CDec(.Item("COMPRA" & sLoja, i).Value), CDec(.Item("COMPRA" & sLoja, i).Value), "G", 0, 0, 0, CDec(.Item("UNITARIO" & sLoja, i).Value), Trim(.Item("CODIGO", i).Value), _drPedidoNew("IDE_PEDIDO"), _drPedidoNew("NRO_PEDIDO"), "1102"))
+                                sbSql.AppendLine(Almevik.StringConexao.InserirPedidoProduto(sLoja, Trim(.Item("Descricao", i).Value), Auxiliares.Publicas.objSTR.PadL(.Item("SEQ", i).Value, 3, "0"), 0, CDec(.Item("Embalagem" & sLoja, i).Value), _
+                                                                                               CDec(.Item("Compra" & sLoja, i).Value), CDec(.Item("Compra" & sLoja, i).Value), "G", 0, 0, 0, CDec(.Item("Unitario" & sLoja, i).Value), Trim(.Item("CODIGO", i).Value), _drPedidoNew("IDE_PEDIDO"), _drPedidoNew("NRO_PEDIDO"), "1102"))
                             End If
-                        End If
 
-                        sbSql.AppendLine(Almevik.StringConexao.AtuPend(True, sLoja, Trim(.Item("CODIGO", i).Value), CDec(.Item("COMPRA" & sLoja, i).Value)))
+                        sbSql.AppendLine(Almevik.StringConexao.AtuPend(True, sLoja, Trim(.Item("CODIGO", i).Value), CDec(.Item("Compra" & sLoja, i).Value)))
 
                     End If
 

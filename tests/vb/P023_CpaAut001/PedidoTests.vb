@@ -23,11 +23,16 @@ Namespace P023
 
         ''' <summary>Store 231 holds 2 units of the product, whose minimum stock is 10; supplier 2301 sells it.</summary>
         Private Sub Abrir(ParamArray aPassos() As Roteiro.Passo)
-            ProPublicas.bMultiloja = False
+            Abrir(False, aPassos)
+        End Sub
+
+        ''' <summary>With bMultiloja, store 232 (1 unit, minimum 6) takes part too, picked with 231 in the store list.</summary>
+        Private Sub Abrir(ByVal bMultiloja As Boolean, ByVal aPassos() As Roteiro.Passo)
+            ProPublicas.bMultiloja = bMultiloja
             ProPublicas.sUser = "00023"
             Using oProg As New Programa(oBanco, "231")
-                oProg.Executar("DELETE FROM TB_PEDIDO_PRODUTO WHERE COD_PRODUTO = @PROD DELETE FROM TB_PEDIDO WHERE COD_LOJA = '231' " &
-                               "DELETE FROM TB_EMPRESAS WHERE COD_LOJA = '231' " &
+                oProg.Executar("DELETE FROM TB_PEDIDO_PRODUTO WHERE COD_PRODUTO = @PROD DELETE FROM TB_PEDIDO WHERE COD_LOJA IN ('231', '232') " &
+                               "DELETE FROM TB_EMPRESAS WHERE COD_LOJA IN ('231', '232') " &
                                "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF, DTA_FATURAMENTO) VALUES ('231', 'CENTRO', 'M', 'SP', '20240320') " &
                                "DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = '2301' " &
                                "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('2301', 'FORNECEDOR CPA', 'FORNECEDOR CPA LTDA', 'A', 'F') " &
@@ -35,12 +40,21 @@ Namespace P023
                                "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD " &
                                "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_FABRICANTE) VALUES (@PROD, 'COMPRA PRODUTO', 'UN', '2301') " &
                                "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_ESTOQUE_MINIMO, QTA_DEMANDA_CALCULADA, QTA_DEMANDA_INFORMADA, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO) " &
-                               "VALUES ('231', @PROD, 2, 10, 0, 0, 1, 5, 5, 9, 'A')",
+                               "VALUES ('231', @PROD, 2, 10, 0, 0, 1, 5, 5, 9, 'A')" &
+                               If(bMultiloja, " INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('232', 'BAIRRO', 'F', 'SP') " &
+                                  "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_ESTOQUE_MINIMO, QTA_DEMANDA_CALCULADA, QTA_DEMANDA_INFORMADA, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO) " &
+                                  "VALUES ('232', @PROD, 1, 6, 0, 0, 1, 5, 5, 9, 'A')", ""),
                                "@PROD", Produto)
-                Roteiro.Durante(Function()
-                                    Call New CpaAut001.Automatica().Inicializa(Nothing)
-                                    Return True
-                                End Function, aPassos)
+                ' The stores' setting is read again from the settings file as the screens connect.
+                If bMultiloja Then IO.File.AppendAllText(IO.Path.Combine(CurDir(), "Dados.cfg"), "Multiloja=S" & vbCrLf)
+                Try
+                    Roteiro.Durante(Function()
+                                        Call New CpaAut001.Automatica().Inicializa(Nothing)
+                                        Return True
+                                    End Function, aPassos)
+                Finally
+                    ProPublicas.bMultiloja = False
+                End Try
             End Using
         End Sub
 
@@ -161,6 +175,39 @@ Namespace P023
                   Roteiro.Aviso("Confirma Limpeza dos Produtos com Quantidade para Compra Zerada?", "Yes"),
                   Roteiro.Aviso("Confirma Abandono da Manutenção de Pedido ?", "Yes"))
             Assert.Equal(0, iLinhas)
+        End Sub
+
+        ''' <summary>
+        ''' Several stores: the suggestion of each store (8 for 231, 5 for 232) saved as one order a store, each with its
+        ''' product line.
+        ''' </summary>
+        <Fact>
+        Public Sub PedidoDeCadaLojaComSeusProdutos()
+            Abrir(True, {Roteiro.Na(Of FormLoja)(Sub(f)
+                                                     For Each oLinha As DataGridViewRow In Roteiro.Controle(Of DataGridView)(f, "LojasDataGridView").Rows
+                                                         oLinha.Cells("check").Value = {"231", "232"}.Contains(oLinha.Cells("cod_loja").Value.ToString.Trim)
+                                                     Next
+                                                     Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                 End Sub),
+                         Selecao(),
+                         New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is CpaAut001.FormCpa002 AndAlso Grade(f).Rows.Count > 0 AndAlso Grade(f).Focused AndAlso
+                                                     Roteiro.Controle(Of Control)(f, "F8Button").Enabled,
+                                                 .Faz = Sub(f) Roteiro.Tecla(f, Keys.F12)},
+                         Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
+                                                                 Roteiro.Controle(Of Control)(f, "TEditData").Text = "30/03/2024"
+                                                                 Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                             End Sub),
+                         Roteiro.Na(Of FormCpa005)(Sub(f)
+                                                       Teclado.Digita(f, "2301")
+                                                       Teclado.Tecla(f, "Return")
+                                                   End Sub),
+                         Roteiro.Aviso("Pedido 1 Gerado Para a Loja"),
+                         Roteiro.Aviso("Pedido 1 Gerado Para a Loja")})
+            Using oProg As New Programa(oBanco, "231")
+                Dim dtItens As DataTable = oProg.Executar("SELECT P.COD_LOJA, I.QTA_PEDIDA FROM TB_PEDIDO P INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO " &
+                                                          "WHERE I.COD_PRODUTO = @PROD ORDER BY P.COD_LOJA", "@PROD", Produto)
+                Assert.Equal({"231|8", "232|5"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim & "|" & CDbl(r(1))))
+            End Using
         End Sub
 
         ''' <summary>
