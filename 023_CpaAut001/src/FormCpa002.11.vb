@@ -180,6 +180,7 @@ Partial Public Class FormCpa002
                     _dtGrid.Rows(_dtGrid.Rows.Count - 1)("VCOMPRA" & _dtProduto.Rows(J)("COD_LOJA")) = Convert.ToDecimal(objAUX.FormatDec(_dtProduto.Rows(J)("VALOR_COMPRA"), ProPublicas.iCasasVlr, True))
                     _dtGrid.Rows(_dtGrid.Rows.Count - 1)("VVENDA" & _dtProduto.Rows(J)("COD_LOJA")) = Convert.ToDecimal(objAUX.FormatDec(_dtProduto.Rows(J)("VALOR_VENDA"), ProPublicas.iCasasVlr, True))
                     _dtGrid.Rows(_dtGrid.Rows.Count - 1)("TRIBUTADO" & _dtProduto.Rows(J)("COD_LOJA")) = _dtProduto.Rows(J)("COD_TRIBUTACAO")
+                    _dtGrid.Rows(_dtGrid.Rows.Count - 1)("FALTAS" & _dtProduto.Rows(J)("COD_LOJA")) = objAUX.FormatDec(_dtProduto.Rows(J)("QTA_FALTA"), ProPublicas.iCasasQtd, True)
                     ' SUGAUX and CalcSug keep dSugestao as a plain decimal, not passed through
                     ' FormatDec. SUGAUX also decides, in the copy loop, whether a row is shown.
                     _dtGrid.Rows(_dtGrid.Rows.Count - 1)("SUGAUX" & _dtProduto.Rows(J)("COD_LOJA")) = dSugestaoTotal

@@ -183,16 +183,9 @@ Namespace P023
         ''' </summary>
         <Fact>
         Public Sub PedidoDeCadaLojaComSeusProdutos()
-            Abrir(True, {Roteiro.Na(Of FormLoja)(Sub(f)
-                                                     For Each oLinha As DataGridViewRow In Roteiro.Controle(Of DataGridView)(f, "LojasDataGridView").Rows
-                                                         oLinha.Cells("check").Value = {"231", "232"}.Contains(oLinha.Cells("cod_loja").Value.ToString.Trim)
-                                                     Next
-                                                     Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
-                                                 End Sub),
+            Abrir(True, {Lojas(),
                          Selecao(),
-                         New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is CpaAut001.FormCpa002 AndAlso Grade(f).Rows.Count > 0 AndAlso Grade(f).Focused AndAlso
-                                                     Roteiro.Controle(Of Control)(f, "F8Button").Enabled,
-                                                 .Faz = Sub(f) Roteiro.Tecla(f, Keys.F12)},
+                         TelaLojas(Sub(f) Roteiro.Tecla(f, Keys.F12)),
                          Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
                                                                  Roteiro.Controle(Of Control)(f, "TEditData").Text = "30/03/2024"
                                                                  Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
@@ -209,6 +202,42 @@ Namespace P023
                 Assert.Equal({"231|8", "232|5"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim & "|" & CDbl(r(1))))
             End Using
         End Sub
+
+        ''' <summary>Ctrl+M on a store's quantity with several stores: the minimum typed is saved for that store.</summary>
+        <Fact>
+        Public Sub MinimoDeUmaLojaAlterado()
+            Abrir(True, {Lojas(),
+                         Selecao(),
+                         TelaLojas(Sub(f)
+                                       Teclado.Tecla(f, "ctrl+m")
+                                       Roteiro.Tecla(f, Keys.F9)
+                                   End Sub),
+                         Roteiro.Na(Of FormMin001)(Sub(f)
+                                                       Teclado.Digita(f, "12")
+                                                       Teclado.Tecla(f, "F12")
+                                                   End Sub),
+                         Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                         Roteiro.Aviso("Confirma Abandono da Manutenção de Pedido ?", "Yes")})
+            Using oProg As New Programa(oBanco, "231")
+                Assert.Equal(1, oProg.Executar("SELECT COD_LOJA FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD AND QTA_ESTOQUE_MINIMO = 12", "@PROD", Produto).Rows.Count)
+            End Using
+        End Sub
+
+        ''' <summary>The store list: stores 231 and 232 ticked.</summary>
+        Private Shared Function Lojas() As Roteiro.Passo
+            Return Roteiro.Na(Of FormLoja)(Sub(f)
+                                               For Each oLinha As DataGridViewRow In Roteiro.Controle(Of DataGridView)(f, "LojasDataGridView").Rows
+                                                   oLinha.Cells("check").Value = {"231", "232"}.Contains(oLinha.Cells("cod_loja").Value.ToString.Trim)
+                                               Next
+                                               Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                           End Sub)
+        End Function
+
+        ''' <summary>A step on the several stores' order screen once its grid holds the suggestion and has the keyboard.</summary>
+        Private Shared Function TelaLojas(ByVal acao As Action(Of Form)) As Roteiro.Passo
+            Return New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is CpaAut001.FormCpa002 AndAlso Grade(f).Rows.Count > 0 AndAlso Grade(f).Focused AndAlso
+                                               Roteiro.Controle(Of Control)(f, "F8Button").Enabled, .Faz = acao}
+        End Function
 
         ''' <summary>
         ''' The delivery date is checked: an empty one is refused ("Data Inválida !"); the order left
