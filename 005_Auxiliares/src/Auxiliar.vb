@@ -292,10 +292,10 @@ Public Class Auxiliar
     End Function
 
     ''' <summary>
-    ''' The states (UF) whose stores run under the fiscal program (PAF-ECF) rules. No file of the
-    ''' program names them, so the list starts empty.
+    ''' The states (UF) whose stores run under the fiscal program (PAF-ECF) rules: Convênio ICMS
+    ''' 15/08 applies in every state but BA, MT, RS and SE, and MS left it (Convênio ICMS 173/19).
     ''' </summary>
-    Public ReadOnly lsPAF As New List(Of String)
+    Public ReadOnly lsPAF As New List(Of String)(Split("AC AL AM AP CE DF ES GO MA MG PA PB PE PI PR RJ RN RO RR SC SP TO"))
 
     ''' <summary>Brings the program's window with this handle to the front.</summary>
     Public Sub WinTop000(ByVal hWnd As IntPtr)

@@ -195,7 +195,8 @@ Public Class ClassFuncoes
     End Function
 
     Public Shared Function VerificaPerfil(ByVal sUf As String, ByVal iPerfil As Integer) As Boolean
-        Throw New Exception("Função Não Desenvolvida !")
+        ' No file of the program gives a state's PAF profiles (1, sale without an ECF), so no state allows one.
+        Return False
     End Function
 
     Public Shared Function RegistroPaf(ByVal oTela As IWin32Window, ByVal sTipo As String, ByVal sCodLoja As String, ByVal sTerminal As String, ByVal sDtInicio As String, ByVal sDtFinal As String,

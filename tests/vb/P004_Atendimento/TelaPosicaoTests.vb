@@ -37,14 +37,15 @@ Namespace P004
         End Sub
 
         ''' <summary>
-        ''' A closed till opened from the cash position on the keyboard: the terminal typed into the box that
-        ''' holds the focus is looked up when Enter leaves it, and F12 opens the till on that NF-e terminal
-        ''' (its ECF file installed) before the checkout opens.
+        ''' A closed till of a store of a PAF-ECF state (SP) opened from the cash position on the keyboard: the terminal
+        ''' typed into the box that holds the focus is looked up when Enter leaves it, and F12 opens the till on that NF-e
+        ''' terminal (its ECF file installed); the opening's PAF check finds no profile for the state, and the checkout opens.
         ''' </summary>
         <Fact>
         Public Sub CaixaFechadoAbertoNoTerminalDigitado()
             oLoja.Executa("UPDATE TB_DADOS_CAIXA SET STS_CAIXA = 'F', COD_TERMINAL = NULL WHERE COD_USUARIO_SISTEMA = 'V1' " &
-                          "UPDATE TB_TERMINAL SET COD_IMPRESSORA_FISCAL = 'N' WHERE COD_TERMINAL = '01'")
+                          "UPDATE TB_TERMINAL SET COD_IMPRESSORA_FISCAL = 'N' WHERE COD_TERMINAL = '01' UPDATE TB_EMPRESAS SET UF = 'SP'")
+            Faturamento(Date.Today)
             IO.File.WriteAllText(IO.Path.Combine(oLoja.Pasta, "ECF0001.001"), "")
             Abre("C", Quando(Of Atendimento.FormPosicaoPix)(Function(f) Ativo(f, "TerminalTextBox"), Sub(f)
                                                                                                        Teclado.Digita(f, "01")

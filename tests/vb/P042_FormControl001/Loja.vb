@@ -8,8 +8,9 @@ Namespace P042
 
     ''' <summary>
     ''' A store as the stock screens find it after the program's start: a working folder holding
-    ''' Dados.cfg and online.ini that point at the SQL Server stand-in, store 0001 in TB_EMPRESAS,
-    ''' and the shared connection opened by ProPublicas.VerDadosInicial. Used by the tests of 033,
+    ''' Dados.cfg and online.ini that point at the SQL Server stand-in, store 0001 in TB_EMPRESAS (in BA,
+    ''' outside the PAF-ECF rules), and the shared connection opened by ProPublicas.VerDadosInicial,
+    ''' which reads the store's PAF-ECF flag afresh. Used by the tests of 033,
     ''' 039, 041 and 042.
     ''' </summary>
     Friend NotInheritable Class Loja
@@ -37,10 +38,11 @@ Namespace P042
             ProPublicas.sUser = "ADMIN"
             ProPublicas.bMultiloja = False
             Executa("IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
-                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
-                    "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = @DATA, IDE_CASAS_QUANTIDADE = 0, IDE_CASAS_VALOR = 2, QTD_DIAS = 30, DTA_SENHA = GETDATE() WHERE COD_LOJA = '0001'",
+                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'BA') " &
+                    "UPDATE TB_EMPRESAS SET UF = 'BA', DTA_FATURAMENTO = @DATA, IDE_CASAS_QUANTIDADE = 0, IDE_CASAS_VALOR = 2, QTD_DIAS = 30, DTA_SENHA = GETDATE() WHERE COD_LOJA = '0001'",
                     "@DATA", New Date(2024, 4, 29))
             ProPublicas.sCodLoja = String.Empty
+            ProPublicas._bPaf = False
             Assert.True(ProPublicas.VerDadosInicial(Nothing, New Util.Server, GenericCommand.GenericConnection, False, False, ProPublicas.sCodLoja, True))
         End Sub
 

@@ -10,7 +10,8 @@ Namespace P060
 
     ''' <summary>
     ''' The program as a user meets it: the back-office menu FormEvteVik opened from a working folder of
-    ''' its own, against the SQL Server stand-in, where the store 0001 and a master user T60 exist.
+    ''' its own, against the SQL Server stand-in, where the store 0001 (in BA, outside the PAF-ECF rules, its flag
+    ''' read afresh at the start) and a master user T60 exist.
     ''' With bConfigurado the folder holds Dados.cfg pointing at the stand-in, as after a first start; with
     ''' bVazio the database is empty and the folder holds only what the README's start writes there.
     ''' </summary>
@@ -31,6 +32,7 @@ Namespace P060
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
             drEmpresa = Nothing
             ProPublicas.sCodLoja = String.Empty
+            ProPublicas._bPaf = False
             ' The user logged in a moment ago: the modules' logins check the session without the
             ' login screen while it lasts (the settings' DURACAO TELA LOGIN, in minutes).
             Util.oUsuarioLogado = New UsuarioLogado With {.Codigo = Usuario, .Nome = "TESTE", .Senha = Senha, .DataLogIn = Date.Now}
@@ -58,7 +60,7 @@ Namespace P060
                 objINI.VarIni("Contrato", "Loja", "0001", Arquivo("Dados.cfg"), "W")
             End If
             Executa("IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
-                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
+                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'BA') " &
                     "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = @DATA, DTA_FATURAMENTO_ANTERIOR = DATEADD(DAY, -1, @DATA), QTD_DIAS = 30, DTA_SENHA = GETDATE() WHERE COD_LOJA = '0001' " &
                     "IF NOT EXISTS (SELECT COD_USUARIO_SISTEMA FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = @USU) " &
                     "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES (@USU, 'TESTE', @SENHA, 'A', 'S') " &
