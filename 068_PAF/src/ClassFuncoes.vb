@@ -164,7 +164,8 @@ Public Class ClassFuncoes
 
             Dim sArquivo As String = CurDir() & "\COTEPE\VDACPF" & sDtInicio & sDtFinal & ".TXT"
             Directory.CreateDirectory(Path.GetDirectoryName(sArquivo))
-            File.WriteAllText(sArquivo, sbArquivo.ToString, Encoding.Default)
+            ' The fiscal layouts are MS-DOS text: one byte a character (Latin-1), no byte-order mark.
+            File.WriteAllText(sArquivo, sbArquivo.ToString, Encoding.GetEncoding("ISO-8859-1"))
 
             VdaCpf = clsEAD.AssinaturaEAD(sArquivo, True, "")
             If VdaCpf Then

@@ -24,7 +24,7 @@ Namespace P068
         ''' ships it (BEMATECH) and a 1024-bit key pair in PAF\GKKUIPER.DLL. Answers modulus and
         ''' public exponent for checking.
         ''' </summary>
-        Private Shared Function Chaves(ByVal sPasta As String) As BigInteger
+        Friend Shared Function Chaves(ByVal sPasta As String) As BigInteger
             Directory.CreateDirectory(Path.Combine(sPasta, "BEMATECH"))
             File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sign_bema.dll"), Path.Combine(sPasta, "BEMATECH", "sign_bema.dll"), True)
             Dim oParam As RSAParameters
@@ -40,7 +40,7 @@ Namespace P068
         End Function
 
         ''' <summary>The last line must be EAD plus the signature of the MD5 of everything before it (the hex digits may hold "EAD" too).</summary>
-        Private Shared Sub ConfereEAD(ByVal sArquivo As String, ByVal n As BigInteger)
+        Friend Shared Sub ConfereEAD(ByVal sArquivo As String, ByVal n As BigInteger)
             Dim aBytes() As Byte = File.ReadAllBytes(sArquivo)
             Dim iEad As Integer = Encoding.ASCII.GetString(aBytes).LastIndexOf(vbLf & "EAD") + 1
             Assert.True(iEad > 0)
