@@ -164,7 +164,8 @@ Public Class ClassFuncoes
 
             Dim sArquivo As String = CurDir() & "\COTEPE\VDACPF" & sDtInicio & sDtFinal & ".TXT"
             Directory.CreateDirectory(Path.GetDirectoryName(sArquivo))
-            File.WriteAllText(sArquivo, sbArquivo.ToString, Encoding.Default)
+            ' The fiscal layouts are MS-DOS text: one byte a character (Latin-1), no byte-order mark.
+            File.WriteAllText(sArquivo, sbArquivo.ToString, Encoding.GetEncoding("ISO-8859-1"))
 
             VdaCpf = clsEAD.AssinaturaEAD(sArquivo, True, "")
             If VdaCpf Then
@@ -195,7 +196,8 @@ Public Class ClassFuncoes
     End Function
 
     Public Shared Function VerificaPerfil(ByVal sUf As String, ByVal iPerfil As Integer) As Boolean
-        Throw New Exception("Função Não Desenvolvida !")
+        ' No file of the program gives a state's PAF profiles (1, sale without an ECF), so no state allows one.
+        Return False
     End Function
 
     Public Shared Function RegistroPaf(ByVal oTela As IWin32Window, ByVal sTipo As String, ByVal sCodLoja As String, ByVal sTerminal As String, ByVal sDtInicio As String, ByVal sDtFinal As String,
