@@ -113,6 +113,7 @@ Partial Class FormLoja
         Me.LojasDataGridView.BackgroundColor = System.Drawing.Color.White
         Me.LojasDataGridView.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.LojasDataGridView.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+        Me.LojasDataGridView.ReadOnly = True
         Me.LojasDataGridView.Location = New System.Drawing.Point(14, 12)
         Me.LojasDataGridView.MultiSelect = False
         Me.LojasDataGridView.Name = "LojasDataGridView"

@@ -143,7 +143,9 @@ Public Class FormLoja
 
     End Sub
     ''' <summary>
-    ''' EditMode is EditProgrammatically, so the checkbox never toggles by itself. This click
+    ''' EditMode is EditProgrammatically and the grid is ReadOnly (Mono's check box cell otherwise
+    ''' begins an edit and toggles itself, then commits that over Marcar's value), so the checkbox
+    ''' never toggles by itself, nor does a click or a key open a box over a store's text. This click
     ''' toggles the current row through Marcar, whichever column's content was clicked.
     ''' </summary>
     Private Sub LojasDataGridView_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles LojasDataGridView.CellContentClick
@@ -256,8 +258,9 @@ Public Class FormLoja
     Private Sub Marcar()
 
         Try
-            ' Raises an error when no row is current, and the message box below reports it.
-            LojasDataGridView.Rows(LojasDataGridView.CurrentRow.Index).Cells("check").Value = Not LojasDataGridView.Rows(LojasDataGridView.CurrentRow.Index).Cells("check").Value
+            ' Raises an error when no row is current, and the message box below reports it. The value
+            ' stays a Boolean (Not of an empty cell is the Integer -1, which Mono draws unticked).
+            LojasDataGridView.Rows(LojasDataGridView.CurrentRow.Index).Cells("check").Value = Not CBool(LojasDataGridView.Rows(LojasDataGridView.CurrentRow.Index).Cells("check").Value)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         End Try

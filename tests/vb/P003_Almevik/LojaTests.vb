@@ -157,18 +157,32 @@ Namespace P003
             Assert.Equal(dCusto, dPmu)
         End Sub
 
+        ''' <summary>
+        ''' The user ticks stores through the display: Space on CENTRO's name, then clicks on BAIRRO's box and on
+        ''' CENTRO's; each box shows the mark it was given (True or False, as the grid draws it), no name is typed
+        ''' over, and F12 hands the ticked store to the caller.
+        ''' </summary>
         <Fact>
         Public Sub SeletorDeLojasDevolveAMarcada()
             Conectar()
             Dim oForm As New FormLoja With {.bUnico = True}
+            Dim lPassos As New List(Of Object())
             Tela.Durante(Function() oForm.ShowDialog(),
                          Sub(f)
                              Dim oGrade = Tela.Controle(Of DataGridView)(f, "LojasDataGridView")
-                             Dim iLinha As Integer = oGrade.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("cod_loja").Value.ToString.Trim = "0002").Index
-                             oGrade.CurrentCell = oGrade.Rows(iLinha).Cells("dsc_loja")
-                             Tela.Tecla(f, Keys.Space)
+                             Dim Linha = Function(sLoja As String) oGrade.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("cod_loja").Value.ToString.Trim = sLoja)
+                             Dim Clica = Sub(sLoja As String, sColuna As String) Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns(sColuna).Index, Linha(sLoja).Index, False))
+                             Dim Anota = Sub() lPassos.Add({Linha("0002").Cells("check").Value, Linha("0001").Cells("check").Value, Linha("0001").Cells("dsc_loja").Value})
+                             Clica("0001", "dsc_loja")
+                             Teclado.Tecla(f, "space")
+                             Anota()
+                             Clica("0002", "check")
+                             Anota()
+                             Clica("0001", "check")
+                             Anota()
                              Tela.Tecla(f, Keys.F12)
                          End Sub)
+            Assert.Equal({New Object() {Nothing, True, "CENTRO"}, New Object() {True, True, "CENTRO"}, New Object() {True, False, "CENTRO"}}, lPassos)
             Assert.False(oForm.bSair)
             Assert.Equal({"0002"}, oForm.arrCodLojas.Cast(Of String).ToArray)
             Assert.Equal("BAIRRO", oForm.arrDscLojas(0))
