@@ -271,7 +271,7 @@ Namespace P003
             Conectar()
             Dim bBloqueado As Boolean
             Try
-                ' Without the Windows network check the program reports it and counts the server unreachable.
+                ' The licence server isn't reached: the program reports it and counts the store blocked.
                 bBloqueado = Tela.Durante(Function() ProPublicas.VerificaBloqueio(), AddressOf Continuar)
             Catch ex As Exception
                 Assert.StartsWith("Erro VerificaBloqueio", ex.Message)

@@ -35,9 +35,6 @@ Namespace P060
             ' login screen while it lasts (the settings' DURACAO TELA LOGIN, in minutes).
             Util.oUsuarioLogado = New UsuarioLogado With {.Codigo = Usuario, .Nome = "TESTE", .Senha = Senha, .DataLogIn = Date.Now}
             If Not bVazio Then Assert.True(oBanco.Estruturar())
-            ' The runner loads the assemblies from a shadow copy, where Mono looks for the wininet stand-in.
-            Dim sCopia As String = Path.Combine(Path.GetDirectoryName(GetType(ADOSeven).Assembly.Location), "libwininet.so")
-            If Not File.Exists(sCopia) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "libwininet.so"), sCopia)
             ' The licence server that ONLINE.INI [CONTRATO] IP names below: its CADCLI holds no contract, so it refuses every store.
             Using oCn = oBanco.Conectar("ralraro")
                 Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand("IF OBJECT_ID('CADCLI') IS NULL CREATE TABLE CADCLI (CONTRATO VARCHAR(10), DS_FANTA VARCHAR(60), " &
