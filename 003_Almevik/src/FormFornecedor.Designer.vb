@@ -78,6 +78,7 @@ Partial Class FormFornecedor
         Me.FornecedorDataGridView.BackgroundColor = System.Drawing.Color.White
         Me.FornecedorDataGridView.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.FornecedorDataGridView.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+        Me.FornecedorDataGridView.ReadOnly = True
         Me.FornecedorDataGridView.Location = New System.Drawing.Point(13, 12)
         Me.FornecedorDataGridView.MultiSelect = False
         Me.FornecedorDataGridView.Name = "FornecedorDataGridView"

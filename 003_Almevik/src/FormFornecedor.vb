@@ -23,8 +23,9 @@ Public Class FormFornecedor
         Try
 
             If FornecedorDataGridView.Rows.Count > 0 Then
-                ' EditMode is EditProgrammatically, so a click never toggles the box by itself;
-                ' only clicks in the checkbox column toggle the current row here.
+                ' EditMode is EditProgrammatically and the grid ReadOnly (Mono's check box cell otherwise
+                ' toggles itself and commits that over Seleciona's value), so a click never toggles the
+                ' box by itself; only clicks in the checkbox column toggle the current row here.
                 If FornecedorDataGridView.CurrentCell.ColumnIndex = iCheck Then
 
                     Seleciona(False)

@@ -104,6 +104,35 @@ Namespace P003
             Assert.True(oBrowse._bEsc)
         End Sub
 
+        ''' <summary>
+        ''' The suppliers' picker (040's Alt+F): ALFA's box clicked through the display, F6 clearing every box, then
+        ''' BETA's box clicked; each box keeps the mark the screen gave it, and F12 hands on BETA alone.
+        ''' </summary>
+        <Fact>
+        Public Sub FornecedoresMarcadosPeloCliqueEF6()
+            Dim oForm As New FormFornecedor
+            oForm._dtFor.Columns.Add("COD_FORNECEDOR")
+            oForm._dtFor.Columns.Add("DSC_FANTASIA")
+            oForm._dtFor.Rows.Add("11", "ALFA")
+            oForm._dtFor.Rows.Add("12", "BETA")
+            Dim lPassos As New List(Of Object())
+            Tela.Durante(Function() oForm.ShowDialog(),
+                         Sub(f)
+                             Dim oGrade = Tela.Controle(Of DataGridView)(f, "FornecedorDataGridView")
+                             Dim Anota = Sub() lPassos.Add({oGrade.Rows(0).Cells("check").Value, oGrade.Rows(1).Cells("check").Value})
+                             Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns("check").Index, 0, False))
+                             Anota()
+                             Tela.Tecla(f, Keys.F6)
+                             Anota()
+                             Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns("check").Index, 1, False))
+                             Anota()
+                             Tela.Tecla(f, Keys.F12)
+                         End Sub)
+            Assert.Equal({New Object() {True, False}, New Object() {False, False}, New Object() {False, True}}, lPassos)
+            Assert.False(oForm._bF9)
+            Assert.Equal({"12"}, oForm._sCodFor)
+        End Sub
+
     End Class
 
 End Namespace
