@@ -28,8 +28,9 @@ Namespace P021Banco
             oProcesso = Iniciar("SqlServer", Porta & " """ & sPasta & """")
             ' The runner loads the assemblies from a shadow copy, where Mono looks for the wininet stand-in; it is put
             ' there before any test's program calls it, as Mono keeps a failed look-up for the rest of the run.
+            Dim sLib As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "libwininet.so")
             Dim sCopia As String = Path.Combine(Path.GetDirectoryName(GetType(ADOSeven).Assembly.Location), "libwininet.so")
-            If Not File.Exists(sCopia) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "libwininet.so"), sCopia)
+            If File.Exists(sLib) AndAlso Not File.Exists(sCopia) Then File.Copy(sLib, sCopia)
         End Sub
 
         ''' <summary>A loopback port that no one listens on.</summary>
