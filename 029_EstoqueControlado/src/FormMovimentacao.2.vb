@@ -233,7 +233,7 @@ Partial Public Class FormMovimentacao
                 " DTA_MOVIMENTACAO = '" & TextoSql(strMov.sDataMovimentacao) & "' " & vbNewLine
 
             If _oAdo.GenericReadSql(dt, Me._oComando, "Mov", Nothing, True) AndAlso dt.Rows.Count > 0 Then
-                dQtdAntes = dt.Rows(0)("QTD_ESTOQUE_ANTERIOR")
+                If dt.Rows(0)("QTD_ESTOQUE_ANTERIOR") IsNot DBNull.Value Then dQtdAntes = dt.Rows(0)("QTD_ESTOQUE_ANTERIOR")
 
                 For i As Integer = 0 To dt.Rows.Count - 1
                     ' Each row's stock after equals its stock before minus its QTD_PEDIDO, and

@@ -27,7 +27,7 @@ Partial Public Class FormMovimentacao
                     txt_NroMovimentacao.Text = .Item("NRO_MOVIMENTACAO").ToString()
                     txt_DscMovimentacao.Text = .Item("MOVIMENTACAO").ToString()
                     txt_QtdPedido.Text = objAUX.FormatDec(.Item("QTD_PEDIDO"), 0)
-                    txt_EstoqueIni.Text = objAUX.FormatDec(.Item("QTD_ESTOQUE_ANTERIOR"), 0)
+                    txt_EstoqueIni.Text = objAUX.FormatDec(.Item("QTD_ESTOQUE_ANTERIOR").ToString(), 0)
                     If cb_Receita.Items.Count > 0 Then
                         cb_Receita.SelectedValue = .Item("COD_RECEITUARIO").ToString()
                     End If

@@ -495,6 +495,12 @@ Public Class FormTrocaLote
         End Try
     End Sub
 
+    ' The grid is edited through KeyPress alone (EditProgrammatically, and nothing calls BeginEdit):
+    ' Mono opens an editing box on a typed key all the same, which would take the keys after the first.
+    Private Sub LoteDataGridView_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles LoteDataGridView.CellBeginEdit
+        e.Cancel = True
+    End Sub
+
     Private Sub LoteDataGridView_KeyDown(sender As Object, e As KeyEventArgs) Handles LoteDataGridView.KeyDown
         Dim nCol As Integer = -1, nLin As Integer = -1
         Try
