@@ -26,9 +26,10 @@ Public Class FormLivro
             ' The F12 key reaches here through FormLivro_KeyDown even when the button is disabled,
             ' so this check covers the keyboard path too.
             If F12.Enabled Then
-                ' Both lists must be bound, and the appended blank row hands back an empty code.
-                Me._sLivro = cb_Livro.SelectedValue.ToString
-                Me._sLista = ListaComboBox.SelectedValue.ToString
+                ' The appended blank row hands back an empty code, as does a list left unbound
+                ' when its table holds no rows (no book types registered yet).
+                Me._sLivro = cb_Livro.SelectedValue & ""
+                Me._sLista = ListaComboBox.SelectedValue & ""
                 Call Sair()
             End If
         Catch ex As Exception

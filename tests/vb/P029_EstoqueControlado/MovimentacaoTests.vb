@@ -61,6 +61,29 @@ Namespace P029
             End Try
         End Sub
 
+        ''' <summary>
+        ''' F7's Notificação-Receita in a store with no book types registered yet: the book's choice has no list to
+        ''' offer, and its F12 goes back to the movements screen without a book, as its blank row does.
+        ''' </summary>
+        <Fact>
+        Public Sub NotificacaoSemTiposDeLivroVoltaSemEscolha()
+            Executa("UPDATE TB_EMPRESAS SET COD_RAMO = 'M' WHERE COD_LOJA = '0001'")
+            Dim iLivros As Integer = -1
+            Try
+                AbreItem(Of EvteVik.FormEstoque)("EstoqueButton", "MovControladoButtonRedim",
+                     Pronta(Of Estoque_Controlado.FormMovimentacao)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "F7")))),
+                     Pronta(Of Estoque_Controlado.FormBrowse)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "Down", "Down", "Down", "Return")))),
+                     Pronta(Of Estoque_Controlado.FormLivro)(Sub(f)
+                                                                 iLivros = Passos.Controle(Of ComboBox)(f, "cb_Livro").Items.Count
+                                                                 f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "F12")))
+                                                             End Sub),
+                     Pronta(Of Estoque_Controlado.FormMovimentacao)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "Escape")))))
+            Finally
+                Executa("UPDATE TB_EMPRESAS SET COD_RAMO = NULL WHERE COD_LOJA = '0001'")
+            End Try
+            Assert.Equal(0, iLivros)
+        End Sub
+
     End Class
 
 End Namespace
