@@ -19,7 +19,7 @@ Partial Public Class FormMovimentacao
 
                 With drPesquisa
 
-                    txt_Data.Text = _oData.CToD(.Item("DTA_MOVIMENTACAO").ToString())
+                    txt_Data.Text = _oData.DToC(.Item("DTA_MOVIMENTACAO"))
                     txt_Codigo.Text = .Item("COD_PRODUTO").ToString()
                     txt_Produto.Text = .Item("DSC_PRODUTO").ToString()
                     FabricanteTextBox.Text = .Item("DSC_FABRICANTE").ToString()
