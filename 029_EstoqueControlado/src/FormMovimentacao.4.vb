@@ -19,7 +19,7 @@ Partial Public Class FormMovimentacao
 
                 With drPesquisa
 
-                    txt_Data.Text = _oData.CToD(.Item("DTA_MOVIMENTACAO").ToString())
+                    txt_Data.Text = _oData.DToC(.Item("DTA_MOVIMENTACAO"))
                     txt_Codigo.Text = .Item("COD_PRODUTO").ToString()
                     txt_Produto.Text = .Item("DSC_PRODUTO").ToString()
                     FabricanteTextBox.Text = .Item("DSC_FABRICANTE").ToString()
@@ -27,7 +27,7 @@ Partial Public Class FormMovimentacao
                     txt_NroMovimentacao.Text = .Item("NRO_MOVIMENTACAO").ToString()
                     txt_DscMovimentacao.Text = .Item("MOVIMENTACAO").ToString()
                     txt_QtdPedido.Text = objAUX.FormatDec(.Item("QTD_PEDIDO"), 0)
-                    txt_EstoqueIni.Text = objAUX.FormatDec(.Item("QTD_ESTOQUE_ANTERIOR"), 0)
+                    txt_EstoqueIni.Text = objAUX.FormatDec(.Item("QTD_ESTOQUE_ANTERIOR").ToString(), 0)
                     If cb_Receita.Items.Count > 0 Then
                         cb_Receita.SelectedValue = .Item("COD_RECEITUARIO").ToString()
                     End If
