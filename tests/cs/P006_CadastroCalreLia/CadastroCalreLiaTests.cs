@@ -1,8 +1,8 @@
 using System;
 using System.Net;
-using System.Net.Sockets;
 using System.Windows.Forms;
 using CadastroCalreLia;
+using Tests.P021Banco;
 using Xunit;
 
 namespace Tests.P006
@@ -36,21 +36,12 @@ namespace Tests.P006
 
     public class NegociosTests
     {
-        // Bound and never listening: a connection is refused, and no other test's server takes the port meanwhile.
-        private static Socket oFechada;
-
-        private static int PortaFechada()
-        {
-            oFechada = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
-            oFechada.Bind(new IPEndPoint(IPAddress.Loopback, 0));
-            return ((IPEndPoint)oFechada.LocalEndPoint).Port;
-        }
-
         // A database failure reaches the caller as a plain Exception with the wrapper's text.
         [Fact]
         public void SqlServer_FailureIsRewrapped()
         {
-            BaseDadosBIG.IP = "127.0.0.1," + PortaFechada();
+            var oFechada = StandIn.PortaFechada();
+            BaseDadosBIG.IP = "127.0.0.1," + ((IPEndPoint)oFechada.LocalEndPoint).Port;
             BaseDadosBIG.nomeBase = "Laudo";
             BaseDadosBIG.usuario = "sa";
             BaseDadosBIG.senha = "x";

@@ -94,9 +94,7 @@ namespace Tests.P027
         [Fact]
         public void Dados_UnreachableServer_FailsWithPlainException()
         {
-            // Bound and never listening: refused, and no other test's server takes the port meanwhile.
-            var probe = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
-            probe.Bind(new IPEndPoint(IPAddress.Loopback, 0));
+            var probe = Tests.P021Banco.StandIn.PortaFechada();
             int port = ((IPEndPoint)probe.LocalEndPoint).Port;
             ConexaoDB.conexao = "Host=127.0.0.1;Port=" + port + ";Username=u;Password=p;Database=d;Timeout=3";
 

@@ -82,9 +82,7 @@ namespace Tests.P066
                 Assert.Equal("Status=1" + Environment.NewLine + "Retorno=Produto Nao Localizado", Rodar(oPasta, "E 7890000000999"));
                 Assert.Equal("Status=1" + Environment.NewLine + "Retorno=Parametros Invalidos: {PBM} {EAN}", Rodar(oPasta, ""));
             }
-            // Bound and never listening: refused, and no other test's server takes the port meanwhile.
-            var oFechada = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
-            oFechada.Bind(new IPEndPoint(IPAddress.Loopback, 0));
+            var oFechada = Tests.P021Banco.StandIn.PortaFechada();
             int iPorta = ((IPEndPoint)oFechada.LocalEndPoint).Port;
             using (var oPasta = new Pasta(oBanco, "066", iPorta))
             {

@@ -14,14 +14,12 @@ Namespace P003
 
         Private ReadOnly oConfig As System.Configuration.ApplicationSettingsBase
         Private ReadOnly sEndereco As String
-        ' Bound and never listening: refused, and no other test's server takes the port meanwhile.
-        Private ReadOnly oFechada As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+        Private ReadOnly oFechada As Socket = P021Banco.StandIn.PortaFechada()
 
         Public Sub New()
             ' The service address is the part's setting; here it points at a closed port of this machine.
             oConfig = CType(GetType(ProPublicas).Assembly.GetType("Almevik.My.MySettings").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
             sEndereco = CStr(oConfig("Senha"))
-            oFechada.Bind(New IPEndPoint(IPAddress.Loopback, 0))
             Dim iPorta As Integer = CType(oFechada.LocalEndPoint, IPEndPoint).Port
             oConfig("Senha") = "http://127.0.0.1:" & iPorta & "/ws/WSV/service.asmx"
         End Sub

@@ -42,6 +42,15 @@ Namespace P021Banco
         End Function
 
         ''' <summary>
+        ''' A loopback port bound and never listening, held until the socket is closed: a connection to it is refused,
+        ''' and no stand-in started meanwhile by a test running beside it can take it (as one given by PortaLivre can).
+        ''' </summary>
+        Public Shared Function PortaFechada() As Socket
+            PortaFechada = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+            PortaFechada.Bind(New IPEndPoint(IPAddress.Loopback, 0))
+        End Function
+
+        ''' <summary>
         ''' Starts the stand-in stubs/sNome (its bin/sNome.dll, found in a folder above the tests) with
         ''' these arguments, and returns once it says it is listening.
         ''' </summary>

@@ -108,9 +108,7 @@ Namespace P038
         ''' </summary>
         <Fact>
         Public Sub TesteDeConexao()
-            ' Bound and never listening: refused, and no other test's server takes the port meanwhile.
-            Dim oFechada As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
-            oFechada.Bind(New IPEndPoint(IPAddress.Loopback, 0))
+            Dim oFechada As Socket = P021Banco.StandIn.PortaFechada()
             Dim iFechada As Integer = CType(oFechada.LocalEndPoint, IPEndPoint).Port
             Dim oTestar As Action(Of Form) = Sub(f) Roteiro.Controle(Of Button)(f, "ConexaoButton").PerformClick()
             Roteiro.Durante(Function() New FormOnline().ShowDialog(),

@@ -107,9 +107,8 @@ Namespace P077
         <Fact>
         Public Sub OnlineFora_DescidaFalhaEALojaFicaComoEstava()
             Executar(oLocal, "INSERT INTO TB_ATRIBUTO_1 (COD_ATRIBUTO_1, DSC_ATRIBUTO_1) VALUES ('7701', 'ANTIGO')")
-            ' Dados.cfg's online database on a port bound and never listening: refused, and no other test's server takes it.
-            Dim oFechada As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
-            oFechada.Bind(New IPEndPoint(IPAddress.Loopback, 0))
+            ' Dados.cfg's online database on a port where nothing listens.
+            Dim oFechada As Socket = P021Banco.StandIn.PortaFechada()
             Dim iPorta As Integer = CType(oFechada.LocalEndPoint, IPEndPoint).Port
             For Each aChave As String() In {({"IP", "127.0.0.1," & iPorta}), ({"Porta", CStr(iPorta)}), ({"User", "sa"}), ({"Senha", "senha"}), ({"Banco", Online}), ({"Time-Out", "5"})}
                 objINI.VarIni("Online", aChave(0), objAUX.Cript(aChave(1), "X"c), Path.Combine(sPasta, "Dados.cfg"), "W")
