@@ -56,12 +56,12 @@ Partial Public Class FormCpa002
                         _oComando.CommandText = Almevik.StringConexao.SelecionaPedidoProduto(sLoja, Trim(.Item("CODIGO", i).Value), _drPedidoNew("IDE_PEDIDO"), _drPedidoNew("NRO_PEDIDO"), "1102")
 
                         If _oAdo.GenericReadSql(dtProduto, _oComando, "PedProd") AndAlso dtProduto.Rows.Count >= 0 Then
-                                sbSql.AppendLine(Almevik.StringConexao.AtualizaPedidoProduo(sLoja, Trim(.Item("Descricao", i).Value), Auxiliares.Publicas.objSTR.PadL(.Item("SEQ", i).Value, 3, "0"), 0, CDec(.Item("Embalagem" & sLoja, i).Value), _
-                                                                                               CDec(.Item("Compra" & sLoja, i).Value), CDec(.Item("Compra" & sLoja, i).Value), "G", 0, 0, 0, CDec(.Item("Unitario" & sLoja, i).Value), Trim(.Item("CODIGO", i).Value), _drPedidoNew("IDE_PEDIDO"), _drPedidoNew("NRO_PEDIDO"), "1102"))
-                            Else
-                                sbSql.AppendLine(Almevik.StringConexao.InserirPedidoProduto(sLoja, Trim(.Item("Descricao", i).Value), Auxiliares.Publicas.objSTR.PadL(.Item("SEQ", i).Value, 3, "0"), 0, CDec(.Item("Embalagem" & sLoja, i).Value), _
-                                                                                               CDec(.Item("Compra" & sLoja, i).Value), CDec(.Item("Compra" & sLoja, i).Value), "G", 0, 0, 0, CDec(.Item("Unitario" & sLoja, i).Value), Trim(.Item("CODIGO", i).Value), _drPedidoNew("IDE_PEDIDO"), _drPedidoNew("NRO_PEDIDO"), "1102"))
-                            End If
+                            sbSql.AppendLine(Almevik.StringConexao.AtualizaPedidoProduo(sLoja, Trim(.Item("Descricao", i).Value), Auxiliares.Publicas.objSTR.PadL(.Item("SEQ", i).Value, 3, "0"), 0, CDec(.Item("Embalagem" & sLoja, i).Value), _
+                                                                                           CDec(.Item("Compra" & sLoja, i).Value), CDec(.Item("Compra" & sLoja, i).Value), "G", 0, 0, 0, CDec(.Item("Unitario" & sLoja, i).Value), Trim(.Item("CODIGO", i).Value), _drPedidoNew("IDE_PEDIDO"), _drPedidoNew("NRO_PEDIDO"), "1102"))
+                        Else
+                            sbSql.AppendLine(Almevik.StringConexao.InserirPedidoProduto(sLoja, Trim(.Item("Descricao", i).Value), Auxiliares.Publicas.objSTR.PadL(.Item("SEQ", i).Value, 3, "0"), 0, CDec(.Item("Embalagem" & sLoja, i).Value), _
+                                                                                           CDec(.Item("Compra" & sLoja, i).Value), CDec(.Item("Compra" & sLoja, i).Value), "G", 0, 0, 0, CDec(.Item("Unitario" & sLoja, i).Value), Trim(.Item("CODIGO", i).Value), _drPedidoNew("IDE_PEDIDO"), _drPedidoNew("NRO_PEDIDO"), "1102"))
+                        End If
 
                         sbSql.AppendLine(Almevik.StringConexao.AtuPend(True, sLoja, Trim(.Item("CODIGO", i).Value), CDec(.Item("Compra" & sLoja, i).Value)))
 
