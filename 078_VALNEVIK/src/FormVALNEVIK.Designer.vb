@@ -22,6 +22,7 @@ Partial Public Class FormVALNEVIK
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.ConfiguraçãoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.BancoDeDadosToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RelatórioToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.VersãoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SairToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Label1 = New System.Windows.Forms.Label()
@@ -56,7 +57,7 @@ Partial Public Class FormVALNEVIK
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ConfiguraçãoToolStripMenuItem, Me.VersãoToolStripMenuItem, Me.SairToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ConfiguraçãoToolStripMenuItem, Me.RelatórioToolStripMenuItem, Me.VersãoToolStripMenuItem, Me.SairToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(484, 24)
@@ -71,6 +72,11 @@ Partial Public Class FormVALNEVIK
         '
         Me.BancoDeDadosToolStripMenuItem.Name = "BancoDeDadosToolStripMenuItem"
         Me.BancoDeDadosToolStripMenuItem.Text = "Banco de Dados"
+        '
+        'RelatórioToolStripMenuItem
+        '
+        Me.RelatórioToolStripMenuItem.Name = "RelatórioToolStripMenuItem"
+        Me.RelatórioToolStripMenuItem.Text = "Relatório"
         '
         'VersãoToolStripMenuItem
         '

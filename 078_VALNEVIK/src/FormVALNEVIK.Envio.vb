@@ -12,6 +12,8 @@ Imports Conexao
 ''' </summary>
 Partial Public Class FormVALNEVIK
 
+    Friend WithEvents RelatórioToolStripMenuItem As ToolStripMenuItem
+
     Private Delegate Sub _Info(ByVal sTexto As String, ByVal bClear As Boolean)
 
     ''' <summary>The product API's integrations, as the back office's setting INTEGRACAO/TIPO numbers them.</summary>
@@ -89,6 +91,10 @@ Partial Public Class FormVALNEVIK
 
     Private Sub SairToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SairToolStripMenuItem.Click
         Sair()
+    End Sub
+
+    Private Sub RelatórioToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RelatórioToolStripMenuItem.Click
+        Relatorio()
     End Sub
 
     ''' <summary>Minimised, the window leaves the task bar for the tray icon, whose double click brings it back.</summary>

@@ -45,10 +45,10 @@ Namespace P078
 
         ''' <summary>
         ''' Runs the program from a working folder whose Dados.cfg names LOJA as the store's database and
-        ''' sOnline (host,port and database) as the online one, until bFim holds for its messages or they hold the send's
-        ''' error; then stops its timers and threads as closing does, and puts the shared state back.
+        ''' sOnline (host,port and database) as the online one, playing aPassos on its screens, until bFim holds for its messages
+        ''' or they hold the send's error; then stops its timers and threads as closing does, and puts the shared state back.
         ''' </summary>
-        Private Function Rodar(ByVal sIpOnline As String, ByVal sBancoOnline As String, ByVal bFim As Func(Of String, Boolean)) As String
+        Private Function Rodar(ByVal sIpOnline As String, ByVal sBancoOnline As String, ByVal bFim As Func(Of String, Boolean), ParamArray aPassos() As Roteiro.Passo) As String
             Dim sAnterior As String = CurDir()
             Dim oCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
             Dim sPasta As String = Path.Combine(Path.GetTempPath(), "valnevik_" & Guid.NewGuid.ToString("N"))
@@ -63,14 +63,14 @@ Namespace P078
             Try
                 Using oForm As New FormVALNEVIK
                     Dim oTexto As RichTextBox = Roteiro.Controle(Of RichTextBox)(oForm, "InfoRichTextBox")
-                    Roteiro.Durante(Function() oForm.ShowDialog(),
+                    Roteiro.Durante(Function() oForm.ShowDialog(), aPassos.Concat({
                                     New Roteiro.Passo With {.Quando = Function(f) f Is oForm AndAlso (bFim(oTexto.Text) OrElse oTexto.Text.Contains("Erro EnviaArquivo")),
                                                             .Faz = Sub(f)
                                                                        sMensagens = oTexto.Text
                                                                        GetType(FormVALNEVIK).GetMethod("StopThreads", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {True})
                                                                        GetType(FormVALNEVIK).GetMethod("PauseResumeStopOutrasTH", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {"S"})
                                                                        f.DialogResult = DialogResult.Cancel
-                                                                   End Sub})
+                                                                   End Sub}}).ToArray)
                 End Using
             Finally
                 Call New ADOSeven.GenericSql().GenericDisconnect(GenericCommand.GenericConnection)
@@ -165,6 +165,79 @@ Namespace P078
                     Executa(P021Banco.StandIn.Loja, "DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'INTEGRACOESOUTRAS_LOCAPP'")
                 End Try
             End Using
+        End Sub
+
+        ''' <summary>The menu's item sItem (under sMenu where given) clicked through the display, once the window is shown.</summary>
+        Private Shared Function Menu(ByVal sMenu As String, ByVal sItem As String) As Roteiro.Passo
+            Return New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormVALNEVIK AndAlso Roteiro.Mostrada(f),
+                                           .Faz = Sub(f)
+                                                      Dim oBarra As MenuStrip = Roteiro.Controle(Of MenuStrip)(f, "MenuStrip1")
+                                                      Dim oItem As ToolStripItem = oBarra.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = If(sMenu, sItem))
+                                                      Teclado.Clica(oBarra, oItem.Bounds)
+                                                      If sMenu IsNot Nothing Then
+                                                          oItem = CType(oItem, ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = sItem)
+                                                          Teclado.Clica(oItem.Owner, oItem.Bounds)
+                                                      End If
+                                                  End Sub}
+        End Function
+
+        ''' <summary>
+        ''' Configuração → Banco de Dados clicked on the window: the login of a master user typed on the display opens the
+        ''' settings screen (FormConfig, its buttons' images from its resources), which F9 leaves.
+        ''' </summary>
+        <Fact>
+        Public Sub ConfiguracaoAbertaPeloMenu()
+            Assert.True(oBanco.Estruturar())
+            Executa(P021Banco.StandIn.Loja,
+                    "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
+                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
+                    "IF NOT EXISTS (SELECT COD_USUARIO_SISTEMA FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'T78') " &
+                    "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES ('T78', 'TESTE', '" &
+                    objSTR.PadL(Trim(Cifra(objSTR.PadL("78787", 5, " "c))), 5, " "c) & "', 'A', 'S')")
+            Dim bAberta As Boolean = False
+            Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, P021Banco.StandIn.Loja, Function(s) s.Contains("Configuração de Banco Finalizada."),
+                  Menu("Configuração", "Banco de Dados"),
+                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormLogSql AndAlso Roteiro.Mostrada(f),
+                                          .Faz = Sub(f)
+                                                     Teclado.Digita(f, "T78")
+                                                     Teclado.Tecla(f, "Return")
+                                                     Teclado.Digita(f, "78787")
+                                                     Teclado.Tecla(f, "Return", "F12")
+                                                 End Sub},
+                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormConfig AndAlso Roteiro.Mostrada(f),
+                                          .Faz = Sub(f)
+                                                     bAberta = Roteiro.Controle(Of Button)(f, "F12Button").Image IsNot Nothing
+                                                     Teclado.Tecla(f, "F9")
+                                                 End Sub})
+            Assert.True(bAberta, sMensagens)
+        End Sub
+
+        ''' <summary>
+        ''' Relatório clicked on the window: the report screen (FormImp001) asks for the period, the store's billing day taken
+        ''' with Enter on both dates, and shows that day's sales of the store (Comparativo) with the office's mark.
+        ''' </summary>
+        <Fact>
+        Public Sub RelatorioAbertoPeloMenu()
+            Assert.True(oBanco.Estruturar())
+            Executa(P021Banco.StandIn.Loja,
+                    "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
+                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
+                    "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = '20240502' WHERE COD_LOJA = '0001' " &
+                    "DELETE FROM TB_VENDAS WHERE NRO_VENDA = '000781' " &
+                    "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA, COD_CAIXA, COD_TERMINAL, PER_FATURA, PER_DSC_CAIXA) VALUES ('000781', '20240502 09:30:00', '0001', 'A', 42.5, '01', '01', 0, 0)")
+            Dim sRelatorio As String = Nothing
+            Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, P021Banco.StandIn.Loja, Function(s) sRelatorio IsNot Nothing,
+                  Menu(Nothing, "Relatório"),
+                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormDat002 AndAlso Roteiro.Mostrada(f),
+                                          .Faz = Sub(f) Teclado.Tecla(f, "Return", "Return")},
+                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormImp001 AndAlso Roteiro.Mostrada(f) AndAlso Roteiro.Controles(f).OfType(Of TextBox).Any(Function(t) t.Text <> ""),
+                                          .Faz = Sub(f)
+                                                     sRelatorio = Roteiro.Controles(f).OfType(Of TextBox).First(Function(t) t.Text <> "").Text
+                                                     f.Close()
+                                                 End Sub})
+            Assert.True(sRelatorio IsNot Nothing, sMensagens)
+            Assert.Contains("Relatório de Vendas 02/05/2024 até 02/05/2024", sRelatorio)
+            Assert.Contains("000781 | 02/05/2024 09:30:00 | 0001", sRelatorio)
         End Sub
 
     End Class
