@@ -172,7 +172,7 @@ Partial Public Class ProPublicas
             AtualizaPromocao = String.Empty
             oCmd.Connection = oConexao
             ' DATEDIFF in days >= 0 keeps promotions that end today or later.
-            oCmd.CommandText = StringConexao.VerificaPromoProd(" AND DATEDIFF(DAY,GETDATE(), C.DAT_FIN_PROMOCAO) >= 0 AND C.COD_PROD = @CODPROD", sCodLoja)
+            oCmd.CommandText = StringConexao.VerificaPromoProd(sCodProd, sCodLoja) & " AND DATEDIFF(DAY,GETDATE(), (SELECT DTA_FIMVAL FROM TB_PROMOCAO WHERE COD_PROMOCAO = TB_PROMO_PRODUTO.COD_PROMOCAO)) >= 0"
             With oCmd.Parameters
                 .Clear()
                 .AddWithValue("@CODPROD", sCodProd)

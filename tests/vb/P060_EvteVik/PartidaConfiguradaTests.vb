@@ -38,6 +38,30 @@ Namespace P060
                   Menu(Sub(oMenu) Assert.All(aBotoes, Sub(b) Assert.True(Passos.Controle(Of Button)(oMenu, b).Enabled))), Sair()}).ToArray)
         End Sub
 
+        ''' <summary>
+        ''' A price change pending for the day (TB_PRECO) is applied at the start, and the product's running promotion
+        ''' (10 % off) follows it: 10,80 of 12,00 becomes 18,00 of 20,00; a promotion that ended yesterday keeps its price.
+        ''' </summary>
+        <Fact>
+        Public Sub PrecoPendenteRecalculaAPromocaoEmVigor()
+            Executa("DELETE FROM TB_PROMO_PRODUTO WHERE COD_PRODUTO = @PROD DELETE FROM TB_PROMO_LOJA WHERE COD_PROMOCAO IN ('601', '602') " &
+                    "DELETE FROM TB_PROMOCAO WHERE COD_PROMOCAO IN ('601', '602') DELETE FROM TB_PRECO WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('0001', @PROD, 6, 6, 100, 12, 1, 4, 'A') " &
+                    "INSERT INTO TB_PROMOCAO (COD_PROMOCAO, DSC_PROMOCAO, DTA_INIVAL, DTA_FIMVAL, STATUS_PROMOCAO, FLAG_TABELA, FLAG_IDENTIFICA, FLAG_CRM, FLAG_CLI, FLAG_PROMOCAO, FLAG_SHARE, PER_INDICE, FLAG_ECOMMERCE, COD_ECOMMERCE, DTA_ULT_ALTERACAO) " &
+                    "VALUES ('601', 'EM VIGOR', DATEADD(DAY, -5, @DATA), DATEADD(DAY, 10, @DATA), 'A', 'P', 'N', 'N', 'N', 'D', 'L', 0, 'N', '', GETDATE()), " &
+                    "('602', 'ENCERRADA', DATEADD(DAY, -5, @DATA), DATEADD(DAY, -1, @DATA), 'A', 'P', 'N', 'N', 'N', 'D', 'L', 0, 'N', '', GETDATE()) " &
+                    "INSERT INTO TB_PROMO_LOJA (COD_LOJA, COD_PROMOCAO, DTA_ULT_ALTERACAO) VALUES ('0001', '601', GETDATE()), ('0001', '602', GETDATE()) " &
+                    "INSERT INTO TB_PROMO_PRODUTO (COD_PRODUTO, COD_PROMOCAO, NRO_DESCONTO, VLR_FINAL, STATUS_PRODUTO, QTD_PAGUE, QTD_COMPRE, DTA_ULT_ALTERACAO) " &
+                    "VALUES (@PROD, '601', 10, 10.8, 'A', 0, 0, GETDATE()), (@PROD, '602', 10, 10.8, 'A', 0, 0, GETDATE()) " &
+                    "INSERT INTO TB_PRECO (COD_LOJA, COD_PRODUTO, DTA_VALIDADE, DSC_PRODUTO, QTD_EMBALAGEM, VLR_COMPRA, PER_MARGEM, VLR_VENDA, FLG_PRECO, FLG_VALOR) VALUES ('0001', @PROD, @DATA, 'PROMOCIONAL', 1, 10, 100, 20, 'V', 'V')",
+                    "@PROD", "6000054", "@DATA", Date.Today)
+            Abrir(Menu(Sub(oMenu) Assert.Equal(20D, CDec(Ler("SELECT VALOR_VENDA FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '6000054'").Rows(0)(0)))), Sair())
+            With Ler("SELECT COD_PROMOCAO, VLR_FINAL FROM TB_PROMO_PRODUTO WHERE COD_PRODUTO = '6000054' ORDER BY COD_PROMOCAO")
+                Assert.Equal(18D, CDec(.Rows(0)("VLR_FINAL")))
+                Assert.Equal(10.8D, CDec(.Rows(1)("VLR_FINAL")))
+            End With
+        End Sub
+
         ''' <summary>The first argument picks the layout: A without the web modules, C the checkout's, E the office's.</summary>
         <Theory>
         <InlineData("A", "FinanceiroButton", "ProdutoButton")>
