@@ -88,10 +88,11 @@ Partial Public Class clsInvoicy
         Dim bRetorno As Boolean
         Dim tsFuso As TimeSpan
         Dim sIntegrador As String = ""
-        ' Integrator name comes from ELLEVAN.INI in the Windows directory. If empty, it defaults
-        ' to IntegradorInvoicySS. If it holds several space-separated words, only the last one is
-        ' used, so "abc ConectorInvoicy" gives "ConectorInvoicy".
-        Publicas.objINI.VarIni("NFe Migrate", "Exe Integrador", sIntegrador, Path.Combine(Environment.GetEnvironmentVariable("windir"), "ELLEVAN.INI"), "R")
+        ' Integrator name comes from ELLEVAN.INI in the Windows directory (the working folder where
+        ' windir is unset, as off Windows). If empty, it defaults to IntegradorInvoicySS. If it holds
+        ' several space-separated words, only the last one is used, so "abc ConectorInvoicy" gives
+        ' "ConectorInvoicy".
+        Publicas.objINI.VarIni("NFe Migrate", "Exe Integrador", sIntegrador, Path.Combine("" & Environment.GetEnvironmentVariable("windir"), "ELLEVAN.INI"), "R")
         sIntegrador = If(sIntegrador, "").Trim()
         If sIntegrador = "" Then
             sIntegrador = enumIntegracao.IntegradorInvoicySS.ToString()

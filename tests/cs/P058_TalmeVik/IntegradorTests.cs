@@ -22,7 +22,7 @@ namespace Tests.P058
     {
         const string Cnpj = "11222333000181";
         readonly string sPasta = Path.Combine(Path.GetTempPath(), "talmevik_" + Guid.NewGuid().ToString("N"));
-        readonly string sEnvio, sResposta, sXml;
+        readonly string sEnvio, sResposta, sXml, sDll;
         readonly Process oInvoicy;
         readonly object oCertificado;
 
@@ -36,7 +36,7 @@ namespace Tests.P058
             oLivre.Start();
             int iPorta = ((IPEndPoint)oLivre.LocalEndpoint).Port;
             oLivre.Stop();
-            string sDir = AppDomain.CurrentDomain.BaseDirectory, sDll = null;
+            string sDir = AppDomain.CurrentDomain.BaseDirectory;
             while (sDir != null && sDll == null)
             {
                 if (File.Exists(Path.Combine(sDir, "stubs", "Invoicy", "bin", "Invoicy.dll"))) sDll = Path.Combine(sDir, "stubs", "Invoicy", "bin", "Invoicy.dll");
@@ -93,7 +93,7 @@ namespace Tests.P058
         /// Drops the export file (unless aLinhas is null), runs the window until the response file is written (answering the print
         /// prompt and the review with Cancelar) or 60 s pass, and returns the window's log.
         /// </summary>
-        string Rodar(string sArquivo, string[] aLinhas, Func<bool> fPronto = null)
+        string Rodar(string sArquivo, string[] aLinhas, Func<bool> fPronto = null, string sIntegracao = "IntegradorInvoicy")
         {
             if (aLinhas != null) File.WriteAllLines(Path.Combine(sEnvio, sArquivo), aLinhas, System.Text.Encoding.GetEncoding("ISO-8859-1"));
             fPronto = fPronto ?? (() => File.Exists(Path.Combine(sResposta, sArquivo)) && !File.Exists(Path.Combine(sEnvio, sArquivo)));
@@ -103,7 +103,7 @@ namespace Tests.P058
             Thread.CurrentThread.CurrentCulture = new CultureInfo("pt-BR");
             try
             {
-                using (var oForm = new FormMain { osParams = new[] { "IntegradorInvoicy" } })
+                using (var oForm = new FormMain { osParams = new[] { sIntegracao } })
                 using (var oTimer = new System.Windows.Forms.Timer { Interval = 200 })
                 {
                     DateTime dLimite = DateTime.Now.AddSeconds(60);
@@ -155,6 +155,35 @@ namespace Tests.P058
             Assert.True(File.Exists(Path.Combine(sXml, aNfe[1] + "-nfeProc.xml")));
             Assert.True(File.Exists(Path.Combine(sXml, aNfe[1] + ".pdf")));
             Assert.Contains("<nNF>123</nNF>", Campos(aResposta, "XMLINVOICY")[1]);
+        }
+
+        // Job (E) through the connector (the integrator started as ELLEVAN.INI's "Exe Integrador=kprnfeintegrador ConectorInvoicy"
+        // gives it): the request goes as a file to the connector's send folder (stubs/Invoicy in conector mode), whose answer
+        // authorises the note; the connector keeps its XML and DANFE, and the response file gives "3|P".
+        [Fact]
+        public void EmissaoPeloConector_AutorizaANota()
+        {
+            string sConector = Path.Combine(sPasta, "conector"), sArquivos = Path.Combine(sPasta, "Arquivos");
+            File.AppendAllText(Path.Combine(sPasta, "kprnfeintegrador.ini"), "[InvoicyWS Conector]\r\nEnvio=" + Path.Combine(sConector, "Envio") +
+                "\r\nResposta=" + Path.Combine(sConector, "Retorno") + "\r\nTimeOut Resposta=60\r\n");
+            var oConector = Process.Start(new ProcessStartInfo("dotnet", "\"" + sDll + "\" conector \"" + Path.Combine(sConector, "Envio") + "\" \"" + Path.Combine(sConector, "Retorno") + "\" \"" +
+                Path.Combine(sArquivos, "XML") + "\" \"" + Path.Combine(sArquivos, "PDF") + "\" PARCEIRO01 " + Cnpj + ":CHAVE01") { UseShellExecute = false, RedirectStandardOutput = true });
+            try
+            {
+                Assert.Contains("listening", oConector.StandardOutput.ReadLine());
+                string sLog = Rodar("NFE000130.TXT", Nota("130"), null, "ConectorInvoicy");
+                string[] aResposta = Resposta("NFE000130.TXT");
+                string[] aNfe = Campos(aResposta, "NFE");
+                Assert.True(aNfe[1].Length == 44, sLog + "\n" + string.Join("\n", aResposta));
+                Assert.Equal(new[] { "0001", "000000130", "001", "3", "P" }, aNfe.Skip(2).Take(5));
+                Assert.Single(Directory.GetFiles(Path.Combine(sArquivos, "XML")));
+                Assert.Single(Directory.GetFiles(Path.Combine(sArquivos, "PDF")));
+            }
+            finally
+            {
+                oConector.Kill();
+                oConector.WaitForExit(5000);
+            }
         }
 
         // Job (S): the note's Invoicy XML, sent back with ID's new number, is authorised again under that number.
