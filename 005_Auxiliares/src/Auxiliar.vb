@@ -186,9 +186,9 @@ Public Class Auxiliar
         System.Diagnostics.Trace.WriteLine(If(bData, Date.Now.ToString("dd/MM/yyyy HH:mm:ss") & " ", "") & sTipo & ": " & sTexto)
     End Sub
 
-    ''' <summary>True when sData is a date written dd/MM/yyyy (or dd/MM/yy), with or without its time (as a date value with a time reads as text).</summary>
+    ''' <summary>True when sData is a date written dd/MM/yyyy (or dd/MM/yy), with or without its time, or a date value as the culture writes it (a date passed as text).</summary>
     Public Function TestData(ByVal sData As String) As Boolean
-        Return New Data().CToD(sData) <> Date.MinValue OrElse New Data().CToDT(sData) <> Date.MinValue
+        Return New Data().CToD(sData) <> Date.MinValue OrElse New Data().CToDT(sData) <> Date.MinValue OrElse Date.TryParseExact(("" & sData).Trim, {"d", "G"}, Nothing, Globalization.DateTimeStyles.None, New Date)
     End Function
 
     ''' <summary>True when sTexto is a number: digits, with decimals after one comma as amounts are typed (10,00), and a leading minus as a returned item's quantity and value carry it; callers that must refuse the comma test for it first.</summary>

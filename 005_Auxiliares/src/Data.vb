@@ -46,9 +46,10 @@ Public Class Data
         Return DToS(dData)
     End Function
 
-    ''' <summary>yyyyMMdd (or a date value) to dd/MM/yyyy, or dd/MM/yy when bAnoCurto; anything else gives "".</summary>
+    ''' <summary>yyyyMMdd (or a date value, or dd/MM/yyyy with its time as DToCT writes it) to dd/MM/yyyy, or dd/MM/yy when bAnoCurto; anything else gives "".</summary>
     Public Function SToC(ByVal oData As Object, Optional ByVal bAnoCurto As Boolean = False) As String
         Dim dData As Date = SToD(oData)
+        If dData = Date.MinValue Then dData = CToDT("" & oData)
         If dData = Date.MinValue Then Return String.Empty
         Return DToC(dData, bAnoCurto)
     End Function

@@ -384,8 +384,9 @@ Public Class TEditData
 
     ''' <summary>
     ''' "A" saves the current patterns and culture name and applies day-first dd/MM/yyyy with
-    ''' 24-hour time. "V" restores them. The saved values live in single fields, so every "A" must
-    ''' be followed by "V". A second "A" before "V" replaces what was saved.
+    ''' 24-hour time. "V" restores them and leaves the culture as "A" found it. The saved values live
+    ''' in single fields, so every "A" must be followed by "V". A second "A" before "V" replaces what
+    ''' was saved.
     ''' </summary>
     Private Function CultureChange(cFuncao As Char) As Boolean
         Dim bRetCulture As Boolean
@@ -420,9 +421,9 @@ Public Class TEditData
                     My.Application.ChangeCulture(sCulture)
                     My.Application.ChangeUICulture(sCulture)
             End Select
-            ' This runs for every code, including "B" and "C". Any exception makes the function
-            ' return False.
-            My.Application.Culture.DateTimeFormat = Dif
+            ' This runs for every code but "V", including "B" and "C". Any exception makes the
+            ' function return False.
+            If cFuncao <> "V"c Then My.Application.Culture.DateTimeFormat = Dif
             bRetCulture = True
         Catch ex As Exception
             bRetCulture = False

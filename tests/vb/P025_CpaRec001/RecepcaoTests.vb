@@ -118,10 +118,10 @@ Namespace P025
         ''' <summary>
         ''' The supplier's note received: the supplier, its order 25001 (of the lines given, product:quantity)
         ''' ticked in FormPedido or none, the supplier's XML of the items given (product:quantity:unit value,
-        ''' one installment of their total) handed through 035's FormDown and read into the note, then F12.
+        ''' one installment of their total) handed through 035's FormDown and read into the note, then F12;
+        ''' iNotas such notes, numbered from 1234, one after the other on the screen; antes runs before it opens.
         ''' </summary>
-        Private Sub Receber(ByVal bPedido As Boolean, ByVal aLinhas As String(), ByVal aItens As String(), ByVal verificar As Action(Of Programa))
-            Dim sXml As String = IO.Path.Combine(IO.Path.GetTempPath(), "nfe025_" & Guid.NewGuid.ToString("N") & ".xml")
+        Private Sub Receber(ByVal bPedido As Boolean, ByVal aLinhas As String(), ByVal aItens As String(), ByVal verificar As Action(Of Programa), Optional ByVal iNotas As Integer = 1, Optional ByVal antes As Action = Nothing)
             Dim sDets As String = String.Empty, dTotal As Decimal = 0
             For Each sItem As String In aItens
                 Dim a As String() = sItem.Split(":"c)
@@ -129,10 +129,14 @@ Namespace P025
                 dTotal += Decimal.Parse(a(1), Globalization.CultureInfo.InvariantCulture) * Decimal.Parse(a(2), Globalization.CultureInfo.InvariantCulture)
             Next
             Dim sTotal As String = dTotal.ToString("0.00", Globalization.CultureInfo.InvariantCulture)
-            IO.File.WriteAllText(sXml, "<nfeProc><NFe><infNFe Id=""NFe35240344555666000181550010000012341000012345""><ide><mod>55</mod><serie>1</serie><nNF>1234</nNF><dhEmi>2024-03-18T10:00:00-03:00</dhEmi></ide>" &
+            Dim aXml As String() = Enumerable.Range(1234, iNotas).Select(Function(iNota)
+                                                                            Dim sXml As String = IO.Path.Combine(IO.Path.GetTempPath(), "nfe025_" & Guid.NewGuid.ToString("N") & ".xml")
+                                                                            IO.File.WriteAllText(sXml, "<nfeProc><NFe><infNFe Id=""NFe352403445556660001815500100000" & iNota & "1000012345""><ide><mod>55</mod><serie>1</serie><nNF>" & iNota & "</nNF><dhEmi>2024-03-18T10:00:00-03:00</dhEmi></ide>" &
                 "<emit><CNPJ>44555666000181</CNPJ><xNome>DISTRIBUIDORA</xNome><IE>111222333</IE><enderEmit><UF>SP</UF></enderEmit></emit><dest><CNPJ>11222333000181</CNPJ><xNome>CENTRO</xNome></dest>" & sDets &
                 "<total><ICMSTot><vProd>" & sTotal & "</vProd><vDesc>0</vDesc><vST>0</vST><vIPI>0</vIPI><vFrete>0</vFrete><vOutro>0</vOutro></ICMSTot></total>" &
                 "<cobr><dup><nDup>001</nDup><dVenc>2024-04-18</dVenc><vDup>" & sTotal & "</vDup></dup></cobr></infNFe></NFe></nfeProc>")
+                                                                            Return sXml
+                                                                        End Function).ToArray
             Try
                 Abrir(Sub(p)
                           p.Executar("DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = 'F251' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PEDIDO WHERE COD_LOJA = '251' DELETE FROM TB_PEDIDO_PRODUTO WHERE COD_LOJA = '251' " &
@@ -145,8 +149,22 @@ Namespace P025
                               p.Executar("INSERT INTO TB_PEDIDO_PRODUTO (COD_PRODUTO, DSC_PRODUTO, NRO_LINDT, IDE_PEDIDO, QTA_ATENDIDA, QTA_EMBALAGEM, QTA_PEDIDA, QTA_PENDENTE, STATUS_PEDIDO_PRODUTO, VLR_DESC1, VLR_DESC2, VLR_DESC3, VLR_VENDA, NRO_PEDIDO, COD_LOJA, NRO_CFOP) " &
                                          "SELECT @PROD, 'PRODUTO', '001', IDE_PEDIDO, 0, 1, @QTD, @QTD, 'G', 0, 0, 0, 2, '25001', '251', '1102' FROM TB_PEDIDO WHERE COD_LOJA = '251'", "@PROD", sLinha.Split(":"c)(0), "@QTD", CDec(sLinha.Split(":"c)(1)))
                           Next
+                          If antes IsNot Nothing Then antes()
                       End Sub,
                       verificar,
+                      aXml.SelectMany(Function(sXml) Nota(bPedido, sXml)).Concat({
+                      Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                      Roteiro.Aviso("Cnpj/Cpf Inválido", "Yes")}).ToArray)
+            Finally
+                For Each sXml As String In aXml
+                    IO.File.Delete(sXml)
+                Next
+            End Try
+        End Sub
+
+        ''' <summary>One note on the screen: the supplier, order 25001 ticked or not, the XML sXml read, then F12.</summary>
+        Private Shared Function Nota(ByVal bPedido As Boolean, ByVal sXml As String) As Roteiro.Passo()
+            Return {
                       Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f)
                                                             Campo(f, "FabricanteTextBox").Text = "DISTRIB"
                                                             Roteiro.Tecla(Campo(f, "FabricanteTextBox"), Keys.Enter)
@@ -166,13 +184,8 @@ Namespace P025
                                                               Roteiro.Tecla(f, Keys.F6)
                                                               Roteiro.Tecla(f, Keys.F12)
                                                           End Sub),
-                      Roteiro.Aviso("Nota Gravada !"),
-                      Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
-                      Roteiro.Aviso("Cnpj/Cpf Inválido", "Yes"))
-            Finally
-                IO.File.Delete(sXml)
-            End Try
-        End Sub
+                      Roteiro.Aviso("Nota Gravada !")}
+        End Function
 
         ''' <summary>
         ''' Against an order of no lines: two items, 4 units at 2,50 where the product cost 2,00 and 3 at
@@ -193,6 +206,22 @@ Namespace P025
                         NotaGravada(p)
                         Assert.Equal("RECEPÇÃO", p.Executar("SELECT DSC_CABECARIO FROM TB_PEDIDO WHERE COD_LOJA = '251'").Rows(0)(0).ToString.Trim)
                     End Sub)
+        End Sub
+
+        ''' <summary>
+        ''' After an order's delivery date confirmed in 081's date box (023's FormEntrega, as the order's F12 opens
+        ''' it), which leaves the culture as it found it: the note is entered today, and a second note of the same
+        ''' products is saved too.
+        ''' </summary>
+        <Fact>
+        Public Sub NotasRecebidasDepoisDaDataDoPedido()
+            Receber(False, {}, {"7890000000251:4.0000:2.50", "7890000000252:3.0000:4.50"},
+                    Sub(p) Assert.Equal({Date.Today, Date.Today}, p.Executar("SELECT DTA_HRA_NOTA FROM TB_NOTA WHERE COD_LOJA = '251' ORDER BY NRO_NOTA").Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0)).Date)),
+                    2, Sub() Roteiro.Durante(Function() New CpaAut001.FormEntrega().ShowDialog(),
+                                            Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
+                                                                                    Roteiro.Controle(Of Control)(f, "TEditData").Text = "30/03/2024"
+                                                                                    Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                                                End Sub)))
         End Sub
 
         ''' <summary>
