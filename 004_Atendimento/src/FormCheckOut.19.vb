@@ -324,8 +324,9 @@ Partial Public Class FormCheckOut
                 End If
 
                 ' The value loaded from the quote header is dropped and rebuilt from the return
-                ' rows.
+                ' rows, each kept on the return grid drawn once here.
                 _strOrcamento.dVLR_TROCA = 0
+                FuncoesClass.Desenhar(_dgvTroca, True)
                 For iConta = 0 To dtSelItens.Rows.Count - 1
                     Dim drItemOrc As DataRow = dtSelItens.Rows(iConta)
                     _bAutori = False
@@ -342,8 +343,6 @@ Partial Public Class FormCheckOut
 
                     ' Status "T" rows go to the return grid.
                     If drItemOrc.Item("STS_ITEM_ORCAMENTO").ToString = "T" Then
-                        FuncoesClass.Desenhar(_dgvTroca, True)
-
                         bFlg_Troca = PreencheProdutoGridF3(dtSelItens.Rows(iConta), _dgvTroca, False, drItemOrc.Item("IDE_SEQFIS"), False, True, False)
 
                         ' The negated VLR_LIQUIDO is added, so a return row of -30.00 adds 30.00.

@@ -6,26 +6,31 @@ Namespace P004
     Partial Public Class AtendimentoTests
 
         ''' <summary>
-        ''' An exchange at the counter: the unit of product 400 bought for 4,00 in sale 900 is picked in
-        ''' FormTroca (its browser), another unit is sold, and the checkout takes the 4,00 as credit:
-        ''' 6,00 is paid, the returned unit goes back into stock and sale 900's item is marked exchanged.
+        ''' An exchange at the counter: the unit of product 400 bought for 4,00 in sale 900 and the two bought
+        ''' for 3,00 in sale 901 are picked in FormTroca (its browser), another unit is sold, and the checkout
+        ''' takes the 7,00 as credit: 3,00 is paid, the returned units go back into stock and both sales'
+        ''' items are marked exchanged.
         ''' </summary>
         <Fact>
         Public Sub TrocaDeItemDeVendaAnteriorAbateNaNovaVenda()
             oLoja.Executa("INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('900', @D, '0001', 'A', 4) " &
                           "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, FLG_OPERACAO, STS_ITEM_MOVIMENTACAO, " &
-                          "QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, COD_VENDEDOR) VALUES ('0001', '400', '900', 'V', @D, 1, 'S', 'A', 1, 4, 4, 'V1')", "@D", Date.Today.AddDays(-5).AddHours(10))
+                          "QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, COD_VENDEDOR) VALUES ('0001', '400', '900', 'V', @D, 1, 'S', 'A', 1, 4, 4, 'V1') " &
+                          "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('901', @D, '0001', 'A', 3) " &
+                          "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, FLG_OPERACAO, STS_ITEM_MOVIMENTACAO, " &
+                          "QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, COD_VENDEDOR) VALUES ('0001', '400', '901', 'V', @D, 1, 'S', 'A', 2, 1.5, 3, 'V1')", "@D", Date.Today.AddDays(-5).AddHours(10))
             Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
                  Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "TrocaButton").PerformClick()),
                  Na(Of Atendimento.FormTroca)(Sub(f) Tecla(f, Keys.F12)),
                  Aviso("Confirma Dados Informados ?", "Yes"),
                  Na(Of Almevik.Formbrowser)(Sub(f)
                                                 Tecla(Controle(Of Control)(f, "DataGrid"), Keys.F5)
+                                                Tecla(Controle(Of Control)(f, "DataGrid"), Keys.F5)
                                                 Tecla(f, Keys.F12)
                                             End Sub),
                  Aviso("Confirma Itens para Troca ?", "Yes"),
-                 Produto400(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1),
-                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 2, Sub(f) Tecla(f, Keys.F12)),
+                 Produto400(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 2),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 3, Sub(f) Tecla(f, Keys.F12)),
                  Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
                  Aviso("Gerada com Sucesso!"),
                  Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
@@ -40,15 +45,15 @@ Namespace P004
                  Aviso("Confirma Pagamento ?", "Yes"),
                  Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
                  Aviso("Confirma Abandono do Check-Out ?", "Yes"))
-            Assert.Contains("14|01|6.00|", oSat.Result)
-            Dim sVenda As String = oLoja.Ler("SELECT NRO_VENDA FROM TB_VENDAS WHERE NRO_VENDA <> '900'").Rows(0)(0).ToString
-            Assert.Equal(6D, CDec(Assert.Single(oLoja.Ler("SELECT VLR_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))(0)))
-            ' The new sale: the unit sold with the 4,00 credit as its discount, and the returned unit.
+            Assert.Contains("14|01|3.00|", oSat.Result)
+            Dim sVenda As String = oLoja.Ler("SELECT NRO_VENDA FROM TB_VENDAS WHERE NRO_VENDA NOT IN ('900', '901')").Rows(0)(0).ToString
+            Assert.Equal(3D, CDec(Assert.Single(oLoja.Ler("SELECT VLR_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))(0)))
+            ' The new sale: the unit sold with the 7,00 credit as its discount, and the returned units.
             Dim dtItens As DataTable = oLoja.Ler("SELECT QTD_PEDIDO, VLR_LIQUIDO, VLR_DESC_TOTAL, FLG_TROCA FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = @V ORDER BY QTD_PEDIDO", "@V", sVenda)
-            Assert.Equal({"-1|0|0|S", "1|6|4|N"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", CDec(r(0)).ToString("0.##"), CDec(r(1)).ToString("0.##"), CDec(r(2)).ToString("0.##"), r(3).ToString.Trim)))
-            Assert.Equal("S", oLoja.Ler("SELECT FLG_TROCA FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '900'").Rows(0)(0).ToString)
-            ' One unit sold and one back: the stock stays at 5.
-            Assert.Equal(5D, CDec(oLoja.Ler("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '400'").Rows(0)(0)))
+            Assert.Equal({"-2|0|0|S", "-1|0|0|S", "1|3|7|N"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", CDec(r(0)).ToString("0.##"), CDec(r(1)).ToString("0.##"), CDec(r(2)).ToString("0.##"), r(3).ToString.Trim)))
+            Assert.Equal({"S", "S"}, oLoja.Ler("SELECT FLG_TROCA FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO IN ('900', '901')").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
+            ' One unit sold and three back: the stock goes from 5 to 7.
+            Assert.Equal(7D, CDec(oLoja.Ler("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '400'").Rows(0)(0)))
         End Sub
 
         ''' <summary>A step on TForm once it is on the display, its Load (and the registration FormClienCheque's runs) over.</summary>
