@@ -37,7 +37,7 @@ Public Class FormMbd001
             ' AndAlso binds tighter than OrElse, so this reads (period mode with a date typed) or
             ' backup-days mode; in any other case nothing runs, but the Finally block still closes
             ' the form.
-            If PeriodoRadioButton.Checked AndAlso DataMaskedTextBox.Text.Replace("\", "") <> "" OrElse DiasRadioButton.Checked Then
+            If PeriodoRadioButton.Checked AndAlso Trim(DataMaskedTextBox.Text.Replace("/", "")) <> "" OrElse DiasRadioButton.Checked Then
                 F12Button.Enabled = False
                 F9Button.Enabled = False
                 ' The clock timer stays off during the purge; Mensagem updates the time label

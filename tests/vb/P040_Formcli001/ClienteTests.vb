@@ -400,6 +400,31 @@ Namespace P040
         End Sub
 
         ''' <summary>
+        ''' The register's Limpeza (FormMbd001) of the customer "before the period" with the date left empty
+        ''' runs nothing: the customer's settled title stays and no clean-up is logged.
+        ''' </summary>
+        <Fact>
+        Public Sub LimpezaSemDataNaoExecuta()
+            Dim bTela As Boolean = False
+            Cliente("4008", "LIMPEZA LTDA")
+            oLoja.Executa("UPDATE TB_EMPRESAS SET NRO_DIAS_BACKUP = 30 WHERE COD_LOJA = '0001' " &
+                          "DELETE FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = '4008' DELETE FROM TB_OCORRENCIA WHERE DSC_OCORRENCIA LIKE 'Limpeza de cliente%' " &
+                          "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, DTA_TITULO_FINANCEIRO, COD_LOJA, COD_RELACIONADO, STS_TITULO_FINANCEIRO, FLG_TITULO_FINANCEIRO, VLR_TITULO, NRO_PARCELA_ATUAL) " &
+                          "VALUES ('4008', '20200101', '0001', '4008', 'Q', 'C', 10, 1)")
+            Auxiliares.Publicas.drEmpresa("NRO_DIAS_BACKUP") = 30
+            Cadastro("4008", New Dictionary(Of String, DialogResult),
+                     Em("FormMbd001", Sub(f)
+                                          bTela = True
+                                          CType(Campo(f, "PeriodoRadioButton"), RadioButton).PerformClick()
+                                          Passos.Clica(f, "F12Button")
+                                      End Sub),
+                     Clica("LimpezaButton"))
+            Assert.True(bTela, oLog.ToString)
+            Assert.Equal(1, oLoja.Ler("SELECT NRO_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = '4008'").Rows.Count)
+            Assert.Empty(oLoja.Ler("SELECT DSC_OCORRENCIA FROM TB_OCORRENCIA WHERE DSC_OCORRENCIA LIKE 'Limpeza de cliente%'").Rows)
+        End Sub
+
+        ''' <summary>
         ''' The quick registration the point-of-sale identification (056) opens: the register stays
         ''' hidden, asks the CPF until a valid one is given and saves the customer under the typed name.
         ''' </summary>
