@@ -48,7 +48,8 @@ Public Class FormInicial
                     ' that is not a number, or is above 2147483647, throws here and the Catch
                     ' reports it.
                     _oComando.CommandText = StringConexao.VerificaNfe(ProPublicas.sCodLoja, CStr(Convert.ToInt32(Me.NotaTextBox.Text.Trim)), Me._sNroSerie, Me._sNroModelo)
-                    If _oAdo.GenericReadSql(dtLista, _oComando, "NFE") Then
+                    ' The read answers False when it finds no row: a number not on record may go in.
+                    If _oAdo.GenericReadSql(dtLista, _oComando, "NFE") OrElse dtLista.Rows.Count = 0 Then
                         If dtLista.Rows.Count > 0 Then
                             ' A row whose NRO_NFE is empty counts as no match, and the number is
                             ' only compared against the highest one.
@@ -101,8 +102,6 @@ Public Class FormInicial
                             _bPodeIncluir = True
                         End If
                     End If
-                    ' If the VerificaNfe read fails, _bPodeIncluir stays False and nothing is
-                    ' written or shown.
                     If _bPodeIncluir Then
                         Me._oComando.CommandText = StringConexao.AtuNfe(CStr(Convert.ToInt32(Me.NotaTextBox.Text.Trim)),
                                                                            ProPublicas.sCodLoja, "Q", Me._sNroSerie, Me._sNroModelo)

@@ -286,6 +286,24 @@ Namespace P072
             Assert.Equal(44.75D, CDec(dr("VLR_PAGAMENTO")))
         End Sub
 
+        ''' <summary>
+        ''' The note's first number, asked (003's FormInicial, as the note from the settlement opens it) where the store
+        ''' has no NF-e of that series yet: a number not on record, typed and confirmed with F12, is taken as used.
+        ''' </summary>
+        <Fact>
+        Public Sub PrimeiroNumeroDaNotaIniciadoComF12()
+            oLoja.Executa("DELETE FROM TB_NFE WHERE COD_LOJA = '0001' AND NRO_SERIE = '7'")
+            Dim oInicial As New Almevik.FormInicial With {._sNroSerie = "7", ._sNroModelo = "55", ._sTerminal = String.Empty}
+            Passos.Executar(Sub() oInicial.ShowDialog(),
+                            Passos.Em(Of Almevik.FormInicial)(Sub(f)
+                                                                  Passos.Controle(Of TextBox)(f, "NotaTextBox").SelectAll()
+                                                                  Teclado.Digita(f, "125")
+                                                                  Teclado.Envia(f, "F12")
+                                                              End Sub),
+                            Passos.Responde("Número de Nota Inicializada!", "OK"))
+            Assert.Equal("Q", oLoja.Ler("SELECT STS_NFE FROM TB_NFE WHERE COD_LOJA = '0001' AND NRO_SERIE = '7' AND NRO_MODELO = '55' AND NRO_NFE = '125'").Rows(0)(0).ToString)
+        End Sub
+
     End Class
 
 End Namespace
