@@ -124,11 +124,12 @@ Public Class FormAguarde
 
     Private Sub FormAguarde_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ' Guards against running the work twice. The form closes itself as soon as the work
-        ' returns.
+        ' returns: through DialogResult, since Mono refuses a Close while the modal screen that
+        ' opened this one still holds the keyboard, as it does until this one is activated.
         If Not _bShow Then
             _bShow = True
             Executar()
-            Close()
+            DialogResult = DialogResult.Cancel
         End If
     End Sub
 

@@ -509,7 +509,8 @@ Namespace P048
 
         ''' <summary>
         ''' That note cancelled from the movement screen, as 048 does it: the cancelling occurrence, the
-        ''' note's number and Enter, confirmed without a stock return; the service
+        ''' note's number and Enter typed on the screen, which keeps the keyboard while the wait box
+        ''' opens, confirmed without a stock return; the service
         ''' (clsInvoicy.Executar_ADM) registers the cancellation, the note is marked cancelled and the
         ''' stock stays as the exit left it.
         ''' </summary>
@@ -527,7 +528,8 @@ Namespace P048
                                Ocorrencia(f, "CANCELA " & sLoja)
                                Historico(f)
                                Roteiro.Controle(Of TextBox)(f, "CodigoTextBox").Text = sNota
-                               Roteiro.Tecla(Roteiro.Controle(Of TextBox)(f, "CodigoTextBox"), Keys.Enter)
+                               Roteiro.Controle(Of TextBox)(f, "CodigoTextBox").Select()
+                               Teclado.Envia(f, "Return")
                            End Sub),
                       Roteiro.Aviso("Cancelamento de Nota SEM Movimentação de Estoque ?", "Yes"),
                       Roteiro.Aviso("Confirma Mesmo Assim ?", "Yes"),
