@@ -6,7 +6,8 @@ Imports Almevik
 ''' <summary>
 ''' Builds printer command text for product labels from layout sections in Etiqueta.ini (current
 ''' directory) and rows of a DataTable. It produces one label unit per unit of the row's QTD column
-''' and sends each finished batch to the "Saida da Impressora" output.
+''' and sends each finished batch to the "Saida da Impressora" output: a port or a printer, which
+''' exists and takes each batch copied over it in turn.
 ''' </summary>
 Public Class ImpLayLbl
 
@@ -152,7 +153,7 @@ Public Class ImpLayLbl
 
                 '*** Envia para a Impressora(nesta versão apenas arquivo)
                 File.WriteAllText(CurDir() & "\tempPrint.txt", sBufferImp)
-                File.Copy(CurDir() & "\tempPrint.txt", sSaidaImp)
+                File.Copy(CurDir() & "\tempPrint.txt", sSaidaImp, True)
                 File.Delete(CurDir() & "\tempPrint.txt")
             Next iCont
 
@@ -317,7 +318,7 @@ Public Class ImpLayLbl
                 '*** Envia para a Impressora(nesta versão apenas arquivo)
                 If bTeste = False Then
                     File.WriteAllText(CurDir() & "\tempPrint.txt", sBufferImp)
-                    File.Copy(CurDir() & "\tempPrint.txt", sSaidaImp)
+                    File.Copy(CurDir() & "\tempPrint.txt", sSaidaImp, True)
                     File.Delete(CurDir() & "\tempPrint.txt")
                 End If
             Next iCont
@@ -468,7 +469,7 @@ Public Class ImpLayLbl
 
                 '*** Envia para a Impressora(nesta versão apenas arquivo)
                 File.WriteAllText(CurDir() & "\tempPrint.txt", sBufferImp)
-                File.Copy(CurDir() & "\tempPrint.txt", sSaidaImp)
+                File.Copy(CurDir() & "\tempPrint.txt", sSaidaImp, True)
                 File.Delete(CurDir() & "\tempPrint.txt")
             Next iCont
 
@@ -595,7 +596,7 @@ Public Class ImpLayLbl
 
                 '*** Envia para a Impressora(nesta versão apenas arquivo)
                 File.WriteAllText(CurDir() & "\tempPrint.txt", sBufferImp)
-                File.Copy(CurDir() & "\tempPrint.txt", sSaidaImp)
+                File.Copy(CurDir() & "\tempPrint.txt", sSaidaImp, True)
                 File.Delete(CurDir() & "\tempPrint.txt")
             Next iCont
 
@@ -723,7 +724,7 @@ Public Class ImpLayLbl
 
                 '*** Envia para a Impressora(nesta versão apenas arquivo)
                 File.WriteAllText(CurDir() & "\tempPrint.txt", sBufferImp)
-                File.Copy(CurDir() & "\tempPrint.txt", sSaidaImp)
+                File.Copy(CurDir() & "\tempPrint.txt", sSaidaImp, True)
                 File.Delete(CurDir() & "\tempPrint.txt")
             Next iCont
 

@@ -102,7 +102,9 @@ Partial Public Class FormEtq001
    End Sub
    Private Sub ProdutoDataGridView_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ProdutoDataGridView.CellValueChanged
       Try
-         If ProdutoDataGridView.CurrentCell.ColumnIndex = ProdutoDataGridView.Columns("QTD").Index AndAlso IsNumeric(ProdutoDataGridView.CurrentCell.Value) Then
+         ' Only the current cell's own change: Mono raises the event for SEL's value set here even
+         ' when it is unchanged, which would run this again without end.
+         If e.ColumnIndex = ProdutoDataGridView.CurrentCell.ColumnIndex AndAlso ProdutoDataGridView.CurrentCell.ColumnIndex = ProdutoDataGridView.Columns("QTD").Index AndAlso IsNumeric(ProdutoDataGridView.CurrentCell.Value) Then
             If ProdutoDataGridView.CurrentCell.Value > 0 Then
                ProdutoDataGridView.CurrentRow.Cells("SEL").Value = True
             Else

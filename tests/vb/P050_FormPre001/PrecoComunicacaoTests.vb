@@ -220,27 +220,65 @@ Namespace P050
             Assert.Equal("A", dtNovo.Rows(0)("STATUS_PRODUTO").ToString)
         End Sub
 
-        ''' <summary>After the update the offer labels are printed: the label screen lists the products whose price changed on the store's day.</summary>
+        ''' <summary>
+        ''' After the update the offer labels are printed (071's FormEtq001): the screen lists the products whose
+        ''' price changed on the store's day; 5 typed in the quantity through the display and a PPLA layout of one
+        ''' label a batch picked (FormEtq002), each label goes in turn to the printer port, a device that exists
+        ''' (here a pipe, read as the printer reads it).
+        ''' </summary>
         <Fact>
         Public Sub EtiquetasDosPrecosAlterados()
             Fornecedor("F", "", "", "senha")
             File.WriteAllText(sArquivos & "PRECO.TXT", Produto & "0000001250" & "0000000800" & vbCrLf)
             Auxiliares.Publicas.drEmpresa("DTA_FATURAMENTO") = Date.Today
+            Dim sPorta As String = Path.Combine(oLoja.Pasta, "porta")
+            Dim sLido As String = Path.Combine(oLoja.Pasta, "lido")
+            Diagnostics.Process.Start("mkfifo", sPorta).WaitForExit()
+            ' The printer reads the port from outside the program, as long as the port stands open.
+            Dim oImpressora As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("sh", "-c ""exec cat 0<> '" & sPorta & "' > '" & sLido & "'""") With {.UseShellExecute = False})
+            Dim iEtiquetas As Func(Of Integer) = Function() File.ReadAllText(sLido).Split({"1911A1200500020DIPIRONA 500MG"}, StringSplitOptions.None).Length - 1
+            oLoja.Executa("DELETE FROM TB_ETIQUETAS WHERE NRO_ETIQUETA = '097' INSERT INTO TB_ETIQUETAS (NRO_ETIQUETA, DSC_TAMANHO, DSC_IMPRESSORA, FLG_ETIQUETA, QTD_ETIQUETAS, FLG_BARRA) VALUES ('097', '30X20', 'ARGOX', 1, 1, 'N')")
+            Almevik.ProPublicas.Configuracao(Nothing, "Etiqueta", "Saida da Impressora", sPorta, Almevik.ProPublicas.ConfiguracaoEnum.SeteShop, String.Empty, Almevik.ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.Local, "W")
+            File.WriteAllLines(Path.Combine(oLoja.Pasta, "Etiqueta.ini"), {"[097]", "Columns=1", "CMDIMPRESSORA1=T=L;", "[097_RP]", "CMDIMPRESSORA1=T=E;", "[097_01]", "Campo1=C=DSC_PRODUTO;X=1911A1200500020;"})
             Dim lsEtiquetas As New List(Of String)
-            Comunicar(Escolhe("Selecione uma Opção", "Preço"),
-                      Escolhe("Fixa Margem", "Não"),
-                      Escolhe("PRECO.TXT", "Atualizar"),
-                      Seleciona(),
-                      Passos.Responde("Imprime Etiqueta ?", "Yes"),
-                      Passos.Em(Of Produto_Etiqueta.FormEtq001)(
-                          Sub(f)
-                              For Each oLinha As DataGridViewRow In Passos.Controle(Of DataGridView)(f, "ProdutoDataGridView").Rows
-                                  lsEtiquetas.Add(oLinha.Cells(0).Value.ToString & " " & CDec(oLinha.Cells(2).Value).ToString("0.00", CultureInfo.InvariantCulture))
-                              Next
-                              f.DialogResult = DialogResult.Cancel
-                          End Sub),
-                      Fecha())
-            Assert.Equal({Produto & " 12.50"}, lsEtiquetas)
+            Try
+                Comunicar(Escolhe("Selecione uma Opção", "Preço"),
+                          Escolhe("Fixa Margem", "Não"),
+                          Escolhe("PRECO.TXT", "Atualizar"),
+                          Seleciona(),
+                          Passos.Responde("Imprime Etiqueta ?", "Yes"),
+                          Passos.Em(Of Produto_Etiqueta.FormEtq001)(
+                              Sub(f)
+                                  Dim dg As DataGridView = Passos.Controle(Of DataGridView)(f, "ProdutoDataGridView")
+                                  For Each oLinha As DataGridViewRow In dg.Rows
+                                      lsEtiquetas.Add(oLinha.Cells(0).Value.ToString & " " & CDec(oLinha.Cells(2).Value).ToString("0.00", CultureInfo.InvariantCulture))
+                                  Next
+                                  Teclado.Clica(dg, dg.GetCellDisplayRectangle(dg.Columns("QTD").Index, 0, False))
+                                  Teclado.Tecla(f, "5")
+                                  Assert.Equal("5", dg.Rows(0).Cells("QTD").Value.ToString)
+                                  Assert.True(CBool(dg.Rows(0).Cells("SEL").Value))
+                                  Passos.Clica(f, "F12Button")
+                              End Sub),
+                          Passos.Em(Of Produto_Etiqueta.FormEtq002)(
+                              Sub(f)
+                                  Dim cb As ComboBox = Passos.Controle(Of ComboBox)(f, "EtiquetaComboBox")
+                                  cb.SelectedItem = cb.Items.Cast(Of String).First(Function(s) s.StartsWith("097-"))
+                                  ' F12 typed on the picker, whose window the user focuses as it opens.
+                                  Teclado.Envia(f, "F12")
+                              End Sub),
+                          Passos.Em(Of Produto_Etiqueta.FormEtq001)(Sub(f) f.DialogResult = DialogResult.Cancel),
+                          Fecha())
+                Dim oFim As Date = Now.AddSeconds(10)
+                While iEtiquetas() < 5 AndAlso Now < oFim
+                    Thread.Sleep(50)
+                End While
+                Assert.Equal({Produto & " 12.50"}, lsEtiquetas)
+                Assert.Equal(5, iEtiquetas())
+            Finally
+                oImpressora.Kill()
+                oImpressora.Dispose()
+                oLoja.Executa("DELETE FROM TB_ETIQUETAS WHERE NRO_ETIQUETA = '097' DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'ETIQUETA'")
+            End Try
         End Sub
 
         ''' <summary>
