@@ -61,6 +61,36 @@ Namespace P001
             Assert.Equal("C:\SAT\Req", sEnvio)
         End Sub
 
+        ''' <summary>
+        ''' SAT → Exportar XMLs on the SAT terminal: the last month's receipts in the integrator's folder listed, and a click on F12 writes
+        ''' them into the folder's Compactados\AAAAMM.zip.
+        ''' </summary>
+        <Fact>
+        Public Sub SatExportaOsXmlsDoMes()
+            Terminal("0", "S")
+            Dim dMes As Date = Date.Today.AddDays(1 - Date.Today.Day).AddDays(-1)
+            Dim sPasta As String = Path.Combine(oLoja.Pasta, "xmlsat")
+            Directory.CreateDirectory(sPasta)
+            File.WriteAllText(Path.Combine(sPasta, "CFe3" & dMes.ToString("yyMM") & "0001.xml"), "<CFe/>")
+            ' The SAT integrator's settings name the receipts' folder, which the screen opens on.
+            objINI.VarIni("SAT Geral", "Path XML", sPasta, Path.Combine(oLoja.Pasta, "ssintg.ini"), "W")
+            Dim sListados As String = Nothing
+            Passos.Executar(Sub() Call New FormAdm().ShowDialog(),
+                            Passos.Em(Of FormAdm)(Sub(f)
+                                                      Passos.Controle(Of ListBox)(f, "AdmListBox").SelectedIndex = FormAdm.Sat.ExportarXMLs
+                                                      Passos.Clica(f, "F12Button")
+                                                  End Sub),
+                            Passos.Em(Of ClassSAT.FormSatExportarXMLs)(Sub(f)
+                                                                           sListados = Passos.Controle(Of TextBox)(f, "TextBoxPathXMLs").Text & "|" & Passos.Controle(Of ListBox)(f, "ListBoxXMLs").Items.Count
+                                                                           Dim oF12 As Button = Passos.Controle(Of Button)(f, "ButtonF12")
+                                                                           f.BeginInvoke(New Action(Sub() Teclado.Clica(oF12, oF12.ClientRectangle)))
+                                                                       End Sub),
+                            Passos.Em(Of ClassSAT.FormSatExportarXMLs)(Sub(f) f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))),
+                            Passos.Em(Of FormAdm)(Sub(f) f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))))
+            Assert.Equal(sPasta & "|1", sListados)
+            Assert.True(File.Exists(Path.Combine(sPasta, "Compactados", dMes.ToString("yyyyMM") & ".zip")))
+        End Sub
+
         ''' <summary>A pharmacy's WSConvenio lists each of its functions once, though the enum carries two spellings of each.</summary>
         <Fact>
         Public Sub WSConvenioListaCadaFuncaoUmaVez()
