@@ -13,7 +13,9 @@ Public Class FormLinha
                 Me.F9Button.Enabled = False
                 bF9 = True
                 Me.F9Button.Enabled = True
-                Me.Close()
+                ' Here and in F12 the dialog ends through its result, as Close does on .NET: Mono, with no window manager,
+                ' takes no window as active on a click, and refuses Close while the modal screen under this one is active.
+                Me.DialogResult = Windows.Forms.DialogResult.Cancel
             End If
 
         Catch ex As Exception
@@ -75,19 +77,19 @@ Public Class FormLinha
                 If Trim(Me.LinhaComboBox.Text) = String.Empty AndAlso MessageBox.Show(sMsg, "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                     Me.sDesLinha = String.Empty
                     Me.sCodLinha = String.Empty
-                    Me.Close()
+                    Me.DialogResult = Windows.Forms.DialogResult.Cancel
                 ElseIf Me.sTipo = "L" Then
                     Me.sDesLinha = Me.LinhaComboBox.Text
                     Me.sCodLinha = CStr(ProPublicas.GetCodTab(Me.sDesLinha, "LINHA", "", Nothing))
                     ' The form closes only when the description resolves to a code.
                     If Me.sDesLinha <> String.Empty AndAlso Me.sCodLinha <> String.Empty Then
-                        Me.Close()
+                        Me.DialogResult = Windows.Forms.DialogResult.Cancel
                     End If
                 ElseIf Me.sTipo = "F" OrElse Me.sTipo = "O" Then
                     Me.sDesLinha = Me.LinhaComboBox.Text
                     Me.sCodLinha = CStr(ProPublicas.GetCodTab(Me.sDesLinha, "TIPO_FABRICANTE", "", Nothing))
                     If Me.sDesLinha <> String.Empty AndAlso Me.sCodLinha <> String.Empty Then
-                        Me.Close()
+                        Me.DialogResult = Windows.Forms.DialogResult.Cancel
                     End If
                 End If
                 Me.F12Button.Enabled = True

@@ -266,6 +266,37 @@ Namespace P045
                   Sub(p) Assert.Equal(0, p.Executar("SELECT COD_CAMPO FROM TB_ARQUIVO_LAYOUT").Rows.Count))
         End Sub
 
+        ''' <summary>
+        ''' The suppliers' list (FormImprime, Enter on its row) asks the type in FormLinha: a click on its F12 button through
+        ''' the display and a click on Yes for all types close it, and the list of every supplier is written.
+        ''' </summary>
+        <Fact>
+        Public Sub ListaDeFornecedoresPeloCliqueNoF12DoTipo()
+            Dim sRelatorio As String = Nothing
+            Using oPrograma As New Programa(oBanco, "1")
+                oPrograma.Executar("DELETE FROM TB_FABRICANTE INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, DSC_ESPECIALISTA, COD_TIPO_FABRICANTE, STATUS_FABRICANTE) " &
+                                   "VALUES ('7', 'ACHE', 'ACHE LTDA', '', 'A', 'A')")
+                P043.Passos.Executar(Sub() Call New FormImprime().ShowDialog(),
+                                     P043.Passos.Em(Of FormImprime)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "Return")))),
+                                     P043.Passos.Em(Of Almevik.FormLinha)(Sub(f)
+                                                                               Dim oBotao As Button = P043.Passos.Controle(Of Button)(f, "F12Button")
+                                                                               f.BeginInvoke(New Action(Sub() Teclado.Clica(oBotao, oBotao.ClientRectangle)))
+                                                                           End Sub),
+                                     Function(oTopo) P043.Passos.Mensagem(oTopo) = "Confirma Seleção de Todos os Fornecedores ?" AndAlso
+                                                     P043.Passos.Em(Of Form)(Sub(f)
+                                                                                 Dim oSim As Button = f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes")
+                                                                                 f.BeginInvoke(New Action(Sub() Teclado.Clica(oSim, oSim.ClientRectangle)))
+                                                                             End Sub)(oTopo),
+                                     Function(oTopo) oTopo.Name = "FormRelatorio" AndAlso P043.Passos.Em(Of Form)(Sub(f)
+                                                                                                                   sRelatorio = P043.Passos.Controle(Of TextBox)(f, "RelatorioTextBox").Text
+                                                                                                                   Dim oSair As Button = f.Controls.OfType(Of Button).First(Function(b) b.Text = "F9 - Sair")
+                                                                                                                   f.BeginInvoke(New Action(Sub() Teclado.Clica(oSair, oSair.ClientRectangle)))
+                                                                                                               End Sub)(oTopo),
+                                     P043.Passos.Em(Of FormImprime)(Sub(f) f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))))
+            End Using
+            Assert.Contains("A 7       ACHE", sRelatorio)
+        End Sub
+
     End Class
 
 End Namespace
