@@ -38,7 +38,7 @@ namespace Tests.P066
             var oInfo = new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TelriLin.exe") + "\" " + sArgumentos)
             { WorkingDirectory = oPasta.Caminho, UseShellExecute = false, RedirectStandardError = true };
             oInfo.EnvironmentVariables["MONO_IOMAP"] = "all";
-            oInfo.EnvironmentVariables["LANG"] = "pt_BR.UTF-8";
+            oInfo.EnvironmentVariables["LANG"] = "pt_BR.ISO-8859-1";
             using (var oProcesso = Process.Start(oInfo))
             {
                 string sErro = oProcesso.StandardError.ReadToEnd();

@@ -47,7 +47,7 @@ Namespace P032
             ' The program is run where it was built, beside the parts it loads.
             Dim oInicio As New ProcessStartInfo("mono", """" & New Uri(GetType(ExGerarPrecoTC.FormGerarPreco).Assembly.CodeBase).LocalPath & """ S") With {
                 .WorkingDirectory = oLoja.Pasta, .UseShellExecute = False}
-            oInicio.EnvironmentVariables("LANG") = "pt_BR.UTF-8"
+            oInicio.EnvironmentVariables("LANG") = "pt_BR.ISO-8859-1"
             Using oPrograma As Process = Process.Start(oInicio)
                 If Not oPrograma.WaitForExit(60000) Then
                     oPrograma.Kill()

@@ -134,7 +134,7 @@ Namespace P041
                          "2" & "7891000000011" & "0002" & vbCrLf &
                          "2" & "7891000000028" & "0003" & vbCrLf &
                          "9" & "02" & "0005" & "000033",
-                         File.ReadAllText(Path.Combine(sSaida, "PEDIDO.TXT"), Text.Encoding.Default))
+                         Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(sSaida, "PEDIDO.TXT"))))
         End Sub
 
         <Fact>

@@ -28,7 +28,7 @@ Namespace P060
 
         Protected Sub New(ByVal oFixture As P021Banco.StandIn, ByVal bConfigurado As Boolean, Optional ByVal bVazio As Boolean = False)
             oBanco = oFixture
-            ' The program runs with Brazilian number formats (README: LANG=pt_BR.UTF-8).
+            ' The program runs with Brazilian number formats (README: LANG=pt_BR.ISO-8859-1).
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
             drEmpresa = Nothing
             ProPublicas.sCodLoja = String.Empty
