@@ -58,7 +58,7 @@ Partial Public Class FormPre001
                     File.Delete(sPathXml)
                 End If
                 'Cria XML
-                sw = New StreamWriter(New FileStream(sPathXml, FileMode.Create), Encoding.Default)
+                sw = New StreamWriter(New FileStream(sPathXml, FileMode.Create), Encoding.UTF8)
                 sw.WriteLine(sData)
                 sw.Close()
                 'Carrega XML
