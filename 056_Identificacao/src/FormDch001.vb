@@ -398,7 +398,7 @@ Public Class FormDch001
             Dim fonte As New Font("Courier New", 10)
             ' The reader is kept across PrintPage calls, so each page continues from the line
             ' where the previous page stopped.
-            If srImpressao Is Nothing Then srImpressao = New System.IO.StreamReader(sPath)
+            If srImpressao Is Nothing Then srImpressao = New System.IO.StreamReader(sPath, System.Text.Encoding.Default)
             Dim s As System.IO.StreamReader = srImpressao
 
             Dim iMax As Integer
