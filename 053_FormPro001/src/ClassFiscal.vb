@@ -286,7 +286,7 @@ Public Class ClassFiscal
             If File.Exists(sArqRetorno) Then
                 File.Delete(sArqRetorno)
             End If
-            oFsWrite = New StreamWriter(New FileStream(sArqRetorno, FileMode.OpenOrCreate), Encoding.Default)
+            oFsWrite = New StreamWriter(New FileStream(sArqRetorno, FileMode.OpenOrCreate), Encoding.UTF8)
             oFsWrite.WriteLine(sXmlRet)
             oFsWrite.Close()
             oFsWrite.Dispose()
@@ -296,7 +296,7 @@ Public Class ClassFiscal
                 oDsXml.ReadXml(sArqRetorno)
             Catch ex As XmlException
                 ' The reader can reject a declared encoding that does not match the file, which is
-                ' written with Encoding.Default. Removing the declaration leaves "<?xml
+                ' written in UTF-8. Removing the declaration leaves "<?xml
                 ' version=...?>" and the file is read again. Without a utf-8 or utf-16 declaration
                 ' the XmlException is swallowed, the DataSet stays empty and the function returns
                 ' True having registered nothing.
@@ -306,7 +306,7 @@ Public Class ClassFiscal
                     If File.Exists(sArqRetorno) Then
                         File.Delete(sArqRetorno)
                     End If
-                    oFsWrite = New StreamWriter(New FileStream(sArqRetorno, FileMode.OpenOrCreate), Encoding.Default)
+                    oFsWrite = New StreamWriter(New FileStream(sArqRetorno, FileMode.OpenOrCreate), Encoding.UTF8)
                     oFsWrite.WriteLine(sXmlRet)
                     oFsWrite.Close()
                     oFsWrite.Dispose()

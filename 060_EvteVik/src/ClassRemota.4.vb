@@ -54,7 +54,7 @@ Partial Public Class ClassRemota
             mMsgAux &= "Gravando xml retorno" & vbCrLf
             ' OpenOrCreate does not truncate, so the delete above keeps a longer earlier file from
             ' leaving old bytes after the new XML.
-            Arquivo = New System.IO.StreamWriter(New System.IO.FileStream(sArquivo, FileMode.OpenOrCreate), System.Text.Encoding.Default)
+            Arquivo = New System.IO.StreamWriter(New System.IO.FileStream(sArquivo, FileMode.OpenOrCreate), System.Text.Encoding.UTF8)
             Arquivo.WriteLine(sXmlRet)
             Arquivo.Close()
             Arquivo.Dispose()
@@ -66,7 +66,7 @@ Partial Public Class ClassRemota
                 TabProList.ReadXmlSchema(sArquivo)
                 TabProList.ReadXml(sArquivo)
             Catch ex As XmlException
-                ' The file is written with Encoding.Default, so a utf-16 declaration makes the
+                ' The file is written in UTF-8, so a utf-16 declaration makes the
                 ' reader fail. Removing the attribute leaves "<?xml version=... ?>" and the file
                 ' is read again. Without that declaration the exception is swallowed and the
                 ' method carries on with whatever tables were read.
@@ -75,7 +75,7 @@ Partial Public Class ClassRemota
                     If File.Exists(sArquivo) Then
                         File.Delete(sArquivo)
                     End If
-                    Arquivo = New System.IO.StreamWriter(New System.IO.FileStream(sArquivo, FileMode.OpenOrCreate), System.Text.Encoding.Default)
+                    Arquivo = New System.IO.StreamWriter(New System.IO.FileStream(sArquivo, FileMode.OpenOrCreate), System.Text.Encoding.UTF8)
                     Arquivo.WriteLine(sXmlRet)
                     Arquivo.Close()
                     Arquivo.Dispose()
