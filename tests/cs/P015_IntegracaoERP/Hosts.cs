@@ -70,7 +70,7 @@ namespace Tests.P015
                 bRoot = geteuid() == 0;
                 if (bRoot) Assert.Equal(0, Executar("chown", "postgres \"" + sPasta + "\"", false));
                 PortaPg = PortaLivre();
-                Assert.Equal(0, Executar(sPgBin + "initdb", "-D \"" + sPgDados + "\" -A trust -U postgres -E UTF8 --no-sync", bRoot));
+                Assert.Equal(0, Executar(sPgBin + "initdb", "-D \"" + sPgDados + "\" -A trust -U postgres -E UTF8 --locale=C.UTF-8 --no-sync", bRoot));
                 Assert.Equal(0, Executar(sPgBin + "pg_ctl", "-D \"" + sPgDados + "\" -w -l \"" + sPgDados + ".log\" -o \"-p " + PortaPg
                     + " -k " + sPasta + " -c listen_addresses=127.0.0.1 -c fsync=off\" start", bRoot));
                 Pg("create database erp_loja", "postgres");
