@@ -442,7 +442,7 @@ Partial Public Class FormAtendimento
         Dim oForm As New FormDadosVda
 
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 ' _bAlt is set by Alt and cleared by every other key except Esc and M.
                 Case 18 'Alt
                     _bAlt = True

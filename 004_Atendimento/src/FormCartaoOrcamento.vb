@@ -481,7 +481,7 @@ Public Class FormCartaoOrcamento
     End Sub
     Private Sub FormCartaoOrcamento_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 ' KeyPreview routes these keys here even while the combo box has focus.
                 Case Keys.Escape, Keys.F9
                     F9Button_Click(sender, New System.EventArgs)

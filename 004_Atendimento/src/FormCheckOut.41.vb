@@ -129,7 +129,7 @@ Partial Public Class FormCheckOut
             ' so Alt+F10 shows this message and then also reaches the F10 case.
             If e.Modifiers = Keys.Alt Then
 
-                Select Case e.KeyValue
+                Select Case e.KeyCode
 
                     Case Keys.F10
 
@@ -200,7 +200,7 @@ Partial Public Class FormCheckOut
             End If
 
 
-            Select Case e.KeyValue
+            Select Case e.KeyCode
 
                 ' The modifier is read live from Control.ModifierKeys here, not from e.Modifiers.
                 Case Keys.E

@@ -245,7 +245,7 @@ Partial Public Class FormPosicao
     ''' </summary>
     Private Sub FormPosicao_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case Keys.Menu
                     _bAlt = True
                 Case Keys.A

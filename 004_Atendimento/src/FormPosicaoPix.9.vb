@@ -200,7 +200,7 @@ Partial Public Class FormPosicaoPix
     Private Sub FormPosicao_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Dim ex As System.Windows.Forms.LinkLabelLinkClickedEventArgs = Nothing
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case 18 'alt
                     ' The Alt flag is used up by the next key listed below, whatever that key is.
                     ' Keys not listed leave it set.

@@ -336,7 +336,7 @@ Partial Public Class FormNAProdutos
                         Call ButtonF12_Click(sender, New System.EventArgs())
                 End Select
             ElseIf e.Modifiers = Keys.Control Then
-                Select Case e.KeyValue
+                Select Case e.KeyCode
                     Case Keys.Delete
                         If sender.GetType Is GetType(FormNAProdutos) Then
                             oControl = CType(sender, Form).ActiveControl

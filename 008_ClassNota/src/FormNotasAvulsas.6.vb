@@ -144,7 +144,7 @@ Partial Public Class FormNotasAvulsas
                         ButtonF12_Click(sender, New EventArgs)
                 End Select
             ElseIf e.Modifiers = Keys.Control Then
-                Dim _key As Integer = e.KeyValue
+                Dim _key As Integer = e.KeyCode
                 Select Case _key
                     Case Keys.Delete
                         If sender.GetType() Is GetType(FormNotasAvulsas) Then

@@ -429,7 +429,7 @@ Public Class FormLogSql
         Try
             If Control.ModifierKeys = System.Windows.Forms.Keys.Alt Then
                 If octl Is UsuarioTextBox Then
-                    If e.KeyValue = Keys.L Then
+                    If e.KeyCode = Keys.L Then
                         e.Handled = True
                         LiberaUser()
                         Exit Sub

@@ -1125,7 +1125,7 @@ Public Class FormCpa010
     Private Sub FormCpa010_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
 
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case Keys.E
                     If Windows.Forms.Control.ModifierKeys = Keys.Alt Then
                         ' Cells 5 and 17 are the status and delivery-due columns.

@@ -278,7 +278,7 @@ Partial Public Class FormCpa011
 
         Try
 
-            Select Case e.KeyValue
+            Select Case e.KeyCode
 
                 Case 116
                     F5Button_Click(sender, New System.EventArgs)

@@ -456,7 +456,7 @@ Partial Public Class FormInv001
         Try
 
             ' F9 and F12 each act on whichever of their two buttons is enabled.
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case Keys.F9
                     If F9Button.Enabled Then
                         F9Button_Click(sender, New EventArgs)

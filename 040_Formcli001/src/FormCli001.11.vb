@@ -157,7 +157,7 @@ Partial Public Class FormCli001
         Dim oDevVen As New System.EventArgs
         Dim oFornecedor As New FormFornecedor
 
-        Select Case e.KeyValue
+        Select Case e.KeyCode
 
             ' Only Alt+F with no other modifier matches, since ModifierKeys must equal Alt
             ' exactly. The vendor form opens only while F4Button is enabled.

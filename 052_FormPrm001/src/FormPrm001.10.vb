@@ -547,7 +547,7 @@ Partial Public Class FormPrm001
                 End If
 
             Else
-                Select Case e.KeyValue
+                Select Case e.KeyCode
                     Case Keys.G
 
                         ' Ctrl+G needs more than one row. It validates every row by making its

@@ -16,7 +16,7 @@ Partial Public Class FormPro001
         Dim fDs As New FormLogSql
 
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 ' Keys.Menu is the Alt key. It only arms the sequence and exits before the reset.
                 Case Keys.Menu
                     _bAlt = True

@@ -167,7 +167,7 @@ Partial Public Class FormFiscal001
         Try
             ' KeyValue holds Keys codes: 68 = D, 82 = R, 115 = F4, 117 = F6, 120 = F9 and 123 =
             ' F12.
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case 68 'D   - Deletar Operação no Keydown
                     ' Equality with Keys.Control means only Ctrl alone matches; Ctrl+Shift+D does
                     ' nothing. Deleting requires _bAdmin.

@@ -514,7 +514,7 @@ Public Class FormProdutos
 #End Region
 #Region " Teclas Especiais "
     Private Sub FormProdutos_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
-        Select Case e.KeyValue
+        Select Case e.KeyCode
             Case Keys.F12
                 F12Button_Click(sender, New EventArgs())
             Case Keys.F9

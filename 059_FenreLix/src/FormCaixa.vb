@@ -1113,7 +1113,7 @@ Public Class FormCaixa
             ' Alt+F opens the fiscal menu advertised in the title set by FormCaixa_Shown.
             If e.Modifiers = Keys.Alt Then
 
-                Select Case e.KeyValue
+                Select Case e.KeyCode
                     Case 70 'letra F
                         If _bPaf Then
                             GeraPaf.ClassFuncoes.Executar(Me, "REQUISITOVII| ; ")
@@ -1126,7 +1126,7 @@ Public Class FormCaixa
             ' the first letter. Only the final V must be pressed with Alt. "DSV" opens FormDsv and
             ' "MRV" starts a manual checkout, both for master users only. A V that completes
             ' neither sequence clears the buffer. S with an empty buffer closes the menu.
-            Select Case e.KeyValue
+            Select Case e.KeyCode
 
                 Case 68 'D
                     _sDsv &= "D"

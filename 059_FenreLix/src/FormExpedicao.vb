@@ -1251,7 +1251,7 @@ Public Class FormExpedicao
     ''' </summary>
     Private Sub FormExpedicao_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case Windows.Forms.Keys.C
                     ' Alt+C is only accepted with no quote loaded, so the search mode cannot
                     ' change in the middle of a check.

@@ -388,7 +388,7 @@ Public Class FormLimpeza
     End Function
     Private Sub FormLimpeza_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         Dim iTamanho As Integer
-        Select Case e.KeyValue
+        Select Case e.KeyCode
             Case Keys.F9
                 F9Button_Click(sender, New System.EventArgs)
             Case Keys.F12

@@ -699,7 +699,7 @@ Public Class FormProduto
 
     Private Sub FormProduto_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
 
                 Case System.Windows.Forms.Keys.C
                     If Control.ModifierKeys = Keys.Control Then

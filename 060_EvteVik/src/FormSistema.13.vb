@@ -343,12 +343,12 @@ Partial Public Class FormSistema
         Try
             ' Modifiers must equal Control exactly, so Ctrl+Shift+F does not start the search.
             If (e.Modifiers = Keys.Control) Then
-                Select Case e.KeyValue
+                Select Case e.KeyCode
                     Case Keys.F    'Ctrl+F localizar
                         LocalizarControles()
                 End Select
             Else
-                Select Case (e.KeyValue)
+                Select Case (e.KeyCode)
                     Case Keys.Enter
                         ' Enter is consumed before the control check, so it is also suppressed on
                         ' grids and buttons. Focus simply does not move from them.
@@ -380,7 +380,7 @@ Partial Public Class FormSistema
         Dim DadosIntegracao As New Integracao.ClassYandeh.DadosApi
         Dim sToken As String = New String("")
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case Keys.T
                     ' Alt+T fetches a token only while TokenTextBox, the other token field, is
                     ' empty. Any other key, or a filled TokenTextBox, does nothing.

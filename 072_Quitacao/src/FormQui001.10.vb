@@ -29,7 +29,7 @@ Partial Public Class FormQui001
     ''' </summary>
     Private Sub vendaDataGridView_KeyDown(sender As Object, e As KeyEventArgs) Handles vendaDataGridView.KeyDown
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 ' Comparing ModifierKeys to Keys.Alt with equality means Alt alone; Ctrl+Alt or
                 ' Shift+Alt does nothing.
                 Case Keys.E

@@ -796,7 +796,7 @@ Public Class FormImp001
     Private Sub FormImp001_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
         Dim frmInicial As New FormInicial
         Try
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case Keys.F
                     ' KeyPreview is set, so these shortcuts work from any control on the form.
                     If ModifierKeys = Keys.Alt AndAlso ProPublicas._bPaf Then

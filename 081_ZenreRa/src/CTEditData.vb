@@ -68,7 +68,7 @@ Public Class TEditData
         ' Only Ctrl alone matches. Ctrl+Shift does not, and it falls through to the handling
         ' below.
         If e.Modifiers = Keys.Control Then
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case Keys.A
                     SelectAll()
                     e.SuppressKeyPress = True

@@ -242,7 +242,7 @@ Partial Public Class TEdit
 
 
             If e.Modifiers = Windows.Forms.Keys.Control Then
-                Select Case e.KeyValue
+                Select Case e.KeyCode
                     ' For letter keys, KeyValue equals the uppercase ASCII code. Modifiers must be
                     ' exactly Control, so Ctrl+Shift combinations skip both copy and paste.
                     Case Asc("C")

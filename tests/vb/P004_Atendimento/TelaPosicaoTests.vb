@@ -58,6 +58,27 @@ Namespace P004
             Assert.Equal({"A", "01"}, {drCaixa("STS_CAIXA").ToString, drCaixa("COD_TERMINAL").ToString.Trim})
         End Sub
 
+        ''' <summary>
+        ''' The open checkout of a store of a PAF-ECF state (SP) on its fiscal terminal: Alt+F pressed on the display, as the
+        ''' checkout's title offers it, opens the fiscal menu (068) on the checkout's terminal, its functions listed.
+        ''' </summary>
+        <Fact>
+        Public Sub AltFNoCheckOutAbreOMenuFiscal()
+            oLoja.Executa("UPDATE TB_TERMINAL SET FLG_TIPO_TERMINAL = 'F' WHERE COD_TERMINAL = '01' UPDATE TB_EMPRESAS SET UF = 'SP'")
+            Faturamento(Date.Today)
+            Dim sTitulo As String = Nothing
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Teclado.Envia(f, "alt+f")),
+                 New Passo With {.Quando = Function(f) TypeOf f Is PAF.FormMenuFiscal AndAlso Controle(Of ListBox)(f, "MenuListBox").Items.Count > 0,
+                                 .Faz = Sub(f)
+                                            sTitulo = f.Text
+                                            Teclado.Envia(f, "F9")
+                                        End Sub},
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Assert.EndsWith(" 01 (CAIXA 1)", sTitulo)
+        End Sub
+
     End Class
 
 End Namespace

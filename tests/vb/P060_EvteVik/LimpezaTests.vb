@@ -51,6 +51,21 @@ Namespace P060
             Assert.Equal({"M1"}, Ler("SELECT NRO_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE FLG_MOVIMENTACAO = 'I'").Rows.Cast(Of DataRow).Select(Function(l) CStr(l(0))))
         End Sub
 
+        ''' <summary>Ctrl+I pressed on the display, with no question, cleans the database, the list showing it from INICIO to FIM.</summary>
+        <Fact>
+        Public Sub CtrlILimpaOBanco()
+            Dim aLista As String() = Nothing
+            Abrir(Liberado(), Botao("ConfiguracaoButton"), Pronta(Of EvteVik.FormManutencao)(Sub(f) Passos.Clica(f, "LimpezaButtonRedim")),
+                  Pronta(Of EvteVik.FormLimpeza)(Sub(oTela) Teclado.Tecla(oTela, "ctrl+i")),
+                  Function(oTopo) TypeOf oTopo Is EvteVik.FormLimpeza AndAlso Passos.Controle(Of RichTextBox)(oTopo, "RichTextBoxList").Text.Contains(" FIM") AndAlso
+                                  Passos.Em(Of EvteVik.FormLimpeza)(Sub(oTela)
+                                                                        aLista = Passos.Controle(Of RichTextBox)(oTela, "RichTextBoxList").Text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                                                                        Passos.Clica(oTela, "F9Button")
+                                                                    End Sub)(oTopo),
+                  Fecha(Of EvteVik.FormManutencao)(), Sair())
+            Assert.Equal({" FIM", " Limpando Banco", " INICIO"}, aLista.Select(Function(l) l.Substring(19)))
+        End Sub
+
     End Class
 
 End Namespace

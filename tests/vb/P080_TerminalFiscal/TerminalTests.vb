@@ -127,6 +127,31 @@ Namespace P080
                   Sub(oLoja) Assert.Equal({"01"}, oLoja.Ler("SELECT COD_TERMINAL FROM TB_TERMINAL WHERE COD_LOJA = '0001'").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("COD_TERMINAL"))).ToArray))
         End Sub
 
+        ''' <summary>
+        ''' A store of a PAF-ECF state (SP): Alt+F pressed on the display opens the fiscal menu (068) on the terminal of
+        ''' online.ini [MENU FISCAL], its functions listed.
+        ''' </summary>
+        <Fact>
+        Public Sub AltFAbreOMenuFiscal()
+            Try
+                Abrir(Sub(oLoja)
+                          oLoja.Executa("UPDATE TB_EMPRESAS SET UF = 'SP' WHERE COD_LOJA = '0001' " &
+                                        "INSERT INTO TB_TERMINAL (COD_TERMINAL, COD_LOJA, DSC_TERMINAL, FLG_IDENTIFICACAO, COD_IMPRESSORA_FISCAL, FLG_TIPO_TERMINAL) VALUES ('01', '0001', 'CAIXA 1', 'N', 'N', 'F')")
+                          Assert.True(Almevik.ProPublicas.VerDadosInicial(Nothing, New Conexao.Util.Server, Conexao.GenericCommand.GenericConnection, False, False, Almevik.ProPublicas.sCodLoja, True))
+                          Auxiliares.Publicas.objINI.VarIni("MENU FISCAL", "Terminal", "01", Path.Combine(oLoja.Pasta, "online.ini"), "W")
+                      End Sub,
+                      {New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormImp001 AndAlso Texto(f, "DescricaoTextBox").Text = "CAIXA 1",
+                                               .Faz = Sub(f) Teclado.Envia(f, "alt+f")},
+                       New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is PAF.FormMenuFiscal AndAlso Roteiro.Controle(Of ListBox)(f, "MenuListBox").Items.Count > 0,
+                                               .Faz = Sub(f) Teclado.Envia(f, "F9")},
+                       Roteiro.Na(Of FormImp001)(Sub(f) Roteiro.Tecla(f, Keys.F9))},
+                      Sub(oLoja)
+                      End Sub)
+            Finally
+                Almevik.ProPublicas._bPaf = False
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
