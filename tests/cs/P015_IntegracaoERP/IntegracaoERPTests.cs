@@ -294,7 +294,7 @@ namespace Tests.P015
 
             var d = Pedido("000123202403101020300");
             Assert.Equal(dVenda, d["_inclusao"]);
-            Assert.Equal("FATURADO|2024-03-10 10:20:30|25.5", string.Join("|", d["status"], d["data_pedido"], d["total_pedido"]));
+            Assert.Equal("FATURADO|2024-03-10 10:20:30|25.5", string.Join("|", d["status"], d["data_pedido"], Convert.ToString(d["total_pedido"], System.Globalization.CultureInfo.InvariantCulture)));
             var p = (Dictionary<string, object>)((System.Collections.ArrayList)d["produtos"]).Cast<object>().Single();
             Assert.Equal("1|7891000000017|DIPIRONA 500MG|2|0.5|12.75|25.5", string.Join("|", p["sequencia"], p["sku"], p["descricao"], p["qtde"],
                 Convert.ToDecimal(p["desconto"]), Convert.ToDecimal(p["valor_unitario"]), Convert.ToDecimal(p["valor_total"])).Replace(",", "."));
