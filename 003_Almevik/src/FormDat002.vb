@@ -322,7 +322,7 @@ Public Class FormDat002
                                 MessageBoxIcon.Information,
                                 MessageBoxDefaultButton.Button1)
                 FinalMaskedTextBox.Text = _oData.DToC(Auxiliares.Publicas.drEmpresa("DTA_FATURAMENTO"))
-                FinalMaskedTextBox.Focus()
+                BeginInvoke(New MethodInvoker(AddressOf FinalMaskedTextBox.Select))
                 FinalMaskedTextBox.SelectionStart = 10
 
             End If
@@ -345,7 +345,7 @@ Public Class FormDat002
                                 MessageBoxIcon.Information,
                                 MessageBoxDefaultButton.Button1)
                 InicioMaskedTextBox.Text = _oData.DToC(Auxiliares.Publicas.drEmpresa("DTA_FATURAMENTO"))
-                InicioMaskedTextBox.Focus()
+                BeginInvoke(New MethodInvoker(AddressOf InicioMaskedTextBox.Select))
                 InicioMaskedTextBox.SelectionStart = 10
 
             End If

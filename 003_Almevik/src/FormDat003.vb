@@ -128,7 +128,7 @@ Public Class FormDat003
                 ' An empty field is refilled from the company's DTA_FATURAMENTO month, not today's
                 ' date.
                 DataMaskedTextBox.Text = _oData.DToC(CDate(Publicas.drEmpresa.Item("DTA_FATURAMENTO"))).Substring(3, 7)
-                DataMaskedTextBox.Focus()
+                BeginInvoke(New MethodInvoker(AddressOf DataMaskedTextBox.Select))
                 DataMaskedTextBox.SelectionStart = 10
 
             End If

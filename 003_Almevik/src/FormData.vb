@@ -111,7 +111,7 @@ Public Class FormData
                 ' An emptied field is refilled with the company billing date rather than left
                 ' blank.
                 DataMaskedTextBox.Text = _oData.DToC(CDate(drEmpresa("DTA_FATURAMENTO")))
-                DataMaskedTextBox.Focus()
+                BeginInvoke(New MethodInvoker(AddressOf DataMaskedTextBox.Select))
                 ' The mask "00/00/0000" is 10 characters long, so this puts the caret after the
                 ' last digit.
                 DataMaskedTextBox.SelectionStart = 10

@@ -920,7 +920,7 @@ Public Class FormPrVcto
                 If Not objAUX.TestData(sender.text) Then
                     If sender.text.replace("/", "").trim <> String.Empty Then
                         MessageBox.Show("Data Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        sender.Select()
+                        BeginInvoke(New MethodInvoker(AddressOf sender.Select))
                     End If
                 Else
                     ' The first letter of the name tells expiry ("V") from manufacture ("F")
@@ -928,7 +928,7 @@ Public Class FormPrVcto
                     ' but is allowed.
                     If sCampo.Substring(0, 1) = "V" AndAlso CType(oData.CToD(sender.text), Date) < Auxiliares.Publicas.drEmpresa.Item("DTA_FATURAMENTO") Then
                         If MessageBox.Show("Data Inferior a Data Atual, Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.No Then
-                            sender.Select()
+                            BeginInvoke(New MethodInvoker(AddressOf sender.Select))
                             Exit Sub
                         End If
                     End If
@@ -939,7 +939,7 @@ Public Class FormPrVcto
                         iContador = CInt(sCampo.Substring(3, sCampo.IndexOf("MaskedTextBox") - 3))
                         If Not VerificaFab(iContador) Then
                             MessageBox.Show(Me, "Data de Fabricação Maior ou Igual a Data de Vencimento.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                            sender.Select()
+                            BeginInvoke(New MethodInvoker(AddressOf sender.Select))
                         End If
                     End If
                 End If

@@ -930,14 +930,14 @@ Public Class FormPrVcto2
                 If Not objAUX.TestData(sender.text) Then
                     If sender.text.replace("/", "").trim <> String.Empty Then
                         MessageBox.Show("Data Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
-                        sender.Select()
+                        BeginInvoke(New MethodInvoker(AddressOf sender.Select))
                     End If
                 ElseIf _sCampo.Substring(0, 1) = "V" Then
                     ' Compared with the billing date in drEmpresa, not the clock. Answering Yes
                     ' keeps the date.
                     If oData.CToD(sender.text) < drEmpresa("DTA_FATURAMENTO") Then
                         If MessageBox.Show("Data Inferior a Data Atual, Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then
-                            sender.select()
+                            BeginInvoke(New MethodInvoker(AddressOf sender.Select))
                             Exit Sub
                         End If
                     End If
@@ -946,7 +946,7 @@ Public Class FormPrVcto2
                     _iPosi = CInt(_sCampo.Substring(3, _sCampo.IndexOf("MaskedTextBox") - 3))
                     If Not VerificaFab(_iPosi) Then
                         MessageBox.Show(Me, "Data de Fabricação Maior ou Igual a Data de Vencimento.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
-                        sender.select()
+                        BeginInvoke(New MethodInvoker(AddressOf sender.Select))
                     End If
                 End If
 

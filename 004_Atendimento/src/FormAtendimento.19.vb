@@ -284,11 +284,11 @@ Partial Public Class FormAtendimento
                         ' formatted.
                         If Not IsNumeric(QtdTextBox.Text) OrElse Convert.ToDecimal(QtdTextBox.Text) <= 0 Then
                             QtdTextBox.Text = objAUX.FormatDec(1, Almevik.ProPublicas.iCasasQtd, True)
-                            QtdTextBox.Select()
+                            BeginInvoke(New MethodInvoker(AddressOf QtdTextBox.Select))
                             Exit Select
                         ElseIf Convert.ToDecimal(QtdTextBox.Text) > _dQtdConfig Then
                             QtdTextBox.Text = objAUX.FormatDec(_dQtdConfig, Almevik.ProPublicas.iCasasQtd, True)
-                            QtdTextBox.Focus()
+                            BeginInvoke(New MethodInvoker(AddressOf QtdTextBox.Select))
                             QtdTextBox.SelectAll()
                         End If
                         ' Rounds to the configured number of quantity decimals.
@@ -302,7 +302,7 @@ Partial Public Class FormAtendimento
                         Exit Sub
                     End If
                     PerDescTextBox.Text = objAUX.FormatDec(0, 2, True)
-                    PerDescTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf PerDescTextBox.Select))
                 Case "PERDESCTOTTEXTBOX"
                     If PerDescTotTextBox.Enabled = False Then
                         Exit Sub

@@ -267,7 +267,7 @@ Public Class FormCartao2
         Try
             If Not objAUX.TestData(DataMaskedTextBox.Text.Trim) Then
                 MessageBox.Show(Me, "Informe uma Data Válida .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                DataMaskedTextBox.Select()
+                BeginInvoke(New MethodInvoker(AddressOf DataMaskedTextBox.Select))
                 DataMaskedTextBox.SelectAll()
             End If
         Catch ex As Exception

@@ -554,7 +554,7 @@ Partial Public Class FormCheckOut
 
                     If Not bRet Then
 
-                        VendedorTextBox.Select()
+                        BeginInvoke(New MethodInvoker(AddressOf VendedorTextBox.Select))
                         VendedorTextBox.SelectAll()
                         MessageBox.Show(Me, "Acesso Não Permitido.", "Atenção",
                                                          MessageBoxButtons.OK, MessageBoxIcon.Information)

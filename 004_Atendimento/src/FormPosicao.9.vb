@@ -402,7 +402,7 @@ Partial Public Class FormPosicao
                         End If
 
                         If bSelect Then
-                            TerminalTextBox.Select()
+                            BeginInvoke(New MethodInvoker(AddressOf TerminalTextBox.Select))
                             TerminalTextBox.SelectAll()
                         End If
 

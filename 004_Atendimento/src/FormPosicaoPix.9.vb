@@ -351,7 +351,7 @@ Partial Public Class FormPosicaoPix
                             bFoco = True
                         End If
                         If bFoco Then
-                            TerminalTextBox.Select()
+                            BeginInvoke(New MethodInvoker(AddressOf TerminalTextBox.Select))
                             TerminalTextBox.SelectAll()
                         End If
                     End If

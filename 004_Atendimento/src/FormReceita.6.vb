@@ -223,7 +223,7 @@ Partial Public Class FormReceita
                             If iRet = Windows.Forms.DialogResult.Yes Then
                                 LimpaMedico(False)
                             Else
-                                CRTextBox.Select()
+                                BeginInvoke(New MethodInvoker(AddressOf CRTextBox.Select))
                                 CRTextBox.SelectAll()
                             End If
                         Else
@@ -268,13 +268,13 @@ Partial Public Class FormReceita
 
                 If Auxiliares.Publicas.objAUX.TestData(PrescricaoMaskedTextBox.Text) = False Then
                     MessageBox.Show(Me, "Informe uma Data Válida .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    PrescricaoMaskedTextBox.Focus()
+                    BeginInvoke(New MethodInvoker(AddressOf PrescricaoMaskedTextBox.Select))
                 Else
                     ' A prescription dated after the company's billing date is allowed only after
                     ' confirmation; answering No returns focus to the date but does not cancel
                     ' validation.
                     If _oData.CToDT(PrescricaoMaskedTextBox.Text) > Auxiliares.Publicas.drEmpresa("DTA_FATURAMENTO") Then
-                        If MessageBox.Show(Me, "Data da Prescrição Maior que Data do Faturamento ." & vbCrLf & "Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then PrescricaoMaskedTextBox.Focus()
+                        If MessageBox.Show(Me, "Data da Prescrição Maior que Data do Faturamento ." & vbCrLf & "Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then BeginInvoke(New MethodInvoker(AddressOf PrescricaoMaskedTextBox.Select))
                     End If
                 End If
 

@@ -495,7 +495,7 @@ Public Class FormSangria
         Try
             If Not VerificaEspecie() Then
                 MessageBox.Show(Me, "Este Caixa Não Utiliza Esta Espécie de Moeda !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                EspecieComboBox.Select()
+                BeginInvoke(New MethodInvoker(AddressOf EspecieComboBox.Select))
                 Return
             End If
 
@@ -534,7 +534,7 @@ Public Class FormSangria
 
                                 ValorTextBox.Text = Publicas.objAUX.FormatDec(f._dValor, Almevik.ProPublicas.iCasasVlr, True)
                             Else
-                                EspecieComboBox.Select()
+                                BeginInvoke(New MethodInvoker(AddressOf EspecieComboBox.Select))
                                 Return
                             End If
                         Else
@@ -567,18 +567,18 @@ Public Class FormSangria
             ' throw, which is caught below.
             If ValorTextBox.Text = String.Empty OrElse Convert.ToDecimal(ValorTextBox.Text) < 0 Then
                 ValorTextBox.Text = Publicas.objAUX.FormatDec(0, Almevik.ProPublicas.iCasasVlr, True)
-                ValorTextBox.Select()
+                BeginInvoke(New MethodInvoker(AddressOf ValorTextBox.Select))
             Else
                 ValorTextBox.Text = Publicas.objAUX.FormatDec(ValorTextBox.Text.Trim, Almevik.ProPublicas.iCasasVlr, True)
 
                 If rbSaida.Checked AndAlso VerificaValor(Convert.ToDecimal(ValorTextBox.Text)) = False Then
                     MessageBox.Show(Me, "Valor de Retirada Inválido, Saldo Insuficiente !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     ValorTextBox.Text = Publicas.objAUX.FormatDec(0, Almevik.ProPublicas.iCasasVlr, True)
-                    ValorTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf ValorTextBox.Select))
                 ElseIf _drCaixa("VLR_LIMITE_SANGRIA") > 0 AndAlso _drCaixa("VLR_LIMITE_SANGRIA") < Convert.ToDecimal(ValorTextBox.Text) Then
                     MessageBox.Show(Me, "Valor Informado Supera o Limite !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     ValorTextBox.Text = Publicas.objAUX.FormatDec(0, Almevik.ProPublicas.iCasasVlr, True)
-                    ValorTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf ValorTextBox.Select))
                 End If
             End If
         Catch ex As Exception

@@ -680,7 +680,7 @@ PlanoContaComboBox.KeyDown, rbEntrada.KeyDown, EspecieComboBox.KeyDown
             ' The register must accept this species before anything else is done.
             If Not VerificaEspecie() Then
                 MessageBox.Show(Me, "Este Caixa Não Utiliza Esta Espécie de Moeda !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                EspecieComboBox.Select()
+                BeginInvoke(New MethodInvoker(AddressOf EspecieComboBox.Select))
             Else
                 ' Skipped while leaving through F9, so closing does not open dialogs.
                 If F9Button.Focused Then Exit Sub
@@ -722,7 +722,7 @@ PlanoContaComboBox.KeyDown, rbEntrada.KeyDown, EspecieComboBox.KeyDown
                                     ValorTextBox.Text = Publicas.objAUX.FormatDec(Cartao._dValor, ProPublicas.iCasasVlr, True)
 
                                 Else
-                                    EspecieComboBox.Select()
+                                    BeginInvoke(New MethodInvoker(AddressOf EspecieComboBox.Select))
                                     Return
                                 End If
                             Else
@@ -756,18 +756,18 @@ PlanoContaComboBox.KeyDown, rbEntrada.KeyDown, EspecieComboBox.KeyDown
             ' An empty or negative value is reset to zero, and the focus is kept on the box.
             If ValorTextBox.Text = String.Empty OrElse Convert.ToDecimal(ValorTextBox.Text) < 0 Then
                 ValorTextBox.Text = Publicas.objAUX.FormatDec(0, ProPublicas.iCasasVlr, True)
-                ValorTextBox.Select()
+                BeginInvoke(New MethodInvoker(AddressOf ValorTextBox.Select))
             Else
                 ValorTextBox.Text = Publicas.objAUX.FormatDec(ValorTextBox.Text.Trim, ProPublicas.iCasasVlr, True)
                 If rbSaida.Checked = True AndAlso VerificaValor(Convert.ToDecimal(ValorTextBox.Text)) = False Then
                     MessageBox.Show(Me, "Valor de Retirada Inválido, Saldo Insuficiente !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     ValorTextBox.Text = Publicas.objAUX.FormatDec(0, ProPublicas.iCasasVlr, True)
 
-                    ValorTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf ValorTextBox.Select))
                 ElseIf _drCaixa("VLR_LIMITE_SANGRIA") > 0 AndAlso _drCaixa("VLR_LIMITE_SANGRIA") < Convert.ToDecimal(ValorTextBox.Text) Then
                     MessageBox.Show(Me, "Valor Informado Supera o Limite !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     ValorTextBox.Text = Publicas.objAUX.FormatDec(0, ProPublicas.iCasasVlr, True)
-                    ValorTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf ValorTextBox.Select))
                 End If
             End If
         Catch ex As Exception

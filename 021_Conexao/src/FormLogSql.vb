@@ -526,7 +526,7 @@ Public Class FormLogSql
                         Else
                             MessageBox.Show(Me, "Usuário Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             UsuarioTextBox.Text = String.Empty
-                            UsuarioTextBox.Select()
+                            BeginInvoke(New MethodInvoker(AddressOf UsuarioTextBox.Select))
                         End If
                     Case "SenhaTextBox"
                         If Senha() Then

@@ -126,7 +126,7 @@ Partial Public Class FormRecPen
         If oCampo.Text.Replace("/", "").Trim <> String.Empty AndAlso _oData.CToD(oCampo.Text) = Date.MinValue Then
             MessageBox.Show(Me, "Data Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
             oCampo.Clear()
-            oCampo.Select()
+            BeginInvoke(New MethodInvoker(AddressOf oCampo.Select))
         End If
     End Sub
 

@@ -30,7 +30,7 @@ Public Class FormMes
             If MesTextBox.Text <= 0 OrElse MesTextBox.Text >= 13 Then
                 MessageBox.Show(Me, "Mês Informado Não é Válido", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 MesTextBox.Text = _sMes
-                MesTextBox.Select()
+                BeginInvoke(New MethodInvoker(AddressOf MesTextBox.Select))
                 MesTextBox.SelectAll()
             End If
 

@@ -142,7 +142,7 @@ Public Class FormTermo
 
                     MessageBox.Show(Me, "CPF\CNPJ Inválido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
 
-                    CpfTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf CpfTextBox.Select))
                     CpfTextBox.SelectAll()
 
                 End If

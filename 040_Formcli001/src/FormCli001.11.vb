@@ -502,7 +502,7 @@ Partial Public Class FormCli001
                             ' before the duplicate lookup, while Yes continues to it with the
                             ' number as typed.
                             If MessageBox.Show("Cnpj/Cpf Inválido,  Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.No Then
-                                Me.CnpjCpfTextBox.Focus()
+                                BeginInvoke(New MethodInvoker(AddressOf Me.CnpjCpfTextBox.Select))
                                 Exit Sub
 
                             End If
@@ -514,7 +514,7 @@ Partial Public Class FormCli001
                         If Me.CnpjCpfTextBox.Text.Length < 11 Then
 
                             If MessageBox.Show("Cnpj/Cpf Inválido, Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.No Then
-                                Me.CnpjCpfTextBox.Focus()
+                                BeginInvoke(New MethodInvoker(AddressOf Me.CnpjCpfTextBox.Select))
                                 Exit Sub
                             End If
 
@@ -612,7 +612,7 @@ Partial Public Class FormCli001
                 If Not objAUX.TestData(Me.DataMaskedTextBox.Text) Then
 
                     MessageBox.Show("Data Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    Me.DataMaskedTextBox.Focus()
+                    BeginInvoke(New MethodInvoker(AddressOf Me.DataMaskedTextBox.Select))
                 End If
             End If
 

@@ -21,7 +21,7 @@ Partial Public Class FormCli001
                 If sValor <> String.Empty AndAlso sValor <> "0,00" Then
                     MessageBox.Show("Cliente Possui Dívida, Não Foi Possível Atualizar o Cadastro !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     FaturaMaskedTextBox.Text = Auxiliares.Publicas.objSTR.PadL(drpesquisar("PERCT_FATURA").ToString, 6, " "c)
-                    FaturaMaskedTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf FaturaMaskedTextBox.Select))
                 Else
                     ' Val("") is 0, so an empty field also lands here. Anything under 1, such as
                     ' "0,50", becomes "100,00".
@@ -127,7 +127,7 @@ Partial Public Class FormCli001
                         ' The Finally closes it again on every path.
                         Auxiliares.Auxiliar.FechaShow(oMsg)
                         MessageBox.Show("Usuário Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        ResponsavelTextBox.Focus() : ResponsavelTextBox.SelectionStart = ResponsavelTextBox.Text.Length
+                        BeginInvoke(New MethodInvoker(AddressOf ResponsavelTextBox.Select)) : ResponsavelTextBox.SelectionStart = ResponsavelTextBox.Text.Length
                     End If
                 End If
             End If
@@ -164,7 +164,7 @@ Partial Public Class FormCli001
                 Else
                     If Auxiliares.Publicas.objAUX.TestData(VencimentoMaskedTextBox.Text) = False Then
                         MessageBox.Show("Data Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                        VencimentoMaskedTextBox.Focus()
+                        BeginInvoke(New MethodInvoker(AddressOf VencimentoMaskedTextBox.Select))
                     End If
                 End If
             ElseIf VencimentoMaskedTextBox.Text <> "  /  /" And bF4 = True Then
@@ -178,11 +178,11 @@ Partial Public Class FormCli001
                         DiasdeCarenciaLabel.Text = "Dias Carência"
                     ElseIf Auxiliares.Publicas.drEmpresa("DTA_FATURAMENTO") > oData.CToD(VencimentoMaskedTextBox.Text) Then
                         MessageBox.Show("Data Digitada  Menor Que  Data Atual !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                        VencimentoMaskedTextBox.Text = String.Empty : VencimentoMaskedTextBox.Focus()
+                        VencimentoMaskedTextBox.Text = String.Empty : BeginInvoke(New MethodInvoker(AddressOf VencimentoMaskedTextBox.Select))
                     End If
                 Else
                     MessageBox.Show("Data Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                    VencimentoMaskedTextBox.Text = String.Empty : VencimentoMaskedTextBox.Focus()
+                    VencimentoMaskedTextBox.Text = String.Empty : BeginInvoke(New MethodInvoker(AddressOf VencimentoMaskedTextBox.Select))
                 End If
             Else
                 DiasdeCarenciaLabel.Text = "Dias a Prazo"

@@ -444,7 +444,7 @@ Partial Public Class FormLay002
             ' that button works with the drive still empty.
             If [DriveTextBox].Text = String.Empty AndAlso [DriveTextBox].Enabled = True AndAlso [F9Button].Focused = False Then
                 MessageBox.Show(Me, "Drive inválido", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                [DriveTextBox].Focus()
+                BeginInvoke(New MethodInvoker(AddressOf [DriveTextBox].Select))
             End If
         End If
     End Sub

@@ -64,7 +64,7 @@ Partial Friend Class FormDep001
                 If Not ValidaData(sender.Text) Then
                     MessageBox.Show("Data Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     sender.Clear()
-                    sender.Focus()
+                    BeginInvoke(New MethodInvoker(AddressOf sender.Select))
                 End If
             End If
         Catch ex As Exception
@@ -217,7 +217,7 @@ Partial Friend Class FormDep001
                             ' Answering Yes keeps a number that fails the check digits. No only
                             ' returns focus and leaves the text as typed.
                             If MessageBox.Show("Cnpj/Cpf Inválido, Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
-                                cpfCnpjTextbox.Focus()
+                                BeginInvoke(New MethodInvoker(AddressOf cpfCnpjTextbox.Select))
                             End If
                         Else
                             oMsg = New FrmShowAlert
@@ -251,7 +251,7 @@ Partial Friend Class FormDep001
                     Else
                         If cpfCnpjTextbox.Text.Length < 11 Then
                             If MessageBox.Show("Cnpj/Cpf Inválido, Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
-                                cpfCnpjTextbox.Focus()
+                                BeginInvoke(New MethodInvoker(AddressOf cpfCnpjTextbox.Select))
                             End If
                             Exit Sub
                         End If
@@ -304,7 +304,7 @@ Partial Friend Class FormDep001
                     MessageBox.Show(Me, "Valor de Limite Maior Que o Permitido!", "Atenção", MessageBoxButtons.OK,
                                             MessageBoxIcon.Asterisk)
                     limiteMaskEdit.Text = "0,00"
-                    limiteMaskEdit.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf limiteMaskEdit.Select))
                 End If
             End If
         Catch ex As Exception

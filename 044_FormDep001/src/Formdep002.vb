@@ -846,7 +846,7 @@ Public Class Formdep002
                 If dVlrLimite < dlimitedep + ValorTDDependente(sCodigoCli, sCodigoCon) Then
                     MessageBox.Show("Valor de Limite Maior Que o Permitido !")
                     limiteMaskEdit.Text = "0,00"
-                    limiteMaskEdit.Focus()
+                    BeginInvoke(New MethodInvoker(AddressOf limiteMaskEdit.Select))
                 End If
             End If
         Catch ex As Exception

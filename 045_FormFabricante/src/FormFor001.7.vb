@@ -160,7 +160,7 @@ Partial Public Class FormFor001
                             ' Answering Yes keeps the duplicate.
                             If MessageBox.Show(Me, "Código Interno Já Utilizado Por Outro Usuário !" & Chr(13) & Chr(10) & dtINt.Rows(0).Item("COD_FABRICANTE").ToString & " - " & dtINt.Rows(0).Item("DSC_FANTASIA").ToString & Chr(13) & Chr(10) & "Permite Inclusão Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then
                                 CInternoTextBox.Text = String.Empty
-                                CInternoTextBox.Select()
+                                BeginInvoke(New MethodInvoker(AddressOf CInternoTextBox.Select))
                             End If
                         End If
                     End If
@@ -193,7 +193,7 @@ Partial Public Class FormFor001
                 If CpfCnpjTextBox.Text <> String.Empty AndAlso Not objAUX.ValidCGCPF(Trim(CpfCnpjTextBox.Text)) Then
                     MessageBox.Show("CPF\CNPJ Inválido", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     CpfCnpjTextBox.SelectionStart = CpfCnpjTextBox.Text.Length
-                    CpfCnpjTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf CpfCnpjTextBox.Select))
                     ' Validated cannot cancel the focus change, so the field is reselected by
                     ' hand. Return also skips the duplicate lookup for an invalid value.
                     Return
@@ -214,7 +214,7 @@ Partial Public Class FormFor001
                             ' A duplicate only warns. The value is kept and the field reselected.
                             MessageBox.Show("CPF\CNPJ Já Utilizado Para " & dtFab.Rows(0).Item("DSC_FANTASIA"), "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                             CpfCnpjTextBox.SelectionStart = CpfCnpjTextBox.Text.Length
-                            CpfCnpjTextBox.Select()
+                            BeginInvoke(New MethodInvoker(AddressOf CpfCnpjTextBox.Select))
                         End If
                     End If
                 End If

@@ -339,7 +339,7 @@ Proximo:
                         If Not Trim(TextBox3.Text) = "P" Then
                             If Not Trim(TextBox3.Text) = "S" Then
                                 MessageBox.Show(Me, "Informação Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                                TextBox3.Select()
+                                BeginInvoke(New MethodInvoker(AddressOf TextBox3.Select))
                             End If
                         End If
                     End If
@@ -382,7 +382,7 @@ Proximo:
                             If Not Trim(TextBox3.Text) = "N" Then
                                 If Not Trim(TextBox3.Text) = String.Empty Then
                                     MessageBox.Show(Me, "Informação Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                                    TextBox5.Select()
+                                    BeginInvoke(New MethodInvoker(AddressOf TextBox5.Select))
                                 End If
                             End If
                         End If

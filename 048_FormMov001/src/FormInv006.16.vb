@@ -25,9 +25,9 @@ Partial Public Class FormInv006
                         If _drLoja Is Nothing Then
                             MessageBox.Show(Me, "Por favor Selecione Uma Loja.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             If CodigoTextBox.Text.Trim = String.Empty Then
-                                CodigoTextBox.Select()
+                                BeginInvoke(New MethodInvoker(AddressOf CodigoTextBox.Select))
                             Else
-                                CodigoTextBox.Select()
+                                BeginInvoke(New MethodInvoker(AddressOf CodigoTextBox.Select))
                                 CodigoTextBox.SelectAll()
                             End If
                             Exit Sub
@@ -46,7 +46,7 @@ Partial Public Class FormInv006
             ' to it, even when the history is blank.
             If F9Button.Focused = False AndAlso OcorrenciaComboBox.Text = String.Empty Then
                 MessageBox.Show(Me, "Por Favor Selecione Uma Ocorrência.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                OcorrenciaComboBox.Select()
+                BeginInvoke(New MethodInvoker(AddressOf OcorrenciaComboBox.Select))
                 Exit Sub
             End If
 
@@ -109,7 +109,7 @@ Partial Public Class FormInv006
                         If Not _drOcor.Item("FLAG_OPERACAO") Is DBNull.Value AndAlso _drOcor.Item("FLAG_OPERACAO") = "T" Then
                             If Not _strPermis.bTransferencia Then
                                 MessageBox.Show(Me, "Usuário Não Tem Permissão Para Fazer Transferência.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                OcorrenciaComboBox.Select()
+                                BeginInvoke(New MethodInvoker(AddressOf OcorrenciaComboBox.Select))
                                 Exit Sub
                             End If
                         Else
@@ -117,13 +117,13 @@ Partial Public Class FormInv006
                                 Case "E"
                                     If Not _strPermis.bEntrada Then
                                         MessageBox.Show(Me, "Usuário Não Tem Permissão Para Fazer Entrada De Mercadoria.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        OcorrenciaComboBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf OcorrenciaComboBox.Select))
                                         Exit Sub
                                     End If
                                 Case "S"
                                     If Not _strPermis.bSaida Then
                                         MessageBox.Show(Me, "Usuário Não Tem Permissão Para Fazer Saida De Mercadoria.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        OcorrenciaComboBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf OcorrenciaComboBox.Select))
                                         Exit Sub
                                     End If
                                 Case "A"
@@ -131,7 +131,7 @@ Partial Public Class FormInv006
                                     ' movement, exit or entry rights.
                                     If Not _strPermis.bMovimentacao AndAlso Not _strPermis.bSaida AndAlso Not _strPermis.bEntrada Then
                                         MessageBox.Show(Me, "Usuário Não Tem Permissão Para Fazer Acerto De Mercadoria.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        OcorrenciaComboBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf OcorrenciaComboBox.Select))
                                         Exit Sub
                                     End If
                             End Select

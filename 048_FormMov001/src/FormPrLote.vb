@@ -346,10 +346,10 @@ Public Class FormPrLote
                                     ' focus goes back to the batch box.
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd1TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        Lote1TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Lote1TextBox.Select))
                                         Lote1TextBox.SelectAll()
                                     ElseIf Not Quantidade(dQtaLote, dQtaPed) Then
-                                        Qtd1TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Qtd1TextBox.Select))
                                         Qtd1TextBox.SelectAll()
                                     End If
                                 End If
@@ -367,10 +367,10 @@ Public Class FormPrLote
                                 If Not Lote3TextBox.Enabled Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd2TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        Lote2TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Lote2TextBox.Select))
                                         Lote2TextBox.SelectAll()
                                     ElseIf Not Quantidade(dQtaLote, dQtaPed) Then
-                                        Qtd2TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Qtd2TextBox.Select))
                                         Qtd2TextBox.SelectAll()
                                     End If
                                 End If
@@ -388,10 +388,10 @@ Public Class FormPrLote
                                 If Not Lote4TextBox.Enabled Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd3TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        Lote3TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Lote3TextBox.Select))
                                         Lote3TextBox.SelectAll()
                                     ElseIf Not Quantidade(dQtaLote, dQtaPed) Then
-                                        Qtd3TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Qtd3TextBox.Select))
                                         Qtd3TextBox.SelectAll()
                                     End If
                                 End If
@@ -409,10 +409,10 @@ Public Class FormPrLote
                                 If Not Lote5TextBox.Enabled Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd4TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        Lote4TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Lote4TextBox.Select))
                                         Lote4TextBox.SelectAll()
                                     ElseIf Not Quantidade(dQtaLote, dQtaPed) Then
-                                        Qtd4TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Qtd4TextBox.Select))
                                         Qtd4TextBox.SelectAll()
                                     End If
                                 End If
@@ -430,10 +430,10 @@ Public Class FormPrLote
                                 If Not Lote6TextBox.Enabled Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd5TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        Lote5TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Lote5TextBox.Select))
                                         Lote5TextBox.SelectAll()
                                     ElseIf Not Quantidade(dQtaLote, dQtaPed) Then
-                                        Qtd5TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Qtd5TextBox.Select))
                                         Qtd5TextBox.SelectAll()
                                     End If
                                 End If
@@ -451,10 +451,10 @@ Public Class FormPrLote
                                 If Not Lote7TextBox.Enabled Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd6TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        Lote6TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Lote6TextBox.Select))
                                         Lote6TextBox.SelectAll()
                                     ElseIf Not Quantidade(dQtaLote, dQtaPed) Then
-                                        Qtd6TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Qtd6TextBox.Select))
                                         Qtd6TextBox.SelectAll()
                                     End If
                                 End If
@@ -472,10 +472,10 @@ Public Class FormPrLote
                                 If Not Lote8TextBox.Enabled Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd7TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        Lote7TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Lote7TextBox.Select))
                                         Lote7TextBox.SelectAll()
                                     ElseIf Not Quantidade(dQtaLote, dQtaPed) Then
-                                        Qtd7TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Qtd7TextBox.Select))
                                         Qtd7TextBox.SelectAll()
                                     End If
                                 End If
@@ -493,10 +493,10 @@ Public Class FormPrLote
                                 If Not Lote9TextBox.Enabled Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd8TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        Lote8TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Lote8TextBox.Select))
                                         Lote8TextBox.SelectAll()
                                     ElseIf Not Quantidade(dQtaLote, dQtaPed) Then
-                                        Qtd8TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Qtd8TextBox.Select))
                                         Qtd8TextBox.SelectAll()
                                     End If
                                 End If
@@ -514,10 +514,10 @@ Public Class FormPrLote
                                 If Not Lote10TextBox.Enabled Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd9TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                        Lote9TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Lote9TextBox.Select))
                                         Lote9TextBox.SelectAll()
                                     ElseIf Not Quantidade(dQtaLote, dQtaPed) Then
-                                        Qtd9TextBox.Select()
+                                        BeginInvoke(New MethodInvoker(AddressOf Qtd9TextBox.Select))
                                         Qtd9TextBox.SelectAll()
                                     End If
                                 End If
@@ -534,10 +534,10 @@ Public Class FormPrLote
                             If Trim(Lote10TextBox.Text) <> String.Empty Then
                                 If Not SelecionaLote(sCodProd, sLote, Trim(Qtd10TextBox.Text), dQtaLote, sVenc, sFab) Then
                                     MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                    Lote10TextBox.Select()
+                                    BeginInvoke(New MethodInvoker(AddressOf Lote10TextBox.Select))
                                     Lote10TextBox.SelectAll()
                                 ElseIf Not Quantidade(dQtaLote, dQtaPed) Then
-                                    Qtd10TextBox.Select()
+                                    BeginInvoke(New MethodInvoker(AddressOf Qtd10TextBox.Select))
                                     Qtd10TextBox.SelectAll()
                                 End If
                             End If

@@ -255,7 +255,7 @@ SAI:
                 If Not objDATA.ValidaData(sender.Text) Then
                     MessageBox.Show("Data Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     ' Sends focus back to the date field so it can be corrected.
-                    sender.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf sender.Select))
                 End If
             End If
 

@@ -297,11 +297,11 @@ Partial Public Class FormPro001
             If Trim(ValidoTEditData.Text.Replace("/", "").Replace("_", "")) <> String.Empty AndAlso Not objAUX.TestData(ValidoTEditData.Text) Then
                 MessageBox.Show(Me, "Data de Validade Inválida.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ValidoTEditData.Clear()
-                ValidoTEditData.Select()
+                BeginInvoke(New MethodInvoker(AddressOf ValidoTEditData.Select))
             ElseIf Trim(ValidoTEditData.Text.Replace("/", "").Replace("_", "")) <> String.Empty AndAlso _oData.CToD(ValidoTEditData.Text) < drEmpresa("DTA_FATURAMENTO") Then
                 If MessageBox.Show(Me, "Data de Validade Menor que Data Atual.Continuar Mesmo Assim?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = DialogResult.No Then
                     ValidoTEditData.Clear()
-                    ValidoTEditData.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf ValidoTEditData.Select))
                 End If
             End If
         Catch ex As Exception

@@ -370,7 +370,7 @@ Partial Public Class FormCli005
 
                 If objAUX.ValidCGCPF(Trim(nr_cfcpfTextBox.Text)) = False Then
                     MessageBox.Show(Me, "CPF\CNPJ Inválido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    nr_cfcpfTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf nr_cfcpfTextBox.Select))
                     nr_cfcpfTextBox.SelectAll()
                 Else
                     ' The current client's code is passed along with the number to Cnpj_Cpf.
@@ -380,7 +380,7 @@ Partial Public Class FormCli005
                         drdCnpjCpf = dtbCnpjCpf.Rows(0)
                         MessageBox.Show(Me, "CPF\CNPJ Já Cadastrado Para Cliente " & vbNewLine & drdCnpjCpf("COD_CLIENTE") & " - " & drdCnpjCpf("NOME_FANTASIA") & ".", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         drdCnpjCpf = Nothing
-                        nr_cfcpfTextBox.Select()
+                        BeginInvoke(New MethodInvoker(AddressOf nr_cfcpfTextBox.Select))
                         nr_cfcpfTextBox.SelectAll()
                     End If
                 End If

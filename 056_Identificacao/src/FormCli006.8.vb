@@ -473,7 +473,7 @@ Partial Public Class FormCli006
 
                 If objAUX.ValidCGCPF(Trim(nr_cfcpfTextBox.Text)) = False Then
                     MessageBox.Show(Me, "CPF\CNPJ Inválido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    nr_cfcpfTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf nr_cfcpfTextBox.Select))
                     nr_cfcpfTextBox.SelectAll()
 
                 Else
@@ -486,7 +486,7 @@ Partial Public Class FormCli006
 
                         MessageBox.Show(Me, "CPF\CNPJ Já Cadastrado Para Cliente " & vbCrLf & dr.Item("COD_CLIENTE") & " - " & dr.Item("NOME_FANTASIA") & ".", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         dr = Nothing
-                        nr_cfcpfTextBox.Select()
+                        BeginInvoke(New MethodInvoker(AddressOf nr_cfcpfTextBox.Select))
                         nr_cfcpfTextBox.SelectAll()
                     End If
                 End If

@@ -402,7 +402,7 @@ Partial Public Class FormCli010
                 ' but does not stop the move.
                 If objAUX.ValidCGCPF(Trim(nr_cfcpfTextBox.Text)) = False Then
                     MessageBox.Show(Me, "CPF\CNPJ Inválido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    nr_cfcpfTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf nr_cfcpfTextBox.Select))
                     nr_cfcpfTextBox.SelectAll()
                 Else
 
@@ -415,7 +415,7 @@ Partial Public Class FormCli010
                             drCli = oDtCliente.Rows(0)
                             MessageBox.Show(Me, "CPF\CNPJ Já Cadastrado Para Cliente " & ControlChars.NewLine & drCli("COD_CLIENTE") & " - " & drCli("NOME_FANTASIA") & ".", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             drCli = Nothing
-                            nr_cfcpfTextBox.Select()
+                            BeginInvoke(New MethodInvoker(AddressOf nr_cfcpfTextBox.Select))
                             nr_cfcpfTextBox.SelectAll()
                         End If
                     End If

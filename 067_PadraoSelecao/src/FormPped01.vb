@@ -890,7 +890,7 @@ Public Class FormPped01
             If Publicas.objAUX.TestNumero(DiasTextBox.Text) Then
                 If Val(DiasTextBox.Text) < 0 Then
                     MessageBox.Show(Me, "Número de Dias Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    DiasTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf DiasTextBox.Select))
                     Exit Sub
                 End If
             End If
@@ -916,7 +916,7 @@ Public Class FormPped01
             If Not F4Button.Enabled AndAlso TipoTextBox.Text <> String.Empty Then
                 If VerificaPadrao() Then
                     MessageBox.Show(Me, Me._sMsg, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    TipoTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf TipoTextBox.Select))
                 End If
             End If
         Catch ex As Exception

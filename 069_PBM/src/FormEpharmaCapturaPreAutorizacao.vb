@@ -155,7 +155,7 @@ Public Class FormEpharmaCapturaPreAutorizacao
 
                 If Conexao.Permissao.Autoriza_Modulo_Funcao(560, VendedorTextBox.Text.Trim, sCodLoja, CType(_oComando.Connection, System.Data.SqlClient.SqlConnection), False) = False Then
                     MessageBox.Show(Me, "Usuário Informado Não é Um Vendedor Válido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    VendedorTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf VendedorTextBox.Select))
                     VendedorTextBox.SelectAll()
                     Exit Sub
                 End If

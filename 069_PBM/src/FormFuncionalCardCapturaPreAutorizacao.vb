@@ -146,7 +146,7 @@ Public Class FormFuncionalCardCapturaPreAutorizacao
                                                                 False, "") Then
 
                     MessageBox.Show(Me, "Usuário Informado Não é Um Vendedor Válido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    Me.VendedorTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf Me.VendedorTextBox.Select))
                     Me.VendedorTextBox.SelectAll()
                 End If
             End If

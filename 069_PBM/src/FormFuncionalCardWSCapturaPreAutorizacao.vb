@@ -233,7 +233,7 @@ Public Class FormFuncionalCardWSCapturaPreAutorizacao
                 Exit Sub
             Else
                 If Not ValidaVendedor() Then
-                    VendedorTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf VendedorTextBox.Select))
                     VendedorTextBox.SelectAll()
                     Exit Sub
                 End If

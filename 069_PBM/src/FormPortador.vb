@@ -518,7 +518,7 @@ CartaoRadioButton.CheckedChanged, NsuRadioButton.CheckedChanged
                     MessageBox.Show(Me, "Dados Inválidos Para Tipo de Complemento (" & _drOper("Tipo_Complementar1") &
                                     " / " & Convert.ToInt32(_drOper("Minimo_Complementar1")) & " )!", "Atenção",
                                     MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Complemento1TextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf Complemento1TextBox.Select))
                 End If
             End If
         Catch ex As Exception  ' erro em geral 
@@ -535,7 +535,7 @@ CartaoRadioButton.CheckedChanged, NsuRadioButton.CheckedChanged
                     MessageBox.Show(Me, "Dados Inválidos Para Tipo de Complemento (" & _drOper("Tipo_Complementar2") &
                                     " / " & Convert.ToInt32(_drOper("Minimo_Complementar2")) & ")!", "Atenção",
                                     MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Complemento2TextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf Complemento2TextBox.Select))
                 End If
             End If
         Catch ex As Exception  ' erro em geral 

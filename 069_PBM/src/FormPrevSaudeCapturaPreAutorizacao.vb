@@ -157,7 +157,7 @@ Public Class FormPrevSaudeCapturaPreAutorizacao
                 ' field but keeps the text, and F12 only tests for empty.
                 If Not Conexao.Permissao.Autoriza_Modulo_Funcao(560, VendedorTextBox.Text.Trim, ProPublicas.sCodLoja, _oComando.Connection) Then
                     MessageBox.Show(Me, "Usuário Informado Não é Um Vendedor Válido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Me.VendedorTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf Me.VendedorTextBox.Select))
                     Me.VendedorTextBox.SelectAll()
                 End If
             End If

@@ -243,7 +243,7 @@ Public Class FormVidaLink
             If VendedorTextBox.Text.Trim <> String.Empty Then
                 If Not Conexao.Permissao.Autoriza_Modulo_Funcao(560, VendedorTextBox.Text.Trim, ProPublicas.sCodLoja, _oComando.Connection, False, "", False) Then
                     MessageBox.Show(Me, "Usuário Informado Não é Um Vendedor Válido .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    VendedorTextBox.Select()
+                    BeginInvoke(New MethodInvoker(AddressOf VendedorTextBox.Select))
                     VendedorTextBox.SelectAll()
                 End If
             End If

@@ -383,7 +383,7 @@ Public Class FormDatPgt
 
                 maskProFec.Enabled = True
 
-                maskVencTit.Select()
+                BeginInvoke(New MethodInvoker(AddressOf maskVencTit.Select))
 
             End If
 

@@ -472,7 +472,7 @@ Public Class FormSl003
                         Else
                             MessageBox.Show(Me, "Não Existem Vendas Abertas Para Esta Loja !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                             LojaTextBox.Text = String.Empty
-                            LojaTextBox.Select()
+                            BeginInvoke(New MethodInvoker(AddressOf LojaTextBox.Select))
                         End If
                     End If
                 End If

@@ -882,7 +882,7 @@ Public Class FormImp001
                 VerTerminal()
             ElseIf Not F9Button.Focused Then
                 MessageBox.Show(Me, "Por Favor Informe um Número de Terminal?", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                TerminalTextBox.Select()
+                BeginInvoke(New MethodInvoker(AddressOf TerminalTextBox.Select))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro TerminalTextBox_Validated", MessageBoxButtons.OK, MessageBoxIcon.Error)
