@@ -74,6 +74,42 @@ Namespace P003
             Assert.Equal(String.Empty, oForm.sDtFinal)
         End Sub
 
+        ''' <summary>
+        ''' The start date erased through the display and left with Tab: refused once, the billing date put back and the
+        ''' focus back in the box, where the date typed then is kept.
+        ''' </summary>
+        <Fact>
+        Public Sub PeriodoInicioApagadoRecusadoECorrigidoNaCaixa()
+            Dim iAvisos As Integer = 0
+            Dim iPasso As Integer = 0
+            Dim sVolta As String = Nothing
+            Dim oForm As New FormDat002
+            Tela.Durante(Function() oForm.ShowDialog(),
+                         Sub(f)
+                             If f IsNot oForm Then
+                                 iAvisos += 1
+                                 Tela.Botao(f, DialogResult.OK).PerformClick()
+                             ElseIf iPasso = 0 AndAlso P074.Roteiro.Mostrada(f) Then
+                                 iPasso = 1
+                                 Teclado.Tecla(f, "Home", "shift+End", "BackSpace")
+                                 Teclado.Envia(f, "Tab")
+                             ElseIf iPasso = 1 AndAlso iAvisos = 1 Then
+                                 iPasso = 2
+                                 Dim oInicio = Tela.Controle(Of MaskedTextBox)(f, "InicioMaskedTextBox")
+                                 sVolta = f.ActiveControl.Name & " " & oInicio.Text
+                                 ' The keyboard handed back to the window's active control, as a window manager does once the message is gone; the date typed over.
+                                 f.ActiveControl.Focus()
+                                 Teclado.Tecla(f, "Home", "shift+End")
+                                 Teclado.Digita(f, "01032024")
+                                 Teclado.Tecla(f, "Return", "Return")
+                             End If
+                         End Sub)
+            Assert.Equal(1, iAvisos)
+            Assert.Equal("InicioMaskedTextBox 15/03/2024", sVolta)
+            Assert.Equal("20240301", oForm.sDtInicio)
+            Assert.Equal("20240315", oForm.sDtFinal)
+        End Sub
+
         <Fact>
         Public Sub ListaDevolveALinhaEscolhidaComEnter()
             Dim dt As New DataTable

@@ -187,6 +187,45 @@ Namespace P052
             Assert.Equal(Loja, Ler("SELECT COD_LOJA FROM TB_PROMO_LOJA WHERE COD_PROMOCAO = '521'").Rows(0).Item(0))
         End Sub
 
+        ''' <summary>
+        ''' The Vigência typed through the display with a month that doesn't exist: refused once, the focus back in the box,
+        ''' the date corrected there and the table saved with it.
+        ''' </summary>
+        <Fact>
+        Public Sub VigenciaInvalidaRecusadaECorrigidaNaCaixa()
+            Abrir(Nothing,
+                  NovaTabela("530").Concat({
+                  Selecao(),
+                  Tela(Sub(f)
+                           Texto(f, "Tabela2TextBox", "VIGENCIA")
+                           Roteiro.Controle(Of Control)(f, "InicioMaskedTextBox").Select()
+                           Teclado.Digita(f, "31132024")
+                           Teclado.Tecla(f, "Return")
+                       End Sub),
+                  Roteiro.Aviso("Data Inválida !"),
+                  Tela(Sub(f)
+                           Dim oInicio = Roteiro.Controle(Of Control)(f, "InicioMaskedTextBox")
+                           Assert.Same(oInicio, f.ActiveControl)
+                           Assert.Equal("31/13/2024", oInicio.Text)
+                           ' The keyboard handed back to the window's active control, as a window manager does once the message is gone; the date typed over.
+                           f.ActiveControl.Focus()
+                           Teclado.Tecla(f, "Home", "shift+End")
+                           Teclado.Digita(f, "01032024")
+                           Teclado.Tecla(f, "Return")
+                           Assert.Same(Roteiro.Controle(Of Control)(f, "FinalMaskedTextBox"), f.ActiveControl)
+                           Teclado.Digita(f, "31032024")
+                           Teclado.Tecla(f, "F4")
+                           Teclado.Digita(f, "50")
+                           Teclado.Tecla(f, "Return", "F12")
+                       End Sub),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                  Sai()}).ToArray)
+            Dim dtPromo As DataTable = Ler("SELECT DTA_INIVAL, DTA_FIMVAL FROM TB_PROMOCAO WHERE COD_PROMOCAO = '530'")
+            Assert.Equal(New Date(2024, 3, 1), CDate(dtPromo.Rows(0).Item("DTA_INIVAL")).Date)
+            Assert.Equal(New Date(2024, 3, 31), CDate(dtPromo.Rows(0).Item("DTA_FIMVAL")).Date)
+            Assert.Equal(50D, CDec(Ler("SELECT NRO_DESCONTO FROM TB_PROMO_PRODUTO WHERE COD_PROMOCAO = '530'").Rows(0).Item(0)))
+        End Sub
+
         ''' <summary>An inactive table loaded and activated with the Ativa button: the status changes in the database and the act is logged.</summary>
         <Fact>
         Public Sub TabelaInativaAtivadaPeloBotao()
