@@ -170,4 +170,10 @@ Partial Public Class FormPre001
         End Try
     End Sub
 
+    ' The grid is only read (EditProgrammatically, and nothing calls BeginEdit): Mono opens an editing box on a
+    ' click on the current row all the same, which would take Enter from the grid's handler.
+    Private Sub FornecedorDataGridView_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles FornecedorDataGridView.CellBeginEdit
+        e.Cancel = True
+    End Sub
+
 End Class

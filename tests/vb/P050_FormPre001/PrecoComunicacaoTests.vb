@@ -104,6 +104,24 @@ Namespace P050
             End Using
         End Sub
 
+        ''' <summary>The supplier's row clicked and Enter typed through the display, once the list is on it, opens the supplier: the update's choice is asked.</summary>
+        <Fact>
+        Public Sub FornecedorAbertoComCliqueEEnter()
+            Fornecedor("F", "", "", "senha")
+            Using oForm As New FormPre001.FormPre001
+                Passos.Executar(Sub() oForm.ShowDialog(),
+                                Function(f)
+                                    If Not TypeOf f Is FormPre001.FormPre001 OrElse Not P074.Roteiro.Mostrada(f) Then Return False
+                                    Dim oGrade = Passos.Controle(Of DataGridView)(f, "FornecedorDataGridView")
+                                    Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns("Descricao").Index, 0, False))
+                                    Teclado.Envia(f, "Return")
+                                    Return True
+                                End Function,
+                                Escolhe("Selecione uma Opção", "Cancelar"),
+                                Passos.Em(Of FormPre001.FormPre001)(Sub(f) Passos.Tecla(f, Keys.Escape)))
+            End Using
+        End Sub
+
         ''' <summary>Prices from the supplier's web server, with sSenha as the supplier's password and sCnpj as the store's: the update asked for, then aPassos.</summary>
         Private Sub PrecoDaWeb(ByVal sSenha As String, ByVal sCnpj As String, ByVal ParamArray aPassos() As Func(Of Form, Boolean))
             Fornecedor("W", "http://127.0.0.1:" & oServidor.PortaHttp & "/", "", sSenha)
