@@ -68,11 +68,9 @@ Public Class FormatVal
             lPosicao = ValorTextBox.SelectionStart
 
             If Not e Is Nothing AndAlso e.KeyChar = "," AndAlso casas > 0 Then
+                ' The decimals are typed after the comma, and completed to casas places when the box is left.
                 If ValorTextBox.Text.IndexOf(",") < 0 Then
-                    ValorTextBox.Text &= ","
-                    For i As Integer = 0 To casas - 1
-                        ValorTextBox.Text &= "0"
-                    Next
+                    ValorTextBox.Text = ValorTextBox.Text.PadLeft(1, "0"c) & ","
                     ValorTextBox.SelectionStart = ValorTextBox.Text.IndexOf(",") + 1
                 End If
             ElseIf Not e Is Nothing AndAlso Char.IsNumber(e.KeyChar) Then
@@ -85,6 +83,8 @@ Public Class FormatVal
                         lPosicao = ValorTextBox.SelectionStart - (ValorTextBox.Text.IndexOf(",") + 1)
                         If ValorTextBox.SelectionStart < ValorTextBox.Text.Length Then
                             sFinal = sFinal.Substring(0, lPosicao) & e.KeyChar & sFinal.Substring(lPosicao + 1, sFinal.Length - (lPosicao + 1))
+                        ElseIf sFinal.Length < casas Then
+                            sFinal &= e.KeyChar
                         Else
                             sFinal = sFinal.Substring(0, sFinal.Length - 1) & e.KeyChar
                         End If
@@ -233,8 +233,8 @@ Public Class FormatVal
             End If
 
             ' An empty or zero result is shown as a formatted zero, for example "0,00" for 2
-            ' places.
-            If Trim(ValorTextBox.Text) = String.Empty OrElse Val(ValorTextBox.Text.Replace(",", ".")) = 0 Then
+            ' places; a zero being typed ("0", "0,") stays as typed.
+            If Trim(ValorTextBox.Text) = String.Empty OrElse (Val(ValorTextBox.Text.Replace(",", ".")) = 0 AndAlso (e Is Nothing OrElse Not (Char.IsDigit(e.KeyChar) OrElse e.KeyChar = ","))) Then
                 ValorTextBox.Text = objAUX.FormatDec("0", casas)
             End If
 
