@@ -122,7 +122,7 @@ Partial Public Class FormLay00
                     ' The comparison is exact, so lower case or surrounding spaces are rejected.
                     If CompletarTextBox.Text <> "A" AndAlso CompletarTextBox.Text <> "E" Then
                         MessageBox.Show("Digite  A  Para Ativo ou  E Para Excluído !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        CompletarTextBox.Select()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf CompletarTextBox.Select))
                     Else
                         _accepted = True
                         FinalizaRegistro()
@@ -138,11 +138,11 @@ Partial Public Class FormLay00
                             FinalizaRegistro()
                         Else
                             MessageBox.Show("Código de Linha Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                            CompletarTextBox.Select()
+                            Me.BeginInvoke(New MethodInvoker(AddressOf CompletarTextBox.Select))
                         End If
                     Else
                         MessageBox.Show("Código de Linha Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        CompletarTextBox.Select()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf CompletarTextBox.Select))
                     End If
                 Else
                     _accepted = True
@@ -168,14 +168,14 @@ Partial Public Class FormLay00
             VerificaData = False
             If (TamanhoTextBox.Text.Trim = String.Empty) OrElse (TamanhoTextBox.Text.Trim <> String.Empty AndAlso objAUX.TestNumero(TamanhoTextBox.Text.Trim) = False) Then
                 MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                TamanhoTextBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf TamanhoTextBox.Select))
                 Exit Function
             End If
             ' The chosen date format must be exactly as long as the field, so an 8-character
             ' format needs size 8.
             If Not DataComboBox.Text.Length = Convert.ToInt32(TamanhoTextBox.Text) Then
                 MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                DataComboBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf DataComboBox.Select))
                 Exit Function
             End If
             ' When alignment is available, focus moves on to the alignment choice; otherwise the
@@ -204,7 +204,7 @@ Partial Public Class FormLay00
             ' Inválido" notice.
             If Not HoraComboBox.Text.Length = Convert.ToInt32(TamanhoTextBox.Text) Then
                 MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                HoraComboBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf HoraComboBox.Select))
                 Exit Function
             End If
             If AlinhamentoPanel.Enabled Then
@@ -289,7 +289,7 @@ Partial Public Class FormLay00
                         If (Convert.ToInt32(objSTR.RetString(InicioTextBox.Text, ";", i))) <= RegistroLabel.Text.Length Then
                             If VerRegistro(Convert.ToInt32(objSTR.RetString(InicioTextBox.Text, ";", i))) Then
                                 MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                InicioTextBox.Select()
+                                Me.BeginInvoke(New MethodInvoker(AddressOf InicioTextBox.Select))
                                 _accepted = False
                                 Exit For
                             Else
@@ -304,7 +304,7 @@ Partial Public Class FormLay00
                         End If
                     Next i
                     If Not _accepted Then
-                        InicioTextBox.Select()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf InicioTextBox.Select))
                     Else
                         FinalTextBox.Text = _rangeAccumulator
                         FinalTextBox.Select()
@@ -323,7 +323,7 @@ Partial Public Class FormLay00
                     If (Convert.ToInt32(InicioTextBox.Text)) <= RegistroLabel.Text.Length Then
                         If VerRegistro(Convert.ToInt32(InicioTextBox.Text)) Then
                             MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                            InicioTextBox.Select()
+                            Me.BeginInvoke(New MethodInvoker(AddressOf InicioTextBox.Select))
                             Exit Function
                         Else
                             _bVerifica = True
@@ -389,7 +389,7 @@ Partial Public Class FormLay00
                 End If
             End If
             If Not _accepted Then
-                FinalTextBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf FinalTextBox.Select))
             Else
                 If FinalTextBox.Text.IndexOf(";") >= 0 Then objAUX.AjeitaPath(FinalTextBox.Text, ";")
                 If FinalTextBox.Text.IndexOf(";") >= 0 AndAlso InicioTextBox.Text.IndexOf(";") >= 0 AndAlso objSTR.Occurs(InicioTextBox.Text, ";") = objSTR.Occurs(FinalTextBox.Text, ";") Then

@@ -36,7 +36,7 @@ Partial Public Class FormLay00
                 End If
 
                 MessageBox.Show("Verifique o Campo Inicial ! " & sMensagem, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                InicioTextBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf InicioTextBox.Select))
                 _bVerifica = True
                 Exit Try
             End If
@@ -52,7 +52,7 @@ Partial Public Class FormLay00
 
                 MessageBox.Show("Verifique o Campo Final ! " & sMensagem, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 _bVerifica = True
-                FinalTextBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf FinalTextBox.Select))
                 Exit Try
             End If
 
@@ -134,7 +134,7 @@ Partial Public Class FormLay00
                     End If
                 End If
             Else
-                TamanhoTextBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf TamanhoTextBox.Select))
             End If
             _bVerifica = True
 

@@ -119,7 +119,7 @@ Partial Public Class FormLay001
                 If CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("COLUNA").Value = Campos.STATUS_PRODUTO.ToString() Then
                     If CompletarTextBox.Text <> "A" AndAlso CompletarTextBox.Text <> "E" Then
                         MessageBox.Show("Digite  A  Para Ativo ou  E Para Excluído !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        CompletarTextBox.Select()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf CompletarTextBox.Select))
                     Else
                         _auxFlag = True
                         Call FinalizaRegistro()
@@ -133,11 +133,11 @@ Partial Public Class FormLay001
                             Call FinalizaRegistro()
                         Else
                             MessageBox.Show("Código de Linha Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                            CompletarTextBox.Select()
+                            Me.BeginInvoke(New MethodInvoker(AddressOf CompletarTextBox.Select))
                         End If
                     Else
                         MessageBox.Show("Código de Linha Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        CompletarTextBox.Select()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf CompletarTextBox.Select))
                     End If
                 Else
                     _auxFlag = True
@@ -161,13 +161,13 @@ Partial Public Class FormLay001
             VerificaData = False
             If TamanhoTextBox.Text.Trim = String.Empty OrElse (TamanhoTextBox.Text.Trim <> String.Empty AndAlso Not objAUX.TestNumero(TamanhoTextBox.Text.Trim)) Then
                 MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                TamanhoTextBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf TamanhoTextBox.Select))
             Else
                 ' The date format's text must be exactly Tamanho characters long, so a format of 8
                 ' characters needs size 8.
                 If DataComboBox.Text.Length <> Convert.ToInt32(TamanhoTextBox.Text) Then
                     MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    DataComboBox.Select()
+                    Me.BeginInvoke(New MethodInvoker(AddressOf DataComboBox.Select))
                 Else
                     ' With alignment enabled, focus moves on to alignment and the record is not
                     ' finalized yet.
@@ -191,7 +191,7 @@ Partial Public Class FormLay001
             ' non-numeric value throws inside Convert.ToInt32 and is shown by the Catch.
             If HoraComboBox.Text.Length <> Convert.ToInt32(TamanhoTextBox.Text) Then
                 MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                HoraComboBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf HoraComboBox.Select))
             Else
                 If AlinhamentoPanel.Enabled = True Then
                     DireitaRadioButton.Select()
@@ -269,7 +269,7 @@ Partial Public Class FormLay001
                             ' later entries are not checked.
                             If VerRegistro(Convert.ToInt32(objSTR.RetString(InicioTextBox.Text, ";", i))) Then
                                 MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                InicioTextBox.Select()
+                                Me.BeginInvoke(New MethodInvoker(AddressOf InicioTextBox.Select))
                                 _auxFlag = False
                                 Exit For
                             Else
@@ -285,7 +285,7 @@ Partial Public Class FormLay001
                         End If
                     Next
                     If Not _auxFlag Then
-                        InicioTextBox.Select()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf InicioTextBox.Select))
                     Else
                         FinalTextBox.Text = _auxText
                         FinalTextBox.Select()
@@ -304,7 +304,7 @@ Partial Public Class FormLay001
                 If _sModifica <> "Y" AndAlso Convert.ToInt32(InicioTextBox.Text) <= RegistroLabel.Text.Length Then
                     If VerRegistro(Convert.ToInt32(InicioTextBox.Text)) Then
                         MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        InicioTextBox.Select()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf InicioTextBox.Select))
                         Exit Function
                     Else
                         _bVerifica = True
@@ -360,7 +360,7 @@ Partial Public Class FormLay001
                 _auxFlag = True
             End If
             If Not _auxFlag Then
-                FinalTextBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf FinalTextBox.Select))
             Else
                 If FinalTextBox.Text.IndexOf(";") >= 0 Then
                     objAUX.AjeitaPath(FinalTextBox.Text, ";")

@@ -27,7 +27,7 @@ Partial Public Class FormLay001
                     sMsg = "Valor Inválido !"
                 End If
                 MessageBox.Show("Verifique o Campo Inicial ! " & sMsg, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                InicioTextBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf InicioTextBox.Select))
                 ' _bVerifica is set even when validation fails.
                 _bVerifica = True
                 Exit Function
@@ -40,7 +40,7 @@ Partial Public Class FormLay001
                 End If
                 MessageBox.Show("Verifique o Campo Final ! " & sMsg, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 _bVerifica = True
-                FinalTextBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf FinalTextBox.Select))
                 Exit Function
             End If
             ' In modify mode ("Y") the size and position checks are skipped, and the entry is
@@ -113,7 +113,7 @@ Partial Public Class FormLay001
                     _bFinaliza = True
                 End If
             Else
-                TamanhoTextBox.Select()
+                Me.BeginInvoke(New MethodInvoker(AddressOf TamanhoTextBox.Select))
             End If
             _bVerifica = True
         Catch ex As Exception
@@ -299,6 +299,12 @@ Partial Public Class FormLay001
         End Try
     End Sub 'CampoDataGridView_KeyDown
 
+    ' The grid is only read (EditProgrammatically, and nothing calls BeginEdit): Mono opens an editing box on a
+    ' click on the current row all the same, which would take Enter from the grid.
+    Private Sub CampoDataGridView_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles CampoDataGridView.CellBeginEdit
+        e.Cancel = True
+    End Sub
+
     ''' <summary>
     ''' Enter moves focus along the entry sequence, keyed by the control's name. Focus moves only on
     ''' Enter.
@@ -464,6 +470,10 @@ Partial Public Class FormLay001
         Try
 
             Select Case e.KeyValue
+                Case Keys.Enter
+                    ' Mono's grid moves to the next row after its own KeyDown handlers, handled or not: the field's
+                    ' row is opened here, before the grid takes the key, as on .NET.
+                    If ActiveControl Is CampoDataGridView Then CampoDataGridView_KeyDown(CampoDataGridView, e)
                 Case Keys.F1
                     If _drFtp IsNot Nothing Then
                         MessageBox.Show("Data Da Última Alteração : " & _drFtp("DTA_ULT_ALTERACAO").ToString)

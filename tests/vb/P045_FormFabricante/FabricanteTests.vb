@@ -196,6 +196,25 @@ Namespace P045
                   End Sub)
         End Sub
 
+        ''' <summary>Desconto: 12,5 typed through the display over the screen's 0,00 is kept, asked for with F12 and given to the supplier's products.</summary>
+        <Fact>
+        Public Sub DescontoDigitadoVaiParaOsProdutos()
+            Using oPrograma As New Programa(oBanco, "1")
+                oPrograma.Executar("DELETE FROM TB_PRODUTO_FORNECEDOR WHERE COD_PRODUTO = '7891000000451' DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7891000000451' " &
+                                   "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, DESCONTO_MAXIMO) VALUES ('1', '7891000000451', 0) " &
+                                   "INSERT INTO TB_PRODUTO_FORNECEDOR (COD_PRODUTO, COD_FABRICANTE, COD_LOJA, STATUS_PROFAB) VALUES ('7891000000451', '1', '1', 'A')")
+                Dim oForm As New FormDsc000 With {.ManufacturerCode = "1", .sloja = "1"}
+                Roteiro.Durante(Function() oForm.ShowDialog(),
+                                New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormDsc000 AndAlso Roteiro.Mostrada(f),
+                                                        .Faz = Sub(f)
+                                                                   Teclado.Digita(f, "12,5")
+                                                                   Teclado.Envia(f, "F12")
+                                                               End Sub},
+                                Roteiro.Aviso("Altera Desconto Máximo dos Produtos Para: 12,50% ?", "Yes"))
+                Assert.Equal(12.5D, CDec(oPrograma.Executar("SELECT DESCONTO_MAXIMO FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7891000000451'").Rows(0)(0)))
+            End Using
+        End Sub
+
         ''' <summary>Raises a control's protected event method (OnMouseClick, OnGotFocus, OnValidated) as the user's click or focus change would.</summary>
         Private Shared Sub Evento(ByVal oControle As Control, ByVal sMetodo As String)
             Dim oArgs As EventArgs = If(sMetodo = "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0), EventArgs.Empty)
@@ -223,13 +242,36 @@ Namespace P045
             Evento(Roteiro.Controle(Of Control)(f, "SeparadorPanel"), "OnValidated")
         End Sub
 
+        ''' <summary>
+        ''' On the order layout screen (F11): the incoming file's transfer settings saved with F12, then in its
+        ''' header the grid's field sDescricao clicked and opened with Enter, and its description sFixo, start 1,
+        ''' end 3 and size 3 typed through the display, each box left with Enter (Enter on the size ends the field).
+        ''' </summary>
+        Private Shared Sub DigitarCampo(ByVal f As Form, ByVal sDescricao As String, ByVal sFixo As String)
+            Evento(Roteiro.Controle(Of Control)(f, "EntradaRadioButton"), "OnMouseClick")
+            Preencher(f, "FtpTextBox", "ftp.fornecedor.local", "UsuarioTextBox", "loja", "TimerTextBox", "5")
+            Roteiro.Tecla(f, Keys.F12)
+            Evento(Roteiro.Controle(Of Control)(f, "CabecalhoRadioButton"), "OnMouseClick")
+            Dim oGrade = Roteiro.Controle(Of DataGridView)(f, "CampoDataGridView")
+            Dim iLinha As Integer = oGrade.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Descricao").Value) = sDescricao).Index
+            oGrade.FirstDisplayedScrollingRowIndex = iLinha
+            Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns("Descricao").Index, iLinha, True))
+            Teclado.Tecla(f, "Return")
+            Assert.Equal(sDescricao, CStr(oGrade.CurrentRow.Cells("Descricao").Value))
+            For Each sTexto As String In {sFixo, "1", "3", "3"}
+                Teclado.Tecla(f, "ctrl+a")
+                If sTexto <> "" Then Teclado.Digita(f, sTexto)
+                Teclado.Tecla(f, "Return")
+            Next
+        End Sub
+
         ''' <summary>A header with its identifier field is saved with F12: the transfer settings and the record's field in its place.</summary>
         <Fact>
         Public Sub LayoutDoArquivoGravadoComIdentificador()
             Abrir(False, "S", {({"1", "ACHE", "A", "A"})}, Sair,
                   {Tela(Sub(f) Roteiro.Tecla(f, Keys.F11)),
                    Roteiro.Na(Of FormLay001)(Sub(f)
-                                                 DefinirCampo(f, "IDENTIFICADOR", "PED")
+                                                 DigitarCampo(f, "IDENTIFICADOR", "PED")
                                                  Assert.Equal("SSS", Texto(f, "RegistroLabel"))
                                                  Roteiro.Tecla(f, Keys.F12)
                                                  Assert.Equal({"REGISTRO 1", "ADICIONAR"}, Roteiro.Controle(Of ComboBox)(f, "RegistrosComboBox").Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray)
