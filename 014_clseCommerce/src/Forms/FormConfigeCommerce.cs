@@ -124,7 +124,10 @@ namespace clseCommerce.Forms
             // Only direct children of the form are visited. Reading c.Handle creates the control's
             // window handle if it does not exist yet. Every check box gets its CheckedChanged and
             // Click handlers here rather than in the designer, so a check box added to the form
-            // gets both automatically.
+            // gets both automatically. The form's own window comes first, as on .NET: Mono gives a control whose
+            // handle is read before its form's a window of its own, and never draws it once it has been hidden
+            // before the first show (a first platform with no fields hides them all).
+            this.CreateHandle();
             foreach (Control c in this.Controls)
             {
                 Auxiliares.clsWin32.SendMessage(c.Handle

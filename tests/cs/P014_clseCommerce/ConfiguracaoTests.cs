@@ -1,0 +1,64 @@
+using System;
+using System.Threading;
+using System.Windows.Forms;
+using Auxiliares;
+using clseCommerce;
+using clseCommerce.Forms;
+using Tests.P021Banco;
+using Tests.P073;
+using Xunit;
+
+namespace Tests.P014
+{
+    /// <summary>The settings screen (060 Sistema → eCommerce.Configurar) of a store whose first platform has no fields of its own.</summary>
+    public class ConfiguracaoTests : Canal
+    {
+        public ConfiguracaoTests(StandIn oFixture) : base(oFixture, Publicas.enumeCommerce.EComPlus)
+        {
+        }
+
+        // Job: Magento 2 chosen after E-Com Plus, F12 lets its fields be typed (clicked on the display); Venda shows the
+        // default seller's field; F9 leaves the edit.
+        [Fact]
+        public void OutraPlataformaRecebeOsCamposDigitados()
+        {
+            Executa("INSERT INTO TB_ECOMMERCE_CONFIG (COD_ECOMMERCE, DSC_ECOMMERCE, STATUS_ECOMMERCE, COD_LOJA, DTA_ULT_ALTERACAO) VALUES ('01', 'eMagento2', 'A', '0001', GETDATE())");
+            Assert.True(oeCommerce.Ativo());
+            string sDigitado = null;
+            Action<Form, string, string> Digita = (f, sCampo, sTexto) =>
+            {
+                TextBox oCampo = Passos.Controle<TextBox>(f, sCampo);
+                Teclado.Clica(oCampo, oCampo.ClientRectangle);
+                Teclado.Digita(f, sTexto);
+            };
+            Passos.Executar(() => oeCommerce.Configurar(),
+                Passos.Em<FormConfigeCommerce>(f =>
+                {
+                    if (!P074.Roteiro.Mostrada(f))
+                        return false;
+                    ComboBox oPlataformas = Passos.Controle<ComboBox>(f, "ComboBoxSelecionar");
+                    Assert.Equal("EComPlus", oPlataformas.Text);
+                    oPlataformas.SelectedIndex = 1;
+                    Teclado.Tecla(f, "F12");
+                    return true;
+                }),
+                Passos.Em<FormConfigeCommerce>(f =>
+                {
+                    Digita(f, "TextBox001", "http://loja.local");
+                    CheckBox oVenda = Passos.Controle<CheckBox>(f, "checkBox004");
+                    Teclado.Clica(oVenda, oVenda.ClientRectangle);
+                    Digita(f, "TextBox005", "22");
+                    sDigitado = Passos.Controle<TextBox>(f, "TextBox001").Text + "|" + oVenda.Checked + "|" + Passos.Controle<TextBox>(f, "TextBox005").Text;
+                    Passos.Tecla(f, Keys.F9);
+                    return true;
+                }),
+                Passos.Responde("Os Dados Alterados Serão Ignorados !\nConfirma ?", "Yes"),
+                Passos.Em<FormConfigeCommerce>(f =>
+                {
+                    Passos.Tecla(f, Keys.F9);
+                    return true;
+                }));
+            Assert.Equal("http://loja.local|True|22", sDigitado);
+        }
+    }
+}
