@@ -55,6 +55,9 @@ namespace Tests.P014
                 Passos.Responde("Os Dados Alterados Serão Ignorados !\nConfirma ?", "Yes"),
                 Passos.Em<FormConfigeCommerce>(f =>
                 {
+                    // Once the cancelled edit is redrawn in view mode (the platforms' choice enabled again).
+                    if (!Passos.Controle<ComboBox>(f, "ComboBoxSelecionar").Enabled)
+                        return false;
                     Passos.Tecla(f, Keys.F9);
                     return true;
                 }));
