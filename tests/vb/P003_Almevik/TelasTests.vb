@@ -80,20 +80,21 @@ Namespace P003
         ''' </summary>
         <Fact>
         Public Sub PeriodoInicioApagadoRecusadoECorrigidoNaCaixa()
-            Dim iAvisos As Integer = 0
+            ' Each message box counted once: the step runs on every tick while a box is still on the screen.
+            Dim oAvisos As New HashSet(Of Form)
             Dim iPasso As Integer = 0
             Dim sVolta As String = Nothing
             Dim oForm As New FormDat002
             Tela.Durante(Function() oForm.ShowDialog(),
                          Sub(f)
                              If f IsNot oForm Then
-                                 iAvisos += 1
+                                 oAvisos.Add(f)
                                  Tela.Botao(f, DialogResult.OK).PerformClick()
                              ElseIf iPasso = 0 AndAlso P074.Roteiro.Mostrada(f) Then
                                  iPasso = 1
                                  Teclado.Tecla(f, "Home", "shift+End", "BackSpace")
                                  Teclado.Envia(f, "Tab")
-                             ElseIf iPasso = 1 AndAlso iAvisos = 1 Then
+                             ElseIf iPasso = 1 AndAlso oAvisos.Count = 1 Then
                                  iPasso = 2
                                  Dim oInicio = Tela.Controle(Of MaskedTextBox)(f, "InicioMaskedTextBox")
                                  sVolta = f.ActiveControl.Name & " " & oInicio.Text
@@ -104,7 +105,7 @@ Namespace P003
                                  Teclado.Tecla(f, "Return", "Return")
                              End If
                          End Sub)
-            Assert.Equal(1, iAvisos)
+            Assert.Equal(1, oAvisos.Count)
             Assert.Equal("InicioMaskedTextBox 15/03/2024", sVolta)
             Assert.Equal("20240301", oForm.sDtInicio)
             Assert.Equal("20240315", oForm.sDtFinal)
