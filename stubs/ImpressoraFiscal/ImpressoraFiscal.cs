@@ -3,7 +3,7 @@
 // framework. It holds only what 068's fiscal menu and ECF data screen, 001's administration and
 // 004's point of sale call. No printer is attached here: every reading, printing or file
 // request fails, leaving the reason in _sbErro, which the callers show through their own paths;
-// the NFC-e framework is not activated, so the callers take their own NFC-e path.
+// the NFC-e printer, which issues the sale's NFC-e, and its framework are in Nfce.cs.
 // Fiscal is the library's module: its members are reached by name wherever ImpressoraFiscal is imported.
 using System.ComponentModel;
 using System.Data;
