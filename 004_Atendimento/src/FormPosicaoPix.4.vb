@@ -395,17 +395,17 @@ Partial Public Class FormPosicaoPix
                     oFormAdm._sTerminal = _drCaixa("COD_TERMINAL").ToString.Trim
                     sImpressoraFiscal = _drCaixa("COD_IMPRESSORA_FISCAL").ToString.Trim
 
-                    ' The admin mode follows COD_IMPRESSORA_FISCAL. "N" is Unifacil2. "0" is NFC-e
-                    ' only when FLG_TIPO_TERMINAL is "S" and nothing otherwise. Any other code is
+                    ' The admin mode follows COD_IMPRESSORA_FISCAL. "N" is Unifacil2. "0" is SAT
+                    ' when FLG_TIPO_TERMINAL is "S" and NFC-e otherwise. Any other code is
                     ' treated as an ECF printer.
                     Select Case sImpressoraFiscal
                         Case "N"
                             oFormAdm._iTipo = Administracao.FormAdm.Adm.Unifacil2
                         Case "0"
                             If _drCaixa("FLG_TIPO_TERMINAL").ToString.ToUpper.Trim = "S" Then
-                                oFormAdm._iTipo = Administracao.FormAdm.Adm.Nfce
+                                oFormAdm._iTipo = Administracao.FormAdm.Adm.SAT
                             Else
-                                oFormAdm._iTipo = Administracao.FormAdm.Adm.Nada
+                                oFormAdm._iTipo = Administracao.FormAdm.Adm.Nfce
                             End If
                         Case Else
                             oFormAdm._iTipo = Administracao.FormAdm.Adm.Ecf
