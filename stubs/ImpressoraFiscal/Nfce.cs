@@ -390,6 +390,7 @@ namespace ImpressoraFiscal
         public FormConfiguracao()
         {
             Text = "Configurar Terminal";
+            StartPosition = FormStartPosition.CenterParent;
             Size = new System.Drawing.Size(520, 160);
             var ok = new Button { Text = "OK", Dock = DockStyle.Bottom, DialogResult = DialogResult.OK };
             Controls.Add(new Label { Dock = DockStyle.Fill, TextAlign = System.Drawing.ContentAlignment.MiddleCenter,
