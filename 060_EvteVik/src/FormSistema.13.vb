@@ -389,7 +389,7 @@ Partial Public Class FormSistema
                         ' passed separately, from drEmpresa.
                         DadosIntegracao.sCnpj = "00000000000000"
                         DadosIntegracao.sToken = "YOUR_API_TOKEN"
-                        DadosIntegracao.sUrl = "https://integration-new.yandeh.com.br"
+                        DadosIntegracao.sUrl = If(System.Configuration.ConfigurationManager.AppSettings("YandehEndereco"), "https://integration-new.yandeh.com.br")
 
                         FrmEspera.Show(Me)
                         FrmEspera.lblMSG.Text = "Verificando Token"

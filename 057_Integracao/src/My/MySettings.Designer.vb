@@ -21,7 +21,7 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/RalsaNex.asmx")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8801/RalsaNex.asmx")>  _
         Public ReadOnly Property Integracao_RalsaNexWS_RalsaNex() As String
             Get
                 Return CType(Me("Integracao_RalsaNexWS_RalsaNex"),String)
