@@ -1,0 +1,72 @@
+Imports System.IO
+Imports Tests.P074.Roteiro
+Imports Xunit
+
+Namespace P004
+
+    Partial Public Class AtendimentoTests
+
+        ''' <summary>
+        ''' Terminal 01 as a fiscal-printer (ECF) terminal in 080: printer 1 (BEMA), terminal type F, its ECF file
+        ''' installed, the operation of product 400 the store's principal one (the one the product's lookup joins); product 400 typed at the checkout and paid with 20,00 in cash, the receipt printed on the
+        ''' ImpressoraFiscal stand-in's paper (Impressora.txt in the working folder).
+        ''' </summary>
+        Private Function VendaNoEcf() As String
+            oLoja.Executa("DELETE FROM TB_IMPRESSORAS_FISCAL INSERT INTO TB_IMPRESSORAS_FISCAL (COD_IMPRESSORAS_FISCAL, DSC_IMPRESSORAS_FISCAL, COD_LOJA) VALUES ('1', 'BEMA', '0001') " &
+                          "UPDATE TB_TERMINAL SET COD_IMPRESSORA_FISCAL = '1', FLG_TIPO_TERMINAL = 'F' WHERE COD_TERMINAL = '01' UPDATE TB_OPERACAO_FISCAL SET FLG_PRINCIPAL = 'S'")
+            File.WriteAllText(Path.Combine(oLoja.Pasta, "ECF0001.001"), "")
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              Controle(Of TextBox)(f, "DinheiroTextBox").Text = "20,00"
+                                                                              Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Return File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"))
+        End Function
+
+        ''' <summary>The sale on the ECF: the receipt's COO and CCF in the sale's row, its item, total, payment and change on the paper.</summary>
+        <Fact>
+        Public Sub VendaNoEcfPagaNoCheckOut()
+            Dim sPapel As String = VendaNoEcf()
+            Dim drVenda As DataRow = oLoja.Ler("SELECT * FROM TB_VENDAS").Rows(0)
+            Assert.Equal(10D, CDec(drVenda("VLR_VENDA")))
+            Assert.Equal({"1", "1"}, {CInt(drVenda("COO")).ToString, CInt(drVenda("CCF")).ToString})
+            Assert.Equal("400", oLoja.Ler("SELECT COD_PRODUTO FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = @V AND FLG_MOVIMENTACAO = 'V'", "@V", drVenda("NRO_VENDA")).Rows(0)(0).ToString.Trim)
+            Assert.Equal(10D, CDec(oLoja.Ler("SELECT VLR_PAGAMENTO FROM TB_PAGAMENTOS WHERE NRO_PAGAMENTO = @V", "@V", drVenda("NRO_VENDA")).Rows(0)(0)))
+            Assert.Contains("COO:000001" & vbLf & "CCF:000001  CUPOM FISCAL" & vbLf & "001 400 DIPIRONA 500MG", sPapel.Replace(vbCr, ""))
+            Assert.Contains("1 UN x 10,00  T18,00%  10,00", sPapel)
+            Assert.Contains("TOTAL R$ 10,00", sPapel)
+            Assert.Contains("TROCO R$ 10,00", sPapel)
+            Assert.Contains("FIM DO CUPOM COO:000001", sPapel)
+        End Sub
+
+        ''' <summary>
+        ''' The ECF till closed after the sale (F3): the cash swept, the X reading and the Z reduction confirmed, the day's
+        ''' counters and its 10,00 at 18% kept in TB_ECF and TB_DADOS_ECF and printed on the paper.
+        ''' </summary>
+        <Fact>
+        Public Sub FechamentoDoCaixaEcfFazLeituraXeReducaoZ()
+            Almevik.ProPublicas.Configuracao(Nothing, "CHECK-OUT", "HORARIO REDUCAO Z", "00:00:00", Almevik.ProPublicas.ConfiguracaoEnum.Texto, "01", "0001", Auxiliares.Auxiliar.TipoConexao.Local, "W")
+            VendaNoEcf()
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F3)),
+                 Aviso("Confirma Fechamento de Caixa ?", "Yes"),
+                 Aviso("Efetua Leitura 'X' ?", "Yes"),
+                 Aviso("Efetua Redução 'Z' ?", "Yes"),
+                 Aviso("Confirma Redução 'Z' de " & Date.Today.ToString("dd/MM/yyyy") & " ?", "Yes"))
+            Dim sPapel As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"))
+            Dim drEcf As DataRow = oLoja.Ler("SELECT * FROM TB_ECF").Rows(0)
+            Assert.Equal(Date.Today, CDate(drEcf("DTA_ECF")))
+            Assert.Equal({"000001", "1", "10"}, {drEcf("COO_INICIAL").ToString.Trim, drEcf("NRO_REDUCAOZ").ToString.Trim, CDec(drEcf("VLR_BRUTO")).ToString("0.##")})
+            Dim drDados As DataRow = oLoja.Ler("SELECT * FROM TB_DADOS_ECF").Rows(0)
+            Assert.Equal({"T", "18", "10", "1,8"}, {drDados("COD_TRIBUTADO").ToString.Trim, CDec(drDados("PER_TRIBUTACAO")).ToString("0.##"), CDec(drDados("VLR_VENDA")).ToString("0.##"), CDec(drDados("VLR_ICM")).ToString("0.##")})
+            Dim iX As Integer = sPapel.IndexOf("LEITURA X"), iZ As Integer = sPapel.IndexOf("REDUÇÃO Z")
+            Assert.True(iX > 0 AndAlso iZ > iX, sPapel)
+            Assert.Contains("VENDA BRUTA: 10,00", sPapel.Substring(iZ))
+            Assert.Contains("T 18,00%  10,00", sPapel.Substring(iZ))
+        End Sub
+
+    End Class
+
+End Namespace
