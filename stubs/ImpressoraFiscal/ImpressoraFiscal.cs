@@ -598,12 +598,15 @@ namespace ImpressoraFiscal
             return string.IsNullOrWhiteSpace(sValor) || !decimal.TryParse(sValor.Trim(), out d) || d <= 0;
         }
 
-        /// <summary>Carries the counters read before the Z reduction into the row read after it, where that row has none.</summary>
+        /// <summary>Carries the counters read before the Z reduction into the row read after it, where that row has none
+        /// (a date or other text that it holds stays).</summary>
         public static void TransfereDadosAntesdaZ(DataTable dtAntes, DataTable dtEcf)
         {
             DataRow drAntes = dtAntes.Rows[0], drEcf = dtEcf.Rows[0];
+            decimal d;
             foreach (DataColumn oColuna in dtAntes.Columns)
-                if (dtEcf.Columns.Contains(oColuna.ColumnName) && NullOrEmptyOrPositiveVal(drEcf[oColuna.ColumnName].ToString()))
+                if (dtEcf.Columns.Contains(oColuna.ColumnName) && NullOrEmptyOrPositiveVal(drEcf[oColuna.ColumnName].ToString()) &&
+                    (drEcf[oColuna.ColumnName].ToString().Trim() == "" || decimal.TryParse(drEcf[oColuna.ColumnName].ToString(), out d)))
                     drEcf[oColuna.ColumnName] = drAntes[oColuna];
         }
 

@@ -57,7 +57,7 @@ Namespace P004
                  Aviso("Confirma Redução 'Z' de " & Date.Today.ToString("dd/MM/yyyy") & " ?", "Yes"))
             Dim sPapel As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"))
             Dim drEcf As DataRow = oLoja.Ler("SELECT * FROM TB_ECF").Rows(0)
-            Assert.Equal(Date.Today, CDate(drEcf("DTA_ECF")))
+            Assert.Equal({Date.Today, Date.Today}, {CDate(drEcf("DTA_ECF")), CDate(drEcf("DTA_REDUCAO")).Date})
             Assert.Equal({"000001", "1", "10"}, {drEcf("COO_INICIAL").ToString.Trim, drEcf("NRO_REDUCAOZ").ToString.Trim, CDec(drEcf("VLR_BRUTO")).ToString("0.##")})
             Dim drDados As DataRow = oLoja.Ler("SELECT * FROM TB_DADOS_ECF").Rows(0)
             Assert.Equal({"T", "18", "10", "1,8"}, {drDados("COD_TRIBUTADO").ToString.Trim, CDec(drDados("PER_TRIBUTACAO")).ToString("0.##"), CDec(drDados("VLR_VENDA")).ToString("0.##"), CDec(drDados("VLR_ICM")).ToString("0.##")})
