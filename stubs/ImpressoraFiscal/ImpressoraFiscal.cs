@@ -342,10 +342,13 @@ namespace ImpressoraFiscal
             if (m.Documento != "CCD") return Erro("Comprovante Não Está Aberto !");
             return Grava(m, (sTexto ?? "").Split('\r', '\n'));
         }
-        public static bool FechaTef(string sTipo, string sTerminal, ref DadosCupom oCupom)
+        public static bool FechaTef(string sTipo, string sTerminal, ref DadosCupom oCupom) { return Fecha("CCD", "Comprovante Não Está Aberto !", ref oCupom); }
+
+        /// <summary>Closes the open document of kind sDocumento and hands back the counters.</summary>
+        private static bool Fecha(string sDocumento, string sErro, ref DadosCupom oCupom)
         {
             Memoria m = Ler();
-            if (m.Documento != "CCD") return Erro("Comprovante Não Está Aberto !");
+            if (m.Documento != sDocumento) return Erro(sErro);
             m.Documento = "";
             Dados(m, ref oCupom);
             return Grava(m);
@@ -367,14 +370,7 @@ namespace ImpressoraFiscal
                 for (int i = 0; i == 0 || i < s.Length; i += iColunas) ls.Add(s.Substring(i, System.Math.Min(iColunas, s.Length - i)));
             return Grava(m, ls.ToArray());
         }
-        public static bool FechaRelatorio(string sTipo, string sTerminal, ref DadosCupom oCupom)
-        {
-            Memoria m = Ler();
-            if (m.Documento != "RG") return Erro("Relatório Gerencial Não Está Aberto !");
-            m.Documento = "";
-            Dados(m, ref oCupom);
-            return Grava(m);
-        }
+        public static bool FechaRelatorio(string sTipo, string sTerminal, ref DadosCupom oCupom) { return Fecha("RG", "Relatório Gerencial Não Está Aberto !", ref oCupom); }
         public static bool VerificaImpressora(string sTipo) { return !Erro(""); }
         public static bool CupomFechado(string sTipo) { _sbErro.Clear(); return Ler().Documento != "CF"; }
         public static string COO(string sTipo, string sTerminal) { _sbErro.Clear(); return Num(Ler().COO); }

@@ -170,13 +170,14 @@ Namespace P001
             Assert.Equal("VIA CLIENTE" & vbNewLine & "VALOR 10,00" & vbNewLine, sTexto)
         End Sub
 
-        ''' <summary>On a fiscal printer that isn't there the report fails, says why and, when no retry is asked, is not printed.</summary>
+        ''' <summary>On a fiscal printer that holds a receipt still open the report fails, says why and, when no retry is asked, is not printed.</summary>
         <Fact>
-        Public Sub SemImpressoraFiscalOComprovanteNaoEImpresso()
+        Public Sub EcfComCupomAbertoNaoImprimeOComprovante()
             Dim drTerminal As DataRow = Terminal("B", "")
+            Assert.True(ImpressoraFiscal.Fiscal.AbrirCupom("B", New ImpressoraFiscal.Fiscal.Identificacao, New ImpressoraFiscal.Fiscal.EstAbreCupom, "", "01"))
             Dim bImpresso As Boolean = True
             Passos.Executar(Sub() bImpresso = FuncaoClass.ImprimirTexto(Nothing, drTerminal, "TEF", New List(Of String) From {"VIA CLIENTE"}, False, "", 10D, "", Nothing),
-                            Passos.Responde("Impressora Fiscal Não Encontrada !", "OK"),
+                            Passos.Responde("Documento Aberto na Impressora !", "OK"),
                             Passos.Responde("Erro ao Imprimir Comprovante" & vbCr & "Tentar Novamente ?", "No"))
             Assert.False(bImpresso)
         End Sub

@@ -154,7 +154,7 @@ Namespace P068
         End Sub
 
         <Fact>
-        Public Sub LeituraXDoMenuChegaAoEcfERelataAFalha()
+        Public Sub LeituraXDoMenuSaiNoPapelDoEcf()
             Using oLoja As New P042.Loja(oBanco)
                 oLoja.Executa("DELETE FROM TB_TERMINAL DELETE FROM TB_PAF " &
                               "INSERT INTO TB_TERMINAL (COD_TERMINAL, COD_LOJA, DSC_TERMINAL, FLG_TIPO_TERMINAL, COD_IMPRESSORA_FISCAL) VALUES ('01', '0001', 'CAIXA 1', 'F', '1')")
@@ -162,7 +162,7 @@ Namespace P068
                 ProPublicas._bPaf = True
                 Try
                     ' The first item of the menu is LX: its reading goes to the printer on a worker
-                    ' thread, and the printer's answer comes back as the menu's message.
+                    ' thread, which prints it on its paper (Impressora.txt in the working folder).
                     Passos.Executar(Sub() Tela.MenuFiscal(Nothing, "01", ""),
                                     Function(oTopo)
                                         Dim oMenu As FormMenuFiscal = TryCast(oTopo, FormMenuFiscal)
@@ -173,12 +173,12 @@ Namespace P068
                                         oMenu.BeginInvoke(New Action(Sub() GetType(FormMenuFiscal).GetMethod("MenuListBox_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oMenu, {oMenu, New KeyEventArgs(Keys.Enter)})))
                                         Return True
                                     End Function,
-                                    Passos.Responde("Impressora Fiscal Não Encontrada !", "OK"),
                                     Function(oTopo)
-                                        If Not TypeOf oTopo Is FormMenuFiscal Then Return False
+                                        If Not TypeOf oTopo Is FormMenuFiscal OrElse Not IO.File.Exists(IO.Path.Combine(oLoja.Pasta, "Impressora.txt")) Then Return False
                                         Passos.Clica(oTopo, "F9Button")
                                         Return True
                                     End Function)
+                    Assert.Contains("LEITURA X", IO.File.ReadAllText(IO.Path.Combine(oLoja.Pasta, "Impressora.txt")))
                 Finally
                     ProPublicas._bPaf = bPaf
                 End Try
