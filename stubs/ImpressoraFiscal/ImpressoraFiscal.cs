@@ -278,10 +278,22 @@ namespace ImpressoraFiscal
         public static bool MemoriaFiscal(string sTipo, string sTerminal, string sInicio, string sFinal, bool bSimplificada) { return LeituraMemoria(false, sInicio, sFinal, bSimplificada); }
         public static bool MemoriaFiscalReducao(string sTipo, string sInicio, string sFinal, bool bSimplificada) { return LeituraMemoria(true, sInicio, sFinal, bSimplificada); }
         /// <summary>Writes the fiscal memory's reductions to sArquivo.</summary>
-        public static bool ArquivoMF(string sTipo, string sArquivo)
+        public static bool ArquivoMF(string sTipo, string sArquivo) { return Arquivo(sArquivo, Ler().Reducoes.SelectMany(d => Relatorio(d, d.GtFinal))); }
+
+        /// <summary>Writes the lines to sArquivo, its folder made where it is missing.</summary>
+        private static bool Arquivo(string sArquivo, IEnumerable<string> aLinhas)
         {
-            File.WriteAllLines(sArquivo, Ler().Reducoes.SelectMany(d => Relatorio(d, d.GtFinal)));
-            return !Erro("");
+            try
+            {
+                sArquivo = sArquivo.Replace('\\', Path.DirectorySeparatorChar);
+                if (Path.GetDirectoryName(sArquivo) != "") Directory.CreateDirectory(Path.GetDirectoryName(sArquivo));
+                File.WriteAllLines(sArquivo, aLinhas);
+                return !Erro("");
+            }
+            catch (Exception ex)
+            {
+                return Erro(ex.Message);
+            }
         }
 
         /// <summary>Writes the documents on the paper whose date (bData) or COO lies between sInicio and sFinal to sArquivo.</summary>
@@ -297,8 +309,7 @@ namespace ImpressoraFiscal
                                     : Valor(s.Substring(i + 6)) >= Valor(sInicio) && Valor(s.Substring(i + 6)) <= Valor(sFinal);
                 if (bDentro) ls.Add(s);
             }
-            File.WriteAllLines(sArquivo, ls);
-            return !Erro("");
+            return Arquivo(sArquivo, ls);
         }
         public static bool ArquivoMFD(string sTipo, bool bData, string sInicio, string sFinal, string sArquivo) { return Fita(bData, sInicio, sFinal, sArquivo); }
         public static bool ArquivoAC1704(string sTipo, bool bData, string sInicio, string sFinal, string sArquivo, string sChvPrivada, string sChvPublica) { return Fita(bData, sInicio, sFinal, sArquivo); }
