@@ -351,7 +351,7 @@ namespace ImpressoraFiscal
         {
             Memoria m = Ler();
             if (m.Documento != "CCD") return Erro("Comprovante Não Está Aberto !");
-            return Grava(m, (sTexto ?? "").Split('\r', '\n'));
+            return Grava(m, (sTexto ?? "").Split(new[] { "\r\n", "\r", "\n" }, StringSplitOptions.None));
         }
         public static bool FechaTef(string sTipo, string sTerminal, ref DadosCupom oCupom) { return Fecha("CCD", "Comprovante Não Está Aberto !", ref oCupom); }
 

@@ -42,6 +42,30 @@ Namespace P004
             Assert.Contains("FIM DO CUPOM COO:000001", sPapel)
         End Sub
 
+        ''' <summary>The card paid through the TEF on the ECF: the receipt's card payment, then the card voucher linked to it with the TEF's slip.</summary>
+        <Fact>
+        Public Sub CartaoDoTefNoComprovanteVinculadoDoEcf()
+            oLoja.Executa("DELETE FROM TB_IMPRESSORAS_FISCAL INSERT INTO TB_IMPRESSORAS_FISCAL (COD_IMPRESSORAS_FISCAL, DSC_IMPRESSORAS_FISCAL, COD_LOJA) VALUES ('1', 'BEMA', '0001') " &
+                          "UPDATE TB_TERMINAL SET COD_IMPRESSORA_FISCAL = '1', FLG_TIPO_TERMINAL = 'F' WHERE COD_TERMINAL = '01' UPDATE TB_OPERACAO_FISCAL SET FLG_PRINCIPAL = 'S'")
+            File.WriteAllText(Path.Combine(oLoja.Pasta, "ECF0001.001"), "")
+            Using oTef As TefCliente.Cliente = ClienteTef(100000)
+                Abre("C", AtePagamento.Concat({
+                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "CartaoOnTextBox").Text = "10,00"
+                                                                                  Tecla(Controle(Of Control)(f, "CartaoOnTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Na(Of wfrmMsgRetorno.frmMsgDisplay)(Sub(f) Tecla(f, Keys.Escape)),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+                Assert.Equal({"000001"}, oTef.Confirmadas)
+            End Using
+            Dim sPapel As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"))
+            Dim iCcd As Integer = sPapel.IndexOf("COMPROVANTE CRÉDITO OU DÉBITO")
+            Assert.True(iCcd > sPapel.IndexOf("FIM DO CUPOM COO:000001"), sPapel)
+            Assert.Contains("COO do cupom: 000001", sPapel.Substring(iCcd))
+            Assert.Contains("NSU 000001", sPapel.Substring(iCcd))
+        End Sub
+
         ''' <summary>
         ''' The ECF till closed after the sale (F3): the cash swept, the X reading and the Z reduction confirmed, the day's
         ''' counters and its 10,00 at 18% kept in TB_ECF and TB_DADOS_ECF and printed on the paper.
