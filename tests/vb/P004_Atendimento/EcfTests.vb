@@ -8,13 +8,20 @@ Namespace P004
 
         ''' <summary>
         ''' Terminal 01 as a fiscal-printer (ECF) terminal in 080: printer 1 (BEMA), terminal type F, its ECF file
-        ''' installed, the operation of product 400 the store's principal one (the one the product's lookup joins); product 400 typed at the checkout and paid with 20,00 in cash, the receipt printed on the
-        ''' ImpressoraFiscal stand-in's paper (Impressora.txt in the working folder).
+        ''' installed; the operation of product 400 is the store's principal one (the one the product's lookup joins).
         ''' </summary>
-        Private Function VendaNoEcf() As String
+        Private Sub TerminalEcf()
             oLoja.Executa("DELETE FROM TB_IMPRESSORAS_FISCAL INSERT INTO TB_IMPRESSORAS_FISCAL (COD_IMPRESSORAS_FISCAL, DSC_IMPRESSORAS_FISCAL, COD_LOJA) VALUES ('1', 'BEMA', '0001') " &
                           "UPDATE TB_TERMINAL SET COD_IMPRESSORA_FISCAL = '1', FLG_TIPO_TERMINAL = 'F' WHERE COD_TERMINAL = '01' UPDATE TB_OPERACAO_FISCAL SET FLG_PRINCIPAL = 'S'")
             File.WriteAllText(Path.Combine(oLoja.Pasta, "ECF0001.001"), "")
+        End Sub
+
+        ''' <summary>
+        ''' Product 400 typed at the ECF terminal's checkout and paid with 20,00 in cash; gives the ImpressoraFiscal
+        ''' stand-in's paper (Impressora.txt in the working folder).
+        ''' </summary>
+        Private Function VendaNoEcf() As String
+            TerminalEcf()
             Abre("C", AtePagamento.Concat({
                  Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
                                                                               Controle(Of TextBox)(f, "DinheiroTextBox").Text = "20,00"
@@ -45,9 +52,7 @@ Namespace P004
         ''' <summary>The card paid through the TEF on the ECF: the receipt's card payment, then the card voucher linked to it with the TEF's slip.</summary>
         <Fact>
         Public Sub CartaoDoTefNoComprovanteVinculadoDoEcf()
-            oLoja.Executa("DELETE FROM TB_IMPRESSORAS_FISCAL INSERT INTO TB_IMPRESSORAS_FISCAL (COD_IMPRESSORAS_FISCAL, DSC_IMPRESSORAS_FISCAL, COD_LOJA) VALUES ('1', 'BEMA', '0001') " &
-                          "UPDATE TB_TERMINAL SET COD_IMPRESSORA_FISCAL = '1', FLG_TIPO_TERMINAL = 'F' WHERE COD_TERMINAL = '01' UPDATE TB_OPERACAO_FISCAL SET FLG_PRINCIPAL = 'S'")
-            File.WriteAllText(Path.Combine(oLoja.Pasta, "ECF0001.001"), "")
+            TerminalEcf()
             Using oTef As TefCliente.Cliente = ClienteTef(100000)
                 Abre("C", AtePagamento.Concat({
                      Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
