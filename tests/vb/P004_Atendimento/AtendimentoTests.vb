@@ -221,14 +221,7 @@ Namespace P004
         Public Sub CartaoAprovadoPeloTefNoCheckOut()
             Using oTef As TefCliente.Cliente = ClienteTef(100000)
                 Dim oSat = Integrador(2)
-                Abre("C", AtePagamento.Concat({
-                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
-                                                                                  Controle(Of TextBox)(f, "CartaoOnTextBox").Text = "10,00"
-                                                                                  Tecla(Controle(Of Control)(f, "CartaoOnTextBox"), Keys.Enter)
-                                                                              End Sub),
-                     Na(Of wfrmMsgRetorno.frmMsgDisplay)(Sub(f) Tecla(f, Keys.Escape)),
-                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+                VendaNoCartaoDoTef()
                 Assert.Equal({"000001"}, oTef.Confirmadas)
                 Dim sPedidos As String = String.Join(vbLf, oSat.Result)
                 Assert.Contains(vbLf & "14|03|10.00|", sPedidos)

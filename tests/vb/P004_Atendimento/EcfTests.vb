@@ -49,19 +49,24 @@ Namespace P004
             Assert.Contains("FIM DO CUPOM COO:000001", sPapel)
         End Sub
 
+        ''' <summary>Product 400 typed at the checkout and paid with a 10,00 card through the TEF, whose client approves it.</summary>
+        Private Sub VendaNoCartaoDoTef()
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              Controle(Of TextBox)(f, "CartaoOnTextBox").Text = "10,00"
+                                                                              Tecla(Controle(Of Control)(f, "CartaoOnTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Na(Of wfrmMsgRetorno.frmMsgDisplay)(Sub(f) Tecla(f, Keys.Escape)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+        End Sub
+
         ''' <summary>The card paid through the TEF on the ECF: the receipt's card payment, then the card voucher linked to it with the TEF's slip.</summary>
         <Fact>
         Public Sub CartaoDoTefNoComprovanteVinculadoDoEcf()
             TerminalEcf()
             Using oTef As TefCliente.Cliente = ClienteTef(100000)
-                Abre("C", AtePagamento.Concat({
-                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
-                                                                                  Controle(Of TextBox)(f, "CartaoOnTextBox").Text = "10,00"
-                                                                                  Tecla(Controle(Of Control)(f, "CartaoOnTextBox"), Keys.Enter)
-                                                                              End Sub),
-                     Na(Of wfrmMsgRetorno.frmMsgDisplay)(Sub(f) Tecla(f, Keys.Escape)),
-                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+                VendaNoCartaoDoTef()
                 Assert.Equal({"000001"}, oTef.Confirmadas)
             End Using
             Dim sPapel As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"))
