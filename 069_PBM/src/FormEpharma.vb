@@ -1,6 +1,5 @@
 ''' <summary>
-''' The ePharma exchange screen: starts the class, waits for the answer file of the request in
-''' Epharma._strEnvio and shows the outcome left in Epharma._strRetorno.
+''' The ePharma exchange screen: starts the class, writes the request in Epharma._strEnvio, waits for its answer file and shows the outcome left in Epharma._strRetorno.
 ''' </summary>
 Public Class FormEpharma
 
@@ -33,7 +32,7 @@ Public Class FormEpharma
                 ' Set before the check so the verification runs once per load.
                 _bShow = True
                 Mensagem("Verificando Arquivo Epharma...", False)
-                Epharma.VerificaRetorno(Me)
+                If Epharma.SolicitacaoEpharma() Then Epharma.VerificaRetorno(Me)
             End If
 
         Catch ex As Exception

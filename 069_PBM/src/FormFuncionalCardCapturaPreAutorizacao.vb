@@ -35,7 +35,7 @@ Public Class FormFuncionalCardCapturaPreAutorizacao
                 Exit Sub
             End If
 
-            With _strEnvio
+            With FuncionalCard._strEnvio
                 .sIdeFuncao = 4
                 ' The mask's prompt character is a space, so unfilled positions of the 12-digit
                 ' mask come back as spaces and are stripped here. An empty box gives an empty
@@ -49,8 +49,8 @@ Public Class FormFuncionalCardCapturaPreAutorizacao
             ' one that query left behind.
             f.ShowDialog(Me)
 
-            If _strRetorno.bTrnOk Then
-                _strConfirmacaoAutorizacao.strFuncionalCard.sCodAtendente = VendedorTextBox.Text.Trim
+            If FuncionalCard._strRetorno.bTrnOk Then
+                FuncionalCard._strConfirmacaoAutorizacao.strFuncionalCard.sCodAtendente = VendedorTextBox.Text.Trim
                 ' Closes this dialog, but the Finally block still runs afterwards, re-enabling the
                 ' buttons and disposing f.
                 F9Button_Click(sender, e)
@@ -76,8 +76,8 @@ Public Class FormFuncionalCardCapturaPreAutorizacao
 
             ' Cleared on every load so a success flag or message from an earlier sale is not
             ' reused.
-            _strConfirmacaoAutorizacao.bTrnOk = False
-            _strConfirmacaoAutorizacao.sMsg = String.Empty
+            FuncionalCard._strConfirmacaoAutorizacao.bTrnOk = False
+            FuncionalCard._strConfirmacaoAutorizacao.sMsg = String.Empty
 
         Catch ex As Exception
             MessageBox.Show(Me, "FormFuncionalCardCapturaPreAutorizacao_Load - " & Chr(13) & ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
