@@ -1,0 +1,122 @@
+Imports System.IO
+Imports Tests.P074.Roteiro
+Imports Xunit
+
+Namespace P004
+
+    Partial Public Class AtendimentoTests
+
+        ''' <summary>
+        ''' Epharma (E) and Funcional Card (N) active in the store, product 7891000000019 (20,00) that
+        ''' their stand-ins cover, its class's operation the principal one (which the PBM's item reads), and the programme's folder setting for terminal 01 as FormConfigPBM
+        ''' saves it; gives the folder.
+        ''' </summary>
+        Private Function PbmArquivo(ByVal sSecao As String, ByVal ParamArray aChaves() As String) As String
+            Dim sPasta As String = Path.Combine(oLoja.Pasta, sSecao)
+            oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'A' WHERE COD_PBM IN ('E', 'N') " &
+                          "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7891000000019' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '7891000000019' " &
+                          "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_CLASSIFICACAO) VALUES ('7891000000019', 'LOSARTANA 50MG', 'UN', '40') " &
+                          "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, VALOR_VENDA, QTA_ESTOQUE, STATUS_PRODUTO, PORCENTO_DESCONTO, VALOR_DESCONTO_1) VALUES ('7891000000019', '0001', 20, 5, 'A', 0, 0) " &
+                          "UPDATE TB_OPERACAO_FISCAL SET FLG_PRINCIPAL = 'S' WHERE COD_CLASSIFICACAO = '40'")
+            For Each sChave As String In aChaves
+                Almevik.ProPublicas.Configuracao(Nothing, sSecao, sChave, Path.Combine(sPasta, sChave), Almevik.ProPublicas.ConfiguracaoEnum.EstacaoTrabalho, "01", "0001", Auxiliares.Auxiliar.TipoConexao.SgdAuxiliar, "W")
+            Next
+            Return sPasta
+        End Function
+
+        Private Sub FimPbmArquivo(ByVal sSecao As String)
+            oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM IN ('E', 'N') DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) = @S", "@S", sSecao.ToUpper)
+        End Sub
+
+        ''' <summary>
+        ''' The checkout's PBM button with the programme chosen in FormPBM, its capture screen (TCaptura)
+        ''' given seller V1 and first the refused authorisation, whose message the exchange screen
+        ''' (TTela) shows, then the good one; the sale paid in cash and closed.
+        ''' </summary>
+        Private Sub VendaPbmArquivo(Of TCaptura As Form, TTela As Form)(ByVal sPbm As String, ByVal sRecusada As String, ByVal sAutorizada As String, ByVal lsMsg As List(Of String))
+            Dim Captura As Func(Of String, Passo) = Function(sNumero) Na(Of TCaptura)(Sub(f)
+                                                                                          Controle(Of Control)(f, "VendedorTextBox").Text = "V1"
+                                                                                          Controle(Of Control)(f, "AutorizacaoMaskedTextBox").Text = sNumero
+                                                                                          Controle(Of Button)(f, "F12Button").PerformClick()
+                                                                                      End Sub)
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
+                 Na(Of Atendimento.FormPBM)(Sub(f)
+                                                Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = sPbm
+                                                Tecla(f, Keys.F12)
+                                            End Sub),
+                 Captura(sRecusada),
+                 Quando(Of TTela)(Function(f) Controle(Of Control)(f, "OkButton").Visible, Sub(f)
+                                                                                            lsMsg.Add(Controle(Of Control)(f, "MsgLabel").Text)
+                                                                                            Controle(Of Button)(f, "OkButton").PerformClick()
+                                                                                        End Sub),
+                 Captura(sAutorizada),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+        End Sub
+
+        ''' <summary>The sale's item as the programme priced it: code, its administrator, net value and discount.</summary>
+        Private Sub ItemPbm(ByVal sPbm As String, ByVal dLiquido As Decimal, ByVal dDesconto As Decimal)
+            Assert.Equal(dLiquido, CDec(oLoja.Ler("SELECT VLR_VENDA FROM TB_VENDAS").Rows(0)(0)))
+            Dim drItem As DataRow = oLoja.Ler("SELECT * FROM TB_ITENS_MOVIMENTACAO WHERE FLG_MOVIMENTACAO = 'V'").Rows(0)
+            Assert.Equal({"7891000000019", sPbm}, {drItem("COD_PRODUTO").ToString.Trim, drItem("COD_ADMINISTRADOR").ToString.Trim})
+            Assert.Equal({dDesconto, dLiquido}, {CDec(drItem("VLR_DESC_3")), CDec(drItem("VLR_LIQUIDO"))})
+        End Sub
+
+        ''' <summary>
+        ''' Epharma at the checkout against stubs/Epharma: an authorisation it refused (a card it doesn't
+        ''' know) is shown with its reason; the one it issued is consulted, its item loaded at the
+        ''' beneficiary's 15,00, the sale paid and confirmed to it with the CF-e's key.
+        ''' </summary>
+        <Fact>
+        Public Sub EpharmaAutorizaEConfirmaAVendaNoCheckOut()
+            Dim sPasta As String = PbmArquivo("EPHARMA", "ENVIO", "RESPOSTA")
+            Dim lsMsg As New List(Of String)
+            Dim oSat = Integrador(2)
+            Using oEpharma As New Global.Epharma.Autorizador(Path.Combine(sPasta, "ENVIO"), Path.Combine(sPasta, "RESPOSTA"),
+                                                             {"cartao 6000000000000001 50.00 MARIA SOUZA", "produto 7891000000019 20.00 15.00 0.00"})
+                Try
+                    Assert.Equal("autorizacao 100001 recusada: CARTAO NAO CADASTRADO", oEpharma.Comando("autoriza 6000000000000099 7891000000019:1"))
+                    Assert.Equal("autorizacao 100002", oEpharma.Comando("autoriza 6000000000000001 7891000000019:1"))
+                    VendaPbmArquivo(Of PBM.FormEpharmaCapturaPreAutorizacao, PBM.FormEpharma)("E", "100001", "100002", lsMsg)
+                Finally
+                    FimPbmArquivo("EPHARMA")
+                End Try
+                Assert.Equal({"CARTAO NAO CADASTRADO"}, lsMsg)
+                Assert.True(oEpharma.Autorizacoes("100002").Vendida)
+                Assert.Equal("35241212345678000195590000012340001234567890", oEpharma.Autorizacoes("100002").Cupom)
+            End Using
+            Assert.Contains("AUTORIZACAO: 100002", String.Join(vbLf, oSat.Result))
+            ItemPbm("E", 15D, 5D)
+        End Sub
+
+        ''' <summary>
+        ''' Funcional Card at the checkout against stubs/FuncionalCard: a transaction it refused (a card it
+        ''' doesn't know) is not found in its file of the day; the one it approved is read, its item loaded
+        ''' at the card's 12,00, the sale paid and its receipt printed.
+        ''' </summary>
+        <Fact>
+        Public Sub FuncionalCardAutorizaAVendaNoCheckOut()
+            Dim sPasta As String = PbmArquivo("FuncionalCard", "RESPOSTA")
+            Dim lsMsg As New List(Of String)
+            Dim oSat = Integrador(2)
+            Dim oCliente As New Global.FuncionalCard.Cliente(Path.Combine(sPasta, "RESPOSTA"), {"cartao 6370000000000001 0 JOAO LIMA", "produto 7891000000019 12.00"})
+            Try
+                Assert.Equal("autorizacao 200001 recusada: CARTAO NAO CADASTRADO", oCliente.Comando("autoriza 6370000000000099 7891000000019:1"))
+                Assert.Equal("autorizacao 200002", oCliente.Comando("autoriza 6370000000000001 7891000000019:1"))
+                VendaPbmArquivo(Of PBM.FormFuncionalCardCapturaPreAutorizacao, PBM.FormFuncionalCard)("N", "200001", "200002", lsMsg)
+            Finally
+                FimPbmArquivo("FuncionalCard")
+            End Try
+            Assert.Equal({"Autorização Não Localizada !"}, lsMsg)
+            Assert.Contains("AUTORIZACAO: 000200002", String.Join(vbLf, oSat.Result))
+            ItemPbm("N", 12D, 8D)
+        End Sub
+
+    End Class
+
+End Namespace
