@@ -23,6 +23,8 @@ Public Class CfgPbmPublic
         Try
             ' Cleared first so the caller gets an empty string whenever no row matches.
             sValor = ""
+            ' As ProPublicas.Configuracao stores them: per terminal only for SeteShop.
+            If sTipo <> CStr(CInt(Almevik.ProPublicas.ConfiguracaoEnum.SeteShop)) Then sTerminal = ""
 
             ' Apostrophes are doubled so a value containing one cannot break the filter
             ' expression. A row must match all four columns, and if several match, only the first
