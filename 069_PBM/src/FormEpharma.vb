@@ -115,7 +115,9 @@ Public Class FormEpharma
 
     Private Sub Sair()
         Try
-            Me.Close()
+            ' Through DialogResult: Mono refuses a Close from Shown while the modal screen that
+            ' opened this one still holds the keyboard.
+            DialogResult = DialogResult.OK
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro Sair", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
