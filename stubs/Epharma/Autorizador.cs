@@ -38,6 +38,7 @@ namespace Epharma
         private readonly Dictionary<string, Cartao> dCartoes = new Dictionary<string, Cartao>();
         private readonly Dictionary<string, Produto> dProdutos = new Dictionary<string, Produto>();
         private readonly List<string[]> lConvenios = new List<string[]>();
+        private readonly Dictionary<string, long> dVistos = new Dictionary<string, long>();
         private readonly Thread oThread;
         private volatile bool bParar;
         private int iNumero, iNsu, iVenda;
@@ -107,6 +108,10 @@ namespace Epharma
             {
                 foreach (string sArquivo in Directory.GetFiles(sEnvio, "TRM.*"))
                 {
+                    // The program copies the request in: it is read once its size stays the same for a round.
+                    long lTam = new FileInfo(sArquivo).Length, lVisto;
+                    if (!dVistos.TryGetValue(sArquivo, out lVisto) || lVisto != lTam) { dVistos[sArquivo] = lTam; continue; }
+                    dVistos.Remove(sArquivo);
                     string[] aPedido;
                     try { aPedido = File.ReadAllLines(sArquivo, oLatin); File.Delete(sArquivo); }
                     catch (IOException) { continue; }
