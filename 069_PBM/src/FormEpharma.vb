@@ -1,5 +1,6 @@
 ''' <summary>
-''' The ePharma exchange screen: starts the class, writes the request in Epharma._strEnvio, waits for its answer file and shows the outcome left in Epharma._strRetorno.
+''' The ePharma exchange screen: starts the class, writes the request in Epharma._strEnvio, waits for
+''' its answer file and shows the outcome left in Epharma._strRetorno.
 ''' </summary>
 Public Class FormEpharma
 
