@@ -1,6 +1,6 @@
 ''' <summary>
-''' The ePharma exchange screen: starts the class, waits for the answer file of the request in
-''' Epharma._strEnvio and shows the outcome left in Epharma._strRetorno.
+''' The ePharma exchange screen: starts the class, writes the request in Epharma._strEnvio, waits for
+''' its answer file and shows the outcome left in Epharma._strRetorno.
 ''' </summary>
 Public Class FormEpharma
 
@@ -33,7 +33,7 @@ Public Class FormEpharma
                 ' Set before the check so the verification runs once per load.
                 _bShow = True
                 Mensagem("Verificando Arquivo Epharma...", False)
-                Epharma.VerificaRetorno(Me)
+                If Epharma.SolicitacaoEpharma() Then Epharma.VerificaRetorno(Me)
             End If
 
         Catch ex As Exception
@@ -116,7 +116,9 @@ Public Class FormEpharma
 
     Private Sub Sair()
         Try
-            Me.Close()
+            ' Through DialogResult: Mono refuses a Close from Shown while the modal screen that
+            ' opened this one still holds the keyboard.
+            DialogResult = DialogResult.OK
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro Sair", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
