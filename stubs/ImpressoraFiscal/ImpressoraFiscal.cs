@@ -175,7 +175,7 @@ namespace ImpressoraFiscal
         private static bool Grava(Memoria m, params string[] aLinhas)
         {
             using (FileStream f = File.Create(sEstado)) new XmlSerializer(typeof(Memoria)).Serialize(f, m);
-            File.AppendAllLines(sPapel, aLinhas.Where(s => s != null));
+            File.AppendAllLines(sPapel, aLinhas.Where(s => s != null), Encoding.Default);
             _sbErro.Clear();
             return true;
         }

@@ -30,7 +30,7 @@ Namespace P004
                  Aviso("Confirma Pagamento ?", "Yes"),
                  Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
                  Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
-            Return File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"))
+            Return File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"), Text.Encoding.Default)
         End Function
 
         ''' <summary>The sale on the ECF: the receipt's COO and CCF in the sale's row, its item, total, payment and change on the paper.</summary>
@@ -69,7 +69,7 @@ Namespace P004
                 VendaNoCartaoDoTef()
                 Assert.Equal({"000001"}, oTef.Confirmadas)
             End Using
-            Dim sPapel As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"))
+            Dim sPapel As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"), Text.Encoding.Default)
             Dim iCcd As Integer = sPapel.IndexOf("COMPROVANTE CRÉDITO OU DÉBITO")
             Assert.True(iCcd > sPapel.IndexOf("FIM DO CUPOM COO:000001"), sPapel)
             Assert.Contains("COO do cupom: 000001", sPapel.Substring(iCcd))
@@ -89,7 +89,7 @@ Namespace P004
                  Aviso("Efetua Leitura 'X' ?", "Yes"),
                  Aviso("Efetua Redução 'Z' ?", "Yes"),
                  Aviso("Confirma Redução 'Z' de " & Date.Today.ToString("dd/MM/yyyy") & " ?", "Yes"))
-            Dim sPapel As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"))
+            Dim sPapel As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"), Text.Encoding.Default)
             Dim drEcf As DataRow = oLoja.Ler("SELECT * FROM TB_ECF").Rows(0)
             Assert.Equal({Date.Today, Date.Today}, {CDate(drEcf("DTA_ECF")), CDate(drEcf("DTA_REDUCAO")).Date})
             Assert.Equal({"000001", "1", "10"}, {drEcf("COO_INICIAL").ToString.Trim, drEcf("NRO_REDUCAOZ").ToString.Trim, CDec(drEcf("VLR_BRUTO")).ToString("0.##")})
