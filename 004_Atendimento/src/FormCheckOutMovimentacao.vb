@@ -56,6 +56,8 @@ Partial Public Class FormCheckOut
         CupomGerencialSat = False
         Try
 
+            ' The caller's alert (the loyalty service's "Enviando Dados Fidelidade!") is closed, not left on the screen.
+            Auxiliar.FechaShow(_oMsg)
             _oMsg = New FrmShowAlert
             _oMsg.lblMSG.Text = "Gerando Cupom Gerencial..."
             _oMsg.Show(Me)

@@ -87,13 +87,14 @@ Public Class ClassFranchisingBrasil
         Return Envia(strDevolucao.strComunicacao, "devolucao", sbEnvio.ToString, New StringBuilder)
     End Function
 
-    ''' <summary>Sends sbEnvio to the address strCom.sApi with sMetodo; sbRet gets the answer. False when the service can't be reached.</summary>
+    ''' <summary>Sends sbEnvio to the address strCom.sApi (http:// when it names no scheme) with sMetodo; sbRet gets the answer. False when the service can't be reached.</summary>
     Public Shared Function Comunica(strCom As Comunicacao, sbEnvio As StringBuilder, sbRet As StringBuilder, sMetodo As String) As Boolean
         Try
             Using oCliente As New WebClient With {.Encoding = Encoding.UTF8}
                 oCliente.Headers(HttpRequestHeader.ContentType) = "application/json"
                 If Not String.IsNullOrEmpty(strCom.sBandeira) Then oCliente.Headers("bandeira") = strCom.sBandeira
-                sbRet.Clear().Append(oCliente.UploadString(strCom.sApi, sMetodo, sbEnvio.ToString))
+                ' The settings give the address as host:port (the default 127.0.0.1:8000) or with its scheme.
+                sbRet.Clear().Append(oCliente.UploadString(If(strCom.sApi.Contains("://"), "", "http://") & strCom.sApi, sMetodo, sbEnvio.ToString))
             End Using
             Return True
         Catch ex As WebException
