@@ -5,8 +5,9 @@
 //   dotnet BoletoApi.dll [port]
 // POST /api/v1/boletos takes the form fields the program sends. It refuses a request without Basic
 // authentication (401), with a missing or malformed field (400), or whose number the same account
-// already used (409); otherwise it answers 201 with the slip's token in Location and a one-page PDF
-// that lists the fields it received. Every other address gets a 404 HTML page.
+// already used (409); a slip sent with no number (the checkout's) gets the account's next free one.
+// Otherwise it answers 201 with the slip's token in Location and a one-page PDF that lists the
+// fields it received, the number it issued among them. Every other address gets a 404 HTML page.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -69,6 +70,13 @@ namespace BoletoApiStandIn
                 Responder(ctx.Response, 400, "application/json", Erro(400, falta));
                 return;
             }
+            if (campo("boleto.numero") == "")
+            {
+                int n = 1;
+                while (Numeros.Contains(conta + "|" + n)) n++;
+                campos.RemoveAll(c => c.Key == "boleto.numero");
+                campos.Add(new KeyValuePair<string, string>("boleto.numero", n.ToString()));
+            }
             if (!Numeros.Add(conta + "|" + campo("boleto.numero")))
             {
                 Responder(ctx.Response, 409, "application/json", Erro(409, "Conflito de dados, já existe um boleto com o mesmo número (" + campo("boleto.numero") + ")."));
@@ -95,7 +103,7 @@ namespace BoletoApiStandIn
         /// <summary>The first problem of the slip's fields, or null when they will do.</summary>
         static string Validar(Func<string, string> campo)
         {
-            var obrigatorios = new List<string> { "boleto.emissao", "boleto.vencimento", "boleto.documento", "boleto.numero", "boleto.titulo", "boleto.valor",
+            var obrigatorios = new List<string> { "boleto.emissao", "boleto.vencimento", "boleto.documento", "boleto.titulo", "boleto.valor",
                 "boleto.pagador.nome", "boleto.pagador.cprf", "boleto.pagador.endereco.cep", "boleto.pagador.endereco.uf", "boleto.pagador.endereco.localidade",
                 "boleto.pagador.endereco.bairro", "boleto.pagador.endereco.logradouro", "boleto.pagador.endereco.numero" };
             if (campo("boleto.conta.token") == "")

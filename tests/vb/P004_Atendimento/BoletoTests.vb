@@ -1,0 +1,71 @@
+Imports System.IO
+Imports Tests.P074.Roteiro
+Imports Xunit
+
+Namespace P004
+
+    Partial Public Class AtendimentoTests
+
+        ''' <summary>
+        ''' A store-credit sale with the bank slips on (settings section BOLETO: the service's account token as the
+        ''' bank, the bank-slip service's stand-in, stubs/BoletoApi): customer 4401 with its address pays on terms
+        ''' in two instalments, "Gerar Boleto ?" is answered Yes, and each instalment's slip, sent with no number
+        ''' as the checkout sends it, is saved as the service's PDF with the number the service issued; the sale
+        ''' keeps the last slip's token and the instalments are marked as slipped.
+        ''' </summary>
+        <Fact>
+        Public Sub VendaNoCrediarioGeraOsBoletosComONumeroDoServico()
+            oLoja.Executa("DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = '4401' DELETE FROM TB_CONSUMIDOR_PRINC WHERE COD_CLIENTE = '4401' DELETE FROM TB_CONSUMIDOR_SEC WHERE COD_CLIENTE = '4401' " &
+                          "DELETE FROM TB_CREDIARIO DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_TITULO_VENDA " &
+                          "INSERT INTO TB_CONSUMIDOR_PRINC (COD_CLIENTE, COD_CONSUMIDOR) VALUES ('4401', '1') " &
+                          "INSERT INTO TB_CONSUMIDOR_SEC (COD_CLIENTE, COD_CONSUMIDOR, COD_CONSUMIDOR_RELAC, NOME_CONSUMIDOR, COD_TIPO_CONSUMIDOR, VLR_LIMITE, FLAG_BLOQUEIO, COD_DEPENDENTE) " &
+                          "VALUES ('4401', '1', '1', 'DIEGO BOLETO', 'T', 100, 'A', '1') " &
+                          "INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, COD_TIPO_CLIENTE, DTA_INCLUSAO, STATUS_CLIENTE, FLAG_LIMITE_CREDITO, FLAG_MILHAGEM, FLAG_GERA_COD_DEPENDENTE, FLAG_DEBITO_CUPOM, SENHA, " &
+                          "CNPJ_CPF, NOME_LOGRADOURO, NRO_IMOVEL, BAIRRO, MUNICIPIO, UF, NRO_CEP) " &
+                          "VALUES ('4401', 'DIEGO BOLETO', 'DIEGO BOLETO', 2, '20240101', 'A', 'N', 'N', 'N', 'N', '', '48209361589', 'RUA BARAO', '10', 'CENTRO', 'CAMPINAS', 'SP', '13010000') " &
+                          "INSERT INTO TB_CREDIARIO (COD_CREDIARIO, COD_LOJA, COD_USUARIO, QTD_PARCELAS, QTD_PERIODO, NRO_INICIAL, PER_JUROS, VLR_MINIMO) VALUES (1, '0001', 'V1', 2, 30, 30, 0, 0) " &
+                          "UPDATE TB_EMPRESAS SET UF = 'SP' WHERE COD_LOJA = '0001'")
+            Faturamento(Date.Today)
+            Using oServico As New P034.Servico
+                For Each aChave As String() In {({"BANCO", "tk-conta-01"}), ({"ENDERECO", oServico.sEndereco}), ({"TOKEN", "conta-teste"}), ({"SEQUENCIA", "1"})}
+                    Almevik.ProPublicas.Configuracao(Nothing, "BOLETO", aChave(0), aChave(1), Almevik.ProPublicas.ConfiguracaoEnum.LojaMaquina, "01", "0001", Auxiliares.Auxiliar.TipoConexao.Remoto, "W")
+                Next
+                Try
+                    Dim oSat = Integrador()
+                    Abre("C", AtePagamento.Concat({
+                         Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                                      Controle(Of TextBox)(f, "PrazoTextBox").Text = "10,00"
+                                                                                      Tecla(Controle(Of Control)(f, "PrazoTextBox"), Keys.Enter)
+                                                                                  End Sub),
+                         Identifica("cliTextBox", "4401"),
+                         Identifica("depTextBox", "1"),
+                         New Passo With {.Quando = Function(f) TypeOf f Is Identificacao.rtCli001 AndAlso Controle(Of Control)(f, "f12Button").Enabled,
+                                         .Faz = Sub(f) Controle(Of Button)(f, "f12Button").PerformClick()},
+                         Na(Of Atendimento.FormCrediario)(Sub(f) Tecla(f, Keys.F12)),
+                         Na(Of Atendimento.FormFatura)(Sub(f) Tecla(f, Keys.F12)),
+                         Aviso("Confirma Parcelas ?", "Yes"),
+                         Aviso("Confirma Geração de Títulos ?", "Yes"),
+                         Aviso("Confirma Pagamento ?", "Yes"),
+                         Aviso("Gerar Boleto ?", "Yes"),
+                         Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                         Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+                    Assert.Contains(oSat.Result, Function(l) l.StartsWith("14|05|10.00|"))
+                Finally
+                    oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) = 'BOLETO'")
+                End Try
+            End Using
+            Dim drVenda As DataRow = oLoja.Ler("SELECT NRO_VENDA, DSC_TOKEN FROM TB_VENDAS").Rows(0)
+            Dim aBoletos As String() = Directory.GetFiles(Path.Combine(oLoja.Pasta, "BOLETO"), drVenda("NRO_VENDA").ToString.Trim & "_*.PDF").OrderBy(Function(s) s).ToArray
+            Assert.Equal(2, aBoletos.Length)
+            For i As Integer = 0 To 1
+                Dim sPdf As String = File.ReadAllText(aBoletos(i), Text.Encoding.GetEncoding("ISO-8859-1"))
+                Assert.Contains("(boleto.numero: " & (i + 1) & ")", sPdf)
+                Assert.Contains("(boleto.pagador.cprf: 482.093.615-89)", sPdf)
+                Assert.Contains("(boleto.valor: 5.00)", sPdf)
+            Next
+            Assert.Contains("(Boleto " & drVenda("DSC_TOKEN").ToString.Trim & ")", File.ReadAllText(aBoletos(1), Text.Encoding.GetEncoding("ISO-8859-1")))
+        End Sub
+
+    End Class
+
+End Namespace
