@@ -11,8 +11,9 @@
 //   POST .../desconto   {sCpf, sCartao, sEan, ...}: "desconto", the product's % for a member (a
 //                       customer of the data file, by CPF or card, or one with a sale recorded
 //                       here), else 0.
-//   POST .../venda      the sale: recorded; "cupom" gives the receipt's text with the points of the
-//                       sale (one a whole real) and the customer's balance over the sales recorded.
+//   POST .../venda      the sale: recorded; "cupom" gives the receipt's text (lines ended by CR LF, as
+//                       the checkout splits it) with the points of the sale (one a whole real) and the
+//                       customer's balance over the sales recorded.
 //   POST .../devolucao  the return: recorded.
 // A sale or return whose brand is not the one it was started with is refused (403), and a
 // discount asked with another brand as well; nothing refused is kept.
@@ -85,8 +86,8 @@ namespace FidelidadeStandIn
                 string cpf = Texto(msg["strCli"]?["scpf"]);
                 long pontos = Pontos(msg), saldo = Vendas(cpf).Sum(Pontos);
                 var r = Resposta("OK", null);
-                r["cupom"] = "PROGRAMA FIDELIDADE " + Bandeira + "\nCPF: " + cpf + "\nVenda: " + Texto(msg["sNroVenda"]) +
-                             "\nPontos nesta compra: " + pontos + "\nSaldo de pontos: " + saldo;
+                r["cupom"] = "PROGRAMA FIDELIDADE " + Bandeira + "\r\nCPF: " + cpf + "\r\nVenda: " + Texto(msg["sNroVenda"]) +
+                             "\r\nPontos nesta compra: " + pontos + "\r\nSaldo de pontos: " + saldo;
                 Responder(ctx.Response, 200, r);
             }
             else Responder(ctx.Response, 200, Resposta("OK", null));

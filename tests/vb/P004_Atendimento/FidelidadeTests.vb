@@ -101,7 +101,7 @@ Namespace P004
                 Assert.Contains("""scpf"":""72451736054""", sVenda)
                 Assert.Contains("""sean"":""400""", sVenda)
                 Assert.Contains("""dValor"":9", sVenda)
-                Assert.Contains("Saldo de pontos: 9", String.Join(vbLf, oSat.Result))
+                Assert.Contains(oSat.Result, Function(l) l.StartsWith("82|""Saldo de pontos: 9"))
             Finally
                 FimFidelidade(oServico)
             End Try
