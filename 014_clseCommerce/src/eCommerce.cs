@@ -336,6 +336,8 @@ namespace clseCommerce
             public string Status;
             public string URL = "";
             public string URLToken = "";
+            // VTEX's price API, on a host of its own (setting "URL Preco").
+            public string URLPreco = "https://api.vtex.com/{nomedaconta}/pricing/prices/";
             public string Usuario = "";
             public string Senha = "";
             public string Chave = "";

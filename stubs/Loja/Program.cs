@@ -28,6 +28,9 @@
 // - PUT  .../logistics/pvt/inventory/skus/<sku>/warehouses/<warehouse> : body {quantity, ...};
 //   the SKU's stock in that warehouse ("true"); an unknown SKU answers 404.
 // - GET  .../logistics/pvt/inventory/skus/<sku> : {skuId, balance: [{warehouseId, totalQuantity}]}.
+// - PUT  /vtex/<account>/pricing/prices/<sku> : body {markup, listPrice, costPrice} (the VTEX/URL Preco
+//   setting is http://127.0.0.1:<port>/vtex/{nomedaconta}/pricing/prices/); the SKU's price, an empty
+//   200; an unknown SKU answers 404, no listPrice 400. GET of the same route: the price as last sent.
 // FarmaciaAPP, under /fapp/ (URL setting http://127.0.0.1:<port>/fapp/partner/v1/, URL Token
 // http://127.0.0.1:<port>/fapp/oauth2/token): the orders are the data folder's fapp/<orderId>.json, with
 // VTEX's order routes under .../partner/v1/. Every other request must carry "Authorization: Bearer"

@@ -1,6 +1,6 @@
 // The VTEX and FarmaciaAPP routes of the shop stand-in (see Program.cs): orders by status and their
 // detail and the start of an order's handling (the same for both), VTEX's catalog product and SKU by
-// code and the SKUs' stock, FarmaciaAPP's token, offers by EAN and their reset.
+// code, the SKUs' stock and prices, FarmaciaAPP's token, offers by EAN and their reset.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -18,6 +18,8 @@ namespace LojaStandIn
         static readonly Dictionary<string, string> Status = new Dictionary<string, string>();
         /// <summary>Each SKU's stock by warehouse, as the program sent it.</summary>
         static readonly Dictionary<string, JsonObject> Estoques = new Dictionary<string, JsonObject>();
+        /// <summary>Each SKU's price as the program sent it.</summary>
+        static readonly Dictionary<string, JsonNode> Precos = new Dictionary<string, JsonNode>();
         /// <summary>FarmaciaAPP's tokens given out, and its offers by EAN as the program sent them.</summary>
         static readonly HashSet<string> Tokens = new HashSet<string>();
         static readonly Dictionary<string, JsonNode> Ofertas = new Dictionary<string, JsonNode>();
@@ -123,6 +125,31 @@ namespace LojaStandIn
                         ["skuId"] = p[4],
                         ["balance"] = new JsonArray(oEstoque.Select(e => (JsonNode)new JsonObject { ["warehouseId"] = e.Key, ["totalQuantity"] = (int)e.Value }).ToArray())
                     }.ToJsonString();
+                    return 200;
+                }
+            }
+            if (sRota.StartsWith("pricing/prices/") && p.Length == 3)
+            {
+                if (!aCatalogo.Any(o => ((int)o["SkuId"]).ToString() == p[2]))
+                {
+                    resposta = Program.Mensagem("sku " + p[2] + " not found");
+                    return 404;
+                }
+                if (req.HttpMethod == "PUT")
+                {
+                    JsonNode oCorpo = JsonNode.Parse(req.Corpo);
+                    if (oCorpo["listPrice"] == null || (double)oCorpo["listPrice"] <= 0)
+                    {
+                        resposta = Program.Mensagem("listPrice is required");
+                        return 400;
+                    }
+                    Precos[p[2]] = oCorpo;
+                    resposta = "";
+                    return 200;
+                }
+                if (req.HttpMethod == "GET" && Precos.TryGetValue(p[2], out JsonNode oPreco))
+                {
+                    resposta = oPreco.ToJsonString();
                     return 200;
                 }
             }

@@ -610,7 +610,7 @@ namespace clseCommerce.Classes
                         break;
                     case enumVTEX_Funcoes.Preco:
                         var iIdSku = Publicas.objSTR.RetString(sDadosEnvio, "\t", 1).Trim();
-                        sPath = sPath + iIdSku;
+                        sPath = oDadoseCommerce.URLPreco + iIdSku;
                         sUrl = sPath.Replace("{nomedaconta}", oDadoseCommerce.Usuario);
                         sPath = "";
                         sDadosEnvio = Publicas.objSTR.RetString(sDadosEnvio, "\t", 2).Trim();
@@ -2268,6 +2268,7 @@ namespace clseCommerce.Classes
                 var sTemp = "";
                 //URL
                 Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "URL", ref oAtivos.URL, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
+                Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "URL Preco", ref oAtivos.URLPreco, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 //Chave
                 Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Chave", ref oAtivos.Chave, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 //Token

@@ -21,7 +21,7 @@ namespace Tests.P014
             Directory.CreateDirectory(Path.Combine(sPedidos, "vtex"));
         }
 
-        void Configurar(bool bVenda, bool bEstoque)
+        void Configurar(bool bVenda, bool bEstoque, bool bPreco = false)
         {
             Configurar("/vtex/api/", oAtivo =>
             {
@@ -32,7 +32,8 @@ namespace Tests.P014
                 oAtivo.BrandId_Marca = "1";
                 oAtivo.Venda = bVenda;
                 oAtivo.Estoque = bEstoque;
-                oAtivo.Preco = false;
+                oAtivo.Preco = bPreco;
+                oAtivo.URLPreco = "http://127.0.0.1:" + iPorta + "/vtex/{nomedaconta}/pricing/prices/";
                 oAtivo.Cadastrar = false;
                 oAtivo.Correio = false;
             });
@@ -70,6 +71,20 @@ namespace Tests.P014
             Executar("U", () => Vtex("logistics/pvt/inventory/skus/500").Contains("totalQuantity"));
 
             Assert.True(Vtex("logistics/pvt/inventory/skus/500").Contains("\"warehouseId\":\"1\",\"totalQuantity\":7"), string.Join("\n", lMensagens));
+        }
+
+        // The price goes to the price API's host (the setting URL Preco), with the account in its path.
+        [Fact]
+        public void PrecoDaPromocaoEnviadoAoHostDePrecos()
+        {
+            Configurar(false, false, true);
+            Promocao("7891000300303", 4, 12.90m, 9.90m);
+            File.WriteAllText(Path.Combine(sPedidos, "vtex", "catalogo.json"), "[{\"RefId\":\"7891000300303\",\"Id\":60,\"SkuId\":600}]");
+            string sPreco = "";
+
+            Executar("U", () => { try { sPreco = Vtex("../loja/pricing/prices/600"); } catch (WebException) { } return sPreco != ""; });
+
+            Assert.True(sPreco.Contains("\"listPrice\":12.9,") && sPreco.Contains("\"costPrice\":9.9"), sPreco + string.Join("\n", lMensagens));
         }
 
         [Fact]
