@@ -49,11 +49,13 @@ Public Class clsXMLJSonClass
         Return If(oNos.Count > 0, oNos(0).OuterXml, "")
     End Function
 
-    ''' <summary>oObjeto as XML text through XmlSerializer.</summary>
+    ''' <summary>oObjeto as XML text through XmlSerializer, with no declaration (a caller that needs one puts its own first).</summary>
     Public Function GerarClassToXML(Of T)(ByVal oObjeto As T) As String
         Using oEscritor As New IO.StringWriter()
-            Dim oSerializador As New Xml.Serialization.XmlSerializer(GetType(T))
-            oSerializador.Serialize(oEscritor, oObjeto)
+            Using oXml As Xml.XmlWriter = Xml.XmlWriter.Create(oEscritor, New Xml.XmlWriterSettings With {.Indent = True, .OmitXmlDeclaration = True})
+                Dim oSerializador As New Xml.Serialization.XmlSerializer(GetType(T))
+                oSerializador.Serialize(oXml, oObjeto)
+            End Using
             Return oEscritor.ToString()
         End Using
     End Function

@@ -14,43 +14,28 @@ namespace Tests.P013
 {
     public class CorreiosTests
     {
-        const string Ns = "http://cliente.bean.master.sigep.bsb.correios.com.br/";
-
-        static string Reply(string operation, string inner) =>
-            "<ns2:" + operation + "Response xmlns:ns2=\"" + Ns + "\">" + inner + "</ns2:" + operation + "Response>";
-
-        static DadosCorreios Dados(string url) =>
-            new DadosCorreios("0067599079", "34028316000103", "08082650", "9912208555", 124884, "10", "senha1", url, "usuario1");
-
-        static XmlNode Call(SoapHost host, string operation)
-        {
-            var req = new XmlDocument();
-            req.LoadXml(host.LastRequest);
-            return req.GetElementsByTagName(operation, Ns)[0];
-        }
+        static DadosCorreios Dados(string url, string senha = "sigep") =>
+            new DadosCorreios("0067599079", "34028316000103", "08082650", "9912208555", 124884, "10", senha, url, "sigep");
 
         static clsCorreios.clsCorreios Correios() =>
             new clsCorreios.clsCorreios(null) { Integracao = clsPublicas.enumIntegracoes.viaSIGEP };
 
-        // Job: ask the service for labels, then give the first one its check digit.
+        // Job: ask the service for labels (the next of the service's range each time), then give the first one its
+        // check digit, which the service computes the same.
         [Fact]
-        public async Task GetEtiquetas_SendsSenderAndService_ThenLabelGetsCheckDigit()
+        public async Task GetEtiquetas_NextOfTheRange_ThenLabelGetsCheckDigit()
         {
-            using (var host = new SoapHost())
+            using (var sigep = new Sigep())
             {
-                host.Reply = Reply("solicitaEtiquetas", "<return>DL76023727 BR,DL76023730 BR</return>");
                 var correios = Correios();
-                string etiqueta = await correios.GetEtiquetas(Dados(host.Url), 3);
-
+                string etiqueta = await correios.GetEtiquetas(Dados(sigep.Url), 3);
                 Assert.Equal("DL76023727 BR", etiqueta);
-                var call = Call(host, "solicitaEtiquetas");
-                Assert.Equal("C", call["tipoDestinatario"].InnerText);
-                Assert.Equal("34028316000103", call["identificador"].InnerText);
-                Assert.Equal("124884", call["idServico"].InnerText);
-                Assert.Equal("3", call["qtdEtiquetas"].InnerText);
-                Assert.Equal("usuario1", call["usuario"].InnerText);
+                Assert.Equal("DL76023730 BR", await correios.GetEtiquetas(Dados(sigep.Url), 1));
+                Assert.Equal(4, sigep.Etiquetas.Length);
+                Assert.StartsWith("DL76023729 BR\t124884\t", sigep.Etiquetas[2]);
 
                 Assert.Equal("DL760237272BR", correios.geraEtiquetaComDigitoVerificador(etiqueta.Trim()));
+                Assert.Equal(new[] { 2 }, await correios.GerarDigitoVerificador(etiqueta, Dados(sigep.Url)));
             }
         }
 
@@ -85,20 +70,22 @@ namespace Tests.P013
             Assert.Contains("<nome_remetente><![CDATA[Farmácia & Cia]]></nome_remetente>", xml);
             Assert.Contains("<uf_destinatario>RJ</uf_destinatario>", xml);
 
-            using (var host = new SoapHost())
+            using (var sigep = new Sigep())
             {
-                host.Reply = Reply("fechaPlpVariosServicos", "<return>4561237</return>");
-                long id = await Correios().FecharPLP(Dados(host.Url), 2412151030, new[] { "DL76023727BR", "DL76023730BR" }, xml);
+                var correios = Correios();
+                await correios.GetEtiquetas(Dados(sigep.Url), 1);
+                long id = await correios.FecharPLP(Dados(sigep.Url), 2412151030, new[] { "DL76023727BR" }, xml);
 
-                Assert.Equal(4561237, id);
-                var call = Call(host, "fechaPlpVariosServicos");
-                Assert.Equal(xml, call["xml"].InnerText);
-                Assert.Equal("2412151030", call["idPlpCliente"].InnerText);
-                Assert.Equal(2, call.SelectNodes("listaEtiquetas").Count);
+                Assert.Equal(1000001, id);
+                Assert.Equal(xml, File.ReadAllText(Path.Combine(sigep.Pasta, "plps", "1000001.xml"), System.Text.Encoding.GetEncoding("ISO-8859-1")));
+                var plp = new XmlDocument();
+                plp.LoadXml(await correios.GetXMLPLP(Dados(sigep.Url), id));
+                Assert.Equal("1000001", plp.SelectSingleNode("/correioslog/plp/id_plp").InnerText);
+                Assert.Equal("DL760237272BR", plp.SelectSingleNode("/correioslog/objeto_postal/numero_etiqueta").InnerText);
 
-                // A list id of 0 is no confirmation.
-                host.Reply = Reply("fechaPlpVariosServicos", "<return>0</return>");
-                Assert.Equal(-1, await Correios().FecharPLP(Dados(host.Url), 1, new[] { "DL76023727BR" }, xml));
+                // A label already in a list closes no other.
+                var ex = await Assert.ThrowsAsync<Exception>(() => correios.FecharPLP(Dados(sigep.Url), 1, new[] { "DL76023727BR" }, xml));
+                Assert.Contains("DL76023727BR já está em outra PLP", ex.Message);
             }
         }
 
@@ -106,24 +93,16 @@ namespace Tests.P013
         [Fact]
         public async Task PostingCard_StatusAndServices()
         {
-            using (var host = new SoapHost())
+            using (var sigep = new Sigep())
             {
-                host.Reply = Reply("getStatusCartaoPostagem", "<return>Ativo</return>");
-                Assert.Equal(statusCartao.Ativo, await Correios().GetStatusCartao(Dados(host.Url)));
-                Assert.Equal("0067599079", Call(host, "getStatusCartaoPostagem")["numeroCartaoPostagem"].InnerText);
-
-                host.Reply = Reply("buscaCliente",
-                    "<return><contratos><cartoesPostagem><servicos><codigo>03220 </codigo><descricao>SEDEX CONTRATO AG</descricao><id>162022</id></servicos>"
-                    + "<servicos><codigo>03298</codigo><descricao>PAC CONTRATO AG</descricao><id>162026</id></servicos></cartoesPostagem>"
-                    + "<codigoDiretoria>10</codigoDiretoria></contratos></return>");
-                clienteERP cliente = await Correios().GetServicosCartao(Dados(host.Url));
+                Assert.Equal(statusCartao.Ativo, await Correios().GetStatusCartao(Dados(sigep.Url)));
+                clienteERP cliente = await Correios().GetServicosCartao(Dados(sigep.Url));
 
                 Assert.Equal("10", cliente.contratos[0].codigoDiretoria);
                 var servicos = cliente.contratos[0].cartoesPostagem[0].servicos;
                 Assert.Equal(2, servicos.Length);
-                Assert.Equal("03220 ", servicos[0].codigo);
-                Assert.Equal(162026, servicos[1].id);
-                Assert.Equal("9912208555", Call(host, "buscaCliente")["idContrato"].InnerText);
+                Assert.Equal("04162", servicos[0].codigo);
+                Assert.Equal(124849, servicos[1].id);
             }
         }
 
@@ -132,38 +111,36 @@ namespace Tests.P013
         [Fact]
         public async Task ConsultarCEP_UsesSettingAddress_AndNormalisesFields()
         {
-            using (var host = new SoapHost())
+            using (var sigep = new Sigep())
             {
                 var settings = (ApplicationSettingsBase)typeof(AtendeClienteService).Assembly
                     .GetType("clsCorreios.Properties.Settings").GetProperty("Default").GetValue(null);
-                settings["clsCorreios_wsCorreios_AtendeClienteService"] = host.Url;
-                host.Reply = Reply("consultaCEP",
-                    "<return><bairro>Bela Vista</bairro><cep>01310100</cep><cidade>São Paulo</cidade><complemento2>- até 610 - lado par</complemento2>"
-                    + "<end>Avenida Paulista da Conceição Antônia</end><uf>sp</uf></return>");
+                settings["clsCorreios_wsCorreios_AtendeClienteService"] = sigep.Url;
+                File.WriteAllText(Path.Combine(sigep.Pasta, "ceps.txt"), "01310100;Avenida Paulista da Conceição Antônia;- até 610 - lado par;Bela Vista;São Paulo;sp\n");
 
                 var cep = await Correios().ConsultarCEP("01.310-100");
 
-                Assert.Equal("01310100", Call(host, "consultaCEP")["cep"].InnerText);
                 Assert.Equal(1, cep.Codigo);
                 Assert.Equal("AVENIDA PAULISTA DA CONCE", cep.Logradouro);
                 Assert.Equal("SAO PAULO", cep.Localidade);
                 Assert.Equal("- ATE 610 - LADO PAR", cep.Complemento);
                 Assert.Equal("BELA VISTA", cep.Bairro);
                 Assert.Equal("sp", cep.UF);
+                var ex = await Assert.ThrowsAsync<Exception>(() => Correios().ConsultarCEP("99999-999"));
+                Assert.Contains("CEP NAO ENCONTRADO", ex.Message);
             }
         }
 
-        // A service fault reaches the caller as one message naming both layers.
+        // A wrong password is refused: the fault reaches the caller as one message naming both layers.
         [Fact]
-        public async Task ServiceFault_IsRethrownWithOperationNames()
+        public async Task WrongPassword_IsRefused_WithOperationNames()
         {
-            using (var host = new SoapHost())
+            using (var sigep = new Sigep())
             {
-                host.Status = 500;
-                host.Reply = "<soap:Fault><faultcode>soap:Server</faultcode><faultstring>Cartao de postagem invalido</faultstring></soap:Fault>";
-                var ex = await Assert.ThrowsAsync<Exception>(() => Correios().GetEtiquetas(Dados(host.Url), 1));
+                var ex = await Assert.ThrowsAsync<Exception>(() => Correios().GetEtiquetas(Dados(sigep.Url, "errada"), 1));
                 Assert.StartsWith("Correios.GetEtiquetas: \nSIGEP.GetEtiquetas.WS: \n", ex.Message);
-                Assert.Contains("Cartao de postagem invalido", ex.Message);
+                Assert.Contains("Usuário ou senha inválidos", ex.Message);
+                Assert.Empty(sigep.Etiquetas);
             }
         }
     }

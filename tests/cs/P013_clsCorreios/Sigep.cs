@@ -1,56 +1,44 @@
 using System;
+using System.Diagnostics;
 using System.IO;
-using System.Net;
-using System.Net.Sockets;
-using System.Text;
-using System.Threading.Tasks;
+using Tests.P021Banco;
 
 namespace Tests.P013
 {
-    /// <summary>
-    /// A one-address SOAP host on 127.0.0.1 for the tests: it keeps the last request body and
-    /// answers every call with the body (or fault) the test gives it, or that Responder gives for the request.
-    /// </summary>
-    sealed class SoapHost : IDisposable
+    /// <summary>The SIGEP stand-in (stubs/Correios) on a free loopback port, with a data folder of its own.</summary>
+    sealed class Sigep : IDisposable
     {
-        readonly HttpListener _listener = new HttpListener();
-        public string Url { get; }
-        public string LastRequest { get; private set; }
-        public string Reply = "";
-        public Func<string, string> Responder;
-        public int Status = 200;
+        readonly Process _processo;
+        public readonly string Pasta = Path.Combine(Path.GetTempPath(), "sigep_" + Guid.NewGuid().ToString("N"));
+        public readonly string Url;
 
-        public SoapHost()
+        public Sigep()
         {
-            var probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            int port = ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
-            Url = "http://127.0.0.1:" + port + "/AtendeCliente/";
-            _listener.Prefixes.Add(Url);
-            _listener.Start();
-            Task.Run(Serve);
+            int iPorta = StandIn.PortaLivre();
+            Url = "http://127.0.0.1:" + iPorta + "/SigepMasterJPA/AtendeClienteService/AtendeCliente";
+            _processo = StandIn.Iniciar("Correios", iPorta + " \"" + Pasta + "\"");
         }
 
-        async Task Serve()
+        /// <summary>The labels it issued, one "label, service id, date" a line.</summary>
+        public string[] Etiquetas => File.Exists(Path.Combine(Pasta, "etiquetas.txt")) ? File.ReadAllLines(Path.Combine(Pasta, "etiquetas.txt")) : new string[0];
+
+        public void Dispose()
         {
-            while (_listener.IsListening)
+            try
             {
-                HttpListenerContext ctx;
-                try { ctx = await _listener.GetContextAsync(); } catch { return; }
-                using (var reader = new StreamReader(ctx.Request.InputStream, Encoding.UTF8))
-                    LastRequest = reader.ReadToEnd();
-                var body = Encoding.UTF8.GetBytes(
-                    "<?xml version=\"1.0\" encoding=\"utf-8\"?><soap:Envelope xmlns:soap=\"http://schemas.xmlsoap.org/soap/envelope/\"><soap:Body>"
-                    + (Responder == null ? Reply : Responder(LastRequest)) + "</soap:Body></soap:Envelope>");
-                ctx.Response.StatusCode = Status;
-                ctx.Response.ContentType = "text/xml; charset=utf-8";
-                ctx.Response.ContentLength64 = body.Length;
-                ctx.Response.OutputStream.Write(body, 0, body.Length);
-                ctx.Response.Close();
+                _processo.Kill();
+                _processo.WaitForExit(5000);
+            }
+            catch (InvalidOperationException)
+            {
+            }
+            try
+            {
+                Directory.Delete(Pasta, true);
+            }
+            catch (IOException)
+            {
             }
         }
-
-        public void Dispose() { _listener.Close(); }
     }
 }
