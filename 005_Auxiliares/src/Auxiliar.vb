@@ -473,7 +473,8 @@ Public Class Auxiliar
     ''' </summary>
     Public Function VerificaCep_XML(ByVal wTela As IWin32Window, ByVal sCep As String) As CEP
         Try
-            Dim oEndereco = New clsCorreios.clsCorreios(TryCast(wTela, Form)).ConsultarCEP(sCep).Result
+            ' Awaited off the screen's thread: its continuation would wait for the thread that waits for it.
+            Dim oEndereco = Threading.Tasks.Task.Run(Function() New clsCorreios.clsCorreios(TryCast(wTela, Form)).ConsultarCEP(sCep)).Result
             Return New CEP With {.sCep = oEndereco.CEP, .sRua = oEndereco.Logradouro, .sBairro = oEndereco.Bairro,
                                  .sCidade = oEndereco.Localidade, .sUf = oEndereco.UF, .sErro = String.Empty}
         Catch ex As Exception

@@ -1,9 +1,11 @@
 using System;
 using System.Configuration;
 using System.IO;
+using System.Threading;
 using System.Threading.Tasks;
 using System.Xml;
 using System.Xml.Serialization;
+using Auxiliares;
 using clsCorreios;
 using clsCorreios.Classes;
 using clsCorreios.Classes.XML;
@@ -106,10 +108,11 @@ namespace Tests.P013
             }
         }
 
-        // Job: CEP lookup at the address from the settings; the address fields follow the
-        // upper-case, 25-character, no-accent rule, UF stays as sent.
+        // Job: the customer register's CEP look-up (005 VerificaCep_XML) at the address from the settings, run on a
+        // screen's thread, whose queue runs nothing while the look-up waits; the address fields follow the
+        // upper-case, 25-character, no-accent rule, UF stays as sent; a CEP the service lacks comes back as the error.
         [Fact]
-        public async Task ConsultarCEP_UsesSettingAddress_AndNormalisesFields()
+        public void ConsultarCEP_UsesSettingAddress_AndNormalisesFields()
         {
             using (var sigep = new Sigep())
             {
@@ -117,17 +120,31 @@ namespace Tests.P013
                     .GetType("clsCorreios.Properties.Settings").GetProperty("Default").GetValue(null);
                 settings["clsCorreios_wsCorreios_AtendeClienteService"] = sigep.Url;
                 File.WriteAllText(Path.Combine(sigep.Pasta, "ceps.txt"), "01310100;Avenida Paulista da Conceição Antônia;- até 610 - lado par;Bela Vista;São Paulo;sp\n");
+                Auxiliar.CEP cep = default(Auxiliar.CEP), falta = default(Auxiliar.CEP);
+                var tela = new Thread(() =>
+                {
+                    SynchronizationContext.SetSynchronizationContext(new FilaDaTela());
+                    cep = Publicas.objAUX.VerificaCep_XML(null, "01.310-100");
+                    falta = Publicas.objAUX.VerificaCep_XML(null, "99999-999");
+                });
+                tela.Start();
 
-                var cep = await Correios().ConsultarCEP("01.310-100");
+                Assert.True(tela.Join(60000), "the look-up waits for the screen's thread");
+                Assert.Equal("", cep.sErro);
+                Assert.Equal("01310100", cep.sCep);
+                Assert.Equal("AVENIDA PAULISTA DA CONCE", cep.sRua);
+                Assert.Equal("SAO PAULO", cep.sCidade);
+                Assert.Equal("BELA VISTA", cep.sBairro);
+                Assert.Equal("sp", cep.sUf);
+                Assert.Contains("CEP NAO ENCONTRADO", falta.sErro);
+            }
+        }
 
-                Assert.Equal(1, cep.Codigo);
-                Assert.Equal("AVENIDA PAULISTA DA CONCE", cep.Logradouro);
-                Assert.Equal("SAO PAULO", cep.Localidade);
-                Assert.Equal("- ATE 610 - LADO PAR", cep.Complemento);
-                Assert.Equal("BELA VISTA", cep.Bairro);
-                Assert.Equal("sp", cep.UF);
-                var ex = await Assert.ThrowsAsync<Exception>(() => Correios().ConsultarCEP("99999-999"));
-                Assert.Contains("CEP NAO ENCONTRADO", ex.Message);
+        /// <summary>A screen thread's queue: what is posted to it runs only when the thread is free again.</summary>
+        sealed class FilaDaTela : SynchronizationContext
+        {
+            public override void Post(SendOrPostCallback d, object state)
+            {
             }
         }
 
