@@ -212,6 +212,8 @@ Partial Public Class FormCheckOut
                             strRecebimento.sNroAutorizacao = _strPbmAut.sNroAutorizacao
                             strRecebimento.sNroCupom = sNroCupom
                             strRecebimento.strPrevSaude.sIdeFuncao = 3
+                            strRecebimento.strPrevSaude.sNOTA_TIPO = sNotaTipo
+                            strRecebimento.sChaveAcesso = If(sNotaTipo = "2", _strNfce.sChaveAcesso, If(sNotaTipo = "3", _strCfec.sChAcesso.ToUpper.Replace("CFE", ""), String.Empty))
                             strRecebimento.strPrevSaude.sNroSeq = _strPbmAut.strPrevSaude.sNroSeq
                             strRecebimento.strItem = _strPbmAut.strPrevSaude.strItem
                             bResultado = strPBM.ConfirmaRecebimento(Me, _strPbmAut.sCodPbm, strRecebimento, strConfirmaRecebimento)

@@ -76,13 +76,13 @@ Public Class FormPBM
 
                         _strConfirmacaoAutorizacao.bTrnOk = bRetorno
 
-                    Case "E", "N", "C", "S", "4"
+                    Case "E", "N", "C", "4"
                         Autorizacao = New PBM.ClassPBM.Autorizacao
 
                         Autorizacao.sCodTerminal = _sCodTerminal
                         bRetorno = _oPbm.ConfirmaPreAutorizacao(Me, PbmComboBox.SelectedValue.ToString, Autorizacao, _strConfirmacaoAutorizacao)
 
-                    Case "T"
+                    Case "T", "S"
 
                         Autorizacao = New PBM.ClassPBM.Autorizacao
                         Solicitacao.sCodTerminal = _sCodTerminal

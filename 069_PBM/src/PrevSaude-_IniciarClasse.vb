@@ -1,7 +1,8 @@
 Partial Public Class PrevSaude
 
     ''' <summary>
-    ''' Resets the cancel flag and the reply before each exchange. A configuration error is not
+    ''' Resets the cancel flag and the reply (keeping the queried items, which each sale request sends)
+    ''' before each exchange. A configuration error is not
     ''' thrown; it is returned as False with the text in _strRetorno.sMsgRet.
     ''' </summary>
     Public Shared Function IniciarClasse() As Boolean
@@ -14,7 +15,8 @@ Partial Public Class PrevSaude
 
             _strRetorno = New GeralRetorno With {
                 .bTrnOk = False,
-                .sMsgRet = String.Empty
+                .sMsgRet = String.Empty,
+                .strItem = _strRetorno.strItem
             }
 
             Configuracao(_sCodTerminal)

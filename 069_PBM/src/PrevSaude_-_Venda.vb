@@ -59,7 +59,7 @@ Partial Public Class PrevSaude
                                 objSTR.PadL(_strEnvio.strConsulta.sNroAut, 12, "0") &
                                 " " &
                                 _strEnvio.sNOTA_TIPO &
-                                objSTR.PadR(_strEnvio.sNFCE_CHAV.Trim, 44, " ") & vbNewLine
+                                objSTR.PadR(Trim(_strEnvio.sNFCE_CHAV), 44, " ") & vbNewLine
 
                             ' *** Dados Item
                             If .strPrevSaude.strItem.Count > 0 Then
@@ -74,7 +74,7 @@ Partial Public Class PrevSaude
                                                  objSTR.PadR(.sCOD_EAN.Trim, 13, " ") &
                                                  objSTR.PadL(.dQTDE, 2, "0") &
                                                  objSTR.PadL(.dPRD_PLOJA.ToString.Replace(",", "").Replace(".", ""), 7, "0") & " " &
-                                                 objSTR.PadL(.sPRD_CAT_COD.Trim, 8, "0") &
+                                                 objSTR.PadL(Trim(.sPRD_CAT_COD), 8, "0") &
                                                  objSTR.PadL("0", 7, "0") &
                                                  objSTR.PadR(.sDsPrd, 40, " ") & vbNewLine
 
