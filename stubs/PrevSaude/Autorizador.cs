@@ -107,8 +107,7 @@ namespace PrevSaudeArquivo
                 }
                 // The program sends the sale twice (ConfirmaPre, then Confirma): the second finds it confirmed.
                 string sRegistro = lNumero + ";" + sCupom + ";" + sNsuVenda;
-                lock (Confirmadas) if (!Confirmadas.Contains(sRegistro)) Confirmadas.Add(sRegistro);
-                Console.WriteLine("confirmed " + sRegistro);
+                lock (Confirmadas) if (!Confirmadas.Contains(sRegistro)) { Confirmadas.Add(sRegistro); Console.WriteLine("confirmed " + sRegistro); }
                 return sSeqFuncao + "OK" + "VENDA CONFIRMADA".PadRight(40) + sNsuVenda + lNumero.ToString("D12") + "\r\n" +
                        string.Join("@", new[] { "PREVSAUDE", "AUTORIZACAO: " + lNumero, "BENEFICIARIO: " + lItens[0].sNome, "CARTAO: " + lItens[0].sCartao,
                                                  "CUPOM: " + sCupom, "NSU: " + sNsuVenda });
