@@ -101,6 +101,17 @@ Public Class FormConsultarCliente
             TextBoxCartao.Select()
         Else
             _strEnvio.sCartao = TextBoxCartao.Text.Trim
+            Try
+                ' The card's holder as the service holds him: his loyalty, instalments and balance.
+                Dim oCliente = clsUltraCard.WS._wsr.executarConsultarCliente(clsUltraCard.WS._estabelecimento, New wsUltraCardV2.ConsultaClienteRequest With {.codigoCliente = _strEnvio.sCartao})
+                _oCliente = oCliente
+                _strEnvio.strDadosPadrao.sFLG_FIDELIDADE = oCliente.integradoFidelidade.GetValueOrDefault.ToString
+                _strEnvio.strDadosPadrao.dNrMaxParcelas = oCliente.numeroMaximoParcelas
+                _strEnvio.strDadosPadrao.dSaldoDisponivel = oCliente.saldoDisponivel
+            Catch ex As Exception
+                clsUltraCard.DisplayMsgPBM(Me, ex.Message, "")
+                Return
+            End Try
             MyBase.Confirmar()
         End If
     End Sub
