@@ -50,13 +50,13 @@ namespace wfrmBrowse
                     switch (sTpBrowse)
                     {
                         case ("TEF"):
-                            dgBrowse.Columns["dsc_tef"].HeaderText = "Gerenciador TEF";
-                            dgBrowse.Columns["dsc_tef"].Visible = true;
-                            dgBrowse.Columns["dsc_tef"].Width = 265;
+                            dgBrowse.Columns["DSC_TEF"].HeaderText = "Gerenciador TEF";
+                            dgBrowse.Columns["DSC_TEF"].Visible = true;
+                            dgBrowse.Columns["DSC_TEF"].Width = 265;
 
-                            dgBrowse.Columns["dsc_descricao"].HeaderText = "Rede";
-                            dgBrowse.Columns["dsc_descricao"].Visible = true;
-                            dgBrowse.Columns["dsc_descricao"].Width = 265;
+                            dgBrowse.Columns["DSC_DESCRICAO"].HeaderText = "Rede";
+                            dgBrowse.Columns["DSC_DESCRICAO"].Visible = true;
+                            dgBrowse.Columns["DSC_DESCRICAO"].Width = 265;
 
                             this.Width = 560;
                             break;
