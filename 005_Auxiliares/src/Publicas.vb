@@ -10,8 +10,6 @@ Public Module Publicas
     Public Enum enumTEF
         <Description("V")> ConvCard
         <Description("P")> VPOSPIX
-        ' The settings screen's card provider that keeps only its service address.
-        <Description("M")> Mercadopago
     End Enum
 
     ''' <summary>Platform codes of TB_ECOMMERCE_CONFIG; each member's description is its COD_ECOMMERCE.</summary>

@@ -10,7 +10,7 @@ Public Class FormConfigTEF
             ListarTEF = False
             dtTEFs = Nothing
             Try
-                If Almevik.ProPublicas.VerDadosInicial(wMe, CfgTefPublic._strServer, CfgTefPublic._oConexao, False, False, sXmlSaida, False, True, False, 1, False) Then
+                If Almevik.ProPublicas.VerDadosInicial(wMe, CfgTefPublic._strServer, CfgTefPublic._oConexao, False, False, sXmlSaida, False, True, False, Auxiliar.TipoConexao.Local, False) Then
                     lstNomeParam = New List(Of String)
                     lstValorParam = New List(Of Object)
                     lstNomeParam.Add("@codloja") : lstValorParam.Add(Nothing)
@@ -213,7 +213,7 @@ Public Class FormConfigTEF
         Me.TextBox007.Text = ""
         Me.TextBox008.Text = ""
         ' File-exchange providers use four fields: send folder, response folder, file name and
-        ' timeout. Mercadopago uses only one, the service address.
+        ' timeout. VPOSPIX uses only one, the service address.
         If sNomeTef = CfgTefPublic.ClienteSitef OrElse sNomeTef = CfgTefPublic.ConvCard OrElse sNomeTef = CfgTefPublic.GerenciadorPadrao Then
             Me.Label001.Text = "Envio"
             Me.Label002.Text = "Resposta"
@@ -229,7 +229,7 @@ Public Class FormConfigTEF
 
         ElseIf Auxiliares.clsEnum.ToEnumFromDescription(Of Publicas.enumTEF)(sNomeTef) Then
             Select Case Auxiliares.clsEnum.ToEnumFromDescription(Of Publicas.enumTEF)(sNomeTef)
-                Case Publicas.enumTEF.Mercadopago
+                Case Publicas.enumTEF.VPOSPIX
                     Me.Label001.Text = "URL"
                     CfgTefPublic.RetornaInf(CfgTefPublic._dtDados, sDscTEF, "URL", Me.TextBox001.Text, 2, CfgTefPublic._sTerminal)
                     Visivel(1, bExibir)
@@ -269,15 +269,15 @@ Public Class FormConfigTEF
 
         If sNomeTef = CfgTefPublic.ClienteSitef OrElse sNomeTef = CfgTefPublic.ConvCard OrElse sNomeTef = CfgTefPublic.GerenciadorPadrao Then
 
-            Almevik.ProPublicas.Configuracao(Me, sDscTEF, "REQ", Me.TextBox001.Text, 2, CfgTefPublic._sTerminal, Almevik.ProPublicas.sCodLoja, 1, "W")
-            Almevik.ProPublicas.Configuracao(Me, sDscTEF, "RESP", Me.TextBox002.Text, 2, CfgTefPublic._sTerminal, Almevik.ProPublicas.sCodLoja, 1, "W")
-            Almevik.ProPublicas.Configuracao(Me, sDscTEF, "ARQUIVO", Me.TextBox003.Text, 2, CfgTefPublic._sTerminal, Almevik.ProPublicas.sCodLoja, 1, "W")
-            Almevik.ProPublicas.Configuracao(Me, sDscTEF, "TIMER", Me.TextBox004.Text, 2, CfgTefPublic._sTerminal, Almevik.ProPublicas.sCodLoja, 1, "W")
+            Almevik.ProPublicas.Configuracao(Me, sDscTEF, "REQ", Me.TextBox001.Text, 2, CfgTefPublic._sTerminal, Almevik.ProPublicas.sCodLoja, Auxiliar.TipoConexao.Local, "W")
+            Almevik.ProPublicas.Configuracao(Me, sDscTEF, "RESP", Me.TextBox002.Text, 2, CfgTefPublic._sTerminal, Almevik.ProPublicas.sCodLoja, Auxiliar.TipoConexao.Local, "W")
+            Almevik.ProPublicas.Configuracao(Me, sDscTEF, "ARQUIVO", Me.TextBox003.Text, 2, CfgTefPublic._sTerminal, Almevik.ProPublicas.sCodLoja, Auxiliar.TipoConexao.Local, "W")
+            Almevik.ProPublicas.Configuracao(Me, sDscTEF, "TIMER", Me.TextBox004.Text, 2, CfgTefPublic._sTerminal, Almevik.ProPublicas.sCodLoja, Auxiliar.TipoConexao.Local, "W")
 
         ElseIf Auxiliares.clsEnum.ToEnumFromDescription(Of Publicas.enumTEF)(sNomeTef) Then
             Select Case Auxiliares.clsEnum.ToEnumFromDescription(Of Publicas.enumTEF)(sNomeTef)
-                Case Publicas.enumTEF.Mercadopago
-                    Almevik.ProPublicas.Configuracao(Me, sDscTEF, "URL", Me.TextBox001.Text, 2, CfgTefPublic._sTerminal, Almevik.ProPublicas.sCodLoja, 1, "W")
+                Case Publicas.enumTEF.VPOSPIX
+                    Almevik.ProPublicas.Configuracao(Me, sDscTEF, "URL", Me.TextBox001.Text, 2, CfgTefPublic._sTerminal, Almevik.ProPublicas.sCodLoja, Auxiliar.TipoConexao.Local, "W")
             End Select
         End If
         _oCAD.ListarConfiguracao(CfgTefPublic._dtDados, Me)
@@ -378,7 +378,7 @@ Public Class FormConfigTEF
             Case Else
                 If Auxiliares.clsEnum.ToEnumFromDescription(Of Publicas.enumTEF)(sNomeTef) Then
                     Select Case Auxiliares.clsEnum.ToEnumFromDescription(Of Publicas.enumTEF)(sNomeTef)
-                        Case Publicas.enumTEF.Mercadopago
+                        Case Publicas.enumTEF.VPOSPIX
                             Me.TextBox001.Text = "https://incubadora-mp-api-hml.matera.systems"
                     End Select
                 End If
