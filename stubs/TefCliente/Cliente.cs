@@ -2,7 +2,7 @@
 // through files: it watches the request folder, answers each request with a status file and, for a
 // sale or a cancellation, with a response file in the response folder, in the "key = value" layout
 // that clsGerenciadorPadraoTxt writes and reads. A sale is approved when its amount (003-000, in
-// cents) is above zero and within the card's limit; a cancellation when it names an NSU this
+// cents, or with SiTef's decimal comma) is above zero and within the card's limit; a cancellation when it names an NSU this
 // client approved, with the same amount. Confirmations (CNF) and undos (NCN) are recorded.
 using System;
 using System.Collections.Generic;
@@ -40,6 +40,8 @@ namespace TefCliente
             {
                 foreach (string sArquivo in Directory.GetFiles(sReq))
                 {
+                    // 018 writes a SiTef request as <file>.wrk and then copies it under its name: the work file is no request.
+                    if (sArquivo.EndsWith(".wrk", StringComparison.OrdinalIgnoreCase)) continue;
                     Dictionary<string, string> dPedido;
                     // The program writes 999-999 last: a request without it is still being written.
                     try { dPedido = Ler(sArquivo); if (!dPedido.ContainsKey("999-999")) continue; File.Delete(sArquivo); }
@@ -72,8 +74,11 @@ namespace TefCliente
                 lock (Confirmadas) (sFuncao == "CNF" ? Confirmadas : Desfeitas).Add(Valor(dPedido, "012-000"));
                 return;
             }
-            long lValor;
-            long.TryParse(Valor(dPedido, "003-000"), NumberStyles.None, CultureInfo.InvariantCulture, out lValor);
+            long lValor; decimal dValor;
+            // SiTef's sale comes with its decimal comma (10,00), the others' amounts in cents (1000); the answer repeats it as sent.
+            string sValor = Valor(dPedido, "003-000");
+            if (sValor.Contains(",")) { decimal.TryParse(sValor.Replace(".", "").Replace(",", "."), NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture, out dValor); lValor = (long)(dValor * 100); }
+            else long.TryParse(sValor, NumberStyles.None, CultureInfo.InvariantCulture, out lValor);
             string sMotivo = null, sNsu = Valor(dPedido, "012-000");
             if (sFuncao == "CRT")
             {
@@ -93,7 +98,7 @@ namespace TefCliente
             DateTime dAgora = DateTime.Now;
             var lResposta = new List<string>
             {
-                "000-000 = " + sFuncao, "001-000 = " + sId, "002-000 = " + Valor(dPedido, "002-000"), "003-000 = " + lValor,
+                "000-000 = " + sFuncao, "001-000 = " + sId, "002-000 = " + Valor(dPedido, "002-000"), "003-000 = " + sValor,
                 "009-000 = " + (sMotivo == null ? "0" : "5"), "010-000 = REDE TESTE",
             };
             if (sMotivo == null)
