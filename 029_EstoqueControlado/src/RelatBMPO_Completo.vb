@@ -98,14 +98,14 @@ Public Class RelatBMPO_Completo
 
                         ' Opening stock comes from the first matching row of table 1 if one
                         ' exists. Otherwise it is QTD_ESTOQUE_INICIAL_INV, or QTD_ESTOQUE_INICIAL
-                        ' when that is null. Only one row of table 1 is used, unlike tables 2 to
-                        ' 4.
+                        ' when that is null; with no stock figure at all it stays 0. Only one row of
+                        ' table 1 is used, unlike tables 2 to 4.
                         If _bInv Then
-                            dQtdInicial = findrow(0).Item("QTD_ESTOQUE_INICIAL")
+                            If Not findrow(0).Item("QTD_ESTOQUE_INICIAL") Is System.DBNull.Value Then dQtdInicial = findrow(0).Item("QTD_ESTOQUE_INICIAL")
                         Else
                             If Not row.Item("QTD_ESTOQUE_INICIAL_INV") Is System.DBNull.Value Then
                                 dQtdInicial = row.Item("QTD_ESTOQUE_INICIAL_INV")
-                            Else
+                            ElseIf Not row.Item("QTD_ESTOQUE_INICIAL") Is System.DBNull.Value Then
                                 dQtdInicial = row.Item("QTD_ESTOQUE_INICIAL")
                             End If
                         End If
@@ -227,7 +227,8 @@ Public Class RelatBMPO_Completo
                 Me.rpvBMPOCplt.LocalReport.DataSources.Clear()
 
                 _oShowAlert.BringToFront()
-                _oShowAlert.Close()
+                ' Disposed, as Close does on .NET: Mono refuses the Close while this modal report is being shown.
+                _oShowAlert.Dispose()
 
                 Me.rpvBMPOCplt.Visible = True
                 _oReportDataSource.Name = "dsBMPO"
