@@ -68,7 +68,8 @@ namespace TefCliente
         private void Responder(string sNome, Dictionary<string, string> dPedido)
         {
             string sFuncao = Valor(dPedido, "000-000"), sId = Valor(dPedido, "001-000");
-            Gravar(Path.GetFileNameWithoutExtension(sNome) + ".sts", new[] { "000-000 = " + sFuncao, "001-000 = " + sId });
+            // The acknowledgement: the TEF Dial and SiTef clients' .sts, ConvCard's .ok.
+            foreach (string sExt in new[] { ".sts", ".ok" }) Gravar(Path.GetFileNameWithoutExtension(sNome) + sExt, new[] { "000-000 = " + sFuncao, "001-000 = " + sId });
             if (sFuncao == "CNF" || sFuncao == "NCN")
             {
                 lock (Confirmadas) (sFuncao == "CNF" ? Confirmadas : Desfeitas).Add(Valor(dPedido, "012-000"));
