@@ -281,7 +281,7 @@ Public Class FormAdm
                     AdmListBox.SelectedIndex = 0
                     CarregaTerminais(String.Empty, _sTerminal)
                 Case Adm.ElloMais.ToString.Trim.ToUpper
-                    For Each enumerador As PBM.clsElloMais.enumElloMais_ADM In [Enum].GetValues(GetType(PBM.clsElloMais.enumElloMais_ADM))
+                    For Each enumerador As PBM.clsElloMais.enumElloMais_ADM In [Enum].GetValues(GetType(PBM.clsElloMais.enumElloMais_ADM)).Cast(Of PBM.clsElloMais.enumElloMais_ADM).Distinct
                         AdmListBox.Items.Add(PBM.ClassPBM.GetEnumDescription(enumerador))
                     Next
                     AdmListBox.SelectedIndex = 0

@@ -17,6 +17,7 @@
 //   POST fechar_venda         closes the authorised sale of that customer (cpf), once: its receipt
 //                             lines (cupom) list the authorisation, customer and products.
 //   POST confirmar_venda      confirms a closed sale, once, with the document it went out on.
+//   POST cancelar_venda       cancels a started sale (the Adm's total cancellation), once.
 // Any other method answers 404.
 using System;
 using System.Collections.Generic;
@@ -34,7 +35,7 @@ namespace ElloMaisStandIn
         static JsonArray Clientes, Produtos;
         static readonly Dictionary<int, JsonNode> Vendas = new Dictionary<int, JsonNode>();
         static readonly Dictionary<int, JsonArray> Autorizadas = new Dictionary<int, JsonArray>();
-        static readonly HashSet<int> Fechadas = new HashSet<int>(), Confirmadas = new HashSet<int>();
+        static readonly HashSet<int> Fechadas = new HashSet<int>(), Confirmadas = new HashSet<int>(), Canceladas = new HashSet<int>();
         static int ProximaVenda = 7001;
         static string Token;
         static readonly JsonSerializerOptions Json = new JsonSerializerOptions { Encoder = System.Text.Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping };
@@ -86,6 +87,7 @@ namespace ElloMaisStandIn
                     case "POST autorizar_venda": resposta = AutorizarVenda(corpo); return 200;
                     case "POST fechar_venda": resposta = FecharVenda(corpo); return 200;
                     case "POST confirmar_venda": resposta = ConfirmarVenda(corpo); return 200;
+                    case "POST cancelar_venda": resposta = CancelarVenda(corpo); return 200;
                 }
             }
             resposta = new JsonObject { ["status"] = 404, ["msg"] = req.HttpMethod + " " + req.Url.AbsolutePath + " não existe." };
@@ -164,6 +166,14 @@ namespace ElloMaisStandIn
             int autorizacao = (int)corpo["autorizacao"];
             if (!Fechadas.Contains(autorizacao)) return new JsonObject { ["status"] = 5, ["msg"] = "Venda " + autorizacao + " não fechada." };
             if (!Confirmadas.Add(autorizacao)) return new JsonObject { ["status"] = 6, ["msg"] = "Venda " + autorizacao + " já confirmada." };
+            return new JsonObject { ["status"] = 0, ["msg"] = "" };
+        }
+
+        static JsonNode CancelarVenda(JsonNode corpo)
+        {
+            int autorizacao = (int)corpo["autorizacao"];
+            if (!Vendas.ContainsKey(autorizacao)) return new JsonObject { ["status"] = 3, ["msg"] = "Venda " + autorizacao + " não iniciada." };
+            if (!Canceladas.Add(autorizacao)) return new JsonObject { ["status"] = 7, ["msg"] = "Venda " + autorizacao + " já cancelada." };
             return new JsonObject { ["status"] = 0, ["msg"] = "" };
         }
     }
