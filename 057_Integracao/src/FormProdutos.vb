@@ -214,6 +214,9 @@ Public Class FormProdutos
                 oPRODUTOS.ValueMember = "Codigo"
                 oPRODUTOS.DisplayMember = "Nome"
                 oPRODUTOS.DataSource = Me.oProdutos.value
+                ' Mono's grid ends the edit under way when the form's BindingContext is first made, which the
+                ' editing box's list asks for: it is made here.
+                dgvGrupos.BindingContext = Me.BindingContext
             End If
         End If
         oPRODUTOS.DropDownWidth = 250
@@ -291,6 +294,23 @@ Public Class FormProdutos
         _sGuardaDados = MontaDadosString()
     End Sub
     Private Sub dgvGrupos_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles dgvGrupos.EditingControlShowing
+        ' Mono's editing box starts on the list's first product and hands back the picked name, and its grid shows
+        ' the code: the box starts on the cell's product, the name becomes the code and the code is shown by name.
+        If TypeOf dgvGrupos.EditingControl Is ComboBox AndAlso Me.oProdutos IsNot Nothing Then
+            DirectCast(dgvGrupos.EditingControl, ComboBox).SelectedIndex = Me.oProdutos.value.FindIndex(Function(oItem) oItem.Codigo.ToString = If(dgvGrupos.CurrentCell.Value, "").ToString)
+        End If
+    End Sub
+    Private Sub dgvGrupos_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvGrupos.CellValueChanged
+        If e.RowIndex > -1 AndAlso dgvGrupos.Columns(e.ColumnIndex).Name = "cmbGrupoProduto" AndAlso Me.oProdutos IsNot Nothing Then
+            Dim iPos As Integer = Me.oProdutos.value.FindIndex(Function(oItem) oItem.Nome = If(dgvGrupos(e.ColumnIndex, e.RowIndex).Value, "").ToString)
+            If iPos > -1 Then dgvGrupos(e.ColumnIndex, e.RowIndex).Value = Me.oProdutos.value(iPos).Codigo
+        End If
+    End Sub
+    Private Sub dgvGrupos_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles dgvGrupos.CellFormatting
+        If e.RowIndex > -1 AndAlso dgvGrupos.Columns(e.ColumnIndex).Name = "cmbGrupoProduto" AndAlso Me.oProdutos IsNot Nothing Then
+            Dim iPos As Integer = Me.oProdutos.value.FindIndex(Function(oItem) oItem.Codigo.ToString = If(e.Value, "").ToString)
+            If iPos > -1 Then e.Value = Me.oProdutos.value(iPos).Nome : e.FormattingApplied = True
+        End If
     End Sub
     Private Sub FormProdutos_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Only F9 sets _bClose, so any other close request, Alt+F4 included, is cancelled.
