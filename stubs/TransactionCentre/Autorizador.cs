@@ -7,9 +7,9 @@
 // It holds operators, cards and covered products (commands below, from a data file and its console);
 // "autoriza <card> <EAN>:<qty> ..." is the pre-authorisation made at the administrator, which gives an
 // NSU. Answered: the pre-authorisation's recovery (0100/800500, by card or NSU: its items with their
-// discount), its effecting at the sale (0200/800300: the items within what was authorised, each at the
-// product's price and net price, an authorisation number and a receipt), the confirmation (0202) and
-// the annulment (0420) of an NSU. A card it doesn't know is refused with its reason.
+// discount), its effecting at the sale (0200/800300: the items within what was authorised, each at its net
+// price and what the customer pays of it, the rest the programme's; an authorisation number and a receipt),
+// the confirmation (0202) and the annulment (0420) of an NSU. A card it doesn't know is refused with its reason.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -31,7 +31,7 @@ namespace TransactionCentre
             public List<Item> Itens = new List<Item>();
         }
 
-        private sealed class Produto { public decimal Preco, Desconto; }
+        private sealed class Produto { public decimal Preco, Desconto, Subsidio; }
 
         private readonly string sInstalacao, sEnvio, sResposta;
         private readonly Dictionary<string, string> dOperadoras = new Dictionary<string, string>();
@@ -58,7 +58,7 @@ namespace TransactionCentre
 
         /// <summary>
         /// operadora &lt;code&gt; &lt;name&gt; | cartao &lt;number&gt; &lt;name&gt; |
-        /// produto &lt;EAN&gt; &lt;price&gt; &lt;discount %&gt; | autoriza &lt;card&gt; &lt;EAN&gt;:&lt;quantity&gt; ...
+        /// produto &lt;EAN&gt; &lt;price&gt; &lt;discount %&gt; [&lt;programme's part of the net price&gt;] | autoriza &lt;card&gt; &lt;EAN&gt;:&lt;quantity&gt; ...
         /// </summary>
         public string Comando(string sLinha)
         {
@@ -76,7 +76,7 @@ namespace TransactionCentre
                         dCartoes[a[1]] = string.Join(" ", a.Skip(2));
                         return "cartao " + a[1];
                     case "produto":
-                        dProdutos[a[1]] = new Produto { Preco = Valor(a[2]), Desconto = Valor(a[3]) };
+                        dProdutos[a[1]] = new Produto { Preco = Valor(a[2]), Desconto = Valor(a[3]), Subsidio = a.Length > 4 ? Valor(a[4]) : 0 };
                         return "produto " + a[1];
                     case "autoriza":
                         if (!dCartoes.ContainsKey(a[1])) return "recusada: CARTAO NAO CADASTRADO";
@@ -176,8 +176,9 @@ namespace TransactionCentre
                         if (oItem == null || iQtd <= 0 || iQtd > oItem.Qtd) { lItens.Add("919-" + n + " = 50"); bRecusa = true; continue; }
                         Produto p = dProdutos[sEan];
                         lItens.Add("905-" + n + " = " + iQtd);
-                        lItens.Add("911-" + n + " = " + Centavos(p.Preco));
-                        lItens.Add("912-" + n + " = " + Centavos(p.Preco - Math.Round(p.Preco * p.Desconto / 100, 2)));
+                        decimal dLiquido = p.Preco - Math.Round(p.Preco * p.Desconto / 100, 2);
+                        lItens.Add("911-" + n + " = " + Centavos(dLiquido));
+                        lItens.Add("912-" + n + " = " + Centavos(dLiquido - p.Subsidio));
                         lItens.Add("919-" + n + " = 00");
                     }
                     if (bRecusa || lItens.Count == 0) return l.Concat(new[] { "009-000 = 50" }).Concat(lItens).ToList();
