@@ -83,6 +83,7 @@ Namespace P003
             ' Each message box counted once: the step runs on every tick while a box is still on the screen.
             Dim oAvisos As New HashSet(Of Form)
             Dim iPasso As Integer = 0
+            Dim iEspera As Integer = 0
             Dim sVolta As String = Nothing
             Dim oForm As New FormDat002
             Tela.Durante(Function() oForm.ShowDialog(),
@@ -94,7 +95,9 @@ Namespace P003
                                  iPasso = 1
                                  Teclado.Tecla(f, "Home", "shift+End", "BackSpace")
                                  Teclado.Envia(f, "Tab")
-                             ElseIf iPasso = 1 AndAlso oAvisos.Count = 1 Then
+                             ElseIf iPasso = 1 AndAlso oAvisos.Count = 1 AndAlso (Tela.Controle(Of MaskedTextBox)(f, "InicioMaskedTextBox").Focused OrElse Threading.Interlocked.Increment(iEspera) > 30) Then
+                                 ' The handler gives the focus back once the box is gone, from the message loop: the date is typed after that
+                                 ' (or after 3 s without it, so that a focus not given back fails below), not into the box Tab had reached.
                                  iPasso = 2
                                  Dim oInicio = Tela.Controle(Of MaskedTextBox)(f, "InicioMaskedTextBox")
                                  sVolta = f.ActiveControl.Name & " " & oInicio.Text
