@@ -63,7 +63,7 @@ Public Class FormSaldo
 
                 ' The alert is closed before binding so it does not stay over the report.
                 oShowAlert.BringToFront()
-                oShowAlert.Close()
+                oShowAlert.Dispose()
 
                 rpvSaldo.Visible = True
                 rpds.Name = "dsEstControl"

@@ -504,7 +504,7 @@ Public Class Gerar_XML
 
             Retorno = ws.EnviaArquivoSNGPC(oWS.sEmail, oWS.sSenha, oWS.byArq, oWS.sHash)
 
-            _oShowAlert.Close()
+            _oShowAlert.Dispose()
 
             If Retorno <> String.Empty Then
                 If lArquivos Is Nothing Then lArquivos = New List(Of clsEnvios)

@@ -110,7 +110,7 @@ Public Class RelTermo
         Catch ex As Exception
             Throw New Exception("RelatTermo_Load -" & vbNewLine & ex.Message)
         Finally
-            oShowAlert.Close()
+            oShowAlert.Dispose()
 
         End Try
 

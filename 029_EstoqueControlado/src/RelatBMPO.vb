@@ -119,7 +119,7 @@ Public Class RelatBMPO
             If _dtMControl.Rows.Count > 0 AndAlso _dtLoja.Rows.Count > 0 Then
                 rpvBMPO.LocalReport.DataSources.Clear()
                 oShowAlert.BringToFront()
-                oShowAlert.Close()
+                oShowAlert.Dispose()
                 rpvBMPO.Visible = True
                 ' This name must match the dataset name in the embedded RDLC, or the report cannot
                 ' bind the data.
@@ -142,7 +142,7 @@ Public Class RelatBMPO
                 rpvBMPO.LocalReport.SetParameters(rpParams)
                 rpvBMPO.RefreshReport()
             Else
-                oShowAlert.Close()
+                oShowAlert.Dispose()
                 MessageBox.Show("Não Há Dados Para Gerar Relatório !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Me.Close()
                 ' Lets the caller tell that no report was shown.

@@ -196,7 +196,7 @@ Public Class RelatBMPO_Mensal
             If (_dtMControl.Rows.Count > 0 AndAlso _dtLoja.Rows.Count > 0) Then
                 rpvBMPOMensal.LocalReport.DataSources.Clear()
                 oShowAlert.BringToFront()
-                oShowAlert.Close()
+                oShowAlert.Dispose()
                 rpvBMPOMensal.Visible = True
                 With rpds
                     ' This name must match the dataset name in RelatBMPO_Mensal.rdlc.
@@ -219,7 +219,7 @@ Public Class RelatBMPO_Mensal
                 rpvBMPOMensal.LocalReport.SetParameters(rpParams)
                 rpvBMPOMensal.RefreshReport()
             Else
-                oShowAlert.Close()
+                oShowAlert.Dispose()
                 MessageBox.Show("Não Há Dados Para Gerar Relatório ! ", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Close()
                 bAchou = True

@@ -327,7 +327,7 @@ Public Class RelatNotificao
         Catch ex As Exception
             Throw New Exception("RelatNotificacoes_Load -" & vbNewLine & ex.Message)
         Finally
-            oShowAlert.Close()
+            oShowAlert.Dispose()
         End Try
     End Sub
 
