@@ -54,7 +54,13 @@ Namespace P029
                                                                           f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))
                                                                       End Sub),
                      Passos.Responde("Imprime Capa ?", "No"),
-                     Pronta(Of Estoque_Controlado.FormBMPO)(Sub(f) f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))),
+                     Pronta(Of Estoque_Controlado.FormBMPO)(Sub(f)
+                                                                Dim oAno As Control = Passos.Controle(Of Control)(f, "txt_Ano")
+                                                                f.BeginInvoke(New Action(Sub()
+                                                                                             Teclado.Clica(oAno, oAno.ClientRectangle)
+                                                                                             Teclado.Tecla(f, "F9")
+                                                                                         End Sub))
+                                                            End Sub),
                      Pronta(Of Estoque_Controlado.FormMovimentacao)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "Escape")))))
             Finally
                 Executa("UPDATE TB_EMPRESAS SET COD_RAMO = NULL WHERE COD_LOJA = '0001' " &
