@@ -15,7 +15,7 @@ namespace TefCliente
 {
     public sealed class Cliente : IDisposable
     {
-        private readonly string sReq, sResp;
+        private readonly string sReq, sResp, sConfirmacao;
         private readonly long lLimiteCentavos;
         private readonly Dictionary<string, long> dAprovadas = new Dictionary<string, long>();
         private readonly Thread oThread;
@@ -25,9 +25,10 @@ namespace TefCliente
         /// <summary>NSUs confirmed (CNF) and undone (NCN), in arrival order.</summary>
         public readonly List<string> Confirmadas = new List<string>(), Desfeitas = new List<string>();
 
-        public Cliente(string sPastaReq, string sPastaResp, long lLimite)
+        /// <param name="sAck">The acknowledgement's extension: the TEF Dial and SiTef clients' .sts, ConvCard's .ok.</param>
+        public Cliente(string sPastaReq, string sPastaResp, long lLimite, string sAck = ".sts")
         {
-            sReq = sPastaReq; sResp = sPastaResp; lLimiteCentavos = lLimite;
+            sReq = sPastaReq; sResp = sPastaResp; lLimiteCentavos = lLimite; sConfirmacao = sAck;
             Directory.CreateDirectory(sReq);
             Directory.CreateDirectory(sResp);
             oThread = new Thread(Vigiar) { IsBackground = true };
@@ -68,8 +69,7 @@ namespace TefCliente
         private void Responder(string sNome, Dictionary<string, string> dPedido)
         {
             string sFuncao = Valor(dPedido, "000-000"), sId = Valor(dPedido, "001-000");
-            // The acknowledgement: the TEF Dial and SiTef clients' .sts, ConvCard's .ok.
-            foreach (string sExt in new[] { ".sts", ".ok" }) Gravar(Path.GetFileNameWithoutExtension(sNome) + sExt, new[] { "000-000 = " + sFuncao, "001-000 = " + sId });
+            Gravar(Path.GetFileNameWithoutExtension(sNome) + sConfirmacao, new[] { "000-000 = " + sFuncao, "001-000 = " + sId });
             if (sFuncao == "CNF" || sFuncao == "NCN")
             {
                 lock (Confirmadas) (sFuncao == "CNF" ? Confirmadas : Desfeitas).Add(Valor(dPedido, "012-000"));
@@ -132,10 +132,10 @@ namespace TefCliente
             oThread.Join(2000);
         }
 
-        /// <summary>TefCliente.exe request-folder response-folder [limit in cents]; runs until Enter.</summary>
+        /// <summary>TefCliente.exe request-folder response-folder [limit in cents] [acknowledgement's extension]; runs until Enter.</summary>
         public static void Main(string[] aArgs)
         {
-            using (new Cliente(aArgs[0], aArgs[1], aArgs.Length > 2 ? long.Parse(aArgs[2]) : 100000))
+            using (new Cliente(aArgs[0], aArgs[1], aArgs.Length > 2 ? long.Parse(aArgs[2]) : 100000, aArgs.Length > 3 ? aArgs[3] : ".sts"))
             {
                 Console.WriteLine("watching " + aArgs[0]);
                 Console.ReadLine();

@@ -88,9 +88,11 @@ Namespace P003
             Dim oForm As New FormDat002
             Tela.Durante(Function() oForm.ShowDialog(),
                          Sub(f)
-                             If f IsNot oForm Then
+                             If f.GetType().Name = "MessageBoxForm" Then
                                  oAvisos.Add(f)
                                  Tela.Botao(f, DialogResult.OK).PerformClick()
+                             ElseIf f IsNot oForm Then
+                                 ' Another test's window still on the screen is no message of this one.
                              ElseIf iPasso = 0 AndAlso P074.Roteiro.Mostrada(f) Then
                                  iPasso = 1
                                  Teclado.Tecla(f, "Home", "shift+End", "BackSpace")
@@ -108,8 +110,8 @@ Namespace P003
                                  Teclado.Tecla(f, "Return", "Return")
                              End If
                          End Sub)
-            Assert.Equal(1, oAvisos.Count)
             Assert.Equal("InicioMaskedTextBox 15/03/2024", sVolta)
+            Assert.Equal("Data Inválida !", String.Join(" | ", oAvisos.Select(Function(a) a.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(q) q.FieldType Is GetType(String)).Select(Function(q) CStr(q.GetValue(a))).FirstOrDefault(Function(t) t IsNot Nothing AndAlso t.Contains("!")))))
             Assert.Equal("20240301", oForm.sDtInicio)
             Assert.Equal("20240315", oForm.sDtFinal)
         End Sub

@@ -19,16 +19,16 @@ Namespace P004
         ''' <summary>The same sale through ConvCard's client, which acknowledges each request with its .ok file.</summary>
         <Fact>
         Public Sub CartaoAprovadoPeloConvCardNoCheckOut()
-            CartaoPeloTef("V", "CONVCARD", "crtsol.001")
+            CartaoPeloTef("V", "CONVCARD", "crtsol.001", ".ok")
         End Sub
 
-        Private Sub CartaoPeloTef(ByVal sCodigo As String, ByVal sTef As String, ByVal sArquivo As String)
+        Private Sub CartaoPeloTef(ByVal sCodigo As String, ByVal sTef As String, ByVal sArquivo As String, Optional ByVal sConfirmacao As String = ".sts")
             oLoja.Executa("INSERT INTO TB_TEF (COD_LOJA, COD_TEF, DSC_TEF, STATUS_TEF, DSC_DESCRICAO, DTA_ULT_ALTERACAO) VALUES ('0001', @C, @D, 'A', 'REDE TESTE', GETDATE())", "@C", sCodigo, "@D", sTef)
             Dim sReq As String = Path.Combine(oLoja.Pasta, "tefreq"), sResp As String = Path.Combine(oLoja.Pasta, "tefresp")
             For Each aChave As String() In {({"REQ", sReq & Path.DirectorySeparatorChar}), ({"RESP", sResp & Path.DirectorySeparatorChar}), ({"ARQUIVO", sArquivo}), ({"TIMER", "10"})}
                 Almevik.ProPublicas.Configuracao(Nothing, "TEF " & sTef, aChave(0), aChave(1), Almevik.ProPublicas.ConfiguracaoEnum.SeteShop, "", "0001", Auxiliares.Auxiliar.TipoConexao.Local, "W")
             Next
-            Using oTef As New TefCliente.Cliente(sReq, sResp, 100000)
+            Using oTef As New TefCliente.Cliente(sReq, sResp, 100000, sConfirmacao)
                 Dim oSat = Integrador(2)
                 Abre("C", AtePagamento.Concat({
                      Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
