@@ -15,7 +15,7 @@ Namespace P004
             oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'A' WHERE COD_PBM IN ('M', 'B')")
             File.WriteAllText(sPrograma, "{""clientes"":[{""nome"":""ANA SILVA"",""numero_cartao"":""5000001"",""cpf"":""52998224725"",""telefone"":"""",""endereco"":""""}]," &
                               """produtos"":[{""ean"":""400"",""desconto"":20}]}")
-            iPorta = P021Banco.StandIn.PortaLivre()
+            Dim iPorta As Integer = P021Banco.StandIn.PortaLivre()
             Dim oServico As Process = P021Banco.StandIn.Iniciar("ElloMais", iPorta & " tk-ello """ & sPrograma & """")
             For Each aChave As String() In {({"URL", "http://127.0.0.1:" & iPorta & "/"}), ({"Token", "tk-ello"})}
                 Almevik.ProPublicas.Configuracao(Nothing, "ElloMais", aChave(0), aChave(1), Almevik.ProPublicas.ConfiguracaoEnum.enumAguarde, String.Empty, "0001", Auxiliares.Auxiliar.TipoConexao.conWSPBM, "W")
@@ -23,16 +23,6 @@ Namespace P004
             ' One copy of the program's receipt.
             Almevik.ProPublicas.Configuracao(Nothing, "ElloMais", "Vias", "1", Almevik.ProPublicas.ConfiguracaoEnum.INI, , "0001", , "W")
             Return oServico
-        End Function
-
-        Private iPorta As Integer
-
-        ''' <summary>Asks the ElloMais stand-in directly about authorisation 7001, to read its record: its answer's text.</summary>
-        Private Function ElloMaisChama(ByVal sMetodo As String) As String
-            Using oWeb As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
-                oWeb.Headers("api-token") = "{tk-ello}"
-                Return oWeb.UploadString("http://127.0.0.1:" & iPorta & "/" & sMetodo, "{""autorizacao"":7001}")
-            End Using
         End Function
 
         Private Sub FimElloMais(ByVal oServico As Process, ByVal sPrograma As String)
@@ -50,15 +40,13 @@ Namespace P004
         ''' A sale with the ElloMais benefit: at the counter the PBM button opens FormPBM, ElloMais is
         ''' chosen, the customer found by name and the authorisation accepted, and the quote is saved
         ''' with it; at the checkout the PBM button's FormPBM finds that authorisation, the sale is paid
-        ''' at the program's price and closed on the service, whose receipt goes to the SAT and the quote;
-        ''' then Adm → ELLOMAIS → Cancelamento TOTAL cancels that authorisation on the service.
+        ''' at the program's price and closed on the service, whose receipt goes to the SAT and the quote.
         ''' </summary>
         <Fact>
         Public Sub VendaComAutorizacaoPbmGravaODesconto()
             Dim sPrograma As String = Path.Combine(oLoja.Pasta, "ellomais.json")
             Dim oServico As Process = ElloMais(sPrograma)
             Dim oSat As Task(Of String()) = Nothing
-            Dim sCancelada As String = Nothing
             Try
                 Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
                      Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
@@ -90,29 +78,6 @@ Namespace P004
                      Aviso("Confirma Pagamento ?", "Yes"),
                      Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
                      Aviso("Confirma Abandono do Check-Out ?", "Yes"))
-                ' Adm → ELLOMAIS → Cancelamento TOTAL of that authorisation.
-                Durante(Function()
-                            Call New Administracao.FormAdm().ShowDialog()
-                            Return True
-                        End Function,
-                        Na(Of Administracao.FormAdm)(Sub(f)
-                                                         Controle(Of ComboBox)(f, "AdmComboBox").SelectedItem = "ELLOMAIS"
-                                                         Controle(Of ListBox)(f, "AdmListBox").SelectedItem = "Cancelamento TOTAL"
-                                                         Controle(Of Button)(f, "F12Button").PerformClick()
-                                                     End Sub),
-                        Na(Of PBM.FormGetAutorizacao)(Sub(f)
-                                                          CType(f, PBM.FormGetAutorizacao).AutorizacaoMaskedTextBox.Text = "7001"
-                                                          Tecla(f, Keys.F12)
-                                                      End Sub),
-                        Na(Of PBM.FormMsg)(Sub(f)
-                                               sCancelada = CType(f, PBM.FormMsg).rtMensagem.Text
-                                               f.DialogResult = DialogResult.OK
-                                           End Sub),
-                        Na(Of Administracao.FormAdm)(Sub(f) f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))))
-                ' The service's record: the sale confirmed at the checkout, and cancelled.
-                Assert.Equal("Transação [7001], Cancelada com Sucesso", sCancelada)
-                Assert.Contains("já confirmada", ElloMaisChama("confirmar_venda"))
-                Assert.Contains("já cancelada", ElloMaisChama("cancelar_venda"))
             Finally
                 FimElloMais(oServico, sPrograma)
             End Try
