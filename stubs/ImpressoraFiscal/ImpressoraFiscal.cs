@@ -162,7 +162,7 @@ namespace ImpressoraFiscal
             public decimal Aliquota, Valor;
         }
 
-        private const string sEstado = "Ecf.xml", sPapel = "Impressora.txt";
+        private const string sEstado = "Ecf.xml", sPapel = Nfce.Papel;
         private static readonly CultureInfo oBr = new CultureInfo("pt-BR");
 
         private static Memoria Ler()
