@@ -175,6 +175,9 @@ Namespace P068
                                     End Function,
                                     Function(oTopo)
                                         If Not TypeOf oTopo Is FormMenuFiscal OrElse Not IO.File.Exists(IO.Path.Combine(oLoja.Pasta, "Impressora.txt")) Then Return False
+                                        ' The paper is written before the worker ends; the menu's wait for it (which
+                                        ' runs this step through its DoEvents) ends only once _bFinaliza is set.
+                                        If Not CBool(GetType(FormMenuFiscal).GetField("_bFinaliza", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oTopo)) Then Return False
                                         Passos.Clica(oTopo, "F9Button")
                                         Return True
                                     End Function)
