@@ -71,7 +71,7 @@ Public Class RelatBMPO
                 .AddWithValue("@CODLOJA", Almevik.ProPublicas.sCodLoja)
             End With
 
-            If _oAdo.GenericReadSql(oDs, _oComando) Then
+            If _oAdo.GenericReadSql(oDs, _oComando, "Movimentacao") Then
                 ' Even in stock mode, the first table must have rows. Otherwise the result is
                 ' empty even if the second table has rows.
                 If oDs.Tables(0).Rows.Count > 0 Then
