@@ -80,8 +80,10 @@ Public Class FormSaldo
                 rpvSaldo.LocalReport.SetParameters(rpParams)
                 rpvSaldo.RefreshReport()
             Else
+                oShowAlert.Dispose()
                 MessageBox.Show("Não Há Dados Para Gerar Relatório !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Me.Close()
+                ' Closed as Close does a modal form on .NET: Mono refuses the Close while the list it came from is the active modal form.
+                Me.DialogResult = DialogResult.Cancel
             End If
 
             rpvSaldo.RefreshReport()
