@@ -246,7 +246,7 @@ namespace PrevSaudeWSStandIn
             }
             aut.Estado = "FECHADA";
             aut.CodigoVenda = ProximaVenda++;
-            resposta = new JsonObject { ["codigoVenda"] = aut.CodigoVenda, ["situacao"] = aut.Estado, ["cupomVinculado"] = cupomVinculado.ToString(), ["itens"] = itens, ["mensagens"] = new JsonArray() };
+            resposta = new JsonObject { ["codigoVenda"] = aut.CodigoVenda, ["situacao"] = aut.Estado, ["cupomVinculado"] = cupomVinculado.ToString().Replace(Environment.NewLine, "\r\n"), ["itens"] = itens, ["mensagens"] = new JsonArray() };
             return 200;
         }
 
