@@ -68,6 +68,8 @@ Namespace P004
             ' The sale screen makes its salesperson the program's user.
             Almevik.ProPublicas.sUser = sUsuarioAnterior
             Thread.CurrentThread.CurrentCulture = oCultura
+            ' The programmes a test turned on are off again (as seeded), so FormPBM's choice is the next test's own.
+            oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I'")
             oLoja.Dispose()
         End Sub
 
