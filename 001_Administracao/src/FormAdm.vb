@@ -274,7 +274,8 @@ Public Class FormAdm
                     AdmListBox.Items.AddRange([Enum].GetNames(GetType(TEF_Padrao)))
                     AdmListBox.SelectedIndex = 0
                     CarregaTerminais(String.Empty, _sTerminal)
-                Case Adm.WSConvenio.ToString.Trim.ToUpper
+                ' The program's own TB_PBM row names it "CONVENIO WS".
+                Case Adm.WSConvenio.ToString.Trim.ToUpper, "CONVENIOWS"
                     For Each enumerador As PBM.clsWSConvenio.enumWSConvenio_ADM In [Enum].GetValues(GetType(PBM.clsWSConvenio.enumWSConvenio_ADM)).Cast(Of PBM.clsWSConvenio.enumWSConvenio_ADM).Distinct
                         AdmListBox.Items.Add(PBM.ClassPBM.GetEnumDescription(enumerador))
                     Next
@@ -358,7 +359,7 @@ Public Class FormAdm
                     ConsultaUltraCard("U")
                 Case Adm.Omega.ToString.ToUpper.Trim()
                     ConsultaUltraCard("O")
-                Case Adm.WSConvenio.ToString.ToUpper.Trim()
+                Case Adm.WSConvenio.ToString.ToUpper.Trim(), "CONVENIOWS"
                     ConsultaWSConvenio()
                 ' With no integration selected, nothing happens.
                 Case String.Empty
