@@ -8,10 +8,10 @@ Public Class Data
 
     Private Shared ReadOnly _oCultura As CultureInfo = CultureInfo.InvariantCulture
 
-    ''' <summary>dd/MM/yyyy (or dd/MM/yy, as a short-year mask gives it) to a date; text that is no date gives Date.MinValue.</summary>
+    ''' <summary>dd/MM/yyyy (or dd/MM/yy, as a short-year mask gives it), with or without its time, to the day; text that is no date gives Date.MinValue.</summary>
     Public Function CToD(ByVal sData As String) As Date
         Dim dRet As Date
-        If Date.TryParseExact(("" & sData).Trim, {"d/M/yyyy", "d/M/yy"}, _oCultura, DateTimeStyles.None, dRet) Then Return dRet
+        If Date.TryParseExact(("" & sData).Trim, {"d/M/yyyy", "d/M/yy", "d/M/yyyy H:mm:ss", "d/M/yyyy H:mm"}, _oCultura, DateTimeStyles.None, dRet) Then Return dRet.Date
         Return Date.MinValue
     End Function
 

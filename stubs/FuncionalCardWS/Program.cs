@@ -22,8 +22,8 @@
 //   mutation Sales_confirmPreAuthorizedSale(customerCode, authorizationID, products)  the sale of that
 //                    card's pre-authorisation, once, with products it authorised up to their
 //                    quantity: CONFIRMADA, with its receipt (lines split by "@").
-//   mutation Sales_updateInvoiceCode(authorizationID, invoiceCode, ...)  the fiscal document of a
-//                    confirmed sale.
+//   mutation Sales_updateInvoiceCode(authorizationID, invoiceCode, saleDate, ...)  the fiscal document
+//                    of a confirmed sale, on a day (yyyy-MM-dd) not before its pre-authorisation.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -250,6 +250,8 @@ namespace FuncionalCardWSStandIn
         {
             string numero = Texto(args, "authorizationID");
             if (!Autorizacoes.TryGetValue(numero, out Autorizacao a) || a.Estado != "CONFIRMADA") throw new Recusa("Venda da autorização " + numero + " não confirmada.");
+            if (!DateTime.TryParseExact(Texto(args, "saleDate"), "yyyy-MM-dd", Inv, DateTimeStyles.None, out DateTime dia) || dia < a.Criada.Date)
+                throw new Recusa("Data da venda inválida: " + Texto(args, "saleDate") + ".");
             a.Nota = Texto(args, "invoiceCode");
             return new JsonObject { ["status"] = "NOTA " + a.Nota, ["statusCode"] = 0, ["statusMessage"] = "" };
         }

@@ -50,7 +50,7 @@ Namespace P004
         ''' <summary>
         ''' Funcional Card WS: the checkout's PBM button, the programme chosen, the card and authorisation typed
         ''' and the pre-authorisation read from the stand-in, whose item comes in at the programme's price; the
-        ''' sale paid in cash is confirmed on the stand-in, its CF-e's key sent to it and its receipt printed.
+        ''' sale paid in cash is confirmed on the stand-in, its CF-e's key sent to it with the sale's day and its receipt printed.
         ''' </summary>
         <Fact>
         Public Sub VendaAutorizadaPelaFuncionalCardWSNoCheckOut()
@@ -66,7 +66,7 @@ Namespace P004
             Dim sRegistro As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "FuncionalCardWS.txt"))
             Assert.Contains("Sales_confirmPreAuthorizedSale storeCode=", sRegistro)
             Assert.Contains("customerCode=12345678901 authorizationID=300002 -> CONFIRMADA", sRegistro)
-            Assert.Contains("invoiceCode=35241212345678000195590000012340001234567890 invoiceAuthProtocol= authorizationID=300002", sRegistro)
+            Assert.Matches("authorizationID=300002 saleDate=\d{4}-\d\d-\d\d -> NOTA 35241212345678000195590000012340001234567890", sRegistro)
         End Sub
 
         ''' <summary>The authorisation the stand-in issued for a card it doesn't know: its reason is shown and the checkout stays empty.</summary>
