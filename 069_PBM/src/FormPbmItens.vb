@@ -1128,6 +1128,7 @@ Public Class FormPbmItens
                                             End If
                                             Me.ProdutoDataGridView.Rows(irowitens).Selected = True
                                             Me.ProdutoDataGridView.Rows(irowitens).Cells("QTD_PEDIDO").Selected = True
+                                            Me.ProdutoDataGridView.CurrentCell = Me.ProdutoDataGridView.Rows(irowitens).Cells("QTD_PEDIDO")
                                             ' Called directly with no event arguments. The handler
                                             ' reads the grid's current cell, not the arguments,
                                             ' and recalculates only when that cell is in
