@@ -124,7 +124,6 @@ Namespace P004
             Try
                 Integrador(2)
                 Dim sNro As String = VendaFarmaciaPopular()
-                Dim lsMsg As New List(Of String)
                 Durante(Function() New Administracao.FormAdm().ShowDialog(),
                         Na(Of Administracao.FormAdm)(Sub(f)
                                                          Controle(Of ComboBox)(f, "AdmComboBox").SelectedItem = "FARMACIA POPULAR"
@@ -136,13 +135,8 @@ Namespace P004
                                                      End Sub),
                         Quando(Of PBM.FormPbmItens)(AddressOf Mostrada, Sub(f) Tecla(f, Keys.F12)),
                         Aviso("Confirma ?", "Yes"),
-                        New Passo With {.Quando = Function(f) f.GetType.FullName.Contains("MessageBox") AndAlso TextoDe(f).Contains("(00E)"),
-                                        .Faz = Sub(f)
-                                                   lsMsg.Add(TextoDe(f))
-                                                   Controles(f).OfType(Of Button).First.PerformClick()
-                                               End Sub},
+                        Aviso("ESTORNO AUTORIZADO. (00E)"),
                         Quando(Of Administracao.FormAdm)(Function(f) f.Visible, Sub(f) f.DialogResult = DialogResult.Cancel))
-                Assert.Equal({"ESTORNO AUTORIZADO. (00E)"}, lsMsg)
                 Dim sEstorno As String = oLoja.Ler("SELECT NRO_AUTORIZACAO FROM TB_ITENS_ORCAMENTO WHERE COD_PRODUTO = '400'").Rows(0)(0).ToString.Trim
                 Assert.NotEqual(sNro, sEstorno)
                 Assert.NotEqual("", sEstorno)
