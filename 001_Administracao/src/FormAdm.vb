@@ -295,7 +295,7 @@ Public Class FormAdm
                 ' UltraCard and Omega share one action list; F12Button_Click tells them apart by
                 ' the code it passes.
                 Case Adm.UltraCard.ToString.Trim.ToUpper, Adm.Omega.ToString.Trim.ToUpper
-                    For Each enumerador As PBM.clsUltraCard.enumUltraCard_ADM In [Enum].GetValues(GetType(PBM.clsUltraCard.enumUltraCard_ADM))
+                    For Each enumerador As PBM.clsUltraCard.enumUltraCard_ADM In [Enum].GetValues(GetType(PBM.clsUltraCard.enumUltraCard_ADM)).Cast(Of PBM.clsUltraCard.enumUltraCard_ADM).Distinct
                         AdmListBox.Items.Add(PBM.ClassPBM.GetEnumDescription(enumerador))
                     Next
                     AdmListBox.SelectedIndex = 0

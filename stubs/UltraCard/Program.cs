@@ -168,7 +168,8 @@ namespace UltraCardStandIn
                             Campo("codigoBarra", long.Parse(Txt(corpo, p, "codigoBarra"), Inv)), Campo("descricao", Txt(corpo, p, "descricao")),
                             Campo("idGrupoProduto", int.TryParse(grupo, out int g) ? g : 0), Campo("porcentagemDesconto", desconto),
                             Campo("precoBrutoLoja", bruto), Campo("precoLiquidoFinal", liquido), Campo("precoLiquidoLoja", liquido), Campo("quantidade", qtde),
-                            Campo("statusProduto", desconto > 0 ? 0 : 1), Campo("subTotalLiquidoFinal", subtotal), Campo("subTotalLiquidoLoja", subtotal)));
+                            Campo("statusProduto", desconto > 0 ? 0 : 1), Campo("subTotalLiquidoAdministradora", subtotal),
+                            Campo("subTotalLiquidoFinal", subtotal), Campo("subTotalLiquidoLoja", subtotal)));
                     }
                     if (itens.Count == 0) throw new Recusa("Nenhum Produto Informado");
                     Transacoes[t.Pre] = t;
