@@ -43,14 +43,17 @@ Namespace P004
                      Aviso("Gerada com Sucesso!"),
                      Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
                      Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
-                oSat = Integrador(2)
                 Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
                      Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
                      Na(Of Atendimento.FormPBM)(Sub(f)
                                                     Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "U"
                                                     Tecla(f, Keys.F12)
                                                 End Sub),
-                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f)
+                                                                                     ' The SAT's answers (its 60 s start with the payment): the CF-e, then the programme's receipt.
+                                                                                     oSat = Integrador(2)
+                                                                                     Tecla(f, Keys.F12)
+                                                                                 End Sub),
                      Aviso("Confirma Pagamento ?", "Yes"),
                      Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
                      Aviso("Confirma Abandono do Check-Out ?", "Yes"))
