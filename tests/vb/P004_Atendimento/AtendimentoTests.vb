@@ -128,7 +128,9 @@ Namespace P004
                                 Dim sPedido As String = Path.Combine(sEnvio, "intpos.001")
                                 Dim lsLinhas As New List(Of String)
                                 Dim sAnterior As String = String.Empty
-                                Dim dFim As Date = Now.AddSeconds(60)
+                                ' Past the driver's 90 s a screen: an answer given before the request comes is deleted by
+                                ' the terminal, which then waits for one without end.
+                                Dim dFim As Date = Now.AddSeconds(180)
                                 For i As Integer = 1 To iPedidos
                                     ' The next request is the one whose text differs from the one answered.
                                     Dim sTexto As String = sAnterior
