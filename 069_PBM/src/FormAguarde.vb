@@ -407,7 +407,8 @@ Partial Class FormAguarde
         If Not _bShow Then
             _bShow = True
             Call Executar()
-            Me.Close()
+            ' Through DialogResult: Mono refuses a Close while another modal screen is the active one.
+            DialogResult = DialogResult.Cancel
         End If
     End Sub
 

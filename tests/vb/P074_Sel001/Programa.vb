@@ -153,10 +153,11 @@ Namespace P074
                         If sFalha IsNot Nothing Then
                             ' Failing: the forms close from the top, one a tick, so each nested dialog ends first;
                             ' from the message loop, since a box that a closing form asks for would stop the ticks.
+                            ' A modal one through DialogResult: Mono refuses its Close while another modal form is active.
                             If oTopo IsNot Nothing AndAlso oFechando.Add(oTopo) Then
                                 oTopo.BeginInvoke(Sub()
                                                       Try
-                                                          oTopo.Close()
+                                                          If oTopo.Modal Then oTopo.DialogResult = DialogResult.Cancel Else oTopo.Close()
                                                       Finally
                                                           oFechando.Remove(oTopo)
                                                       End Try

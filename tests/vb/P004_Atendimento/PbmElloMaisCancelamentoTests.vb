@@ -1,0 +1,91 @@
+Imports System.IO
+Imports Tests.P074.Roteiro
+Imports Xunit
+
+Namespace P004
+
+    Partial Public Class AtendimentoTests
+
+        ''' <summary>
+        ''' An ElloMais sale cancelled from Adm: authorised at the counter through the PBM button and
+        ''' closed at the checkout as the program does it, then the cash position's F5 opens Adm, where
+        ''' ELLOMAIS → Cancelamento TOTAL asks for the authorisation and cancels it on the service,
+        ''' which refuses a second cancellation of it.
+        ''' </summary>
+        <Fact>
+        Public Sub VendaPbmElloMaisCanceladaNoAdm()
+            Dim sPrograma As String = Path.Combine(oLoja.Pasta, "ellomais.json")
+            Dim oServico As Process = ElloMais(sPrograma)
+            Dim oSat As Task(Of String()) = Nothing
+            Dim lsMsg As New List(Of String)
+            Try
+                Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                     Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
+                     Na(Of Atendimento.FormPBM)(Sub(f)
+                                                    Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"
+                                                    Tecla(f, Keys.F12)
+                                                End Sub),
+                     Na(Of PBM.FormPSBuscarCliente)(Sub(f)
+                                                        Controle(Of TextBox)(f, "TextBoxBeneficiario").Text = "silva"
+                                                        Controle(Of Button)(f, "F12Button").PerformClick()
+                                                    End Sub),
+                     Na(Of PBM.FormBuscarClienteExibir)(Sub(f) Controle(Of Button)(f, "F12Button").PerformClick()),
+                     Aviso("Pagamento em Crediário/Convênio ?", "No"),
+                     Na(Of PBM.FormAutorizarVendaExibir)(Sub(f) Controle(Of Button)(f, "F12Button").PerformClick()),
+                     Aviso("Gerada com Sucesso!"),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+                oSat = Integrador(2)
+                Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                     Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
+                     Na(Of Atendimento.FormPBM)(Sub(f)
+                                                    Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"
+                                                    Tecla(f, Keys.F12)
+                                                End Sub),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                     Aviso("Confirma Pagamento ?", "Yes"),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+                oSat.Wait()
+                ' The cash position's F5: Adm → ELLOMAIS → Cancelamento TOTAL of authorisation 7001, then again.
+                Dim Cancela As Action(Of Form) = Sub(f)
+                                                     Controle(Of ComboBox)(f, "AdmComboBox").SelectedItem = "ELLOMAIS"
+                                                     Controle(Of ListBox)(f, "AdmListBox").SelectedItem = "Cancelamento TOTAL"
+                                                     Tecla(f, Keys.F12)
+                                                 End Sub
+                Dim Autorizacao As Action(Of Form) = Sub(f)
+                                                         CType(f, PBM.FormGetAutorizacao).AutorizacaoMaskedTextBox.Text = "7001"
+                                                         Tecla(f, Keys.F12)
+                                                     End Sub
+                Dim Responde As Action(Of Form) = Sub(f)
+                                                      lsMsg.Add(CType(f, PBM.FormMsg).rtMensagem.Text)
+                                                      f.DialogResult = DialogResult.OK
+                                                  End Sub
+                Abre("C", Quando(Of Atendimento.FormPosicaoPix)(AddressOf Mostrada, Sub(f) Tecla(f, Keys.F5)),
+                     Quando(Of Administracao.FormAdm)(AddressOf Mostrada, Cancela),
+                     Quando(Of PBM.FormGetAutorizacao)(AddressOf Mostrada, Autorizacao),
+                     Na(Of PBM.FormMsg)(Responde),
+                     Quando(Of Administracao.FormAdm)(AddressOf Mostrada, Cancela),
+                     Quando(Of PBM.FormGetAutorizacao)(AddressOf Mostrada, Autorizacao),
+                     Na(Of PBM.FormMsg)(Responde),
+                     Quando(Of Administracao.FormAdm)(AddressOf Mostrada, Sub(f) Tecla(f, Keys.F9)),
+                     Quando(Of Atendimento.FormPosicaoPix)(Function(f) f.Enabled, Sub(f) Tecla(f, Keys.F9)),
+                     Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Finally
+                FimElloMais(oServico, sPrograma)
+            End Try
+            ' The service cancelled the sale once and refused it the second time; the sale's rows keep
+            ' the authorisation and the program's price.
+            Assert.Equal("Transação [7001], Cancelada com Sucesso", lsMsg(0))
+            Assert.Contains("Venda 7001 já cancelada", lsMsg(1))
+            Assert.Equal("7001", oLoja.Ler("SELECT NRO_AUTORIZACAO FROM TB_ORCAMENTOS WHERE COD_PBM = 'M'").Rows(0)(0).ToString.Trim)
+            Assert.Equal(8D, CDec(oLoja.Ler("SELECT VLR_VENDA FROM TB_VENDAS").Rows(0)(0)))
+        End Sub
+
+    End Class
+
+End Namespace
