@@ -50,7 +50,9 @@ Namespace P004
                      Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
                      Aviso("Confirma Abandono do Check-Out ?", "Yes"))
                 oSat.Wait()
-                ' The cash position's F5: Adm → ELLOMAIS → Cancelamento TOTAL of authorisation 7001, then again.
+                ' The cash position's F5: Adm → ELLOMAIS → Cancelamento TOTAL of authorisation 7001, then again, with Adm's
+                ' window the active one, as the user's keys make it (no window manager does it here): the screens it opens
+                ' must close all the same, as Mono closes no screen through Close while another modal one is active.
                 Dim Cancela As Action(Of Form) = Sub(f)
                                                      Controle(Of ComboBox)(f, "AdmComboBox").SelectedItem = "ELLOMAIS"
                                                      Controle(Of ListBox)(f, "AdmListBox").SelectedItem = "Cancelamento TOTAL"
@@ -65,7 +67,8 @@ Namespace P004
                                                       f.DialogResult = DialogResult.OK
                                                   End Sub
                 Abre("C", Quando(Of Atendimento.FormPosicaoPix)(AddressOf Mostrada, Sub(f) Tecla(f, Keys.F5)),
-                     Quando(Of Administracao.FormAdm)(AddressOf Mostrada, Cancela),
+                     Quando(Of Administracao.FormAdm)(AddressOf Mostrada, Sub(f) Process.Start("xdotool", "windowfocus " & f.Handle.ToInt64()).Dispose()),
+                     Quando(Of Administracao.FormAdm)(Function(f) Form.ActiveForm Is f, Cancela),
                      Quando(Of PBM.FormGetAutorizacao)(AddressOf Mostrada, Autorizacao),
                      Na(Of PBM.FormMsg)(Responde),
                      Quando(Of Administracao.FormAdm)(AddressOf Mostrada, Cancela),
