@@ -7,8 +7,7 @@ Namespace P004
     Partial Public Class AtendimentoTests
 
         ''' <summary>
-        ''' An ElloMais sale cancelled from Adm: authorised at the counter through the PBM button and
-        ''' closed at the checkout as the program does it, then the cash position's F5 opens Adm, where
+        ''' An ElloMais sale (VendaElloMais) cancelled from Adm: the cash position's F5 opens Adm, where
         ''' ELLOMAIS → Cancelamento TOTAL asks for the authorisation and cancels it on the service,
         ''' which refuses a second cancellation of it.
         ''' </summary>
@@ -16,40 +15,9 @@ Namespace P004
         Public Sub VendaPbmElloMaisCanceladaNoAdm()
             Dim sPrograma As String = Path.Combine(oLoja.Pasta, "ellomais.json")
             Dim oServico As Process = ElloMais(sPrograma)
-            Dim oSat As Task(Of String()) = Nothing
             Dim lsMsg As New List(Of String)
             Try
-                Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
-                     Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
-                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
-                     Na(Of Atendimento.FormPBM)(Sub(f)
-                                                    Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"
-                                                    Tecla(f, Keys.F12)
-                                                End Sub),
-                     Na(Of PBM.FormPSBuscarCliente)(Sub(f)
-                                                        Controle(Of TextBox)(f, "TextBoxBeneficiario").Text = "silva"
-                                                        Controle(Of Button)(f, "F12Button").PerformClick()
-                                                    End Sub),
-                     Na(Of PBM.FormBuscarClienteExibir)(Sub(f) Controle(Of Button)(f, "F12Button").PerformClick()),
-                     Aviso("Pagamento em Crediário/Convênio ?", "No"),
-                     Na(Of PBM.FormAutorizarVendaExibir)(Sub(f) Controle(Of Button)(f, "F12Button").PerformClick()),
-                     Aviso("Gerada com Sucesso!"),
-                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                     Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
-                oSat = Integrador(2)
-                Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
-                     Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
-                     Na(Of Atendimento.FormPBM)(Sub(f)
-                                                    Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"
-                                                    Tecla(f, Keys.F12)
-                                                End Sub),
-                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
-                     Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
-                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
-                     Aviso("Confirma Pagamento ?", "Yes"),
-                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                     Aviso("Confirma Abandono do Check-Out ?", "Yes"))
-                oSat.Wait()
+                VendaElloMais()
                 ' The cash position's F5: Adm → ELLOMAIS → Cancelamento TOTAL of authorisation 7001, then again, with Adm's
                 ' window the active one, as the user's keys make it (no window manager does it here): the screens it opens
                 ' must close all the same, as Mono closes no screen through Close while another modal one is active.

@@ -37,52 +37,60 @@ Namespace P004
         End Sub
 
         ''' <summary>
-        ''' A sale with the ElloMais benefit: at the counter the PBM button opens FormPBM, ElloMais is
-        ''' chosen, the customer found by name and the authorisation accepted, and the quote is saved
-        ''' with it; at the checkout the PBM button's FormPBM finds that authorisation, the sale is paid
-        ''' at the program's price and closed on the service, whose receipt goes to the SAT and the quote.
+        ''' The ElloMais sale as the program makes it: at the counter the PBM button opens FormPBM, ElloMais is chosen,
+        ''' the customer found by name and the authorisation accepted, and the quote is saved with it; at the checkout
+        ''' the PBM button's FormPBM finds that authorisation, and the sale is paid at the program's price and closed
+        ''' on the service. Gives the lines of the SAT's requests (the receipt, then the operator's).
+        ''' </summary>
+        Private Function VendaElloMais() As String()
+            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                 Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
+                 Na(Of Atendimento.FormPBM)(Sub(f)
+                                                Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"
+                                                Tecla(f, Keys.F12)
+                                            End Sub),
+                 Na(Of PBM.FormPSBuscarCliente)(Sub(f)
+                                                    Controle(Of TextBox)(f, "TextBoxBeneficiario").Text = "silva"
+                                                    Controle(Of Button)(f, "F12Button").PerformClick()
+                                                End Sub),
+                 Na(Of PBM.FormBuscarClienteExibir)(Sub(f) Controle(Of Button)(f, "F12Button").PerformClick()),
+                 Aviso("Pagamento em Crediário/Convênio ?", "No"),
+                 Na(Of PBM.FormAutorizarVendaExibir)(Sub(f) Controle(Of Button)(f, "F12Button").PerformClick()),
+                 Aviso("Gerada com Sucesso!"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+            Dim oSat As Task(Of String()) = Integrador(2)
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
+                 Na(Of Atendimento.FormPBM)(Sub(f)
+                                                Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"
+                                                Tecla(f, Keys.F12)
+                                            End Sub),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Return oSat.Result
+        End Function
+
+        ''' <summary>
+        ''' A sale with the ElloMais benefit (VendaElloMais): the program's discount on the item, the
+        ''' authorisation on the quote and its item, and the service's receipt on the SAT and the quote.
         ''' </summary>
         <Fact>
         Public Sub VendaComAutorizacaoPbmGravaODesconto()
             Dim sPrograma As String = Path.Combine(oLoja.Pasta, "ellomais.json")
             Dim oServico As Process = ElloMais(sPrograma)
-            Dim oSat As Task(Of String()) = Nothing
+            Dim sPedidos As String = Nothing
             Try
-                Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
-                     Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
-                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
-                     Na(Of Atendimento.FormPBM)(Sub(f)
-                                                    Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"
-                                                    Tecla(f, Keys.F12)
-                                                End Sub),
-                     Na(Of PBM.FormPSBuscarCliente)(Sub(f)
-                                                        Controle(Of TextBox)(f, "TextBoxBeneficiario").Text = "silva"
-                                                        Controle(Of Button)(f, "F12Button").PerformClick()
-                                                    End Sub),
-                     Na(Of PBM.FormBuscarClienteExibir)(Sub(f) Controle(Of Button)(f, "F12Button").PerformClick()),
-                     Aviso("Pagamento em Crediário/Convênio ?", "No"),
-                     Na(Of PBM.FormAutorizarVendaExibir)(Sub(f) Controle(Of Button)(f, "F12Button").PerformClick()),
-                     Aviso("Gerada com Sucesso!"),
-                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                     Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
-                oSat = Integrador(2)
-                Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
-                     Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
-                     Na(Of Atendimento.FormPBM)(Sub(f)
-                                                    Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = "M"
-                                                    Tecla(f, Keys.F12)
-                                                End Sub),
-                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
-                     Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
-                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
-                     Aviso("Confirma Pagamento ?", "Yes"),
-                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                     Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+                sPedidos = String.Join(vbLf, VendaElloMais())
             Finally
                 FimElloMais(oServico, sPrograma)
             End Try
             ' The CF-e: the item at 10,00 less the program's 2,00; then the operator's receipt as free text.
-            Dim sPedidos As String = String.Join(vbLf, oSat.Result)
             Assert.Contains("10|1|T1800|1.0000|10.000|D$|2.00|400|", sPedidos)
             Assert.Contains(vbLf & "14|01|8.00|", sPedidos)
             Assert.Contains("82|""AUTORIZACAO: 7001", sPedidos)
