@@ -243,11 +243,11 @@ Partial Class FormConfigPBM
         '
         Me.llbl001.Location = New System.Drawing.Point(228, 276)
         Me.llbl001.Name = "llbl001"
-        Me.llbl001.Size = New System.Drawing.Size(217, 13)
+        Me.llbl001.Size = New System.Drawing.Size(217, 17)
         Me.llbl001.TabIndex = 9
         Me.llbl001.TabStop = True
         Me.llbl001.Text = "[llbl001]"
-        Me.llbl001.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.llbl001.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'F12Button
         '
