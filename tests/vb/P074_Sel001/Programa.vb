@@ -33,6 +33,8 @@ Namespace P074
             Conexao = oBanco.Conectar(StandIn.Loja)
             GenericCommand.GenericConnection = Conexao
             ProPublicas.sCodLoja = sLoja
+            ' The store's two places for values, as the start reads them from its row (a test that met no store left 0).
+            ProPublicas.iCasasVlr = 2
             Dim dt As New DataTable
             dt.Columns.Add("DTA_FATURAMENTO", GetType(Date))
             dt.Columns.Add("UF")
