@@ -25,7 +25,7 @@ Namespace P004
         End Function
 
         Private Sub FimPbmArquivo(ByVal sSecao As String)
-            oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM IN ('E', 'N') DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) = @S", "@S", sSecao.ToUpper)
+            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) = @S", "@S", sSecao.ToUpper)
         End Sub
 
         ''' <summary>

@@ -37,7 +37,7 @@ Namespace P004
         Private Sub FimFarmaciaPopular(ByVal oAutorizador As P069.Autorizador)
             oAutorizador.Dispose()
             Controlado(False)
-            oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM = 'F' DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'Farmacia Popular'")
+            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'Farmacia Popular'")
         End Sub
 
         ''' <summary>

@@ -33,7 +33,7 @@ Namespace P004
             Catch ex As InvalidOperationException
             End Try
             oServico.Dispose()
-            oLoja.Executa("DELETE FROM TB_PBM WHERE COD_PBM = 'C' UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM = 'N' DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) = 'FUNCIONALCARDWS'")
+            oLoja.Executa("DELETE FROM TB_PBM WHERE COD_PBM = 'C' DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) = 'FUNCIONALCARDWS'")
         End Sub
 
         ''' <summary>The programme's capture screen once shown: seller V1, the card, the authorisation and its date and time, then F12.</summary>

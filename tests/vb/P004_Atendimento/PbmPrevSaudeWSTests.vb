@@ -13,7 +13,7 @@ Namespace P004
         ''' off, pointed at as FormConfigPBM saves it; gives the stand-in's address.
         ''' </summary>
         Private Function PrevSaudeWS(ByVal sPlanos As String, ByRef oServico As Process) As String
-            oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' UPDATE TB_PBM SET STATUS_PBM = 'A' WHERE COD_PBM = 'D'")
+            oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'A' WHERE COD_PBM = 'D'")
             File.WriteAllText(sPlanos, "{""planos"":[{""codigo"":10,""nome"":""PLANO EMPRESA"",""carteirinha"":"""",""comunicado"":"""",""descontoFolha"":true," &
                               """beneficiarios"":[{""nome"":""MARIA DA SILVA"",""cartao"":""900123"",""cpf"":""52998224725"",""nascimento"":""19801225""}]," &
                               """produtos"":[{""ean"":400,""descricao"":""DIPIRONA 500MG"",""desconto"":30,""qtdeMaxima"":2,""receita"":false}]}]}")
@@ -112,7 +112,7 @@ Namespace P004
                 Catch ex As InvalidOperationException
                 End Try
                 oServico.Dispose()
-                oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM = 'D' DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = @S", "@S", PBM.clsPrevSaudeWS._sSecaoCfg)
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = @S", "@S", PBM.clsPrevSaudeWS._sSecaoCfg)
             End Try
             ' The CF-e: the item at 10,00 less the plan's 3,00; then the service's receipt as free text.
             Dim sPedidos As String = String.Join(vbLf, oSat.Result)

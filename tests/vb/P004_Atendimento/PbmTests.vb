@@ -33,7 +33,7 @@ Namespace P004
             End Try
             oServico.Dispose()
             File.Delete(sPrograma)
-            oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM IN ('M', 'B') DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) = 'ELLOMAIS'")
+            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) = 'ELLOMAIS'")
         End Sub
 
         ''' <summary>

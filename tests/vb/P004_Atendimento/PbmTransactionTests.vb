@@ -23,7 +23,6 @@ Namespace P004
                     Abre("C", {Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9))}.Concat(aPassos).ToArray)
                 Finally
                     FimPbmArquivo("TRANSACTION")
-                    oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM = 'T'")
                 End Try
                 Return oCliente.Autorizacoes("500001")
             End Using

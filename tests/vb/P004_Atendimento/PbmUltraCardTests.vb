@@ -50,7 +50,7 @@ Namespace P004
                                                     Tecla(f, Keys.F12)
                                                 End Sub),
                      Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f)
-                                                                                     ' The SAT's answers (its 60 s start with the payment): the CF-e, then the programme's receipt.
+                                                                                     ' The SAT's answers (its wait starts with the payment): the CF-e, then the programme's receipt.
                                                                                      oSat = Integrador(2)
                                                                                      Tecla(f, Keys.F12)
                                                                                  End Sub),
@@ -82,7 +82,7 @@ Namespace P004
                 Catch ex As InvalidOperationException
                 End Try
                 oServico.Dispose()
-                oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM IN ('U', 'O') DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'ULTRACARD%'")
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'ULTRACARD%'")
             End Try
             ' The CF-e: the item at 10,00 less the programme's 2,00, paid by the card (other means, 99); then its receipt.
             Dim sPedidos As String = String.Join(vbLf, oSat.Result)

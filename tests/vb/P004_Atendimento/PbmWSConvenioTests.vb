@@ -71,7 +71,7 @@ Namespace P004
                 oServico.Kill()
                 oServico.WaitForExit(5000)
                 oServico.Dispose()
-                oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM IN ('M', 'B') DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'WSCONVENIO%'")
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) LIKE 'WSCONVENIO%'")
             End Try
             ' The sale: product 400 at 10,00 less the service's 2,00, all of it on the card (99 on the CF-e), its receipt on the SAT.
             Dim sPedidos As String = String.Join(vbLf, oSat.Result)
