@@ -1,7 +1,12 @@
 // Stand-in for the Control iD receipt printer SDK (CIDPrinter), a vendor library for a device
-// this machine does not have. It holds only what 017 clsPrintiD calls. No printer is attached
-// here, so every call throws and clsPrintiD reports the failure through its own error path.
+// this machine does not have. It holds only what 017 clsPrintiD calls. CIDPrintiD is a plain
+// printer of its own: like the fiscal printer's stand-in, it appends what it prints to the paper
+// file Impressora.txt in the working folder, each line in its alignment (48 columns, 64 condensed),
+// a bar code or QR code as a line of its data, a cut as a dashed line. Commands (line spacing) leave
+// nothing on the paper, and the drawer, opened by a pulse, is closed again by hand.
 using System;
+using System.IO;
+using System.Text;
 
 namespace CIDPrinter
 {
@@ -33,24 +38,52 @@ namespace CIDPrinter
 
     public class CIDPrintiD : ICIDPrint
     {
-        private static Exception SemImpressora()
+        /// <summary>The printer's paper in the working folder.</summary>
+        public const string Papel = "Impressora.txt";
+        private readonly StringBuilder _sbLinha = new StringBuilder();
+        private char _cAlinhamento = 'E';
+        private int _iColunas = 48;
+
+        public void Iniciar() { _sbLinha.Clear(); _cAlinhamento = 'E'; }
+        public void Finalizar() { if (_sbLinha.Length > 0) Avancar(); }
+        public void AbrirGaveta(PinoGaveta pino, int tempoLigado, int tempoDesligado) { }
+        public StatusGaveta LerStatusGaveta() { return StatusGaveta.FECHADA; }
+        public void AtivarGuilhotina(TipoCorte corte) { Finalizar(); Escrever(new string('-', 48)); }
+        public void EnviarComando(byte[] comando) { }
+        public void AlinharEsquerda() { _cAlinhamento = 'E'; }
+        public void AlinharCentral() { _cAlinhamento = 'C'; }
+        public void AlinharDireita() { _cAlinhamento = 'D'; }
+        public void Imprimir(string texto) { ImprimirFormatado(texto, false, false, false, false, false); }
+
+        /// <summary>Adds the text to the line; each line break prints the line.</summary>
+        public void ImprimirFormatado(string texto, bool italico, bool sublinhado, bool expandido, bool negrito, bool condensado)
         {
-            return new InvalidOperationException("Impressora Control iD nao encontrada");
+            _iColunas = condensado ? 64 : 48;
+            string[] aPartes = texto.Replace("\r\n", "\n").Split('\n');
+            _sbLinha.Append(aPartes[0]);
+            for (int i = 1; i < aPartes.Length; i++)
+            {
+                Avancar();
+                _sbLinha.Append(aPartes[i]);
+            }
         }
 
-        public void Iniciar() { throw SemImpressora(); }
-        public void Finalizar() { throw SemImpressora(); }
-        public void AbrirGaveta(PinoGaveta pino, int tempoLigado, int tempoDesligado) { throw SemImpressora(); }
-        public StatusGaveta LerStatusGaveta() { throw SemImpressora(); }
-        public void AtivarGuilhotina(TipoCorte corte) { throw SemImpressora(); }
-        public void EnviarComando(byte[] comando) { throw SemImpressora(); }
-        public void AlinharEsquerda() { throw SemImpressora(); }
-        public void AlinharCentral() { throw SemImpressora(); }
-        public void AlinharDireita() { throw SemImpressora(); }
-        public void Imprimir(string texto) { throw SemImpressora(); }
-        public void ImprimirFormatado(string texto, bool italico, bool sublinhado, bool expandido, bool negrito, bool condensado) { throw SemImpressora(); }
-        public void ConfigurarCodigoDeBarras(int altura, int largura, PosicaoCaracteresBarras posicao) { throw SemImpressora(); }
-        public void ImprimirCodigoDeBarras(string codigo, TipoCodigoBarras tipo) { throw SemImpressora(); }
-        public void ImprimirCodigoQR(string codigo, int tamanho, QRCorrecaoErro correcao, QRModelo modelo) { throw SemImpressora(); }
+        public void ConfigurarCodigoDeBarras(int altura, int largura, PosicaoCaracteresBarras posicao) { }
+        public void ImprimirCodigoDeBarras(string codigo, TipoCodigoBarras tipo) { Finalizar(); _sbLinha.Append("[" + tipo + "] " + codigo.Trim()); Avancar(); }
+        public void ImprimirCodigoQR(string codigo, int tamanho, QRCorrecaoErro correcao, QRModelo modelo) { Finalizar(); _sbLinha.Append("[QR] " + codigo.Trim()); Avancar(); }
+
+        /// <summary>Prints the line in its alignment and starts the next.</summary>
+        private void Avancar()
+        {
+            string sLinha = _sbLinha.ToString();
+            int iSobra = Math.Max(0, _iColunas - sLinha.Length);
+            Escrever(new string(' ', _cAlinhamento == 'D' ? iSobra : _cAlinhamento == 'C' ? iSobra / 2 : 0) + sLinha);
+            _sbLinha.Clear();
+        }
+
+        private static void Escrever(string sLinha)
+        {
+            File.AppendAllText(Papel, sLinha.TrimEnd() + Environment.NewLine, Encoding.Default);
+        }
     }
 }

@@ -72,23 +72,30 @@ Namespace P010
                             End Function)
         End Function
 
-        ''' <summary>Sends sale sVenda (a dipyrone at 18% ICMS, paid 4,50 in cash and 5,00 by card) as the checkout does.</summary>
-        Private Function Vender(ByVal sVenda As String, ByVal ParamArray aPassos() As Func(Of Form, Boolean)) As Boolean
-            Dim oImpressora As New SAT.ImpressoraSat With {.sTerminal = "1", .sPorta = "", .sPortaCfg = "115200;"}
-            Dim oProduto As New SAT.ProdutoSat With {
-                .sSeq = "1", .sIcms = "T1800", .sQtd = "2", .sVlrUnitario = "5", .sDesconto = "0,50", .sCodPrd = "7891000100103", .sNcm = "30049099",
-                .sCfop = "5102", .sUnidade = "UN", .sDscPrd = "DIPIRONA 500MG", .sOrigemIcms = "0", .sCodSitIcms = "000", .sModBc = "0",
+        ''' <summary>Item sSeq of the sale: two units at 5,00 less 0,50, at 18% ICMS.</summary>
+        Private Shared Function Produto(ByVal sSeq As String, ByVal sCodPrd As String, ByVal sDscPrd As String) As SAT.ProdutoSat
+            Return New SAT.ProdutoSat With {
+                .sSeq = sSeq, .sIcms = "T1800", .sQtd = "2", .sVlrUnitario = "5", .sDesconto = "0,50", .sCodPrd = sCodPrd, .sNcm = "30049099",
+                .sCfop = "5102", .sUnidade = "UN", .sDscPrd = sDscPrd, .sOrigemIcms = "0", .sCodSitIcms = "000", .sModBc = "0",
                 .sCodPis = "01", .sPerPis = "1,65", .sCodCofins = "01", .sPerCofins = "7,60", .sIndRegra = "A", .sCest = "1300100",
                 .sLeiImposto = "1,23", .svItem = "9,50"}
-            Dim lsPagamentos As New List(Of SAT.PagamentoSat) From {
-                New SAT.PagamentoSat With {.sFormaPgt = "03", .sValorPgt = "5,00", .sAdmC = "001", .dValor = 5D},
-                New SAT.PagamentoSat With {.sFormaPgt = "01", .sValorPgt = "4,50", .sAdmC = "", .dValor = 4.5D}}
+        End Function
+
+        ''' <summary>Sends sale sVenda (a dipyrone, paid 4,50 in cash and 5,00 by card) as the checkout does.</summary>
+        Private Function Vender(ByVal sVenda As String, ByVal ParamArray aPassos() As Func(Of Form, Boolean)) As Boolean
+            Return Vender(sVenda, {Produto("1", "7891000100103", "DIPIRONA 500MG")},
+                          {New SAT.PagamentoSat With {.sFormaPgt = "03", .sValorPgt = "5,00", .sAdmC = "001", .dValor = 5D},
+                           New SAT.PagamentoSat With {.sFormaPgt = "01", .sValorPgt = "4,50", .sAdmC = "", .dValor = 4.5D}}, aPassos)
+        End Function
+
+        Private Function Vender(ByVal sVenda As String, ByVal aProdutos As SAT.ProdutoSat(), ByVal aPagamentos As SAT.PagamentoSat(), ByVal ParamArray aPassos() As Func(Of Form, Boolean)) As Boolean
+            Dim oImpressora As New SAT.ImpressoraSat With {.sTerminal = "1", .sPorta = "", .sPortaCfg = "115200;"}
             Dim oVenda As New SAT.VendaSat With {
                 .sNroVda = sVenda, .sDtaVda = "2024-04-29 10:30:00", .sAcrDesc = "D$", .sValorAcrDesc = "0,00", .sCnpj = "", .sNome = "",
                 .sNrSerie = "001", .sInfo = "", .sValorLei12741 = "1,23", .sStReg = "V",
                 .lsMsgPromocional = New List(Of String) From {"OBRIGADO PELA PREFERENCIA"}}
             Dim bRealizou As Boolean
-            Passos.Executar(Sub() bRealizou = SAT.Generico(Nothing, SAT.TipoSat.EnviarDadosVenda, oImpressora, lsPagamentos, New List(Of SAT.ProdutoSat) From {oProduto}, oVenda, Nothing, New SAT.RetornoSat), aPassos)
+            Passos.Executar(Sub() bRealizou = SAT.Generico(Nothing, SAT.TipoSat.EnviarDadosVenda, oImpressora, aPagamentos.ToList, aProdutos.ToList, oVenda, Nothing, New SAT.RetornoSat), aPassos)
             Return bRealizou
         End Function
 
@@ -131,6 +138,59 @@ Namespace P010
                 Assert.Equal("12345678909", .Item("NRO_CNPJ").ToString)
                 Assert.Equal("V", .Item("STS_CFEC").ToString)
             End With
+        End Sub
+
+        ''' <summary>The CF-e the SAT issues for the request's items (10) and payments (14), as the integrator keeps it in its XML folder.</summary>
+        Private Shared Function Extrato(ByVal aPedido As String()) As String
+            Dim oPonto As CultureInfo = CultureInfo.InvariantCulture
+            Dim sDet As String = String.Empty, sPgto As String = String.Empty, dBruto As Decimal = 0, dTotal As Decimal = 0
+            For Each c As String() In aPedido.Where(Function(l) l.StartsWith("10|")).Select(Function(l) l.Split("|"c))
+                Dim dProd As Decimal = Decimal.Parse(c(3), oPonto) * Decimal.Parse(c(4), oPonto)
+                sDet &= "<det nItem=""" & c(1) & """><prod><cProd>" & c(7) & "</cProd><xProd>" & c(11) & "</xProd><CFOP>" & c(9) & "</CFOP><uCom>" & c(10) & "</uCom>" &
+                    "<qCom>" & c(3) & "</qCom><vUnCom>" & c(4) & "</vUnCom><vProd>" & dProd.ToString("0.00", oPonto) & "</vProd>" &
+                    "<indRegra>A</indRegra><vDesc>" & c(6) & "</vDesc><vItem>" & c(24) & "</vItem></prod><imposto><vItem12741>" & c(22) & "</vItem12741></imposto></det>"
+                dBruto += dProd
+                dTotal += Decimal.Parse(c(24), oPonto)
+            Next
+            For Each c As String() In aPedido.Where(Function(l) l.StartsWith("14|")).Select(Function(l) l.Split("|"c))
+                sPgto &= "<MP><cMP>" & c(1) & "</cMP><vMP>" & c(2) & "</vMP></MP>"
+            Next
+            Dim sTotal As String = dTotal.ToString("0.00", oPonto)
+            Return "<CFe><infCFe Id=""" & Chave & """ versao=""0.08""><ide><cUF>35</cUF><cNF>123456</cNF><mod>59</mod><nserieSAT>" & Chave.Substring(25, 9) & "</nserieSAT>" &
+                "<nCFe>000123</nCFe><dEmi>20240429</dEmi><hEmi>103000</hEmi><cDV>0</cDV><tpAmb>1</tpAmb><CNPJ>11222333000181</CNPJ><signAC>AC</signAC>" &
+                "<assinaturaQRCODE>QRSIG</assinaturaQRCODE><numeroCaixa>001</numeroCaixa></ide><emit><CNPJ>12345678000195</CNPJ><xNome>FARMACIA CENTRO LTDA</xNome>" &
+                "<xFant>FARMACIA</xFant><enderEmit><xLgr>RUA A</xLgr><nro>10</nro><xBairro>CENTRO</xBairro><xMun>SAO PAULO</xMun><CEP>01001000</CEP></enderEmit>" &
+                "<IE>111222333444</IE><cRegTrib>3</cRegTrib></emit><dest><CPF>12345678909</CPF></dest>" & sDet & "<total><ICMSTot><vProd>" & dBruto.ToString("0.00", oPonto) & "</vProd><vDesc>" & (dBruto - dTotal).ToString("0.00", oPonto) & "</vDesc><vOutro>0.00</vOutro></ICMSTot>" &
+                "<vCFe>" & sTotal & "</vCFe><vCFeLei12741>1.23</vCFeLei12741></total><pgto>" & sPgto & "<vTroco>0.00</vTroco></pgto></infCFe>" &
+                "<Signature><SignedInfo><Reference URI=""""><DigestValue>DV</DigestValue></Reference></SignedInfo></Signature></CFe>"
+        End Function
+
+        ''' <summary>
+        ''' A terminal whose receipt prints on the local Control iD printer (7shop.ini [SAT] Impressora=LOCAL;PRINTID;;1;1): once the
+        ''' SAT has issued the sale, 017 prints the CF-e's XML (the integrator's ssintg.ini [SAT Geral] Path XML) through clsPrintiD on
+        ''' the printer's paper, Impressora.txt in the working folder, and the screen ends by itself.
+        ''' </summary>
+        <Fact>
+        Public Sub CupomSaiNaImpressoraLocal()
+            objINI.VarIni("SAT", "Impressora", "LOCAL;PRINTID;;1;1", Path.Combine(oLoja.Pasta, "7shop.ini"), "W")
+            Dim sXml As String = Path.Combine(oLoja.Pasta, "SAT", "XML")
+            Directory.CreateDirectory(sXml)
+            objINI.VarIni("SAT Geral", "Path XML", sXml, Path.Combine(oLoja.Pasta, "ssintg.ini"), "W")
+            Dim oSat = Integrador(Function(a)
+                                      File.WriteAllText(Path.Combine(sXml, "AD" & Chave.Substring(3) & ".xml"), Extrato(a))
+                                      Return a(0) & vbCrLf & "09|1|" & vbCrLf & "30|Emitido com sucesso|" & vbCrLf & "71|12345678909|" & vbCrLf &
+                                             "72|000123|" & vbCrLf & "73|" & Chave & "|" & vbCrLf & "79|59|" & vbCrLf & "80|1|" & vbCrLf
+                                  End Function)
+
+            Assert.True(Vender("1003", {Produto("1", "7891000100103", "DIPIRONA 500MG"), Produto("2", "7891000100110", "PARACETAMOL 750MG")},
+                               {New SAT.PagamentoSat With {.sFormaPgt = "01", .sValorPgt = "19,00", .sAdmC = "", .dValor = 19D}}))
+
+            oSat.Wait()
+            Dim sPapel As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"), Encoding.Default)
+            Assert.Contains("001 7891000100103 DIPIRONA 500MG", sPapel)
+            Assert.Contains("002 7891000100110 PARACETAMOL 750MG", sPapel)
+            Assert.Matches("TOTAL R\$ +19,00", sPapel)
+            Assert.Contains("[Code128] " & Chave.Substring(3), sPapel)
         End Sub
 
         ''' <summary>
