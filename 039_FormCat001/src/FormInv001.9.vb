@@ -645,6 +645,8 @@ Partial Public Class FormInv001
             ' With an empty inventory table the refresh is skipped, except in manual mode, where
             ' rows come from individual lookups.
             If (_dtInvPrd.Rows.Count = 0) AndAlso Not _bManual Then Exit Sub
+            ' Mono raises SelectionChanged inside Rows.Add before the row's values are set.
+            If ProdutoDataGridView.CurrentRow.Cells(0).Value Is Nothing Then Exit Sub
 
             PreencheCampos()
 

@@ -109,6 +109,9 @@ Partial Public Class FormLay001
                 ElseIf AlinhamentoPanel.Enabled AndAlso Not bFinaliza Then
                     DireitaRadioButton.Select()
                 ElseIf Not _bFinaliza Then
+                    ' Checked: the boxes FinalizaRegistro empties are not checked again as the grid takes the focus. On
+                    ' Mono the focus given back to this box after a refusal's message arrives late and clears the flag.
+                    _bVerifica = True
                     FinalizaRegistro()
                     _bFinaliza = True
                 End If

@@ -341,6 +341,12 @@ Public Class FormConfig
         End Try
     End Sub
 
+    ' The grid is edited through KeyPress alone (EditProgrammatically, and nothing calls BeginEdit):
+    ' Mono opens an editing box on a typed key all the same, which would take the keys after the first.
+    Private Sub DadosDataGridView_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles DadosDataGridView.CellBeginEdit
+        e.Cancel = True
+    End Sub
+
     Private Sub FormConfig_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             ' 115, 120 and 123 are the F4, F9 and F12 key codes. KeyPreview lets the form see them

@@ -96,28 +96,23 @@ Namespace P039
             Return CDec(oLoja.Ler("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @P AND COD_LOJA = '0001'", "@P", sProduto).Rows(0)(0))
         End Function
 
-        ''' <summary>
-        ''' A step on the count screen. Filling its grid on Mono selects the first row before its values
-        ''' are set, and the screen reports that as "Erro PreencheCampos"; that box is closed first.
-        ''' </summary>
+        ''' <summary>A step on the count screen.</summary>
         Private Shared Function Contagem(ByVal acao As Action(Of FormInv001)) As Func(Of Form, Boolean)
-            Return Function(f)
-                       If f.Text = "Erro PreencheCampos" Then
-                           f.Controls.OfType(Of Button).First.PerformClick()
-                           Return False
-                       End If
-                       Return P043.Passos.Em(acao)(f)
-                   End Function
+            Return P043.Passos.Em(acao)
         End Function
 
         <Fact>
         Public Sub ContagemDigitadaEFechadaAcertaOEstoque()
             Catalogo()
+            Dim sTotal As String = Nothing
             Abrir(Pagina("1").Concat({
                   Contagem(Sub(f)
                                Assert.Equal(2, P043.Passos.Controle(Of DataGridView)(f, "ProdutoDataGridView").RowCount)
-                               P043.Passos.Controle(Of Control)(f, "QtdTextBox").Text = "8"
-                               P043.Passos.Tecla(P043.Passos.Controle(Of Control)(f, "QtdTextBox"), Keys.Enter)
+                               Dim oQtd As Control = P043.Passos.Controle(Of Control)(f, "QtdTextBox")
+                               Teclado.Clica(oQtd, oQtd.ClientRectangle)
+                               Teclado.Digita(f, "8")
+                               Teclado.Tecla(f, "Return")
+                               sTotal = P043.Passos.Controle(Of Control)(f, "VlrInformadoLabel").Text
                            End Sub),
                   Contagem(Sub(f) P043.Passos.Tecla(f, Keys.F12)),
                   P043.Passos.Responde("Confirma Acerto de Estoque ?", "Yes"),
@@ -125,6 +120,8 @@ Namespace P039
                   P043.Passos.Responde("Inventário 1 Atualizado com Sucesso !", "OK"),
                   P043.Passos.Em(Of FormInv001)(Sub(f) P043.Passos.Tecla(f, Keys.F9))}).ToArray)
 
+            ' Counted 8 at the sale price 4.
+            Assert.Equal("32,00", sTotal)
             Assert.Equal(8D, Estoque(Produto))
             Assert.Equal(0D, Estoque(Outro))
             Dim dtCab As DataTable = oLoja.Ler("SELECT STATUS_INVENTARIO, VLR_ESTOQUE, VLR_INFORMADO FROM TB_INVENTARIO WHERE COD_LOJA = '0001'")

@@ -245,9 +245,9 @@ Namespace P045
         ''' <summary>
         ''' On the order layout screen (F11): the incoming file's transfer settings saved with F12, then in its
         ''' header the grid's field sDescricao clicked and opened with Enter, and its description sFixo, start 1,
-        ''' end 3 and size 3 typed through the display, each box left with Enter (Enter on the size ends the field).
+        ''' end 3 and size sTamanho typed through the display, each box left with Enter (Enter on the size 3 ends the field).
         ''' </summary>
-        Private Shared Sub DigitarCampo(ByVal f As Form, ByVal sDescricao As String, ByVal sFixo As String)
+        Private Shared Sub DigitarCampo(ByVal f As Form, ByVal sDescricao As String, ByVal sFixo As String, Optional ByVal sTamanho As String = "3")
             Evento(Roteiro.Controle(Of Control)(f, "EntradaRadioButton"), "OnMouseClick")
             Preencher(f, "FtpTextBox", "ftp.fornecedor.local", "UsuarioTextBox", "loja", "TimerTextBox", "5")
             Roteiro.Tecla(f, Keys.F12)
@@ -258,7 +258,7 @@ Namespace P045
             Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns("Descricao").Index, iLinha, True))
             Teclado.Tecla(f, "Return")
             Assert.Equal(sDescricao, CStr(oGrade.CurrentRow.Cells("Descricao").Value))
-            For Each sTexto As String In {sFixo, "1", "3", "3"}
+            For Each sTexto As String In {sFixo, "1", "3", sTamanho}
                 Teclado.Tecla(f, "ctrl+a")
                 If sTexto <> "" Then Teclado.Digita(f, sTexto)
                 Teclado.Tecla(f, "Return")
@@ -290,6 +290,30 @@ Namespace P045
                           Assert.Equal("PED", .Rows(0)("DSC_DESCRICAO"))
                           Assert.Equal("1|3|C|1|12", String.Join("|", CStr(.Rows(0)("NUM_INICIO")), CStr(.Rows(0)("NUM_FINAL")), .Rows(0)("FLAG_REGISTRO"), CStr(.Rows(0)("QTA_REGISTRO")), CStr(.Rows(0)("IDE_CAMPO"))))
                       End With
+                  End Sub)
+        End Sub
+
+        ''' <summary>
+        ''' A size that doesn't fit start and end is refused ("Valor Inválido !"); corrected in its box (clicked, typed through
+        ''' the display), Enter places the field, with no second message.
+        ''' </summary>
+        <Fact>
+        Public Sub TamanhoRecusadoECorrigidoColocaOCampo()
+            Abrir(False, "S", {({"1", "ACHE", "A", "A"})}, Sair,
+                  {Tela(Sub(f) Roteiro.Tecla(f, Keys.F11)),
+                   Roteiro.Na(Of FormLay001)(Sub(f)
+                                                 DigitarCampo(f, "IDENTIFICADOR", "PED", "4")
+                                                 Dim oTamanho As Control = Roteiro.Controle(Of Control)(f, "TamanhoTextBox")
+                                                 Teclado.Clica(oTamanho, oTamanho.ClientRectangle)
+                                                 Teclado.Tecla(f, "ctrl+a")
+                                                 Teclado.Digita(f, "3")
+                                                 Teclado.Tecla(f, "Return")
+                                                 Assert.Equal("SSS", Texto(f, "RegistroLabel"))
+                                                 f.Close()
+                                             End Sub),
+                   Roteiro.Aviso("Valor Inválido !"),
+                   Tela(Sub(f) Roteiro.Tecla(f, Keys.F9))},
+                  Sub(p)
                   End Sub)
         End Sub
 

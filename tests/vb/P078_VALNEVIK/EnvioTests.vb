@@ -183,7 +183,8 @@ Namespace P078
 
         ''' <summary>
         ''' Configuração → Banco de Dados clicked on the window: the login of a master user typed on the display opens the
-        ''' settings screen (FormConfig, its buttons' images from its resources), which F9 leaves.
+        ''' settings screen (FormConfig, its buttons' images from its resources); F4 adds a server, its cells clicked and
+        ''' typed through the display (the password shown as asterisks), F12 writes it to WEB.CFG, password whole, and F9 leaves.
         ''' </summary>
         <Fact>
         Public Sub ConfiguracaoAbertaPeloMenu()
@@ -195,6 +196,7 @@ Namespace P078
                     "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES ('T78', 'TESTE', '" &
                     objSTR.PadL(Trim(Cifra(objSTR.PadL("78787", 5, " "c))), 5, " "c) & "', 'A', 'S')")
             Dim bAberta As Boolean = False
+            Dim sSenha As String = Nothing, sGravada As String = String.Empty
             Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, P021Banco.StandIn.Loja, Function(s) s.Contains("Configuração de Banco Finalizada."),
                   Menu("Configuração", "Banco de Dados"),
                   New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormLogSql AndAlso Roteiro.Mostrada(f),
@@ -207,9 +209,21 @@ Namespace P078
                   New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormConfig AndAlso Roteiro.Mostrada(f),
                                           .Faz = Sub(f)
                                                      bAberta = Roteiro.Controle(Of Button)(f, "F12Button").Image IsNot Nothing
+                                                     Teclado.Tecla(f, "F4")
+                                                     Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DadosDataGridView")
+                                                     Dim iLinha As Integer = oGrade.Rows.Count - 1
+                                                     For Each aCelula As String() In {({"IP", "10.0.0.9"}), ({"Banco", "WEB2"}), ({"Usuario", "web"}), ({"Senha", "web2pw"})}
+                                                         Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns(aCelula(0)).Index, iLinha, True))
+                                                         Teclado.Digita(f, aCelula(1))
+                                                     Next
+                                                     sSenha = CStr(oGrade.Rows(iLinha).Cells("Senha").Value)
+                                                     Teclado.Tecla(f, "F12")
+                                                     objINI.VarIni("CON", "SENHA1", sGravada, CurDir() & "\WEB.CFG", "R")
                                                      Teclado.Tecla(f, "F9")
                                                  End Sub})
             Assert.True(bAberta, sMensagens)
+            Assert.Equal("******", sSenha)
+            Assert.Equal("web2pw", Cifra(objSTR.RetQuotedStr(sGravada, False)))
         End Sub
 
         ''' <summary>
