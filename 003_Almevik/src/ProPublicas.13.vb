@@ -482,7 +482,6 @@ Sai:
         GeralLoja = Apotheke
         HD = Apotheke
         INI = Apotheke
-        LojaMaquina = Apotheke
         ManutencaoDeDados = Apotheke
         Parametro = Apotheke
         SISTEMA_PDV_EMPRESA = Apotheke
@@ -524,6 +523,8 @@ Sai:
         ' The card payment part (018) reads the TEF folders and URL that 060 FormConfigTEF writes as type 2
         Arquivo = SeteShop
         Estacao = SeteShop
+        ' The checkout (004) reads the slip settings (BOLETO) that 060 FormSistema writes per terminal as type 2
+        LojaMaquina = SeteShop
         ' The integrations (057) read the TLS protocol of the product API under this name
         yandeh_Protocolo = Apotheke
         ' The stock movements (048) read their settings under this name

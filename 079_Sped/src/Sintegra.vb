@@ -118,8 +118,8 @@ Public Class Sintegra
             ' Encoding.Default is the machine's ANSI code page, so each accented letter is written
             ' as a single byte.
             oWrite = New StreamWriter(New FileStream(_sCaminho, FileMode.OpenOrCreate), System.Text.Encoding.Default)
-            ' WriteLine adds one more line break after the end-of-file marker.
-            oWrite.WriteLine(_sbDados.ToString)
+            ' One more line break after the end-of-file marker, CR LF as every record's.
+            oWrite.Write(_sbDados.ToString & vbNewLine)
             oWrite.Close() : oWrite.Dispose()
 
             Dim oProcess As New System.Diagnostics.Process
@@ -227,7 +227,7 @@ Public Class Sintegra
                             Publicas.objSTR.PadR(.Item("DSC_COMPLEMENTO").ToString, 22, " "c) &
                             Publicas.objSTR.PadR(.Item("DSC_BAIRRO").ToString, 15, " "c) &
                             Publicas.objSTR.PadL(.Item("NRO_CEP").ToString, 8, "0"c) &
-                            Publicas.objSTR.PadR(.Item("CONTATO").ToString, 28, "N"c) &
+                            Publicas.objSTR.PadR(.Item("CONTATO").ToString, 28, " "c) &
                             Publicas.objSTR.PadL(.Item("TELEFONE").ToString, 12, "0"c) &
                             vbNewLine
                 End With
@@ -834,9 +834,7 @@ Public Class Sintegra
             If _oAdo.GenericReadSql(dt, _oComando, "74", Nothing, False) AndAlso dt.Rows.Count > 0 Then
                 For i = 0 To dt.Rows.Count - 1
                     With dt.Rows(i)
-                        ' AppendLine ends each line with Environment.NewLine, the same break as
-                        ' vbNewLine in the other records.
-                        sb.AppendLine(.Item("TIPO").ToString &
+                        sb.Append(.Item("TIPO").ToString &
                             _sDtaInicial &
                             Publicas.objSTR.PadR(.Item("COD_PRODUTO").ToString, 14, " "c) &
                             Publicas.objSTR.PadL(Publicas.objAUX.FormatDec(.Item("QTD_ESTOQUE"), 3, True).ToString.Replace(",", ""), 13, "0"c) &
@@ -845,7 +843,7 @@ Public Class Sintegra
                             Publicas.objSTR.PadL(.Item("NRO_CNPJ").ToString, 14, "0"c) &
                             Publicas.objSTR.PadR(String.Empty, 14, " "c) &
                             .Item("UF").ToString &
-                            Publicas.objSTR.PadR(.Item("BRANCO").ToString, 45, " "c))
+                            Publicas.objSTR.PadR(.Item("BRANCO").ToString, 45, " "c) & vbNewLine)
                     End With
                 Next
                 _dt90.Rows.Add("74", dt.Rows.Count)
@@ -873,7 +871,7 @@ Public Class Sintegra
             If _oAdo.GenericReadSql(dt, _oComando, "75", Nothing, True) AndAlso dt.Rows.Count > 0 Then
                 For i = 0 To dt.Rows.Count - 1
                     With dt.Rows(i)
-                        sb.AppendLine(.Item("TIPO").ToString &
+                        sb.Append(.Item("TIPO").ToString &
                             _sDtaInicial &
                             _sDtaFinal &
                             Publicas.objSTR.PadR(.Item("PRODUTO").ToString, 14, " "c) &
@@ -883,7 +881,7 @@ Public Class Sintegra
                             Publicas.objSTR.PadL(Publicas.objAUX.FormatDec(.Item("ALIQ_IPI"), 2, True).ToString.Replace(",", ""), 5, "0"c) &
                             Publicas.objSTR.PadL(Publicas.objAUX.FormatDec(.Item("ALIQ_ICMS"), 2, True).ToString.Replace(",", ""), 4, "0"c) &
                             Publicas.objSTR.PadL(Publicas.objAUX.FormatDec(.Item("REDUCAO"), 2, True).ToString.Replace(",", ""), 5, "0"c) &
-                            Publicas.objSTR.PadL(Publicas.objAUX.FormatDec(.Item("BASE"), 2, True).ToString.Replace(",", ""), 13, "0"c))
+                            Publicas.objSTR.PadL(Publicas.objAUX.FormatDec(.Item("BASE"), 2, True).ToString.Replace(",", ""), 13, "0"c) & vbNewLine)
                     End With
                 Next
                 iQtd = dt.Rows.Count

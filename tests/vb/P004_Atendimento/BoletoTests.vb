@@ -7,8 +7,8 @@ Namespace P004
     Partial Public Class AtendimentoTests
 
         ''' <summary>
-        ''' A store-credit sale with the bank slips on (settings section BOLETO: the service's account token as the
-        ''' bank, the bank-slip service's stand-in, stubs/BoletoApi): customer 4401 with its address pays on terms
+        ''' A store-credit sale with the bank slips on (settings section BOLETO typed for terminal 01 on the Sistema screen:
+        ''' the service's account token as the bank, the bank-slip service's stand-in, stubs/BoletoApi): customer 4401 with its address pays on terms
         ''' in two instalments, "Gerar Boleto ?" is answered Yes, and each instalment's slip, sent with no number
         ''' as the checkout sends it, is saved as the service's PDF with the number the service issued; the sale
         ''' keeps the last slip's token and the instalments are marked as slipped.
@@ -27,10 +27,24 @@ Namespace P004
                           "UPDATE TB_EMPRESAS SET UF = 'SP' WHERE COD_LOJA = '0001'")
             Faturamento(Date.Today)
             Using oServico As New P034.Servico
-                For Each aChave As String() In {({"BANCO", "tk-conta-01"}), ({"ENDERECO", oServico.sEndereco}), ({"TOKEN", "conta-teste"}), ({"SEQUENCIA", "1"})}
-                    Almevik.ProPublicas.Configuracao(Nothing, "BOLETO", aChave(0), aChave(1), Almevik.ProPublicas.ConfiguracaoEnum.LojaMaquina, "01", "0001", Auxiliares.Auxiliar.TipoConexao.Remoto, "W")
-                Next
                 Try
+                    ' The slip settings as the store types them: Manutenção → Sistema, tab Checkout, terminal 01, F12 and F9.
+                    Durante(Function() New EvteVik.FormSistema().ShowDialog(),
+                            Quando(Of EvteVik.FormSistema)(AddressOf Mostrada,
+                                Sub(f)
+                                    Dim oAba As TabPage = Controle(Of TabPage)(f, "Checkout")
+                                    CType(oAba.Parent, TabControl).SelectedTab = oAba
+                                    Controle(Of ComboBox)(f, "TerminalComboBox").SelectedItem = "01-CAIXA 1"
+                                    For Each aCampo As String() In {({"CodigoBancoTextBox", "tk-conta-01"}), ({"EnderecoApiTextBox", oServico.sEndereco}), ({"TokenTextBox", "conta-teste"})}
+                                        Controle(Of TextBox)(f, aCampo(0)).Focus()
+                                        Teclado.Digita(f, aCampo(1))
+                                    Next
+                                    Teclado.Tecla(f, "F12")
+                                End Sub),
+                            Aviso("Deseja Gravar as Alterações?", "Yes"),
+                            Quando(Of EvteVik.FormSistema)(Function(f) Controle(Of Button)(f, "F12Button").Enabled, Sub(f) Teclado.Tecla(f, "F9")))
+                    ' SEQUENCIA, which no screen writes: the store's own row for the terminal.
+                    Almevik.ProPublicas.Configuracao(Nothing, "BOLETO", "SEQUENCIA", "1", Almevik.ProPublicas.ConfiguracaoEnum.LojaMaquina, "01", "0001", Auxiliares.Auxiliar.TipoConexao.Remoto, "W")
                     Dim oSat = Integrador()
                     Abre("C", AtePagamento.Concat({
                          Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)

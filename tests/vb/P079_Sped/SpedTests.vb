@@ -1,3 +1,4 @@
+Imports System.IO
 Imports Sped
 Imports Tests.P021Banco
 Imports Tests.P074
@@ -97,11 +98,13 @@ Namespace P079
         ''' <summary>
         ''' SINTEGRA with every type marked: the March note as type 50 (total 100,00, base 100,00,
         ''' ICMS 18,00) and 54 (its item), the stock in 74, the product in 75 and 88, one type 90 line
-        ''' per type with its count and the file's total; every line 126 characters.
+        ''' per type with its count and the file's total; every line 126 characters and ending in CR LF, the last (the
+        ''' end-of-file mark) too; record 11's contact padded with spaces.
         ''' </summary>
         <Fact>
         Public Sub SintegraDoPeriodo()
             Using oLoja As New Escrituracao(oBanco)
+                oLoja.Programa.Executar("UPDATE TB_EMPRESAS SET DSC_CONTATO = 'JOSÉ' WHERE COD_LOJA = @LOJA", "@LOJA", oLoja.Loja)
                 Roteiro.Durante(Function() Executa(Sub() Call New Sintegra().Main(Nothing, String.Empty, False)),
                                 Escrituracao.Marco(),
                                 Roteiro.Na(Of FormFiltro)(Sub(f) Roteiro.Controle(Of Button)(f, "F12").PerformClick()),
@@ -119,6 +122,10 @@ Namespace P079
                 Assert.Equal({"5000000001", "5400000001", "7400000001", "7500000001", "8800000001"}, a90.Select(Function(s) s.Substring(30, 10)))
                 Assert.Equal("99" & CStr(aLinhas.Length).PadLeft(8, "0"c), a90.Last.Substring(40, 10))
                 Assert.All(a90, Sub(s) Assert.Equal("5", s.Substring(125)))
+                Dim sTexto As String = File.ReadAllText(Path.Combine(CurDir(), "SINTEGRA", "Sintegra.txt"), Text.Encoding.Default)
+                Assert.DoesNotMatch("[^\r]\n", sTexto)
+                Assert.EndsWith(ChrW(26) & vbCrLf, sTexto)
+                Assert.Equal("JOSÉ".PadRight(28), sTexto.Split({vbCrLf}, StringSplitOptions.None)(1).Substring(86, 28))
             End Using
         End Sub
 
