@@ -257,11 +257,12 @@ namespace clseCommerce
             }
         }
 
-        /// <summary>One platform's upload ("U") or download ("D"), through its own class and settings.</summary>
+        /// <summary>One platform's upload ("U") or download ("D"), through its own class and settings, read into a fresh entry as at the first round.</summary>
         private void ExecutarCanal(eCommerceAtivos oAtivo, string sIntegracao)
         {
             try
             {
+                oAtivo = new eCommerceAtivos(oAtivo.Codigo, oAtivo.Descricao, oAtivo.Status);
                 Publicas.enumeCommerce eCanal = clsEnum.ToEnumFromDescription<Publicas.enumeCommerce>(oAtivo.Codigo);
                 switch (eCanal)
                 {

@@ -18,7 +18,10 @@
 //  - EnvioEvento: the note (issuer, number, series) must be held (217) and not cancelled (218);
 //    110111 cancellation with a justification of 15 characters or more (else 225) cancels it
 //    (135, the note's situation becomes 101); 110110 CC-e with a correction of 15 to 1000
-//    characters registers it with the next sequence (135); any other event 490.
+//    characters registers it with the next sequence (135); 110130 delivery receipt with the
+//    receiver's document and name, the delivery time and the proof's hash (else 225) registers it
+//    (135) under the sequence sent, and 110131 cancels the receipt whose protocol it names (else
+//    494); any other event 490.
 //  - Inutilizacao: a range first <= last, a justification of 15 characters or more, no number in
 //    it used or inutilised: homologated (102).
 //  - Consulta by access key: 44 digits with a valid check digit else 236; not held 217; else the
@@ -47,7 +50,7 @@ namespace InvoicyStandIn
 {
     class Nota
     {
-        public string Cnpj, Numero, Serie, Chave, Protocolo, Xml;
+        public string Cnpj, Numero, Serie, Chave, Protocolo, Xml, ProtCE = "";
         public int Situacao = 100, SeqCCe;
         public decimal Total;
         public DateTime Emissao;
@@ -368,14 +371,28 @@ namespace InvoicyStandIn
                 if (texto.Length < 15 || texto.Length > 1000) throw new Recusa(225, "Falha no Schema XML: correção com 15 a 1000 caracteres");
                 n.SeqCCe++;
             }
+            else if (tipo == "110130")
+            {
+                XElement ce = Filho(det, "ComprovanteEntrega");
+                var faltam = new[] { "nDoc", "xNome", "dhEntrega", "hashEntrega" }.Where(c => Valor(ce, c) == "").ToList();
+                if (faltam.Count > 0) throw new Recusa(225, "Falha no Schema XML: " + string.Join(", ", faltam));
+                texto = Valor(det, "EveDesc");
+            }
+            else if (tipo == "110131")
+            {
+                if (n.ProtCE == "" || Valor(Filho(det, "ComprovanteEntrega"), "nProtCE") != n.ProtCE) throw new Recusa(494, "Comprovante de Entrega inexistente para o protocolo informado");
+                texto = Valor(det, "EveDesc");
+            }
             else throw new Recusa(490, "Tipo de evento não tratado: " + tipo);
             string prot = "1" + n.Chave.Substring(0, 2) + (++Protocolos).ToString("000000000000", Inv);
+            if (tipo == "110130" || tipo == "110131") n.ProtCE = tipo == "110130" ? prot : "";
+            long seq = tipo == "110110" ? n.SeqCCe : tipo == "110111" ? 1 : Math.Max(1, Num(Valor(inf, "EvenSeq")));
             string xml = new XElement("procEventoNFe", new XElement("evento", new XElement("chNFe", n.Chave), new XElement("tpEvento", tipo),
-                new XElement("nSeqEvento", tipo == "110110" ? n.SeqCCe : 1), new XElement("xJust", texto)),
+                new XElement("nSeqEvento", seq), new XElement("xJust", texto)),
                 new XElement("retEvento", new XElement("cStat", 135), new XElement("nProt", prot))).ToString(SaveOptions.DisableFormatting);
             return Resposta(135, "Evento registrado e vinculado a NF-e", new XElement("DocModelo", "55"), new XElement("DocNumero", n.Numero),
                 new XElement("DocSerie", n.Serie), new XElement("DocChaAcesso", n.Chave), new XElement("DocProtocolo", prot),
-                new XElement("DocEveTp", tipo), new XElement("DocEvenSeq", tipo == "110110" ? n.SeqCCe : 1),
+                new XElement("DocEveTp", tipo), new XElement("DocEvenSeq", seq),
                 new XElement("DocXMLBase64", Convert.ToBase64String(Encoding.ASCII.GetBytes(xml))));
         }
 

@@ -85,6 +85,30 @@ namespace Tests.P014
             Assert.Contains("\"stock_item\":{\"qty\":7}", sProduto);
         }
 
+        /// <summary>One worker, two rounds: the second, after the promotion price changed, logs in again and sends the new price.</summary>
+        [Fact]
+        public void PrecoAlteradoEnviadoNaRodadaSeguinte()
+        {
+            Configurar(Token);
+            oeCommerce.SecondsTimeOut = 1;
+            bool bAlterado = false;
+
+            Executar("U", () =>
+            {
+                string sAtual = Produto(iPorta, "7891000900101") ?? "";
+                if (!bAlterado && sAtual.Contains("\"price\":12.9"))
+                {
+                    Executa("UPDATE TB_PROMO_PRODUTO SET VLR_FINAL = 11.5 WHERE COD_PROMOCAO = 'EC1'");
+                    bAlterado = true;
+                }
+                return bAlterado && sAtual.Contains("\"price\":11.5");
+            });
+
+            Assert.True(bAlterado, string.Join("\n", lMensagens));
+            Assert.Contains("\"price\":11.5", Produto(iPorta, "7891000900101"));
+            Assert.False(Mensagem("isn't authorized"), string.Join("\n", lMensagens));
+        }
+
         [Fact]
         public void SenhaRecusadaNadaEEnviado()
         {

@@ -51,7 +51,7 @@ Namespace P059
         ''' The program's file dialog (Mono's own form): sArquivo typed as the file name and confirmed. The
         ''' form goes into lsDialogos, for the test to dispose, since nothing in the program does.
         ''' </summary>
-        Private Shared Function Arquivo(ByVal sArquivo As String, ByVal lsDialogos As List(Of Form)) As Func(Of Form, Boolean)
+        Friend Shared Function Arquivo(ByVal sArquivo As String, ByVal lsDialogos As List(Of Form)) As Func(Of Form, Boolean)
             Return Function(oTopo)
                        Dim oDono As FieldInfo = oTopo.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
                        Dim oDialogo As FileDialog = TryCast(oDono?.GetValue(oTopo), FileDialog)
