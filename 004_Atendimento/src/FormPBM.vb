@@ -207,7 +207,9 @@ Public Class FormPBM
 
         Try
             _bF9 = f9Button
-            Call Me.Close()
+            ' Through DialogResult, as Close does on .NET: Mono refuses a Close while the programme's
+            ' screen that just ended itself is still taken as the active one.
+            DialogResult = DialogResult.Cancel
 
 
         Catch ex As Exception

@@ -235,7 +235,10 @@ Partial Public Class FuncoesClass
                                                         If Not FormPbmItens.ProdutoDataGridView.Columns.Contains("VALOR_UNITARIO_DSC_PRD") Then
                                                             ProdutoDataGridView.Rows(c).Cells(15).Value = drItem.Cells(15).Value
                                                             ProdutoDataGridView.Rows(c).Cells(30).Value = drItem.Cells(30).Value
-                                                        Else
+                                                        ElseIf drItem.Cells("VALOR_UNITARIO_DSC_PRD").Value IsNot Nothing Then
+                                                            ' Only a row the items screen recalculated (one the authoriser
+                                                            ' accepted, or whose quantity was edited) holds its unit values;
+                                                            ' any other row keeps the price it had here.
                                                             ' Must run after the quantity above is settled,
                                                             ' since the rounded values use the row's final
                                                             ' quantity.

@@ -22,7 +22,9 @@ Public Class FormEpharmaCapturaPreAutorizacao
         Try
             F9Button.Enabled = False
             F12Button.Enabled = False
-            Me.Close()
+            ' Through DialogResult, as Close does on .NET: Mono refuses a Close while the exchange screen
+            ' that just ended itself is still taken as the active one.
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Catch ex As Exception
             F9Button.Enabled = True
             F12Button.Enabled = True

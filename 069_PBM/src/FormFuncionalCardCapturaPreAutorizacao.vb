@@ -11,7 +11,9 @@ Public Class FormFuncionalCardCapturaPreAutorizacao
             Me.F9Button.Enabled = False
             Me.F12Button.Enabled = False
 
-            Me.Close()
+            ' Through DialogResult, as Close does on .NET: Mono refuses a Close while the card screen that
+            ' just ended itself is still taken as the active one.
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
 
         Catch ex As Exception
             Me.F9Button.Enabled = True
@@ -51,7 +53,7 @@ Public Class FormFuncionalCardCapturaPreAutorizacao
 
             If FuncionalCard._strRetorno.bTrnOk Then
                 FuncionalCard._strConfirmacaoAutorizacao.strFuncionalCard.sCodAtendente = VendedorTextBox.Text.Trim
-                ' Closes this dialog, but the Finally block still runs afterwards, re-enabling the
+                ' Ends this dialog, but the Finally block still runs afterwards, re-enabling the
                 ' buttons and disposing f.
                 F9Button_Click(sender, e)
             End If

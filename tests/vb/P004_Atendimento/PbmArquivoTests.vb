@@ -29,28 +29,35 @@ Namespace P004
         End Sub
 
         ''' <summary>
-        ''' The checkout's PBM button with the programme chosen in FormPBM, its capture screen (TCaptura)
-        ''' given seller V1 and first the refused authorisation, whose message the exchange screen
-        ''' (TTela) shows, then the good one; the sale paid in cash and closed.
+        ''' The checkout's PBM button with sPbm the store's one active programme, which FormPBM confirms at once, its capture
+        ''' screen (TCaptura) typed through the display: seller V1 and first the refused authorisation, whose
+        ''' message the exchange screen (TTela) shows, then the good one over it; the sale paid in cash and closed.
         ''' </summary>
         Private Sub VendaPbmArquivo(Of TCaptura As Form, TTela As Form)(ByVal sPbm As String, ByVal sRecusada As String, ByVal sAutorizada As String, ByVal lsMsg As List(Of String))
-            Dim Captura As Func(Of String, Passo) = Function(sNumero) Na(Of TCaptura)(Sub(f)
-                                                                                          Controle(Of Control)(f, "VendedorTextBox").Text = "V1"
-                                                                                          Controle(Of Control)(f, "AutorizacaoMaskedTextBox").Text = sNumero
-                                                                                          Controle(Of Button)(f, "F12Button").PerformClick()
-                                                                                      End Sub)
-            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
-                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
-                 Na(Of Atendimento.FormPBM)(Sub(f)
-                                                Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = sPbm
-                                                Tecla(f, Keys.F12)
-                                            End Sub),
-                 Captura(sRecusada),
+            oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM <> @P", "@P", sPbm)
+            Abre("C", Quando(Of Atendimento.FormPosicaoPix)(AddressOf Mostrada, Sub(f) Teclado.Tecla(f, "F9")),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f)
+                                                                          Dim oPbm As Control = Controle(Of Control)(f, "PbmButton")
+                                                                          Teclado.Clica(oPbm, oPbm.ClientRectangle)
+                                                                      End Sub),
+                 Quando(Of TCaptura)(AddressOf Mostrada, Sub(f)
+                                                             Teclado.Digita(f, "V1")
+                                                             Teclado.Tecla(f, "Return")
+                                                             Teclado.Digita(f, sRecusada)
+                                                             Teclado.Tecla(f, "F12")
+                                                         End Sub),
                  Quando(Of TTela)(Function(f) Controle(Of Control)(f, "OkButton").Visible, Sub(f)
                                                                                             lsMsg.Add(Controle(Of Control)(f, "MsgLabel").Text)
                                                                                             Controle(Of Button)(f, "OkButton").PerformClick()
                                                                                         End Sub),
-                 Captura(sAutorizada),
+                 Na(Of TCaptura)(Sub(f)
+                                     ' A click on the seller first: the keyboard goes nowhere after the exchange screen closes until a field is focused.
+                                     Dim oVendedor As Control = Controle(Of Control)(f, "VendedorTextBox")
+                                     Teclado.Clica(oVendedor, oVendedor.ClientRectangle)
+                                     Teclado.Tecla(f, {"Return", "End"}.Concat(Enumerable.Repeat("BackSpace", 12)).ToArray)
+                                     Teclado.Digita(f, sAutorizada)
+                                     Teclado.Tecla(f, "F12")
+                                 End Sub),
                  Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
                  Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
                  Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),

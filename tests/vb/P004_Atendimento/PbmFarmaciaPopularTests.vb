@@ -41,16 +41,19 @@ Namespace P004
         End Sub
 
         ''' <summary>
-        ''' A Farmácia Popular sale: at the counter product 400 is tied to the beneficiary's
-        ''' prescription (F10: CPF, prescriber, date), the PBM button opens the items screen, whose F12
-        ''' gets the authoriser's authorisation, and the quote is saved with it; at the checkout the
-        ''' PBM button loads that quote and the sale is paid, the Ministry's share (the whole price, as
-        ''' the stand-in pays it) as the programme's payment; gives the authorisation number.
+        ''' The Farmácia Popular quote: at the counter product 400 (after sSemReceita, if given) is typed, 400 is
+        ''' tied to the beneficiary's prescription (F10: CPF, prescriber, date), the PBM button opens the items
+        ''' screen, whose F12 gets the authoriser's authorisation, and the quote is saved with it.
         ''' </summary>
-        Private Function VendaFarmaciaPopular() As String
-            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
-                 Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
-                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F10)),
+        Private Sub OrcamentoFarmaciaPopular(Optional ByVal sSemReceita As String = Nothing)
+            Dim iLinhas As Integer = If(sSemReceita Is Nothing, 1, 2)
+            Dim aOutro As Passo() = If(sSemReceita Is Nothing, New Passo() {}, {Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                                                                                     Controle(Of TextBox)(f, "ProdutoTextBox").Text = sSemReceita
+                                                                                                                                     Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                                                                                 End Sub)})
+            Abre("A", {Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12))}.Concat(aOutro).Concat({
+                 Produto400(Of Atendimento.FormAtendimento)(Function(f) Pronta(f) AndAlso Linhas(f) = iLinhas - 1),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = iLinhas, Sub(f) Tecla(f, Keys.F10)),
                  Na(Of Atendimento.FormReceita)(Sub(f) Tecla(f, Keys.F5)),
                  Na(Of Almevik.Formbrowser)(Sub(f)
                                                 Tecla(f, Keys.Space)
@@ -63,14 +66,23 @@ Namespace P004
                                                     Tecla(f, Keys.F12)
                                                 End Sub),
                  Aviso("Confirma Dados?", "Yes"),
-                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = iLinhas, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
                  Quando(Of PBM.FormPbmItens)(AddressOf Mostrada, Sub(f) Tecla(f, Keys.F12)),
                  Aviso("Confirma ?", "Yes"),
                  Na(Of PBM.FormMsg)(Sub(f) f.DialogResult = DialogResult.OK),
                  Quando(Of PBM.FormPbmItens)(AddressOf Mostrada, Sub(f) Tecla(f, Keys.F12)),
                  Aviso("Gerada com Sucesso!"),
                  Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes")}).ToArray)
+        End Sub
+
+        ''' <summary>
+        ''' A Farmácia Popular sale: the quote of product 400 (OrcamentoFarmaciaPopular); at the checkout the
+        ''' PBM button loads that quote and the sale is paid, the Ministry's share (the whole price, as
+        ''' the stand-in pays it) as the programme's payment; gives the authorisation number.
+        ''' </summary>
+        Private Function VendaFarmaciaPopular() As String
+            OrcamentoFarmaciaPopular()
             Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
                  Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
                  Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
@@ -111,6 +123,26 @@ Namespace P004
             Finally
                 FimFarmaciaPopular(oAutorizador)
             End Try
+        End Sub
+
+        ''' <summary>
+        ''' A Farmácia Popular quote of LOSARTANA (35,00) without a prescription and product 400 with one: the
+        ''' authoriser is sent 400 alone, and LOSARTANA comes back to the counter and is saved at its own price.
+        ''' </summary>
+        <Fact>
+        Public Sub FarmaciaPopularGuardaOPrecoDoItemSemReceita()
+            Dim oAutorizador As P069.Autorizador = FarmaciaPopular()
+            oLoja.Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7891000000019' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '7891000000019' " &
+                          "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_CLASSIFICACAO) VALUES ('7891000000019', 'LOSARTANA 50MG', 'UN', '40') " &
+                          "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, VALOR_VENDA, QTA_ESTOQUE, STATUS_PRODUTO, PORCENTO_DESCONTO, VALOR_DESCONTO_1) VALUES ('7891000000019', '0001', 35, 5, 'A', 0, 0)")
+            Try
+                OrcamentoFarmaciaPopular("7891000000019")
+            Finally
+                FimFarmaciaPopular(oAutorizador)
+            End Try
+            Dim drItem As DataRow = oLoja.Ler("SELECT * FROM TB_ITENS_ORCAMENTO WHERE COD_PRODUTO = '7891000000019'").Rows(0)
+            Assert.Equal({"", "35"}, {drItem("COD_ADMINISTRADOR").ToString.Trim, CDec(drItem("VLR_LIQUIDO")).ToString("0.##")})
+            Assert.Equal("45", CDec(oLoja.Ler("SELECT VLR_ORCAMENTO FROM TB_ORCAMENTOS WHERE COD_PBM = 'F'").Rows(0)(0)).ToString("0.##"))
         End Sub
 
         ''' <summary>

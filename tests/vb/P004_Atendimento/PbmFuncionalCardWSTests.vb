@@ -7,7 +7,7 @@ Namespace P004
     Partial Public Class AtendimentoTests
 
         ''' <summary>
-        ''' Funcional Card WS (C) active in the store beside Funcional Card (N), and its service stand-in
+        ''' Funcional Card WS (C) the store's one active programme, and its service stand-in
         ''' (stubs/FuncionalCardWS) with login LOJA:segredo, card 12345678901 of JOAO DA SILVA and product 400
         ''' at 25 % off, which issued 300001 for a card it doesn't know (refused) and 300002 for that card's
         ''' unit of product 400; pointed at as FormConfigPBM saves it (URL, Usuario, Senha) with one copy of
@@ -15,7 +15,7 @@ Namespace P004
         ''' </summary>
         Private Function FuncionalCardWS() As Process
             oLoja.Executa("DELETE FROM TB_PBM WHERE COD_PBM = 'C' INSERT INTO TB_PBM (COD_PBM, DSC_PBM, STATUS_PBM, DTA_ULT_ALTERACAO) VALUES ('C', 'FUNCIONAL CARD WS', 'A', GETDATE()) " &
-                          "UPDATE TB_PBM SET STATUS_PBM = 'A' WHERE COD_PBM = 'N' UPDATE TB_OPERACAO_FISCAL SET FLG_PRINCIPAL = 'S'")
+                          "UPDATE TB_OPERACAO_FISCAL SET FLG_PRINCIPAL = 'S'")
             Dim sDados As String = Path.Combine(oLoja.Pasta, "FuncionalCardWS.dat")
             File.WriteAllLines(sDados, {"cartao 12345678901 JOAO DA SILVA", "produto 400 10.00 25 DIPIRONA 500MG", "autoriza 99999999999 400:1", "autoriza 12345678901 400:1"})
             Dim iPorta As Integer = P021Banco.StandIn.PortaLivre()
@@ -36,19 +36,19 @@ Namespace P004
             oLoja.Executa("DELETE FROM TB_PBM WHERE COD_PBM = 'C' DELETE FROM TB_CONFIGURACAO WHERE UPPER(DSC_SECAO) = 'FUNCIONALCARDWS'")
         End Sub
 
-        ''' <summary>The programme's capture screen once shown: seller V1, the card, the authorisation and its date and time, then F12.</summary>
+        ''' <summary>The programme's capture screen once shown, typed through the display: seller V1, the card, the authorisation and its date and time, each ended with Enter, then F12.</summary>
         Private Shared Function CapturaWS(ByVal sCartao As String, ByVal sAutorizacao As String) As Passo
             Return Quando(Of PBM.FormFuncionalCardWSCapturaPreAutorizacao)(AddressOf Mostrada, Sub(f)
-                                                                                                   Controle(Of TextBox)(f, "VendedorTextBox").Text = "V1"
-                                                                                                   Controle(Of TextBox)(f, "TextBoxCartao").Text = sCartao
-                                                                                                   Controle(Of MaskedTextBox)(f, "AutorizacaoMaskedTextBox").Text = sAutorizacao
-                                                                                                   Controle(Of MaskedTextBox)(f, "MaskedTextBoxDataHoraPV").Text = Now.ToString("dd/MM/yyyy HH:mm:ss")
-                                                                                                   Tecla(f, Keys.F12)
+                                                                                                   For Each sCampo As String In {"V1", sCartao, sAutorizacao, Now.ToString("ddMMyyyyHHmmss")}
+                                                                                                       Teclado.Digita(f, sCampo)
+                                                                                                       Teclado.Tecla(f, "Return")
+                                                                                                   Next
+                                                                                                   Teclado.Tecla(f, "F12")
                                                                                                End Sub)
         End Function
 
         ''' <summary>
-        ''' Funcional Card WS: the checkout's PBM button, the programme chosen, the card and authorisation typed
+        ''' Funcional Card WS: the checkout's PBM button, the programme confirmed at once as the only one, the card and authorisation typed
         ''' and the pre-authorisation read from the stand-in, whose item comes in at the programme's price; the
         ''' sale paid in cash is confirmed on the stand-in, its CF-e's key sent to it with the sale's day and its receipt printed.
         ''' </summary>
@@ -57,7 +57,7 @@ Namespace P004
             Dim oServico As Process = FuncionalCardWS()
             Dim sPedidos As String
             Try
-                sPedidos = PagaAutorizada("C", {CapturaWS("12345678901", "300002")})
+                sPedidos = PagaAutorizada(Nothing, {CapturaWS("12345678901", "300002")})
             Finally
                 FimFuncionalCardWS(oServico)
             End Try
@@ -75,7 +75,7 @@ Namespace P004
             Dim oServico As Process = FuncionalCardWS()
             Dim sMensagem As String = String.Empty
             Try
-                Abre("C", PbmNoCheckOut("C", CapturaWS("99999999999", "300001"),
+                Abre("C", PbmNoCheckOut(Nothing, CapturaWS("99999999999", "300001"),
                      Na(Of PBM.FormMsg)(Sub(f)
                                             sMensagem = CType(f, PBM.FormMsg).rtMensagem.Text
                                             f.DialogResult = DialogResult.OK

@@ -22,14 +22,17 @@ Namespace P004
             Return aPastas
         End Function
 
-        ''' <summary>The checkout's PBM button, the programme chosen in FormPBM, then the programme's own screens (aCaptura).</summary>
+        ''' <summary>
+        ''' The checkout's PBM button, the programme chosen in FormPBM (with sCodigo Nothing, the store's one active
+        ''' programme, which FormPBM confirms at once), then the programme's own screens (aCaptura).
+        ''' </summary>
         Private Shared Function PbmNoCheckOut(ByVal sCodigo As String, ByVal ParamArray aCaptura() As Passo) As Passo()
             Return {Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
-                    Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick()),
-                    Na(Of Atendimento.FormPBM)(Sub(f)
-                                                   Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = sCodigo
-                                                   Tecla(f, Keys.F12)
-                                               End Sub)}.Concat(aCaptura).ToArray
+                    Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "PbmButton").PerformClick())}.Concat(
+                    If(sCodigo Is Nothing, New Passo() {}, {Na(Of Atendimento.FormPBM)(Sub(f)
+                                                                                         Controle(Of ComboBox)(f, "PbmComboBox").SelectedValue = sCodigo
+                                                                                         Tecla(f, Keys.F12)
+                                                                                     End Sub)})).Concat(aCaptura).ToArray
         End Function
 
         ''' <summary>The authorisation's seller and number typed on the programme's capture screen once it is shown (its Load connects), then F12.</summary>
