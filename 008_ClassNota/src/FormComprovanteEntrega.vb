@@ -429,6 +429,9 @@ Public Class FormComprovanteEntrega
             Me.sPastaAnexo = Me.sPastaAnexo & ""
             Me.sPastaAnexo = Me.sPastaAnexo.Trim
             If Me.sPastaAnexo <> "" Then
+                ' Taken whole, as Mono maps a backslashed path onto folders only from the root: a relative one
+                ' became one folder named with its backslashes, and the dialog's file in it was not found.
+                Me.sPastaAnexo = Path.GetFullPath(Me.sPastaAnexo)
                 If Not Directory.Exists(Me.sPastaAnexo) Then
                     Directory.CreateDirectory(Me.sPastaAnexo)
                 End If

@@ -35,12 +35,13 @@ Partial Public Class TEdit
         ' The point of sale's exchange screen (004): digits.
         Numerico = SomenteNumero
         Telefone = SomenteNumero
-        Numero = SomenteNumero
         Numeros = SomenteNumero
         Inteiro = [Integer]
         Inteiro_Positivo = [Integer]
         iInteger = [Integer]
         tInteger = [Integer]
+        ' The delivery receipt's latitude and longitude (008): four places and a sign.
+        Numero = [Decimal]
         iCurrency = [Decimal]
         tFloat = [Decimal]
         Porcentagem = [Decimal]

@@ -20,8 +20,9 @@ Namespace P008
             Assert.True(Emite(oNota, "1", "CAMPINAS", NaoImprime))
             ' The store's integration for the events, read from ELLEVAN.INI in the Windows folder (here the working folder).
             objINI.VarIni("NFe Migrate", "Exe Integrador", "InvoicyWS", Path.Combine(oLoja.Pasta, "ELLEVAN.INI"), "W")
-            Dim sImagem As String = Path.Combine(oLoja.Pasta, "entrega.png")
-            File.WriteAllBytes(sImagem, {137, 80, 78, 71, 13, 10, 26, 10})
+            ' The proof's image in the screen's own folder, picked there by name in the file dialog.
+            Directory.CreateDirectory(Path.Combine(oLoja.Pasta, "imagem", "comprovante", "nfe"))
+            File.WriteAllBytes(Path.Combine(oLoja.Pasta, "imagem", "comprovante", "nfe", "entrega.png"), {137, 80, 78, 71, 13, 10, 26, 10})
             Dim dtTerminais As New DataTable
             dtTerminais.Columns.Add("nro_serie") : dtTerminais.Columns.Add("dsc_terminal") : dtTerminais.Columns.Add("cod_terminal")
             dtTerminais.Rows.Add("1", "NOTA FISCAL", "999")
@@ -35,15 +36,27 @@ Namespace P008
                                                          End Sub),
                     Passos.Em(Of FormComprovanteEntrega)(Sub(f)
                                                              Assert.False(Passos.Controle(Of ComboBox)(f, "ComboBoxNroSerie").Enabled)
-                                                             Passos.Controle(Of Control)(f, "TEditDocumento").Text = "12345678909"
-                                                             Passos.Controle(Of TextBox)(f, "TextBoxNome").Text = "MARIA DA SILVA"
-                                                             Passos.Controle(Of Control)(f, "TEditLatitude").Text = "-22,9056"
-                                                             Passos.Controle(Of Control)(f, "TEditLongitude").Text = "-47,0608"
+                                                             ' Typed through the display from the document the screen gives the focus to: the place with a comma and a sign.
+                                                             Teclado.Digita(f, "12345678909")
+                                                             Teclado.Tecla(f, "Return")
+                                                             Teclado.Digita(f, "MARIA DA SILVA")
+                                                             Teclado.Tecla(f, "Return")
+                                                             Teclado.Digita(f, "22,9056-")
+                                                             Teclado.Tecla(f, "Return")
+                                                             Teclado.Digita(f, "47,0608-")
+                                                             Assert.Equal("-22,9056", Passos.Controle(Of Control)(f, "TEditLatitude").Text)
+                                                             Assert.Equal("-47,0608", Passos.Controle(Of Control)(f, "TEditLongitude").Text)
                                                              Passos.Controle(Of MaskedTextBox)(f, "MaskedTextBoxdhEntrega").Text = Date.Now.ToString("dd/MM/yyyy HH:mm:ss")
                                                              Passos.Controle(Of MaskedTextBox)(f, "MaskedTextBoxFusoEntrega").Text = "-03:00"
                                                              Passos.Clica(f, "ButtonAnexar")
                                                          End Sub),
-                    P059.OperacaoTests.Arquivo(sImagem, lsDialogos),
+                    Function(oTopo)
+                        If oTopo.Text <> "Arquivo Imagem Entrega" Then Return False
+                        lsDialogos.Add(oTopo)
+                        Teclado.Digita(oTopo, "entrega.png")
+                        Teclado.Envia(oTopo, "Return")
+                        Return True
+                    End Function,
                     Passos.Em(Of FormComprovanteEntrega)(Sub(f) Passos.Clica(f, "F12Button")),
                     Passos.Responde("Comprovante de Entrega Enviado com Sucesso", "OK"),
                     Passos.Em(Of FormComprovanteEntrega)(Sub(f)
