@@ -118,10 +118,12 @@ Public Class clsMensagem
 
     Public Async Sub ReleaseWindow()
         If oMensagem IsNot Nothing Then
-            ' bClose must be set before Close, or onFormClosing cancels the close.
+            ' bClose must be set before the close, or onFormClosing cancels it. A notice on the screen ends
+            ' through its DialogResult, as Close does a modal form on .NET: Mono refuses its Close while another
+            ' modal form is the active one (the notice shown from a redraw's DoEvents under the screen that saves).
             bClose = True
             oTimerPisca.Enabled = False
-            oMensagem.Close()
+            If oMensagem.Modal Then oMensagem.DialogResult = DialogResult.Cancel Else oMensagem.Close()
             ' This waits until ShowDialog returns. Because the method is Async Sub, the caller
             ' carries on at this point.
             Await oMensagemTask

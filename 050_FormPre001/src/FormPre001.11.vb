@@ -165,8 +165,11 @@ Partial Public Class FormPre001
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro FornecedorDataGridView_KeyDown", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            ' Closes the alert even when Preco or Promocao throws.
+            ' Closes the alert even when Preco or Promocao throws. The list takes the keyboard back once the boxes
+            ' it opened are closed, as Windows gives it back to the active window: Mono with no window manager left
+            ' it with no control, and the list took no key.
             FechaShow(_oMsg)
+            FornecedorDataGridView.Focus()
         End Try
     End Sub
 

@@ -63,5 +63,44 @@ namespace Tests.P014
                 }));
             Assert.Equal("http://loja.local|True|22", sDigitado);
         }
+
+        // Job: Magento 2's URL typed in edit mode and F12 pressed on the display: the settings are saved, the
+        // "Gravando Dados !" notice closes, the screen is back in view mode showing them, and F9 on the display leaves it.
+        [Fact]
+        public void F12GravaEATelaSegueUsavel()
+        {
+            Executa("INSERT INTO TB_ECOMMERCE_CONFIG (COD_ECOMMERCE, DSC_ECOMMERCE, STATUS_ECOMMERCE, COD_LOJA, DTA_ULT_ALTERACAO) VALUES ('01', 'eMagento2', 'A', '0001', GETDATE())");
+            Assert.True(oeCommerce.Ativo());
+            string sMostrado = null;
+            Passos.Executar(() => oeCommerce.Configurar(),
+                Passos.Em<FormConfigeCommerce>(f =>
+                {
+                    if (!P074.Roteiro.Mostrada(f))
+                        return false;
+                    Passos.Controle<ComboBox>(f, "ComboBoxSelecionar").SelectedIndex = 1;
+                    Teclado.Tecla(f, "F12");
+                    return true;
+                }),
+                Passos.Em<FormConfigeCommerce>(f =>
+                {
+                    TextBox oCampo = Passos.Controle<TextBox>(f, "TextBox001");
+                    Teclado.Clica(oCampo, oCampo.ClientRectangle);
+                    Teclado.Digita(f, "http://loja.local");
+                    Teclado.Tecla(f, "F12");
+                    return true;
+                }),
+                Passos.Em<FormConfigeCommerce>(f =>
+                {
+                    if (!f.Enabled || !Passos.Controle<ComboBox>(f, "ComboBoxSelecionar").Enabled)
+                        return false;
+                    sMostrado = Passos.Controle<TextBox>(f, "TextBox001").Text;
+                    Teclado.Tecla(f, "F9");
+                    return true;
+                }));
+            Assert.Equal("http://loja.local", sMostrado);
+            eCommerce oLido = new eCommerce { ConectarEm = Auxiliar.TipoConexao.Local };
+            Assert.True(oLido.Ativo());
+            Assert.Equal("http://loja.local", oLido.Ativos[oLido.DadosConfiguracao(Publicas.enumeCommerce.eMagento2, "R")].URL);
+        }
     }
 }

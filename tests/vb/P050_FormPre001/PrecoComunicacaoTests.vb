@@ -104,7 +104,7 @@ Namespace P050
             End Using
         End Sub
 
-        ''' <summary>The supplier's row clicked and Enter typed through the display, once the list is on it, opens the supplier: the update's choice is asked.</summary>
+        ''' <summary>The supplier's row clicked and Enter typed through the display, once the list is on it, opens the supplier: the update's choice is asked; once it is cancelled, the list holds the keyboard again and Escape typed leaves it.</summary>
         <Fact>
         Public Sub FornecedorAbertoComCliqueEEnter()
             Fornecedor("F", "", "", "senha")
@@ -118,7 +118,10 @@ Namespace P050
                                     Return True
                                 End Function,
                                 Escolhe("Selecione uma Opção", "Cancelar"),
-                                Passos.Em(Of FormPre001.FormPre001)(Sub(f) Passos.Tecla(f, Keys.Escape)))
+                                Passos.Em(Of FormPre001.FormPre001)(Sub(f)
+                                                                        Assert.True(Passos.Controle(Of DataGridView)(f, "FornecedorDataGridView").Focused)
+                                                                        Teclado.Tecla(f, "Escape")
+                                                                    End Sub))
             End Using
         End Sub
 
