@@ -1,4 +1,5 @@
 using System;
+using System.Data.SqlClient;
 using System.Threading;
 using System.Windows.Forms;
 using Auxiliares;
@@ -72,6 +73,12 @@ namespace Tests.P014
             Executa("INSERT INTO TB_ECOMMERCE_CONFIG (COD_ECOMMERCE, DSC_ECOMMERCE, STATUS_ECOMMERCE, COD_LOJA, DTA_ULT_ALTERACAO) VALUES ('01', 'eMagento2', 'A', '0001', GETDATE())");
             Assert.True(oeCommerce.Ativo());
             string sMostrado = null;
+            int iEspera = 0;
+            Func<bool> bGravado = () =>
+            {
+                using (SqlConnection oCn = oBanco.Conectar(StandIn.Loja))
+                    return Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM TB_CONFIGURACAO WHERE DSC_CHAVE = 'URL' AND DSC_VALOR = 'http://loja.local'", oCn).ExecuteScalar()) > 0;
+            };
             Passos.Executar(() => oeCommerce.Configurar(),
                 Passos.Em<FormConfigeCommerce>(f =>
                 {
@@ -86,17 +93,25 @@ namespace Tests.P014
                     TextBox oCampo = Passos.Controle<TextBox>(f, "TextBox001");
                     Teclado.Clica(oCampo, oCampo.ClientRectangle);
                     Teclado.Digita(f, "http://loja.local");
-                    Teclado.Tecla(f, "F12");
+                    // Typed once the step has returned, so that the run's watch still ticks while the save's notice is up.
+                    f.BeginInvoke(new Action(() => Teclado.Tecla(f, "F12")));
                     return true;
                 }),
-                Passos.Em<FormConfigeCommerce>(f =>
+                oTopo =>
                 {
-                    if (!f.Enabled || !Passos.Controle<ComboBox>(f, "ComboBoxSelecionar").Enabled)
+                    // Once the save is written and its notice has come and gone: the screen, enabled in view mode, stays on
+                    // top for half a second (while the notice is up, it is the form on top).
+                    if (!(oTopo is FormConfigeCommerce f) || !f.Enabled || !Passos.Controle<ComboBox>(f, "ComboBoxSelecionar").Enabled || !bGravado())
+                    {
+                        iEspera = 0;
+                        return false;
+                    }
+                    if (++iEspera < 5)
                         return false;
                     sMostrado = Passos.Controle<TextBox>(f, "TextBox001").Text;
                     Teclado.Tecla(f, "F9");
                     return true;
-                }));
+                });
             Assert.Equal("http://loja.local", sMostrado);
             eCommerce oLido = new eCommerce { ConectarEm = Auxiliar.TipoConexao.Local };
             Assert.True(oLido.Ativo());
