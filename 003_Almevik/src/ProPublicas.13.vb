@@ -473,10 +473,8 @@ Sai:
         Convenio = Apotheke
         PorComputador = Apotheke
         ' The point of sale (004) reads and writes its settings under these names
-        Acesso = Apotheke
         BANCO = Apotheke
         [BOOLEAN] = Apotheke
-        Computador = Apotheke
         ConfigAll = Apotheke
         DefinirValor = Apotheke
         GeralLoja = Apotheke
@@ -490,7 +488,6 @@ Sai:
         ClassDll = Apotheke
         ' The receiving screen (025) reads its settings under these names
         StringConf = Apotheke
-        BoolConf = Apotheke
         Str1 = Apotheke
         MultiLoja = Apotheke
         ADICIONAR = Apotheke
@@ -520,11 +517,15 @@ Sai:
         TabelaMemoria = Comissao
         USUARIO_MAQUINA = Online
         Alfa = Apotheke
-        ' The card payment part (018) reads the TEF folders and URL that 060 FormConfigTEF writes as type 2
+        ' The card payment part (018) reads the TEF folders and URL that 060 FormConfigTEF writes as type 2,
+        ' and the checkout (004) the settings that 060 FormSistema writes per terminal as type 2
         Arquivo = SeteShop
         Estacao = SeteShop
-        ' The checkout (004) reads the slip settings (BOLETO) that 060 FormSistema writes per terminal as type 2
         LojaMaquina = SeteShop
+        Acesso = SeteShop
+        Computador = SeteShop
+        ' The receiving screen (025) reads the identification by code that 060 FormSistema writes as type 2
+        BoolConf = SeteShop
         ' The integrations (057) read the TLS protocol of the product API under this name
         yandeh_Protocolo = Apotheke
         ' The stock movements (048) read their settings under this name

@@ -229,7 +229,7 @@ Partial Public Class FormPosicaoPix
                 ' The check below compares times as strings. That orders correctly only for
                 ' zero-padded 24-hour text like 18:00:00.
                 sHora = "18:00:00"
-                Configuracao(Me, "CHECK-OUT", "HORARIO REDUCAO Z", sHora, ProPublicas.ConfiguracaoEnum.Texto, _drCaixa("COD_TERMINAL").ToString, sCodLoja, Auxiliar.TipoConexao.Local, "RW")
+                Configuracao(Me, "CHECK-OUT", "HORARIO REDUCAO Z", sHora, ProPublicas.ConfiguracaoEnum.Estacao, _drCaixa("COD_TERMINAL").ToString, sCodLoja, Auxiliar.TipoConexao.Local, "RW")
 
                 ' Before the configured hour, both the Yes answer and authorization 343 are
                 ' required. AndAlso means authorization is asked only after Yes.

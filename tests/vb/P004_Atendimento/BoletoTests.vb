@@ -7,6 +7,28 @@ Namespace P004
     Partial Public Class AtendimentoTests
 
         ''' <summary>
+        ''' Settings typed as the store types them: Manutenção → Sistema, tab Checkout, terminal 01, each box (its name, its
+        ''' text) typed over what it shows, F12, "Deseja Gravar as Alterações?" Yes, and F9.
+        ''' </summary>
+        Private Shared Sub NoSistema(ParamArray aCampos As String()())
+            Durante(Function() New EvteVik.FormSistema().ShowDialog(),
+                    Quando(Of EvteVik.FormSistema)(AddressOf Mostrada,
+                        Sub(f)
+                            Dim oAba As TabPage = Controle(Of TabPage)(f, "Checkout")
+                            CType(oAba.Parent, TabControl).SelectedTab = oAba
+                            Controle(Of ComboBox)(f, "TerminalComboBox").SelectedItem = "01-CAIXA 1"
+                            For Each aCampo As String() In aCampos
+                                Controle(Of TextBox)(f, aCampo(0)).Focus()
+                                Controle(Of TextBox)(f, aCampo(0)).SelectAll()
+                                Teclado.Digita(f, aCampo(1))
+                            Next
+                            Teclado.Tecla(f, "F12")
+                        End Sub),
+                    Aviso("Deseja Gravar as Alterações?", "Yes"),
+                    Quando(Of EvteVik.FormSistema)(Function(f) Controle(Of Button)(f, "F12Button").Enabled, Sub(f) Teclado.Tecla(f, "F9")))
+        End Sub
+
+        ''' <summary>
         ''' A store-credit sale with the bank slips on (settings section BOLETO typed for terminal 01 on the Sistema screen:
         ''' the service's account token as the bank, the bank-slip service's stand-in, stubs/BoletoApi): customer 4401 with its address pays on terms
         ''' in two instalments, "Gerar Boleto ?" is answered Yes, and each instalment's slip, sent with no number
@@ -28,21 +50,7 @@ Namespace P004
             Faturamento(Date.Today)
             Using oServico As New P034.Servico
                 Try
-                    ' The slip settings as the store types them: Manutenção → Sistema, tab Checkout, terminal 01, F12 and F9.
-                    Durante(Function() New EvteVik.FormSistema().ShowDialog(),
-                            Quando(Of EvteVik.FormSistema)(AddressOf Mostrada,
-                                Sub(f)
-                                    Dim oAba As TabPage = Controle(Of TabPage)(f, "Checkout")
-                                    CType(oAba.Parent, TabControl).SelectedTab = oAba
-                                    Controle(Of ComboBox)(f, "TerminalComboBox").SelectedItem = "01-CAIXA 1"
-                                    For Each aCampo As String() In {({"CodigoBancoTextBox", "tk-conta-01"}), ({"EnderecoApiTextBox", oServico.sEndereco}), ({"TokenTextBox", "conta-teste"})}
-                                        Controle(Of TextBox)(f, aCampo(0)).Focus()
-                                        Teclado.Digita(f, aCampo(1))
-                                    Next
-                                    Teclado.Tecla(f, "F12")
-                                End Sub),
-                            Aviso("Deseja Gravar as Alterações?", "Yes"),
-                            Quando(Of EvteVik.FormSistema)(Function(f) Controle(Of Button)(f, "F12Button").Enabled, Sub(f) Teclado.Tecla(f, "F9")))
+                    NoSistema({"CodigoBancoTextBox", "tk-conta-01"}, {"EnderecoApiTextBox", oServico.sEndereco}, {"TokenTextBox", "conta-teste"})
                     ' SEQUENCIA, which no screen writes: the store's own row for the terminal.
                     Almevik.ProPublicas.Configuracao(Nothing, "BOLETO", "SEQUENCIA", "1", Almevik.ProPublicas.ConfiguracaoEnum.LojaMaquina, "01", "0001", Auxiliares.Auxiliar.TipoConexao.Remoto, "W")
                     Dim oSat = Integrador()

@@ -104,6 +104,23 @@ Namespace P004
             Assert.Contains(oSat.Result, Function(l) l.StartsWith("82|""Valor      : 50,00"))
         End Sub
 
+        ''' <summary>
+        ''' The cash limit (SANGRIA, VALOR MAXIMO) typed for terminal 01 on the Sistema screen (10, which the box shows as
+        ''' 0,10): the checkout opened on a till holding 50,00 in cash warns that a sweep is due.
+        ''' </summary>
+        <Fact>
+        Public Sub LimiteDeDinheiroDoSistemaAvisaSangria()
+            Try
+                NoSistema({"ValorMaxTextBox", "10"})
+                Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Saldo em Dinheiro Acima Do Permitido, Necessário Efetuar Sangria !"),
+                     Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Finally
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_CHAVE = 'VALOR MAXIMO'")
+            End Try
+        End Sub
+
     End Class
 
 End Namespace

@@ -77,18 +77,23 @@ Namespace P004
         End Sub
 
         ''' <summary>
-        ''' The ECF till closed after the sale (F3): the cash swept, the X reading and the Z reduction confirmed, the day's
+        ''' The ECF till closed after the sale (F3), with the Z reduction's hour typed for terminal 01 on the Sistema screen as
+        ''' 00:00:00: the cash swept, the X reading and the Z reduction confirmed with no question on the hour, the day's
         ''' counters and its 10,00 at 18% kept in TB_ECF and TB_DADOS_ECF and printed on the paper.
         ''' </summary>
         <Fact>
         Public Sub FechamentoDoCaixaEcfFazLeituraXeReducaoZ()
-            Almevik.ProPublicas.Configuracao(Nothing, "CHECK-OUT", "HORARIO REDUCAO Z", "00:00:00", Almevik.ProPublicas.ConfiguracaoEnum.Texto, "01", "0001", Auxiliares.Auxiliar.TipoConexao.Local, "W")
-            VendaNoEcf()
-            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F3)),
-                 Aviso("Confirma Fechamento de Caixa ?", "Yes"),
-                 Aviso("Efetua Leitura 'X' ?", "Yes"),
-                 Aviso("Efetua Redução 'Z' ?", "Yes"),
-                 Aviso("Confirma Redução 'Z' de " & Date.Today.ToString("dd/MM/yyyy") & " ?", "Yes"))
+            Try
+                NoSistema({"HorarioReducaozTextBox", "00:00:00"})
+                VendaNoEcf()
+                Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F3)),
+                     Aviso("Confirma Fechamento de Caixa ?", "Yes"),
+                     Aviso("Efetua Leitura 'X' ?", "Yes"),
+                     Aviso("Efetua Redução 'Z' ?", "Yes"),
+                     Aviso("Confirma Redução 'Z' de " & Date.Today.ToString("dd/MM/yyyy") & " ?", "Yes"))
+            Finally
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_CHAVE = 'HORARIO REDUCAO Z'")
+            End Try
             Dim sPapel As String = File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"), Text.Encoding.Default)
             Dim drEcf As DataRow = oLoja.Ler("SELECT * FROM TB_ECF").Rows(0)
             Assert.Equal({Date.Today, Date.Today}, {CDate(drEcf("DTA_ECF")), CDate(drEcf("DTA_REDUCAO")).Date})
@@ -99,6 +104,27 @@ Namespace P004
             Assert.True(iX > 0 AndAlso iZ > iX, sPapel)
             Assert.Contains("VENDA BRUTA: 10,00", sPapel.Substring(iZ))
             Assert.Contains("T 18,00%  10,00", sPapel.Substring(iZ))
+        End Sub
+
+        ''' <summary>
+        ''' The Z reduction's hour typed for terminal 01 on the Sistema screen as 23:59:59: closing the ECF till before it asks
+        ''' whether to reduce anyway, which would block the day's sales; answered No, no Z reduction is made.
+        ''' </summary>
+        <Fact>
+        Public Sub ReducaoZAntesDoHorarioDoSistemaPerguntaAntes()
+            Try
+                NoSistema({"HorarioReducaozTextBox", "23:59:59"})
+                VendaNoEcf()
+                Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F3)),
+                     Aviso("Confirma Fechamento de Caixa ?", "Yes"),
+                     Aviso("Efetua Leitura 'X' ?", "Yes"),
+                     Aviso("Efetua Redução 'Z' ?", "Yes"),
+                     Aviso("Confirma Redução 'Z' de " & Date.Today.ToString("dd/MM/yyyy") & " ?", "Yes"),
+                     Aviso("Horário Para Redução 'Z' Inferior ao Configurado", "No"))
+            Finally
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_CHAVE = 'HORARIO REDUCAO Z'")
+            End Try
+            Assert.DoesNotContain("REDUÇÃO Z", File.ReadAllText(Path.Combine(oLoja.Pasta, "Impressora.txt"), Text.Encoding.Default))
         End Sub
 
     End Class

@@ -73,6 +73,29 @@ Namespace P004
             Assert.Equal("12345678909", oLoja.Ler("SELECT NRO_CGCPF FROM TB_DADOS_VENDAS WHERE FLG_DADOS_VENDAS = 'N'").Rows(0)(0).ToString.Trim)
         End Sub
 
+        ''' <summary>
+        ''' The CPF identification typed for terminal 01 on the Sistema screen as "S;S;S;": the checkout's CPF button opens
+        ''' FormCnpjCpf with the name and address boxes open to typing (closed by default).
+        ''' </summary>
+        <Fact>
+        Public Sub IdentificacaoDeCpfDoSistemaAbreNomeEEndereco()
+            Dim aAbertas As Boolean() = Nothing
+            Try
+                NoSistema({"IdentificacaocpfTextBox", "S;S;S;"})
+                Abre("C", {Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                     Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Controle(Of Button)(f, "IdentificaCPFButton").PerformClick()),
+                     Na(Of Atendimento.FormCnpjCpf)(Sub(f)
+                                                        aAbertas = {Controle(Of Control)(f, "NomeTextBox").Enabled, Controle(Of Control)(f, "EnderecoTextBox").Enabled}
+                                                        Tecla(f, Keys.F9)
+                                                    End Sub),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) True, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes")})
+            Finally
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_CHAVE = 'IDENTIFICACAO DE CPF'")
+            End Try
+            Assert.Equal({True, True}, aAbertas)
+        End Sub
+
         ''' <summary>An invalid CPF is refused: the screen stays open on it, and F9 leaves the receipt without one.</summary>
         <Fact>
         Public Sub CpfInvalidoERecusado()
