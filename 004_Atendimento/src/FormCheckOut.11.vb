@@ -471,6 +471,8 @@ Partial Public Class FormCheckOut
                 frmPag.VlrSubTotalLabel = Me.VlrSubTotalLabel
 
                 frmPag.ShowDialog(Me)
+                ' The payment screen may end by hiding itself (a partial crediário): Mono then leaves its owner disabled.
+                Me.Enabled = True
 
                 ' With F9 the operator went back. When _bRecal is set, the client and dependant
                 ' rows are dropped. Prepared crediário rows are discarded only if the operator

@@ -333,14 +333,8 @@ Namespace P004
                                           End Sub}
         End Function
 
-        ''' <summary>
-        ''' A store-credit sale: the credit field identifies customer 4001 (a crediário account) and its
-        ''' dependant 1, the plan
-        ''' of two monthly instalments is picked (FormCrediario) and its instalments confirmed (FormFatura);
-        ''' the sale records the credit payment and one receivable title an instalment.
-        ''' </summary>
-        <Fact>
-        Public Sub VendaNoCrediarioGeraAsParcelasDoCliente()
+        ''' <summary>Customer 4001, a crediário account with dependant 1, and the store's plan of two monthly instalments.</summary>
+        Private Sub ClienteCrediario()
             oLoja.Executa("DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = '4001' DELETE FROM TB_CONSUMIDOR_PRINC WHERE COD_CLIENTE = '4001' DELETE FROM TB_CONSUMIDOR_SEC WHERE COD_CLIENTE = '4001' " &
                           "DELETE FROM TB_CREDIARIO DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_TITULO_VENDA " &
                           "INSERT INTO TB_CONSUMIDOR_PRINC (COD_CLIENTE, COD_CONSUMIDOR) VALUES ('4001', '1') " &
@@ -349,6 +343,17 @@ Namespace P004
                           "INSERT INTO TB_CLIENTE (COD_CLIENTE, NOME_FANTASIA, RAZAO_SOCIAL, COD_TIPO_CLIENTE, DTA_INCLUSAO, STATUS_CLIENTE, FLAG_LIMITE_CREDITO, FLAG_MILHAGEM, FLAG_GERA_COD_DEPENDENTE, FLAG_DEBITO_CUPOM, SENHA) " &
                           "VALUES ('4001', 'ANA CREDIARIO', 'ANA CREDIARIO', 2, '20240101', 'A', 'N', 'N', 'N', 'N', '') " &
                           "INSERT INTO TB_CREDIARIO (COD_CREDIARIO, COD_LOJA, COD_USUARIO, QTD_PARCELAS, QTD_PERIODO, NRO_INICIAL, PER_JUROS, VLR_MINIMO) VALUES (1, '0001', 'V1', 2, 30, 30, 0, 0)")
+        End Sub
+
+        ''' <summary>
+        ''' A store-credit sale: the credit field identifies customer 4001 (a crediário account) and its
+        ''' dependant 1, the plan
+        ''' of two monthly instalments is picked (FormCrediario) and its instalments confirmed (FormFatura);
+        ''' the sale records the credit payment and one receivable title an instalment.
+        ''' </summary>
+        <Fact>
+        Public Sub VendaNoCrediarioGeraAsParcelasDoCliente()
+            ClienteCrediario()
             Dim oSat = Integrador()
             Abre("C", AtePagamento.Concat({
                  Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
