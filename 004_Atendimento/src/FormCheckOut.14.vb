@@ -192,7 +192,7 @@ Partial Public Class FormCheckOut
 
             'Configurações do Checkout
             sConfig = "100;1000;100000;1;"
-            ProPublicas.Configuracao(Nothing, "CHECK-OUT", "QTDE VALOR TOTAL PESO", sConfig,  ProPublicas.ConfiguracaoEnum.Estacao, _sTerminal, sCodLoja)
+            ProPublicas.Configuracao(Nothing, "CHECK-OUT", "QTDE VALOR TOTAL PESO", sConfig, ProPublicas.ConfiguracaoEnum.Estacao, _sTerminal, sCodLoja)
             sQtdConfig = objSTR.RetString(sConfig, ";".ToCharArray()(0), 1)
             If Not IsNumeric(sQtdConfig) Then sQtdConfig = "100"
             _dQtdConfig = CDec(sQtdConfig)
@@ -281,7 +281,7 @@ Partial Public Class FormCheckOut
             ' to "0". Convert.ToDecimal keeps no result and only rejects text that TestNumero
             ' passed but Decimal cannot hold.
             _sSangria = 0
-            ProPublicas.Configuracao(Nothing, "SANGRIA", "VALOR MAXIMO", _sSangria,  ProPublicas.ConfiguracaoEnum.Estacao, _sTerminal, sCodLoja, , "R")
+            ProPublicas.Configuracao(Nothing, "SANGRIA", "VALOR MAXIMO", _sSangria, ProPublicas.ConfiguracaoEnum.Estacao, _sTerminal, sCodLoja, , "R")
             If Not objAUX.TestNumero(_sSangria) OrElse _sSangria = String.Empty Then _sSangria = 0
             Try
                 Convert.ToDecimal(_sSangria)
@@ -401,10 +401,10 @@ Partial Public Class FormCheckOut
                 sair()
             End If
 
-            ProPublicas.Configuracao(Me, "CODIGO DE BARRA", "TIPO DE BARRA", _sBarra,  ProPublicas.ConfiguracaoEnum.Estacao, _sTerminal, sCodLoja, , "R")
+            ProPublicas.Configuracao(Me, "CODIGO DE BARRA", "TIPO DE BARRA", _sBarra, ProPublicas.ConfiguracaoEnum.Estacao, _sTerminal, sCodLoja, , "R")
 
             sDados = "N"
-            ProPublicas.Configuracao(Me, "GERAL", "VENDA SEM ESTOQUE", sDados,  ProPublicas.ConfiguracaoEnum.Estacao, _sTerminal, sCodLoja, , "R")
+            ProPublicas.Configuracao(Me, "GERAL", "VENDA SEM ESTOQUE", sDados, ProPublicas.ConfiguracaoEnum.Estacao, _sTerminal, sCodLoja, , "R")
             ' Any value other than "N" allows selling without stock. "P" also sets _bSemEstPsi.
             _bSemEstoque = Not (sDados.ToUpper = "N")
             _bSemEstPsi = (sDados.ToUpper = "P")

@@ -385,7 +385,8 @@ namespace InvoicyStandIn
             }
             else throw new Recusa(490, "Tipo de evento não tratado: " + tipo);
             string prot = "1" + n.Chave.Substring(0, 2) + (++Protocolos).ToString("000000000000", Inv);
-            if (tipo == "110130" || tipo == "110131") n.ProtCE = tipo == "110130" ? prot : "";
+            if (tipo == "110130") n.ProtCE = prot;
+            else if (tipo == "110131") n.ProtCE = "";
             long seq = tipo == "110110" ? n.SeqCCe : tipo == "110111" ? 1 : Math.Max(1, Num(Valor(inf, "EvenSeq")));
             string xml = new XElement("procEventoNFe", new XElement("evento", new XElement("chNFe", n.Chave), new XElement("tpEvento", tipo),
                 new XElement("nSeqEvento", seq), new XElement("xJust", texto)),
