@@ -55,7 +55,7 @@ namespace clseCommerce
             DisplayMessage?.Invoke(sTexto, bErro);
         }
 
-        /// <summary>Reads the store's active platforms into Ativos; true when there is at least one.</summary>
+        /// <summary>Reads the store's active platforms into Ativos, and the worker's wait (SecondsTimeOut); true when there is at least one platform.</summary>
         public bool Ativo()
         {
             Ativos = new List<eCommerceAtivos>();
@@ -77,6 +77,7 @@ namespace clseCommerce
                             Ativos.Add(new eCommerceAtivos(dr["COD_ECOMMERCE"].ToString().Trim(), dr["DSC_ECOMMERCE"].ToString().Trim(), dr["STATUS_ECOMMERCE"].ToString().Trim()));
                     if (oErro != null)
                         throw oErro;
+                    DadosConfiguracaoGeral("R");
                 }
             }
             finally

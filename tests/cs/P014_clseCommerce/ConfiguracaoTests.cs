@@ -65,8 +65,9 @@ namespace Tests.P014
             Assert.Equal("http://loja.local|True|22", sDigitado);
         }
 
-        // Job: Magento 2's URL typed in edit mode and F12 pressed on the display: the settings are saved, the
-        // "Gravando Dados !" notice closes, the screen is back in view mode showing them, and F9 on the display leaves it.
+        // Job: Magento 2's URL and the worker's TimeOut typed in edit mode and F12 pressed on the display: the settings are
+        // saved, the "Gravando Dados !" notice closes, the screen is back in view mode showing them, and F9 on the display
+        // leaves it; a worker's object as 078 makes it reads the TimeOut with the active platforms.
         [Fact]
         public void F12GravaEATelaSegueUsavel()
         {
@@ -93,6 +94,10 @@ namespace Tests.P014
                     TextBox oCampo = Passos.Controle<TextBox>(f, "TextBox001");
                     Teclado.Clica(oCampo, oCampo.ClientRectangle);
                     Teclado.Digita(f, "http://loja.local");
+                    TextBox oTempo = Passos.Controle<TextBox>(f, "textBoxTimeOut");
+                    Teclado.Clica(oTempo, oTempo.ClientRectangle);
+                    Teclado.Tecla(f, "Home", "shift+End");
+                    Teclado.Digita(f, "15");
                     // Typed once the step has returned, so that the run's watch still ticks while the save's notice is up.
                     f.BeginInvoke(new Action(() => Teclado.Tecla(f, "F12")));
                     return true;
@@ -113,8 +118,9 @@ namespace Tests.P014
                     return true;
                 });
             Assert.Equal("http://loja.local", sMostrado);
-            eCommerce oLido = new eCommerce { ConectarEm = Auxiliar.TipoConexao.Local };
+            eCommerce oLido = new eCommerce { ConectarEm = Auxiliar.TipoConexao.ADM };
             Assert.True(oLido.Ativo());
+            Assert.Equal(15, oLido.SecondsTimeOut);
             Assert.Equal("http://loja.local", oLido.Ativos[oLido.DadosConfiguracao(Publicas.enumeCommerce.eMagento2, "R")].URL);
         }
     }
