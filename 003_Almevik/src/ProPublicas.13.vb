@@ -439,7 +439,7 @@ Sai:
         Ler = Apotheke
         Funcionalidade = Apotheke
         ConfigLocal = Apotheke
-        ConexaoSistema = Apotheke
+        ConexaoSistema = Online ' 035 reads the XML folder and certificate that 060 FormSistema writes as type 5
         ckSisRecursive = Apotheke
         tpString = Apotheke
         LerTexto = Apotheke
@@ -538,7 +538,7 @@ Sai:
         CanaisTerminais = Apotheke
         CanaisLoja = Apotheke
         BD = Apotheke
-        TEXTO_ESTATICO = Apotheke
+        TEXTO_ESTATICO = Online ' the XML folder, as 060 FormSistema writes it (type 5)
         PATHs = Apotheke
         ' The customer register (040) reads its settings under these names
         Value = Apotheke

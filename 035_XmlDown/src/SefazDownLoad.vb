@@ -53,7 +53,7 @@ Public Class SefazDownLoad
             ' This folder is used unless the stored "XML"/"PATH" setting replaces it.
             Dim PATH_XML_DOWNLOAD = Path.Combine(CurDir(), "XML")
             sFileXML = ""
-            Configuracao(oTela, "XML", "PATH", PATH_XML_DOWNLOAD, ConfiguracaoEnum.ckSisRecursive, "", sCodLoja, tpConexao, "R")
+            Configuracao(oTela, "XML", "PATH", PATH_XML_DOWNLOAD, ConfiguracaoEnum.Online, "", sCodLoja, tpConexao, "R")
             PATH_XML_DOWNLOAD = If(PATH_XML_DOWNLOAD, "").Trim
             If PATH_XML_DOWNLOAD <> "" Then
                 If Not IO.Directory.Exists(PATH_XML_DOWNLOAD) Then

@@ -180,16 +180,16 @@ Namespace P008
 
         ''' <summary>
         ''' 035's FormDown as the purchase reception (025) and the stock movements (048) open it: the
-        ''' service option, a note's key, F5 downloads its XML into the store's XML folder and hands
-        ''' the file back.
+        ''' service option, a note's key, F5 downloads its XML into the XML folder typed on the Sistema
+        ''' screen and hands the file back.
         ''' </summary>
         <Fact>
         Public Sub XmlBaixadoPelaTelaDeDownload()
             Dim oNota As Nota.DadosNota
             Assert.True(Emite(oNota, "1", "CAMPINAS", NaoImprime))
             Dim sChave As String = CStr(oLoja.Ler("SELECT KEY_ELETRONICA FROM TB_NOTA WHERE NRO_NOTA = @N", "@N", oNota.sNrNfe).Rows(0)(0)).Trim
-            Dim sPasta As String = Path.Combine(oLoja.Pasta, "XML")
-            ProPublicas.Configuracao(Nothing, "XML", "PATH", sPasta, ProPublicas.ConfiguracaoEnum.ConexaoSistema, "", ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.ConnSISTEMA, "W")
+            Dim sPasta As String = Path.Combine(oLoja.Pasta, "NOTAS")
+            P035.Sistema.PastaXml(sPasta)
             Using oTela As New XmlDown.FormDown
                 P043.Passos.Executar(Sub() oTela.ShowDialog(),
                     P043.Passos.Em(Of XmlDown.FormDown)(Sub(f)

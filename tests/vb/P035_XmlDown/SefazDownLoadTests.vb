@@ -6,6 +6,7 @@ Imports Almevik
 Imports Auxiliares.Publicas
 Imports Conexao
 Imports Tests.P043
+Imports Tests.P074
 Imports XmlDown
 Imports Xunit
 
@@ -38,6 +39,30 @@ Namespace P035
         End Sub
 
     End Class
+
+    ''' <summary>
+    ''' The XML folder as the store types it: Manutenção → Sistema, tab Online, the folder typed over what its box
+    ''' shows, F12, "Deseja Gravar as Alterações?" Yes, and F9; on the shared connection the program's start opens.
+    ''' </summary>
+    Friend Module Sistema
+
+        Friend Sub PastaXml(ByVal sPasta As String)
+            Roteiro.Durante(Function() New EvteVik.FormSistema().ShowDialog(),
+                New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is EvteVik.FormSistema AndAlso Roteiro.Mostrada(f),
+                                        .Faz = Sub(f)
+                                                   Dim oAba As TabPage = Roteiro.Controle(Of TabPage)(f, "Online")
+                                                   CType(oAba.Parent, TabControl).SelectedTab = oAba
+                                                   Roteiro.Controle(Of TextBox)(f, "CaminhoxmlTextBox").Focus()
+                                                   Roteiro.Controle(Of TextBox)(f, "CaminhoxmlTextBox").SelectAll()
+                                                   Teclado.Digita(f, sPasta)
+                                                   Teclado.Tecla(f, "F12")
+                                               End Sub},
+                Roteiro.Aviso("Deseja Gravar as Alterações?", "Yes"),
+                New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is EvteVik.FormSistema AndAlso Roteiro.Controle(Of Button)(f, "F12Button").Enabled,
+                                        .Faz = Sub(f) Teclado.Tecla(f, "F9")})
+        End Sub
+
+    End Module
 
     ''' <summary>
     ''' The supplier NF-e download by access key as the purchase and stock-entry screens reach it
@@ -139,12 +164,14 @@ Namespace P035
         End Function
 
         ' Job: the NF-e is confirmed to the SEFAZ with the store's certificate, downloaded by its key and
-        ' stored as <key>.xml in the XML folder the store's settings name.
+        ' stored as <key>.xml in the XML folder typed on the Sistema screen.
         <Fact>
         Public Sub BaixaPelaChave_ManifestaEGuardaNaPastaDoXml()
             Certificar()
             Dim sNotas As String = Path.Combine(sPasta, "NOTAS")
-            ProPublicas.Configuracao(Nothing, "XML", "PATH", sNotas, ProPublicas.ConfiguracaoEnum.ConexaoSistema, "", "0001", Auxiliares.Auxiliar.TipoConexao.ConnSISTEMA, "W")
+            Assert.True(ProPublicas.VerDadosInicial(Nothing, New Util.Server, GenericCommand.GenericConnection, False, False, ProPublicas.sCodLoja, True))
+            Sistema.PastaXml(sNotas)
+            oSql.GenericDisconnect(GenericCommand.GenericConnection)
             Dim sTexto As String = Nothing
             Dim sChave As String = Nota(sTexto)
             Dim sArquivo As String = Nothing
