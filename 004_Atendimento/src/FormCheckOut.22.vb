@@ -291,7 +291,7 @@ Partial Public Class FormCheckOut
             ' covers the whole sale. Example: 2 units on the grid checks stock for 3.
             dQtdEstoqueAtual = FuncoesClass.VerificaQtdProd(ProdutoDataGridView, _drProd.Item("COD_PRODUTO"))
 
-            If _bSemEstoque OrElse _drProd.Item("FLAG_CONTROLE").ToString.Trim = "S" Then
+            If Not _bSemEstoque OrElse _drProd.Item("FLAG_CONTROLE").ToString.Trim = "S" Then
                 ' Skipped with F6 and for sale types "D" and "C". On failure the product is
                 ' cleared and focus goes back to the product box.
                 If Not _bF6 AndAlso _sVenda <> "D" AndAlso _sVenda <> "C" AndAlso Not VerificaEstoque(1 + dQtdEstoqueAtual, _

@@ -199,10 +199,10 @@ Partial Public Class FormCheckOut
                         Dim decQtdVerif As Decimal = VerificaQtdProd(ProdutoDataGridView, _drProd("COD_PRODUTO"))
 
                         ' Stock is only checked here for quantities above 1. It only applies when
-                        ' _bSemEstoque is set or the product is controlled (FLAG_CONTROLE = "S").
+                        ' sale without stock is off or the product is controlled (FLAG_CONTROLE = "S").
                         If Convert.ToDecimal(QtdTextBox.Text) > 1 Then
 
-                            If _bSemEstoque OrElse _drProd("FLAG_CONTROLE").ToString.Trim = "S" Then
+                            If Not _bSemEstoque OrElse _drProd("FLAG_CONTROLE").ToString.Trim = "S" Then
                                 ' The typed quantity is added to decQtdVerif, so the check covers
                                 ' the whole amount of this product in the sale. For example,
                                 ' typing 3 with decQtdVerif at 2 checks 5.
