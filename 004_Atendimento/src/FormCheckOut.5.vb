@@ -238,7 +238,7 @@ Partial Public Class FormCheckOut
                                             ' every item and is written to FuncionalCard after the
                                             ' loop.
                                             ValorCompra += ProPublicas.Arredondar("V", drItem("VALOR_VENDA"), drItem("QTD_PEDIDO"), "", "S")
-                                            Desconto = ProPublicas.Arredondar("V", drItem("VLR_DESC_3"), drItem("QTD_PEDIDO"), "", "S")
+                                            Desconto += ProPublicas.Arredondar("V", drItem("VLR_DESC_3"), drItem("QTD_PEDIDO"), "", "S")
                                             drItem("VLR_LIQUIDO") = ProPublicas.Arredondar("V", drItem("VLR_LIQUIDO"), drItem("QTD_PEDIDO"), "", "S")
 
                                             ' Unlike case E, the reimbursement from the

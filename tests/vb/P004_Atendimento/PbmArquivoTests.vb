@@ -31,9 +31,9 @@ Namespace P004
         ''' <summary>
         ''' The checkout's PBM button with sPbm the store's one active programme, which FormPBM confirms at once, its capture
         ''' screen (TCaptura) typed through the display: seller V1 and first the refused authorisation, whose
-        ''' message the exchange screen (TTela) shows, then the good one over it; the sale paid in cash and closed.
+        ''' message the exchange screen (TTela) shows, then the good one over it, of iItens items; the sale paid in cash and closed.
         ''' </summary>
-        Private Sub VendaPbmArquivo(Of TCaptura As Form, TTela As Form)(ByVal sPbm As String, ByVal sRecusada As String, ByVal sAutorizada As String, ByVal lsMsg As List(Of String))
+        Private Sub VendaPbmArquivo(Of TCaptura As Form, TTela As Form)(ByVal sPbm As String, ByVal sRecusada As String, ByVal sAutorizada As String, ByVal lsMsg As List(Of String), Optional ByVal iItens As Integer = 1)
             oLoja.Executa("UPDATE TB_PBM SET STATUS_PBM = 'I' WHERE COD_PBM <> @P", "@P", sPbm)
             Abre("C", Quando(Of Atendimento.FormPosicaoPix)(AddressOf Mostrada, Sub(f) Teclado.Tecla(f, "F9")),
                  Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f)
@@ -58,7 +58,7 @@ Namespace P004
                                      Teclado.Digita(f, sAutorizada)
                                      Teclado.Tecla(f, "F12")
                                  End Sub),
-                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = iItens, Sub(f) Tecla(f, Keys.F12)),
                  Quando(Of Atendimento.FormCheckOut)(Function(f) Ativo(f, "VlrDescCxTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
                  Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
                  Aviso("Confirma Pagamento ?", "Yes"),
@@ -103,25 +103,35 @@ Namespace P004
 
         ''' <summary>
         ''' Funcional Card at the checkout against stubs/FuncionalCard: a transaction it refused (a card it
-        ''' doesn't know) is not found in its file of the day; the one it approved is read, its item loaded
-        ''' at the card's 12,00, the sale paid and its receipt printed.
+        ''' doesn't know) is not found in its file of the day; the one it approved is read, its two items loaded
+        ''' at the card's 12,00 and 18,00 (20,00 and 24,00 in the store), the sale paid and its receipt printed
+        ''' with the purchase and the sum of both items' discounts.
         ''' </summary>
         <Fact>
         Public Sub FuncionalCardAutorizaAVendaNoCheckOut()
             Dim sPasta As String = PbmArquivo("FuncionalCard", "RESPOSTA")
+            oLoja.Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7891000000026' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '7891000000026' " &
+                          "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_CLASSIFICACAO) VALUES ('7891000000026', 'ATENOLOL 25MG', 'UN', '40') " &
+                          "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, VALOR_VENDA, QTA_ESTOQUE, STATUS_PRODUTO, PORCENTO_DESCONTO, VALOR_DESCONTO_1) VALUES ('7891000000026', '0001', 24, 5, 'A', 0, 0)")
             Dim lsMsg As New List(Of String)
             Dim oSat = Integrador(2)
-            Dim oCliente As New Global.FuncionalCard.Cliente(Path.Combine(sPasta, "RESPOSTA"), {"cartao 6370000000000001 0 JOAO LIMA", "produto 7891000000019 12.00"})
+            Dim oCliente As New Global.FuncionalCard.Cliente(Path.Combine(sPasta, "RESPOSTA"), {"cartao 6370000000000001 0 JOAO LIMA", "produto 7891000000019 12.00", "produto 7891000000026 18.00"})
             Try
                 Assert.Equal("autorizacao 200001 recusada: CARTAO NAO CADASTRADO", oCliente.Comando("autoriza 6370000000000099 7891000000019:1"))
-                Assert.Equal("autorizacao 200002", oCliente.Comando("autoriza 6370000000000001 7891000000019:1"))
-                VendaPbmArquivo(Of PBM.FormFuncionalCardCapturaPreAutorizacao, PBM.FormFuncionalCard)("N", "200001", "200002", lsMsg)
+                Assert.Equal("autorizacao 200002", oCliente.Comando("autoriza 6370000000000001 7891000000019:1 7891000000026:1"))
+                VendaPbmArquivo(Of PBM.FormFuncionalCardCapturaPreAutorizacao, PBM.FormFuncionalCard)("N", "200001", "200002", lsMsg, 2)
             Finally
                 FimPbmArquivo("FuncionalCard")
             End Try
             Assert.Equal({"Autorização Não Localizada !"}, lsMsg)
-            Assert.Contains("AUTORIZACAO: 000200002", String.Join(vbLf, oSat.Result))
-            ItemPbm("N", 12D, 8D)
+            Dim sRecibo As String = String.Join(vbLf, oSat.Result)
+            Assert.Contains("AUTORIZACAO: 000200002", sRecibo)
+            Assert.Contains("COMPRA $ : 44,00", sRecibo)
+            Assert.Contains("DESCONTO : 14,00", sRecibo)
+            Assert.Equal(30D, CDec(oLoja.Ler("SELECT VLR_VENDA FROM TB_VENDAS").Rows(0)(0)))
+            Dim dtItens As DataTable = oLoja.Ler("SELECT COD_PRODUTO, COD_ADMINISTRADOR, VLR_DESC_3, VLR_LIQUIDO FROM TB_ITENS_MOVIMENTACAO WHERE FLG_MOVIMENTACAO = 'V' ORDER BY COD_PRODUTO")
+            Assert.Equal({"7891000000019|N|8|12", "7891000000026|N|6|18"},
+                         dtItens.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r(0).ToString.Trim, r(1).ToString.Trim, CDec(r(2)).ToString("0.##"), CDec(r(3)).ToString("0.##"))))
         End Sub
 
     End Class
