@@ -486,11 +486,11 @@ Sai:
         ServidorLocal = Apotheke
         SimNao = Apotheke
         ClassDll = Apotheke
-        ' The receiving screen (025) reads its settings under these names
+        ' The receiving screen (025) reads its settings under these names, the price server's IP (ADICIONAR) as 060 FormSistema writes it (5)
         StringConf = Apotheke
         Str1 = Apotheke
         MultiLoja = Apotheke
-        ADICIONAR = Apotheke
+        ADICIONAR = Online
         Empresa = Apotheke
         ChaveSimples = Apotheke
         Usuario = Apotheke
@@ -540,11 +540,11 @@ Sai:
         BD = Apotheke
         TEXTO_ESTATICO = Apotheke
         PATHs = Apotheke
-        ' The customer register (040) reads its settings under these names
-        Value = Apotheke
+        ' The customer register (040) reads its settings under these names, its starting code and groups (Value, User_String) as 060 FormSistema writes them (5)
+        Value = Online
         Loja_String = Apotheke
         Machine_String = Apotheke
-        User_String = Apotheke
+        User_String = Online
         Configuracao = Apotheke
         ConfigWindows = Apotheke
         INT = Apotheke

@@ -123,7 +123,7 @@ Public Class FormImprime
                             Dim Z As Integer
                             ' Reads the configured program list for the text export into
                             ' sPrograma.
-                            Call Almevik.ProPublicas.Configuracao(Me, "PRODUTO", "ARQUIVO TEXTO", sPrograma, ProPublicas.ConfiguracaoEnum.Texto, String.Empty, ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.Local, "R")
+                            Call Almevik.ProPublicas.Configuracao(Me, "PRODUTO", "ARQUIVO TEXTO", sPrograma, ProPublicas.ConfiguracaoEnum.Online, String.Empty, ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.Local, "R")
                             If sPrograma.Trim() <> String.Empty Then
                                 objAUX.AjeitaPath(sPrograma, ";")
                             End If

@@ -16,7 +16,7 @@ End Class
 Public Enum eConf_Valor
     Loja = 1
     Terminais = 2
-    Cliente = 4
+    Cliente = 5
     ObdaLin = 6
     ValneVik = 7
 End Enum

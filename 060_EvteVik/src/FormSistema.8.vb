@@ -32,7 +32,7 @@ Partial Public Class FormSistema
 
             If Alterou("Ping", "Timeout", 5, String.Empty, OnlineTimeoutTextBox.Text.Trim) Then sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "Ping", "Timeout", 5, String.Empty, OnlineTimeoutTextBox.Text.Trim, ProPublicas.sUser))
 
-            If Alterou("PRECO", "IP", 5, String.Empty, OnlineTimeoutTextBox.Text.Trim) Then sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "PRECO", "IP", 5, String.Empty, OnlineTimeoutTextBox.Text.Trim, ProPublicas.sUser))
+            If Alterou("PRECO", "IP", 5, String.Empty, IPTextBox.Text.Trim) Then sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "PRECO", "IP", 5, String.Empty, IPTextBox.Text.Trim, ProPublicas.sUser))
 
             If Alterou("PRODUTO", "ARQUIVO TEXTO", 5, String.Empty, ArqProdTextBox.Text.Trim) Then sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "PRODUTO", "ARQUIVO TEXTO", 5, String.Empty, ArqProdTextBox.Text.Trim, ProPublicas.sUser))
             If Alterou("PRODUTO", "CODIGO INICIAL", 5, String.Empty, CodIniProdTextBox.Text.Trim) Then sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "PRODUTO", "CODIGO INICIAL", 5, String.Empty, CodIniProdTextBox.Text.Trim, ProPublicas.sUser))

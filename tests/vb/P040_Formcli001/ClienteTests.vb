@@ -187,6 +187,27 @@ Namespace P040
             Assert.Equal(sCodigo & " ANA PEREIRA", sAchado)
         End Sub
 
+        ''' <summary>
+        ''' The starting code typed on Manutenção → Sistema (tab Online, customer's starting code): a new customer (F4)
+        ''' is given it.
+        ''' </summary>
+        <Fact>
+        Public Sub ClienteNovoComecaNoCodigoInicialDoSistema()
+            Dim sCodigo As String = Nothing
+            Try
+                P060.SistemaOnline.Digita({"CodIniCliTextBox", "4090"})
+                Cadastro(Nothing, New Dictionary(Of String, DialogResult), Nothing,
+                         Clica("F4Button"),
+                         Function(f)
+                             sCodigo = Campo(f, "CodigoTextBox").Text
+                             Return True
+                         End Function)
+            Finally
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'CLIENTE' AND DSC_CHAVE = 'CODIGO INICIAL'")
+            End Try
+            Assert.Equal("4090", sCodigo)
+        End Sub
+
         <Fact>
         Public Sub LimiteDeCreditoGravadoNaAlteracao()
             Cliente("4001", "LIMITE LTDA")
