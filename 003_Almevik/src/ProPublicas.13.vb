@@ -483,7 +483,7 @@ Sai:
         ManutencaoDeDados = Apotheke
         Parametro = Apotheke
         SISTEMA_PDV_EMPRESA = Apotheke
-        ServidorLocal = Apotheke
+        ServidorLocal = SeteShop ' the print-by-address section, which 060 FormSistema writes as type 2
         SimNao = Apotheke
         ClassDll = Apotheke
         ' The receiving screen (025) reads its settings under these names

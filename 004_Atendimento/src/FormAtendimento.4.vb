@@ -26,7 +26,7 @@ Partial Public Class FormAtendimento
             ' msgImpressao holds the label of the current step, which is reported by the Catch
             ' below. Keep it updated when adding steps.
             msgImpressao = "config Desc"
-            Configuracao(Me, "Ticket", "Desconto", DescMerc, ConfiguracaoEnum.Loja, , sCodLoja)
+            Configuracao(Me, "Ticket", "Desconto", DescMerc, ConfiguracaoEnum.Estacao, , sCodLoja)
             ' When the store setting is empty, the discount percentage column defaults to shown
             ' ("S"). The setting is uppercased so that "s" also matches.
             If DescMerc = "" Then DescMerc = "S"

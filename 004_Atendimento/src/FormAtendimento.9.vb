@@ -54,7 +54,7 @@ Partial Public Class FormAtendimento
             _sAltProdVen = _sAltProdVen.ToUpper()
 
             strPesquisa = "S"
-            Configuracao(Nothing, "ORCAMENTO", "PESQUISA ORCAMENTO", strPesquisa, ProPublicas.ConfiguracaoEnum.String, String.Empty, sCodLoja, , "R")
+            Configuracao(Nothing, "ORCAMENTO", "PESQUISA ORCAMENTO", strPesquisa, ProPublicas.ConfiguracaoEnum.Estacao, String.Empty, sCodLoja, , "R")
             ' An empty setting means the quote search stays enabled.
             If strPesquisa = String.Empty Then strPesquisa = "S"
             _bPesquisa = strPesquisa.ToUpper = "S"
@@ -231,10 +231,10 @@ Partial Public Class FormAtendimento
             _sAlteraValorInf = (If(_sAlteraValorInf, "N").ToString.Trim.ToUpper)
             _bAlteracaoValor = _sAlteraValorInf = "S" OrElse _sAlteraValorInf = "A"
 
-            Configuracao(Nothing, "CODIGO DE BARRA", "TIPO DE BARRA", _sBarra, ProPublicas.ConfiguracaoEnum.String, String.Empty, sCodLoja, , "R")
+            Configuracao(Nothing, "CODIGO DE BARRA", "TIPO DE BARRA", _sBarra, ProPublicas.ConfiguracaoEnum.Estacao, String.Empty, sCodLoja, , "R")
 
             strAux = "N"
-            Configuracao(Nothing, "GERAL", "ATENDIMENTO SEM ESTOQUE", strAux, ProPublicas.ConfiguracaoEnum.String, String.Empty, sCodLoja, , "RW")
+            Configuracao(Nothing, "GERAL", "ATENDIMENTO SEM ESTOQUE", strAux, ProPublicas.ConfiguracaoEnum.Estacao, String.Empty, sCodLoja, , "RW")
             ' "N" sets the no-stock flag and "P" sets the other stock flag; any other value leaves
             ' both False.
             _bSemEstoque = strAux.ToUpper = "N"

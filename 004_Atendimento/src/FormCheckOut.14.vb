@@ -264,7 +264,7 @@ Partial Public Class FormCheckOut
 
             ProPublicas.Configuracao(Nothing, "Fidelidade", "BANDEIRA", _strFidel.sBandeira, , , ProPublicas.sCodLoja)
 
-            ProPublicas.Configuracao(Nothing, "GERAL", "FORCA CPF", sForcaCpf, , , ProPublicas.sCodLoja)
+            ProPublicas.Configuracao(Nothing, "GERAL", "FORCA CPF", sForcaCpf, ProPublicas.ConfiguracaoEnum.Estacao, , ProPublicas.sCodLoja)
             'FINALIZADOR
             ProPublicas.Configuracao(Nothing, "GERAL", "MENSAGEM DE ECONOMIA NO CUPOM", _sMsgEconomiaCupom, , , ProPublicas.sCodLoja)
 
@@ -300,7 +300,7 @@ Partial Public Class FormCheckOut
                 _sCodFidel = "1"
             End If
 
-            ProPublicas.Configuracao(Me, "Email", "SSL", _sSsl, , , , , "R")
+            ProPublicas.Configuracao(Me, "Email", "SSL", _sSsl, ProPublicas.ConfiguracaoEnum.Estacao, , , , "R")
 
             VerificaPaf(True)
 

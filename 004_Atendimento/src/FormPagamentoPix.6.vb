@@ -35,7 +35,7 @@ Partial Public Class FormPagamentoPix
             objINI.VarIni("CheckOut", "Debug", sDebug, CurDir() & "\online.ini", "RW")
             _bDebug = CType(sDebug.ToUpper() = "S", Boolean)
             'Grava flag se o cartao sera quitado automaticamente
-            Configuracao(Me, "FINANCEIRO", "Cartao Quitado Automaticamente", _sCarAut, ConfiguracaoEnum.Empresa, String.Empty, sCodLoja, TipoConexao.Local)
+            Configuracao(Me, "FINANCEIRO", "Cartao Quitado Automaticamente", _sCarAut, ConfiguracaoEnum.Estacao, String.Empty, sCodLoja, TipoConexao.Local)
             ' An empty setting means cards are not settled automatically.
             If _sCarAut.Trim() = String.Empty Then
                 _sCarAut = "N"

@@ -135,7 +135,7 @@ Partial Public Class FormSistema
                 str.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "EMAIL", "SSL", RalraRo.Constantes.FLG_TIPO_CAMPO.LISTA, String.Empty, SSLTextBox.Text.Trim, ProPublicas.sUser))
             End If
 
-            If (Alterou("FINANCEIRO", "Cartao Quitado Automatcamente", RalraRo.Constantes.FLG_TIPO_CAMPO.LISTA, String.Empty, CartaoQuitadoTextBox.Text.Trim)) Then
+            If (Alterou("FINANCEIRO", "Cartao Quitado Automaticamente", RalraRo.Constantes.FLG_TIPO_CAMPO.LISTA, String.Empty, CartaoQuitadoTextBox.Text.Trim)) Then
                 str.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "FINANCEIRO", "Cartao Quitado Automaticamente", RalraRo.Constantes.FLG_TIPO_CAMPO.LISTA, String.Empty, CartaoQuitadoTextBox.Text.Trim, ProPublicas.sUser))
             End If
 

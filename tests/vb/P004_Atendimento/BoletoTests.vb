@@ -7,14 +7,14 @@ Namespace P004
     Partial Public Class AtendimentoTests
 
         ''' <summary>
-        ''' Settings typed as the store types them: Manutenção → Sistema, tab Checkout, terminal 01, each box (its name, its
+        ''' Settings typed as the store types them: Manutenção → Sistema, the first box's tab, terminal 01, each box (its name, its
         ''' text) typed over what it shows, F12, "Deseja Gravar as Alterações?" Yes, and F9.
         ''' </summary>
         Private Shared Sub NoSistema(ParamArray aCampos As String()())
             Durante(Function() New EvteVik.FormSistema().ShowDialog(),
                     Quando(Of EvteVik.FormSistema)(AddressOf Mostrada,
                         Sub(f)
-                            Dim oAba As TabPage = Controle(Of TabPage)(f, "Checkout")
+                            Dim oAba As TabPage = CType(Controle(Of TextBox)(f, aCampos(0)(0)).Parent, TabPage)
                             CType(oAba.Parent, TabControl).SelectedTab = oAba
                             Controle(Of ComboBox)(f, "TerminalComboBox").SelectedItem = "01-CAIXA 1"
                             For Each aCampo As String() In aCampos
