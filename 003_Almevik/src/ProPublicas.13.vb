@@ -480,7 +480,7 @@ Sai:
         GeralLoja = Apotheke
         HD = Apotheke
         INI = Apotheke
-        ManutencaoDeDados = Apotheke
+        ManutencaoDeDados = SeteShop ' the e-mail settings, which 060 FormSistema writes as type 2
         Parametro = Apotheke
         SISTEMA_PDV_EMPRESA = Apotheke
         ServidorLocal = Apotheke
@@ -500,8 +500,8 @@ Sai:
         ConfiguracaoCodLoja = Apotheke
         Tipo = Apotheke
         VARCHAR = Apotheke
-        FlagOnOff = Apotheke
-        Configuração_do_Sistema = Apotheke
+        FlagOnOff = SeteShop ' this and the next: Identifica Dependente, which 060 FormSistema writes as type 2
+        Configuração_do_Sistema = SeteShop
         ConfigRegEditAtendLocal = Apotheke
         ConfigRegEditLocal = Apotheke
         [Texto] = Apotheke
@@ -550,7 +550,7 @@ Sai:
         INT = Apotheke
         ' The collection part (011) reads its settings under these names
         iString = Apotheke
-        CampoSql = Apotheke
+        CampoSql = SeteShop ' the e-mail SSL, which 060 FormSistema writes as type 2
         TabelaLoja = Apotheke
         ' The back office (060) reads its own settings under these names, and the web portal's under Campo
         CadastroLoja = Apotheke

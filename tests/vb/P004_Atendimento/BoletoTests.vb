@@ -8,9 +8,9 @@ Namespace P004
 
         ''' <summary>
         ''' Settings typed as the store types them: Manutenção → Sistema, tab Checkout, terminal 01, each box (its name, its
-        ''' text) typed over what it shows, F12, "Deseja Gravar as Alterações?" Yes, and F9.
+        ''' text) typed over what it shows on its own tab, F12, "Deseja Gravar as Alterações?" Yes, and F9.
         ''' </summary>
-        Private Shared Sub NoSistema(ParamArray aCampos As String()())
+        Friend Shared Sub NoSistema(ParamArray aCampos As String()())
             Durante(Function() New EvteVik.FormSistema().ShowDialog(),
                     Quando(Of EvteVik.FormSistema)(AddressOf Mostrada,
                         Sub(f)
@@ -18,6 +18,11 @@ Namespace P004
                             CType(oAba.Parent, TabControl).SelectedTab = oAba
                             Controle(Of ComboBox)(f, "TerminalComboBox").SelectedItem = "01-CAIXA 1"
                             For Each aCampo As String() In aCampos
+                                Dim oPai As Control = Controle(Of TextBox)(f, aCampo(0))
+                                Do Until oPai Is f
+                                    If TypeOf oPai Is TabPage Then CType(oPai.Parent, TabControl).SelectedTab = CType(oPai, TabPage)
+                                    oPai = oPai.Parent
+                                Loop
                                 Controle(Of TextBox)(f, aCampo(0)).Focus()
                                 Controle(Of TextBox)(f, aCampo(0)).SelectAll()
                                 Teclado.Digita(f, aCampo(1))

@@ -242,6 +242,42 @@ Namespace P056
             Assert.True(TorneRia.publica.oCliDataRow Is Nothing, oLog.ToString)
         End Sub
 
+        ''' <summary>
+        ''' Identifica Dependente typed "S" on the Sistema screen (tab Terminais): the dependant identified for the sale
+        ''' opens his register (044 FormDep001) to be brought up to date, which F12 saves and leaves.
+        ''' </summary>
+        <Fact>
+        Public Sub DependenteIdentificadoAbreSeuCadastroPeloSistema()
+            Cliente("5609", "PEDRO TITULAR", 16, "A")
+            oLoja.Executa("DELETE FROM TB_CONSUMIDOR_PRINC WHERE COD_CLIENTE = '5609' INSERT INTO TB_CONSUMIDOR_PRINC (COD_CLIENTE, COD_CONSUMIDOR) VALUES ('5609', '1') " &
+                          "INSERT INTO TB_CONSUMIDOR_SEC (COD_CLIENTE, COD_CONSUMIDOR, COD_CONSUMIDOR_RELAC, NOME_CONSUMIDOR, COD_TIPO_CONSUMIDOR, VLR_LIMITE, FLAG_BLOQUEIO, COD_DEPENDENTE) " &
+                          "VALUES ('5609', '1', '1', 'LUCAS DEPENDENTE', 'T', 0, 'A', '1')")
+            Dim sCadastro As String = Nothing
+            Try
+                P004.AtendimentoTests.NoSistema({"GeralIdentificaTextBox", "S"})
+                Identifica(Function(f)
+                               If f.GetType().Name <> "FormDep001" Then Return False
+                               ' The register as FormHandle opened it (its code, before F12 leaves it).
+                               If sCadastro Is Nothing Then sCadastro = f.GetType().GetField("sModo").GetValue(f) & " " & f.GetType().GetField("sCodDep").GetValue(f)
+                               Teclado.Tecla(f, "F12")
+                               Return True
+                           End Function,
+                           Digita("5609"),
+                           Function(w)
+                               If Not w.Campo("dependTextBox").Enabled Then Return False
+                               w.Campo("dependTextBox").Focus()
+                               CType(w.Campo("dependTextBox"), TextBox).SelectAll()
+                               Teclado.Digita(w.Tela, "1")
+                               Teclado.Tecla(w.Tela, "Return")
+                               Return True
+                           End Function,
+                           Function(w) sCadastro IsNot Nothing)
+            Finally
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_CHAVE = 'Identifica Dependente'")
+            End Try
+            Assert.Equal("WRITE 1", sCadastro)
+        End Sub
+
         <Fact>
         Public Sub ClienteComMilhagemVeOsPontosNosPremios()
             Cliente("5608", "LUIZA PONTOS", 1, "A")
