@@ -56,11 +56,11 @@ Namespace P060
             oLoja.Dispose()
         End Sub
 
-        ''' <summary>The customer's and the product's starting codes typed and saved: the screen reopened shows them.</summary>
+        ''' <summary>The customer's and the product's starting codes and the XML folder typed and saved: the screen reopened shows them.</summary>
         <Fact>
         Public Sub CodigosIniciaisGravadosVoltamAoReabrir()
-            SistemaOnline.Digita({"CodIniCliTextBox", "4500"}, {"CodIniProdTextBox", "7800"})
-            Assert.Equal({"4500", "7800"}, SistemaOnline.Mostra("CodIniCliTextBox", "CodIniProdTextBox"))
+            SistemaOnline.Digita({"CodIniCliTextBox", "4500"}, {"CodIniProdTextBox", "7800"}, {"CaminhoxmlTextBox", "NOTAS"})
+            Assert.Equal({"4500", "7800", "NOTAS"}, SistemaOnline.Mostra("CodIniCliTextBox", "CodIniProdTextBox", "CaminhoxmlTextBox"))
         End Sub
 
     End Class
