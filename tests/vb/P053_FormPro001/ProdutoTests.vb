@@ -145,6 +145,39 @@ Namespace P053
                   End Sub)
         End Sub
 
+        ''' <summary>
+        ''' F7 opens the report list (FormImprime): the price row chosen with the arrows and Enter typed through the display
+        ''' start the price report, which lists the store's product with its prices.
+        ''' </summary>
+        <Fact>
+        Public Sub RelatorioDePrecoPelasSetasEEnterNaLista()
+            Dim sCodigo As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            Dim sRelatorio As String = Nothing
+            bAtivacao = False
+            Abrir(Entrada.Concat({
+                      Tela(Sub(f) Roteiro.Controle(Of Button)(f, "F7Button").PerformClick()),
+                      Roteiro.Aviso("Confirma Alterações ?", "No"),
+                      Roteiro.Na(Of FormPro001.FormImprime)(Sub(f) Teclado.Envia(f, "Down", "Down", "Down", "Down", "Return")),
+                      Roteiro.Na(Of FormLinha)(Sub(f) Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()),
+                      Roteiro.Aviso("Confirma Seleção de Todas as Linhas ?", "Yes"),
+                      New Roteiro.Passo With {.Quando = Function(f) f.Name = "FormRelatorio",
+                                              .Faz = Sub(f)
+                                                         sRelatorio = Roteiro.Controle(Of TextBox)(f, "RelatorioTextBox").Text
+                                                         f.DialogResult = DialogResult.Cancel
+                                                     End Sub},
+                      Roteiro.Na(Of FormPro001.FormImprime)(Sub(f) f.DialogResult = DialogResult.Cancel),
+                      Tela(Sub(f) f.Close()),
+                      Roteiro.Aviso("Permitir Desconto na Venda ?", "No")}).ToArray,
+                  Nothing,
+                  Sub(oPrograma)
+                      oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_LINHA_PRODUTO) VALUES (@PROD, 'CREME TESTE', '53')", "@PROD", sCodigo)
+                      oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, FLG_MARGEM, STATUS_PRODUTO) " &
+                                         "VALUES (@LOJA, @PROD, 10, 50, 15, 1, 'S', 'A')", "@LOJA", sLoja, "@PROD", sCodigo)
+                  End Sub)
+            Assert.Contains("RELATÓRIO LISTA DE PREÇO", sRelatorio)
+            Assert.Matches(sCodigo & " +CREME TESTE +PERFUMARIA +10,00 50,0000 +15,00", sRelatorio)
+        End Sub
+
     End Class
 
 End Namespace
