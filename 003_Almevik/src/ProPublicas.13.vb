@@ -513,7 +513,7 @@ Sai:
         ' settings and the NF-e send date under these names
         cfgStr = Valnevik
         Fronte = Valnevik
-        Inteiro = Comissao
+        Inteiro = Apotheke ' the commission rules, as 060 FormSistema writes them (type 1)
         TabelaMemoria = Comissao
         USUARIO_MAQUINA = Online
         Alfa = Apotheke
@@ -526,8 +526,8 @@ Sai:
         Computador = SeteShop
         ' The receiving screen (025) reads the identification by code that 060 FormSistema writes as type 2
         BoolConf = SeteShop
-        ' The integrations (057) read the TLS protocol of the product API under this name
-        yandeh_Protocolo = Apotheke
+        ' The integrations (057) read the TLS protocol of the product API, which 060 FormSistema writes as type 7, under this name
+        yandeh_Protocolo = Valnevik
         ' The stock movements (048) read their settings under this name
         SolnoviaString = Apotheke
         ' The notes (008) read and write their settings under these names

@@ -15,7 +15,7 @@ Namespace P078
     ''' the local database (LOJA) goes up to the online one (WEB, named by Dados.cfg [Online]), both on
     ''' the stand-in; and an online database that can't be reached.
     ''' </summary>
-    Public Class EnvioTests
+    Partial Public Class EnvioTests
         Implements IClassFixture(Of P021Banco.StandIn)
 
         Private ReadOnly oBanco As P021Banco.StandIn
@@ -87,6 +87,24 @@ Namespace P078
             Return sMensagens
         End Function
 
+        ''' <summary>The online database (WEB) built by the program's own scripts, and store 0001 billing 29/04/2024 on both sides.</summary>
+        Private Sub DiaNosDoisBancos()
+            Assert.True(oBanco.Estruturar())
+            ' Built once: on a built database with no store given, the scripts' check asks for the store's code.
+            If IsDBNull(Ler(P021Banco.StandIn.Loja, "SELECT DB_ID('" & Web & "')").Rows(0)(0)) Then
+                Dim drAnterior As DataRow = drEmpresa
+                drEmpresa = Nothing
+                Assert.True(Util.VerificaBanco(Nothing, New Util.Server With {.sIP = "127.0.0.1," & oBanco.Porta, .sPorta = CStr(oBanco.Porta), .sUser = "sa", .sPWD = "senha", .sBD = Web, .iTimer = 60},
+                                               Auxiliares.Auxiliar.TipoConexao.Local, True, "", "N", ""))
+                drEmpresa = drAnterior
+            End If
+            For Each sBanco As String In {P021Banco.StandIn.Loja, Web}
+                Executa(sBanco, "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
+                                "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
+                                "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = '20240429', DTA_FATURAMENTO_ANTERIOR = '20240428' WHERE COD_LOJA = '0001'")
+            Next
+        End Sub
+
         ''' <summary>
         ''' A day of store 0001 (29/04/2024): a sale of two items paid in cash and a title settled that
         ''' day. The program waits for the first sale, runs the demand and the monthly curves, then
@@ -94,17 +112,7 @@ Namespace P078
         ''' </summary>
         <Fact>
         Public Sub DiaEnviadoAoBancoOnline()
-            Assert.True(oBanco.Estruturar())
-            Dim drAnterior As DataRow = drEmpresa
-            drEmpresa = Nothing
-            Assert.True(Util.VerificaBanco(Nothing, New Util.Server With {.sIP = "127.0.0.1," & oBanco.Porta, .sPorta = CStr(oBanco.Porta), .sUser = "sa", .sPWD = "senha", .sBD = Web, .iTimer = 60},
-                                           Auxiliares.Auxiliar.TipoConexao.Local, True, "", "N", ""))
-            drEmpresa = drAnterior
-            For Each sBanco As String In {P021Banco.StandIn.Loja, Web}
-                Executa(sBanco, "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
-                                "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
-                                "UPDATE TB_EMPRESAS SET DTA_FATURAMENTO = '20240429', DTA_FATURAMENTO_ANTERIOR = '20240428' WHERE COD_LOJA = '0001'")
-            Next
+            DiaNosDoisBancos()
             Executa(P021Banco.StandIn.Loja,
                     "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA, COD_CAIXA, COD_TERMINAL, PER_FATURA, PER_DSC_CAIXA) VALUES ('000501', '20240429 10:15:00', '0001', 'A', 30, '01', '01', 0, 0) " &
                     "INSERT INTO TB_ITENS_MOVIMENTACAO (NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_LOJA, COD_PRODUTO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, STS_ITEM_MOVIMENTACAO, FLG_MOVIMENTACAO, QTD_EMBALAGEM, DIA_DURACAO) VALUES " &

@@ -149,10 +149,11 @@ Namespace P078
         ''' <summary>
         ''' Yandeh (INTEGRACAO TIPO 1) with the token its CLIENTS gave the store: the customers go to its customers route,
         ''' one with the e-mail on record among the contacts (another customer's older contact being a phone); the program
-        ''' notes the customers' sending done.
+        ''' notes the customers' sending done, over the protocol its TLS setting names (1, "TLS", as the Sistema screen keeps it).
         ''' </summary>
         <Fact>
         Public Sub ClientesEnviadosAYandeh()
+            Dim eProtocolo As Net.SecurityProtocolType = Net.ServicePointManager.SecurityProtocol
             Using oServico As New ServicoIntegracoes
                 Dim sToken As String
                 Using oCliente As New Net.WebClient
@@ -162,7 +163,7 @@ Namespace P078
                 Dim sCpf As String = (Environment.TickCount And &H7FFFFFFF).ToString("00000000000").Substring(0, 11)
                 Dim sCodigo As String = "Y" & sCpf.Substring(5)
                 Dim sControle As String = ""
-                Dim sMsg As String = Integrar("INTEGRACAO", {"TIPO", "1", "ENDERECO", oServico.sEndereco & "yandeh", "TOKEN", sToken},
+                Dim sMsg As String = Integrar("INTEGRACAO", {"TIPO", "1", "ENDERECO", oServico.sEndereco & "yandeh", "TOKEN", sToken, "TLS", "1"},
                         "DELETE FROM TB_CONTATO WHERE COD_CLIENTE IN ('" & sCodigo & "', 'F" & sCpf.Substring(5) & "') " &
                         "INSERT INTO TB_CLIENTE (COD_CLIENTE, RAZAO_SOCIAL, NOME_FANTASIA, STATUS_CLIENTE, CNPJ_CPF, NOME_LOGRADOURO, NRO_IMOVEL, COMPLEMENTO, BAIRRO, NRO_CEP, MUNICIPIO, UF, " &
                         "VLR_LIMITE_CREDITO, NRO_DDD, NRO_FONE, NRO_CELULAR, DTA_ALTERACAO, DTA_INCLUSAO, COD_TIPO_CLIENTE, SENHA, FLAG_GERA_COD_DEPENDENTE) VALUES " &
@@ -179,7 +180,9 @@ Namespace P078
                 Dim sClientes As String = oServico.Guardado("Yandeh", Cnpj, "customers.json")
                 Assert.Contains("""taxvat"": """ & sCpf & """", sClientes)
                 Assert.Contains("""email"": ""maria@exemplo.com.br""", sClientes)
+                Assert.Equal(Net.SecurityProtocolType.Tls, Net.ServicePointManager.SecurityProtocol)
             End Using
+            Net.ServicePointManager.SecurityProtocol = eProtocolo
         End Sub
 
         ''' <summary>With another key SolleNix refuses the sending: nothing is kept there, nothing is marked sent, and the refusal is told.</summary>
