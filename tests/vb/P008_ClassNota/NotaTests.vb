@@ -189,7 +189,7 @@ Namespace P008
             Assert.True(Emite(oNota, "1", "CAMPINAS", NaoImprime))
             Dim sChave As String = CStr(oLoja.Ler("SELECT KEY_ELETRONICA FROM TB_NOTA WHERE NRO_NOTA = @N", "@N", oNota.sNrNfe).Rows(0)(0)).Trim
             Dim sPasta As String = Path.Combine(oLoja.Pasta, "NOTAS")
-            P060.SistemaOnline.Digita({"CaminhoxmlTextBox", sPasta})
+            P004.AtendimentoTests.NoSistema({"CaminhoxmlTextBox", sPasta})
             Using oTela As New XmlDown.FormDown
                 P043.Passos.Executar(Sub() oTela.ShowDialog(),
                     P043.Passos.Em(Of XmlDown.FormDown)(Sub(f)

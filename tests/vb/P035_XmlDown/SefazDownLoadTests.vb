@@ -145,7 +145,7 @@ Namespace P035
             Certificar()
             Dim sNotas As String = Path.Combine(sPasta, "NOTAS")
             Assert.True(ProPublicas.VerDadosInicial(Nothing, New Util.Server, GenericCommand.GenericConnection, False, False, ProPublicas.sCodLoja, True))
-            P060.SistemaOnline.Digita({"CaminhoxmlTextBox", sNotas})
+            P004.AtendimentoTests.NoSistema({"CaminhoxmlTextBox", sNotas})
             oSql.GenericDisconnect(GenericCommand.GenericConnection)
             Dim sTexto As String = Nothing
             Dim sChave As String = Nota(sTexto)

@@ -195,7 +195,7 @@ Namespace P040
         Public Sub ClienteNovoComecaNoCodigoInicialDoSistema()
             Dim sCodigo As String = Nothing
             Try
-                P060.SistemaOnline.Digita({"CodIniCliTextBox", "4090"})
+                P004.AtendimentoTests.NoSistema({"CodIniCliTextBox", "4090"})
                 Cadastro(Nothing, New Dictionary(Of String, DialogResult), Nothing,
                          Clica("F4Button"),
                          Function(f)

@@ -1,5 +1,4 @@
 Imports Auxiliares.Publicas
-Imports Tests.P074
 Imports Xunit
 
 Namespace P078
@@ -28,21 +27,7 @@ Namespace P078
                     "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, COD_LOJA, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, STS_PAGAMENTO, IDE_SEQFIS) VALUES ('000578', '20240429 14:20:00', '0001', '01', 12, 'Q', 1)")
             Try
                 Using oLoja As New P042.Loja(oBanco)
-                    Roteiro.Durante(Function() New EvteVik.FormSistema().ShowDialog(),
-                        New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is EvteVik.FormSistema AndAlso Roteiro.Mostrada(f),
-                                                .Faz = Sub(f)
-                                                           Dim oAba As TabPage = Roteiro.Controle(Of TabPage)(f, "Apotheke1")
-                                                           CType(oAba.Parent, TabControl).SelectedTab = oAba
-                                                           For Each aCampo As String() In {({"ProdutoQuantidadeTextBox", "S"}), ({"ComissaoSobrePromocaoTextBox", "S"}), ({"FormadePagamentoTextBox", "01;03"})}
-                                                               Roteiro.Controle(Of TextBox)(f, aCampo(0)).Focus()
-                                                               Roteiro.Controle(Of TextBox)(f, aCampo(0)).SelectAll()
-                                                               Teclado.Digita(f, aCampo(1))
-                                                           Next
-                                                           Teclado.Tecla(f, "F12")
-                                                       End Sub},
-                        Roteiro.Aviso("Deseja Gravar as Alterações?", "Yes"),
-                        New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is EvteVik.FormSistema AndAlso Roteiro.Controle(Of Button)(f, "F12Button").Enabled,
-                                                .Faz = Sub(f) Teclado.Tecla(f, "F9")})
+                    P004.AtendimentoTests.NoSistema({"ProdutoQuantidadeTextBox", "S"}, {"ComissaoSobrePromocaoTextBox", "S"}, {"FormadePagamentoTextBox", "01;03"})
                 End Using
                 Almevik.ProPublicas.sCodLoja = String.Empty
                 drEmpresa = Nothing
