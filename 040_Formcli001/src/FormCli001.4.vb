@@ -42,6 +42,8 @@ Partial Public Class FormCli001
                                 Else
                                     ClienteTextBox.Focus()
                                 End If
+                                F12Button.Enabled = True
+                                Exit Sub
                             Else
                                 Dim strModulo As String = ""
                                 ' Users with function 616 may save without a CNPJ/CPF. Everyone

@@ -272,18 +272,40 @@ Namespace P040
             Assert.Contains("Ativos", sRelatorio)
         End Sub
 
+        ''' <summary>
+        ''' A new customer's F12 with the name left empty is refused once: the screen keeps the code and the CPF
+        ''' typed, with the focus on the name, and the name typed there and F12 (through the display) save it.
+        ''' </summary>
         <Fact>
-        Public Sub SemNomeNaoGrava()
-            Dim iAntes As Integer = CInt(oLoja.Ler("SELECT COUNT(*) FROM TB_CLIENTE").Rows(0)(0))
+        Public Sub SemNomeRecusaEGravaComONomeDigitado()
+            Dim sCodigo As String = Nothing
+            Dim sMantido As String = Nothing
+            Dim sCaixas As String = Nothing
+            oLoja.Executa("DELETE FROM TB_CLIENTE WHERE CNPJ_CPF = '11144477735'")
             Cadastro(Nothing, New Dictionary(Of String, DialogResult), Nothing,
                      Clica("F4Button"),
                      Function(f)
-                         Campo(f, "ClienteTextBox").Text = String.Empty
+                         sCodigo = Campo(f, "CodigoTextBox").Text
+                         CType(Campo(f, "TipoClienteComboBox"), ComboBox).Text = "Convênio"
+                         Campo(f, "CnpjCpfTextBox").Focus()
+                         Teclado.Digita(f, "11144477735")
+                         Teclado.Tecla(f, "F12")
                          Return True
                      End Function,
-                     Clica("F12Button"))
-            Assert.Contains("Nome ou Código do Cliente Não Informado !", oLog.ToString)
-            Assert.Equal(iAntes, CInt(oLoja.Ler("SELECT COUNT(*) FROM TB_CLIENTE").Rows(0)(0)))
+                     Function(f)
+                         ' The boxes met so far, and the screen as the refusal left it.
+                         sCaixas = String.Join(vbLf, oLog.ToString.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(s) s.StartsWith("MessageBoxForm")))
+                         sMantido = Campo(f, "CodigoTextBox").Text & " " & Campo(f, "CnpjCpfTextBox").Text & " " & (f.ActiveControl Is Campo(f, "ClienteTextBox"))
+                         Teclado.Digita(f, "BRUNO SEM NOME")
+                         Teclado.Tecla(f, "F12")
+                         Return True
+                     End Function)
+            Assert.Equal("MessageBoxForm | Atenção | Nome ou Código do Cliente Não Informado !", sCaixas)
+            Assert.Equal(sCodigo & " 11144477735 True", sMantido)
+            Assert.DoesNotContain("MessageBoxForm | Erro", oLog.ToString)
+            Dim dt As DataTable = oLoja.Ler("SELECT NOME_FANTASIA, CNPJ_CPF FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", sCodigo)
+            Assert.True(dt.Rows.Count = 1, oLog.ToString)
+            Assert.Equal("BRUNO SEM NOME 11144477735", dt.Rows(0)(0).ToString.Trim & " " & dt.Rows(0)(1).ToString.Trim)
         End Sub
 
         <Fact>
