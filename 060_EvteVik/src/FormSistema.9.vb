@@ -325,9 +325,10 @@ Partial Public Class FormSistema
                 If (MessageBox.Show(Me, "Deseja Gravar as Alterações?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = vbYes) Then
 
                     If (GravaDados()) Then
-                        ' After a save, the configuration is read again and only the commission
-                        ' fields are refreshed. The snapshot is then retaken, so the saved state
-                        ' counts as unchanged.
+                        ' After a save, the configuration is read again into a new table, so Alterou
+                        ' compares with what was saved, and only the commission fields are refreshed.
+                        ' The snapshot is then retaken, so the saved state counts as unchanged.
+                        _dtConfig = New DataTable()
                         _oComando.CommandText = LandeZaOn.Configuracao(ProPublicas.sCodLoja)
                         Call _oAdo.GenericReadSql(_dtConfig, _oComando, "Config", Nothing) : Call VerificaComissao(_dtConfig)
                         Call VerTela(_sTabela)

@@ -7,12 +7,13 @@ Namespace P004
     Partial Public Class AtendimentoTests
 
         ''' <summary>
-        ''' Settings typed as the store types them: Manutenção → Sistema, tab Checkout, terminal 01, each box (its name, its
-        ''' text) typed over what it shows on its own tab, F12, "Deseja Gravar as Alterações?" Yes, and F9.
+        ''' Settings typed as the store types them: Manutenção → Sistema, tab Checkout, terminal 01, then for each save in
+        ''' aGravacoes each box (its name, its text) typed over what it shows on its own tab, F12, "Deseja Gravar as
+        ''' Alterações?" Yes; and F9, all in one opening.
         ''' </summary>
-        Friend Shared Sub NoSistema(ParamArray aCampos As String()())
+        Friend Shared Sub NoSistemaGrava(ParamArray aGravacoes As String()()())
             Durante(Function() New EvteVik.FormSistema().ShowDialog(),
-                    Quando(Of EvteVik.FormSistema)(AddressOf Mostrada,
+                    aGravacoes.SelectMany(Function(aCampos) {Quando(Of EvteVik.FormSistema)(Function(f) Mostrada(f) AndAlso Controle(Of Button)(f, "F12Button").Enabled,
                         Sub(f)
                             Dim oAba As TabPage = Controle(Of TabPage)(f, "Checkout")
                             CType(oAba.Parent, TabControl).SelectedTab = oAba
@@ -29,8 +30,13 @@ Namespace P004
                             Next
                             Teclado.Tecla(f, "F12")
                         End Sub),
-                    Aviso("Deseja Gravar as Alterações?", "Yes"),
-                    Quando(Of EvteVik.FormSistema)(Function(f) Controle(Of Button)(f, "F12Button").Enabled, Sub(f) Teclado.Tecla(f, "F9")))
+                        Aviso("Deseja Gravar as Alterações?", "Yes")}).Concat(
+                    {Quando(Of EvteVik.FormSistema)(Function(f) Controle(Of Button)(f, "F12Button").Enabled, Sub(f) Teclado.Tecla(f, "F9"))}).ToArray())
+        End Sub
+
+        ''' <summary>NoSistemaGrava with one save.</summary>
+        Friend Shared Sub NoSistema(ParamArray aCampos As String()())
+            NoSistemaGrava(aCampos)
         End Sub
 
         ''' <summary>

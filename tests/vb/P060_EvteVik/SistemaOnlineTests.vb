@@ -23,7 +23,7 @@ Namespace P060
 
     End Class
 
-    ''' <summary>The Sistema screen's tab Online against the SQL Server stand-in, opened as the menu opens it.</summary>
+    ''' <summary>The Sistema screen (its tab Online, and saving twice in one opening) against the SQL Server stand-in, opened as the menu opens it.</summary>
     Public Class SistemaOnlineTests
         Implements IClassFixture(Of P021Banco.StandIn), IDisposable
 
@@ -42,6 +42,20 @@ Namespace P060
         Public Sub CodigosIniciaisGravadosVoltamAoReabrir()
             P004.AtendimentoTests.NoSistema({"CodIniCliTextBox", "4500"}, {"CodIniProdTextBox", "7800"}, {"CaminhoxmlTextBox", "NOTAS"})
             Assert.Equal({"4500", "7800", "NOTAS"}, SistemaOnline.Mostra("CodIniCliTextBox", "CodIniProdTextBox", "CaminhoxmlTextBox"))
+        End Sub
+
+        ''' <summary>
+        ''' Produto x Quantidade (tab Empresa 2) saved as N, then in one opening typed S and saved, typed N and saved again:
+        ''' the second save, back to the value the screen opened with, is written, and the screen reopened shows it.
+        ''' </summary>
+        <Fact>
+        Public Sub SegundaGravacaoNaMesmaAberturaVoltaAoValorDeAntes()
+            P004.AtendimentoTests.NoSistema({"ProdutoQuantidadeTextBox", "N"})
+            P004.AtendimentoTests.NoSistemaGrava({New String() {"ProdutoQuantidadeTextBox", "S"}}, {New String() {"ProdutoQuantidadeTextBox", "N"}})
+            With oLoja.Ler("SELECT DSC_VALOR FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'COMISSAO' AND DSC_CHAVE = 'PRODUTO x QUANTIDADE'")
+                Assert.Equal({"N"}, .Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString).ToArray)
+            End With
+            Assert.Equal({"N"}, SistemaOnline.Mostra("ProdutoQuantidadeTextBox"))
         End Sub
 
     End Class
