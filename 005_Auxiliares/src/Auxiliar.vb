@@ -330,8 +330,8 @@ Public Class Auxiliar
 
     ''' <summary>
     ''' Sends a message through the sender's SMTP server to each address in aDestinos, with the files
-    ''' in oAnexos (one path or a list of paths) attached; bCopia sends a copy to the sender. True
-    ''' once the server takes it.
+    ''' in oAnexos (one path or a list of paths) attached; bCopia sends a copy to the sender. A message
+    ''' that begins with an HTML tag goes as HTML, any other as plain text. True once the server takes it.
     ''' </summary>
     Public Function EnviarEmail(ByVal sAssunto As String, ByVal sMensagem As String, ByVal aDestinos As ArrayList, ByVal sRemetente As String,
                                 ByVal sSenha As String, ByVal sSmtp As String, ByVal oAnexos As Object, ByVal iPorta As Integer,
@@ -344,6 +344,7 @@ Public Class Auxiliar
             If bCopia Then oEmail.CC.Add(sRemetente)
             oEmail.Subject = sAssunto
             oEmail.Body = sMensagem
+            oEmail.IsBodyHtml = ("" & sMensagem).TrimStart.StartsWith("<")
             Dim lAnexos As New List(Of String)
             If TypeOf oAnexos Is String Then
                 lAnexos.Add(oAnexos)

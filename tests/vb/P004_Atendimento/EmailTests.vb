@@ -10,7 +10,7 @@ Namespace P004
         ''' The quote's e-mail settings typed on the Sistema screen (tab Terminais): the proposal valid for 15 days and a
         ''' copy to the store. The quote of 01/03/2024 e-mailed as the counter's Email button sends it (FuncoesClass.EnviaOrc),
         ''' the recipient typed in FormEmail, through the store's mail server (stubs/Smtp): its text gives 16/03/2024 and
-        ''' the store's address has the copy.
+        ''' the store's address has the copy, and the message goes as HTML (its item table a table, not tags to read).
         ''' </summary>
         <Fact>
         Public Sub OrcamentoPorEmailLeValidadeECopiaDoSistema()
@@ -30,7 +30,9 @@ Namespace P004
                                                 Teclado.Tecla(f, "F12")
                                             End Sub)))
                     Assert.Contains("Proposta Valida.: 16/03/2024", File.ReadAllText(Path.Combine(oLoja.Pasta, "EMAIL", "TVDV1.TXT")))
-                    Assert.Contains("X-Envelope-To: cliente@cliente.test, loja@loja.test", oCorreio.Recebidos().Single)
+                    Dim sRecebido As String = oCorreio.Recebidos().Single
+                    Assert.Contains("X-Envelope-To: cliente@cliente.test, loja@loja.test", sRecebido)
+                    Assert.Matches("(?i)content-type: text/html;", sRecebido)
                 Finally
                     oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'EMAIL'")
                 End Try

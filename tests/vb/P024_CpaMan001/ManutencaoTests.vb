@@ -204,7 +204,7 @@ Namespace P024
         ''' <summary>
         ''' The order's text file (FormManure's ARQUIVO TEXTO) previewed in ReportPedido.rdlc, as the
         ''' store's setting asks, then e-mailed to the supplier through the mail server the store names
-        ''' (stubs/Smtp, which keeps what it receives).
+        ''' (stubs/Smtp, which keeps what it receives), the message typed as plain text.
         ''' </summary>
         <Fact>
         Public Sub PedidoImpressoEEnviadoPorEmail()
@@ -240,6 +240,7 @@ Namespace P024
                 Assert.Contains("X-Envelope-To: vendas@fornecedor.test, compras@loja.test", aRecebidos(0))
                 Assert.Contains("Subject: Pedido 51", aRecebidos(0))
                 Assert.Contains("filename=P51.TXT", aRecebidos(0))
+                Assert.Matches("(?i)content-type: text/plain; charset=[^\r\n]*\r\n([^\r\n]+\r\n)*\r\nSegue o pedido\.\r\n", aRecebidos(0))
             End Using
         End Sub
 
