@@ -65,7 +65,7 @@ Partial Class FormEmail
         Me.F9Button.Text = "F9"
         Me.F9Button.UseVisualStyleBackColor = True
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(540, 300)
         Me.ControlBox = False
         Me.Controls.Add(Me.EmailLabel)
