@@ -306,7 +306,11 @@ namespace Clientes_Cobranca
             }
             if (sBoleto != string.Empty)
             {
-                sql += " FLG_BOLETO = '" + Escapar(sBoleto) + "' \n ";
+                sql += (sRemessa != string.Empty ? " , " : "") + " FLG_BOLETO = '" + Escapar(sBoleto) + "' \n ";
+            }
+            else if (sRemessa == string.Empty)
+            {
+                sql += " FLG_BOLETO = FLG_BOLETO \n ";
             }
             sql += " WHERE " +
                 " FLG_TITULO_FINANCEIRO = 'C' AND " +
