@@ -21,6 +21,18 @@ namespace Clientes_Cobranca
             return sValor == null ? sValor : sValor.Replace("'", "''");
         }
 
+        /// <summary>
+        /// The rows the query returned for one title of the file, matched in memory on number,
+        /// due date and value. For Itaú the number is compared without its leading zeros, as the
+        /// query allows. DTA_VENCIMENTO2 must come back from SelectTitBol in the same yyyyMMdd
+        /// text form built from the file.
+        /// </summary>
+        private static DataRow[] TituloLido(DataTable dtSelect, DataRow drLido, bool bItau, Auxiliar Aux)
+        {
+            return dtSelect.Select((bItau ? "" : "NRO_TITULO_FINANCEIRO = '" + SqlTexto(drLido["NRO_TITULO_FINANCEIRO"].ToString()) + "' AND ") + "DTA_VENCIMENTO2 = '" + SqlTexto(drLido["DTA_VENCIMENTO"].ToString()) + "' AND  VLR_TITULO = " + Aux.FormatDec(drLido["VLR_TITULO"].ToString(), 2, false).Replace(",", "."))
+                .Where(r => !bItau || r["NRO_TITULO_FINANCEIRO"].ToString().Trim().TrimStart('0') == drLido["NRO_TITULO_FINANCEIRO"].ToString().TrimStart('0')).ToArray();
+        }
+
         public void Controle(String sResult, Form _oTela)
         {
             OpenFileDialog oFD = new OpenFileDialog();
@@ -49,6 +61,7 @@ namespace Clientes_Cobranca
             {
                 case "Gerar":
                     oFormGerar.ShowDialog(_oTela);
+                    oFormGerar.Dispose();
                     break;
                 case "Receber":
                     try
@@ -87,7 +100,7 @@ namespace Clientes_Cobranca
                                         oDTLidoCrl.Columns.Add("VLR_PAGAMENTO");
                                         oDTLidoCrl.Columns.Add("DTA_PAGAMENTO");
 
-                                        oSR = new StreamReader(oFD.FileName, Encoding.Default);
+                                        using (oSR = new StreamReader(oFD.FileName, Encoding.Default))
                                         // LE O ARQUIVO DO COMECO AO FIM
                                         while (!oSR.EndOfStream)
                                         {
@@ -156,10 +169,9 @@ namespace Clientes_Cobranca
                                         oDTRejeitados.Columns.Add("NOME_FANTASIA");
                                         oDTRejeitados.Columns.Add("COD_REJEICAO");
 
-                                        oSR = new StreamReader(oFD.FileName, Encoding.Default);
-
                                         sLinha = String.Empty;
 
+                                        using (oSR = new StreamReader(oFD.FileName, Encoding.Default))
                                         // LE O ARQUIVO DO COMECO AO FIM
                                         while (!oSR.EndOfStream)
                                         {
@@ -318,13 +330,8 @@ namespace Clientes_Cobranca
                                         for (int i = 0; i < oDTLidoCrl.Rows.Count; i++)
                                         {
                                             // This second match runs in memory against the rows
-                                            // the query returned and compares number, due date and
-                                            // value exactly. So a title found only through the
-                                            // zero-padded forms in the query is reported as not
-                                            // found here. DTA_VENCIMENTO2 must come back from
-                                            // SelectTitBol in the same yyyyMMdd text form built
-                                            // from the file.
-                                            drSelect = oDTSelectCobranca.Select("NRO_TITULO_FINANCEIRO = '" + SqlTexto(oDTLidoCrl.Rows[i]["NRO_TITULO_FINANCEIRO"].ToString()) + "' AND DTA_VENCIMENTO2 = '" + SqlTexto(oDTLidoCrl.Rows[i]["DTA_VENCIMENTO"].ToString()) + "' AND  VLR_TITULO = " + Aux.FormatDec(oDTLidoCrl.Rows[i]["VLR_TITULO"].ToString(), 2, false).Replace(",", "."));
+                                            // the query returned.
+                                            drSelect = TituloLido(oDTSelectCobranca, oDTLidoCrl.Rows[i], oTelaBanco._sCodBanco == "341", Aux);
 
                                             // A title is updated only when exactly one database
                                             // row matches. If more than one row matches, or none
@@ -335,7 +342,7 @@ namespace Clientes_Cobranca
                                                 // All updates are joined into one command and sent
                                                 // once after the loop, so nothing is written until
                                                 // every row has been checked.
-                                                oSTUpLoca.AppendLine(CommandCobranca.UpdateTitulo(oDTLidoCrl.Rows[i]["NRO_TITULO_FINANCEIRO"].ToString(), oDTLidoCrl.Rows[i]["DTA_VENCIMENTO"].ToString(), Convert.ToDecimal(oDTLidoCrl.Rows[i]["VLR_TITULO"].ToString()), Convert.ToDecimal(oDTLidoCrl.Rows[i]["VLR_PAGAMENTO"].ToString()), oDTLidoCrl.Rows[i]["DTA_PAGAMENTO"].ToString()));
+                                                oSTUpLoca.AppendLine(CommandCobranca.UpdateTitulo(drSelect[0]["NRO_TITULO_FINANCEIRO"].ToString(), oDTLidoCrl.Rows[i]["DTA_VENCIMENTO"].ToString(), Convert.ToDecimal(oDTLidoCrl.Rows[i]["VLR_TITULO"].ToString()), Convert.ToDecimal(oDTLidoCrl.Rows[i]["VLR_PAGAMENTO"].ToString()), oDTLidoCrl.Rows[i]["DTA_PAGAMENTO"].ToString()));
                                                 oSTConcat.AppendLine("S-Titulo Quitado: " + oDTLidoCrl.Rows[i]["NRO_TITULO_FINANCEIRO"].ToString() + " Vencimento: " + oData.SToC(oDTLidoCrl.Rows[i]["DTA_VENCIMENTO"].ToString()) + " Valor :" + Aux.FormatDec(oDTLidoCrl.Rows[i]["VLR_TITULO"].ToString(), 2, false));
                                             }
                                             else if (drSelect.Length > 1)
@@ -411,13 +418,13 @@ namespace Clientes_Cobranca
                                         oSTUpLoca.Clear();
                                         for (int i = 0; i < oDTRegistrados.Rows.Count; i++)
                                         {
-                                            drSelect = oDTSelectCobranca.Select("NRO_TITULO_FINANCEIRO = '" + SqlTexto(oDTRegistrados.Rows[i]["NRO_TITULO_FINANCEIRO"].ToString()) + "' AND DTA_VENCIMENTO2 = '" + SqlTexto(oDTRegistrados.Rows[i]["DTA_VENCIMENTO"].ToString()) + "' AND  VLR_TITULO = " + Aux.FormatDec(oDTRegistrados.Rows[i]["VLR_TITULO"].ToString(), 2, false).Replace(",", "."));
+                                            drSelect = TituloLido(oDTSelectCobranca, oDTRegistrados.Rows[i], oTelaBanco._sCodBanco == "341", Aux);
 
                                             if (drSelect.Length == 1)
                                             {
                                                 // UpdateTituloBolRem is given "R" for titles the
                                                 // bank registered.
-                                                oSTUpLoca.AppendLine(CommandCobranca.UpdateTituloBolRem(oDTRegistrados.Rows[i]["NRO_TITULO_FINANCEIRO"].ToString(), oDTRegistrados.Rows[i]["DTA_VENCIMENTO"].ToString(), Convert.ToDecimal(oDTRegistrados.Rows[i]["VLR_TITULO"].ToString()), "R", String.Empty));
+                                                oSTUpLoca.AppendLine(CommandCobranca.UpdateTituloBolRem(drSelect[0]["NRO_TITULO_FINANCEIRO"].ToString(), oDTRegistrados.Rows[i]["DTA_VENCIMENTO"].ToString(), Convert.ToDecimal(oDTRegistrados.Rows[i]["VLR_TITULO"].ToString()), "R", String.Empty));
                                                 oSTConcat.AppendLine("S-Titulo Registrado: " + oDTRegistrados.Rows[i]["NRO_TITULO_FINANCEIRO"].ToString() + " Vencimento: " + oData.SToC(oDTRegistrados.Rows[i]["DTA_VENCIMENTO"].ToString()) + " Valor :" + Aux.FormatDec(oDTRegistrados.Rows[i]["VLR_TITULO"].ToString(), 2, false));
                                             }
                                             else if (drSelect.Length > 1)
@@ -482,14 +489,14 @@ namespace Clientes_Cobranca
                                         oSTUpLoca.Clear();
                                         for (int i = 0; i < oDTRejeitados.Rows.Count; i++)
                                         {
-                                            drSelect = oDTSelectCobranca.Select("NRO_TITULO_FINANCEIRO = '" + SqlTexto(oDTRejeitados.Rows[i]["NRO_TITULO_FINANCEIRO"].ToString()) + "' AND DTA_VENCIMENTO2 = '" + SqlTexto(oDTRejeitados.Rows[i]["DTA_VENCIMENTO"].ToString()) + "' AND  VLR_TITULO = " + Aux.FormatDec(oDTRejeitados.Rows[i]["VLR_TITULO"].ToString(), 2, false).Replace(",", "."));
+                                            drSelect = TituloLido(oDTSelectCobranca, oDTRejeitados.Rows[i], oTelaBanco._sCodBanco == "341", Aux);
 
                                             if (drSelect.Length == 1)
                                             {
                                                 // UpdateTituloBolRem is given "N" for titles the
                                                 // bank rejected. The report line adds the customer
                                                 // name and the rejection text from the file.
-                                                oSTUpLoca.AppendLine(CommandCobranca.UpdateTituloBolRem(oDTRejeitados.Rows[i]["NRO_TITULO_FINANCEIRO"].ToString(), oDTRejeitados.Rows[i]["DTA_VENCIMENTO"].ToString(), Convert.ToDecimal(oDTRejeitados.Rows[i]["VLR_TITULO"].ToString()), "N", String.Empty));
+                                                oSTUpLoca.AppendLine(CommandCobranca.UpdateTituloBolRem(drSelect[0]["NRO_TITULO_FINANCEIRO"].ToString(), oDTRejeitados.Rows[i]["DTA_VENCIMENTO"].ToString(), Convert.ToDecimal(oDTRejeitados.Rows[i]["VLR_TITULO"].ToString()), "N", String.Empty));
                                                 oSTConcat.AppendLine("S-Titulo Rejeitado: " + oDTRejeitados.Rows[i]["NRO_TITULO_FINANCEIRO"].ToString() + " Cliente: " + oDTRejeitados.Rows[i]["NOME_FANTASIA"].ToString() + " Vencimento: " + oData.SToC(oDTRejeitados.Rows[i]["DTA_VENCIMENTO"].ToString()) + " Valor :" + Aux.FormatDec(oDTRejeitados.Rows[i]["VLR_TITULO"].ToString(), 2, false) + " - " + oDTRejeitados.Rows[i]["COD_REJEICAO"].ToString());
                                             }
                                             else if (drSelect.Length > 1)
@@ -571,6 +578,7 @@ namespace Clientes_Cobranca
                         // FechaShow is also called inside the try on each path. This call covers
                         // the early return and any exception.
                         Auxiliar.FechaShow(ref oShowAlert);
+                        oTelaBanco.Dispose();
                     }
                     break;
             }//switch (sResult)
