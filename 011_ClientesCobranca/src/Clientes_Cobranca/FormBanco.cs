@@ -99,6 +99,9 @@ namespace Clientes_Cobranca
 
                 switch (sTecla)
                 {
+                    case "F9":
+                        F9Button_Click(sender, new EventArgs());
+                        break;
                     case "F12":
                         // KeyPreview is set in the designer, so the form sees F12 before the
                         // focused control. Matching the KeyData string means F12 with a modifier,
