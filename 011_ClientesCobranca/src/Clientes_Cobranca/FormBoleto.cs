@@ -241,17 +241,17 @@ namespace Clientes_Cobranca
                     sContador = "1";
                 }
                 // The incremented counter is saved before any row is built. The value is consumed
-                // even if the slips are never confirmed, and it advances by one however many
-                // instalments follow.
-                sContAdd = (Convert.ToInt64(sContador) + 1).ToString();
+                // even if the slips are never confirmed, and it advances by the number of
+                // instalments that follow.
+                sContAdd = (Convert.ToInt64(sContador) + iPar).ToString();
                 Almevik.ProPublicas.Configuracao(this, "BOLETO", "ESCRITORIO SEQUENCIA", ref sContAdd, 
                                                     Almevik.ProPublicas.ConfiguracaoEnum.TabelaLoja, string.Empty, 
                                                     Almevik.ProPublicas.sCodLoja, 
                                                     Auxiliares.Auxiliar.TipoConexao.Empresa, 
                                                     "W");
                 // The slip number is the stored counter value with a leading "2". For example, a
-                // stored 7 becomes "27" here before padding, and 8 has already been written back
-                // for the next run.
+                // stored 7 becomes "27" here before padding, and 7 plus the instalment count has
+                // already been written back for the next run.
                 sContador = "2" + sContador;
                 sContador = _objStr.PadL(sContador, 6, '0');
 
@@ -526,11 +526,11 @@ namespace Clientes_Cobranca
                         dPrincipal = Convert.ToDecimal(this.TitulosdataGridView.Rows[i].Cells["VLR_TITULO"].Value.ToString());
                         dAcrescimo = Convert.ToDecimal(this.AcrescimotextBox.Text);
                         dAcrescimo = (dAcrescimo / 100) * Convert.ToDecimal(this.ValortextBox.Text);
-                        dAcrescimo = dAcrescimo / Convert.ToInt32(this.PeriodotextBox.Text);
+                        dAcrescimo = dAcrescimo / this.TitulosdataGridView.RowCount;
 
                         dJuros = Convert.ToDecimal(this.JurostextBox.Text);
                         dJuros = (dJuros / 100) * Convert.ToDecimal(this.ValortextBox.Text);
-                        dJuros = dJuros / Convert.ToInt32(this.PeriodotextBox.Text);
+                        dJuros = dJuros / this.TitulosdataGridView.RowCount;
 
                         this._oTitulo.codCliente = this._drCliente["COD_CLIENTE"].ToString();
                         this._oTitulo.codEstTit = "T";
