@@ -201,6 +201,7 @@ namespace Clientes_Cobranca
 
                             // Each load starts with every row checked, which also gives each
                             // checkbox cell a Value.
+                            iCntChk = 0;
                             bt_todos_Click(null, null);
                             bRetorno = true;
                         }
@@ -253,6 +254,7 @@ namespace Clientes_Cobranca
                         sCodigo = oFormClienteGrid.sCodigo;
                         tb_cliente.Text = oFormClienteGrid.sCliente;
                         _drCliente = oFormClienteGrid._drCliente;
+                        oFormClienteGrid.Dispose();
                     }
                     else
                     {
@@ -297,7 +299,7 @@ namespace Clientes_Cobranca
                 bRetorno = false;
             else if ((iAno < 1900) || (iAno > 3000))
                 bRetorno = false;
-            else if ((iDia < 0) || (iDia > (diasMes(iMes, iAno))))
+            else if ((iDia < 1) || (iDia > (diasMes(iMes, iAno))))
                 bRetorno = false;
 
             return bRetorno;
@@ -1019,6 +1021,7 @@ namespace Clientes_Cobranca
                         oFormCadBanco._iPosConta = iPosConta;
 
                         oFormCadBanco.ShowDialog(this);
+                        oFormCadBanco.Dispose();
                     }
                     F4button.Enabled = true;
                 }
@@ -1105,7 +1108,10 @@ namespace Clientes_Cobranca
                                     // Obtém informações do banco
                                     int iBanco = -1, iConta = -1;
                                     if (!GetIndexBancoConta(ref iBanco, ref iConta))
+                                    {
+                                        Boletobutton.Enabled = true;
                                         return;
+                                    }
 
                                     oDadosBanco.sAgencia    = oCobranca.oCadastroBanco.oDadosBanco[iBanco].oDadosConta[iConta].sAgencia;
                                     oDadosBanco.sCarteira   = oCobranca.oCadastroBanco.oDadosBanco[iBanco].oDadosConta[iConta].sCodCarteira;
@@ -1223,8 +1229,7 @@ namespace Clientes_Cobranca
             {
                 MessageBox.Show(this, ex.Message, "Erro BoletoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 Boletobutton.Enabled = true;
-                // The button is re-enabled before the exception is rethrown to the caller.
-                throw;
+                // The button is re-enabled after the message is shown.
             }
             #endregion
         }
@@ -1290,6 +1295,7 @@ namespace Clientes_Cobranca
 
                                 tb_Ate_Enter();
                             }
+                            oFormBoleto.Dispose();
                         }
                     }
                     else
