@@ -48,7 +48,8 @@ namespace clsBarrasQrCode
                 // C40 packs uppercase letters and digits compactly; other characters take more
                 // space in this scheme.
                 options.Scheme = DataMatrix.net.DmtxScheme.DmtxSchemeC40;
-                bmpRetorno = new Bitmap(enc.EncodeImage(sDados, options));
+                using (Image imgEnc = enc.EncodeImage(sDados, options))
+                    bmpRetorno = new Bitmap(imgEnc);
             }
             catch (Exception ex)
             {
@@ -99,7 +100,8 @@ namespace clsBarrasQrCode
                         // drawer, so only the factory instance does the drawing.
                         QrCode = Zen.Barcode.BarcodeDrawFactory.CodeQr;
                         /* draw with no special options*/
-                        PosicaoImg.BitMap = new Bitmap(QrCode.Draw(pobjClsQrCode.lstURL[i].Dados, 50, 2));
+                        using (Image imgQr = QrCode.Draw(pobjClsQrCode.lstURL[i].Dados, 50, 2))
+                            PosicaoImg.BitMap = new Bitmap(imgQr);
                         // PosicaoImg was assigned just above, so this test always passes.
                         if (PosicaoImg != null)
                         {
