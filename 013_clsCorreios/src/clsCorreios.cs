@@ -294,6 +294,8 @@ namespace clsCorreios
         public bool FazAlgo()
         {
             var parenteApp = System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>().Last();
+            var desabilitados = new System.Collections.Generic.List<System.Windows.Forms.Control>();
+            ColetarDesabilitados(parenteApp, desabilitados);
             // Disables every child control recursively, then re-enables the form itself, so the
             // window stays active but its inputs are locked.
             parenteApp.Enable(false);
@@ -334,11 +336,24 @@ namespace clsCorreios
             finally
             {
                 // Runs even if the wait is interrupted, so the panel is always removed and the
-                // controls are re-enabled.
+                // controls get back their previous enabled state.
                 pl.Dispose();
                 parenteApp.Enable(true);
+                foreach (System.Windows.Forms.Control c in desabilitados)
+                    c.Enabled = false;
             }
             return true;
+        }
+
+        private static void ColetarDesabilitados(System.Windows.Forms.Control con, System.Collections.Generic.List<System.Windows.Forms.Control> lista)
+        {
+            if (!con.Enabled)
+            {
+                lista.Add(con);
+                return;
+            }
+            foreach (System.Windows.Forms.Control child in con.Controls)
+                ColetarDesabilitados(child, lista);
         }
     }
 
