@@ -47,8 +47,7 @@ namespace clseCommerce.Classes
 
                 string HttpMethod = Publicas.objSTR.RetString(Metodo, " ", 1).Trim();
                 // The path is resolved against the shop URL with Uri(Uri, string). A relative path
-                // replaces the last segment of the base unless the base ends in "/", and the
-                // leading "/" on GetPedidos resolves from the host root.
+                // replaces the last segment of the base unless the base ends in "/".
                 string Endpoint = Publicas.objSTR.RetString(Metodo, " ", 2).Trim() + "/" + parameters;
 
                 apiMagento = CreateRequest(oDadoseCommerce.URL, Endpoint, HttpMethod, token);
@@ -200,8 +199,10 @@ namespace clseCommerce.Classes
 
                 if (apiMagento != null)
                 {
-                    // Execute() writes no body, so this PUT carries none of the product's fields.
-                    HttpWebResposta oHttpWebResposta = Execute();
+                    // The product is sent as the JSON body of the PUT, under "product" as the update
+                    // call takes it.
+                    string body = oJSON.GerarClassToJSON(new { product = oMagentoProdutos });
+                    HttpWebResposta oHttpWebResposta = Execute(body);
 
                     oRetorno = oHttpWebResposta;
 
@@ -311,9 +312,15 @@ namespace clseCommerce.Classes
 
                     oRetErro = new RetornoErro();
                     // Prefers the "message" field of a JSON error body and otherwise keeps the raw
-                    // body. Unparseable JSON throws from here and lands in the general catch
-                    // below.
-                    oRetErro = oJSON.GerarJSonToClass<RetornoErro>(sConteudoErro);
+                    // body, also when the body is not valid JSON.
+                    try
+                    {
+                        oRetErro = oJSON.GerarJSonToClass<RetornoErro>(sConteudoErro);
+                    }
+                    catch (System.Exception)
+                    {
+                        oRetErro = null;
+                    }
 
                     if (oRetErro != null && (oRetErro.message ?? "").Trim() != "")
                         oRetorno.ContentError = oRetErro.message;
@@ -387,7 +394,14 @@ namespace clseCommerce.Classes
                     string sConteudoErro = oStreamErro.ReadToEnd();
 
                     oRetErro = new RetornoErro();
-                    oRetErro = oJSON.GerarJSonToClass<RetornoErro>(sConteudoErro);
+                    try
+                    {
+                        oRetErro = oJSON.GerarJSonToClass<RetornoErro>(sConteudoErro);
+                    }
+                    catch (System.Exception)
+                    {
+                        oRetErro = null;
+                    }
 
                     if (oRetErro != null && (oRetErro.message ?? "").Trim() != "")
                         oRetorno.ContentError = oRetErro.message;
@@ -450,7 +464,7 @@ namespace clseCommerce.Classes
         {
             [Description("POST rest/V1/integration/admin/token")]
             GetToken = 0,
-            [Description("GET /rest/V1/orders")]
+            [Description("GET rest/V1/orders")]
             GetPedidos = 1,
             [Description("GET rest/V1/products")]
             GetProduto = 2,
