@@ -30,7 +30,10 @@ namespace clseCommerce.Classes
             {
                 // Holds one instance per derived converter type, registered by the first
                 // constructor call of that type.
-                return convertersToRegister.Values;
+                lock (sync)
+                {
+                    return convertersToRegister.Values.ToList();
+                }
             }
         }
 
@@ -56,12 +59,10 @@ namespace clseCommerce.Classes
         /// </summary>
         public CustomJavaScriptSerializer()
         {
-            // Unlocked check first, locked re-check second, so the first instance of a type
-            // registers once. Later instances return early and keep ClassAttribute null, and any
-            // serialize or deserialize through them throws NullReferenceException.
+            // Checked under the lock, so the first instance of a type registers once. Later
+            // instances return early and keep ClassAttribute null, and any serialize or
+            // deserialize through them throws NullReferenceException.
             var type = this.GetType();
-            if (convertersToRegister.ContainsKey(type))
-                return;
             lock (sync)
             {
                 if (convertersToRegister.ContainsKey(type))
@@ -269,6 +270,7 @@ namespace clseCommerce.Classes
             // ScriptIgnore marks the property ignored even when a JsonProperty attribute says
             // otherwise.
             customattr.Ignored |= ignored;
+            bool explicitName = attr != null && !String.IsNullOrWhiteSpace(attr.PropertyName);
 
             // Wenn kein Property-name gesetzt ist, heißt der einfach so wie die C#-Prop.
             if (String.IsNullOrWhiteSpace(customattr.PropertyName))
@@ -283,7 +285,7 @@ namespace clseCommerce.Classes
             {
                 // An explicit name is never lowered, so JsonProperty("SKU") stays "SKU" while a
                 // property named Sku becomes "sku".
-                if (attr == null || String.IsNullOrWhiteSpace(attr.PropertyName))
+                if (!explicitName)
                 {
                     string fc = customattr.PropertyName.Substring(0, 1).ToLowerInvariant();
                     if (customattr.PropertyName.Length > 1)
