@@ -65,10 +65,9 @@ namespace clseCommerce.Classes.JSON
         {
             public float subtotal { get; set; } // valor dos produtos
             /// <summary>
-            /// Discount is int while the other amounts are float, so a fractional discount would
-            /// not fit.
+            /// Discount is float like the other amounts, so a fractional discount fits.
             /// </summary>
-            public int discount { get; set; } // valor do desconto 
+            public float discount { get; set; } // valor do desconto 
             public float freight { get; set; } // valor do frete 
             public float total { get; set; } // total do pedido 
         }
