@@ -71,10 +71,10 @@ namespace clseCommerce.Classes {
 "    from \n" +
 "       tb_cliente cdt \n" +
 "    left outer join tb_consumidor_princ fcl on \n" +
-"       fcl.cod_cliente = cdt.cod_cliente \n" +
+"       fcl.cod_cliente = cdt.cod_cliente and \n" +
+"       fcl.cpf = @cnpjcpf \n" +
 "    where \n" +
-"       cdt.cnpj_cpf = @cnpjcpf and \n" +
-"       fcl.cpf = @cnpjcpf \n";
+"       cdt.cnpj_cpf = @cnpjcpf \n";
 
          return sSql;
       }
@@ -1009,7 +1009,7 @@ namespace clseCommerce.Classes {
 "          @scodconsumidor = fcl.cod_consumidor \n" +
 "       from \n" +
 "          tb_cliente cdt with(nolock) \n" +
-"       cross apply \n" +
+"       outer apply \n" +
 "       ( \n" +
 "          select top 1 cod_consumidor \n" +
 "          from tb_consumidor_princ fcl with(nolock) \n" +
@@ -1041,7 +1041,7 @@ namespace clseCommerce.Classes {
 "          @snscontato = cto.ns_contato \n" +
 "       from \n" +
 "          tb_contato cto with (nolock) \n" +
-"       cross apply \n" +
+"       outer apply \n" +
 "       ( \n" +
 "          select top 1 cod_consumidor \n" +
 "          from tb_consumidor_princ fcl with(nolock) \n" +
@@ -1764,7 +1764,7 @@ namespace clseCommerce.Classes {
 "       tb_ecomd ecomd on \n" +
 "          ecomd.nro_orcamento = ecomc.nro_orcamento and \n" +
 "          ecomd.dta_orcamento = ecomc.dta_orcamento and \n" +
-"          ecomd.nro_orcamento = ecomc.nro_orcamento and \n" +
+"          ecomd.cod_loja = ecomc.cod_loja and \n" +
 "          ecomd.cod_ecommerce = ecomc.cod_ecommerce \n" +
 "    left outer join \n" +
 "       tb_produto_basico pr1 on \n" +
@@ -1816,7 +1816,7 @@ namespace clseCommerce.Classes {
 "       tb_ecomd ecomd on \n" +
 "          ecomd.nro_orcamento = ecomc.nro_orcamento and \n" +
 "          ecomd.dta_orcamento = ecomc.dta_orcamento and \n" +
-"          ecomd.nro_orcamento = ecomc.nro_orcamento and \n" +
+"          ecomd.cod_loja = ecomc.cod_loja and \n" +
 "          ecomd.cod_ecommerce = ecomc.cod_ecommerce \n" +
 "    left outer join \n" +
 "       tb_produto_basico pr1 on \n" +
@@ -2435,6 +2435,7 @@ namespace clseCommerce.Classes {
 "                            and cod_tipo_sequencial = @sCodSeq) \n" +
 " if (@nrosequencia > @sLimite) \n" +
 " begin \n" +
+"    set @nrosequencia = '1' \n" +
 "    update tb_numero_seq set \n" +
 "       nro_sequencial = '1', dta_ult_alteracao = GETDATE() \n" +
 "    where cod_loja = @codloja and cod_terminal = @sTerminal \n" +
