@@ -75,7 +75,7 @@ namespace clseCommerce.Classes
             catch (Exception exception)
             {
                 flag = false;
-                eCommerce._sbLog.AppendLine($"{DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss")}\tEComPlus (AlterarMD5TXT)");
+                eCommerce._sbLog.AppendLine($"{DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss")}\tEComPlus (AlterarMD5TXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n(AlterarMD5TXT)\n" + exception.Message, true);
                 throw new Exception("EComPlus\n(AlterarMD5TXT)\n" + exception.Message);
@@ -274,7 +274,7 @@ namespace clseCommerce.Classes
                     {
                         str = "ERRO";
                         this.oeComm.onDisplayMessage("ECOMPLUS\n(BD.BD_Cliente-" + sLocal + ".CLIENTE)\n" + exception.Message, true);
-                        File.AppendAllText("ERRO_ECOMPLUS.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sLocal + ": " + exception.Message + "\nNUVEM: " + nroBase + "\nLOCAL: " + str7);
+                        File.AppendAllText("ERRO_ECOMPLUS.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sLocal + ": " + exception.Message + "\nNUVEM: " + nroBase + "\nLOCAL: " + str7);
                     }
                 }
             }
@@ -282,7 +282,7 @@ namespace clseCommerce.Classes
             {
                 str = "ERRO";
                 this.oeComm.onDisplayMessage("ECOMPLUS\n(BD.BD_Cliente-" + sLocal + ".CLIENTE)\n" + exception2.Message, true);
-                File.AppendAllText("ERRO_ECOMPLUS.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sLocal + ": " + exception2.Message + "\nNUVEM: " + nroBase + "\nLOCAL: " + str7);
+                File.AppendAllText("ERRO_ECOMPLUS.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sLocal + ": " + exception2.Message + "\nNUVEM: " + nroBase + "\nLOCAL: " + str7);
             }
             return str;
         }
@@ -740,7 +740,7 @@ namespace clseCommerce.Classes
                         sDadosEnvio = "";
                         break;
                 }
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + new Uri(new Uri(url), str2));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + new Uri(new Uri(url), str2));
                 this._apiEComPlus = WebRequest.Create(new Uri(new Uri(url), str2)) as HttpWebRequest;
                 this._apiEComPlus.Timeout = 0x3a98;
                 this._apiEComPlus.CookieContainer = new CookieContainer();
@@ -758,7 +758,7 @@ namespace clseCommerce.Classes
                 this._apiEComPlus.ServicePoint.Expect100Continue = false;
                 if (!string.IsNullOrEmpty(sDadosEnvio))
                 {
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + ((enumFuncao == enumEComPlus_Funcoes.GetToken) ? "********" : sDadosEnvio));
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + ((enumFuncao == enumEComPlus_Funcoes.GetToken) ? "********" : sDadosEnvio));
                     bytes = Encoding.UTF8.GetBytes(sDadosEnvio);
                     this._apiEComPlus.ContentLength = bytes.Length;
                     using (Stream stream = this._apiEComPlus.GetRequestStream())
@@ -775,7 +775,7 @@ namespace clseCommerce.Classes
                     rootobject.APIRestResult = reader.ReadToEnd();
                 }
                 rootobject.APIRestResult = ((rootobject.APIRestResult != null) && ((rootobject.APIRestResult != string.Empty) && (rootobject.APIRestResult != "null"))) ? rootobject.APIRestResult : "";
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t<< " + ((enumFuncao == enumEComPlus_Funcoes.GetToken) ? "********" : rootobject.APIRestResult));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t<< " + ((enumFuncao == enumEComPlus_Funcoes.GetToken) ? "********" : rootobject.APIRestResult));
             }
             catch (WebException exception)
             {
@@ -798,14 +798,14 @@ namespace clseCommerce.Classes
                     rootobject.RetornoMensagem = exception.Message;
                     rootobject.APIRestResult = exception.Message;
                 }
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (Comunicar-Web-Ex): << " + rootobject.APIRestResult);
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (Comunicar-Web-Ex): << " + rootobject.APIRestResult);
             }
             catch (Exception exception2)
             {
                 rootobject.RetornoCodigo = 0xf423f;
                 rootobject.RetornoMensagem = exception2.Message;
                 this._sMensagem = "Comunicar: \n" + rootobject.RetornoMensagem;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsEComPlus.Comunicar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsEComPlus.Comunicar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception2.Message);
                 this.oeComm.onDisplayMessage("EComPlus (Comunicar-Ex): \n" + rootobject.RetornoMensagem, true);
                 throw new Exception("RA-Comunicar - \n" + exception2.Message);
@@ -904,7 +904,7 @@ namespace clseCommerce.Classes
                 ProPublicas.Configuracao(wTela, sSecao, "Correios_DimensoesEmbalagem", ref oAtivos.oDadosCorreio.DimensoesEmbalagem, ProPublicas.ConfiguracaoEnum.String, String.Empty, ProPublicas.sCodLoja, tpConexao, sGravarLer);
 
                 // LOG DE ECOMMERCE
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"));
                 eCommerce._sbLog.AppendLine(" \t\t\tURL       : " + oAtivos.URL);
                 eCommerce._sbLog.AppendLine(" \t\t\tUSUARIO   : " + oAtivos.Usuario);
                 eCommerce._sbLog.AppendLine(" \t\t\tCHAVE     : " + (string.IsNullOrEmpty(oAtivos.Chave) ? "" : "********"));
@@ -919,7 +919,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsEComPlus.DadosConfiguracao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsEComPlus.DadosConfiguracao");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 throw new Exception("clsEComPlus.DadosConfiguracao: " + exception.Message);
             }
@@ -1004,7 +1004,7 @@ namespace clseCommerce.Classes
             catch (Exception exception)
             {
                 this._sMensagem = "Executar: \n" + exception.Message;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsEComPlus.Executar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsEComPlus.Executar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n" + exception.Message, true);
             }
@@ -1033,7 +1033,10 @@ namespace clseCommerce.Classes
                             List<eCommerce.DadosTransportador> lsCorreiosCfg = await this.PreencheClassConfiguracaoTransportadoras();
                             if ((lsCorreiosCfg != null) && (lsCorreiosCfg.Count > 0))
                             {
-                                new FormGerarEtiquetas { _oAtivo = oAtivo, _oEcommerce = this.oeComm, _lsCorreiosCfg = lsCorreiosCfg }.ShowDialog(this.oeComm.Tela);
+                                using (FormGerarEtiquetas oForm = new FormGerarEtiquetas { _oAtivo = oAtivo, _oEcommerce = this.oeComm, _lsCorreiosCfg = lsCorreiosCfg })
+                                {
+                                    oForm.ShowDialog(this.oeComm.Tela);
+                                }
                                 return;
                             }
                             MessageBox.Show(this.oeComm.Tela, "Dados do Correio não Configurados !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
@@ -1128,7 +1131,7 @@ namespace clseCommerce.Classes
                     this.oeComm.onDisplayMessage("EComPlus\n(Baixar_Vendas)\nVendedor Padrao nao Cadastrado", true);
                     return;
                 }
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (Baixar_Vendas): Buscando Pedidos");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (Baixar_Vendas): Buscando Pedidos");
                 this.oeComm.onDisplayMessage("EComPlus\nBuscando Pedidos...", false);
                 Pedidos_Retorno pedidos = this.JSONGetPedidos();
                 if ((pedidos != null) && ((pedidos.result != null) && (pedidos.result.Count<PedidosResult>() > 0)))
@@ -1173,7 +1176,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (Baixar_Vendas)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (Baixar_Vendas)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n(Baixar_Vendas)\n" + exception.Message, true);
                 throw new Exception("EComPlus\n(Baixar_Vendas)\n" + exception.Message);
@@ -1341,7 +1344,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (GetXMLControleProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (GetXMLControleProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n(GetXMLControleProdutos)\n" + exception.Message, true);
                 throw new Exception("EComPlus\n(GetXMLControleProdutos)\n" + exception.Message);
@@ -1407,7 +1410,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (GetXMLProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (GetXMLProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n(GetXMLProdutosEstoque)\n" + exception.Message, true);
                 throw new Exception("EComPlus\n(GetXMLProdutosEstoque)\n" + exception.Message);
@@ -1451,7 +1454,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tVTEX (GetTXTProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tVTEX (GetTXTProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("VTEX\n(GetTXTProdutosEstoque)\n" + exception.Message, true);
                 throw new Exception("VTEX\n(GetTXTProdutosEstoque)\n" + exception.Message);
@@ -1488,7 +1491,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (PutXMLPromoProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (PutXMLPromoProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n(PutXMLPromoProdutos)\n" + exception.Message, true);
                 throw new Exception("EComPlus\n(PutXMLPromoProdutos)\n" + exception.Message);
@@ -1525,7 +1528,7 @@ namespace clseCommerce.Classes
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@CODLOJA", ProPublicas.sCodLoja);
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@DTFATAT", Auxiliares.Publicas.drEmpresa["DTA_FATURAMENTO"]);
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@CODECOMMERCE", this.oDadoseCommerce.Codigo);
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao");
                 eCommerce._sbLog.AppendLine(" \t\t\tLOJA    : " + ProPublicas.sCodLoja);
                 eCommerce._sbLog.AppendLine(" \t\t\tDT_FATAT: " + Auxiliares.Publicas.drEmpresa["DTA_FATURAMENTO"].ToString());
                 this.oeComm.onDisplayMessage("EComPlus-Verificando Produtos para Envio (Controle)", false);
@@ -1597,12 +1600,12 @@ namespace clseCommerce.Classes
                 else
                 {
                     this.oeComm.onDisplayMessage("EComPlus: Produtos_x_Promocao: Nao Localizados", true);
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao: Nao Localizados");
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao: Nao Localizados");
                 }
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (Subir_DadosProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (Subir_DadosProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n(Subir_DadosProdutos)\n" + exception.Message, true);
                 throw new Exception("EComPlus\n(Subir_DadosProdutos)\n" + exception.Message);
@@ -1635,7 +1638,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (Subir_VendasStatus)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n(Subir_Etiquetas)\n" + exception.Message, true);
                 throw new Exception("EComPlus\n(Subir_Etiquetas)\n" + exception.Message);
@@ -1668,7 +1671,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (Subir_VendasStatus)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n(Subir_VendasStatus)\n" + exception.Message, true);
                 throw new Exception("EComPlus\n(Subir_VendasStatus)\n" + exception.Message);
@@ -1704,7 +1707,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (VerificarMD5WithTXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n(VerificarMD5WithTXT)\n" + exception.Message, true);
                 throw new Exception("EComPlus\n(VerificarMD5WithTXT)\n" + exception.Message);
@@ -1752,7 +1755,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception exception)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tEComPlus (VerificarMD5WithTXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tEComPlus (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this.oeComm.onDisplayMessage("EComPlus\n(VerificarMD5WithTXT)\n" + exception.Message, true);
                 throw new Exception("EComPlus\n(VerificarMD5WithTXT)\n" + exception.Message);
@@ -2049,7 +2052,7 @@ namespace clseCommerce.Classes
                     sIdProduct = drProd["COD_PRODUTO"].ToString().Trim();
                     flag = true;
                 }
-                if (!string.IsNullOrEmpty(json))
+                if (!string.IsNullOrEmpty(json) && ((sIdProduct != "-1") || this.oDadoseCommerce.Cadastrar))
                 {
                     if (sIdProduct == "-1")
                     {
@@ -2542,7 +2545,7 @@ namespace clseCommerce.Classes
             catch (Exception exception)
             {
                 this.ReiniciarWC();
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsEComPlus.IniciarWC");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsEComPlus.IniciarWC");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + exception.Message);
                 this._sMensagem = "IniciarWC: \n" + exception.Message;
                 this.oeComm.onDisplayMessage("EComPlus\n" + exception.Message, true);
