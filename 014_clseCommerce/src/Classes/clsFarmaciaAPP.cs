@@ -392,7 +392,7 @@ namespace clseCommerce.Classes
                     {
                         result = "ERRO";
                         oeComm.onDisplayMessage("FarmaciaAPP\n(BD.BD_Cliente-" + sOrigem + ".CLIENTE)\n" + ex1.Message);
-                        System.IO.File.AppendAllText("ERRO_FarmaciaAPP.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sOrigem + ": " + ex1.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
+                        System.IO.File.AppendAllText("ERRO_FarmaciaAPP.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sOrigem + ": " + ex1.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
                     }
                 }
             }
@@ -400,7 +400,7 @@ namespace clseCommerce.Classes
             {
                 result = "ERRO";
                 oeComm.onDisplayMessage("FarmaciaAPP\n(BD.BD_Cliente-" + sOrigem + ".CLIENTE)\n" + ex1.Message);
-                System.IO.File.AppendAllText("ERRO_FarmaciaAPP.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sOrigem + ": " + ex1.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
+                System.IO.File.AppendAllText("ERRO_FarmaciaAPP.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sOrigem + ": " + ex1.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
             }
             return result;
         }
@@ -724,7 +724,7 @@ namespace clseCommerce.Classes
                     {
                         var oToken = new JSON.FAPP_Token_Retorno();
 
-                        result = Comunicar(enumFarmaciaAPP_Funcoes.GetToken, "grant_type=" + oDadoseCommerce.LojaNumeroCRF + "&scope=" + oDadoseCommerce.Scope + "&client_id=" + oDadoseCommerce.ClientId + "&client_secret=" + oDadoseCommerce.Chave ?? "");
+                        result = Comunicar(enumFarmaciaAPP_Funcoes.GetToken, "grant_type=" + Uri.EscapeDataString(oDadoseCommerce.LojaNumeroCRF ?? "") + "&scope=" + Uri.EscapeDataString(oDadoseCommerce.Scope ?? "") + "&client_id=" + Uri.EscapeDataString(oDadoseCommerce.ClientId ?? "") + "&client_secret=" + Uri.EscapeDataString(oDadoseCommerce.Chave ?? ""));
                         if (result != null)
                         {
                             if (!string.IsNullOrEmpty(result.APIRestResult))
@@ -837,7 +837,7 @@ namespace clseCommerce.Classes
 
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + new Uri(new Uri(sURL), sURLComp));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + new Uri(new Uri(sURL), sURLComp));
 
                 _apiFarmaciaAPP = (HttpWebRequest)WebRequest.Create(new Uri(new Uri(sURL), sURLComp));
                 _apiFarmaciaAPP.Timeout = 40000;
@@ -861,7 +861,7 @@ namespace clseCommerce.Classes
 
                 if (!string.IsNullOrEmpty(sDadosEnvio))
                 {
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + (enumFuncao != enumFarmaciaAPP_Funcoes.GetToken ? sDadosEnvio : "****"));
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + (enumFuncao != enumFarmaciaAPP_Funcoes.GetToken ? sDadosEnvio : "****"));
 
                     requestBytes = System.Text.Encoding.UTF8.GetBytes(sDadosEnvio);
                     _apiFarmaciaAPP.ContentLength = requestBytes.Length;
@@ -882,7 +882,7 @@ namespace clseCommerce.Classes
                 }
 
                 result.APIRestResult = (result.APIRestResult != null && result.APIRestResult != string.Empty && result.APIRestResult != "null") ? result.APIRestResult : "";
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t<< " + (enumFuncao != enumFarmaciaAPP_Funcoes.GetToken ? result.APIRestResult : "****"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t<< " + (enumFuncao != enumFarmaciaAPP_Funcoes.GetToken ? result.APIRestResult : "****"));
             }
             catch (WebException wex)
             {
@@ -908,14 +908,14 @@ namespace clseCommerce.Classes
                     result.RetornoMensagem = wex.Message;
                     result.APIRestResult = wex.Message;
                 }
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (Comunicar-Web-Ex): << " + result.APIRestResult);
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (Comunicar-Web-Ex): << " + result.APIRestResult);
             }
             catch (Exception ex)
             {
                 result.RetornoCodigo = 999999;
                 result.RetornoMensagem = ex.Message;
                 _sMensagem = "Comunicar: " + '\n' + result.RetornoMensagem;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsFarmaciaAPP.Comunicar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsFarmaciaAPP.Comunicar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP (Comunicar-Ex): " + '\n' + result.RetornoMensagem);
                 throw new Exception("RA-Comunicar - \n" + ex.Message);
@@ -944,7 +944,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 ReiniciarWC();
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsFarmaciaAPP.IniciarWC");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsFarmaciaAPP.IniciarWC");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 _sMensagem = "IniciarWC: " + '\n' + ex.Message;
                 oeComm.onDisplayMessage("FarmaciaAPP" + '\n' + ex.Message);
@@ -993,7 +993,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 result = false;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (AlterarMD5TXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (AlterarMD5TXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP\n(AlterarMD5TXT)\n" + ex.Message);
                 throw new Exception("FarmaciaAPP\n(AlterarMD5TXT)\n" + ex.Message);
@@ -1028,7 +1028,7 @@ namespace clseCommerce.Classes
                     return;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (Baixar_Vendas): Buscando Pedidos");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (Baixar_Vendas): Buscando Pedidos");
 
                 oeComm.onDisplayMessage("FarmaciaAPP\nBuscando Pedidos...", false);
 
@@ -1071,7 +1071,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (Baixar_Vendas)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (Baixar_Vendas)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 oeComm.onDisplayMessage("FarmaciaAPP\n(Baixar_Vendas)\n" + ex.Message);
@@ -1218,7 +1218,7 @@ namespace clseCommerce.Classes
 
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (GetXMLControleProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (GetXMLControleProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP\n(GetXMLControleProdutos)\n" + ex.Message);
                 throw new Exception("FarmaciaAPP\n(GetXMLControleProdutos)\n" + ex.Message);
@@ -1286,7 +1286,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (GetXMLProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (GetXMLProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP\n(GetXMLProdutosEstoque)\n" + ex.Message);
                 throw new Exception("FarmaciaAPP\n(GetXMLProdutosEstoque)\n" + ex.Message);
@@ -1333,7 +1333,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (GetTXTProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (GetTXTProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP\n(GetTXTProdutosEstoque)\n" + ex.Message);
                 throw new Exception("FarmaciaAPP\n(GetTXTProdutosEstoque)\n" + ex.Message);
@@ -1376,7 +1376,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (PutXMLPromoProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (PutXMLPromoProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP\n(PutXMLPromoProdutos)\n" + ex.Message);
                 throw new Exception("FarmaciaAPP\n(PutXMLPromoProdutos)\n" + ex.Message);
@@ -1414,7 +1414,7 @@ namespace clseCommerce.Classes
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@CODLOJA", ProPublicas.sCodLoja);
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@DTFATAT", Publicas.drEmpresa["DTA_FATURAMENTO"]);
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao");
                 eCommerce._sbLog.AppendLine(" \t\t\tLOJA    : " + ProPublicas.sCodLoja);
                 eCommerce._sbLog.AppendLine(" \t\t\tDT_FATAT: " + Publicas.drEmpresa["DTA_FATURAMENTO"].ToString());
 
@@ -1446,6 +1446,8 @@ namespace clseCommerce.Classes
                         {
                             if (eCommerce.bTerminar || eCommerce.bSuspend)
                             {
+                                if (lProdutos != null)
+                                    AlterarMD5TXT(ref oTXTPromoProdutos, lProdutos);
                                 sbProds = null;
                                 lProdutos = null;
                                 break;
@@ -1511,13 +1513,13 @@ namespace clseCommerce.Classes
                 else
                 {
                     oeComm.onDisplayMessage("FarmaciaAPP: Produtos_x_Promocao: Nao Localizados");
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao: Nao Localizados");
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao: Nao Localizados");
                 }
 
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (Subir_DadosProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (Subir_DadosProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP\n(Subir_DadosProdutos)\n" + ex.Message);
                 throw new Exception("FarmaciaAPP\n(Subir_DadosProdutos)\n" + ex.Message);
@@ -1551,7 +1553,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (Subir_VendasStatus)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP\n(Subir_Etiquetas)\n" + ex.Message);
                 throw new Exception("FarmaciaAPP\n(Subir_Etiquetas)\n" + ex.Message);
@@ -1585,7 +1587,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (Subir_VendasStatus)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP\n(Subir_VendasStatus)\n" + ex.Message);
                 throw new Exception("FarmaciaAPP\n(Subir_VendasStatus)\n" + ex.Message);
@@ -1650,7 +1652,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tFarmaciaAPP (VerificarMD5WithTXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tFarmaciaAPP (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP\n(VerificarMD5WithTXT)\n" + ex.Message);
                 throw new Exception("FarmaciaAPP\n(VerificarMD5WithTXT)\n" + ex.Message);
@@ -1847,8 +1849,9 @@ namespace clseCommerce.Classes
                 oRet = new JSON.RetornoHTTP.Rootobject();
                 bool lError = false;
 
-                oPedido.invoiceNumber = GetInvoiceNumberOrKey("N", oVenda);
                 oPedido.invoiceNumber = GetInvoiceNumberOrKey("K", oVenda);
+                if (string.IsNullOrEmpty(oPedido.invoiceNumber))
+                    oPedido.invoiceNumber = GetInvoiceNumberOrKey("N", oVenda);
                 oPedido.invoiceValue = Convert.ToInt32((decimal)oVenda["vlr_venda"] * 100);
                 oPedido.issuanceDate = System.DateTime.UtcNow.ToString("s");
                 
@@ -2273,7 +2276,7 @@ namespace clseCommerce.Classes
                 ProPublicas.Configuracao(wTela, sCommerce, "Venda", ref sTemp, ProPublicas.ConfiguracaoEnum.IP, "", ProPublicas.sCodLoja, tpConexao, sGravarLer);
                 oAtivos.Venda = sTemp == "S";
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"));
                 eCommerce._sbLog.AppendLine(" \t\t\tURL           : " + oAtivos.URL);
                 eCommerce._sbLog.AppendLine(" \t\t\tURL TOKEN     : " + oAtivos.URLToken);
                 eCommerce._sbLog.AppendLine(" \t\t\tGRANT TYPE    : " + oAtivos.LojaNumeroCRF);
@@ -2287,7 +2290,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsFarmaciaAPP.DadosConfiguracao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsFarmaciaAPP.DadosConfiguracao");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 throw new Exception("clsFarmaciaAPP.DadosConfiguracao: " + ex.Message);
             }
@@ -2379,7 +2382,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 _sMensagem = "Executar: " + '\n' + ex.Message;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsFarmaciaAPP.Executar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsFarmaciaAPP.Executar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("FarmaciaAPP" + '\n' + ex.Message);
                 return;
