@@ -70,7 +70,7 @@ namespace clseCommerce.Classes
                 oComando.Parameters.AddWithValue("@DTFATAT", Publicas.drEmpresa["DTA_FATURAMENTO"]);
                 
                 //GRAVARLOG
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao");
                 eCommerce._sbLog.AppendLine(" \t\t\tLOJA    : " + Almevik.ProPublicas.sCodLoja);
                 eCommerce._sbLog.AppendLine(" \t\t\tDT_FATAT: " + Publicas.drEmpresa["DTA_FATURAMENTO"].ToString());
 
@@ -151,13 +151,13 @@ namespace clseCommerce.Classes
                 {
                     oeComm.onDisplayMessage("Magento: " + "Produtos_x_Promocao: " + "Nao Localizados", true);
                     //GRAVARLOG
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao: " + "Nao Localizados");
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao: " + "Nao Localizados");
                 }
             }
             catch (Exception ex)
             {
                 //GRAVARLOG
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsMagento.Atualizar_Produto");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsMagento.Atualizar_Produto");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("Magento" + "\n" + ex.Message, true);
             }
@@ -244,7 +244,7 @@ namespace clseCommerce.Classes
                     oComando.Connection = (System.Data.SqlClient.SqlConnection)oConexao;
 
                 //GRAVARLOG
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "ConectarBaseDados: " + oeComm.ConectarEm);
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "ConectarBaseDados: " + oeComm.ConectarEm);
             }
             catch (Exception ex)
             {
@@ -253,7 +253,7 @@ namespace clseCommerce.Classes
             }
             finally
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "ConectarBaseDados: " + (bRetorno ? "CONECTADO AO BANCO DE DADOS" : "ERRO AO CONECTAR A BASE DE DADOS"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "ConectarBaseDados: " + (bRetorno ? "CONECTADO AO BANCO DE DADOS" : "ERRO AO CONECTAR A BASE DE DADOS"));
             }
 
             return bRetorno;
@@ -286,7 +286,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 //GRAVARLOG
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsMagento.ConectarMagento");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsMagento.ConectarMagento");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 _sMensagem = "ConectarMagento: " + "\n" + ex.Message;
@@ -340,7 +340,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 //GRAVARLOG
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsMagento.IniciarWS");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsMagento.IniciarWS");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 _sMensagem = "IniciarWS: " + "\n" + ex.Message;
                 _wsMgt = null;
@@ -348,8 +348,8 @@ namespace clseCommerce.Classes
             }
             finally
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "TOKEN    : " + (string.IsNullOrEmpty(oDadoseCommerce.Token) ? "" : "********"));
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "IniciarWS: " + (retorno ? "CONECTADO" : "NAO CONECTADO"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "TOKEN    : " + (string.IsNullOrEmpty(oDadoseCommerce.Token) ? "" : "********"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "IniciarWS: " + (retorno ? "CONECTADO" : "NAO CONECTADO"));
 
                 if (!retorno)
                     oeComm.onDisplayMessage("Erro ao Conectar MAGENTO" + "\n" + "Verifique Usuário e Senha", true);
@@ -387,7 +387,7 @@ namespace clseCommerce.Classes
                 oAtivos.Estoque = (sOutros == "S");
 
                 //GRAVARLOG
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"));
                 eCommerce._sbLog.AppendLine(" \t\t\tURL       : " + oAtivos.URL);
                 eCommerce._sbLog.AppendLine(" \t\t\tUSUARIO   : " + oAtivos.Usuario);
                 // The password is never written to the log, only a mask showing whether one is
@@ -400,7 +400,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 //GRAVARLOG
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsMagento.DadosConfiguracao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsMagento.DadosConfiguracao");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 throw new Exception("clsMagento.DadosConfiguracao: " + ex.Message);
@@ -451,7 +451,7 @@ namespace clseCommerce.Classes
             {
                 _sMensagem = "Executar: " + "\n" + ex.Message;
                 //GRAVARLOG
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsMagento.Executar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsMagento.Executar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("Magento" + "\n" + ex.Message, true);
             }
@@ -492,7 +492,7 @@ namespace clseCommerce.Classes
                     else
                     {
                         //GRAVARLOG
-                        eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "(FAULT) clsMagento.WSProdutoIncluir");
+                        eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "(FAULT) clsMagento.WSProdutoIncluir");
                         eCommerce._sbLog.AppendLine(" \t\t\t" + "Produto: " + sCodigo);
                         eCommerce._sbLog.AppendLine(" \t\t\t" + exFault.Message);
                     }
@@ -500,7 +500,7 @@ namespace clseCommerce.Classes
                 else
                 {
                     //GRAVARLOG
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "(FAULT) clsMagento.WSProdutoIncluir");
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "(FAULT) clsMagento.WSProdutoIncluir");
                     eCommerce._sbLog.AppendLine(" \t\t\t" + "Produto: " + sCodigo);
                     eCommerce._sbLog.AppendLine(" \t\t\t" + exFault.Message);
                 }
