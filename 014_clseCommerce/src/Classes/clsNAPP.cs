@@ -439,7 +439,7 @@ namespace clseCommerce.Classes
                 {
                     sRet = "ERRO";
                     oeComm.onDisplayMessage("NAPP" + "\n(BD.BD_Cliente-" + sLR + ".CLIENTE)\n" + se.Message, true);
-                    System.IO.File.AppendAllText("ERRO_NAPP.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sLR + ": " + se.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
+                    System.IO.File.AppendAllText("ERRO_NAPP.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sLR + ": " + se.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
                 }
 
 
@@ -449,7 +449,7 @@ namespace clseCommerce.Classes
                 sRet = "ERRO";
 
                 oeComm.onDisplayMessage("NAPP" + "\n(BD.BD_Cliente-" + sLR + ".CLIENTE)\n" + err.Message, true);
-                System.IO.File.AppendAllText("ERRO_NAPP.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sLR + ": " + err.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
+                System.IO.File.AppendAllText("ERRO_NAPP.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sLR + ": " + err.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
 
 
             }
@@ -646,7 +646,7 @@ namespace clseCommerce.Classes
                     sSQLNormal = MyExtensions.Parametro(sSQLNormal, "ideproduto", (oItem.external_sku ?? ""));
                     sSQLNormal = MyExtensions.Parametro(sSQLNormal, "qtdproduto", (decimal)oItem.quantity);
                     sSQLNormal = MyExtensions.Parametro(sSQLNormal, "vlritem", Almevik.ProPublicas.Arredondar("V", (decimal)oItem.values_amount.unit, (decimal)oItem.quantity, ""));
-                    sSQLNormal = MyExtensions.Parametro(sSQLNormal, "vlrdesc2", Almevik.ProPublicas.Arredondar("V", dValorDescontoRateado, (decimal)oItem.quantity, ""));
+                    sSQLNormal = MyExtensions.Parametro(sSQLNormal, "vlrdesc2", Almevik.ProPublicas.Arredondar("V", dValorDescontoRateado, (decimal)1, ""));
                     sSQLNormal = MyExtensions.Parametro(sSQLNormal, "vlrdesc3", Almevik.ProPublicas.Arredondar("V", dDescontoGeralIns, (decimal)oItem.quantity, ""));
                     sSQLNormal = MyExtensions.Parametro(sSQLNormal, "vlrvenda", Almevik.ProPublicas.Arredondar("V", (decimal)oItem.values_amount.total - dFreteTotal - dAcrescimoTotal, (decimal)1, ""));
 
@@ -887,7 +887,7 @@ namespace clseCommerce.Classes
                 }
 
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + new System.Uri(new System.Uri(sURL), sMetodo).ToString());
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + new System.Uri(new System.Uri(sURL), sMetodo).ToString());
 
                 _apiNAPP = (HttpWebRequest)System.Net.WebRequest.Create(new System.Uri(new System.Uri(sURL), sMetodo));
                 _apiNAPP.Timeout = ((40 * 1000));
@@ -914,7 +914,7 @@ namespace clseCommerce.Classes
 
                 if (string.IsNullOrEmpty(sDadosEnvio) == false)
                 {
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + sDadosEnvio);
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + sDadosEnvio);
                     byte[] requestBytes = Encoding.UTF8.GetBytes(sDadosEnvio);
                     _apiNAPP.ContentLength = (long)requestBytes.Length;
                     using (Stream stRequest = _apiNAPP.GetRequestStream())
@@ -934,7 +934,7 @@ namespace clseCommerce.Classes
                 }
 
                 BodyRetorno.APIRestResult = ((BodyRetorno.APIRestResult == null) || (BodyRetorno.APIRestResult == string.Empty) || (BodyRetorno.APIRestResult == "null") ? "" : BodyRetorno.APIRestResult);
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t<< " + BodyRetorno.APIRestResult);
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t<< " + BodyRetorno.APIRestResult);
             }
             catch (WebException wex)
             {
@@ -963,7 +963,7 @@ namespace clseCommerce.Classes
                     BodyRetorno.APIRestResult = wex.Message;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "NAPP (Comunicar-Web-Ex): " + "<< " + BodyRetorno.APIRestResult);
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "NAPP (Comunicar-Web-Ex): " + "<< " + BodyRetorno.APIRestResult);
 
             }
             catch (Exception err)
@@ -973,7 +973,7 @@ namespace clseCommerce.Classes
                 BodyRetorno.RetornoMensagem = err.Message;
                 _sMensagem = "Comunicar: \n" + BodyRetorno.RetornoMensagem;
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "clsNAPP.Comunicar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "clsNAPP.Comunicar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + err.Message);
                 oeComm.onDisplayMessage("NAPP (Comunicar-Ex): \n" + BodyRetorno.RetornoMensagem, true);
                 throw new Exception("RA-Comunicar - " + "\n" + err.Message);
@@ -1000,7 +1000,7 @@ namespace clseCommerce.Classes
             {
                 ReiniciarWC();
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "clsNAPP.IniciarWC");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "clsNAPP.IniciarWC");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + err.Message);
                 _sMensagem = "IniciarWC: \n" + err.Message;
                 oeComm.onDisplayMessage("NAPP\n" + err.Message, true);
@@ -1039,7 +1039,7 @@ namespace clseCommerce.Classes
                     return;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "NAPP (Baixar_Vendas): Buscando Pedidos");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "NAPP (Baixar_Vendas): Buscando Pedidos");
                 oeComm.onDisplayMessage("NAPP-\nBuscando Pedidos...", false);
 
 
@@ -1097,7 +1097,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception err)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "NAPP (Baixar_Vendas)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "NAPP (Baixar_Vendas)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + err.Message);
                 oeComm.onDisplayMessage("NAPP" + "\n" + "(Baixar_Vendas)" + "\n" + err.Message, true);
                 throw new Exception("NAPP" + "\n" + "(Baixar_Vendas)" + "\n" + err.Message);
@@ -1388,7 +1388,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception err)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "NAPP (Subir_VendasStatus)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "NAPP (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + err.Message);
                 oeComm.onDisplayMessage("NAPP" + "\n" + "(Subir_VendasStatus)" + "\n" + err.Message, true);
 
@@ -1925,7 +1925,7 @@ namespace clseCommerce.Classes
                 ProPublicas.Configuracao(wTela, sInt, "Venda", ref sDados, ProPublicas.ConfiguracaoEnum.Usuario_Local, string.Empty, ProPublicas.sCodLoja, tpConexao, sGravarLer);
                 oAtivos.Venda = (sDados == "S");
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"));
                 eCommerce._sbLog.AppendLine(" \t\t\t" + "URL           : " + oAtivos.URL);
                 eCommerce._sbLog.AppendLine(" \t\t\t" + "TOKEN         : " + (string.IsNullOrEmpty(oAtivos.Token) ? "" : "********"));
                 eCommerce._sbLog.AppendLine(" \t\t\t" + "VEN PADRAO    : " + oAtivos.VendedorPadrao);
@@ -1937,7 +1937,7 @@ namespace clseCommerce.Classes
             catch (Exception err)
             {
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "clsNAPP.DadosConfiguracao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "clsNAPP.DadosConfiguracao");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + err.Message);
                 throw new Exception("clsNAPP.DadosConfiguracao: " + err.Message);
             }
@@ -2010,7 +2010,7 @@ namespace clseCommerce.Classes
             catch (Exception err)
             {
                 _sMensagem = "Executar: \n" + err.Message;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + "clsNAPP.Executar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + "clsNAPP.Executar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + err.Message);
                 oeComm.onDisplayMessage("NAPP" + "\n" + err.Message, true);
             }
