@@ -594,7 +594,7 @@ namespace clseCommerce.Classes
             {
                 bRetorno = false;
                 dtAtivos = null;
-                SetMensagem(ex.ToString(), "");
+                throw new Exception(SetMensagem($"{nameof(GetIntegracoes)}: \n{ex.Message}", ""));
             }            
             return bRetorno;
         }
