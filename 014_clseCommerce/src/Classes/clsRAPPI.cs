@@ -82,7 +82,7 @@ namespace clseCommerce.Classes
                 // The API key travels as an "api_key" header, not in the body.
                 dBody.Add("api_key", oDadoseCommerce.Token);
                 //
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + new Uri(sLink));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + new Uri(sLink));
                 //------------------------------------------------------
                 this._apiRAPPI = (System.Net.HttpWebRequest)System.Net.WebRequest.Create(new Uri(sLink));
                 this._apiRAPPI.Timeout = 90000;
@@ -107,7 +107,7 @@ namespace clseCommerce.Classes
                 this._apiRAPPI.ServicePoint.Expect100Continue = false;
                 if (!string.IsNullOrEmpty(sDadosEnvio))
                 {
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + sDadosEnvio);
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + sDadosEnvio);
                     bPostData = System.Text.Encoding.UTF8.GetBytes(sDadosEnvio);
                     // The length is set in bytes of the UTF-8 body, not in characters, since
                     // accented product names take more than one byte.
@@ -128,7 +128,7 @@ namespace clseCommerce.Classes
                 }
                 //
                 oRetEnvio.APIRestResult = (oRetEnvio.APIRestResult != null) && (oRetEnvio.APIRestResult != string.Empty) && (oRetEnvio.APIRestResult != "null") ? oRetEnvio.APIRestResult : "";
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t<< " + oRetEnvio.APIRestResult);
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t<< " + oRetEnvio.APIRestResult);
             }
             catch (System.Net.WebException ex)
             {
@@ -153,14 +153,14 @@ namespace clseCommerce.Classes
                     oRetEnvio.APIRestResult = ex.Message;
                 }
                 //
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tRAPPI (Comunicar-Web-Ex): << " + oRetEnvio.APIRestResult);
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tRAPPI (Comunicar-Web-Ex): << " + oRetEnvio.APIRestResult);
             }
             catch (System.Exception ex)
             {
                 oRetEnvio.RetornoCodigo            = 999999;
                 oRetEnvio.RetornoMensagem          = ex.Message;
                 _sMensagem                         = "Comunicar: \n" + oRetEnvio.RetornoMensagem;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsRAPPI.Comunicar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsRAPPI.Comunicar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("RAPPI (Comunicar-Ex): \n" + oRetEnvio.RetornoMensagem, true);
                 // The caller's catch block wraps this message again, so the displayed text nests
@@ -189,7 +189,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 this.ReiniciarWC();
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsRAPPI.IniciarWC");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsRAPPI.IniciarWC");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 _sMensagem = "IniciarWC: \n" + ex.Message;
                 oeComm.onDisplayMessage("RAPPI\n" + ex.Message, true);
@@ -249,7 +249,7 @@ namespace clseCommerce.Classes
             catch (System.Exception ex)
             {
                 fRetorno = false;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tRAPPI (AlterarMD5TXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tRAPPI (AlterarMD5TXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("RAPPI\n(AlterarMD5TXT)\n" + ex.Message, true);
                 throw new Exception("RAPPI\n(AlterarMD5TXT)\n" + ex.Message);
@@ -277,7 +277,7 @@ namespace clseCommerce.Classes
             }
             catch (System.Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tRAPPI (ApagarTXTControleProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tRAPPI (ApagarTXTControleProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("RAPPI\n(ApagarTXTControleProdutos)\n" + ex.Message, true);
                 throw new Exception("RAPPI\n(ApagarTXTControleProdutos)\n" + ex.Message);
@@ -416,7 +416,7 @@ namespace clseCommerce.Classes
             }
             catch (System.Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tRAPPI (GetTXTControleProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tRAPPI (GetTXTControleProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("RAPPI\n(GetTXTControleProdutos)\n" + ex.Message, true);
                 throw new Exception("RAPPI\n(GetTXTControleProdutos)\n" + ex.Message);
@@ -467,7 +467,7 @@ namespace clseCommerce.Classes
             }
             catch (System.Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tVTEX (GetTXTProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tVTEX (GetTXTProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n(GetTXTProdutosEstoque)\n" + ex.Message, true);
                 throw new Exception("VTEX\n(GetTXTProdutosEstoque)\n" + ex.Message);
@@ -539,7 +539,7 @@ namespace clseCommerce.Classes
             }
             catch (System.Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tRAPPI (PutXMLPromoProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tRAPPI (PutXMLPromoProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("RAPPI\n(PutXMLPromoProdutos)\n" + ex.Message, true);
                 throw new Exception("RAPPI\n(PutXMLPromoProdutos)\n" + ex.Message);
@@ -583,7 +583,7 @@ namespace clseCommerce.Classes
                 clsPublicas._oComandoLocal.Parameters.Clear();
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@CODLOJA", Almevik.ProPublicas.sCodLoja);
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@DTFATAT", Auxiliares.Publicas.drEmpresa["DTA_FATURAMENTO"]);
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao");
                 eCommerce._sbLog.AppendLine(" \t\t\tLOJA    : " + Almevik.ProPublicas.sCodLoja);
                 eCommerce._sbLog.AppendLine(" \t\t\tDT_FATAT: " + Auxiliares.Publicas.drEmpresa["DTA_FATURAMENTO"].ToString());
                 //
@@ -666,12 +666,12 @@ namespace clseCommerce.Classes
                 else
                 {
                     oeComm.onDisplayMessage("RAPPI: Produtos_x_Promocao: Nao Localizados", true);
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao: Nao Localizados");
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao: Nao Localizados");
                 }
             }
             catch (System.Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tRAPPI (Subir_DadosProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tRAPPI (Subir_DadosProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("RAPPI\n(Subir_DadosProdutos)\n" + ex.Message, true);
                 throw new Exception("RAPPI\n(Subir_DadosProdutos)\n" + ex.Message);
@@ -730,7 +730,7 @@ namespace clseCommerce.Classes
             }
             catch (System.Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tRAPPI (VerificarMD5WithTXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tRAPPI (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("RAPPI\n(VerificarMD5WithTXT)\n" + ex.Message, true);
                 throw new Exception("RAPPI\n(VerificarMD5WithTXT)\n" + ex.Message);
@@ -809,7 +809,7 @@ namespace clseCommerce.Classes
             }
             catch (System.Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tRAPPI (VerificarMD5WithTXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tRAPPI (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("RAPPI\n(VerificarMD5WithTXT)\n" + ex.Message, true);
                 throw new Exception("RAPPI\n(VerificarMD5WithTXT)\n" + ex.Message);
@@ -918,13 +918,13 @@ namespace clseCommerce.Classes
                 Almevik.ProPublicas.Configuracao(wTela, sNomeCommerce, "API Key-Token", ref oAtivos.Token, ProPublicas.ConfiguracaoEnum.String, "", Almevik.ProPublicas.sCodLoja, tpConexao, sGravarLer);
                 Almevik.ProPublicas.Configuracao(wTela, sNomeCommerce, "TOKEN VALIDADE", ref oAtivos.TokenValidade, ProPublicas.ConfiguracaoEnum.String, "", Almevik.ProPublicas.sCodLoja, tpConexao, sGravarLer);
                 //
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"));
                 eCommerce._sbLog.AppendLine(" \t\t\tURL       : " + oAtivos.URL);
                 eCommerce._sbLog.AppendLine(" \t\t\tAPI-KEY-T : " + (string.IsNullOrEmpty(oAtivos.Token) ? "" : "****"));
             }
             catch (System.Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsRAPPI.DadosConfiguracao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsRAPPI.DadosConfiguracao");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 throw new Exception("clsRAPPI.DadosConfiguracao: " + ex.Message);
             }
@@ -986,7 +986,7 @@ namespace clseCommerce.Classes
             catch (System.Exception ex)
             {
                 this._sMensagem = "Executar: \n" + ex.Message;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsRAPPI.Executar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsRAPPI.Executar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("RAPPI\n" + ex.Message, true);
             }
