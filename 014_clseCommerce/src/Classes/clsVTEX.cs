@@ -235,7 +235,7 @@ namespace clseCommerce.Classes
                         oeComm.onDisplayMessage("VTEX\n(BD.BD_Cliente-" + sFonelocal + ".CLIENTE)\n" + sql_ex.Message, true);
 
                         File.AppendAllText("ERRO_VTEX.TXT",
-                            DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sFonelocal + ": " + sql_ex.Message +
+                            DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sFonelocal + ": " + sql_ex.Message +
                             "\nNUVEM: " + sSQL +
                             "\nLOCAL: " + sSQL2);
                     }
@@ -246,7 +246,7 @@ namespace clseCommerce.Classes
                     oeComm.onDisplayMessage("VTEX\n(BD.BD_Cliente-" + sFonelocal + ".CLIENTE)\n" + ex.Message, true);
 
                     File.AppendAllText("ERRO_VTEX.TXT",
-                        DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sFonelocal + ": " + ex.Message +
+                        DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sFonelocal + ": " + ex.Message +
                         "\nNUVEM: " + sSQL +
                         "\nLOCAL: " + sSQL2);
                 }
@@ -398,6 +398,7 @@ namespace clseCommerce.Classes
                     sSQL = sSQL.Parametro("vlrvenda",
                         Almevik.ProPublicas.Arredondar("V", oProd.sellingPrice / 100.00M, oProd.quantity, "", 'S'));
 
+                    pesotot = 0.00M;
                     if (oProd.additionalInfo != null && oProd.additionalInfo.dimension != null)
                         pesotot = (decimal) oProd.additionalInfo.dimension.weight;
 
@@ -492,7 +493,7 @@ namespace clseCommerce.Classes
                 bRetorno = false;
                 oeComm.onDisplayMessage("VTEX\n(BD.BD_Venda)\n" + ex.Message, true);
                 File.AppendAllText("ERRO_VTEX_VENDA.TXT",
-                    "<< " + DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + ex.ToString() +
+                    "<< " + DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + ex.ToString() +
                     "\nComando: " + clsPublicas._oComandoLocal.CommandText + "\n");
             }
 
@@ -623,7 +624,7 @@ namespace clseCommerce.Classes
                         break;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " +
                                             new Uri(new Uri(sUrl), sPath));
 
                 _apiVTEX = (HttpWebRequest) WebRequest.Create(new Uri(new Uri(sUrl), sPath));
@@ -639,7 +640,7 @@ namespace clseCommerce.Classes
 
                 if (!string.IsNullOrEmpty(sDadosEnvio))
                 {
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + sDadosEnvio);
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + sDadosEnvio);
                     buffer = Encoding.UTF8.GetBytes(sDadosEnvio);
                     _apiVTEX.ContentLength = buffer.Length;
 
@@ -663,7 +664,7 @@ namespace clseCommerce.Classes
                     ? oRetorno.APIRestResult
                     : "";
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t<< " +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t<< " +
                                             oRetorno.APIRestResult);
             }
             catch (WebException ex)
@@ -690,7 +691,7 @@ namespace clseCommerce.Classes
                     oRetorno.APIRestResult = ex.Message;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (Comunicar-Web-Ex): << " + oRetorno.APIRestResult);
             }
             catch (Exception ex)
@@ -699,7 +700,7 @@ namespace clseCommerce.Classes
                 oRetorno.RetornoMensagem = ex.Message;
 
                 _sMensagem = "Comunicar: \n" + oRetorno.RetornoMensagem;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsVTEX.Comunicar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsVTEX.Comunicar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX (Comunicar-Ex): \n" + oRetorno.RetornoMensagem, true);
                 throw new Exception("RA-Comunicar - \n" + ex.Message);
@@ -725,7 +726,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 ReiniciarWC();
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsVTEX.IniciarWC");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsVTEX.IniciarWC");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 _sMensagem = "IniciarWC: \n" + ex.Message;
                 oeComm.onDisplayMessage("VTEX\n" + ex.Message, true);
@@ -762,7 +763,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 bRetorno = false;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (AlterarMD5TXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n(AlterarMD5TXT)\n" + ex.Message, true);
@@ -792,7 +793,7 @@ namespace clseCommerce.Classes
                     return;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (Baixar_Vendas): Buscando Pedidos");
 
                 oeComm.onDisplayMessage("VTEX\nBuscando Pedidos...", false);
@@ -841,7 +842,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tVTEX (Baixar_Vendas)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tVTEX (Baixar_Vendas)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n(Baixar_Vendas)\n" + ex.Message, true);
                 throw new Exception("VTEX\n(Baixar_Vendas)\n" + ex.Message);
@@ -979,7 +980,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (GetXMLControleProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n(GetXMLControleProdutos)\n" + ex.Message, true);
@@ -1053,7 +1054,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (GetXMLProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n(GetXMLProdutosEstoque)\n" + ex.Message, true);
@@ -1097,7 +1098,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (GetTXTProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n(GetTXTProdutosEstoque)\n" + ex.Message, true);
@@ -1127,7 +1128,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (GravaProdutosSemSKUEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n(GravaProdutosSemSKUEstoque)\n" + ex.Message, true);
@@ -1165,7 +1166,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (PutXMLPromoProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n(PutXMLPromoProdutos)\n" + ex.Message, true);
@@ -1214,7 +1215,7 @@ namespace clseCommerce.Classes
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@DTFATAT",
                     Publicas.drEmpresa["DTA_FATURAMENTO"]);
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao");
                 eCommerce._sbLog.AppendLine(" \t\t\tLOJA    : " + Almevik.ProPublicas.sCodLoja);
                 eCommerce._sbLog.AppendLine(" \t\t\tDT_FATAT: " +
                                             Publicas.drEmpresa["DTA_FATURAMENTO"].ToString());
@@ -1263,9 +1264,9 @@ namespace clseCommerce.Classes
                             if (eCommerce.bTerminar || eCommerce.bSuspend) break;
                             if (bFlag && iIdSku >= 0)
                             {
-                                if (oDadoseCommerce.Estoque) JSONPutEstoque(iIdSku, dt.Rows[j]);
+                                if (oDadoseCommerce.Estoque && !JSONPutEstoque(iIdSku, dt.Rows[j])) bAlterar = false;
                                 if (eCommerce.bTerminar || eCommerce.bSuspend) break;
-                                if (oDadoseCommerce.Preco) JSONPutPreco(iIdSku, dt.Rows[j]);
+                                if (oDadoseCommerce.Preco && !JSONPutPreco(iIdSku, dt.Rows[j])) bAlterar = false;
                             }
                             else
                             {
@@ -1293,13 +1294,13 @@ namespace clseCommerce.Classes
                 else
                 {
                     oeComm.onDisplayMessage("VTEX: Produtos_x_Promocao: Nao Localizados", true);
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                                 "\tProdutos_x_Promocao: Nao Localizados");
                 }
             }
             catch (Exception e)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (Subir_DadosProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + e.Message);
                 oeComm.onDisplayMessage("VTEX\n(Subir_DadosProdutos)\n" + e.Message, true);
@@ -1333,7 +1334,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception e)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + e.Message);
                 oeComm.onDisplayMessage("VTEX\n(Subir_Etiquetas)\n" + e.Message, true);
@@ -1365,7 +1366,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception e)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + e.Message);
                 oeComm.onDisplayMessage("VTEX\n(Subir_VendasStatus)\n" + e.Message, true);
@@ -1411,7 +1412,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n(VerificarMD5WithTXT)\n" + ex.Message, true);
@@ -1472,7 +1473,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") +
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") +
                                             "\tVTEX (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n(VerificarMD5WithTXT)\n" + ex.Message, true);
@@ -1807,8 +1808,8 @@ namespace clseCommerce.Classes
                 oRetHTTP = new JSON.RetornoHTTP.Rootobject();
                 var bFlag = false;
 
-                JSONEnvio.invoiceNumber = GetInvoiceNumberOrKey("N", oVenda);
                 JSONEnvio.invoiceNumber = GetInvoiceNumberOrKey("K", oVenda);
+                if (string.IsNullOrEmpty(JSONEnvio.invoiceNumber)) JSONEnvio.invoiceNumber = GetInvoiceNumberOrKey("N", oVenda);
                 JSONEnvio.invoiceValue = Convert.ToInt32((decimal) oVenda["vlr_venda"] * 100.00M);
                 JSONEnvio.issuanceDate = DateTime.UtcNow.ToString("s");
 
@@ -2069,7 +2070,7 @@ namespace clseCommerce.Classes
                 dVendaN = Publicas.objAUX.Trunca(dVendaN, 2);
                 dPromoN = Publicas.objAUX.Trunca(dPromoN, 2);
 
-                var cFrete = ((100 - (dPromoN / dVendaN) * 100));
+                var cFrete = dVendaN != 0.00M ? ((100 - (dPromoN / dVendaN) * 100)) : 0.00M;
                 cFrete = Publicas.objAUX.Trunca(cFrete, 2);
 
                 JSONEnvio.markup = 0.0f;
@@ -2318,7 +2319,7 @@ namespace clseCommerce.Classes
                 Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_NumeroDiretoria", ref oAtivos.oDadosCorreio.NumeroDiretoria, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
                 Almevik.ProPublicas.Configuracao(wTela, sSecaoeCommerce, "Correios_DimensoesEmbalagem", ref oAtivos.oDadosCorreio.DimensoesEmbalagem, eTipoIni: Almevik.ProPublicas.ConfiguracaoEnum.Configurar, sCodLoja: Almevik.ProPublicas.sCodLoja, tpConexao: tpConexao, sTipo: sGravarLer);
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"));
                 eCommerce._sbLog.AppendLine(" \t\t\tURL       : " + oAtivos.URL);
                 eCommerce._sbLog.AppendLine(" \t\t\tUSUARIO   : " + oAtivos.Usuario);
                 eCommerce._sbLog.AppendLine(" \t\t\tCHAVE     : " + oAtivos.Chave);
@@ -2333,7 +2334,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsVTEX.DadosConfiguracao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsVTEX.DadosConfiguracao");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 throw new Exception("clsVTEX.DadosConfiguracao: " + ex.Message);
             }
@@ -2408,7 +2409,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 _sMensagem = "Executar: \n" + ex.Message;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsVTEX.Executar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsVTEX.Executar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("VTEX\n" + ex.Message, true);
             }
