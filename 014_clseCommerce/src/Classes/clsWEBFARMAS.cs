@@ -109,8 +109,8 @@ namespace clseCommerce.Classes
 
                 if (enumFuncao == enumWEBFARMAS_Funcoes.GetToken)
                 {
-                    sAction = sAction.Replace("{usuario}", this.oDadoseCommerce.Usuario);
-                    sAction = sAction.Replace("{senhausuario}", this.oDadoseCommerce.Senha);
+                    sAction = sAction.Replace("{usuario}", Uri.EscapeDataString(this.oDadoseCommerce.Usuario ?? ""));
+                    sAction = sAction.Replace("{senhausuario}", Uri.EscapeDataString(this.oDadoseCommerce.Senha ?? ""));
                     sDadosEnvio = ""; //Nao passa body
                 }
                 else
@@ -153,6 +153,8 @@ namespace clseCommerce.Classes
                 oRetHttp.RetornoMensagem = _APIResp.StatusDescription;
 
                 oRetHttp.APIRestResult = reader.ReadToEnd();
+                reader.Close();
+                _APIResp.Close();
                 // An empty body and a literal "null" body both become "", so callers only have to
                 // test for empty.
                 oRetHttp.APIRestResult = ((oRetHttp.APIRestResult != null) && (oRetHttp.APIRestResult != string.Empty) && (oRetHttp.APIRestResult != "null")) ? oRetHttp.APIRestResult : "";
@@ -179,6 +181,8 @@ namespace clseCommerce.Classes
                 if (reader != null)
                 {
                     oRetHttp.APIRestResult = reader.ReadToEnd();
+                    reader.Close();
+                    _APIResp.Close();
                 }
                 else
                 {
@@ -196,7 +200,7 @@ namespace clseCommerce.Classes
 
                 this._sMensagem = "Comunicar: \n" + oRetHttp.RetornoMensagem;
 
-                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsWEBFARMAS.Comunicar");
+                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsWEBFARMAS.Comunicar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("WEBFARMAS\n" + oRetHttp.RetornoMensagem, true);
 
@@ -263,7 +267,7 @@ namespace clseCommerce.Classes
             {
                 ReiniciarWC();
 
-                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsWEBFARMAS.IniciarWC");
+                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsWEBFARMAS.IniciarWC");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this._sMensagem = "IniciarWC: \n" + ex.Message;
@@ -306,30 +310,32 @@ namespace clseCommerce.Classes
                 sMetodo = objSTR.RetString(sLink, " ", 1).Trim();
                 sAction = objSTR.RetString(sLink, " ", 2).Trim();
 
-                var form = new MultipartFormDataContent();
-                var fileContent = new ByteArrayContent(File.ReadAllBytes(filePath));
+                using (var form = new MultipartFormDataContent())
+                using (HttpClient client = new HttpClient())
+                {
+                    var fileContent = new ByteArrayContent(File.ReadAllBytes(filePath));
 
-                HttpClient client = new HttpClient();
+                    // Here the token gets a "Basic " prefix, unlike Comunicar, which sends it bare.
+                    client.DefaultRequestHeaders.Add("Authorization", string.Format("Basic {0}", this.oDadoseCommerce.Token));
 
-                // Here the token gets a "Basic " prefix, unlike Comunicar, which sends it bare.
-                client.DefaultRequestHeaders.Add("Authorization", string.Format("Basic {0}", this.oDadoseCommerce.Token));
+                    fileContent.Headers.ContentType = MediaTypeHeaderValue.Parse("multipart/form-data");
+                    form.Add(fileContent, "file", Path.GetFileName(filePath));
 
-                fileContent.Headers.ContentType = MediaTypeHeaderValue.Parse("multipart/form-data");
-                form.Add(fileContent, "file", Path.GetFileName(filePath));
+                    using (var response = await client.PostAsync(string.Format("{0}{1}", sURL, sAction), form))
+                    {
+                        response.EnsureSuccessStatusCode();
 
-                var response = await client.PostAsync(string.Format("{0}{1}", sURL, sAction), form);
+                        string strJson = await response.Content.ReadAsStringAsync();
 
-                response.EnsureSuccessStatusCode();
-
-                string strJson = await response.Content.ReadAsStringAsync();
-
-                oResult = oJSONAux.GerarJSonToClass<Classes.JSON.WEBFARMAS_EnviarProdutos_Retorno.Rootobject>(strJson);
+                        oResult = oJSONAux.GerarJSonToClass<Classes.JSON.WEBFARMAS_EnviarProdutos_Retorno.Rootobject>(strJson);
+                    }
+                }
 
                 return oResult;
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsWEBFARMAS.Comunicar");
+                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsWEBFARMAS.Comunicar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 throw new Exception("RA-UploadFile - \n" + ex.Message);
@@ -501,7 +507,7 @@ namespace clseCommerce.Classes
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@CODLOJA", Almevik.ProPublicas.sCodLoja);
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@DTFATAT", Publicas.drEmpresa["DTA_FATURAMENTO"]);
 
-                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao");
+                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao");
                 eCommerce._sbLog.AppendLine(" \t\t\tLOJA    : " + Almevik.ProPublicas.sCodLoja);
                 eCommerce._sbLog.AppendLine(" \t\t\tDT_FATAT: " + Publicas.drEmpresa["DTA_FATURAMENTO"].ToString());
 
@@ -555,12 +561,12 @@ namespace clseCommerce.Classes
                 else
                 {
                     oeComm.onDisplayMessage("WEBFARMAS: Produtos_x_Promocao: Nao Localizados", true);
-                    eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao: Nao Localizados");
+                    eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao: Nao Localizados");
                 }
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tWEBFARMAS (Subir_DadosProdutos)");
+                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tWEBFARMAS (Subir_DadosProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 oeComm.onDisplayMessage("WEBFARMAS\n(Subir_DadosProdutos)\n" + ex.Message, true);
@@ -610,14 +616,14 @@ namespace clseCommerce.Classes
               ProPublicas.Configuracao(wTela, sCodigoeCommerce, "Cadastrar", ref sCadastrar, ProPublicas.ConfiguracaoEnum.Senha, string.Empty, ProPublicas.sCodLoja, tpConexao, sGravarLer);
               oAtivos.Cadastrar = sCadastrar == "S" ? true : false; ;
 
-             eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
+             eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"));
              eCommerce._sbLog.AppendLine(" \t\t\tURL       : " + oAtivos.URL);
              eCommerce._sbLog.AppendLine(" \t\t\tUSUARIO   : " + oAtivos.Usuario);
              eCommerce._sbLog.AppendLine(" \t\t\tSENHA     : " + (string.IsNullOrEmpty(oAtivos.Senha) ? "" : "********"));
           }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsWEBFARMAS.DadosConfiguracao");
+                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsWEBFARMAS.DadosConfiguracao");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 throw new Exception("clsWEBFARMAS.DadosConfiguracao: " + ex.Message);
@@ -672,7 +678,7 @@ namespace clseCommerce.Classes
                     if (GetToken())
                     {
                         //Integrao de Dados para Upload
-                        if (psIntegracao == "U")
+                        if (psIntegracao == "U" || psIntegracao == "A")
                         {
                             //Verificar Produtos
                             if ((this.oDadoseCommerce.Cadastrar || this.oDadoseCommerce.Preco || this.oDadoseCommerce.Estoque) && (eCommerce.bTerminar == false) && (eCommerce.bSuspend == false))
@@ -680,7 +686,7 @@ namespace clseCommerce.Classes
                                 Subir_DadosProdutos();
                             }
                         }
-                        else if (psIntegracao == "D")
+                        if (psIntegracao == "D" || psIntegracao == "A")
                         {
                             clsPublicas.ConectarBaseDadosNuvem(oeComm);
                         }
@@ -690,7 +696,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 _sMensagem = "Executar: \n" + ex.Message;
-                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsWEBFARMAS.Executar");
+                eCommerce._sbLog.AppendLine(System.DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsWEBFARMAS.Executar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("WEBFARMAS\n" + ex.Message, true);
             }
