@@ -270,14 +270,14 @@ namespace clseCommerce.Classes
                 {
                     sRetorno = "ERRO";
                     this.oeComm.onDisplayMessage("ePadoca\n(BD.BD_Cliente-" + sDtaCad + ".CLIENTE)\n" + bsqle.Message, true);
-                    File.AppendAllText("ERRO_ePadoca.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sDtaCad + ": " + bsqle.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
+                    File.AppendAllText("ERRO_ePadoca.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sDtaCad + ": " + bsqle.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
                 }
             }
             catch (Exception ex)
             {
                 sRetorno = "ERRO";
                 this.oeComm.onDisplayMessage("ePadoca\n(BD.BD_Cliente-" + sDtaCad + ".CLIENTE)\n" + ex.Message, true);
-                File.AppendAllText("ERRO_ePadoca.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sDtaCad + ": " + ex.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
+                File.AppendAllText("ERRO_ePadoca.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sDtaCad + ": " + ex.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLocal);
             }
 
             return sRetorno;
@@ -394,7 +394,7 @@ namespace clseCommerce.Classes
                     sSeqFis = MyExtensions.Parametro(sSeqFis, "dscproduto", sXNome);
                     sSeqFis = MyExtensions.Parametro(sSeqFis, "perdesc1", 0);
                     sSeqFis = MyExtensions.Parametro(sSeqFis, "perdesc2", 0);
-                    sSeqFis = MyExtensions.Parametro(sSeqFis, "perdesc3", ProPublicas.Arredondar("V", 1, ((dDesconto3 / dVlrVenda) * 100), "", 'S'));
+                    sSeqFis = MyExtensions.Parametro(sSeqFis, "perdesc3", ProPublicas.Arredondar("V", 1, (dVlrVenda != 0 ? ((dDesconto3 / dVlrVenda) * 100) : 0), "", 'S'));
                     sSeqFis = MyExtensions.Parametro(sSeqFis, "vlrdesc1", dDesconto1);
                     sSeqFis = MyExtensions.Parametro(sSeqFis, "vlrdesc2", dDesconto2);
                     sSeqFis = MyExtensions.Parametro(sSeqFis, "vlrdesc3", dDesconto3);
@@ -534,7 +534,7 @@ namespace clseCommerce.Classes
                         // PAGADA A CHAVE
                         oDadoseCommerce.Chave = "";
 
-                        oRetorno = Comunicar(enumePadoca_Funcoes.GetToken, "username=" + oDadoseCommerce.Usuario + "&password=" + oDadoseCommerce.Senha + "&grant_type=" + oDadoseCommerce.LojaNumeroCRF);
+                        oRetorno = Comunicar(enumePadoca_Funcoes.GetToken, "username=" + WebUtility.UrlEncode(oDadoseCommerce.Usuario) + "&password=" + WebUtility.UrlEncode(oDadoseCommerce.Senha) + "&grant_type=" + WebUtility.UrlEncode(oDadoseCommerce.LojaNumeroCRF));
 
                         if (oRetorno != null && !string.IsNullOrEmpty(oRetorno.APIRestResult))
                         {
@@ -687,11 +687,18 @@ namespace clseCommerce.Classes
                         sDadosEnvio = Publicas.objSTR.RetString(sDadosEnvio, "\t", 2).Trim();
                         break;
 
+                    // - - - - - - - - - - - - - - - - - - - - - - - - - - - - - 
+                    // Estoque Pelo Id do Produto
+                    case enumePadoca_Funcoes.EstoqueListByProductId:
+                        sTipo += sDadosEnvio.Trim();
+                        sDadosEnvio = "";
+                        break;
+
                     default:
                         break;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + new Uri(new Uri(sUrl), sTipo));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + new Uri(new Uri(sUrl), sTipo));
 
                 // INICIAR O WEBCLIENT
                 _apiePadoca = (System.Net.HttpWebRequest)System.Net.WebRequest.Create(new Uri(new Uri(sUrl), sTipo));
@@ -706,7 +713,7 @@ namespace clseCommerce.Classes
                     // HEADER PARA BUSCA DE TOKENS
                     _apiePadoca.ContentType = "application/x-www-form-urlencoded";
                     _apiePadoca.Accept = "*/*";
-                    _apiePadoca.Headers.Add("Accept-Encoding", "gzip, deflate, br");
+                    _apiePadoca.AutomaticDecompression = DecompressionMethods.GZip | DecompressionMethods.Deflate;
                 }
                 else
                 {
@@ -718,7 +725,7 @@ namespace clseCommerce.Classes
 
                 if (!string.IsNullOrEmpty(sDadosEnvio))
                 {
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + (enumFuncao != enumePadoca_Funcoes.GetToken ? sDadosEnvio : "[credenciais]"));
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + (enumFuncao != enumePadoca_Funcoes.GetToken ? sDadosEnvio : "[credenciais]"));
 
                     var bArrBytes = UTF8Encoding.UTF8.GetBytes(sDadosEnvio);
                     _apiePadoca.ContentLength = bArrBytes.Length;
@@ -741,7 +748,7 @@ namespace clseCommerce.Classes
                 }
 
                 oRetorno.APIRestResult = (oRetorno.APIRestResult != null && oRetorno.APIRestResult != string.Empty && oRetorno.APIRestResult != "null" ? oRetorno.APIRestResult : "");
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t<< " + (enumFuncao != enumePadoca_Funcoes.GetToken ? oRetorno.APIRestResult : "[token]"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t<< " + (enumFuncao != enumePadoca_Funcoes.GetToken ? oRetorno.APIRestResult : "[token]"));
 
 
 
@@ -771,7 +778,7 @@ namespace clseCommerce.Classes
                     oRetorno.APIRestResult = webex.Message;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tePadoca (Comunicar-Web-Ex): << " + oRetorno.APIRestResult);
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tePadoca (Comunicar-Web-Ex): << " + oRetorno.APIRestResult);
 
             }
             catch (Exception ex)
@@ -781,7 +788,7 @@ namespace clseCommerce.Classes
                 oRetorno.RetornoMensagem = ex.Message;
                 _sMensagem = "Comunicar: \n" + oRetorno.RetornoMensagem;
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsePadoca.Comunicar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsePadoca.Comunicar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("ePadoca (Comunicar-Ex): \n" + oRetorno.RetornoMensagem, true);
@@ -810,7 +817,7 @@ namespace clseCommerce.Classes
             {
                 ReiniciarWC();
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsePadoca.IniciarWC");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsePadoca.IniciarWC");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 _sMensagem = "IniciarWC: \n" + ex.Message;
@@ -853,7 +860,7 @@ namespace clseCommerce.Classes
             {
                 bRetorno = false;
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tePadoca (AlterarMD5TXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tePadoca (AlterarMD5TXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("ePadoca\n(AlterarMD5TXT)\n" + ex.Message, true);
@@ -895,7 +902,7 @@ namespace clseCommerce.Classes
                 }
 
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tePadoca (Baixar_Vendas): Buscando Pedidos");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tePadoca (Baixar_Vendas): Buscando Pedidos");
 
                 oeComm.onDisplayMessage("ePadoca\nBuscando Pedidos...");
 
@@ -939,7 +946,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tePadoca (Baixar_Vendas)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tePadoca (Baixar_Vendas)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("ePadoca\n(Baixar_Vendas)\n" + ex.Message, true);
@@ -1105,7 +1112,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tePadoca (GetXMLControleProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tePadoca (GetXMLControleProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("ePadoca\n(GetXMLControleProdutos)\n" + ex.Message, true);
@@ -1183,7 +1190,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tePadoca (GetXMLProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tePadoca (GetXMLProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("ePadoca\n(GetXMLProdutosEstoque)\n" + ex.Message, true);
@@ -1235,7 +1242,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tVTEX (GetTXTProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tVTEX (GetTXTProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("VTEX\n(GetTXTProdutosEstoque)\n" + ex.Message, true);
@@ -1263,7 +1270,8 @@ namespace clseCommerce.Classes
 
                 if (clsPublicas._oAdoLocal.GenericReadSql(ref dtConsulta, clsPublicas._oComandoLocal, "TB_STATUS_ECOMMERCE", ref exExcept))
                 {
-                    if (dtConsulta != null && dtConsulta.Rows.Count > 0)
+                    bRetorno = dtConsulta != null && dtConsulta.Rows.Count > 0;
+                    if (bRetorno)
                     {
                         if (dtConsulta.Rows[0]["sts_orc"].ToString() != "Q" &&
                             dtConsulta.Rows[0]["sts_orc"].ToString() != "U" &&
@@ -1323,7 +1331,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tePadoca (PutXMLPromoProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tePadoca (PutXMLPromoProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("ePadoca\n(PutXMLPromoProdutos)\n" + ex.Message, true);
@@ -1372,7 +1380,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tePadoca (Subir_VendasStatus)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tePadoca (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("ePadoca\n(Subir_VendasStatus)\n" + ex.Message, true);
@@ -1413,7 +1421,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tePadoca (VerificarMD5WithTXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tePadoca (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("ePadoca\n(VerificarMD5WithTXT)\n" + ex.Message, true);
@@ -1470,7 +1478,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tePadoca (VerificarMD5WithTXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tePadoca (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("ePadoca\n(VerificarMD5WithTXT)\n" + ex.Message, true);
@@ -1813,7 +1821,7 @@ namespace clseCommerce.Classes
                 ProPublicas.Configuracao(wTela, sSecao, "Correios_NumeroDiretoria", ref oAtivos.oDadosCorreio.NumeroDiretoria, ProPublicas.ConfiguracaoEnum.Ambos, string.Empty, ProPublicas.sCodLoja, tpConexao, sGravarLer);
                 ProPublicas.Configuracao(wTela, sSecao, "Correios_DimensoesEmbalagem", ref oAtivos.oDadosCorreio.DimensoesEmbalagem, ProPublicas.ConfiguracaoEnum.Ambos, string.Empty, ProPublicas.sCodLoja, tpConexao, sGravarLer);
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"));
                 eCommerce._sbLog.AppendLine(" \t\t\tURL       : " + oAtivos.URL);
                 eCommerce._sbLog.AppendLine(" \t\t\tUSUARIO   : " + oAtivos.Usuario);
                 eCommerce._sbLog.AppendLine(" \t\t\tCHAVE     : " + oAtivos.Chave);
@@ -1825,7 +1833,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsePadoca.DadosConfiguracao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsePadoca.DadosConfiguracao");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 throw new Exception("clsePadoca.DadosConfiguracao: " + ex.Message);
@@ -1930,7 +1938,7 @@ namespace clseCommerce.Classes
             {
                 _sMensagem = "Executar: \n" + ex.Message;
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsePadoca.Executar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsePadoca.Executar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 this.oeComm.onDisplayMessage("ePadoca\n" + ex.Message, true);
