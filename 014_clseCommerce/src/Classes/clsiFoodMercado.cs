@@ -302,12 +302,12 @@ namespace clseCommerce.Classes
                 } else {
                     sIDCLIENTE = "ERRO";
                     oeComm.onDisplayMessage("iFoodMercado\n(BD.BD_Cliente-" + sTipoBanco + ".CLIENTE)\n" + ex.Message, true);
-                    File.AppendAllText("ERRO_iFoodMercado.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sTipoBanco + ": " + ex.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLOCAL);
+                    File.AppendAllText("ERRO_iFoodMercado.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sTipoBanco + ": " + ex.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLOCAL);
                 }
             } catch(Exception ex) {
                 sIDCLIENTE = "ERRO";
                 oeComm.onDisplayMessage("iFoodMercado\n(BD.BD_Cliente-" + sTipoBanco + ".CLIENTE)\n" + ex.Message, true);
-                File.AppendAllText("ERRO_iFoodMercado.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sTipoBanco + ": " + ex.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLOCAL);
+                File.AppendAllText("ERRO_iFoodMercado.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sTipoBanco + ": " + ex.Message + "\nNUVEM: " + sSQL + "\nLOCAL: " + sSQLLOCAL);
             }
             return sIDCLIENTE;
         }
@@ -412,7 +412,7 @@ namespace clseCommerce.Classes
                     if(eCommerce.bTerminar || eCommerce.bSuspend) {
                         break;
                     }
-                    oeComm.onDisplayMessage("Produto: " + oItem.codigoBarra.ToString(), false);
+                    oeComm.onDisplayMessage("Produto: " + (oItem.codigoBarra ?? ""), false);
                     if(!oItem.indisponivel && oItem.quantidade3 > 0) {
                         sSQL += clsComandos.InserteCommerceVendaItens();
                         sITENS += clsComandos.InsertOrcamentoItens();
@@ -715,7 +715,7 @@ namespace clseCommerce.Classes
                 }
                 #endregion
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + new Uri(new Uri(sUrl), sPath));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + new Uri(new Uri(sUrl), sPath));
                 _apiiFoodMercado = (HttpWebRequest)WebRequest.Create(new Uri(new Uri(sUrl), sPath));
                 _apiiFoodMercado.Timeout = 40000;
                 _apiiFoodMercado.CookieContainer = new CookieContainer();
@@ -736,7 +736,7 @@ namespace clseCommerce.Classes
 
                 ////'Valida se o envio de dados está vazio ou nao. Quando for GET o envio é vazio----
                 if(!String.IsNullOrEmpty(sDadosEnvio)) {
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + (enumFuncao == enumiFoodMercado_Funcoes.GetToken ? "***" : sDadosEnvio));
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + (enumFuncao == enumiFoodMercado_Funcoes.GetToken ? "***" : sDadosEnvio));
                     buffer = Encoding.UTF8.GetBytes(sDadosEnvio);
                     _apiiFoodMercado.ContentLength = buffer.Length;
 
@@ -754,7 +754,7 @@ namespace clseCommerce.Classes
 
                 //Tratamento do Retorno
                 oRetorno.APIRestResult = (oRetorno.APIRestResult  != null && oRetorno.APIRestResult != string.Empty && oRetorno.APIRestResult != "null") ? oRetorno.APIRestResult : "";
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t<< " + (enumFuncao == enumiFoodMercado_Funcoes.GetToken ? "***" : oRetorno.APIRestResult));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t<< " + (enumFuncao == enumiFoodMercado_Funcoes.GetToken ? "***" : oRetorno.APIRestResult));
                 return oRetorno;
             }
             catch(WebException wex) {
@@ -777,13 +777,13 @@ namespace clseCommerce.Classes
                     oRetorno.APIRestResult = wex.Message;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (Comunicar-Web-Ex): << " + oRetorno.APIRestResult);
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (Comunicar-Web-Ex): << " + oRetorno.APIRestResult);
                 return oRetorno;
             } catch(Exception ex) {
                 oRetorno.RetornoCodigo = 999999;
                 oRetorno.RetornoMensagem = ex.Message;
                 _sMensagem = "Comunicar: \n" + oRetorno.RetornoMensagem;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsiFoodMercado.Comunicar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsiFoodMercado.Comunicar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado (Comunicar-Ex): \n" + oRetorno.RetornoMensagem, true);
                 throw new Exception("RA-Comunicar - \n" + ex.Message);
@@ -802,7 +802,7 @@ namespace clseCommerce.Classes
                 bResult = true;
             } catch(Exception ex) {
                 ReiniciarWC();
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsiFoodMercado.IniciarWC");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsiFoodMercado.IniciarWC");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 _sMensagem = "IniciarWC: \n" + ex.Message;
                 oeComm.onDisplayMessage("iFoodMercado\n" + ex.Message, true);
@@ -836,7 +836,7 @@ namespace clseCommerce.Classes
                 }
             } catch(Exception ex) {
                 bResult = false;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (AlterarMD5TXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (AlterarMD5TXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(AlterarMD5TXT)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(AlterarMD5TXT)\n" + ex.Message);
@@ -864,7 +864,7 @@ namespace clseCommerce.Classes
                     oeComm.onDisplayMessage("iFoodMercado\n(Baixar_Vendas)\nVendedor Padrao nao Cadastrado", true);
                     return;
                 }
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (Baixar_Vendas): Buscando Pedidos");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (Baixar_Vendas): Buscando Pedidos");
                 oeComm.onDisplayMessage("iFoodMercado\nBuscando Pedidos...", false);
 
                 List<IM_Pedidos_Retorno> oPedidos;
@@ -905,7 +905,7 @@ namespace clseCommerce.Classes
                     }
                 } 
             } catch(Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (Baixar_Vendas)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (Baixar_Vendas)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(Baixar_Vendas)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(Baixar_Vendas)\n" + ex.Message);
@@ -1027,7 +1027,7 @@ namespace clseCommerce.Classes
                     bResult = (oTXTPromoProdutos != null);
                 }
             } catch(Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (GetXMLControleProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (GetXMLControleProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(GetXMLControleProdutos)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(GetXMLControleProdutos)\n" + ex.Message);
@@ -1079,7 +1079,7 @@ namespace clseCommerce.Classes
                     bResult = (oTXTProdutosEstoque != null && oTXTProdutosEstoque.Count > -1);
                 }
             } catch(Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (GetXMLProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (GetXMLProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(GetXMLProdutosEstoque)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(GetXMLProdutosEstoque)\n" + ex.Message);
@@ -1114,7 +1114,7 @@ namespace clseCommerce.Classes
                     bResult = (oTXTProdutosEstoque != null && oTXTProdutosEstoque.Count > -1);
                 }
             } catch(Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (GetTXTProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (GetTXTProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(GetTXTProdutosEstoque)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(GetTXTProdutosEstoque)\n" + ex.Message);
@@ -1147,7 +1147,7 @@ namespace clseCommerce.Classes
                     }
                 }
             } catch(Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (PutXMLPromoProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (PutXMLPromoProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(PutXMLPromoProdutos)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(PutXMLPromoProdutos)\n" + ex.Message);
@@ -1257,7 +1257,7 @@ namespace clseCommerce.Classes
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@CODLOJA", ProPublicas.sCodLoja);
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@DTFATAT", Publicas.drEmpresa["DTA_FATURAMENTO"]);
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@CODECOMMERCE", oDadoseCommerce.Codigo);
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao");
                 eCommerce._sbLog.AppendLine(" \t\t\tLOJA    : " + ProPublicas.sCodLoja);
                 eCommerce._sbLog.AppendLine(" \t\t\tDT_FATAT: " + Publicas.drEmpresa["DTA_FATURAMENTO"].ToString());
                 oeComm.onDisplayMessage("iFoodMercado-Verificando Produtos para Envio (Controle)", false);
@@ -1279,6 +1279,9 @@ namespace clseCommerce.Classes
                         bool bAlterado = false;
                         for(int iProdutoAtual = 0; iProdutoAtual <= dtProdutos.Rows.Count - 1; iProdutoAtual++) {
                             if (eCommerce.bTerminar || eCommerce.bSuspend) {
+                                if(olsProduto != null) {
+                                    AlterarMD5TXT(ref oTXTPromoProdutos, olsProduto);
+                                }
                                 sbJSON = null;
                                 olsProduto = null;
                                 break;
@@ -1329,7 +1332,7 @@ namespace clseCommerce.Classes
                                 }
                                 olsProduto = null;
                                 sbJSON = null;
-                                break;
+                                continue;
                             }
                         }
 
@@ -1348,11 +1351,11 @@ namespace clseCommerce.Classes
                     }
                 } else {
                     oeComm.onDisplayMessage("iFoodMercado: Produtos_x_Promocao: Nao Localizados", true);
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao: Nao Localizados");
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao: Nao Localizados");
                 }
             }
             catch(Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (Subir_DadosProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (Subir_DadosProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(Subir_DadosProdutos)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(Subir_DadosProdutos)\n" + ex.Message);
@@ -1378,7 +1381,7 @@ namespace clseCommerce.Classes
                     }
                 }
             } catch (Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (Subir_Etiquetas)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (Subir_Etiquetas)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(Subir_Etiquetas)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(Subir_Etiquetas)\n" + ex.Message);
@@ -1404,7 +1407,7 @@ namespace clseCommerce.Classes
                     }
                 }
             } catch(Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (Subir_VendasStatus)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(Subir_VendasStatus)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(Subir_VendasStatus)\n" + ex.Message);
@@ -1474,7 +1477,7 @@ namespace clseCommerce.Classes
                 }
 
             } catch(Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (VerificarMD5WithTXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(VerificarMD5WithTXT)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(VerificarMD5WithTXT)\n" + ex.Message);
@@ -1519,7 +1522,7 @@ namespace clseCommerce.Classes
                 }
                 
             } catch(Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tiFoodMercado (VerificarMD5WithTXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tiFoodMercado (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n(VerificarMD5WithTXT)\n" + ex.Message, true);
                 throw new Exception("iFoodMercado\n(VerificarMD5WithTXT)\n" + ex.Message);
@@ -1710,8 +1713,10 @@ namespace clseCommerce.Classes
                 oRet = new RetornoHTTP.Rootobject();
                 bool bError = false;
 
-                ordersInvoice.invoiceNumber = this.GetInvoiceNumberOrKey("N", oVenda);
                 ordersInvoice.invoiceNumber = this.GetInvoiceNumberOrKey("K", oVenda);
+                if (String.IsNullOrEmpty(ordersInvoice.invoiceNumber)) {
+                    ordersInvoice.invoiceNumber = this.GetInvoiceNumberOrKey("N", oVenda);
+                }
                 ordersInvoice.invoiceValue = Convert.ToInt32((decimal)oVenda["vlr_venda"] * 100);
                 ordersInvoice.issuanceDate = DateTime.UtcNow.ToString("s");
 
@@ -2069,7 +2074,7 @@ namespace clseCommerce.Classes
                 ProPublicas.Configuracao(wTela, sMaroteplace, "Venda", ref sResult, ProPublicas.ConfiguracaoEnum.CharBox1, String.Empty, ProPublicas.sCodLoja, tpConexao, sGravarLer);
                 oAtivos.Venda = sResult == "S";
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"));
                 eCommerce._sbLog.AppendLine(" \t\t\tURL           : " + oAtivos.URL);
                 eCommerce._sbLog.AppendLine(" \t\t\tGRANT TYPE    : " + oAtivos.LojaNumeroCRF);
                 eCommerce._sbLog.AppendLine(" \t\t\tSCOPE         : " + oAtivos.Usuario);
@@ -2081,7 +2086,7 @@ namespace clseCommerce.Classes
                 eCommerce._sbLog.AppendLine(" \t\t\tESTOQUE       : " + oAtivos.Estoque.ToString());
                 eCommerce._sbLog.AppendLine(" \t\t\tVENDA         : " + oAtivos.Venda.ToString());
             } catch(Exception ex) {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsiFoodMercado.DadosConfiguracao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsiFoodMercado.DadosConfiguracao");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 throw new Exception("clsiFoodMercado.DadosConfiguracao: " + ex.Message);
             }
@@ -2143,7 +2148,7 @@ namespace clseCommerce.Classes
                 }
             } catch(Exception ex) {
                 _sMensagem = "Executar: \n" + ex.Message;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsiFoodMercado.Executar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsiFoodMercado.Executar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("iFoodMercado\n" + ex.Message, true);
             }
