@@ -402,7 +402,7 @@ namespace clseCommerce.Forms
 			}
 			catch (Exception ex)
 			{
-				throw new Exception("GravarDadosAsync: \n" + ex.Message);
+				MessageBox.Show(this, "GravarDadosAsync: \n" + ex.Message, "Erro GravarDadosAsync", MessageBoxButtons.OK, MessageBoxIcon.Error);
 			}
 			return;
 		}
@@ -547,7 +547,7 @@ namespace clseCommerce.Forms
 			}
 		}
 
-		private void F12Button_Click(object sender, EventArgs e)
+		private async void F12Button_Click(object sender, EventArgs e)
 		{
 			try
 			{
@@ -556,7 +556,7 @@ namespace clseCommerce.Forms
 					F9Button.Enabled = false;
 					F12Button.Enabled = false;
 
-					GravarDadosAsync("N");
+					await GravarDados("N");
 
 					TextBox001.Select();
 					TextBox001.SelectAll();
