@@ -362,10 +362,12 @@ namespace clseCommerce.Forms
             {
                 // Nothing is sent when the grid matches the snapshot taken at load or after the
                 // last save.
+                dgvTransportador.EndEdit();
                 if (this._sGuardaDados != this.MontaDadosString())
                 {
                     oMSG = new Auxiliares.clsMensagem();
                     oMSG.Mensagem("Gravando Dados Transportadoras !");
+                    string sDadosGravados = this.MontaDadosString();
 
                     await Task.Run(() =>
                     {
@@ -382,6 +384,8 @@ namespace clseCommerce.Forms
                                 List<eCommerce.DadosTransportador> oDados = null;
 
                                 oDados = new List<eCommerce.DadosTransportador>();
+                                this.Invoke((Action)(() =>
+                                {
                                 foreach (DataGridViewRow orow in dgvTransportador.Rows)
                                 {
                                     // The row is matched back to its carrier by the selected SIGEP
@@ -397,6 +401,8 @@ namespace clseCommerce.Forms
                                         }
                                     }
                                 }
+                                sDadosGravados = this.MontaDadosString();
+                                }));
 
                                 if (oDados != null && oDados.Count() > 0)
                                 {
@@ -406,6 +412,8 @@ namespace clseCommerce.Forms
                                 break;
                             case Publicas.enumeCommerce.Avanti:
                                 oDados = new List<eCommerce.DadosTransportador>();
+                                this.Invoke((Action)(() =>
+                                {
                                 foreach (DataGridViewRow orow in dgvTransportador.Rows)
                                 {
                                     // Only rows with a non-blank image are stored. They are looked
@@ -423,6 +431,8 @@ namespace clseCommerce.Forms
                                         }
                                     }
                                 }
+                                sDadosGravados = this.MontaDadosString();
+                                }));
 
                                 if (oDados != null && oDados.Count() > 0)
                                 {
@@ -433,7 +443,7 @@ namespace clseCommerce.Forms
 
                         // Resets the baseline after a save, so closing right afterwards does not
                         // ask to discard changes.
-                        this._sGuardaDados = this.MontaDadosString();
+                        this._sGuardaDados = sDadosGravados;
                     });
                 }
             }
@@ -639,6 +649,7 @@ namespace clseCommerce.Forms
                     // the default button is No.
                     DialogResult oResult = DialogResult.Yes;
 
+                    dgvTransportador.EndEdit();
                     if (_sGuardaDados != this.MontaDadosString())
                     {
                         oResult = MessageBox.Show(this, "Os Dados Alterados Serão Ignorados !\n" +
