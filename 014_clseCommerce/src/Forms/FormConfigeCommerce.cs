@@ -983,15 +983,8 @@ namespace clseCommerce.Forms
                                     p.URL = this.TextBox001.Text.Trim();
                                     p.Usuario = this.TextBox002.Text.Trim();
                                     p.Senha = this.TextBox003.Text.Trim();
-                                    p.Token = this.TextBox004.Text.Trim();
-                                    p.BrandId_Marca = this.TextBox005.Text.Trim();
-                                    p.VendedorPadrao = this.TextBox006.Text.Trim();
 
                                     p.Cadastrar = this.checkBox001.Checked;
-                                    p.Preco = this.checkBox002.Checked;
-                                    p.Estoque = this.checkBox003.Checked;
-                                    p.Venda = this.checkBox004.Checked;
-                                    p.Correio = this.checkBox005.Checked;
                                 }
                             });
 
@@ -1065,12 +1058,10 @@ namespace clseCommerce.Forms
 
         /// <summary>
         /// Saves only when the snapshot differs from the screen, and refreshes the snapshot only
-        /// after the save completes. Being async void, it returns to its caller at the first await
-        /// inside GravarDados, so callers continue while the write is still running. An exception
-        /// raised after that point is not seen by the caller's try/catch; it is raised on the
-        /// synchronization context.
+        /// after the save completes. A caller that awaits it goes on once the write has finished.
+        /// An exception is not seen by the caller's try/catch; it is shown here in a message box.
         /// </summary>
-        private async void GravarDadosAsync()
+        private async Task GravarDadosAsync()
         {
             try
             {
@@ -1082,7 +1073,11 @@ namespace clseCommerce.Forms
             }
             catch (Exception ex)
             {
-                throw new Exception("GravarDadosAsync: \n" + ex.Message);
+                MessageBox.Show(this
+                                    , "GravarDadosAsync: \n" + ex.Message
+                                    , "Erro"
+                                    , MessageBoxButtons.OK
+                                    , MessageBoxIcon.Error);
             }
         }
 
@@ -1595,7 +1590,7 @@ namespace clseCommerce.Forms
         /// edit mode it saves (only if something changed) and returns to view mode. An empty combo
         /// does nothing. finally always re-enables both buttons.
         /// </summary>
-        private void F12Button_Click(object sender, EventArgs e)
+        private async void F12Button_Click(object sender, EventArgs e)
         {
             try
             {
@@ -1608,10 +1603,12 @@ namespace clseCommerce.Forms
                     {
                         if (!this.ComboBoxSelecionar.Enabled)
                         {
-                            // The save is not awaited, so the redraw below runs while the write
-                            // may still be on the pool thread. The screen values are already
-                            // copied into Ativos before this returns.
-                            GravarDadosAsync();
+                            // The save is awaited, so the redraw below runs only after the write
+                            // has finished. The snapshot check matches GravarDadosAsync.
+                            if (_sGuardaDados != MontaDadosString())
+                            {
+                                await this.GravarDados();
+                            }
 
                             ComboBoxSelecionar_SelectedIndexChanged(sender, null);
                             this.ComboBoxSelecionar.Focus();
@@ -1710,7 +1707,7 @@ namespace clseCommerce.Forms
         /// raises CheckedChanged but not Click, so loading data never opens the dialog. Unticking
         /// opens nothing.
         /// </summary>
-        private void FormConfigeCommerce_Click(object sender, EventArgs e)
+        private async void FormConfigeCommerce_Click(object sender, EventArgs e)
         {
             int iSel;
             string sCodigo = "";
@@ -1737,9 +1734,9 @@ namespace clseCommerce.Forms
                                 {
                                     try
                                     {
-                                        // This save is not awaited either, so the dialog can open
-                                        // while the write is still running.
-                                        GravarDadosAsync();
+                                        // The save is awaited, so the dialog opens only after the
+                                        // write has finished.
+                                        await GravarDadosAsync();
 
                                         FormConfigCorreios oFormCorreios = new FormConfigCorreios();
 
@@ -1801,7 +1798,7 @@ namespace clseCommerce.Forms
                             bProcessar = true;
 
                             sNome = "";
-                            sNome = this.ComboBoxSelecionar.SelectedValue.ToString();
+                            sNome = Convert.ToString(this.ComboBoxSelecionar.SelectedValue);
                             sNome = this.ComboBoxSelecionar.Text.Trim();
 
                             switch (clsEnum.ToEnumFromString<Auxiliares.Publicas.enumeCommerce>(sNome))
