@@ -532,6 +532,10 @@ namespace clseCommerce.Forms
                             //
                             dPeso = (decimal)rowsSel[0]["qtd_peso"];
                             //
+                            if (dPeso < 99)
+                            {
+                                dPeso = dPeso * 1000;
+                            }
                             dPeso = Math.Ceiling(dPeso);
 
                             //
@@ -703,6 +707,7 @@ namespace clseCommerce.Forms
                         {
                             if (MessageBox.Show(this, "Fechar PLP dos Pedidos Selecionados ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) != DialogResult.Yes)
                             {
+                                iCont = -2;
                                 break;
                             }
 
@@ -710,7 +715,7 @@ namespace clseCommerce.Forms
                             break;
                         }
                     }
-                    if (iCont < 0)
+                    if (iCont == -1)
                     {
                         MessageBox.Show("Nenhuma PLP a ser Gerada !");
                     }
@@ -1037,11 +1042,18 @@ namespace clseCommerce.Forms
         /// </summary>
         private async void buttonFiltrar_Click(object sender, EventArgs e)
         {
-            PutServicosFiltro(ref oServicosFiltro);
+            try
+            {
+                PutServicosFiltro(ref oServicosFiltro);
 
-            await CarregarDadosAsync(oServicosFiltro);
+                await CarregarDadosAsync(oServicosFiltro);
 
-            DesenharTelaAsync();
+                await DesenharTela();
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(this, "buttonFiltrar_Click: \n" + ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error);
+            }
         }
         #endregion
         #region ButtonImprimir_Click
@@ -1223,7 +1235,7 @@ namespace clseCommerce.Forms
                                     + _lsCorreiosCfg[iPos].CodigoCorreios.ToString().PadLeft(5, '0')
                                     + "00"
                                     + sNumEndereco.PadLeft(5, '0')
-                                    + sCompl.PadRight(20)
+                                    + sCompl.PadRight(20).Substring(0, 20)
                                     + "00000"
                                     + sTelefone.PadLeft(12, '0')
                                     + "00000000000000000000|"
@@ -1260,6 +1272,11 @@ namespace clseCommerce.Forms
             }
             finally
             {
+                if (oFormRel != null)
+                {
+                    oFormRel.Dispose();
+                    oFormRel = null;
+                }
                 if (oMSG != null)
                 {
                     oMSG.ReleaseWindow();
@@ -1411,10 +1428,11 @@ namespace clseCommerce.Forms
                 await CarregarDadosAsync(oServicosFiltro);
                 
                 //
-                DesenharTelaAsync();
+                await DesenharTela();
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                MessageBox.Show(this, "FormGerarEtiquetas_Load: \n" + ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 // _bClose is set first, so FormClosing does not send this close back through F9.
                 _bClose = true;
                 Close();
