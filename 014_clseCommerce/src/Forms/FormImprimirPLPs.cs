@@ -440,8 +440,8 @@ namespace clseCommerce.Forms
 
                             oRel._oDadosPLP[0].dta_hra_fechamentoplp = oItemListView.SubItems[listViewPLPs.Columns["dta_hra_fechamentoplp"].Index].Text;
 
-                            // Configs are scanned in order, and only the first whose count parses
-                            // above zero is added, so the report lists at most one service per
+                            // Configs are scanned in order, and every one whose count parses
+                            // above zero is added, so the report lists each service of the
                             // PLP. A cell that fails to parse leaves iPos at 0 and is skipped.
                             foreach (var oDeclTrans in _lsCorreiosCfg)
                             {
@@ -452,7 +452,6 @@ namespace clseCommerce.Forms
                                 if (iPos > 0)
                                 {
                                     oRel._oDadosPLPServicos.Add(new clseCommerce.Report.Servicos(iPos, oDeclTrans.NomeCorreios));
-                                    break;
                                 }
                             }
 
@@ -461,6 +460,7 @@ namespace clseCommerce.Forms
                             // Reports open modally one after another, so the next PLP is prepared
                             // only after the previous dialog closes.
                             oRel.ShowDialog();
+                            oRel.Dispose();
                         }
                     }
                     else
@@ -523,10 +523,11 @@ namespace clseCommerce.Forms
             {
                 bool bResult = await CarregarDadosAsync(_oServicosFiltro);
 
-                this.DesenharTelaAsync();
+                await this.DesenharTela();
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                MessageBox.Show(this, "FormImprimirPLPs_Load: \n" + ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 // A failed load closes the window. _bClose is set first so FormClosing does not
                 // route the close through F9.
                 _bClose = true;
