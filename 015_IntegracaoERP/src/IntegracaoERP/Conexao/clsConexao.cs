@@ -63,8 +63,12 @@ namespace IntegracaoERP.Conexao
 
         public void CancelExecSQL()
         {
-            if (tokenConnectionExec != null)
-                tokenConnectionExec.Cancel();
+            CancellationTokenSource tokenExec = tokenConnectionExec;
+            if (tokenExec != null)
+            {
+                try { tokenExec.Cancel(); }
+                catch (ObjectDisposedException) { }
+            }
 
             while ((!AbortExecSQL && (tokenConnectionExec != null && oCommand != null && oConnection != null && oConnection.State == ConnectionState.Open)))
                 System.Threading.Thread.Sleep(100);
@@ -289,7 +293,11 @@ namespace IntegracaoERP.Conexao
                 }
                 catch (Exception)
                 {
+                    oCommand.Cancel();
+                    try { oTaskExec.Wait(); } catch (Exception) { }
+                    return null;
                 }
+                if (oTaskExec.IsFaulted) throw oTaskExec.Exception.InnerException;
             }
             catch (Exception e)
             {
@@ -1080,7 +1088,7 @@ namespace IntegracaoERP.Conexao
                     }
                     if (sSQL != string.Empty)
                     {
-                        ExecInputAsync(sSQL);
+                        ExecInput(sSQL);
                     }
                     bResult = true;
                 }
