@@ -104,10 +104,14 @@ namespace IntegracaoERP
         }
 
         public void THStart(Object poParam) {
-            enumStatus = Status.Started;
+            lock (lockObject) {
+                if (enumStatus != Status.Aborting) {
+                    enumStatus = Status.Started;
+                    bStatusSuspended = false;
+                }
+            }
             bStatusAborted = false;
             bStatusStarded = true;
-            bStatusSuspended = false;
             try
             {
                 onDisplayStatus("Thread Principal Iniciada !",false);
