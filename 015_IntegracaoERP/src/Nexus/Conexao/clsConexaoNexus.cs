@@ -70,7 +70,12 @@ namespace Nexus.Conexao
         {
             enumStatus = Status.CancelingExec;
 
-            if (tokenConnectionExec != null) tokenConnectionExec.Cancel();
+            CancellationTokenSource tokenExec = tokenConnectionExec;
+            if (tokenExec != null)
+            {
+                try { tokenExec.Cancel(); }
+                catch (ObjectDisposedException) { }
+            }
 
             while (!AbortExecSQL && tokenConnectionExec != null && oCommand != null && oConnection != null && oConnection.State == System.Data.ConnectionState.Open)
             {
@@ -85,11 +90,16 @@ namespace Nexus.Conexao
 
             enumStatus = Status.ConnectionClosing;
 
-            if (tokenConnection != null) tokenConnection.Cancel();
+            CancellationTokenSource tokenConn = tokenConnection;
+            if (tokenConn != null)
+            {
+                try { tokenConn.Cancel(); }
+                catch (ObjectDisposedException) { }
+            }
 
             // Polls every 100 ms while Conectar still holds a token and the connection is not
             // open; Conectar's finally clears the token, which ends the wait.
-            while (!AbortConnection && tokenConnection != null && oConnection != null && oConnection.State == System.Data.ConnectionState.Open)
+            while (!AbortConnection && tokenConnection != null && oConnection != null && oConnection.State != System.Data.ConnectionState.Open)
             {
                 Thread.Sleep(100);
             }
@@ -241,8 +251,8 @@ namespace Nexus.Conexao
 
         /// <summary>
         /// Runs the fill on a worker task and polls every 100 ms, so CancelExecSQL can stop the
-        /// wait. Cancelling ends only the wait, not the fill itself, and the partly filled table is
-        /// still returned.
+        /// wait. Cancelling asks the server to stop the command and waits for the fill to end, and
+        /// the partly filled table is still returned.
         /// </summary>
         public DataTable ExecSelectAsync(string sSQL)
         {
@@ -281,6 +291,14 @@ namespace Nexus.Conexao
                 if (tokenConnectionExec.IsCancellationRequested)
                 {
                     enumStatus = Status.CanceledExec;
+                    try { oCommand.Cancel(); }
+                    catch (Exception) { }
+                    try { task.Wait(); }
+                    catch (AggregateException) { }
+                }
+                else if (task.IsFaulted && task.Exception != null)
+                {
+                    throw task.Exception;
                 }
 
             }
