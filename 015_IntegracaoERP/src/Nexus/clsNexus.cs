@@ -162,7 +162,7 @@ namespace Nexus
                 sSubItem = objSTR.RetString(sTime, "|", 2).Trim();
                 sTime = sSubItem;
                 onDisplayListViewMensagem("S", sItem, sSubItem, "Em execução");
-                enumStatus = Status.Started;
+                if (enumStatus != Status.Aborting) enumStatus = Status.Started;
 
                 while (enumStatus != Status.Aborting)
                 {
@@ -342,6 +342,7 @@ namespace Nexus
         {
             if (bStatusStarted && bStatusSuspended)
             {
+                enumStatus = Status.Started;
                 bStatusAborted = false;
                 bStatusSuspended = false;
                 onDisplayListViewMensagem("S", sItem, sSubItem, "Em execuçao");
@@ -1285,7 +1286,7 @@ namespace Nexus
 
                     Thread.Sleep(100);
                     // The processing date moves forward only while it is behind the billing date.
-                    if (sDatProcessar != objSTR.RetString(sDataFaturamento, " ", 1))
+                    if (sDatProcessar != objSTR.RetString(sDataFaturamento, " ", 1) && Continue())
                     {
                         VerificarDataProcessamento(sDatProcessar, sDataFaturamento);
                         Thread.Sleep(100);
@@ -1395,6 +1396,7 @@ namespace Nexus
                     odrProdutos["dsc_atributo_2"].ToString() +
                     odrProdutos["dsc_unidade"].ToString() +
                     odrProdutos["qta_estoque"].ToString() +
+                    odrProdutos["qta_embalagem"].ToString() +
                     odrProdutos["valor_venda"].ToString() +
                     odrProdutos["valor_compra"].ToString());
 
