@@ -308,7 +308,12 @@ namespace clsIntegracoes.Forms
             }
             catch (Exception ex)
             {
-                throw new Exception("GravarDadosAsync: " + '\n' + ex.Message);
+                MessageBox.Show(this, "GravarDadosAsync: " + '\n' + ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error);
+            }
+            finally
+            {
+                F9Button.Enabled = true;
+                F12Button.Enabled = true;
             }
         }
 
@@ -494,9 +499,6 @@ namespace clsIntegracoes.Forms
                     F12Button.Enabled = false;
 
                     GravarDadosAsync();
-
-                    F9Button.Enabled = true;
-                    F12Button.Enabled = true;
                 }
             }
             catch (Exception ex)
