@@ -265,6 +265,7 @@ namespace clsReport {
                             strBuilder.AppendLine(sLinha);
                         }
                         if (strBuilder.ToString() != string.Empty) File.WriteAllText(paf, strBuilder.ToString());
+                        else File.Delete(paf);
                         if (File.Exists(paf)) System.Diagnostics.Process.Start(paf);
                         this.Close();
 
