@@ -3,6 +3,7 @@ using clsSATImprime.Classes;
 using System;
 using System.IO;
 using System.IO.Ports;
+using System.Text;
 using System.Xml;
 
 namespace clsSATImprime.BEMATECH
@@ -55,6 +56,7 @@ namespace clsSATImprime.BEMATECH
             clsPublicas.AtualizarRetorno("-1", "Create BEMATECH", string.Empty);
 
             this.oCOM = new SerialPort();
+            this.oCOM.Encoding = Encoding.GetEncoding("ISO-8859-1");
             this.DLLName = Path.Combine(Environment.SystemDirectory, "MP2032.dll");
             this.XmlTipo = 'V';
             this.RetornoImpressora = string.Empty;
@@ -98,13 +100,13 @@ namespace clsSATImprime.BEMATECH
             try
             {
                 // A blank value or "usb" in any case selects the name "USB". Anything else is
-                // taken as a port number, so "3" becomes "COM3". Porta is overwritten with the
-                // result.
+                // taken as a port number, so "3" becomes "COM3"; a name already starting with COM
+                // is kept. Porta is overwritten with the result.
                 if (String.IsNullOrEmpty(this.Porta) || this.Porta.Equals("usb", StringComparison.InvariantCultureIgnoreCase))
                 {
                     this.Porta = "USB";
                 }
-                else
+                else if (!this.Porta.StartsWith("COM", StringComparison.InvariantCultureIgnoreCase))
                 {
                     this.Porta = "COM" + this.Porta;
                 }
