@@ -311,13 +311,17 @@ namespace clsSATImprime.Classes
             string StrEnd = "</" + Tag.Replace("<", "").Replace(">", "") + ">";
 
             // Each miss resumes one character past the last match, because InBetween sets Starting
-            // to where it matched. The loop ends only when ExactTag returns true.
+            // to where it matched. The loop ends when ExactTag returns true or Starting becomes -1.
             while (FindArray == true)
             {
                 if (ExactTag(StrSource, Tag, ref Starting))
                 {
                     FindArray = false;
                     result = InBetween(StrSource, "<" + Tag.Replace(">", "").Replace("<", ""), ">", ref Starting);
+                }
+                else if (Starting < 0)
+                {
+                    FindArray = false;
                 }
                 else
                 {
