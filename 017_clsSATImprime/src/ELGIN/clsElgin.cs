@@ -264,6 +264,11 @@ namespace clsSATImprime.ELGIN
             {
                 return;
             }
+            if (hModule != IntPtr.Zero)
+            {
+                cppInterop.FreeLibrary(hModule);
+                hModule = IntPtr.Zero;
+            }
             disposed = true;
         }
 
@@ -286,6 +291,7 @@ namespace clsSATImprime.ELGIN
             IntPtr iPrtPortClose = IntPtr.Zero;
 
             clsPublicas.AtualizarRetorno("-1", "ELGIN.Imprimir (%1)", "INICIO");
+            bRetImpressora = true;
 
             try
             {
@@ -305,11 +311,12 @@ namespace clsSATImprime.ELGIN
                                 }
                                 else
                                 {
-                                    // Every "COM" in the text is removed and the prefix is added
-                                    // back, so "com3" and "3" both become "COM3". Example:
-                                    // PortaCfg "9600" gives "COM3,BAUDRATE_9600". PortaCfg must
-                                    // not be null for a serial port.
-                                    Porta = Porta.ToUpper().Replace("COM", "");
+                                    // Anything from a comma on (an earlier call's baud suffix) is
+                                    // dropped and every "COM" in the text is removed, then the
+                                    // prefix is added back, so "com3" and "3" both become "COM3".
+                                    // Example: PortaCfg "9600" gives "COM3,BAUDRATE_9600".
+                                    // PortaCfg must not be null for a serial port.
+                                    Porta = Porta.Split(',')[0].ToUpper().Replace("COM", "");
                                     Porta = "COM" + Porta + ",BAUDRATE_" + PortaCfg.Trim();
                                 }
 
@@ -417,9 +424,21 @@ namespace clsSATImprime.ELGIN
             {
                 // FecharPorta also clears Printer, so a later call must create a new printer
                 // object.
+                IntPtr pPrinter = this.Printer;
                 if (bFechar)
                 {
                     FecharPorta(iPrtPortClose);
+                }
+
+                if (pPrinter != IntPtr.Zero && hModule != IntPtr.Zero)
+                {
+                    IntPtr iPrtPrinterDestroy = cppInterop.GetProcAddress(hModule, "PrtPrinterDestroy");
+                    if (iPrtPrinterDestroy != IntPtr.Zero)
+                    {
+                        PrtPrinterDestroy oDestroy = (PrtPrinterDestroy)Marshal.GetDelegateForFunctionPointer(iPrtPrinterDestroy, typeof(PrtPrinterDestroy));
+                        oDestroy(pPrinter);
+                    }
+                    this.Printer = IntPtr.Zero;
                 }
 
                 iPrtPrinterCreatorA = IntPtr.Zero;
@@ -880,9 +899,9 @@ namespace clsSATImprime.ELGIN
 
                         if (!string.IsNullOrEmpty(sTextoFinal))//CHAMAR FUNÇÃO DE IMPRESSÃO DE TEXTO SO QDO TIVER COISA PRA IMPRIMIR
                         {
-                            // The text result replaces bRetorno, so it reflects only the last call
-                            // made for this line.
-                            bRetorno = this.callPrtPrintText(iPrtPrintTextA, sTextoFinal, iTamTexto[0], iTamTexto[1], iTamTexto[2]);
+                            // The text result is combined with bRetorno, so an earlier failure on
+                            // this line is kept and the text is not sent.
+                            bRetorno = bRetorno && this.callPrtPrintText(iPrtPrintTextA, sTextoFinal, iTamTexto[0], iTamTexto[1], iTamTexto[2]);
                         }
 
                         // A TAGi_gui line cuts the paper in the middle of the run, in addition to
