@@ -126,6 +126,7 @@ namespace clsSATImprime.PrintiD
             bool bRetorno = false;
             bool bFechaPorta = false;
             clsPublicas.AtualizarRetorno("-1", "PRINTID.Imprimir (%1)", "INICIO");
+            string sMensagemInicio = clsRetorno.Mensagem;
             try
             {
                 // Porta is rewritten in place. Empty or "usb" in any case becomes "USB", and
@@ -184,8 +185,8 @@ namespace clsSATImprime.PrintiD
                 if (!bRetorno)
                 {
                     // Keeps any message a helper already recorded. The generic printer error is
-                    // written only when clsRetorno.Mensagem is empty.
-                    if (String.IsNullOrEmpty(clsRetorno.Mensagem))
+                    // written only when clsRetorno.Mensagem is empty or still the start-up one.
+                    if (String.IsNullOrEmpty(clsRetorno.Mensagem) || clsRetorno.Mensagem == sMensagemInicio)
                     {
                         clsPublicas.AtualizarRetorno(iRetImpressora.ToString(), "Erro Retornado Pela Impressora", "");
                     }
@@ -553,7 +554,7 @@ namespace clsSATImprime.PrintiD
 
                     if (!String.IsNullOrEmpty(str))
                     {
-                        bRetorno = ImprimirTexto(str, format[1], format[2], format[3], format[4], format[0]);
+                        bRetorno = bRetorno && ImprimirTexto(str, format[1], format[2], format[3], format[4], format[0]);
                     }
 
                     // The cut runs after this line's text is printed.
@@ -596,7 +597,7 @@ namespace clsSATImprime.PrintiD
             bRetorno = true;
             if (asTexto != null)
             {
-                for (int x = 0; x < this.asTexto.Length; x++)
+                for (int x = 0; bRetorno && x < this.asTexto.Length; x++)
                 {
                     // A line holding the literal "<gui></gui>" is never printed. It flushes
                     // whatever is buffered and then cuts the paper.
