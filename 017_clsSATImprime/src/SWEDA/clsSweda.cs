@@ -91,8 +91,8 @@ namespace clsSATImprime.SWEDA
         #endregion
         #region "Destructor"
         /// <summary>
-        /// The native library is released only by the finalizer. Dispose just marks the object and
-        /// suppresses finalization, so after Dispose the module stays loaded.
+        /// The native library is released by Dispose, or by the finalizer when Dispose is never
+        /// called.
         /// </summary>
         ~clsSweda()
         {
@@ -113,6 +113,8 @@ namespace clsSATImprime.SWEDA
             if (disposed)
                 return;
 
+            if (hModule != System.IntPtr.Zero) { cppInterop.FreeLibrary(hModule); }
+            hModule = IntPtr.Zero;
             disposed = true;
         }
         #endregion
@@ -294,8 +296,8 @@ namespace clsSATImprime.SWEDA
 
             eMetodo = (SI300_rStatusGaveta)Marshal.GetDelegateForFunctionPointer(ipMetodo, typeof(SI300_rStatusGaveta));
 
-            // iStatus is passed by value. The driver's return code alone decides success here.
-            iRetorno = eMetodo(iStatus);
+            // iStatus is passed by reference so the driver can fill it. The driver's return code alone decides success here.
+            iRetorno = eMetodo(ref iStatus);
 
             return iRetorno == cstImpressoraOk;
         }
@@ -485,7 +487,7 @@ namespace clsSATImprime.SWEDA
         public delegate int SI300_iImprimirXMLString(string stringXml, string ptAutorizacao, string dhRecto, int tpCupom, string CIDTOKEN, string CSC, int viaEstabelecimento, bool Endereco);
 
         [UnmanagedFunctionPointer(CallingConvention.Cdecl)]
-        public delegate int SI300_rStatusGaveta(int GavetaStatus);
+        public delegate int SI300_rStatusGaveta(ref int GavetaStatus);
 
         [UnmanagedFunctionPointer(CallingConvention.Cdecl)]
         public delegate int SI300_regModoGaveta(string status);
