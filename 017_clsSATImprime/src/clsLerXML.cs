@@ -270,6 +270,7 @@ namespace clsSATImprime
             int iTamanho = 1;
             if (oPGT != null)
             {
+                iTamanho = oPGT.Length;
                 if (!string.IsNullOrEmpty(oPGT[oPGT.Length - 1].cMP))
                 {
                     if (oPGT != null)
@@ -290,6 +291,7 @@ namespace clsSATImprime
             int iTamanho = 1;
             if (oPRD != null)
             {
+                iTamanho = oPRD.Length;
                 if (!string.IsNullOrEmpty(oPRD[oPRD.Length - 1].xProd))
                 {
                     if (oPRD != null)
@@ -416,11 +418,11 @@ namespace clsSATImprime
 
                 sTexto = string.Empty;
                 // IM is printed only when it has more than 6 characters and is not made only of
-                // dots and dashes. The raw value, punctuation included, goes to ToUInt64, so a
-                // punctuated IM throws and fails the receipt.
+                // dots and dashes. Dots and dashes are removed before ToUInt64, so a punctuated
+                // IM prints in the same format.
                 if (!string.IsNullOrEmpty(oEMIT.IM) && !string.IsNullOrEmpty(oEMIT.IM.Replace(".", "").Replace("-", "")) && oEMIT.IM.Count() > 6)
                 {
-                    sTexto += " IM " + Convert.ToUInt64(oEMIT.IM).ToString(@"0000\.000\.000\.000");
+                    sTexto += " IM " + Convert.ToUInt64(oEMIT.IM.Replace(".", "").Replace("-", "")).ToString(@"0000\.000\.000\.000");
                 }
                 if (sTexto != string.Empty)
                 {
@@ -695,14 +697,14 @@ namespace clsSATImprime
                         if (sTexto != string.Empty)
                         {
                             // Only this item line and its adjustment lines get the ajustar tag
-                            // around the text. Those adjustment lines repeat TAGi_ajustar as the
-                            // closing tag, where the totals below use TAGf_ajustar.
+                            // around the text. Those adjustment lines close it with TAGf_ajustar,
+                            // as the totals below do.
                             addImp(asTexto, Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_n) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_c) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ae) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ajustar) +
                                 sTexto +
-                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ajustar) +
+                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_ajustar) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_ae) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_c) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_n) +
@@ -717,7 +719,7 @@ namespace clsSATImprime
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ae) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ajustar) +
                                 "desconto sobre item|-" + FormatNumber('V', oPRD[iCont].vDesc) +
-                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ajustar) +
+                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_ajustar) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_ae) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_c) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_n) +
@@ -731,7 +733,7 @@ namespace clsSATImprime
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ae) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ajustar) +
                                 "rateio de desconto sobre subtotal|-" + FormatNumber('V', oPRD[iCont].vRatDesc) +
-                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ajustar) +
+                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_ajustar) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_ae) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_c) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_n) +
@@ -745,7 +747,7 @@ namespace clsSATImprime
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ae) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ajustar) +
                                 "acréscimo sobre item|+" + FormatNumber('V', oPRD[iCont].vOutro) +
-                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ajustar) +
+                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_ajustar) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_ae) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_c) +
                                 Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_n) +
@@ -759,7 +761,7 @@ namespace clsSATImprime
                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ae) +
                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ajustar) +
                                "rateio de acréscimo sobre subtotal|+" + FormatNumber('V', oPRD[iCont].vRatAcr) +
-                               Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGi_ajustar) +
+                               Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_ajustar) +
                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_ae) +
                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_c) +
                                Classes.clsPublicas.eTAGTXTToStr(Classes.clsPublicas.eTAGTXT.TAGf_n) +
