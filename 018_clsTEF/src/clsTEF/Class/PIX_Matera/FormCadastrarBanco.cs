@@ -303,6 +303,7 @@ namespace clsTEF.Class.PIX_Matera
             this.toolTip.ShowAlways = true;
 
             this._bClose = false;
+            this._sGuardaDados = MontaDadosString();
 
         }
 
