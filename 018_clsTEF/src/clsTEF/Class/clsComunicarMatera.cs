@@ -15,6 +15,7 @@ namespace clsTEF.Class
             RetornoHTTP.Rootobject _retorno;
             Dictionary<string, string> _Headers = null;
             StreamReader _Reader = null;
+            HttpWebRequest _API = null;
 
             _retorno = new RetornoHTTP.Rootobject();
             // The result starts at -1 so a caller can tell that no response was ever recorded.
@@ -137,8 +138,7 @@ namespace clsTEF.Class
                 if (_Reader != null)
                     _Reader.Close();
 
-                // The request lives in a static field, so concurrent calls share it; clearing it
-                // here ends this call's use of it.
+                // The request is local to this call; clearing it here ends this call's use of it.
                 _API = null;
 
                 // Line breaks are flattened so each reply occupies a fixed log shape; this log
