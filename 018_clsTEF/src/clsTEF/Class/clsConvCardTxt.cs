@@ -237,6 +237,7 @@ namespace clsTEF.Class
                         }
                         else if (clsResult._Resultado == "800011")
                         {
+                            ApagarArquivo(sFile);
                             _Resultado = "000001";
                         }
                         else
@@ -621,7 +622,7 @@ namespace clsTEF.Class
                                         // When the reply leaves a field out, the request value is
                                         // used. It is also queued in _ltemp, and later appended to
                                         // the file only when the transaction needs confirmation.
-                                        _ltemp.Add(this.s002_000);
+                                        _ltemp.Add("002-000" + cstSeparaCampos + this.s002_000);
                                     }
                                     if (!string.IsNullOrEmpty(oSTRTxt.s003_000))
                                     {
@@ -631,7 +632,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(this.s003_000))
                                     {
                                         double.TryParse(this.s003_000, out dMontanreversao);
-                                        _ltemp.Add(this.s003_000);
+                                        _ltemp.Add("003-000" + cstSeparaCampos + this.s003_000);
                                     }
                                     // File amounts are in cents, so 1250 becomes 12.5. If the
                                     // field is missing or can't be parsed, the value stays 0.
@@ -647,7 +648,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(this.s010_000))
                                     {
                                         clsResult._TEFRedeAdquirente = this.s010_000;
-                                        _ltemp.Add(this.s010_000);
+                                        _ltemp.Add("010-000" + cstSeparaCampos + this.s010_000);
                                     }
                                     if (!string.IsNullOrEmpty(oSTRTxt.s012_000))
                                     {
@@ -656,7 +657,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(this.s012_000))
                                     {
                                         clsResult._NSU = this.s012_000;
-                                        _ltemp.Add(this.s012_000);
+                                        _ltemp.Add("012-000" + cstSeparaCampos + this.s012_000);
                                     }
                                     if (!string.IsNullOrEmpty(oSTRTxt.s022_000))
                                     {
@@ -665,7 +666,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(this.s022_000))
                                     {
                                         clsResult._TEFDataComprovante = this.s022_000;
-                                        _ltemp.Add(this.s022_000);
+                                        _ltemp.Add("022-000" + cstSeparaCampos + this.s022_000);
                                     }
                                     if (!string.IsNullOrEmpty(oSTRTxt.s023_000))
                                     {
@@ -674,7 +675,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(this.s023_000))
                                     {
                                         clsResult._TEFHoraComprovante = this.s023_000;
-                                        _ltemp.Add(this.s023_000);
+                                        _ltemp.Add("023-000" + cstSeparaCampos + this.s023_000);
                                     }
                                     clsResult._MsgTEFRet = (clsResult._MsgTEFRet ?? "").Trim();
                                     if (!string.IsNullOrEmpty(oSTRTxt.s030_000))
@@ -753,8 +754,8 @@ namespace clsTEF.Class
                                             clsPublicas.DeletarArquivosFimTransacao(sFile);
                                         }
                                         // For a recovered file, 800011 tells ExecutarPendente that
-                                        // this file needed nothing and the scan should go on. The
-                                        // file itself is kept.
+                                        // this file needed nothing and the scan should go on.
+                                        // ExecutarPendente then deletes the file.
                                         if (s001_000 == "PENDENTE")
                                         {
                                             bRetorno = false;
@@ -788,7 +789,11 @@ namespace clsTEF.Class
                                         // never to a recovered file or to other functions.
                                         if (s001_000 != "PENDENTE" && this._bCNFAutomatico && oSTRTxt.s000_000 == TEF_Funcoes.CRT.ToString())
                                         {
+                                            string sResultadoVenda = _Resultado;
+                                            string sMensagemVenda = _Mensagem;
                                             CNF_Automatico(ref clsResult);
+                                            _Resultado = sResultadoVenda;
+                                            _Mensagem = sMensagemVenda;
                                         }
                                     }
                                     break;
