@@ -220,6 +220,7 @@ namespace clsTEF.Class
                         }
                         else
                         {
+                            ApagarArquivo(sTmp);
                             this._Resultado = "000001";
                         }
                         clsResult._CdTEFRet = "";
@@ -357,6 +358,7 @@ namespace clsTEF.Class
                     this.s010_000 = clsTrn._TEFRedeAdquirente;
                     this.s012_000 = clsTrn._NSU;
                     this.s027_000 = clsTrn._TEFCodigoControle;
+                    clsResult._Resultado = "000000";
                 }
                 else
                 {
@@ -685,7 +687,7 @@ namespace clsTEF.Class
                                     else if (string.IsNullOrEmpty(this.s002_000) == false)
                                     {
                                         clsResult._TEFDocumentoFiscal = this.s002_000;
-                                        lsAux.Add(this.s002_000);
+                                        lsAux.Add("002-000" + cstSeparaCampos + this.s002_000);
                                     }
 
                                     if (string.IsNullOrEmpty(oSTRResp.s003_000) == false)
@@ -697,9 +699,9 @@ namespace clsTEF.Class
                                     }
                                     else if (string.IsNullOrEmpty(this.s003_000) == false)
                                     {
-                                        this.s003_000 = this.s003_000.Replace(",", "").Replace(".", "");
-                                        double.TryParse(this.s003_000, out dVlr);
-                                        lsAux.Add(this.s003_000);
+                                        sTmp = this.s003_000.Replace(",", "").Replace(".", "");
+                                        double.TryParse(sTmp, out dVlr);
+                                        lsAux.Add("003-000" + cstSeparaCampos + this.s003_000);
                                     }
                                     // With no amount in either source, dVlr stays 0 and the
                                     // transaction value is 0.
@@ -716,7 +718,7 @@ namespace clsTEF.Class
                                     else if (string.IsNullOrEmpty(this.s010_000) == false)
                                     {
                                         clsResult._TEFRedeAdquirente = this.s010_000;
-                                        lsAux.Add(this.s010_000);
+                                        lsAux.Add("010-000" + cstSeparaCampos + this.s010_000);
                                     }
 
                                     if (string.IsNullOrEmpty(oSTRResp.s012_000) == false)
@@ -726,7 +728,7 @@ namespace clsTEF.Class
                                     else if (string.IsNullOrEmpty(this.s012_000) == false)
                                     {
                                         clsResult._NSU = this.s012_000;
-                                        lsAux.Add(this.s012_000);
+                                        lsAux.Add("012-000" + cstSeparaCampos + this.s012_000);
                                     }
 
                                     if (string.IsNullOrEmpty(oSTRResp.s022_000) == false)
@@ -736,7 +738,7 @@ namespace clsTEF.Class
                                     else if (string.IsNullOrEmpty(this.s022_000) == false)
                                     {
                                         clsResult._TEFDataComprovante = this.s022_000;
-                                        lsAux.Add(this.s022_000);
+                                        lsAux.Add("022-000" + cstSeparaCampos + this.s022_000);
                                     }
 
                                     if (string.IsNullOrEmpty(oSTRResp.s023_000) == false)
@@ -746,7 +748,7 @@ namespace clsTEF.Class
                                     else if (string.IsNullOrEmpty(this.s023_000) == false)
                                     {
                                         clsResult._TEFHoraComprovante = this.s023_000;
-                                        lsAux.Add(this.s023_000);
+                                        lsAux.Add("023-000" + cstSeparaCampos + this.s023_000);
                                     }
 
                                     if (string.IsNullOrEmpty(oSTRResp.s027_000) == false)
@@ -756,7 +758,7 @@ namespace clsTEF.Class
                                     else if (string.IsNullOrEmpty(this.s027_000) == false)
                                     {
                                         clsResult._TEFCodigoControle = this.s027_000;
-                                        lsAux.Add(this.s027_000);
+                                        lsAux.Add("027-000" + cstSeparaCampos + this.s027_000);
                                     }
 
                                     if (string.IsNullOrEmpty(oSTRResp.s030_000) == false)
@@ -855,8 +857,8 @@ namespace clsTEF.Class
                                     }
                                     else
                                     {
-                                        // Values filled from this instance are appended as bare
-                                        // lines, so the file keeps its own copy of them when it is
+                                        // Values filled from this instance are appended as keyed
+                                        // field lines, so the file keeps its own copy of them when it is
                                         // reread later as a pending transaction.
                                         if (lsAux != null && lsAux.Count > 0) File.AppendAllLines(sFile, lsAux);
                                         // Only a fresh reply is renamed into the pending set; a
