@@ -308,6 +308,7 @@ namespace clsTEF.Class
                         // caller still holds the original name.
                         File.Move(sFile, sTmpFile);
                         sFile = sTmpFile;
+                        bRet = true;
 
                         // A null receipt list still counts as success for the rename. Only the
                         // cpv_ companion file is skipped.
