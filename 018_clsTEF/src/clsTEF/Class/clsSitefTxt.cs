@@ -209,6 +209,7 @@ namespace clsTEF.Class
                         else if(clsResult._Resultado == "800011") 
                         {
                             this._Resultado = "000001";
+                            ApagarArquivo(sFileComRenomear);
                         }
                         else
                         {
@@ -742,7 +743,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(this.s002_000))
                                     {
                                         clsResult._TEFDocumentoFiscal = this.s002_000;
-                                        lstValorPendente.Add(this.s002_000);
+                                        lstValorPendente.Add("002-000" + cstSeparaCampos + this.s002_000);
                                     }
 
                                     if (!(string.IsNullOrEmpty(oSTRTxt.s003_000)))
@@ -755,9 +756,9 @@ namespace clsTEF.Class
                                     }
                                     else if (!string.IsNullOrEmpty(this.s003_000))
                                     {
-                                        this.s003_000 = this.s003_000.Replace(",", "").Replace(".", "");
-                                        double.TryParse(this.s003_000, out dVlr);
-                                        lstValorPendente.Add(this.s003_000);
+                                        string sVlrPendente = this.s003_000.Replace(",", "").Replace(".", "");
+                                        double.TryParse(sVlrPendente, out dVlr);
+                                        lstValorPendente.Add("003-000" + cstSeparaCampos + this.s003_000);
                                     }
                                     clsResult._dVlrTrn = (dVlr / 100);
 
@@ -773,7 +774,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(s010_000))
                                     {
                                         clsResult._TEFRedeAdquirente = s010_000;
-                                        lstValorPendente.Add(s010_000);
+                                        lstValorPendente.Add("010-000" + cstSeparaCampos + s010_000);
                                     }
 
                                     if (!(string.IsNullOrEmpty(oSTRTxt.s012_000)))
@@ -783,7 +784,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(s012_000))
                                     {
                                         clsResult._NSU = s012_000;
-                                        lstValorPendente.Add(s012_000);
+                                        lstValorPendente.Add("012-000" + cstSeparaCampos + s012_000);
                                     }
 
                                     if (!(string.IsNullOrEmpty(oSTRTxt.s022_000)))
@@ -793,7 +794,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(s022_000))
                                     {
                                         clsResult._TEFDataComprovante = s022_000;
-                                        lstValorPendente.Add(s022_000);
+                                        lstValorPendente.Add("022-000" + cstSeparaCampos + s022_000);
                                     }
 
                                     if (!(string.IsNullOrEmpty(oSTRTxt.s023_000)))
@@ -803,7 +804,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(s023_000))
                                     {
                                         clsResult._TEFHoraComprovante = s023_000;
-                                        lstValorPendente.Add(s023_000);
+                                        lstValorPendente.Add("023-000" + cstSeparaCampos + s023_000);
                                     }
 
                                     if (!(string.IsNullOrEmpty(oSTRTxt.s027_000)))
@@ -813,7 +814,7 @@ namespace clsTEF.Class
                                     else if (!string.IsNullOrEmpty(s027_000))
                                     {
                                         clsResult._TEFCodigoControle = s027_000;
-                                        lstValorPendente.Add(s027_000);
+                                        lstValorPendente.Add("027-000" + cstSeparaCampos + s027_000);
                                     }
 
                                     if (!(string.IsNullOrEmpty(oSTRTxt.s030_000)))
@@ -928,7 +929,7 @@ namespace clsTEF.Class
                                         if (lstValorPendente != null && lstValorPendente.Count > 0)
                                         {
                                             // The request values used as fallbacks are appended as
-                                            // bare lines, without a key, after the reply content.
+                                            // "key = value" lines after the reply content.
                                             File.AppendAllLines(sFile, lstValorPendente);
                                         }
 
@@ -947,7 +948,11 @@ namespace clsTEF.Class
                                         {
                                             if (oSTRTxt.s000_000 == TEF_Funcoes.CRT.ToString())
                                             {
+                                                string sResultadoVenda = _Resultado;
+                                                string sMensagemVenda = _Mensagem;
                                                 CNF_Automatico(ref clsResult);
+                                                _Resultado = sResultadoVenda;
+                                                _Mensagem = sMensagemVenda;
                                             }
                                         }
 
