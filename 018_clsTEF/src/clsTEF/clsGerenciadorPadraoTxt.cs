@@ -435,6 +435,7 @@ namespace clsTEF
                                 // returns that result.
                                 if (clsResult._Resultado == "800011")
                                 {
+                                    ApagarArquivo(sFTRF);
                                     _Resultado = "000001";
                                 }
                                 else
@@ -980,7 +981,7 @@ namespace clsTEF
                                             // Only fallback values are queued. They are written to
                                             // the file below, and only when the transaction
                                             // requires confirmation.
-                                            lsDados.Add(s002_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
+                                            lsDados.Add("002-000" + cstSeparaCampos + s002_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
                                         }
                                         if (!string.IsNullOrEmpty(oSTRTxt.s003_000))
                                         {
@@ -989,9 +990,9 @@ namespace clsTEF
                                         }
                                         else if (!string.IsNullOrEmpty(s003_000))
                                         {
-                                            s003_000 = s003_000.Replace(",", "").Replace(".", "");
-                                            double.TryParse(s003_000, out dVlr);
-                                            lsDados.Add(s003_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
+                                            string sVlrFallback = s003_000.Replace(",", "").Replace(".", "");
+                                            double.TryParse(sVlrFallback, out dVlr);
+                                            lsDados.Add("003-000" + cstSeparaCampos + sVlrFallback); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
                                         }
                                         // The amount travels in cents with separators removed, for
                                         // example "1.234,56" becomes "123456" and is read as
@@ -1008,7 +1009,7 @@ namespace clsTEF
                                         else if (!string.IsNullOrEmpty(s010_000))
                                         {
                                             clsResult._TEFRedeAdquirente = s010_000;
-                                            lsDados.Add(s010_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
+                                            lsDados.Add("010-000" + cstSeparaCampos + s010_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
                                         }
                                         if (!string.IsNullOrEmpty(oSTRTxt.s012_000))
                                         {
@@ -1017,7 +1018,7 @@ namespace clsTEF
                                         else if (!string.IsNullOrEmpty(s012_000))
                                         {
                                             clsResult._NSU = (s012_000);
-                                            lsDados.Add(s012_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
+                                            lsDados.Add("012-000" + cstSeparaCampos + s012_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
                                         }
                                         if (!string.IsNullOrEmpty(oSTRTxt.s022_000))
                                         {
@@ -1026,7 +1027,7 @@ namespace clsTEF
                                         else if (!string.IsNullOrEmpty(s022_000))
                                         {
                                             clsResult._TEFDataComprovante = (s022_000);
-                                            lsDados.Add(s022_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
+                                            lsDados.Add("022-000" + cstSeparaCampos + s022_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
                                         }
                                         if (!string.IsNullOrEmpty(oSTRTxt.s023_000))
                                         {
@@ -1035,7 +1036,7 @@ namespace clsTEF
                                         else if (!string.IsNullOrEmpty(s023_000))
                                         {
                                             clsResult._TEFHoraComprovante = (s023_000);
-                                            lsDados.Add(s023_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
+                                            lsDados.Add("023-000" + cstSeparaCampos + s023_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
                                         }
                                         if (!string.IsNullOrEmpty(oSTRTxt.s027_000))
                                         {
@@ -1044,7 +1045,7 @@ namespace clsTEF
                                         else if (!string.IsNullOrEmpty(s027_000))
                                         {
                                             clsResult._TEFCodigoControle = (s027_000);
-                                            lsDados.Add(s027_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
+                                            lsDados.Add("027-000" + cstSeparaCampos + s027_000); //salvar no arquivo para poder recuperar em caso de reprint ou reversão
                                         }
                                         if (!string.IsNullOrEmpty(oSTRTxt.s030_000))
                                         {
@@ -1172,7 +1173,11 @@ namespace clsTEF
                                             {
                                                 if (oSTRTxt.s000_000 == TEF_Funcoes.CRT.ToString())
                                                 {
+                                                    string sResultadoVenda = _Resultado;
+                                                    string sMensagemVenda = _Mensagem;
                                                     CNF_Automatico(ref clsResult);
+                                                    _Resultado = sResultadoVenda;
+                                                    _Mensagem = sMensagemVenda;
                                                 }
                                             }
                                         }
