@@ -116,6 +116,7 @@ namespace clsTEF
                     };
                     frmAguarde.ShowDialog(clsPublicas._Me);
                     clsResult = frmAguarde._clsResult;
+                    frmAguarde.Dispose();
                     #endregion Chama Formulário aguarde.
                 }
                 else
@@ -243,6 +244,7 @@ namespace clsTEF
                     };
                     frmAguarde.ShowDialog(clsPublicas._Me);
                     clsResult = frmAguarde._clsResult;
+                    frmAguarde.Dispose();
                     #endregion Chama Formulário aguarde.
                 }
                 else
@@ -309,6 +311,7 @@ namespace clsTEF
                     };
                     frmAguarde.ShowDialog(clsPublicas._Me);
                     clsResult = frmAguarde._clsResult;
+                    frmAguarde.Dispose();
                     #endregion Chama Formulário aguarde.
 
                     // The .TRN file is deleted only after a confirm or undo that returned CdOk. On
@@ -452,6 +455,7 @@ namespace clsTEF
             }
             finally
             {
+                frmAguarde?.Dispose();
                 ExibirMensagem(clsResultRet);
             }
             return clsResultRet;
@@ -493,6 +497,7 @@ namespace clsTEF
                     };
                     frmAguarde.ShowDialog(clsPublicas._Me);
                     clsResult = frmAguarde._clsResult;
+                    frmAguarde.Dispose();
                     #endregion Chama Formulário aguarde.
                 }
                 else
@@ -549,6 +554,7 @@ namespace clsTEF
                     // This copies back whatever list the dialog produced, which may still be null
                     // when no pending transaction was found.
                     lstPendentes = frmAguarde._lstPendentes;
+                    frmAguarde.Dispose();
                     #endregion Chama Formulário aguarde.
                 }
                 else
@@ -641,6 +647,7 @@ namespace clsTEF
                         var frmShowDisplay = new wfrmMsgRetorno.frmMsgDisplay((Form)clsPublicas._Me) { _iShow = iTypeShow };
                         frmShowDisplay.Display(sbMensagem.ToString());
                         frmShowDisplay.ShowDialog(clsPublicas._Me);
+                        frmShowDisplay.Dispose();
                     }
                 }
                 #endregion SeTa o Type de Mensagem a ser mostrado
