@@ -24,6 +24,7 @@ namespace wfrmBrowse
         /// </summary>
         private void Confirmar()
         {
+            if (dgBrowse.CurrentCell == null) return;
             iRowSel = dgBrowse.CurrentCell.RowIndex;
             DialogResult = DialogResult.OK;
         }
@@ -35,11 +36,11 @@ namespace wfrmBrowse
             try
             {
                 dgBrowse.Columns.Clear();
-                // The grid is bound to a copy, so sorting or editing in the grid never changes
-                // dtGrid.
-                dgBrowse.DataSource = dtGrid.Copy();
                 if (dtGrid != null)
                 {
+                    // The grid is bound to a copy, so sorting or editing in the grid never changes
+                    // dtGrid.
+                    dgBrowse.DataSource = dtGrid.Copy();
                     oFont = new Font("Courier New", 8, System.Drawing.FontStyle.Bold);
                     this.dgBrowse.Font = oFont;
                     dgBrowse.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
