@@ -692,7 +692,7 @@ namespace clsControliD
                 {
                     try
                     {
-                        File.Delete(sFile);
+                        File.Delete(Path.ChangeExtension(sFile, "fid"));
                     }
                     catch (System.Exception)
                     {
