@@ -14,6 +14,7 @@ namespace DistNFe
             System.Security.Cryptography.X509Certificates.X509Store store = new System.Security.Cryptography.X509Certificates.X509Store("MY", System.Security.Cryptography.X509Certificates.StoreLocation.CurrentUser);
             store.Open(System.Security.Cryptography.X509Certificates.OpenFlags.OpenExistingOnly);
             System.Security.Cryptography.X509Certificates.X509Certificate2Collection collection = System.Security.Cryptography.X509Certificates.X509Certificate2UI.SelectFromCollection(store.Certificates, "Certificados disponíveis", "Selecione o certificado digital", System.Security.Cryptography.X509Certificates.X509SelectionFlag.SingleSelection);
+            store.Close();
             // Cancelling the dialog yields an empty collection, so callers must handle a null
             // return.
             if (collection.Count == 0)
