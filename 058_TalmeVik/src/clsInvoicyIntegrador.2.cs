@@ -266,9 +266,9 @@ partial class clsInvoicyIntegrador
                         }
                     }
 
-                // sNumeroInicial may still be null when no ID line exists; null != "" is true, so
-                // the request is still sent without a start number.
-                if (pStruct.sNumeroInicial != string.Empty)
+                // sNumeroInicial may still be null when no ID line exists; in that case nothing
+                // is sent.
+                if (!string.IsNullOrEmpty(pStruct.sNumeroInicial))
                     {
 
                     onDisplayLogTarefa("      Inutilizar NFe " + ((pStruct.sNumeroFinal == pStruct.sNumeroInicial) ? pStruct.sNumeroInicial : "De " + pStruct.sNumeroInicial + " Até " + pStruct.sNumeroFinal ));
