@@ -710,7 +710,7 @@ partial class clsInvoicyIntegrador
                             _objDet[_objDet.Count() - 1].imposto.ICMS.orig = (sAux2.Split('|')[1] ?? "").Trim();
                             _objDet[_objDet.Count() - 1].imposto.ICMS.CST = clsEnum.ToEnumFromXmlAttrName<ClassNota.Invoicy.EnvioDetItemImpostoICMSCST>(sAux2.Split('|')[2]);
                             _objDet[_objDet.Count() - 1].imposto.ICMS.vBCST = RetornaNumero((sAux2.Split('|')[3] ?? "").Trim().Replace(".", ","), 2);
-                            _objDet[_objDet.Count() - 1].imposto.ICMS.vBCSpecified = _objDet[_objDet.Count() - 1].imposto.ICMS.vBCST > 0;
+                            _objDet[_objDet.Count() - 1].imposto.ICMS.vBCSTSpecified = _objDet[_objDet.Count() - 1].imposto.ICMS.vBCST > 0;
                             _objDet[_objDet.Count() - 1].imposto.ICMS.vICMSST_icms = RetornaNumero((sAux2.Split('|')[4] ?? "").Trim().Replace(".", ","), 2);
                             _objDet[_objDet.Count() - 1].imposto.ICMS.vICMSST_icmsSpecified = _objDet[_objDet.Count() - 1].imposto.ICMS.vICMSST_icms > 0;
                             _objDet[_objDet.Count() - 1].imposto.ICMS.pST = RetornaNumero((sAux2.Split('|')[5] ?? "").Trim().Replace(".", ","), 4);
@@ -1411,6 +1411,7 @@ partial class clsInvoicyIntegrador
                         // Closing the review in any way other than OK leaves bOkExecute false.
                         // Nothing is sent, and RespostaAC later reports the failure.
                         bOkExecute = (x.ShowDialog(formTela) == DialogResult.OK);
+                        x.Dispose();
                     }
                     else
                         bOkExecute = true;
