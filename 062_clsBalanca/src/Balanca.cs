@@ -351,8 +351,8 @@ namespace clsBalanca
                     }
                     iValor = 0;
                     int.TryParse(Publicas.objSTR.RetString(_FoxCfg, ";", 4), out iValor);
-                    // Codes 0 and 3 both mean one stop bit. Codes outside 0..4 keep the current
-                    // _StopBits.
+                    // Codes 0, 3 and 4 all mean one stop bit, since the port does not accept
+                    // StopBits.None. Codes outside 0..4 keep the current _StopBits.
                     switch (iValor)
                     {
                         case 0:
@@ -366,7 +366,7 @@ namespace clsBalanca
                             _StopBits = StopBits.Two;
                             break;
                         case 4:
-                            _StopBits = StopBits.None;
+                            _StopBits = StopBits.One;
                             break;
                         default:
                             break;
