@@ -128,7 +128,7 @@ namespace clsBalanca
                     //Verificar Retorno
                     if (sResposta.IndexOf("NEG") != -1)
                     {
-                        Balanca._Mensagem = "Peso Instável !";
+                        Balanca._Mensagem = "Peso Negativo !";
                     }
                     else if (sResposta.IndexOf("OVR") != -1 || sResposta.IndexOf("SOBR") != -1)
                     {
