@@ -67,20 +67,22 @@ namespace ZENDABEX
                     // becomes "-1|..." and nothing is touched.
                     if (ValidarID(_Dados))
                         if (Inicializar())             //Inicialização dos Objetos
+                        {
+                            NBioAPI.Type.HFIR hCapFIR = null;
+                            m_NBioAPI.OpenDevice(255);
+                            //Realiza uma leitura na leitora e armazena em hCapFIR
+                            nRet = m_NBioAPI.Enroll(out hCapFIR, null);
+                            if (nRet != NBioAPI.Error.NONE)
+                            {
+                                _MsgErro = RetErrorMsg(nRet);
+                            }
+                            m_NBioAPI.CloseDevice(255);
+                            if (nRet == NBioAPI.Error.NONE)
                             if (Excluir('N'))       //Exclui o FID original mantendo o DB para substituir o código.
                                 if (CarregarBase(_FileBD, ref aDB))
                                 {
                                     uint nID = 0;
-                                    NBioAPI.Type.HFIR hCapFIR = null;
                                     nID = Convert.ToUInt32( this._Dados, 10);
-                                    m_NBioAPI.OpenDevice(255);
-                                    //Realiza uma leitura na leitora e armazena em hCapFIR
-                                    nRet = m_NBioAPI.Enroll(out hCapFIR, null);
-                                    if (nRet != NBioAPI.Error.NONE)
-                                    {
-                                        _MsgErro = RetErrorMsg(nRet);
-                                    }
-                                    m_NBioAPI.CloseDevice(255);
                                     if (nRet == NBioAPI.Error.NONE)
                                     {
                                         NBioAPI.NSearch.FP_INFO[] FP_DATA;
@@ -111,6 +113,7 @@ namespace ZENDABEX
                                         }
                                     }
                                 }
+                        }
                 }
                 catch (Exception)
                 {
@@ -152,6 +155,10 @@ namespace ZENDABEX
                                 }
                             }
                             retFunc = true;
+                        }
+                        else
+                        {
+                            _MsgErro = RetErrorMsg(nRet);
                         }
                         retFunc = retFunc && SalvarBase(_FileBD, ref aDB);
                     }
