@@ -699,7 +699,10 @@ namespace Rentabilidade
                         oMsg.lblMSG.Refresh();
 
                         _oComand.CommandText = sbUpate.ToString();
-                        _ado.GenericExecSqlNonQuery(_oComand, true, false, true, true);
+                        if (_ado.GenericExecSqlNonQuery(_oComand, true, false, true, true) != true)
+                        {
+                            throw new Exception("Falha ao gravar o custo dos produtos.");
+                        }
                     }
 
                     if (sbLogUpdate.ToString() != string.Empty)
@@ -751,7 +754,10 @@ namespace Rentabilidade
 
                         rent_dataGrid.Rows[iLinha].Cells["$ Rentab."].Value = oMat.FormatDec(dVal.ToString(), 2, true);
 
-                        dPerc = ((dVal * 100) / ((decimal)rent_dataGrid.Rows[iLinha].Cells["VALOR_VENDA"].Value));
+                        if ((decimal)rent_dataGrid.Rows[iLinha].Cells["VALOR_VENDA"].Value != 0)
+                        {
+                            dPerc = ((dVal * 100) / ((decimal)rent_dataGrid.Rows[iLinha].Cells["VALOR_VENDA"].Value));
+                        }
                         rent_dataGrid.Rows[iLinha].Cells["% Rentab."].Value = oMat.FormatDec(dPerc.ToString(), 2, false);
                     }
 
