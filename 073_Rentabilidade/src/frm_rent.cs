@@ -395,6 +395,10 @@ namespace Rentabilidade
                                     }
                                 }
                             }
+                            if (sbLogUpdate.Length > 0 && sbLogUpdate[sbLogUpdate.Length - 1] == ',')
+                            {
+                                sbLogUpdate.Length--;
+                            }
                         }
 
                         // Flushes every 100 grid rows, counting unchecked rows too. The buffer is
@@ -417,6 +421,12 @@ namespace Rentabilidade
                         if (_ado.GenericExecSqlNonQuery(_oComand, true, false, false, true) == true)
                         {
                             sbUpatePMU.Clear();
+                        }
+                        else
+                        {
+                            Auxiliar.FechaShow(ref oMsgUpdate);
+                            MessageBox.Show(this, "Falha ao Gravar Preço de Custo!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                            return;
                         }
                     }
 
@@ -478,7 +488,7 @@ namespace Rentabilidade
                         cntCommit++;
                     }
                     // Processa de 1000 em 1000
-                    if (cntCommit > 0 && (cntCommit % 1000) == 0)
+                    if (bCell && cntCommit > 0 && (cntCommit % 1000) == 0)
                     {
                         oMsgUpdate.lblMSG.Text = "Gravando Produtos !";
                         oMsgUpdate.lblMSG.Refresh();
