@@ -143,7 +143,7 @@ Public Class ClassAdm
                     "     AND F.NRO_VENDA  = V.NRO_VENDA " & vbCrLf &
                     "     AND F.DTA_HRA_VENDA   = V.DTA_HRA_VENDA " & vbCrLf &
                     "  WHERE V.COD_LOJA='" & sLoja & "'  " & vbCrLf &
-                    "        AND REPLACE(O.NRO_AUTORIZACAO,'.','')  ='" & sAutorizacao & "' " & vbCrLf
+                    "        AND REPLACE(O.NRO_AUTORIZACAO,'.','')  ='" & sAutorizacao.Replace("'", "''") & "' " & vbCrLf
 
         Catch ex As Exception
             Return String.Empty
@@ -248,33 +248,33 @@ Public Class ClassAdm
                         "      C.KEY_ACESSO," & vbCrLf &
                         "      C.NRO_PROTOCOLO," & vbCrLf &
                         "      C.NRO_CNPJ," & vbCrLf &
-                        "      CONVERT(DECIMAL, C.VLR_DESC,0) AS VLR_DESC," & vbCrLf &
+                        "      ISNULL(CONVERT(DECIMAL(18, 2), C.VLR_DESC),0) AS VLR_DESC," & vbCrLf &
                         "      C.STS_CFEC" & vbCrLf &
                         "   FROM TB_CFEC C" & vbCrLf &
                         "   WHERE C.COD_LOJA='" & sCodLoja & "'"
 
             If sVenda <> String.Empty Then
-                SelectCfec = SelectCfec & " AND NRO_VENDA = '" & sVenda & "'"
+                SelectCfec = SelectCfec & " AND NRO_VENDA = '" & sVenda.Replace("'", "''") & "'"
             End If
 
             If sControle <> String.Empty Then
-                SelectCfec = SelectCfec & " AND NRO_CONTROLE = '" & sControle & "'"
+                SelectCfec = SelectCfec & " AND NRO_CONTROLE = '" & sControle.Replace("'", "''") & "'"
             End If
 
             If sChave <> String.Empty Then
-                SelectCfec = SelectCfec & " AND KEY_ACESSO like '%'+'" & sChave & "'"
+                SelectCfec = SelectCfec & " AND KEY_ACESSO like '%'+'" & sChave.Replace("'", "''") & "'"
             End If
 
             If sCnpjCpf <> String.Empty Then
-                SelectCfec = SelectCfec & " AND NRO_CNPJ = '" & sCnpjCpf & "'"
+                SelectCfec = SelectCfec & " AND NRO_CNPJ = '" & sCnpjCpf.Replace("'", "''") & "'"
             End If
 
             If sSerie <> String.Empty Then
-                SelectCfec = SelectCfec & " AND NRO_SERIE = '" & sSerie & "'"
+                SelectCfec = SelectCfec & " AND NRO_SERIE = '" & sSerie.Replace("'", "''") & "'"
             End If
 
             If sProtocolo <> String.Empty Then
-                SelectCfec = SelectCfec & " AND NRO_PROTOCOLO = '" & sProtocolo & "'"
+                SelectCfec = SelectCfec & " AND NRO_PROTOCOLO = '" & sProtocolo.Replace("'", "''") & "'"
             End If
 
             SelectCfec = SelectCfec & " ORDER BY DTA_HRA_VENDA DESC"
@@ -311,23 +311,23 @@ Public Class ClassAdm
                          "  C.COD_LOJA = V.COD_LOJA " & vbCrLf &
                          " WHERE V.STS_VENDA IN('Q','A') " & vbCrLf &
                          "  AND V.COD_LOJA='" & sCodLoja & "'" & vbCrLf &
-                         "  AND C.KEY_ACESSO = '" & sChave & "'" & vbCrLf &
-                         "  AND C.NRO_CONTROLE = '" & sControle & "'"
+                         "  AND C.KEY_ACESSO = '" & sChave.Replace("'", "''") & "'" & vbCrLf &
+                         "  AND C.NRO_CONTROLE = '" & sControle.Replace("'", "''") & "'"
 
             If sVenda <> String.Empty Then
-                SelectVenda = SelectVenda & " AND V.NRO_VENDA = '" & sVenda & "'"
+                SelectVenda = SelectVenda & " AND V.NRO_VENDA = '" & sVenda.Replace("'", "''") & "'"
             End If
 
             If sCnpjCpf <> String.Empty Then
-                SelectVenda = SelectVenda & " AND NRO_CNPJ = '" & sCnpjCpf & "'"
+                SelectVenda = SelectVenda & " AND NRO_CNPJ = '" & sCnpjCpf.Replace("'", "''") & "'"
             End If
 
             If sSerie <> String.Empty Then
-                SelectVenda = SelectVenda & " AND NRO_SERIE = '" & sSerie & "'"
+                SelectVenda = SelectVenda & " AND NRO_SERIE = '" & sSerie.Replace("'", "''") & "'"
             End If
 
             If sProtocolo <> String.Empty Then
-                SelectVenda = SelectVenda & " AND NRO_PROTOCOLO = '" & sProtocolo & "'"
+                SelectVenda = SelectVenda & " AND NRO_PROTOCOLO = '" & sProtocolo.Replace("'", "''") & "'"
             End If
 
             SelectVenda = SelectVenda & " ORDER BY V.DTA_HRA_VENDA DESC"
