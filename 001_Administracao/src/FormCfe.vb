@@ -63,13 +63,11 @@ Public Class FormCfe
                     End If
 
                     If ControleTextBox.Text.Trim = String.Empty Then
-                        ' Text keeps the mask's separator spaces, so group n starts at offset
-                        ' 5*(n-1). Offsets 31..36 hold the 2nd-4th digits of the seventh group,
-                        ' one space, and the 1st-2nd digits of the eighth, which leaves five
-                        ' digits once spaces are removed. The 37-digit guard keeps Substring
-                        ' inside the text.
+                        ' Offsets are taken after the mask's separator spaces are removed, so
+                        ' digits 31..36 of the key hold the six-digit control number. The
+                        ' 37-digit guard keeps Substring inside the text.
                         If ChaveMaskTextBox.Text.Replace(" ", String.Empty).Length >= 37 Then
-                            ControleTextBox.Text = ChaveMaskTextBox.Text.Substring(31, 6).Replace(" ", String.Empty)
+                            ControleTextBox.Text = ChaveMaskTextBox.Text.Replace(" ", String.Empty).Substring(31, 6)
                         End If
 
                         If ControleTextBox.Text.Trim = String.Empty Then
@@ -136,7 +134,7 @@ Public Class FormCfe
     Private Function PesquisaCfe() As Boolean
 
         Dim dt As New DataTable
-        Dim b As New Formbrowser
+        Dim b As Formbrowser = Nothing
         Dim objData As New Auxiliares.Data
 
         Try
@@ -189,6 +187,8 @@ Public Class FormCfe
         Catch ex As Exception
             ' Rethrown with the method name so the caller's handler shows where it failed.
             Throw New Exception("Erro PesquisaCfe - " & ex.Message)
+        Finally
+            If b IsNot Nothing Then b.Dispose()
         End Try
     End Function
 
