@@ -115,7 +115,7 @@ Public Class FormEventos
                     oNota.sChave = String.Empty
                     oNota.sMsg = String.Empty
                     oNota.sCodEvento = objSTR.RetString(Me.EventoComboBox.Text, "-", 1).Trim
-                    oNota.sDscEvento = objSTR.RetString(Me.EventoComboBox.Text, "-", 2).Trim
+                    oNota.sDscEvento = Me.EventoComboBox.Text.Substring(Me.EventoComboBox.Text.IndexOf("-") + 1).Trim
                     oNota.sDscEvento = objAUX.TiraAcento(oNota.sDscEvento)
                     oNota.sCorrecaoCC = Me.CorrecaoTextBox.Text.Trim
                     ' CR becomes a space and LF is dropped, so "A<CR><LF>B" is sent as "A B".
