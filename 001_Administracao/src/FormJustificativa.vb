@@ -74,6 +74,13 @@ Public Class FormJustificativa
                         NumFimTextBox.Text = NumInicioTextBox.Text
                     End If
 
+                    If objAUX.IXROVELStrToInt(NumFimTextBox.Text.Trim) < objAUX.IXROVELStrToInt(NumInicioTextBox.Text.Trim) Then
+                        MessageBox.Show(Me, "Número Final Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        NumFimTextBox.Focus()
+                        NumFimTextBox.Select()
+                        Return
+                    End If
+
                     If NFCeInvoicyFrameWork.Ativado(Nothing) Then
                         If NumInicioTextBox.Text.Trim <> NumFimTextBox.Text.Trim Then
                             l_sGeral &= "Número Inicial: " & NumInicioTextBox.Text.Trim & vbNewLine & "Número Final: " & NumFimTextBox.Text.Trim
