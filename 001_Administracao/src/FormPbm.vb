@@ -87,6 +87,7 @@ Partial Public Class FormPbm
                                     _dtItens = _FormPbmCancelamento._dtItens
 
                                 End If
+                                _FormPbmCancelamento.Dispose()
 
                             End If
 
@@ -101,6 +102,7 @@ Partial Public Class FormPbm
                         _FormPbmItens._dtVenda = _dtOrcamento
                         _FormPbmItens._dtItens = _dtItens
                         _FormPbmItens.ShowDialog()
+                        _FormPbmItens.Dispose()
                         ' The dialog closes once the item screen returns, whatever its result.
                         Sair()
                     End If
@@ -115,6 +117,7 @@ Partial Public Class FormPbm
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F12Button.Enabled = True
         End Try
 
     End Sub
