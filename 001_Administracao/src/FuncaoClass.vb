@@ -45,6 +45,8 @@ Public Class FuncaoClass
 
         Catch ex As Exception
             Throw New Exception("Autoriza - " & vbNewLine & ex.Message)
+        Finally
+            fUsuario.Dispose()
         End Try
 
         Return bTemAcesso
