@@ -210,7 +210,7 @@ Partial Public Class ComandoTxt
                           " TB_CONSUMIDOR_SEC.COD_CONSUMIDOR, " & vbNewLine &
                           " TB_CONSUMIDOR_SEC.COD_CONSUMIDOR_RELAC ," & vbNewLine &
                           " (SELECT " & vbNewLine &
-                          " TOP 1 NRO_VENDA " & vbNewLine &
+                          " TOP 1 TB_VENDAS.NRO_VENDA " & vbNewLine &
                           " FROM TB_VENDAS " & vbNewLine &
                           " LEFT OUTER JOIN TB_DADOS_VENDAS ON " & vbNewLine &
                           " TB_DADOS_VENDAS.NRO_VENDA = TB_VENDAS.NRO_VENDA AND " & vbNewLine &
@@ -237,7 +237,7 @@ Partial Public Class ComandoTxt
                           " TB_CONSUMIDOR_SEC.COD_CONSUMIDOR, " & vbNewLine &
                           " TB_CONSUMIDOR_SEC.COD_CONSUMIDOR_RELAC ," & vbNewLine &
                           " (SELECT " & vbNewLine &
-                          " TOP 1 NRO_VENDA " & vbNewLine &
+                          " TOP 1 TB_VENDAS.NRO_VENDA " & vbNewLine &
                           " FROM TB_VENDAS " & vbNewLine &
                           " LEFT OUTER JOIN TB_DADOS_VENDAS ON " & vbNewLine &
                           " TB_DADOS_VENDAS.NRO_VENDA = TB_VENDAS.NRO_VENDA AND " & vbNewLine &
@@ -265,7 +265,7 @@ Partial Public Class ComandoTxt
                           " TB_CONSUMIDOR_SEC.COD_CONSUMIDOR, " & vbNewLine &
                           " TB_CONSUMIDOR_SEC.COD_CONSUMIDOR_RELAC ," & vbNewLine &
                           " (SELECT " & vbNewLine &
-                          " TOP 1 NRO_VENDA " & vbNewLine &
+                          " TOP 1 TB_VENDAS.NRO_VENDA " & vbNewLine &
                           " FROM TB_VENDAS " & vbNewLine &
                           " LEFT OUTER JOIN TB_DADOS_VENDAS ON " & vbNewLine &
                           " TB_DADOS_VENDAS.NRO_VENDA = TB_VENDAS.NRO_VENDA AND " & vbNewLine &
@@ -356,7 +356,7 @@ Partial Public Class ComandoTxt
                ' @NRO starts at 0 and then takes the title generated from @TITULO, but only one
                ' with a non-empty DSC_OBSERVACAO. If none matches, the SELECT leaves @NRO at 0 and
                ' the loop below never runs.
-               sRetorno = " DECLARE @NRO VARCHAR, @AUX VARCHAR " & vbNewLine &
+               sRetorno = " DECLARE @NRO VARCHAR(MAX), @AUX VARCHAR(MAX) " & vbNewLine &
                           " SELECT @NRO = 0  " & vbNewLine &
                           " SELECT TOP 1  " & vbNewLine &
                           " @NRO = NRO_TITULO_FINANCEIRO " & vbNewLine &
