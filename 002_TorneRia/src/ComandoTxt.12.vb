@@ -149,7 +149,7 @@ Partial Public Class ComandoTxt
                            " COD_LOJA= '" & Replace(sCodLoja, "'", "''") & "' AND " & vbNewLine &
                            " DTA_MOVIMENTACAO = '" & Replace(sDtHraVenda, "'", "''") & "' " & vbNewLine
 
-                    str += " UPDATE DADOS_VENDAS SET " & vbNewLine &
+                    str += " UPDATE TB_DADOS_VENDAS SET " & vbNewLine &
                            " STS_VENDA= 'Q' " & vbNewLine &
                            " WHERE " & vbNewLine &
                            " NRO_VENDA= '" & Replace(sNroVenda, "'", "''") & "' AND " & vbNewLine &
