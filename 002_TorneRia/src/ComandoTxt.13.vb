@@ -332,6 +332,13 @@ Partial Public Class ComandoTxt
             If sCliente <> "" Then
                 RelatDep = RelatDep & " AND CP.COD_CLIENTE IN  ( " & ListaInClientes(sCliente) & ")" & vbNewLine
             End If
+            ' An empty date adds no condition. The end date includes its whole day.
+            If sDtInicio <> "" Then
+                RelatDep = RelatDep & " AND CP.DTA_CADASTRO >= '" & Replace(sDtInicio, "'", "''") & "'" & vbNewLine
+            End If
+            If sDtFinal <> "" Then
+                RelatDep = RelatDep & " AND CP.DTA_CADASTRO <= '" & Replace(sDtFinal, "'", "''") & " 23:59:59'" & vbNewLine
+            End If
             RelatDep = RelatDep & " ORDER BY  C.NOME_FANTASIA ASC ,CS.NOME_CONSUMIDOR " & vbNewLine
         Catch ex As Exception
             RelatDep = String.Empty
