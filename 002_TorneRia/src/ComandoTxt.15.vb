@@ -40,7 +40,7 @@ Partial Public Class ComandoTxt
                         " TB_CLIENTE.NRO_FAX, " & vbCrLf & _
                         " '' AS VENCIMENTO, " & vbCrLf & _
                         " TB_CLIENTE.COD_TIPO_CLIENTE, " & vbCrLf & _
-                        " (SELECT TOP 1 TB_CONTATO.NOME_CONTATO (NOLOCK) " & vbCrLf & _
+                        " (SELECT TOP 1 TB_CONTATO.NOME_CONTATO " & vbCrLf & _
                         " FROM TB_CONTATO (NOLOCK) " & vbCrLf & _
                         " WHERE " & vbCrLf & _
                         " TB_CONTATO.COD_CLIENTE = TB_CLIENTE.COD_CLIENTE AND " & vbCrLf & _
