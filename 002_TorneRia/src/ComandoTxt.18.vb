@@ -356,7 +356,7 @@ Partial Public Class ComandoTxt
                                           "  TB_CLIENTE.COD_FABRICANTE, " & vbNewLine &
                                           "  TB_TIPO_CLIENTE.DSC_TIPO_CLIENTE,  " & vbNewLine &
                                           "  '' AS COD_CONSUMIDOR,   " & vbNewLine &
-                                          "  TF.COD_LOJA AS COD_CLIENTE, " & vbNewLine &
+                                          "  TF.COD_RELACIONADO AS COD_CLIENTE, " & vbNewLine &
                                           "  CASE WHEN TF.COD_ESTADO_TITULO = 'S' THEN 'SALDO' ELSE TF.NRO_TITULO_FINANCEIRO END AS NRO_VENDA,  " & vbNewLine &
                                           "  TF.DTA_TITULO_FINANCEIRO AS DTA_HRA_VENDA,  " & vbNewLine &
                                           "  TF.COD_LOJA,  " & vbNewLine &
@@ -698,7 +698,7 @@ Partial Public Class ComandoTxt
                                " TB_DADOS_VENDAS.FLG_DADOS_VENDAS = 'I' " & vbNewLine &
                                " WHERE " & vbNewLine &
                                " COD_CLIENTE = TB_CLIENTE.COD_CLIENTE AND " & vbNewLine &
-                               " STS_VENDA = 'A'),0) AS VLR_VENDA " & vbNewLine &
+                               " TB_VENDAS.STS_VENDA = 'A'),0) AS VLR_VENDA " & vbNewLine &
                                " FROM TB_CLIENTE " & vbNewLine &
                                " LEFT OUTER JOIN TB_TIPO_CLIENTE ON " & vbNewLine &
                                " TB_CLIENTE.COD_TIPO_CLIENTE = TB_TIPO_CLIENTE.COD_TIPO_CLIENTE " & vbNewLine &
