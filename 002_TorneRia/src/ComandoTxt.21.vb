@@ -428,7 +428,7 @@ Partial Public Class ComandoTxt
                 " NRO_MOVIMENTACAO, " & vbCrLf &
                 " @DTAVENDA , " & vbCrLf &
                 " FLG_MOVIMENTACAO, " & vbCrLf &
-                " COD_LOJA, " & vbCrLf &
+                " TB_ITENS_MOVIMENTACAO.COD_LOJA, " & vbCrLf &
                 " COD_VENDEDOR, " & vbCrLf &
                 " COD_PRODUTO, " & vbCrLf &
                 " DSC_PRODUTO, " & vbCrLf &
@@ -467,7 +467,7 @@ Partial Public Class ComandoTxt
             Return " INSERT INTO TB_PAGAMENTOS ( " & vbCrLf &
                         " COD_CONSUMIDOR, " & vbCrLf &
                         " COD_CLIENTE, " & vbCrLf &
-                        " NRO_PAGAMENTOS, " & vbCrLf &
+                        " NRO_PAGAMENTO, " & vbCrLf &
                         " DTA_HRA_MOVIMENTACAO, " & vbCrLf &
                         " COD_LOJA, " & vbCrLf &
                         " IDE_SEQFIS, " & vbCrLf &
@@ -477,7 +477,7 @@ Partial Public Class ComandoTxt
                         " SELECT  " & vbCrLf &
                         " COD_CONSUMIDOR, " & vbCrLf &
                         " COD_CLIENTE, " & vbCrLf &
-                        " NRO_PAGAMENTOS, " & vbCrLf &
+                        " NRO_PAGAMENTO, " & vbCrLf &
                         " @DTAVENDA, " & vbCrLf &
                         " COD_LOJA, " & vbCrLf &
                         " IDE_SEQFIS, " & vbCrLf &
@@ -495,8 +495,8 @@ Partial Public Class ComandoTxt
 
     Public Shared Function Inserir_Venda() As String
         Try 'Insere as informações das vendas e das vendas informações
-            ' Copies the sale found at @DTAHRAVENDA under the same sale number, stamping it with
-            ' @DTAVENDA and replacing its value with @VLRVENDA. The source is only found through a
+            ' Copies the sale found at @DTA under the same sale number, stamping it with
+            ' @DTAVENDA and replacing its value with @VALORVENDA. The source is only found through a
             ' sale-data row flagged 'I' for the client @CODCLI.
             Inserir_Venda = " INSERT INTO TB_VENDAS ( " & vbCrLf &
                 " NRO_VENDA, " & vbCrLf &
@@ -508,20 +508,18 @@ Partial Public Class ComandoTxt
                 " CCF, " & vbCrLf &
                 " STS_VENDA, " & vbCrLf &
                 " PER_FATURA, " & vbCrLf &
-                " ONLINE, " & vbCrLf &
                 " COD_CAIXA ) " & vbCrLf &
                 " (( " & vbCrLf &
                 " SELECT  " & vbCrLf &
-                " NRO_VENDA, " & vbCrLf &
+                " TB_VENDAS.NRO_VENDA, " & vbCrLf &
                 " @DTAVENDA, " & vbCrLf &
-                " @VLRVENDA, " & vbCrLf &
-                " COD_LOJA, " & vbCrLf &
+                " @VALORVENDA, " & vbCrLf &
+                " TB_VENDAS.COD_LOJA, " & vbCrLf &
                 " FLG_COMISSAO, " & vbCrLf &
                 " COO, " & vbCrLf &
                 " CCF, " & vbCrLf &
-                " STS_VENDA, " & vbCrLf &
+                " TB_VENDAS.STS_VENDA, " & vbCrLf &
                 " PER_FATURA, " & vbCrLf &
-                " ONLINE, " & vbCrLf &
                 " COD_CAIXA " & vbCrLf &
                 " FROM TB_VENDAS " & vbCrLf &
                 " LEFT OUTER JOIN TB_DADOS_VENDAS ON " & vbCrLf &
@@ -533,7 +531,7 @@ Partial Public Class ComandoTxt
                 " WHERE " & vbCrLf &
                 " TB_VENDAS.NRO_VENDA = @NROVENDA AND " & vbCrLf &
                 " TB_DADOS_VENDAS.COD_CLIENTE = @CODCLI AND " & vbCrLf &
-                " TB_VENDAS.DTA_HRA_VENDA =@DTAHRAVENDA)) "
+                " TB_VENDAS.DTA_HRA_VENDA =@DTA)) "
 
             ' This copies every sale-data row of the original sale, whatever its FLG_DADOS_VENDAS,
             ' under the new date @DTAVENDA.
@@ -555,9 +553,9 @@ Partial Public Class ComandoTxt
                 " FLG_DADOS_VENDAS " & vbCrLf &
                 " FROM TB_DADOS_VENDAS " & vbCrLf &
                 " WHERE " & vbCrLf &
-                " NRO_VENDA = @NRO_VENDA AND " & vbCrLf &
+                " NRO_VENDA = @NROVENDA AND " & vbCrLf &
                 " COD_CLIENTE = @CODCLI AND " & vbCrLf &
-                " DTA_HRA_VENDA = @DTAHRAVENDA))"
+                " DTA_HRA_VENDA = @DTA))"
 
         Catch ex As Exception
             Return String.Empty
@@ -581,10 +579,10 @@ Partial Public Class ComandoTxt
                     " COD_CLIENTE = '" & Replace(sCliente, "'", "''") & "' "
             End If
 
-            ' The consumer filter is appended with AND, so it only applies together with the
-            ' client filter above.
+            ' The consumer filter is appended with AND after the client filter above, or with
+            ' WHERE when there is no client filter.
             If sConsumidor <> String.Empty Then
-                Brinde = Brinde & " AND COD_CONSUMIDOR = '" & Replace(sConsumidor, "'", "''") & "' "
+                Brinde = Brinde & If(sCliente <> String.Empty, " AND ", " WHERE ") & "COD_CONSUMIDOR = '" & Replace(sConsumidor, "'", "''") & "' "
             End If
         Catch ex As Exception
             Return String.Empty
