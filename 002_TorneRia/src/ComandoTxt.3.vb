@@ -461,7 +461,7 @@ Partial Public Class ComandoTxt
             sSql1 += " TB_DADOS_VENDAS.COD_CONSUMIDOR = DS.COD_CONSUMIDOR AND " & vbCrLf
             sSql1 += " V.NRO_VENDA = F.NRO_VENDA And " & vbCrLf
             sSql1 += " V.DTA_HRA_VENDA = F.DTA_HRA_MOVIMENTACAO) AND " & vbCrLf
-            sSql1 += " V.STS_VENDA = @STSVENDA AND " & vbCrLf
+            sSql1 += " V.STS_VENDA = @status AND " & vbCrLf
             sSql1 += " TB_DADOS_VENDAS.COD_CLIENTE = DS.COD_CLIENTE "
             ' Both date bounds here are inclusive (>= and <=), while Atraso_Prazo uses > for the
             ' start. A sale stamped exactly at @datade counts here but not there. A Nothing or
