@@ -194,7 +194,7 @@ Partial Public Class ComandoTxt
                               " WHERE " & vbCrLf &
                               " TB_TITULO_VENDA.COD_CLIENTE = @CODCLIENTE AND  " & vbCrLf &
                               " TB_TITULO_FINANCEIRO.STS_TITULO_FINANCEIRO IN (@STATUS3,@STATUS1)" & vbCrLf &
-                              " AND TB_TITULO_FINANCEIRO.NRO_TITULO_FINANCEIRO IS NULL "
+                              " AND TB_TITULO_FINANCEIRO.NRO_TITULO_FINANCEIRO IS NOT NULL "
 
 
                     ' Date bounds are spliced into the text, not bound as parameters. Doubling
@@ -406,6 +406,8 @@ Partial Public Class ComandoTxt
                      " FROM TB_ITENS_MOVIMENTACAO " & vbCrLf &
                      " WHERE " & vbCrLf &
                      " TB_ITENS_MOVIMENTACAO.FLG_MOVIMENTACAO = 'V' AND " & vbCrLf &
+                     " TB_ITENS_MOVIMENTACAO.NRO_MOVIMENTACAO = TB_VENDAS.NRO_VENDA AND " & vbCrLf &
+                     " TB_ITENS_MOVIMENTACAO.DTA_MOVIMENTACAO = TB_VENDAS.DTA_HRA_VENDA AND " & vbCrLf &
                      " TB_CONSUMIDOR_PRINC.COD_CONSUMIDOR = TB_DADOS_VENDAS.COD_CONSUMIDOR AND " & vbCrLf &
                      " TB_CONSUMIDOR_PRINC.COD_CLIENTE = TB_DADOS_VENDAS.COD_CLIENTE  AND " & vbCrLf &
                      " TB_DADOS_VENDAS.DTA_HRA_VENDA =TB_VENDAS.DTA_HRA_VENDA  AND " & vbCrLf &
@@ -448,6 +450,8 @@ Partial Public Class ComandoTxt
 
     Public Shared Function Loja() As String
         Try
+            ' SUM goes with no GROUP BY here: the caller appends its date and status filters and
+            ' then the GROUP BY of the store.
             Loja = " SELECT " & vbCrLf &
                    " TB_PAGAMENTOS.COD_LOJA, " & vbCrLf &
                    " SUM(VLR_PAGAMENTO) AS VALOR " & vbCrLf &
