@@ -281,7 +281,9 @@ Partial Public Class ComandoTxt
                     ' component in ISNULL, so 1.00 + NULL + 0.50 + 0 gives 1.50 instead of NULL.
                     ' The financial title is reached only through TB_TITULO_VENDA, matched on sale
                     ' number, date, client and consumer. A sale with no such link gets NULL title
-                    ' columns.
+                    ' columns. Payments join as one row per sale, so items are not repeated per
+                    ' payment; its highest means is other than cash (1) whenever any payment is,
+                    ' for the caller's COD_MEIO_PAGAMENTO <> 1.
                     Monta_String = " SELECT " & vbNewLine &
                                    " TB_TITULO_FINANCEIRO.NRO_TITULO_FINANCEIRO, " & vbNewLine &
                                    " TB_TITULO_FINANCEIRO.STS_TITULO_FINANCEIRO," & vbNewLine &
@@ -322,7 +324,7 @@ Partial Public Class ComandoTxt
                                    " TB_TITULO_VENDA.DTA_HRA_VENDA = TB_VENDAS.DTA_HRA_VENDA AND " & vbNewLine &
                                    " TB_TITULO_VENDA.COD_CLIENTE = TB_DADOS_VENDAS.COD_CLIENTE AND " & vbNewLine &
                                    " TB_TITULO_VENDA.COD_CONSUMIDOR = TB_DADOS_VENDAS.COD_CONSUMIDOR " & vbNewLine &
-                                   " LEFT OUTER JOIN TB_PAGAMENTOS (NOLOCK) ON " & vbNewLine &
+                                   " LEFT OUTER JOIN (SELECT NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, COD_CLIENTE, COD_LOJA, MAX(COD_MEIO_PAGAMENTO) AS COD_MEIO_PAGAMENTO FROM TB_PAGAMENTOS (NOLOCK) GROUP BY NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, COD_CLIENTE, COD_LOJA) AS TB_PAGAMENTOS ON " & vbNewLine &
                                    " TB_PAGAMENTOS.NRO_PAGAMENTO = TB_VENDAS.NRO_VENDA AND " & vbNewLine &
                                    " TB_PAGAMENTOS.DTA_HRA_MOVIMENTACAO = TB_VENDAS.DTA_HRA_VENDA AND " & vbNewLine &
                                    " TB_PAGAMENTOS.COD_CLIENTE = TB_DADOS_VENDAS.COD_CLIENTE AND " & vbNewLine &
