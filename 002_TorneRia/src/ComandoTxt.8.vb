@@ -183,7 +183,7 @@ Partial Public Class ComandoTxt
                     sSQL += " TB_VENDAS.* , " & vbCrLf
                     sSQL += " TB_DADOS_VENDAS.*, " & vbCrLf
                     sSQL += " TB_PAGAMENTOS.IDE_SEQFIS, " & vbCrLf
-                    sSQL += " TB_PAGAMENTOS.COD_MEIO_PAGAMENTOTO, " & vbCrLf
+                    sSQL += " TB_PAGAMENTOS.COD_MEIO_PAGAMENTO, " & vbCrLf
                     sSQL += " TB_PAGAMENTOS.VLR_PAGAMENTO, " & vbCrLf
                     sSQL += " TB_MEIOS_PAGTO.FLAG_FATURAVEL, " & vbCrLf
                     sSQL += " TB_CONSUMIDOR_SEC.COD_DEPENDENTE, " & vbCrLf
@@ -201,7 +201,7 @@ Partial Public Class ComandoTxt
                     sSQL += " TB_DADOS_VENDAS.DTA_HRA_VENDA = TB_VENDAS.DTA_HRA_VENDA AND " & vbCrLf
                     sSQL += " TB_DADOS_VENDAS.STS_VENDA = TB_VENDAS.STS_VENDA AND " & vbCrLf
                     sSQL += " TB_DADOS_VENDAS.FLG_DADOS_VENDAS = 'I' " & vbCrLf
-                    sSQL += " LEFT OUTER JOIN TB_PAGAMENTO ON " & vbCrLf
+                    sSQL += " LEFT OUTER JOIN TB_PAGAMENTOS ON " & vbCrLf
                     sSQL += " TB_DADOS_VENDAS.COD_CONSUMIDOR = TB_PAGAMENTOS.COD_CONSUMIDOR AND " & vbCrLf
                     sSQL += " TB_DADOS_VENDAS.COD_CLIENTE = TB_PAGAMENTOS.COD_CLIENTE AND " & vbCrLf
                     sSQL += " TB_VENDAS.NRO_VENDA = TB_PAGAMENTOS.NRO_PAGAMENTO AND " & vbCrLf
@@ -348,7 +348,7 @@ Partial Public Class ComandoTxt
                     sSQL += " INNER JOIN TB_TITULO_VENDA ON " & vbCrLf
                     sSQL += " TB_TITULO_FINANCEIRO.COD_RELACIONADO = TB_TITULO_VENDA.COD_CLIENTE AND " & vbCrLf
                     sSQL += " TB_TITULO_FINANCEIRO.NRO_TITULO_FINANCEIRO = TB_TITULO_VENDA.NRO_TITULO AND " & vbCrLf
-                    sSQL += " TB_TITULO.DTA_TITULO_FINANCEIRO = TB_TITULO_VENDA.DTA_GERACAO_TITULO " & vbCrLf
+                    sSQL += " TB_TITULO_FINANCEIRO.DTA_TITULO_FINANCEIRO = TB_TITULO_VENDA.DTA_GERACAO_TITULO " & vbCrLf
                     ' The INNER JOIN returns one row per sold item for each title. VLR_TITULO
                     ' repeats on every item row, so summing it from this result counts a title
                     ' once per item.
@@ -369,7 +369,7 @@ Partial Public Class ComandoTxt
                     sSQL += " TB_VENDAS.NRO_VENDA, " & vbCrLf
                     sSQL += " TB_CONSUMIDOR_SEC.COD_DEPENDENTE, " & vbCrLf
                     sSQL += " TB_CONSUMIDOR_SEC.NOME_CONSUMIDOR, " & vbCrLf
-                    sSQL += " TB_VENDAS.PERC_FATURA, " & vbCrLf
+                    sSQL += " TB_VENDAS.PER_FATURA, " & vbCrLf
                     sSQL += " TB_VENDAS.DTA_HRA_VENDA, " & vbCrLf
                     sSQL += " TB_ITENS_MOVIMENTACAO.COD_PRODUTO, " & vbCrLf
                     sSQL += " TB_ITENS_MOVIMENTACAO.DSC_PRODUTO, " & vbCrLf
@@ -382,8 +382,8 @@ Partial Public Class ComandoTxt
                     sSQL += " TB_ITENS_MOVIMENTACAO.STS_ITEM_MOVIMENTACAO, " & vbCrLf
                     ' Sale value minus the linked title total, for example 100.00 - 80.00 = 20.00.
                     ' The result is NULL when no title row joins, because the LEFT JOIN leaves
-                    ' VLR_TOTAL NULL.
-                    sSQL += " (TB_VENDAS.VLR_VENDA - TB_TITULO_FINANCEIRO.VLR_TOTAL) AS DIFERENCA " & vbCrLf
+                    ' VLR_TITULO NULL.
+                    sSQL += " (TB_VENDAS.VLR_VENDA - TB_TITULO_FINANCEIRO.VLR_TITULO) AS DIFERENCA " & vbCrLf
                     sSQL += " FROM TB_VENDAS " & vbCrLf
                     sSQL += " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO ON " & vbCrLf
                     sSQL += " TB_ITENS_MOVIMENTACAO.NRO_MOVIMENTACAO=TB_VENDAS.NRO_VENDA AND " & vbCrLf
@@ -405,11 +405,11 @@ Partial Public Class ComandoTxt
                     sSQL += " TB_TITULO_VENDA.COD_CLIENTE = TB_DADOS_VENDAS.COD_CLIENTE AND " & vbCrLf
                     sSQL += " TB_TITULO_VENDA.COD_CONSUMIDOR = TB_DADOS_VENDAS.COD_CONSUMIDOR " & vbCrLf
                     sSQL += " LEFT OUTER JOIN TB_TITULO_FINANCEIRO ON " & vbCrLf
-                    sSQL += " TB_TITULO_FINANCEIRO.NRO_TITULO_FINAMCEIRO = TB_TITULO_VENDA.NRO_TITULO AND " & vbCrLf
+                    sSQL += " TB_TITULO_FINANCEIRO.NRO_TITULO_FINANCEIRO = TB_TITULO_VENDA.NRO_TITULO AND " & vbCrLf
                     sSQL += " TB_TITULO_FINANCEIRO.dta_titulo_financeiro = TB_TITULO_VENDA.DTA_GERACAO_TITULO AND " & vbCrLf
                     sSQL += " TB_TITULO_FINANCEIRO.COD_RELACIONADO = TB_TITULO_VENDA.COD_CLIENTE " & vbCrLf
                     sSQL += " WHERE " & vbCrLf
-                    sSQL += " TB_DADOS_VENDAA.COD_CLIENTE=@CODCLIENTE AND " & vbCrLf
+                    sSQL += " TB_DADOS_VENDAS.COD_CLIENTE=@CODCLIENTE " & vbCrLf
                     sSQL += " ORDER BY TB_VENDAS.DTA_HRA_VENDA, " & vbCrLf
                     sSQL += " TB_CONSUMIDOR_SEC.NOME_CONSUMIDOR, " & vbCrLf
                     sSQL += " TB_VENDAS.NRO_VENDA"
