@@ -33,7 +33,7 @@ Partial Public Class ComandoTxt
                 sclau &= " TB_CLIENTE.STATUS_CLIENTE='" & CStr(sClauString(i)).Replace("'", "''") & "'"
             Next
 
-            If sClauString.Length > 1 Then
+            If sClauString.Length > 0 Then
                 sclau += " ) "
             End If
 
@@ -714,7 +714,7 @@ Partial Public Class ComandoTxt
 
                 Case "E"
 
-                    Promocao = " FROM TB_PROMOCAO " & vbNewLine &
+                    Promocao &= " FROM TB_PROMOCAO " & vbNewLine &
                                 " WHERE " & vbNewLine &
                                 " COD_PROMOCAO = @CODPRO "
 
