@@ -152,6 +152,7 @@ Public Class Diversos
             End If
 
         Catch ex As Exception
+            Throw New Exception("Erro FillRow - " & vbCrLf & ex.Message)
         End Try
 
     End Sub
@@ -247,7 +248,7 @@ Public Class Diversos
                         Campo = "CLIENTE"
                         CmdGen.CommandText = ComandoTxt.Tipo_Cliente("D")
                     Case "PROMOCAO"
-                        CampoDesc = "dsc_promocao"
+                        CampoDesc = "cod_promocao"
                         Campo = "PROMOCAO"
                         CmdGen.CommandText = ComandoTxt.Promocao("D")
                     Case "SOBRE"
@@ -313,7 +314,7 @@ Public Class Diversos
                         Campo = "UF"
                         CmdGen.CommandText = ComandoTxt.UF("C")
                     Case "PBM"
-                        CampoDesc = "COD_PBM"
+                        CampoDesc = "DSC_PBM"
                         Campo = "PBM"
                         CmdGen.CommandText = ComandoTxt.PBM("'A'", pesquisaString, "C")
                     Case "SETOR"
@@ -425,6 +426,7 @@ Public Class Diversos
 
             debitoCliente = aAux.FormatDec(debitoCliente, 2, True)
             saldoCliente = aAux.FormatDec(saldoCliente, 2, True)
+            GetDebitoSaldoCliente = True
 
         Catch ex As Exception
             Throw (New Exception("Erro GetDebitoSaldoCliente - " & vbCrLf & ex.Message))
@@ -470,10 +472,13 @@ Public Class Diversos
 
             If LimiteDependente > 0 Then
                 SaldoDependente = Str(LimiteDependente - debitoVar)
+            Else
+                SaldoDependente = "0"
             End If
 
             DebitoDependente = aAux.FormatDec(Str(debitoVar), 2, True)
             SaldoDependente = aAux.FormatDec(SaldoDependente, 2, True)
+            GetDebitoSaldoDependente = True
 
         Catch ex As Exception
             Throw (New Exception("Erro GetDebitoSaldoDependente - " & vbCrLf & ex.Message))
@@ -498,6 +503,7 @@ Public Class Diversos
                 dPrazo = dPrazo + dPrazoVda
             End If
         Catch ex As Exception
+            Throw New Exception("Erro DiasPrazo - " & vbCrLf & ex.Message)
         End Try
 
     End Sub
@@ -1069,7 +1075,8 @@ Public Class Diversos
                 pesquisaDepDep = False
             End If
         Catch ex As Exception
-            pesquisaDepDep = False
+            Throw (New Exception("pesquisaDepDep - " & vbCrLf &
+                                ex.Message))
         End Try
 
     End Function
@@ -1106,7 +1113,8 @@ Public Class Diversos
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw (New Exception("pesquisaDepDep - " & vbCrLf &
+                                ex.Message))
         End Try
 
     End Function
