@@ -284,12 +284,12 @@ Public Class FormSequencial
                     _sValor = CStr(ProdutoDataGridView.Rows(_iRow).Cells(_iCol).Value)
                 End If
 
-                If _iCol = colunas.COD_ALTERNATIVO AndAlso e.KeyChar <> Convert.ToChar(Keys.Delete) AndAlso e.KeyChar <> Convert.ToChar(Keys.Back) AndAlso _sValor.Length >= 14 Then
+                If _iCol = colunas.COD_ALTERNATIVO AndAlso e.KeyChar <> ChrW(127) AndAlso e.KeyChar <> Convert.ToChar(Keys.Back) AndAlso _sValor.Length >= 14 Then
                     e.Handled = True
                     Return
                 End If
 
-                If e.KeyChar = Convert.ToChar(Keys.Delete) OrElse e.KeyChar = Convert.ToChar(Keys.Back) Then
+                If e.KeyChar = ChrW(127) OrElse e.KeyChar = Convert.ToChar(Keys.Back) Then
                     If _sValor <> System.String.Empty Then
                         If _sValor.Length = 1 Then
                             _sValor = System.String.Empty
