@@ -8,15 +8,17 @@ Public Class Formdat001
     Public sDtInicio As String = String.Empty
     Public sDtFinal As String = String.Empty
     Private oData As New Auxiliares.Data
+    Private bFechando As Boolean = False
     Private Sub F9Button_Click(sender As Object, e As EventArgs) Handles F9Button.Click
         Try
             InicioMaskedTextBox.Text = String.Empty
             FinalMaskedTextBox.Text = String.Empty
-            sDtInicio = InicioMaskedTextBox.Text
-            sDtFinal = FinalMaskedTextBox.Text
+            sDtInicio = String.Empty
+            sDtFinal = String.Empty
             ' F9 and Esc both leave the dates empty, so callers read bF9 to tell a deliberate
             ' clear from a cancel.
             bF9 = True
+            bFechando = True
             Close()
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F9Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -42,6 +44,7 @@ Public Class Formdat001
         Try
             ' Reset on every load so an earlier F9 does not carry over.
             bF9 = False
+            bFechando = False
             FinalMaskedTextBox.Text() = oData.DToC(DateTime.Now)
             InicioMaskedTextBox.Text() = oData.DToC(DateTime.Now)
             InicioMaskedTextBox.Select()
@@ -135,14 +138,15 @@ Public Class Formdat001
                     If InicioMaskedTextBox.Text = "  /  /" Then
                         If FinalMaskedTextBox.Text <> "  /  /" Then
                             If oData.ValidaData(FinalMaskedTextBox.Text) Then
-                                sDtInicio = InicioMaskedTextBox.Text
+                                sDtInicio = String.Empty
                                 sDtFinal = FinalMaskedTextBox.Text
                                 Close()
                                 Exit Sub
                             End If
                         End If
                         If FinalMaskedTextBox.Text = "  /  /" Then
-                            sDtFinal = FinalMaskedTextBox.Text
+                            sDtFinal = String.Empty
+                            sDtInicio = String.Empty
                             Close()
                         Else
                             MessageBox.Show(Me, "Data Final Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -174,6 +178,7 @@ Public Class Formdat001
                 Case 27 'ESC 
 
                     ' Esc closes without writing sDtInicio, sDtFinal or bF9.
+                    bFechando = True
                     Close()
 
                 Case 120 ' F9
@@ -190,7 +195,7 @@ Public Class Formdat001
         Try
             ' Leaving for the F9 button skips this check, so clearing both dates is not blocked by
             ' an empty-start message.
-            If F9Button.Focused = False Then
+            If F9Button.Focused = False AndAlso Not bFechando Then
                 If InicioMaskedTextBox.Text = "  /  /" Or InicioMaskedTextBox.Text = "__/__/" Then
                     MessageBox.Show(Me, "Data de Inicio Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     InicioMaskedTextBox.Text = Date.Now
