@@ -72,8 +72,8 @@ Public Class Formrelcli
                                         MessageBoxDefaultButton.Button1)
                         ' Having no rows is reported to the caller through F9, the same flag as
                         ' cancel.
-                        Me.Close()
                         F9 = True
+                        Me.Close()
 
                     End If
                 Else
