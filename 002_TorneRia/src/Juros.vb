@@ -483,6 +483,7 @@ TESTE2:         decSaldo = dSoma - decAVista
 
             debitoCliente = Auxiliar.FormatDec(debitoCliente, 2, True)
             saldoCliente = Auxiliar.FormatDec(saldoCliente, 2, True)
+            Return True
 
         Catch ex As Exception
             ' On any failure both outputs become "?" and the function returns False.
@@ -525,13 +526,15 @@ TESTE2:         decSaldo = dSoma - decAVista
         End If
 
 
-        ' With no positive limit, SaldoDependente keeps the value the caller passed in, and that
-        ' value is then formatted.
+        ' With no positive limit the saldo is "0", as for the client.
         If LimiteDependente > 0 Then
             SaldoDependente = Str(LimiteDependente - debitoDep)
+        Else
+            SaldoDependente = "0"
         End If
         DebitoDependente = Auxiliar.FormatDec(Str(debitoDep), 2, True)
         SaldoDependente = Auxiliar.FormatDec(SaldoDependente, 2, True)
+        Return True
 
     End Function
 
@@ -615,9 +618,9 @@ TESTE2:         decSaldo = dSoma - decAVista
             End If
             Exit Function
         Catch ex As Exception
-            ' Any error, including reading Rows(0) from an empty result, returns 0 here, while the
-            ' store overload rethrows instead.
-            TituloTotal = 0
+            ' Any error, including reading Rows(0) from an empty result, is passed to the caller,
+            ' as in the store overload.
+            Throw New Exception("Erro TituloTotal- " & vbCrLf & ex.Message)
         End Try
 
     End Function
