@@ -164,7 +164,7 @@ Partial Public Module Publicas
                                        oData.DToC(.Item("DTA_HRA_VENDA")) +
                                        objSTR.PadL(objAux.FormatDec((dAux1 + dAux2), iCasasVlr, True), 9, " ") +
                                        objSTR.PadL(objAux.FormatDec(dAux2, 2, True), 7, " ") +
-                                       objSTR.PadL(objAux.FormatDec((dAux1 * -1), iCasasVlr, True), 10, " ") +
+                                       objSTR.PadL(objAux.FormatDec(dAux1, iCasasVlr, True), 10, " ") +
                                        objSTR.PadL(objAux.FormatDec(dAux3, iCasasVlr, True), 10, " ") + vbNewLine
                         Else
                             dAux1 = GetValueDBNull(.Item("VLR_VENDA"), 0)
@@ -191,8 +191,8 @@ Partial Public Module Publicas
                         ' called once per row with dPrazo as its first argument.
                         If GetValueDBNull(oTable.Rows(0).Item("JUROS_DIA"), 0) > 0 AndAlso
                            publica.oCliDataRow.Item("DTA_VENCIMENTO") Is DBNull.Value AndAlso
-                           (Not publica.oCliDataRow.Item("DIAS_CARENCIA") Is DBNull.Value Or
-                            publica.oCliDataRow.Item("DIAS_CARENCIA") > 0) Then
+                           (Not publica.oCliDataRow.Item("DIAS_CARENCIA") Is DBNull.Value OrElse
+                            GetValueDBNull(publica.oCliDataRow.Item("DIAS_CARENCIA"), 0) > 0) Then
                             clsPrazo.DiasPrazo(dPrazo,
                                                publica.oCliDataRow.Item("DIAS_CARENCIA"),
                                                oData.DToS(drEmpresa.Item("DTA_FATURAMENTO")),
@@ -252,8 +252,7 @@ Partial Public Module Publicas
                     sBuffer += "Total Geral: " + objSTR.Space(67) + objSTR.PadL(objAux.FormatDec(total.ToString, 2, True), 10, " ")
                 Else
                     If dPrazo > 0 Then
-                        sBuffer += "Total Geral: " + objSTR.Space(67) + objSTR.PadL(objAux.FormatDec(dAux6, iCasasVlr, True) &
-                                                                                    objAux.FormatDec(dPrazo, 2, True), 10, " ")
+                        sBuffer += "Total Geral: " + objSTR.Space(67) + objSTR.PadL(objAux.FormatDec((dAux6 + dPrazo), iCasasVlr, True), 10, " ")
                     Else
                         sBuffer += "Total Geral: " + objSTR.Space(67) + objSTR.PadL(objAux.FormatDec(dAux6, iCasasVlr, True), 10, " ")
                     End If
@@ -271,6 +270,7 @@ Partial Public Module Publicas
                 MessageBox.Show(oTela, "Não Existe Dados Para Essa Seleção!", "ATenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Dispose()
             MessageBox.Show(ex.Message, "Erro Pra101", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
