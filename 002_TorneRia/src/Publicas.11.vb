@@ -41,7 +41,6 @@ Partial Public Module Publicas
             dAux5 = 0
             dAux6 = 0
             ttRelatorio(iCount).sOrdem = oRetorno
-            dtDiasAtraso = Nothing
             sNroVda = String.Empty
             MontaStringSQL(iCount, sSQL, vendaDataGridView, oTela)
             If publica.oDepDepDataRow IsNot Nothing AndAlso GetValueDBNull(publica.oDepDepDataRow("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
@@ -145,19 +144,19 @@ Partial Public Module Publicas
                         If .Item("STS_VENDA").ToString.ToUpper = "D" OrElse .Item("STS_DEVOLUCAO").ToString.ToUpper = "D" Then
                             dAux1 = CDec(GetValueDBNull(.Item("VLR_VENDA"), 0))
                             dAux1 = dAux1 * -1
-                            dAux2 = CDec(.Item("DESCONTO"))
+                            dAux2 = CDec(GetValueDBNull(.Item("DESCONTO"), 0))
                             dAux2 = dAux2 * -1
                             dAux3 = CDec(GetValueDBNull(.Item("VLR_PAGAMENTO"), 0) * -1)
                             dAux4 += dAux1
                             dAux5 += dAux2
                             dAux6 += dAux3
-                            ' On a return, Valor and Descto print as negative and Total as the
-                            ' positive sale value. For example, VLR_VENDA 50 with DESCONTO 5
-                            ' prints -55.00, -5.00 and 50.00.
-                            sBuffer &= objSTR.PadR(.Item("COD_LOJA").ToString, 5, " "c) & objSTR.PadR(.Item("NRO_VENDA").ToString, 8, " "c) & objSTR.PadR(.Item("COD_DEPENDENTE").ToString, 9, " "c) & " " & objSTR.PadR(.Item("NOME_CONSUMIDOR").ToString, 20, " "c) & " " & oData.DToC(CDate(.Item("DTA_HRA_VENDA"))) & objSTR.PadL(objAUX.FormatDec(CStr(dAux1 + dAux2), Almevik.ProPublicas.iCasasVlr, True), 9, " "c) & objSTR.PadL(objAUX.FormatDec(CStr(dAux2), 2, True), 7, " "c) & objSTR.PadL(objAUX.FormatDec(CStr(dAux1 * -1), Almevik.ProPublicas.iCasasVlr, True), 10, " "c) & objSTR.PadL(objAUX.FormatDec(CStr(dAux3), Almevik.ProPublicas.iCasasVlr, True), 10, " "c) & vbCrLf
+                            ' On a return, Valor, Descto and Total print as negative, as they
+                            ' count in the totals. For example, VLR_VENDA 50 with DESCONTO 5
+                            ' prints -55.00, -5.00 and -50.00.
+                            sBuffer &= objSTR.PadR(.Item("COD_LOJA").ToString, 5, " "c) & objSTR.PadR(.Item("NRO_VENDA").ToString, 8, " "c) & objSTR.PadR(.Item("COD_DEPENDENTE").ToString, 9, " "c) & " " & objSTR.PadR(.Item("NOME_CONSUMIDOR").ToString, 20, " "c) & " " & oData.DToC(CDate(.Item("DTA_HRA_VENDA"))) & objSTR.PadL(objAUX.FormatDec(CStr(dAux1 + dAux2), Almevik.ProPublicas.iCasasVlr, True), 9, " "c) & objSTR.PadL(objAUX.FormatDec(CStr(dAux2), 2, True), 7, " "c) & objSTR.PadL(objAUX.FormatDec(CStr(dAux1), Almevik.ProPublicas.iCasasVlr, True), 10, " "c) & objSTR.PadL(objAUX.FormatDec(CStr(dAux3), Almevik.ProPublicas.iCasasVlr, True), 10, " "c) & vbCrLf
                         Else
                             dAux1 = CDec(GetValueDBNull(.Item("VLR_VENDA"), 0))
-                            dAux2 = CDec(.Item("DESCONTO"))
+                            dAux2 = CDec(GetValueDBNull(.Item("DESCONTO"), 0))
                             dAux3 = CDec(GetValueDBNull(.Item("VLR_PAGAMENTO"), 0))
                             dAux4 += dAux1
                             dAux5 += dAux2
@@ -168,7 +167,7 @@ Partial Public Module Publicas
                         ' The rate check reads the first query row, but the rate passed on
                         ' comes from the client row. Per-row interest applies only when the
                         ' client has no due date.
-                        If GetValueDBNull(oTable.Rows(0)("JUROS_DIA"), 0) > 0 AndAlso publica.oCliDataRow("DTA_VENCIMENTO") Is DBNull.Value AndAlso (publica.oCliDataRow("DIAS_CARENCIA") IsNot DBNull.Value Or publica.oCliDataRow("DIAS_CARENCIA") > 0) Then
+                        If GetValueDBNull(oTable.Rows(0)("JUROS_DIA"), 0) > 0 AndAlso publica.oCliDataRow("DTA_VENCIMENTO") Is DBNull.Value AndAlso (publica.oCliDataRow("DIAS_CARENCIA") IsNot DBNull.Value OrElse GetValueDBNull(publica.oCliDataRow("DIAS_CARENCIA"), 0) > 0) Then
                             ' Interest is figured on the row's paid amount from the sale date,
                             ' using the client's grace days and the company billing date.
                             clsPrazo.DiasPrazo(dPrazo, CDec(publica.oCliDataRow("DIAS_CARENCIA")), oData.DToS(CDate(drEmpresa("DTA_FATURAMENTO"))), CDate(.Item("DTA_HRA_VENDA")), CDec(publica.oCliDataRow("JUROS_DIA")), CDec(.Item("VLR_PAGAMENTO")), dJuros)
@@ -224,6 +223,7 @@ Partial Public Module Publicas
                 Auxiliares.SReport.EnvImp("Relatório Gerado", "PRA101", sFile, oTela, Almevik.ProPublicas.sCodLoja)
             End If
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
             MessageBox.Show(ex.Message, "Erro Pra111", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
