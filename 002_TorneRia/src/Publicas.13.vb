@@ -250,8 +250,8 @@ Partial Public Module Publicas
             OdtIni.bRel = True
             OdtIni.ShowDialog()
             ' The day boundaries are appended so the whole start and end days are covered.
-            OdtIni.sDtInicio = oData.CToS(OdtIni.sDtInicio) & " 00:00:00"
-            OdtIni.sDtFinal = oData.CToS(OdtIni.sDtFinal) & " 23:59:59"
+            If OdtIni.sDtInicio <> "" Then OdtIni.sDtInicio = oData.CToS(OdtIni.sDtInicio) & " 00:00:00"
+            If OdtIni.sDtFinal <> "" Then OdtIni.sDtFinal = oData.CToS(OdtIni.sDtFinal) & " 23:59:59"
 
             ' oSqlCMD is shared by the module, so parameters from an earlier run must be cleared
             ' first.
@@ -323,6 +323,7 @@ Partial Public Module Publicas
 
             End If
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
             MessageBox.Show(ex.Message, "Erro Maior Compra", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
