@@ -30,6 +30,7 @@ Partial Public Module Publicas
         Dim dDesconto As Decimal = Decimal.Zero
         Dim dBruto As Decimal = Decimal.Zero
         Dim vlr_pgmto As Decimal = Decimal.Zero
+        Dim bArqAberto As Boolean = False
 
         Try
 
@@ -122,6 +123,7 @@ Partial Public Module Publicas
                 If oAdoSeven.GenericReadSql(dtItens, oSqlCMD, "Valor", Nothing, True) AndAlso dtItens.Rows.Count > 0 Then
 
                     AbreArqRPF(sFile, fs)
+                    bArqAberto = True
 
                     If oLoja.sFantasia IsNot Nothing Then
                         ' 20 + 1 + 23 + 1 + 33 = 78 characters, matching the 78-character rule
@@ -169,7 +171,7 @@ Partial Public Module Publicas
                                 Dim dvs = dtItens.Select("NRO_VENDA = '" & oRowItens("NRO_MOVIMENTACAO") & "' AND " & " DTA_VDA = '" & oData.DToST(oRowItens("DTA_MOVIMENTACAO"), False) & "' AND " & " COD_LOJA = '" & oRowItens("COD_LOJA") & "'")
 
                                 If dvs.Count Then
-                                    If dvs(0)("sts_venda").ToString.ToUpper <> "T" OrElse dvs(0)("sts_venda").ToString.ToUpper <> "Q" Then
+                                    If dvs(0)("sts_venda").ToString.ToUpper <> "T" AndAlso dvs(0)("sts_venda").ToString.ToUpper <> "Q" Then
                                         If dvs.Count AndAlso dvs(0)("sts_venda").ToString.ToUpper = "D" OrElse dvs(0)("STS_DEVOLUCAO").ToString.ToUpper = "D" Then
                                             vlr_pgmto += oRowItens("VLR_PAGAMENTO") * -1
                                         Else
@@ -188,20 +190,6 @@ Partial Public Module Publicas
 
                             ' Lets the alert form repaint while the loop runs.
                             System.Windows.Forms.Application.DoEvents()
-
-                            If GetValueDBNull(publica.oCliDataRow("JUROS_DIA"), 0) > 0 AndAlso
-                               publica.oCliDataRow("DTA_VENCIMENTO") Is DBNull.Value AndAlso
-                               ((Not publica.oCliDataRow("DIAS_CARENCIA") Is DBNull.Value) Or publica.oCliDataRow("DIAS_CARENCIA") > 0) Then
-
-                                clsPrazo.DiasPrazo(dPrazo,
-                                                   publica.oCliDataRow("DIAS_CARENCIA"),
-                                                   oData.DToS(drEmpresa("DTA_FATURAMENTO")),
-                                                   oTable.Rows(iCount2)("DTA_MOVIMENTACAO"),
-                                                   publica.oCliDataRow("JUROS_DIA"),
-                                                   oTable.Rows(iCount2)("VLR_PAGAMENTO"),
-                                                   0)
-
-                            End If
 
                             If iCount2 > 0 Then
 
@@ -260,6 +248,20 @@ Partial Public Module Publicas
                                 End Try
 
                                 sBuffer += vbCrLf
+
+                            End If
+
+                            If GetValueDBNull(publica.oCliDataRow("JUROS_DIA"), 0) > 0 AndAlso
+                               publica.oCliDataRow("DTA_VENCIMENTO") Is DBNull.Value AndAlso
+                               ((Not publica.oCliDataRow("DIAS_CARENCIA") Is DBNull.Value) OrElse GetValueDBNull(publica.oCliDataRow("DIAS_CARENCIA"), 0) > 0) Then
+
+                                clsPrazo.DiasPrazo(dPrazo,
+                                                   publica.oCliDataRow("DIAS_CARENCIA"),
+                                                   oData.DToS(drEmpresa("DTA_FATURAMENTO")),
+                                                   oTable.Rows(iCount2)("DTA_MOVIMENTACAO"),
+                                                   publica.oCliDataRow("JUROS_DIA"),
+                                                   oTable.Rows(iCount2)("VLR_PAGAMENTO"),
+                                                   0)
 
                             End If
 
@@ -395,6 +397,7 @@ Partial Public Module Publicas
         Finally
             ' The alert form is closed on every exit path, including when no rows were found.
             FechaShow(oMsg)
+            If bArqAberto AndAlso fs IsNot Nothing Then fs.Dispose()
         End Try
 
     End Sub
