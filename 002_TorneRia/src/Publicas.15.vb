@@ -131,6 +131,9 @@ Partial Public Module Publicas
             End If
 
         Catch ex As Exception
+            If fs IsNot Nothing Then
+                fs.Dispose()
+            End If
             MessageBox.Show(ex.Message, "Erro " & "Pra104", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
