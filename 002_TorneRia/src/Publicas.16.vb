@@ -190,7 +190,7 @@ Partial Public Module Publicas
                         ' The walk goes breadth first. Each collected title pulls in the titles
                         ' generated from it, and a title already in oTableAux is never imported
                         ' twice, so a loop of titles cannot grow the table without end. The walk
-                        ' stops at the first collected row that has no titles generated from it.
+                        ' stops once every collected row has been visited.
                         Do While (m <= oTableAux.Rows.Count - 1)
                             drsGeral = Nothing
                             drsGeral = oTable.Select("NRO_TITULO_GERADO = '" & oTableAux.Rows(m)("NRO_TITULO_FINANCEIRO") & "'", "NRO_TIT")
@@ -202,7 +202,7 @@ Partial Public Module Publicas
                                     oTableAux.ImportRow(drsGeral(n))
                                 End If
                             Next
-                            If drsGeral.Count = 0 Then
+                            If drsGeral.Count = 0 AndAlso m >= oTableAux.Rows.Count - 1 Then
                                 Exit Do
                             End If
                             m += 1
@@ -303,8 +303,9 @@ Partial Public Module Publicas
                             drsGeral = oTable.Select("NRO_TITULO_FINANCEIRO = '" & .Item("NRO_TITULO_FINANCEIRO") &
                                                      "' AND DTA_TIT = '" & oData.DToS(.Item("DTA_TITULO_FINANCEIRO")) & "'", "NRO_TIT")
                             ' The title summary line is written once per title number and date.
-                            ' kCount is reset only here, so it keeps adding root sale rows until
-                            ' it equals the number of rows stored for that title and date.
+                            ' kCount counts the rows stored for that title and date that have
+                            ' already been passed, so the line follows the last of them.
+                            kCount = drsGeral.Count(Function(r) Array.IndexOf(drs, r) <= x)
                             If kCount = drsGeral.Length AndAlso sLista.IndexOf(.Item("NRO_TITULO_FINANCEIRO") & "-" & oData.DToS(.Item("DTA_TITULO_FINANCEIRO")) & ";") < 0 Then
                                 kCount = 0
                                 sLista &= .Item("NRO_TITULO_FINANCEIRO") & "-" & oData.DToS(.Item("DTA_TITULO_FINANCEIRO")) & ";"
