@@ -78,10 +78,12 @@ Partial Public Module Publicas
             dDesconto = 0
             If GetVendaCliente(codCliente, "A", oTable) > 0 Then
                 For i = 0 To oTable.Rows.Count - 1
+                    dValor = 0
                     PegaDscVenda(codCliente, CType(oTable.Rows(i).Item("NRO_VENDA"), String), CType(oTable.Rows(i).Item("COD_LOJA"), String), dValor, oSqlCmd, oSqlSeven, False)
                     dDesconto = dDesconto + dValor
                 Next
             End If
+            GetDscTodasVendas = True
         Catch ex As Exception
             Throw New Exception("Erro GetDscTodasVendas - " & vbCrLf & ex.Message)
         End Try
@@ -346,10 +348,12 @@ Partial Public Module Publicas
             dValorTotal = 0
             If GetVendaCliente(codCliente, "A", oTable) > 0 Then
                 For i = 0 To oTable.Rows.Count - 1
+                    dValor = 0
                     GetVlrVenda(codCliente, oTable.Rows(i).Item("NRO_VENDA"), dValor)
                     dValorTotal = dValorTotal + dValor
                 Next
             End If
+            GetVlrTodasVendas = True
         Catch ex As Exception
             Throw New Exception("Erro GetVlrTodasVendas - " & vbCrLf & ex.Message)
         End Try
