@@ -315,9 +315,9 @@ Partial Public Module Publicas
                     ' "0", the default of nroTitulo, means a new number is generated from the
                     ' client code. Any other value must convert to Int32, or the outer Catch
                     ' rethrows the error.
-                    If oTitulo.nroTitulo = "0" Then
+                    If nroTitulo = "0" Then
                         If publica.oCliDataRow IsNot Nothing Then oTitulo.nroTitulo = publica.oCliDataRow("COD_CLIENTE")
-                        GeraNroTitulo(oTitulo.nroTitulo, Conexao.GenericCommand.GenericConnection)
+                        If Not GeraNroTitulo(oTitulo.nroTitulo, Conexao.GenericCommand.GenericConnection) Then Throw New Exception("Não Foi Possível Gerar Número de Titulo !" & vbNewLine & " Função PreencheStruturaTitulo")
                     Else
                         oTitulo.nroTitulo = Convert.ToInt32(nroTitulo)
                     End If
@@ -354,25 +354,25 @@ Partial Public Module Publicas
                                 oTitulo.ValorJuros = "000"
                                 oTitulo.ValorAcrescimo = "000"
                                 oTitulo.ValorDesconto = "000"
-                                ' Format follows the current culture. With "," as the group
-                                ' separator and "." as the decimal separator, 1234.5 becomes
-                                ' "1,234.50" and then "1234.50".
-                                oTitulo.valorTotal = Format(dEncargoTit, "###,###,##0.00").Replace(",", String.Empty)
+                                ' Amounts are written in cents, as the zeros above: the
+                                ' format has no group separator and the decimal comma is
+                                ' removed, so 1234.5 becomes "1234,50" and then "123450".
+                                oTitulo.valorTotal = Format(dEncargoTit, "########0.00").Replace(",", String.Empty)
                                 oTitulo.observacao = "Encargo Gerado " & oTitulo.observacao & " do Título/Venda : " & Titulo.Trim
                             Case "S"
                                 oTitulo.CodConsumidor = IIf(publica.sCodDependente <> String.Empty, publica.sCodDependente, DBNull.Value)
                                 oTitulo.ValorJuros = "000"
                                 oTitulo.ValorAcrescimo = "000"
                                 oTitulo.ValorDesconto = "000"
-                                oTitulo.valorTotal = Format(dSaldoTit, "###,###,##0.00").Replace(",", String.Empty)
+                                oTitulo.valorTotal = Format(dSaldoTit, "########0.00").Replace(",", String.Empty)
                                 oTitulo.observacao = "Saldo Gerado " & oTitulo.observacao & " do Título/Venda : " & Titulo.Trim
                             Case "T"
                                 oTitulo.CodConsumidor = "?"
                                 oTitulo.dtaPgt = dt.DToS(Now.Date)
-                                oTitulo.ValorJuros = Format(dVlrJuros, "###,###,##0.00").Replace(",", String.Empty)
-                                oTitulo.ValorAcrescimo = Format(dVlrAcrescimo, "###,###,##0.00").Replace(",", String.Empty)
-                                oTitulo.ValorDesconto = Format(dVlrDesconto, "###,###,##0.00").Replace(",", String.Empty)
-                                oTitulo.valorTotal = Format(dVlrTotal, "###,###,##0.00").Replace(",", String.Empty)
+                                oTitulo.ValorJuros = Format(dVlrJuros, "########0.00").Replace(",", String.Empty)
+                                oTitulo.ValorAcrescimo = Format(dVlrAcrescimo, "########0.00").Replace(",", String.Empty)
+                                oTitulo.ValorDesconto = Format(dVlrDesconto, "########0.00").Replace(",", String.Empty)
+                                oTitulo.valorTotal = Format(dVlrTotal, "########0.00").Replace(",", String.Empty)
                                 oTitulo.observacao = "?"
                         End Select
                     Catch ex As Exception
@@ -450,7 +450,7 @@ Partial Public Module Publicas
                 ' space for this case to match.
                 Case " PRA103" ' Consulta de Compras
                     sSQL = ComandoTxt.Relatorio(" PRA103")
-                    If publica.oDepDataRow IsNot Nothing AndAlso GetValueDBNull(publica.oDepDataRow(" COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
+                    If publica.oDepDataRow IsNot Nothing AndAlso GetValueDBNull(publica.oDepDataRow("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
                         ' Each fragment ends in "AND " so the status condition can follow. The
                         ' status IN clause always closes the condition list before ORDER BY.
                         sSQL &= "TB_DADOS_VENDAS.COD_CONSUMIDOR = @CODCONSUMIDOR AND "
@@ -470,8 +470,11 @@ Partial Public Module Publicas
                     sSQL = ComandoTxt.Relatorio("PRA105")
                 Case "PRA106"
                     sSQL = ComandoTxt.Relatorio("PRA106")
+                Case Else
+                    Return False
             End Select
         End With
+        Return True
 
     End Function
 
