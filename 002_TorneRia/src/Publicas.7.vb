@@ -44,7 +44,7 @@ Partial Public Module Publicas
             .AddWithValue("@NRO_CEP", GetValueNothing(cep, DBNull.Value))
             .AddWithValue("@NRO_FONE", GetValueNothing(telefone, DBNull.Value))
             .AddWithValue("@NRO_DOCUMENTO", GetValueNothing(nroDocumento, DBNull.Value))
-            .AddWithValue("@COD_TIPO_DOCUMENTO", 1)
+            .AddWithValue("@COD_TIPO_DOCUMENTO", GetValueNothing(tpDoc, 1))
             .AddWithValue("@UF", GetValueNothing(uf, DBNull.Value))
             .AddWithValue("@CNPJ_CPF", GetValueNothing(cpf, DBNull.Value))
             .AddWithValue("@NRO_DDD", GetValueNothing(ddd, DBNull.Value))
@@ -424,8 +424,8 @@ Partial Public Module Publicas
                                     oSqlCMD.Parameters.AddWithValue("@NROVENDA", .Item("NRO_VENDA").ToString())
                                     oSqlCMD.Parameters.AddWithValue("@DTAHRAVENDA", .Item("DTA_HRA_VENDA"))
 
-                                    ' Any error in this block is dropped without a message,
-                                    ' leaving the last sale without totals.
+                                    ' Any error in this block shows the message, and the last
+                                    ' sale prints without totals.
                                     If oAdoSeven.GenericReadSql(oDataTemp, oSqlCMD, "PRA106", Nothing, True) Then
                                         'Monta total geral...
                                         sBuffer &= " Total Bruto:   " & objSTR.PadL(Format(oDataTemp.Rows(0).Item("VLR_VENDA") + oDataTemp.Rows(0).Item("DESCONTO"), ",###,###,##0.00"), 10, " "c)
@@ -437,7 +437,7 @@ Partial Public Module Publicas
                                         dAux6 = dAux6 + Val(oDataTemp.Rows(0).Item("DESCONTO").ToString.Replace(",", "."))
                                     End If
                                 Catch ex As Exception
-
+                                    System.Windows.Forms.MessageBox.Show(ex.Message)
                                 End Try
                             End If
                         End With
