@@ -99,16 +99,18 @@ Partial Public Module Publicas
 
                     For nx = 0 To datAbertos.Rows.Count - 1
                         nTotVendas = 0
+                        Dim bCancelada As Boolean = False
                         If datCanceladas.Rows.Count > 0 Then
                             For k As Integer = 0 To datCanceladas.Rows.Count - 1
                                 If datCanceladas.Rows(k)("cod_loja").ToString() = datAbertos.Rows(nx)("COD_LOJA").ToString() Then
                                     ' For example, sales of 500 with 120 cancelled give 380.
                                     nTotVendas = datAbertos.Rows(nx)("VALOR") - datCanceladas.Rows(k)("VALOR")
+                                    bCancelada = True
                                 End If
                             Next
                         End If
                         ' A store with no matching cancelled row keeps its full sales value.
-                        If nTotVendas = 0 Then nTotVendas = datAbertos.Rows(nx)("VALOR")
+                        If Not bCancelada Then nTotVendas = datAbertos.Rows(nx)("VALOR")
                         sRel &= objSTR.PadR(datAbertos.Rows(nx)("COD_LOJA").ToString, 50, " ") & _
                             objSTR.PadL(nTotVendas.ToString & vbNewLine, 20, " ")
 
