@@ -322,6 +322,9 @@ Partial Public Module Publicas
                         MessageBox.Show("Usuário Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         Return False
                     End If
+                Else
+                    MessageBox.Show("Usuário Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Return False
                 End If
                 Return True
             Else
@@ -479,15 +482,15 @@ Partial Public Module Publicas
         Dim nSeg As Integer = Nothing
 
         Try
-            ' Unlike FormatarData, the format is not lowercased and there is no count check before
-            ' each replace, so "h", "m" and "s" are matched in lower case only.
+            ' Unlike FormatarData, the format is not lowercased, so "h", "m" and "s" are matched in
+            ' lower case only.
             nHr = Auxiliares.Publicas.objSTR.Occurs(sFormato, "h")
             nMin = Auxiliares.Publicas.objSTR.Occurs(sFormato, "m")
             nSeg = Auxiliares.Publicas.objSTR.Occurs(sFormato, "s")
 
-            sFormato = sFormato.Replace(Auxiliares.Publicas.objSTR.Replicate("h", nHr), Trim(Auxiliares.Publicas.objSTR.PadL(CStr(oTime.Hours).Trim, nHr, "0"c)))
-            sFormato = sFormato.Replace(Auxiliares.Publicas.objSTR.Replicate("m", nMin), Trim(Auxiliares.Publicas.objSTR.PadL(CStr(oTime.Minutes).Trim, nMin, "0"c)))
-            sFormato = sFormato.Replace(Auxiliares.Publicas.objSTR.Replicate("s", nSeg), Trim(Auxiliares.Publicas.objSTR.PadL(CStr(oTime.Seconds).Trim, nSeg, "0"c)))
+            If nHr > 0 Then sFormato = sFormato.Replace(Auxiliares.Publicas.objSTR.Replicate("h", nHr), Trim(Auxiliares.Publicas.objSTR.PadL(CStr(oTime.Hours).Trim, nHr, "0"c)))
+            If nMin > 0 Then sFormato = sFormato.Replace(Auxiliares.Publicas.objSTR.Replicate("m", nMin), Trim(Auxiliares.Publicas.objSTR.PadL(CStr(oTime.Minutes).Trim, nMin, "0"c)))
+            If nSeg > 0 Then sFormato = sFormato.Replace(Auxiliares.Publicas.objSTR.Replicate("s", nSeg), Trim(Auxiliares.Publicas.objSTR.PadL(CStr(oTime.Seconds).Trim, nSeg, "0"c)))
 
             Return sFormato
         Catch ex As Exception
