@@ -13,7 +13,9 @@ Public MustInherit Class CustomJavaScriptSerializer
 
     Public Shared ReadOnly Property ConvertersToRegister As IEnumerable(Of CustomJavaScriptSerializer)
         Get
-            Return dicconvertersToRegister.Values
+            SyncLock sync
+                Return dicconvertersToRegister.Values.ToList()
+            End SyncLock
         End Get
     End Property
 
@@ -33,13 +35,9 @@ Public MustInherit Class CustomJavaScriptSerializer
     Public Sub New()
         Dim converterType = Me.GetType()
 
-        If dicconvertersToRegister.ContainsKey(converterType) Then
-            Return
-        End If
-
         SyncLock sync
-            ' Checked again under the lock so that two threads constructing the same type register
-            ' a single instance.
+            ' Checked under the lock so that two threads constructing the same type register a single
+            ' instance, and no thread reads the dictionary while another writes it.
             If dicconvertersToRegister.ContainsKey(converterType) Then
                 Return
             End If
