@@ -407,7 +407,7 @@ namespace clseCommerce.Classes
                     {
                         _bRetorno = "ERRO";
                         oeComm.onDisplayMessage("MagentoAPI\n(BD.BD_Cliente-" + sOnde + ".CLIENTE)\n" + sqlErro.Message, true);
-                        File.AppendAllText("ERRO_MagentoAPI.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sOnde + ": " + sqlErro.Message + "\nNUVEM: " + _sComando + "\nLOCAL: " + _sCliLocal);
+                        File.AppendAllText("ERRO_MagentoAPI.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sOnde + ": " + sqlErro.Message + "\nNUVEM: " + _sComando + "\nLOCAL: " + _sCliLocal);
                     }
                 }
             }
@@ -415,7 +415,7 @@ namespace clseCommerce.Classes
             {
                 _bRetorno = "ERRO";
                 oeComm.onDisplayMessage("MagentoAPI\n(BD.BD_Cliente-" + sOnde + ".CLIENTE)\n" + ex.Message, true);
-                File.AppendAllText("ERRO_MagentoAPI.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t" + sOnde + ": " + ex.Message + "\nNUVEM: " + _sComando + "\nLOCAL: " + _sCliLocal);
+                File.AppendAllText("ERRO_MagentoAPI.TXT", DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t" + sOnde + ": " + ex.Message + "\nNUVEM: " + _sComando + "\nLOCAL: " + _sCliLocal);
             }
             return _bRetorno;
         }
@@ -842,7 +842,7 @@ namespace clseCommerce.Classes
                         break;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + (new Uri(new Uri(sUrl), method)));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + (new Uri(new Uri(sUrl), method)));
                 apiMagento = (HttpWebRequest)WebRequest.Create(new Uri(new Uri(sUrl), method));
                 apiMagento.Timeout = 40000;
                 apiMagento.CookieContainer = new CookieContainer();
@@ -863,7 +863,7 @@ namespace clseCommerce.Classes
 
                 if (!string.IsNullOrEmpty(sDadosEnvio))
                 {
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t>> " + sDadosEnvio);
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t>> " + sDadosEnvio);
                     var data = Encoding.UTF8.GetBytes(sDadosEnvio);
                     apiMagento.ContentLength = data.Length;
 
@@ -883,7 +883,7 @@ namespace clseCommerce.Classes
 
 
                 oRetorno.APIRestResult = oRetorno.APIRestResult != null && oRetorno.APIRestResult != string.Empty && oRetorno.APIRestResult != "null" ? oRetorno.APIRestResult : "";
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\t<< " + oRetorno.APIRestResult);
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\t<< " + oRetorno.APIRestResult);
 
             }
             catch (WebException we)
@@ -910,14 +910,14 @@ namespace clseCommerce.Classes
                     oRetorno.APIRestResult = we.Message;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (Comunicar-Web-Ex): << " + oRetorno.APIRestResult);                
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (Comunicar-Web-Ex): << " + oRetorno.APIRestResult);                
             }
             catch (Exception ex)
             {
                 oRetorno.RetornoCodigo = 999999;
                 oRetorno.RetornoMensagem = ex.Message;
                 _sMensagem = "Comunicar: \n" + oRetorno.RetornoMensagem;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsMagentoAPI.Comunicar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsMagentoAPI.Comunicar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI (Comunicar-Ex): \n" + oRetorno.RetornoMensagem, true);
                 throw new Exception("RA-Comunicar - \n" + ex.Message);
@@ -962,7 +962,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 _bRetorno = false;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (AlterarMD5TXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (AlterarMD5TXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n(AlterarMD5TXT)\n" + ex.Message, true);
                 throw new Exception("MagentoAPI\n(AlterarMD5TXT)\n" + ex.Message);
@@ -1005,7 +1005,7 @@ namespace clseCommerce.Classes
                     return;
                 }
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (Baixar_Vendas): Buscando Pedidos");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (Baixar_Vendas): Buscando Pedidos");
                 oeComm.onDisplayMessage("MagentoAPI\nBuscando Pedidos...", false);
 
                 if ((oDadoseCommerce.Token ?? "") == "")
@@ -1082,7 +1082,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (Baixar_Vendas)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (Baixar_Vendas)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n(Baixar_Vendas)\n" + ex.Message, true);
                 throw new Exception("MagentoAPI\n(Baixar_Vendas)\n" + ex.Message);
@@ -1264,7 +1264,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (GetXMLControleProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (GetXMLControleProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n(GetXMLControleProdutos)\n" + ex.Message, true);
                 throw new Exception("MagentoAPI\n(GetXMLControleProdutos)\n" + ex.Message);
@@ -1338,7 +1338,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (GetXMLProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (GetXMLProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n(GetXMLProdutosEstoque)\n" + ex.Message, true);
                 throw new Exception("MagentoAPI\n(GetXMLProdutosEstoque)\n" + ex.Message);
@@ -1389,7 +1389,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (GetTXTProdutosEstoque)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (GetTXTProdutosEstoque)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n(GetTXTProdutosEstoque)\n" + ex.Message, true);
                 throw new Exception("MagentoAPI\n(GetTXTProdutosEstoque)\n" + ex.Message);
@@ -1440,7 +1440,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (PutXMLPromoProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (PutXMLPromoProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n(PutXMLPromoProdutos)\n" + ex.Message, true);
                 throw new Exception("MagentoAPI\n(PutXMLPromoProdutos)\n" + ex.Message);
@@ -1477,7 +1477,7 @@ namespace clseCommerce.Classes
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@DTFATAT", Publicas.drEmpresa["DTA_FATURAMENTO"]);
                 clsPublicas._oComandoLocal.Parameters.AddWithValue("@CODECOMMERCE", oDadoseCommerce.Codigo);
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao");
                 eCommerce._sbLog.AppendLine(" \t\t\tLOJA    : " + ProPublicas.sCodLoja);
                 eCommerce._sbLog.AppendLine(" \t\t\tDT_FATAT: " + Publicas.drEmpresa["DTA_FATURAMENTO"].ToString());
 
@@ -1531,12 +1531,12 @@ namespace clseCommerce.Classes
                 else
                 {
                     oeComm.onDisplayMessage("MagentoAPI: Produtos_x_Promocao: Nao Localizados", true);
-                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tProdutos_x_Promocao: Nao Localizados");
+                    eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tProdutos_x_Promocao: Nao Localizados");
                 }
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (Subir_DadosProdutos)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (Subir_DadosProdutos)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n(Subir_DadosProdutos)\n" + ex.Message, true);
                 throw new Exception("MagentoAPI\n(Subir_DadosProdutos)\n" + ex.Message);
@@ -1574,7 +1574,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (Subir_VendasStatus)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n(Subir_Etiquetas)\n" + ex.Message, true);
                 throw new Exception("MagentoAPI\n(Subir_Etiquetas)\n" + ex.Message);
@@ -1611,7 +1611,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (Subir_VendasStatus)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (Subir_VendasStatus)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n(Subir_VendasStatus)\n" + ex.Message, true);
                 throw new Exception("MagentoAPI\n(Subir_VendasStatus)\n" + ex.Message);
@@ -1675,7 +1675,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tMagentoAPI (VerificarMD5WithTXT)");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tMagentoAPI (VerificarMD5WithTXT)");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n(VerificarMD5WithTXT)\n" + ex.Message, true);
                 throw new Exception("MagentoAPI\n(VerificarMD5WithTXT)\n" + ex.Message);
@@ -2001,8 +2001,9 @@ namespace clseCommerce.Classes
                 oTXT = new JSON.RetornoHTTP.Rootobject();
                 bool sVerificarErro = false;
 
-                oEnvio.invoiceNumber = GetInvoiceNumberOrKey("N", oVenda);
                 oEnvio.invoiceNumber = GetInvoiceNumberOrKey("K", oVenda);
+                if (string.IsNullOrEmpty(oEnvio.invoiceNumber))
+                    oEnvio.invoiceNumber = GetInvoiceNumberOrKey("N", oVenda);
                 oEnvio.invoiceValue = Convert.ToInt32((decimal)oVenda["vlr_venda"] * 100);
                 oEnvio.issuanceDate = DateTime.UtcNow.ToString("s");
 
@@ -2297,7 +2298,7 @@ namespace clseCommerce.Classes
                 ProPublicas.Configuracao(wTela, sEº, "Venda", ref tVariavel, ProPublicas.ConfiguracaoEnum.String, string.Empty, ProPublicas.sCodLoja, tpConexao, sGravarLer);
                 oAtivos.Venda = (tVariavel == "S");
 
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss"));
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss"));
                 eCommerce._sbLog.AppendLine(" \t\t\tURL           : " + oAtivos.URL);
                 eCommerce._sbLog.AppendLine(" \t\t\tUSUARIO       : " + oAtivos.Usuario);
                 eCommerce._sbLog.AppendLine(" \t\t\tSENHA         : " + (string.IsNullOrEmpty(oAtivos.Senha) ? "" : "********"));
@@ -2309,7 +2310,7 @@ namespace clseCommerce.Classes
             }
             catch (Exception ex)
             {
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsMagentoAPI.DadosConfiguracao");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsMagentoAPI.DadosConfiguracao");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 throw new Exception("clsMagentoAPI.DadosConfiguracao: " + ex.Message);
             }
@@ -2403,7 +2404,7 @@ namespace clseCommerce.Classes
             catch (Exception ex)
             {
                 _sMensagem = "Executar: \n" + ex.Message;
-                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:MM:ss") + "\tclsMagentoAPI.Executar");
+                eCommerce._sbLog.AppendLine(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss") + "\tclsMagentoAPI.Executar");
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
                 oeComm.onDisplayMessage("MagentoAPI\n" + ex.Message, true);
             }
