@@ -490,7 +490,7 @@ namespace clsSATImprime.DARUMA
 
                 // An empty Porta leaves all port keys untouched. "usb" in any case switches both
                 // DUAL and SAT to USB. Any other value is taken as a COM number, e.g. "3" becomes
-                // "COM3".
+                // "COM3"; a name already starting with COM is kept.
                 if (Porta.Equals("usb", StringComparison.InvariantCultureIgnoreCase))
                 {
                     bRet = bRet && AlterarXmlDaruma(ipSetChave, "DUAL\\ComunicacaoUSB", "1");
@@ -501,8 +501,9 @@ namespace clsSATImprime.DARUMA
                     bRet = bRet && AlterarXmlDaruma(ipSetChave, "DUAL\\ComunicacaoUSB", "0");
                     bRet = bRet && AlterarXmlDaruma(ipSetChave, "SAT\\IMPRESSORA\\ComunicacaoUSB", "0");
 
-                    bRet = bRet && AlterarXmlDaruma(ipSetChave, "DUAL\\PortaComunicacao", "COM" + Porta);
-                    bRet = bRet && AlterarXmlDaruma(ipSetChave, "SAT\\IMPRESSORA\\PortaComunicacao", "COM" + Porta);
+                    string sPorta = Porta.StartsWith("COM", StringComparison.InvariantCultureIgnoreCase) ? Porta : "COM" + Porta;
+                    bRet = bRet && AlterarXmlDaruma(ipSetChave, "DUAL\\PortaComunicacao", sPorta);
+                    bRet = bRet && AlterarXmlDaruma(ipSetChave, "SAT\\IMPRESSORA\\PortaComunicacao", sPorta);
                 }
 
                 // Velocidade is written from PortaCfg for USB and serial alike.
