@@ -496,7 +496,7 @@ Public Class FormSl003
     End Sub
 
     ''' <summary>
-    ''' Presets the date fields from the client's most recent open ("A") sale.
+    ''' Presets the date fields from the client's earliest open ("A") sale.
     ''' </summary>
     Private Sub PegaUltimaDataVendaTitulo(ByVal sCdCli As String)
 
