@@ -490,9 +490,9 @@ namespace clseCommerce.Classes
         }
 
         /// <summary>
-        /// This is async void, so Executar does not wait for it. An exception thrown after the
-        /// first await cannot be caught by the caller, and the finally block in Executar can run
-        /// while the upload is still in progress.
+        /// This is async void, so Executar does not wait for it: an error is logged and shown, not
+        /// thrown, as no caller could catch it, and the finally block in Executar can run while the
+        /// upload is still in progress.
         /// </summary>
         private async void Subir_DadosProdutos()
         {
@@ -570,7 +570,6 @@ namespace clseCommerce.Classes
                 eCommerce._sbLog.AppendLine(" \t\t\t" + ex.Message);
 
                 oeComm.onDisplayMessage("WEBFARMAS\n(Subir_DadosProdutos)\n" + ex.Message, true);
-                throw new Exception("WEBFARMAS\n(Subir_DadosProdutos)\n" + ex.Message);
             }
         }
 
