@@ -289,6 +289,14 @@ namespace Tests.P011
                         if (Passos.Controle<DataGridView>(f, "dtGrid").Rows.Count == 0) return false;
                         Passos.Tecla(f, Keys.F3);
                         return true;
+                    }),
+                    // The grid reloaded after the slips has every row checked again, as each load does.
+                    Passos.Em<FormGerar>(f =>
+                    {
+                        var oGrade = Passos.Controle<DataGridView>(f, "dtGrid");
+                        if (oGrade.Rows.Count == 0) return false;
+                        Assert.All(oGrade.Rows.Cast<DataGridViewRow>(), r => Assert.Equal(true, r.Cells["seleciona"].Value));
+                        return true;
                     })
                 }).Concat(Sair());
                 Cobranca(aPassos.ToArray());
@@ -299,6 +307,48 @@ namespace Tests.P011
                                               "boleto.pagador.cprf: 123.456.789-09", "boleto.conta.banco: 001", "boleto.beneficiario.nome: FARMACIA CENTRO" })
                 Assert.Contains(sCampo, sPdf);
             Assert.True(File.Exists(Path.Combine(oPasta.Caminho, "BOLETO", "1102.PDF")));
+        }
+
+        /// <summary>
+        /// F2 joins the customer's checked titles (230.50) into new slips in FormBoleto: 10% added, in 2
+        /// instalments 30 days apart. The old titles are settled; the addition is split over the slips, and
+        /// the slip counter moves past every number this run used.
+        /// </summary>
+        [Fact]
+        public void UnificarTitulosEmParcelas()
+        {
+            Conta("001", "BANCO DO BRASIL");
+            Cobranca(Titulos("01/01/2024", "MARIA").Concat(new[]
+            {
+                Passos.Em<FormGerar>(f =>
+                {
+                    if (Passos.Controle<DataGridView>(f, "dtGrid").Rows.Count == 0) return false;
+                    Passos.Tecla(f, Keys.F2);
+                    return true;
+                }),
+                Passos.Em<FormBoleto>(f =>
+                {
+                    Passos.Controle<TextBox>(f, "AcrescimotextBox").Text = "10,00";
+                    Passos.Controle<TextBox>(f, "ParcelatextBox").Text = "2";
+                    Passos.Controle<TextBox>(f, "PeriodotextBox").Text = "30";
+                    Passos.Controle<TextBox>(f, "PeriodotextBox").Focus();
+                    Passos.Tecla(Passos.Controle<TextBox>(f, "PeriodotextBox"), Keys.Enter);
+                    return true;
+                }),
+                Passos.Em<FormBoleto>(f =>
+                {
+                    if (Passos.Controle<DataGridView>(f, "TitulosdataGridView").Rows.Count == 0) return false;
+                    Passos.Tecla(f, Keys.F12);
+                    return true;
+                })
+            }).Concat(Sair()).ToArray());
+
+            Assert.Equal(new object[] { "Q", "Q" }, Executar("SELECT STS_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO IN ('1101', '1102')").Rows.Cast<DataRow>().Select(r => r[0]));
+            DataTable dtNovos = Executar("SELECT NRO_TITULO_FINANCEIRO, VLR_ACRESCIMO FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = 'C11' AND COD_LOJA = '011' AND STS_TITULO_FINANCEIRO = 'A' ORDER BY NRO_TITULO_FINANCEIRO");
+            Assert.Equal(new object[] { "000021", "22" }, dtNovos.Rows.Cast<DataRow>().Select(r => r[0]));
+            Assert.All(dtNovos.Rows.Cast<DataRow>(), r => Assert.Equal(11.525m, Convert.ToDecimal(r[1]), 2));
+            // The next run starts at 23.
+            Assert.Equal("3", Executar("SELECT DSC_VALOR FROM TB_CONFIGURACAO WHERE COD_LOJA = '011' AND DSC_SECAO = 'BOLETO' AND DSC_CHAVE = 'ESCRITORIO SEQUENCIA'").Rows[0][0]);
         }
 
         /// <summary>F3 (return file) asks first for the bank, from the store's accounts; leaving it with F9 reads nothing.</summary>

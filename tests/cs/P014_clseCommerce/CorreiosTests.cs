@@ -236,6 +236,13 @@ namespace Tests.P014
                             f.BeginInvoke(new Action(Passos.Controle<Button>(f, "buttonFecharPLP").PerformClick));
                             return true;
                         }),
+                        // Declined, the list is left as it was, with no other message; asked again, it is closed.
+                        Passos.Responde("Fechar PLP dos Pedidos Selecionados ?", "No"),
+                        Passos.Em<FormGerarEtiquetas>(f =>
+                        {
+                            f.BeginInvoke(new Action(Passos.Controle<Button>(f, "buttonFecharPLP").PerformClick));
+                            return true;
+                        }),
                         Passos.Responde("Fechar PLP dos Pedidos Selecionados ?", "Yes"),
                         Passos.Em<FormGerarEtiquetas>(f =>
                         {
@@ -256,6 +263,8 @@ namespace Tests.P014
                 string sPlp = File.ReadAllText(Path.Combine(oSigep.Pasta, "plps", "1000001.xml"), Encoding.GetEncoding("ISO-8859-1"));
                 Assert.Contains("<numero_etiqueta>DL760237272BR</numero_etiqueta>", sPlp);
                 Assert.Contains("<codigo_servico_postagem>04162</codigo_servico_postagem>", sPlp);
+                // The item's 1.2 kg goes in grams, as the printed label shows it.
+                Assert.Contains("<peso>1200</peso>", sPlp);
                 Assert.Contains("MARIA DA SILVA", sPlp);
                 // What the program wrote back: the label with its check digit on the order's item, the list's id on the order.
                 Assert.Equal("DL760237272BR", Ler("SELECT NRO_TRACK FROM TB_ECOMD WHERE NRO_ORCAMENTO = @PEDIDO", sOrc).Rows[0][0].ToString().Trim());

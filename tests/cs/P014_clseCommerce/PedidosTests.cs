@@ -39,6 +39,9 @@ namespace Tests.P014
             });
         }
 
+        /// <summary>The buyer's CPF in the orders Pedido writes.</summary>
+        string sDocumento = "123.456.789-09";
+
         /// <summary>An order as NAPP's order detail gives it: each item is (EAN, quantity, unit price).</summary>
         void Pedido(int iPedido, string sStatus, decimal dDesconto, params object[] aItens)
         {
@@ -56,9 +59,9 @@ namespace Tests.P014
                 "{{\"code\":\"P{0}\",\"date\":\"{1:yyyy-MM-ddTHH:mm:ss}\",\"status\":\"{2}\"," +
                 "\"values_amount\":{{\"discount\":{3},\"items\":{4},\"change\":0,\"total\":{5}}}," +
                 "\"shipping\":{{\"type\":\"DELIVERY\",\"address\":{{\"receiver_name\":\"Maria\",\"street\":\"Rua A\",\"number\":\"10\",\"neighborhood\":\"Centro\",\"city\":\"Sao Paulo\",\"state\":\"SP\",\"zip_code\":\"01001000\"}}}}," +
-                "\"customer\":{{\"name\":\"Maria da Silva\",\"document\":\"123.456.789-09\",\"email\":\"maria{0}@exemplo.com\"}}," +
+                "\"customer\":{{\"name\":\"Maria da Silva\",\"document\":\"{7}\",\"email\":\"maria{0}@exemplo.com\"}}," +
                 "\"items\":[{6}]}}",
-                iPedido, DateTime.Now, sStatus, dDesconto, dItens, dItens - dDesconto, string.Join(",", sItens)));
+                iPedido, DateTime.Now, sStatus, dDesconto, dItens, dItens - dDesconto, string.Join(",", sItens), sDocumento));
         }
 
         void Baixar(Func<bool> bAte)
@@ -110,6 +113,27 @@ namespace Tests.P014
             Assert.Equal(18.90m, Convert.ToDecimal(dtItens.Rows[0]["VLR_LIQUIDO"]));
             Assert.Equal(4.50m, Convert.ToDecimal(dtItens.Rows[1]["VLR_LIQUIDO"]));
             Assert.Equal(23.40m, Convert.ToDecimal(Ler(SqlVenda, "1002").Rows[0]["VLR_VENDA"]));
+            // The sale's item keeps the line's share of the discount, not that share times the quantity.
+            Assert.Equal(2.10m, Convert.ToDecimal(Ler("SELECT VLR_DESC_2 FROM TB_ECOMD WHERE NRO_ECOMMERCE = @PEDIDO ORDER BY COD_PRODUTO", "1002").Rows[0]["VLR_DESC_2"]));
+        }
+
+        /// <summary>A customer already registered under the buyer's CPF, with no consumer record yet, gets the order; no second customer is made.</summary>
+        [Fact]
+        public void ClienteDoCpfSemConsumidorRecebeOPedido()
+        {
+            Configurar(Token, "22");
+            sDocumento = "987.654.321-00";
+            Executa("DELETE FROM TB_CONSUMIDOR_PRINC WHERE COD_CLIENTE = '9000001' DELETE FROM TB_CLIENTE WHERE CNPJ_CPF = '98765432100' " +
+                    "INSERT INTO TB_CLIENTE (COD_CLIENTE, RAZAO_SOCIAL, NOME_FANTASIA, COD_TIPO_CLIENTE, DTA_INCLUSAO, FLAG_GERA_COD_DEPENDENTE, SENHA, STATUS_CLIENTE, CNPJ_CPF) " +
+                    "VALUES ('9000001', 'MARIA DA SILVA', 'MARIA', 1, GETDATE(), 'N', '', 'A', '98765432100')");
+            Pedido(1006, "PAYMENT_APPROVED", 0, "7891000100103", 1, 10.50m);
+
+            Baixar(() => Ler(SqlVenda, "1006").Rows.Count > 0 && Feed(Token) == "[]");
+
+            DataTable dtVenda = Ler(SqlVenda, "1006");
+            Assert.True(dtVenda.Rows.Count == 1, string.Join("\n", lMensagens));
+            Assert.Equal("9000001", dtVenda.Rows[0]["COD_CLIENTE"].ToString().Trim());
+            Assert.Equal(1, Ler("SELECT COD_CLIENTE FROM TB_CLIENTE WHERE CNPJ_CPF = @PEDIDO", "98765432100").Rows.Count);
         }
 
         [Fact]

@@ -235,6 +235,11 @@ namespace Tests.P015
             Rodar("Produtos", Nexus());
             Assert.Equal("DIPIRONA 500MG", h.LerSql("select dsc_produto from tb_produto_basico").Rows.Cast<DataRow>().Single()[0]);
             Assert.Equal(20m, h.LerSql("select valor_venda from tb_produto_estoque where cod_produto = '7891000000017'").Rows[0][0]);
+
+            // A changed package quantity sends the product again too.
+            h.Pg("update sysemp.welsarel_1_produtos set produto_qtde_caixa = 12 where id = 1");
+            Rodar("Produtos", Nexus());
+            Assert.Equal(12m, h.LerSql("select qta_embalagem from tb_produto_estoque where cod_produto = '7891000000017'").Rows[0][0]);
         }
 
         // With the partner's database out of reach the job stops before the store is touched.
@@ -345,6 +350,45 @@ namespace Tests.P015
                 Assert.True(Esperar(() => oTarefas.Count == 0));
                 th.Abort();
             }
+        }
+
+        // A worker stopped while a day's sales go up leaves the day where it is; the sales it had
+        // not tried yet go up on its next run, and only then does the day move on.
+        [Fact]
+        public void Vendas_StoppedMidDay_DayWaitsForTheRest()
+        {
+            Loja(dVenda.Date.AddDays(1));
+            Venda("000123", dVenda, "Q", true);
+            Venda("000124", dVenda.AddHours(1), "Q", true);
+            var oIni = new ClassINI();
+            string sData = "20240310";
+            oIni.VarIni("Nexus_Vendas_Geral", "Data", ref sData, sIni, "W");
+
+            var oFim = new ManualResetEventSlim();
+            var oNexus = new clsNexus(new clsConexao(), Nexus(), sIni);
+            var oStatus = typeof(clsNexus).GetField("enumStatus", BindingFlags.NonPublic | BindingFlags.Instance);
+            oNexus.DisplayLogTarefa += (e, sTexto, s, f) =>
+            {
+                // The worker is suspended (the partner made inactive) as the second sale is about to go up.
+                if (sTexto != "000124") return;
+                new Thread(() => oNexus.SuspendThread(false)) { IsBackground = true }.Start();
+                SpinWait.SpinUntil(() => oStatus.GetValue(oNexus).ToString() == "Suspending", 30000);
+            };
+            oNexus.DisplayListViewMensagem += (c, i, s, sTexto) => { if (c == "M" && sTexto.StartsWith("Verificar em")) oFim.Set(); };
+            new Thread(oNexus.THStart) { IsBackground = true }.Start("Nexus|Vendas");
+            Assert.True(oFim.Wait(60000));
+            oNexus.AbortThread();
+
+            sData = "";
+            oIni.VarIni("Nexus_Vendas_Geral", "Data", ref sData, sIni);
+            Assert.Equal("20240310", sData);
+            Assert.Equal(1, h.LerPg("select 1 from sysemp.plataforma_pedidos").Rows.Count);
+
+            Rodar("Vendas", Nexus());
+            sData = "";
+            oIni.VarIni("Nexus_Vendas_Geral", "Data", ref sData, sIni);
+            Assert.Equal("20240311", sData);
+            Assert.Equal(2, h.LerPg("select 1 from sysemp.plataforma_pedidos").Rows.Count);
         }
 
         // The processing day moves on only when every sale of it was sent; a sale without items

@@ -88,6 +88,18 @@ namespace Tests.P017
             Assert.Equal(new[] { "Corte:TOTAL", "Finalizar" }, c.Skip(c.Count - 2));
         }
 
+        // The emitter's municipal registration written with dots and a dash prints in the receipt's own
+        // format; the receipt is not lost over it.
+        [Fact]
+        public void InscricaoMunicipalPontuadaSaiNoCupom()
+        {
+            string sVenda = CFeExemplo.Venda().Replace("<cRegTrib>", "<IM>1.234.567-8</IM><cRegTrib>");
+            SATImprime oSAT = Cupom(Gravar("AD" + CFeExemplo.ChaveVenda + ".xml", sVenda), 'V');
+
+            Assert.True(oSAT.ExecutarFuncaoImpressora());
+            Assert.Contains(_imp.Chamadas, s => s.StartsWith("Fmt:C:") && s.Contains("IM 0000.012.345.678"));
+        }
+
         [Fact]
         public void ImprimeCancelamentoComOsDadosDoCupomCancelado()
         {

@@ -194,6 +194,21 @@ namespace Tests.P018
             }
         }
 
+        /// <summary>An approved reply left without a receipt needs no confirmation: the pending check lists nothing and removes the file.</summary>
+        [Fact]
+        public void RespostaSemComprovanteNaoFicaPendente()
+        {
+            Dial();
+            Directory.CreateDirectory(sResp);
+            File.WriteAllLines(Path.Combine(sResp, "intpos.001"), new[] { "000-000 = CRT", "001-000 = 1217083000", "002-000 = 123456", "003-000 = 5000",
+                "009-000 = 0", "010-000 = REDE TESTE", "012-000 = 000007", "030-000 = TRANSACAO APROVADA", "999-999 = 0" });
+
+            List<clsRetornoComprovante> lPendentes = null;
+            Tela(() => new clsTEF.clsTEF(null).TEF_VerificarPendentes(Terminal, ref lPendentes));
+            Assert.Null(lPendentes);
+            Assert.Empty(Directory.GetFiles(sResp));
+        }
+
         /// <summary>With no TEF client answering, the request is withdrawn once the status file fails to come.</summary>
         [Fact]
         public void SemClienteTEFARequisicaoEhRetirada()

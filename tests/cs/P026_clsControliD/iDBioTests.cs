@@ -22,14 +22,17 @@ namespace Tests.P026
         }
 
         // Job: deleting every fingerprint (Ctrl+Del on the maintenance screen). The reader is emptied
-        // and the id file beside the base is deleted, not left empty.
+        // and the id file (the base's name with the fid extension) is deleted, not left empty.
         [Fact]
         public void Excluir_EmptiesReader_AndDeletesIdFile()
         {
             string file = Path.GetTempFileName();
+            string fid = Path.ChangeExtension(file, "fid");
+            File.WriteAllText(fid, "421\n");
             var bio = new iDBio { FileDB = file };
             Assert.True(bio.Excluir('N'));
-            Assert.False(File.Exists(file));
+            Assert.False(File.Exists(fid));
+            File.Delete(file);
         }
 
         [Fact]

@@ -53,7 +53,7 @@ namespace Tests.P062
         [InlineData("Toledo", "01,250\u0003", "Peso Inválido !")]
         [InlineData("Torrey", "", "Erro na Comunicação com a Balança !")]
         [InlineData("Torrey", " 1,250 KG\r", "Peso Inválido !")]
-        [InlineData("Torrey", "NEG\r\n", "Peso Instável !")]
+        [InlineData("Torrey", "NEG\r\n", "Peso Negativo !")]
         [InlineData("Torrey", "OVR\r\n", "Em Sobrecarga !")]
         public void Reply_Refused(string sMarca, string sResposta, string sMensagem)
         {
@@ -105,6 +105,7 @@ namespace Tests.P062
         [Theory]
         [InlineData("9600;7;2;2;16393", 9600, 7, Parity.Even, StopBits.Two)]
         [InlineData("4800;8;9;9;0", 4800, 8, Parity.Mark, StopBits.One)]
+        [InlineData("1200;8;1;4;0", 1200, 8, Parity.Odd, StopBits.One)]
         [InlineData("", 2400, 8, Parity.Mark, StopBits.One)]
         public void BuscarPesoComTela_SettingsApplied_PortMissing(string sFoxCfg, int iBaud, int iBits, Parity eParidade, StopBits eParada)
         {

@@ -3,6 +3,7 @@ using System.Data.SqlClient;
 using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using Rentabilidade;
@@ -26,15 +27,16 @@ namespace Tests.P073
         public RentabilidadeTests(Banco oFixture)
         {
             oBanco = oFixture;
-            // RENTA: cost 8.00 a pack of 1, sells at 20.00 with 18% tax; RENTB: 12.00 a pack of 2, sells at 10.00, untaxed.
+            // RENTA: cost 8.00 a pack of 1, sells at 20.00 with 18% tax; RENTB: 12.00 a pack of 2, sells at 10.00, untaxed;
+            // SEMPRECO: cost 4.00, no sale price yet.
             Pasta.Executar(oBanco.Conexao,
                 "IF NOT EXISTS (SELECT 1 FROM TB_EMPRESAS WHERE COD_LOJA = '073') " +
                 "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF, IDE_CASAS_QUANTIDADE, IDE_CASAS_VALOR, DTA_FATURAMENTO) VALUES ('073', 'CENTRO', 'M', 'SP', 0, 2, @FAT) " +
-                "DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('R731', 'R732') DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('R731', 'R732') " +
+                "DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('R731', 'R732', 'R733') DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('R731', 'R732', 'R733') " +
                 "DELETE FROM TB_OPERACAO_FISCAL WHERE COD_CLASSIFICACAO = '73' " +
-                "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_CLASSIFICACAO) VALUES ('R731', 'RENTA DIPIRONA', '73'), ('R732', 'RENTB SORO', NULL) " +
+                "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_CLASSIFICACAO) VALUES ('R731', 'RENTA DIPIRONA', '73'), ('R732', 'RENTB SORO', NULL), ('R733', 'SEMPRECO ALCOOL', NULL) " +
                 "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, VALOR_COMPRA, VALOR_PMU, QTA_EMBALAGEM, VALOR_VENDA, PER_MARGEM, STATUS_PRODUTO) VALUES " +
-                "('R731', '073', 6, 8, 1, 20, 50, 'A'), ('R732', '073', 11, 12, 2, 10, 30, 'A') " +
+                "('R731', '073', 6, 8, 1, 20, 50, 'A'), ('R732', '073', 11, 12, 2, 10, 30, 'A'), ('R733', '073', 4, 4, 1, 0, 0, 'A') " +
                 "INSERT INTO TB_OPERACAO_FISCAL (COD_CLASSIFICACAO, COD_LOJA, FLG_PRINCIPAL, COD_TRIBUTACAO, PER_TRIBUTACAO, FLG_TIPO_OPERACAO, FLG_OPERACAO, FLG_CGCPF, FLG_ESTADO, IDE_CFOP, COD_SITUACAO) " +
                 "VALUES ('73', '073', 'S', 'T', 18, 'S', 'V', 'F', 'D', 5102, '00')",
                 "@FAT", new DateTime(2024, 3, 20));
@@ -113,6 +115,26 @@ namespace Tests.P073
                 }));
             Assert.Equal(10m, Pmu("R732"));
             Assert.Equal(8m, Pmu("R731"));
+        }
+
+        /// <summary>A cost typed for a product with no sale price yet leaves its profit percentage at zero, as the grid loads it.</summary>
+        [Fact]
+        public void CustoDeProdutoSemPrecoDeVenda()
+        {
+            Passos.Executar(() => new frm_rent().ShowDialog(),
+                Seleciona("SEMPRECO", "SEMPRECOZ"),
+                Passos.Em<frm_rent>(f =>
+                {
+                    var oGrade = Passos.Controle<DataGridView>(f, "rent_dataGrid");
+                    if (!oGrade.Enabled || oGrade.Rows.Count == 0) return false;
+                    oGrade.CurrentCell = Linha(oGrade, "R733").Cells["$ Custo"];
+                    oGrade.CurrentCell.Value = 5m;
+                    var oCelula = new DataGridViewCellEventArgs(oGrade.CurrentCell.ColumnIndex, oGrade.CurrentCell.RowIndex);
+                    oGrade.BeginInvoke(new Action(() => typeof(DataGridView).GetMethod("OnCellValidated", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(oGrade, new object[] { oCelula })));
+                    return true;
+                }),
+                NaGrade((f, oGrade) =>
+                    Assert.Equal(new[] { -5m, 0m }, new[] { "$ Rentab.", "% Rentab." }.Select(c => Convert.ToDecimal(Linha(oGrade, "R733").Cells[c].Value)))));
         }
 
         /// <summary>F5 marks the current product; F2, confirmed as "Compra", resets the marked products' cost to their purchase price only.</summary>

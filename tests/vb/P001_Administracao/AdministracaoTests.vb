@@ -182,6 +182,25 @@ Namespace P001
             Assert.False(bImpresso)
         End Sub
 
+        ''' <summary>
+        ''' SAT → Cancelamento's receipt look-up (FormCfe, as FormAdm opens it), a sale the store doesn't hold taken anyway with
+        ''' only its access key typed: the control number handed back is the key's six-digit receipt number (nCFe).
+        ''' </summary>
+        <Fact>
+        Public Sub CancelamentoSatTiraOControleDaChaveDigitada()
+            oLoja.Executa("DELETE FROM TB_CFEC")
+            Dim fCfe As New FormCfe With {._bSat = True}
+            Passos.Executar(Sub() fCfe.ShowDialog(),
+                            Passos.Em(Of FormCfe)(Sub(f)
+                                                      Passos.Controle(Of MaskedTextBox)(f, "ChaveMaskTextBox").Text = "35240412345678000195590000012340001234567890"
+                                                      Passos.Tecla(f, Keys.F12)
+                                                  End Sub),
+                            Passos.Responde("Venda Não Localizada ! Confirma Mesmo Assim ?", "Yes"))
+            Assert.Equal("35240412345678000195590000012340001234567890", fCfe._strSat.sChAcesso)
+            Assert.Equal("000123", fCfe._strSat.sNrNum)
+            fCfe.Dispose()
+        End Sub
+
     End Class
 
 End Namespace

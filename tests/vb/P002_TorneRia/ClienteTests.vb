@@ -172,6 +172,142 @@ Namespace P002
             Assert.True(lsLinhas.Take(9).All(Function(s) s.Length <= 40))
         End Sub
 
+        <Fact>
+        Public Sub VendaParceladaNaAlteracaoDeVencimentoSeCopiaParaOMesSeguinte()
+            oLoja.Executa("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '000010' " &
+                          "INSERT INTO TB_ITENS_MOVIMENTACAO (FLG_MOVIMENTACAO, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_LOJA, IDE_SEQFIS, COD_PRODUTO, QTD_PEDIDO, VLR_ITEM, STS_ITEM_MOVIMENTACAO) " &
+                          "VALUES ('V', '000010', '20240410 10:00:00', '0001', 1, '1', 1, 25, 'A')")
+            ' The second instalment of sale 000010, bound as 072 FormAltVct binds it.
+            Dim aParametros As Object() = {"@DTAVENDA", "20240510 10:00:00", "@CODCLI", Cliente, "@NROVENDA", "000010", "@DTA", "20240410 10:00:00", "@PARCELAS", 2, "@VALORVENDA", 12.5D}
+            oLoja.Executa(ComandoTxt.Inserir_Venda(), aParametros)
+            oLoja.Executa(ComandoTxt.Inserir_Itens_Venda(), aParametros)
+            oLoja.Executa(ComandoTxt.Inserir_Formas_Pagamento(), aParametros)
+
+            Dim dt As DataTable = oLoja.Ler("SELECT DTA_HRA_VENDA, VLR_VENDA FROM TB_VENDAS WHERE NRO_VENDA = '000010' ORDER BY DTA_HRA_VENDA")
+            Assert.Equal(2, dt.Rows.Count)
+            Assert.Equal(New Date(2024, 5, 10, 10, 0, 0), CDate(dt.Rows(1)("DTA_HRA_VENDA")))
+            Assert.Equal(12.5D, CDec(dt.Rows(1)("VLR_VENDA")))
+            Assert.Equal(2, oLoja.Ler("SELECT COD_CLIENTE FROM TB_DADOS_VENDAS WHERE NRO_VENDA = '000010' AND COD_CLIENTE = @C", "@C", Cliente).Rows.Count)
+            Assert.Equal(2, oLoja.Ler("SELECT COD_PRODUTO FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '000010'").Rows.Count)
+            dt = oLoja.Ler("SELECT VLR_PAGAMENTO FROM TB_PAGAMENTOS WHERE NRO_PAGAMENTO = '000010' ORDER BY DTA_HRA_MOVIMENTACAO")
+            Assert.Equal({25D, 12.5D}, dt.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))).ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub BaixaDoTituloPeloBoletoQuitaAVendaEOsSeusDados()
+            ' The sale of the paid title, as 040 FormBol001 adds it to the title's update.
+            oLoja.Executa(ComandoTxt.Atualiza_Venda_Itens("B", Cliente, "1", "", "", "", "000010", "20240410 10:00:00", "V1", "0001"))
+            Assert.Equal("Q", oLoja.Ler("SELECT STS_VENDA FROM TB_VENDAS WHERE NRO_VENDA = '000010'").Rows(0)(0).ToString)
+            Assert.Equal("Q", oLoja.Ler("SELECT STS_VENDA FROM TB_DADOS_VENDAS WHERE NRO_VENDA = '000010'").Rows(0)(0).ToString)
+        End Sub
+
+        <Fact>
+        Public Sub ExtratoDoClienteTrazOTituloAntesDaVendaQueEleCobre()
+            ' Title 900 covers sale 000010 of consumer 1, of one item.
+            oLoja.Executa("DELETE FROM TB_TITULO_VENDA WHERE COD_CLIENTE = @C DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '000010' " &
+                          "INSERT INTO TB_TITULO_VENDA (NRO_TITULO, DTA_GERACAO_TITULO, COD_CLIENTE, COD_CONSUMIDOR, NRO_VENDA, DTA_HRA_VENDA, COD_LOJA) VALUES ('900', '20240401', @C, '1', '000010', '20240410 10:00:00', '0001') " &
+                          "INSERT INTO TB_ITENS_MOVIMENTACAO (FLG_MOVIMENTACAO, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_LOJA, IDE_SEQFIS, COD_PRODUTO, DSC_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_DESC_CAIXA, VLR_DESC_1, VLR_DESC_2, VLR_DESC_3, STS_ITEM_MOVIMENTACAO) " &
+                          "VALUES ('V', '000010', '20240410 10:00:00', '0001', 1, '1', 'SABONETE', 1, 25, 0, 0, 0, 0, 'A')",
+                          "@C", Cliente)
+            publica.oCliDataRow = oLoja.Ler("SELECT * FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", Cliente).Rows(0)
+            publica.oDepDataRow = Nothing
+            publica.oDepDepDataRow = Nothing
+            publica.dateDe = Nothing
+            publica.dateAte = Nothing
+            For i As Integer = 0 To Publicas.ttRelatorio.Length - 1
+                Publicas.ttRelatorio(i) = New Publicas.tRelatorio With {.sCodigo = If(i = 7, "EXTRATO", "L1"), .bMarcado = (i = 7)}
+            Next
+            Dim sTexto As String = Nothing
+            Passos.Executar(Sub() Publicas.GeraTxtRelatorio("V1", New DataGridView, Nothing),
+                            Function(f)
+                                If f.Name <> "FormRelatorio" Then Return False
+                                sTexto = Passos.Controle(Of TextBox)(f, "RelatorioTextBox").Text
+                                f.Close()
+                                Return True
+                            End Function)
+            publica.oCliDataRow = Nothing
+            File.Delete(Path.Combine(Application.StartupPath, "EXTRATOV1.TXT"))
+
+            Dim lsLinhas As String() = sTexto.Split({vbCrLf}, StringSplitOptions.None)
+            Dim iTitulo As Integer = Array.FindIndex(lsLinhas, Function(s) s.StartsWith(Space(5) & "900".PadRight(10)))
+            Assert.True(iTitulo >= 0, sTexto)
+            Assert.Contains("TITULO".PadLeft(30) & " " & "40,00".PadLeft(8), lsLinhas(iTitulo))
+            Assert.StartsWith("0001 000010", lsLinhas(iTitulo + 1))
+            Assert.Contains("SABONETE", lsLinhas(iTitulo + 1))
+        End Sub
+
+        <Fact>
+        Public Sub AnaliticoDeQuitacoesListaCadaItemUmaVezComDoisPagamentosAPrazo()
+            ' Sale 000012, settled by title 901, paid half on credit (4) and half on current account (9).
+            oLoja.Executa("DELETE FROM TB_TITULO_VENDA WHERE COD_CLIENTE = @C DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '000012' " &
+                          "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('000012', '20240415 10:00:00', '0001', 'Q', 30) " &
+                          "INSERT INTO TB_DADOS_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, FLG_DADOS_VENDAS, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('000012', '20240415 10:00:00', '0001', 'Q', 'I', @C, '1') " &
+                          "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, COD_LOJA, DTA_HRA_MOVIMENTACAO, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('000012', '0001', '20240415 10:00:00', 1, 4, 15, @C, '1') " &
+                          "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, COD_LOJA, DTA_HRA_MOVIMENTACAO, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('000012', '0001', '20240415 10:00:00', 2, 9, 15, @C, '1') " &
+                          "INSERT INTO TB_ITENS_MOVIMENTACAO (FLG_MOVIMENTACAO, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_LOJA, IDE_SEQFIS, COD_PRODUTO, DSC_PRODUTO, QTD_PEDIDO, VLR_ITEM, STS_ITEM_MOVIMENTACAO) " &
+                          "VALUES ('V', '000012', '20240415 10:00:00', '0001', 1, '1', 'SABONETE', 1, 30, 'Q') " &
+                          "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, DTA_TITULO_FINANCEIRO, COD_RELACIONADO, VLR_TITULO, STS_TITULO_FINANCEIRO, FLG_TITULO_FINANCEIRO, COD_LOJA, NRO_PARCELA_ATUAL) " &
+                          "VALUES ('901', '20240420', @C, 30, 'Q', 'C', '0001', 1) " &
+                          "INSERT INTO TB_TITULO_VENDA (NRO_TITULO, DTA_GERACAO_TITULO, COD_CLIENTE, COD_CONSUMIDOR, NRO_VENDA, DTA_HRA_VENDA, COD_LOJA) VALUES ('901', '20240420', @C, '1', '000012', '20240415 10:00:00', '0001')",
+                          "@C", Cliente)
+            publica.oCliDataRow = oLoja.Ler("SELECT * FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", Cliente).Rows(0)
+            publica.oDepDataRow = Nothing
+            publica.oDepDepDataRow = Nothing
+            publica.dateDe = Nothing
+            publica.dateAte = Nothing
+            For i As Integer = 0 To Publicas.ttRelatorio.Length - 1
+                Publicas.ttRelatorio(i) = New Publicas.tRelatorio With {.sCodigo = If(i = 7, "PRA106", "L1"), .bMarcado = (i = 7)}
+            Next
+            Dim sTexto As String = Nothing
+            Passos.Executar(Sub() Publicas.GeraTxtRelatorio("V1", New DataGridView, Nothing),
+                            Function(f)
+                                If f.Name <> "FormRelatorio" Then Return False
+                                sTexto = Passos.Controle(Of TextBox)(f, "RelatorioTextBox").Text
+                                f.Close()
+                                Return True
+                            End Function)
+            publica.oCliDataRow = Nothing
+            File.Delete(Path.Combine(Application.StartupPath, "PRA106V1.TXT"))
+
+            Assert.Equal(1, sTexto.Split({vbCrLf}, StringSplitOptions.None).Count(Function(s) s.Contains("SABONETE")))
+        End Sub
+
+        <Fact>
+        Public Sub ComprasDoClienteSomamOAcrescimoAoTotalGeral()
+            ' Without grace days set there is no surcharge, and the report still comes out.
+            Dim lsLinhas As String() = ComprasDoCliente(DBNull.Value)
+            Assert.Equal("Total Geral: " & Space(67) & "20,00".PadLeft(10), lsLinhas.Last(Function(s) s.StartsWith("Total Geral:")))
+            ' The return counts against the customer in every column, as in the subtotal.
+            Assert.EndsWith("-5,00".PadLeft(9) & "0,00".PadLeft(7) & "-5,00".PadLeft(10) & "-5,00".PadLeft(10), lsLinhas.Single(Function(s) s.Contains("000011")))
+            ' 0,1% a day up to the billing date (29/04): 19 days on 25,00 and 17 on 5,00 add 0,56.
+            lsLinhas = ComprasDoCliente(0)
+            Assert.Equal("Total Geral: " & Space(67) & "20,56".PadLeft(10), lsLinhas.Last(Function(s) s.StartsWith("Total Geral:")))
+        End Sub
+
+        ''' <summary>PRA101, the customer's purchases, as the customer screen asks for it, at 0,1% a day.</summary>
+        Private Function ComprasDoCliente(ByVal oCarencia As Object) As String()
+            oLoja.Executa("UPDATE TB_CLIENTE SET JUROS_DIA = 0.1, DIAS_CARENCIA = @D WHERE COD_CLIENTE = @C", "@D", oCarencia, "@C", Cliente)
+            publica.oCliDataRow = oLoja.Ler("SELECT * FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", Cliente).Rows(0)
+            publica.oDepDataRow = Nothing
+            publica.oDepDepDataRow = Nothing
+            publica.dateDe = Nothing
+            publica.dateAte = Nothing
+            For i As Integer = 0 To Publicas.ttRelatorio.Length - 1
+                Publicas.ttRelatorio(i) = New Publicas.tRelatorio With {.sCodigo = If(i = 0, "PRA101", "L1"), .bMarcado = (i = 0)}
+            Next
+            Dim sTexto As String = Nothing
+            Passos.Executar(Sub() Publicas.GeraTxtRelatorio("V1", New DataGridView, Nothing),
+                            Function(f)
+                                If f.Name <> "FormRelatorio" Then Return False
+                                sTexto = Passos.Controle(Of TextBox)(f, "RelatorioTextBox").Text
+                                f.Close()
+                                Return True
+                            End Function)
+            publica.oCliDataRow = Nothing
+            File.Delete(Path.Combine(Application.StartupPath, "PRA101V1.TXT"))
+            Return sTexto.Split({vbCrLf}, StringSplitOptions.None)
+        End Function
+
     End Class
 
 End Namespace

@@ -107,6 +107,19 @@ Namespace P002
         End Sub
 
         <Fact>
+        Public Sub F9LimpaOPeriodoSemAvisoDeDataInvalida()
+            ' F9 from the start date, where the screen opens: both dates come back empty, with no
+            ' message for the start date it has just cleared.
+            Using oForm As New Formdat001
+                Passos.Executar(Sub() oForm.ShowDialog(),
+                                Passos.Em(Of Formdat001)(Sub(f) P003.Tela.Tecla(f, Keys.F9)))
+                Assert.True(oForm.bF9)
+                Assert.Equal(String.Empty, oForm.sDtInicio)
+                Assert.Equal(String.Empty, oForm.sDtFinal)
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub ObservacaoEditadaSoVoltaComF12()
             Using oForm As New TorneRia.FormObs With {._sTexto = "ENTREGAR NA PORTARIA", ._sTitulo = "Observação"}
                 Passos.Executar(Sub() oForm.ShowDialog(),
@@ -142,6 +155,8 @@ Namespace P002
                                         Passos.Clica(f, "F12Button")
                                     End Sub),
                                 Passos.Responde("Não Há Cliente Para Esta Seleção !", "OK"))
+                ' Nobody found is handed back as F9, so the customer register does not open.
+                Assert.True(oForm.bF9)
             End Using
             Assert.Equal("Masculino", Formrelcli.sSexo)
             ' The filter is shared and carries over to the next customer screen: the next test starts without it.
