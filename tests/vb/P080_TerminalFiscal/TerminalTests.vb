@@ -37,12 +37,14 @@ Namespace P080
         ''' <summary>
         ''' A store with no terminal: the screen opens for a new one; number and description typed and
         ''' F12 save it, and the screen turns to editing it (F9 then leaves with nothing pending).
+        ''' The typing waits until the screen is shown: its Load pumps messages (VerDadosInicial) while the
+        ''' number box is still enabled, before the screen enters new-record mode.
         ''' </summary>
         <Fact>
         Public Sub TerminalNovoGravado()
             Abrir(Sub(oLoja)
                   End Sub,
-                  {New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormImp001 AndAlso Texto(f, "TerminalTextBox").Enabled,
+                  {New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormImp001 AndAlso Roteiro.Mostrada(f) AndAlso Texto(f, "TerminalTextBox").Enabled,
                                            .Faz = Sub(f)
                                                       Texto(f, "TerminalTextBox").Text = "01"
                                                       Texto(f, "DescricaoTextBox").Text = "CAIXA 1"
