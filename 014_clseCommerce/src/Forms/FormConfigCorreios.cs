@@ -394,18 +394,6 @@ namespace clseCommerce.Forms
 			}
 			return;
 		}
-		private async void GravarDadosAsync(string sForca)
-		{
-			try
-			{
-				await GravarDados(sForca);
-			}
-			catch (Exception ex)
-			{
-				MessageBox.Show(this, "GravarDadosAsync: \n" + ex.Message, "Erro GravarDadosAsync", MessageBoxButtons.OK, MessageBoxIcon.Error);
-			}
-			return;
-		}
 		/// <summary>
 		/// Values are trimmed and joined with a tab after each, so a form holding "a" and "b" gives
 		/// "a\tb\t\t\t\t\t\t". Edits that only add or remove surrounding spaces do not count as

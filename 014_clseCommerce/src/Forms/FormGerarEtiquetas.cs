@@ -312,23 +312,6 @@ namespace clseCommerce.Forms
             }
         }
         #endregion
-        #region DesenharTelaAsync
-        /// <summary>
-        /// async void: callers cannot await it, so the list may still be filling after they return.
-        /// </summary>
-        private async void DesenharTelaAsync()
-        {
-            try
-            {
-                await DesenharTela();
-                //
-            }
-            catch (Exception ex)
-            {
-                throw new Exception("DesenharTelaAsync: \n" + ex.Message);
-            }
-        }
-        #endregion
         #region DigitoValidadosCEP
         /// <summary>
         /// Check digit for a CEP, used in the data-matrix payload. Null or empty input returns 0.

@@ -291,17 +291,6 @@ namespace clseCommerce.Forms
                 }
             }
         }
-        private async void DesenharTelaAsync()
-        {
-            try
-            {
-                await DesenharTela();
-            }
-            catch (Exception ep)
-            {
-                throw new Exception("DesenharTelaAsync: \n" + ep.Message);
-            }
-        }
         private IEnumerable<ListViewItem> GetSelectedItens()
         {
 
