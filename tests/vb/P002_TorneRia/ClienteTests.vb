@@ -140,29 +140,7 @@ Namespace P002
 
         <Fact>
         Public Sub DebitosDoClienteEm40ColunasPorConsumidor()
-            Dim oCli As DataRow = oLoja.Ler("SELECT * FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", Cliente).Rows(0)
-            publica.oCliDataRow = oCli
-            publica.oDepDataRow = Nothing
-            publica.oDepDepDataRow = Nothing
-            publica.dateDe = Nothing
-            publica.dateAte = Nothing
-            For i As Integer = 0 To Publicas.ttRelatorio.Length - 1
-                Publicas.ttRelatorio(i) = New Publicas.tRelatorio With {.sCodigo = If(i = 7, "TKTDBCLI", "L1"), .bMarcado = (i = 7)}
-            Next
-            Dim sTexto As String = Nothing
-            Passos.Executar(Sub() Publicas.GeraTxtRelatorio("V1", New DataGridView, Nothing),
-                            Function(f)
-                                If f.Name <> "FormRelatorio" Then Return False
-                                sTexto = Passos.Controle(Of TextBox)(f, "RelatorioTextBox").Text
-                                f.Close()
-                                Return True
-                            End Function)
-            ' The identified customer is shared by every screen: the next test starts without one.
-            publica.oCliDataRow = Nothing
-
-            ' The report file goes beside the program, as every report does.
-            File.Delete(Path.Combine(Application.StartupPath, "TKTDBCLIV1.TXT"))
-            Dim lsLinhas As String() = sTexto.Split({vbCrLf}, StringSplitOptions.None)
+            Dim lsLinhas As String() = Relatorio("TKTDBCLI", 7)
             Assert.Equal("TKTDBCLI-Débitos dos Clientes", lsLinhas(1).Trim)
             Assert.Equal("MERCADO BOM", lsLinhas(2).Trim)
             Assert.Equal(New String("-"c, 40), lsLinhas(4))
@@ -209,28 +187,9 @@ Namespace P002
                           "INSERT INTO TB_ITENS_MOVIMENTACAO (FLG_MOVIMENTACAO, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_LOJA, IDE_SEQFIS, COD_PRODUTO, DSC_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_DESC_CAIXA, VLR_DESC_1, VLR_DESC_2, VLR_DESC_3, STS_ITEM_MOVIMENTACAO) " &
                           "VALUES ('V', '000010', '20240410 10:00:00', '0001', 1, '1', 'SABONETE', 1, 25, 0, 0, 0, 0, 'A')",
                           "@C", Cliente)
-            publica.oCliDataRow = oLoja.Ler("SELECT * FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", Cliente).Rows(0)
-            publica.oDepDataRow = Nothing
-            publica.oDepDepDataRow = Nothing
-            publica.dateDe = Nothing
-            publica.dateAte = Nothing
-            For i As Integer = 0 To Publicas.ttRelatorio.Length - 1
-                Publicas.ttRelatorio(i) = New Publicas.tRelatorio With {.sCodigo = If(i = 7, "EXTRATO", "L1"), .bMarcado = (i = 7)}
-            Next
-            Dim sTexto As String = Nothing
-            Passos.Executar(Sub() Publicas.GeraTxtRelatorio("V1", New DataGridView, Nothing),
-                            Function(f)
-                                If f.Name <> "FormRelatorio" Then Return False
-                                sTexto = Passos.Controle(Of TextBox)(f, "RelatorioTextBox").Text
-                                f.Close()
-                                Return True
-                            End Function)
-            publica.oCliDataRow = Nothing
-            File.Delete(Path.Combine(Application.StartupPath, "EXTRATOV1.TXT"))
-
-            Dim lsLinhas As String() = sTexto.Split({vbCrLf}, StringSplitOptions.None)
+            Dim lsLinhas As String() = Relatorio("EXTRATO", 7)
             Dim iTitulo As Integer = Array.FindIndex(lsLinhas, Function(s) s.StartsWith(Space(5) & "900".PadRight(10)))
-            Assert.True(iTitulo >= 0, sTexto)
+            Assert.True(iTitulo >= 0, String.Join(vbCrLf, lsLinhas))
             Assert.Contains("TITULO".PadLeft(30) & " " & "40,00".PadLeft(8), lsLinhas(iTitulo))
             Assert.StartsWith("0001 000010", lsLinhas(iTitulo + 1))
             Assert.Contains("SABONETE", lsLinhas(iTitulo + 1))
@@ -250,26 +209,7 @@ Namespace P002
                           "VALUES ('901', '20240420', @C, 30, 'Q', 'C', '0001', 1) " &
                           "INSERT INTO TB_TITULO_VENDA (NRO_TITULO, DTA_GERACAO_TITULO, COD_CLIENTE, COD_CONSUMIDOR, NRO_VENDA, DTA_HRA_VENDA, COD_LOJA) VALUES ('901', '20240420', @C, '1', '000012', '20240415 10:00:00', '0001')",
                           "@C", Cliente)
-            publica.oCliDataRow = oLoja.Ler("SELECT * FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", Cliente).Rows(0)
-            publica.oDepDataRow = Nothing
-            publica.oDepDepDataRow = Nothing
-            publica.dateDe = Nothing
-            publica.dateAte = Nothing
-            For i As Integer = 0 To Publicas.ttRelatorio.Length - 1
-                Publicas.ttRelatorio(i) = New Publicas.tRelatorio With {.sCodigo = If(i = 7, "PRA106", "L1"), .bMarcado = (i = 7)}
-            Next
-            Dim sTexto As String = Nothing
-            Passos.Executar(Sub() Publicas.GeraTxtRelatorio("V1", New DataGridView, Nothing),
-                            Function(f)
-                                If f.Name <> "FormRelatorio" Then Return False
-                                sTexto = Passos.Controle(Of TextBox)(f, "RelatorioTextBox").Text
-                                f.Close()
-                                Return True
-                            End Function)
-            publica.oCliDataRow = Nothing
-            File.Delete(Path.Combine(Application.StartupPath, "PRA106V1.TXT"))
-
-            Assert.Equal(1, sTexto.Split({vbCrLf}, StringSplitOptions.None).Count(Function(s) s.Contains("SABONETE")))
+            Assert.Equal(1, Relatorio("PRA106", 7).Count(Function(s) s.Contains("SABONETE")))
         End Sub
 
         <Fact>
@@ -287,13 +227,21 @@ Namespace P002
         ''' <summary>PRA101, the customer's purchases, as the customer screen asks for it, at 0,1% a day.</summary>
         Private Function ComprasDoCliente(ByVal oCarencia As Object) As String()
             oLoja.Executa("UPDATE TB_CLIENTE SET JUROS_DIA = 0.1, DIAS_CARENCIA = @D WHERE COD_CLIENTE = @C", "@D", oCarencia, "@C", Cliente)
+            Return Relatorio("PRA101", 0)
+        End Function
+
+        ''' <summary>
+        ''' The report sCodigo, marked at iPosicao of the list, as the customer screen asks for it for this customer;
+        ''' its lines.
+        ''' </summary>
+        Private Function Relatorio(ByVal sCodigo As String, ByVal iPosicao As Integer) As String()
             publica.oCliDataRow = oLoja.Ler("SELECT * FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", Cliente).Rows(0)
             publica.oDepDataRow = Nothing
             publica.oDepDepDataRow = Nothing
             publica.dateDe = Nothing
             publica.dateAte = Nothing
             For i As Integer = 0 To Publicas.ttRelatorio.Length - 1
-                Publicas.ttRelatorio(i) = New Publicas.tRelatorio With {.sCodigo = If(i = 0, "PRA101", "L1"), .bMarcado = (i = 0)}
+                Publicas.ttRelatorio(i) = New Publicas.tRelatorio With {.sCodigo = If(i = iPosicao, sCodigo, "L1"), .bMarcado = (i = iPosicao)}
             Next
             Dim sTexto As String = Nothing
             Passos.Executar(Sub() Publicas.GeraTxtRelatorio("V1", New DataGridView, Nothing),
@@ -303,8 +251,10 @@ Namespace P002
                                 f.Close()
                                 Return True
                             End Function)
+            ' The identified customer is shared by every screen: the next test starts without one.
             publica.oCliDataRow = Nothing
-            File.Delete(Path.Combine(Application.StartupPath, "PRA101V1.TXT"))
+            ' The report file goes beside the program, as every report does.
+            File.Delete(Path.Combine(Application.StartupPath, sCodigo & "V1.TXT"))
             Return sTexto.Split({vbCrLf}, StringSplitOptions.None)
         End Function
 
