@@ -530,8 +530,8 @@ Public Class SFuncoes
                   'Em milhares de milhões
                ElseIf valorstring.Length >= (casas + 7) And _
                   valorstring.Length < (casas + 10) Then
-                  valorstring = valorstring.Substring(0, valorstring.Length - (casas + 5)) & _
-                                  Milhar & valorstring.Substring(valorstring.Length - (casas + 5), 3) & _
+                  valorstring = valorstring.Substring(0, valorstring.Length - (casas + 6)) & _
+                                  Milhar & valorstring.Substring(valorstring.Length - (casas + 6), 3) & _
                                   Milhar & valorstring.Substring(valorstring.Length - (casas + 3), 3)
 
                End If
@@ -592,7 +592,7 @@ Public Class SFuncoes
                objcommand.Parameters.Clear()
                With objcommand.Parameters
                   .AddWithValue("@titulo", dtTitulo.Rows(i)("NRO_TITULO_FINANCEIRO"))
-                  .AddWithValue("@CODCLI", dtTitulo.Rows(i)("COD_CLIENTE"))
+                  .AddWithValue("@CODRELACIONADO", dtTitulo.Rows(i)("COD_CLIENTE"))
                   ' Lists from different queries name the date column differently;
                   ' DTA_GERACAO_TITULO is used when the table has it, DTA_TITULO_FINANCEIRO
                   ' otherwise.
@@ -602,6 +602,7 @@ Public Class SFuncoes
                      .AddWithValue("@dta", dtTitulo.Rows(i)("DTA_TITULO_FINANCEIRO"))
                   End If
                End With
+               ObjAdoGeneric.GenericExecSqlNonQuery(objcommand, False, False, False)
 
             Catch ex As Exception
                MessageBox.Show(ex.Message, "Erro ApagaTitulo", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -628,7 +629,7 @@ Public Class SFuncoes
       Dim vlrdesccaixaadd As Decimal = New Decimal
       Dim vlrdescaddnew As Decimal = New Decimal
       Dim fl_comissao As Char = "N"c
-      Dim casas As Integer = CInt(drEmpresa("IDE_CASAS_VALOR"))
+      Dim casas As Integer = If(drEmpresa Is Nothing, 0, CInt(drEmpresa("IDE_CASAS_VALOR")))
       Dim generic As New Conexao.GenericCommand
       Dim genericsql As New Conexao.ADOSeven.GenericSql
       Dim percomissao As Decimal
@@ -751,7 +752,6 @@ Public Class SFuncoes
                         .AddWithValue("@nrovenda", dgProduto.Rows(i).Cells("venda").Value)
                         .AddWithValue("@codcli", publica.oCliDataRow("COD_CLIENTE"))
                         .AddWithValue("@dta", oData.DToST(dgProduto.Rows(i).Cells("dtavenda").Value))
-                        .AddWithValue("@codloja", dgProduto.Rows(i).Cells("loja").Value)
                      End With
 
                      ' A failed write is reported but does not change the return value.
@@ -1027,10 +1027,14 @@ Public Class SFuncoes
             If codsort.Length >= 9 Then
                If indrand < codsort.Length - 3 Then
                   codsort = codsort.Substring(2, indrand)
+               Else
+                  codsort = codsort.Substring(2, codsort.Length - 2)
                End If
             Else
                If indrand < codsort.Length - 3 Then
                   codsort = codsort.Substring(2, indrand)
+               Else
+                  codsort = codsort.Substring(2, codsort.Length - 2)
                End If
             End If
 
@@ -1179,6 +1183,7 @@ Public Class SFuncoes
          ObjCmd1.Parameters.AddWithValue("@status2", "T")
 
          If GenericSql.GenericReadSql(DtTituloFinanceiro, ObjCmd1, "TITULO", Nothing, False) Then
+            Dim dtTituloApagar As DataTable = DtTituloFinanceiro.Clone()
 
             For i = 0 To DtTituloFinanceiro.Rows.Count - 1
 
@@ -1196,6 +1201,7 @@ Public Class SFuncoes
                   If bExecutaLimpeza Then
 
                      Application.DoEvents()
+                     dtTituloApagar.ImportRow(DtTituloFinanceiro.Rows(i))
 
                      Sql = ComandoTxt.Limpeza_Titulo_Venda("B")
                      ObjCmd1.CommandText = Sql
@@ -1239,8 +1245,8 @@ Public Class SFuncoes
             Next
             bLimite = False
 
-            ' Second pass over the sales read above; a table with no rows sends the whole title
-            ' list to ApagaTitulo instead.
+            ' Second pass over the sales read above; a table with no rows sends the titles found
+            ' eligible above to ApagaTitulo instead.
             If DstVendaTituloBackup.Tables.Count > 0 Then
                For indSecVenda2 = 0 To DstVendaTituloBackup.Tables.Count - 1
                   If DstVendaTituloBackup.Tables(indSecVenda2).Rows.Count > 0 Then
@@ -1281,11 +1287,11 @@ Public Class SFuncoes
                         End With
                      Next
                   Else
-                     ApagaTitulo(DtTituloFinanceiro, ObjCmd1, GenericSql)
+                     ApagaTitulo(dtTituloApagar, ObjCmd1, GenericSql)
                   End If
                Next
             ElseIf DtTituloFinanceiro.Rows.Count > 0 Then
-               ApagaTitulo(DtTituloFinanceiro, ObjCmd1, GenericSql)
+               ApagaTitulo(dtTituloApagar, ObjCmd1, GenericSql)
             End If
          End If
 
@@ -1648,6 +1654,7 @@ Public Class SFuncoes
                   If Not genericsql.GenericReadSql(dt, generic, "Titulo") Then Exit While
                   i += 1
                Catch ex As Exception
+                  Exit While
                End Try
             End While
          End If
