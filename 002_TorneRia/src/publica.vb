@@ -264,16 +264,19 @@ Public Class publica
 
                 Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Proxy", dadosHost.proxy, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
                 Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Proxy-Port", dadosHost.proxyport, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Proxy-PWD", dadosHost.proxypw, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
                 Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Proxy-UID", dadosHost.proxyuid, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
                 Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "Time-Out", dadosHost.TimeOut, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
-                Almevik.ProPublicas.Configuracao(Nothing, "Convenio ", "SSL", sSSL, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
+                Almevik.ProPublicas.Configuracao(Nothing, "Convenio", "SSL", sSSL, Almevik.ProPublicas.ConfiguracaoEnum.Gravar, String.Empty, Almevik.ProPublicas.sCodLoja, TipoConexao.Offline, "RW")
                 dadosHost.SSL = (sSSL = "S")
             End If
 
-            ' Port is only assigned here, to 0 when no port text was read. Non-empty port text
-            ' leaves dadosHost.Port as it was.
+            ' Port is only assigned here, to 0 when no port text was read, otherwise to the port
+            ' text read.
             If retString = String.Empty Then
                 dadosHost.Port = 0
+            Else
+                dadosHost.Port = CInt(retString)
             End If
 
             If System.IO.File.Exists("ClienNetConfig.exe") Then
@@ -284,10 +287,8 @@ Public Class publica
                     ' closes. Only then are the "Cliente" values read.
                     Shell("ClienNetConfig.exe", AppWinStyle.NormalFocus, True, -1)
                     If LerEndereco(dadosHost) Then
-                        ' The recursive call always uses the default "O" section, whatever
-                        ' cConvenio was. Its result is not checked, and this call goes on to
-                        ' return True.
-                        ConfigHost(dadosHost)
+                        ' The values read from the "Cliente" section are kept, and this call
+                        ' goes on to return True.
                     Else
                         MessageBox.Show("Necessário Configurar Endereço IP !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         Return False
@@ -561,6 +562,7 @@ Public Class publica
         FWAString.Flush()
         FWAString.Close()
         FWAString.Dispose()
+        Return True
     End Function
 
 #End Region
