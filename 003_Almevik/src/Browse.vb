@@ -92,7 +92,7 @@ Public Class Browse
             PesquisaDataGridView.Columns(0).HeaderText = "CEP"
             PesquisaDataGridView.Columns(0).Visible = True
 
-            Me.ShowDialog()
+            If Me.ShowDialog() <> Windows.Forms.DialogResult.OK Then ObjIndex = -1
             Return ObjIndex
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
