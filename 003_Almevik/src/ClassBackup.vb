@@ -145,7 +145,9 @@ Public Class ClassBackup
                         oCmdBase.CommandText &= " BACKUP DATABASE @BANCO " & vbCrLf &
                             " TO DISK = '" & sCaminhoFile.Replace("'", "''") & "'  with init"
 
-                        Call THGenericExecSqlNonQuery(oCmdBase, True, False, False, False)
+                        If Not THGenericExecSqlNonQuery(oCmdBase, True, False, False, False) Then
+                            Throw New Exception("Erro ao Fazer o Backup do Banco Local !")
+                        End If
 
                         If oForm IsNot Nothing Then
                             oForm.DisplayList("Backup Efetuado com Sucesso", True, "N")
@@ -169,7 +171,7 @@ Public Class ClassBackup
                             oForm.DisplayList("   " & ex.ToString, False, "N")
                         End If
 
-                        If (MessageBox.Show(wTela, "Erro ao Fazer o Backup do Banco Local !" & vbCrLf &
+                        If Not bAutomatico AndAlso (MessageBox.Show(wTela, "Erro ao Fazer o Backup do Banco Local !" & vbCrLf &
                                   "Continua Mesmo Assim ?", "Atenção", Windows.Forms.MessageBoxButtons.YesNo,
                                   MessageBoxIcon.Warning)) = Windows.Forms.DialogResult.Yes Then
 
@@ -384,6 +386,7 @@ Public Class ClassBackup
                     Dim sIpLocalLast As String
 
                     reply = ping.Send(hostIP)
+                    ping.Dispose()
 
                     ' A host address only counts if it answers a ping. A loopback address is
                     ' accepted at once.
