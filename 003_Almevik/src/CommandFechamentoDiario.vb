@@ -482,7 +482,7 @@ Public Class CommandFechamentoDiario
 
         DadosCaixa = DadosCaixa & " SELECT " & vbCrLf &
                                   " ISNULL(P.COD_LINHA_PRODUTO,'') AS COD_LINHA_PRODUTO, " & vbCrLf &
-                                  " COUNT(*) AS QTD_VENDA " & vbCrLf &
+                                  " COUNT(DISTINCT CAST(V.NRO_VENDA AS VARCHAR(50)) + '|' + CONVERT(VARCHAR(30), V.DTA_HRA_VENDA, 121)) AS QTD_VENDA " & vbCrLf &
                                   " FROM TB_VENDAS V " & vbCrLf &
                                   " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO I ON " & vbCrLf &
                                   " I.NRO_MOVIMENTACAO = V.NRO_VENDA AND " & vbCrLf &
@@ -517,7 +517,7 @@ Public Class CommandFechamentoDiario
 
         DadosCaixa = DadosCaixa & " SELECT " & vbCrLf &
                                   " ISNULL(P.COD_LINHA_PRODUTO,'') AS COD_LINHA_PRODUTO, " & vbCrLf &
-                                  " COUNT(*) AS QTD_VENDA " & vbCrLf &
+                                  " COUNT(DISTINCT CAST(V.NRO_VENDA AS VARCHAR(50)) + '|' + CONVERT(VARCHAR(30), V.DTA_HRA_VENDA, 121)) AS QTD_VENDA " & vbCrLf &
                                   " FROM TB_VENDAS V " & vbCrLf &
                                   " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO I ON " & vbCrLf &
                                   " I.NRO_MOVIMENTACAO = V.NRO_VENDA AND " & vbCrLf &
@@ -1033,82 +1033,100 @@ Public Class CommandFechamentoDiario
                                 " DTA_ORCAMENTO=NULL, " & vbCrLf &
                                 " DTA_ULT_ALTERACAO=GETDATE() " & vbCrLf &
                                 " WHERE  " & vbCrLf &
-                                " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbCrLf &
+                                " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbCrLf &
                                 " WHERE " & vbCrLf &
-                                " STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
-                                " COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
-                                " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') " & vbCrLf
+                                " O.NRO_ORCAMENTO = TB_CARTAO_ORCAMENTO.NRO_ORCAMENTO AND " & vbCrLf &
+                                " O.DTA_ORCAMENTO = TB_CARTAO_ORCAMENTO.DTA_ORCAMENTO AND " & vbCrLf &
+                                " O.STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
+                                " O.COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
+                                " O.DTA_ORCAMENTO <= '" & sDtaOrcamento & "') " & vbCrLf
 
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ENTREGAS " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " &
+                            " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
-                            " COD_LOJA= '" & sCodloja & "' AND  " & vbCrLf &
-                            " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
+                            " O.NRO_ORCAMENTO = TB_ENTREGAS.NRO_ORCAMENTO AND " & vbCrLf &
+                            " O.DTA_ORCAMENTO = TB_ENTREGAS.DTA_ORCAMENTO AND " & vbCrLf &
+                            " O.STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
+                            " O.COD_LOJA= '" & sCodloja & "' AND  " & vbCrLf &
+                            " O.DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
                             " COD_LOJA ='" & sCodloja & "' " & vbCrLf
 
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ITENS_AUXILIAR " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbCrLf &
+                            " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
-                            " COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
-                            " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
+                            " O.NRO_ORCAMENTO = TB_ITENS_AUXILIAR.NRO_ORCAMENTO AND " & vbCrLf &
+                            " O.DTA_ORCAMENTO = TB_ITENS_AUXILIAR.DTA_ORCAMENTO AND " & vbCrLf &
+                            " O.STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
+                            " O.COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
+                            " O.DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
                             " COD_LOJA= '" & sCodloja & "' " & vbCrLf
 
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ITENS_ORCAMENTO " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbCrLf &
+                            " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
-                            " COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
-                            " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
+                            " O.NRO_ORCAMENTO = TB_ITENS_ORCAMENTO.NRO_ORCAMENTO AND " & vbCrLf &
+                            " O.DTA_ORCAMENTO = TB_ITENS_ORCAMENTO.DTA_ORCAMENTO AND " & vbCrLf &
+                            " O.STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
+                            " O.COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
+                            " O.DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
                             " COD_LOJA= '" & sCodloja & "' " & vbCrLf
 
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ITENS_RECEITA " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbCrLf &
+                            " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
-                            " COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
-                            " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
+                            " O.NRO_ORCAMENTO = TB_ITENS_RECEITA.NRO_ORCAMENTO AND " & vbCrLf &
+                            " O.DTA_ORCAMENTO = TB_ITENS_RECEITA.DTA_ORCAMENTO AND " & vbCrLf &
+                            " O.STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
+                            " O.COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
+                            " O.DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
                             " COD_LOJA='" & sCodloja & "' " & vbCrLf
 
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ORCAMENTO_PBM " & vbCrLf &
                                 " WHERE " & vbCrLf &
-                                " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbCrLf &
+                                " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbCrLf &
                                 " WHERE " & vbCrLf &
-                                " STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
-                                " COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
-                                " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
+                                " O.NRO_ORCAMENTO = TB_ORCAMENTO_PBM.NRO_ORCAMENTO AND " & vbCrLf &
+                                " O.DTA_ORCAMENTO = TB_ORCAMENTO_PBM.DTA_ORCAMENTO AND " & vbCrLf &
+                                " O.STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
+                                " O.COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
+                                " O.DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
                                 " COD_LOJA='" & sCodloja & "' " & vbCrLf
 
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_PAGTO_ORCAMENTO " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbCrLf &
+                            " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
-                            " COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
-                            " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
+                            " O.NRO_ORCAMENTO = TB_PAGTO_ORCAMENTO.NRO_ORCAMENTO AND " & vbCrLf &
+                            " O.DTA_ORCAMENTO = TB_PAGTO_ORCAMENTO.DTA_ORCAMENTO AND " & vbCrLf &
+                            " O.STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
+                            " O.COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
+                            " O.DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
                             " COD_LOJA='" & sCodloja & "' " & vbCrLf
 
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_CREDIARIO_AUXILIAR " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbCrLf &
+                            " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
-                            " COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
-                            " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
+                            " O.NRO_ORCAMENTO = TB_CREDIARIO_AUXILIAR.NRO_ORCAMENTO AND " & vbCrLf &
+                            " O.DTA_ORCAMENTO = TB_CREDIARIO_AUXILIAR.DTA_ORCAMENTO AND " & vbCrLf &
+                            " O.STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
+                            " O.COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
+                            " O.DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
                             " COD_LOJA= '" & sCodloja & "' " & vbCrLf
 
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ORCAMENTO_AUXILIAR " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbCrLf &
+                            " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbCrLf &
                             " WHERE " & vbCrLf &
-                            " STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
-                            " COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
-                            " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
+                            " O.NRO_ORCAMENTO = TB_ORCAMENTO_AUXILIAR.NRO_ORCAMENTO AND " & vbCrLf &
+                            " O.DTA_ORCAMENTO = TB_ORCAMENTO_AUXILIAR.DTA_ORCAMENTO AND " & vbCrLf &
+                            " O.STS_ORCAMENTO IN('U','X') AND " & vbCrLf &
+                            " O.COD_LOJA='" & sCodloja & "' AND  " & vbCrLf &
+                            " O.DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbCrLf &
                             " COD_LOJA= '" & sCodloja & "' " & vbCrLf
 
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ORCAMENTOS  " & vbCrLf &
