@@ -208,6 +208,7 @@ Public Class DSC001
             _preco = objAUX.Arred(objAUX.Trunca(_preco, ttPAR.iIdCsDcVl) * dQtAten, 2)
         Else
             _preco = objAUX.Trunca(objAUX.Trunca(_preco, ttPAR.iIdCsDcVl) * dQtAten, 2)
+        End If
 
             _acu = ttPAR.iIdAcu
 
@@ -231,7 +232,6 @@ Public Class DSC001
             ' This replaces the valliqu that RtDsc001 computed.
             ttRET.valliqu = _preco - (ttRET._dsc1v + ttRET._dsc2v + ttRET._dsc3v + ttRET._dsctv + ttRET._dsccx)
 
-        End If
     End Sub
 
 
