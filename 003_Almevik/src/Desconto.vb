@@ -155,7 +155,7 @@ Public Class Desconto
                             End If
                         End If
                     ElseIf CDbl(sIdAcuCli) = TipoDesconto.SobreZeros AndAlso dDsc1 = Nothing Then
-                        dVlDesc2RET = dValorSDesconto * (dDsc2 / 100)
+                        dVlDesc2RET = dValorSDesconto * (IIf(dDsc3 <> Nothing, dDSC2AUX, dDsc2) / 100)
                     Else
                         dVlDesc1RET = dValorSDesconto * (dDsc1 / 100)
                     End If
@@ -217,7 +217,7 @@ Public Class Desconto
                                 End If
                             End If
                         Else
-                            dVlDesc2RET = dVlDesconto * (dDsc2 / 100)
+                            dVlDesc2RET = dVlDesconto * (IIf(dDsc3 <> Nothing, dDSC2AUX, dDsc2) / 100)
 
                             dVlDesconto = dVlDesconto - dVlDesc2RET
                         End If
