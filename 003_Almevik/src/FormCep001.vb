@@ -73,7 +73,10 @@ Public Class FormCep001
             If Trim(CepTextBox.Text) <> String.Empty AndAlso Trim(EnderecoTextBox.Text) <> String.Empty AndAlso Trim(MunicipioTextBox.Text) <> String.Empty AndAlso Trim(EstadoComboBox.Text) <> String.Empty Then
                 Ler(sTela)
                 If sTabela <> sTela AndAlso MessageBox.Show(Me, "Confirma Alterações ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
-                    Grava(False)
+                    If Grava(False) = False Then
+                        F9Button.Enabled = True
+                        Exit Sub
+                    End If
                 End If
             End If
             Sair()
@@ -124,6 +127,7 @@ Public Class FormCep001
             oDadosIBGEConsulta.xMun = Publicas.drEmpresa("DSC_MUNICIPIO")
             oDadosIBGEConsulta.xUF = Publicas.drEmpresa("UF")
             oTask = Task(Of DadosIBGE).Factory.StartNew(Function() Me.GetIBGE(oDadosIBGEConsulta))
+            oTask.Wait()
 
             If EstadoComboBox.Items.Count = 0 Then
                 ProPublicas.FillCombo(EstadoComboBox, "UF", False, "", Nothing) : EstadoComboBox.Items.Add("")
