@@ -200,7 +200,8 @@ Public Class FormDat002
                                 sDtFinal = _oData.CToS(FinalMaskedTextBox.Text)
                                 Me.Close()
 
-                            ElseIf Trim(FinalMaskedTextBox.Text.Replace("/", "")) <> String.Empty Then
+                            ElseIf Trim(FinalMaskedTextBox.Text.Replace("/", "")) <> String.Empty _
+                                AndAlso _oData.ValidaData(FinalMaskedTextBox.Text) Then
                                 sDtFinal = _oData.CToS(FinalMaskedTextBox.Text)
                                 Me.Close()
 
