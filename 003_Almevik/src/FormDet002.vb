@@ -110,6 +110,8 @@ Public Class FormDet002
         Catch ex As Exception
             F11Button.Enabled = True
             MessageBox.Show(ex.Message, "Erro F11Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            frm.Dispose()
         End Try
     End Sub
 End Class
