@@ -261,7 +261,7 @@ Public Class FormEstOnl
                     ' Only a single match is accepted. Zero rows, or several from the same store,
                     ' date and user, leave _drTrans Nothing, and InsertTrans returns False.
                     If dtTransLoja.Rows.Count = 1 Then
-                        _drTrans = dtTransLoja(0)
+                        _drTrans = dtTransLoja.Rows(0)
                     End If
                 End If
             End If
