@@ -52,7 +52,7 @@ Public Class FormLinha
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub F12Button_Click(sender As Object, e As EventArgs) Handles F12Button.Click
@@ -95,7 +95,10 @@ Public Class FormLinha
                 Me.F12Button.Enabled = True
             End If
         Catch ex As Exception
+            Me.sDesLinha = String.Empty
+            Me.sCodLinha = String.Empty
             Me.F12Button.Enabled = True
+            MessageBox.Show(ex.Message, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
