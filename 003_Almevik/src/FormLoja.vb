@@ -78,6 +78,8 @@ Public Class FormLoja
             ' it back to True.
             If F12Button.Enabled Then
                 F12Button.Enabled = False
+                Dim sCodMultAnt As String = sCodMult
+                Dim sDscMultAnt As String = sDscMult
 
                 For i As Integer = 0 To LojasDataGridView.Rows.Count - 1
                     If LojasDataGridView.Rows(i).Cells("check").Value Then
@@ -125,6 +127,8 @@ Public Class FormLoja
                         MessageBox.Show(" Selecione Somente Uma Loja !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
                         arrCodLojas = New ArrayList
                         arrDscLojas = New ArrayList
+                        sCodMult = sCodMultAnt
+                        sDscMult = sDscMultAnt
                     Else
                         Me.Close()
                     End If
