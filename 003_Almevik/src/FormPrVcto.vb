@@ -278,7 +278,7 @@ Public Class FormPrVcto
                     ' example, after lots A and B it holds "A;B;". A repeated lot adds its
                     ' quantity to the first row for that lot and keeps that row's dates. For
                     ' example, lot L1 with 5 in row 1 and 3 in row 3 becomes one row with QTD 8.
-                    If sLtNao.IndexOf(sLote1 & ";") < 0 Then
+                    If (";" & sLtNao).IndexOf(";" & sLote1 & ";") < 0 Then
                         ' The values are added by position, so they must stay in the column order
                         ' QTD, VENCIMENTO, FABRICACAO, LOTE that MontaLote creates.
                         dtLote.Rows.Add(dQtd, sVenc1, sFabr1, sLote1)
@@ -406,11 +406,13 @@ Public Class FormPrVcto
                 Else
                     ' Incomplete rows that are disabled are skipped. The first enabled incomplete
                     ' row stops the loop with False. sCampo gets a value only when that row has a
-                    ' lot number.
+                    ' lot number or a quantity.
                     If Me.Controls.Item("Qtd" & i & "TextBox").Enabled Then
                         If Me.Controls.Item("Lote" & i & "TextBox").Text.Trim <> String.Empty Then
-                            If Me.Controls.Item("Qtd" & i & "TextBox").Text.Trim = String.Empty Then sCampo = "Quantidade Linha 1"
-                            If sCampo = String.Empty AndAlso Me.Controls.Item("Venc" & i & "MaskedTextBox").Text.Replace("/", "").Trim = String.Empty Then sCampo = "Vencimento Linha 1"
+                            If Me.Controls.Item("Qtd" & i & "TextBox").Text.Trim = String.Empty Then sCampo = "Quantidade Linha " & i
+                            If sCampo = String.Empty AndAlso Me.Controls.Item("Venc" & i & "MaskedTextBox").Text.Replace("/", "").Trim = String.Empty Then sCampo = "Vencimento Linha " & i
+                        ElseIf Me.Controls.Item("Qtd" & i & "TextBox").Text.Trim <> String.Empty Then
+                            sCampo = "Lote Linha " & i
                         End If
                         bTrue = False
                         Exit For
