@@ -277,7 +277,7 @@ Public Class FormPrVcto2
                     If objAUX.TestData(_sVenc) Then
                         ' _sLoteD collects each added lot as "lot;" so a repeat can be spotted
                         ' without scanning dtLote.
-                        If _sLoteD.IndexOf(_sLote & ";") < 0 Then
+                        If (";" & _sLoteD).IndexOf(";" & _sLote & ";") < 0 Then
                             dtLote.Rows.Add(_dQuant, _sVenc, _sFab, _sLote)
                             _sLoteD = _sLoteD & _sLote & ";"
                         Else
@@ -415,12 +415,12 @@ Public Class FormPrVcto2
                 ElseIf Me.Controls("Qtd" & i & "TextBox").Enabled Then
                     If Me.Controls("Lote" & i & "TextBox").Text.Trim <> String.Empty Then
                         If Me.Controls("Qtd" & i & "TextBox").Text.Trim = String.Empty Then
-                            sCampo = "Quantidade Linha 1"
+                            sCampo = "Quantidade Linha " & i
                         End If
 
                         If sCampo = String.Empty Then
                             If Me.Controls("Venc" & i & "MaskedTextBox").Text.Replace("/", "").Trim = String.Empty Then
-                                sCampo = "Vencimento Linha 1"
+                                sCampo = "Vencimento Linha " & i
                             End If
                         End If
 
@@ -940,6 +940,11 @@ Public Class FormPrVcto2
                             BeginInvoke(New MethodInvoker(AddressOf sender.Select))
                             Exit Sub
                         End If
+                    End If
+                    _iPosi = CInt(_sCampo.Substring(4, _sCampo.IndexOf("MaskedTextBox") - 4))
+                    If objAUX.TestData(Me.Controls("Fab" & _iPosi & "MaskedTextBox").Text) AndAlso Not VerificaFab(_iPosi) Then
+                        MessageBox.Show(Me, "Data de Fabricação Maior ou Igual a Data de Vencimento.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                        BeginInvoke(New MethodInvoker(AddressOf sender.Select))
                     End If
                 ElseIf _sCampo.Substring(0, 1) = "F" Then
                     'FABRICAÇÃO MAIOR QUE VENCIMENTO
