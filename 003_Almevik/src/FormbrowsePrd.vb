@@ -38,8 +38,8 @@ Public Class FormbrowsePrd
     ''' </summary>
     Public _bControlado As Boolean = False
     ''' <summary>
-    ''' Read only by Enter for "P" and "P1", where it makes COD_PROD the key field when _bControlado
-    ''' is False.
+    ''' Read by Enter and BrowseTable for "P" and "P1", where it makes COD_PROD the key field when
+    ''' _bControlado is False.
     ''' </summary>
     Public _bControlMov As Boolean = False
 
@@ -60,8 +60,8 @@ Public Class FormbrowsePrd
     ''' </summary>
     Dim _frmDetalhe As New FormDet002
     ''' <summary>
-    ''' The F5 handler reads rows from this table by grid row index, and the F7 import excludes its
-    ''' product codes from the search.
+    ''' The F5 handler reads rows from this table by the current row's position in the grid's copy,
+    ''' and the F7 import excludes its product codes from the search.
     ''' </summary>
     Dim _dtAux As New DataTable
 #End Region
@@ -155,6 +155,9 @@ Public Class FormbrowsePrd
             ' Clears a row picked through F5 on an earlier call, which would otherwise be returned
             ' ahead of the grid selection.
             _frmDetalhe.drPrd = Nothing
+            ' Clears the choice and the Escape flag left from an earlier call.
+            _iCurrenRow = -1
+            _bEsc = False
             Me.Text = titleString
             DataGrid.Font = fonteNegrito
             ' Removes columns left from an earlier call before the new table is bound.
@@ -355,7 +358,7 @@ Public Class FormbrowsePrd
                     DataGrid.Columns("DSC_DETALHE").HeaderText = "Descrição"
                     DataGrid.Columns("DSC_DETALHE").Width = 590
                 Case "H"
-                    sCampo = "DSC_HISTORICO_OCORRENCIA"
+                    sCampo = "COD_HISTORICO_OCORRENCIA"
                     DataGrid.Columns("COD_HISTORICO_OCORRENCIA").Visible = True
                     DataGrid.Columns("COD_HISTORICO_OCORRENCIA").HeaderText = "Código"
                     DataGrid.Columns("COD_HISTORICO_OCORRENCIA").Width = 100
@@ -525,7 +528,13 @@ Public Class FormbrowsePrd
                     DataGrid.Columns("DS_PRD").HeaderText = "Nome do Produto"
                     DataGrid.Columns("DS_PRD").Width = 600
                 Case "P"
-                    sCampo = "COD_PRODUTO"
+                    If _bControlado Then
+                        sCampo = "COD_MS"
+                    ElseIf _bControlMov Then
+                        sCampo = "COD_PROD"
+                    Else
+                        sCampo = "COD_PRODUTO"
+                    End If
                     DataGrid.SelectionMode = DataGridViewSelectionMode.FullRowSelect
                     ' Columns(name) yields Nothing when the table has no such column, and
                     ' IndexOf(Nothing) is -1, so this tests that the column exists. The window is
@@ -730,7 +739,13 @@ Public Class FormbrowsePrd
                 ' In "P1", and likewise in "P2", DSC_TECNICO is used without an existence check
                 ' whenever bTecnico is set, so the table must carry it.
                 Case "P1" 'Produtos no campo primario
-                    sCampo = "COD_PRODUTO"
+                    If _bControlado Then
+                        sCampo = "COD_MS"
+                    ElseIf _bControlMov Then
+                        sCampo = "COD_PROD"
+                    Else
+                        sCampo = "COD_PRODUTO"
+                    End If
                     If bTecnico AndAlso DataGrid.Columns.IndexOf(DataGrid.Columns("DSC_TECNICO")) >= 0 Then
                         Me.Size = New Size(1024, Me.Size.Height)
                     End If
@@ -1044,7 +1059,7 @@ Public Class FormbrowsePrd
                     DataGrid.Columns("DSC_PRODUTO").HeaderText = "Nome do Produto"
                     DataGrid.Columns("DSC_PRODUTO").Width = 615
                 Case "X1"
-                    sCampo = "CFOP"
+                    sCampo = "LOTE"
                     DataGrid.Columns("CFOP").Visible = True
                     DataGrid.Columns("CFOP").HeaderText = "CFOP"
                     DataGrid.Columns("CFOP").Width = 60
@@ -1123,6 +1138,8 @@ Public Class FormbrowsePrd
                     ' keys end with ';', so the count equals the number of fields. Example:
                     ' "123;1;55;" gives 3, and three fields are compared.
                     iCont = objSTR.Occurs(_CodBrown, ";")
+                    ' Cleared first so that a key with no match yields Nothing.
+                    _iCurrenRow = -1
                     For i = 0 To DataGrid.RowCount - 1
                         Select Case iCont
                             Case 0
@@ -1171,6 +1188,9 @@ Public Class FormbrowsePrd
                                         Exit For
                                     End If
                                 Next
+                                If _iCurrenRow >= 0 Then
+                                    Exit For
+                                End If
                         End Select
                     Next
                 End If
@@ -1546,6 +1566,8 @@ Public Class FormbrowsePrd
                         ' Enter is ignored for kind "A" and the dialog stays open. _iCurrenRow has
                         ' already been set, but Escape resets it to -1.
                         Exit Sub
+                    Case "B1"
+                        _CodBrown = "DTA_OCORRENCIA"
                     Case "B"
                         _CodBrown = "dta_acompanhamento"
                     Case "C"
@@ -1564,8 +1586,12 @@ Public Class FormbrowsePrd
                         _CodBrown = "COD_DETALHE"
                     Case "H"
                         _CodBrown = "COD_HISTORICO_OCORRENCIA"
+                    Case "I"
+                        _CodBrown = "IDE_INVENTATIO"
                     Case "J"
                         _CodBrown = "COD_PRODUTO" 'Tela do Despacho
+                    Case "K"
+                        _CodBrown = "IDE_CFOP"
                     Case "L"
                         _CodBrown = "COD_LOJA"
                     Case "M"
@@ -1574,7 +1600,7 @@ Public Class FormbrowsePrd
                         _CodBrown = "NRO_NOTA;DSC_FANTASIA;VLR_NOTA;DTA_HRA_NOTA;NRO_SERIE;NRO_CNPJ;"
                     Case "N1" 'Serviço
                         _CodBrown = "NRO_NFE;NRO_SERIE;NRO_MODELO;"
-                    Case "0"
+                    Case "O"
                         _CodBrown = "cd_prd"
                     Case "P"
                         If _bControlado Then
@@ -1592,6 +1618,8 @@ Public Class FormbrowsePrd
                         Else
                             _CodBrown = "cod_produto"
                         End If
+                    Case "P2"
+                        _CodBrown = "COD_PRODUTO"
                     Case "Q"
                         _CodBrown = "NRO_TRANSLOJA"
                     Case "R"
@@ -1642,13 +1670,14 @@ Public Class FormbrowsePrd
                 Me.Close()
 
             Case Keys.F5
-                ' Only kind "P" supports the detail form. The grid row index is used as a row
-                ' index into the caller's table, so both must keep the same row order.
+                ' Only kind "P" supports the detail form. The current row's position in the bound
+                ' copy is used as a row index into the caller's table, since the copy keeps its
+                ' row order.
                 If _tpChar = "P" Then
                     ' A fresh form is created on each F5, so a product picked on an earlier F5 is
                     ' not carried over.
                     _frmDetalhe = New FormDet002
-                    _frmDetalhe.drDetalhe = _dtAux.Rows(DataGrid.CurrentRow.Index)
+                    _frmDetalhe.drDetalhe = _dtAux.Rows(CType(DataGrid.CurrentRow.DataBoundItem, DataRowView).Row.Table.Rows.IndexOf(CType(DataGrid.CurrentRow.DataBoundItem, DataRowView).Row))
                     ' Requires a non-null DSC_DETALHE; otherwise the user is told the substance is
                     ' not registered.
                     If _frmDetalhe.drDetalhe IsNot Nothing AndAlso _frmDetalhe.drDetalhe("DSC_DETALHE") IsNot DBNull.Value Then
@@ -1737,7 +1766,7 @@ Public Class FormbrowsePrd
 
             End Select
         Catch ex As Exception
-
+            MessageBox.Show(Me, ex.Message, "Erro FormbrowsePrd_KeyDown", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
