@@ -449,7 +449,7 @@ Public Class Formbrowser
                                 Exit For
                             End If
                         Case 3
-                            If _objData.Rows(iPos).Item(objSTR.RetString(_sCampo, ";", 1)).ToString = objSTR.RetString(_sCodBrown, ";", 1) AndAlso _objData.Rows(iPos).Item(objSTR.RetString(_sCampo, ";", 2)).ToString = objSTR.RetString(_sCodBrown, ";", 2) AndAlso _objData.Rows(iPos).Item(objSTR.RetString(_sCampo, ";", 2)).ToString = objSTR.RetString(_sCodBrown, ";", 3) Then
+                            If _objData.Rows(iPos).Item(objSTR.RetString(_sCampo, ";", 1)).ToString = objSTR.RetString(_sCodBrown, ";", 1) AndAlso _objData.Rows(iPos).Item(objSTR.RetString(_sCampo, ";", 2)).ToString = objSTR.RetString(_sCodBrown, ";", 2) AndAlso _objData.Rows(iPos).Item(objSTR.RetString(_sCampo, ";", 3)).ToString = objSTR.RetString(_sCodBrown, ";", 3) Then
                                 _iCurrenRow = iPos
                                 Exit For
                             End If
@@ -469,6 +469,7 @@ Public Class Formbrowser
             ' Runs on every exit, including a thrown error, to pair with CultureChange("A") in
             ' Load.
             _oData.CultureChange("V")
+            oFont.Dispose()
         End Try
     End Function
 
