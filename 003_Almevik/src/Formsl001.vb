@@ -277,7 +277,7 @@ Public Class Formsl001
                             If AuxString.IndexOf("WHERE") > 0 Then
                                 AuxString &= " AND STATUS_PROFAB = 'A' ORDER BY DSC_FANTASIA"
                             Else
-                                AuxString &= " WHERE STATUS_PROFAB = 'A' ORDER BY DSC_FABRICANTE"
+                                AuxString &= " WHERE STATUS_PROFAB = 'A' ORDER BY DSC_FANTASIA"
                             End If
                         ElseIf InativoRadioButton.Checked Then
                             If AuxString.IndexOf("WHERE") > 0 Then
