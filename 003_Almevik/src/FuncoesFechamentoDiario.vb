@@ -161,7 +161,7 @@ Public Class FuncoesFechamentoDiario
 
                                     ' 56 = 5 code + 1 + 49 description + 1, so the subtotal lines
                                     ' up with the 14-wide value column.
-                                    oTxt.AppendLine(objSTR.PadR("SubTotal", 56, vbNullChar) & objSTR.PadL(objAUX.FormatDec(deSubTot, 2, True), 14, " "c))
+                                    oTxt.AppendLine(objSTR.PadR("SubTotal", 56, " "c) & objSTR.PadL(objAUX.FormatDec(deSubTot, 2, True), 14, " "c))
                                     oTxt.AppendLine("")
                                     deSubTot = 0
                                 End If
@@ -184,7 +184,7 @@ Public Class FuncoesFechamentoDiario
                             ' operation will trigger it.
                             If n = dsReport.Tables(0).Rows.Count - 1 Then
                                 If deSubTot <> 0 Then
-                                    oTxt.AppendLine(objSTR.PadR("SubTotal", 56, vbNullChar) & objSTR.PadL(objAUX.FormatDec(deSubTot, 2, True), 14, " "c))
+                                    oTxt.AppendLine(objSTR.PadR("SubTotal", 56, " "c) & objSTR.PadL(objAUX.FormatDec(deSubTot, 2, True), 14, " "c))
                                     oTxt.AppendLine("")
                                     deSubTot = 0
                                 End If
@@ -194,7 +194,7 @@ Public Class FuncoesFechamentoDiario
                         End With
                     Next
 
-                    oTxt.AppendLine(objSTR.PadR("Total", 56, Chr(00)) & objSTR.PadL(objAUX.FormatDec(deTot, 2, True), 14, " "c))
+                    oTxt.AppendLine(objSTR.PadR("Total", 56, " "c) & objSTR.PadL(objAUX.FormatDec(deTot, 2, True), 14, " "c))
                     oTxt.AppendLine("")
                     oTxt.AppendLine("")
                     oTxt.AppendLine(objSTR.PadR("_", 80, "_"c))
@@ -219,7 +219,7 @@ Public Class FuncoesFechamentoDiario
                                             objSTR.PadL(objAUX.FormatDec(.Item("QTD_MEDIA_VENDA"), 2, True), 9, " "c) & Space(1) &
                                             objSTR.PadL(objAUX.FormatDec(.Item("QTD_PEDIDO"), iCasasQtd, True), 9, " "c) & Space(1) &
                                             objSTR.PadL(objAUX.FormatDec(.Item("QTD_MEDIA_ITENS"), 2, True), 8, " "c) & Space(1) &
-                                            objSTR.PadL(objAUX.FormatDec(.Item("QTD_ITENS_VENDA") / .Item("QTD_VENDA"), 2, True), 10, " "c) & Space(1))
+                                            objSTR.PadL(objAUX.FormatDec(If(.Item("QTD_VENDA") <> 0, .Item("QTD_ITENS_VENDA") / .Item("QTD_VENDA"), 0), 2, True), 10, " "c) & Space(1))
 
 
                             deTotLiquido += .Item("VLR_LIQUIDO")
@@ -240,7 +240,7 @@ Public Class FuncoesFechamentoDiario
                                     objSTR.PadL(objAUX.FormatDec(deTotQtdMdVda, 2, True), 9, " "c) & Space(1) &
                                     objSTR.PadL(objAUX.FormatDec(deTotQtdPed, iCasasQtd, True), 9, " "c) & Space(1) &
                                     objSTR.PadL(objAUX.FormatDec(deTotQtdMdItens, 2, True), 8, " "c) & Space(1) &
-                                    objSTR.PadL(objAUX.FormatDec(deTotQtdItens / deTotQtdVda, 2, True), 10, " "c) & Space(1))
+                                    objSTR.PadL(objAUX.FormatDec(If(deTotQtdVda <> 0, deTotQtdItens / deTotQtdVda, 0D), 2, True), 10, " "c) & Space(1))
                     oTxt.AppendLine("")
                     oTxt.AppendLine("")
                     oTxt.AppendLine(objSTR.PadR("_", 80, "_"c))
