@@ -236,7 +236,7 @@ Partial Public Class ProPublicas
                 PsqProduto = (drPesquisa IsNot Nothing)
             ElseIf bNumeroFlag = True Then
 
-                If Not StringConexao.SelectSelecao(sSql, oSelecao, sCodLoja, True, False, String.Empty, False, bPromo, sUFDest) Then
+                If Not StringConexao.SelectSelecao(sSql, oSelecao, sLoja, True, False, String.Empty, False, bPromo, sUFDest) Then
                     sSql = " SELECT  " & vbCrLf &
                            "TB_PRODUTO_BASICO.*, " & vbCrLf &
                            "TB_PRODUTO_ESTOQUE.* " & vbCrLf &
@@ -244,7 +244,7 @@ Partial Public Class ProPublicas
                            " LEFT OUTER JOIN TB_PRODUTO_ESTOQUE ON " & vbCrLf &
                            "TB_PRODUTO_BASICO.COD_PRODUTO=TB_PRODUTO_ESTOQUE.COD_PRODUTO " & vbCrLf &
                             "LEFT OUTER JOIN TB_CODIGO_ALTERNATIVO ON " & vbCrLf &
-                           "TB_PRODUTO_BASICO.COD_PRODUTO=TB_CODIGO_ALTERNATIVO.COD_PRODUTO AND TB_PRODUTO_ESTOQUE.COD_PRODUTO=TB_CODIGO_ALTERNATIVO.COD_LOJA"
+                           "TB_PRODUTO_BASICO.COD_PRODUTO=TB_CODIGO_ALTERNATIVO.COD_PRODUTO AND TB_PRODUTO_ESTOQUE.COD_LOJA=TB_CODIGO_ALTERNATIVO.COD_LOJA"
                 End If
 
                 ' An alternative-code search with no status given is limited to active products.
@@ -563,9 +563,9 @@ Partial Public Class ProPublicas
 
                 If IPerCentagemX < 0 Then
                     ' vai alterar a resolução para uma maior
-                    iPosX = pCompPadrao.X - ((pCompPadrao.X * IPerCentagemX) / 100)
+                    iPosX = pCompPadrao.X + ((pCompPadrao.X * IPerCentagemX) / 100)
                     If iTamPadrao > 0 Then
-                        iTam = iTamPadrao - ((iTamPadrao * IPerCentagemX) / 100)
+                        iTam = iTamPadrao + ((iTamPadrao * IPerCentagemX) / 100)
                     End If
                 Else
                     ' vai alterar a resolução para menor tem que diminuir o campo 
@@ -576,7 +576,7 @@ Partial Public Class ProPublicas
                 End If
 
                 If iPercentagemY < 0 Then
-                    iPosY = pCompPadrao.Y - ((pCompPadrao.Y * iPercentagemY) / 100)
+                    iPosY = pCompPadrao.Y + ((pCompPadrao.Y * iPercentagemY) / 100)
                 Else
                     iPosY = pCompPadrao.Y + ((pCompPadrao.Y * iPercentagemY) / 100)
                 End If
