@@ -174,7 +174,7 @@ Partial Public Class ProPublicas
                 sBarNum = Trim(sBarra).Substring(0, Trim(sBarra).Length - 1)
                 iDigitoX = Trim(sBarra).Substring(Trim(sBarra).Length - 1, 1)
                 For iLenCode = 0 To sBarNum.Length - 1 Step 1
-                    If iLenCode Mod 2 = 0 Then
+                    If (sBarNum.Length - 1 - iLenCode) Mod 2 = 1 Then
                         sSomaPar += Val(sBarNum.Substring(iLenCode, 1))
                     Else
                         sSoma += Val(sBarNum.Substring(iLenCode, 1))
