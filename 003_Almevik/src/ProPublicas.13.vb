@@ -123,7 +123,7 @@ Partial Public Class ProPublicas
                                     MessageBox.Show("Foi Encontrada Mais de um Produto Para " & sDsc & "-" & sCod & ". Por Favor Verifique e Tente Novamente.", "Atenção Verifica Produto", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 End If
                                 dr = Nothing
-                            Else
+                            ElseIf dt.Rows.Count > 0 Then
                                 dr = dt.Rows(0)
                             End If
                         End If
