@@ -216,6 +216,7 @@ Partial Public Class ProPublicas
                 End If
                 ' This runs whenever bAtualizar is set, even if the connection or a read above
                 ' failed, so the resume point is always dropped after a run.
+                sDataIni = objData.DToS(drEmpresa("DTA_FATURAMENTO"))
                 objINI.VarIni("Mensal", "Data", sDataIni, CurDir() & "\web.cfg", "W")
                 objINI.DelChave("Mensal", "Produto", CurDir() & "\web.cfg")
             End If
