@@ -210,7 +210,7 @@ Partial Public Class ProPublicas
  DSC_USUARIO_SISTEMA 
  FROM TB_USUARIO_SISTEMA  WHERE 
  ISNULL(FLG_ENTREGADOR,'') = 'S' AND 
- DSC_USUARIO_SISTEMA = @pesquisa"
+ COD_USUARIO_SISTEMA = @pesquisa"
                     Case "FABRICANTE"
                         coluna = "DSC_FANTASIA"
                         nomeTabela = "FABRICANTE"
