@@ -158,14 +158,14 @@ Partial Public Class ProPublicas
             Try
                 'conecta no banco daquela loja
 
-                If Not VerDadosInicial(Nothing, strDados, objComD.Connection, False, False, sCodLoja, False) Then
-                    Throw New Exception("Sem Conexão Com a Base de Dados Local, Verifique !")
-                End If
-
                 ' Reset on every pass so the error from an earlier attempt is not logged or shown
                 ' again.
                 objErro = Nothing
                 sErrer = "N"
+
+                If Not VerDadosInicial(Nothing, strDados, objComD.Connection, False, False, sCodLoja, False) Then
+                    Throw New Exception("Sem Conexão Com a Base de Dados Local, Verifique !")
+                End If
                 objLogERR.LogSimples(vbTab & vbTab & ">> GravandoNfcEBanco: Parametros")
                 'update do nucupon
                 objComD.CommandText = StringConexao.UpdateCfe(strNfce.sTpMov)
@@ -233,6 +233,7 @@ Partial Public Class ProPublicas
 
                 End Try
             End If
+            DesconectarBase(objComD.Connection)
 
             If sErrer = "N" Then
                 If MessageBox.Show(Nothing, "(NFCe) Erro ao Gravar Informações na Base de Dados !" & vbCrLf & If(objErro Is Nothing, "", objErro.Message & vbCrLf) & "Tenta Novamente ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.No Then
@@ -298,8 +299,8 @@ Partial Public Class ProPublicas
                 End With
 
 
-                If objSql.GenericReadSql(dtSecao, objComD, "TB_CONFIGURACAO") Then
-                    If dtSecao.Rows.Count > 0 Then
+                If objSql.GenericReadSql(dtRetSecao, objComD, "TB_CONFIGURACAO") Then
+                    If dtRetSecao.Rows.Count > 0 Then
                         dtSecao = dtRetSecao
                     End If
                 End If
@@ -423,6 +424,8 @@ Partial Public Class ProPublicas
             End If
         Catch ex As Exception
             MessageBox.Show("Usuário Não Tem Permissão Para Limpar Logs no Banco de Dados !" & ControlChars.NewLine & ex.Message, "Erro LimpaLog", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            objSql.GenericDisconnect(objCon)
         End Try
     End Sub
 
