@@ -465,7 +465,7 @@ Partial Public Class StringConexao
   Public Shared Function InsertLote() As String
     Try
       ' Holds the negative stock read below and is used only on the shortfall branch.
-      InsertLote = "DECLARE @ESTAUX DECIMAL " & vbCrLf
+      InsertLote = "DECLARE @ESTAUX FLOAT " & vbCrLf
 
       ' Outer test: stock below zero. If the store has no TB_PRODUTO_ESTOQUE row for the product,
       ' the subquery yields NULL, the test is not true, and control goes to the ELSE branch at the
