@@ -48,10 +48,8 @@ Partial Public Class StringConexao
             ' The variables carry sCount as a suffix so several of these batches can be joined and
             ' run as one. Each joined call needs its own sCount, since SQL Server rejects a
             ' variable declared twice in one batch.
-            sSql = " DECLARE @AUX" & sCount & " DECIMAL " & vbCrLf
-            ' DECIMAL with no precision is DECIMAL(18,0) in SQL Server, so these variables hold no
-            ' fractional part.
-            sSql &= " DECLARE @QTDLOTE" & sCount & " DECIMAL " & vbCrLf
+            sSql = " DECLARE @AUX" & sCount & " FLOAT " & vbCrLf
+            sSql &= " DECLARE @QTDLOTE" & sCount & " FLOAT " & vbCrLf
 
             If bEmbalagem Then
 
@@ -130,7 +128,7 @@ Partial Public Class StringConexao
                                         "'" & sStatus & "', " & vbCrLf & _
                                         " @AUX" & sCount & " +  @QTDLOTE" & sCount & ", " & vbCrLf & _
                                         "'" & data.DToST(dtVencimento, False) & "', " & vbCrLf & _
-                                        "'" & IIf(dtFabricacao = New Date, DBNull.Value, data.DToST(dtFabricacao, False)) & "', " & vbCrLf & _
+                                        IIf(dtFabricacao = New Date, "NULL", "'" & data.DToST(dtFabricacao, False) & "'") & ", " & vbCrLf & _
                                         "'" & sCodLoja & "', " & vbCrLf & _
                                         "'" & sNroMov & "', " & vbCrLf & _
                                         "'" & sDtMov & "', " & vbCrLf & _
@@ -187,7 +185,7 @@ Partial Public Class StringConexao
                                        "'" & "E" & "', " & vbCrLf & _
                                        " 0, " & vbCrLf & _
                                        "'" & data.DToST(dtVencimento, False) & "', " & vbCrLf & _
-                                       "'" & IIf(dtFabricacao = New Date, DBNull.Value, data.DToST(dtFabricacao, False)) & "', " & vbCrLf & _
+                                       IIf(dtFabricacao = New Date, "NULL", "'" & data.DToST(dtFabricacao, False) & "'") & ", " & vbCrLf & _
                                        "'" & sCodLoja & "', " & vbCrLf & _
                                        "'" & sNroMov & "', " & vbCrLf & _
                                        "'" & sDtMov & "', " & vbCrLf & _
@@ -230,7 +228,7 @@ Partial Public Class StringConexao
                                         "'" & sStatus & "', " & vbCrLf & _
                                         " @QTDLOTE" & sCount & ", " & vbCrLf & _
                                         "'" & data.DToST(dtVencimento, False) & "', " & vbCrLf & _
-                                        "'" & IIf(dtFabricacao = New Date, DBNull.Value, data.DToST(dtFabricacao, False)) & "', " & vbCrLf & _
+                                        IIf(dtFabricacao = New Date, "NULL", "'" & data.DToST(dtFabricacao, False) & "'") & ", " & vbCrLf & _
                                         "'" & sCodLoja & "', " & vbCrLf & _
                                         "'" & sNroMov & "', " & vbCrLf & _
                                         "'" & sDtMov & "', " & vbCrLf & _
@@ -283,7 +281,7 @@ Partial Public Class StringConexao
                                        "'" & "E" & "', " & vbCrLf & _
                                        " 0, " & vbCrLf & _
                                        "'" & data.DToST(dtVencimento, False) & "', " & vbCrLf & _
-                                       "'" & IIf(dtFabricacao = New Date, DBNull.Value, data.DToST(dtFabricacao, False)) & "', " & vbCrLf & _
+                                       IIf(dtFabricacao = New Date, "NULL", "'" & data.DToST(dtFabricacao, False) & "'") & ", " & vbCrLf & _
                                        "'" & sCodLoja & "', " & vbCrLf & _
                                        "'" & sNroMov & "', " & vbCrLf & _
                                        "'" & sDtMov & "', " & vbCrLf & _
