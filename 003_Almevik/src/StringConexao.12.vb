@@ -178,8 +178,10 @@ Partial Public Class StringConexao
                             sSQL &= " WHERE " & vbCrLf &
                                     " TB_PRODUTO_BASICO.DSC_PRODUTO = '" & TextoSql(Trim(sPesquisa)) & "' "
                     End Select
-                    If sSQL.IndexOf("WHERE") >= 0 Then
+                    If sTipo.ToUpper = "C" OrElse sTipo.ToUpper = "D" Then
                         sSQL &= " AND TB_PRODUTO_ESTOQUE.COD_LOJA = '" & TextoSql(Trim(sCodLoja)) & "' "
+                    Else
+                        sSQL &= " WHERE TB_PRODUTO_ESTOQUE.COD_LOJA = '" & TextoSql(Trim(sCodLoja)) & "' "
                     End If
                 End If
             End If
@@ -294,7 +296,7 @@ Partial Public Class StringConexao
                                  " TB_ITENS_MOVIMENTACAO.VLR_ICMS, " & vbCrLf &
                                  " TB_ITENS_MOVIMENTACAO.VLR_MVA, " & vbCrLf &
                                  " TB_ITENS_MOVIMENTACAO.COD_LOJA " & vbCrLf &
-                                      " FROM TB_NOTA_PRODUTO " & vbCrLf &
+                                      " FROM TB_ITENS_MOVIMENTACAO " & vbCrLf &
                                       " WHERE " & vbCrLf &
                                       " TB_ITENS_MOVIMENTACAO.NRO_MOVIMENTACAO = @NRONOTA AND " & vbCrLf &
                                       " TB_ITENS_MOVIMENTACAO.COD_LOJA = @CODLOJA AND " & vbCrLf &
