@@ -92,7 +92,7 @@ Partial Public Class StringConexao
             ' Non-numeric title numbers are filtered out before the BIGINT conversion. With no
             ' numeric titles the query yields 1; with a highest title of 41 it yields 42.
             Return " SELECT " & vbCrLf &
-                   " ISNULL(MAX(CONVERT(BIGINT,NRO_TITULO_FINANCEIRO)),0) + 1 AS NRO_TITULO " & vbCrLf &
+                   " ISNULL(MAX(CASE WHEN NRO_TITULO_FINANCEIRO NOT LIKE '%[^0-9]%' THEN CONVERT(BIGINT,NRO_TITULO_FINANCEIRO) END),0) + 1 AS NRO_TITULO " & vbCrLf &
                    " FROM TB_TITULO_FINANCEIRO " & vbCrLf &
                    " WHERE " & vbCrLf &
                    " COD_LOJA = '" & Replace(sCodloja, "'", "''") & "' AND " & vbCrLf &
@@ -106,7 +106,7 @@ Partial Public Class StringConexao
         Try
 
             Return " SELECT " & vbCrLf &
-                   " ISNULL(MAX(CONVERT(BIGINT,NRO_TITULO_FINANCEIRO)),0) + 1 AS NRO_TITULO " & vbCrLf &
+                   " ISNULL(MAX(CASE WHEN NRO_TITULO_FINANCEIRO NOT LIKE '%[^0-9]%' THEN CONVERT(BIGINT,NRO_TITULO_FINANCEIRO) END),0) + 1 AS NRO_TITULO " & vbCrLf &
                    " FROM TB_TITULO_FINANCEIRO " & vbCrLf &
                    " WHERE " & vbCrLf &
                    " COD_LOJA = @CODLOJA AND " & vbCrLf &
@@ -175,10 +175,10 @@ Partial Public Class StringConexao
                    " LEFT OUTER JOIN TB_OPERACAO_FISCAL ON " & vbCrLf &
                    " TB_OPERACAO_FISCAL.COD_CLASSIFICACAO = TB_PRODUTO_BASICO.COD_CLASSIFICACAO AND " & vbCrLf &
                    " TB_OPERACAO_FISCAL.FLG_PRINCIPAL = 'S' AND " & vbCrLf &
-                   " TB_OPERACAO_FISCAL.COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA " & vbCrLf &
+                   " TB_OPERACAO_FISCAL.COD_LOJA = TB_PEDIDO_PRODUTO.COD_LOJA " & vbCrLf &
                    " LEFT OUTER JOIN TB_MVA ON " & vbCrLf &
                    " TB_MVA.COD_MVA = TB_OPERACAO_FISCAL.COD_MVA AND " & vbCrLf &
-                   " TB_MVA.COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA " & vbCrLf &
+                   " TB_MVA.COD_LOJA = TB_PEDIDO_PRODUTO.COD_LOJA " & vbCrLf &
                    " WHERE " & vbCrLf &
                    " TB_PEDIDO_PRODUTO.NRO_PEDIDO = @NROPEDIDO AND " & vbCrLf &
                    " TB_PEDIDO_PRODUTO.IDE_PEDIDO = @IDEPEDIDO "
