@@ -226,8 +226,10 @@ Partial Public Class StringConexao
 									" TB_PRODUTO_BASICO.DSC_PRODUTO = '" & Trim(sPesquisa) & "' "
 					End Select
 
-					If RecProduto.IndexOf("WHERE") >= 0 Then
+					If sTipo.ToUpper = "C" OrElse sTipo.ToUpper = "D" Then
 						RecProduto &= " AND TB_PRODUTO_ESTOQUE.COD_LOJA = '" & Trim(sCodLoja) & "' "
+					Else
+						RecProduto &= " WHERE TB_PRODUTO_ESTOQUE.COD_LOJA = '" & Trim(sCodLoja) & "' "
 					End If
 				End If
 
