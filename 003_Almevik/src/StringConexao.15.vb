@@ -203,6 +203,8 @@ Partial Public Class StringConexao
                   Case "D"
                      sSql = sSql & " WHERE " & vbCrLf &
                         " TB_PRODUTO_BASICO.DSC_PRODUTO = '" & TextoSql(Trim(sPesquisa)) & "' "
+                  Case Else
+                     sSql = sSql & " WHERE 1 = 1 "
                End Select
 
                If sSql.IndexOf("WHERE") >= 0 Then
@@ -287,7 +289,7 @@ Partial Public Class StringConexao
          " NRO_LOTE = @NROLOTE, " & vbCrLf &
          " COD_PRODUTO = @CODPRODUTO, " & vbCrLf &
          " STATUS_LOTE = @STATUSLOTE, " & vbCrLf &
-         " QTD_LOTE = @QTALOTE, " & vbCrLf &
+         " QTA_LOTE = @QTALOTE, " & vbCrLf &
          " DTA_VENCIMENTO = @DTAVENCIMENTO, " & vbCrLf &
          " DTA_FABRICACAO = @DTAFABRICACAO, " & vbCrLf &
          " COD_LOJA =@CODLOJA, " & vbCrLf &
