@@ -264,8 +264,8 @@ Partial Public Class StringConexao
                    " AND " & vbCrLf & _
                    "COD_CAIXA='" & DobraAspas(sCaixa) & "'" & vbCrLf & _
                    " AND " & vbCrLf & _
-                   "DTA_HRA_VENDA>='" & DobraAspas(sData) & " 00:00:00'" & vbCrLf & _
-                   " " & vbCrLf & _
+                   "DTA_HRA_VENDA>='" & DobraAspas(sData) & " 00:00:00' AND " & vbCrLf & _
+                   "DTA_HRA_VENDA<='" & DobraAspas(sData) & " 23:59:59' " & vbCrLf & _
                    "ORDER BY " & vbCrLf & _
                    "" & TpOrder & " "
             If bFinal Then
@@ -510,7 +510,7 @@ Partial Public Class StringConexao
                              " END " & vbCrLf
         sSQL += " ELSE " & vbCrLf &
                 " BEGIN " & vbCrLf
-        sSQL += "                UPDATE TB_NFE SET STS_NFE = '' " & vbCrLf &
+        sSQL += "                UPDATE TB_NFE SET STS_NFE = '" & sSTS_NFE & "' " & vbCrLf &
                 "                       WHERE " & vbCrLf &
                 "                       COD_LOJA = '" & sCOD_LOJA & "' AND " & vbCrLf &
                 "                       STS_NFE = '' AND " & vbCrLf &
