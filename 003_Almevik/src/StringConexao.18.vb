@@ -10,7 +10,7 @@ Partial Public Class StringConexao
               "DELETE TB_PRODUTO_FORNECEDOR WHERE COD_LOJA = '" & scodloja & "'" & vbNewLine & _
               "DELETE TB_MOVIMENTACAO WHERE COD_LOJA = '" & scodloja & "'" & vbNewLine & _
               "DELETE TB_PROMO_LOJA WHERE COD_LOJA = '" & scodloja & "'" & vbNewLine & _
-              "DELETE TB_ITENS_MOVIMENTACAO WHERE NRO_TRANSLOJA IN( " & vbNewLine & _
+              "DELETE TB_TRANSLOJA_PRODUTO WHERE NRO_TRANSLOJA IN( " & vbNewLine & _
               "SELECT NRO_TRANSLOJA FROM TB_TRANSLOJA WHERE COD_LOJA_ORIGEM = '" & scodloja & "')" & vbNewLine & _
               "DELETE TB_TRANSLOJA_PRODUTO WHERE NRO_TRANSLOJA IN ( " & vbNewLine & _
               "SELECT NRO_TRANSLOJA FROM TB_TRANSLOJA WHERE COD_LOJA_DESTINO = '" & scodloja & "')" & vbNewLine & _
