@@ -234,6 +234,19 @@ Partial Public Class StringConexao
                 sSql = sSql & " FLG_ESTADO = @FLAGESTADOANT AND " & vbCrLf
                 sSql = sSql & " COD_LOJA = @CODLOJA " & vbCrLf
             Else
+                ' A rule saved as principal gets its own flag back after the clear above. The rule
+                ' row keeps its previous flag values here, so it is matched on the ANT parameters.
+                sSql = sSql & " IF (@FLGPRINC = 'S') " & vbCrLf
+                sSql = sSql & " UPDATE TB_OPERACAO_FISCAL SET " & vbCrLf
+                sSql = sSql & " FLG_PRINCIPAL = @FLGPRINC, " & vbCrLf
+                sSql = sSql & " DTA_ULT_ALTERACAO = GETDATE() " & vbCrLf
+                sSql = sSql & " WHERE " & vbCrLf
+                sSql = sSql & " COD_CLASSIFICACAO = @CODCLASSIFICACAO AND " & vbCrLf
+                sSql = sSql & " FLG_TIPO_OPERACAO = @FLAGTIPOOPERACAOANT AND " & vbCrLf
+                sSql = sSql & " FLG_OPERACAO = @FLAGOPERACAOANT AND " & vbCrLf
+                sSql = sSql & " FLG_CGCPF = @FLAGCGCPFANT AND " & vbCrLf
+                sSql = sSql & " FLG_ESTADO = @FLAGESTADOANT AND " & vbCrLf
+                sSql = sSql & " COD_LOJA = @CODLOJA " & vbCrLf
                 ' This runs after the flag move above, so it matches on the new flag values and
                 ' sees rows that were just moved. When the rule did not exist yet, this branch is
                 ' skipped and no product row is written.
