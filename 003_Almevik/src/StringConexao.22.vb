@@ -259,7 +259,7 @@ Partial Public Class StringConexao
         Try
 
             InserirTransProd = " INSERT INTO TB_ITENS_MOVIMENTACAO ( " & vbCrLf & _
-                                   " NRO_MOVIMEMTACAO, " & vbCrLf & _
+                                   " NRO_MOVIMENTACAO, " & vbCrLf & _
                                    " QTD_PEDIDO, " & vbCrLf & _
                                    " QTD_ATENDIDO, " & vbCrLf & _
                                    " QTD_RECEBIDO, " & vbCrLf & _
