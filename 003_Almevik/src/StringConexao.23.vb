@@ -355,7 +355,7 @@ Partial Public Class StringConexao
             'Verifica se existe COD_CFOP
             If sCfop <> String.Empty Then
 
-                If sCodProd = String.Empty Then
+                If sCodProd = String.Empty OrElse (sTipo <> "B" AndAlso sTipo <> "B1") Then
 
                     If sStrRet.IndexOf("WHERE") >= 0 Then 'Significa que já existe
                         sStrRet &= " AND TB_CFOP.COD_CFOP = '" & sCfop & "' " & vbCrLf
