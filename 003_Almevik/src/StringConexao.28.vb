@@ -175,7 +175,7 @@ Partial Public Class StringConexao
             Case 1
                 sMes = "JANEIRO"
             Case 2
-                sMes = "FEVERREIRO"
+                sMes = "FEVEREIRO"
             Case 3
                 sMes = "MARÇO"
             Case 4
