@@ -316,7 +316,8 @@ Partial Public Class StringConexao
                                 strDML += " FLG_MARGEM = @FLGMARGEM, " & vbNewLine
                             End If
 
-                            If strAlterado.sDTA_ALTERACAO_VALOR IsNot Nothing AndAlso strAlterado.sDTA_ALTERACAO_VALOR = "S" Then
+                            If strAlterado.sDTA_ALTERACAO_VALOR IsNot Nothing AndAlso strAlterado.sDTA_ALTERACAO_VALOR = "S" AndAlso _
+                               (strAlterado.sVALOR_VENDA Is Nothing OrElse strAlterado.sVALOR_VENDA <> "S") Then
                                 strDML += " DTA_ALTERACAO_VALOR = @DTAVLRVENDA , " & vbNewLine
                             End If
 
@@ -358,7 +359,6 @@ Partial Public Class StringConexao
                                       " FLAG_KIT = @FLAGKIT, " & vbNewLine & _
                                       " FLAG_CONTROLE = @FLAGCONTROLE, " & vbNewLine & _
                                       " FLG_MARGEM = @FLGMARGEM, " & vbNewLine & _
-                                      " DTA_ULT_ALTERACAO = GETDATE(), " & vbNewLine & _
                                       " QTA_EMBALAGEM = @EMBALAGEM, " & vbNewLine & _
                                       " DTA_ALTERACAO_VALOR = @DTAVLRVENDA , " & vbNewLine & _
                                       " DTA_ALTERACAO_VENDA = @DTAALTERACAOVENDA, " & vbNewLine & _
