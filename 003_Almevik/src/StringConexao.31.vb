@@ -315,15 +315,15 @@ Partial Public Class StringConexao
 
         Try
 
-            ' Both value slots take @CODTIPOPRODUTO, so one bound parameter fills both
-            ' COD_TIPO_PRODUTO and DSC_TIPO_PRODUTO.
+            ' @CODTIPOPRODUTO fills COD_TIPO_PRODUTO and @DSCTIPOPRODUTO fills
+            ' DSC_TIPO_PRODUTO.
             sSQL = " INSERT INTO TB_TIPO_PRODUTO 
 (COD_TIPO_PRODUTO,
  DSC_TIPO_PRODUTO, 
  DTA_ULT_ALTERACAO) 
  VALUES 
 (@CODTIPOPRODUTO,
- @CODTIPOPRODUTO,
+ @DSCTIPOPRODUTO,
  GETDATE()) "
 
             Return sSQL
