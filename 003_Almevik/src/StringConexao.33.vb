@@ -283,8 +283,8 @@ Partial Public Class StringConexao
 
     Public Shared Function TituloFinancairoSelect() As String
         Try
-            Return "SELECT TB_TITULO_FINANCEIRO  " & vbNewLine &
-                   "COD_PLANO_CONTAS " & vbNewLine &
+            Return "SELECT COD_PLANO_CONTAS " & vbNewLine &
+                   "FROM TB_TITULO_FINANCEIRO " & vbNewLine &
                    "WHERE " & vbNewLine &
                    "COD_PLANO_CONTAS = @CODPLANOCONTAS"
         Catch ex As Exception
