@@ -370,18 +370,19 @@ Partial Public Class StringConexao
                 ' 29, so the bound becomes the year-and-month text followed by 29 23:59:59.
                 strDia = Date.DaysInMonth(dtmVencimento.Year, dtmVencimento.Month)
 
-                sSelecao = sSelecao & " LEFT OUTER JOIN TB_LOTE ON " &
+                strFiltroLote = " LEFT OUTER JOIN TB_LOTE ON " &
                     " TB_LOTE.COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND " &
                     " TB_LOTE.COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND " &
-                    " DTA_VENCIMENTO >= '" & Strutura.sVencimento.Replace("'", "''") & "' AND " &
+                    " DTA_VENCIMENTO >= '" & Strutura.sVencimento.Replace("'", "''") & "01' AND " &
                     " DTA_VENCIMENTO <= '" & Strutura.sVencimento.Substring(0, 6).Replace("'", "''") & strDia & " 23:59:59' AND " &
-                    " TB_LOTE.NRO_LOTE = (SELECT TOP 1 NRO_LOTE FROM TB_LOTE WHERE COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND STATUS_LOTE = 'A' AND DTA_VENCIMENTO >= '" & Strutura.sVencimento.Replace("'", "''") & "' AND DTA_VENCIMENTO <= '" & Strutura.sVencimento.Substring(0, 6).Replace("'", "''") & strDia & " 23:59:59') AND " &
-                    " TB_LOTE.NRO_MOVIMENTACAO = (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_LOTE WHERE COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND STATUS_LOTE = 'A' AND DTA_VENCIMENTO >= '" & Strutura.sVencimento.Replace("'", "''") & "' AND DTA_VENCIMENTO <= '" & Strutura.sVencimento.Substring(0, 6).Replace("'", "''") & strDia & " 23:59:59') AND " &
-                    " TB_LOTE.DTA_MOVIMENTACAO = (SELECT TOP 1 DTA_MOVIMENTACAO FROM TB_LOTE WHERE COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND STATUS_LOTE = 'A' AND DTA_VENCIMENTO >= '" & Strutura.sVencimento.Replace("'", "''") & "' AND DTA_VENCIMENTO <= '" & Strutura.sVencimento.Substring(0, 6).Replace("'", "''") & strDia & " 23:59:59') "
-            ElseIf bLote Then
-                ' Placeholder in the join position. It is swapped for the earliest-expiry lot join
-                ' after the filters and ordering are added, so anything that runs in between,
-                ' RetornaSelecao included, has to leave this text in place.
+                    " TB_LOTE.NRO_LOTE = (SELECT TOP 1 NRO_LOTE FROM TB_LOTE WHERE COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND STATUS_LOTE = 'A' AND DTA_VENCIMENTO >= '" & Strutura.sVencimento.Replace("'", "''") & "01' AND DTA_VENCIMENTO <= '" & Strutura.sVencimento.Substring(0, 6).Replace("'", "''") & strDia & " 23:59:59' ORDER BY DTA_VENCIMENTO, NRO_LOTE, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO) AND " &
+                    " TB_LOTE.NRO_MOVIMENTACAO = (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_LOTE WHERE COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND STATUS_LOTE = 'A' AND DTA_VENCIMENTO >= '" & Strutura.sVencimento.Replace("'", "''") & "01' AND DTA_VENCIMENTO <= '" & Strutura.sVencimento.Substring(0, 6).Replace("'", "''") & strDia & " 23:59:59' ORDER BY DTA_VENCIMENTO, NRO_LOTE, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO) AND " &
+                    " TB_LOTE.DTA_MOVIMENTACAO = (SELECT TOP 1 DTA_MOVIMENTACAO FROM TB_LOTE WHERE COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND STATUS_LOTE = 'A' AND DTA_VENCIMENTO >= '" & Strutura.sVencimento.Replace("'", "''") & "01' AND DTA_VENCIMENTO <= '" & Strutura.sVencimento.Substring(0, 6).Replace("'", "''") & strDia & " 23:59:59' ORDER BY DTA_VENCIMENTO, NRO_LOTE, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO) "
+            End If
+            If strFiltroLote <> String.Empty OrElse bLote Then
+                ' Placeholder in the join position. It is swapped for the lot join after the
+                ' filters and ordering are added, so the WHERE of the lot subqueries is not taken
+                ' for the query's own by RetornaSelecao and the filters below.
                 sSelecao = sSelecao & "@LOTE " & vbCrLf
             End If
 
@@ -398,7 +399,7 @@ Partial Public Class StringConexao
             If sCodLoja <> "" Then
                 ' Decides whether the store filter opens the WHERE clause or extends one added by
                 ' RetornaSelecao. The test is a case-sensitive search over the whole text built so
-                ' far, subqueries included.
+                ' far.
                 If sSelecao.IndexOf("WHERE") > 0 Then
                     sSelecao = sSelecao & " AND " & vbCrLf &
                                     " TB_PRODUTO_ESTOQUE.COD_LOJA = '" & sCodLoja.Replace("'", "''") & "' " & vbCrLf
@@ -427,11 +428,10 @@ Partial Public Class StringConexao
                 sSelecao = sSelecao & " ORDER BY TB_PRODUTO_BASICO.DSC_PRODUTO " & vbCrLf
             End If
 
-            ' Picks, per product and store, the active lot with stock left (QTA_LOTE above zero)
-            ' that expires first. Products with no such lot still come back, with NRO_LOTE and
-            ' DTA_VENCIMENTO as empty strings. This is only reached when no expiry month was
-            ' given, since that path never writes the placeholder.
-            If bLote AndAlso sSelecao.IndexOf("@LOTE") >= 0 Then
+            ' Without an expiry month, picks per product and store the active lot with stock
+            ' left (QTA_LOTE above zero) that expires first. Products with no such lot still come
+            ' back, with NRO_LOTE and DTA_VENCIMENTO as empty strings.
+            If strFiltroLote = String.Empty AndAlso bLote Then
 
                 strFiltroLote = " LEFT OUTER JOIN TB_LOTE (NOLOCK) ON " & vbCrLf &
                              " TB_LOTE.COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND " & vbCrLf &
@@ -440,9 +440,8 @@ Partial Public Class StringConexao
                              " TB_LOTE.QTA_LOTE > 0 AND " & vbCrLf &
                              " NRO_LOTE = (SELECT TOP 1 NRO_LOTE FROM TB_LOTE WHERE COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND STATUS_LOTE = 'A' AND QTA_LOTE > 0 ORDER BY DTA_VENCIMENTO ) AND " & vbCrLf &
                              " DTA_MOVIMENTACAO = (SELECT TOP 1 DTA_MOVIMENTACAO FROM TB_LOTE WHERE COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND STATUS_LOTE = 'A' AND QTA_LOTE > 0 ORDER BY DTA_VENCIMENTO ) " & vbCrLf
-
-                sSelecao = sSelecao.Replace("@LOTE", strFiltroLote)
             End If
+            sSelecao = sSelecao.Replace("@LOTE", strFiltroLote)
 
             Return True
         Catch ex As Exception
