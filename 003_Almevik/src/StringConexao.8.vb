@@ -237,11 +237,11 @@ Partial Public Class StringConexao
                 ' match, so a changed rate or origin for an existing key is not written.
                 InsertOperacaoFiscal &= "  IF NOT EXISTS (SELECT COD_CLASSIFICACAO" & vbCrLf & _
                                         "                       FROM TB_OPERACAO_FISCAL" & vbCrLf & _
-                                        "                    WHERE COD_CLASSIFICACAO =" & strFiscal.sCOD_CLASSIFICACAO & vbCrLf & _
-                                        "                       AND IDE_CFOP=@IDECFOP" & icount & vbCrLf & _
+                                        "                    WHERE (COD_CLASSIFICACAO =" & strFiscal.sCOD_CLASSIFICACAO & " OR (COD_CLASSIFICACAO IS NULL AND " & strFiscal.sCOD_CLASSIFICACAO & " IS NULL))" & vbCrLf & _
+                                        "                       AND (IDE_CFOP=@IDECFOP" & icount & " OR (IDE_CFOP IS NULL AND @IDECFOP" & icount & " IS NULL))" & vbCrLf & _
                                         "                       AND FLG_TIPO_OPERACAO=" & strFiscal.sFLG_TIPO_OPERACAO & vbCrLf & _
-                                        "                       AND COD_LOJA=" & strFiscal.sCOD_LOJA & vbCrLf & _
-                                        "                       AND FLG_CGCPF=" & strFiscal.sFLG_CGCPF & vbCrLf & _
+                                        "                       AND (COD_LOJA=" & strFiscal.sCOD_LOJA & " OR (COD_LOJA IS NULL AND " & strFiscal.sCOD_LOJA & " IS NULL))" & vbCrLf & _
+                                        "                       AND (FLG_CGCPF=" & strFiscal.sFLG_CGCPF & " OR (FLG_CGCPF IS NULL AND " & strFiscal.sFLG_CGCPF & " IS NULL))" & vbCrLf & _
                                         "                       AND FLG_OPERACAO=" & strFiscal.sFLG_OPERACAO & ")" & vbCrLf & _
                                         "  BEGIN" & vbCrLf & _
                                         "     INSERT INTO TB_OPERACAO_FISCAL(" & vbCrLf & _
