@@ -3,6 +3,9 @@ Partial Public Class StringConexao
 
     Shared Function AtualizaPromoProd(sCodProd As String, sCodLoja As String, sCodPromo As String, iCasasValor As Integer, dPerAtu As Decimal) As String
         Dim sSQL As String
+        sCodProd = Replace(sCodProd, "'", "''")
+        sCodLoja = Replace(sCodLoja, "'", "''")
+        sCodPromo = Replace(sCodPromo, "'", "''")
 
         If dPerAtu = 0 Then
             sSQL = " UPDATE TB_PROMOCAO SET DTA_ULT_ALTERACAO = GETDATE() " & vbNewLine &
@@ -68,7 +71,7 @@ Partial Public Class StringConexao
                    " WHERE " & vbNewLine &
                    " COD_PRODUTO = '" & sCodProd & "' AND " & vbNewLine &
                    " COD_PROMOCAO = '" & sCodPromo & "' AND " & vbNewLine &
-                   " ((SELECT FLAG_PROMOCAO FROM TB_PROMOCAO WHERE COD_PROMOCAO =  TB_PROMO_PRODUTO.COD_PROMOCAO) <> 'F' OR " & vbNewLine &
+                   " ((SELECT FLAG_TABELA FROM TB_PROMOCAO WHERE COD_PROMOCAO =  TB_PROMO_PRODUTO.COD_PROMOCAO) <> 'F' OR " & vbNewLine &
                    " (SELECT FLAG_TABELA FROM TB_PROMOCAO WHERE COD_PROMOCAO =  TB_PROMO_PRODUTO.COD_PROMOCAO) = 'Q') "
             sSQL = sSQL &
                    " UPDATE TB_PROMO_PRODUTO Set " & vbNewLine &
@@ -84,7 +87,7 @@ Partial Public Class StringConexao
                    " WHERE " & vbNewLine &
                    " COD_PRODUTO = '" & sCodProd & "' AND " & vbNewLine &
                    " COD_PROMOCAO = '" & sCodPromo & "' AND " & vbNewLine &
-                   " ((SELECT FLAG_PROMOCAO FROM TB_PROMOCAO WHERE COD_PROMOCAO =  TB_PROMO_PRODUTO.COD_PROMOCAO) = 'F' OR " & vbNewLine &
+                   " ((SELECT FLAG_TABELA FROM TB_PROMOCAO WHERE COD_PROMOCAO =  TB_PROMO_PRODUTO.COD_PROMOCAO) = 'F' AND " & vbNewLine &
                    " (SELECT FLAG_TABELA FROM TB_PROMOCAO WHERE COD_PROMOCAO =  TB_PROMO_PRODUTO.COD_PROMOCAO) <> 'Q') "
             sSQL = sSQL &
                    " UPDATE TB_PROMO_PRODUTO SET " & vbNewLine &
