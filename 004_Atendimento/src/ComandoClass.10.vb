@@ -176,7 +176,7 @@ Partial Public Class ComandoClass
                " N.COD_LOJA = V.COD_LOJA AND " & vbCrLf & _
                " N.IDE_NOTA = V.IDE_NOTA " & vbCrLf & _
                " LEFT OUTER JOIN TB_CFEC  (NOLOCK) F ON " & vbCrLf & _
-               " F.COD_LOJA = F.COD_LOJA AND " & vbCrLf & _
+               " F.COD_LOJA = V.COD_LOJA AND " & vbCrLf & _
                " F.NRO_VENDA  = V.NRO_VENDA AND " & vbCrLf & _
                " F.DTA_HRA_VENDA   = V.DTA_HRA_VENDA " & vbCrLf & _
                " WHERE " & vbCrLf & _
@@ -190,7 +190,7 @@ Partial Public Class ComandoClass
             End If
 
             If sNroVenda <> String.Empty Then
-                sSql += " AND (O.NRO_ORCAMENTO='" & sNroVenda & "' OR V.NRO_VENDA='" & sNroVenda & "')" & vbCrLf
+                sSql += " AND (O.NRO_ORCAMENTO='" & Replace(sNroVenda, "'", "''") & "' OR V.NRO_VENDA='" & Replace(sNroVenda, "'", "''") & "')" & vbCrLf
             End If
 
             If bNotEcf Then
@@ -297,7 +297,7 @@ Partial Public Class ComandoClass
                " N.COD_LOJA = V.COD_LOJA AND " & vbCrLf & _
                " N.IDE_NOTA = V.IDE_NOTA " & vbCrLf & _
                " LEFT OUTER JOIN TB_CFEC  (NOLOCK) F ON " & vbCrLf & _
-               " F.COD_LOJA = F.COD_LOJA AND " & vbCrLf & _
+               " F.COD_LOJA = V.COD_LOJA AND " & vbCrLf & _
                " F.NRO_VENDA  = V.NRO_VENDA AND " & vbCrLf & _
                " F.DTA_HRA_VENDA   = V.DTA_HRA_VENDA " & vbCrLf & _
                " WHERE " & vbCrLf & _
@@ -312,7 +312,7 @@ Partial Public Class ComandoClass
             End If
 
             If sNroVenda <> String.Empty Then
-                sSql += " AND (O.NRO_ORCAMENTO='" & sNroVenda & "' OR V.NRO_VENDA='" & sNroVenda & "')" & vbCrLf
+                sSql += " AND (O.NRO_ORCAMENTO='" & Replace(sNroVenda, "'", "''") & "' OR V.NRO_VENDA='" & Replace(sNroVenda, "'", "''") & "')" & vbCrLf
             End If
 
             If bNotEcf Then
@@ -353,7 +353,7 @@ Partial Public Class ComandoClass
                " DTA_HRA_VENDA >= CONVERT(VARCHAR,GETDATE(),112) " & vbCrLf
 
             If sNroVenda <> String.Empty Then
-                sSql += " AND V.NRO_VENDA='" & sNroVenda & "' " & vbCrLf
+                sSql += " AND V.NRO_VENDA='" & Replace(sNroVenda, "'", "''") & "' " & vbCrLf
             End If
 
         Catch ex As Exception
@@ -389,6 +389,8 @@ Partial Public Class ComandoClass
                 "  LEFT OUTER JOIN TB_LOTE L" & vbCrLf & _
                 "   ON L.COD_PRODUTO= M.COD_PRODUTO " & vbCrLf & _
                 "   AND L.NRO_LOTE = M.NRO_LOTE " & vbCrLf & _
+                "   AND L.NRO_MOVIMENTACAO = (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_LOTE WHERE COD_PRODUTO = M.COD_PRODUTO AND NRO_LOTE = M.NRO_LOTE ORDER BY DTA_MOVIMENTACAO DESC, NRO_MOVIMENTACAO DESC ) " & vbCrLf & _
+                "   AND L.DTA_MOVIMENTACAO = (SELECT TOP 1 DTA_MOVIMENTACAO FROM TB_LOTE WHERE COD_PRODUTO = M.COD_PRODUTO AND NRO_LOTE = M.NRO_LOTE ORDER BY DTA_MOVIMENTACAO DESC, NRO_MOVIMENTACAO DESC ) " & vbCrLf & _
                 "  WHERE M.NRO_MOVIMENTACAO ='" & sNroVda & "' AND" & vbCrLf & _
                 "     M.DTA_MOVIMENTACAO='" & sDtaVenda & "' AND" & vbCrLf & _
                 "     M.COD_LOJA='" & sLoja & "' AND" & vbCrLf & _
