@@ -280,7 +280,7 @@ Partial Public Class ComandoClass
  WHERE 
  NRO_LOTE= '" + EscapaLiteral(sNroLote) + "' AND 
  COD_PRODUTO='" + EscapaLiteral(sCodPrd) + "' AND 
- NRO_MOVIMENTACAO = (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_LOTE WHERE NRO_LOTE = '" + EscapaLiteral(sNroLote) + "' ORDER BY DTA_MOVIMENTACAO DESC ) 
+ NRO_MOVIMENTACAO = (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_LOTE WHERE NRO_LOTE = '" + EscapaLiteral(sNroLote) + "' AND COD_PRODUTO = '" + EscapaLiteral(sCodPrd) + "' ORDER BY DTA_MOVIMENTACAO DESC ) 
 "
             End If
             sCMD &= " END 
