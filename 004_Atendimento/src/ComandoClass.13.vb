@@ -116,12 +116,12 @@ Partial Public Class ComandoClass
             VerificaTerminalUso += " COD_TERMINAL='" + Replace(sTerminal, "'", "''") + "' AND " + vbCrLf
             VerificaTerminalUso += " COD_LOJA='" + Replace(sLoja, "'", "''") + "' AND " + vbCrLf
             ' Statuses 'A' and 'U' both count as the terminal being in use.
-            VerificaTerminalUso += " (STS_CAIXA='A' OR STS_CAIXA='U') AND " + vbCrLf
+            VerificaTerminalUso += " (STS_CAIXA='A' OR STS_CAIXA='U') " + vbCrLf
 
             ' With a user code, that user's own session is excluded, so only other users holding
             ' the terminal are returned.
             If sCaixa <> String.Empty Then
-                VerificaTerminalUso += " COD_USUARIO_SISTEMA <> '" + Replace(sCaixa, "'", "''") + "' "
+                VerificaTerminalUso += " AND COD_USUARIO_SISTEMA <> '" + Replace(sCaixa, "'", "''") + "' "
             End If
         Catch ex As Exception
             ' An empty string signals failure to build the query.
@@ -486,8 +486,9 @@ Partial Public Class ComandoClass
             Responsavel += "      WHERE " + vbCrLf
             Responsavel += "         C.COD_CLIENTE = '" + Replace(sCodCliente, "'", "''") + "' AND  " + vbCrLf
             ' The filter on G in WHERE drops clients whose responsible user has no commission row
-            ' for this product line, and also clients with no responsible user. In both cases no
-            ' row comes back.
+            ' for this store and product line, and also clients with no responsible user. In both
+            ' cases no row comes back.
+            Responsavel += "         G.COD_LOJA = '" + Replace(sCodloja, "'", "''") + "' AND  " + vbCrLf
             Responsavel += "         G.COD_LINHA_PRODUTO = '" + Replace(sCodLinha, "'", "''") + "' " + vbCrLf
 
         Catch
