@@ -159,8 +159,8 @@ Partial Public Class ComandoClass
                     " (CONVERT(VARCHAR,LO.DTA_MOVIMENTACAO,112) + ' ' + CONVERT(VARCHAR,LO.DTA_MOVIMENTACAO,108)) AS DTA_MOVIMENTACAO, " & vbCrLf &
                     " ISNULL(TB_REDUCAO.PER_REDUCAO, 0) AS PER_REDUCAO, " & vbCrLf &
                     " ISNULL(VE.DSC_USUARIO_SISTEMA,'') AS DSC_VENDEDOR, " & vbCrLf &
-                    "  CONVERT(VARCHAR,ISNULL(IA.DSC_OBSERVACAO,'')) AS DSC_OBSERVACAO_INTEGRACAO, " & vbCrLf &
-                    "  CONVERT(VARCHAR,ISNULL(IA.DSC_NFE_MENSAGEM,'')) AS DSC_NFE_MENSAGEM, " & vbCrLf &
+                    "  CONVERT(VARCHAR(MAX),ISNULL(IA.DSC_OBSERVACAO,'')) AS DSC_OBSERVACAO_INTEGRACAO, " & vbCrLf &
+                    "  CONVERT(VARCHAR(MAX),ISNULL(IA.DSC_NFE_MENSAGEM,'')) AS DSC_NFE_MENSAGEM, " & vbCrLf &
                     "  ISNULL(IA.NRO_CFOP,'') AS NRO_CFOP_INTEGRACAO " & vbCrLf &
                     "     FROM TB_ITENS_ORCAMENTO I " & vbCrLf &
                     "  LEFT OUTER JOIN TB_ITENS_AUXILIAR IA (NOLOCK) ON " & vbCrLf &
@@ -246,7 +246,7 @@ Partial Public Class ComandoClass
                     "                                                                                  COD_PRODUTO = I.COD_PRODUTO AND " & vbCrLf &
                     "                                                                                  NRO_LOTE = I.NRO_LOTE AND " & vbCrLf &
                     "                                                                                  STATUS_LOTE = 'A' AND " & vbCrLf &
-                    "                                                                                  ISNULL(QTA_LOTE,0) > 0) END AND " & vbCrLf &
+                    "                                                                                  ISNULL(QTA_LOTE,0) > 0 ORDER BY DTA_MOVIMENTACAO, NRO_MOVIMENTACAO) END AND " & vbCrLf &
                     " LO.DTA_MOVIMENTACAO = CASE WHEN I.DTA_MOV_LOTE IS NOT NULL " & vbCrLf &
                     "                                                        THEN I.DTA_MOV_LOTE " & vbCrLf &
                     "                                                        ELSE (SELECT TOP 1 DTA_MOVIMENTACAO FROM TB_LOTE " & vbCrLf &
@@ -255,7 +255,7 @@ Partial Public Class ComandoClass
                     "                                                                                  COD_PRODUTO = I.COD_PRODUTO AND " & vbCrLf &
                     "                                                                                  NRO_LOTE = I.NRO_LOTE AND " & vbCrLf &
                     "                                                                                  STATUS_LOTE = 'A' AND " & vbCrLf &
-                    "                                                                                  ISNULL(QTA_LOTE,0) > 0) END  " & vbCrLf
+                    "                                                                                  ISNULL(QTA_LOTE,0) > 0 ORDER BY DTA_MOVIMENTACAO, NRO_MOVIMENTACAO) END  " & vbCrLf
 
             sSql &= " LEFT OUTER JOIN TB_PRODUTO_AUXILIAR PA (NOLOCK) ON " & vbCrLf &
                     " PA.COD_PRODUTO = E.COD_PRODUTO AND " & vbCrLf &
