@@ -131,8 +131,8 @@ Partial Public Class ComandoClass
                              "  ISNULL(LO.NRO_MOVIMENTACAO,'') AS NRO_MOVIMENTACAO, " & vbCrLf & _
                              "  (CONVERT(VARCHAR,LO.DTA_MOVIMENTACAO,112) + ' ' + CONVERT(VARCHAR,LO.DTA_MOVIMENTACAO,108)) AS DTA_MOVIMENTACAO, " & vbCrLf & _
                              "  ISNULL(TB_REDUCAO.PER_REDUCAO, 0) AS PER_REDUCAO, " & vbCrLf & _
-                             "    CONVERT(VARCHAR,ISNULL(IA.DSC_OBSERVACAO,'')) AS DSC_OBSERVACAO_INTEGRACAO, " & vbCrLf & _
-                             "    CONVERT(VARCHAR,ISNULL(IA.DSC_NFE_MENSAGEM,'')) AS DSC_NFE_MENSAGEM, " & vbCrLf & _
+                             "    CONVERT(VARCHAR(MAX),ISNULL(IA.DSC_OBSERVACAO,'')) AS DSC_OBSERVACAO_INTEGRACAO, " & vbCrLf & _
+                             "    CONVERT(VARCHAR(MAX),ISNULL(IA.DSC_NFE_MENSAGEM,'')) AS DSC_NFE_MENSAGEM, " & vbCrLf & _
                              "    ISNULL(IA.NRO_CFOP,'') AS NRO_CFOP_INTEGRACAO " & vbCrLf & _
                              " FROM TB_ITENS_ORCAMENTO I " & vbCrLf & _
                              "  LEFT OUTER JOIN TB_ITENS_AUXILIAR IA (NOLOCK) ON " & vbCrLf & _
