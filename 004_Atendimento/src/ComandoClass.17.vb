@@ -203,9 +203,9 @@ Partial Public Class ComandoClass
 "
 
             If sAlternativo <> String.Empty Then
-                sSql = sSql & " CA.COD_ALTERNATIVO ='" & sAlternativo & "'" & vbNewLine
+                sSql = sSql & " CA.COD_ALTERNATIVO ='" & EscapaAspas(sAlternativo) & "'" & vbNewLine
             Else
-                sSql = sSql & " B.COD_PRODUTO= '" & sProduto & "'" & vbNewLine
+                sSql = sSql & " B.COD_PRODUTO= '" & EscapaAspas(sProduto) & "'" & vbNewLine
             End If
 
         Catch ex As Exception
@@ -261,9 +261,9 @@ Partial Public Class ComandoClass
 
         Try
             sSql = "SELECT STS_ORCAMENTO FROM TB_ORCAMENTOS 
-WHERE NRO_ORCAMENTO='" & sNroOrc & "' 
- AND DTA_ORCAMENTO='" & sDtaOrc & "'
- AND COD_LOJA='" & sLoja & "' AND STS_ORCAMENTO='U'"
+WHERE NRO_ORCAMENTO='" & EscapaAspas(sNroOrc) & "' 
+ AND DTA_ORCAMENTO='" & EscapaAspas(sDtaOrc) & "'
+ AND COD_LOJA='" & EscapaAspas(sLoja) & "' AND STS_ORCAMENTO='U'"
 
         Catch ex As Exception
             sSql = String.Empty
@@ -283,8 +283,8 @@ WHERE NRO_ORCAMENTO='" & sNroOrc & "'
      COD_LOJA
   FROM TB_PBM 
   WHERE STATUS_PBM='A' 
-     AND COD_LOJA='" & sLoja & "'
-     AND DSC_PBM='" & sDscPbm & "'"
+     AND COD_LOJA='" & EscapaAspas(sLoja) & "'
+     AND DSC_PBM='" & EscapaAspas(sDscPbm) & "'"
 
         Catch ex As Exception
             sSql = String.Empty
@@ -304,7 +304,7 @@ WHERE NRO_ORCAMENTO='" & sNroOrc & "'
  COD_TUSS 
  FROM TB_PRODUTO_BASICO 
  WHERE 
- COD_PRODUTO = '" & scodProd & "'"
+ COD_PRODUTO = '" & EscapaAspas(scodProd) & "'"
 
         Return sSql
 
@@ -356,13 +356,13 @@ WHERE NRO_ORCAMENTO='" & sNroOrc & "'
    (PL.COD_LOJA = @CODLOJA OR P.FLAG_SHARE = 'M'))) 
 "
             If sPromo <> String.Empty Then
-                sSql = sSql & "  AND P.COD_PROMOCAO='" & sPromo & "'"
+                sSql = sSql & "  AND P.COD_PROMOCAO='" & EscapaAspas(sPromo) & "'"
             Else
                 sSql = sSql & "  AND P.FLAG_IDENTIFICA='S'"
             End If
 
             If sCodPadrao <> String.Empty Then
-                sSql = sSql & "  AND P.COD_PROMOCAO <> '" & sCodPadrao & "'"
+                sSql = sSql & "  AND P.COD_PROMOCAO <> '" & EscapaAspas(sCodPadrao) & "'"
             End If
 
             sSql = sSql & " ORDER BY (CASE WHEN ISNUMERIC(P.COD_PROMOCAO) = 1 THEN CONVERT(INT,P.COD_PROMOCAO) ELSE 999 END) ASC , PP.QTD_COMPRE DESC "
@@ -469,7 +469,7 @@ WHERE  ISNULL(STATUS_PROMOCAO,'') = 'A' AND
  (DTA_FIMVAL IS NULL)) 
 "
             If sPromo <> String.Empty Then
-                sSql = sSql & "  AND P.COD_PROMOCAO='" & sPromo & "'"
+                sSql = sSql & "  AND P.COD_PROMOCAO='" & EscapaAspas(sPromo) & "'"
             Else
                 sSql = sSql & " ORDER BY (CASE WHEN ISNUMERIC(P.COD_PROMOCAO) = 1 THEN CONVERT(INT,P.COD_PROMOCAO) ELSE 999 END) "
             End If
