@@ -216,20 +216,27 @@ Partial Public Class ComandoClass
             If strEntrega.sNRO_ORCAMENTO IsNot Nothing AndAlso
             strEntrega.sNRO_ORCAMENTO.ToString.Trim <> String.Empty Then
 
+                Dim sCodLojaEnt As String
+                Dim sDtaOrcEnt As String
+
                 If strEntrega.sCOD_LOJA Is Nothing OrElse strEntrega.sCOD_LOJA = String.Empty Then
-                    strEntrega.sCOD_LOJA = "NULL"
+                    sCodLojaEnt = "NULL"
+                Else
+                    sCodLojaEnt = "'" & Replace(strEntrega.sCOD_LOJA, "'", "''") & "'"
                 End If
 
                 If strEntrega.sDTA_ORCAMENTO Is Nothing OrElse strEntrega.sDTA_ORCAMENTO = String.Empty Then
-                    strEntrega.sDTA_ORCAMENTO = "NULL"
+                    sDtaOrcEnt = "NULL"
+                Else
+                    sDtaOrcEnt = "'" & Replace(strEntrega.sDTA_ORCAMENTO, "'", "''") & "'"
                 End If
                 If strEntrega.sNRO_ORCAMENTO Is Nothing OrElse strEntrega.sNRO_ORCAMENTO = String.Empty Then
                     strEntrega.sNRO_ORCAMENTO = "NULL"
                 End If
 
                 sSql = "   IF NOT EXISTS (SELECT NRO_ORCAMENTO FROM TB_ENTREGAS " & vbCrLf & _
-                                "     WHERE COD_LOJA='" & Replace(strEntrega.sCOD_LOJA, "'", "''") & "' " & vbCrLf & _
-                                "           AND DTA_ORCAMENTO ='" & Replace(strEntrega.sDTA_ORCAMENTO, "'", "''") & "'" & vbCrLf & _
+                                "     WHERE COD_LOJA=" & sCodLojaEnt & " " & vbCrLf & _
+                                "           AND DTA_ORCAMENTO =" & sDtaOrcEnt & vbCrLf & _
                                 "           AND NRO_ORCAMENTO ='" & Replace(strEntrega.sNRO_ORCAMENTO, "'", "''") & "')" & vbCrLf & _
                                 "  BEGIN" & vbCrLf & _
                                 "     INSERT INTO TB_ENTREGAS ( " & vbCrLf & _
@@ -260,9 +267,9 @@ Partial Public Class ComandoClass
                                 "'" & Replace(strEntrega.sDSC_MUNICIPIO, "'", "''") & "', " & vbCrLf & _
                                 "'" & Replace(strEntrega.sUF, "'", "''") & "'," & vbCrLf & _
                                 "'" & Replace(strEntrega.sDSC_REFERENCIA, "'", "''") & "', " & vbCrLf & _
-                                "'" & Replace(strEntrega.sCOD_LOJA, "'", "''") & "'," & vbCrLf & _
+                                sCodLojaEnt & "," & vbCrLf & _
                                 "'" & Replace(strEntrega.sNRO_ORCAMENTO, "'", "''") & "', " & vbCrLf & _
-                                "'" & Replace(strEntrega.sDTA_ORCAMENTO, "'", "''") & "', " & vbCrLf & _
+                                sDtaOrcEnt & ", " & vbCrLf & _
                                 "'" & Replace(strEntrega.sDTA_ENTREGA, "'", "''") & "')" & vbCrLf & _
                                 "  END" & vbCrLf & _
                                 "  ELSE" & vbCrLf & _
@@ -281,8 +288,8 @@ Partial Public Class ComandoClass
                                 " DSC_REFERENCIA='" & Replace(strEntrega.sDSC_REFERENCIA, "'", "''") & "'," & vbCrLf & _
                                 " DTA_ENTREGA = '" & Replace(strEntrega.sDTA_ENTREGA, "'", "''") & "' " & vbCrLf & _
                                 " WHERE " & vbCrLf & _
-                                " COD_LOJA='" & Replace(strEntrega.sCOD_LOJA, "'", "''") & "' AND " & vbCrLf & _
-                                " DTA_ORCAMENTO ='" & Replace(strEntrega.sDTA_ORCAMENTO, "'", "''") & "' AND " & vbCrLf & _
+                                " COD_LOJA=" & sCodLojaEnt & " AND " & vbCrLf & _
+                                " DTA_ORCAMENTO =" & sDtaOrcEnt & " AND " & vbCrLf & _
                                 " NRO_ORCAMENTO ='" & Replace(strEntrega.sNRO_ORCAMENTO, "'", "''") & "'" & vbCrLf & _
                                 "  END" & vbCrLf
 
