@@ -10,9 +10,8 @@ Partial Public Class ComandoClass
         Try
             ' The status is read here, before the loop below rewrites sSTS_ITEM_ORCAMENTO into its
             ' quoted form ('C'), after which it would no longer equal "C". If sCOD_LOJA is set but
-            ' the status is Nothing, Trim throws and the Catch makes the method return an empty
-            ' string.
-            If Not strItemOrc.sCOD_LOJA Is Nothing AndAlso strItemOrc.sSTS_ITEM_ORCAMENTO.Trim().ToUpper = "C" Then
+            ' the status is Nothing, the price is not treated as negotiated.
+            If Not strItemOrc.sCOD_LOJA Is Nothing AndAlso Not strItemOrc.sSTS_ITEM_ORCAMENTO Is Nothing AndAlso strItemOrc.sSTS_ITEM_ORCAMENTO.Trim().ToUpper = "C" Then
                 Preco_Negociado = True
             End If
 
