@@ -82,8 +82,8 @@ Partial Public Class ComandoClass
             " IM.STS_ITEM_MOVIMENTACAO, " & vbCrLf & _
             " CONVERT(DECIMAL(10," & iCasasVlr & "), ISNULL(IM.VLR_DESC_TOTAL,0)) AS VLR_DESC_TOTAL, " & vbCrLf & _
             " CONVERT(DECIMAL(10," & iCasasVlr & "), ISNULL((IM.VLR_DESC_TOTAL/ " & vbCrLf & _
-            "    (CASE WHEN ISNULL(IM.VLR_ITEM,1) = 0 THEN 1 ELSE ISNULL(IM.VLR_ITEM,1) *  " & vbCrLf & _
-            "       CONVERT(DECIMAL(10," & iCasasQtd & "), ISNULL(IM.QTD_PEDIDO,0)) END) " & vbCrLf & _
+            "    (CASE WHEN ISNULL(IM.VLR_ITEM,1) = 0 THEN 1 ELSE NULLIF(ISNULL(IM.VLR_ITEM,1) *  " & vbCrLf & _
+            "       CONVERT(DECIMAL(10," & iCasasQtd & "), ISNULL(IM.QTD_PEDIDO,0)), 0) END) " & vbCrLf & _
             "    )*100,0)) AS PER_DESC_TOTAL, " & vbCrLf & _
             " CONVERT(DECIMAL(10," & iCasasVlr & "), ISNULL(IM.VLR_LIQUIDO,0)) AS VLR_LIQUIDO, " & vbCrLf & _
             " ISNULL(IM.PER_DESC_1,0) AS PER_DESC_1, " & vbCrLf & _
@@ -154,7 +154,7 @@ Partial Public Class ComandoClass
             "         ON C.COD_COFINS = OP.COD_COFINS  " & vbCrLf & _
             "         AND C.FLAG_COFINS = OP.FLG_OPERACAO  " & vbCrLf & _
             "      LEFT OUTER JOIN TB_PIS P " & vbCrLf & _
-            "         ON P.COD_PIS  = OP.COD_COFINS  " & vbCrLf & _
+            "         ON P.COD_PIS  = OP.COD_PIS  " & vbCrLf & _
             "         AND P.FLAG_PIS  = OP.FLG_OPERACAO  " & vbCrLf & _
             "     LEFT OUTER JOIN TB_CFOP  " & vbCrLf & _
             "        ON TB_CFOP.IDE_CFOP = OP.IDE_CFOP  " & vbCrLf & _
