@@ -215,8 +215,8 @@ Partial Public Class ComandoClass
                                              "		COD_RELACIONADO = '" & sCODRELACIONADO & "' AND " & vbNewLine & _
                                              "		DTA_VENCIMENTO = '" & sDTAVENCIMENTO & "' AND " & vbNewLine & _
                                              "		NRO_TITULO_BANCARIO = '" & sNROTITULOBANCARIO & "' AND " & vbNewLine & _
-                                             "		FLG_TITULO_FINANCEIRO = 'F' AND " & vbNewLine & _
-                                             "		FLG_SERVICO = 'PD'" & vbNewLine & _
+                                             "		FLG_TITULO_FINANCEIRO = '" & sFLGTITULOFINANCEIRO & "' AND " & vbNewLine & _
+                                             "		FLG_SERVICO = '" & sFLGSERVICO & "'" & vbNewLine & _
                                              " END" & vbNewLine
 
         Return sSql
