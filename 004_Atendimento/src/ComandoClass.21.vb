@@ -681,10 +681,10 @@ Partial Public Class ComandoClass
             sSQL &= "  SELECT @CODBANCO = (SELECT COD_BANCO FROM TB_BANCO WHERE COD_BANCO = @CODAUX AND FLG_TIPO='A')" & vbCrLf
             sSQL &= "  IF @CODBANCO IS NOT NULL" & vbCrLf
             sSQL &= "  BEGIN" & vbCrLf
-            ' MAX runs on the text codes and the +1 converts the result to int. With codes up to
-            ' '0005', the new code is 6, stored in @CODAUX as '6'. Codes that ISNUMERIC rejects
-            ' are ignored.
-            sSQL &= "      SELECT @CODAUX = (SELECT ISNULL(MAX(COD_BANCO),-1)+1 AS COD_BANCO " & vbCrLf
+            ' MAX runs on the codes converted to int and the +1 keeps the result an int. With codes
+            ' up to '10', the new code is 11, stored in @CODAUX as '11'. Codes that ISNUMERIC
+            ' rejects are ignored.
+            sSQL &= "      SELECT @CODAUX = (SELECT ISNULL(MAX(CONVERT(INT, COD_BANCO)),-1)+1 AS COD_BANCO " & vbCrLf
             sSQL &= "                        FROM TB_BANCO" & vbCrLf
             sSQL &= "                        WHERE FLG_TIPO='A' AND ISNUMERIC(COD_BANCO) = 1)" & vbCrLf
             sSQL &= "      IF (@CODBANCO <= '9999')" & vbCrLf
