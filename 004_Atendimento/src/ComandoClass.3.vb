@@ -155,7 +155,7 @@ Partial Public Class ComandoClass
                 " VLR_SERVICO DECIMAL(10,3), " & vbCrLf &
                 " FLG_TIPO_SERVICO VARCHAR(5), " & vbCrLf &
                 " COD_TIPO_FRETE  VARCHAR(5), " & vbCrLf &
-                " DSC_TIPO_FRETE VARCHAR(5), " & vbCrLf &
+                " DSC_TIPO_FRETE VARCHAR(MAX), " & vbCrLf &
                 " NRO_DIAS_PRAZO VARCHAR(5), " & vbCrLf &
                 " NRO_DIAS_ENTREGA VARCHAR(5), " & vbCrLf &
                 " ITENS INT, " & vbCrLf &
@@ -185,7 +185,7 @@ Partial Public Class ComandoClass
                 " WHERE " & vbCrLf &
                 " (ISNULL(O.STS_ORCAMENTO,'') NOT IN('Q','D','C','U') OR " & vbCrLf &
                 "  (O.NRO_ORCAMENTO = @NROORC AND ISNULL(O.STS_ORCAMENTO,'') = 'U')) " & vbCrLf &
-                "  And (O.COD_ATENDENTE='" & EscapaSql(sVendedor) & "' AND ISNULL(O.NRO_ORCAMENTO,'') <> '')) > 0 " & vbCrLf &
+                "  And (CO.NRO_CARTAO = @NROCARTAO OR (O.COD_ATENDENTE='" & EscapaSql(sVendedor) & "' AND ISNULL(O.NRO_ORCAMENTO,'') <> ''))) > 0 " & vbCrLf &
                 " BEGIN " & vbCrLf
         sRet &= "INSERT INTO #COMANDA(" & vbCrLf &
                 "NRO_CARTAO," & vbCrLf &
