@@ -12,7 +12,7 @@ Partial Public Class ComandoClass
  " ISNULL(MAX(CAST(COD_CONSUMIDOR AS INT)),0) +1 AS CODIGO " & vbCrLf &
  " FROM TB_CONSUMIDOR_SEC " & vbCrLf &
  " WHERE " & vbCrLf &
- " ISNUMERIC(COD_CONSUMIDOR) = 1 "
+ " LTRIM(RTRIM(COD_CONSUMIDOR)) NOT LIKE '%[^0-9]%' "
 
         Catch ex As Exception
             Return String.Empty
