@@ -10,6 +10,7 @@ Partial Public Class ComandoClass
                                      sNcm As String, dQtVda As Decimal) As String
 
         Dim sComando As String
+        If sCodProd IsNot Nothing Then sCodProd = sCodProd.Replace("'", "''")
 
         sComando = " IF EXISTS(SELECT COD_PRODUTO FROM TB_PRODUTO_AUXILIAR WHERE COD_LOJA = '" & sCodloja & "' AND COD_PRODUTO = '" & sCodProd & "') AND " & vbCrLf & _
                    " (SELECT ISNULL(QTA_ESTOQUE,0) - ISNULL(QTA_VENDIDO,0) FROM TB_PRODUTO_AUXILIAR WHERE COD_LOJA = '" & sCodloja & "' AND COD_PRODUTO = '" & sCodProd & "') > 0 " & vbCrLf & _
@@ -145,6 +146,7 @@ Partial Public Class ComandoClass
     Public Shared Function SelectClienteCpf(sCpfCnpf As String)
         Try
 
+            If sCpfCnpf IsNot Nothing Then sCpfCnpf = sCpfCnpf.Replace("'", "''")
             SelectClienteCpf = "SELECT " & vbCrLf & _
     " TB_CLIENTE.COD_CLIENTE, " & vbCrLf & _
     " TB_CLIENTE.CNPJ_CPF, " & vbCrLf & _
@@ -318,6 +320,9 @@ Partial Public Class ComandoClass
         Dim sPer As String = String.Empty
 
         Try
+            If sClassificacao IsNot Nothing Then sClassificacao = sClassificacao.Replace("'", "''")
+            If sProduto IsNot Nothing Then sProduto = sProduto.Replace("'", "''")
+
             If sFlgCnpj = String.Empty Then
                 sFlgCnpj = "N"
             End If
@@ -509,6 +514,7 @@ Partial Public Class ComandoClass
 
     Public Shared Function SelectPesquisaCliente(sNroCpf As String) As String
         Try
+            If sNroCpf IsNot Nothing Then sNroCpf = sNroCpf.Replace("'", "''")
             SelectPesquisaCliente = "  SELECT TOP 1" & vbCrLf & _
                     "        COD_CLIENTE, RAZAO_SOCIAL," & vbCrLf & _
                     "        NOME_FANTASIA, RAZAO_SOCIAL," & vbCrLf & _
