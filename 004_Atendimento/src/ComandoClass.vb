@@ -283,7 +283,7 @@ Partial Public Class ComandoClass
                         "  END " & vbNewLine &
                         "  ELSE " & vbNewLine &
                         "  BEGIN " & vbNewLine &
-                        "  DECLARE @QTDENCOMENDAATU DECIMAL " & vbNewLine &
+                        "  DECLARE @QTDENCOMENDAATU DECIMAL(12,4) " & vbNewLine &
                         " SELECT @QTDENCOMENDAATU= (SELECT QTD_ENCOMENDA + @QTDENCOMENDA FROM TB_ENCOMENDAS " & vbNewLine &
                         "     WHERE COD_PRODUTO=@CODPRODUTO AND COD_CLIENTE=@CODCLIENTE " & vbNewLine &
                         "        AND COD_LOJA=@CODLOJA AND DTA_ENCOMENDA=@DTAENCOMENDA) " & vbNewLine &
@@ -465,7 +465,7 @@ BEGIN
 	'" & TextoSql(sFLG_RELACIONADO) & "', 
 " & dVLR_DESCONTO.ToString.Replace(",", ".") & ", 
 '" & TextoSql(sDSC_RELACIONADO) & "', 
-'" & TextoSql(sNRO_RELACIONADO) & " ', 
+'" & TextoSql(sNRO_RELACIONADO) & "', 
 '" & TextoSql(sNRO_AUTORIZACAO) & "', 
 '" & TextoSql(sDTA_RELACIONADO) & "', 
 " & iQTD_PARCELA & ", 
@@ -483,7 +483,7 @@ BEGIN
 			FLG_RELACIONADO = '" & TextoSql(sFLG_RELACIONADO) & "',
         VLR_DESCONTO = " & dVLR_DESCONTO.ToString.Replace(",", ".") & ", 
         DSC_RELACIONADO = '" & TextoSql(sDSC_RELACIONADO) & "', 
-        NRO_RELACIONADO = '" & TextoSql(sNRO_RELACIONADO) & " ', 
+        NRO_RELACIONADO = '" & TextoSql(sNRO_RELACIONADO) & "', 
         NRO_AUTORIZACAO = '" & TextoSql(sNRO_AUTORIZACAO) & "', 
         DTA_RELACIONADO = '" & TextoSql(sDTA_RELACIONADO) & "', 
         QTD_PARCELA = " & iQTD_PARCELA & ", 
