@@ -80,8 +80,8 @@ Public Class FormAcerto
                     ' "'E','S'".
                     sMovimento = "'Q'"
 
-                    If NroMovComboBox.SelectedText.ToString() <> String.Empty Then
-                        sNroVenda = NroMovComboBox.SelectedText.ToString()
+                    If NroMovComboBox.Text.Trim() <> String.Empty Then
+                        sNroVenda = NroMovComboBox.Text.Trim()
                     End If
 
                     _oComando.CommandText = ComandoClass.MovCaixa(_sCaixa, sCodLoja, _sData, sMovimento, sEspecie, False, sNroVenda)
@@ -114,8 +114,8 @@ Public Class FormAcerto
                         End If
                     End If
 
-                    If NroMovComboBox.SelectedText.ToString() <> String.Empty Then
-                        sNroVenda = NroMovComboBox.SelectedText.ToString()
+                    If NroMovComboBox.Text.Trim() <> String.Empty Then
+                        sNroVenda = NroMovComboBox.Text.Trim()
                     End If
 
                     _oComando.CommandText = ComandoClass.Vendas(_sCaixa, sCodLoja, _sData, sEspecie, False, sNroVenda, sMovimento)
@@ -242,6 +242,7 @@ Public Class FormAcerto
                                     If Not UpdateMeioPgt(sCodMPt, iCount) Then
                                         Exit Sub
                                     End If
+                                    oRows.Cells(FormAcerto.Colunas.COD_MEIO_PAGTO_ANT).Value = sCodMPt
 
                                 End If
                             End If
@@ -259,6 +260,7 @@ Public Class FormAcerto
                                         If Not UpdateCartao(sCodCrt, iCount) Then
                                             Exit Sub
                                         End If
+                                        oRows.Cells(FormAcerto.Colunas.COD_BANCO_ANT).Value = sCodCrt
 
                                     End If
                                 End If
@@ -295,7 +297,7 @@ Public Class FormAcerto
 
         Try
             If (NroMovComboBox.Items.Count > 0) Then
-                NroMovComboBox = New ComboBox
+                NroMovComboBox.DataSource = Nothing
             End If
 
             If (EspecieComboBox.SelectedIndex <> 0) Then
@@ -333,7 +335,7 @@ Public Class FormAcerto
 
                 Case FormAcerto.SelTipo.Sangria
 
-                    NroMovComboBox = New ComboBox()
+                    NroMovComboBox.DataSource = Nothing
                     NroMovComboBox.Enabled = False
                     OperacaoComboBox.Enabled = True
                     OperacaoComboBox.Select()
@@ -362,7 +364,7 @@ Public Class FormAcerto
 
                 Case FormAcerto.SelTipo.Todos
 
-                    NroMovComboBox = New ComboBox()
+                    NroMovComboBox.DataSource = Nothing
                     NroMovComboBox.Enabled = False
 
             End Select
@@ -713,8 +715,8 @@ Public Class FormAcerto
             End If
 
         Catch ex As Exception
-            ' Rethrown rather than shown, so StringCaixaVenda's handler reports it and returns an
-            ' empty string.
+            ' Rethrown rather than shown; StringCaixaVenda passes it on and UpdateMeioPgt's
+            ' handler reports it.
             Throw New Exception("Erro PegaTitulo" & vbNewLine & ex.Message)
         End Try
 
@@ -1005,8 +1007,8 @@ Public Class FormAcerto
             StringCaixaVenda = StringCaixaVenda + ComandoClass.UpdateVlrCaixa(oEstrutura, sMeioPgto) + vbNewLine
 
         Catch ex As Exception
-            MessageBox.Show(Me, ex.Message, "Erro StringCaixa", MessageBoxButtons.OK, MessageBoxIcon.Error)
             StringCaixaVenda = String.Empty
+            Throw New Exception("Erro StringCaixa" & vbNewLine & ex.Message)
         End Try
 
     End Function
