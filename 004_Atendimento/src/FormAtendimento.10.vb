@@ -384,25 +384,26 @@ Partial Public Class FormAtendimento
                 For i As Int32 = 0 To dtAux.Rows.Count - 1
                     dr1 = dtAux.Rows(i)
                     ' Items with status T or C are left out of both passes.
-                    If dr1("STS_ITEM_ORCAMENTO") = "T" OrElse dr1("STS_ITEM_ORCAMENTO") = "C" Then Continue For
-                    Item = dtAux.Rows(i)
-                    sSeq = Item("IDE_SEQFIS")
-                    bRet = PreencheProdutoGridF3(dtAux.Rows(i), dgAux, sSeq, False)
-                    ' The row keeps the IDE_SEQFIS value left in sSeq after the fill. The second
-                    ' pass reads these same rows.
-                    Item("IDE_SEQFIS") = sSeq
-                    ' A failed fill stops the merge with False. Status changes already made for
-                    ' earlier quotes are not undone.
-                    If Not bRet Then Exit Function
+                    If dr1("STS_ITEM_ORCAMENTO") <> "T" AndAlso dr1("STS_ITEM_ORCAMENTO") <> "C" Then
+                        Item = dtAux.Rows(i)
+                        sSeq = Item("IDE_SEQFIS")
+                        bRet = PreencheProdutoGridF3(dtAux.Rows(i), dgAux, sSeq, False)
+                        ' The row keeps the IDE_SEQFIS value left in sSeq after the fill. The second
+                        ' pass reads these same rows.
+                        Item("IDE_SEQFIS") = sSeq
+                        ' A failed fill stops the merge with False. Status changes already made for
+                        ' earlier quotes are not undone.
+                        If Not bRet Then Exit Function
+                    End If
                     ' Marks the end of each quote's items. This relies on the rows coming back
                     ' grouped by NRO_ORCAMENTO.
-                    If i + 1 = dtAux.Rows.Count OrElse dtAux.Rows(i + 1)("NRO_ORCAMENTO") <> Item("NRO_ORCAMENTO") Then
+                    If i + 1 = dtAux.Rows.Count OrElse dtAux.Rows(i + 1)("NRO_ORCAMENTO") <> dr1("NRO_ORCAMENTO") Then
                         AlteraStsOrcamento("M", _strOrcamento.sNRO_ORCAMENTO, _strOrcamento.sDTA_ORCAMENTO, False, _sComanda, False, ProPublicas.sUser)
                         dgAux.Rows.Clear()
                     End If
                     ' Records whether any merged item carried a prescription, so the operator can
                     ' be warned at the end.
-                    If bReceita = False AndAlso Item("IDE_RECEITA").ToString <> String.Empty Then
+                    If bReceita = False AndAlso Item IsNot Nothing AndAlso Item("IDE_RECEITA").ToString <> String.Empty Then
                         bReceita = True
                     End If
                     Item = Nothing
@@ -504,20 +505,21 @@ Partial Public Class FormAtendimento
                 For i As Int32 = 0 To dtAux.Rows.Count - 1
                     dr1 = dtAux.Rows(i)
                     ' Items with status T or C are left out of both passes.
-                    If dr1("STS_ITEM_ORCAMENTO") = "T" OrElse dr1("STS_ITEM_ORCAMENTO") = "C" Then Continue For
-                    Item = dtAux.Rows(i)
-                    sSeq = Item("IDE_SEQFIS")
-                    bRet = PreencheProdutoGridF3(dtAux.Rows(i), dgAux, sSeq, False)
-                    Item("IDE_SEQFIS") = sSeq
-                    ' A failed fill stops the merge with False. Status changes already made for
-                    ' earlier quotes are not undone.
-                    If Not bRet Then Exit Function
+                    If dr1("STS_ITEM_ORCAMENTO") <> "T" AndAlso dr1("STS_ITEM_ORCAMENTO") <> "C" Then
+                        Item = dtAux.Rows(i)
+                        sSeq = Item("IDE_SEQFIS")
+                        bRet = PreencheProdutoGridF3(dtAux.Rows(i), dgAux, sSeq, False)
+                        Item("IDE_SEQFIS") = sSeq
+                        ' A failed fill stops the merge with False. Status changes already made for
+                        ' earlier quotes are not undone.
+                        If Not bRet Then Exit Function
+                    End If
                     ' Relies on the rows coming back grouped by NRO_ORCAMENTO.
-                    If i + 1 = dtAux.Rows.Count OrElse dtAux.Rows(i + 1)("NRO_ORCAMENTO") <> Item("NRO_ORCAMENTO") Then
+                    If i + 1 = dtAux.Rows.Count OrElse dtAux.Rows(i + 1)("NRO_ORCAMENTO") <> dr1("NRO_ORCAMENTO") Then
                         AlteraStsOrcamento("M", _strOrcamento.sNRO_ORCAMENTO, _strOrcamento.sDTA_ORCAMENTO, False, _sComanda, False, ProPublicas.sUser)
                         dgAux.Rows.Clear()
                     End If
-                    If bReceita = False AndAlso Item("IDE_RECEITA").ToString <> String.Empty Then
+                    If bReceita = False AndAlso Item IsNot Nothing AndAlso Item("IDE_RECEITA").ToString <> String.Empty Then
                         bReceita = True
                     End If
                     Item = Nothing
