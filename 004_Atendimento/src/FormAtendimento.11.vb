@@ -200,10 +200,15 @@ Partial Public Class FormAtendimento
             If IO.File.Exists("logo_atendimento_grid.jpg") Then
                 ProdutoDataGridView.BackgroundImage = New Bitmap("logo_atendimento_grid.jpg")
             End If
+            Dim oLogoAnt As Image = LogoPictureBox.Image
             LogoPictureBox.Image = My.Resources.LogoPictureBox_Image
+            If oLogoAnt IsNot Nothing Then oLogoAnt.Dispose()
         ElseIf ProdutoDataGridView.BackgroundImage IsNot Nothing Then
+            Dim oFundo As Image = ProdutoDataGridView.BackgroundImage
             ProdutoDataGridView.BackgroundImage = Nothing
-            LogoPictureBox.Image = New Bitmap("logo_atendimento_grid.jpg")
+            Dim oLogoAnt As Image = LogoPictureBox.Image
+            LogoPictureBox.Image = oFundo
+            If oLogoAnt IsNot Nothing Then oLogoAnt.Dispose()
         End If
     End Sub
 
