@@ -41,7 +41,7 @@ Partial Public Class FormAtendimento
             cQtd = objAUX.FormatDec(QtdTextBox.Text, iCasasQtd, True)
             ' Exiting here still runs Finally, so grid drawing is resumed and focus returns to the
             ' product box.
-            If _drProd Is Nothing AndAlso cQtd <= 0 Then Exit Sub
+            If _drProd Is Nothing OrElse cQtd <= 0 Then Exit Sub
             If _bCalcTroca Then
                 DesfazTroca(False)
             End If
@@ -242,7 +242,7 @@ Partial Public Class FormAtendimento
                                         objDesc.ifidelidade = 0
                                     End If
                                     objDesc.sCpf = oCliDataRow("CNPJ_CPF")
-                                    objDesc.sCartao = oCliDataRow("COD_EXTERNO")
+                                    objDesc.sCartao = Convert.ToString(oCliDataRow("COD_EXTERNO"))
                                     objDesc.sEan = _drProd("COD_PRODUTO")
                                     objDesc.Dvenda = _drProd("VALOR_VENDA")
                                     objDesc.dDesconto = dPercTabela
@@ -353,7 +353,7 @@ Partial Public Class FormAtendimento
                 dVlrFinal = objAUX.FormatDec((dVlrTotal - cVlrSubTotal), 2, True)
                 ' A zero final value becomes 0.01 unless the sale type is "C" or "T".
                 If dVlrFinal = 0 AndAlso _sVenda.ToUpper <> "C" And _sVenda.ToUpper <> "T" Then dVlrFinal = 0.01
-                cVlrSubTotal += dVlrDesc
+                cVlrSubTotal += dVlrDesc * dQtd
 
                 ' Throws on zero price or zero quantity. For example, a discount of 3.00 on 10.00
                 ' × 3 shows 10.00%.
