@@ -91,7 +91,7 @@ Partial Public Class FormAtendimento
                 ElseIf Not drEmpresa.Item("COD_TABELA_PADRAO").ToString = String.Empty AndAlso
                     Not drEmpresa.Item("COD_TABELA_PADRAO").ToString.Trim = "0" Then
                     _drPrdPromo = PesquisaPromocao(drEmpresa.Item("COD_TABELA_PADRAO").ToString.Trim, _oComandoLocal)
-                    If _drPromocao IsNot Nothing Then sMsgAux = _drPromocao.Item("COD_PROMOCAO").ToString.Trim Else strMsg = String.Empty
+                    If _drPrdPromo IsNot Nothing Then sMsgAux = _drPrdPromo.Item("COD_PROMOCAO").ToString.Trim Else strMsg = String.Empty
                 Else
                     strMsg = String.Empty
                 End If
@@ -281,6 +281,7 @@ Partial Public Class FormAtendimento
             ' CSng throws on a non-numeric value, which lands in the Catch.
             If objAUX.TestNumero(strTamanhoFonteTicketRestaurante) = False Then strTamanhoFonteTicketRestaurante = "7"
             If objAUX.TestNumero(strTamanhoFonteTicket) = False Then strTamanhoFonteTicket = "11"
+            newFont.Dispose()
 
             If drEmpresa.Item("COD_RAMO") = "R" Then
                 newFont = New Font(strFonteTicketRestaurante, Convert.ToInt32(strTamanhoFonteTicketRestaurante))
@@ -307,6 +308,7 @@ Partial Public Class FormAtendimento
                 If strLinha Is Nothing AndAlso _ReadFileImprimir.EndOfStream Then
                     Exit While
                 End If
+                newFont.Dispose()
                 ' Bold applies only to the total lines, and only when the matching Negrito key is
                 ' "S". Every other line rebuilds the regular font, so bold never carries over to
                 ' the next line.
@@ -337,8 +339,9 @@ Partial Public Class FormAtendimento
                     Dim strImg As String = strLinha
                     strImg = strImg.Replace("@img", "")
                     If System.IO.File.Exists(strImg) Then
-                        Dim _image As Drawing.Image = Drawing.Image.FromFile(strImg)
-                        e.Graphics.DrawImage(_image, 10, yPos, 250, 140)
+                        Using _image As Drawing.Image = Drawing.Image.FromFile(strImg)
+                            e.Graphics.DrawImage(_image, 10, yPos, 250, 140)
+                        End Using
                     End If
                     bImg = False
                     yPos = yPos + 155
@@ -362,6 +365,8 @@ Partial Public Class FormAtendimento
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro prtDoc_PrintPage", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If newFont IsNot Nothing Then newFont.Dispose()
         End Try
     End Sub
     Private Sub Orcamento()
@@ -412,6 +417,7 @@ Partial Public Class FormAtendimento
                 MessageBox.Show(Me, "Não Existe Orcamento Selecionado!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         End If
+        frm.Dispose()
     End Sub
     Private Sub Sair()
         Try
