@@ -360,7 +360,7 @@ Partial Public Class FormAtendimento
 
                             ' sStr collects each matched key once, each followed by ";", in the
                             ' order first seen. The loop below walks this list.
-                            If sStr.IndexOf(sChaveAtual & ";") < 0 Then
+                            If (";" & sStr).IndexOf(";" & sChaveAtual & ";") < 0 Then
                                 sStr += sChaveAtual & ";"
                             End If
 
