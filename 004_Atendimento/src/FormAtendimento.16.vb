@@ -444,6 +444,7 @@ Partial Public Class FormAtendimento
                                             If ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrPromo).Value > 0 Then
                                                 dVlrDescLinha = ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrPromo).Value * ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.Qtd).Value
                                                 ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrDesc).Value -= dVlrDescLinha
+                                                ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrLquido).Value += dVlrDescLinha
                                             End If
 
                                             ' Promotion units are spread over the product's rows
@@ -453,7 +454,7 @@ Partial Public Class FormAtendimento
                                                 ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrPromo).Value = dDescval
                                                 iQtd = iQtd - ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.Qtd).Value
                                             Else
-                                                ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrPromo).Value = dDescval
+                                                ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrPromo).Value = dDescval * iQtd / ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.Qtd).Value
                                                 iQtd = 0
                                             End If
 
@@ -464,9 +465,9 @@ Partial Public Class FormAtendimento
                                             End If
 
                                             ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrDesc).Value += (ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrPromo).Value * ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.Qtd).Value)
-                                            ' The whole accumulated VlrDesc, not just the
-                                            ' promotion part, comes off the row's net value.
-                                            ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrLquido).Value -= ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrDesc).Value
+                                            ' Only the promotion part comes off the row's net
+                                            ' value.
+                                            ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrLquido).Value -= (ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.VlrPromo).Value * ProdutoDataGridView.Rows(iGrid).Cells(TabOrcamento.Qtd).Value)
 
                                             If iQtd = 0 Then Exit For
 
@@ -549,10 +550,10 @@ Partial Public Class FormAtendimento
                 ' finishing checks run.
                 VerificaGrid()
 
-                If _strOrcamento.dVLR_TROCA <> 0 Then
-                    Troca(_strOrcamento.dVLR_TROCA)
-                End If
+            End If
 
+            If _strOrcamento.dVLR_TROCA <> 0 Then
+                Troca(_strOrcamento.dVLR_TROCA)
             End If
 
         Catch ex As Exception
