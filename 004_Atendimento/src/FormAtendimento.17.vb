@@ -226,7 +226,7 @@ Partial Public Class FormAtendimento
                             PerDescTextBox.SelectAll()
                         End If
                     Case "PERDESCTOTTEXTBOX"
-                        PerDescTextBox.Text = objAUX.FormatDec(PerDescTotTextBox.Text, 2, True)
+                        PerDescTotTextBox.Text = objAUX.FormatDec(PerDescTotTextBox.Text, 2, True)
                         dDesconto = PerDescTotTextBox.Text
                         bAutorizaDesc = False
 
@@ -425,7 +425,7 @@ Partial Public Class FormAtendimento
                     Case "VALORTEXTBOX"
                         Valor()
                     Case "VENDEDORTEXTBOX"
-                        ProdutoTextBox.Enabled = False
+                        ProdutoTextBox.Enabled = True
                         If ProdutoTextBox.Enabled Then
                             ProdutoTextBox.Select()
                             ProdutoTextBox.SelectAll()
@@ -439,7 +439,7 @@ Partial Public Class FormAtendimento
 
 
     Private Sub FormAtend_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        Dim oForm As New FormDadosVda
+        Dim oForm As FormDadosVda = Nothing
 
         Try
             Select Case e.KeyCode
@@ -504,9 +504,11 @@ Partial Public Class FormAtendimento
                     ' data window.
                     If System.Windows.Forms.Control.ModifierKeys = System.Windows.Forms.Keys.Alt Then
                         If ProdutoDataGridView.RowCount > 0 Then
+                            oForm = New FormDadosVda
                             oForm._sNroVda = NroVendaTextBox.Text
                             oForm._ProdGrid = ProdutoDataGridView
                             oForm.ShowDialog(Me)
+                            oForm.Dispose()
                         End If
                     End If
                 Case Else
