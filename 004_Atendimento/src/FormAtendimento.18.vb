@@ -90,6 +90,8 @@ Partial Public Class FormAtendimento
                                             e.Handled = True
                                             Exit Sub
                                         End If
+                                    Else
+                                        e.Handled = True
                                     End If
                                 Else
                                     ' Answering No drops the key, so the quantity is left
