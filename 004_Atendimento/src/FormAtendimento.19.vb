@@ -169,6 +169,9 @@ Partial Public Class FormAtendimento
                             If dDescDigitado > 0 AndAlso .Cells(26).Value > 0 Then
                                 MessageBox.Show(Me, "Produto em Promoção, Desconto Não Permitido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                 .Cells(indiceColuna).Value = objAUX.FormatDec(0, 2, True)
+                                If _strOrcamento.dVLR_TROCA <> 0 AndAlso Not _bCalcTroca Then
+                                    Troca(_strOrcamento.dVLR_TROCA)
+                                End If
                                 Exit Sub
                             End If
                             ' Only the first discount pair is cleared. The amounts in columns
@@ -195,7 +198,7 @@ Partial Public Class FormAtendimento
                             oRow = dtmaster.Rows(0)
                             'Valida Alçada Maxima de desconto
                             bRetorno = FuncoesClass.PermiteDesconto(Me, oRow, _drVendedor, publica.oCliDataRow, _oComandoLocal, NroVendaTextBox.Text.Trim, False, String.Empty, dDescDigitado, dDescLimite, True)
-                            If dDescDigitado > 0 Then
+                            If bRetorno AndAlso dDescDigitado > 0 Then
                                 'Valida Margem de Lucro
                                 bRetorno = FuncoesClass.DescontoMargem(Me, False, _oComandoLocal, NroVendaTextBox.Text.Trim, dDescDigitado, _bDescCusto, _dDescMargem, _sDescLinha, ProdutoDataGridView.Rows(indiceLinha))
                             End If
@@ -218,10 +221,13 @@ Partial Public Class FormAtendimento
                     .Cells(7).Value = "T" AndAlso
                     indiceColuna = 14 AndAlso .Cells(indiceColuna).IsInEditMode Then
                     ' Returned quantities are stored negative, so a positive entry is negated.
-                    If Not IsNumeric(.Cells(indiceColuna).Value) OrElse .Cells(indiceColuna).Value > 0 Then
+                    If Not IsNumeric(.Cells(indiceColuna).Value) Then
+                        .Cells(indiceColuna).Value = -1
+                    ElseIf .Cells(indiceColuna).Value > 0 Then
                         .Cells(indiceColuna).Value = .Cells(indiceColuna).Value * (-1)
-                    ElseIf Convert.ToDecimal(.Cells(indiceColuna).Value) > _dQtdConfig Then
-                        .Cells(indiceColuna).Value = _dQtdConfig
+                    End If
+                    If Convert.ToDecimal(.Cells(indiceColuna).Value) * -1 > _dQtdConfig Then
+                        .Cells(indiceColuna).Value = _dQtdConfig * -1
                     End If
                     dQtd = Convert.ToDecimal(.Cells(indiceColuna).Value)
                     ' dQtd must be negative from here on. The amounts below use its positive form.
@@ -298,6 +304,7 @@ Partial Public Class FormAtendimento
                 Case "PERDESCTEXTBOX"
                     'Percentual de Desconto
                     If PerDescTextBox.Text <> String.Empty _
+                    AndAlso IsNumeric(PerDescTextBox.Text) _
                     AndAlso Convert.ToDecimal(PerDescTextBox.Text) >= 0 Then
                         Exit Sub
                     End If
