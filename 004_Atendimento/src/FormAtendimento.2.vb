@@ -138,10 +138,10 @@ Partial Public Class FormAtendimento
             If F3Button.Enabled = True Then
                 F3Button.Enabled = False
 
-                ' Confirmation is asked only when the grid has items and AutorizaAbandono returns
-                ' True. Answering No keeps the current quote and leaves.
-                If ProdutoDataGridView.Rows.Count > 0 AndAlso FuncoesClass.AutorizaAbandono(False, Almevik.ProPublicas.sUser, _oComandoLocal, NroVendaTextBox.Text.Trim) Then
-                    If MessageBox.Show(Me, "Abandona Orçamento ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then
+                ' Confirmation is asked only when the grid has items. Answering No, or
+                ' AutorizaAbandono returning False, keeps the current quote and leaves.
+                If ProdutoDataGridView.Rows.Count > 0 Then
+                    If MessageBox.Show(Me, "Abandona Orçamento ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No OrElse Not FuncoesClass.AutorizaAbandono(False, Almevik.ProPublicas.sUser, _oComandoLocal, NroVendaTextBox.Text.Trim) Then
                         F3Button.Enabled = True
                         Return
                     End If
