@@ -34,6 +34,7 @@ Partial Public Class FormAtendimento
             End If
             F10Button.Enabled = True
         Catch ex As Exception
+            F10Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F10Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Focus goes back to the product field only when that field can take it.
@@ -45,7 +46,7 @@ Partial Public Class FormAtendimento
     End Sub
 
     Private Sub F11Button_Click(sender As Object, e As EventArgs) Handles F11Button.Click
-        Dim _FrmObs As New FormObs
+        Dim _FrmObs As FormObs = Nothing
         Try
             If F11Button.Enabled = False Then Exit Sub
             F11Button.Select()
@@ -58,12 +59,14 @@ Partial Public Class FormAtendimento
             ' The observation is read back from the dialog after it closes and kept in the quote
             ' in memory.
             _strOrcamento.sDSC_OBSERVACAO = _FrmObs._sTexto
+            F11Button.Enabled = True
 
         Catch ex As Exception
+            F11Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F11Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            ' This Finally re-enables F11 on every path, including the early exit.
-            If F11Button.Enabled = False Then F11Button.Enabled = True
+            ' F11 is re-enabled in the Try and Catch paths, not on the early exit.
+            If _FrmObs IsNot Nothing Then _FrmObs.Dispose()
             If ProdutoTextBox.Enabled = True Then
                 ProdutoTextBox.Select()
                 ProdutoTextBox.SelectAll()
@@ -122,7 +125,7 @@ Partial Public Class FormAtendimento
             ' A pending exchange calculation is undone first, so the totals below start from the
             ' plain grid.
             If _bCalcTroca = True Then DesfazTroca(False)
-            If _dtF3.Rows.Count > 0 Then
+            If _dtF3 IsNot Nothing AndAlso _dtF3.Rows.Count > 0 Then
                 For Each _drProdGrid As DataGridViewRow In ProdutoDataGridView.Rows
                     ' Rows whose FaturarReceita is "C" keep the typed value and are not
                     ' recalculated.
@@ -250,6 +253,7 @@ Partial Public Class FormAtendimento
             ProdutoTextBox.Select()
             FaltaButton.Enabled = True
         Catch ex As Exception
+            FaltaButton.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro FaltaButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -450,6 +454,7 @@ Partial Public Class FormAtendimento
                 SubsDetalheButton.Enabled = True
             End If
         Catch ex As Exception
+            SubsDetalheButton.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro SubsDetalheButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -481,10 +486,11 @@ Partial Public Class FormAtendimento
             TrocaButton.Enabled = True
 
         Catch ex As Exception
+            TrocaButton.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro TrocaButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            ' A product field left disabled still gets focus back here.
-            If Not ProdutoTextBox.Enabled Then
+            ' Focus goes back to the product field only when that field can take it.
+            If ProdutoTextBox.Enabled Then
                 ProdutoTextBox.Focus()
                 ProdutoTextBox.SelectAll()
             End If
