@@ -224,7 +224,7 @@ Partial Public Class FormAtendimento
                 End If
 
                 If _strOrcamento.dVLR_SERVICO > 0 Then
-                    strBuilder.AppendLine("Acrescimo R$" & objSTR.PadL(_strOrcamento.dVLR_SERVICO, 10))
+                    strBuilder.AppendLine("Acrescimo R$" & objSTR.PadL(objAUX.FormatDec(_strOrcamento.dVLR_SERVICO, iCasasVlr, True), 10))
                 End If
 
                 msgImpressao = "frete"
@@ -234,7 +234,7 @@ Partial Public Class FormAtendimento
                     If Not _strOrcamento.sCOD_TIPO_FRETE Is Nothing AndAlso Not _strOrcamento.sCOD_TIPO_FRETE = "" Then
                         strBuilder.AppendLine("Codigo Frete " & objSTR.PadL(_strOrcamento.sCOD_TIPO_FRETE & "-" & _strOrcamento.sDSC_TIPO_FRETE, 30))
                     End If
-                    strBuilder.AppendLine("Frete R$" & objSTR.PadL(_strOrcamento.dVLR_FRETE, 10))
+                    strBuilder.AppendLine("Frete R$" & objSTR.PadL(objAUX.FormatDec(_strOrcamento.dVLR_FRETE, iCasasVlr, True), 10))
                 End If
                 ' 54 + 9 + 9 + 9 = 81. Desconto and Total line up under the item columns in both
                 ' layouts. The quantity total lines up only in the layout without the % column,
