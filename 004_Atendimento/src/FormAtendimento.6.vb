@@ -224,6 +224,7 @@ Partial Public Class FormAtendimento
                             Else
                                 MessageBox.Show(Me, "Usuário Não Autorizado", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 _bCancelClose = True
+                                _drVendedor = Nothing
                             End If
 
                         Else
