@@ -79,13 +79,14 @@ Partial Public Class FormAtendimento
             ' are saved.
             If _strEntrega.sDSC_ENDERECO IsNot Nothing AndAlso _strEntrega.sDSC_ENDERECO.ToString.Trim <> String.Empty Then
                 If _bPrazoPagto Then
+                    DtpPrazo.Dispose()
                     DtpPrazo = New FormPrazo
                     DtpPrazo._sTipo = "P"
                     ' Days already saved on the order take precedence. Otherwise the deadline is
                     ' recovered from the observation text. Example: "Entregar cedo Pagamento 30
                     ' Dias" gives "30 Dias" after the 10-character marker and 30 as days, and the
-                    ' observation is cut back to "Entregar cedo ". The text after the marker must
-                    ' contain " Dias", or the Substring call throws.
+                    ' observation is cut back to "Entregar cedo ". The days are taken only when the
+                    ' text after the marker contains " Dias".
                     If _strOrcamento.iNRO_DIAS_PRAZO > 0 Then
                         DtpPrazo._iRetorno = _strOrcamento.iNRO_DIAS_PRAZO
                     Else
@@ -98,7 +99,9 @@ Partial Public Class FormAtendimento
                                 ' The text before " Dias" is converted implicitly to a number.
                                 ' Text that is not numeric raises an exception, which the outer
                                 ' Catch handles.
-                                DtpPrazo._iRetorno = DtpPrazo._sRetorno.Substring(0, iPos)
+                                If iPos >= 0 Then
+                                    DtpPrazo._iRetorno = DtpPrazo._sRetorno.Substring(0, iPos)
+                                End If
                                 iPos = strProcura.IndexOf("Pagamento ")
                                 _strOrcamento.sDSC_OBSERVACAO = strProcura.Substring(0, iPos)
                             Else
@@ -106,6 +109,7 @@ Partial Public Class FormAtendimento
                             End If
                         End If
                     End If
+                    strObservacao = If(_strOrcamento.sDSC_OBSERVACAO, String.Empty)
                     DtpPrazo.ShowDialog(Me)
                     ' The chosen values are copied back only when _bF9 is False. Otherwise the
                     ' order keeps its previous values.
@@ -119,6 +123,7 @@ Partial Public Class FormAtendimento
                 ' The delivery deadline is prefilled only from saved days. No text is parsed for
                 ' it.
                 If _bPrazoEntrega Then
+                    DtpPrazo.Dispose()
                     DtpPrazo = New FormPrazo
                     DtpPrazo._sTipo = "E"
                     If _strOrcamento.iNRO_DIAS_ENTREGA > 0 Then
@@ -205,7 +210,7 @@ Partial Public Class FormAtendimento
                             End Select
                         End If
                         If _strOrcamento.sFLG_TIPO_ACRESCIMO Is Nothing Then
-                            _strOrcamento.sFLG_TIPO_ACRESCIMO = drEmpresa.Item("FLG_ACRESCIMO").ToString
+                            _strOrcamento.sFLG_TIPO_ACRESCIMO = drEmpresa.Item("FLG_TIPO_ACRESCIMO").ToString
                         End If
                         ' The company PER_ACRESCIMO is used only for "P" or "V" types, and only
                         ' when nothing was restored.
@@ -390,7 +395,7 @@ Partial Public Class FormAtendimento
                             ' when it is Nothing, not when it is empty. The company percentage and
                             ' the radio buttons are then set from that type.
                             If _strOrcamento.sFLG_TIPO_ACRESCIMO Is Nothing Then
-                                _strOrcamento.sFLG_TIPO_ACRESCIMO = drEmpresa.Item("FLG_ACRESCIMO").ToString
+                                _strOrcamento.sFLG_TIPO_ACRESCIMO = drEmpresa.Item("FLG_TIPO_ACRESCIMO").ToString
                                 If FrmAcresc._dAcrescimo = 0 Then
                                     FrmAcresc._dAcrescimo = drEmpresa.Item("PER_ACRESCIMO")
                                 End If
@@ -546,6 +551,12 @@ Partial Public Class FormAtendimento
                         ' "Imprimir". Code must test the DialogResult value, never the caption,
                         ' and Cancel here means print after saving.
                         eResult = oMsgBox.SvMsgBox("Atenção", "Confirma Venda ?", MessageBoxIcon.Question, strBtns, strBtnTxt, Me, System.Windows.Forms.DialogResult.OK, ContentAlignment.MiddleCenter)
+                        If eResult <> Windows.Forms.DialogResult.OK AndAlso eResult <> Windows.Forms.DialogResult.Cancel Then
+                            Call VoltaDescTot()
+                            Call EncerraTelaOrcamento(False, True)
+                            ProdutoTextBox.Select()
+                            Exit Try
+                        End If
                         eRetorno = GravaOrcamento("V")
                         If eRetorno Then
                             If drEmpresa.Item("COD_RAMO").ToString = "R" Then
@@ -598,7 +609,7 @@ Partial Public Class FormAtendimento
                                     End Select
                                 End If
                                 If _strOrcamento.sFLG_TIPO_ACRESCIMO Is Nothing Then
-                                    _strOrcamento.sFLG_TIPO_ACRESCIMO = drEmpresa.Item("FLG_ACRESCIMO").ToString
+                                    _strOrcamento.sFLG_TIPO_ACRESCIMO = drEmpresa.Item("FLG_TIPO_ACRESCIMO").ToString
                                 End If
                                 If _strOrcamento.sFLG_TIPO_ACRESCIMO.ToString.Trim = "P" OrElse _strOrcamento.sFLG_TIPO_ACRESCIMO.ToString.Trim = "V" Then
                                     If FrmAcresc._dAcrescimo = 0 Then
@@ -809,7 +820,7 @@ Partial Public Class FormAtendimento
                                             End Select
                                         End If
                                         If _strOrcamento.sFLG_TIPO_ACRESCIMO Is Nothing Then
-                                            _strOrcamento.sFLG_TIPO_ACRESCIMO = drEmpresa.Item("FLG_ACRESCIMO").ToString
+                                            _strOrcamento.sFLG_TIPO_ACRESCIMO = drEmpresa.Item("FLG_TIPO_ACRESCIMO").ToString
                                         End If
                                         If _strOrcamento.sFLG_TIPO_ACRESCIMO.ToString.Trim = "P" OrElse _strOrcamento.sFLG_TIPO_ACRESCIMO.ToString.Trim = "V" Then
                                             If FrmAcresc._dAcrescimo = 0 Then
@@ -923,6 +934,7 @@ Partial Public Class FormAtendimento
                                             Call Conexao.Util.Registra_Ocor("Não Foi POssível Enviar Email (" & _strOrcamento.sNRO_ORCAMENTO & ")", _oData.DToS(drEmpresa.Item("DTA_FATURAMENTO")), Almevik.ProPublicas.sCodLoja, "Y", _strOrcamento.sNRO_ORCAMENTO, _strOrcamento.sCOD_ATENDENTE, _oComandoLocal.Connection)
                                             Call EncerraTelaOrcamento(False, True)
                                             ProdutoTextBox.Select()
+                                            Return eRetorno
                                         End If
                                     Catch ex As Exception
                                         ' Choosing to continue after an error appends the text
@@ -935,6 +947,7 @@ Partial Public Class FormAtendimento
                                         Else
                                             Call EncerraTelaOrcamento(False, True)
                                             ProdutoTextBox.Select()
+                                            Return eRetorno
                                         End If
                                     End Try
                                 Else
@@ -994,6 +1007,10 @@ Partial Public Class FormAtendimento
             MessageBox.Show(Me, ex.Message, "Erro ConfirmaOrcamento", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Call Conexao.Util.Registra_Ocor("Não Foi Possível Finalizar ConfirmaOrcamento (" & _strOrcamento.sNRO_ORCAMENTO & ")" & Chr(13) & Chr(10) & ex.Message, _oData.DToS(drEmpresa.Item("DTA_FATURAMENTO")), Almevik.ProPublicas.sCodLoja, "Y", _strOrcamento.sNRO_ORCAMENTO, _strOrcamento.sCOD_ATENDENTE, _oComandoLocal.Connection)
             eRetorno = False
+        Finally
+            FrmFPgto.Dispose()
+            FrmAcresc.Dispose()
+            DtpPrazo.Dispose()
         End Try
 
         Return eRetorno
