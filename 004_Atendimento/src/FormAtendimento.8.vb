@@ -77,7 +77,7 @@ Partial Public Class FormAtendimento
                         End If
                     End If
 
-                    dtGrupos = DadosVendedor(Me, _drVendedor("COD_USUARIO_SISTEMA"), sCodLoja)
+                    If _drVendedor IsNot Nothing Then dtGrupos = DadosVendedor(Me, _drVendedor("COD_USUARIO_SISTEMA"), sCodLoja)
 
                     For I = 0 To ProdutoDataGridView.Rows.Count - 1
 
@@ -89,7 +89,7 @@ Partial Public Class FormAtendimento
 
                             ' The first matching product line gives the limit. With no match the
                             ' limit stays 0.
-                            drLIn = dtGrupos.Select("COD_LINHA_PRODUTO = '" & ProdutoDataGridView.Rows(I).Cells(63).Value & "'")
+                            If _drVendedor IsNot Nothing Then drLIn = dtGrupos.Select("COD_LINHA_PRODUTO = '" & ProdutoDataGridView.Rows(I).Cells(63).Value & "'")
                             If drLIn IsNot Nothing AndAlso drLIn.Length > 0 Then
                                 dLimite = drLIn(0).Item("PER_LIMITADOR")
                             End If
@@ -233,7 +233,7 @@ Partial Public Class FormAtendimento
                                     If .Cells(27).Value < 0 Then .Cells(27).Value = 0
 
                                     If .Cells(15).Value > 0 Then
-                                        .Cells(24).Value = (100 * .Cells(27).Value) / .Cells(15).Value
+                                        .Cells(24).Value = (100 * .Cells(27).Value * .Cells(14).Value) / .Cells(15).Value
                                     Else
                                         .Cells(24).Value = 0.0
                                     End If
@@ -298,15 +298,15 @@ Partial Public Class FormAtendimento
 
                                 If .Cells(14).Value > 0 Then
 
-                                    dDifer = dDifer / .Cells(14).Value
+                                    Dim dDiferUni As Decimal = dDifer / .Cells(14).Value
 
-                                    If .Cells(27).Value >= dDifer Then
-                                        .Cells(27).Value -= dDifer
+                                    If .Cells(27).Value >= dDiferUni Then
+                                        .Cells(27).Value -= dDiferUni
                                         .Cells(27).Value = objAUX.FormatDec(.Cells(27).Value, iCasasVlr, True)
 
                                         If bFinal Then
 
-                                            .Cells(30).Value += dDifer * .Cells(14).Value
+                                            .Cells(30).Value += dDiferUni * .Cells(14).Value
                                             .Cells(30).Value = objAUX.FormatDec(.Cells(30).Value, 2, True)
 
                                         End If
@@ -314,7 +314,7 @@ Partial Public Class FormAtendimento
                                         If .Cells(27).Value = 0 Then
                                             .Cells(24).Value = 0.0
                                         Else
-                                            .Cells(24).Value = objAUX.FormatDec(((100 * .Cells(27).Value) / .Cells(15).Value), 2, True)
+                                            .Cells(24).Value = objAUX.FormatDec(((100 * .Cells(27).Value * .Cells(14).Value) / .Cells(15).Value), 2, True)
                                         End If
 
                                         Exit For
@@ -368,11 +368,13 @@ Partial Public Class FormAtendimento
             Else
                 Try
 
-                    ' A failed load is ignored. The path stays non-empty, so the previous picture
-                    ' remains instead of the default logo.
+                    ' A failed load falls back to the default logo.
+                    Dim oImagemAnterior As System.Drawing.Image = LogoPictureBox.Image
                     LogoPictureBox.Image = New System.Drawing.Bitmap(sCodProduto)
+                    If oImagemAnterior IsNot Nothing Then oImagemAnterior.Dispose()
 
                 Catch ex As Exception
+                    sCodProduto = ""
                 End Try
 
             End If
@@ -383,7 +385,9 @@ Partial Public Class FormAtendimento
         ' handler with no sender or arguments.
         If sCodProduto = "" Then
 
+            Dim oImagemPadraoAnt As System.Drawing.Image = LogoPictureBox.Image
             LogoPictureBox.Image = My.Resources.LogoPictureBox_Image
+            If oImagemPadraoAnt IsNot Nothing Then oImagemPadraoAnt.Dispose()
 
             ProdutoDataGridView_RowsAdded(Nothing, Nothing)
         End If
