@@ -141,6 +141,8 @@ Public Class FormCartaoOrcamento
         Catch ex As Exception
             ' Wrapped and rethrown. The form KeyDown handler shows the message.
             Throw New Exception("Erro Excluir" & vbNewLine & ex.Message)
+        Finally
+            oLogSql.Dispose()
         End Try
     End Function
     Private Function Liberar(ByVal sMsg As String) As Boolean
@@ -194,6 +196,7 @@ Public Class FormCartaoOrcamento
                 ' After Yes, sMsg holds the abandonment text, which goes into the log in
                 ' parentheses.
                 If sMsg = String.Empty OrElse sMsg <> "999999" Then
+                    _drComanda = Nothing
                     oLogSql._sCodLoja = ProPublicas.sCodLoja
                     oLogSql._oConexao = _oComando.Connection
                     oLogSql.ShowDialog(Me)
@@ -224,6 +227,7 @@ Public Class FormCartaoOrcamento
             Throw New Exception("Erro Liberar " & vbNewLine & ex.Message)
         Finally
             oSMsg = Nothing
+            oLogSql.Dispose()
         End Try
     End Function
     Private Sub FormCartaoComanda_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -257,7 +261,7 @@ Public Class FormCartaoOrcamento
     End Sub
     Private Sub PesquisaCartao2(ByVal sCartao As String)
         Dim dt As New DataTable
-        Dim frm As Formbrowser
+        Dim frm As Formbrowser = Nothing
         Dim sFoco As New String(String.Empty)
         Dim sUser As New String(String.Empty)
 
@@ -456,6 +460,8 @@ Public Class FormCartaoOrcamento
             Me.CartaoComboBox.SelectAll()
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro PesquisaCartao2", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If frm IsNot Nothing Then frm.Dispose()
         End Try
     End Sub
 
