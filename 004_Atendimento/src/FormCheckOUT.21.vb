@@ -204,7 +204,7 @@ Partial Public Class FormCheckOut
                         dVlrTotDesc -= dValorAuxiliar
                         drItens("VLR_LIQUIDO") += dValorAuxiliar
                     Else
-                        drItens("VLR_LIQUIDO") += 0.01
+                        drItens("VLR_LIQUIDO") += dValorAuxiliar
                         drItens("VLR_ITEM") += dValorAuxiliar
                         drItens("VALOR_VENDA") += dValorAuxiliar
                     End If
