@@ -26,6 +26,7 @@ Partial Public Class FormCheckOut
         Dim bEcf As Boolean = True
         Dim bAut As Boolean
         Dim bAutItem As Boolean
+        Dim bCanc As Boolean
 
         Dim sMsgAuto As String = New String("")
         Dim sCodPbm As New String("")
@@ -79,6 +80,7 @@ Partial Public Class FormCheckOut
                                 bAutItem = True
                                 ' For PBM "T", COD_PBM is filled when the row's product code
                                 ' appears in the authorization product list.
+                                sCodPbm = String.Empty
                                 If _strPbmAut.sCodPbm IsNot Nothing AndAlso _strPbmAut.sCodPbm <> String.Empty Then
                                     Select Case _strPbmAut.sCodPbm
                                         Case "T"
@@ -139,6 +141,7 @@ Partial Public Class FormCheckOut
                                         SizeGridCancel(ProdutoDataGridView, keyRow)
                                         LimpaReceita(keyRow, ProdutoDataGridView)
                                         VerificaGrid(False, False, False)
+                                        bCanc = True
                                         ' Only the first matching row is cancelled. After a failed
                                         ' printer cancel the loop goes on to the other rows.
                                         Exit For
@@ -147,6 +150,7 @@ Partial Public Class FormCheckOut
                                     End If
                                 End If
                             Next
+                            If Not bCanc Then Exit Sub
                             If _sInfProd.ToUpper = "S" AndAlso _dtICartao.Rows.Count > 0 Then
                                 ' Spreads the cancelled quantity over card items of the same
                                 ' product. If the cancelled quantity is 3 and the card rows hold 2
@@ -157,11 +161,13 @@ Partial Public Class FormCheckOut
                                     If aDath("COD_PRODUTO").ToString = odrDsc("COD_PRODUTO").ToString Then
                                         If aDath("QTD_PEDIDO") = odrDsc("QTD_PEDIDO") Then
                                             sLstIten = sLstIten & CStr(iCart) & ";"
+                                            odrDsc("QTD_PEDIDO") = 0
                                         ElseIf aDath("QTD_PEDIDO") <= odrDsc("QTD_PEDIDO") Then
                                             sLstIten = sLstIten & CStr(iCart) & ";"
                                             odrDsc("QTD_PEDIDO") = odrDsc("QTD_PEDIDO") - aDath("QTD_PEDIDO")
                                         Else
                                             aDath("QTD_PEDIDO") = aDath("QTD_PEDIDO") - odrDsc("QTD_PEDIDO")
+                                            odrDsc("QTD_PEDIDO") = 0
                                         End If
                                     End If
                                 Next
