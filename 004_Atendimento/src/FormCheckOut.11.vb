@@ -1015,6 +1015,8 @@ Partial Public Class FormCheckOut
 
                                     If Not (FinalizarTEF(dtPagami, clsNfce, bFechaTEF)) Then
                                         DocComprovante = "Erro ao Finalizar TEF !"
+                                        bRet = False
+                                        Call Fim_TEF_VDA(DocComprovante, "Atenção", bCFeVincula, bFechaTEF)
                                     End If
 
                                 End If
