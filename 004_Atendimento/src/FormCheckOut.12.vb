@@ -92,7 +92,9 @@ Partial Public Class FormCheckOut
                 ' If the file exists but fails to load, the error is ignored. The picture box
                 ' keeps its current image, and the default is not restored.
                 Try
+                    Dim oImagemAnterior As Drawing.Image = Me.LogoPictureBox.Image
                     Me.LogoPictureBox.Image = New Drawing.Bitmap(sCodProduto)
+                    If oImagemAnterior IsNot Nothing Then oImagemAnterior.Dispose()
 
                 Catch ex As Exception
 
@@ -101,7 +103,9 @@ Partial Public Class FormCheckOut
         End If
 
         If sCodProduto = "" Then
+            Dim oImagemPadraoAnterior As Drawing.Image = Me.LogoPictureBox.Image
             Me.LogoPictureBox.Image = My.Resources.LogoPictureBox_Image
+            If oImagemPadraoAnterior IsNot Nothing Then oImagemPadraoAnterior.Dispose()
 
             ' The handler is called with Nothing for both arguments, so it must not use sender or
             ' e.
@@ -132,9 +136,9 @@ Partial Public Class FormCheckOut
                 ' Only the last item takes the leftover. In the example it gets 3.34, so the parts
                 ' add up to exactly 10.00. This works only if the caller starts both accumulators
                 ' at zero and sets bUltimo on the final item alone. When the rounded parts go over
-                ' the total, nothing is taken back.
+                ' the total, the excess is taken back from the last item.
                 If bUltimo Then
-                    If Me._strOrcamento.dVLR_SERVICO > dAuxServico Then
+                    If Me._strOrcamento.dVLR_SERVICO <> dAuxServico Then
                         dValor += (Me._strOrcamento.dVLR_SERVICO - dAuxServico)
                         dAuxServico += (Me._strOrcamento.dVLR_SERVICO - dAuxServico)
                     End If
@@ -151,7 +155,7 @@ Partial Public Class FormCheckOut
                 dValor = objAUX.FormatDec((Me._strOrcamento.dVLR_FRETE * dPercent) / 100, 2, True)
                 dAuxFrete += dValor
                 If bUltimo Then
-                    If Me._strOrcamento.dVLR_FRETE > dAuxFrete Then
+                    If Me._strOrcamento.dVLR_FRETE <> dAuxFrete Then
                         dValor += (Me._strOrcamento.dVLR_FRETE - dAuxFrete)
                         dAuxFrete += (Me._strOrcamento.dVLR_FRETE - dAuxFrete)
                     End If
@@ -311,6 +315,8 @@ Partial Public Class FormCheckOut
 
         Catch ex As Exception
             Throw New Exception("Erro Entrega " & ControlChars.CrLf & ex.Message)
+        Finally
+            fEntregas.Dispose()
         End Try
     End Sub
 
@@ -402,6 +408,10 @@ Partial Public Class FormCheckOut
                     dVlrUnit = objAUX.FormatDec(Me._drProd.Item("VALOR_VENDA"), ProPublicas.iCasasVlr, True)
                     dVlrAcre = CDec(dRow.Cells(26).Value)
                     dVlrDesc = CDec(dRow.Cells(29).Value)
+                    sCodPbmCred = Convert.ToString(dRow.Cells(16).Value)
+                    If Convert.ToString(dRow.Cells(71).Value).Trim <> String.Empty Then
+                        dReceita = Convert.ToDecimal(dRow.Cells(71).Value)
+                    End If
                     ' With bCartao the line keeps the discount already on it. Otherwise the
                     ' percentage typed on screen replaces it and becomes a per-unit value.
                     If Not bCartao Then
