@@ -55,9 +55,9 @@ Partial Public Class FormCheckOut
             If Not _bFecha Then
                 F9Button_Click(sender, New EventArgs)
                 e.Cancel = _bCancelClose
-                ' This runs even when e.Cancel was set, so the register goes back to "A" while the
+                ' This runs only when the close goes ahead, so the register stays in use while the
                 ' form stays open.
-                AlteraStsCaixa("A", _drCaixa, _oComandoLocal)
+                If Not e.Cancel Then AlteraStsCaixa("A", _drCaixa, _oComandoLocal)
             Else
                 ' The closing path depends on the register state. If _drCaixa is Nothing, or its
                 ' status is not "A" or "U", the quote status is restored instead.
@@ -167,7 +167,7 @@ Partial Public Class FormCheckOut
             objLogERR.Caixa = _drCaixa("cod_usuario_sistema").ToString
 
 
-            F7Button.Enabled = _drCaixa("FLG_ALTERA_VENDEDOR") = "S"
+            F7Button.Enabled = _drCaixa("FLG_ALTERA_VENDEDOR").ToString = "S"
 
 
             sSeVazio = "N"
