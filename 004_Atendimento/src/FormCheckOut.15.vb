@@ -144,7 +144,7 @@ Partial Public Class FormCheckOut
 
             Me.F5Button.Enabled = bInicia
             Me.F6Button.Enabled = True
-            Me.F7Button.Enabled = (Me._drCaixa.Item("FLG_ALTERA_VENDEDOR") = "S")
+            Me.F7Button.Enabled = (Me._drCaixa.Item("FLG_ALTERA_VENDEDOR").ToString = "S")
             Me.F8Button.Enabled = True
 
             If Me._bF8 Then
@@ -168,8 +168,8 @@ Partial Public Class FormCheckOut
 
             Me.ProdutoDataGridView.Enabled = True
 
-            ' CurrentCell is touched only when the grid has rows.
-            If Me.ProdutoDataGridView.Rows.Count > 0 Then
+            ' CurrentCell is touched only when the grid has rows and a current cell.
+            If (Me.ProdutoDataGridView.Rows.Count > 0) AndAlso (Me.ProdutoDataGridView.CurrentCell IsNot Nothing) Then
                 Me.ProdutoDataGridView.CurrentCell.Selected = False
             End If
 
@@ -210,7 +210,7 @@ Partial Public Class FormCheckOut
             For Each oControl In oControls
                 ' Child controls are visited before the control itself, but only Buttons are
                 ' recorded or changed.
-                If ((oControl.Controls IsNot Nothing) AndAlso (TypeOf oControl.Controls Is System.Windows.Forms.Form.ControlCollection) AndAlso (oControl.Controls.Count > 0)) Then
+                If ((oControl.Controls IsNot Nothing) AndAlso (oControl.Controls.Count > 0)) Then
                     Me.HabilitarControles(oControl.Controls, bEnabled)
 
                 End If
@@ -531,7 +531,7 @@ Partial Public Class FormCheckOut
     End Function
 
     Private Function IniciaTelaCheck(ByVal bInicia As Boolean, Optional ByVal bCliente As Boolean = False) As Boolean
-        Dim oForm As FormCartaoOrcamento
+        Dim oForm As FormCartaoOrcamento = Nothing
         Dim drOrcamento As DataRow
         Dim eE As New System.EventArgs
         ' Set for the whole setup and cleared in Finally, even on errors.
@@ -651,6 +651,9 @@ Partial Public Class FormCheckOut
                 HabilitarInicio(bInicia)
             End If
             Auxiliares.Publicas._bPopKeyAll = False
+            If oForm IsNot Nothing Then
+                oForm.Dispose()
+            End If
         End Try
 
         Return bRetorno
