@@ -15,6 +15,7 @@ Partial Public Class FormCheckOut
     ''' </summary>
     Private Function JuntaOrcamentos(dtOrc As DataTable) As Boolean
         Dim dtVenda As New DataTable
+        Dim bLeuItens As Boolean = False
         Dim bTemControlado As Boolean = Nothing
         Dim bTemTroca As Boolean = Nothing
         Dim bItemIncluido As Boolean = Nothing
@@ -68,6 +69,7 @@ Partial Public Class FormCheckOut
             'LE OS ITENS
             If _oAdo.GenericReadSql(dtVenda, _oComandoLocal, "TB_ITENS_ORCAMENTO", Nothing, True) Then
                 If dtVenda.Rows.Count > 0 Then
+                    bLeuItens = True
                     ' The current sale is finalized and cleared only when there are items to
                     ' merge. If the read returns nothing, the screen is left as it was.
                     FinalizaOrc(False)
@@ -99,10 +101,9 @@ Partial Public Class FormCheckOut
 
                         Else
 
-                            ' Overwritten on every row that is not T or C, so after the loop it
-                            ' holds the outcome of the last item tried, not whether any item was
-                            ' added.
-                            bItemIncluido = PreencheProdutoGridF3(dtVenda.Rows(I), ProdutoDataGridView, True, ProdutoDataGridView.Rows.Count + 1, False, False, False)
+                            ' Stays True once any row that is not T or C was added, so after the
+                            ' loop it tells whether any item was added.
+                            bItemIncluido = PreencheProdutoGridF3(dtVenda.Rows(I), ProdutoDataGridView, True, ProdutoDataGridView.Rows.Count + 1, False, False, False) OrElse bItemIncluido
 
                             If bItemIncluido Then
                                 dr2 = Nothing
@@ -126,9 +127,12 @@ Partial Public Class FormCheckOut
                 VerificaGrid(False, Nothing, False)
 
             ElseIf Not bItemIncluido Then
-                ' Reached when the read fails, returns no rows, or the last item tried was not
-                ' added. In those cases bItemIncluido stays False and the new sale is cancelled.
+                ' Reached when the read fails, returns no rows, or no item was added. When no
+                ' items were read the screen is left as it was; otherwise the new sale is cancelled.
                 MessageBox.Show(Me, "Não Foi Possível Juntar Orcamento!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                If Not bLeuItens Then
+                    Return False
+                End If
                 ' Convert.ToDecimal throws on an empty string. The default is written with a
                 ' decimal comma, like the other amounts on the screen.
                 If LiquidoLabel.Text = String.Empty Then
@@ -170,6 +174,7 @@ Partial Public Class FormCheckOut
     ''' </summary>
     Private Function JuntaOrcamentosNovo(dtOrc As DataTable) As Boolean
         Dim dtVenda As New DataTable
+        Dim bLeuItens As Boolean = False
         Dim bTemControlado As Boolean = Nothing
         Dim bTemTroca As Boolean = Nothing
         Dim bItemIncluido As Boolean = Nothing
@@ -217,6 +222,7 @@ Partial Public Class FormCheckOut
             'LE OS ITENS
             If _oAdo.GenericReadSql(dtVenda, _oComandoLocal, "TB_ITENS_ORCAMENTO", Nothing, True) Then
                 If dtVenda.Rows.Count > 0 Then
+                    bLeuItens = True
 
                     ' Unlike JuntaOrcamentos, an active PBM authorization keeps the current sale
                     ' open, so the quote items are appended to it instead of starting a new one.
@@ -251,7 +257,7 @@ Partial Public Class FormCheckOut
 
 
                         Else
-                            bItemIncluido = PreencheProdutoGridF3(dtVenda.Rows(I), ProdutoDataGridView, True, ProdutoDataGridView.Rows.Count + 1, False, False, False)
+                            bItemIncluido = PreencheProdutoGridF3(dtVenda.Rows(I), ProdutoDataGridView, True, ProdutoDataGridView.Rows.Count + 1, False, False, False) OrElse bItemIncluido
 
                             If bItemIncluido Then
                                 dr2 = Nothing
@@ -274,6 +280,9 @@ Partial Public Class FormCheckOut
 
             ElseIf Not bItemIncluido Then
                 MessageBox.Show(Me, "Não Foi Possível Juntar Orcamento!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                If Not bLeuItens Then
+                    Return False
+                End If
                 If LiquidoLabel.Text = String.Empty Then
                     LiquidoLabel.Text = "0,00"
                 End If
