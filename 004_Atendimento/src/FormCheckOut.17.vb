@@ -288,6 +288,7 @@ Partial Public Class FormCheckOut
 
                             sMsg += "Bandeira" + vbNewLine
                             PagamentoGeral.sBandeira = Nfce.RetCodBandeiraCA(._TEFNomeCartaoOuAdministradora)
+                            PagamentoGeral.sBandeiraNFe = Nota.RetCodBandeiraCANFe(._TEFNomeCartaoOuAdministradora)
 
                             nfePgto.indPag_pag = 0
                         Else
@@ -301,6 +302,7 @@ Partial Public Class FormCheckOut
 
                             sMsg += "Bandeira" + vbNewLine
                             PagamentoGeral.sBandeira = ""
+                            PagamentoGeral.sBandeiraNFe = ""
 
                             nfePgto.indPag_pag = 0
                         End If
@@ -353,9 +355,9 @@ Partial Public Class FormCheckOut
                 ecfPgto.sPagamento = sTefCartao
 
                 ecfPgto.dValor = dTotalTEF + dTotalCartao
-                ' Unlike the per-row strings, the consolidated values here and below keep
-                ' FormatDec's output without swapping the comma.
-                ecfPgto.sValor = objAUX.FormatDec(ecfPgto.dValor, iCasasVlr, True)
+                ' Like the per-row strings, the consolidated values here and below swap
+                ' FormatDec's comma for a dot.
+                ecfPgto.sValor = objAUX.FormatDec(ecfPgto.dValor, iCasasVlr, True).Replace(",", ".")
 
                 PagamentoGeral.iCdFPSis = 3
                 PagamentoGeral.sPagamento = sTefCartao
@@ -370,7 +372,7 @@ Partial Public Class FormCheckOut
                     strPagamento.dTotalTEF = PagamentoGeral.dValor
                 End If
 
-                PagamentoGeral.sVlrPgto = objAUX.FormatDec(PagamentoGeral.dValor, iCasasVlr, True)
+                PagamentoGeral.sVlrPgto = objAUX.FormatDec(PagamentoGeral.dValor, iCasasVlr, True).Replace(",", ".")
                 'e incluido na listagem
                 strPagamento.Fiscal.Add(PagamentoGeral)
                 strPagamento.ECF.Add(ecfPgto)
