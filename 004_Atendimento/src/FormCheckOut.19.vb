@@ -371,16 +371,16 @@ Partial Public Class FormCheckOut
 
                                 For i As Integer = 0 To _dtICartao.Rows.Count - 1
                                     If _dtICartao.Rows(i).Item("STS_ITEM_ORCAMENTO").ToString = "C" Then
-                                        sCartoes = i.ToString & ";"
+                                        sCartoes += i.ToString & ";"
                                     ElseIf _dtICartao.Rows(i).Item("STS_ITEM_ORCAMENTO").ToString = "T" Then
-                                        sCartoes = i.ToString & ";"
+                                        sCartoes += i.ToString & ";"
 
                                     ElseIf _dtICartao.Rows(i).Item("IDE_RECEITA").ToString <> String.Empty Then
                                         FuncoesClass.PreencheDadosReceita(_dtICartao.Rows(i), _dtReceita)
                                     End If
                                 Next
 
-                                For i As Integer = 0 To objSTR.Occurs(sCartoes, ";") - 1
+                                For i As Integer = objSTR.Occurs(sCartoes, ";") - 1 To 0 Step -1
                                     itemRemove = CInt(objSTR.RetString(sCartoes, ";", i + 1))
                                     _dtICartao.Rows.RemoveAt(itemRemove)
                                 Next
@@ -458,12 +458,12 @@ Partial Public Class FormCheckOut
                                         strPbmPop.strItemPopular.dFqtPrescrita = dFqtGrade / .Cells(14).Value
                                     End If
                                     ' This uses += so a product spread over several rows adds up.
-                                    ' For box-of-20 items the running total is divided by 20, for
-                                    ' example 2 × 20 = 40 becomes 2.
-                                    strPbmPop.strItemPopular.dFqtSolicitada += .Cells(14).Value * dFqtGrade
-
+                                    ' For box-of-20 items each row's quantity is divided by 20, for
+                                    ' example 2 × 20 = 40 adds 2.
                                     If bMedCaixa20 Then
-                                        strPbmPop.strItemPopular.dFqtSolicitada = strPbmPop.strItemPopular.dFqtSolicitada / 20
+                                        strPbmPop.strItemPopular.dFqtSolicitada += .Cells(14).Value * dFqtGrade / 20
+                                    Else
+                                        strPbmPop.strItemPopular.dFqtSolicitada += .Cells(14).Value * dFqtGrade
                                     End If
 
                                     strPbmPop.strItemPopular.dFqtDevolvida = strPbmPop.strItemPopular.dFqtSolicitada
@@ -551,7 +551,7 @@ Partial Public Class FormCheckOut
             ' For _sVenda "C" only the current cell is deselected. Screen setup, the note dialog
             ' and field enabling are skipped.
             If _sVenda = "C" Then
-                ProdutoDataGridView.CurrentCell.Selected = False
+                If ProdutoDataGridView.CurrentCell IsNot Nothing Then ProdutoDataGridView.CurrentCell.Selected = False
             Else
                 If ProdutoDataGridView.Rows.Count > 0 Then
                     Call IniciaTelaCheck(False, False)
