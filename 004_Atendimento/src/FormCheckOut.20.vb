@@ -221,6 +221,7 @@ Partial Public Class FormCheckOut
         Dim bPromTab As Boolean
         Dim iMaxLista As Integer = 0
         Dim iLinP As Integer
+        Dim bNaGrade As Boolean
         Dim sMsg As String = String.Empty
         Dim sValidadeDtn As String = String.Empty
         Dim strMed As New PBM.ClassPBM.Medicamento
@@ -321,7 +322,8 @@ Partial Public Class FormCheckOut
                     End If
                     ' If the product already has a grid row, that row is updated at iLinP.
                     ' Otherwise a new row is appended at iSeq.
-                    If Not ExisteProd(strLote, dQtd, dTot, dVlrPrd, sViaApli, iLinP, True) Then
+                    bNaGrade = ExisteProd(strLote, dQtd, dTot, dVlrPrd, sViaApli, iLinP, True)
+                    If Not bNaGrade Then
                         bVerificado = PreencheProdutoGridF3(drAux, ProdutoDataGridView, bImprime, iSeq, False, True, False)
                     Else
                         bVerificado = PreencheProdutoGridF3(drAux, ProdutoDataGridView, bImprime, iLinP, False, True, True)
@@ -330,9 +332,9 @@ Partial Public Class FormCheckOut
                     If bVerificado AndAlso drAux("VLR_REEMBOLSO") > 0 Then
 
                         sMsg &= "VerificaQtdCaixa " & vbNewLine
-                        ' Cells are read from the last grid row, whether the item was appended at
-                        ' iSeq or updated at iLinP.
-                        Dim drAux2 As DataGridViewRow = ProdutoDataGridView.Rows(ProdutoDataGridView.Rows.Count - 1)
+                        ' Cells are read from the row updated at iLinP, or from the last grid row
+                        ' when the item was appended at iSeq.
+                        Dim drAux2 As DataGridViewRow = ProdutoDataGridView.Rows(If(bNaGrade, iLinP, ProdutoDataGridView.Rows.Count - 1))
                         strMed = New PBM.ClassPBM.Medicamento
                         strMed.sCodPrd = drAux2.Cells(2).Value.Trim
                         iLin = -1
@@ -355,12 +357,13 @@ Partial Public Class FormCheckOut
                             strMed.strItemPopular.dFqtPrescrita = dQtdCaixa / drAux2.Cells(14).Value
                         End If
                         ' The amount is added to whatever dFqtSolicitada already held for this
-                        ' product, and the division below applies to the whole sum. For example, a
-                        ' held value of 40, with cell 14 = 2 and dQtdCaixa = 10, gives 60, then 3
-                        ' when bQtdCaixaInt is True.
-                        strMed.strItemPopular.dFqtSolicitada += drAux2.Cells(14).Value * dQtdCaixa
+                        ' product. When bQtdCaixaInt is True only the new amount is divided by 20.
+                        ' For example, a held value of 40, with cell 14 = 2 and dQtdCaixa = 10,
+                        ' gives 60, or 41 when bQtdCaixaInt is True.
                         If bQtdCaixaInt Then
-                            strMed.strItemPopular.dFqtSolicitada = strMed.strItemPopular.dFqtSolicitada / 20
+                            strMed.strItemPopular.dFqtSolicitada += drAux2.Cells(14).Value * dQtdCaixa / 20
+                        Else
+                            strMed.strItemPopular.dFqtSolicitada += drAux2.Cells(14).Value * dQtdCaixa
                         End If
                         strMed.strItemPopular.dFqtDevolvida = strMed.strItemPopular.dFqtSolicitada
                         strMed.strItemPopular.dFvlPrecoSubsidiado = drAux.Item("VLR_REEMBOLSO")
