@@ -321,8 +321,8 @@ Partial Public Class FormCheckOut
 
                 _drPrdPromo = PesquisaPromocao(Publicas.drEmpresa("COD_TABELA_PADRAO").ToString.Trim, _oComandoLocal)
 
-                If Not _drPromocao Is Nothing Then
-                    sCodPromocao1 = _drPromocao.Item("COD_PROMOCAO").ToString.Trim
+                If Not _drPrdPromo Is Nothing Then
+                    sCodPromocao1 = _drPrdPromo.Item("COD_PROMOCAO").ToString.Trim
                 Else
                     sCodPromocao = String.Empty
                 End If
