@@ -169,6 +169,7 @@ Partial Public Class FormCheckOut
 
             Next
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro Recalculo", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
