@@ -109,6 +109,8 @@ Partial Public Class FormCheckOut
                                             str.sDTA_FABRICACAO = .Item("DTA_FABRICACAO").ToString.Trim
                                             str.sDTA_VENCIMENTO = .Item("DTA_VENCIMENTO").ToString.Trim
                                             str.sCOD_PRODUTO = .Item("COD_PRODUTO").ToString.Trim
+                                            str.sNRO_MOVIMENTACAO = String.Empty
+                                            str.sDTA_MOVIMENTACAO = String.Empty
 
                                             sUpdEst &= ComandoClass.UpdateLoteEntrada(.Item("QTD_PEDIDO"), str, "K" & CStr(k))
                                         End If
