@@ -270,7 +270,7 @@ Partial Public Class FormCheckOut
                     If AlimentaStructItemControlado(i, ProdutoDataGridView) = False Then Exit Function
 
                     DistribuirServicoProduto(_strItensMov, dValAcrescimoCompraVenda, dValAcrServico,
-                                             i = (ProdutoDataGridView.Rows.Count - 1))
+                                             bExecutar)
 
 
                     'Se tabela de preço diferenciada ja está alimentada, aqui consultamos a ultima linha com desconto preenchido
@@ -526,7 +526,9 @@ Partial Public Class FormCheckOut
                             End If
 
                             'Se esta inserindo lote é porque movimenta estoque
-                            sComando = sComando & ComandoClass.InsertItemMovimentacao(_strItensMov, iSequencia, True)
+                            If _strOrcamento.sFLG_BAIXA_ESTOQUE Is Nothing Then _strOrcamento.sFLG_BAIXA_ESTOQUE = String.Empty
+                            sComando = sComando & ComandoClass.InsertItemMovimentacao(_strItensMov, iSequencia,
+                                                                                      _bManual = False AndAlso _strOrcamento.sFLG_BAIXA_ESTOQUE.ToString.ToUpper <> "N")
 
                             'Devemos mudar e colocar a informação BAIXA DE ESTOQUE vindo do orçamento
                             If _strOrcamento.sFLG_BAIXA_ESTOQUE Is Nothing Then _strOrcamento.sFLG_BAIXA_ESTOQUE = String.Empty
@@ -574,6 +576,8 @@ Partial Public Class FormCheckOut
             ' Only the message is kept, prefixed with the function name; the original exception
             ' type and stack trace are lost.
             Throw New Exception("StringFinalizaVenda - " & vbNewLine & ex.Message)
+        Finally
+            Sequencial.Dispose()
         End Try
     End Function
 
