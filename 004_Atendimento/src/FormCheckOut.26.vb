@@ -51,13 +51,13 @@ Partial Public Class FormCheckOut
                             Exit For
                         Else
                             ' An exit walks the lots in query order and subtracts each lot's
-                            ' quantity until nothing remains. The quantity passed is the amount
-                            ' still outstanding after this lot. With 10 requested and lots of 4
-                            ' and 8, the first statement gets 6, the second gets 6, and the loop
-                            ' stops.
+                            ' quantity until nothing remains. A used-up lot gets its own quantity;
+                            ' the last lot gets the amount still outstanding. With 10 requested and
+                            ' lots of 4 and 8, the first statement gets 4, the second gets 6, and
+                            ' the loop stops.
                             If dt.Rows(nI)("QTA_LOTE") <= dQuantidade Then
                                 dQuantidade -= (dt.Rows(nI)("QTA_LOTE"))
-                                StringLote &= ComandoClass.UpdateLoteSaida(dQuantidade, strlote)
+                                StringLote &= ComandoClass.UpdateLoteSaida(CDec(dt.Rows(nI)("QTA_LOTE")), strlote)
                                 If dQuantidade > 0 Then
                                     Continue For
                                 Else
@@ -158,6 +158,7 @@ Partial Public Class FormCheckOut
                         .sFLG_RELACIONADO = drConsumidor(0).Item("FLG_RELACIONADO").ToString.Trim
                     Else
                         .sCOD_RELACIONADO = oTitulo.CodConsumidor.ToString
+                        .sFLG_RELACIONADO = Nothing
                     End If
                     .sCOD_LOJA = sCodLoja
                     .sCOD_MEIO_PAGAMENTO = dtPagamento.Rows(nI).Item("COD_MEIO_PAGAMENTO")
