@@ -238,7 +238,7 @@ Partial Public Class FormCheckOut
 
                                     dRet = dRet.AddDays(CDbl(publica.oCliDataRow.Item("DIAS_CARENCIA")))
 
-                                Else
+                                ElseIf publica.oCliDataRow.Item("DTA_VENCIMENTO") Is DBNull.Value Then
 
                                     dRet = _oData.SToD(_strVenda.sDTA_HRA_VENDA).AddDays(7)
 
