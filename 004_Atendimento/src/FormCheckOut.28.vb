@@ -304,14 +304,14 @@ Partial Public Class FormCheckOut
                     sFile = IO.Path.GetFileName(aArq(i)).ToUpper
                     strCli = strCom
                     sb.Clear()
-                    If sFile.Substring(0, 3) = "VDA" Then
+                    If sFile.StartsWith("VDA", StringComparison.Ordinal) Then
                         ' Read with the system ANSI code page.
                         mStreamReader = New IO.StreamReader(New IO.FileStream(aArq(i), IO.FileMode.Open), System.Text.Encoding.Default)
                         sb.AppendLine(mStreamReader.ReadToEnd)
                         mStreamReader.Close()
                         objAUX.AjeitaPath(strCli.sApi, "/")
                         strCli.sApi &= "venda"
-                    ElseIf sFile.Substring(0, 3) = "DEV" Then
+                    ElseIf sFile.StartsWith("DEV", StringComparison.Ordinal) Then
                         mStreamReader = New IO.StreamReader(New IO.FileStream(aArq(i), IO.FileMode.Open), System.Text.Encoding.Default)
                         sb.AppendLine(mStreamReader.ReadToEnd)
                         mStreamReader.Close()
