@@ -123,7 +123,7 @@ Partial Public Class FormCheckOut
                     With dtQtd.Rows(iRow)
                         ' QTD_COMPRE above zero guards the division below. Pairs whose ordered
                         ' quantity does not reach QTD_COMPRE get no discount.
-                        If .Item("QTD_COMPRE") > 0 AndAlso .Item("QTD_COMPRE") <= .Item("QTD_PEDIDO") Then
+                        If Convert.ToDecimal(.Item("QTD_COMPRE")) > 0 AndAlso Convert.ToDecimal(.Item("QTD_COMPRE")) <= Convert.ToDecimal(.Item("QTD_PEDIDO")) Then
                             ' Counts whole groups, then units covered by them. For example, 7
                             ' ordered with QTD_COMPRE 3 gives 7 / 3 ≈ 2.33, formatted to 2, so
                             ' iCompre becomes 6 units.
@@ -160,7 +160,7 @@ Partial Public Class FormCheckOut
                                             .Cells(29).Value = dVlrDescSemRest
                                             iCompre -= .Cells(14).Value
                                         Else
-                                            .Cells(29).Value = dVlrDescSemRest
+                                            .Cells(29).Value = dVlrDescSemRest * iCompre / Convert.ToDecimal(.Cells(14).Value)
                                             iCompre = 0
                                         End If
 
@@ -213,7 +213,7 @@ Partial Public Class FormCheckOut
                     If TotalVlrDescLabel.Text = String.Empty Then
                         TotalVlrDescLabel.Text = VlrDescCxTextBox.Text
                     Else
-                        TotalVlrDescLabel.Text = objAUX.FormatDec(Convert.ToDecimal(VlrDescCxTextBox.Text) + dVlrDesc, iCasasVlr, True)
+                        TotalVlrDescLabel.Text = objAUX.FormatDec(Convert.ToDecimal(TotalVlrDescLabel.Text) + dVlrDesc, iCasasVlr, True)
                     End If
                     TotalFinalLabel.Text = LiquidoLabel.Text
                 End If
