@@ -188,6 +188,7 @@ Partial Public Class FormCheckOut
                 F10Button.Enabled = True
             End If
         Catch ex As Exception
+            F10Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F10Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             If ProdutoTextBox.Enabled Then
