@@ -402,9 +402,9 @@ Partial Public Class FormCheckOut
                                         tbItem.sFLG_PRIMEIRO = String.Empty
                                         tbItem.sFLG_TROCA = String.Empty
                                         tbItem.sIDE_MAQUINA = String.Empty
-                                        ' This is the zero-based position in _drMovi: three items
-                                        ' get 0, 1 and 2.
-                                        tbItem.sIDE_SEQFIS = iCont
+                                        ' This is the one-based position in _drMovi: three items
+                                        ' get 1, 2 and 3.
+                                        tbItem.sIDE_SEQFIS = iCont + 1
                                         tbItem.sNRO_CFOP = String.Empty
                                         tbItem.sNRO_CGCPF = String.Empty
                                         tbItem.sNRO_CRM = String.Empty
