@@ -258,7 +258,7 @@ Partial Public Class FormCheckOut
 
                             With ProdutoDataGridView.Rows(iCont1)
 
-                                bOK = (sValorTotalPBM.IndexOf(ProdutoDataGridView.Rows(iCont1).Cells("COD_PRODUTO").Value + ";") < 0)
+                                bOK = ((";" & sValorTotalPBM).IndexOf(";" & ProdutoDataGridView.Rows(iCont1).Cells("COD_PRODUTO").Value & ";") < 0)
 
                                 If .Cells("COD_ADMINISTRADOR").Value.ToString <> String.Empty Then
 
@@ -281,7 +281,7 @@ Partial Public Class FormCheckOut
 
                                                 strProdComunicaco = strAutorizacao.strProd(iCont2)
                                                 strProdComunicaco.s905_000 = objSTR.PadL(objAUX.FormatDec(ProdutoDataGridView.Rows(iCont1).Cells("QTD_PEDIDO").Value + Convert.ToDecimal(strProdComunicaco.s905_000), 0, True), 3, " "c).Trim
-                                                strProdComunicaco.s911_000 = objSTR.PadL(objAUX.FormatDec((ProdutoDataGridView.Rows(iCont1).Cells("VALOR_VENDA").Value * ProdutoDataGridView.Rows(iCont1).Cells("QTD_PEDIDO").Value) - ((ProdutoDataGridView.Rows(iCont1).Cells("VLR_DESC_1").Value + ProdutoDataGridView.Rows(iCont1).Cells("VLR_DESC_2").Value + ProdutoDataGridView.Rows(iCont1).Cells("VLR_DESC_3").Value) * ProdutoDataGridView.Rows(iCont1).Cells("QTD_PEDIDO").Value) + Convert.ToDecimal(strProdComunicaco.s911_000), 2, True).Replace(",", ""), 7, "0"c)
+                                                strProdComunicaco.s911_000 = objSTR.PadL(objAUX.FormatDec((ProdutoDataGridView.Rows(iCont1).Cells("VALOR_VENDA").Value * ProdutoDataGridView.Rows(iCont1).Cells("QTD_PEDIDO").Value) - ((ProdutoDataGridView.Rows(iCont1).Cells("VLR_DESC_1").Value + ProdutoDataGridView.Rows(iCont1).Cells("VLR_DESC_2").Value + ProdutoDataGridView.Rows(iCont1).Cells("VLR_DESC_3").Value) * ProdutoDataGridView.Rows(iCont1).Cells("QTD_PEDIDO").Value) + (Convert.ToDecimal(strProdComunicaco.s911_000) / 100), 2, True).Replace(",", ""), 7, "0"c)
                                                 strAutorizacao.strProd(iCont2) = strProdComunicaco
 
                                             End If
