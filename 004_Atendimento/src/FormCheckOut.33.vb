@@ -86,7 +86,7 @@ Partial Public Class FormCheckOut
                             ' bAchou is True when this product code is not yet in sCodigos. The
                             ' first row of a product creates its entry, and later rows of the same
                             ' product add to it.
-                            bAchou = sCodigos.IndexOf(.Cells("COD_PRODUTO").Value + ";") < 0
+                            bAchou = (";" & sCodigos).IndexOf(";" & .Cells("COD_PRODUTO").Value & ";") < 0
 
                             ' Only rows with a non-empty COD_ADMINISTRADOR are sent for
                             ' confirmation.
@@ -420,6 +420,8 @@ Partial Public Class FormCheckOut
                                                                         _oComandoLocal.Connection)
 
                             Else
+
+                                bCupomFinal = False
 
                                 If _bEcf Then
 
