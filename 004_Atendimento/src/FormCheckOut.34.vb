@@ -95,9 +95,9 @@ Partial Public Class FormCheckOut
                             & objSTR.PadL(objAUX.FormatDec(dValorDevolvido, ProPublicas.iCasasVlr, True), 10, " ") & "\"
                         dr = Nothing
                     Next
-                    ' Here the box is not defaulted, so an empty or non-numeric value throws and
-                    ' the Catch ends the routine without printing.
-                    dDescontoVenda = Convert.ToDecimal(VlrDescCxTextBox.Text)
+                    ' An empty box counts as zero; a non-numeric value throws and the Catch ends
+                    ' the routine without printing.
+                    dDescontoVenda = If(VlrDescCxTextBox.Text.Trim = String.Empty, 0D, Convert.ToDecimal(VlrDescCxTextBox.Text))
                     If dDescontoVenda > 0 Then
                         sCupom = sCupom & objSTR.PadR("Desconto Caixa", 27, ".") & "$" & objSTR.PadL(objAUX.FormatDec(dDescontoVenda, ProPublicas.iCasasVlr, True), 12, " ") & "\"
                     End If
