@@ -439,7 +439,7 @@ Partial Public Class FormCheckOut
 
                 If bRetorno Then
                     Call IniciaShow(_oMsg, "Imprimindo Item", Me)
-                    bRetorno = ImpressoraFiscal.Fiscal.ItemCupom(sTipoImp, _strPrdFiscal, _strEstPrdFiscal, False, _sTerminal)
+                    bRetorno = ImpressoraFiscal.Fiscal.ItemCupom(sTipoImp, strPrdFiscal, strEstPrdFiscal, False, _sTerminal)
                     Call FechaShow(_oMsg)
 
                     Call ImpressoraFiscal.Fiscal.ExibirMensagemErro("")
