@@ -194,10 +194,10 @@ Partial Public Class FormCheckOut
 					ElseIf Convert.ToDecimal(LiquidoLabel.Text) < Convert.ToDecimal(TotalFinalLabel.Text) Then	  'Desconto
 						StrVendaNFCe.sVlrAcrDesc = objAUX.FormatDec(Convert.ToDecimal(TotalFinalLabel.Text) - Convert.ToDecimal(LiquidoLabel.Text), iCasasVlr, True).Replace(",", ".")
 					ElseIf _strOrcamento.dVLR_SERVICO > 0 Then 'Acrescimo
-						StrVendaNFCe.sVlrAcrDesc = _strOrcamento.dVLR_SERVICO
+						StrVendaNFCe.sVlrAcrDesc = objAUX.FormatDec(_strOrcamento.dVLR_SERVICO, iCasasVlr, True).Replace(",", ".")
 						StrVendaNFCe.sFlgAcrDesc = "A$"
 					ElseIf _strOrcamento.dPER_SERVICO > 0 Then 'Percentual
-						StrVendaNFCe.sVlrAcrDesc = _strOrcamento.dPER_SERVICO
+						StrVendaNFCe.sVlrAcrDesc = objAUX.FormatDec(_strOrcamento.dPER_SERVICO, iCasasVlr, True).Replace(",", ".")
 						StrVendaNFCe.sFlgAcrDesc = "A%"
 					ElseIf _dDescEcf > 0 Then 'Desconto
 						StrVendaNFCe.sVlrAcrDesc = objAUX.FormatDec(_dDescEcf, iCasasVlr, True).Replace(",", ".")
@@ -332,6 +332,7 @@ Partial Public Class FormCheckOut
 
 		Finally
 			objLogERR.LogSimples("<< GravaNfce: " & GravaNfce.ToString)
+			If fNfce IsNot Nothing Then fNfce.Dispose()
 			' The step trace in sMsg survives only when bCriouNFCe is set (failed cancel or
 			' exception). Every other exit clears it, including the early exits after a message
 			' box and a sale whose dialog did not finish.
