@@ -54,14 +54,14 @@ Partial Public Class FormCheckOut
             End If
 
             ' Dependent data is used only when the flag is "S" (any case) and a dependent row
-            ' exists. The document number always comes from the customer row.
+            ' exists. The document number and its state registration always come from the customer row.
             If _sDadosdoDependente.ToUpper = "S" AndAlso Not oDepDataRow Is Nothing Then
                 strCliOrigem.sNroCnpj = sDoc
                 strCliOrigem.sBairro = oDepDataRow.Item("BAIRRO").ToString
                 strCliOrigem.sCodCliente = oDepDataRow.Item("COD_CLIENTE")
                 strCliOrigem.sComplemento = oDepDataRow.Item("COMPL_LOGR").ToString
                 strCliOrigem.sDscEndereco = oDepDataRow.Item("NOME_LOGRADOURO").ToString
-                strCliOrigem.sDscEstadual = oDepDataRow.Item("NOME_CONSUMIDOR").ToString
+                strCliOrigem.sDscEstadual = oCliDataRow("INSC_ESTADUAL").ToString
                 strCliOrigem.sDscRazao = oDepDataRow.Item("NOME_CONSUMIDOR").ToString
                 strCliOrigem.sEmail = String.Empty
                 strCliOrigem.sFlagCliente = "C"
@@ -88,7 +88,11 @@ Partial Public Class FormCheckOut
                 ' The e-mail comes from the remote connection only when _sOnline is "0" or empty
                 ' and that connection opens. Otherwise the local connection is used.
                 If (_sOnline = "0" OrElse _sOnline = String.Empty) AndAlso FuncoesClass.ConectarRemoto(oCmd, bConectado) Then
-                    strCliOrigem.sEmail = PegaEmail(oCliDataRow("COD_CLIENTE"), oCmd.Connection)
+                    Try
+                        strCliOrigem.sEmail = PegaEmail(oCliDataRow("COD_CLIENTE"), oCmd.Connection)
+                    Finally
+                        oCmd.Connection.Close()
+                    End Try
                 Else
                     ' An empty _sOnline becomes "1", so later calls skip the remote attempt. A "0"
                     ' stays "0", so the remote connection is tried again next time.
@@ -186,7 +190,7 @@ Partial Public Class FormCheckOut
             ' Otherwise an empty value is filled from _drCaixa and aborts if still empty.
             If _sManual <> String.Empty Then
                 sNroModelo = String.Empty
-                sNroModelo = String.Empty
+                sNroSerie = String.Empty
             Else
                 If sNroModelo = String.Empty Then
                     sNroModelo = _drCaixa.Item("NRO_MODELO").ToString.Trim
@@ -293,6 +297,8 @@ Partial Public Class FormCheckOut
                         _strProdutoNota.Item(0) = strNotaProduto
                     End If
                 End If
+
+                _fRef.Dispose()
             End If
 
             ' Empty or non-numeric text throws here. The Catch then records it and returns False.
@@ -351,9 +357,11 @@ Partial Public Class FormCheckOut
                     End If
 
                     ' On success, a "C" call with an update command keeps that command alone.
-                    ' Every other success puts the sale insert first, then the original command.
+                    ' Every other success with a command object puts the sale insert first, then the original command.
                     If bRet Then
-                        If sCmdUpdate <> String.Empty AndAlso sTipo = "C" Then
+                        If sCommand Is Nothing Then
+                            ' No command object was passed, so there is no text to set.
+                        ElseIf sCmdUpdate <> String.Empty AndAlso sTipo = "C" Then
                             sCommand.CommandText = sCmdUpdate
                         Else
                             sCommand.CommandText = ComandoClass.InsertVenda(_strVenda) & ControlChars.CrLf & sCmdUpdate
