@@ -25,6 +25,7 @@ Partial Public Class FormCheckOut
         Dim dtRet As New DataTable
         Dim cm As New Conexao.GenericCommand
         Dim bRetorno As Boolean = False
+        Dim bChamouSat As Boolean = False
 
         ' Reset so the Catch below can tell whether this call emitted a receipt.
         bEmitiuFiscal = False
@@ -135,7 +136,7 @@ Partial Public Class FormCheckOut
                             .sValorAcrDesc = _strOrcamento.dVLR_SERVICO
                             .sAcrDesc = "A"
                         ElseIf _strOrcamento.dPER_SERVICO > 0 Then
-                            .sValorAcrDesc = _strOrcamento.dPER_SERVICO
+                            .sValorAcrDesc = Math.Round(Convert.ToDecimal(TotalFinalLabel.Text) * _strOrcamento.dPER_SERVICO / 100, 2)
                             .sAcrDesc = "A"
                         ElseIf _dDescEcf > 0 Then
                             .sValorAcrDesc = _dDescEcf
@@ -182,6 +183,7 @@ Partial Public Class FormCheckOut
 
                     sCupomAnterior = sCupomAnterior & "SAT Generico!" & vbNewLine
 
+                    bChamouSat = True
                     Generico(Me, iTipoDoc, _strImpressora, lstPgtsSAT, _strProdutoSat, _strVendaCfe, Nothing, _strCfec)
 
                     sCupomAnterior = sCupomAnterior & "Retorno SAT: " & _bRealizou & " Imprimiu: " & _bImprimiu & " EmitiuSAT: " & _bEmitiuSAT & " !" & vbNewLine
@@ -214,7 +216,7 @@ Partial Public Class FormCheckOut
             ' If the receipt was already emitted when the exception arose, it is cancelled so no
             ' fiscal document stands for a sale reported as failed. bEmitiuFiscal stays True only
             ' when that cancellation fails.
-            If bEmitiuFiscal = False Then
+            If bEmitiuFiscal = False AndAlso bChamouSat Then
                 bEmitiuFiscal = _bEmitiuSAT
             End If
 
@@ -300,7 +302,11 @@ Partial Public Class FormCheckOut
                                     dPerDescLimite = _drVendedor("LIM_DESC_DIGITADO")
                                 End If
 
-                                dtVend = DadosVendedor(Me, _drVendedor("COD_USUARIO_SISTEMA"), sCodLoja)
+                                If Not _drVendedor Is Nothing Then
+                                    dtVend = DadosVendedor(Me, _drVendedor("COD_USUARIO_SISTEMA"), sCodLoja)
+                                Else
+                                    dtVend.Columns.Add("COD_LINHA_PRODUTO")
+                                End If
 
                                 '==============================================================================
                                 'verifica se o limite é maior do que o perm. do vendedor
@@ -514,6 +520,7 @@ Partial Public Class FormCheckOut
                         If _bEcf Then
                             _bF6 = True
                             Call Cancel_Devolucao(NroVendaTextBox.Text.Trim, True)
+                            bCancelou = True
                         End If
                     Catch exx As Exception
                         MessageBox.Show(Me, "Não Foi Possivél Cancelar Cupom Fiscal", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
