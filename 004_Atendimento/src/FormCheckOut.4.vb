@@ -273,6 +273,8 @@ Partial Public Class FormCheckOut : Inherits System.Windows.Forms.Form
             Registra_Ocor("F12Button_Click (" & NroVendaTextBox.Text & ")=> " & ex.Message, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "K", NroVendaTextBox.Text, ProPublicas.sUser, _oComandoLocal.Connection)
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             F12Button.Enabled = True
+        Finally
+            _frmAcresc.Dispose()
         End Try
     End Sub
 
@@ -331,7 +333,9 @@ Partial Public Class FormCheckOut : Inherits System.Windows.Forms.Form
             IdentificaCPFButton.Enabled = True
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro IdentificaCPFButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            IdentificaCPFButton.Enabled = True
         Finally
+            If _frmIdentCNPJ IsNot Nothing Then _frmIdentCNPJ.Dispose()
             ' Focus returns to product entry on every path, including errors.
             ProdutoTextBox.Focus()
             ProdutoTextBox.Select()
