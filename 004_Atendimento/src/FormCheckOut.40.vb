@@ -412,8 +412,8 @@ Partial Public Class FormCheckOut
 
                         decDesc = PerDescTextBox.Text
 
-                        ' A positive discount needs a product. A zero discount skips this check.
-                        If decDesc > 0 Then
+                        ' Any discount needs a product. A zero discount with a product skips this check.
+                        If decDesc > 0 OrElse _drProd Is Nothing Then
 
                             If _drProd Is Nothing OrElse ProdutoTextBox.Text.Trim = String.Empty Then
 
