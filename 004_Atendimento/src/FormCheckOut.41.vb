@@ -126,7 +126,7 @@ Partial Public Class FormCheckOut
 
 
             ' The Select further down also runs for the same KeyValue whatever the modifiers are,
-            ' so Alt+F10 shows this message and then also reaches the F10 case.
+            ' so Alt+F10 returns after showing this message instead of reaching the F10 case.
             If e.Modifiers = Keys.Alt Then
 
                 Select Case e.KeyCode
@@ -134,7 +134,7 @@ Partial Public Class FormCheckOut
                     Case Keys.F10
 
                         MessageBox.Show("TiraTeima em Desenvolvimento")
-                        Exit Select
+                        Return
 
                     Case Keys.F ' alt + f = instancia o formulario de clientes
 
@@ -302,6 +302,8 @@ Partial Public Class FormCheckOut
             ' keystrokes ignored.
             _bPopKeyAll = False
             _bGaveta = False
+            FormManual.Dispose()
+            FormDadosVda.Dispose()
 
         End Try
     End Sub
@@ -428,21 +430,29 @@ Partial Public Class FormCheckOut
     ''' </summary>
     Private Sub ProdutoDataGridView_RowsAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles ProdutoDataGridView.RowsAdded
 
+        Dim oImgAnt As Image
+
         'SE NÃO TEM PRODUTO NO GRID, COLOCA A IMAGEM 
         If ProdutoDataGridView.Rows.Count = 0 AndAlso ProdutoDataGridView.BackgroundImage Is Nothing Then
 
             If File.Exists("logo_checkout_grid.jpg") Then
 
-                ProdutoDataGridView.BackgroundImage = New Bitmap("logo_checkout_grid.jpg")
+                ProdutoDataGridView.BackgroundImage = CarregaLogo()
 
             End If
 
+            oImgAnt = LogoPictureBox.Image
             LogoPictureBox.Image = My.Resources.LogoPictureBox_Image
+            If oImgAnt IsNot Nothing Then oImgAnt.Dispose()
 
         ElseIf ProdutoDataGridView.BackgroundImage IsNot Nothing Then
 
+            oImgAnt = ProdutoDataGridView.BackgroundImage
             ProdutoDataGridView.BackgroundImage = Nothing
-            LogoPictureBox.Image = New Bitmap("logo_checkout_grid.jpg")
+            oImgAnt.Dispose()
+            oImgAnt = LogoPictureBox.Image
+            LogoPictureBox.Image = CarregaLogo()
+            If oImgAnt IsNot Nothing Then oImgAnt.Dispose()
 
         End If
 
@@ -453,6 +463,12 @@ Partial Public Class FormCheckOut
         ProdutoDataGridView_RowsAdded(sender, Nothing)
 
     End Sub
+
+    Private Shared Function CarregaLogo() As Image
+        Using bmp As New Bitmap("logo_checkout_grid.jpg")
+            Return New Bitmap(bmp)
+        End Using
+    End Function
 
     Private Sub ProdutoTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProdutoTextBox.GotFocus
 
