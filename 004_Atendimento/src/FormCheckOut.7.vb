@@ -200,9 +200,11 @@ Partial Public Class FormCheckOut
                         ' Each item's exchange share is dPerTroca percent of the value in cell 30,
                         ' stored as a negative number to 4 places. dVlrTroca sums these negatives
                         ' over the sale.
-                        _strItensMov.dVLR_TROCA = -objAUX.FormatDec((dPerTroca * _
-                                                                     .Cells(30).Value) _
-                                                                    / 100, 4, False)
+                        If .Cells(30).Value.ToString <> String.Empty Then
+                            _strItensMov.dVLR_TROCA = -objAUX.FormatDec((dPerTroca * _
+                                                                         .Cells(30).Value) _
+                                                                        / 100, 4, False)
+                        End If
 
                         dVlrTroca += _strItensMov.dVLR_TROCA
                     End If
