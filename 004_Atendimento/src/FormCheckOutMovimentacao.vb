@@ -121,9 +121,8 @@ Partial Public Class FormCheckOut
                     Next
 
 
-                    ' No default is applied here, so an empty box makes Convert.ToDecimal throw
-                    ' and the Catch returns False.
-                    dDscCx = Convert.ToDecimal(VlrDescCxTextBox.Text)
+                    ' An empty box counts as no cash discount.
+                    dDscCx = If(VlrDescCxTextBox.Text = String.Empty, 0D, Convert.ToDecimal(VlrDescCxTextBox.Text))
                     If dDscCx > 0 Then
 
                         Array.Resize(sMsg, sMsg.Count + 1)
