@@ -128,9 +128,8 @@ Partial Public Class FormCheckOut
                     sMsg = sMsg & objSTR.PadR(String.Empty, iTamCol, "-") & "||"
                     ' Inclusao do valor da devolucao na NF de devolucao
                     Dim vl_dev As Decimal = 0.00
-                    ' The box must hold a number. Empty text fails the conversion, and through the
-                    ' Catch nothing is printed.
-                    vl_dev = VlrDescCxTextBox.Text
+                    ' An empty box counts as zero.
+                    If VlrDescCxTextBox.Text.Trim <> String.Empty Then vl_dev = VlrDescCxTextBox.Text
                     If vl_dev > 0 Then
                         sMsg = sMsg & objSTR.PadR("Desconto Caixa", 27, ".") & "$" & objSTR.PadL(objAUX.FormatDec(vl_dev, ProPublicas.iCasasVlr), iTamCol - 28, " ") & "|"
                     End If
@@ -190,7 +189,11 @@ Partial Public Class FormCheckOut
                                 ' places. For example, 5 / 50 gives 10.00.
                                 If row.Cells(21).Value IsNot Nothing AndAlso row.Cells(21).Value IsNot DBNull.Value AndAlso row.Cells(21).Value.ToString.Trim <> String.Empty AndAlso row.Cells(21).Value > 0 Then
                                     dVlrDesc = CDec(row.Cells(21).Value)
-                                    dPerDesc = objAUX.FormatDec(100 * (dVlrDesc / nTotalSemDescItem), 2)
+                                    If nTotalSemDescItem <> 0 Then
+                                        dPerDesc = objAUX.FormatDec(100 * (dVlrDesc / nTotalSemDescItem), 2)
+                                    Else
+                                        dPerDesc = 0.0
+                                    End If
                                 Else
                                     dVlrDesc = 0.0
                                     dPerDesc = 0.0
@@ -402,7 +405,7 @@ Partial Public Class FormCheckOut
             objLogERR.LogSimples($"{vbTab}>> VerificaImpressora")
             If Not ImpressoraFiscal.Nfce.VerificaImpressora(sMsgErro, False) Then
                 MessageBox.Show(Me, sMsgErro, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return True
+                Return False
             End If
             objLogERR.LogSimples($"{vbTab}<< VerificaImpressora")
 
