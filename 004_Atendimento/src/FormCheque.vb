@@ -97,7 +97,7 @@ Public Class FormCheque
 
             If MessageBox.Show(Me, "Confirma Cheque(s) Informado(s) ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
-                _dValor = Nothing
+                Dim dSoma As Decimal = Nothing
                 ' A fresh table each time, so the columns are not added twice when the operator
                 ' confirms again after a failed check.
                 _dtCheque = New DataTable
@@ -118,7 +118,7 @@ Public Class FormCheque
 
                         ' The customer must be identified only when there is more than one cheque.
                         ' On the first row that fails, the table is emptied, the form stays open
-                        ' and _dValor keeps the sum of the rows already read.
+                        ' and _dValor keeps the original amount.
                         If Not VerificaCampos(iCnt, ChequeDataGridView.Rows.Count > 1) Then
                             _dtCheque = New DataTable
                             Exit Sub
@@ -143,12 +143,13 @@ Public Class FormCheque
 
                             ' The returned total is the sum of the grid values. Values edited by
                             ' hand change it and are not rebalanced against the original amount.
-                            _dValor += ChequeDataGridView.Rows(iCnt).Cells(5).Value
+                            dSoma += ChequeDataGridView.Rows(iCnt).Cells(5).Value
 
                         End With
                     Next
                 End With
 
+                _dValor = dSoma
                 Sair()
 
             End If
@@ -178,6 +179,7 @@ Public Class FormCheque
             ' is put back to the current row count.
             If ChequeDataGridView.Rows(iRow).Cells(Cheque.QTD_CHEQUES).Value = String.Empty OrElse _
                 Not IsNumeric((ChequeDataGridView.Rows(iRow).Cells(Cheque.QTD_CHEQUES).Value)) OrElse _
+                    ChequeDataGridView.Rows(iRow).Cells(Cheque.QTD_CHEQUES).Value <= 0 OrElse _
                     ChequeDataGridView.Rows.Count > 1 Then
 
                 MessageBox.Show(Me, "Não é Possível a Alteração de Quantidade de Cheques .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -807,6 +809,7 @@ Public Class FormCheque
                                 End If
 
                                 If Not _bOnline Then
+                                    ChequeDataGridView.Rows(iRowIdx).Cells(Cheque.COD_CLIENTE).Value = String.Empty
                                     MessageBox.Show(Me, "Trabalhando Offline !" & vbCrLf & "Não é Possível Cadastrar Cliente.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 End If
 
