@@ -522,7 +522,7 @@ Partial Public Class ComandoClass
                     "        NRO_IMOVEL, COMPLEMENTO," & vbCrLf & _
                     "        BAIRRO, MUNICIPIO," & vbCrLf & _
                     "        NRO_DOCUMENTO, COD_TIPO_DOCUMENTO," & vbCrLf & _
-                    "        NRO_DDD, NRO_FONE" & vbCrLf & _
+                    "        NRO_DDD, NRO_FONE, UF" & vbCrLf & _
                     "        FROM TB_CLIENTE" & vbCrLf & _
                     "     WHERE CNPJ_CPF='" & sNroCpf & "'"
         Catch ex As Exception

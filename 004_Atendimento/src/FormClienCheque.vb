@@ -129,10 +129,10 @@ Public Class FormClienCheque
 
                 _sCliente = Trim(FormCodigo.CodigoTextBox.Text)
 
-                ' Sair only closes the form. This function keeps running, and the insert below
-                ' still uses whatever code was in the box.
+                ' Closing the code dialog abandons: the code is cleared and nothing is inserted.
                 If FormCodigo._bClose Then
-                    Sair()
+                    _sCliente = String.Empty
+                    Return False
                 End If
 
             End If
@@ -151,6 +151,7 @@ Public Class FormClienCheque
             ' OrElse skips the insert when the code is empty. Both causes show the same message.
             If _sCliente = String.Empty OrElse Not _oAdo.GenericExecSqlNonQuery(_oComando, False, False, True) Then
                 MessageBox.Show(Me, "Código do Cliente Não Encontrado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                _sCliente = String.Empty
                 Return False
             End If
 
@@ -216,9 +217,10 @@ Public Class FormClienCheque
                 FoneTextBox.Text = Trim(.Item("NRO_FONE").ToString)
                 NomeTextBox.Text = Trim(.Item("NOME_FANTASIA").ToString)
                 NroTextBox.Text = Trim(.Item("NRO_IMOVEL").ToString)
-                ' UfComboBox is not set from the record and stays unselected, so @UF is saved as
-                ' DBNull unless the operator picks a state.
+                ' UfComboBox is set from the record, so @UF keeps the stored state unless the
+                ' operator picks another.
                 TipoComboBox.SelectedValue = Trim(.Item("COD_TIPO_DOCUMENTO").ToString)
+                UfComboBox.SelectedValue = Trim(.Item("UF").ToString)
             End With
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro PreencheTela", MessageBoxButtons.OK, MessageBoxIcon.Error)
