@@ -87,7 +87,7 @@ Public Class Browse
         End With
     End Sub
     ''' <summary>
-    ''' Returns the table row position of the pick, or -1 on Escape. If an exception happens before
+    ''' Returns the table row position of the pick, or -1 when closed without one. If an exception happens before
     ''' ShowDialog, the message is shown and 0 is returned.
     ''' </summary>
     Public Function Pesquisa(dtPesquisa As DataTable) As Integer
@@ -112,7 +112,7 @@ Public Class Browse
             ' 320 wide fits the 105 + 200 visible columns.
             Me.Size = New Size(320, 254)
             StartPosition = FormStartPosition.CenterScreen
-            ShowDialog()
+            If ShowDialog() <> Windows.Forms.DialogResult.OK Then _iIndex = -1
             Pesquisa = _iIndex
         Catch ex As Exception
             MessageBox.Show(ex.Message)
