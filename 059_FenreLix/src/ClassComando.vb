@@ -2019,7 +2019,7 @@ Public Class ClassComando
                                   " ORDER BY ISNULL(L.DSC_LINHA_PRODUTO,'INDETERMINADA') " & vbNewLine
         DadosCaixa = DadosCaixa & " SELECT " & vbNewLine & _
                                   " ISNULL(P.COD_LINHA_PRODUTO,'') AS COD_LINHA_PRODUTO, " & vbNewLine & _
-                                  " COUNT(*) AS QTD_VENDA " & vbNewLine & _
+                                  " COUNT(DISTINCT CAST(V.NRO_VENDA AS VARCHAR(50)) + '|' + CONVERT(VARCHAR(30), V.DTA_HRA_VENDA, 121)) AS QTD_VENDA " & vbNewLine & _
                                   " FROM TB_VENDAS V " & vbNewLine & _
                                   " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO I ON " & vbNewLine & _
                                   " I.NRO_MOVIMENTACAO = V.NRO_VENDA AND " & vbNewLine & _
@@ -2047,7 +2047,7 @@ Public Class ClassComando
                                   " ORDER BY ISNULL(P.COD_LINHA_PRODUTO,'') " & vbNewLine
         DadosCaixa = DadosCaixa & " SELECT " & vbNewLine & _
                                   " ISNULL(P.COD_LINHA_PRODUTO,'') AS COD_LINHA_PRODUTO, " & vbNewLine & _
-                                  " COUNT(*) AS QTD_VENDA " & vbNewLine & _
+                                  " COUNT(DISTINCT CAST(V.NRO_VENDA AS VARCHAR(50)) + '|' + CONVERT(VARCHAR(30), V.DTA_HRA_VENDA, 121)) AS QTD_VENDA " & vbNewLine & _
                                   " FROM TB_VENDAS V " & vbNewLine & _
                                   " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO I ON " & vbNewLine & _
                                   " I.NRO_MOVIMENTACAO = V.NRO_VENDA AND " & vbNewLine & _
