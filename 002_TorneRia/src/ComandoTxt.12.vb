@@ -587,7 +587,7 @@ Final1:
                   " ISNULL(MAX(CAST(COD_CONSUMIDOR AS INT)),0) +1 AS CODIGO " & vbNewLine &
                   " FROM TB_CONSUMIDOR_SEC " & vbNewLine &
                   " WHERE " & vbNewLine &
-                  " ISNUMERIC(COD_CONSUMIDOR) = 1 "
+                  " LTRIM(RTRIM(COD_CONSUMIDOR)) NOT LIKE '%[^0-9]%' "
 
 
         Catch ex As Exception
