@@ -815,7 +815,7 @@ Public Class ClassComando
             "  I.DSC_OPERADORA, " & vbNewLine & _
             "  I.NRO_NSU, " & vbNewLine & _
             "  I.STS_PBM, " & vbNewLine & _
-            "  CONVERT(VARCHAR,ISNULL(IA.DSC_OBSERVACAO,'')) AS DSC_OBSERVACAO_ITEM " & vbNewLine & _
+            "  CONVERT(VARCHAR(MAX),ISNULL(IA.DSC_OBSERVACAO,'')) AS DSC_OBSERVACAO_ITEM " & vbNewLine & _
             "     FROM TB_ITENS_ORCAMENTO I " & vbNewLine & _
             "  LEFT OUTER JOIN TB_ITENS_AUXILIAR IA (NOLOCK) ON " & vbNewLine & _
             "     IA.COD_LOJA = I.COD_LOJA AND " & vbNewLine & _
