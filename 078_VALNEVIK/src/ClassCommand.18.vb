@@ -279,6 +279,7 @@ Partial Public Class ClassCommand
                      " G.COD_GRUPO_COMISSAO = U.COD_GRUPO_COMISSAO " & vbCrLf & _
                      " WHERE " & vbCrLf & _
                      " C.COD_CLIENTE = '" & sCodcliente & "' AND  " & vbCrLf & _
+                     " G.COD_LOJA = '" & sCodloja & "' AND  " & vbCrLf & _
                      " G.COD_LINHA_PRODUTO = '" & sCodLinha & "' " & vbCrLf
 
 
