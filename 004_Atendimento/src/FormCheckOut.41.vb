@@ -588,7 +588,7 @@ Partial Public Class FormCheckOut
                         ' After this, the salesperson can only be changed through F7, which is
                         ' enabled only when FLG_ALTERA_VENDEDOR is "S".
                         VendedorTextBox.Enabled = False
-                        F7Button.Enabled = Me._drCaixa("FLG_ALTERA_VENDEDOR") = "S"
+                        F7Button.Enabled = Me._drCaixa("FLG_ALTERA_VENDEDOR").ToString = "S"
 
                         ProdutoTextBox.Enabled = True
                         ProdutoTextBox.Focus()

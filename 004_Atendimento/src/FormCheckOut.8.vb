@@ -362,7 +362,7 @@ Partial Public Class FormCheckOut
                 End If
                 ' Changing the seller is allowed only when the register has FLG_ALTERA_VENDEDOR
                 ' set to "S".
-                F7Button.Enabled = _drCaixa.Item("FLG_ALTERA_VENDEDOR") = "S"
+                F7Button.Enabled = _drCaixa.Item("FLG_ALTERA_VENDEDOR").ToString = "S"
                 PerDescTextBox.Enabled = _bF8
             Else
                 F7Button.Enabled = False
