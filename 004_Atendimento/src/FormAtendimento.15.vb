@@ -159,12 +159,12 @@ Partial Public Class FormAtendimento
                                     Else
                                         ' For rows that already have a discount, the new share is
                                         ' added to the existing per-unit value, and Cells(24) is
-                                        ' recomputed as 100 * Cells(27) / Cells(15).
+                                        ' recomputed as 100 * Cells(27) * Cells(14) / Cells(15).
                                         dAux1 = .Cells(27).Value
                                         .Cells(27).Value = ((.Cells(15).Value * dDescProp) / 100) / .Cells(14).Value + dAux1
                                         .Cells(27).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(27).Value, 2, True))
 
-                                        .Cells(24).Value = (100 * .Cells(27).Value) / .Cells(15).Value
+                                        .Cells(24).Value = (100 * .Cells(27).Value * .Cells(14).Value) / .Cells(15).Value
 
                                         ' Only the added part counts toward the applied total,
                                         ' taken as an absolute difference.
