@@ -93,7 +93,7 @@ Partial Public Class FormCheckOut
                                 End If
 
                                 dPercProd.sCpf = oCliDataRow.Item("CNPJ_CPF")
-                                dPercProd.sCartao = oCliDataRow.Item("COD_EXTERNO")
+                                dPercProd.sCartao = Convert.ToString(oCliDataRow.Item("COD_EXTERNO"))
                                 dPercProd.sEan = _drProd.Item("COD_PRODUTO")
                                 dPercProd.Dvenda = _drProd.Item("VALOR_VENDA")
                                 dPercProd.dDesconto = dPerDesc
