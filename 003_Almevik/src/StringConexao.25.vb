@@ -585,7 +585,7 @@ Partial Public Class StringConexao
                     sString = sString & " WHERE " & vbCrLf
                 End If
 
-                Dim dData As DateTime = oData.SToD(strutura.sVencimento)
+                Dim dData As DateTime = oData.SToD(strutura.sVencimento & "01")
                 ' DaysInMonth returns 28 to 31, always two digits, so the upper bound keeps the
                 ' same length as a full date. A 30-day month gives the six-character prefix
                 ' followed by 30.
@@ -595,7 +595,7 @@ Partial Public Class StringConexao
                 ' month's day count. This needs sVencimento to be at least six characters long, or
                 ' Substring throws and the query is cleared. Only lots with STATUS_LOTE 'A' are
                 ' kept.
-                sString = sString & " TB_LOTE.DTA_VENCIMENTO >= '" & TextoSql(strutura.sVencimento) & " 00:00:00' AND " & vbCrLf &
+                sString = sString & " TB_LOTE.DTA_VENCIMENTO >= '" & TextoSql(strutura.sVencimento) & "01 00:00:00' AND " & vbCrLf &
                                     " TB_LOTE.DTA_VENCIMENTO <= '" & TextoSql(strutura.sVencimento.Substring(0, 6)) & iConta & " 23:59:59' AND " & vbCrLf &
                                     " TB_LOTE.STATUS_LOTE = 'A' " & vbCrLf
 
