@@ -958,29 +958,29 @@ Public Class CommandPromocao
                 StringPromo &= " LEFT OUTER JOIN TB_LOTE ON " & _
                                " TB_LOTE.COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND " & _
                                " TB_LOTE.COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND " & _
-                               " DTA_VENCIMENTO >= '" & Literal(oSel.sVencimento) & "' AND " & _
+                               " DTA_VENCIMENTO >= '" & Literal(oSel.sVencimento) & "01' AND " & _
                                " DTA_VENCIMENTO <= '" & Literal(oSel.sVencimento.Substring(0, 6)) & Fim & " 23:59:59' AND " & _
                                " TB_LOTE.NRO_LOTE = (SELECT TOP 1 NRO_LOTE FROM TB_LOTE " & _
                                                     " WHERE " & _
                                                     " COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND " & _
                                                     " COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND " & _
                                                     " STATUS_LOTE = 'A' AND " & _
-                                                    " DTA_VENCIMENTO >= '" & Literal(oSel.sVencimento) & "' AND " & _
-                                                    " DTA_VENCIMENTO <= '" & Literal(oSel.sVencimento.Substring(0, 6)) & Fim & " 23:59:59') AND " & _
+                                                    " DTA_VENCIMENTO >= '" & Literal(oSel.sVencimento) & "01' AND " & _
+                                                    " DTA_VENCIMENTO <= '" & Literal(oSel.sVencimento.Substring(0, 6)) & Fim & " 23:59:59' ORDER BY DTA_VENCIMENTO, NRO_LOTE, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO) AND " & _
                                " TB_LOTE.NRO_MOVIMENTACAO = (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_LOTE " & _
                                                     " WHERE " & _
                                                     " COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND " & _
                                                     " COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND " & _
                                                     " STATUS_LOTE = 'A' AND " & _
-                                                    " DTA_VENCIMENTO >= '" & Literal(oSel.sVencimento) & "' AND " & _
-                                                    " DTA_VENCIMENTO <= '" & Literal(oSel.sVencimento.Substring(0, 6)) & Fim & " 23:59:59') AND " & _
+                                                    " DTA_VENCIMENTO >= '" & Literal(oSel.sVencimento) & "01' AND " & _
+                                                    " DTA_VENCIMENTO <= '" & Literal(oSel.sVencimento.Substring(0, 6)) & Fim & " 23:59:59' ORDER BY DTA_VENCIMENTO, NRO_LOTE, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO) AND " & _
                                " TB_LOTE.DTA_MOVIMENTACAO = (SELECT TOP 1 DTA_MOVIMENTACAO FROM TB_LOTE " & _
                                                     " WHERE " & _
                                                     " COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND " & _
                                                     " COD_LOJA = TB_PRODUTO_ESTOQUE.COD_LOJA AND " & _
                                                     " STATUS_LOTE = 'A' AND " & _
-                                                    " DTA_VENCIMENTO >= '" & Literal(oSel.sVencimento) & "' AND " & _
-                                                    " DTA_VENCIMENTO <= '" & Literal(oSel.sVencimento.Substring(0, 6)) & Fim & " 23:59:59') " & vbNewLine
+                                                    " DTA_VENCIMENTO >= '" & Literal(oSel.sVencimento) & "01' AND " & _
+                                                    " DTA_VENCIMENTO <= '" & Literal(oSel.sVencimento.Substring(0, 6)) & Fim & " 23:59:59' ORDER BY DTA_VENCIMENTO, NRO_LOTE, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO) " & vbNewLine
 
 
             End If
