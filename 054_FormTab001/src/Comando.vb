@@ -1326,7 +1326,7 @@ Public Class Comando
                                 "DSC_TIPO_PRODUTO, " &
                                 " DTA_ULT_ALTERACAO) " &
                                 " VALUES (@CODTIPOPRODUTO, " &
-                                "@CODTIPOPRODUTO, " &
+                                "@DSCTIPOPRODUTO, " &
                                 "GETDATE()) "
         Catch ex As Exception
             TipoProdutoInsert = String.Empty
