@@ -249,7 +249,7 @@ Public Class CommandSQLHist
                     " I.COD_PRODUTO, " + vbNewLine +
                     " SUBSTRING(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),1,6) AS NRO_MES, " + vbNewLine +
                     " CASE WHEN CONVERT(INT,substring(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),5,2)) = 1 THEN 'JANEIRO'
-                         WHEN CONVERT(INT,substring(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),5,2)) = 2 THEN 'FEVERREIRO'
+                         WHEN CONVERT(INT,substring(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),5,2)) = 2 THEN 'FEVEREIRO'
 	                      WHEN CONVERT(INT,substring(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),5,2)) = 3 THEN 'MARÇO'
 	                      WHEN CONVERT(INT,substring(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),5,2)) = 4 THEN 'ABRIL'
 	                      WHEN CONVERT(INT,substring(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),5,2)) = 5 THEN 'MAIO'
