@@ -114,6 +114,25 @@ Namespace P002
             Assert.Equal("LIBERADO", sTexto)
         End Sub
 
+        ''' <summary>
+        ''' The purge of settled titles (040's FormMbd001), ten backup days before the billing date: a title paid before
+        ''' them is deleted, one whose sale holds a controlled product stays.
+        ''' </summary>
+        <Fact>
+        Public Sub LimpezaApagaOTituloQuitadoEGuardaODeProdutoControlado()
+            oLoja.Executa("DELETE FROM TB_TITULO_VENDA WHERE NRO_TITULO = '902' DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '000020' " &
+                          "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, DTA_TITULO_FINANCEIRO, COD_RELACIONADO, VLR_TITULO, STS_TITULO_FINANCEIRO, FLG_TITULO_FINANCEIRO, COD_LOJA, NRO_PARCELA_ATUAL, DTA_PAGAMENTO) " &
+                          "VALUES ('901', '20240301', @C, 40, 'Q', 'C', '0001', 1, '20240305'), ('902', '20240302', @C, 30, 'Q', 'C', '0001', 1, '20240305') " &
+                          "INSERT INTO TB_TITULO_VENDA (NRO_TITULO, DTA_GERACAO_TITULO, NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('902', '20240302', '000020', '20240301 10:00:00', '0001', @C, '1') " &
+                          "INSERT INTO TB_ITENS_MOVIMENTACAO (NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, FLG_MOVIMENTACAO, COD_LOJA, COD_PRODUTO, IDE_SEQFIS, FLG_CONTROLE) VALUES ('000020', '20240301 10:00:00', 'V', '0001', '7890000000001', 1, 'S')",
+                          "@C", "000777")
+            Auxiliares.Publicas.drEmpresa("NRO_DIAS_BACKUP") = 10
+            Dim bLimpou As Boolean
+            Passos.Executar(Sub() bLimpou = New SFuncoes().LimpezaTitulosVendas("000777", "ADMIN"))
+            Assert.True(bLimpou)
+            Assert.Equal({"902"}, oLoja.Ler("SELECT NRO_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = '000777'").AsEnumerable.Select(Function(r) r(0).ToString).ToArray)
+        End Sub
+
         <Fact>
         Public Sub DescontoAcimaDoLimiteDoUsuarioOuSemPermissaoERecusado()
             Assert.True(Publicas.AutorizarDesconto("V1", "10", "0001"))

@@ -59,6 +59,18 @@ Namespace P003
             Assert.Equal(75D, oRet.dVlLiq)
         End Sub
 
+        ''' <summary>"Sobre zeros" with a third discount keeps the second: on the price, or on what the third left.</summary>
+        <Theory>
+        <InlineData("N", 5, 75)>
+        <InlineData("S", 4, 76)>
+        Public Sub SobreZerosComTerceiroDescontoFicaComOSegundo(ByVal sSobreDesconto As String, ByVal dDesc2 As Decimal, ByVal dLiquido As Decimal)
+            Loja(sSobreDesconto)
+            Dim oRet As New Desconto.strRetorno
+            Assert.True(Desconto.Rtdsc002(0, 5, 20, 0, 0, 100D, CStr(Desconto.TipoDesconto.SobreZeros), 1, 0, oRet))
+            Assert.Equal(dDesc2, oRet.dVlDesc2)
+            Assert.Equal(dLiquido, oRet.dVlLiq)
+        End Sub
+
         <Fact>
         Public Sub DescontoDeCaixaComTrocaViraTrocoNegativo()
             Loja("N")

@@ -130,6 +130,9 @@ Namespace P003
             Assert.Equal(String.Empty, sOutro)
             Dim dt As DataTable = ProPublicas.ConfiguracaoSecao(Nothing, "Email", ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, "0001", Auxiliares.Auxiliar.TipoConexao.Local)
             Assert.Equal("10", dt.Select("DSC_CHAVE = 'VALIDADE DA PROPOSTA'")(0)("DSC_VALOR").ToString)
+            Dim dtSecao As DataTable = Nothing
+            ProPublicas.LerSecao(Nothing, "Email", dtSecao, ProPublicas.ConfiguracaoEnum.Apotheke, String.Empty, "0001", Auxiliares.Auxiliar.TipoConexao.Local)
+            Assert.Equal("10", dtSecao.Select("DSC_CHAVE = 'VALIDADE DA PROPOSTA'")(0)("DSC_VALOR").ToString)
         End Sub
 
         <Fact>
@@ -155,6 +158,28 @@ Namespace P003
                                                End Sub)
             Assert.Null(sErro)
             Assert.Equal(dCusto, dPmu)
+        End Sub
+
+        ''' <summary>A selection by expiry month (saved as yyyyMM) lists the store's products with a lot expiring in that month, and no other.</summary>
+        <Fact>
+        Public Sub SelecaoPorVencimentoTrazOsLotesDoMes()
+            Const sApaga As String = "DELETE FROM TB_LOTE WHERE COD_PRODUTO IN ('VEN1', 'VEN2') DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('VEN1', 'VEN2') " &
+                                     "DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('VEN1', 'VEN2') "
+            Executa(sApaga & "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO) VALUES ('VEN1', 'VENCE EM ABRIL') " &
+                    "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO) VALUES ('VEN2', 'VENCE EM MAIO') " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, STATUS_PRODUTO) SELECT COD_PRODUTO, '0001', 'A' FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('VEN1', 'VEN2') " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, STATUS_PRODUTO) VALUES ('VEN2', '0002', 'A') " &
+                    "INSERT INTO TB_LOTE (COD_LOJA, COD_PRODUTO, NRO_LOTE, QTA_LOTE, STATUS_LOTE, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, DTA_VENCIMENTO) VALUES ('0001', 'VEN1', 'A1', 5, 'A', '1', '20240301', '20240415') " &
+                    "INSERT INTO TB_LOTE (COD_LOJA, COD_PRODUTO, NRO_LOTE, QTA_LOTE, STATUS_LOTE, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, DTA_VENCIMENTO) VALUES ('0001', 'VEN2', 'M1', 5, 'A', '1', '20240301', '20240510') " &
+                    "INSERT INTO TB_LOTE (COD_LOJA, COD_PRODUTO, NRO_LOTE, QTA_LOTE, STATUS_LOTE, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, DTA_VENCIMENTO) VALUES ('0002', 'VEN2', 'A2', 5, 'A', '1', '20240301', '20240420')")
+            Try
+                Using oCn = oBanco.Conectar(P021Banco.StandIn.Loja)
+                    Dim dt = ProPublicas.PsqProduto(New ProPublicas.PadraoSelecao With {.sVencimento = "202404"}, New GenericCommand(String.Empty, oCn), "0001")
+                    Assert.Equal({"VEN1"}, dt.Rows.Cast(Of DataRow).Select(Function(r) r("COD_PRODUTO").ToString.Trim).ToArray)
+                End Using
+            Finally
+                Executa(sApaga)
+            End Try
         End Sub
 
         ''' <summary>
@@ -223,6 +248,7 @@ Namespace P003
             Dim sRelatorio As String = File.ReadAllText(Path.Combine(sPasta, "Fechamento", "Caixa20240429.html"))
             Assert.Contains("SANGRIA", sRelatorio)
             Assert.Contains("29/04/2024", sRelatorio)
+            Assert.Contains("SubTotal" & Space(48), sRelatorio)
         End Sub
 
         <Fact>
@@ -235,6 +261,23 @@ Namespace P003
             Dim drLoja As DataRow = Ler("SELECT DTA_FATURAMENTO, FLG_FECHAMENTO FROM TB_EMPRESAS WHERE COD_LOJA = '0001'").Rows(0)
             Assert.Equal(dtFaturamento, CDate(drLoja("DTA_FATURAMENTO")))
             Assert.Equal("OUTRA", drLoja("FLG_FECHAMENTO").ToString)
+        End Sub
+
+        ''' <summary>
+        ''' The closing frees the quotes left in use up to the billing day, with their items and prescriptions; a later
+        ''' quote under the same number keeps its own.
+        ''' </summary>
+        <Fact>
+        Public Sub FechamentoLiberaOOrcamentoEmUsoEGuardaOOutroDeMesmoNumero()
+            Executa("DELETE FROM TB_ORCAMENTOS DELETE FROM TB_ITENS_ORCAMENTO DELETE FROM TB_ITENS_RECEITA " &
+                    "INSERT INTO TB_ORCAMENTOS (NRO_ORCAMENTO, DTA_ORCAMENTO, COD_LOJA, STS_ORCAMENTO) VALUES ('5', '20240428 10:00', '0001', 'U'), ('5', '20240430 09:00', '0001', 'O') " &
+                    "INSERT INTO TB_ITENS_ORCAMENTO (NRO_ORCAMENTO, DTA_ORCAMENTO, COD_LOJA, COD_PRODUTO, IDE_SEQFIS) VALUES ('5', '20240428 10:00', '0001', 'A', 1), ('5', '20240430 09:00', '0001', 'B', 1) " &
+                    "INSERT INTO TB_ITENS_RECEITA (NRO_ORCAMENTO, DTA_ORCAMENTO, COD_LOJA, COD_PRODUTO, DTA_RECEITA, IDE_SEQFIS) VALUES ('5', '20240428 10:00', '0001', 'A', '20240428', 1), ('5', '20240430 09:00', '0001', 'B', '20240428', 1)")
+            Executa(CommandFechamentoDiario.DeletaOrcamentoUso("0001", "20240429 23:59:59"))
+            Assert.Equal("O", Ler("SELECT STS_ORCAMENTO FROM TB_ORCAMENTOS").Rows.Cast(Of DataRow).Single()(0).ToString)
+            For Each sTabela As String In {"TB_ITENS_ORCAMENTO", "TB_ITENS_RECEITA"}
+                Assert.Equal("B", Ler("SELECT COD_PRODUTO FROM " & sTabela).Rows.Cast(Of DataRow).Single()(0).ToString)
+            Next
         End Sub
 
         ''' <summary>

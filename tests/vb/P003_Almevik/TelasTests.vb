@@ -116,6 +116,24 @@ Namespace P003
             Assert.Equal("20240315", oForm.sDtFinal)
         End Sub
 
+        ''' <summary>The lots of a received product, 11 and then 1: F12 hands back both, each with its own quantity.</summary>
+        <Fact>
+        Public Sub LotesDeNumeroParecidoVoltamCadaUmComSuaQuantidade()
+            Dim oForm As New FormPrVcto With {.dQtd = 8, .sCodProd = "L60"}
+            oForm.Qtd1TextBox.Text = "5" : oForm.Lote1TextBox.Text = "11" : oForm.Venc1MaskedTextBox.Text = "31/12/2030"
+            oForm.Qtd2TextBox.Text = "3" : oForm.Lote2TextBox.Text = "1" : oForm.Venc2MaskedTextBox.Text = "31/12/2030"
+            Dim bF12 As Boolean = False
+            Tela.Durante(Function() oForm.ShowDialog(),
+                         Sub(f)
+                             If f Is oForm AndAlso Not bF12 Then
+                                 bF12 = True
+                                 Tela.Tecla(f, Keys.F12)
+                             End If
+                         End Sub)
+            Assert.False(oForm._bF9)
+            Assert.Equal({"11 5", "1 3"}, oForm.dtLote.Rows.Cast(Of DataRow).Select(Function(r) r("LOTE") & " " & r("QTD")))
+        End Sub
+
         <Fact>
         Public Sub ListaDevolveALinhaEscolhidaComEnter()
             Dim dt As New DataTable
@@ -132,6 +150,21 @@ Namespace P003
                                          End Sub)
             Assert.Same(dt.Rows(1), drEscolha)
             Assert.False(oBrowse._bEsc)
+        End Sub
+
+        ''' <summary>Two notes under one number, as the note lookups of 008 and 048 list them: the first one, picked with Enter, comes back.</summary>
+        <Fact>
+        Public Sub NotaFiscalEscolhidaEntreDuasComEnter()
+            Dim dt As New DataTable
+            For Each sColuna As String In {"NRO_NOTA", "DSC_FANTASIA", "VLR_NOTA", "TIPO", "NRO_SERIE", "NRO_CNPJ"}
+                dt.Columns.Add(sColuna)
+            Next
+            dt.Columns.Add("DTA_HRA_NOTA", GetType(Date))
+            dt.Rows.Add("123", "ALFA", "10,00", "E", "1", "11222333000181", New Date(2024, 3, 1, 10, 30, 0))
+            dt.Rows.Add("123", "BETA", "20,00", "E", "1", "44555666000172", New Date(2024, 3, 2, 11, 0, 0))
+            Dim drEscolha = Tela.Durante(Function() New FormbrowsePrd().BrowseTable(dt, "Nota Fiscal", "N"),
+                                         Sub(f) Tela.Tecla(Tela.Controle(Of DataGridView)(f, "DataGrid"), Keys.Enter))
+            Assert.Same(dt.Rows(0), drEscolha)
         End Sub
 
         <Fact>

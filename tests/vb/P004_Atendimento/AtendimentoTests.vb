@@ -296,6 +296,51 @@ Namespace P004
             Assert.Equal(0, iLinhas)
         End Sub
 
+        ''' <summary>Enter on the salesperson's box at the counter hands the keys to the product box, where product 400 goes onto the sale.</summary>
+        <Fact>
+        Public Sub EnterNoVendedorPassaAoProduto()
+            Dim iLinhas As Integer = -1
+            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                              Controle(Of Control)(f, "VendedorTextBox").Select()
+                                                                              Tecla(Controle(Of Control)(f, "VendedorTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Produto400(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "ProdutoTextBox") AndAlso Controle(Of Control)(f, "ProdutoTextBox").Enabled),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f)
+                                                                                    iLinhas = Linhas(f)
+                                                                                    Tecla(f, Keys.F9)
+                                                                                End Sub),
+                 Aviso("Abandona Orçamento ?", "Yes"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+            Assert.Equal(1, iLinhas)
+        End Sub
+
+        ''' <summary>
+        ''' A pre-sale saved at the counter, picked up again through F3 and confirmed with F12: "Não" on "Confirma Venda ?"
+        ''' leaves it unsaved (no "Atualizada com Sucesso!") and the quote on the screen.
+        ''' </summary>
+        <Fact>
+        Public Sub PreVendaRecarregadaNaoConfirmadaNaoEGravada()
+            ' With no mail server (another test may have left one) the confirmation is the Sim / Não box.
+            oLoja.Executa("UPDATE TB_EMPRESAS SET SMTP_EMAIL = NULL WHERE COD_LOJA = '0001'")
+            Faturamento(Date.Today)
+            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                 Produto400(Of Atendimento.FormAtendimento)(AddressOf Pronta),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Aviso("Gerada com Sucesso!"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F3)),
+                 Na(Of Almevik.Formbrowser)(Sub(f) Tecla(Controle(Of Control)(f, "DataGrid"), Keys.Enter)),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Aviso("Confirma Venda ?", "Não"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Controle(Of Control)(f, "F12Button").Enabled, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Abandona Orçamento ?", "Yes"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+        End Sub
+
         ''' <summary>
         ''' Cash below the total at the checkout: 5,00 of the 10,00 leaves the payment open, with nothing to
         ''' confirm; the second 5,00 completes it and the sale closes on one cash payment of 10,00.

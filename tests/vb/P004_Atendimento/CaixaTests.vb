@@ -105,6 +105,71 @@ Namespace P004
         End Sub
 
         ''' <summary>
+        ''' Two counter quotes, of 400 and of 401, merged at the checkout (F3, both marked with Space, F12, the merge
+        ''' confirmed) once 401 is out of stock: 401, the last item, is refused at the stock question and the merged
+        ''' sale keeps 400, with no "Não Foi Possível Juntar Orcamento!" and nothing cancelled.
+        ''' </summary>
+        <Fact>
+        Public Sub OrcamentosUnificadosSemEstoqueDoUltimoItem()
+            oLoja.Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '401' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '401' " &
+                          "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_CLASSIFICACAO) VALUES ('401', 'PARACETAMOL 750MG', 'UN', '40') " &
+                          "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, VALOR_VENDA, QTA_ESTOQUE, STATUS_PRODUTO, PORCENTO_DESCONTO, VALOR_DESCONTO_1) VALUES ('401', '0001', 7.5, 5, 'A', 0, 0)")
+            For Each sProduto As String In {"400", "401"}
+                Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                     Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "ProdutoTextBox").Text = sProduto
+                                                                                  Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                     Aviso("Gerada com Sucesso!"),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+            Next
+            oLoja.Executa("UPDATE TB_PRODUTO_ESTOQUE SET QTA_ESTOQUE = 0 WHERE COD_PRODUTO = '401'")
+            Dim lsProdutos As New List(Of String)
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F3)),
+                 Na(Of Almevik.Formbrowser)(Sub(f)
+                                                Tecla(f, Keys.Space)
+                                                Tecla(f, Keys.Space)
+                                                Tecla(f, Keys.F12)
+                                            End Sub),
+                 Aviso("Confirma a UNIFICAÇÃO de 2 Vendas ?", "Yes"),
+                 Aviso("Sem ESTOQUE para Venda !" & vbNewLine & "Autoriza?", "No"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 1 AndAlso Ativo(f, "ProdutoTextBox"), Sub(f)
+                                                                                                                    lsProdutos.Add(Controle(Of DataGridView)(f, "ProdutoDataGridView").Rows(0).Cells(2).Value.ToString.Trim)
+                                                                                                                    Tecla(f, Keys.F9)
+                                                                                                                End Sub),
+                 Aviso("Abandona Venda ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Assert.Equal({"400"}, lsProdutos)
+        End Sub
+
+        ''' <summary>
+        ''' A till whose row has no FLG_ALTERA_VENDEDOR (the column the structure script adds later, NULL on older
+        ''' rows): the checkout sells product 400 in cash as on any till, with no error box, and the next sale
+        ''' starts with F7 off and F8, F10, F11 and the PBM button on.
+        ''' </summary>
+        <Fact>
+        Public Sub CaixaSemAlteraVendedorVendeNoCheckOut()
+            oLoja.Executa("UPDATE TB_DADOS_CAIXA SET FLG_ALTERA_VENDEDOR = NULL")
+            Dim lsBotoes As New List(Of String)
+            Dim oSat = Integrador()
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f)
+                                                                                    lsBotoes.AddRange({"F7Button", "F8Button", "F10Button", "F11Button", "PbmButton"}.Where(Function(s) Controle(Of Control)(f, s).Enabled))
+                                                                                    Tecla(f, Keys.F9)
+                                                                                End Sub),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Assert.Contains("14|01|10.00|", oSat.Result)
+            Assert.Equal({"F8Button", "F10Button", "F11Button", "PbmButton"}, lsBotoes)
+        End Sub
+
+        ''' <summary>
         ''' The cash limit (SANGRIA, VALOR MAXIMO) typed for terminal 01 on the Sistema screen (10, which the box shows as
         ''' 0,10): the checkout opened on a till holding 50,00 in cash warns that a sweep is due.
         ''' </summary>
@@ -119,6 +184,34 @@ Namespace P004
             Finally
                 oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_CHAVE = 'VALOR MAXIMO'")
             End Try
+        End Sub
+
+        ''' <summary>
+        ''' The till adjustment (F6 on the cash position, FormAcerto) with sales 0000101 and 0000102 of cashier V1 today:
+        ''' the type Venda chosen and the number 0000102 typed, F3 lists that sale alone.
+        ''' </summary>
+        <Fact>
+        Public Sub AcertoDoCaixaListaAVendaDoNumeroEscolhido()
+            For Each sVenda As String In {"0000101", "0000102"}
+                oLoja.Executa("INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA, COD_CAIXA, COD_TERMINAL) VALUES (@V, @D, '0001', 'A', 10, 'V1', '01') " &
+                              "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, COD_LOJA, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, STS_PAGAMENTO, IDE_SEQFIS) VALUES (@V, @D, '0001', '01', 10, 'Q', 1)",
+                              "@V", sVenda, "@D", Date.Today.AddHours(9))
+            Next
+            Dim lsVendas As New List(Of String)
+            Abre("C", Na(Of Atendimento.FormPosicaoPix)(Sub(f) Controle(Of Button)(f, "F6Button").PerformClick()),
+                 NaTela(Of Atendimento.FormAcerto)(Sub(f)
+                                                       Controle(Of ComboBox)(f, "TipoComboBox").SelectedIndex = Atendimento.FormAcerto.SelTipo.Venda
+                                                       Teclado.Digita(f, "0000102")
+                                                       Teclado.Tecla(f, "F3")
+                                                       For Each oLinha As DataGridViewRow In Controle(Of DataGridView)(f, "MovimentacaoDataGridView").Rows
+                                                           lsVendas.Add(oLinha.Cells(Atendimento.FormAcerto.Colunas.NRO_MOVCAIXA).Value.ToString.Trim)
+                                                       Next
+                                                       Tecla(f, Keys.F9)
+                                                   End Sub),
+                 Na(Of Atendimento.FormPosicaoPix)(Sub(f) Tecla(f, Keys.F9)),
+                 Quando(Of Atendimento.FormCheckOut)(AddressOf Pronta, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes"))
+            Assert.Equal({"0000102"}, lsVendas)
         End Sub
 
     End Class

@@ -36,6 +36,27 @@ Namespace P004
             Assert.Equal(0, iLinhas)
         End Sub
 
+        ''' <summary>
+        ''' Product 400 with one active lot of a single unit, sold (one unit) at the checkout and paid in cash: the
+        ''' sale takes that unit from the lot, which is left empty and closed.
+        ''' </summary>
+        <Fact>
+        Public Sub VendaBaixaOLoteQueEsgota()
+            oLoja.Executa("DELETE FROM TB_LOTE WHERE COD_PRODUTO = '400' " &
+                          "INSERT INTO TB_LOTE (COD_LOJA, COD_PRODUTO, NRO_LOTE, QTA_LOTE, STATUS_LOTE, DTA_FABRICACAO, DTA_VENCIMENTO, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, DTA_ULT_ALTERACAO) " &
+                          "VALUES ('0001', '400', 'L40', 1, 'A', '20240101', @V, '77', '20240102', GETDATE())", "@V", Date.Today.AddYears(1))
+            Dim oSat = Integrador()
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Assert.Contains("14|01|10.00|", oSat.Result)
+            Dim drLote As DataRow = oLoja.Ler("SELECT QTA_LOTE, STATUS_LOTE FROM TB_LOTE WHERE COD_PRODUTO = '400'").Rows(0)
+            Assert.Equal(0D, CDec(drLote("QTA_LOTE")))
+            Assert.Equal("E", drLote("STATUS_LOTE").ToString)
+        End Sub
+
     End Class
 
 End Namespace

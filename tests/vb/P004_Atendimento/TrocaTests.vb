@@ -157,6 +157,31 @@ Namespace P004
             Assert.Empty(oLoja.Ler("SELECT * FROM TB_TITULO_FINANCEIRO").Rows)
         End Sub
 
+        ''' <summary>A count of 0 cheques typed on FormCheque is refused and put back to 1; abandoned, the sale is paid in cash.</summary>
+        <Fact>
+        Public Sub QuantidadeZeroDeChequesERecusada()
+            Dim sQtd As String = Nothing
+            Dim oSat = Integrador()
+            Abre("C", AtePagamento.Concat({
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                              Controle(Of TextBox)(f, "ChequeTextBox").Text = "10,00"
+                                                                              Tecla(Controle(Of Control)(f, "ChequeTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 NaTela(Of Atendimento.FormCheque)(Sub(f) Teclado.Envia(f, {"0", "Return", "Return"})),
+                 Aviso("Não é Possível a Alteração de Quantidade de Cheques ."),
+                 Na(Of Atendimento.FormCheque)(Sub(f)
+                                                   sQtd = CStr(Controle(Of DataGridView)(f, "ChequeDataGridView").Rows(0).Cells(Atendimento.FormCheque.Cheque.QTD_CHEQUES).Value)
+                                                   Tecla(f, Keys.F9)
+                                               End Sub),
+                 Aviso("Confirma Abandono ?", "Yes"),
+                 Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
+                 Aviso("Confirma Pagamento ?", "Yes"),
+                 Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Assert.Equal("1", sQtd)
+            Assert.Contains("14|01|10.00|", oSat.Result)
+        End Sub
+
     End Class
 
 End Namespace

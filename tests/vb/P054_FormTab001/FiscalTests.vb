@@ -27,7 +27,7 @@ Namespace P054
         ''' Opens the screen on a classification of its own, with no operation yet or (bVenda) with its sale
         ''' operation (CPF buyer inside the state, taxed 18% under CFOP 5102), plays aPassos and checks the database.
         ''' </summary>
-        Private Sub Abrir(ByVal bVenda As Boolean, ByVal aPassos() As Roteiro.Passo, ByVal verificar As Action(Of Programa))
+        Private Sub Abrir(ByVal bVenda As Boolean, ByVal aPassos() As Roteiro.Passo, ByVal verificar As Action(Of Programa), Optional ByVal sProduto As String = "")
             Using oPrograma As New Programa(oBanco, sLoja)
                 ProPublicas.bMultiloja = False
                 ProPublicas.sUser = "00001"
@@ -41,7 +41,7 @@ Namespace P054
                                        "@COD", sCodClasse, "@LOJA", sLoja)
                 End If
                 Try
-                    Using oForm As New FormFiscal001 With {._bAdmin = False, ._bTotal = False}
+                    Using oForm As New FormFiscal001 With {._bAdmin = False, ._bTotal = False, ._sCodProd = sProduto}
                         Roteiro.Durante(Function() oForm.ShowDialog(), aPassos)
                     End Using
                     verificar(oPrograma)
@@ -131,6 +131,21 @@ Namespace P054
                                     End Sub),
                           Roteiro.Aviso("Confirma Alterações?", "Yes")},
                   Sub(p) Assert.Equal(12D, CDec(p.Executar("SELECT PER_TRIBUTACAO FROM TB_OPERACAO_FISCAL WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)(0))))
+        End Sub
+
+        ''' <summary>Opened from a product, the sale operation marked principal and saved for that product alone: the operation is the classification's principal.</summary>
+        <Fact>
+        Public Sub PrincipalDoProdutoFicaNaOperacao()
+            Abrir(True, {Classe(),
+                          Carregada(Sub(f)
+                                        Roteiro.Controle(Of CheckBox)(f, "PrincipalcheckBox").Checked = True
+                                        Roteiro.Tecla(f, Keys.F12)
+                                        f.DialogResult = DialogResult.Cancel
+                                    End Sub),
+                          Roteiro.Aviso("Confirma Alterações?", "Yes"),
+                          Roteiro.Aviso("Dados Fiscal Será Alterado Somente Para Esse Produto.")},
+                  Sub(p) Assert.Equal("S", p.Executar("SELECT FLG_PRINCIPAL FROM TB_OPERACAO_FISCAL WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)(0)),
+                  "P54")
         End Sub
 
         ''' <summary>A new operation without a description is refused with the field named; nothing is saved.</summary>

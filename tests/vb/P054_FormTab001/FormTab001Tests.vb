@@ -43,7 +43,7 @@ Namespace P054
         End Sub
 
         Private Sub Limpar()
-            Dim oCmd As New GenericCommand("DELETE FROM TB_GRUPO WHERE COD_GRUPO = @COD", oCn)
+            Dim oCmd As New GenericCommand("DELETE FROM TB_GRUPO WHERE COD_GRUPO = @COD DELETE FROM TB_TIPO_PRODUTO WHERE COD_TIPO_PRODUTO = @COD", oCn)
             oCmd.Parameters.AddWithValue("@COD", sCodigo)
             oSql.GenericExecSqlNonQuery(oCmd, False)
         End Sub
@@ -93,6 +93,20 @@ Namespace P054
             Dim dt = Grupo()
             Assert.Equal(1, dt.Rows.Count)
             Assert.Equal("GRUPO TESTE", CStr(dt.Rows(0)("DSC_GRUPO")).Trim)
+        End Sub
+
+        <Fact>
+        Public Sub TipoDeProdutoGravaADescricao()
+            Abrir(Novo(Tab.Tipos_de_Produtos, "TIPO TESTE"),
+                  Passos.Responde("Confirma Alterações ?", "Yes"),
+                  Passos.Responde("Cadastro Tipos de Produtos Inserido Com Sucesso !", "OK"),
+                  Fechar())
+
+            Dim dt As New DataTable
+            Dim oCmd As New GenericCommand("SELECT DSC_TIPO_PRODUTO FROM TB_TIPO_PRODUTO WHERE COD_TIPO_PRODUTO = @COD", oCn)
+            oCmd.Parameters.AddWithValue("@COD", sCodigo)
+            oSql.GenericReadSql(dt, oCmd, "Tipo", Nothing, True)
+            Assert.Equal("TIPO TESTE", CStr(Assert.Single(dt.Rows.Cast(Of DataRow))(0)).Trim)
         End Sub
 
         <Fact>
