@@ -190,7 +190,7 @@ Partial Public Class ComandoClass
             End If
 
             If sNroVenda <> String.Empty Then
-                sSql += " AND (O.NRO_ORCAMENTO='" & Replace(sNroVenda, "'", "''") & "' OR V.NRO_VENDA='" & Replace(sNroVenda, "'", "''") & "')" & vbCrLf
+                sSql += " AND (O.NRO_ORCAMENTO='" & EscapaAspas(sNroVenda) & "' OR V.NRO_VENDA='" & EscapaAspas(sNroVenda) & "')" & vbCrLf
             End If
 
             If bNotEcf Then
@@ -312,7 +312,7 @@ Partial Public Class ComandoClass
             End If
 
             If sNroVenda <> String.Empty Then
-                sSql += " AND (O.NRO_ORCAMENTO='" & Replace(sNroVenda, "'", "''") & "' OR V.NRO_VENDA='" & Replace(sNroVenda, "'", "''") & "')" & vbCrLf
+                sSql += " AND (O.NRO_ORCAMENTO='" & EscapaAspas(sNroVenda) & "' OR V.NRO_VENDA='" & EscapaAspas(sNroVenda) & "')" & vbCrLf
             End If
 
             If bNotEcf Then
@@ -353,7 +353,7 @@ Partial Public Class ComandoClass
                " DTA_HRA_VENDA >= CONVERT(VARCHAR,GETDATE(),112) " & vbCrLf
 
             If sNroVenda <> String.Empty Then
-                sSql += " AND V.NRO_VENDA='" & Replace(sNroVenda, "'", "''") & "' " & vbCrLf
+                sSql += " AND V.NRO_VENDA='" & EscapaAspas(sNroVenda) & "' " & vbCrLf
             End If
 
         Catch ex As Exception

@@ -10,7 +10,7 @@ Partial Public Class ComandoClass
                                      sNcm As String, dQtVda As Decimal) As String
 
         Dim sComando As String
-        If sCodProd IsNot Nothing Then sCodProd = sCodProd.Replace("'", "''")
+        sCodProd = EscapaAspas(sCodProd)
 
         sComando = " IF EXISTS(SELECT COD_PRODUTO FROM TB_PRODUTO_AUXILIAR WHERE COD_LOJA = '" & sCodloja & "' AND COD_PRODUTO = '" & sCodProd & "') AND " & vbCrLf & _
                    " (SELECT ISNULL(QTA_ESTOQUE,0) - ISNULL(QTA_VENDIDO,0) FROM TB_PRODUTO_AUXILIAR WHERE COD_LOJA = '" & sCodloja & "' AND COD_PRODUTO = '" & sCodProd & "') > 0 " & vbCrLf & _
@@ -146,7 +146,7 @@ Partial Public Class ComandoClass
     Public Shared Function SelectClienteCpf(sCpfCnpf As String)
         Try
 
-            If sCpfCnpf IsNot Nothing Then sCpfCnpf = sCpfCnpf.Replace("'", "''")
+            sCpfCnpf = EscapaAspas(sCpfCnpf)
             SelectClienteCpf = "SELECT " & vbCrLf & _
     " TB_CLIENTE.COD_CLIENTE, " & vbCrLf & _
     " TB_CLIENTE.CNPJ_CPF, " & vbCrLf & _
@@ -320,8 +320,8 @@ Partial Public Class ComandoClass
         Dim sPer As String = String.Empty
 
         Try
-            If sClassificacao IsNot Nothing Then sClassificacao = sClassificacao.Replace("'", "''")
-            If sProduto IsNot Nothing Then sProduto = sProduto.Replace("'", "''")
+            sClassificacao = EscapaAspas(sClassificacao)
+            sProduto = EscapaAspas(sProduto)
 
             If sFlgCnpj = String.Empty Then
                 sFlgCnpj = "N"
@@ -514,7 +514,7 @@ Partial Public Class ComandoClass
 
     Public Shared Function SelectPesquisaCliente(sNroCpf As String) As String
         Try
-            If sNroCpf IsNot Nothing Then sNroCpf = sNroCpf.Replace("'", "''")
+            sNroCpf = EscapaAspas(sNroCpf)
             SelectPesquisaCliente = "  SELECT TOP 1" & vbCrLf & _
                     "        COD_CLIENTE, RAZAO_SOCIAL," & vbCrLf & _
                     "        NOME_FANTASIA, RAZAO_SOCIAL," & vbCrLf & _
