@@ -139,7 +139,7 @@ Namespace P053
                   Sub(oPrograma)
                       oPrograma.Executar("IF NOT EXISTS (SELECT 1 FROM TB_FABRICANTE WHERE COD_FABRICANTE = '530') " &
                                          "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('530', 'DISTRIBUIDORA 53', 'DISTRIBUIDORA 53 LTDA', 'A', 'F')")
-                      oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_LINHA_PRODUTO) VALUES (@PROD, 'CREME TESTE', '53')", "@PROD", sCodigo)
+                      oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, DSC_TECNICO, COD_LINHA_PRODUTO) VALUES (@PROD, 'CREME TESTE', 'CREME TESTE', '53')", "@PROD", sCodigo)
                       oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, FLG_MARGEM, STATUS_PRODUTO) " &
                                          "VALUES (@LOJA, @PROD, 10, 50, 15, 1, 'S', 'A')", "@LOJA", sLoja, "@PROD", sCodigo)
                   End Sub)
