@@ -144,6 +144,7 @@ Namespace P074
             Dim oEmUso As New List(Of Form)
             Dim oAvisos As New HashSet(Of Form)
             Dim oFechando As New HashSet(Of Form)
+            Dim oVistas As New List(Of Form)
             Dim oRet As T
             Using oTimer As New Timer With {.Interval = 100}
                 AddHandler oTimer.Tick,
@@ -168,6 +169,10 @@ Namespace P074
                             Return
                         End If
                         If oTopo Is Nothing OrElse oEmUso.Contains(oTopo) Then Return
+                        oVistas.AddRange(Application.OpenForms.Cast(Of Form).Where(Function(f) Not oVistas.Contains(f)).ToList)
+                        ' A dialog closed over this form is hidden before its modal loop ends (Mono): the step waits until
+                        ' that loop has ended and the code after its ShowDialog has run, as a user's next key comes after that code.
+                        If oVistas.Skip(oVistas.IndexOf(oTopo) + 1).Any(Function(f) f.Modal AndAlso Not f.Visible) Then Return
                         If iPasso < aPassos.Length AndAlso aPassos(iPasso).Quando(oTopo) Then
                             Dim oPasso As Passo = aPassos(iPasso)
                             iPasso += 1
