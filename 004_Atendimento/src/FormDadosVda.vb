@@ -188,7 +188,7 @@ Public Class FormDadosVda
                     dDesc = 0
                     dPerDesc = 0
                     dMarkup = (Linha.Cells.Item(30).Value - (Linha.Cells.Item(14).Value * (Linha.Cells.Item(10).Value / Linha.Cells.Item(9).Value)))
-                    dMarkup = dMarkup / Linha.Cells.Item(30).Value
+                    If Linha.Cells.Item(30).Value <> 0 Then dMarkup = dMarkup / Linha.Cells.Item(30).Value Else dMarkup = 0
                     dMarkup = dMarkup * 100
                     dMarkup = objAUX.FormatDec(dMarkup, 2, True)
                     dValPDesc = Linha.Cells.Item(14).Value * Linha.Cells.Item(12).Value
