@@ -337,6 +337,14 @@ Public Class FormDuracao
                              AndAlso sNroMov = .Cells(4).Value AndAlso sDtaMov = .Cells(5).Value Then
                             If objAUX.TestNumero(.Cells(1).Value) Then
                                 If Convert.ToDecimal(.Cells(1).Value) > 0 Then
+                                    If dt.Rows.Count > 0 AndAlso dt.Rows(0)("QTA_LOTE") < Convert.ToDecimal(_dtLote.Rows(_dtLote.Rows.Count - 1)("QTD_PEDIDO")) + Convert.ToDecimal(.Cells(1).Value) Then
+                                        MessageBox.Show(Me, "Quantidade Informada (" & objAUX.FormatDec(Convert.ToDecimal(_dtLote.Rows(_dtLote.Rows.Count - 1)("QTD_PEDIDO")) + Convert.ToDecimal(.Cells(1).Value), ProPublicas.iCasasQtd, True) &
+                                                            ") Maior Quantidade do Lote (" &
+                                                            objAUX.FormatDec(dt.Rows(0)("QTA_LOTE"), ProPublicas.iCasasQtd, True) & ")!",
+                                                        "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                        .Cells(1).Selected = True
+                                        Exit Function
+                                    End If
                                     _dtLote.Rows(_dtLote.Rows.Count - 1)("QTD_PEDIDO") += Convert.ToDecimal(.Cells(1).Value)
                                     dQtdPedido += Convert.ToDecimal(.Cells(1).Value)
                                 End If
@@ -492,7 +500,7 @@ Public Class FormDuracao
                     oCommand.Connection = _oCommand.Connection
                     If _oAdo.GenericReadSql(dt, oCommand, "Lote") Then
                         If dt.Rows.Count > 0 Then
-                            If dt.Rows.Count = 0 Then
+                            If dt.Rows.Count = 1 Then
                                 LoteDataGridView.Rows(iLinha).Cells(0).Value = dt.Rows(0)("NRO_LOTE").ToString
                             Else
                                 _oBrowser = New FormbrowsePrd
@@ -747,10 +755,10 @@ Public Class FormDuracao
                                 ' quantities above 1. GravaInformacao is where an oversized
                                 ' quantity blocks saving.
                                 If _strDuracao.dQtdPedido > 1 Then
-                                    If dt.Rows(0)("QTA_LOTE") < dQtdPedido Then
+                                    If drLote("QTA_LOTE") < dQtdPedido Then
                                         MessageBox.Show(Me, "Quantidade Informada (" & objAUX.FormatDec(dQtdPedido, ProPublicas.iCasasQtd, True) &
                                                             ") Maior Quantidade do Lote (" & _
-                                                            objAUX.FormatDec(dt.Rows(0)("QTA_LOTE"), ProPublicas.iCasasQtd, True) & ")!",
+                                                            objAUX.FormatDec(drLote("QTA_LOTE"), ProPublicas.iCasasQtd, True) & ")!",
                                                         "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                     End If
                                 End If
@@ -864,7 +872,6 @@ Public Class FormDuracao
                     End If
                     LoteDataGridView.CurrentCell = LoteDataGridView.Rows(iLinha).Cells(1)
                     If LoteDataGridView.Rows(iLinha).Cells(Lote.NRO_LOTE).Value = String.Empty Then
-                        dQtd -= Convert.ToDecimal(LoteDataGridView.Rows(iLinha).Cells(Lote.QTD_PEDIDO).Value)
                         If dQtd < _strDuracao.dQtdPedido Then
                             LoteDataGridView.Rows(iLinha).Cells(Lote.NRO_LOTE).Selected = True
                             LoteDataGridView.CurrentCell = LoteDataGridView.Rows(iLinha).Cells(Lote.NRO_LOTE)
