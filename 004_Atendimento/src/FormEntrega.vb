@@ -543,7 +543,7 @@ Public Class FormEntrega
         ' Processo: Só Aceita Caractere Numérico
         '-------------------------------------------------------------------------------
         Try
-            If Not (Char.IsDigit(e.KeyChar) Or Convert.ToInt32(e.KeyChar) = Keys.Back Or Convert.ToInt32(e.KeyChar) = Keys.Delete) Then
+            If Not (Char.IsDigit(e.KeyChar) Or Convert.ToInt32(e.KeyChar) = Keys.Back Or Char.IsControl(e.KeyChar)) Then
                 e.Handled = True
             End If
         Catch ex As Exception
@@ -688,6 +688,8 @@ Public Class FormEntrega
         Catch oExcept
             F3Button.Enabled = True
             MessageBox.Show(Me, oExcept.Message, "Erro F3Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            fBrowser.Dispose()
         End Try
     End Sub
 
@@ -761,8 +763,8 @@ Public Class FormEntrega
                         End If
 
                         If _bOnline Then
-                            If _bEndDep = True AndAlso DependenteTextBox.Enabled = True AndAlso VerificaAlteracao(_drDep, True) Then
-                                If _drCli("COD_TIPO_CLIENTE").ToString() <> 4 Then
+                            If _bEndDep = True AndAlso DependenteTextBox.Enabled = True Then
+                                If VerificaAlteracao(_drDep, True) AndAlso _drCli("COD_TIPO_CLIENTE").ToString() <> 4 Then
                                     If MessageBox.Show(Me, "Substitui Endereço Informado como Endereço Principal do Dependente ?", "Atenção", _
                                         MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                                         GravaDependente()                                       'Grava Endereço Principal de Dependente
