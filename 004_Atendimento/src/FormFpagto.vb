@@ -34,7 +34,7 @@ Public Class FormFpagto
             End If
 
         Catch ex As Exception
-            F9Button.Enabled = True
+            F12Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
