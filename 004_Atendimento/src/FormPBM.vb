@@ -54,6 +54,7 @@ Public Class FormPBM
                 If Convert.ToString(PbmComboBox.SelectedValue).Trim = String.Empty Then
                     MessageBox.Show(Me, "Por Favor Selecione o Pbm .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     PbmComboBox.Select()
+                    F12Button.Enabled = True
                     Exit Sub
                 End If
 
@@ -170,6 +171,7 @@ Public Class FormPBM
                 ' The browser lets the cashier pick. Its selection replaces _dtOrc, and the result
                 ' is accepted only if exactly one row remains.
                 If _dtOrc.Rows.Count > 1 Then
+                    frmBrowser.Dispose()
                     frmBrowser = New Almevik.Formbrowser
                     frmBrowser._sTipo = "O"
                     frmBrowser._sTitulo = "Autorização Pbm"
@@ -196,6 +198,9 @@ Public Class FormPBM
         Catch ex As Exception
             ' The error is rethrown with this prefix so the F12 handler shows where it came from.
             Throw New Exception("Erro PesquisaAutorizacao" + vbNewLine + ex.Message)
+
+        Finally
+            frmBrowser.Dispose()
 
         End Try
     End Function
