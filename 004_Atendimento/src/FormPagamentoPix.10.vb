@@ -314,10 +314,12 @@ Partial Public Class FormPagamentoPix
 
                         If (bAchou) Then
                             _sLog &= "- ENCONTROU" & vbCrLf
-                            ' A new TEF row is always added, never merged. Outside atendimento the
+                            ' Outside atendimento a new TEF row is always added, never merged. Its
                             ' stored value is the amount on the TEF return, and the accumulated
-                            ' dValor is not used.
+                            ' dValor is not used. In atendimento the earlier TEF row is replaced
+                            ' by one holding the summed amount.
                             dValor += _dtPagamento.Rows(posPagto).Item("VLR_PAGAMENTO")
+                            If (_bAtendimento) Then _dtPagamento.Rows.Remove(_dtPagamento.Rows(posPagto))
                         Else
                             _sLog &= "- ADICIONOU" & vbCrLf
                         End If
@@ -346,16 +348,16 @@ Partial Public Class FormPagamentoPix
                         _sLog &= "- USUARIO NAO PERMITIDO" & vbCrLf
                     Else
                         If (_dtPagamento.Rows.Count > 0) Then
-                            For cnt As Integer = 0 To _dtPagamento.Rows.Count - 1
+                            For cnt As Integer = _dtPagamento.Rows.Count - 1 To 0 Step -1
                                 With _dtPagamento.Rows(cnt)
                                     ' Any earlier credit-type row is deleted so the new entry
-                                    ' replaces it. Only rows before that credit row are summed
-                                    ' into dTotalRestante, because the loop stops there.
+                                    ' replaces it. All other rows are summed into
+                                    ' dTotalRestante; the loop runs backwards so a deletion does
+                                    ' not shift the rows still to be checked.
                                     If ((.Item("COD_MEIO_PAGAMENTO") = FormPagamentoPix.MeioPagamento.Crediario) OrElse
                                         (.Item("COD_MEIO_PAGAMENTO") = FormPagamentoPix.MeioPagamento.ContaCorrente) OrElse
                                         (.Item("COD_MEIO_PAGAMENTO") = FormPagamentoPix.MeioPagamento.Convenio)) Then
                                         _dtPagamento.Rows(cnt).Delete()
-                                        Exit For
                                     Else
                                         dTotalRestante += objAUX.FormatDec(_dtPagamento.Rows(cnt).Item("VLR_PAGAMENTO"), 2)
                                         _sLog &= "- SOMA" & vbCrLf
@@ -374,12 +376,10 @@ Partial Public Class FormPagamentoPix
                             _sLog &= "- PEGA INFORMAÇÕES" & vbCrLf
                         End If
                         If (dValor > 0) Then
-                            ' Above the net total, the value is capped at the net total alone.
-                            ' Otherwise it is capped at the net total minus the other payments.
-                            ' With net 100 and 30 in cash, typing 90 gives 70 and typing 120 gives
-                            ' 100.
+                            ' The value is capped at the net total minus the other payments.
+                            ' With net 100 and 30 in cash, typing 90 or 120 gives 70.
                             If (dValor > _strPgto.dLiquido) Then
-                                dValor = _strPgto.dLiquido
+                                dValor = _strPgto.dLiquido - dTotalRestante
                             Else
                                 dVlrVenda = _strPgto.dLiquido - dTotalRestante
                                 If (dValor > dVlrVenda) Then
@@ -519,6 +519,7 @@ Partial Public Class FormPagamentoPix
                                             If ((_dFalta - dValor) > 0) Then
                                                 PrazoTextBox.Text = objAUX.FormatDec(_dFalta, 2)
                                                 PrazoTextBox.SelectAll()
+                                                bValidandoPagamento = False
                                                 Exit Sub
                                             Else
                                                 ' When more was received than the net total, dValor
@@ -701,9 +702,10 @@ Partial Public Class FormPagamentoPix
             Confirma()
             bValidandoPagamento = False
         Catch ex As Exception
-            ' Any exception ends the step with no message. The flag is cleared so the next entry
+            ' Any exception ends the step with a message. The flag is cleared so the next entry
             ' is still processed.
             bValidandoPagamento = False
+            MessageBox.Show(Me, ex.Message, "Erro ValidarPagamento", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' This runs on every exit, including the early Exit Sub paths. It closes any alert
             ' shown and, in debug mode, writes the log.
