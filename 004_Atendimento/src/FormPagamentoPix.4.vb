@@ -181,7 +181,7 @@ Partial Public Class FormPagamentoPix
                                         ' PIX is filled only when PixPayLoad returns True.
                                         ' Otherwise this row leaves no field value and no
                                         ' _dtPagamento row.
-                                        If PixPayLoad(PixTextBox.Text.ToString) = True Then
+                                        If PixPayLoad(objAUX.FormatDec(drLinha("VLR_PAGAMENTO"), 2, True).ToString) = True Then
                                             PixTextBox.Enabled = True
                                             PixTextBox.Text = objAUX.FormatDec(drLinha("VLR_PAGAMENTO") + drLinha("VLR_TROCO"), 2, True)
                                             _dtPagamento.Rows.Add(MeioPagamento.PIX.GetHashCode, objAUX.FormatDec(drLinha("VLR_PAGAMENTO") + drLinha("VLR_TROCO"), iCasasVlr, True), drLinha("STS_PAGAMENTO"), String.Empty, String.Empty, objAUX.FormatDec(drLinha("VLR_TROCO"), iCasasVlr, True), String.Empty, String.Empty, String.Empty, String.Empty, String.Empty)
