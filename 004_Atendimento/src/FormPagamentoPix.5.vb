@@ -25,7 +25,7 @@ Partial Public Class FormPagamentoPix
                 RecebidoLabel.Text = objAUX.FormatDec(CStr(_dFalta), 2, True)
             End If
         Catch ex As Exception
-
+            Throw New Exception("Erro AtualizaRecebido" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -166,15 +166,15 @@ Partial Public Class FormPagamentoPix
                 If _drVendedor("LIM_DESC_DIGITADO") IsNot DBNull.Value Then
                     dPerDescProd = CDec(_drVendedor("LIM_DESC_DIGITADO"))
                 End If
+                dtRetorno = FuncoesClass.DadosVendedor(Me, CStr(_drVendedor("COD_USUARIO_SISTEMA")), ProPublicas.sCodLoja)
             End If
-            dtRetorno = FuncoesClass.DadosVendedor(Me, CStr(_drVendedor("COD_USUARIO_SISTEMA")), ProPublicas.sCodLoja)
 
-            ' Snapshot of the total before recalculation, including rounding, surcharge, freight
-            ' and tax. It is compared with the new net total below to find how much this pass
-            ' changed.
+            ' Snapshot of the total before recalculation, with rounding taken off and surcharge,
+            ' freight and tax added. It is compared with the new net total below to find how much
+            ' this pass changed.
             Dim dBruto As Decimal = _strPgto.dLiquido
             If _dArred > 0 Then
-                dBruto += _dArred
+                dBruto -= _dArred
             End If
             dBruto += _strPgto.dVlrAcrescimo + _strPgto.dVlrFrete + _strPgto.dVlrImposto
 
@@ -187,7 +187,9 @@ Partial Public Class FormPagamentoPix
                 dPerLimitador = 0
                 ' Finds the seller's limit for this product line. With no matching row the limiter
                 ' stays 0 for this item.
-                dRow = dtRetorno.Select("COD_LINHA_PRODUTO = '" & _ProdutoDataGridView.Rows(iLin).Cells(63).Value & "'")
+                If _drVendedor IsNot Nothing Then
+                    dRow = dtRetorno.Select("COD_LINHA_PRODUTO = '" & _ProdutoDataGridView.Rows(iLin).Cells(63).Value & "'")
+                End If
                 If dRow IsNot Nothing Then
                     If dRow.Length > 0 Then
                         dPerLimitador = CDec(dRow(0)("PER_LIMITADOR"))
