@@ -146,7 +146,7 @@ Partial Public Class FormPagamentoPix
             ' With no key configured no QR code is shown and the function still returns True.
             If sChave <> String.Empty Then
 
-                Dim oPix As New FormPixQrCode
+                Using oPix As New FormPixQrCode
                 Dim oQRCodeCls As New clsBarrasQrCode.BarrasQrCode
 
                 If sTitular = String.Empty Then
@@ -179,8 +179,13 @@ Partial Public Class FormPagamentoPix
 
                 If sPayLoad <> String.Empty Then
                     oPix.picQrCode.Image = oQRCodeCls.QrCode(sPayLoad, 3)
-                    bResp = CType(oPix.ShowDialog(Me) = DialogResult.OK, Boolean)
+                    Try
+                        bResp = CType(oPix.ShowDialog(Me) = DialogResult.OK, Boolean)
+                    Finally
+                        If oPix.picQrCode.Image IsNot Nothing Then oPix.picQrCode.Image.Dispose()
+                    End Try
                 End If
+                End Using
 
             End If
 
