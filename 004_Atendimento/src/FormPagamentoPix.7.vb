@@ -548,7 +548,7 @@ Partial Public Class FormPagamentoPix
                         End If
 
                     Case MeioPagamento.TEF
-                        ' A TEF entry without an administrator code produces no title and is not
+                        ' A TEF entry without an administrator code produces no title but is still
                         ' removed from _lstTEFTIT. An empty list makes this index access throw,
                         ' and the Catch rewraps it.
                         If Not String.IsNullOrEmpty(_lstTEFTIT(0)._SistemaCodigoAdm) Then
@@ -580,6 +580,8 @@ Partial Public Class FormPagamentoPix
                             ' successive calls consume the pending TEF entries in order.
                             _lstTEFTIT.RemoveAt(0)
                             sAux = ComandoClass.InsertTituloFinanceiro(_strTitPagamento, iSeq)
+                        Else
+                            _lstTEFTIT.RemoveAt(0)
                         End If
 
                     Case MeioPagamento.Outros
