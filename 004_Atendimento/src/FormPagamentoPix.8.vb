@@ -57,7 +57,7 @@ Partial Public Class FormPagamentoPix
             End If
             _sLog &= "FOCUS PARA O PROXIMO" & vbNewLine
         Catch ex As Exception
-            Throw New Exception("VerificaFocusDown ")
+            Throw New Exception("VerificaFocus" & vbNewLine & ex.Message, ex)
         End Try
 
     End Sub
@@ -479,7 +479,7 @@ Partial Public Class FormPagamentoPix
 
             _sLog &= "FOCUS PARA O PROXIMO" & vbNewLine
         Catch ex As Exception
-            Throw New Exception("VerificaFocusDown ")
+            Throw New Exception("VerificaFocusDown" & vbNewLine & ex.Message, ex)
         End Try
     End Sub
 
