@@ -15,7 +15,7 @@ Partial Public Class FormPosicao
         Dim sAviso As String = (New [String](String.Empty))
         Dim sMeioPgto As String = (New [String](String.Empty))
 
-        Dim frmFiltro As Almevik.FormDat002
+        Dim frmFiltro As Almevik.FormDat002 = Nothing
         Dim NumCupom As ImpressoraFiscal.Fiscal.DadosCupom = New ImpressoraFiscal.Fiscal.DadosCupom
 
         Try
@@ -169,8 +169,10 @@ Partial Public Class FormPosicao
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F2Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F2Button.Enabled = True
         Finally
             Auxiliar.FechaShow(_oMsg)
+            If frmFiltro IsNot Nothing Then frmFiltro.Dispose()
         End Try
 
 
