@@ -395,11 +395,14 @@ Partial Public Class FormPosicao
                     Parametros(True)
                     TerminalTextBox.Select()
                     TerminalTextBox.SelectAll()
+                Else
+                    F4Button.Enabled = True
                 End If
             End If
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F4Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F4Button.Enabled = True
         End Try
 
     End Sub
