@@ -195,7 +195,11 @@ Partial Public Class FormPosicao
                                 .AddWithValue("@CODUSUARIOSISTEMA", _drCaixa("COD_USUARIO_SISTEMA"))
                             End With
 
-                            _oAdo.GenericExecSqlNonQuery(_oComando)
+                            If Not _oAdo.GenericExecSqlNonQuery(_oComando) Then
+                                MessageBox.Show(Me, "Não Foi Possível Gravar Parâmetros do Caixa .", "Atenção", _
+                                                MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                                Exit Sub
+                            End If
                         End If
 
                     End If
@@ -344,6 +348,7 @@ Partial Public Class FormPosicao
         Finally
             ' The wait alert is closed whether the report opened, failed or was never authorized.
             Call FechaShow(_oMsg)
+            oForm.Dispose()
 
         End Try
 
