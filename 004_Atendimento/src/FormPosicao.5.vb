@@ -193,7 +193,7 @@ Partial Public Class FormPosicao
                                                                 Convert.ToDecimal(DevolucaoContaLabel.Text)), _
                                                                 iCasasVlr, True)
 
-                    SaldoClienteLabel.Text = objAUX.FormatDec(Convert.ToDecimal(VendaClienteLabel.Text + _
+                    SaldoClienteLabel.Text = objAUX.FormatDec((Convert.ToDecimal(VendaClienteLabel.Text) + _
                                                                 Convert.ToDecimal(EntradaClienteLabel.Text) - _
                                                                 Convert.ToDecimal(SaidaClienteLabel.Text) - _
                                                                 Convert.ToDecimal(DevolucaoClienteLabel.Text)), _
