@@ -352,6 +352,7 @@ Partial Public Class FormPosicao
                 If sErro = String.Empty Then
                     sErro = "Impressora Não Responde"
                 End If
+                MessageBox.Show(Me, sErro, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Try
             End If
 
