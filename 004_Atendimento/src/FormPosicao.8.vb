@@ -156,10 +156,10 @@ Partial Public Class FormPosicao
                 While nLin < nTotLin
                     sTexto = _ReadFileImprimir.ReadLine()
 
-                    ' ReadLine has already consumed the line when EndOfStream turns true, so the
-                    ' last line of the file is never drawn. For files written by Imprimir that
-                    ' last line is the "<gui></gui>" marker.
-                    If sTexto Is Nothing OrElse _ReadFileImprimir.EndOfStream Then
+                    ' Reading stops only when ReadLine returns Nothing, so the last line of the
+                    ' file is drawn too. For files written by Imprimir that last line is the
+                    ' "<gui></gui>" marker.
+                    If sTexto Is Nothing Then
                         Exit While
                     End If
 
@@ -186,6 +186,7 @@ Partial Public Class FormPosicao
             ' Errors are shown here and not rethrown, so Print in Imprimir still returns normally.
             MessageBox.Show(Me, ex.Message, "Erro prtDoc_PrintPage", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
+            If fFonte IsNot Nothing Then fFonte.Dispose()
         End Try
 
     End Sub
@@ -427,6 +428,8 @@ Partial Public Class FormPosicao
             Me.Enabled = True
 
         Catch ex As Exception
+            Auxiliar.FechaShow(_oMsg)
+            Me.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro ExtratoSAT", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
