@@ -23,13 +23,13 @@ Partial Public Class FormPosicaoPix
         Dim r1 As New String(String.Empty)
         Dim r2 As New String(String.Empty)
         Dim meio As New String(String.Empty)
-        Dim form As FormDat002
+        Dim form As FormDat002 = Nothing
         Dim oDadosCupom As New Fiscal.DadosCupom()
 
         Try
 
             ' The button's Enabled state guards against re-entry. It is cleared here and set again
-            ' only at the end of the normal path.
+            ' at the end of the normal path or when an error is caught.
             If F2Button.Enabled Then
 
                 F2Button.Enabled = False
@@ -175,8 +175,10 @@ Partial Public Class FormPosicaoPix
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F2Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F2Button.Enabled = True
         Finally
             FechaShow(_oMsg)
+            If form IsNot Nothing Then form.Dispose()
         End Try
 
 
