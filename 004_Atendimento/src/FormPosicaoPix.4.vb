@@ -365,10 +365,13 @@ Partial Public Class FormPosicaoPix
                     Parametros(True)
                     TerminalTextBox.Select()
                     TerminalTextBox.SelectAll()
+                Else
+                    F4Button.Enabled = True
                 End If
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F4Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F4Button.Enabled = True
         End Try
     End Sub
     ''' <summary>
