@@ -251,7 +251,11 @@ Partial Public Class FormPosicaoPix
                             .AddWithValue("@CODUSUARIOSISTEMA", _drCaixa.Item("COD_USUARIO_SISTEMA"))
                         End With
 
-                        _oAdo.GenericExecSqlNonQuery(_oComando, False, False, True, True)
+                        If Not _oAdo.GenericExecSqlNonQuery(_oComando, False, False, True, True) Then
+                            MessageBox.Show(Me, "Não Foi Possível Gravar Parâmetros do Caixa .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            TerminalTextBox.Select()
+                            Exit Sub
+                        End If
 
                     End If
                 End If
