@@ -430,6 +430,7 @@ Partial Public Class FormPosicaoPix
             FechaShow(_oMsg)
             ExibirMensagemErro("")
         Catch ex As Exception
+            FechaShow(_oMsg)
             Throw New Exception("Erro VerificaSerie" & vbCrLf & ex.Message)
         End Try
 
