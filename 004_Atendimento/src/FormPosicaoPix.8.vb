@@ -133,7 +133,7 @@ Partial Public Class FormPosicaoPix
                 ' gives 51 lines.
                 While (i < topMargin)
                     sLinha = _ReadFileImprimir.ReadLine()
-                    If sLinha Is Nothing OrElse _ReadFileImprimir.EndOfStream Then Exit While
+                    If sLinha Is Nothing Then Exit While
 
 
                     If sGuilhotina <> "S" Then
