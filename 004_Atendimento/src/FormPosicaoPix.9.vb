@@ -314,7 +314,7 @@ Partial Public Class FormPosicaoPix
             If Trim(DescontoMaxTextBox.Text) = String.Empty Then
                 DescontoMaxTextBox.Text = CStr(0)
             ElseIf Convert.ToDecimal(DescontoMaxTextBox.Text) > 100 Then
-                DescontoMaxTextBox.Text = CStr(99)
+                DescontoMaxTextBox.Text = CStr(100)
             End If
             ' Always rewritten with 2 decimal places, the same precision that KeyPress allows.
             DescontoMaxTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(DescontoMaxTextBox.Text, 2, True)
