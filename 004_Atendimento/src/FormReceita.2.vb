@@ -57,10 +57,10 @@ Partial Public Class FormReceita
                         Next
                     Next
                 ElseIf oBrowse._bF12 Then
-                    ' With nothing selected and _bF12 set, this empties IDE_RECEITA on every
-                    ' product row in the sale, not only on rows of this prescription.
+                    ' With nothing selected and _bF12 set, this empties IDE_RECEITA only on the
+                    ' product rows of this prescription.
                     For i As Integer = 0 To _dtPrdReceita.Rows.Count - 1
-                        _dtPrdReceita.Rows(i).Item("IDE_RECEITA") = String.Empty
+                        If _dtPrdReceita.Rows(i).Item("IDE_RECEITA").ToString = _IdeReceita.ToString Then _dtPrdReceita.Rows(i).Item("IDE_RECEITA") = String.Empty
                     Next
                 End If
             End If
@@ -68,6 +68,7 @@ Partial Public Class FormReceita
             MessageBox.Show(Me, ex.Message, "Erro F5Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             If Not F5Button.Enabled Then F5Button.Enabled = True
+            oBrowse.Dispose()
         End Try
     End Sub
 
