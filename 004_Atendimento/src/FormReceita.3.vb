@@ -187,6 +187,9 @@ Partial Public Class FormReceita
 
                     _oComandoLocal.Parameters.Clear()
                     _oComandoLocal.Parameters.AddWithValue("@CODFABRICANTE", sCodigo.Trim)
+                Else
+                    MessageBox.Show(Me, "Erro ou Grava Médico", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Return False
                 End If
             End If
 
