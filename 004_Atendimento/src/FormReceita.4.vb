@@ -9,6 +9,9 @@ Imports Auxiliares.Publicas
 Partial Public Class FormReceita
     Inherits System.Windows.Forms.Form
 
+    Private _iReceitaAnterior As Integer = -1
+    Private _bVoltandoReceita As Boolean
+
     Private Sub FormReceita_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim dtorgaodoc As DataTable
 
@@ -53,7 +56,7 @@ Partial Public Class FormReceita
 
             End If
 
-            If bOnline = False Then
+            If online <> "N" AndAlso bOnline = False Then
 
                 MessageBox.Show(Me, "Não Foi Possível Conectar Ao Banco de Dados.",
                                 "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -160,6 +163,7 @@ Partial Public Class FormReceita
     Private Sub IdReceitaComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IdReceitaComboBox.SelectedIndexChanged
 
         Try
+            If _bVoltandoReceita Then Exit Sub
 
             ' The "NOVA" item starts a blank prescription. F6 is disabled because there is no
             ' saved entry to act on yet.
@@ -174,12 +178,14 @@ Partial Public Class FormReceita
             Else
 
                 ' _bVerifica decides whether switching away from the current entry must be
-                ' confirmed. Answering No selects the last item again, which raises this handler
-                ' once more.
+                ' confirmed. Answering No selects the previous item again without reloading its
+                ' data.
                 If IdReceitaComboBox.Items.Count > 0 AndAlso _bVerifica Then
 
                     If MessageBox.Show(Me, "Confirma Abandono ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
-                        IdReceitaComboBox.SelectedIndex = IdReceitaComboBox.Items.Count - 1
+                        _bVoltandoReceita = True
+                        IdReceitaComboBox.SelectedIndex = _iReceitaAnterior
+                        _bVoltandoReceita = False
 
                         Exit Sub
                     End If
@@ -198,6 +204,8 @@ Partial Public Class FormReceita
                 F6Button.Enabled = True
 
             End If
+
+            _iReceitaAnterior = IdReceitaComboBox.SelectedIndex
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro IdReceitaComboBox_SelectedIndexChanged", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -244,10 +252,10 @@ Partial Public Class FormReceita
                 Case FormReceita.TipoDoc.Certidão_Casamento
             End Select
 
-            ' The buyer block is written only when the patient name is filled in. Otherwise an
+            ' The buyer block is written only when the buyer name is filled in. Otherwise an
             ' empty file goes to the printer.
-            If PacienteTextBox.Text.Trim <> String.Empty Then
-                bf.AppendLine("Comprador: " & PacienteTextBox.Text.Trim)
+            If CompradorTextBox.Text.Trim <> String.Empty Then
+                bf.AppendLine("Comprador: " & CompradorTextBox.Text.Trim)
                 ' Address, district and city are right-padded with spaces to 30 columns for the
                 ' ticket layout.
                 bf.AppendLine("Endereço: " & objSTR.PadR(EnderecoTextBox.Text.Trim.Trim & "," & NroTextBox.Text.Trim, 30, " "c))
@@ -283,10 +291,12 @@ Partial Public Class FormReceita
                 MessageBox.Show(Me, exi.Message, "Erro Impressora", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Catch ex As Exception
                 MessageBox.Show(Me, ex.Message, "Erro Impressora", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If _ReadFileImprimir IsNot Nothing Then _ReadFileImprimir.Close()
             End Try
 
         Catch axc As Exception
-            ' nothing
+            MessageBox.Show(Me, axc.Message, "Erro Imprimir", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
