@@ -167,6 +167,7 @@ Partial Public Class FormReceita
                 sTamanho = "11"
             End If
 
+            nFont.Dispose()
             If drEmpresa("COD_RAMO") = "R" Then
                 nFont = New Font(sFonteTR, Convert.ToInt32(sTamanhoTR))
             Else
@@ -174,7 +175,7 @@ Partial Public Class FormReceita
             End If
             Dim iLinha As Integer = 1
             Dim count As Integer
-            count = CInt(e.MarginBounds.Height / nFont.GetHeight(e.Graphics))
+            count = CInt(e.MarginBounds.Height / Math.Max(15.0F, nFont.GetHeight(e.Graphics)))
 
             Dim yo1 As Single = 0.0
 
@@ -188,6 +189,7 @@ Partial Public Class FormReceita
                 If (sBuffer Is Nothing AndAlso _ReadFileImprimir.EndOfStream) Then
                     Exit While
                 End If
+                nFont.Dispose()
                 If (sBuffer.IndexOf("Total da Compra") >= 0 OrElse sBuffer.IndexOf("Total....") >= 0) Then
                     If drEmpresa("COD_RAMO") = "R" Then
                         If (sNegritoTR.ToUpper = "S") Then
@@ -222,6 +224,8 @@ Partial Public Class FormReceita
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro prtDoc_PrintPage", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            nFont.Dispose()
         End Try
     End Sub
 #End Region
