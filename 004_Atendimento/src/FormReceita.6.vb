@@ -182,6 +182,7 @@ Partial Public Class FormReceita
                     End If
                 End If
             Else
+                _bEnter = False
                 bLocaliza = True
             End If
 
