@@ -126,6 +126,7 @@ Public Class FormReferencia
 
                         FechaShow(oMostrando)
 
+                        oFormB.Dispose()
                         oFormB = New Almevik.Formbrowser()
                         oFormB._sTipo = "V"
                         oFormB._sTitulo = "Vendas"
@@ -172,6 +173,7 @@ Public Class FormReferencia
         Finally
             ' Closes the alert on every path, including exceptions.
             FechaShow(oMostrando)
+            oFormB.Dispose()
         End Try
     End Sub
 End Class
