@@ -199,7 +199,7 @@ Public Class FormReport
                                         ' trailing comma is cut below. For example, codes 7, 7 and
                                         ' 12 give "7,12". The list is never empty here because
                                         ' drVen has at least one row.
-                                        If sVendedor.IndexOf(drVen(n).Item("COD_VENDEDOR") & ",") < 0 Then
+                                        If ("," & sVendedor).IndexOf("," & drVen(n).Item("COD_VENDEDOR") & ",") < 0 Then
                                             sVendedor &= drVen(n).Item("COD_VENDEDOR") & ","
                                         End If
                                     Next
@@ -363,7 +363,7 @@ Public Class FormReport
                         dtVencimento = dtVencimento.AddDays(_dtCrediario.Rows(0).Item("NRO_INICIAL"))
 
                         If i > 0 Then
-                            dtVencimento = dtVencimento.AddDays(_dtCrediario.Rows(0).Item("QTD_PERIODO"))
+                            dtVencimento = dtVencimento.AddDays(_dtCrediario.Rows(0).Item("QTD_PERIODO") * i)
                         End If
 
                         sPrazo += obData.DToC(dtVencimento)
