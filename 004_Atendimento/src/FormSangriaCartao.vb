@@ -37,7 +37,7 @@ Public Class FormSangriaCartao
             End If
         Catch ex As Exception
             Windows.Forms.MessageBox.Show(Me, ex.Message, "Erro F6Button_Click", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
-            F5Button.Enabled = True
+            F6Button.Enabled = True
         End Try
     End Sub
     ''' <summary>
@@ -52,7 +52,7 @@ Public Class FormSangriaCartao
             End If
         Catch ex As Exception
             Windows.Forms.MessageBox.Show(Me, ex.Message, "Erro F9Button_Click", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
-            F5Button.Enabled = True
+            F9Button.Enabled = True
         End Try
     End Sub
     ''' <summary>
