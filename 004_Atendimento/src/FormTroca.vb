@@ -220,6 +220,11 @@ Public Class FormTroca
         Catch ex As Exception
             ConOk = False
             MessageBox.Show(Me, ex.Message, "Erro Pesquisar", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If cm.Connection IsNot Nothing Then
+                cm.Connection.Close()
+                cm.Connection.Dispose()
+            End If
         End Try
         Return ConOk
     End Function
