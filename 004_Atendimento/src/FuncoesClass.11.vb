@@ -268,8 +268,8 @@ Partial Public Class FuncoesClass
                     ' comparison never sees DBNull. A zero or blank quantity falls back to the
                     ' ordered quantity.
                     If (.Cells(90).Value Is System.DBNull.Value) OrElse
-                            (.Cells(90).Value = 0) OrElse
-                            (Convert.ToString(.Cells(90).Value).Trim() = String.Empty) Then
+                            (Convert.ToString(.Cells(90).Value).Trim() = String.Empty) OrElse
+                            (.Cells(90).Value = 0) Then
                         strItensRec.dQTD_RECEITA = strItensOrc.dQTD_PEDIDO
                     Else
                         strItensRec.dQTD_RECEITA = .Cells(90).Value 'OK
