@@ -166,15 +166,15 @@ Partial Public Class FuncoesClass
                                     oComando.CommandText &= ComandoClass.UpdateReceitaItem(strItensRec, oComando.Parameters) & vbNewLine
                                 End If
                                 AtualizaOrcamento = _oAdo.GenericExecSqlNonQuery(oComando, False, False, True, True)
+                                If bGravaCab Then
+                                    strOrcamento.dVLR_ORCAMENTO += strItensOrc.dVLR_LIQUIDO  '--- acumula os VALORES do orçamento
+                                End If
                             End If
                         End If
                     End If
                     ' Stops at the first failed item so the header is not written over a partial
                     ' item set.
                     If Not AtualizaOrcamento Then Exit For '--- sai do LOOP se encontrou um erro
-                    If bGravaCab Then
-                        strOrcamento.dVLR_ORCAMENTO += strItensOrc.dVLR_LIQUIDO  '--- acumula os VALORES do orçamento
-                    End If
                 Next
             Else
 
@@ -519,7 +519,7 @@ Partial Public Class FuncoesClass
             Try
                 ' Any exception while checking the state counts as not open, so a connection is
                 ' attempted.
-                bOpen = (oComando.Connection = ConnectionState.Open)
+                bOpen = (oComando.Connection.State = ConnectionState.Open)
             Catch ex As Exception
                 'Consider nothing
             End Try
@@ -554,7 +554,7 @@ Partial Public Class FuncoesClass
             'PRIMEIRO VERIFICA SE JA ESTA AONLINE
             ConectarRemoto = False
             Try
-                ConectarRemoto = (oComando.Connection = ConnectionState.Open)
+                ConectarRemoto = (oComando.Connection.State = ConnectionState.Open)
             Catch ex As Exception
                 'NÃO FAZ NADA
             End Try
