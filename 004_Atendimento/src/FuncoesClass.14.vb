@@ -272,6 +272,8 @@ Partial Public Class FuncoesClass
             Duracao = True
         Catch EX As Exception
             Throw New Exception("Duracao - " & vbNewLine & EX.Message)
+        Finally
+            oFormDuração.Dispose()
         End Try
     End Function
 
@@ -343,6 +345,8 @@ Partial Public Class FuncoesClass
 
         Catch EX As Exception
             Throw New Exception("Erro Entrega" & vbNewLine & EX.Message)
+        Finally
+            oFormEntrega.Dispose()
         End Try
     End Sub
 
@@ -451,7 +455,8 @@ Partial Public Class FuncoesClass
             End With
             If Not _oAdo.GenericExecSqlNonQuery(oComando, False, False, True, True) Then
                 MessageBox.Show(wTela, "Erro Ao Tentar Gravar Comanda .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
-
+            Else
+                GravaComanda = True
             End If
 
         Catch EX As Exception
