@@ -136,8 +136,9 @@ Partial Public Class FuncoesClass
                         ' outcome.
                         strConfirmacaoAutorizacao = FormPBM._strConfirmacaoAutorizacao
                         dtPesquisa = FormPBM._dtOrc
+                        FormPBM.Dispose()
                     Else
-                        If iPos = -9 Then
+                        If iPos = -9 AndAlso dtTemp.Rows.Count > 0 Then
                             iPos = 0
                         End If
                     End If
@@ -259,6 +260,7 @@ Partial Public Class FuncoesClass
                                             End If
                                         Next
                                     End If
+                                    FormPbmItens.Dispose()
                             End Select
                         End If
                     End If
