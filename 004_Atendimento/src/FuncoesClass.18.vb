@@ -129,6 +129,7 @@ Partial Public Class FuncoesClass
                         Else
                             bEscPromo = FormBrowse._dtSel.Rows.Count <= 0
                         End If
+                        FormBrowse.Dispose()
                     Else
                         ' Rows(0) is the row added above when a header was found, so a second row
                         ' is preferred when one exists.
