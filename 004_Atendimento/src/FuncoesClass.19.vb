@@ -572,7 +572,7 @@ Partial Public Class FuncoesClass
                             ' A product enters the totals only through a row whose cell 17 is
                             ' empty. Once a total exists, every later row with that code adds its
                             ' quantity.
-                            If .Cells(17).Value Is DBNull.Value AndAlso .Cells(17).Value Is Nothing OrElse .Cells(17).Value = String.Empty Then
+                            If .Cells(17).Value Is DBNull.Value OrElse .Cells(17).Value Is Nothing OrElse .Cells(17).Value = String.Empty Then
                                 dtCompra.Rows.Add(.Cells(2).Value, .Cells(14).Value)
                             End If
                         Else
@@ -661,7 +661,7 @@ Partial Public Class FuncoesClass
                 If sAltConfig.ToUpper = "S" Then
                     If sAltUsuario.ToUpper = "S" Then
                         VerificaValor = True
-                    ElseIf sAltUsuario = "Z" Then
+                    ElseIf sAltUsuario.ToUpper = "Z" Then
                         If bZero Then
                             VerificaValor = True
                         End If
@@ -694,9 +694,9 @@ Partial Public Class FuncoesClass
                 For i = 0 To dvgBkp.Rows.Count - 1
                     ' Rows without a product code are not restored.
                     If dvgBkp.Rows(i).Cells(2).Value IsNot Nothing AndAlso dvgBkp.Rows(i).Cells(2).Value.ToString <> String.Empty Then
-                        ProdutoDataGridView.Rows.Add()
+                        Dim iNovaLinha As Integer = ProdutoDataGridView.Rows.Add()
                         For j As Integer = 0 To dvgBkp.ColumnCount - 1
-                            ProdutoDataGridView.Rows(i).Cells(j).Value = dvgBkp.Rows(i).Cells(j).Value
+                            ProdutoDataGridView.Rows(iNovaLinha).Cells(j).Value = dvgBkp.Rows(i).Cells(j).Value
                         Next
                     End If
                 Next
