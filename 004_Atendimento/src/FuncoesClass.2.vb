@@ -162,7 +162,7 @@ Partial Public Class FuncoesClass
 					.Cells(30).Value = objAUX.FormatDec(dVlEmb, 2, True)
 					' This must be taken before the discount cells are zeroed. It is the row's
 					' previous discount total, which the ECF delta below is measured against.
-					dVlTotSelecao = ((dDescAux1 + dPerc2) + .Cells(29).Value) * dQtdOrig
+					dVlTotSelecao = ((dDescAux1 + Convert.ToDecimal(.Cells(28).Value)) + .Cells(29).Value) * dQtdOrig
 					'Zerar o desconto de linha
 					.Cells(24).Value = 0
 					.Cells(25).Value = 0
@@ -201,7 +201,7 @@ Partial Public Class FuncoesClass
 								End If
 							Case "2"
 								If (dPerDesc1 + dPerc1 + .Cells(26).Value) < dPerDesconto Then
-									dPerDesconto = dPerDesconto - .Cells(24).Value - .Cells(26).Value
+									dPerDesconto = dPerDesconto - dPerDesc1 - .Cells(26).Value
 								Else
 									dPerDesconto = 0
 									dManteve = dDescAux1 + dPerc2 + .Cells(29).Value
