@@ -597,7 +597,7 @@ Partial Public Class FuncoesClass
                                                 If(strLinhaBloq = "N", MessageBoxIcon.Question, MessageBoxIcon.Information), msg, (msgBtn), wTela, _
                                                 DialogResult.OK, ContentAlignment.MiddleCenter) = DialogResult.Yes Then
                                     permiteDesc = AutorizaDesconto(wTela, dPerDesc, _
-                                                                    bCheck, oComando, sNroVenda.Trim, sCaixa, False, codProduto, _
+                                                                    bCheck, oComando, sNroVenda.Trim, sCaixa, False, drProd("COD_PRODUTO").ToString, _
                                                                     drUsuarioAut, pAutorizou, pPermiteVendedor)
                                     dPerOldVendedor = -1
                                 End If
