@@ -117,7 +117,7 @@ Partial Public Class FuncoesClass
                             For ix = 0 To iPont - 1
                                 sBairroCli = sBairroCli + sTexto.Substring(ix * iFatia, iFatia)
                                 If ix < iPont - 1 Then
-                                    sBairroCli = sBairroCli + vbCrLf
+                                    sBairroCli = sBairroCli + vbCrLf + Space(14)
                                 End If
                             Next
                             If iResto > 0 Then
