@@ -19,18 +19,18 @@ Partial Public Class FuncoesClass
             Dim dValUnit As Decimal
             Dim iPessoas As Integer
 
-            ' With iCol 30, iCol2 is 0 and the centred heading lines use 29 columns.
-            iCol2 = 30 - iCol
+            ' With iCol 30, iCol2 is 10 and the centred heading lines use 29 columns.
+            iCol2 = 40 - iCol
             buffer.AppendLine(Auxiliares.Publicas.objSTR.PadC(String.Empty, iCol, " "))
-            buffer.AppendLine(Auxiliares.Publicas.objSTR.PadC("CONFERÊNCIA DE MESA", (29 - iCol2)))
+            buffer.AppendLine(Auxiliares.Publicas.objSTR.PadC("CONFERÊNCIA DE MESA", (39 - iCol2)))
             buffer.AppendLine()
-            buffer.AppendLine(Auxiliares.Publicas.objSTR.PadC("AGUARDE A IMPRESSÃO DO CUPOM FISCAL", (29 - iCol2)))
+            buffer.AppendLine(Auxiliares.Publicas.objSTR.PadC("AGUARDE A IMPRESSÃO DO CUPOM FISCAL", (39 - iCol2)))
 
             buffer.AppendLine()
-            buffer.AppendLine(Auxiliares.Publicas.objSTR.PadC("(CARTAO \ MESA " & sComanda & ")", (29 - iCol2)))
+            buffer.AppendLine(Auxiliares.Publicas.objSTR.PadC("(CARTAO \ MESA " & sComanda & ")", (39 - iCol2)))
             buffer.AppendLine(Auxiliares.Publicas.objSTR.PadC(String.Empty, iCol, "-"))
             buffer.AppendLine(Auxiliares.Publicas.objSTR.PadR("Qtde", 6, " ") & _
-                              Auxiliares.Publicas.objSTR.PadR("Descricao", (10 - iCol2), " ") & _
+                              Auxiliares.Publicas.objSTR.PadR("Descricao", (20 - iCol2), " ") & _
                               Auxiliares.Publicas.objSTR.PadR("Unit.", 7, " ") & _
                               Auxiliares.Publicas.objSTR.PadR("Total", 7, " "))
             buffer.AppendLine(Auxiliares.Publicas.objSTR.PadC(String.Empty, iCol, "-"))
