@@ -71,6 +71,7 @@ Partial Public Class FuncoesClass
             End If
             oFalta._drUsuario = drVendedor
             oFalta.ShowDialog(WTELA)
+            oFalta.Dispose()
             sender.Enabled = True
         Catch ew As Exception
             Throw New Exception("FaltaButton_Click - " & vbNewLine & ew.Message)
@@ -180,6 +181,7 @@ Partial Public Class FuncoesClass
                         Next
                     End If
                 End If
+                oTroca.Dispose()
             End If
         Catch ex As Exception
             ' Unlike the other helpers, errors here are shown rather than rethrown. Rows added
@@ -290,7 +292,7 @@ Partial Public Class FuncoesClass
                 ' package quantity.
                 dVlrDesc = objAUX.FormatDec((dDesconto * ProdutoDataGridView.Cells(12).Value) / 100, 2, True)
                 dCusto = ProdutoDataGridView.Cells(10).Value / ProdutoDataGridView.Cells(9).Value
-                dMargBruta = objAUX.FormatDec(dDescMargem / 100, 2, True)
+                dMargBruta = dDescMargem / 100
                 dLimMargem = objAUX.FormatDec(dCusto + (dCusto * dMargBruta), 2, True)
                 dValVenda = objAUX.FormatDec(ProdutoDataGridView.Cells(12).Value, 2, True)
                 ' Example: price 50.00, PMU 80.00 and package 2 give cost 40.00. A 20% margin then
