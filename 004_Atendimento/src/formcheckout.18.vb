@@ -213,7 +213,7 @@ Partial Public Class FormCheckOut
             objINI.VarInis("Ticket Impressora NF", "Linhas por Pagina", sLinPorPg, sEnd, "RW")
 
             ' A font size that does not convert to Single throws and ends in the message box.
-            Dim _oFontPrint As New Font(sFont, CType(sFSize, Single))
+            Using _oFontPrint As New Font(sFont, CType(sFSize, Single))
             Dim monopitch As Integer
             Integer.TryParse(sLinPorPg, monopitch)
 
@@ -244,11 +244,11 @@ Partial Public Class FormCheckOut
                     sLine = _ReadFileImprimir.ReadLine
                     If sLine Is Nothing Then Exit While
 
-                    If _ReadFileImprimir.EndOfStream Then Exit While
                     ' With the guillotine off, the "<gui></gui>" markers are stripped from the
                     ' text.
                     If sAciona <> "S" Then sLine = sLine.Replace("<gui></gui>", "")
                     e.Graphics.DrawString(sLine, _oFontPrint, Brushes.Black, CType(sMargEsq, Single), height)
+                    If _ReadFileImprimir.EndOfStream Then Exit While
                     linesPerPage = linesPerPage + 1
                     height += 15.0F
 
@@ -266,6 +266,7 @@ Partial Public Class FormCheckOut
                 End If
 
             End If
+            End Using
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro prtDoc_PrintPage", MessageBoxButtons.OK, MessageBoxIcon.Error)
