@@ -315,7 +315,7 @@ Partial Public Class Script
                                 "     COD_TIPO_OCORRENCIA = 'I' " & vbNewLine &
                                 " END " & vbNewLine
 
-            Script = Script & " IF ((SELECT COUNT(*) FROM TB_TIPO_OCORRENCIA WHERE COD_TIPO_OCORRENCIA = 'j')=0) " & vbNewLine &
+            Script = Script & " IF ((SELECT COUNT(*) FROM TB_TIPO_OCORRENCIA WHERE COD_TIPO_OCORRENCIA = 'J')=0) " & vbNewLine &
                                 " BEGIN " & vbNewLine &
                                 vbTab & vbTab & "INSERT INTO TB_TIPO_OCORRENCIA( " & vbNewLine &
                                 vbTab & vbTab & "COD_TIPO_OCORRENCIA,  " & vbNewLine &
