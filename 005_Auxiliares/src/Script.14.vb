@@ -105,8 +105,9 @@ Partial Public Class Script
 
         Dim retorno As String
 
-        ' Each block checks sys.tables for the table name as well as for its code, so the insert
-        ' is skipped where TB_TIPO_PLANO_CONTAS is not present. The name test is on the bare table
+        ' Each block checks sys.tables for the table name as well as for its code, and the whole
+        ' script is wrapped in the same check at the end, so no block runs where
+        ' TB_TIPO_PLANO_CONTAS is not present. The name test is on the bare table
         ' name, with no schema, so a table of that name in any schema satisfies it.
         retorno = " IF EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_TIPO_PLANO_CONTAS') AND " & vbCrLf & _
                     "    NOT EXISTS(SELECT COD_TIPO_PLANO_CONTAS FROM TB_TIPO_PLANO_CONTAS WHERE COD_TIPO_PLANO_CONTAS = 'IN') " & vbCrLf & _
@@ -337,6 +338,9 @@ Partial Public Class Script
                         "  					'R', " & vbCrLf & _
                         "  					GETDATE()) " & vbCrLf & _
                         " END " & vbCrLf
+
+        retorno = " IF EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_TIPO_PLANO_CONTAS') " & vbCrLf & _
+                  " BEGIN " & vbCrLf & retorno & " END " & vbCrLf
 
         Return retorno
 
