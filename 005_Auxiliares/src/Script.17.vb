@@ -289,9 +289,12 @@ Partial Public Class Script
              " END " & vbCrLf
 
         ' Rows are moved from type 'D' to 'F' before 'D' is deleted, so no TB_FABRICANTE row still
-        ' carries 'D' when the type goes. Once 'D' is gone the outer IF is false, so a rerun does
+        ' carries 'D' when the type goes. Once 'D' is gone the IF on 'D' is false, so a rerun does
         ' nothing.
-        SB += " IF EXISTS(SELECT COD_TIPO_FABRICANTE FROM TB_TIPO_FABRICANTE WHERE COD_TIPO_FABRICANTE = 'D')" & vbCrLf &
+        SB += " IF EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_TIPO_FABRICANTE') AND " & vbCrLf &
+             "   EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_FABRICANTE') " & vbCrLf &
+             " BEGIN " & vbCrLf &
+             " IF EXISTS(SELECT COD_TIPO_FABRICANTE FROM TB_TIPO_FABRICANTE WHERE COD_TIPO_FABRICANTE = 'D')" & vbCrLf &
              " BEGIN" & vbCrLf &
              "		IF EXISTS (SELECT TOP 1 COD_TIPO_FABRICANTE FROM TB_FABRICANTE WHERE COD_TIPO_FABRICANTE = 'D')" & vbCrLf &
              "		BEGIN" & vbCrLf &
@@ -302,6 +305,7 @@ Partial Public Class Script
              "			COD_TIPO_FABRICANTE = 'D'" & vbCrLf &
              "		END" & vbCrLf &
              "		DELETE TB_TIPO_FABRICANTE WHERE COD_TIPO_FABRICANTE = 'D'" & vbCrLf &
+             " END" & vbCrLf &
              " END" + vbCrLf
         Return SB
 
