@@ -512,12 +512,14 @@ Partial Public Class Script
                    "  " & vbCrLf &
                    " DROP TABLE #CHAVEPBM " & vbCrLf &
                    ""
-        ' Deletes every row of a duplicated COD_PBM, not all but one: three rows with the same
-        ' code are all removed. This leaves COD_PBM unique for the new primary key.
-        sScript &= " 		ALTER TABLE TB_PBM " & vbCrLf &
-                   " 			DROP COLUMN COD_LOJA " & vbCrLf &
+        ' Before the store column goes, a COD_PBM held by several stores keeps only the row of its
+        ' lowest COD_LOJA: of three rows with the same code, one is kept. This leaves COD_PBM unique
+        ' for the new primary key. EXEC compiles the DELETE only when it runs, as the batch is
+        ' compiled whole and TB_PBM may lack COD_LOJA.
+        sScript &= " 		EXEC ('DELETE TB_PBM WHERE COD_LOJA > (SELECT MIN(P.COD_LOJA) FROM TB_PBM P WHERE P.COD_PBM = TB_PBM.COD_PBM)') " & vbCrLf &
                    "  " & vbCrLf &
-                   " 		DELETE TB_PBM WHERE COD_PBM IN(SELECT COD_PBM FROM TB_PBM GROUP BY COD_PBM HAVING COUNT(*) > 1) " & vbCrLf &
+                   " 		ALTER TABLE TB_PBM " & vbCrLf &
+                   " 			DROP COLUMN COD_LOJA " & vbCrLf &
                    "  " & vbCrLf &
                    " 		ALTER TABLE TB_PBM " & vbCrLf &
                    " 			ADD CONSTRAINT TB_PBM_PK PRIMARY KEY(COD_PBM) " & vbCrLf &
