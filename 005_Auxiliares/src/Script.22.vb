@@ -51,7 +51,7 @@ Partial Public Class Script
             mscript += "						  AND NAME = 'COD_ARQUIVO_FTP') " & vbNewLine
             mscript += "	BEGIN " & vbNewLine
             mscript += "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine
-            mscript += "			ADD COD_ARQUIVO_FTP NUMERIC(11,0) NOT NULL " & vbNewLine
+            mscript += "			ADD COD_ARQUIVO_FTP NUMERIC(11,0) NOT NULL DEFAULT 0 " & vbNewLine
             mscript += "	END " & vbNewLine
             mscript += "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine
             mscript += "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine
@@ -59,7 +59,7 @@ Partial Public Class Script
             mscript += "						  AND NAME = 'COD_CAMPO') " & vbNewLine
             mscript += "	BEGIN " & vbNewLine
             mscript += "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine
-            mscript += "			ADD COD_CAMPO NUMERIC(5,0) " & vbNewLine
+            mscript += "			ADD COD_CAMPO NUMERIC(5,0) NOT NULL DEFAULT 0 " & vbNewLine
             mscript += "	END " & vbNewLine
             mscript += "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine
             mscript += "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine
@@ -75,7 +75,7 @@ Partial Public Class Script
             mscript += "						  AND NAME = 'NUM_INICIO') " & vbNewLine
             mscript += "	BEGIN " & vbNewLine
             mscript += "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine
-            mscript += "			ADD NUM_INICIO VARCHAR(20) NOT NULL " & vbNewLine
+            mscript += "			ADD NUM_INICIO VARCHAR(20) NOT NULL DEFAULT '' " & vbNewLine
             mscript += "	END " & vbNewLine
             mscript += "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine
             mscript += "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine
@@ -83,7 +83,7 @@ Partial Public Class Script
             mscript += "						  AND NAME = 'NUM_FINAL') " & vbNewLine
             mscript += "	BEGIN " & vbNewLine
             mscript += "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine
-            mscript += "			ADD NUM_FINAL VARCHAR(20) NOT NULL " & vbNewLine
+            mscript += "			ADD NUM_FINAL VARCHAR(20) NOT NULL DEFAULT '' " & vbNewLine
             mscript += "	END " & vbNewLine
             mscript += "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine
             mscript += "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine
@@ -91,7 +91,7 @@ Partial Public Class Script
             mscript += "						  AND NAME = 'NUM_TAMANHO') " & vbNewLine
             mscript += "	BEGIN " & vbNewLine
             mscript += "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine
-            mscript += "			ADD NUM_TAMANHO VARCHAR(20) NOT NULL " & vbNewLine
+            mscript += "			ADD NUM_TAMANHO VARCHAR(20) NOT NULL DEFAULT '' " & vbNewLine
             mscript += "	END " & vbNewLine
             mscript += "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine
             mscript += "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine
@@ -147,7 +147,7 @@ Partial Public Class Script
             mscript += "						  AND NAME = 'QTA_REGISTRO') " & vbNewLine
             mscript += "	BEGIN " & vbNewLine
             mscript += "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine
-            mscript += "			ADD QTA_REGISTRO NUMERIC(5,0) NOT NULL " & vbNewLine
+            mscript += "			ADD QTA_REGISTRO NUMERIC(5,0) NOT NULL DEFAULT 0 " & vbNewLine
             mscript += "	END " & vbNewLine
             mscript += "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine
             mscript += "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine
@@ -230,7 +230,7 @@ Partial Public Class Script
             mscript += vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ARQUIVO_MAGNETICO'))" & vbNewLine
             mscript += vbTab & vbTab & "BEGIN" & vbNewLine
             mscript += vbTab & vbTab & vbTab & "   ALTER TABLE TB_ARQUIVO_MAGNETICO" & vbNewLine
-            mscript += vbTab & vbTab & vbTab & vbTab & "  ADD STATUS_ARQUIVO_MAGNETICO VARCHAR(1) NOT NULL" & vbNewLine
+            mscript += vbTab & vbTab & vbTab & vbTab & "  ADD STATUS_ARQUIVO_MAGNETICO VARCHAR(1) NOT NULL DEFAULT ''" & vbNewLine
             mscript += vbTab & vbTab & "END" & vbNewLine
             mscript += vbTab & vbTab & "IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine
             mscript += vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " WHERE NAME = 'COD_LOJA' AND " & vbNewLine
