@@ -165,7 +165,7 @@ Partial Public Class Script
                     vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'FLG_SANGRIA') " & vbNewLine &
                     "         BEGIN " & vbNewLine &
                     vbTab & vbTab & vbTab & "ALTER TABLE TB_CAIXA " & vbNewLine &
-                    vbTab & vbTab & vbTab & vbTab & "ADD FLG_SANGRIA VARCHAR(2)  " & vbNewLine &
+                    vbTab & vbTab & vbTab & vbTab & "ADD FLG_SANGRIA VARCHAR(1)  " & vbNewLine &
                     "        END " & vbNewLine &
                     " END " & vbNewLine
 
@@ -408,7 +408,7 @@ Partial Public Class Script
                 vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "                                                         AND NAME = 'FLAG_CAMPO') " & vbNewLine &
                 vbTab & "               BEGIN " & vbNewLine &
                 vbTab & vbTab & "                                 ALTER TABLE TB_CAMPOS " & vbNewLine &
-                vbTab & vbTab & vbTab & "                                          ADD FLAG_CAMPO CHAR(1) NOT NULL DEFAULT('A') " & vbNewLine &
+                vbTab & vbTab & vbTab & "                                          ADD FLAG_CAMPO CHAR(3) NOT NULL DEFAULT('A') " & vbNewLine &
                 vbTab & "               END " & vbNewLine &
                 vbTab & "               IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                 vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "                                                         WHERE " & vbNewLine &
