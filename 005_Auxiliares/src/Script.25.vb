@@ -22,7 +22,7 @@ Partial Public Class Script
                       "								                        AND NAME = 'COD_CARTAO') " & vbCrLf &
                       "                BEGIN " & vbCrLf &
                       "	                              ALTER TABLE TB_CARTOES " & vbCrLf &
-                      "		                                    ADD COD_CARTAO VARCHAR(4)  NOT NULL " & vbCrLf &
+                      "		                                    ADD COD_CARTAO VARCHAR(10)  NOT NULL " & vbCrLf &
                       "                END " & vbCrLf &
                       "	               IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID =  " & vbCrLf &
                       "						                     		(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_CARTOES') " & vbCrLf &
