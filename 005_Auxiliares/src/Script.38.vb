@@ -293,7 +293,7 @@ Partial Public Class Script
                        vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_INVENTARIO_PRODUTO'))" & vbNewLine &
                        vbTab & "      BEGIN" & vbNewLine &
                        vbTab & "            ALTER TABLE TB_INVENTARIO_PRODUTO" & vbNewLine &
-                       vbTab & vbTab & "            ADD NRO_INVENTARIO VARCHAR(10) NOT NULL " & vbNewLine &
+                       vbTab & vbTab & "            ADD NRO_INVENTARIO VARCHAR(10) NOT NULL DEFAULT ('')" & vbNewLine &
                        vbTab & "      END" & vbNewLine &
                        vbTab & "      IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND " & vbNewLine &
                        vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_INVENTARIO_PRODUTO'))" & vbNewLine &
