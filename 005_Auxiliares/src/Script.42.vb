@@ -112,7 +112,7 @@ Partial Public Class Script
 				  "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbNewLine &
 				  "     BEGIN" & vbNewLine &
 				  "           ALTER TABLE TB_ITENS_RECEITA " & vbNewLine &
-				  "              ADD DSC_COMPRADOR VARCHAR(20) " & vbNewLine &
+				  "              ADD DSC_COMPRADOR VARCHAR(100) " & vbNewLine &
 				  "     END" & vbNewLine &
 				  " 	  IF EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_ENDERECO_COMPRADOR' AND OBJECT_ID =  " & vbNewLine &
 				  " 						   (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbNewLine &
@@ -141,7 +141,7 @@ Partial Public Class Script
 				  "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbNewLine &
 				  "     BEGIN" & vbNewLine &
 				  "           ALTER TABLE TB_ITENS_RECEITA " & vbNewLine &
-				  "              ADD DSC_PACIENTE VARCHAR(30) " & vbNewLine &
+				  "              ADD DSC_PACIENTE VARCHAR(100) " & vbNewLine &
 				  "     END" & vbNewLine &
 				  "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_CID' AND OBJECT_ID =  " & vbNewLine &
 				  "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbNewLine &
