@@ -245,7 +245,7 @@ Partial Public Class Script
                   "									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'FLG_CGCPF')" & vbCrLf &
                   "	   BEGIN" & vbCrLf &
                   "			 ALTER TABLE TB_OPERACAO_FISCAL" & vbCrLf &
-                  "				ADD FLG_CGCPF VARCHAR(1) NOT NULL" & vbCrLf &
+                  "				ADD FLG_CGCPF VARCHAR(1) NOT NULL DEFAULT ('')" & vbCrLf &
                   "	   END" & vbCrLf &
                   "	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = " & vbCrLf &
                   "									(SELECT OBJECT_ID FROM SYS.TABLES " & vbCrLf &
@@ -259,7 +259,7 @@ Partial Public Class Script
                   "									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'FLG_ESTADO')" & vbCrLf &
                   "	   BEGIN" & vbCrLf &
                   "			 ALTER TABLE TB_OPERACAO_FISCAL" & vbCrLf &
-                  "				ADD FLG_ESTADO VARCHAR(1) NOT NULL " & vbCrLf &
+                  "				ADD FLG_ESTADO VARCHAR(1) NOT NULL DEFAULT ('') " & vbCrLf &
                   "	   END" & vbCrLf &
                   "	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = " & vbCrLf &
                   "									(SELECT OBJECT_ID FROM SYS.TABLES " & vbCrLf &
@@ -315,7 +315,7 @@ Partial Public Class Script
                   "									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'COD_LOJA')" & vbCrLf &
                   "	   BEGIN" & vbCrLf &
                   "			 ALTER TABLE TB_OPERACAO_FISCAL" & vbCrLf &
-                  "				ADD COD_LOJA VARCHAR(10) NOT NULL" & vbCrLf &
+                  "				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('')" & vbCrLf &
                   "	   END" & vbCrLf &
                   "	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = " & vbCrLf &
                   "									(SELECT OBJECT_ID FROM SYS.TABLES " & vbCrLf &
@@ -433,7 +433,7 @@ Partial Public Class Script
                   "						  NAME = 'COD_LOJA') " & vbCrLf & _
                   "		BEGIN   " & vbCrLf & _
                   "			ALTER TABLE  TB_PADRAO_SELECAO " & vbCrLf & _
-                  "				ADD  COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf & _
+                  "				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf & _
                   " " & vbCrLf & _
                   "		END   " & vbCrLf & _
                   " " & vbCrLf & _
