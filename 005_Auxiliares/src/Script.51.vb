@@ -74,7 +74,7 @@ Partial Public Class Script
                    "						  NAME = 'COD_LOJA') " & vbCrLf &
                    "		BEGIN   " & vbCrLf &
                    "			ALTER TABLE  TB_PEDIDO " & vbCrLf &
-                   "				ADD  COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                   "				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT('') " & vbCrLf &
                    " " & vbCrLf &
                    "		END   " & vbCrLf &
                    "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
