@@ -43,7 +43,7 @@ Partial Public Class Script
             sql = sql & "ISNULL(C.MUNICIPIO,'''') AS Cidade, " & vbCrLf
             sql = sql & "ISNULL(TB_UF.DSC_UF,'''') AS Estado," & vbCrLf
             sql = sql & "ISNULL(C.NRO_CELULAR,'''') AS Celular," & vbCrLf
-            sql = sql & "COUNT(*) AS QtdVendas" & vbCrLf
+            sql = sql & "COUNT(DV.COD_CLIENTE) AS QtdVendas" & vbCrLf
             ' NOLOCK lets the views read without waiting on writers' locks. In exchange they can
             ' return uncommitted rows.
             sql = sql & "FROM TB_CLIENTE C (NOLOCK)" & vbCrLf
@@ -102,7 +102,7 @@ Partial Public Class Script
             sql = sql & "ISNULL(C.MUNICIPIO,'''') AS Cidade, " & vbCrLf
             sql = sql & "ISNULL(TB_UF.DSC_UF,'''') AS Estado," & vbCrLf
             sql = sql & "ISNULL(C.NRO_CELULAR,'''') AS Celular," & vbCrLf
-            sql = sql & "COUNT(*) AS QtdVendas" & vbCrLf
+            sql = sql & "COUNT(DV.COD_CLIENTE) AS QtdVendas" & vbCrLf
             sql = sql & "FROM TB_CLIENTE C (NOLOCK)" & vbCrLf
             sql = sql & "LEFT OUTER JOIN TB_EMPRESAS E (NOLOCK) ON " & vbCrLf
             sql = sql & "E.COD_LOJA IN (SELECT COD_LOJA FROM TB_EMPRESAS) " & vbCrLf
@@ -217,14 +217,14 @@ Partial Public Class Script
             sql = sql & "EXEC sp_executesql N'ALTER VIEW COMPRAS AS" & vbCrLf
             sql = sql & "SELECT" & vbCrLf
             sql = sql & "I.COD_LOJA AS codigoloja," & vbCrLf
-            sql = sql & "ISNULL(N.NRO_NOTA,'''') AS nronf," & vbCrLf
+            sql = sql & "ISNULL(N.NRO_NOTA,'''') AS NroNf," & vbCrLf
             sql = sql & "I.NRO_MOVIMENTACAO AS codigocompra," & vbCrLf
             sql = sql & "COD_PRODUTO AS codigoproduto," & vbCrLf
             sql = sql & "F.DSC_FANTASIA AS nomefornecedorfantasia," & vbCrLf
             sql = sql & "F.DSC_RAZAO AS nomerazaosocialfornecedor," & vbCrLf
             sql = sql & "ISNULL(I.NRO_CFOP,'''') AS Cfop," & vbCrLf
             sql = sql & "0 AS tipocompra," & vbCrLf
-            sql = sql & "ISNULL(CONVERT(VARCHAR,N.DTA_EMISSAO,103),'''') AS dataemissaonf," & vbCrLf
+            sql = sql & "ISNULL(CONVERT(VARCHAR,N.DTA_EMISSAO,103),'''') AS DataEmissaoNf," & vbCrLf
             sql = sql & "ISNULL(N.DTA_HRA_NOTA,I.DTA_MOVIMENTACAO) AS datahoranota," & vbCrLf
             sql = sql & "ISNULL(N.DTA_EMISSAO,I.DTA_MOVIMENTACAO) AS datahoraemissao," & vbCrLf
             sql = sql & "ISNULL(I.QTD_EMBALAGEM,1) AS Fracao," & vbCrLf
@@ -879,8 +879,8 @@ Partial Public Class Script
             ' The brackets around the database name are added where it is used in CREATE LOGIN.
             Dim sBancoId As String = Replace(sBanco, "]", "]]")
 
-            ' Only enabled SQL logins satisfy this existence test.
-            sql = sql & " IF Not EXISTS(SELECT NAME FROM SYS.sql_logins WHERE IS_DISABLED = 0 And NAME = '" & sUsuarioTexto & "')" & vbCrLf
+            ' Any SQL login of this name, enabled or disabled, satisfies this existence test.
+            sql = sql & " IF Not EXISTS(SELECT NAME FROM SYS.sql_logins WHERE NAME = '" & sUsuarioTexto & "')" & vbCrLf
             sql = sql & " BEGIN" & vbCrLf
             ' CHECK_POLICY = OFF skips the Windows password policy, so a password of any length or
             ' form is accepted. The login's default language governs the date formats and messages
