@@ -581,7 +581,7 @@ Partial Public Class Script
                            "						  NAME = 'FLAG_CODIGO') " & vbNewLine &
                            "		BEGIN   " & vbNewLine &
                            "			ALTER TABLE  TB_PRODUTO_ESTOQUE" & vbNewLine &
-                           "				ADD FLAG_CODIGO VARCHAR(2) " & vbNewLine &
+                           "				ADD FLAG_CODIGO CHAR(1) NULL " & vbNewLine &
                            "		END   " & vbNewLine &
                            "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
                            "					WHERE OBJECT_ID =   " & vbNewLine &
