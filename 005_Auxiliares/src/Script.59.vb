@@ -457,14 +457,14 @@ Partial Public Class Script
             Str &= "			  OBJECT_ID = (SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_PROMO_PRODUTO')) " & vbCrLf
             Str &= "     BEGIN " & vbCrLf
             Str &= "	      ALTER TABLE TB_PROMO_PRODUTO " & vbCrLf
-            Str &= "		      ADD QTD_PAGUE INT NOT NULL" & vbCrLf
+            Str &= "		      ADD QTD_PAGUE INT NOT NULL DEFAULT 0" & vbCrLf
             Str &= "     END " & vbCrLf
             Str &= " " & vbCrLf
             Str &= " IF NOT EXISTS(SELECT NAME FROM sys.columns WHERE name = 'QTD_COMPRE' AND " & vbCrLf
             Str &= "			  OBJECT_ID = (SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_PROMO_PRODUTO')) " & vbCrLf
             Str &= "      BEGIN " & vbCrLf
             Str &= "	      ALTER TABLE TB_PROMO_PRODUTO " & vbCrLf
-            Str &= "		      ADD QTD_COMPRE INT NOT NULL " & vbCrLf
+            Str &= "		      ADD QTD_COMPRE INT NOT NULL DEFAULT 0 " & vbCrLf
             Str &= "     END " & vbCrLf
             Str &= " END " & vbCrLf
             Str &= " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_PROMO_PRODUTO_PK') " & vbCrLf
