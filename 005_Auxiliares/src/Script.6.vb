@@ -35,7 +35,7 @@ Partial Public Class Script
                                 "             '9','Conta Corrente','S','CC' UNION ALL SELECT " & vbCrLf & _
                                 "             '10','Convênio','S','CN' UNION ALL SELECT " & _
                                 "             '11','Crediário','S','RE' UNION ALL SELECT " & _
-                                "             '12','PIX','S','PX') " & vbCrLf & _
+                                "             '12','PIX','N','PX') " & vbCrLf & _
                                 "END " & vbCrLf & _
                                 "ELSE " & vbCrLf & _
                                 "BEGIN " & vbCrLf & _
