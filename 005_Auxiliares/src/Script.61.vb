@@ -648,6 +648,12 @@ Partial Public Class Script
             " " + vbTab + vbTab + vbTab + vbTab + "ALTER TABLE TB_TERMINAL " + vbCrLf + _
             " " + vbTab + vbTab + vbTab + vbTab + vbTab + "ADD NRO_MODELO VARCHAR(5) " + vbCrLf + _
             " " + vbTab + vbTab + "END " + vbCrLf + _
+            " " + vbTab + vbTab + "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_TIPO' AND  " + vbCrLf + _
+            " " + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TERMINAL')) " + vbCrLf + _
+            " " + vbTab + vbTab + "BEGIN " + vbCrLf + _
+            " " + vbTab + vbTab + vbTab + vbTab + "ALTER TABLE TB_TERMINAL " + vbCrLf + _
+            " " + vbTab + vbTab + vbTab + vbTab + vbTab + "ADD FLG_TIPO VARCHAR(2) " + vbCrLf + _
+            " " + vbTab + vbTab + "END " + vbCrLf + _
             " END " + vbCrLf
 
         ' Terminal codes are unique only within a store because the key is (COD_TERMINAL,
