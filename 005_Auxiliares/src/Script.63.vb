@@ -94,7 +94,7 @@ Partial Public Class Script
         script += "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_TIPO_FRETE' AND OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_FRETE'))" & vbCrLf &
                   "		BEGIN" & vbCrLf &
                   "			ALTER TABLE TB_TIPO_FRETE " & vbCrLf &
-                  "				ADD DSC_TIPO_FRETE VARCHAR(10)" & vbCrLf &
+                  "				ADD DSC_TIPO_FRETE VARCHAR(100)" & vbCrLf &
                   "		END" & vbCrLf
 
         script += "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ULT_ALTERACAO' AND OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_FRETE'))" & vbCrLf &
