@@ -256,7 +256,7 @@ Partial Public Class Script
                       vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
                       vbTab & vbTab & "BEGIN" & vbNewLine &
                       vbTab & vbTab & vbTab & " ALTER TABLE TB_TITULO_FINANCEIRO" & vbNewLine &
-                      vbTab & vbTab & vbTab & vbTab & "ADD NRO_PARCELA_ATUAL INT NOT NULL" & vbNewLine &
+                      vbTab & vbTab & vbTab & vbTab & "ADD NRO_PARCELA_ATUAL INT NOT NULL DEFAULT 1" & vbNewLine &
                       vbTab & vbTab & "END" & vbNewLine &
                       vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_PERIODO' AND OBJECT_ID = " & vbNewLine &
                       vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
