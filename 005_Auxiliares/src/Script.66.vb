@@ -51,8 +51,8 @@ BEGIN
 						ISNULL(PB.COD_PRODUTO,''0'') AS COD_BARRA,
 						ISNULL(PB.COD_FABRICANTE,''0'') AS ExtracaoFabricante_FabricanteID,
 						ISNULL(F.DSC_FANTASIA,''SEM CLASSIFICAÇÃO'') AS ExtracaoFabricante_Descricao,
-						ISNULL(PB.COD_LINHA_PRODUTO,''0'') AS ExtracaoProdutoGrupo_ProdutoGrupoID,
-						ISNULL(LP.DSC_LINHA_PRODUTO,''SEM CLASSIFICAÇÃO'') AS ExtracaoProdutoGrupo_Descricao,
+						ISNULL(PB.COD_GRUPO_PRODUTO,''0'') AS ExtracaoProdutoGrupo_ProdutoGrupoID,
+						ISNULL(GP.DSC_GRUPO_PRODUTO,''SEM CLASSIFICAÇÃO'') AS ExtracaoProdutoGrupo_Descricao,
 						ISNULL(PD.COD_DETALHE,''0'') AS ExtracaoProdutoTipo_ProdutoTipoID,
 						ISNULL(PD.DSC_DETALHE,''0'') AS ExtracaoProdutoTipo_Descricao,
 						''0'' AS ExtracaoProdutoModalidade_ProdutoModalidadeID,
@@ -94,8 +94,8 @@ END
 						ISNULL(PB.COD_PRODUTO,''0'') AS COD_BARRA,
 						ISNULL(PB.COD_FABRICANTE,''0'') AS ExtracaoFabricante_FabricanteID,
 						ISNULL(F.DSC_FANTASIA,''SEM CLASSIFICAÇÃO'') AS ExtracaoFabricante_Descricao,
-						ISNULL(PB.COD_LINHA_PRODUTO,''0'') AS ExtracaoProdutoGrupo_ProdutoGrupoID,
-						ISNULL(LP.DSC_LINHA_PRODUTO,''SEM CLASSIFICAÇÃO'') AS ExtracaoProdutoGrupo_Descricao,
+						ISNULL(PB.COD_GRUPO_PRODUTO,''0'') AS ExtracaoProdutoGrupo_ProdutoGrupoID,
+						ISNULL(GP.DSC_GRUPO_PRODUTO,''SEM CLASSIFICAÇÃO'') AS ExtracaoProdutoGrupo_Descricao,
 						ISNULL(PD.COD_DETALHE,''0'') AS ExtracaoProdutoTipo_ProdutoTipoID,
 						ISNULL(PD.DSC_DETALHE,''0'') AS ExtracaoProdutoTipo_Descricao,
 						''0'' AS ExtracaoProdutoModalidade_ProdutoModalidadeID,
@@ -473,7 +473,7 @@ BEGIN
 						CONVERT(DATE,CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,102)) AS DATA,
 						I.COD_VENDEDOR AS VENDEDORID,
 						COUNT(*) AS QTDEITEM,
-						(SELECT COUNT(*) FROM TB_VENDAS V 
+						(SELECT COUNT(DISTINCT V.NRO_VENDA) FROM TB_VENDAS V 
 										 LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO IM (NOLOCK) ON 
 										 IM.NRO_MOVIMENTACAO = V.NRO_VENDA AND
 										 IM.DTA_MOVIMENTACAO = V.DTA_HRA_VENDA AND
@@ -502,7 +502,7 @@ END
 						CONVERT(DATE,CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,102)) AS DATA,
 						I.COD_VENDEDOR AS VENDEDORID,
 						COUNT(*) AS QTDEITEM,
-						(SELECT COUNT(*) FROM TB_VENDAS V 
+						(SELECT COUNT(DISTINCT V.NRO_VENDA) FROM TB_VENDAS V 
 										 LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO IM (NOLOCK) ON 
 										 IM.NRO_MOVIMENTACAO = V.NRO_VENDA AND
 										 IM.DTA_MOVIMENTACAO = V.DTA_HRA_VENDA AND
@@ -561,7 +561,7 @@ END
 
         Else
 
-            script = script + " IF NOT EXISTS(SELECT NAME FROM SYS.sql_logins WHERE IS_DISABLED = 0 AND NAME = '" + Replace(sUsuario, "'", "''") + "')
+            script = script + " IF NOT EXISTS(SELECT NAME FROM SYS.sql_logins WHERE NAME = '" + Replace(sUsuario, "'", "''") + "')
  BEGIN
     create login [" + Replace(sUsuario, "]", "]]") + "] with password ='" + Replace(sSenha, "'", "''") + "', DEFAULT_DATABASE = [" + Replace(sBanco, "]", "]]") + "], DEFAULT_LANGUAGE = PORTUGUESE, CHECK_POLICY = OFF
  END
