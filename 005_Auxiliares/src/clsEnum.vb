@@ -147,12 +147,11 @@ Public Module clsEnum
             For Each field In fields
                 ' IsLiteral skips the instance field value__ and keeps only the members.
                 If field.IsLiteral = True Then
-                    ' Indexing (0) expects every member to carry XmlEnumAttribute. A member
-                    ' without it ends the scan through the Catch, which returns False.
-                    Dim XmlNome As XmlEnumAttribute = CType(field.GetCustomAttributes(GetType(XmlEnumAttribute), False)(0), XmlEnumAttribute)
+                    ' A member without XmlEnumAttribute gives Nothing and is skipped.
+                    Dim XmlNome As XmlEnumAttribute = CType(Attribute.GetCustomAttribute(field, GetType(XmlEnumAttribute)), XmlEnumAttribute)
                     ' A Name of Nothing compares equal to "" here, so members without a name are
                     ' skipped and "" never matches.
-                    If XmlNome.Name <> String.Empty Then
+                    If XmlNome IsNot Nothing AndAlso XmlNome.Name <> String.Empty Then
                         If XmlNome.Name = sAttr Then
                             Return True
                         End If
@@ -317,14 +316,14 @@ Public Module clsEnum
     '/// <param name="sAttr">Membro pai correspondente</param>
     '/// <returns>valor do Membro no enumerador (Valor) or Nothing</returns>
     Public Function ToEnumFromXmlAttrName(Of T)(ByVal sAttr As String) As T
-        ' Not found, or an exception as in ContainsFromXmlAttrName, gives the value 0.
+        ' Not found, or an exception, gives the value 0.
         ToEnumFromXmlAttrName = Nothing
         Try
             Dim fields() As FieldInfo = GetType(T).GetFields()
             For Each field In fields
                 If field.IsLiteral = True Then
-                    Dim XmlNome As XmlEnumAttribute = CType(field.GetCustomAttributes(GetType(XmlEnumAttribute), False)(0), XmlEnumAttribute)
-                    If XmlNome.Name <> String.Empty Then
+                    Dim XmlNome As XmlEnumAttribute = CType(Attribute.GetCustomAttribute(field, GetType(XmlEnumAttribute)), XmlEnumAttribute)
+                    If XmlNome IsNot Nothing AndAlso XmlNome.Name <> String.Empty Then
                         If XmlNome.Name = sAttr Then
                             Return CType(field.GetValue(Nothing), T)
                         End If
