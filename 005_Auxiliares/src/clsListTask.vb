@@ -10,9 +10,8 @@ Public Class clsListTask
     Public Function AddTask(ByVal sNameTask As String, ByVal oAction As Action) As Boolean
         AddTask = False
         Try
-            ' Only a task with status Running blocks a new one, and then AddTask returns False
-            ' without starting oAction. A task still WaitingToRun is dropped from the dictionary
-            ' but goes on running.
+            ' Any task that has not completed blocks a new one, and then AddTask returns False
+            ' without starting oAction. Only completed tasks are dropped from the dictionary.
             RemoveTask(sNameTask)
             If ContainsTask(sNameTask) Is Nothing Then
                 dicTasks.Add(sNameTask, Task.Factory.StartNew(oAction))
@@ -43,7 +42,7 @@ Public Class clsListTask
         Try
             For Each Msg In dicTasks.ToList
                 If sNameTask = Msg.Key Then
-                    If Msg.Value.Status <> Tasks.TaskStatus.Running Then
+                    If Msg.Value.IsCompleted Then
                         dicTasks.Remove(Msg.Key)
                     End If
                     Exit For
