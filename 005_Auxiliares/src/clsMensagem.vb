@@ -33,6 +33,7 @@ Public Class clsMensagem
         oMensagem = Nothing
         oMensagemTask = Nothing
         oLabel = Nothing
+        If oTimerPisca IsNot Nothing Then oTimerPisca.Dispose()
         oTimerPisca = Nothing
         bClose = False
         bonBotton = False
@@ -121,13 +122,14 @@ Public Class clsMensagem
             ' bClose must be set before the close, or onFormClosing cancels it. A notice on the screen ends
             ' through its DialogResult, as Close does a modal form on .NET: Mono refuses its Close while another
             ' modal form is the active one (the notice shown from a redraw's DoEvents under the screen that saves).
+            Dim oForm As Form = oMensagem
             bClose = True
             oTimerPisca.Enabled = False
             If oMensagem.Modal Then oMensagem.DialogResult = DialogResult.Cancel Else oMensagem.Close()
             ' This waits until ShowDialog returns. Because the method is Async Sub, the caller
             ' carries on at this point.
             Await oMensagemTask
-            oMensagem = Nothing
+            If oMensagem Is oForm Then oMensagem = Nothing
         End If
     End Sub
 
