@@ -248,7 +248,7 @@ Public Class ClassComando
                              " '" & sFlgControle & "', " & vbCrLf & _
                              " '" & sFlgKit & "', " & vbCrLf & _
                              " @CODLOJA, " & vbCrLf & _
-                             " '" & sDscClassificao & "', " & vbCrLf & _
+                             " '" & sDscClassificao.Replace("'", "''") & "', " & vbCrLf & _
                              " GETDATE()) " & vbCrLf
         Catch ex As Exception
             InsertMovItens = String.Empty
@@ -340,7 +340,7 @@ Public Class ClassComando
                              " " & dQtdPed.ToString.Replace(",", ".") & ", " & vbCrLf & _
                              " " & dQtdEstAnt.ToString.Replace(",", ".") & ", " & vbCrLf & _
                              " " & dVlrPmu.ToString.Replace(",", ".") & ", " & vbCrLf & _
-                             " '" & sDscClas & "', " & vbCrLf & _
+                             " '" & sDscClas.Replace("'", "''") & "', " & vbCrLf & _
                              " '" & sCFOP & "', " & vbCrLf & _
                              " " & dVlrIpi.ToString.Replace(",", ".") & ", " & vbCrLf & _
                              " '" & sCodTrb & "', " & vbCrLf & _
@@ -551,7 +551,7 @@ Public Class ClassComando
                                 "    STATUS_INVENTARIO_PRODUTO = 'F'," & vbCrLf & _
                                 "    FLG_FECHAMENTO='S'," & vbCrLf & _
                                 "    COD_USUARIO=@CODUSUARIO," & vbCrLf & _
-                                "    QTD_ESTOQUE=(SELECT ISNULL(QTD_ESTOQUE,0) AS QTD_ESTOQUE FROM TB_PRODUTO_ESTOQUE " & vbCrLf & _
+                                "    QTD_ESTOQUE=(SELECT ISNULL(QTA_ESTOQUE,0) AS QTD_ESTOQUE FROM TB_PRODUTO_ESTOQUE " & vbCrLf & _
                                 "                   WHERE COD_LOJA=@CODLOJA AND COD_PRODUTO= TB_INVENTARIO_PRODUTO.COD_PRODUTO )," & vbCrLf & _
                                 "    DTA_ULT_ALTERACAO = GETDATE()" & vbCrLf & _
                                 " WHERE " & vbCrLf & _
