@@ -146,6 +146,7 @@ Public Class FormColetor
                                     sbComando.Clear()
                                 Else
                                     MessageBox.Show(Me, "Não Foi Possível Gravar Produto do Catalogo " & sNroInv & "!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                    Exit Function
                                 End If
                             End If
                         End If
@@ -498,7 +499,7 @@ Public Class FormColetor
                                     End If
                                 Next
                                 If _dtArq.Rows.Count > 0 Then
-                                    GeraInventario(sNroInv, _dtArq)
+                                    If Not GeraInventario(sNroInv, _dtArq) Then Return False
                                 End If
                             End If
                         End If
