@@ -299,8 +299,8 @@ Public Class FormVisualiza
         _dVlrInf += .Cells("VALOR_LIQUIDO").Value
         ' Stock value is quantity times unit cost, where unit cost is purchase value divided by
         ' package quantity. Example: stock 10, VALOR_COMPRA 24, QTA_EMBALAGEM 12 gives 20. A
-        ' package quantity of zero throws here. The catch then returns an empty command while iSeq
-        ' has already advanced.
+        ' package quantity of zero throws here. The catch then passes the error on, so the save
+        ' stops.
         _dVlrEst += .Cells("QTD_ESTOQUE").Value * (.Cells("VALOR_COMPRA").Value / .Cells("QTA_EMBALAGEM").Value)
         ' A manual adjustment sends "A" with the counted quantity. Every other case sends the
         ' row's E/S flag with the difference held in QTD_PEDIDO.
@@ -345,8 +345,7 @@ Public Class FormVisualiza
 
       AlimentaProdutos = sCmdLoc
     Catch ex As Exception
-      MessageBox.Show(Me, ex.Message, "Erro AlimentaProdutos", MessageBoxButtons.OK, MessageBoxIcon.Stop)
-      AlimentaProdutos = String.Empty
+      Throw New Exception("Erro AlimentaProdutos" & vbNewLine & ex.Message)
     End Try
   End Function
 
