@@ -913,8 +913,10 @@ Public Class ClassComando
                      " 	SELECT @NROMODELO = CONVERT(INT,@NROMODELO) " & vbCrLf &
                      " END " & vbCrLf &
                      " " & vbCrLf &
-                     " SELECT @NROAUX = CONVERT(VARCHAR,(ISNULL((SELECT MIN(CAST(NRO_NFE AS INT)) FROM TB_NFE WHERE COD_LOJA = @CODLOJA AND NRO_SERIE = CAST(@NROSERIE AS INT) AND NRO_MODELO = @NROMODELO AND (STS_NFE = '' OR STS_NFE IS NULL)),0)))" & vbCrLf &
-                     " SELECT @NRONFE = CONVERT(VARCHAR,(ISNULL((SELECT MAX(CAST(NRO_NFE AS INT)) FROM TB_NFE WHERE COD_LOJA = @CODLOJA AND NRO_SERIE = CAST(@NROSERIE AS INT) AND NRO_MODELO = @NROMODELO) ,0) + 1)) " & vbCrLf &
+                     " BEGIN TRY " & vbCrLf &
+                     " BEGIN TRANSACTION " & vbCrLf &
+                     " SELECT @NROAUX = CONVERT(VARCHAR,(ISNULL((SELECT MIN(CAST(NRO_NFE AS INT)) FROM TB_NFE WITH (UPDLOCK, HOLDLOCK) WHERE COD_LOJA = @CODLOJA AND NRO_SERIE = CAST(@NROSERIE AS INT) AND NRO_MODELO = @NROMODELO AND (STS_NFE = '' OR STS_NFE IS NULL)),0)))" & vbCrLf &
+                     " SELECT @NRONFE = CONVERT(VARCHAR,(ISNULL((SELECT MAX(CAST(NRO_NFE AS INT)) FROM TB_NFE WITH (UPDLOCK, HOLDLOCK) WHERE COD_LOJA = @CODLOJA AND NRO_SERIE = CAST(@NROSERIE AS INT) AND NRO_MODELO = @NROMODELO) ,0) + 1)) " & vbCrLf &
                      "  " & vbCrLf &
                      " IF @NROAUX = '' OR @NROAUX = 0 " & vbCrLf &
                      " BEGIN " & vbCrLf &
@@ -950,6 +952,12 @@ Public Class ClassComando
                      " 		SELECT @NRONFE = @NROAUX " & vbCrLf &
                      " END " & vbCrLf &
                      "  " & vbCrLf &
+                     " COMMIT TRANSACTION " & vbCrLf &
+                     " END TRY " & vbCrLf &
+                     " BEGIN CATCH " & vbCrLf &
+                     " 		IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION; " & vbCrLf &
+                     " 		THROW; " & vbCrLf &
+                     " END CATCH " & vbCrLf &
                      " SELECT @NRONFE AS NRO_NFE " & vbCrLf
 
         Catch ex As Exception
@@ -1447,7 +1455,7 @@ Public Class ClassComando
                       "  SELECT @CODCLASSIFICACAO=(SELECT TOP 1 COD_CLASSIFICACAO FROM  TB_CLASSIFICACAO WHERE DSC_CLASSIFICACAO='" & SqlTexto(sClassificacao) & "')" & vbCrLf
 
             sTxtSql &= "IF EXISTS (SELECT TOP 1 COD_TRIBUTACAO FROM TB_DADOS_OPERACAO" & vbCrLf &
-                       "            WHERE COD_CLASSIFICACAO ='" & SqlTexto(sClassificacao) & "' AND" & vbCrLf &
+                       "            WHERE COD_CLASSIFICACAO =@CODCLASSIFICACAO AND" & vbCrLf &
                        "                  FLG_TIPO_OPERACAO ='" & SqlTexto(sTOperacao) & "' AND" & vbCrLf &
                        "                  FLG_OPERACAO ='" & SqlTexto(sOperacao) & "' AND" & vbCrLf &
                        "                  FLG_CGCPF='" & SqlTexto(sFlgCnpj) & "' AND" & vbCrLf &
