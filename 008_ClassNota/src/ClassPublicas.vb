@@ -40,15 +40,15 @@ Public Class ClassPublicas
                 If strCfg.ocBenef IsNot Nothing AndAlso strCfg.ocBenef.Count > 0 Then
                     strCfg.ocBenef.ForEach(
                         Sub(oItem As NotaParceiros.clscBenef)
-                            ' This writes the "null" marker into the objects of the caller's list.
-                            ' After a write, GetcBenef returns "null" for those CSTs until the
-                            ' list is rebuilt. VerificarCfgcBenef turns the same marker back into
-                            ' Nothing on read.
+                            ' This sets the "null" marker on the objects of the caller's list only
+                            ' for the write. It is turned back into Nothing right after each key is
+                            ' stored, as VerificarCfgcBenef does on read.
                             If oItem.Codigo Is Nothing Then oItem.Codigo = "null"
                         End Sub)
 
                     For Each oItem As NotaParceiros.clscBenef In strCfg.ocBenef
                         Almevik.ProPublicas.Configuracao(wTela, sSecao & " cBenef", oItem.CST, oItem.Codigo, eConfig, sTerminal, Almevik.ProPublicas.sCodLoja, sTipoConexao, sGravarLer)
+                        If oItem.Codigo = "null" Then oItem.Codigo = Nothing
                     Next
                 End If
             End If
@@ -245,9 +245,9 @@ Public Class ClassPublicas
         IndIEDest = EnvioDestIndIEDest.Item1
 
 
-        ' A recipient without a CNPJ/CPF is reported as a non-taxpayer (9), so no IE should be
-        ' sent for it.
-        If String.IsNullOrEmpty(strCliente.sNroCnpj) AndAlso strCliente.sNroCnpj.ToString.Trim.Length <= 11 Then
+        ' A recipient without a CNPJ/CPF, or with a CPF, is reported as a non-taxpayer (9), so no
+        ' IE should be sent for it.
+        If String.IsNullOrEmpty(strCliente.sNroCnpj) OrElse strCliente.sNroCnpj.ToString.Trim.Length <= 11 Then
 
             Return clsEnum.ToEnumFromXmlAttrName(Of EnvioDestIndIEDest)("9") 'NOTA: Cliente não contribuinte não pode ter o campo IE informado
 
@@ -520,6 +520,7 @@ Public Class ClassPublicas
         Auxiliares.Publicas.objINI.VarInis("NFe Emitente DSV", "CRT", sValue, Path.Combine(CurDir(), "online.ini"))
         If sValue <> String.Empty Then sRegime = sValue
 
+        sValue = ""
         Auxiliares.Publicas.objINI.VarInis("NFe Emitente DSV", "UF", sValue, Path.Combine(CurDir(), "online.ini"))
         If sValue <> String.Empty Then sUFEmp = sValue
 
