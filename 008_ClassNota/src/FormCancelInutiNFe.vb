@@ -20,11 +20,12 @@ Public Class FormCancelInutiNFe
     End Sub
 
     Private Sub F12Button_Click(sender As Object, e As EventArgs) Handles F12Button.Click
+        ' The form's KeyDown handler calls this method directly on F12, bypassing the button's
+        ' own disabled state, so this check stops a second run from starting while one is in
+        ' progress.
+        If Not F12Button.Enabled Then Exit Sub
+
         Try
-            ' The form's KeyDown handler calls this method directly on F12, bypassing the button's
-            ' own disabled state, so this check stops a second run from starting while one is in
-            ' progress.
-            If Not F12Button.Enabled Then Exit Sub
 
             ' Both buttons are disabled while the operation runs. The Finally block turns them
             ' back on on every path, including a failed number check.
