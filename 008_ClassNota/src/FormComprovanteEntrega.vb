@@ -216,6 +216,7 @@ Public Class FormComprovanteEntrega
                     eTipoConexao = Auxiliares.Auxiliar.TipoConexao.CONEXAO_ONLINE
                 End If
 
+                If Me.oAdo Is Nothing Then Me.oAdo = New Conexao.ADOSeven.GenericSql
                 Auxiliares.Auxiliar.IniciaShow(oMSG, "Conectando a Base de Dados" & vbNewLine & "(" & If(eTipoConexao = Auxiliares.Auxiliar.TipoConexao.CONEXAO_LOCAL, "Local", "OnLine") & ")",
                                                Me, 0, True)
                 With oComando
@@ -261,15 +262,13 @@ Public Class FormComprovanteEntrega
                     oControleAtivo = If(oControleAtivo Is Nothing, Me.TextBoxNome, oControleAtivo)
                 End If
 
-                iValor = Double.Parse(Me.TEditLatitude.Text.Trim)
                 ' The field starts at 0,0000, so zero is taken as not filled in.
-                If iValor = 0 Then
+                If Double.Parse(Me.TEditLatitude.Text.Trim) = 0 Then
                     sMsgErro &= If(sMsgErro <> "", vbNewLine, "") & "Latitude Inválida !"
                     oControleAtivo = If(oControleAtivo Is Nothing, Me.TEditLatitude, oControleAtivo)
                 End If
 
-                iValor = Double.Parse(Me.TEditLongitude.Text.Trim)
-                If iValor = 0 Then
+                If Double.Parse(Me.TEditLongitude.Text.Trim) = 0 Then
                     sMsgErro &= If(sMsgErro <> "", vbNewLine, "") & "Longitude Inválida !"
                     oControleAtivo = If(oControleAtivo Is Nothing, Me.TEditLongitude, oControleAtivo)
                 End If
@@ -322,7 +321,7 @@ Public Class FormComprovanteEntrega
             Me.F9Button.Enabled = True
             Me.F12Button.Enabled = True
         Finally
-            ' oAdo is created on the first lookup, so before that there is nothing to disconnect.
+            ' oAdo is created before the first lookup connects, so before that there is nothing to disconnect.
             ' This also covers the connection opened by EnviarComprovante or CancelarComprovante.
             If Me.oAdo IsNot Nothing AndAlso Me.oComando IsNot Nothing AndAlso Me.oComando.Connection IsNot Nothing Then
                 With oComando
@@ -812,6 +811,7 @@ ETR:
                         If bReturno Then
                             odrNFe = objSelect._dtSel.Rows(0)
                         End If
+                        objSelect.Dispose()
 
                     Else
                         bReturno = True
