@@ -39,6 +39,8 @@ Public Class FormDataEntradaSaida
       Case Keys.Enter, Keys.F12
         ' With no date entered, Enter does nothing and the dialog stays open.
         If TEditDataEntradaSaida.Value = String.Empty Then Exit Sub
+        Dim sData As String = TEditDataEntradaSaida.Value
+        If Not VerificarData(String.Empty, sData) Then Exit Sub
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
       Case Keys.Escape
