@@ -162,6 +162,7 @@ Public Class FormDiferencialST
             Dim dTotalICMSST As Decimal = 0
             Dim dTotalDif As Decimal = 0
             Dim dSt As Decimal = 0
+            Dim dSTAliquota As Decimal = 0
             Dim dMVA As Decimal = 0
             Dim lP As Integer = -1
             Dim pICMSIntra As Decimal = 0
@@ -189,7 +190,7 @@ Public Class FormDiferencialST
                         If TEditCFOP.Text <> "" Then oProduto.sCfop = TEditCFOP.Text
                         dTotal = oProduto.dBase
                         ' Dividing by the quantity gives a unit base, so a zero dQtde throws. The
-                        ' catch below then shows the error and the dialog still closes with OK.
+                        ' catch below then passes the error on and the dialog is not closed with OK.
                         dBaseCalculo = oProduto.dBaseSt / oProduto.dQtde
                         dMVA = oProduto.dPerMva
                         dAliquota = oProduto.dTributacaoOriginal
@@ -204,6 +205,7 @@ Public Class FormDiferencialST
                         ' 66.00.
                         dBaseCalculo = Math.Round((dBaseCalculo + dSt + impFECP) * oProduto.dQtde, 2)
                         dSt = dBaseCalculo * (dAliquota / 100)
+                        dSTAliquota += dSt
                         ' Only the magnitude of the difference is kept, so a lower destination tax
                         ' still yields a positive amount.
                         dSt = Math.Round(Math.Abs(dSt - (dTotalICMSST * oProduto.dQtde)), 2)
@@ -237,17 +239,17 @@ Public Class FormDiferencialST
                 End If
             Next
             ' Totals are recomputed from the rounded sum of bases rather than by adding the
-            ' per-item rounded values, so they can differ from the item sum by cents. dAliquota
-            ' here is the rate of the last item processed.
+            ' per-item rounded values, so they can differ from the item sum by cents. The ST
+            ' total uses each item's own rate on its base.
             If oDiferencalST IsNot Nothing AndAlso oDiferencalST.vTotalBCST > 0 Then
                 dTotalDif = Math.Round(dTotalDif, 2)
                 oDiferencalST.vTotalBCST = Math.Round(oDiferencalST.vTotalBCST, 2)
-                oDiferencalST.vTotalST = Math.Round(oDiferencalST.vTotalBCST * (dAliquota / 100), 2)
+                oDiferencalST.vTotalST = Math.Round(dSTAliquota, 2)
                 oDiferencalST.vTotalST = Math.Round(Math.Abs(oDiferencalST.vTotalST - dTotalDif), 2)
                 oDiferencalST.vTotalFCP = Math.Round(oDiferencalST.vTotalBCST * (pFECP / 100), 2)
             End If
         Catch ex As Exception
-            MessageBox.Show(Me, "GravarDados: " & vbCrLf & ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Throw New Exception("GravarDados: " & vbCrLf & ex.Message)
         Finally
             Auxiliares.Auxiliar.FechaShowAndNull(oMSG)
         End Try
@@ -337,8 +339,8 @@ Public Class FormDiferencialST
             If F12Button.Enabled = True Then
                 F9Button.Enabled = False
                 F12Button.Enabled = False
-                ' GravarDados shows its own errors and does not rethrow, so OK follows even after
-                ' a failed calculation.
+                ' GravarDados passes its errors on, so OK is not set after a failed
+                ' calculation; the catch below shows the error.
                 Call GravarDados()
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
             End If
