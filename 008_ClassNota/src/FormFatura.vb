@@ -168,16 +168,16 @@ Public Class FormFatura
 
             'Confirmar a Nota selecionada
 
-            Me.F9Button.Enabled = False
-            Me.F12Button.Enabled = False
-
-            Dim dLocal As Windows.Forms.DialogResult = Windows.Forms.DialogResult.Yes
-
             ' Moving focus off the date mask ends the grid edit. CellEndEdit then copies the typed
             ' text into the cell before the rows are read below.
             If Me.DataGridViewParcelas.IsCurrentCellInEditMode AndAlso Me.oColumnDataVenc.Focused Then
                 Me.F12Button.Select()
             End If
+
+            Me.F9Button.Enabled = False
+            Me.F12Button.Enabled = False
+
+            Dim dLocal As Windows.Forms.DialogResult = Windows.Forms.DialogResult.Yes
 
             ' With no rows no question is asked, and the loop returns an empty list rather than
             ' Nothing.
