@@ -22,7 +22,7 @@ Public Class FormGridCheckBox
     Private Sub DataGrid_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGrid.CellContentClick
         Try
             ' Marcar works on the current cell's row, which the click has already made current.
-            If iColCheckBox >= 0 Then
+            If iColCheckBox >= 0 AndAlso e.RowIndex >= 0 Then
                 If DataGrid.Columns(e.ColumnIndex).CellType Is GetType(DataGridViewCheckBoxColumn) OrElse
                     DataGrid.Columns(e.ColumnIndex).CellType Is GetType(DataGridViewCheckBoxCell) Then
                     Marcar(Keys.F5)
