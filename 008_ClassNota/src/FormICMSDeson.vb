@@ -154,11 +154,13 @@ Public Class FormICMSDeson
         If e.Index < 0 Then Exit Sub
         Dim cbx As ComboBox = DirectCast(sender, ComboBox)
         e.DrawBackground()
-        Dim bckBrush As Brush = New SolidBrush(cbx.ForeColor)
-        If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
-            bckBrush = System.Drawing.SystemBrushes.HighlightText
-        End If
-        e.Graphics.DrawString(cbx.Items(e.Index).ToString, cbx.Font, bckBrush, e.Bounds)
+        Using foreBrush As New SolidBrush(cbx.ForeColor)
+            Dim bckBrush As Brush = foreBrush
+            If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
+                bckBrush = System.Drawing.SystemBrushes.HighlightText
+            End If
+            e.Graphics.DrawString(cbx.Items(e.Index).ToString, cbx.Font, bckBrush, e.Bounds)
+        End Using
         e.DrawFocusRectangle()
     End Sub
 
@@ -257,8 +259,10 @@ Public Class FormICMSDeson
                         If Decimal.Parse(EditpICMSDeson.Text) > 0 Then
                             .smotDesICMS = sMotDeson
                             ' The message text is appended to any text already there, with no
-                            ' separator.
-                            .sinfAdProd &= sCodMenFiscal
+                            ' separator, unless that text already contains it.
+                            If Not .sinfAdProd.Contains(sCodMenFiscal) Then
+                                .sinfAdProd &= sCodMenFiscal
+                            End If
                             ' The value stored under the product's NCM is read back by
                             ' MensagensDeson and used to build the section name "NCM MSG DESON
                             ' FISCO " plus that value, so it has to be the two-digit message code.
@@ -273,9 +277,9 @@ Public Class FormICMSDeson
 
 
         Catch ex As Exception
-            ' Errors are shown here and not rethrown, so F12Button_Click still sets DialogResult
-            ' to OK.
-            MessageBox.Show(Me, "GravarDados: " & vbCrLf & ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ' Errors are passed on to F12Button_Click, which shows them and does not set
+            ' DialogResult to OK.
+            Throw New Exception("GravarDados: " & vbCrLf & ex.Message)
         Finally
             Auxiliar.FechaShowAndNull(Me.oMSG)
         End Try
