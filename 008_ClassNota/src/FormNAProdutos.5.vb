@@ -402,6 +402,8 @@ Partial Public Class FormNAProdutos
             ' The dot is swapped for a comma to match how the boxes show numbers. With no line,
             ' the original equals the current quantity, so nothing is rescaled.
             Decimal.TryParse(If(_oProdutos(_iPosProduto).prod.qCom, "0.00").Replace(".", ","), iQtdeOriginal)
+            ' With no usable stored quantity there is nothing to rescale from.
+            If iQtdeOriginal = 0 Then iQtdeOriginal = iQtde
         Else
             iQtdeOriginal = iQtde
         End If
@@ -417,8 +419,11 @@ Partial Public Class FormNAProdutos
                 TextBoxvICMSST.Text = ProPublicas.Arredondar("V", 1, (strImpostoProdutoOriginal.dvICMSST / iQtdeOriginal) * iQtde, "", "S"c)
             End If
 
-            If objAUX.IXROVELStrToFloat(TextBoxOutrasDespesas.Text) > 0 AndAlso _oProdutos(_iPosProduto).prod.vOutro Then
-                TextBoxOutrasDespesas.Text = ProPublicas.Arredondar("V", 1, (_oProdutos(_iPosProduto).prod.vOutro / iQtdeOriginal) * iQtde, "", "S"c)
+            ' The stored value uses a dot as decimal separator. Its sign is carried by CheckBoxIncluirBC.
+            Dim dvOutroOriginal As Decimal
+            Decimal.TryParse(If(_oProdutos(_iPosProduto).prod.vOutro, "").Replace("-", ""), System.Globalization.NumberStyles.Number, System.Globalization.CultureInfo.InvariantCulture, dvOutroOriginal)
+            If objAUX.IXROVELStrToFloat(TextBoxOutrasDespesas.Text) > 0 AndAlso dvOutroOriginal > 0 Then
+                TextBoxOutrasDespesas.Text = ProPublicas.Arredondar("V", 1, (dvOutroOriginal / iQtdeOriginal) * iQtde, "", "S"c)
             End If
 
         End If
@@ -439,16 +444,21 @@ Partial Public Class FormNAProdutos
             Dim r As New RectangleF(e.Bounds.X - 5, e.Bounds.Y + 6, e.Bounds.Width + 10, e.Bounds.Height)
             brush = New SolidBrush(tp.BackColor)
             g.FillRectangle(brush, e.Bounds)
+            brush.Dispose()
             'cor do texto selecionado
             brush = New SolidBrush(Color.CornflowerBlue)
             g.DrawString(txt, DirectCast(sender, TabControl).Font, brush, r, sf)
+            brush.Dispose()
         Else
             Dim r As New RectangleF(e.Bounds.X - 5, e.Bounds.Y + 4, e.Bounds.Width + 10, e.Bounds.Height)
             brush = New SolidBrush(tp.BackColor)
             g.FillRectangle(brush, e.Bounds)
+            brush.Dispose()
             brush = New SolidBrush(tp.ForeColor)
             g.DrawString(txt, DirectCast(sender, TabControl).Font, brush, r, sf)
+            brush.Dispose()
         End If
+        sf.Dispose()
 
     End Sub
 
