@@ -197,6 +197,9 @@ Partial Public Class FormNotasAvulsas
                         ' work from the current screen data.
                         AtualizarXML(True, False)
 
+                        If Not Conectar(Me) Then .ButtonF12.Enabled = True : Exit Sub
+                        GravaNfeAvulsas(Me, oNotasAvulsas, .CheckBoxAlteraEstoque.Checked, Auxiliar.TipoConexao.Servidor)
+
                         AlteraEstoque("W")
 
                         ' The change snapshot is reset to the current screen, so Alterou reports
@@ -204,9 +207,6 @@ Partial Public Class FormNotasAvulsas
                         bForcaQAlterou = False
                         sGuardaDados = ""
                         MontaStringConteudo(.Controls, sGuardaDados)
-
-                        If Not Conectar(Me) Then Exit Sub
-                        GravaNfeAvulsas(Me, oNotasAvulsas, .CheckBoxAlteraEstoque.Checked, Auxiliar.TipoConexao.Servidor)
                     End If
                     .ButtonF12.Enabled = True
                 End With
@@ -220,7 +220,7 @@ Partial Public Class FormNotasAvulsas
 
     Private Sub ButtonIncluirNFeRef_Click(sender As Object, e As EventArgs) Handles ButtonIncluirNFeRef.Click
 
-        Dim frmReferenciada As New FormNFeChaveXML
+        Dim frmReferenciada As FormNFeChaveXML
         frmReferenciada = New FormNFeChaveXML
         If frmReferenciada.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             AddInListNFeReferenciada(frmReferenciada.TextBoxChave.Text, frmReferenciada.TEditDataEmissao.Text)
@@ -278,7 +278,7 @@ Partial Public Class FormNotasAvulsas
                                 ' Taxes are reread from the referenced invoice only when the
                                 ' emitter and recipient states differ. For items within one state,
                                 ' the det keeps the tax data it already had.
-                                If frmReferenciada._oXMLOrigem.infNFe.emit.enderEmit.UF <> frmReferenciada._oXMLOrigem.infNFe.dest.enderDest.UF Then
+                                If frmReferenciada._oXMLOrigem.infNFe.emit IsNot Nothing AndAlso frmReferenciada._oXMLOrigem.infNFe.dest IsNot Nothing AndAlso frmReferenciada._oXMLOrigem.infNFe.emit.enderEmit.UF <> frmReferenciada._oXMLOrigem.infNFe.dest.enderDest.UF Then
                                     LerImpostos(frmReferenciada._oXMLOrigem.infNFe, oProdutos(ArraySize))
                                 End If
                             End If
@@ -291,6 +291,7 @@ Partial Public Class FormNotasAvulsas
                 End If
             End If
         End If
+        frmReferenciada.Dispose()
 
     End Sub
 
