@@ -184,7 +184,7 @@ Partial Public Class FormNotasAvulsas
 
                 If .xNome <> String.Empty AndAlso .xNome.IndexOf(" - ") > -1 Then
                     TextBoxCodigo.Text = objSTR.RetString(.xNome, " - ", 1).Trim()
-                    TextBoxDestinatario.Text = objSTR.RetString(.xNome, " - ", 2).Trim()
+                    TextBoxDestinatario.Text = .xNome.Substring(.xNome.IndexOf(" - ") + 3).Trim()
                     TextBoxCodigo.Text = If(TextBoxCodigo.Text = "......", "", TextBoxCodigo.Text)
                 Else
                     TextBoxDestinatario.Text = .xNome
@@ -343,9 +343,9 @@ Partial Public Class FormNotasAvulsas
                 Me.oNotasAvulsas.infNFe.ide.serie = Me.TextBoxSerie.Text
                 Me.oNotasAvulsas.infNFe.ide.natOp = Me.TextBoxNatureza.Text
 
-                ' A CR becomes ". " and an LF is dropped. For example, "A" CRLF "B" is saved as
+                ' Each line break (CRLF, CR or LF) becomes ". ". For example, "A" CRLF "B" is saved as
                 ' "A. B", so line breaks do not come back on load.
-                Me.oNotasAvulsas.infNFe.infAdic.infAdFisco = Me.RichTextBoxinfAdFisco.Text.Replace(vbCr, ". ").Replace(vbLf, "")
+                Me.oNotasAvulsas.infNFe.infAdic.infAdFisco = Me.RichTextBoxinfAdFisco.Text.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Replace(vbLf, ". ")
                 ' The discount text and the radio state share infCpl, separated by "|". For
                 ' example, "10,00|True" is read back as field 1 and field 2 when the invoice is
                 ' loaded.
