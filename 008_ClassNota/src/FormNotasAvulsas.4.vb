@@ -17,7 +17,7 @@ Partial Public Class FormNotasAvulsas
             If sAlteraEstoque = "" Then sAlteraEstoque = "N"
             CheckBoxAlteraEstoque.Checked = If(sAlteraEstoque = "S", True, False)
         Catch ex As Exception
-
+            MessageBox.Show(Me, "AlteraEstoque: " & vbCrLf & ex.Message, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -123,10 +123,10 @@ Partial Public Class FormNotasAvulsas
             If MessageBox.Show(Me, "Excluir Dados Selecionados ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                 For Each oItem As ListViewItem In oListChecked
                     If sender Is ListViewProdutos Then
-                        ' The product is matched by the row's Text and the Descrição column, which
-                        ' is SubItems(3) in the Desenhar column order. Only the first match is
-                        ' removed from the array.
-                        Dim iIndex As Integer = oProdutos.ToList.FindIndex(Function(x) x.prod.cProd = oItem.Text And x.prod.xProd = oItem.SubItems(3).Text)
+                        ' The product is matched by the Código and Descrição columns, which are
+                        ' SubItems(1) and SubItems(3) in the Desenhar column order. Only the first
+                        ' match is removed from the array.
+                        Dim iIndex As Integer = oProdutos.ToList.FindIndex(Function(x) x.prod.cProd = oItem.SubItems(1).Text And x.prod.xProd = oItem.SubItems(3).Text)
                         If iIndex >= 0 Then
                             oProdutos = oProdutos.Where(Function(x, i) i <> iIndex).ToArray
                         End If
