@@ -401,7 +401,7 @@ Partial Public Class FormNotasAvulsas
             '' Se o grid tem itens, busca o item para inserir os itens de saída
             '   Inicialmente na linha que esta como o mesmo valor de produto
             '
-            oItemFound = ListViewProdutos.FindItemWithText(sDados.PadLeft(3, Chr(48)))
+            oItemFound = ListViewProdutos.FindItemWithText(sDados.PadLeft(3, Chr(48)), False, 0, False)
             If Not oItemFound Is Nothing AndAlso oItemFound.Index >= 0 Then
                 iLV = oItemFound.Index
             End If
