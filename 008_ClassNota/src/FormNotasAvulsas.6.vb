@@ -51,9 +51,9 @@ Partial Public Class FormNotasAvulsas
             ' and one empty value, falls through to plain string comparison.
             If IsNumeric(string_x) And IsNumeric(string_y) Then
                 If m_SortOrder = SortOrder.Ascending Then
-                    result = Val(string_x).CompareTo(Val(string_y))
+                    result = CDbl(string_x).CompareTo(CDbl(string_y))
                 Else
-                    result = -Val(string_x).CompareTo(Val(string_y))
+                    result = -CDbl(string_x).CompareTo(CDbl(string_y))
                 End If
             ElseIf IsDate(string_x) And IsDate(string_y) Then
                 If m_SortOrder = SortOrder.Ascending Then
@@ -300,6 +300,7 @@ Partial Public Class FormNotasAvulsas
                     rc_header = New RectangleF(e.Bounds.X - 5, e.Bounds.Y + 6, e.Bounds.Width + 10, e.Bounds.Height)
                     br = New SolidBrush(tp.BackColor)
                     g.FillRectangle(br, e.Bounds)
+                    br.Dispose()
                     ' Draw the tab header text.
                     br = New SolidBrush(Color.CornflowerBlue)
                     g.DrawString(strTitle, DirectCast(sender, TabControl).Font, br, rc_header, sf)
@@ -307,10 +308,13 @@ Partial Public Class FormNotasAvulsas
                     rc_header = New RectangleF(e.Bounds.X - 5, e.Bounds.Y + 4, e.Bounds.Width + 10, e.Bounds.Height)
                     br = New SolidBrush(tp.BackColor)
                     g.FillRectangle(br, e.Bounds)
+                    br.Dispose()
                     ' Draw the tab header text.
                     br = New SolidBrush(tp.ForeColor)
                     g.DrawString(strTitle, DirectCast(sender, TabControl).Font, br, rc_header, sf)
                 End If
+                br.Dispose()
+                sf.Dispose()
 
             End If
 
