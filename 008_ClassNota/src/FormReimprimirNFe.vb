@@ -190,9 +190,9 @@ Public Class FormReimprimirNFe
             pdtNFes.AcceptChanges()
 
             If pdtNFes.Rows.Count > 0 Then
-                With New FormReimprimirDanfe With {._sTerminal = sTerminal, .dtNFes = pdtNFes}
-                    .ShowDialog(Me)
-                End With
+                Using frmDanfe As New FormReimprimirDanfe With {._sTerminal = sTerminal, .dtNFes = pdtNFes}
+                    frmDanfe.ShowDialog(Me)
+                End Using
             Else
                 MessageBox.Show(Me, "Danfe e/ou XML, não Localizados !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
