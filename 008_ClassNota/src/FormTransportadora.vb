@@ -501,6 +501,7 @@ Public Class FormTransportadora
                         Else
                             dtTransp = Nothing
                         End If
+                        frmGrid.Dispose()
                     End If
                 Else
                     MessageBox.Show("Transportadora não Localizada !")
@@ -587,9 +588,13 @@ Public Class FormTransportadora
                 If DirectCast(sender, Form).ActiveControl.GetType IsNot GetType(Button) AndAlso DirectCast(sender, Form).ActiveControl.GetType IsNot GetType(RichTextBox) Then
                     e.Handled = True
                     If DirectCast(sender, Form).ActiveControl Is TextBoxNomeRzSocial Then
-                        If GetTransportadoras(DirectCast(DirectCast(sender, Form).ActiveControl, TextBox).Text, _oCNX) Then
-                            ProcessTabKey(True)
-                        End If
+                        Try
+                            If GetTransportadoras(DirectCast(DirectCast(sender, Form).ActiveControl, TextBox).Text, _oCNX) Then
+                                ProcessTabKey(True)
+                            End If
+                        Catch ex As Exception
+                            MessageBox.Show(Me, ex.Message, "Erro GetTransportadoras", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        End Try
                     Else
                         ProcessTabKey(True)
                     End If
