@@ -336,7 +336,7 @@ SAI:
 
                     'SERIE
                     strdbNota.sCdMaq = sCodMaq
-                    strdbNota.dQtPrd = 0
+                    strdbNota.dQtPrd = strProduto.Count
                     strdbNota.sNrPerio = String.Empty
                     strdbNota.sNaturez = sCodNatureza
                     strdbNota.sNrVenda = String.Empty
@@ -401,7 +401,7 @@ SAI:
                     strdbNota.sDtEmis = objDATA.DToS(CDate(drEmpresa.Item("DTA_FATURAMENTO")))
 
                     strdbNota.sCdMaq = sCodMaq
-                    strdbNota.dQtPrd = 0
+                    strdbNota.dQtPrd = strProduto.Count
                     strdbNota.sNrPerio = String.Empty
                     strdbNota.sNaturez = sCodNatureza
                     strdbNota.sNrVenda = String.Empty
