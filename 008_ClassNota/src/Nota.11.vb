@@ -186,11 +186,11 @@ Partial Public Class Nota
                                             ' "1234567" becomes 123.4567, which rounds to 123.46.
                                             ' Math.Round uses banker's rounding here, so 0.125
                                             ' becomes 0.12.
-                                            strNota.dVlBrt = objAUX.IXROVELStrToInt64(Valor) / 10000
-                                            strNota.dVlBrt = Round(strNota.dVlBrt, 2)
-                                        Case "VPROD_TTLNFE"
                                             strNota.dVlLiq = objAUX.IXROVELStrToInt64(Valor) / 10000
                                             strNota.dVlLiq = Round(strNota.dVlLiq, 2)
+                                        Case "VPROD_TTLNFE"
+                                            strNota.dVlBrt = objAUX.IXROVELStrToInt64(Valor) / 10000
+                                            strNota.dVlBrt = Round(strNota.dVlBrt, 2)
                                         Case "VICMS_TTLNFE"
                                             strNota.dVlIcms = objAUX.IXROVELStrToInt64(Valor) / 10000
                                             strNota.dVlIcms = Round(strNota.dVlIcms, 2)
