@@ -46,13 +46,13 @@ Partial Public Class Nota
                 sMaquina = [String].Empty
                 ' The next item's code is cleaned before the merge test compares it with this one.
                 ' Each item is stored back into the list so the change is kept.
-                If i + 1 <= strProduto.Count - 1 Then
+                If i + 1 <= strProduto.Count - 1 AndAlso strProduto(i + 1).sCodProduto IsNot Nothing Then
                     nProduto = strProduto(i + 1)
                     nProduto.sCodProduto = nProduto.sCodProduto.ToString.Replace(vbCr, "").Replace(vbLf, "")
                     strProduto(i + 1) = nProduto
                 End If
                 nProduto = strProduto(i)
-                nProduto.sCodProduto = nProduto.sCodProduto.ToString().Replace(vbCr, "").Replace(vbLf, "")
+                If nProduto.sCodProduto IsNot Nothing Then nProduto.sCodProduto = nProduto.sCodProduto.ToString().Replace(vbCr, "").Replace(vbLf, "")
                 strProduto(i) = nProduto
 
                 ' Items without code, description or tax flag are skipped entirely: no record, no
@@ -109,8 +109,8 @@ Partial Public Class Nota
                     ' the next item, and no record is written for this one. Its quantity is
                     ' carried in dTotqtd, so only the last item of a run writes a record, and that
                     ' record holds the whole quantity.
-                    If i + 1 < (strProduto.Count - 1) AndAlso nProduto.sCodProduto = strProduto(i + 1).sCodProduto AndAlso nProduto.dDesc1 = strProduto(i + 1).dDesc1 AndAlso nProduto.dDesc2 = strProduto(i + 1).dDesc2 AndAlso nProduto.dDesc3 = strProduto(i + 1).dDesc3 AndAlso nProduto.dDescCx = strProduto(i + 1).dDescCx AndAlso nProduto.dVlrVda = strProduto(i + 1).dVlrVda AndAlso nProduto.dVlrCpa = strProduto(i + 1).dVlrCpa Then
-                        If (nProduto.sNroLote IsNot Nothing AndAlso strProduto(i + 1).sNroLote IsNot Nothing AndAlso nProduto.sNroLote = strProduto(i + 1).sNroLote) OrElse (nProduto.sNroLote Is Nothing AndAlso strProduto(i + 1).sNroLote Is Nothing) Then
+                    If i + 1 < (strProduto.Count - 1) AndAlso strProduto(i + 1).sCodProduto IsNot Nothing AndAlso strProduto(i + 1).sDscProduto IsNot Nothing AndAlso strProduto(i + 1).sTributado IsNot Nothing AndAlso nProduto.sCodProduto = strProduto(i + 1).sCodProduto AndAlso nProduto.dDesc1 = strProduto(i + 1).dDesc1 AndAlso nProduto.dDesc2 = strProduto(i + 1).dDesc2 AndAlso nProduto.dDesc3 = strProduto(i + 1).dDesc3 AndAlso nProduto.dDescCx = strProduto(i + 1).dDescCx AndAlso nProduto.dVlrVda = strProduto(i + 1).dVlrVda AndAlso nProduto.dVlrCpa = strProduto(i + 1).dVlrCpa Then
+                        If (nProduto.sNroLote IsNot Nothing AndAlso strProduto(i + 1).sNroLote IsNot Nothing AndAlso nProduto.sNroLote = strProduto(i + 1).sNroLote) OrElse (strProduto(i).sNroLote Is Nothing AndAlso strProduto(i + 1).sNroLote Is Nothing) Then
                             nProd = New NotaProduto
                             nProd = strProduto(i + 1)
                             nProd.dProdUf += nProduto.dProdUf
@@ -135,7 +135,7 @@ Partial Public Class Nota
                     dTotqtd = dTotqtd + nProduto.dQtde
                     ' sNroVda keys are sale number followed by COO and ";". Each distinct key adds
                     ' its COO to sCoo once, or its sale number when the COO is zero.
-                    If sNroVda.IndexOf(nProduto.sNroVenda & nProduto.dCoo.ToString & ";") < 0 Then
+                    If (";" & sNroVda).IndexOf(";" & nProduto.sNroVenda & nProduto.dCoo.ToString & ";") < 0 Then
                         If nProduto.dCoo > 0 Then
                             sCoo += nProduto.dCoo.ToString & " " 'refere-se às vendas digitadas sem o ECF
                         ElseIf nProduto.sNroVenda IsNot Nothing Then
@@ -337,7 +337,6 @@ Partial Public Class Nota
                         sArquivo += vbNewLine
                         ' Rounded expenses are returned to the caller through dOutras.
                         dOutras += Math.Round(nProduto.dDespesas, 2)
-                        sTxtaux = 0
 
                         dValLqdo += dValPro
                         dAcresPro += Math.Round(nProduto.dDespesas, 2)
@@ -346,6 +345,7 @@ Partial Public Class Nota
                         dtotDescon += nProduto.dDesc1 + nProduto.dDesc2 + nProduto.dDesc3 + nProduto.dDescCx
                         sVlDev += nProduto.dProdUf
                         dQtdeProdutos += sTxtaux
+                        sTxtaux = 0
 
                         'REGISTRO 15
                         If nProduto.dCoo > 0 Then
