@@ -40,18 +40,18 @@ Partial Public Class Nota
                 ItemProd.dVlPro = dVlBrt - ItemProd.dVldscPro
 
                 strNota.dVlBrt = strNota.dVlBrt + dVlBrt
-                ' The totals take dVlPro minus dDescCx again. For example, gross 100, dDesc1 5 and
-                ' dDescCx 2 give dVlPro 93, net 91 and discount 9.
-                strNota.dVlLiq = strNota.dVlLiq + (ItemProd.dVlPro - ItemProd.dDescCx)
-                strNota.dVlDsc = strNota.dVlDsc + (ItemProd.dDescCx + ItemProd.dVldscPro)
+                ' The totals take dVlPro and dVldscPro as they are. For example, gross 100, dDesc1 5 and
+                ' dDescCx 2 give dVlPro 93, net 93 and discount 7.
+                strNota.dVlLiq = strNota.dVlLiq + ItemProd.dVlPro
+                strNota.dVlDsc = strNota.dVlDsc + ItemProd.dVldscPro
 
                 ' Only "I", "F" and "T" feed a tax bucket; any other status adds to no bucket.
                 If ItemProd.sTributado.ToString = "I" Then
-                    strNota.dVlIsento = strNota.dVlIsento + (ItemProd.dVlPro - ItemProd.dDescCx)
+                    strNota.dVlIsento = strNota.dVlIsento + ItemProd.dVlPro
                 ElseIf ItemProd.sTributado.ToString = "F" Then
-                    strNota.dVlrSubst = strNota.dVlrSubst + (ItemProd.dVlPro - ItemProd.dDescCx)
+                    strNota.dVlrSubst = strNota.dVlrSubst + ItemProd.dVlPro
                 ElseIf ItemProd.sTributado.ToString = "T" Then
-                    strNota.dVlIcms = strNota.dVlIcms + (ItemProd.dVlPro - ItemProd.dDescCx)
+                    strNota.dVlIcms = strNota.dVlIcms + ItemProd.dVlPro
                 End If
 
                 ' Stores the item with the discount and value just set back in the list the caller
