@@ -131,7 +131,7 @@ Partial Public Class Nota
                 strProdutoAvulsa.dVlPro = dValorProduto - strProdutoAvulsa.dVldscPro
 
                 ' The ICMS rate is kept only for "T" items with a positive rate; every other item
-                ' writes 0.
+                ' writes 0 in record 10.
                 If strProdutoAvulsa.dTributacao <= 0 OrElse strProdutoAvulsa.sTributado.ToString() <> "T" Then strProdutoAvulsa.dTributacao = 0
 
                 If det.prod.rastro IsNot Nothing AndAlso det.prod.rastro.Count > 0 Then
@@ -197,11 +197,11 @@ Partial Public Class Nota
                 sArquivo &= (strProdutoAvulsa.sDtFab.ToString() & ";" &
                                 strProdutoAvulsa.sDtVal.ToString() & ";" &
                                 objSTR.PadL(objSTR.SetPoint(objAUX.FormatDec(strProdutoAvulsa.dQtLot, 0, True), 3, 0, " "), 9, "0") & ";" &
-                                objSTR.PadL(objSTR.SetPoint(objAUX.FormatDec(strProdutoAvulsa.dVlPmc, 0, True), 2, 0, " "), 9, "0") & ";" &
+                                objSTR.PadL(objSTR.SetPoint(objAUX.FormatDec(strProdutoAvulsa.dVlPmc, 2, True), 2, 0, " "), 9, "0") & ";" &
                                 Trim(objSTR.SetPoint(objAUX.FormatDec(strProdutoAvulsa.dVlPro, 2, True), 2, 0, " ")) & ";" &
                                 Trim(objSTR.SetPoint(objAUX.FormatDec(strProdutoAvulsa.dVldscPro, 2, True), 2, 0, " ")) & ";" &
                                 Trim(objSTR.SetPoint(objAUX.FormatDec(strProdutoAvulsa.dVlDscTv, 2, True), 2, 0, " ")) & ";" &
-                                If(strProdutoAvulsa.sTributado.ToString() = "F", objSTR.PadR(objSTR.SetPoint(objAUX.FormatDec(strProdutoAvulsa.dTributacao, 2, True), 2, 0, " "), 4, "0"), objSTR.PadR("0", 4, "0")) & ";" &
+                                If(strProdutoAvulsa.sTributado.ToString() = "F", objSTR.PadR(objSTR.SetPoint(objAUX.FormatDec(strDadosImpostoProd.dpICMS, 2, True), 2, 0, " "), 4, "0"), objSTR.PadR("0", 4, "0")) & ";" &
                                 Trim(objSTR.SetPoint(objAUX.FormatDec(strProdutoAvulsa.dVlrUnit, 4, True), 4, 0, " ")) & ";" &
                                 Trim(objSTR.PadL(strProdutoAvulsa.sCdOrigem.ToString(), 1, " ")) & ";" &
                                 Trim(objSTR.SetPoint(objAUX.FormatDec(Math.Round(dValorProduto, 2), 2, True), 2, 0, " ")) & ";" &
