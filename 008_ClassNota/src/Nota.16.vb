@@ -115,8 +115,8 @@ Partial Public Class Nota
 
             sSql = sSql.Parametro("nrolote", If(iReg > -1, (ReturnNullIfEmpty(strProduto(iReg).sNroLote)), Nothing))
 
-            sSql = sSql.Parametro("lotedtfab", If(iReg > -1, (ReturnNullIfEmpty(strProduto(iReg).sDtFab & " 00:00:00")), Nothing))
-            sSql = sSql.Parametro("lotedtvenc", If(iReg > -1, (ReturnNullIfEmpty(strProduto(iReg).sDtVal & " 00:00:00")), Nothing))
+            sSql = sSql.Parametro("lotedtfab", If(iReg > -1, (ReturnNullIfEmpty(If(String.IsNullOrWhiteSpace(strProduto(iReg).sDtFab), "", strProduto(iReg).sDtFab & " 00:00:00"))), Nothing))
+            sSql = sSql.Parametro("lotedtvenc", If(iReg > -1, (ReturnNullIfEmpty(If(String.IsNullOrWhiteSpace(strProduto(iReg).sDtVal), "", strProduto(iReg).sDtVal & " 00:00:00"))), Nothing))
 
             sSql = sSql.Parametro("statuslotefinalidade_i", If(oNFe.ide.tpNf = Invoicy.EnvioIdeTpNf.Entrada, "(CASE WHEN @qtdpedido > 0 THEN 'A' ELSE 'E' END)", "'E'"), True, True)
             sSql = sSql.Parametro("statuslotefinalidade_u", "(CASE WHEN QTA_LOTE" & If(oNFe.ide.tpNf = Invoicy.EnvioIdeTpNf.Entrada, " + ", " - ") & "@qtdpedido > 0 THEN 'A' ELSE 'E' END)", True, True)
