@@ -168,7 +168,7 @@ Partial Public Class Nota
                             Exit For
 
                         Else
-                            If sDescricao.Length > 2 AndAlso sDescricao.Substring(iPos - 1, 2).Trim() = "N" Then
+                            If sDescricao.Length > 2 AndAlso iPos > 0 AndAlso sDescricao.Substring(iPos - 1, 2).Trim() = "N" Then
                                 sDescricao = sDescricao.Substring(0, iPos - 1)
                                 Exit For
 
