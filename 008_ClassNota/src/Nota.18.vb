@@ -31,7 +31,7 @@ Partial Public Class Nota
             sCodCFOP = (sCodCFOP & "").Trim
             sDesCFOP = (sDesCFOP & "").Trim
 
-            sChvNotasVec = ""
+            sChvNotasVec = ";"
             Dim sDesproLote As String = "N"
             Auxiliares.Publicas.objINI.VarInis("Gerais", "Todos Produtos com Lote", sDesproLote, IO.Path.Combine(CurDir(), "notas.ini"), "RW")
             sDesproLote = (sDesproLote & "").Trim.ToUpper()
@@ -164,12 +164,12 @@ Partial Public Class Nota
                         ' The sale number plus COO is kept as a key so each receipt is written
                         ' once. For example, machine "1" with COO 123 gives
                         ' "15B20J=2D|001|000123|".
-                        If sChvNotasVec.IndexOf(oProduto.sNroVenda & oProduto.dCoo.ToString & ";") < 0 Then
+                        If sChvNotasVec.IndexOf(";" & oProduto.sNroVenda & oProduto.dCoo.ToString & ";") < 0 Then
                             sChvNotasVec &= oProduto.sNroVenda & oProduto.dCoo.ToString & ";"
                             If oProduto.dCoo > 0 Then
                                 sCOODados &= oProduto.dCoo.ToString & " "
                                 sb15B20J.AppendLine("15B20J=2D|" & objSTR.PadL(oProduto.sCdMaq, 3, "0") & "|" & objSTR.PadL(Convert.ToInt32(oProduto.dCoo), 6, "0") & "|")
-                            ElseIf Not oProduto.sNroVenda Is Nothing Then
+                            ElseIf oProduto.sNroVenda <> "" Then
                                 sCOODados &= oProduto.sNroVenda & " "
                                 sb15B20J.AppendLine("15B20J=2D|" & objSTR.PadL(oProduto.sCdMaq, 3, "0") & "|" & objSTR.PadL(Convert.ToInt32(oProduto.sNroVenda), 6, "0") & "|")
                             End If
@@ -180,7 +180,7 @@ Partial Public Class Nota
 
                     ' Lines merge only when product code, lot and unit price all agree. A
                     ' different price still becomes a separate line.
-                    iIdx = strFilIndices.FindIndex(Function(f) f.sCodProduto = oProduto.sCodProduto And f.sNroLote = oProduto.sNroLote)
+                    iIdx = strFilIndices.FindIndex(Function(f) f.sCodProduto = oProduto.sCodProduto And f.sNroLote = oProduto.sNroLote And f.dVlrUnit = oProduto.dVlrUnit)
                     If iIdx > -1 Then
                         If strFilIndices(iIdx).dVlrUnit = oProduto.dVlrUnit And strFilIndices(iIdx).sNroLote = oProduto.sNroLote Then
                             Dim olista As NotaProduto = Nothing
