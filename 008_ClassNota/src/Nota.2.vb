@@ -226,7 +226,7 @@ Partial Public Class Nota
                         oNota.sChave = String.Empty
 
                         bCancelarNfe = GravaNotaFiscal(wtela, New NotaCliente, New NotaCliente, Nothing,
-                                        oNota, oTransp, TipoConexao.SqlServer, , , , , "7")
+                                        oNota, oTransp, sTipoConexao, , , , , "7")
                     End If
 
                     If bCancelarNfe Then
@@ -250,7 +250,7 @@ Partial Public Class Nota
                             If oRet Then
 
                                 Conexao.Util.Registra_Ocor("Cancelamento de NFe: " &
-                                    " " & Trim(sNroNota) & " Usuário: " & sCodLoja & " COM Baixa de Estoque", objDATA.DToS(drEmpresa.Item("DTA_FATURAMENTO")), _
+                                    " " & Trim(sNroNota) & " Usuário: " & ProPublicas.sUser & " COM Baixa de Estoque", objDATA.DToS(drEmpresa.Item("DTA_FATURAMENTO")), _
                                     sCodLoja, sTipoOcor, sCodLoja, sCodLoja, Nothing)
 
                             Else
@@ -265,7 +265,7 @@ Partial Public Class Nota
                             sMsg = "OBS: Cancelamento sem Baixa de Estoque !"
 
                             Conexao.Util.Registra_Ocor("Cancelamento de Nfe: " &
-                                Trim(sNroNota) & " Usuário: " & sCodLoja & " SEM Baixa de Estoque", objDATA.DToS(drEmpresa.Item("DTA_FATURAMENTO")), _
+                                Trim(sNroNota) & " Usuário: " & ProPublicas.sUser & " SEM Baixa de Estoque", objDATA.DToS(drEmpresa.Item("DTA_FATURAMENTO")), _
                                 sCodLoja, sTipoOcor, sCodLoja, sCodLoja, Nothing)
 
                         End If
@@ -395,18 +395,19 @@ Partial Public Class Nota
         Dim bRetorno As Boolean = False
 
         Try
-            Dim formSelecao As New FormCHKCancelar With {
+            Using formSelecao As New FormCHKCancelar With {
                     .sNroVenda = sNroVenda
                     }
 
-            If formSelecao.ShowDialog(oTela) = DialogResult.OK Then
-                bRetorno = (formSelecao.sNroVenda <> "" AndAlso formSelecao.sDtaHraVenda <> "")
-            End If
+                If formSelecao.ShowDialog(oTela) = DialogResult.OK Then
+                    bRetorno = (formSelecao.sNroVenda <> "" AndAlso formSelecao.sDtaHraVenda <> "")
+                End If
 
-            ' Both values are written back even when the dialog is not confirmed. Nothing becomes
-            ' an empty string, and surrounding spaces are trimmed.
-            sNroVenda = If(formSelecao.sNroVenda, "").Trim
-            sDtaHraVenda = If(formSelecao.sDtaHraVenda, "").Trim
+                ' Both values are written back even when the dialog is not confirmed. Nothing becomes
+                ' an empty string, and surrounding spaces are trimmed.
+                sNroVenda = If(formSelecao.sNroVenda, "").Trim
+                sDtaHraVenda = If(formSelecao.sDtaHraVenda, "").Trim
+            End Using
 
         Catch ex As Exception
             bRetorno = False
