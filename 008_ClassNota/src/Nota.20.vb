@@ -49,7 +49,7 @@ Partial Public Class Nota
                         sMSG = "Venda Devolvida, não Permitido Cancelar !"
                     ElseIf drNFe("FLAG_SITUACAO") = "I" Then
                         sMSG = "Nota Inutilizada, não Permitido Cancelar !"
-                    ElseIf DateDiff(DateInterval.Hour, CDate(drNFe("DTA_HRA_NOTA")), Date.Now) > 24 Then
+                    ElseIf Date.Now.Subtract(CDate(drNFe("DTA_HRA_NOTA"))).TotalHours > 24 Then
                         sMSG = ("Conforme Ato COTEPE 35/10:" & vbCrLf & "Nota " & drNFe("NRO_NOTA") &
                                " Excedeu o Tempo Limite de 24 Horas." & vbCrLf & "Cancelamento não Autorizado !")
                     End If
