@@ -183,7 +183,7 @@ Partial Public Class Nota
 
             ' Any CST not listed above lands here, including one that did not resolve, and is
             ' retried as a Simples Nacional CSOSN. If it matches none of the inner cases either,
-            ' the ICMS entry stays in Items with no group set on it.
+            ' an exception is thrown.
             Case Else
                 'Outros - Simples Nacional
 
@@ -273,6 +273,8 @@ Partial Public Class Nota
                         oICMSSN900.vICMSST = strImp.dvICMSST.ToString().Replace(",", ".")
                         oICMSSN900.pFCPST = strImp.dpFCPST.ToString().Replace(",", ".")
                         CType(oImp.Items(i), NFeSefaz.TNFeInfNFeDetImpostoICMS).Item = oICMSSN900
+                    Case Else
+                        Throw New Exception("GravarImposto: ICMS - CST Invalido: [" & strImp.sCST & "]")
                 End Select
         End Select
 
