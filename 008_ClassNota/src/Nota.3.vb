@@ -287,6 +287,7 @@ Sair:
                     oSql.CommandText = String.Empty
                     For i As Integer = 0 To dt.Rows.Count - 1
                         Dim drProd As DataRow = dt.Rows(i)
+                        dQtf = 0
                         If drProd("QTA_PENDENTE") > 0 Then
                             '>se a qts pedida for menos que a qts pendente na cotação recalcula
                             If drProd("QTA_PEDIDA") > 0 AndAlso drProd("QTA_PENDENTE") >= drProd("QTA_PEDIDA") Then
