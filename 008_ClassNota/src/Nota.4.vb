@@ -257,13 +257,13 @@ Partial Class Nota
                 .sNroTel = oXML.infNFe.dest.enderDest.fone
                 .sNroDDD = oXML.infNFe.dest.enderDest.fone
 
-                ' Eight or nine digits means there is no area code. More than eleven keeps the
+                ' Eight or nine digits means there is no area code. Eleven or more keeps the
                 ' last nine digits; any other length keeps the last eight. The area code is what
                 ' remains once the number is removed. For example, "1133334444" gives the number
                 ' "33334444" and the area code "11".
                 If .sNroTel.ToString.Length = 9 OrElse .sNroTel.ToString.Length = 8 Then
                     .sNroDDD = ""
-                ElseIf .sNroTel.ToString.Length > 11 Then
+                ElseIf .sNroTel.ToString.Length >= 11 Then
                     .sNroTel = Microsoft.VisualBasic.Right(oXML.infNFe.dest.enderDest.fone, 9)
                 Else
                     .sNroTel = Microsoft.VisualBasic.Right(oXML.infNFe.dest.enderDest.fone, 8)
@@ -292,7 +292,7 @@ Partial Class Nota
             'Montar os dados dos produtos avulsos
             If Not oXML.infNFe.det Is Nothing AndAlso oXML.infNFe.det.Count > 0 Then
                 ' The first item's CFOP is used for the record that InsertNota writes on the
-                ' emitter-answer path.
+                ' emitter-answer paths.
                 sCFOP = oXML.infNFe.det(0).prod.CFOP
                 MontaProdutosAvulsas(sTemp, oXML, lstProdutos, iTamanho, sUser, _oMsg, Db_Nota, oDadosNota.sOperacao)
             End If
@@ -471,7 +471,13 @@ Partial Class Nota
                                    lstFaturas, bVerificarEstoque, DadosAdicionais)
 
                 ' A False result returns without writing the layout or running the emitter.
-                If Not bResult Then GoTo Sair
+                If Not bResult Then
+                    If bVerificarNotaGerada Then
+                        UpdateNfe(NotaEmitente.sCodCliente, _
+                                  oDadosNota.sNroSerie, oDadosNota.sNroModelo, oDadosNota.sNrNfe, , oCmd.Connection, tpConexao)
+                    End If
+                    GoTo Sair
+                End If
 
                 ' The change value is written with two decimals and a dot separator.
                 sTemp = sTemp & "15" & "vTroco=" & objAUX.FormatDec(oDadosNota.vTroco.ToString, 2, True).Replace(",", ".") & vbCrLf
@@ -669,7 +675,7 @@ FimRetorno:
                     ' number whose invoice is being recorded.
                     bVerificarNotaGerada = False
 
-                    bResult = InsertNota(wtela, Db_Nota, lstProdutos, Cliente, sCfopPadrao, oDadosNota, tpConexao = Auxiliar.TipoConexao.Normal, oCmd.Connection, bGravarMovimentacao)
+                    bResult = InsertNota(wtela, Db_Nota, lstProdutos, Cliente, sCFOP, oDadosNota, tpConexao = Auxiliar.TipoConexao.Normal, oCmd.Connection, bGravarMovimentacao)
 
                 End If
 
