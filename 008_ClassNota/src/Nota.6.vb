@@ -432,6 +432,10 @@ Partial Public Class Nota
                                              strCliente, strDadosNota.sMsg, cCmd.Connection, lstPagamento, strDadosNota.lstMsgPromocional, strFatura, bTrataEnviarEmail, sDadosAdicionais)
 
                         If Not bRetorno Then
+                            If bNotaOrcamento Then
+                                bNotaOrcamento = False
+                                UpdateNfe(CStr(strLoja.sCodCliente), strDadosNota.sNroSerie, strDadosNota.sNroModelo, strDadosNota.sNrNfe, String.Empty, cCmd.Connection, tpConexao)
+                            End If
                             Return bRetorno
                         Else
                             ' Change is always written with "." as the decimal separator.
@@ -635,6 +639,11 @@ Partial Public Class Nota
 
                     End Try
 
+                Else
+                    If bNotaOrcamento Then
+                        bNotaOrcamento = False
+                        UpdateNfe(CStr(strLoja.sCodCliente), strDadosNota.sNroSerie, strDadosNota.sNroModelo, strDadosNota.sNrNfe, String.Empty, cCmd.Connection, tpConexao)
+                    End If
                 End If
 
             ElseIf sTipoNFe = "M" Then
