@@ -315,9 +315,9 @@ Partial Public Class Nota
         If dPerMVA > 0 Then dvBCST = dvBCST + (dvBCST * (dPerMVA / 100))
         ' The MVA-adjusted base is multiplied by the ST rate and the own ICMS is subtracted. For
         ' example, base 100, MVA 40, rate 18 and ICMS 18 give base 140, ST 25.2 and a result of
-        ' 7.2. Math.Abs keeps the result positive even when ICMS exceeds the ST amount.
+        ' 7.2. The result is zero when ICMS exceeds the ST amount.
         dvVlST = (dvBCST * (dpST / 100))
-        dvVlST = Math.Abs(dvICMS - dvVlST)
+        dvVlST = Math.Max(0D, dvVlST - dvICMS)
     End Sub
 
     Public Shared Overloads Function CancelaNFeInvoicy(wTela As IWin32Window, strDadosNota As DadosNota, strEmitente As NotaCliente, strDestinatario As NotaCliente, oConexao As Object, tpConexao As Auxiliares.Auxiliar.TipoConexao) As Boolean
