@@ -85,7 +85,7 @@ Partial Public Class clsInvoicy
                     End If
                     If Not String.IsNullOrEmpty(oImpostos.smodBCST) Then
                         oXMLDestino.det(iItem).imposto.ICMS.modBCST = Auxiliares.clsEnum.ToEnumFromXmlAttrName(Of Invoicy.EnvioDetItemImpostoICMSModBCST)(oImpostos.smodBCST)
-                        oXMLDestino.det(iItem).imposto.ICMS.modBCSpecified = True
+                        oXMLDestino.det(iItem).imposto.ICMS.modBCSTSpecified = True
                     End If
 
                     ' Calcular o Valor do produto menos o desconto X aliq
@@ -294,12 +294,12 @@ Partial Public Class clsInvoicy
                                 oXMLDestino.det(iItem).imposto.ICMS.orig = Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(oImp.orig)
 
                                 ' Botar icms igual ao efetivo, caso da erro
-                                oXMLDestino.det(iItem).imposto.ICMS.pICMS = CDec(oImp.pICMSEfet)
+                                oXMLDestino.det(iItem).imposto.ICMS.pICMS = CDec(oImp.pICMSEfet.Replace(".", ","))
                                 ' These CDec calls rely on the "0" defaults above; an empty string
                                 ' would fail the conversion.
-                                oXMLDestino.det(iItem).imposto.ICMS.pRedBC = CDec(oImp.pRedBCEfet)
-                                oXMLDestino.det(iItem).imposto.ICMS.vBCST = CDec(oImp.vBCSTRet)
-                                oXMLDestino.det(iItem).imposto.ICMS.pFCPST = CDec(oImp.pFCPSTRet)
+                                oXMLDestino.det(iItem).imposto.ICMS.pRedBC = CDec(oImp.pRedBCEfet.Replace(".", ","))
+                                oXMLDestino.det(iItem).imposto.ICMS.vBCST = CDec(oImp.vBCSTRet.Replace(".", ","))
+                                oXMLDestino.det(iItem).imposto.ICMS.pFCPST = CDec(oImp.pFCPSTRet.Replace(".", ","))
 
                             Case GetType(TNFeInfNFeDetImpostoICMSICMSSN900)
                                 Dim oImp As TNFeInfNFeDetImpostoICMSICMSSN900 = oICMS.Item
