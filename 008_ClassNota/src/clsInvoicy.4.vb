@@ -358,6 +358,7 @@ Partial Public Class clsInvoicy
 
             Next
 
+            dDescAplicar = 0
             'DESCONTO
             If dDescontoTotal - dDescApli <> 0 Then
                 ' This is the remainder left by rounding and by items skipped above. The second
@@ -365,6 +366,7 @@ Partial Public Class clsInvoicy
                 dDescAplicar = dDescontoTotal - dDescApli
             End If
 
+            dFreteAplicar = 0
             'FRETE
             If strTrans.dFreteValor - dFreteApli <> 0 Then
                 dFreteAplicar = strTrans.dFreteValor - dFreteApli
