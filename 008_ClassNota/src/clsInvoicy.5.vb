@@ -114,8 +114,8 @@ Partial Public Class clsInvoicy
                     End If
                 End If
                 ' With iQTD = 2 the sale XML goes first and the discard of the earlier document
-                ' second. bRet is overwritten on each pass, so the value returned is the outcome
-                ' of the last call.
+                ' second. A failed sale ends the loop, so the discard is sent only after a
+                ' successful sale and its outcome is the value returned.
                 For i As Integer = 1 To iQTD
                     'quando for conector
                     If IsConector(_enumTipoIntegracao) Then
@@ -151,6 +151,7 @@ Partial Public Class clsInvoicy
                     If i = 1 Then
                         'verificar status
                         bRet = bRet AndAlso Not String.IsNullOrEmpty(strRetorno.sXMLNFe) AndAlso Not strRetorno.byDanfePDF Is Nothing AndAlso strRetorno.byDanfePDF.Length > 0
+                        If Not bRet Then Exit For
                         'ver se tem retorno
                         If bRet Then
                             ' In direct mode the processed XML and the DANFE are saved as
@@ -178,6 +179,7 @@ Partial Public Class clsInvoicy
         Catch ex As Exception
             strRetorno.Status = "-999999"
             strRetorno.Msg = "Erro FP_Venda - " & ex.Message
+            bRet = False
             CriaLog("*** Exception (" & _oData.DToCT(Date.Now) & ")" & vbNewLine & "   " & ex.ToString & vbNewLine, _sTerminal)
         Finally
             ' Runs on every path, including the exception one, so the wait form always stops.
@@ -329,6 +331,7 @@ Partial Public Class clsInvoicy
             oReimprimirDanfe._sTerminal = _sTerminal
 
             oReimprimirDanfe.ShowDialog(oAguarde)
+            oReimprimirDanfe.Dispose()
             '
             strResposta.Status = "999999"
             strResposta.Msg = ""
@@ -424,6 +427,7 @@ Partial Public Class clsInvoicy
         Catch ex As Exception
             strRetorno.Status = "-999999"
             strRetorno.Msg = "Erro FO_DownLoadXMLNFe - " & ex.Message
+            bRet = False
         Finally
             If Not oAguarde Is Nothing Then oAguarde.subStop()
         End Try
