@@ -536,9 +536,9 @@ Partial Public Class clsInvoicy
                                         ' converto o xml em base64 para string 
                                         _b64 = Convert.FromBase64String(_xmlci.DocXML)
 
-                                        ' The decoding is ASCII, so any byte above 127 becomes
-                                        ' '?'.
-                                        strResposta.sXMLNFe = Encoding.ASCII.GetString(_b64)
+                                        ' The decoding is UTF-8, so accented characters are
+                                        ' kept.
+                                        strResposta.sXMLNFe = Encoding.UTF8.GetString(_b64)
 
                                         ' gravo o xml 
                                         File.WriteAllText("retorno.xml", strResposta.sXMLNFe)
@@ -560,7 +560,7 @@ Partial Public Class clsInvoicy
                                         ' converto o xml em base64 para string 
                                         _b64 = Convert.FromBase64String(_xmlci.DocXMLBase64)
 
-                                        strResposta.sXMLNFe = Encoding.ASCII.GetString(_b64)
+                                        strResposta.sXMLNFe = Encoding.UTF8.GetString(_b64)
 
                                         ' gravo o xml 
                                         File.WriteAllText("retorno.xml", strResposta.sXMLNFe)
@@ -761,7 +761,7 @@ Partial Public Class clsInvoicy
                                         ' converto o xml em base64 para string 
                                         _b64 = Convert.FromBase64String(_xmlci.DocXML)
 
-                                        strResposta.sXMLNFe = Encoding.ASCII.GetString(_b64)
+                                        strResposta.sXMLNFe = Encoding.UTF8.GetString(_b64)
 
                                         ' gravo o xml 
                                         File.WriteAllText("retorno.xml", strResposta.sXMLNFe)
@@ -783,7 +783,7 @@ Partial Public Class clsInvoicy
                                         ' converto o xml em base64 para string 
                                         _b64 = Convert.FromBase64String(_xmlci.DocXMLBase64)
 
-                                        strResposta.sXMLNFe = Encoding.ASCII.GetString(_b64)
+                                        strResposta.sXMLNFe = Encoding.UTF8.GetString(_b64)
 
                                         ' gravo o xml 
                                         File.WriteAllText("retorno.xml", strResposta.sXMLNFe)
