@@ -121,7 +121,7 @@ Partial Public Class clsInvoicy
                 ' This must run after EveDh and EveFusoHorario are set, because the hash date and
                 ' zone are copied from them. The incoming hashEntrega is replaced by the SHA-1 of
                 ' the access key concatenated with that value.
-                If oEnvio.Evento.EveInf.Evedet IsNot Nothing AndAlso oEnvio.Evento.EveInf.Evedet.ComprovanteEntrega IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(oEnvio.Evento.EveInf.Evedet.ComprovanteEntrega.hashEntrega) Then
+                If oEnvio.Evento.EveInf IsNot Nothing AndAlso oEnvio.Evento.EveInf.Evedet IsNot Nothing AndAlso oEnvio.Evento.EveInf.Evedet.ComprovanteEntrega IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(oEnvio.Evento.EveInf.Evedet.ComprovanteEntrega.hashEntrega) Then
                     oEnvio.Evento.EveInf.Evedet.ComprovanteEntrega.hashEntrega = WS.GetHashSHA1(oEnvio.Evento.ChaAcesso & oEnvio.Evento.EveInf.Evedet.ComprovanteEntrega.hashEntrega)
                     oEnvio.Evento.EveInf.Evedet.ComprovanteEntrega.dhHashEntrega = oEnvio.Evento.EveInf.EveDh
                     oEnvio.Evento.EveInf.Evedet.ComprovanteEntrega.fusoHashEntrega = oEnvio.Evento.EveInf.EveFusoHorario
