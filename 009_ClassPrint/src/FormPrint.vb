@@ -223,7 +223,10 @@ Public Class FormPrint
                         Exit Sub
                 End Select
                 ' The source is added once here, after the Select, so every model shares the same
-                ' step.
+                ' step. A source of the same name already on the viewer is replaced by this one.
+                For i As Integer = EtiquetaReportViewer.LocalReport.DataSources.Count - 1 To 0 Step -1
+                    If EtiquetaReportViewer.LocalReport.DataSources(i).Name = rds.Name Then EtiquetaReportViewer.LocalReport.DataSources.RemoveAt(i)
+                Next
                 EtiquetaReportViewer.LocalReport.DataSources.Add(rds)
                 ' The wait notice is closed before RefreshReport starts rendering.
                 Auxiliares.Auxiliar.FechaShow(_oMsg)
