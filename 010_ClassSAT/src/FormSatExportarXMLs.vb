@@ -114,6 +114,7 @@ Public Class FormSatExportarXMLs
                     Me.ListBoxXMLs.Items.Add(Path.GetFileNameWithoutExtension(oItem))
                 Next
             Catch ex As Exception
+                MessageBox.Show(Me, "DateTimePickerRef_ValueChanged: " & vbCrLf & ex.Message, "Erro", MessageBoxButtons.OK)
             Finally
                 Auxiliar.FechaShowAndNull(oMSG)
                 Me.DateTimePickerRef.Enabled = True
