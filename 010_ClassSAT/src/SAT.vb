@@ -278,6 +278,8 @@ Public Class SAT
 
             Try
 
+                sContinua = "N"
+
                 ' The connection is checked again on every attempt, so a retry can recover
                 ' after the local database comes back.
                 If Not VerDadosInicial(Nothing, objServer, objWork.Connection, False, False, sCodLoja) Then
@@ -669,8 +671,9 @@ Public Class SAT
 
                 Case TipoSatOutras.ExportarXMLs
 
-                    Dim frmSatExportarXml As New FormSatExportarXMLs
-                    frmSatExportarXml.ShowDialog(wMe)
+                    Using frmSatExportarXml As New FormSatExportarXMLs
+                        frmSatExportarXml.ShowDialog(wMe)
+                    End Using
 
                 Case Else
                     Throw New Exception("Função não Desenvolvida: " & eTipo.ToString)
