@@ -194,10 +194,10 @@ Partial Public Class ClassCaixa
                 ' "    123".
                 nTam = DBF.LengthCampo(nArq, "nr_vda")
                 ' An empty sale number skips the search and returns the whole file from the first
-                ' record. Otherwise every record from the match to the end of the file is
-                ' returned, in index order.
+                ' record. Otherwise only the records of the matched sale number are returned, in
+                ' index order.
                 If sNroVda = String.Empty OrElse DBF.Find(nArq, Auxiliares.Publicas.objSTR.PadL(sNroVda, nTam, " "c), True, False) Then
-                    While Not DBF.EOF(nArq)
+                    While Not DBF.EOF(nArq) AndAlso (sNroVda = String.Empty OrElse DBF.FieldAsString(nArq, "NR_VDA").Trim = sNroVda.Trim)
                         ' The fields are added by position and must follow the column order set by
                         ' Vdapedc.
                         dt.Rows.Add(DBF.FieldAsString(nArq, "CD_CLI"), DBF.FieldAsString(nArq, "CD_DEPN"), DBF.FieldAsString(nArq, "CD_DEPN1"), DBF.FieldAsString(nArq, "CD_IRR"), DBF.FieldAsString(nArq, "CD_MAQ"), _
