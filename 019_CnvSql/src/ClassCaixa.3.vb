@@ -23,6 +23,7 @@ Partial Public Class ClassCaixa
             dQtPed = Nothing
             dVlVda = Nothing
             iVdre = -1
+            iItv = -1
             bPriBusca = False
 
             If Not VerificaPath() Then Throw New Exception("Não Foi Possível Encontrar Caminho do Sistema - BuscaVdre")
@@ -50,7 +51,9 @@ Partial Public Class ClassCaixa
                         ' Only sales whose st_reg is Q or D are collected from the open-day file.
                         ' Other statuses never reach the item files.
                         If Conexao.ADOSeven.DBF.FieldAsString(iItv, "st_reg").Trim = "Q" OrElse Conexao.ADOSeven.DBF.FieldAsString(iItv, "st_reg").Trim = "D" Then
-                            dtNroVda.Rows.Add(Conexao.ADOSeven.DBF.FieldAsString(iItv, "nr_vda").Trim)
+                            If sNroVda = String.Empty OrElse Conexao.ADOSeven.DBF.FieldAsString(iItv, "nr_vda").Trim = sNroVda.Trim Then
+                                dtNroVda.Rows.Add(Conexao.ADOSeven.DBF.FieldAsString(iItv, "nr_vda").Trim)
+                            End If
                         End If
 
                         Conexao.ADOSeven.DBF.RNext(iItv)
@@ -64,8 +67,8 @@ Partial Public Class ClassCaixa
                 End If
 
 
-                ' In this branch sNroVda is overwritten on each pass. Every collected sale is
-                ' returned, whatever sale number the caller passed in.
+                ' In this branch sNroVda is overwritten on each pass. Only the requested sale is
+                ' collected, or every sale when sNroVda is empty.
                 For iCont As Integer = 0 To dtNroVda.Rows.Count - 1
 
                     sNroVda = dtNroVda.Rows(iCont).Item("nr_vda").trim
@@ -221,10 +224,11 @@ Partial Public Class ClassCaixa
 
         Try
             dtVdre = New DataTable
-            Dim iPrmExc As Integer = 0
-            Dim iValorTotal As Integer = 0
+            Dim iPrmExc As Decimal = 0
+            Dim iValorTotal As Decimal = 0
             Dim bClirec As Boolean
             iVdre = -1
+            iProdut = -1
             ' bPriBusca stays False in this method, so no seek is made. Reading starts at the
             ' first record and ends at the first record whose NR_VDA differs from the padded sale
             ' number.
@@ -274,16 +278,14 @@ Partial Public Class ClassCaixa
                     End If
 
                     If Conexao.ADOSeven.DBF.FieldAsString(iVdre, "QT_PED").Trim <> String.Empty Then
-                        ' CInt rounds to the nearest even integer. A quantity of 0.4 becomes 0 and
-                        ' its record is dropped, while 1.5 becomes 2. Values outside the Integer
-                        ' range make CInt throw. A blank field keeps the previous record's value.
-                        iPrmExc = CInt(Convert.ToDecimal(Conexao.ADOSeven.DBF.FieldAsString(iVdre, "QT_PED")))
+                        ' The quantity is read as Decimal. A blank field keeps the previous
+                        ' record's value.
+                        iPrmExc = Convert.ToDecimal(Conexao.ADOSeven.DBF.FieldAsString(iVdre, "QT_PED"))
                     End If
 
                     If Conexao.ADOSeven.DBF.FieldAsString(iVdre, "VL_VDA").Trim <> String.Empty Then
-                        ' The same rounding applies to the value. For example, -1 with a value of
-                        ' 0.3 becomes 0, so that record passes the negative-quantity test below.
-                        iValorTotal = CInt(Convert.ToDecimal(Conexao.ADOSeven.DBF.FieldAsString(iVdre, "VL_VDA")))
+                        ' The value is read as Decimal in the same way.
+                        iValorTotal = Convert.ToDecimal(Conexao.ADOSeven.DBF.FieldAsString(iVdre, "VL_VDA"))
                     End If
 
                     If Conexao.ADOSeven.DBF.FieldAsString(iVdre, "ST_REG") <> "C" Then
@@ -378,8 +380,8 @@ Partial Public Class ClassCaixa
                 Do While Not Conexao.ADOSeven.DBF.EOF(iTabcta)
 
                     ' When a title is given, the file is sought once with the key "R" plus the
-                    ' title, and the call throws if it is not found. With an empty title, every
-                    ' record is returned.
+                    ' title, and the call throws if it is not found. Its records are then read
+                    ' until nr_tit changes. With an empty title, every record is returned.
                     If sTitulo <> String.Empty AndAlso Not bPriBusca Then
 
                         sBusca = "R" & sTitulo
@@ -389,11 +391,12 @@ Partial Public Class ClassCaixa
                         End If
 
                         bPriBusca = True
+                        bBusca = True
 
                     ElseIf sTitulo <> String.Empty Then
 
                         If bPriBusca Then
-                            bBusca = True
+                            bBusca = Conexao.ADOSeven.DBF.FieldAsString(iTabcta, "nr_tit").Trim = sTitulo.Trim
                         Else
                             bBusca = False
                         End If
