@@ -45,11 +45,11 @@ Partial Public Class ClassCaixa
     ''' any file is touched, so every early exit still returns a table with its full schema.
     ''' </summary>
     Public Shared Function Compras(sDtEmis As String, sCodLoja As String) As DataTable
-        Dim iNtfd As Integer
-        Dim iNtf As Integer
-        Dim iPr1 As Integer
-        Dim iPr2 As Integer
-        Dim iPfor As Integer
+        Dim iNtfd As Integer = -1
+        Dim iNtf As Integer = -1
+        Dim iPr1 As Integer = -1
+        Dim iPr2 As Integer = -1
+        Dim iPfor As Integer = -1
         Try
             Compras = New DataTable
             BuildInvoiceDetailTable(Compras)
