@@ -122,7 +122,7 @@ Partial Public Class ClassCaixa
                         sCdRef = objSTR.PadL(sCdRef.Trim, iLict, " "c)
 
                         If _dtRET.Rows.Count > 0 Then
-                            If _dtRET.Select("cd_prd = '" & sCdRef & "'").Length > 0 Then
+                            If _dtRET.Select("cd_prd = '" & sCdRef.Trim & "'").Length > 0 Then
                                 Continue For
                             End If
                         End If
@@ -314,7 +314,7 @@ Partial Public Class ClassCaixa
                                                                           DBF.FieldAsString(iArqPrd2, "cd_endpr").Trim, _
                                                                           DBF.FieldAsString(iArqPrd, "cd_sittrib").Trim, _
                                                                           DBF.FieldAsString(iArqPrd, "cd_clasfis").Trim, _
-                                                                          DBF.FieldAsString(iArqPrd, "gr_fis"), _
+                                                                          DBF.FieldAsString(iArqPrd2, "gr_fis"), _
                                                                           Decimal.Parse(DBF.FieldAsString(iArqPrd2, "qt_est")), _
                                                                           Decimal.Parse(DBF.FieldAsString(iArqPrd2, "qt_pend")), _
                                                                           DBF.FieldAsString(iArqPrd2, "vl_ipi"), _
@@ -484,10 +484,12 @@ Partial Public Class ClassCaixa
                         ' menor entre  b - % desconto tabela acucli 
                         If _dsc3 <> 0 Then
                             'a
+                            strDesconto.valliqu = strDesconto.valliqu + strDesconto.vDesc3
                             strDesconto.vDesc3 = 0
                             'b
                             'Se o desconto está dentro do percentual a porcentagem deve ser recalcula dentro do range de 0 a max
                             strDesconto.vDescTv = _valor_tt * (IIf(ddsct > _dsc3, ddsct, _dsc3) / 100)
+                            strDesconto.valliqu = strDesconto.valliqu - strDesconto.vDescTv
 
                         Else
                             ' maior entre          a  - % desconto tabela do produto 
@@ -495,6 +497,7 @@ Partial Public Class ClassCaixa
 
                             'Se o desconto está dentro do percentual a porcentagem deve ser recalcula dentro do range de 0 a max
                             strDesconto.vDescTv = _valor_tt * (IIf(_dsct > _dsc1, _dsct, _dsc1) / 100)
+                            strDesconto.valliqu = strDesconto.valliqu - strDesconto.vDescTv
                         End If
                     Else
                         ' This is id_acucli "3" with no Discount1Amount: only the table discount
