@@ -97,11 +97,11 @@ Partial Public Class ClassCaixa
                         Case "P"
                             If DBF.FieldAsString(iTabDbf, "tp_serv") = "PD" Then
                                 ' A PD record is kept when sDtPagt is given and equals dt_pgtit,
-                                ' or when sDtEmiss is given and equals dt_emiss. If both filters
+                                ' or when sDtEmiss is given and equals dt_emis. If both filters
                                 ' are empty, nothing is kept. For example, with sDtPagt set and
                                 ' sDtEmiss empty, only PD titles whose dt_pgtit equals sDtPagt are
-                                ' listed, whatever their dt_emiss.
-                                If Not ((sDtPagt = System.String.Empty OrElse DBF.FieldAsString(iTabDbf, "dt_pgtit") <> sDtPagt) AndAlso (sDtEmiss = System.String.Empty OrElse DBF.FieldAsString(iTabDbf, "dt_emiss") <> sDtEmiss)) Then
+                                ' listed, whatever their dt_emis.
+                                If Not ((sDtPagt = System.String.Empty OrElse DBF.FieldAsString(iTabDbf, "dt_pgtit") <> sDtPagt) AndAlso (sDtEmiss = System.String.Empty OrElse DBF.FieldAsString(iTabDbf, "dt_emis") <> sDtEmiss)) Then
                                     bInserir = True
                                 Else
                                     bInserir = False
