@@ -51,6 +51,7 @@ Partial Public Class ClassCaixa
                     Call ADOSeven.DBF.Edit(_iPRE)
                     Call ADOSeven.DBF.ReplaceAsString(_iPRE, "dt_prev", sDtPrev)
                     Call ADOSeven.DBF.Post(_iPRE)
+                    _bRetorno = True
                 End If
             End If
         Catch ex As Exception
@@ -137,7 +138,7 @@ Partial Public Class ClassCaixa
                         End If
                         ' Only a change of sale number ends the scan. Later records of the same
                         ' sale with another operation type are also visited.
-                        If sNroVda <> ADOSeven.DBF.FieldAsString(_iCxc, "nr_vda").ToString Then
+                        If sNroVda.Trim <> ADOSeven.DBF.FieldAsString(_iCxc, "nr_vda").ToString.Trim Then
                             Exit While
                         End If
 
@@ -240,7 +241,7 @@ Partial Public Class ClassCaixa
         'vl_troco	N	15,2
         'hr_stamp	C	6
 
-        Dim _iCxm As Integer
+        Dim _iCxm As Integer = -1
         Dim _bAbreCxm As Boolean = False
         Dim _bEncontraDtVda As Boolean = False
         Dim _bEncontrou As Boolean = False
@@ -409,7 +410,7 @@ Partial Public Class ClassCaixa
     ''' </summary>
     Public Shared Function BuscaEcfc(ByVal sDtVda As String) As DataTable
 
-        Dim _iEcf As Integer
+        Dim _iEcf As Integer = -1
         Dim _dtRetorno As New DataTable
         Dim _Data As New Auxiliares.Data
         Dim _sPathFileECX As String
@@ -488,7 +489,7 @@ _Fim:
     ''' </summary>
     Public Shared Function BuscaEcfd(ByVal sDtVda As String) As DataTable
 
-        Dim _iEcf As Integer
+        Dim _iEcf As Integer = -1
         Dim _dtRetorno As New DataTable
         Dim _Data As New Auxiliares.Data
         Dim _sPathFileECX As String
