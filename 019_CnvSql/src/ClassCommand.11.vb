@@ -421,7 +421,7 @@ Partial Public Class ClassCommand
                 strVda.sFLG_NOTA = String.Empty
             End If
             If strVda.sNRO_VENDA Is Nothing Then
-                strVda.sSTS_VENDA = String.Empty
+                strVda.sNRO_VENDA = String.Empty
             End If
 
             ' The day is taken as the first 8 characters of sDTA_HRA_VENDA and compared with
