@@ -173,7 +173,8 @@ Partial Public Class ClassCommand
             " I.COD_PRODUTO = PE.COD_PRODUTO AND " &
             " I.FLG_MOVIMENTACAO = 'V' AND " &
             " I.DTA_MOVIMENTACAO >= '" & sDtInicio & "' AND " &
-            " I.DTA_MOVIMENTACAO < '" & sDtFinal & "'),0) AS QTD_VENDIDO, " & vbCrLf &
+            " I.DTA_MOVIMENTACAO < '" & sDtFinal & "' AND " &
+            " V.STS_VENDA <> 'C'),0) AS QTD_VENDIDO, " & vbCrLf &
             " ISNULL((SELECT SUM(VLR_LIQUIDO) " &
             " FROM TB_VENDAS V  " & vbCrLf &
             " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO I ON  " & vbCrLf &
@@ -186,7 +187,8 @@ Partial Public Class ClassCommand
             " I.COD_PRODUTO = PE.COD_PRODUTO AND " &
             " I.FLG_MOVIMENTACAO = 'V' AND " &
             " I.DTA_MOVIMENTACAO >= '" & sDtInicio & "' AND " &
-            " I.DTA_MOVIMENTACAO < '" & sDtFinal & "'),0) AS VLR_VENDIDO " & vbCrLf &
+            " I.DTA_MOVIMENTACAO < '" & sDtFinal & "' AND " &
+            " V.STS_VENDA <> 'C'),0) AS VLR_VENDIDO " & vbCrLf &
             " FROM TB_PRODUTO_BASICO PB " & vbCrLf &
             " LEFT OUTER JOIN TB_PRODUTO_ESTOQUE PE ON " & vbCrLf &
             " PE.COD_PRODUTO = PB.COD_PRODUTO " & vbCrLf &
@@ -264,7 +266,7 @@ Partial Public Class ClassCommand
                " LEFT OUTER JOIN TB_PRODUTO_ESTOQUE PE ON " & vbCrLf &
                " PE.COD_PRODUTO = PB.COD_PRODUTO " & vbCrLf &
                " WHERE " & vbCrLf &
-               " PB.COD_PRODUTO = '" & sCodProd & "' AND " & vbCrLf &
+               " PB.COD_PRODUTO = '" & EscapeQuotes(sCodProd) & "' AND " & vbCrLf &
                " PE.COD_LOJA = '" & sCodLoja & "' " & vbCrLf
 
         Return sCmd
@@ -286,7 +288,7 @@ Partial Public Class ClassCommand
             sCmdSql += " UPDATE TB_TITULO_FINANCEIRO SET " & vbCrLf &
                        " DTA_PAGAMENTO = '" & strTit.sDTA_PAGAMENTO & "', " & vbCrLf &
                        " STS_TITULO_FINANCEIRO = '" & strTit.sSTS_TITULO_FINANCEIRO & "', " & vbCrLf &
-                       " DSC_OBSERVACAO = '" & strTit.sDSC_OBSERVACAO & "' " & vbCrLf &
+                       " DSC_OBSERVACAO = '" & EscapeQuotes(strTit.sDSC_OBSERVACAO) & "' " & vbCrLf &
                        " WHERE " & vbCrLf &
                        " NRO_TITULO_FINANCEIRO = '" & strTit.sNRO_TITULO_FINANCEIRO & "' AND " & vbCrLf &
                        " FLG_TITULO_FINANCEIRO = '" & strTit.sFLG_TITULO_FINANCEIRO & "' AND " & vbCrLf &
@@ -317,7 +319,7 @@ Partial Public Class ClassCommand
                        "'" & strTit.sFLG_TITULO_FINANCEIRO & "', " & vbCrLf &
                        "'" & strTit.sCOD_RELACIONADO & "' ," & vbCrLf &
                        "'" & strTit.sSTS_TITULO_FINANCEIRO & "', " & vbCrLf &
-                       "'" & strTit.sDSC_OBSERVACAO & " ** ', " & strTit.dVLR_PAGAMENTO.ToString.Replace(",", ".") & ", " & vbCrLf &
+                       "'" & EscapeQuotes(strTit.sDSC_OBSERVACAO) & " ** ', " & strTit.dVLR_PAGAMENTO.ToString.Replace(",", ".") & ", " & vbCrLf &
                        "" & strTit.dVLR_PAGAMENTO.ToString.Replace(",", ".") & ", " & vbCrLf &
                        "0) " & vbCrLf
 
@@ -390,7 +392,7 @@ Partial Public Class ClassCommand
                               " FROM TB_BANCO (NOLOCK) " &
                               " WHERE " &
                               " FLG_TIPO = 'A' AND " &
-                              " DSC_BANCO = '" & sCartao & "' " & vbCrLf
+                              " DSC_BANCO = '" & EscapeQuotes(sCartao) & "' " & vbCrLf
 
                 Case "B"
 
