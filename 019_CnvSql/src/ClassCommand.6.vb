@@ -148,15 +148,16 @@ Partial Public Class ClassCommand
         End If
 
 
-        ' The duplicate test covers only NRO_PEDIDO, COD_RELACIONA and DTA_EMISSAO. The same order
-        ' number for another store with the same relation and date counts as existing and is
-        ' skipped. With ANSI_NULLS on, a key that became NULL never matches, so such an order is
+        ' The duplicate test covers NRO_PEDIDO, COD_RELACIONA, DTA_EMISSAO and COD_LOJA. The same
+        ' order number for another store with the same relation and date is inserted as a
+        ' separate order. With ANSI_NULLS on, a key that became NULL never matches, so such an order is
         ' inserted every time.
         sScript = " IF NOT EXISTS (SELECT NRO_PEDIDO FROM TB_PEDIDO " & _
                         " WHERE " & _
                         " NRO_PEDIDO = " & strPed.sNROPEDIDO & " AND " & _
                         " COD_RELACIONA = " & strPed.sCODRELACIONA & " AND " & _
-                        " DTA_EMISSAO = " & strPed.IssueDate & ") " & vbNewLine & _
+                        " DTA_EMISSAO = " & strPed.IssueDate & " AND " & _
+                        " COD_LOJA = " & strPed.sCODLOJA & ") " & vbNewLine & _
                         " BEGIN " & vbNewLine
 
         ' The 27 columns and the 27 values are matched by position only, so adding or moving one
@@ -298,7 +299,7 @@ Partial Public Class ClassCommand
 
 
             ' The same parent-order subquery appears in the existence test, the INSERT value and
-            ' the UPDATE filter, so all three must stay identical. Unlike the guard in
+            ' the UPDATE filter, so all three must stay identical. Like the guard in
             ' InsertPedido, it also filters by COD_LOJA. If several orders match, TOP 1 without
             ' ORDER BY picks any one of them. If none match, it yields NULL, so the order script
             ' has to run before this one.
