@@ -388,7 +388,7 @@ Partial Public Class ClassCommand
             End If
 
             If (strVda.sNRO_VENDA Is Nothing) Then
-                strVda.sSTS_VENDA = String.Empty
+                strVda.sNRO_VENDA = String.Empty
             End If
 
             ' The VALUES list is left open after COD_ENTREGADOR with a trailing comma. IDE_NOTA
