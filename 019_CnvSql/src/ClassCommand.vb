@@ -68,12 +68,13 @@ Partial Public Class ClassCommand
                                         ByVal sNroPed As String, ByVal sDtEmis As String, ByVal sCodFor As String)
         Dim sSQLNota As String
         sSQLNota = " UPDATE TB_NOTA SET " & vbCrLf &
-                   " IDE_PEDIDO = (SELECT IDE_PEDIDO FROM TB_PEDIDO WHERE NRO_PEDIDO = '" & sNroPed & "' AND DTA_EMISSAO = '" & sDtEmis & "' AND COD_RELACIONA = '" & sCodFor & "' AND COD_LOJA = '" & sCodLoja & "') " & vbCrLf &
+                   " IDE_PEDIDO = (SELECT IDE_PEDIDO FROM TB_PEDIDO WHERE NRO_PEDIDO = '" & EscapeQuotes(sNroPed) & "' AND DTA_EMISSAO = '" & EscapeQuotes(sDtEmis) & "' AND COD_RELACIONA = '" & EscapeQuotes(sCodFor) & "' AND COD_LOJA = '" & EscapeQuotes(sCodLoja) & "') " & vbCrLf &
                    " WHERE " & vbCrLf &
-                   " DTA_VENCIMENTO = '" & sDtVenc & "' AND " & vbCrLf &
-                   " DTA_EMISSAO = '" & sDtEmis & "' AND " & vbCrLf &
-                   " COD_LOJA = '" & sCodLoja & "' AND " & vbCrLf &
-                   " COD_RELACIONA = '" & sCodFor & "' AND " & vbCrLf &
+                   " NRO_NOTA = '" & EscapeQuotes(sNroNota) & "' AND " & vbCrLf &
+                   " DTA_VENCIMENTO = '" & EscapeQuotes(sDtVenc) & "' AND " & vbCrLf &
+                   " DTA_EMISSAO = '" & EscapeQuotes(sDtEmis) & "' AND " & vbCrLf &
+                   " COD_LOJA = '" & EscapeQuotes(sCodLoja) & "' AND " & vbCrLf &
+                   " COD_RELACIONA = '" & EscapeQuotes(sCodFor) & "' AND " & vbCrLf &
                    " FLAG_RELACIONA = 'F'" & vbCrLf
         Return sSQLNota
     End Function
@@ -158,7 +159,7 @@ Partial Public Class ClassCommand
 
             If strVda.sFLG_NOTA Is Nothing Then strVda.sFLG_NOTA = String.Empty
 
-            If strVda.sNRO_VENDA Is Nothing Then strVda.sSTS_VENDA = String.Empty
+            If strVda.sNRO_VENDA Is Nothing Then strVda.sNRO_VENDA = String.Empty
 
             Select Case sTipo.ToUpper
                 Case "A"
@@ -179,9 +180,9 @@ Partial Public Class ClassCommand
                     If sNota <> String.Empty Then
                         AtualizaVenda = AtualizaVenda &
                                     " IDE_NOTA = (SELECT TOP 1 IDE_NOTA FROM TB_NOTA (NOLOCK)  WHERE " &
-                                    " COD_LOJA = '" & strVda.sCOD_LOJA & "' AND " &
-                                    " NRO_NOTA = '" & sNota & "' AND " &
-                                    " DTA_HRA_NOTA = '" & sDtEmis & " 00:00:00') " & vbCrLf
+                                    " COD_LOJA = '" & EscapeQuotes(strVda.sCOD_LOJA) & "' AND " &
+                                    " NRO_NOTA = '" & EscapeQuotes(sNota) & "' AND " &
+                                    " DTA_HRA_NOTA = '" & EscapeQuotes(sDtEmis) & " 00:00:00') " & vbCrLf
                     Else
                         AtualizaVenda = AtualizaVenda & " IDE_NOTA = NULL " & vbCrLf
                     End If
