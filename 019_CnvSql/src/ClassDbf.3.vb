@@ -90,6 +90,8 @@ Partial Public Class ClassDbf
                             ' "N" with an empty code instead of failing the lookup.
                             If Trim(DBF.FieldCampo(nArea, "cd_munic")) Then
                                 bOK = True
+                            Else
+                                bOK = False
                             End If
                         Catch ex As Exception
                             bOK = False
@@ -434,7 +436,7 @@ Partial Public Class ClassDbf
             nArea = -1
 
             BuscaDbAccess = New DataTable
-            If sCdUsu <> String.Empty Then
+            If sCdUsu = String.Empty Then
                 Exit Function
             End If
 
@@ -452,7 +454,7 @@ Partial Public Class ClassDbf
                 sCdUsu = objSTR.PadL(sCdUsu, 5)
                 If DBF.Find(nArea, sCdUsu, False, False) Then
                     Do While Not DBF.EOF(nArea)
-                        If Trim(DBF.FieldAsString(nArea, "cd_user")) <> sCdUsu Then
+                        If objSTR.PadL(Trim(DBF.FieldAsString(nArea, "cd_user")), 5) <> sCdUsu Then
                             Exit Do
                         End If
 
