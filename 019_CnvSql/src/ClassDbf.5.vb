@@ -169,6 +169,8 @@ Partial Public Class ClassDbf
         Dim ilenFor1 As Integer
         Dim bPmu As Boolean = False
         Dim bFor As Boolean
+        Dim bForAberto As Boolean = False
+        Dim bPr1Aberto As Boolean = False
 
         ' Only indexes 0 to 4 are used, one for each of the cd_for01 to cd_for05 slots.
         Dim fornecedor() As String = New String(5) {}
@@ -201,15 +203,16 @@ Partial Public Class ClassDbf
             If Not bFor Then
                 bFor = DBF.SvAbreArq(arqForBas, "for", Publicas.sPathDBF & "forbas.dbf",
                                           Publicas.sPathDBF, False, False, False)
+                bForAberto = bFor
             End If
 
             If Not bPr1Used Then
-                Call DBF.SvAbreArq(arqPr1, "pr1",
+                bPr1Aberto = DBF.SvAbreArq(arqPr1, "pr1",
                                    Publicas.sPathDBF & "prdbas.dbf",
                                    Publicas.sPathDBF, False, False, False)
             End If
 
-            If arqPmu >= 0 AndAlso arqForBas >= 0 Then
+            If arqPmu >= 0 AndAlso arqForBas >= 0 AndAlso arqPr1 >= 0 Then
                 DBF.Index(arqPmu, "pmu1")
                 DBF.Index(arqForBas, "for1")
                 DBF.Index(arqPr1, "pr11")
@@ -305,6 +308,10 @@ Partial Public Class ClassDbf
             Throw New Exception("Erro BuscaPrdpmu" & vbNewLine & ex.Message)
         Finally
             If arqPmu >= 0 Then : DBF.CloseDBF(arqPmu)
+            End If
+            If bForAberto AndAlso arqForBas >= 0 Then : DBF.CloseDBF(arqForBas)
+            End If
+            If bPr1Aberto AndAlso arqPr1 >= 0 Then : DBF.CloseDBF(arqPr1)
             End If
         End Try
     End Function
