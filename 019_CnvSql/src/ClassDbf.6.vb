@@ -461,9 +461,8 @@ Partial Public Class ClassDbf
 
             Return dtRet
         Catch ex As Exception
-            ' Any failure, including an unreadable Qt_est, returns a table with no columns and
-            ' drops the rows already read. No error text reaches the caller.
-            Return New DataTable
+            ' Any failure, including an unreadable Qt_est, is rethrown as "Erro BuscaPrdVenc".
+            Throw New Exception("Erro BuscaPrdVenc" & vbCrLf & ex.Message)
         Finally
             If iPrv >= 0 Then
                 ADOSeven.DBF.CloseDBF(iPrv)
@@ -524,9 +523,8 @@ Partial Public Class ClassDbf
 
             Return dtRet
         Catch ex As Exception
-            ' Any failure returns a table with no columns and drops the rows already read. No
-            ' error text reaches the caller.
-            Return New DataTable
+            ' Any failure is rethrown as "Erro BuscaPsico".
+            Throw New Exception("Erro BuscaPsico" & vbCrLf & ex.Message)
         Finally
             If iPrdPsi >= 0 Then
                 ADOSeven.DBF.CloseDBF(iPrdPsi)
