@@ -274,13 +274,12 @@ Partial Public Class ClassDbf
 
             VerificaPath()
             ADOSeven.DBF.Iniciar(_sPath)
-            fJaAberto = ADOSeven.DBF.Used("VCO", fJaAberto)
+            fJaAberto = ADOSeven.DBF.Used("VCO", intVCO)
 
             ConstrucaoVencom(TblVCO)
 
-            ' When Used reports the alias VCO as open, SvAbreArq is skipped and intVCO stays -1.
-            ' The loop and the close are then both skipped, and the table comes back with columns
-            ' but no rows.
+            ' When Used reports the alias VCO as open, SvAbreArq is skipped and intVCO holds the
+            ' handle Used returned.
             If Not fJaAberto Then
                 fJaAberto = ADOSeven.DBF.SvAbreArq(intVCO, "VCO", sPathDBF & "venCom.dbf", sPathDBF, False, False, False)
             End If
@@ -343,10 +342,10 @@ Partial Public Class ClassDbf
                     '=======================================
                     ContrucaoContasBco(TblCtBco)
 
-                    ' The loop runs from the record Find positioned on to end of file and never
-                    ' compares cd_bco, so every record after the match in cto1 order is added as
-                    ' well.
-                    Do While Not ADOSeven.DBF.EOF(intBCO)
+                    ' The loop runs from the record Find positioned on and stops at end of file or
+                    ' at the first record whose cd_bco differs from CodBco.
+                    Do While Not ADOSeven.DBF.EOF(intBCO) AndAlso
+                             Trim(ADOSeven.DBF.FieldAsString(intBCO, "cd_bco")) = Trim(CodBco)
 
                         TblCtBco.Rows.Add(ADOSeven.DBF.FieldAsString(intBCO, "cd_bco"),
                                             ADOSeven.DBF.FieldAsString(intBCO, "nr_agen"),
