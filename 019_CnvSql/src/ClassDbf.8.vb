@@ -43,7 +43,7 @@ Partial Public Class ClassDbf
                 ADOSeven.DBF.SvAbreArq(numeroDet, "PR2", sPathDBFE & "PRDEST.dbf", sPathDBF, False, False, False) 'ABRIR TABELA DE PRODUTO DETALHE
             End If
             'SE A TABELA DE PRODUTO ESTIVER ABERTA E A DETALHE, PESQUISAR
-            If numero >= 0 AndAlso numeroDet > 0 Then
+            If numero >= 0 AndAlso numeroDet >= 0 Then
                 ADOSeven.DBF.Index(numero, "pr11") 'USAR PRODUTO
                 ADOSeven.DBF.Index(numeroDet, "pr21") 'USAR PRODUTO DETALHE
                 ADOSeven.DBF.RFirst(numero) 'IR PARA O PRIMEIRO PRODUTO
@@ -222,7 +222,7 @@ Partial Public Class ClassDbf
             inum = -1
             VerificaPath()
             '1. ABRIR TABELA CBS
-            inum = 0
+            inum = -1
             ' 15 is only a starting value; it is replaced by the field width once the table is
             ' open.
             ilen = 15
