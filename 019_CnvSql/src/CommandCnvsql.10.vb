@@ -272,7 +272,7 @@ Partial Public Class CommandCnvsql
         ' result is NULL, not 1. This method has no Try, so a failure during building propagates
         ' to the caller.
         strSQL = " SELECT  " & vbCrLf & _
-                 " MAX(COD_DEPENDENTE) + 1 AS COD_DEPENDENTE " & vbCrLf & _
+                 " MAX(CAST(COD_DEPENDENTE AS INT)) + 1 AS COD_DEPENDENTE " & vbCrLf & _
                  " FROM TB_CONSUMIDOR_SEC  " & vbCrLf & _
                  " WHERE " & vbCrLf & _
                  " COD_CLIENTE = '" & Replace(sCodCliente, "'", "''") & "' AND " & vbCrLf & _
