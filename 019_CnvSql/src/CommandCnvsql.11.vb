@@ -1447,7 +1447,7 @@ Partial Public Class CommandCnvsql
             ' filtered out before MAX, so they never decide the next value.
             Dim sSQL As String =
                 " SELECT " &
-                " ISNULL(CONVERT(BIGINT,MAX(NRO_TITULO_FINANCEIRO)),0) + 1 AS NRO_TITULO " &
+                " ISNULL(MAX(CONVERT(BIGINT,NRO_TITULO_FINANCEIRO)),0) + 1 AS NRO_TITULO " &
                 " FROM TB_TITULO_FINANCEIRO " &
                 " WHERE " &
                 " COD_LOJA = '" & Replace(sCodLoja, "'", "''") & "' AND " &
