@@ -284,7 +284,7 @@ Partial Public Class CommandCnvsql
              & "							   @CODLOJA," & vbNewLine _
              & "							   @NOMECONTATO," & vbNewLine _
              & "							   @DSCCONTATO," & vbNewLine _
-             & "							   ISNULL((SELECT MAX(NS_CONTATO) FROM TB_CONTATO WHERE COD_CLIENTE = @CODCLIENTE AND ISNUMERIC(NS_CONTATO) = 1),0) + 1," & vbNewLine _
+             & "							   ISNULL((SELECT MAX(CAST(NS_CONTATO AS INT)) FROM TB_CONTATO WHERE COD_CLIENTE = @CODCLIENTE AND ISNUMERIC(NS_CONTATO) = 1),0) + 1," & vbNewLine _
              & "							   (SELECT TOP 1 COD_TIPO_CONTATO FROM TB_TIPO_CONTATO WHERE DSC_TIPO_CONTATO = 'EMAIL')," & vbNewLine _
              & "							   GETDATE())" & vbNewLine _
              & " END" & vbNewLine
