@@ -449,6 +449,7 @@ Partial Public Class FormPosicao
             FechaShow(_oMsg)
             ExibirMensagemErro("")
         Catch ex As Exception
+            FechaShow(_oMsg)
             Throw New Exception("Erro VerificaSerie" & vbNewLine & ex.Message)
         End Try
         FechaShow(_oMsg)

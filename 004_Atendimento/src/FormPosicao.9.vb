@@ -353,7 +353,7 @@ Partial Public Class FormPosicao
     End Sub
 
     ''' <summary>
-    ''' An empty value becomes 0. Values above 100 become 99, so 100 stays 100 and 100.5 becomes 99.
+    ''' An empty value becomes 0. Values above 100 become 100, so 100.5 becomes 100.
     ''' The result is always reformatted to 2 decimals. Text that Convert.ToDecimal cannot parse
     ''' raises the error message and is left unchanged.
     ''' </summary>
@@ -363,7 +363,7 @@ Partial Public Class FormPosicao
                 DescontoMaxTextBox.Text = 0
             Else
                 If Convert.ToDecimal(DescontoMaxTextBox.Text) > 100 Then
-                    DescontoMaxTextBox.Text = 99
+                    DescontoMaxTextBox.Text = 100
                 End If
             End If
             DescontoMaxTextBox.Text = objAUX.FormatDec(DescontoMaxTextBox.Text, 2, True)
