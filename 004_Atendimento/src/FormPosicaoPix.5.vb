@@ -369,6 +369,7 @@ Partial Public Class FormPosicaoPix
                 oForm._sCaixa = CaixaLabel.Text.Trim
 
                 oForm.ShowDialog(Me)
+                oForm.Dispose()
             End If
 
         Catch ex As Exception

@@ -154,6 +154,7 @@ Partial Public Class FormPosicaoPix
                 End If
 
             End If
+            printFont.Dispose()
         Catch ex As Exception
             ' Errors here are shown, not rethrown, so the Catch in Imprimir does not see them.
             MessageBox.Show(Me, ex.Message, "Erro prtDoc_PrintPage", MessageBoxButtons.OK, MessageBoxIcon.Error)
