@@ -31,21 +31,21 @@ Namespace P004
         Public Sub VendaPagaPorPixNoCheckOut()
             AceitaPix()
             Dim oQrCode As Form = Nothing
+            Dim oImagem As Drawing.Image = Nothing
             Dim oSat = Integrador()
             Abre("C", AtePagamento.Concat({PagaPix(),
                  Na(Of Atendimento.FormPixQrCode)(Sub(f)
                                                       oQrCode = f
+                                                      oImagem = Controle(Of PictureBox)(f, "picQrCode").Image
                                                       Tecla(f, Keys.F12)
                                                   End Sub),
                  Aviso("Pagamento Efetuado com Sucesso ?", "Yes"),
                  Aviso("Confirma Pagamento ?", "Yes"),
                  Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
                  Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
-            ' The program leaves the QR code's screen and image to the finalizer.
-            Dim oImagem As Drawing.Image = Controle(Of PictureBox)(oQrCode, "picQrCode").Image
-            oQrCode.Dispose()
+            ' The QR code's screen is disposed once the payment has taken it.
             Assert.NotNull(oImagem)
-            oImagem.Dispose()
+            Assert.True(oQrCode.IsDisposed)
             Assert.Contains("14|17|10.00|", oSat.Result)
             Dim drPagamento As DataRow = Assert.Single(oLoja.Ler("SELECT COD_MEIO_PAGAMENTO, VLR_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))
             Assert.Equal(Atendimento.FormPagamentoPix.MeioPagamento.PIX, CType(CInt(drPagamento("COD_MEIO_PAGAMENTO")), Atendimento.FormPagamentoPix.MeioPagamento))
@@ -57,19 +57,13 @@ Namespace P004
         <Fact>
         Public Sub PixNaoRecebidoFicaForaDoPagamento()
             AceitaPix()
-            Dim oQrCode As Form = Nothing
             Dim oSat = Integrador()
             Abre("C", AtePagamento.Concat({PagaPix(),
-                 Na(Of Atendimento.FormPixQrCode)(Sub(f)
-                                                      oQrCode = f
-                                                      Tecla(f, Keys.F9)
-                                                  End Sub),
+                 Na(Of Atendimento.FormPixQrCode)(Sub(f) Tecla(f, Keys.F9)),
                  Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f) Tecla(Controle(Of Control)(f, "DinheiroTextBox"), Keys.Enter)),
                  Aviso("Confirma Pagamento ?", "Yes"),
                  Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
                  Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
-            Controle(Of PictureBox)(oQrCode, "picQrCode").Image.Dispose()
-            oQrCode.Dispose()
             Assert.Contains("14|01|10.00|", oSat.Result)
             Assert.Equal(1, CInt(Assert.Single(oLoja.Ler("SELECT COD_MEIO_PAGAMENTO FROM TB_PAGAMENTOS").Rows.Cast(Of DataRow))(0)))
         End Sub
