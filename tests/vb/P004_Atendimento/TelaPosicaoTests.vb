@@ -37,6 +37,43 @@ Namespace P004
         End Sub
 
         ''' <summary>
+        ''' The till's parameters opened with F4 by a user with full access (the login's MODULO "S"), cash turned off with a
+        ''' click and F12 typed: the parameters are confirmed and saved, and the till no longer takes cash.
+        ''' </summary>
+        <Fact>
+        Public Sub ParametrosAbertosComF4SaoGravadosNoF12()
+            IO.File.WriteAllText(IO.Path.Combine(oLoja.Pasta, "ECF0001.001"), "")
+            Dim oPosicao As New Atendimento.FormPosicaoPix With {._sCaixa = "V1", ._bFaturamento = True,
+                ._drUsuario = oLoja.Ler("SELECT *, 'S' AS MODULO FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)}
+            Durante(Function() oPosicao.ShowDialog(),
+                    Quando(Of Atendimento.FormPosicaoPix)(AddressOf Mostrada, Sub(f) Teclado.Tecla(f, "F4")),
+                    Quando(Of Atendimento.FormPosicaoPix)(Function(f) Controle(Of Control)(f, "DinheiroCheckBox").Enabled,
+                                                          Sub(f)
+                                                              Dim oDinheiro As Control = Controle(Of Control)(f, "DinheiroCheckBox")
+                                                              Teclado.Clica(oDinheiro, oDinheiro.ClientRectangle)
+                                                              Teclado.Tecla(f, "F12")
+                                                          End Sub),
+                    Aviso("Confirma Parâmetros ?", "Yes"))
+            Assert.Equal("N", oLoja.Ler("SELECT FLG_DINHEIRO FROM TB_DADOS_CAIXA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)(0).ToString)
+        End Sub
+
+        ''' <summary>F4 typed by a user without full access and its login left with F9: access is refused and F4 is ready again.</summary>
+        <Fact>
+        Public Sub F4ComLoginAbandonadoFicaDisponivel()
+            Dim oPosicao As New Atendimento.FormPosicaoPix With {._sCaixa = "V1", ._bFaturamento = True,
+                ._drUsuario = oLoja.Ler("SELECT *, 'N' AS MODULO FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)}
+            Dim bF4 As Boolean
+            Durante(Function() oPosicao.ShowDialog(),
+                    Quando(Of Atendimento.FormPosicaoPix)(AddressOf Mostrada, Sub(f) Teclado.Tecla(f, "F4")),
+                    Na(Of Conexao.FormLogSql)(Sub(f) Teclado.Tecla(f, "F9")),
+                    Na(oPosicao, Sub(f)
+                                     bF4 = Controle(Of Control)(f, "F4Button").Enabled
+                                     Teclado.Tecla(f, "F9")
+                                 End Sub))
+            Assert.True(bF4)
+        End Sub
+
+        ''' <summary>
         ''' A closed till of a store of a PAF-ECF state (SP) opened from the cash position on the keyboard: the terminal
         ''' typed into the box that holds the focus is looked up when Enter leaves it, and F12 opens the till on that NF-e
         ''' terminal (its ECF file installed); the opening's PAF check finds no profile for the state, and the checkout opens.
