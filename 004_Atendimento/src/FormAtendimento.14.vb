@@ -290,10 +290,10 @@ Partial Public Class FormAtendimento
             End If
 
             iPage = 1
-            ' Lines per page come from the margin height over the font's line height, e.g. 900 /
-            ' 18 = 50. With iPage starting at 1 and the loop running while below iCount, at most
-            ' 49 lines are read per page.
-            iCount = CInt(e.MarginBounds.Height / newFont.GetHeight(e.Graphics))
+            ' Lines per page come from the margin height over the font's line height, or over the
+            ' 15 that each line advances when the font is smaller, e.g. 900 / 18 = 50. With iPage
+            ' starting at 1 and the loop running while below iCount, at most 49 lines are read.
+            iCount = CInt(e.MarginBounds.Height / Math.Max(15.0F, newFont.GetHeight(e.Graphics)))
             yPos = 0
             e.Graphics.DrawString(" " & vbCrLf, newFont, Brushes.Black, CSng(strMargemEsquerda), yPos)
             yPos = 15
@@ -348,8 +348,7 @@ Partial Public Class FormAtendimento
                 Else
                     e.Graphics.DrawString(strLinha, newFont, Brushes.Black, CSng(strMargemEsquerda), yPos)
                     ' The vertical step is fixed at 15 per text line and 155 per image line (140
-                    ' of image plus a gap), whatever the font size. The line budget above, by
-                    ' contrast, uses the real font height.
+                    ' of image plus a gap), whatever the font size.
                     yPos = yPos + 15
                 End If
                 iPage += 1
