@@ -141,6 +141,43 @@ Namespace P004
             End Try
         End Sub
 
+        ''' <summary>
+        ''' The counter with OnLine N in Clien.ini, the store's own base only: the prescription opens on the local base
+        ''' and, filled in and confirmed, the quote saves the item's prescription.
+        ''' </summary>
+        <Fact>
+        Public Sub ReceitaSemBaseOnlineUsaABaseLocal()
+            Controlado()
+            Try
+                Auxiliares.Publicas.objINI.VarIni("Geral", "OnLine", "N", IO.Path.Combine(oLoja.Pasta, "Clien.ini"), "W")
+                Dim sTitulo As String = Nothing
+                Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                     Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "ProdutoTextBox").Text = "401"
+                                                                                  Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Aviso("CONTROLADO, " & vbCrLf & "Sem Identificação de Cliente e/ou Receita !"),
+                     Na(Of Atendimento.FormReceita)(Sub(f)
+                                                        sTitulo = f.Text
+                                                        PreencheReceita(f, "5544")
+                                                        Tecla(f, Keys.F12)
+                                                    End Sub),
+                     Aviso("Confirma Dados?", "Yes"),
+                     Na(Of Atendimento.FormDuracao)(Sub(f) Tecla(f, Keys.F12)),
+                     Aviso("Confirma Dados Informados?", "Yes"),
+                     Aviso("Produto CONTROLADO Confirma Lote Em Branco ?", "Yes"),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                     Aviso("Gerada com Sucesso!"),
+                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+                Assert.Equal("Identificação (Local)", sTitulo)
+                Assert.Equal("5544", Assert.Single(oLoja.Ler("SELECT R.NRO_CRM FROM TB_ITENS_RECEITA R JOIN TB_ORCAMENTOS O ON O.NRO_ORCAMENTO = R.NRO_ORCAMENTO").Rows.Cast(Of DataRow))(0).ToString.Trim)
+            Finally
+                Controlado(False)
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
