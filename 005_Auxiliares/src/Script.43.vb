@@ -436,13 +436,12 @@ Partial Public Class Script
 
             ' Each value is escaped for the place it lands. Quotes are doubled inside string
             ' literals and ] is doubled inside bracketed names, so sUsuario is escaped differently
-            ' in the test and in CREATE LOGIN. The test only matches enabled logins. If a disabled
-            ' login with this name exists, CREATE LOGIN still runs and fails on the duplicate
-            ' name. CHECK_POLICY = OFF skips the Windows password policy for sSenha.
+            ' in the test and in CREATE LOGIN. Any SQL login of this name, enabled or disabled,
+            ' satisfies the test. CHECK_POLICY = OFF skips the Windows password policy for sSenha.
             ' DEFAULT_LANGUAGE sets the login's message and date-format language. sBanco only
             ' becomes the default database: the script has no USE, so the user below is created in
             ' whatever database the connection is on when the script runs.
-            sSql = sSql & " IF NOT EXISTS(SELECT NAME FROM SYS.sql_logins WHERE IS_DISABLED = 0 AND NAME = '" & Replace(sUsuario, "'", "''") & "')" & vbNewLine &
+            sSql = sSql & " IF NOT EXISTS(SELECT NAME FROM SYS.sql_logins WHERE NAME = '" & Replace(sUsuario, "'", "''") & "')" & vbNewLine &
             " BEGIN" & vbNewLine & "    create login [" & Replace(sUsuario, "]", "]]") & "] with password ='" & Replace(sSenha, "'", "''") & "', DEFAULT_DATABASE = [" & Replace(sBanco, "]", "]]") & "], DEFAULT_LANGUAGE = PORTUGUESE, CHECK_POLICY = OFF" & vbNewLine &
             " END" & vbNewLine
 
