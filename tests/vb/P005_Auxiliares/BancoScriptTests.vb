@@ -1,0 +1,61 @@
+Imports Auxiliares
+Imports Conexao
+Imports Xunit
+
+Namespace P005
+
+    ''' <summary>
+    ''' The structure scripts on a store database, sent through the program's GenericSql as
+    ''' Util.VerificaBanco sends them, against the SQL Server stand-in.
+    ''' </summary>
+    Public Class BancoScriptTests
+        Implements IClassFixture(Of P021Banco.StandIn)
+
+        Private ReadOnly oBanco As P021Banco.StandIn
+        Private ReadOnly oSql As New ADOSeven.GenericSql
+
+        Public Sub New(ByVal oFixture As P021Banco.StandIn)
+            oBanco = oFixture
+        End Sub
+
+        Private Function Contar(ByVal oCn As Object, ByVal sTexto As String) As Integer
+            Dim dt As New DataTable
+            oSql.GenericReadSql(dt, New GenericCommand(sTexto, oCn), "Tabela", Nothing, True)
+            Return CInt(dt.Rows(0)(0))
+        End Function
+
+        <Fact>
+        Public Sub PixEntraSemFaturamentoNumaLojaNova()
+            Assert.True(oBanco.Estruturar())
+            Using oCn = oBanco.Conectar(P021Banco.StandIn.Loja)
+                Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand("DELETE FROM TB_MEIOS_PAGTO", oCn), False))
+                Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand(Script.Alimenta_MeioPagto, oCn), False))
+                Assert.Equal(12, Contar(oCn, "SELECT COUNT(*) FROM TB_MEIOS_PAGTO"))
+                Assert.Equal(0, Contar(oCn, "SELECT COUNT(*) FROM TB_MEIOS_PAGTO WHERE COD_MEIO_PAGTO = '12' AND FLAG_FATURAVEL = 'S'"))
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub PbmDeVariasLojasFicaComUmaLinhaPorCodigo()
+            Assert.True(oBanco.Estruturar())
+            Using oCn = oBanco.Conectar(P021Banco.StandIn.Loja)
+                ' The PBM list as it was kept before it was shared: one row per code and store.
+                For Each sTexto As String In {Script.Alimenta_PBM, Script.Inicial, "UPDATE TB_PBM SET COD_LOJA = '0001'", "ALTER TABLE TB_PBM DROP CONSTRAINT TB_PBM_PK",
+                                              "INSERT INTO TB_PBM (COD_PBM, DSC_PBM, STATUS_PBM, COD_LOJA) SELECT COD_PBM, DSC_PBM, STATUS_PBM, '0002' FROM TB_PBM"}
+                    Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand(sTexto, oCn), False))
+                Next
+                Dim iCodigos As Integer = Contar(oCn, "SELECT COUNT(DISTINCT COD_PBM) FROM TB_PBM")
+                Assert.NotEqual(0, iCodigos)
+                Assert.Equal(2 * iCodigos, Contar(oCn, "SELECT COUNT(*) FROM TB_PBM"))
+
+                Dim oCmd As New GenericCommand(Script.Alteracao, oCn)
+                oCmd.Parameters.AddWithValue("@CODLOJA", "0001")
+                Assert.True(oSql.GenericExecSqlNonQuery(oCmd, False, False, False, True))
+
+                Assert.Equal(iCodigos, Contar(oCn, "SELECT COUNT(*) FROM TB_PBM"))
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
