@@ -1,3 +1,5 @@
+Imports System.IO
+Imports Auxiliares.Publicas
 Imports ClassNota
 Imports Xunit
 
@@ -11,6 +13,7 @@ Namespace P008
         Implements IClassFixture(Of P021Banco.StandIn), IDisposable
 
         Private ReadOnly oLoja As P042.Loja
+        Private ReadOnly sNotasIni As String = ClassPublicas._sININTFG
 
         Public Sub New(ByVal oFixture As P021Banco.StandIn)
             oLoja = New P042.Loja(oFixture)
@@ -79,6 +82,30 @@ Namespace P008
             Assert.Equal("S", stDadosAdic.sTransportadora)
             Assert.Equal("N", stDadosAdic.sFaturamento)
             Assert.Equal("A", stDadosAdic.sDataEmiEntSai)
+        End Sub
+
+        ''' <summary>
+        ''' The cBenef codes a note's items get (NotaParceiros: DefaultCfgAdicionais, then the terminal's
+        ''' settings read and written with "RW", then GetcBenef per item) for a store in RS whose regime 3
+        ''' comes from online.ini's CRT alone: CST 20 takes the state's default code, CST 00 none at all.
+        ''' </summary>
+        <Fact>
+        Public Sub CBenefDaLojaNoRegimeNormal()
+            oLoja.Executa("UPDATE TB_EMPRESAS SET UF = 'RS' WHERE COD_LOJA = '0001'")
+            Almevik.ProPublicas.sCodLoja = String.Empty
+            Assert.True(Almevik.ProPublicas.VerDadosInicial(Nothing, New Conexao.Util.Server, Conexao.GenericCommand.GenericConnection, False, False, Almevik.ProPublicas.sCodLoja, True))
+            objINI.VarIni("NFe Emitente DSV", "CRT", "3", Path.Combine(oLoja.Pasta, "online.ini"), "W")
+            ClassPublicas._sININTFG = Path.Combine(oLoja.Pasta, "NOTAS.INI")
+            Try
+                Dim strCfg As New NotaParceiros.strCfgAdicionais
+                ClassPublicas.DefaultCfgAdicionais(strCfg)
+                ClassPublicas.BuscarCfgAdicionais(Nothing, strCfg, "NFE", "001", Auxiliares.Auxiliar.TipoConexao.Local, "RW")
+                Assert.Equal("052999", ClassPublicas.GetcBenef("20", strCfg))
+                Assert.Null(ClassPublicas.GetcBenef("00", strCfg))
+            Finally
+                ClassPublicas._sININTFG = sNotasIni
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'NFE cBenef'")
+            End Try
         End Sub
 
     End Class
