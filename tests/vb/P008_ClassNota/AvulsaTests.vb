@@ -117,6 +117,29 @@ Namespace P008
             Assert.Equal("Q", oLoja.Ler("SELECT STS_NFE FROM TB_NFE WHERE NRO_NFE = @N", "@N", dr("NRO_NOTA")).Rows(0)(0))
         End Sub
 
+        ''' <summary>
+        ''' The fiscal rule the product screen of a stand-alone note (FormNAProdutos.OperacaoFiscal) reads
+        ''' for a product found by its classification's description: a rule kept for that very product in
+        ''' TB_DADOS_OPERACAO comes before the classification's own one.
+        ''' </summary>
+        <Fact>
+        Public Sub OperacaoFiscalDoProduto()
+            oLoja.Executa("DELETE FROM TB_CLASSIFICACAO WHERE COD_CLASSIFICACAO = 'P8' INSERT INTO TB_CLASSIFICACAO (COD_CLASSIFICACAO, DSC_CLASSIFICACAO) VALUES ('P8', '30049099') " &
+                          "DELETE FROM TB_OPERACAO_FISCAL WHERE COD_CLASSIFICACAO = 'P8' DELETE FROM TB_DADOS_OPERACAO WHERE COD_CLASSIFICACAO = 'P8' " &
+                          "INSERT INTO TB_OPERACAO_FISCAL (COD_CLASSIFICACAO, IDE_CFOP, COD_TRIBUTACAO, COD_SITUACAO, FLG_TIPO_OPERACAO, FLG_OPERACAO, PER_TRIBUTACAO, FLG_CGCPF, FLG_ESTADO, COD_LOJA) " &
+                          "VALUES ('P8', 5102, 'T', '000', 'V', 'S', 18, 'S', 'D', '0001') " &
+                          "INSERT INTO TB_DADOS_OPERACAO (COD_CLASSIFICACAO, COD_TRIBUTACAO, COD_SITUACAO, FLG_TIPO_OPERACAO, FLG_OPERACAO, PER_TRIBUTACAO, FLG_CGCPF, FLG_ESTADO, COD_LOJA, COD_PRODUTO, IDE_CFOP) " &
+                          "VALUES ('P8', 'F', '060', 'V', 'S', 0, 'S', 'D', '0001', '7891000000017', 5405)")
+            Dim dt As New DataTable
+            Dim oComando As New Conexao.GenericCommand(ClassComando.SelectOperacaoFiscal("30049099", "V", "S", "D", "S", "0001", "7891000000017", "SP"), Conexao.GenericCommand.GenericConnection)
+            Try
+                Assert.True(New Conexao.ADOSeven.GenericSql().GenericReadSql(dt, oComando, "TB_OPERACAO_FISCAL", Nothing, True))
+            Finally
+                oLoja.Executa("DELETE FROM TB_OPERACAO_FISCAL WHERE COD_CLASSIFICACAO = 'P8' DELETE FROM TB_DADOS_OPERACAO WHERE COD_CLASSIFICACAO = 'P8'")
+            End Try
+            Assert.Equal("F", Assert.Single(dt.Rows.Cast(Of DataRow))("COD_TRIBUTACAO").ToString)
+        End Sub
+
     End Class
 
 End Namespace
