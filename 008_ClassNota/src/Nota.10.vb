@@ -223,11 +223,11 @@ SAI:
                                             ' rounded to two. "1234567" gives 123.4567, which
                                             ' becomes 123.46. Math.Round defaults to banker's
                                             ' rounding, so 0.125 becomes 0.12.
-                                            strdbNota.dVlBrt = (objAUX.IXROVELStrToInt64(sValor)) / 10000
-                                            strdbNota.dVlBrt = Round(strdbNota.dVlBrt, 2)
-                                        Case "VPROD_TTLNFE"
                                             strdbNota.dVlLiq = (objAUX.IXROVELStrToInt64(sValor)) / 10000
                                             strdbNota.dVlLiq = Round(strdbNota.dVlLiq, 2)
+                                        Case "VPROD_TTLNFE"
+                                            strdbNota.dVlBrt = (objAUX.IXROVELStrToInt64(sValor)) / 10000
+                                            strdbNota.dVlBrt = Round(strdbNota.dVlBrt, 2)
                                         Case "VICMS_TTLNFE" 'çargo d icms
                                             strdbNota.dVlIcms = (objAUX.IXROVELStrToInt64(sValor)) / 10000
                                             strdbNota.dVlIcms = Round(strdbNota.dVlIcms, 2)
