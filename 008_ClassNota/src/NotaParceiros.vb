@@ -1122,7 +1122,7 @@ Public Class NotaParceiros
                 strNota.dNrPerio = 1
                 strNota.sDtEmis = objDATA.DToS(drEmpresa.Item("DTA_FATURAMENTO"))
                 strNota.sCdMaq = sCodMaq
-                strNota.dQtPrd = 0
+                strNota.dQtPrd = strProduto.Count
                 strNota.sNrPerio = String.Empty
                 strNota.sNaturez = sCodNatureza
                 strNota.sNrVenda = String.Empty
@@ -1188,7 +1188,7 @@ Public Class NotaParceiros
                 strNota.dNrPerio = 1
                 strNota.sDtEmis = objDATA.DToS(drEmpresa.Item("DTA_FATURAMENTO"))
                 strNota.sCdMaq = sCodMaq
-                strNota.dQtPrd = 0
+                strNota.dQtPrd = strProduto.Count
                 strNota.sNrPerio = String.Empty
                 strNota.sNaturez = sCodNatureza
                 strNota.sNrVenda = String.Empty
