@@ -244,7 +244,7 @@ Partial Public Class Nota
                                     "|" & nProduto.sDtFab.ToString & _
                                     ";" & nProduto.sDtVal.ToString & _
                                     ";" & Publicas.objSTR.PadL(Publicas.objSTR.SetPoint(Publicas.objAUX.FormatDec(nProduto.dQtLot, 0, True), 3, 0, " "c), 9, "0"c) & _
-                                    ";" & Publicas.objSTR.PadL(Publicas.objSTR.SetPoint(Publicas.objAUX.FormatDec(nProduto.dVlPmc, 0, True), 2, 0, " "c), 9, "0"c) & _
+                                    ";" & Publicas.objSTR.PadL(Publicas.objSTR.SetPoint(Publicas.objAUX.FormatDec(nProduto.dVlPmc, 2, True), 2, 0, " "c), 9, "0"c) & _
                                     ";" & Trim(Publicas.objSTR.SetPoint(Publicas.objAUX.FormatDec(nProduto.dVlPro, 2, True), 2, 0, " "c)) & _
                                     ";" & Trim(Publicas.objSTR.SetPoint(Publicas.objAUX.FormatDec(nProduto.dVldscPro, 2, True), 2, 0, " "c)) & _
                                     ";" & Trim(Publicas.objSTR.SetPoint(Publicas.objAUX.FormatDec(nProduto.dVlDscTv, 2, True), 2, 0, " "c)) & ";"

@@ -113,7 +113,7 @@ Partial Public Class Nota
                 sArquivo = sArquivo + ItemProd.sDtFab.ToString + ";"
                 sArquivo = sArquivo + ItemProd.sDtVal.ToString + ";"
                 sArquivo = sArquivo + objSTR.PadL(objSTR.SetPoint(objAUX.FormatDec(ItemProd.dQtLot, 0, True), 3, 0, " "c), 9, "0"c) + ";"
-                sArquivo = sArquivo + objSTR.PadL(objSTR.SetPoint(objAUX.FormatDec(ItemProd.dVlPmc, 0, True), 2, 0, " "c), 9, "0"c) + ";"
+                sArquivo = sArquivo + objSTR.PadL(objSTR.SetPoint(objAUX.FormatDec(ItemProd.dVlPmc, 2, True), 2, 0, " "c), 9, "0"c) + ";"
                 sArquivo = sArquivo + Trim(objSTR.SetPoint(objAUX.FormatDec(ItemProd.dVlPro, 2, True), 2, 0, " "c)) + ";"
                 sArquivo = sArquivo + Trim(objSTR.SetPoint(objAUX.FormatDec(ItemProd.dVldscPro, 2, True), 2, 0, " "c)) + ";"
                 sArquivo = sArquivo + Trim(objSTR.SetPoint(objAUX.FormatDec(ItemProd.dVlDscTv, 2, True), 2, 0, " "c)) + ";"

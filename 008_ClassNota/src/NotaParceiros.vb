@@ -1470,7 +1470,7 @@ Public Class NotaParceiros
                         sLinha &= ";"
                         sLinha &= objSTR.PadL(objSTR.SetPoint(objAUX.FormatDec(item.dQtLot, 0, True), 2, 0, " "), 9, "0")
                         sLinha &= ";"
-                        sLinha &= objSTR.PadL(objSTR.SetPoint(objAUX.FormatDec(item.dVlPmc, 0, True), 2, 0, " "), 9, "0")
+                        sLinha &= objSTR.PadL(objSTR.SetPoint(objAUX.FormatDec(item.dVlPmc, 2, True), 2, 0, " "), 9, "0")
                         sLinha &= ";"
                         sLinha &= Trim(objSTR.SetPoint(objAUX.FormatDec(item.dVlPro, 2, True), 2, 0, " "))
                         sLinha &= ";"
