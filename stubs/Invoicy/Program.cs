@@ -304,7 +304,7 @@ namespace InvoicyStandIn
             Resposta(sit, desc, new XElement("DocModelo", "55"), new XElement("DocNumero", n.Numero), new XElement("DocSerie", n.Serie),
                 new XElement("DocChaAcesso", n.Chave), new XElement("DocProtocolo", n.Protocolo),
                 new XElement("DocDhAut", n.Emissao.ToString("yyyy-MM-ddTHH:mm:ss", Inv)),
-                xml ? new XElement("DocXMLBase64", Convert.ToBase64String(Encoding.ASCII.GetBytes(n.Xml))) : null,
+                xml ? new XElement("DocXMLBase64", Convert.ToBase64String(Encoding.UTF8.GetBytes(n.Xml))) : null,
                 pdf ? new XElement("DocPDFBase64", Convert.ToBase64String(Danfe(n))) : null);
 
         static Nota Achar(string cnpj, string numero, string serie) =>
@@ -394,7 +394,7 @@ namespace InvoicyStandIn
             return Resposta(135, "Evento registrado e vinculado a NF-e", new XElement("DocModelo", "55"), new XElement("DocNumero", n.Numero),
                 new XElement("DocSerie", n.Serie), new XElement("DocChaAcesso", n.Chave), new XElement("DocProtocolo", prot),
                 new XElement("DocEveTp", tipo), new XElement("DocEvenSeq", seq),
-                new XElement("DocXMLBase64", Convert.ToBase64String(Encoding.ASCII.GetBytes(xml))));
+                new XElement("DocXMLBase64", Convert.ToBase64String(Encoding.UTF8.GetBytes(xml))));
         }
 
         static XElement Inutilizar(XElement doc, string cnpj)
@@ -413,7 +413,7 @@ namespace InvoicyStandIn
                 new XElement("cStat", 102), new XElement("nProt", prot))).ToString(SaveOptions.DisableFormatting);
             return Resposta(102, "Inutilização de número homologado", new XElement("DocModelo", "55"), new XElement("DocNumero", de),
                 new XElement("DocSerie", serie), new XElement("DocChaAcesso", id), new XElement("DocProtocolo", prot),
-                new XElement("DocXMLBase64", Convert.ToBase64String(Encoding.ASCII.GetBytes(xml))));
+                new XElement("DocXMLBase64", Convert.ToBase64String(Encoding.UTF8.GetBytes(xml))));
         }
 
         static XElement Consultar(XElement doc, XElement par)
