@@ -77,6 +77,19 @@ Namespace P008
             End Try
         End Sub
 
+        ''' <summary>
+        ''' The note's overall discount and freight spread over its items by their net value (clsInvoicy.RatearValores,
+        ''' as the Invoicy note is built): two items of 50,00 take half of each, once.
+        ''' </summary>
+        <Fact>
+        Public Sub DescontoEFreteRateadosPelosItens()
+            Dim oEnvio As New Invoicy.Envio With {.det = {New Invoicy.EnvioDetItem With {.prod = New Invoicy.EnvioDetItemProd With {.vProd = 50D}},
+                                                          New Invoicy.EnvioDetItem With {.prod = New Invoicy.EnvioDetItemProd With {.vProd = 50D}}}}
+            clsInvoicy.RatearValores(oEnvio, New Nota.Transportador With {.dFreteValor = 6D}, 100D, 10D)
+            Assert.Equal({5D, 5D}, oEnvio.det.Select(Function(d) d.prod.vDesc))
+            Assert.Equal({3D, 3D}, oEnvio.det.Select(Function(d) d.prod.vFrete))
+        End Sub
+
     End Class
 
 End Namespace

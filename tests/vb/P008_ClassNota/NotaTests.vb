@@ -72,7 +72,7 @@ Namespace P008
                 .sMunicipio = dr("DSC_MUNICIPIO").ToString, .sNroCep = dr("NRO_CEP").ToString, .sNroCnpj = dr("NRO_CNPJ").ToString,
                 .sNroDDD = "", .sNroImovel = "", .sNroTel = dr("NRO_TELEFONE").ToString, .sUF = dr("UF").ToString}
             Dim Destinatario As New Nota.NotaCliente With {
-                .sCodCliente = "000072", .sBairro = "CENTRO", .sComplemento = "", .sDscEndereco = "RUA BARAO", .sDscEstadual = "ISENTO",
+                .sCodCliente = "000072", .sBairro = "CENTRO", .sComplemento = "", .sDscEndereco = "RUA BARÃO", .sDscEstadual = "ISENTO",
                 .sDscRazao = "PADARIA SOL LTDA", .sEmail = "", .sMunicipio = sMunicipio, .sNroCep = "13010000", .sNroCnpj = "11444777000161",
                 .sNroDDD = "19", .sNroImovel = "10", .sNroTel = "32323232", .sUF = "SP", .sFlagCliente = "C", .sCodSuframa = ""}
             Dim oItem As New Nota.NotaProduto With {
@@ -102,7 +102,26 @@ Namespace P008
             Assert.Contains("<cStat>100</cStat>", sXml)
             Assert.Contains("<nNF>" & oNota.sNrNfe & "</nNF>", sXml)
             Assert.Contains("<vNF>19", sXml)
+            ' The service's XML comes back in UTF-8: the customer's accents are kept.
+            Assert.Contains("<xLgr_dest>RUA BARÃO</xLgr_dest>", sXml)
             Assert.Equal("Q", oLoja.Ler("SELECT STS_NFE FROM TB_NFE WHERE NRO_NFE = @N", "@N", oNota.sNrNfe).Rows(0)(0))
+            Assert.Equal(1D, CDec(oLoja.Ler("SELECT QTA_PRODUTO FROM TB_NOTA WHERE NRO_NOTA = @N", "@N", oNota.sNrNfe).Rows(0)(0)))
+        End Sub
+
+        ''' <summary>
+        ''' The ST of FormDiferencialST: the rate on the base raised by the MVA, less the item's own ICMS, and
+        ''' nothing when that ICMS is the larger.
+        ''' </summary>
+        <Fact>
+        Public Sub SubstituicaoTributariaMenosIcmsProprio()
+            Dim dBase As Decimal = 0D, dST As Decimal, dMVA As Decimal = 40D
+            Nota.CalcularVlST(New Nota.NotaProduto, 100D, 18D, dBase, 18D, dST, dMVA)
+            Assert.Equal(140D, dBase)
+            Assert.Equal(7.2D, dST)
+            dBase = 0D
+            dMVA = 10D
+            Nota.CalcularVlST(New Nota.NotaProduto, 100D, 30D, dBase, 18D, dST, dMVA)
+            Assert.Equal(0D, dST)
         End Sub
 
         ''' <summary>What the Adm functions receive from their callers (as 008 Nota.CancelaNfe builds it for 048).</summary>
