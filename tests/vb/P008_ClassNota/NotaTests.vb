@@ -163,6 +163,26 @@ Namespace P008
             Assert.Contains("218 -    NF-e já está cancelada", sMsg)
         End Sub
 
+        ''' <summary>
+        ''' Adm → Cancelamento on FormCancelInutiNFe of a note authorised 24 hours and 40 minutes ago: past the
+        ''' 24 hours of Ato COTEPE 35/10 it is refused before anything is asked or sent.
+        ''' </summary>
+        <Fact>
+        Public Sub CancelamentoRecusadoPassadasVinteQuatroHoras()
+            Dim oNota As Nota.DadosNota
+            Assert.True(Emite(oNota, "1", "CAMPINAS", NaoImprime))
+            oLoja.Executa("UPDATE TB_NOTA SET DTA_HRA_NOTA = @D WHERE NRO_NOTA = @N", "@D", Date.Now.AddMinutes(-24 * 60 - 40), "@N", oNota.sNrNfe)
+            Dim strResposta As New ClassPublicas.strResposta With {.Status = "", .Msg = ""}
+            P043.Passos.Executar(Sub() clsInvoicy.Executar_ADM(Nothing, Auxiliares.clsEnum.ToDescriptionFromEnum(clsInvoicy.enum_ADM.Cancelamento), 3, Envio("", "", ""), strResposta),
+                P043.Passos.Em(Of FormCancelInutiNFe)(Sub(f)
+                                                          P043.Passos.Controle(Of TextBox)(f, "NotaInicialTextBox").Text = oNota.sNrNfe
+                                                          P043.Passos.Clica(f, "F12Button")
+                                                      End Sub),
+                P043.Passos.Responde("Conforme Ato COTEPE 35/10:" & vbCrLf & "Nota " & oNota.sNrNfe & " Excedeu o Tempo Limite de 24 Horas." & vbCrLf & "Cancelamento não Autorizado !", "OK"),
+                P043.Passos.Em(Of FormCancelInutiNFe)(Sub(f) P043.Passos.Clica(f, "F9Button")))
+            Assert.Empty(Directory.GetFiles(Path.Combine(oLoja.Pasta, "NFE"), "canc-*.xml"))
+        End Sub
+
         <Fact>
         Public Sub CartaDeCorrecaoRegistradaNaNota()
             Dim oNota As Nota.DadosNota
