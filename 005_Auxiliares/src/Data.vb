@@ -163,16 +163,13 @@ Public Class Data
     End Function
 
     ''' <summary>
-    ''' A date (yyyyMMdd text or a date value) in another form. "T": the three-digit day of the year
-    ''' ("001" to "366"), the extension of the daily data files; blank when the date can't be read.
+    ''' A date (yyyyMMdd text, with or without its time, or a date value) in another form. "T": the
+    ''' three-digit day of the year ("001" to "366"), the extension of the daily data files; blank
+    ''' when the date can't be read.
     ''' </summary>
     Public Function ConvData(ByVal oData As Object, ByVal cTipo As Char) As String
-        Dim dData As Date
-        If TypeOf oData Is Date Then
-            dData = CDate(oData)
-        ElseIf Not Date.TryParseExact(("" & Convert.ToString(oData)).Trim, "yyyyMMdd", _oCultura, DateTimeStyles.None, dData) Then
-            Return String.Empty
-        End If
+        Dim dData As Date = SToD(oData)
+        If dData = Date.MinValue Then Return String.Empty
         If Char.ToUpperInvariant(cTipo) = "T"c Then Return dData.DayOfYear.ToString("000", _oCultura)
         Return String.Empty
     End Function
