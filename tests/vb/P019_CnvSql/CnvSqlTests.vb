@@ -272,6 +272,58 @@ Namespace P019
         End Sub
 
         <Fact>
+        Public Sub VendaNoCartaoGeraOTituloDoCartao()
+            Executa("DELETE FROM TB_VENDAS DELETE FROM TB_ITENS_MOVIMENTACAO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_NOTA DELETE FROM TB_DADOS_VENDAS")
+            sVendas = "10/03/2024"
+            Dbf.Grava(Path.Combine(sPasta, "CXME0001.070"), {"CD_USER,C,20", "NR_DOC,C,20", "ST_REG,C,1", "TP_MVCX,C,1", "TP_OPCX,C,2", "VL_MVCX,N,15,2", "DS_HIST,C,10", "HR_STAMP,C,6"},
+                      {"CX1", "123", "A", "E", "CA", "20", "VENDA", ""})
+            Dbf.Grava(Path.Combine(sPasta, "VDAE0001.070"), {"NR_VDA,C,7", "DT_EMIS,D,8", "HR_MOV,C,8", "CD_USER2,C,20", "ST_REG,C,1", "TP_PGT,C,2", "VL_DSCCX,N,10", "PC_DSCF,N,6", "CD_MAQ,N,3", "NR_CGCPF,C,14", "ID_ACUCLI,C,1"},
+                      {"    123", "20240310", "10:15:00", "CX1", "Q", "CA", "0", "0", "1", "", "1"})
+            Dbf.Grava(Path.Combine(sPasta, "VDRE0001.070"), {"NR_VDA,C,7", "CD_PRD,C,13", "ID_SEQFIS,N,3", "CD_USER,C,20", "ST_REG,C,1", "VL_VDA,N,10,2", "VL_LIQ,N,10,2", "QT_ATEN,N,8,3"},
+                      {"    123", "100", "1", "V1", "Q", "10", "10", "2"})
+            Dbf.Grava(Path.Combine(sPasta, "PRDESTD.070"), {"CD_PRD,C,13", "QT_EST,N,8", "QT_PEND,N,8"}, {"          100", "5", "0"})
+            Dbf.Grava(Path.Combine(sDbf, "PRDBAS.dbf"), {"ST_REG,C,1", "CD_PRD,C,13", "DS_PRD,C,30", "PC_MARK,N,6", "CD_CLASFIS,C,5"}, {"A", "          100", "DIPIRONA", "0", "01"})
+            ' The card's slip in the store's daily register archive keeps the sale number padded to its field.
+            Dbf.Grava(Path.Combine(sDbf, "CXCE0001.070"), {"NR_VDA,C,7", "TP_OPCX,C,2", "CD_USER,C,20", "VL_DOC,N,10,2", "NR_FONE,C,20", "TP_CAR,C,1", "DT_VENC,C,8", "ST_REG,C,1"},
+                      {"    123", "CA", "CX1", "20", "VISA", "C", "20240410", "A"})
+            Dim sLog As String = Converte({48})
+            Assert.False(sLog.Contains("Pagamento ("), sLog)
+            Assert.Equal({"123|CA|VISA|20"}, Le("SELECT NRO_PAGAMENTO, FLG_SERVICO, DSC_CARTAO, VLR_TITULO FROM TB_TITULO_FINANCEIRO").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & r(1) & "|" & r(2).ToString.Trim & "|" & CDec(r(3)).ToString("0.##")).ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub ClienteDoDbfEntraComOTicketDeDebitoEOEmailNoProximoContato()
+            Executa("DELETE FROM TB_CONTATO WHERE COD_CLIENTE = 'C01' DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = 'C01' " &
+                    "INSERT INTO TB_CONTATO (COD_CLIENTE, NS_CONTATO, NOME_CONTATO) VALUES ('C01', '9', 'FONE') " &
+                    "INSERT INTO TB_CONTATO (COD_CLIENTE, NS_CONTATO, NOME_CONTATO) VALUES ('C01', '10', 'CELULAR')")
+            Dbf.Grava(Path.Combine(sDbf, "CLIBAS.dbf"), {"CD_CLI,C,7", "ST_REG,C,1", "DS_RAZSC,C,50", "CD_UF,C,2"}, {"    C01", "A", "MARIA DA SILVA", "SP"})
+            sDataConversao = "01/01/2024"
+            ' The detail is sought by status and code.
+            Dbf.Grava(Path.Combine(sDbf, "CLIDET.dbf"), {"ST_REG,C,1", "CD_CLI,C,7", "NR_CGCPF,C,14", "ID_TKDEB,C,1", "DS_CONTT,C,50"}, {"A", "    C01", "12345678909", "S", "maria@exemplo.com.br"})
+            Dim sLog As String = Converte({7})
+            Assert.False(sLog.Contains("CLIENTE"), sLog)
+            Assert.Equal({"C01|S"}, Le("SELECT COD_CLIENTE, FLAG_DEBITO_CUPOM FROM TB_CLIENTE WHERE COD_CLIENTE = 'C01'").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1)).ToArray)
+            Assert.Equal({"10|CELULAR", "11|maria@exemplo.com.br", "9|FONE"}, Le("SELECT NS_CONTATO, NOME_CONTATO FROM TB_CONTATO WHERE COD_CLIENTE = 'C01' ORDER BY NS_CONTATO").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & r(1)).ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub PedidoDeCompraEntraPorLojaEPrendeSoASuaNota()
+            ' Another store already holds an order with the same number, supplier and date.
+            Executa("DELETE FROM TB_PEDIDO DELETE FROM TB_NOTA " &
+                    "INSERT INTO TB_PEDIDO (NRO_PEDIDO, COD_RELACIONA, DTA_EMISSAO, COD_LOJA) VALUES ('77', 'F01', '20240301', '0002')")
+            For Each sNota As String In {"N1", "N2"}
+                Executa("INSERT INTO TB_NOTA (COD_LOJA, COD_RELACIONA, DTA_EMISSAO, DTA_HRA_NOTA, DTA_VENCIMENTO, NRO_CNPJ, NRO_NOTA, FLAG_RELACIONA) " &
+                        "VALUES ('0001', 'F01', '20240301', '20240301', '20240331', '1', '" & sNota & "', 'F')")
+            Next
+            Executa(CnvSql.ClassCommand.InsertPedido(New CnvSql.ClassCommand.Pedido With {.sNROPEDIDO = "77", .sCODRELACIONA = "F01", .IssueDate = "20240301", .sCODLOJA = "0001"}))
+            Executa(CnvSql.ClassCommand.AtualizaNota("N1", "20240331", "0001", "77", "20240301", "F01"))
+            Dim sPedido As String = Le("SELECT IDE_PEDIDO FROM TB_PEDIDO WHERE COD_LOJA = '0001' AND NRO_PEDIDO = '77'").Rows(0)(0).ToString
+            Assert.Equal({"N1|" & sPedido, "N2|"}, Le("SELECT NRO_NOTA, IDE_PEDIDO FROM TB_NOTA ORDER BY NRO_NOTA").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1).ToString).ToArray)
+        End Sub
+
+        <Fact>
         Public Sub TituloDeSaldoLevaValoresEmFormatoBrasileiroETextoComAspas()
             ' Amounts come from the DBF in the Brazilian form; a missing due date takes the generation date.
             Dim sSql As String = CnvSql.CommandCnvsql.Inserir_Saldo("123", "20240310 00:00:00", "", DBNull.Value, "12,5", "C'01", "01", "0", DBNull.Value,
