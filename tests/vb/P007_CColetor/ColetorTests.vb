@@ -174,6 +174,43 @@ Namespace P007
         End Sub
 
         <Fact>
+        Public Sub ContagemDoInventarioGuardaOEstoqueDoFechamento()
+            ' The inventory was opened with 12 in stock, 2 were sold since, and 7 are counted; the
+            ' product's classification has an apostrophe.
+            oLoja.Executa("DELETE FROM TB_INVENTARIO_PRODUTO WHERE NRO_INVENTARIO = '707' " &
+                          "DELETE FROM TB_INVENTARIO WHERE NRO_INVENTARIO = '707' " &
+                          "DELETE FROM TB_CLASSIFICACAO WHERE COD_CLASSIFICACAO = '07' " &
+                          "INSERT INTO TB_CLASSIFICACAO (COD_CLASSIFICACAO, DSC_CLASSIFICACAO) VALUES ('07', 'PERFUMARIA D''ORO') " &
+                          "UPDATE TB_PRODUTO_BASICO SET COD_CLASSIFICACAO = '07' WHERE COD_PRODUTO = @P " &
+                          "INSERT INTO TB_INVENTARIO (NRO_INVENTARIO, COD_LOJA, STATUS_INVENTARIO) VALUES ('707', '0001', 'A') " &
+                          "INSERT INTO TB_INVENTARIO_PRODUTO (NRO_INVENTARIO, COD_LOJA, COD_PRODUTO, QTD_ESTOQUE, STATUS_INVENTARIO_PRODUTO) VALUES ('707', '0001', @P, 12, 'A')",
+                          "@P", Produto)
+            Layout("0")
+            ' Flag O (count) at 47 and the inventory number at 48.
+            Dim sArquivo As String = Arquivo(Produto & "01/05" & "INVENTARIO" & "00000000007" & Space(8) & "O" & "000707")
+            Dim bGravou As Boolean = False
+            Dim lMensagens As New List(Of String)
+            Importar(sArquivo,
+                     Sub(f)
+                         If Not bGravou Then
+                             bGravou = True
+                             f.BeginInvoke(New Action(Sub() P003.Tela.Tecla(f, Keys.F12)))
+                         End If
+                     End Sub,
+                     Function(f)
+                         lMensagens.Add(f.Text)
+                         Return If(lMensagens.Count < 3, DialogResult.Yes, DialogResult.OK)
+                     End Function)
+
+            Assert.Equal(3, lMensagens.Count)
+            Assert.Equal(7D, Estoque(Produto))
+            Dim dtInv As DataTable = oLoja.Ler("SELECT QTD_ESTOQUE, QTD_INFORMADO FROM TB_INVENTARIO_PRODUTO WHERE NRO_INVENTARIO = '707'")
+            Assert.Equal(10D, CDec(dtInv.Rows(0)("QTD_ESTOQUE")))
+            Assert.Equal(7D, CDec(dtInv.Rows(0)("QTD_INFORMADO")))
+            Assert.Equal("PERFUMARIA D'ORO", oLoja.Ler("SELECT DSC_CLASSIFICACAO FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '707'").Rows(0)(0).ToString)
+        End Sub
+
+        <Fact>
         Public Sub ArquivoInexistenteOuLayoutDesconhecidoNaoImportam()
             Dim iVisualiza As Integer = 0
             Dim lMensagens As New List(Of String)
