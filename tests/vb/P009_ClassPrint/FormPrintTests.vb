@@ -58,6 +58,18 @@ Namespace P009
         End Sub
 
         <Fact>
+        Public Sub ModeloTrezeMostraAsLinhasDoChamadorNoLayoutDaGondola()
+            ' Model 13 binds the table through its own source under the name that the viewer
+            ' already holds from its design.
+            Dim dt As New DataTable
+            For Each sColuna As String In {"DSC_PRODUTO1", "COD_PRODUTO1", "VALOR_VENDA1"}
+                dt.Columns.Add(sColuna)
+            Next
+            dt.Rows.Add("DIPIRONA 500MG", "7891000000011", "9,90")
+            Assert.Contains("DIPIRONA 500MG | 7891000000011 | 9,90", Visualizar(13, dt))
+        End Sub
+
+        <Fact>
         Public Sub ModeloInexistenteOuNenhumAvisaEFecha()
             Visualizar(999, New DataTable, Passos.Responde("Etiqueta 999 Não Encontrada !", "OK"))
             Visualizar(0, New DataTable, Passos.Responde("Não Existe Etiqueta Selecionada", "OK"))
