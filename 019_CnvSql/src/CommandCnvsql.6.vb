@@ -135,8 +135,8 @@ Partial Public Class CommandCnvsql
     " @FLAGESTADO," & vbCrLf & _
     " @CODPIS," & vbCrLf & _
     " @CODCOFINS," & vbCrLf & _
-    " @FLAGTIPOOPERACAO," & vbCrLf & _
-    " @FLAGTIPOOPERACAO," & vbCrLf & _
+    " @FLAGPIS," & vbCrLf & _
+    " @FLAGCOFINS," & vbCrLf & _
     " @CODLOJA," & vbCrLf & _
     " @IDECFOP," & vbCrLf & _
     " GETDATE())" & vbCrLf
