@@ -243,8 +243,9 @@ Partial Public Class CommandCnvsql
                 ' receives.
                 Dim dt As DateTime = _oData.SToD(sDTAHRAVDA.ToString.Replace("'", ""))
                 ' AddDays takes a Double, so a fractional duration also moves the time of day.
-                ' dDiaDuracao keeps its original value here and is placed in the INSERT unchanged.
+                ' dDiaDuracao is turned into its SQL number only after the date is worked out.
                 sDTAHRASAI = _oData.DToST(dt.AddDays(dDiaDuracao), False)
+                dDiaDuracao = LiteralNumerico(dDiaDuracao)
             End If
 
             ' The text from DToST is quoted as is, without doubling embedded quotes.
@@ -400,7 +401,7 @@ Partial Public Class CommandCnvsql
                     " AND " &
                     " IDE_SEQFIS = " & iIDESEQFIS &
                     " AND " &
-                    " DTA_MOVIMENTACAO = " & sDTAHRAVDA & vbNewLine
+                    " CONVERT(VARCHAR,DTA_MOVIMENTACAO,112) = " & sDTAHRAVDA & vbNewLine
 
             ' The first END closes the ELSE block and the second closes the outer sale check.
             ' Removing either leaves the batch unbalanced.
