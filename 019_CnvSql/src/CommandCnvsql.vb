@@ -301,7 +301,7 @@ Partial Public Class CommandCnvsql
 
         Dim strSql As String
         Try
-            strSql = " IF NOT EXISTS (SELECT * FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @CODPRODUTO) " & vbCrLf &
+            strSql = " IF NOT EXISTS (SELECT * FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '" & EscaparSql(sCODPRODUTO) & "') " & vbCrLf &
                      " BEGIN " & vbCrLf
 
             strSql = strSql & " INSERT INTO TB_PRODUTO_BASICO (" & vbCrLf &
@@ -756,7 +756,7 @@ Partial Public Class CommandCnvsql
                      "  '" & EscaparSql(strControlado._sDscLista) & "',        " & vbCrLf &
                      "  '" & strControlado._cFlgBMPO & "',         " & vbCrLf &
                      "  '" & strControlado._cFlgMensal & "',       " & vbCrLf &
-                     "  '" & EscaparSql(strControlado._sQtdPadrao) & "',       " & vbCrLf &
+                     "  '" & EscaparSql(strControlado._sQtdPadrao.Replace(",", ".")) & "',       " & vbCrLf &
                      "  '" & strControlado._cFlgSNGPC & "',        " & vbCrLf &
                      "        GETDATE() )             " & vbCrLf
 
