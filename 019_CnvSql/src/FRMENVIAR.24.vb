@@ -133,12 +133,13 @@ Partial Public Class frmEnviar
                         ' must see this insert, or two dependents of one client would get the same
                         ' number.
                         _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
+                        oComando.CommandText = String.Empty
 
                     End If
 
                 Next
 
-                _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
+                If Not oComando.CommandText = String.Empty Then _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
 
             End If
 
@@ -218,7 +219,7 @@ Partial Public Class frmEnviar
                                             " DTA_HRA_VENDA = V.DTA_HRA_VENDA GROUP BY NRO_VENDA) = 1)) " & vbCrLf
 
             ' Both set-based inserts run in one call. If the row-by-row batch below runs, its
-            ' result replaces this one as the return value.
+            ' result is combined with this one in the return value.
             Vendas = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, False, True)
 
             ' Sales that appear more than once in VENDAS. VLR_VENDA is selected as the constant 0.
@@ -345,7 +346,7 @@ Partial Public Class frmEnviar
 
                 Next
 
-                Vendas = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, False, True)
+                Vendas = Vendas And _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, False, True)
 
             End If
 
