@@ -40,7 +40,7 @@ Public Class FormBanco
             If F9Button.Enabled = True Then
                 F12Button.Enabled = False
 
-                _bF12 = False
+                _bF12 = True
 
                 ' _bDados becomes True only when all four fields hold non-blank text after
                 ' trimming; Load is the only place that sets it back to False.
@@ -67,7 +67,7 @@ Public Class FormBanco
 
     Private Sub FormBanco_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
-            ' While _bF12 is False, every close marks _bSair, including a close started by F12.
+            ' While _bF12 is False, every close marks _bSair; a close started by F12 sets it True first.
             If _bF12 = False Then
                 If _bSair = False Then
                     _bSair = True
@@ -83,6 +83,7 @@ Public Class FormBanco
         Try
             _bSair = False
             _bDados = False
+            _bF12 = False
 
             ' The prompt appears only if at least one field has non-blank text; fields holding
             ' only spaces count as empty.
