@@ -412,6 +412,8 @@ Partial Public Class frmEnviar
 
                     If Conectar("EMPRESA") = False Then Return False
 
+                    Return Empresa()
+
                 Case 2627
                     ' Não Faz Nada, Ignora Cadastro Duplicado
 
