@@ -82,6 +82,14 @@ Partial Public Class frmEnviar
                         objINI.DelChave("Cliente", "Codigo", CurDir() & "\cnvsql.ini")
                         objINI.DelChave("Produtos", "codigo", CurDir() & "\cnvsql.ini")
                     End If
+                    ' If the saved step's box is now unchecked, resume at the next checked step.
+                    Dim iMarca As Integer
+                    If Integer.TryParse(sUltimo, iMarca) Then
+                        While iMarca <= 52 AndAlso Not MarcadorMarcado(iMarca)
+                            iMarca += 1
+                        End While
+                        sUltimo = CStr(iMarca)
+                    End If
                 Else
                     ' Nothing has been converted yet. The Finally block still calls F12Botao.
                     Exit Function
@@ -131,8 +139,8 @@ Partial Public Class frmEnviar
                     'gravando
                     objINI.VarInis("Conversor", "Ultimo", sUltimo, CurDir() & "\cnvsql.ini", "W")
                     ' Clearing the marker here lets every later checked step run. This happens
-                    ' only inside the checked branch. If the resumed table's box is unchecked,
-                    ' sUltimo never clears and every later step is skipped too.
+                    ' only inside the checked branch. A resumed marker whose box is unchecked is
+                    ' moved on to the next checked step before this point.
                     sUltimo = String.Empty
                     Atributo1()
                     ' The name is added only after the step returns. sTabelas lists, in order, the
@@ -834,10 +842,10 @@ Partial Public Class frmEnviar
             End If
 
             ' Reached only when no step threw. Removing the whole section clears the marker, so
-            ' the next run does not offer a resume. A saved marker that matches no step, or whose
-            ' box is unchecked, also ends up here after everything was skipped, and is cleared the
-            ' same way.
+            ' the next run does not offer a resume. A saved marker that matches no step also ends
+            ' up here after everything was skipped, and is cleared the same way.
             objINI.DelSecao("Conversor", CurDir() & "\cnvsql.ini")
+            EnviaSql = True
 
 
             F12Botao()
@@ -883,6 +891,24 @@ Partial Public Class frmEnviar
             F12Botao()
         End Try
 
+    End Function
+
+    Private Function MarcadorMarcado(ByVal iMarca As Integer) As Boolean
+        Select Case iMarca
+            Case 2 To 8
+                Return chkLstTabelas.GetItemChecked(iMarca - 2)
+            Case 9
+                Return chkLstTabelas.GetItemChecked(48)
+            Case 10 To 19
+                Return chkLstTabelas.GetItemChecked(iMarca - 3)
+            Case 20
+                Return chkLstTabelas.GetItemChecked(17) OrElse chkLstTabelas.GetItemChecked(18)
+            Case 21 To 49
+                Return chkLstTabelas.GetItemChecked(iMarca - 2)
+            Case 50 To 52
+                Return chkLstTabelas.GetItemChecked(iMarca - 1)
+        End Select
+        Return True
     End Function
 
 #End Region
