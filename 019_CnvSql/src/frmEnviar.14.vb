@@ -376,7 +376,7 @@ Partial Public Class frmEnviar
                     ' Written after both steps whatever their outcome, since their errors are
                     ' caught above. Only the exits through cliente_final or the outer Catch leave
                     ' this value in the file for the next run.
-                    sCodigo = oDtProd.Rows(i)("CD_EANPR")
+                    sCodigo = oDtProd.Rows(i)("CD_PRD")
                     Call objINI.VarInis("Produtos", "codigo", sCodigo, CurDir() & "\cnvsql.ini", "W")
                 End If
             Next i
@@ -386,6 +386,7 @@ Partial Public Class frmEnviar
             Call objINI.DelSecao("Cfop", CurDir() & "\CNVSQL.INI")
             ' The count is every row read, including skipped and failed ones.
             Call Mensagem("Produto(s): " & CType(oDtProd.Rows.Count, String) & vbCrLf, False)
+            Produto = True
         Catch ex As Exception
             Call Mensagem("PRODUTO --> " & vbCrLf & _
                           "Mensagem : " & vbCrLf & _
