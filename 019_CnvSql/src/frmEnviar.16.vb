@@ -250,6 +250,7 @@ Partial Public Class frmEnviar
             dt_user = ClassDbf.BuscaDbUser("")
 
             For i = 0 To dt_user.Rows.Count - 1
+                Try
 
                 MostrarNatela("Usuario", dt_user.Rows.Count - 1, i)
 
@@ -278,7 +279,7 @@ Partial Public Class frmEnviar
                         .AddWithValue("@DTTERMCX", DBNull.Value)
                     End If
                     If dt_user.Rows(i).Item("pc_cms") <> String.Empty Then
-                        .AddWithValue("@PCCMS", Convert.ToDecimal(dt_user.Rows(i).Item("pc_cms").ToString().Replace(",", ".")))
+                        .AddWithValue("@PCCMS", Convert.ToDecimal(dt_user.Rows(i).Item("pc_cms").ToString().Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture))
                     Else
                         .AddWithValue("@PCCMS", 0)
                     End If
@@ -343,28 +344,34 @@ Partial Public Class frmEnviar
 
                 oComando.CommandText = sAcesso
 
-                If Not _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, False, True) Then
+                Usuarios = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, False, True)
+                If Not Usuarios Then
                     Mensagem("Dbuser -->" & vbNewLine & "Cd_user = " & dt_user.Rows(i).Item("cd_user") & vbNewLine & "Mensagem : " & vbNewLine & "Não Foi Possível Adicionar Usuário." & vbNewLine, False)
                 End If
+
+                Catch exSql As SqlException
+
+                    If exSql.Number = -1 Then
+                        Mensagem("Dbuser -->" & vbNewLine & "Cd_user = " & dt_user.Rows(i).Item("cd_user") & vbNewLine & "Mensagem : " & vbNewLine & _sMsgQueda & vbNewLine, True)
+                        i = i - 1
+                    ElseIf exSql.Number = 0 Or exSql.Number = -2 Then
+                        If Not Conectar("DBUSER") Then Exit Function
+                        i = i - 1
+                    Else
+                        If Not exSql.Number = 2627 Then
+                            Mensagem("DBUSER -->" & vbNewLine & "Cod_Usuario = " & dt_user.Rows(i).Item("cd_user") & vbNewLine & "Mensagem : " & vbNewLine & exSql.Message & vbNewLine & "Numero: " & exSql.Number, False)
+                        End If
+                    End If
+
+
+                Catch ex As Exception
+                    Mensagem("DBUSER -->" & vbNewLine & "Cod_Usuario = " & dt_user.Rows(i).Item("cd_user") & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine, False)
+                End Try
             Next
 
-        Catch exSql As SqlException
-
-            If exSql.Number = -1 Then
-                Mensagem("Dbuser -->" & vbNewLine & "Cd_user = " & dt_user.Rows(i).Item("cd_user") & vbNewLine & "Mensagem : " & vbNewLine & _sMsgQueda & vbNewLine, True)
-                i = i - 1
-            ElseIf exSql.Number = 0 Or exSql.Number = -2 Then
-                If Not Conectar("DBUSER") Then Exit Function
-                i = i - 1
-            Else
-                If Not exSql.Number = 2627 Then
-                    Mensagem("DBUSER -->" & vbNewLine & "Cod_Usuario = " & dt_user.Rows(i).Item("cd_user") & vbNewLine & "Mensagem : " & vbNewLine & exSql.Message & vbNewLine & "Numero: " & exSql.Number, False)
-                End If
-            End If
-
-
         Catch ex As Exception
-            Mensagem("DBUSER -->" & vbNewLine & "Cod_Usuario = " & dt_user.Rows(i).Item("cd_user") & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine, False)
+            Mensagem("ERRO DBUSER -->" & vbNewLine & "Mensagem : " & vbNewLine & ex.Message & vbNewLine, False)
+            Return False
         End Try
 
 
