@@ -60,10 +60,10 @@ Partial Public Class frmEnviar
                         .AddWithValue("@FLGOPERACAO", "S")
                         .AddWithValue("@FLGCGCPF", "N")
 
-                        If oDt.Rows(0)("PRINCIPAL").ToString.ToUpper = "S" Then
-                            oComando.Parameters.AddWithValue("@FLGPRINCIPAL", "N")
+                        If oDt.Rows.Count > 0 AndAlso oDt.Rows(0)("PRINCIPAL").ToString.ToUpper = "S" Then
+                            .AddWithValue("@FLGPRINCIPAL", "N")
                         Else
-                            oComando.Parameters.AddWithValue("@FLGPRINCIPAL", "S")
+                            .AddWithValue("@FLGPRINCIPAL", "S")
                         End If
 
                         .AddWithValue("@DTAULT_ALTERACAO", drEmpresa("DTA_FATURAMENTO") & " " & oData.DToHS(Now))
