@@ -175,12 +175,12 @@ Partial Public Class frmEnviar
                 " ROW_NUMBER() OVER (PARTITION BY NRO_NOTA ORDER BY NRO_NOTA) AS SEQ " & _
                 " FROM TB_NOTA_PRODUTO " & _
                 " WHERE " & _
-                " (SELECT NRO_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE  " & _
+                " NOT EXISTS (SELECT NRO_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE  " & _
                 " NRO_CGCPF = TB_NOTA_PRODUTO.NRO_CNPJ AND " & _
                 " NRO_MOVIMENTACAO = TB_NOTA_PRODUTO.NRO_NOTA AND " & _
                 " NRO_CFOP = TB_NOTA_PRODUTO.NRO_CFOP AND " & _
                 " COD_PRODUTO = TB_NOTA_PRODUTO.COD_PRODUTO AND " & _
-                " DTA_MOVIMENTACAO = TB_NOTA_PRODUTO.DTA_HRA_NOTA) IS NULL " & _
+                " DTA_MOVIMENTACAO = TB_NOTA_PRODUTO.DTA_HRA_NOTA) " & _
                 " ORDER BY NRO_NOTA"
 
             If _sqlAdapter.GenericReadSql(oTab, oComando, "", Nothing, True) Then
@@ -208,10 +208,10 @@ Partial Public Class frmEnviar
                     " ((SELECT  " & " NRO_CNPJ,  NRO_NOTA,  NRO_CFOP,  COD_PRODUTO,  QTD_PEDIDO,  VLR_PRODUTO,  VLR_DESC, " & _
                     " VLR_BASE,  VLR_IPI,  TRIBUTACAO,  DSC_PRODUTO,  COD_UNIDADE,  COD_SITUACAO,  VLR_LIQUIDO,  VLR_ICMS, " & _
                     " COD_LOJA,  COD_TRIBUTACAO,  DTA_HRA_NOTA,  VLR_MVA,  'N',  ROW_NUMBER() OVER (PARTITION BY NRO_NOTA ORDER BY NRO_NOTA) AS SEQ " & _
-                    " FROM TB_NOTA_PRODUTO  WHERE  (SELECT NRO_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE  " & _
+                    " FROM TB_NOTA_PRODUTO  WHERE  NOT EXISTS (SELECT NRO_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE  " & _
                     " NRO_CGCPF = TB_NOTA_PRODUTO.NRO_CNPJ AND  NRO_MOVIMENTACAO = TB_NOTA_PRODUTO.NRO_NOTA AND " & _
                     " NRO_CFOP = TB_NOTA_PRODUTO.NRO_CFOP AND  COD_PRODUTO = TB_NOTA_PRODUTO.COD_PRODUTO AND " & _
-                    " DTA_MOVIMENTACAO = TB_NOTA_PRODUTO.DTA_HRA_NOTA) IS NULL)) "
+                    " DTA_MOVIMENTACAO = TB_NOTA_PRODUTO.DTA_HRA_NOTA))) "
 
 
             Return _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, False, True)
