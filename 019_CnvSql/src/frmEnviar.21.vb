@@ -66,7 +66,8 @@ Partial Public Class frmEnviar
 					oComando.CommandText = String.Empty
 					For ct As Integer = 0 To ODTB.Rows.Count - 1
 						With oComando
-							.CommandText += " INSERT INTO TB_BANCO(" & _
+							.CommandText += " IF NOT EXISTS(SELECT COD_BANCO FROM TB_BANCO WHERE COD_BANCO = '" & TextoSql(ODTB.Rows(ct).Item("NR_BANCO")) & "')" & vbNewLine & _
+								" INSERT INTO TB_BANCO(" & _
 								" COD_BANCO, " & _
 								" DSC_BANCO " & _
 								" ) " & _
@@ -91,6 +92,7 @@ Partial Public Class frmEnviar
 						" RTRIM(LTRIM(NR_TPDOC))) IS NULL AND " & _
 						" RTRIM(LTRIM(NR_TPDOC)) <> '' "
 
+				ODTB = New DataTable
 				If _sqlAdapter.GenericReadSql(ODTB, oComando, "TPDOC", oExc) AndAlso ODTB.Rows.Count > 0 Then
 					oComando.CommandText = String.Empty
 					For ct As Integer = 0 To ODTB.Rows.Count - 1
@@ -386,6 +388,7 @@ Partial Public Class frmEnviar
 				_sqlAdapter.GenericReadSql(ODTB2, oComando, "Formas", Nothing)
 
 				If ODTB2.Rows.Count > 0 Then
+					oComando.CommandText = String.Empty
 					For ctr As Integer = 0 To ODTB2.Rows.Count - 1
 						With oComando
 							.CommandText += " INSERT INTO TB_EMPRESAS(" & _
