@@ -80,8 +80,8 @@ Partial Public Class frmEnviar
                         ' nothing is queued for this EAN.
                         If Trim(oTablePro.Rows(0)("CD_PRD")) <> Trim(oTablePro.Rows(0)("CD_EANPR")) Then
 
-                            ' This check sees only rows already stored, not inserts queued in sSql
-                            ' for earlier EANs of this loop.
+                            ' This check sees rows already stored; inserts queued in sSql for
+                            ' earlier EANs of this loop are checked in the condition below.
                             oComando.CommandText = " SELECT  COD_PRODUTO " & _
                                                    " FROM TB_PRODUTO_BASICO " & _
                                                    " WHERE  COD_PRODUTO = '" & TextoSql(Trim(oTablePro.Rows(0)("CD_EANPR"))) & "'"
@@ -90,7 +90,7 @@ Partial Public Class frmEnviar
 
                             If _sqlAdapter.GenericReadSql(oTableItem, oComando, "ITEM", Nothing, True) Then
 
-                                If oTableItem.Rows.Count = 0 Then
+                                If oTableItem.Rows.Count = 0 AndAlso Not sSql.Contains("VALUES (  '" & TextoSql(Trim(oTablePro.Rows(0)("CD_EANPR"))) & "', ") Then
                                     bExist = True
                                 End If
 
@@ -314,15 +314,16 @@ Partial Public Class frmEnviar
                 oComando.CommandText = String.Empty
 
                 For Each oitens As DataRow In oTableItem.Rows
-                    ' Every value, numeric columns included, is sent as a quoted string, and SQL
-                    ' Server converts it to the column type. The IF test matches on the five key
-                    ' columns only, without the movement flag.
+                    ' Text values are sent as quoted strings; numeric columns are sent in invariant
+                    ' format, or NULL, and SQL Server converts them to the column type. The IF test
+                    ' matches on the five key columns and the 'V' movement flag.
                     oComando.CommandText &= " IF NOT EXISTS(SELECT NRO_VENDA FROM TB_ITENS_MOVIMENTACAO " & _
                                                               " WHERE " & _
                                                               " NRO_MOVIMENTACAO = '" & TextoSql(oitens.Item("NRO_VENDA")) & "' AND " & _
                                                               " DTA_MOVIMENTACAO = '" & oData.DToST(CDate(oitens.Item("DTA_HRA_VENDA")), False) & "' AND " & _
                                                               " COD_PRODUTO = '" & TextoSql(oitens.Item("COD_EAN")) & "' AND  " & _
                                                               " IDE_SEQFIS = '" & TextoSql(oitens.Item("ID_SEQFIS")) & "' AND " & _
+                                                              " FLG_MOVIMENTACAO = 'V' AND " & _
                                                               " COD_LOJA = '" & TextoSql(oitens.Item("COD_LOJA")) & "') " & vbNewLine & _
                                                               " BEGIN " & vbNewLine & _
                                                               " INSERT INTO TB_ITENS_MOVIMENTACAO(  COD_LOJA,  DTA_MOVIMENTACAO, " & _
@@ -356,23 +357,23 @@ Partial Public Class frmEnviar
                                                                "'" & TextoSql(oitens.Item("COD_EAN")) & "', " & vbNewLine & _
                                                                "'" & TextoSql(oitens.Item("ID_SEQFIS")) & "', " & vbNewLine & _
                                                                "'" & TextoSql(oitens.Item("FLG_MOVIMENTACAO")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("PC_DSC1")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("PC_DSC2")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("PC_DSC3")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("QTD_PEDIDO")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("VLR_ITEM")) & "', " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("PC_DSC1")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("PC_DSC2")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("PC_DSC3")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("QTD_PEDIDO")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("VLR_ITEM")) & ", " & vbNewLine & _
                                                                "'" & TextoSql(oitens.Item("COD_VENDEDOR")) & "', " & vbNewLine & _
                                                                "'" & TextoSql(oitens.Item("ID_CRM")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("QT_EST")) & "', " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("QT_EST")) & ", " & vbNewLine & _
                                                                "'" & TextoSql(oitens.Item("DS_MOVIMENTACAO")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("CD_OCEST")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("QT_ESTANT")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("VL_LIQPRD")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("VL_DSC1")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("VL_DSC2")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("VL_DSC3")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("VL_DSCTV")) & "', " & vbNewLine & _
-                                                               "'" & TextoSql(oitens.Item("VL_DSCCX")) & "', " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("CD_OCEST")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("QT_ESTANT")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("VL_LIQPRD")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("VL_DSC1")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("VL_DSC2")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("VL_DSC3")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("VL_DSCTV")) & ", " & vbNewLine & _
+                                                               NumeroSql(oitens.Item("VL_DSCCX")) & ", " & vbNewLine & _
                                                                "'" & TextoSql(oitens.Item("CGCPF_FOR")) & "', " & vbNewLine & _
                                                                "'" & TextoSql(oitens.Item("ST_PREMIO")) & "', " & vbNewLine & _
                                                                "'" & TextoSql(oitens.Item("FLG_OPERACAO")) & "') " & vbNewLine
@@ -384,23 +385,23 @@ Partial Public Class frmEnviar
                     ' Only the non-key columns are overwritten. The five key columns in the WHERE
                     ' stay as they were inserted.
                     oComando.CommandText &= " UPDATE TB_ITENS_MOVIMENTACAO SET " & _
-                                            " PER_DESC_1 = '" & TextoSql(oitens.Item("PC_DSC1")) & "', " & vbNewLine & _
-                                            " PER_DESC_2 = '" & TextoSql(oitens.Item("PC_DSC2")) & "', " & vbNewLine & _
-                                            " PER_DESC_3 = '" & TextoSql(oitens.Item("PC_DSC3")) & "', " & vbNewLine & _
-                                            " QTD_PEDIDO = '" & TextoSql(oitens.Item("QTD_PEDIDO")) & "', " & vbNewLine & _
-                                            " VLR_ITEM = '" & TextoSql(oitens.Item("VLR_ITEM")) & "', " & vbNewLine & _
+                                            " PER_DESC_1 = " & NumeroSql(oitens.Item("PC_DSC1")) & ", " & vbNewLine & _
+                                            " PER_DESC_2 = " & NumeroSql(oitens.Item("PC_DSC2")) & ", " & vbNewLine & _
+                                            " PER_DESC_3 = " & NumeroSql(oitens.Item("PC_DSC3")) & ", " & vbNewLine & _
+                                            " QTD_PEDIDO = " & NumeroSql(oitens.Item("QTD_PEDIDO")) & ", " & vbNewLine & _
+                                            " VLR_ITEM = " & NumeroSql(oitens.Item("VLR_ITEM")) & ", " & vbNewLine & _
                                             " COD_VENDEDOR = '" & TextoSql(oitens.Item("COD_VENDEDOR")) & "', " & vbNewLine & _
                                             " NRO_CRM = '" & TextoSql(oitens.Item("ID_CRM")) & "', " & vbNewLine & _
-                                            " QTD_ESTOQUE = '" & TextoSql(oitens.Item("QT_EST")) & "', " & vbNewLine & _
+                                            " QTD_ESTOQUE = " & NumeroSql(oitens.Item("QT_EST")) & ", " & vbNewLine & _
                                             " DSC_OPERACAO = '" & TextoSql(oitens.Item("DS_MOVIMENTACAO")) & "', " & vbNewLine & _
-                                            " COD_OCORRENCIA_ESTOQUE = '" & TextoSql(oitens.Item("CD_OCEST")) & "', " & vbNewLine & _
-                                            " QTD_ESTOQUE_ANTERIOR = '" & TextoSql(oitens.Item("QT_ESTANT")) & "', " & vbNewLine & _
-                                            " VLR_LIQUIDO = '" & TextoSql(oitens.Item("VL_LIQPRD")) & "', " & vbNewLine & _
-                                            " VLR_DESC_1 = '" & TextoSql(oitens.Item("VL_DSC1")) & "', " & vbNewLine & _
-                                            " VLR_DESC_2 = '" & TextoSql(oitens.Item("VL_DSC2")) & "', " & vbNewLine & _
-                                            " VLR_DESC_3 = '" & TextoSql(oitens.Item("VL_DSC3")) & "', " & vbNewLine & _
-                                            " VLR_DESC_TOTAL = '" & TextoSql(oitens.Item("VL_DSCTV")) & "', " & vbNewLine & _
-                                            " VLR_DESC_CAIXA = '" & TextoSql(oitens.Item("VL_DSCCX")) & "', " & vbNewLine & _
+                                            " COD_OCORRENCIA_ESTOQUE = " & NumeroSql(oitens.Item("CD_OCEST")) & ", " & vbNewLine & _
+                                            " QTD_ESTOQUE_ANTERIOR = " & NumeroSql(oitens.Item("QT_ESTANT")) & ", " & vbNewLine & _
+                                            " VLR_LIQUIDO = " & NumeroSql(oitens.Item("VL_LIQPRD")) & ", " & vbNewLine & _
+                                            " VLR_DESC_1 = " & NumeroSql(oitens.Item("VL_DSC1")) & ", " & vbNewLine & _
+                                            " VLR_DESC_2 = " & NumeroSql(oitens.Item("VL_DSC2")) & ", " & vbNewLine & _
+                                            " VLR_DESC_3 = " & NumeroSql(oitens.Item("VL_DSC3")) & ", " & vbNewLine & _
+                                            " VLR_DESC_TOTAL = " & NumeroSql(oitens.Item("VL_DSCTV")) & ", " & vbNewLine & _
+                                            " VLR_DESC_CAIXA = " & NumeroSql(oitens.Item("VL_DSCCX")) & ", " & vbNewLine & _
                                             " NRO_CGCPF = '" & TextoSql(oitens.Item("CGCPF_FOR")) & "', " & vbNewLine & _
                                             " FLG_PREMIO = '" & TextoSql(oitens.Item("ST_PREMIO")) & "', " & vbNewLine & _
                                             " FLG_OPERACAO = '" & TextoSql(oitens.Item("FLG_OPERACAO")) & "' " & vbNewLine & _
@@ -409,6 +410,7 @@ Partial Public Class frmEnviar
                                             " DTA_MOVIMENTACAO = '" & oData.DToST(CDate(oitens.Item("DTA_HRA_VENDA")), False) & "' AND " & _
                                             " COD_PRODUTO = '" & TextoSql(oitens.Item("COD_EAN")) & "' AND  " & _
                                             " IDE_SEQFIS = '" & TextoSql(oitens.Item("ID_SEQFIS")) & "' AND " & _
+                                            " FLG_MOVIMENTACAO = 'V' AND " & _
                                             " COD_LOJA = '" & TextoSql(oitens.Item("COD_LOJA")) & "' " & vbNewLine
 
 
@@ -446,6 +448,15 @@ Partial Public Class frmEnviar
         If valor Is Nothing OrElse IsDBNull(valor) Then Return String.Empty
         ' CStr converts non-string values with the current culture.
         Return CStr(valor).Replace("'", "''")
+    End Function
+
+    ''' <summary>
+    ''' Formats a numeric value for SQL: NULL for Nothing or DBNull, otherwise a quoted literal in
+    ''' invariant culture.
+    ''' </summary>
+    Private Shared Function NumeroSql(ByVal valor As Object) As String
+        If valor Is Nothing OrElse IsDBNull(valor) Then Return "NULL"
+        Return "'" & Convert.ToString(valor, System.Globalization.CultureInfo.InvariantCulture).Replace("'", "''") & "'"
     End Function
 #End Region
 
