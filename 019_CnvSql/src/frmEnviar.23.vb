@@ -120,7 +120,6 @@ Partial Public Class frmEnviar
                                    " GETDATE(), " & vbCrLf &
                                    " 'N', " & vbCrLf &
                                    " 'N', " & vbCrLf &
-                                   " 'N', " & vbCrLf &
                                    " GETDATE()) " & vbCrLf)
                         str.Append(" END " & vbCrLf)
 
@@ -226,7 +225,10 @@ Partial Public Class frmEnviar
                 ' to 249 when there are 250.
                 If str.ToString <> String.Empty Then
                     oComando.CommandText = str.ToString
-                    _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, False, True)
+                    If Not _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, False, True) Then
+                        TB_ITENS_VENDAS = False
+                        Exit Function
+                    End If
                 End If
             End If
 
@@ -289,8 +291,8 @@ Partial Public Class frmEnviar
                                     " COD_LOJA = TB_ITENS_VENDAS.COD_LOJA AND " &
                                     " COD_PRODUTO = TB_ITENS_VENDAS.COD_PRODUTO AND " &
                                     " IDE_SEQFIS = TB_ITENS_VENDAS.NS_ITEM) IS NULL)) "
-            ' The return value reflects only this final insert. Failures of the store or product
-            ' batches above do not change it.
+            ' The return value reflects only this final insert. Failures of the store batch
+            ' above do not change it.
             TB_ITENS_VENDAS = _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, False, True)
 
 
