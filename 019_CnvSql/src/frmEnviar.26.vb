@@ -111,7 +111,7 @@ Partial Public Class frmEnviar
                                     For indexItem As Integer = 0 To .strItens.Length - 1
                                         sSQL = String.Empty
 
-                                        If sEstoque.IndexOf(.strItens(indexItem).sCOD_PRODUTO & ";") < 0 Then
+                                        If (";" & sEstoque).IndexOf(";" & .strItens(indexItem).sCOD_PRODUTO & ";") < 0 Then
                                             sEstoque = sEstoque & .strItens(indexItem).sCOD_PRODUTO & ";"
 
                                             dtDados = New DataTable
@@ -307,6 +307,9 @@ Partial Public Class frmEnviar
                     Next
 
                     If Not spErro.ToString = String.Empty Then
+                        sVdaErro = spErro.ToString
+                        sDtaErro = sDtVenda
+                        GravaDados = False
                     End If
 
                 Else
