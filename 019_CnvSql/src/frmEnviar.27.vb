@@ -134,8 +134,8 @@ Partial Public Class frmEnviar
                                 .sDDD_TELEFONE = String.Empty
                                 ' For card rows the NR_FONE and TP_CAR columns carry the card
                                 ' description and card flag.
-                                .sDSC_CARTAO = dtTmp.Rows(i)("NR_FONE")
-                                .sFLG_CARTAO = dtTmp.Rows(i)("TP_CAR")
+                                .sDSC_CARTAO = dtTmp.Rows(i)("NR_FONE").ToString
+                                .sFLG_CARTAO = dtTmp.Rows(i)("TP_CAR").ToString
                                 .sFLG_TITULO_FINANCEIRO = "A"
                                 .sSTS_TITULO_FINANCEIRO = "A"
                                 .dVLR_PAGAMENTO = 0
