@@ -51,8 +51,8 @@ Partial Public Class frmEnviar
                     ' An item counts as a duplicate when four fields all match: product code,
                     ' id_seqfis, sale number and sale date. The code is built the same way as
                     ' sCOD_PRODUTO below, so the comparison lines up with stored items.
-                    If aItens(iCont1).sCOD_PRODUTO = Auxiliares.Publicas.objSTR.PadL(drItem.Item("cd_eanpr").ToString.Trim,
-                                                                               13, " "c).Trim AndAlso aItens(iCont1).iIDE_SEQFIS = CInt(drVdre("id_seqfis").Trim) AndAlso
+                    If aItens(iCont1).sCOD_PRODUTO = If(drItem.Item("cd_eanpr").ToString.Trim <> String.Empty, Auxiliares.Publicas.objSTR.PadL(drItem.Item("cd_eanpr").ToString.Trim,
+                                                                               13, " "c).Trim, drItem("cd_prd").ToString.Trim) AndAlso aItens(iCont1).iIDE_SEQFIS = CInt(drVdre("id_seqfis").Trim) AndAlso
                        aItens(iCont1).sNRO_MOVIMENTACAO = drVdre("nr_vda").ToString.Trim AndAlso aItens(iCont1).sDTA_MOVIMENTACAO = sDtaVenda Then
                         bAchou = True
                         Exit For
@@ -156,7 +156,7 @@ Partial Public Class frmEnviar
 
                 If drItem.Item("vl_pmu").ToString.Trim = "" Then
                     aItens(aItens.Length - 1).dVLR_PMU = 0
-                ElseIf CDec(drItem.Item("pc_cnvcp")) = 0 Then
+                ElseIf drItem.Item("pc_cnvcp").ToString.Trim = "" OrElse CDec(drItem.Item("pc_cnvcp")) = 0 Then
                     aItens(aItens.Length - 1).dVLR_PMU = drItem.Item("vl_pmu")
                 Else
                     aItens(aItens.Length - 1).dVLR_PMU = CDec(drItem.Item("vl_pmu")) / CDec(drItem.Item("pc_cnvcp"))
@@ -173,7 +173,7 @@ Partial Public Class frmEnviar
                 aItens(aItens.Length - 1).sCURVA_RANKQ = drItem("cl_rankq")
                 aItens(aItens.Length - 1).sCURVA_RANKV = drItem("cl_rankv")
                 aItens(aItens.Length - 1).dPER_MARGEM = drItem("pc_mark")
-                If Not drItem("cd_endpr") Is Nothing Then
+                If Not IsDBNull(drItem("cd_endpr")) Then
                     ' Addresses longer than 10 characters are dropped, not truncated.
                     If drItem("cd_endpr").ToString.Length > 10 Then
                         aItens(aItens.Length - 1).sCOD_ENDERECO = String.Empty
@@ -222,10 +222,10 @@ Partial Public Class frmEnviar
                 Else
                     aItens(aItens.Length - 1).sCOD_TRIBUTACAO = sCodTributacao
                 End If
-                ' Description and CFOP always come from the first row of dtTabdiv. The CFOP keeps
+                ' Description and CFOP come from the matched row. The CFOP keeps
                 ' only the part before "/".
-                aItens(aItens.Length - 1).sDSC_CLASSIFICACAO = dtTabdiv.Rows(0).Item("ds_tab")
-                aItens(aItens.Length - 1).sNRO_CFOP = objSTR.RetString(dtTabdiv.Rows(0).Item("cd_aux1"), "/", 1).ToString.Trim
+                aItens(aItens.Length - 1).sDSC_CLASSIFICACAO = drPais(0).Item("ds_tab")
+                aItens(aItens.Length - 1).sNRO_CFOP = objSTR.RetString(drPais(0).Item("cd_aux1"), "/", 1).ToString.Trim
             Else
                 aItens(aItens.Length - 1).sCOD_PIS = String.Empty
                 If sCodTributacao.Trim = String.Empty Then
