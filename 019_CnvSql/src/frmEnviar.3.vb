@@ -95,7 +95,7 @@ Partial Public Class frmEnviar
 
                         Case 0, -2
 
-                            If Not Conectar("ARQUIVO_MAGNETICO") Then Exit Function
+                            If Not Conectar("ARQUIVO_MAGNETICO") Then Return False
 
                             IND -= 1
 
@@ -167,7 +167,7 @@ Partial Public Class frmEnviar
                     dtMil1 = ClassDbf.DadosBanco(Cod_Banco, st_reg)
 
                     If dtMil1.Rows.Count > 0 Then ' se  retorna valor , vou pegar o tamanho dos campos
-                        iAux = Len(dtMil1.Rows(0).Item("nr_fone"))
+                        iAux = Len(Trim(dtMil1.Rows(0).Item("nr_fone")))
                     End If
 
                     If dtDbf.Rows(IND).Item("cd_bco").ToString.Trim.Length = 4 Then
@@ -244,9 +244,9 @@ Partial Public Class frmEnviar
                                 .AddWithValue("@INSCRICAOESTADUAL", Trim(dtMil1.Rows(0).Item("nr_doc2")))
                                 .AddWithValue("@NROCEP", Trim(dtMil1.Rows(0).Item("nr_cep")))
 
-                                If dtMil1.Rows(0).Item("nr_fone") <> String.Empty AndAlso _
+                                If iAux > 8 AndAlso dtMil1.Rows(0).Item("nr_fone") <> String.Empty AndAlso _
                                     Trim(dtMil1.Rows(0).Item("nr_fone")).Substring(0, 1) = "0" Then ' nroDDD
-                                    .AddWithValue("@NRODDD", Trim(dtMil1.Rows(0).Item("nr_fone").Substring(0, 1)))
+                                    .AddWithValue("@NRODDD", Trim(dtMil1.Rows(0).Item("nr_fone").Substring(0, iAux - 8)))
                                 Else
                                     .AddWithValue("@NRODDD", "")
                                 End If
@@ -285,7 +285,7 @@ Partial Public Class frmEnviar
 
                             Case 0, -2
 
-                                If Not Conectar("BANCOS") Then Exit Function
+                                If Not Conectar("BANCOS") Then Return False
 
                                 IND -= 1
 
@@ -512,7 +512,7 @@ Partial Public Class frmEnviar
                                                    cod_cons, _
                                                    .Item("ds_depn").ToString.Trim.Replace("'", ""), _
                                                    DBNull.Value, _
-                                                   Convert.ToDecimal(.Item("vl_limcr").ToString), _
+                                                   Convert.ToDecimal(If(.Item("vl_limcr").ToString = String.Empty, "0", .Item("vl_limcr").ToString)), _
                                                    DBNull.Value, _
                                                    .Item("st_reg").ToString.Trim(), _
                                                    .Item("cd_depn1").ToString.Trim()) & vbNewLine
