@@ -230,10 +230,9 @@ Partial Public Class frmEnviar
                         .sCOD_LOJA = sCodLoja
 
                         If sStsVda = "C" Then
-                            ' For a cancelled sale the date is taken from the previous element of
-                            ' strvda. This needs at least two elements, or the index is -1 and it
-                            ' throws.
-                            .sDTA_HRA_VENDA = strvda(strvda.Length - 2).strVenda.sDTA_HRA_VENDA
+                            ' For a cancelled sale the date is taken from this sale's element of
+                            ' strvda, which already holds the cancellation date.
+                            .sDTA_HRA_VENDA = strvda(strvda.Length - 1).strVenda.sDTA_HRA_VENDA
                         Else
                             .sDTA_HRA_VENDA = drVdae("DT_EMIS").trim & " " & drVdae("HR_MOV").trim
 
@@ -273,7 +272,7 @@ Partial Public Class frmEnviar
                         .sCOD_LOJA = sCodLoja
 
                         If sStsVda = "C" Then
-                            .sDTA_HRA_VENDA = strvda(strvda.Length - 2).strVenda.sDTA_HRA_VENDA
+                            .sDTA_HRA_VENDA = strvda(strvda.Length - 1).strVenda.sDTA_HRA_VENDA
                         Else
                             .sDTA_HRA_VENDA = drVdae("DT_EMIS").trim & " " & drVdae("HR_MOV").trim
                         End If
