@@ -310,7 +310,9 @@ Partial Public Class frmEnviar
             strItem.sNRO_CRM = drItem.Item("CD_CRM").ToString.Trim
             strItem.sNRO_RECEITA = drItem.Item("CD_RCTA").ToString.Trim
             strItem.sSTS_ITEM_ORCAMENTO = drItem.Item("ST_REG").ToString.Trim
-            strItem.iDIA_DURACAO = drItem.Item("NR_DUR").ToString.Trim
+            If drItem.Item("NR_DUR").ToString.Trim <> String.Empty Then
+                strItem.iDIA_DURACAO = drItem.Item("NR_DUR").ToString.Trim
+            End If
             strItem.iIDE_SEQFIS = iIdeSeqfis
 
             ' An empty value leaves the field as the new instance has it. In that case the
