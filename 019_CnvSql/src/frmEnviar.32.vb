@@ -12,9 +12,9 @@ Partial Public Class frmEnviar
             strOr = New ClassEstrutura.TB_ORCAMENTOS
             strOr.sCOD_ATENDENTE = drOrc("CD_USER").ToString.Trim
             strOr.sCOD_CLIENTE = drOrc("CD_CLI").ToString.Trim
-            ' The emptiness test runs on the untrimmed value, so a CD_DEPN1 holding only spaces
-            ' still wins and stores an empty dependent code.
-            If drOrc("CD_DEPN1").ToString <> String.Empty Then
+            ' The emptiness test runs on the trimmed value, so a CD_DEPN1 holding only spaces
+            ' falls back to CD_DEPN.
+            If drOrc("CD_DEPN1").ToString.Trim <> String.Empty Then
                 strOr.sCOD_DEPENDENTE = drOrc("CD_DEPN1").ToString.Trim
             Else
                 strOr.sCOD_DEPENDENTE = drOrc("CD_DEPN").ToString.Trim
@@ -107,10 +107,10 @@ Partial Public Class frmEnviar
             ' Without a configured local database nothing is read.
             If _bLocal Then
 
-                ' The loop runs DateDiff - 1 times from the start date, so the final date itself
-                ' is never read. For dates two days apart, only the start day and the next day are
-                ' converted, and equal dates convert nothing.
-                For dDiaNota As Integer = 0 To DateDiff(DateInterval.Day, oData.SToD(sDtInicio), oData.SToD(sDtFinal)) - 1
+                ' The loop runs DateDiff + 1 times from the start date, so the final date itself
+                ' is also read. For dates two days apart, the start day, the next day and the final
+                ' day are converted, and equal dates convert that single day.
+                For dDiaNota As Integer = 0 To DateDiff(DateInterval.Day, oData.SToD(sDtInicio), oData.SToD(sDtFinal))
                     sDtVenda = oData.DToS(oData.SToD(sDtInicio).AddDays(dDiaNota))
                     dtVenda = ClassCaixa.BuscaVdaeStatus("A", sDtVenda, String.Empty)
                     If dtVenda.Rows.Count > 0 Then
@@ -141,14 +141,15 @@ Partial Public Class frmEnviar
                                 Next
 
                                 ' The quote header and its item inserts go out together in one
-                                ' command. The builder is emptied only when that call reports
-                                ' success.
+                                ' command. The builder is emptied after that call, whether it
+                                ' reports success or not.
                                 If sL_Insert.ToString() <> String.Empty Then
                                     _oComandoLocal.CommandText = sL_Insert.ToString() + vbNewLine
                                     If _sqlAdapter.GenericExecSqlNonQuery(_oComandoLocal, True, bExisteOrcamento, True, True) Then
                                         sL_Insert.Clear()
                                     Else
                                         Mensagem("Não Foi Possivel Gravar Orcamento " & strOr.sNRO_ORCAMENTO & " " & strOr.sDTA_ORCAMENTO, False)
+                                        sL_Insert.Clear()
                                     End If
                                 End If
 
@@ -219,7 +220,7 @@ Partial Public Class frmEnviar
             strNota.sNRO_SSERIE = String.Empty
             strNota.sNRO_TRANS = drNota("TR_NUM").ToString.Replace("'", "")
             strNota.sPLC_VEICULO = drNota("TR_PLACA").ToString.Replace("'", "")
-            strNota.sUF_ENDERECO = drNota("TR_ENDER").ToString.Replace("'", "")
+            strNota.sUF_ENDERECO = drNota("CD_UF").ToString()
             strNota.sUF_NOTA = drNota("CD_UF").ToString()
             strNota.sUF_TRANS = drNota("TR_UFCAR").ToString()
             strNota.dQTA_ITENS = CDec(drNota("QT_ITENS"))
@@ -350,7 +351,7 @@ Partial Public Class frmEnviar
                 strItem.dVLR_DESC_2 = Nothing
                 strItem.dVLR_DESC_3 = Nothing
                 If dr("PER_DESC_1").ToString <> String.Empty Then
-                    strItem.dVLR_DESC_TOTAL = dr("PER_DESC_1")
+                    strItem.dVLR_DESC_TOTAL = strItem.dVLR_DESC_1
 
                 End If
 
