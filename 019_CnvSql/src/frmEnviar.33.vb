@@ -154,6 +154,7 @@ Partial Public Class frmEnviar
                                         ' increment, so the same row is processed again.
                                         If ex.Number = -1 Then
                                             Mensagem("Não Foi Possível Adicionar Compra " & oNota.sNRO_NOTA & "-" & oNota.sDTA_HRA_NOTA & vbCrLf & _sMsgQueda, False)
+                                            If Not Conectar("COMPRA") Then Exit Sub
                                             i -= 1
                                         ElseIf ex.Number = 0 OrElse ex.Number = -2 Then
                                             If Not Conectar("COMPRA") Then Exit Sub
@@ -181,7 +182,7 @@ Partial Public Class frmEnviar
         Catch ex As Exception
             ' Any unexpected error stops the remaining days; the message names the last invoice
             ' that was being prepared.
-            Mensagem("Não Foi Possível Adicionar Compra " & oNota.sNRO_NOTA & "-" & oNota.sDTA_HRA_NOTA, False)
+            Mensagem("Não Foi Possível Adicionar Compra " & oNota.sNRO_NOTA & "-" & oNota.sDTA_HRA_NOTA & vbCrLf & ex.Message, False)
         End Try
     End Sub
     ''' <summary>
