@@ -30,7 +30,7 @@ Partial Public Class frmEnviar
             End If
 
             If strNota.sCOD_RELACIONA Is Nothing Then
-                strNota.sCOD_RELACIONA = ""
+                strNota.sCOD_RELACIONA = "''"
             Else
                 strNota.sCOD_RELACIONA = "'" + strNota.sCOD_RELACIONA.Replace("'", "''") + "'"
             End If
@@ -153,7 +153,7 @@ Partial Public Class frmEnviar
             End If
 
             If strNota.sNRO_CNPJ Is Nothing Then
-                strNota.sNRO_CNPJ = ""
+                strNota.sNRO_CNPJ = "''"
             Else
                 strNota.sNRO_CNPJ = "'" + strNota.sNRO_CNPJ.Replace("'", "''") + "'"
             End If
