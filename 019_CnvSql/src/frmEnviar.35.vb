@@ -368,23 +368,28 @@ Partial Public Class frmEnviar
                             ' invoice update and all its items.
                             oComando.CommandText = scriptPedidos.ToString 'puxa a variavel de script do comando
                             If Not _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, False, True) Then
-                                ' A False result only logs the order. It neither retries nor
-                                ' clears the script.
+                                ' A False result logs the order and clears the script. It does
+                                ' not retry.
                                 Mensagem("Não Foi Possível Adicionar Pedido " & oPedido.sNROPEDIDO & "-" & oPedido.IssueDate, False)
+                                scriptPedidos.Clear()
                             Else
-                                ' The script is cleared only after a successful send, a duplicate
-                                ' key, or a final error, so the next order starts from an empty
-                                ' batch in those cases.
+                                ' The script is cleared after every attempt, so the next order or
+                                ' retry starts from an empty batch.
                                 scriptPedidos.Clear()
                             End If
                         Catch ex As SqlException
                             If ex.Number = -1 Then '' Perdeu conexao
                                 Mensagem("Não Foi Possível Adicionar Pedido " & oPedido.sNROPEDIDO & "-" & oPedido.IssueDate & vbCrLf & _sMsgQueda, False)
                                 ' Lowering the loop index makes Next return to the same order, so
-                                ' after a lost connection the order is rebuilt and sent again. No
-                                ' reconnect happens on this path.
+                                ' after a lost connection and a reconnect the order is rebuilt and
+                                ' sent again. A failed reconnect ends the run.
+                                scriptPedidos.Clear()
+                                If Not Conectar("Pedido") Then
+                                    Exit Sub
+                                End If
                                 iPed -= 1
                             ElseIf ex.Number = 0 OrElse ex.Number = -2 Then 'estourou timeout
+                                scriptPedidos.Clear()
                                 ' SqlClient reports a command timeout as -2. A failed reconnect
                                 ' ends the whole run and leaves the remaining orders unsent. A
                                 ' successful one retries the current order.
