@@ -329,6 +329,7 @@ GravaDados:
 
                         With dtFin.Rows(iCont)
 
+                            iTpVda = 1
                             Select Case .Item("tp_opcx").ToString.Trim
                                 Case "DN" 'DINHEIRO
                                     iTpVda = 1
