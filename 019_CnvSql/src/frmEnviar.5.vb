@@ -82,7 +82,7 @@ Partial Public Class frmEnviar
                         ElseIf ex.Number = 0 OrElse ex.Number = -2 Then
                             ' A failed reconnect abandons the whole copy. Otherwise the same code
                             ' is retried.
-                            If Not Conectar(("CFOP")) Then Exit Function
+                            If Not Conectar(("CFOP")) Then Return False
                             lngX = lngX - 1
                         ElseIf ex.Number = 2627 Then  'Os dados ja existem no fox
                         Else
