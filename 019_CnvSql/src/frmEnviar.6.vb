@@ -51,6 +51,7 @@ Partial Public Class frmEnviar
             objINI.VarInis("Tributacao", "CodSit", sCodSit, CurDir() & "\" & "cnvsql.ini", "RW")
             objINI.VarInis("Tributacao", "PerSit", sCodSitPerc, CurDir() & "\" & "cnvsql.ini", "RW")
             objINI.VarInis("Tributacao", "Cfop", sCfop, CurDir() & "\" & "cnvsql.ini", "RW")
+            Dim sCfopIni As String = sCfop
 
             dtbTabdiv = ClassDbf.BuscaTabdiv("cd_clasfis", "")
 
@@ -145,7 +146,7 @@ Partial Public Class frmEnviar
                 sCodPisEnt = String.Empty
                 sCodCofinsEnt = String.Empty
                 IdeCfop = String.Empty
-                sCfop = String.Empty
+                sCfop = sCfopIni
 
                 ' Each row has its own Try, so one failing class does not stop the rest.
                 Try
