@@ -49,6 +49,7 @@ Partial Public Class frmEnviar
                         ' A blank code is reported by company name and is not recorded as the
                         ' resume marker.
                         If Trim(oDs.Rows(Linha).Item("CD_CLI")) <> String.Empty Then
+                            Dim sCodCliLocal As String = Trim(oDs.Rows(Linha).Item("CD_CLI"))
 
                             'Codigo Consumidor
                             oComando.CommandText = ComandoTxt.Codigo_Consumidor
@@ -162,7 +163,14 @@ Partial Public Class frmEnviar
                                         Linha -= 1
                                         Continue For
 
+                                    Else
+                                        Call Mensagem("CLIENTE Pesquisa SQL--> " & vbCrLf &
+                                                      "cod_cliente = " & Trim(oDs.Rows(Linha).Item("cd_cli")) & vbCrLf &
+                                                      "Mensagem : " & vbCrLf &
+                                                      ex.Message & vbCrLf &
+                                                      "Numero: " & ex.Number, False)
                                     End If
+                                    Continue For
                                 Catch ex As Exception
                                     Call Mensagem("CLIENTE Pesquisa--> " & vbCrLf &
                                                   "cod_cliente = " & Trim(oDs.Rows(Linha).Item("cd_cli")) & vbCrLf &
@@ -191,16 +199,19 @@ Partial Public Class frmEnviar
                                             ' existing server record is the one changed.
                                             oDs.Rows(Linha).Item("CD_CLI") = sCodClientes
 
-                                            Call ComandoCliente(oDs.Rows(Linha), sVendedora, True)
+                                            Try
+                                                Call ComandoCliente(oDs.Rows(Linha), sVendedora, True)
 
-                                            If _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True) Then
-                                                Call Mensagem("Cliente Atualizado " & Trim(sCodClientesAntes) & " - " & Trim(oDs.Rows(Linha).Item("DS_FANTA")) & " - " & Trim(oDs.Rows(Linha).Item("NR_CGCPF")) & " Para " & sCodClientes, False)
-                                            End If
+                                                If _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True) Then
+                                                    Call Mensagem("Cliente Atualizado " & Trim(sCodClientesAntes) & " - " & Trim(oDs.Rows(Linha).Item("DS_FANTA")) & " - " & Trim(oDs.Rows(Linha).Item("NR_CGCPF")) & " Para " & sCodClientes, False)
+                                                End If
 
-                                            ' Restoring the local code keeps the messages, the
-                                            ' third VerDados argument and the resume marker on the
-                                            ' local code.
-                                            oDs.Rows(Linha).Item("CD_CLI") = sCodClientesAntes
+                                            Finally
+                                                ' Restoring the local code keeps the messages, the
+                                                ' third VerDados argument and the resume marker on the
+                                                ' local code.
+                                                oDs.Rows(Linha).Item("CD_CLI") = sCodClientesAntes
+                                            End Try
 
                                         End If
 
@@ -217,11 +228,13 @@ Partial Public Class frmEnviar
                                             Linha -= 1
 
                                         ElseIf ex.Number = 0 OrElse ex.Number = -2 Then
-                                            ' Unlike the other handlers, the row is not retried
-                                            ' after reconnecting.
+                                            ' The row is retried after reconnecting.
                                             If Not Conectar("CLIENTE") Then
                                                 Exit Function
                                             End If
+
+                                            Linha -= 1
+                                            Continue For
 
                                         Else
                                             If ex.Number <> 2627 Then
@@ -304,7 +317,7 @@ Partial Public Class frmEnviar
 
                             ' The marker is written only for rows that reach this point. Rows that
                             ' leave through Continue For are not recorded.
-                            sCodCliIni = Trim(oDs.Rows(Linha).Item("CD_CLI"))
+                            sCodCliIni = sCodCliLocal
                             objINI.VarInis("Cliente", "Codigo", sCodCliIni, CurDir() & "\cnvsql.ini", "W")
                             ' Clearing the saved code lets every later row past the filter above.
                             sCodCliIni = String.Empty
