@@ -45,7 +45,7 @@ Partial Public Class frmEnviar
                 ' COLUNA = DS_FANTA, TIPO = C, TAMANHO = 25 
                 .AddWithValue("@NOME_FANTASIA", Trim(CStr(drCliente("DS_FANTA"))).Replace("'", ""))
                 ' COLUNA = NR_CEP, TIPO = C, TAMANHO = 10 
-                .AddWithValue("@NRO_CEP", Trim(CStr(drCliente("NR_CEP"))))
+                .AddWithValue("@NRO_CEP", Trim(CStr(drCliente("NR_CEP"))).Replace("-", "").Replace(".", ""))
                 ' COLUNA = DS_END, TIPO = C, TAMANHO = 40 
                 .AddWithValue("@NOME_LOGRADOURO", Trim(CStr(drCliente("DS_END"))).Replace("'", ""))
                 .AddWithValue("@NRO_IMOVEL", DBNull.Value)
@@ -182,6 +182,9 @@ Partial Public Class frmEnviar
                 ElseIf sFone.Length = 10 Then
                     sDDD = sFone.Substring(0, 2)
                     sFone = sFone.Substring(2, sFone.Length - 2)
+                ElseIf sFone.Length = 11 AndAlso Not sFone.StartsWith("0") Then
+                    sDDD = sFone.Substring(0, 2)
+                    sFone = sFone.Substring(2, sFone.Length - 2)
                 ElseIf sFone.Length >= 11 Then
                     sDDD = sFone.Substring(0, 3)
                     sFone = sFone.Substring(3, sFone.Length - 3)
@@ -214,9 +217,9 @@ Partial Public Class frmEnviar
                 .AddWithValue("@MUN", Trim(CStr(drCliente("DS_MUNIC"))))
 
                 If Trim(CStr(drCliente("NR_CEP"))) <> String.Empty Then
-                    ' The raw CEP value must convert to Int64. If it does not, the record fails
-                    ' and is reported through the catch below.
-                    .AddWithValue("@CEP", Convert.ToInt64(drCliente("NR_CEP")))
+                    ' The CEP value, without "-" and ".", must convert to Int64. If it does not,
+                    ' the record fails and is reported through the catch below.
+                    .AddWithValue("@CEP", Convert.ToInt64(Trim(CStr(drCliente("NR_CEP"))).Replace("-", "").Replace(".", "")))
                 Else
                     .AddWithValue("@CEP", DBNull.Value)
                 End If
