@@ -7,7 +7,7 @@ Partial Public Class frmEnviar
     ''' <summary>
     ''' Sends every row of dtconta: looks up each account by bank, agency, account and store, then
     ''' updates it if found or inserts it otherwise. Returns the result of the last row written, and
-    ''' False on an unexpected error outside the row loop.
+    ''' False on an unexpected error outside the row loop or when reconnecting fails.
     ''' </summary>
     Private Function Contas(ByVal dtconta) As Boolean
 
@@ -26,8 +26,8 @@ Partial Public Class frmEnviar
 
                 Call MostrarNatela("Conta", dtconta.Rows.Count - 1, i)
 
-                iTam = Len(dtconta.Rows(i).Item("nr_fone"))
-                iTamFax = Len(dtconta.Rows(i).Item("nr_fax"))
+                iTam = Len(RTrim(dtconta.Rows(i).Item("nr_fone")))
+                iTamFax = Len(RTrim(dtconta.Rows(i).Item("nr_fax")))
 
                 ' A four-character bank code keeps only its last three characters, e.g. "0341"
                 ' becomes "341". Other lengths are sent trimmed as they are.
@@ -92,7 +92,7 @@ Partial Public Class frmEnviar
                         If Trim(dtconta.Rows(i).Item("nr_fone")) = String.Empty Then
                             .AddWithValue("@NRODDD", "")
                         ElseIf Trim(dtconta.Rows(i).Item("nr_fone")).Substring(0, 1) = "0" Then
-                            .AddWithValue("@NRODDD", dtconta.Rows(i).Item("nr_fone").Substring(0, 3))
+                            .AddWithValue("@NRODDD", Microsoft.VisualBasic.Left(Trim(dtconta.Rows(i).Item("nr_fone")), 3))
                         Else
                             .AddWithValue("@NRODDD", "")
                         End If
@@ -146,7 +146,7 @@ Partial Public Class frmEnviar
                                           & _sMsgQueda & vbNewLine, True)
                         i -= 1
                     ElseIf oSqlConn.Number = 0 OrElse oSqlConn.Number = -2 Then
-                        If Conectar("CONTA") = False Then Exit Function
+                        If Conectar("CONTA") = False Then Return False
                         i -= 1
                     Else
                         ' 2627 is SQL Server's duplicate-key error, so a row that already exists
