@@ -200,7 +200,7 @@ Partial Public Class frmEnviar
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro btnSair_Click", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            btnSair.Enabled = False
+            btnSair.Enabled = True
         End Try
     End Sub
 
@@ -303,7 +303,7 @@ Partial Public Class frmEnviar
                 For Each dr As DataRow In dt.Rows
                     ' Resume rule: while sProduto holds a saved code, rows are skipped until
                     ' CD_PRD equals it. Once matched, sProduto stays set until the insert succeeds
-                    ' and is then cleared, so every later row is processed.
+                    ' or the user chooses to continue, and is then cleared, so every later row is processed.
                     If sProduto = String.Empty OrElse sProduto = dr("CD_PRD").ToString.Trim Then
                         oAlert.lblMSG.Text = "Gravando Dados Produto " & dr("CD_PRD").ToString.Trim
                         oAlert.lblMSG.Refresh()
@@ -327,6 +327,7 @@ Partial Public Class frmEnviar
                             If MessageBox.Show(Me, "Não Foi Possível Cadastrar Produto " & sProduto & ". Continue?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then
                                 Exit Function
                             End If
+                            sProduto = String.Empty
                         End If
                     Else
                         oAlert.lblMSG.Text = "Localizando Produto!"
