@@ -2125,18 +2125,18 @@ Public Class ADOSeven
 
             Try
                 'inicia transacao
-                objcmd.Connection.BeginTransaction()
+                objcmd.Transaction = objcmd.Connection.BeginTransaction()
 
                 'realiza leitura em uma sql string
                 objDataReader = objcmd.ExecuteReader()
 
                 'confirma alteracao
-                objcmd.Connection.BeginTransaction.Commit()
+                objcmd.Transaction.Commit()
 
             Catch ex As Exception
 
                 'descarta leitura
-                objcmd.Connection.BeginTransaction.Rollback()
+                If objcmd.Transaction IsNot Nothing Then objcmd.Transaction.Rollback()
 
             End Try
 
@@ -2285,6 +2285,7 @@ Public Class ADOSeven
                 If Connection.State = ConnectionState.Open Then
                     Connection.close()
                 End If
+                GenericDisconnect = True
             Catch objEx As Threading.ThreadAbortException
                 Throw objEx
             Catch ex As Exception
