@@ -199,7 +199,7 @@ Public Class FormLogSql
                 If UsuarioTextBox.Text.Trim <> String.Empty Then
                     _oComando.CommandText &= " AND COD_USUARIO_SISTEMA = '" & Replace(UsuarioTextBox.Text.Trim, "'", "''") & "'" & vbCrLf
                 End If
-                _oComando.CommandText = " UPDATE TB_USUARIO_SISTEMA SET " & vbCrLf & _
+                _oComando.CommandText &= " UPDATE TB_USUARIO_SISTEMA SET " & vbCrLf & _
                                         " ID_MODULO_LOGADO = NULL, " & vbCrLf & _
                                         " COD_LOJA_LOGADO = NULL " & vbCrLf
                 If UsuarioTextBox.Text.Trim <> String.Empty Then
@@ -215,6 +215,8 @@ Public Class FormLogSql
             End If
         Catch ex As Exception
             Throw New Exception("Erro LiberaUser" & vbCrLf & ex.Message)
+        Finally
+            Auxiliar.FechaShowAndNull(_oMsg)
         End Try
     End Sub
 
