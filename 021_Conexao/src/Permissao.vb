@@ -181,6 +181,8 @@ Public Class Permissao
         Catch ex As Exception
             Login = False
             Throw ex
+        Finally
+            fLogin.Dispose()
         End Try
 
     End Function
