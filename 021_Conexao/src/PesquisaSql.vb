@@ -94,6 +94,7 @@ Public Class PesquisaSql
                         End If
                     Else
                         consultaStringsql = comm & "order by nome_fantasia"
+                        command.CommandText = consultaStringsql
                         If _ADO.GenericReadSql(objTable, command, "CLIENTE", Nothing, True) Then
                             If objTable.Rows.Count > 0 Then
                                 drPesquisar = objTable.Rows(0)
@@ -106,7 +107,7 @@ Public Class PesquisaSql
                 Case "atualizar"
                     '-------Seleçao para atulizar cliente atual--------------------
                     objTable = New DataTable
-                    consultaStringsql = comm & "where TB_CLIENTE.COD_CLIENTE = '" & TextoSql(pesquisaString) & "' Order by nome_fantasia"
+                    consultaStringsql = comm & If(sGrupo = "" AndAlso sSetor = "" AndAlso sTipo = "", "where", "and") & " TB_CLIENTE.COD_CLIENTE = '" & TextoSql(pesquisaString) & "' Order by nome_fantasia"
 
                     command.CommandText = consultaStringsql
                     command.Connection = GenericConnection
@@ -135,10 +136,10 @@ Public Class PesquisaSql
                     '-------------Seleçao para cep de cliente----------------------
                     objTable = Nothing
                     If sGrupo = "" AndAlso sSetor = "" AndAlso sTipo = "" Then
-                        consultaStringsql = comm & "where TB_CLIENTE.NRO_CEP LIKE '" & Decimal.Parse(pesquisaString) & _
+                        consultaStringsql = comm & "where TB_CLIENTE.NRO_CEP LIKE '" & TextoSql(pesquisaString.Trim.Replace("-", "")) & _
                                                     "%'ORDER BY NOME_FANTASIA"
                     Else
-                        consultaStringsql = comm & "and TB_CLIENTE.NRO_CEP LIKE '" & Decimal.Parse(pesquisaString) & _
+                        consultaStringsql = comm & "and TB_CLIENTE.NRO_CEP LIKE '" & TextoSql(pesquisaString.Trim.Replace("-", "")) & _
                                                     "%'ORDER BY NOME_FANTASIA"
                     End If
 
@@ -158,7 +159,7 @@ Public Class PesquisaSql
 
                     If (sGrupo = "") AndAlso (sSetor = "") AndAlso (sTipo = "") Then
 
-                        If status.ToString = "" OrElse status Is Nothing Then
+                        If status Is Nothing OrElse status = "" Then
                             consultaStringsql = comm & "where TB_CLIENTE.NOME_FANTASIA LIKE '" & TextoSql(pesquisaString) & "%'" _
                                                    & "Order by nome_fantasia"
                         Else
@@ -167,7 +168,7 @@ Public Class PesquisaSql
                         End If
 
                     Else
-                        If status.ToString = "" OrElse status Is Nothing Then
+                        If status Is Nothing OrElse status = "" Then
                             consultaStringsql = comm & " and TB_CLIENTE.NOME_FANTASIA LIKE '" & TextoSql(pesquisaString) & _
                                 "%' ORDER BY NOME_FANTASIA"
                         Else
