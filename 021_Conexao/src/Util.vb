@@ -429,12 +429,14 @@ Public Class Util
             Dim request As FtpWebRequest = CType(WebRequest.Create(sCaminho), FtpWebRequest)
             request.Method = WebRequestMethods.Ftp.DownloadFile
             request.Credentials = New NetworkCredential(strFtp.sUsuario, strFtp.sPassword)
-            Dim responseStream As Stream = CType(request.GetResponse(), FtpWebResponse).GetResponseStream()
-            ' Encoding.Default is the system ANSI code page, so the file is decoded with it rather
-            ' than as UTF-8.
-            Dim reader As New StreamReader(responseStream, Encoding.Default)
-
-            sSite = reader.ReadToEnd
+            Using response As FtpWebResponse = CType(request.GetResponse(), FtpWebResponse)
+                Dim responseStream As Stream = response.GetResponseStream()
+                ' Encoding.Default is the system ANSI code page, so the file is decoded with it rather
+                ' than as UTF-8.
+                Using reader As New StreamReader(responseStream, Encoding.Default)
+                    sSite = reader.ReadToEnd
+                End Using
+            End Using
 
             ' Any local file with the same name is replaced.
             If File.Exists(sSalvar & strFtp.sNomeArq) Then File.Delete(sSalvar & strFtp.sNomeArq)
@@ -473,10 +475,12 @@ Public Class Util
             request.UseBinary = True
 
             Dim sizeStream As Stream = request.GetRequestStream()
-            sizeStream.Write(barray, 0, barray.Length)
-
-            sizeStream.Close()
-            sizeStream.Dispose()
+            Try
+                sizeStream.Write(barray, 0, barray.Length)
+            Finally
+                sizeStream.Close()
+                sizeStream.Dispose()
+            End Try
 
             response = CType(request.GetResponse(), FtpWebResponse)
             If response IsNot Nothing Then
@@ -493,6 +497,8 @@ Public Class Util
 
         Catch ex As Exception
             strFtp.sMsg &= " ERRO = > " & vbCrLf & ex.Message
+        Finally
+            If response IsNot Nothing Then response.Close()
         End Try
 
         Return bRet
@@ -574,7 +580,8 @@ Public Class Util
                     ElseIf dia = Val(Date.Now.Day) Then
                         dia = 30
                     End If
-                ElseIf Val(Date.Now.Month) > mes Then
+                ElseIf Val(Date.Now.Month) <= mes Then
+                    ano = ano - 1
                     mes = (12 - mes) + Val(Date.Now.Month)
                     If dia < Val(Date.Now.Day) Then
                         dia = Val(Date.Now.Day) - dia
@@ -584,7 +591,7 @@ Public Class Util
                         dia = 30
                     End If
                 End If
-            ElseIf data < Val(Date.Now.Year) Then
+            ElseIf data < Val(Date.Now.Month) Then
                 ano = Val(Date.Now.Year)
                 mes = Val(Date.Now.Month) - data
                 If dia < Val(Date.Now.Day) Then
@@ -598,7 +605,7 @@ Public Class Util
             ElseIf data > Val(Date.Now.Month) Then
 
 
-                ano = Val(Date.Now.Year)
+                ano = Val(Date.Now.Year) - 1
 
                 mes = 12 - data + Val(Date.Now.Month)
 
@@ -612,7 +619,7 @@ Public Class Util
 
             ElseIf data = Val(Date.Now.Month) Then
 
-                ano = Val(Date.Now.Year)
+                ano = Val(Date.Now.Year) - 1
                 mes = 12
 
                 If dia < Val(Date.Now.Day) Then
