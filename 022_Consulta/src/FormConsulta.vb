@@ -133,7 +133,7 @@ Public Class FormConsulta
             Try
                 ' Any exception here leaves the result False, so a new local connection is
                 ' attempted instead.
-                Conectar = _oComando.Connection = ConnectionState.Open
+                Conectar = _oComando.Connection.State = ConnectionState.Open
             Catch ex As Exception
 
             End Try
@@ -256,7 +256,11 @@ Public Class FormConsulta
                             End If
 
                             If sArq <> String.Empty Then
-                                ProdutoPictureBox.Image = New Bitmap(sArq)
+                                Dim oImgAnterior As Image = ProdutoPictureBox.Image
+                                Using oImgArquivo As New Bitmap(sArq)
+                                    ProdutoPictureBox.Image = New Bitmap(oImgArquivo)
+                                End Using
+                                If oImgAnterior IsNot Nothing Then oImgAnterior.Dispose()
                                 ProdutoPictureBox.Refresh()
                             Else
                                 ProdutoPictureBox.Image = Nothing
