@@ -469,7 +469,7 @@ Public Class CommandAutomatico
             StringCompraAut += " ORDER BY TB_PRODUTO_BASICO.DSC_PRODUTO " & vbNewLine
 
         Catch ex As Exception
-            StringCompraAut = -String.Empty
+            StringCompraAut = String.Empty
         End Try
 
     End Function
@@ -566,7 +566,7 @@ Public Class CommandAutomatico
             Case Is = 1
                 Return "JANEIRO"
             Case Is = 2
-                Return "FEVERREIRO"
+                Return "FEVEREIRO"
             Case Is = 3
                 Return "MARÇO"
             Case Is = 4
