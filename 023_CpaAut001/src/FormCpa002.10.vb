@@ -130,14 +130,14 @@ Partial Public Class FormCpa002
                             ' negative.
                             If cfSugestaoCalc > 0 OrElse (cfSugestao.dQtdVenda > 0 AndAlso _sSugestao = "N") Then
 
-                                ' Codes are stored wrapped in single quotes, so a real match is
-                                ' never at index 0. A result of 0 or less therefore means the code
+                                ' Codes are stored wrapped in single quotes, so the search includes
+                                ' the quotes. A negative result therefore means the code
                                 ' is not listed yet.
-                                If sbProd.ToString.Trim <> String.Empty AndAlso sbProd.ToString.IndexOf(_dtProduto.Rows(cfItem).Item("COD_PRODUTO").ToString) <= 0 Then
+                                If sbProd.ToString.Trim <> String.Empty AndAlso sbProd.ToString.IndexOf("'" & _dtProduto.Rows(cfItem).Item("COD_PRODUTO").ToString & "'") < 0 Then
                                     sbProd.Append(",")
                                 End If
 
-                                If sbProd.ToString.IndexOf(_dtProduto.Rows(cfItem).Item("COD_PRODUTO").ToString) <= 0 Then
+                                If sbProd.ToString.IndexOf("'" & _dtProduto.Rows(cfItem).Item("COD_PRODUTO").ToString & "'") < 0 Then
                                     ' Builds a list such as "'123'" + newline + ",'456'" +
                                     ' newline, with each comma before the next code.
                                     sbProd.AppendLine("'" & _dtProduto.Rows(cfItem).Item("COD_PRODUTO").ToString & "'")
