@@ -125,7 +125,7 @@ Partial Public Class FormCpa002
                         End If
                         _dtGrid.Rows.Add(_dtProduto.Rows(J)("COD_PRODUTO").ToString, sDescProduto,
                                 _dtProduto.Rows(J)("DSC_LINHA_PRODUTO").ToString, _dtProduto.Rows(J)("DSC_FANTASIA").ToString,
-                                 _dtProduto.Rows(J)("DSC_ATRIBUTO_1").ToString, _dtProduto.Rows(J)("DSC_ATRIBUTO_2").ToString, ProdutosDataGridView.Rows.Count + 1,
+                                 _dtProduto.Rows(J)("DSC_ATRIBUTO_1").ToString, _dtProduto.Rows(J)("DSC_ATRIBUTO_2").ToString, ProdutosDataGridView.Rows.Count + _dtGrid.Rows.Count + 1,
                                  _dtProduto.Rows(J)("NRO_DIAS").ToString)
                     End If
 
