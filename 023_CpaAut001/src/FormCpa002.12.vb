@@ -389,6 +389,8 @@ Partial Public Class FormCpa002
 
         Catch ex As Exception
             Throw New Exception("Erro Vencimento" & vbNewLine & ex.Message)
+        Finally
+            frmVenc.Dispose()
         End Try
 
     End Sub
