@@ -169,6 +169,8 @@ Partial Public Class FormCpa002
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro VerificaMinimo", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oFrmMin.Dispose()
         End Try
 
     End Sub
