@@ -133,6 +133,7 @@ Partial Public Class FormCpa002
             F2Button.Enabled = True
         Finally
             Auxiliares.Auxiliar.FechaShow(_oMsg)
+            _oFormVerCur.Dispose()
         End Try
 
     End Sub
@@ -177,7 +178,7 @@ Partial Public Class FormCpa002
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F6Button", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            F5Button.Enabled = True
+            F6Button.Enabled = True
         End Try
 
     End Sub
@@ -373,7 +374,11 @@ Partial Public Class FormCpa002
                                 If Not _drTrans Is Nothing Then
                                     MessageBox.Show(Me, "Transferência " & _drTrans("NRO_TRANSLOJA").ToString & "Gerada !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     Call Sair(False, False)
+                                Else
+                                    BackupTimer.Enabled = True
                                 End If
+                            Else
+                                BackupTimer.Enabled = True
                             End If
 
                         End If
@@ -391,6 +396,10 @@ Partial Public Class FormCpa002
             MessageBox.Show(Me, ex.Message, "Erro F12Button_click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             F12Button.Enabled = True
             BackupTimer.Enabled = True
+        Finally
+            _oFormCpa005.Dispose()
+            _oFormPreco.Dispose()
+            _oFormEntrega.Dispose()
         End Try
 
 
@@ -469,6 +478,7 @@ Partial Public Class FormCpa002
             End If
 
         Catch ex As Exception
+            BackupTimer.Enabled = False
             MessageBox.Show(Me, ex.Message, "Erro BackupTimer_Tick", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' After an error any running backup is aborted and the timer resumes, so backups keep
             ' being attempted.
