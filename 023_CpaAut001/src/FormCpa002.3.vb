@@ -125,7 +125,7 @@ Partial Public Class FormCpa002
         Dim chk = New DataGridViewCheckBoxColumn()
         chk.FalseValue = False
         chk.TrueValue = True
-        chk.ValueType = Type.GetType("Boolean")
+        chk.ValueType = GetType(Boolean)
         chk.Name = "Sel"
         chk.HeaderText = ""
         chk.Width = 30
@@ -147,32 +147,32 @@ Partial Public Class FormCpa002
                 .Columns.Add("Pendente", "Pendente")
                 .Columns("Pendente").Width = 70
                 .Columns("Pendente").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Pendente").ValueType = Type.GetType("Decimal")
+                .Columns("Pendente").ValueType = GetType(Decimal)
                 .Columns("Pendente").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("Estoque", "Estoque")
                 .Columns("Estoque").Width = 60
                 .Columns("Estoque").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Estoque").ValueType = Type.GetType("Decimal")
+                .Columns("Estoque").ValueType = GetType(Decimal)
                 .Columns("Estoque").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("EstoqueMinimo", "Minimo")
                 .Columns("EstoqueMinimo").Width = 55
                 .Columns("EstoqueMinimo").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("EstoqueMinimo").ValueType = Type.GetType("Decimal")
+                .Columns("EstoqueMinimo").ValueType = GetType(Decimal)
                 .Columns("EstoqueMinimo").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("DemandaInformada", "Informada")
                 .Columns("DemandaInformada").Width = 70
                 .Columns("DemandaInformada").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DemandaInformada").ValueType = Type.GetType("Decimal")
+                .Columns("DemandaInformada").ValueType = GetType(Decimal)
                 .Columns("DemandaInformada").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("DemandaCalculada", "Calculada")
                 .Columns("DemandaCalculada").Width = 70
                 .Columns("DemandaCalculada").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DemandaCalculada").ValueType = Type.GetType("Decimal")
+                .Columns("DemandaCalculada").ValueType = GetType(Decimal)
                 .Columns("DemandaCalculada").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("Atendido", "Atendido")
                 .Columns("Atendido").Width = 60
                 .Columns("Atendido").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Atendido").ValueType = Type.GetType("Decimal")
+                .Columns("Atendido").ValueType = GetType(Decimal)
                 ' Atendido is hidden but keeps index 6, between DemandaCalculada and Compra.
                 ' Leaving DemandaCalculada therefore skips straight to Compra.
                 .Columns("Atendido").Visible = False
@@ -180,25 +180,25 @@ Partial Public Class FormCpa002
                 .Columns.Add("Compra", "Compra")
                 .Columns("Compra").Width = 60
                 .Columns("Compra").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Compra").ValueType = Type.GetType("Decimal")
+                .Columns("Compra").ValueType = GetType(Decimal)
                 .Columns("Compra").DefaultCellStyle.Font = Me._oFont
                 .Columns("Compra").Visible = True
                 'FINAL COMPRA
                 .Columns.Add("Unitario", "Unitário")
                 .Columns("Unitario").Width = 60
                 .Columns("Unitario").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Unitario").ValueType = Type.GetType("Decimal")
+                .Columns("Unitario").ValueType = GetType(Decimal)
                 .Columns("Unitario").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("Total", "Total")
                 .Columns("Total").Width = 80
                 .Columns("Total").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Total").ValueType = Type.GetType("Decimal")
+                .Columns("Total").ValueType = GetType(Decimal)
                 .Columns("Total").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("Embalagem", "Embalagem")
                 .Columns("Embalagem").Width = 80
                 .Columns("Embalagem").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("Embalagem").Visible = False
-                .Columns("Embalagem").ValueType = Type.GetType("Decimal")
+                .Columns("Embalagem").ValueType = GetType(Decimal)
                 .Columns("Embalagem").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("Sugestao", "Sugestão")
                 .Columns("Sugestao").Width = 80
@@ -219,13 +219,13 @@ Partial Public Class FormCpa002
                 .Columns("Tributacao").Width = 80
                 .Columns("Tributacao").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("Tributacao").Visible = False
-                .Columns("Tributacao").ValueType = Type.GetType("Decimal")
+                .Columns("Tributacao").ValueType = GetType(Decimal)
                 .Columns("Tributacao").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("Margem", "Margem")
                 .Columns("Margem").Width = 80
                 .Columns("Margem").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("Margem").Visible = False
-                .Columns("Margem").ValueType = Type.GetType("Decimal")
+                .Columns("Margem").ValueType = GetType(Decimal)
                 .Columns("Margem").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("Atributo1", "Atributo1")
                 .Columns("Atributo1").Width = 80
@@ -271,13 +271,13 @@ Partial Public Class FormCpa002
                 .Columns("ValorCompra").Width = 80
                 .Columns("ValorCompra").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("ValorCompra").Visible = False
-                .Columns("ValorCompra").ValueType = Type.GetType("Decimal")
+                .Columns("ValorCompra").ValueType = GetType(Decimal)
                 .Columns("ValorCompra").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("ValorVenda", "Vlr Venda")
                 .Columns("ValorVenda").Width = 80
                 .Columns("ValorVenda").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("ValorVenda").Visible = False
-                .Columns("ValorVenda").ValueType = Type.GetType("Decimal")
+                .Columns("ValorVenda").ValueType = GetType(Decimal)
                 .Columns("ValorVenda").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("TRIBUTADO", "TRIBUTADO")
                 .Columns("TRIBUTADO").Width = 80
@@ -302,7 +302,7 @@ Partial Public Class FormCpa002
                 .Columns.Add("PMU", "PMU")
                 .Columns("PMU").Width = 70
                 .Columns("PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("PMU").ValueType = Type.GetType("Decimal")
+                .Columns("PMU").ValueType = GetType(Decimal)
                 .Columns("PMU").DefaultCellStyle.Font = Me._oFont
                 .Columns("PMU").Visible = False
 
@@ -311,44 +311,44 @@ Partial Public Class FormCpa002
                 .Columns.Add("CalcSug", "CalcSug")
                 .Columns("CalcSug").Width = 70
                 .Columns("CalcSug").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("CalcSug").ValueType = Type.GetType("Decimal")
+                .Columns("CalcSug").ValueType = GetType(Decimal)
                 .Columns("CalcSug").DefaultCellStyle.Font = Me._oFont
                 .Columns("CalcSug").Visible = False
                 .Columns.Add("DemandaInformadadia", "Dem. Info.")
                 .Columns("DemandaInformadadia").Width = 70
                 .Columns("DemandaInformadadia").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DemandaInformadadia").ValueType = Type.GetType("Decimal")
+                .Columns("DemandaInformadadia").ValueType = GetType(Decimal)
                 .Columns("DemandaInformadadia").DefaultCellStyle.Font = Me._oFont
                 .Columns("DemandaInformadadia").Visible = False
                 .Columns.Add("DemandaCalculadadia", "Dem. Calc.")
                 .Columns("DemandaCalculadadia").Width = 70
                 .Columns("DemandaCalculadadia").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DemandaCalculadadia").ValueType = Type.GetType("Decimal")
+                .Columns("DemandaCalculadadia").ValueType = GetType(Decimal)
                 .Columns("DemandaCalculadadia").DefaultCellStyle.Font = Me._oFont
                 .Columns("DemandaCalculadadia").Visible = False
                 .Columns.Add("dias", "Dias")
                 .Columns("dias").Width = 70
                 .Columns("dias").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("dias").ValueType = Type.GetType("Integer")
+                .Columns("dias").ValueType = GetType(Integer)
                 .Columns("dias").DefaultCellStyle.Font = Me._oFont
                 .Columns("dias").Visible = False
                 .Columns.Add("QTAESTOQUEMINIMO", "QTAESTOQUEMINIMO")
                 .Columns("QTAESTOQUEMINIMO").Width = 70
                 .Columns("QTAESTOQUEMINIMO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("QTAESTOQUEMINIMO").ValueType = Type.GetType("Decimal")
+                .Columns("QTAESTOQUEMINIMO").ValueType = GetType(Decimal)
                 .Columns("QTAESTOQUEMINIMO").DefaultCellStyle.Font = Me._oFont
                 .Columns("QTAESTOQUEMINIMO").Visible = False
                 .Columns.Add("orcamento", "orcamento")
                 .Columns("orcamento").Width = 80
                 .Columns("orcamento").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("orcamento").Visible = False
-                .Columns("orcamento").ValueType = Type.GetType("Decimal")
+                .Columns("orcamento").ValueType = GetType(Decimal)
                 .Columns("orcamento").DefaultCellStyle.Font = Me._oFont
                 .Columns.Add("venda", "venda")
                 .Columns("venda").Width = 80
                 .Columns("venda").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("venda").Visible = False
-                .Columns("venda").ValueType = Type.GetType("Decimal")
+                .Columns("venda").ValueType = GetType(Decimal)
                 .Columns("venda").DefaultCellStyle.Font = Me._oFont
                 ' 19-09-2020
                 .Columns.Add("cod_unidade", "UnidadeProduto")
@@ -362,7 +362,7 @@ Partial Public Class FormCpa002
                 .Columns("qtd_encomenda").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("qtd_encomenda").Visible = False
                 ' 23-10-2020
-                .Columns("venda").ValueType = Type.GetType("Decimal")
+                .Columns("qtd_encomenda").ValueType = GetType(Decimal)
                 .Columns("qtd_encomenda").DefaultCellStyle.Font = Me._oFont
             End With
         Catch excecao As Exception
