@@ -100,7 +100,7 @@ Partial Public Class FormCpa002
                     .Columns.Add("dias", "Dias")
                     .Columns("dias").Width = 70
                     .Columns("dias").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                    .Columns("dias").ValueType = Type.GetType("Integer")
+                    .Columns("dias").ValueType = GetType(Integer)
                     .Columns("dias").DefaultCellStyle.Font = _oFont
                     .Columns("dias").Visible = False
                     _dtGrid.Columns.Add("dias")
@@ -338,7 +338,7 @@ Partial Public Class FormCpa002
                         .Columns.Add("QTAESTOQUEMINIMO" & _arrCodLoja(I1), "QTAESTOQUEMINIMO")
                         .Columns("QTAESTOQUEMINIMO" & _arrCodLoja(I1)).Width = 70
                         .Columns("QTAESTOQUEMINIMO" & _arrCodLoja(I1)).DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                        .Columns("QTAESTOQUEMINIMO" & _arrCodLoja(I1)).ValueType = Type.GetType("Decimal")
+                        .Columns("QTAESTOQUEMINIMO" & _arrCodLoja(I1)).ValueType = GetType(Decimal)
                         .Columns("QTAESTOQUEMINIMO" & _arrCodLoja(I1)).DefaultCellStyle.Font = _oFont
                         .Columns("QTAESTOQUEMINIMO" & _arrCodLoja(I1)).Visible = False
                         _dtGrid.Columns.Add("QTAESTOQUEMINIMO" & _arrCodLoja(I1))
@@ -354,7 +354,7 @@ Partial Public Class FormCpa002
                         .Columns("orcamento" & _arrCodLoja(I1)).Width = 80
                         .Columns("orcamento" & _arrCodLoja(I1)).DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                         .Columns("orcamento" & _arrCodLoja(I1)).Visible = False
-                        .Columns("orcamento" & _arrCodLoja(I1)).ValueType = Type.GetType("Decimal")
+                        .Columns("orcamento" & _arrCodLoja(I1)).ValueType = GetType(Decimal)
                         .Columns("orcamento" & _arrCodLoja(I1)).DefaultCellStyle.Font = _oFont
                         _dtGrid.Columns.Add("orcamento" & _arrCodLoja(I1))
 
@@ -362,7 +362,7 @@ Partial Public Class FormCpa002
                         .Columns("venda" & _arrCodLoja(I1)).Width = 80
                         .Columns("venda" & _arrCodLoja(I1)).DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                         .Columns("venda" & _arrCodLoja(I1)).Visible = False
-                        .Columns("venda" & _arrCodLoja(I1)).ValueType = Type.GetType("Decimal")
+                        .Columns("venda" & _arrCodLoja(I1)).ValueType = GetType(Decimal)
                         .Columns("venda" & _arrCodLoja(I1)).DefaultCellStyle.Font = _oFont
                         _dtGrid.Columns.Add("venda" & _arrCodLoja(I1))
 
@@ -371,7 +371,7 @@ Partial Public Class FormCpa002
                         .Columns("qtd_encomenda" & _arrCodLoja(I1)).Width = 80
                         .Columns("qtd_encomenda" & _arrCodLoja(I1)).DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                         .Columns("qtd_encomenda" & _arrCodLoja(I1)).Visible = False
-                        .Columns("qtd_encomenda" & _arrCodLoja(I1)).ValueType = Type.GetType("Decimal")
+                        .Columns("qtd_encomenda" & _arrCodLoja(I1)).ValueType = GetType(Decimal)
                         .Columns("qtd_encomenda" & _arrCodLoja(I1)).DefaultCellStyle.Font = _oFont
                         _dtGrid.Columns.Add("qtd_encomenda" & _arrCodLoja(I1))
 
