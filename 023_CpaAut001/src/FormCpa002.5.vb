@@ -128,6 +128,8 @@ Partial Public Class FormCpa002
             End If
         Catch exc As Exception
             MessageBox.Show(Me, exc.Message, "Erro GeraTXT", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oFormCom002.Dispose()
         End Try
         '---------------------------------------------------------------------------------------
     End Sub
@@ -139,6 +141,7 @@ Partial Public Class FormCpa002
         Dim i As Integer
         Dim j As Integer
         Dim Cell As DataGridViewRow
+        Dim bGravado As Boolean = False
         '#############################################################################################
         Try
             ' With an empty grid nothing is rotated or written, so an existing restore file is
@@ -191,15 +194,16 @@ Partial Public Class FormCpa002
                 ' The restore file was deleted above when it existed, so this append always starts
                 ' a new file from the current grid.
                 File.AppendAllText(_sRestore, oTexto.ToString())
+                bGravado = True
             End If
         Catch exc1 As ThreadAbortException
         Catch exc As Exception
             MessageBox.Show(Me, exc.Message, "GravaBuckup", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            ' This runs on every exit, including after a failed write, so the .BKP copy only
-            ' exists while this method runs. Ativa(True) is likewise always called, even when the
+            ' The .BKP copy is deleted only after the new restore file was written, so a failed
+            ' write keeps it. Ativa(True) is always called, even when the
             ' grid is empty.
-            If File.Exists(sPathArq & "CPA" & sUser & ".BKP") Then File.Delete(sPathArq & "CPA" & sUser & ".BKP")
+            If bGravado AndAlso File.Exists(sPathArq & "CPA" & sUser & ".BKP") Then File.Delete(sPathArq & "CPA" & sUser & ".BKP")
             Ativa(True)
         End Try
     End Sub
