@@ -34,7 +34,7 @@ Partial Public Class FormCpa002
                 ' Purchase columns are named "COMPRA" plus a store code. Removing "COMPRA" leaves
                 ' the store suffix used to build the other per-store column names, e.g. "COMPRA03"
                 ' gives "03".
-                If ProdutosDataGridView.Columns(iCol).Name.ToUpper.IndexOf("COMPRA") >= 0 Then
+                If ProdutosDataGridView.Columns(iCol).Name.ToUpper.StartsWith("COMPRA") Then
 
                     sCod = ProdutosDataGridView.Columns(iCol).Name
                     sCod = sCod.ToUpper.Replace("COMPRA", "")
