@@ -43,7 +43,7 @@ Partial Public Class FormCpa002
                             If Not _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True) Then
                                 InsertProdPed = False
                                 MessageBox.Show(Me, "Não Foi Possível Gravar Produtos no Pedido!", "Erro InsertProdPed", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                Continue For
+                                Exit Function
                             Else
                                 sbIns.Clear()
                             End If
@@ -52,13 +52,16 @@ Partial Public Class FormCpa002
                                 Conexao.Util.Registra_Ocor("DeadLock : " & _drPedidoNew.Item("NRO_PEDIDO") & "=>" & _drPedidoNew.Item("NRO_PEDIDO") & " Tentando Novamente.", objDATA.DToS(drEmpresa("DTA_FATURAMENTO")), ProPublicas.sCodLoja, "I", _drPedidoNew.Item("IDE_PEDIDO"), ProPublicas.sUser, _oComando.Connection)
                                 System.Threading.Thread.Sleep(10000)
                                 If _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True) Then
+                                    sbIns.Clear()
                                 Else
                                     InsertProdPed = False
                                     System.Windows.Forms.MessageBox.Show("Não Foi Possivel Adicionar os Produtos!", "Atenção", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
-                                    Continue For
+                                    Exit Function
                                 End If
                             Else
                                 MessageBox.Show(ex.Message, "Erro Insert Prod Pedido", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                InsertProdPed = False
+                                Exit Function
                             End If
                         End Try
                     End If
@@ -71,7 +74,7 @@ Partial Public Class FormCpa002
                     _oMsg.lblMSG.Refresh()
                     _oMsg.Refresh()
                     Application.DoEvents()
-                    InsertProdPed = _oAdo.GenericExecSqlNonQuery(_oComando, True, False, False, True)
+                    If Not _oAdo.GenericExecSqlNonQuery(_oComando, True, False, False, True) Then Exit Function
                 Catch ex As Data.SqlClient.SqlException
                     If ex.Number = 1205 Then
                         Conexao.Util.Registra_Ocor("DeadLock : " & _drPedidoNew.Item("NRO_PEDIDO") & "=>" & _drPedidoNew.Item("NRO_PEDIDO") & " Tentando Novamente.", objDATA.DToS(drEmpresa("DTA_FATURAMENTO")), ProPublicas.sCodLoja, "I", _drPedidoNew.Item("IDE_PEDIDO"), ProPublicas.sUser, _oComando.Connection)
@@ -80,9 +83,12 @@ Partial Public Class FormCpa002
                         Else
                             InsertProdPed = False
                             System.Windows.Forms.MessageBox.Show("Não Foi Possivel Adicionar os Produtos!", "Atenção", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                            Exit Function
                         End If
                     Else
                         MessageBox.Show(ex.Message, "Erro Insert Prod Pedido", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        InsertProdPed = False
+                        Exit Function
                     End If
                 End Try
             End If
@@ -189,7 +195,7 @@ Partial Public Class FormCpa002
                     _oComando.Parameters.AddWithValue("@NROPEDIDO", sNroPed)
                     dt = New DataTable
                     _drPedidoNew = Nothing
-                    If _oAdo.GenericReadSql(dt, _oComando, "Pedido", Nothing, False) AndAlso dt.Rows.Count > 0 Then
+                    If _oAdo.GenericReadSql(dt, _oComando, "Pedido", Nothing, False) AndAlso dt.Rows.Count >= 0 Then
                         _drPedidoNew = dt.Rows(0)
                     End If
                 End If
