@@ -291,15 +291,15 @@ Partial Public Class FormCpa002
                                     ' which keeps the list in the form 'A',<newline>'B' with no
                                     ' trailing comma.
                                     If Not sCodProduto.ToString.Trim = String.Empty Then
-                                        ' Every code is stored quoted, so a real match starts at
-                                        ' position 1 or later; -1 and 0 both count as not listed
+                                        ' Every code is stored quoted, so the quoted code is
+                                        ' searched; -1 counts as not listed
                                         ' yet.
-                                        If sCodProduto.ToString.IndexOf(_dtProduto.Rows(i)("COD_PRODUTO").ToString) <= 0 Then
+                                        If sCodProduto.ToString.IndexOf("'" & _dtProduto.Rows(i)("COD_PRODUTO").ToString.Replace("'", "''") & "'") < 0 Then
                                             sCodProduto.Append(",")
                                         End If
                                     End If
 
-                                    If sCodProduto.ToString.IndexOf(_dtProduto.Rows(i)("COD_PRODUTO").ToString) <= 0 Then
+                                    If sCodProduto.ToString.IndexOf("'" & _dtProduto.Rows(i)("COD_PRODUTO").ToString.Replace("'", "''") & "'") < 0 Then
                                         sCodProduto.AppendLine("'" & _dtProduto.Rows(i)("COD_PRODUTO").ToString.Replace("'", "''") & "'")
                                     End If
                                 Next
@@ -374,6 +374,8 @@ Partial Public Class FormCpa002
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro Multiloja", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            Auxiliares.Auxiliar.FechaShow(_oMsg)
         End Try
     End Sub
 
