@@ -174,26 +174,33 @@ Public Class FormPreco
         Dim drPedido As DataRow = Nothing
 
         Dim bBruto As Boolean = False
+        Dim bFalha As Boolean = False
 
         Try
 
             For i As Integer = 0 To _drFab.Length - 1
                 ' Messages appear only for suppliers that produced an order (bBruto True). If no
                 ' supplier had a chosen product, bRet stays False and F12 leaves the form open.
-                ' Each supplier that writes or fails sets bRet again, so the last one decides the
-                ' result.
+                ' Any supplier that fails makes the result False. The choices of a supplier whose
+                ' order was written are cleared, so a later F12 does not order them again.
                 If InsertPedido(_drFab(i).Item("COD_FORNECEDOR"), drPedido, bBruto) Then
                     If bBruto = True Then
                         MessageBox.Show(Me, "Pedido " & drPedido("NRO_PEDIDO").ToString & " Gerado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         bRet = True
+                        For Each oRow As DataGridViewRow In ProdutoDataGridView.Rows
+                            oRow.Cells(_drFab(i).Item("COD_FORNECEDOR") & "FORNECEDOR").Style.ForeColor = Color.Black
+                        Next
                     End If
                 Else
+                    bFalha = True
                     If bBruto = True Then
                         MessageBox.Show(Me, "Não Foi Possivel Gerar Pedido.Entre em Contato com Seu Suporte !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         bRet = False
                     End If
                 End If
             Next
+            If bFalha Then bRet = False
+            verificaTotais()
 
         Catch ex As SqlClient.SqlException
             ' 2627 is SQL Server's unique key violation. It is reported here as a repeated order
@@ -706,7 +713,7 @@ Public Class FormPreco
                 If ProdutoDataGridView.Rows(i).Cells(iColFor).Style.ForeColor = Color.Red Then
 
                     For x As Integer = 0 To _dgProduto.RowCount - 1
-                        If _dgProduto.Rows(x).Cells("CODIGO").Value = ProdutoDataGridView.Rows(i).Cells("CODIGO").Value Then
+                        If _dgProduto.Rows(x).Cells("CODIGO").Value = ProdutoDataGridView.Rows(i).Cells("CODIGO").Value AndAlso Convert.ToDecimal(_dgProduto.Rows(x).Cells("COMPRA" & sLoja).Value) > 0 Then
                             ' The counter shows the position within _dgProduto, not among the
                             ' chosen rows.
                             _oMsg.lblMSG.Text = "Produto " & x + 1 & " de " & _dgProduto.Rows.Count
@@ -714,7 +721,8 @@ Public Class FormPreco
                             _oMsg.Refresh()
 
                             dValor = ProdutoDataGridView.Rows(i).Cells(sCodFab & "FORNECEDOR").Value
-                            dValor = dValor / Convert.ToDecimal(_dgProduto.Rows(x).Cells("COMPRA" & sLoja).Value)
+                            ' The grid value covers all stores together, so it is divided by the combined quantity.
+                            dValor = dValor / Convert.ToDecimal(ProdutoDataGridView.Rows(i).Cells("QUANTIDADE").Value)
                             With _oComando.Parameters
                                 .Clear()
                                 .AddWithValue("@CODPRODUTO", Trim(_dgProduto.Rows(x).Cells("CODIGO").Value))
@@ -931,6 +939,7 @@ Public Class FormPreco
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro VerificaFornecedor", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Throw
         Finally
 
         End Try
