@@ -64,7 +64,7 @@ Public Class FormVenc
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            F12Button.Enabled = True
+            F8Button.Enabled = True
         End Try
     End Sub
 
