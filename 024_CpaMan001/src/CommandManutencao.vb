@@ -310,7 +310,7 @@ Public Class CommandManutencao
                          " INSCRICAO_ESTADUAL," & vbCrLf & _
                          " DSC_RAZAO, " & vbCrLf & _
                          " COD_TIPO_FABRICANTE," & vbCrLf & _
-                         " FLAG_NOTA" & vbCrLf & _
+                         " FLAG_NOTA," & vbCrLf & _
                          " DSC_NOTA, " & vbCrLf & _
                          " CNPJCPF," & vbCrLf & _
                          " UF " & vbCrLf & _
@@ -1400,7 +1400,6 @@ Public Class CommandManutencao
                 "  TB_PEDIDO.COD_RELACIONA," & vbCrLf & _
                 "  TB_PEDIDO_PRODUTO.COD_PRODUTO," & vbCrLf & _
                 "  TB_PRODUTO_BASICO.DSC_PRODUTO," & vbCrLf & _
-                "  TB_PEDIDO_PRODUTO.QTA_ATENDIDA, " & vbCrLf &
                 "  TB_PRODUTO_ESTOQUE.VALOR_COMPRA, " & vbCrLf &
                 "  TB_PRODUTO_ESTOQUE.QTA_PENDENTE, " & vbCrLf &
                 "  TB_PRODUTO_ESTOQUE.QTA_EMBALAGEM"
