@@ -148,6 +148,8 @@ Public Class FormCpa010
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F3Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             F3Button.Enabled = True
+        Finally
+            frmPsqNota.Dispose()
         End Try
     End Sub
     Private Sub F5Button_Click(sender As Object, e As EventArgs) Handles F5Button.Click
@@ -169,6 +171,7 @@ Public Class FormCpa010
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F5Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.F5Button.Enabled = True
         End Try
     End Sub
     Private Sub F6Button_Click(sender As Object, e As EventArgs) Handles F6Button.Click
@@ -386,6 +389,9 @@ Public Class FormCpa010
                 _oMsg.lblMSG.Refresh()
                 _oMsg.Refresh()
                 ' A new details form instance is created for every order opened.
+                If _oCpa IsNot Nothing Then
+                    _oCpa.Dispose()
+                End If
                 _oCpa = New FormCpa011
                 iRow = Me.NotaDataGridView.CurrentCell.RowIndex
                 For i As Integer = 0 To Me._dtNota.Rows.Count - 1
@@ -890,6 +896,9 @@ Public Class FormCpa010
                 ElseIf _dtNota.Rows(x).Item("STATUS_PEDIDO") = "R" Then
                     dVlrNota = _dtNota.Rows(x).Item("VLR_LIQUIDO")
                     sStatus = "RECEBIDO"
+                Else
+                    dVlrNota = 0
+                    sStatus = String.Empty
                 End If
 
                 If _dtNota.Rows(x).Item("DTA_EMISSAO") IsNot DBNull.Value Then
@@ -953,7 +962,8 @@ Public Class FormCpa010
     End Sub
     ''' <summary>
     ''' Merges the orders whose IDs are in sIdePedido, a comma list of quoted IDs, into one new
-    ''' order. Returns True unless the final batch fails or an error is caught.
+    ''' order. Returns True unless the products cannot be read, the header insert fails, the final
+    ''' batch fails or an error is caught.
     ''' </summary>
     Private Function UnificaPedido(sIdePedido As String, sNroPedido As String) As Boolean
         Dim dtProdPed As New DataTable
@@ -989,6 +999,8 @@ Public Class FormCpa010
                         Conexao.Util.Registra_Ocor("Pedidos " & sNroPedido & " Unificado no Pedido " & _drPedidoNew.Item("IDE_PEDIDO") & " !", _oData.DToS(Auxiliares.Publicas.drEmpresa.Item("DTA_FATURAMENTO")), Almevik.ProPublicas.sCodLoja, "I", _drPedidoNew.Item("COD_RELACIONA"), Almevik.ProPublicas.sUser, Nothing)
                     End If
                 End If
+            Else
+                UnificaPedido = False
             End If
         Catch ex As Exception
             UnificaPedido = False
@@ -1187,26 +1199,15 @@ Public Class FormCpa010
         Try
             ' Saves the column and order so Preenchegrid can re-apply them after a reload.
             _sOrderCol = e.Column.Name
-            _mdOrder = NotaDataGridView.SortOrder
-            ' Data and Entrada hold display text, so their sort is redirected to the hidden
-            ' DataEmissao and DataNota date columns, each with its own direction that flips every
-            ' time this runs.
+            _mdOrder = If(NotaDataGridView.SortOrder = SortOrder.Descending, ComponentModel.ListSortDirection.Descending, ComponentModel.ListSortDirection.Ascending)
+            ' Data and Entrada hold display text, so their rows are compared by the hidden
+            ' DataEmissao and DataNota date cells; the grid applies the sort direction.
             If e.Column.Name = "Data" Then
+                e.SortResult = System.Collections.Comparer.Default.Compare(NotaDataGridView.Rows(e.RowIndex1).Cells("DataEmissao").Value, NotaDataGridView.Rows(e.RowIndex2).Cells("DataEmissao").Value)
                 e.Handled = True
-                If _mdEmissao = ComponentModel.ListSortDirection.Ascending Then
-                    _mdEmissao = ComponentModel.ListSortDirection.Descending
-                Else
-                    _mdEmissao = ComponentModel.ListSortDirection.Ascending
-                End If
-                NotaDataGridView.Sort(NotaDataGridView.Columns("DataEmissao"), _mdEmissao)
             ElseIf e.Column.Name = "Entrada" Then
+                e.SortResult = System.Collections.Comparer.Default.Compare(NotaDataGridView.Rows(e.RowIndex1).Cells("DataNota").Value, NotaDataGridView.Rows(e.RowIndex2).Cells("DataNota").Value)
                 e.Handled = True
-                If _mdEntrada = ComponentModel.ListSortDirection.Ascending Then
-                    _mdEntrada = ComponentModel.ListSortDirection.Descending
-                Else
-                    _mdEntrada = ComponentModel.ListSortDirection.Ascending
-                End If
-                NotaDataGridView.Sort(NotaDataGridView.Columns("DataNota"), _mdEntrada)
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro NotaDataGridView_SortCompare", MessageBoxButtons.OK, MessageBoxIcon.Error)
