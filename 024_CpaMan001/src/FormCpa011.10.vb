@@ -302,7 +302,7 @@ Partial Public Class FormCpa011
                     iLin = ProdutosDataGridView.CurrentCell.RowIndex
                     iCol = ProdutosDataGridView.CurrentCell.ColumnIndex
                     If ProdutosDataGridView.CurrentCell.ColumnIndex = 9 Then
-                        If iLin + 1 <= ProdutoNotaDataGridView.RowCount - 1 Then
+                        If iLin + 1 <= ProdutosDataGridView.RowCount - 1 Then
                             ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iLin + 1).Cells(9)
                             ProdutosDataGridView.Rows(iLin + 1).Cells(9).Selected = True
                             AtualizaGrid(False, False)
@@ -310,7 +310,7 @@ Partial Public Class FormCpa011
                         End If
 
                     ElseIf ProdutosDataGridView.CurrentCell.ColumnIndex = 10 Then
-                        If iLin + 1 <= ProdutoNotaDataGridView.RowCount - 1 Then
+                        If iLin + 1 <= ProdutosDataGridView.RowCount - 1 Then
                             ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iLin + 1).Cells(10)
                             ProdutosDataGridView.Rows(iLin + 1).Cells(10).Selected = True
                             AtualizaGrid(False, False)
@@ -615,7 +615,7 @@ Partial Public Class FormCpa011
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro F9SairButton", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            F9SairButton.Enabled = False
+            F9SairButton.Enabled = True
         End Try
 
 
