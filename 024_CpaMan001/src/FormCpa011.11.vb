@@ -43,7 +43,7 @@ Partial Public Class FormCpa011
             F12ConfirmaButton.Enabled = False
 
             If VerificaPsico("E") = False Then
-                F12Button.Enabled = True
+                F12ConfirmaButton.Enabled = True
                 Exit Sub
             End If
             For i As Integer = 0 To ProdutoNotaDataGridView.Rows.Count - 1
@@ -73,7 +73,7 @@ Partial Public Class FormCpa011
                             End If
                         End If
                     Next
-                    Exit For
+                    If ResultAltera = DialogResult.Yes Then Exit For
 
                 End If
             Next
@@ -87,7 +87,9 @@ Partial Public Class FormCpa011
 
                         If Not dsLote Is Nothing Then
                             If dsLote.Tables.Count > 0 Then
-                                AdicionaLote(New DataTable, True, Trim(ProdutoNotaDataGridView.Rows(i).Cells("CODIGO").Value), Trim(ProdutoNotaDataGridView.Rows(i).Cells("CFOP").Value))
+                                If AdicionaLote(New DataTable, True, Trim(ProdutoNotaDataGridView.Rows(i).Cells("CODIGO").Value), Trim(ProdutoNotaDataGridView.Rows(i).Cells("CFOP").Value)) = False Then
+                                    GoTo dv
+                                End If
                             End If
                         End If
                     Next
@@ -268,8 +270,7 @@ dv:
 
             End With
         Catch ex As Exception
-            MessageBox.Show(ex.Message, "Erro addProd",
-                           MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+            Throw New Exception("Erro addProd" & vbNewLine & ex.Message)
 
         End Try
     End Sub
@@ -367,8 +368,7 @@ dv:
             Next
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message, "Erro altProd",
-       MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+            Throw New Exception("Erro altProd" & vbNewLine & ex.Message)
         End Try
 
     End Sub
