@@ -183,7 +183,7 @@ Partial Public Class FormCpa011
             strNota.dLiquido = CDec(Val(Me.VlrLiquidoTextBox.Text.Replace(".", "").Replace(",", ".")))
             strNota.dDescGeral = CDec(Val(Me.DescGeralTextBox.Text.Replace(".", "").Replace(",", ".")))
             strNota.dSubstituicao = CDec(Val(Me.VlrSubsTextBox.Text.Replace(".", "").Replace(",", ".")))
-            strNota.dOutros = CDec(Val(Me.VlrOutrosTextBox.Text.Replace(",", ".")))
+            strNota.dOutros = CDec(Val(Me.VlrOutrosTextBox.Text.Replace(".", "").Replace(",", ".")))
             strNota.dIpi = CDec(Val(Me.IPITextBox.Text.Replace(".", "").Replace(",", ".")))
             strNota.dFrete = CDec(Val(Me.FreteNotaTextBox.Text.Replace(".", "").Replace(",", ".")))
             strNota.dBaseIcms = CDec(Val(Me.RetidoTextBox.Text.Replace(".", "").Replace(",", ".")))
@@ -200,18 +200,18 @@ Partial Public Class FormCpa011
 
 
             ' Substitution percentage is taken over net, not gross.
-            If Val(Me.VlrSubsTextBox.Text.Replace(",", ".")) > 0 Then
+            If Val(Me.VlrSubsTextBox.Text.Replace(".", "").Replace(",", ".")) > 0 Then
                 strNota.dPerSubs = CDec(Val(Me.VlrLiquidoTextBox.Text.Replace(".", "").Replace(",", ".")))
-                strNota.dPerSubs = objAUX.FormatDec(((Val(Me.VlrSubsTextBox.Text.Replace(",", ".")) * 100) / CDbl(strNota.dPerSubs)), 2, True)
+                strNota.dPerSubs = objAUX.FormatDec(((Val(Me.VlrSubsTextBox.Text.Replace(".", "").Replace(",", ".")) * 100) / CDbl(strNota.dPerSubs)), 2, True)
             Else
                 strNota.dPerSubs = 0
             End If
 
 
             ' Repasse percentage is taken over the grand total shown in VlrTotalLabel.
-            If Val(Me.VlrRepasseTextBox.Text.Replace(",", ".")) > 0 Then
+            If Val(Me.VlrRepasseTextBox.Text.Replace(".", "").Replace(",", ".")) > 0 Then
                 strNota.dPerRepasse = CDec(Val(Me.VlrTotalLabel.Text.Replace(".", "").Replace(",", ".")))
-                strNota.dPerRepasse = objAUX.FormatDec((Val(Me.VlrRepasseTextBox.Text.Replace(",", ".")) * 100) / CDbl(strNota.dPerRepasse), 2, True)
+                strNota.dPerRepasse = objAUX.FormatDec((Val(Me.VlrRepasseTextBox.Text.Replace(".", "").Replace(",", ".")) * 100) / CDbl(strNota.dPerRepasse), 2, True)
             Else
                 strNota.dPerRepasse = 0
             End If
