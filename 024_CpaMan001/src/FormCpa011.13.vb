@@ -32,35 +32,35 @@ Partial Public Class FormCpa011
             desconto.Name = "DESCONTO"
             desconto.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             desconto.DefaultCellStyle.Font = oFontMin
-            desconto.ValueType = System.Type.GetType("Decimal")
+            desconto.ValueType = GetType(Decimal)
 
             recebido.Name = "RECEBIDO"
             recebido.HeaderText = "RECEBIDO"
             recebido.Width = 73
             recebido.DefaultCellStyle.Font = oFontMin
             recebido.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            recebido.ValueType = System.Type.GetType("Decimal")
+            recebido.ValueType = GetType(Decimal)
 
             unitario.Name = "UNITARIO"
             unitario.HeaderText = "UNITÁRIO"
             unitario.Width = 73
             unitario.DefaultCellStyle.Font = oFontMin
             unitario.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            unitario.ValueType = System.Type.GetType("Decimal")
+            unitario.ValueType = GetType(Decimal)
 
             liquido.Name = "LIQUIDO"
             liquido.HeaderText = "LÍQUIDO"
             liquido.Width = 73
             liquido.DefaultCellStyle.Font = oFontMin
             liquido.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            liquido.ValueType = System.Type.GetType("Decimal")
+            liquido.ValueType = GetType(Decimal)
 
             substituicao.Name = "SUBSTITUICAO"
             substituicao.HeaderText = "SUBSTITUIÇÃO"
             substituicao.Width = 90
             substituicao.DefaultCellStyle.Font = oFontMin
             substituicao.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            substituicao.ValueType = System.Type.GetType("Decimal")
+            substituicao.ValueType = GetType(Decimal)
             substituicao.Visible = True
             ' rTributo is never shown. It only serves as a container that FillCombo fills, so its
             ' items can be copied into a plain list for the grid column.
@@ -93,7 +93,7 @@ Partial Public Class FormCpa011
             compra.Width = 73
             compra.DefaultCellStyle.Font = oFontMin
             compra.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            compra.ValueType = System.Type.GetType("Decimal")
+            compra.ValueType = GetType(Decimal)
             compra.Visible = False
 
             ProdutoNotaDataGridView.Columns.Add("CODIGO", "CÓDIGO")
@@ -120,7 +120,7 @@ Partial Public Class FormCpa011
             ProdutoNotaDataGridView.Columns("ORDEM").Width = 30
             ProdutoNotaDataGridView.Columns("ORDEM").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("ORDEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutoNotaDataGridView.Columns("ORDEM").ValueType = System.Type.GetType("Integer")
+            ProdutoNotaDataGridView.Columns("ORDEM").ValueType = GetType(Integer)
 
             ProdutoNotaDataGridView.Columns.Add(tributado)
 
@@ -130,7 +130,7 @@ Partial Public Class FormCpa011
             ProdutoNotaDataGridView.Columns("TRIBUTACAO").Width = 60
             ProdutoNotaDataGridView.Columns("TRIBUTACAO").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("TRIBUTACAO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutoNotaDataGridView.Columns("TRIBUTACAO").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("TRIBUTACAO").ValueType = GetType(Decimal)
             ProdutoNotaDataGridView.Columns("TRIBUTACAO").Visible = True
 
             ProdutoNotaDataGridView.Columns.Add("EMBALAGEM", "EMBALAGEM")
@@ -140,7 +140,7 @@ Partial Public Class FormCpa011
             ' Hidden columns still hold and return values. They carry per-row data that is not
             ' shown to the user.
             ProdutoNotaDataGridView.Columns("EMBALAGEM").Visible = False
-            ProdutoNotaDataGridView.Columns("EMBALAGEM").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("EMBALAGEM").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("UNIDADE", "UNIDADE")
             ProdutoNotaDataGridView.Columns("UNIDADE").Width = 40
@@ -159,7 +159,7 @@ Partial Public Class FormCpa011
             ProdutoNotaDataGridView.Columns("VALOR").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("VALOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("VALOR").Visible = False
-            ProdutoNotaDataGridView.Columns("VALOR").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("VALOR").ValueType = GetType(Decimal)
 
 
             ProdutoNotaDataGridView.Columns.Add("ICMS", "ICMS")
@@ -167,21 +167,21 @@ Partial Public Class FormCpa011
             ProdutoNotaDataGridView.Columns("ICMS").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("ICMS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("ICMS").Visible = True
-            ProdutoNotaDataGridView.Columns("ICMS").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("ICMS").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("IPI", "IPI")
             ProdutoNotaDataGridView.Columns("IPI").Width = 70
             ProdutoNotaDataGridView.Columns("IPI").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("IPI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("IPI").Visible = True
-            ProdutoNotaDataGridView.Columns("IPI").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("IPI").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("PIPI", "PIPI")
             ProdutoNotaDataGridView.Columns("PIPI").Width = 40
             ProdutoNotaDataGridView.Columns("PIPI").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("PIPI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("PIPI").Visible = False
-            ProdutoNotaDataGridView.Columns("PIPI").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("PIPI").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("CFOP", "CFOP")
             ProdutoNotaDataGridView.Columns("CFOP").Width = 40
@@ -201,35 +201,35 @@ Partial Public Class FormCpa011
             ProdutoNotaDataGridView.Columns("ESTOQUE").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("ESTOQUE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("ESTOQUE").Visible = False
-            ProdutoNotaDataGridView.Columns("ESTOQUE").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("ESTOQUE").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("PMU", "PMU")
             ProdutoNotaDataGridView.Columns("PMU").Width = 100
             ProdutoNotaDataGridView.Columns("PMU").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("PMU").Visible = False
-            ProdutoNotaDataGridView.Columns("PMU").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("PMU").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("VENDA", "VENDA")
             ProdutoNotaDataGridView.Columns("VENDA").Width = 100
             ProdutoNotaDataGridView.Columns("VENDA").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("VENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("VENDA").Visible = False
-            ProdutoNotaDataGridView.Columns("VENDA").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("VENDA").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("MVAI", "MVAI")
             ProdutoNotaDataGridView.Columns("MVAI").Width = 100
             ProdutoNotaDataGridView.Columns("MVAI").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("MVAI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("MVAI").Visible = False
-            ProdutoNotaDataGridView.Columns("MVAI").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("MVAI").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("MVAE", "MVAE")
             ProdutoNotaDataGridView.Columns("MVAE").Width = 100
             ProdutoNotaDataGridView.Columns("MVAE").DefaultCellStyle.Font = oFontMin
             ProdutoNotaDataGridView.Columns("MVAE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("MVAE").Visible = False
-            ProdutoNotaDataGridView.Columns("MVAE").ValueType = System.Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("MVAE").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("PSICO", "Psico")
             ProdutoNotaDataGridView.Columns("PSICO").Width = 100
@@ -243,9 +243,9 @@ Partial Public Class FormCpa011
 
             ProdutoNotaDataGridView.Columns.Add("IDENOTA", "IDENOTA")
             ProdutoNotaDataGridView.Columns("IDENOTA").Width = 30
-            ProdutoNotaDataGridView.Columns("ORDEM").DefaultCellStyle.Font = oFontMin
-            ProdutoNotaDataGridView.Columns("ORDEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutoNotaDataGridView.Columns("ORDEM").ValueType = System.Type.GetType("Integer")
+            ProdutoNotaDataGridView.Columns("IDENOTA").DefaultCellStyle.Font = oFontMin
+            ProdutoNotaDataGridView.Columns("IDENOTA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
+            ProdutoNotaDataGridView.Columns("IDENOTA").ValueType = GetType(Integer)
             ProdutoNotaDataGridView.Columns("IDENOTA").Visible = False
 
 
