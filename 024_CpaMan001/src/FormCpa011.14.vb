@@ -157,7 +157,7 @@ Partial Public Class FormCpa011
                             ' The typed amount adds to what was already received, so RECEBIDO
                             ' 2 plus a typed 3 gives 5.
                             dItem = Val(RecebidoTextBox.Text.Replace(".", "").Replace(",", ".")) + ProdutoNotaDataGridView.Rows(iLin).Cells("RECEBIDO").Value
-                            dItens += dItem
+                            dItens += dItem - ProdutoNotaDataGridView.Rows(iLin).Cells("RECEBIDO").Value
 
                             ' The sum passes through a TextBox so FormatVal.Valor can format
                             ' it with iCasasQtd. That formatted text is both stored in
@@ -194,7 +194,7 @@ Partial Public Class FormCpa011
 
                             ' Typing zero clears the chosen row. Its received quantity leaves
                             ' dItens, its old LIQUIDO leaves dDigitado, and _totalQuantity
-                            ' drops by one whether or not the row had any quantity.
+                            ' drops by one when the row had a received quantity.
                             dDesconto = ProdutoNotaDataGridView.Rows(iLin).Cells("LIQUIDO").Value
                             ' A zero dValor skips the tax block, so after the clear LIQUIDO is
                             ' written as zero again.
@@ -203,7 +203,9 @@ Partial Public Class FormCpa011
                             ' must stay ahead of the reset.
                             dItens -= ProdutoNotaDataGridView.Rows(iLin).Cells("RECEBIDO").Value
 
-                            _totalQuantity -= 1
+                            If ProdutoNotaDataGridView.Rows(iLin).Cells("RECEBIDO").Value > 0 Then
+                                _totalQuantity -= 1
+                            End If
 
                             dqtd = 0
 
