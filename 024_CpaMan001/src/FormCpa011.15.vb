@@ -224,10 +224,7 @@ Partial Public Class FormCpa011
                 End If
 
                 ' _totalQuantity counts grid lines, while dItens sums received quantities. Both
-                ' change before the row is added, so an exception while building the row leaves
-                ' them advanced with no new line.
-                _totalQuantity += 1
-                dItens += CDec(objAUX.FormatDec(RecebidoTextBox.Text, ProPublicas.iCasasQtd, True))
+                ' change only after the row is added below.
                 sPerc = "0,00"
                 dComissao = CDec(drProduto("valor_compra"))
                 ' The Replace calls turn "1.234,500" into "1234.500" for Val, giving 1234.5. The
@@ -253,9 +250,8 @@ Partial Public Class FormCpa011
                         dVlrTab = (dComissao * dPerc)
                     End If
                     dVlrTab = CDec(dVlrTab / 100)
-                    ' BaseTextBox was set to zero just above, so this value comes from that zeroed
-                    ' base.
-                    PercTextBox.Text = objAUX.FormatDec(CStr((Val(BaseTextBox.Text.Replace(".", "").Replace(",", ".")) * drProduto("TRIBUTACAO")) / 100), ProPublicas.iCasasVlr, True)
+                    ' The base is the line cost, the same value BaseTextBox shows below.
+                    PercTextBox.Text = objAUX.FormatDec(CStr((dComissao * drProduto("TRIBUTACAO")) / 100), ProPublicas.iCasasVlr, True)
                     FormatVal.Valor(Nothing, PercTextBox, True, ProPublicas.iCasasVlr)
                 Else
                     dVlrTab = 0
@@ -342,6 +338,8 @@ Partial Public Class FormCpa011
                                                      CDec(objAUX.FormatDec(CStr(drProduto("VALOR_COMPRA")), ProPublicas.iCasasVlr, True)), _
                                                      dtNotaProd.Rows(0)("IDE_NOTA"), _
                                                      "N")
+                _totalQuantity += 1
+                dItens += CDec(objAUX.FormatDec(RecebidoTextBox.Text, ProPublicas.iCasasQtd, True))
                 ' The grid is enabled only while the row is added.
                 Me.ProdutoNotaDataGridView.Enabled = False
                 ' The base shows quantity times purchase price before the general discount.
