@@ -140,6 +140,7 @@ Partial Public Class FormCpa011
                                 oVenc.dsLote = dsLote
                                 oVenc.ShowDialog()
                                 AdicionaLote(oVenc.dtLote, False, "", "")
+                                oVenc.Dispose()
                             End If
                         End If
                     End If
