@@ -45,7 +45,7 @@ Partial Public Class FormCpa011
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Erro VerFabricante", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         End Try
     End Sub
     ''' <summary>
@@ -190,7 +190,7 @@ Partial Public Class FormCpa011
 
                 dIcmsSub = strNota.dSubstituicao
             ElseIf strNota.dTotal > 0 AndAlso strNota.dSubstituicao = 0 Then
-                dDifN = dTotLiq + dCusMe + dIcmsSub + strNota.dOutros + strNota.dFrete
+                dDifN = dTotLiq + dCusMe + dIpi + dIcmsSub + strNota.dOutros + strNota.dFrete
             Else
                 dDifN = dTotLiq + dCusMe + dIcmsSub
             End If
@@ -298,6 +298,8 @@ Partial Public Class FormCpa011
                 If MessageBox.Show("Existe Arquivo De Compras Pendente. Deseja Carregar as Informções?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) _
                     <> Windows.Forms.DialogResult.Yes Then
                     File.Delete(Almevik.ProPublicas.sPathArq & "MAN" & Almevik.ProPublicas.sUser & ".rst")
+                Else
+                    bRet = True
                 End If
             End If
 
