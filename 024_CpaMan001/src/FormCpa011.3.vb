@@ -75,11 +75,11 @@ Partial Public Class FormCpa011
                                     MessageBoxDefaultButton.Button1) = DialogResult.Yes)
 
                                 ' The order is deleted only after the invoice deletion succeeds.
-                                ' The result of DeletaPedido is not checked, so success here
-                                ' reflects DeletaNota alone.
+                                ' Success here requires both DeletaNota and DeletaPedido to
+                                ' succeed.
                                 bExecutouOk = DeletaNota(bSim)
                                 If bExecutouOk Then
-                                    DeletaPedido(sMsgErro)
+                                    bExecutouOk = DeletaPedido(sMsgErro)
                                 End If
 
                                 sMsgOk = " IDE_PEDIDO = " & drPedido.Item("IDE_PEDIDO").ToString & Chr(13) & Chr(10) &
@@ -109,7 +109,7 @@ Partial Public Class FormCpa011
                                 .AddWithValue("@IDEPEDIDO", Convert.ToInt32(drPedido.Item("IDE_PEDIDO").ToString))
                                 .AddWithValue("@CODLOJA", drPedido.Item("COD_LOJA").ToString)
                             End With
-                            bExecutouOk = _historyAdo.GenericExecSqlNonQuery(_oComando, True, False, False, True)
+                            bExecutouOk = _historyAdo.GenericExecSqlNonQuery(oComando, True, False, False, True)
                             sMsgOk = " IDE_PEDIDO = " & drPedido.Item("IDE_PEDIDO").ToString & Chr(13) & Chr(10) &
                                     " Nro_Pedido = " & drPedido.Item("NRO_PEDIDO").ToString & Chr(13) & Chr(10) &
                                     " Cod_Relaciona = " & drPedido.Item("COD_RELACIONA").ToString & Chr(13) & Chr(10) &
