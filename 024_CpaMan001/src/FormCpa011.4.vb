@@ -37,8 +37,8 @@ Partial Public Class FormCpa011
 
                 _oComando.CommandText = CommandManutencao.ItensNota(drPedido.Item("NRO_NOTA").ToString(), drPedido.Item("DTA_HRA_NOTA").ToString(), drPedido.Item("COD_LOJA").ToString())
 
-                ' If the item read fails or finds no rows, the batch still runs with the header
-                ' delete alone, and no stock is returned.
+                ' If the item read finds no rows, the batch still runs with the header delete
+                ' alone, and no stock is returned. If the read fails, nothing is run.
                 If _historyAdo.GenericReadSql(dtTable, _oComando, "Itens") Then
                     If dtTable.Rows.Count > 0 Then
 
@@ -78,6 +78,8 @@ Partial Public Class FormCpa011
                         Next
 
                     End If
+                Else
+                    Exit Function
                 End If
 
                 If bVoltaEstoque Then
@@ -122,7 +124,11 @@ Partial Public Class FormCpa011
                                                                               drPedido.Item("COD_LOJA").ToString(),
                                                                               Convert.ToInt32(drPedido.Item("IDE_PEDIDO").ToString()))
 
-            If _historyAdo.GenericReadSql(dtTable, _oComando, "Produto") AndAlso dtTable.Rows.Count > 0 Then
+            If Not _historyAdo.GenericReadSql(dtTable, _oComando, "Produto") Then
+                Exit Function
+            End If
+
+            If dtTable.Rows.Count > 0 Then
 
                 sAux = "Pedido: " & drPedido.Item("NRO_PEDIDO").ToString() & " ==> "
 
