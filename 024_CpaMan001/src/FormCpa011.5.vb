@@ -55,7 +55,7 @@ Partial Public Class FormCpa011
                 End If
                 CompraLabel.Text = objAUX.FormatDec(drProduto("VALOR_COMPRA"), iCasasVlr, True)
 
-                QtdGridLabel.Text = objAUX.FormatDec(ProdutosDataGridView.Rows.Count, iCasasVlr, True)
+                QtdGridLabel.Text = objAUX.FormatDec(ProdutosDataGridView.Rows.Count, iCasasQtd, True)
 
                 QtdLabel.Text = objAUX.FormatDec(Qtd, iCasasQtd, True)
 
