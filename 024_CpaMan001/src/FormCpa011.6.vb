@@ -64,13 +64,13 @@ Partial Public Class FormCpa011
                 .Columns.Add("PENDENTE", "Pend.")
                 .Columns.Item("PENDENTE").Width = 50
                 .Columns.Item("PENDENTE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("PENDENTE").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("PENDENTE").ValueType = GetType(Decimal)
                 .Columns.Item("PENDENTE").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("Pedido", "Pedido")
                 .Columns.Item("Pedido").Width = 50
                 .Columns.Item("Pedido").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("Pedido").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("Pedido").ValueType = GetType(Decimal)
                 .Columns.Item("Pedido").DefaultCellStyle.Font = oFont
 
                 ' Estoque stays visible in both modes, unlike the minimum and demand columns that
@@ -78,13 +78,13 @@ Partial Public Class FormCpa011
                 .Columns.Add("Estoque", "Estoque")
                 .Columns.Item("Estoque").Width = 60
                 .Columns.Item("Estoque").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("Estoque").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("Estoque").ValueType = GetType(Decimal)
                 .Columns.Item("Estoque").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("EstoqueMinimo", "Mínimo")
                 .Columns.Item("EstoqueMinimo").Width = 50
                 .Columns.Item("EstoqueMinimo").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("EstoqueMinimo").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("EstoqueMinimo").ValueType = GetType(Decimal)
                 .Columns.Item("EstoqueMinimo").DefaultCellStyle.Font = oFont
                 ' Mínimo, Informada and Calculada show only for open orders. Atendido below uses
                 ' Not bEstoque, so exactly one of the two groups is on screen.
@@ -93,21 +93,21 @@ Partial Public Class FormCpa011
                 .Columns.Add("DemandaInformada", "Informada")
                 .Columns.Item("DemandaInformada").Width = 70
                 .Columns.Item("DemandaInformada").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("DemandaInformada").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("DemandaInformada").ValueType = GetType(Decimal)
                 .Columns.Item("DemandaInformada").DefaultCellStyle.Font = oFont
                 .Columns.Item("DemandaInformada").Visible = bEstoque
 
                 .Columns.Add("DemandaCalculada", "Calculada")
                 .Columns.Item("DemandaCalculada").Width = 60
                 .Columns.Item("DemandaCalculada").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("DemandaCalculada").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("DemandaCalculada").ValueType = GetType(Decimal)
                 .Columns.Item("DemandaCalculada").DefaultCellStyle.Font = oFont
                 .Columns.Item("DemandaCalculada").Visible = bEstoque
 
                 .Columns.Add("Atendido", "Atendido")
                 .Columns.Item("Atendido").Width = 60
                 .Columns.Item("Atendido").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("Atendido").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("Atendido").ValueType = GetType(Decimal)
                 ' Shown only for a saved order, the opposite of the three columns above.
                 .Columns.Item("Atendido").Visible = Not bEstoque
                 .Columns.Item("Atendido").DefaultCellStyle.Font = oFont
@@ -115,20 +115,20 @@ Partial Public Class FormCpa011
                 .Columns.Add("Compra", "Compra")
                 .Columns.Item("Compra").Width = 60
                 .Columns.Item("Compra").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("Compra").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("Compra").ValueType = GetType(Decimal)
                 .Columns.Item("Compra").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("Unitario", "Unitario")
                 .Columns.Item("Unitario").Width = 70
                 .Columns.Item("Unitario").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("Unitario").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("Unitario").ValueType = GetType(Decimal)
                 .Columns.Item("Unitario").Visible = True
                 .Columns.Item("Unitario").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("Total", "Total")
                 .Columns.Item("Total").Width = 70
                 .Columns.Item("Total").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("Total").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("Total").ValueType = GetType(Decimal)
                 .Columns.Item("Total").DefaultCellStyle.Font = oFont
 
                 ' Every column from here through EstoqueAnterior is hidden. Hidden columns still
@@ -138,7 +138,7 @@ Partial Public Class FormCpa011
                 .Columns.Item("Embalagem").Width = 80
                 .Columns.Item("Embalagem").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns.Item("Embalagem").Visible = False
-                .Columns.Item("Embalagem").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("Embalagem").ValueType = GetType(Decimal)
                 .Columns.Item("Embalagem").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("Sugestao", "Sugestão")
@@ -163,14 +163,14 @@ Partial Public Class FormCpa011
                 .Columns.Item("Tributacao").Width = 80
                 .Columns.Item("Tributacao").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns.Item("Tributacao").Visible = False
-                .Columns.Item("Tributacao").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("Tributacao").ValueType = GetType(Decimal)
                 .Columns.Item("Tributacao").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("Margem", "Margem")
                 .Columns.Item("Margem").Width = 80
                 .Columns.Item("Margem").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns.Item("Margem").Visible = False
-                .Columns.Item("Margem").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("Margem").ValueType = GetType(Decimal)
                 .Columns.Item("Margem").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("Atributo1", "Atributo1")
@@ -229,14 +229,14 @@ Partial Public Class FormCpa011
                 .Columns.Item("ValorCompra").Width = 80
                 .Columns.Item("ValorCompra").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns.Item("ValorCompra").Visible = False
-                .Columns.Item("ValorCompra").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("ValorCompra").ValueType = GetType(Decimal)
                 .Columns.Item("ValorCompra").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("ValorVenda", "Vlr Venda")
                 .Columns.Item("ValorVenda").Width = 80
                 .Columns.Item("ValorVenda").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns.Item("ValorVenda").Visible = False
-                .Columns.Item("ValorVenda").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("ValorVenda").ValueType = GetType(Decimal)
                 .Columns.Item("ValorVenda").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("TRIBUTADO", "TRIBUTADO")
@@ -263,14 +263,14 @@ Partial Public Class FormCpa011
                 .Columns.Item("VLRVENDA").Width = 80
                 .Columns.Item("VLRVENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns.Item("VLRVENDA").Visible = False
-                .Columns.Item("VLRVENDA").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLRVENDA").ValueType = GetType(Decimal)
                 .Columns.Item("VLRVENDA").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("VLRDESC1", "VLRDESC1")
                 .Columns.Item("VLRDESC1").Width = 80
                 .Columns.Item("VLRDESC1").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns.Item("VLRDESC1").Visible = False
-                .Columns.Item("VLRDESC1").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLRDESC1").ValueType = GetType(Decimal)
                 .Columns.Item("VLRDESC1").DefaultCellStyle.Font = oFont
 
                 .Columns.Add("ALTERNATIVO", "ALTERNATIVO")
@@ -327,7 +327,7 @@ Partial Public Class FormCpa011
                 .Columns.Add("EstoqueAnterior", "Estoq. ant")
                 .Columns.Item("EstoqueAnterior").Width = 100
                 .Columns.Item("EstoqueAnterior").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("EstoqueAnterior").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("EstoqueAnterior").ValueType = GetType(Decimal)
                 .Columns.Item("EstoqueAnterior").DefaultCellStyle.Font = oFont
                 .Columns.Item("EstoqueAnterior").Visible = False
 
@@ -359,7 +359,7 @@ Partial Public Class FormCpa011
                 .Columns.Add("VALORITEM", "VALORITEM")
                 .Columns.Item("VALORITEM").Width = 100
                 .Columns.Item("VALORITEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VALORITEM").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VALORITEM").ValueType = GetType(Decimal)
                 .Columns.Item("VALORITEM").DefaultCellStyle.Font = oFont
                 .Columns.Item("VALORITEM").Visible = False
 
@@ -376,49 +376,49 @@ Partial Public Class FormCpa011
                 .Columns.Add("VLR_ITEM_COMPRA", "VLR_ITEM_COMPRA")
                 .Columns.Item("VLR_ITEM_COMPRA").Width = 100
                 .Columns.Item("VLR_ITEM_COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_ITEM_COMPRA").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLR_ITEM_COMPRA").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_ITEM_COMPRA").DefaultCellStyle.Font = oFont
                 .Columns.Item("VLR_ITEM_COMPRA").Visible = False
 
                 .Columns.Add("VLR_SUBSTITUICAO_COMPRA", "VLR_SUBSTITUICAO_COMPRA")
                 .Columns.Item("VLR_SUBSTITUICAO_COMPRA").Width = 100
                 .Columns.Item("VLR_SUBSTITUICAO_COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_SUBSTITUICAO_COMPRA").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLR_SUBSTITUICAO_COMPRA").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_SUBSTITUICAO_COMPRA").DefaultCellStyle.Font = oFont
                 .Columns.Item("VLR_SUBSTITUICAO_COMPRA").Visible = False
 
                 .Columns.Add("VLR_OUTROS_COMPRA", "VLR_OUTROS_COMPRA")
                 .Columns.Item("VLR_OUTROS_COMPRA").Width = 100
                 .Columns.Item("VLR_OUTROS_COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_OUTROS_COMPRA").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLR_OUTROS_COMPRA").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_OUTROS_COMPRA").DefaultCellStyle.Font = oFont
                 .Columns.Item("VLR_OUTROS_COMPRA").Visible = False
 
                 .Columns.Add("VLR_IPI_COMPRA", "VLR_IPI_COMPRA")
                 .Columns.Item("VLR_IPI_COMPRA").Width = 100
                 .Columns.Item("VLR_IPI_COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_IPI_COMPRA").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLR_IPI_COMPRA").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_IPI_COMPRA").DefaultCellStyle.Font = oFont
                 .Columns.Item("VLR_IPI_COMPRA").Visible = False
 
                 .Columns.Add("VLR_FCP_COMPRA", "VLR_FCP_COMPRA")
                 .Columns.Item("VLR_FCP_COMPRA").Width = 100
                 .Columns.Item("VLR_FCP_COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_FCP_COMPRA").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLR_FCP_COMPRA").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_FCP_COMPRA").DefaultCellStyle.Font = oFont
                 .Columns.Item("VLR_FCP_COMPRA").Visible = False
 
                 .Columns.Add("VLR_DESC1_COMPRA", "VLR_DESC1_COMPRA")
                 .Columns.Item("VLR_DESC1_COMPRA").Width = 100
                 .Columns.Item("VLR_DESC1_COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_DESC1_COMPRA").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLR_DESC1_COMPRA").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_DESC1_COMPRA").DefaultCellStyle.Font = oFont
                 .Columns.Item("VLR_DESC1_COMPRA").Visible = False
 
                 .Columns.Add("QTD_PEDIDO_COMPRA", "QTD_PEDIDO_COMPRA")
                 .Columns.Item("QTD_PEDIDO_COMPRA").Width = 100
                 .Columns.Item("QTD_PEDIDO_COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("QTD_PEDIDO_COMPRA").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("QTD_PEDIDO_COMPRA").ValueType = GetType(Decimal)
                 .Columns.Item("QTD_PEDIDO_COMPRA").DefaultCellStyle.Font = oFont
                 .Columns.Item("QTD_PEDIDO_COMPRA").Visible = False
 
@@ -428,28 +428,28 @@ Partial Public Class FormCpa011
                 .Columns.Add("VLR_SUBSTITUICAO", "VLR_SUBSTITUICAO")
                 .Columns.Item("VLR_SUBSTITUICAO").Width = 100
                 .Columns.Item("VLR_SUBSTITUICAO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_SUBSTITUICAO").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLR_SUBSTITUICAO").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_SUBSTITUICAO").DefaultCellStyle.Font = oFont
                 .Columns.Item("VLR_SUBSTITUICAO").Visible = False
 
                 .Columns.Add("VLR_OUTROS", "VLR_OUTROS")
                 .Columns.Item("VLR_OUTROS").Width = 100
                 .Columns.Item("VLR_OUTROS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_OUTROS").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLR_OUTROS").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_OUTROS").DefaultCellStyle.Font = oFont
                 .Columns.Item("VLR_OUTROS").Visible = False
 
                 .Columns.Add("VLR_IPI", "VLR_IPI")
                 .Columns.Item("VLR_IPI").Width = 100
                 .Columns.Item("VLR_IPI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_IPI").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLR_IPI").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_IPI").DefaultCellStyle.Font = oFont
                 .Columns.Item("VLR_IPI").Visible = False
 
                 .Columns.Add("VLR_FCP", "VLR_FCP")
                 .Columns.Item("VLR_FCP").Width = 100
                 .Columns.Item("VLR_FCP").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns.Item("VLR_FCP").ValueType = System.Type.GetType("Decimal")
+                .Columns.Item("VLR_FCP").ValueType = GetType(Decimal)
                 .Columns.Item("VLR_FCP").DefaultCellStyle.Font = oFont
                 .Columns.Item("VLR_FCP").Visible = False
             End With
