@@ -9,6 +9,7 @@ Partial Public Class FormCpa011
 
     Private Function InsertProdPed(ByVal bMantem As Boolean) As Boolean
         Dim nPendente As Decimal = 0
+        InsertProdPed = True
         Try
 
             oMsg = New FrmShowAlert
@@ -102,8 +103,12 @@ Partial Public Class FormCpa011
                             If Not _adoSql.GenericExecSqlNonQuery(oComando, True, False, True, True) Then
                                 InsertProdPed = False
                                 MessageBox.Show("Não Foi Possivel Adicionar os Produtos!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Else
+                                oComando.CommandText = String.Empty
+                                oComando.Parameters.Clear()
                             End If
                         Else
+                            InsertProdPed = False
                             MessageBox.Show(myerror.Message, "Erro Insert Prod Pedido", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End If
                     End Try
@@ -133,12 +138,13 @@ Partial Public Class FormCpa011
                             MessageBox.Show("Não Foi Possivel Adicionar os Produtos!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End If
                     Else
+                        InsertProdPed = False
                         MessageBox.Show(myerror.Message, "Erro Insert Prod Pedido", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End If
                 End Try
             End If
             Auxiliar.FechaShow(oMsg)
-            Return True
+            Return InsertProdPed
         Catch myerror As SqlException
             ' 2627 is SQL Server's unique-key violation, meaning a product line with the same key
             ' already exists.
