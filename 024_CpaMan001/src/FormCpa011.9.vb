@@ -204,7 +204,7 @@ Partial Public Class FormCpa011
                             Convert.ToDecimal(objAUX.FormatDec(drProduto("QTA_DEMANDA_INFORMADA"), 4, True)),
                             Convert.ToDecimal(objAUX.FormatDec(drProduto("QTA_DEMANDA_CALCULADA"), 4, True)),
                             Convert.ToDecimal(objAUX.FormatDec("0,000", iCasasQtd, True)),
-                            Convert.ToDecimal(objAUX.FormatDec("0,000", iCasasQtd, True)),
+                            Convert.ToDecimal(objAUX.FormatDec(nQta_Atendida, iCasasQtd, True)),
                             Convert.ToDecimal(objAUX.FormatDec(nValor, iCasasVlr, True)),
                             Convert.ToDecimal(objAUX.FormatDec(nCx, iCasasVlr, True)),
                             Convert.ToDecimal(objAUX.FormatDec(drProduto("QTA_EMBALAGEM"), iCasasQtd, True)),
@@ -284,10 +284,10 @@ Partial Public Class FormCpa011
                                 End With
                             Next
                             Try
-                                ' Selection only happens when the found row index is above 0. A
-                                ' product that sorts to the first row, or is not found (nLinha
-                                ' stays 0), gets no cell selected and no scroll.
-                                If ProdutosDataGridView.RowCount > 1 AndAlso nLinha > 0 Then
+                                ' Selection happens when the grid has more than one row. A
+                                ' product that is not found leaves nLinha at 0, so the first
+                                ' row is selected.
+                                If ProdutosDataGridView.RowCount > 1 AndAlso nLinha >= 0 Then
                                     ' Cell 9 holds nQta_Atendida, which is 1 when _bForca is set,
                                     ' so focus lands on the quantity the user is expected to edit.
                                     ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(nLinha).Cells(9)
@@ -368,6 +368,9 @@ Partial Public Class FormCpa011
 
 
         Catch ex As Exception
+            If oMsg IsNot Nothing AndAlso Not oMsg.IsDisposed Then
+                Auxiliares.Auxiliar.FechaShow(oMsg)
+            End If
             ' Callers receive the error text prefixed with "Produto".
             Throw New Exception("Produto" & vbNewLine & ex.Message)
         End Try
