@@ -356,10 +356,10 @@ Public Class FormManure
                         oFormEmail.ShowDialog()
                         If oFormEmail.EmailTextBox.Text.Trim <> String.Empty Then
                             If oFormEmail.EmailTextBox.Text.IndexOf(";") >= 0 Then
-                                ' Adds one entry per ';' found: "a@x;b@y;" has two separators and
-                                ' yields two recipients. Text with no ';' is taken whole.
-                                For nOcc As Integer = 1 To Publicas.objSTR.Occurs(oFormEmail.EmailTextBox.Text, ";")
-                                    ArrayEmail.Add(Publicas.objSTR.RetString(oFormEmail.EmailTextBox.Text, ";", nOcc))
+                                ' Adds one entry per non-empty part between ';': "a@x;b@y;" and
+                                ' "a@x;b@y" both yield two recipients. Text with no ';' is taken whole.
+                                For Each sEmail As String In oFormEmail.EmailTextBox.Text.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
+                                    If sEmail.Trim <> String.Empty Then ArrayEmail.Add(sEmail.Trim)
                                 Next
                             Else
                                 ArrayEmail.Add(oFormEmail.EmailTextBox.Text.Trim)
@@ -866,6 +866,8 @@ Public Class FormManure
                     ' lists every row.
                     If Convert.ToDecimal(_dgProduto.Rows(nInd).Cells("ATENDIDO").Value) > 0 OrElse Not _bFinalizado Then
                         'Pega Preco Ult. Compra
+                        d5 = 0
+                        sRel = String.Empty
                         Try
                             ' Last-purchase unit cost: the item value less VLR_DESC1_COMPRA
                             ' percent when sDesc is 'S', plus each enabled tax divided by the
@@ -912,7 +914,7 @@ Public Class FormManure
                         If _drPedido("FLAG_ESTOQUE").ToString.ToUpper = "S" Then
                             sReg &= Publicas.objSTR.PadL(Publicas.objAUX.FormatDec(_dgProduto.Rows(nInd).Cells("ESTOQUE").Value, ProPublicas.iCasasQtd, True), 5, CChar(" ")) & Space(1)
                         Else
-                            sReg &= Space(9)
+                            sReg &= Space(6)
                         End If
                         sReg &= Publicas.objSTR.PadL(Publicas.objAUX.FormatDec(_dgProduto.Rows(nInd).Cells("ATENDIDO").Value, ProPublicas.iCasasQtd, True), 8, CChar(" ")) & " "
                         sReg &= Publicas.objSTR.PadL(Publicas.objAUX.FormatDec(_dgProduto.Rows(nInd).Cells("VALORCOMPRA").Value, ProPublicas.iCasasVlr, True), 8, CChar(" ")) & " "
