@@ -21,8 +21,8 @@ Public Class FormPsqNota
                 F9Button.Enabled = True
             End If
         Catch ex As Exception
-            MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            F12Button.Enabled = True
+            MessageBox.Show(Me, ex.Message, "Erro F9Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F9Button.Enabled = True
         End Try
     End Sub
 
