@@ -261,7 +261,7 @@ Public Class ClassComando
 
 		Try
 
-			If dConversor <= 0 AndAlso dEmbalagem > 0 Then
+			If (dConversor <= 0 AndAlso dEmbalagem > 0) OrElse dEmbalagem = 0 Then
 				dCompra = dValor
 			Else
 				dCompra = dValor / dEmbalagem
@@ -291,7 +291,7 @@ Public Class ClassComando
 						" DTA_ALTERACAO_VENDA = CASE WHEN VALOR_VENDA <> " & dVenda.ToString.Replace(",", ".") & " THEN GETDATE() ELSE DTA_ALTERACAO_VENDA END, " & vbCrLf & _
 						" VALOR_COMPRA = " & dValor.ToString.Replace(",", ".") & ", " & vbCrLf & _
 						" QTA_EMBALAGEM = " & dEmbalagem.ToString.Replace(",", ".") & "," & vbCrLf & _
-						" PER_MARGEM = CASE WHEN (((" & dVenda.ToString.Replace(",", ".") & " * 100) / " & dCompra.ToString.Replace(",", ".") & ") - 100) > 999.99 THEN 999.99 ELSE ((" & dVenda.ToString.Replace(",", ".") & " * 100) / " & dCompra.ToString.Replace(",", ".") & ") - 100 END, " & vbCrLf & _
+						" PER_MARGEM = ISNULL(CASE WHEN (((" & dVenda.ToString.Replace(",", ".") & " * 100) / NULLIF(" & dCompra.ToString.Replace(",", ".") & ", 0)) - 100) > 999.99 THEN 999.99 ELSE ((" & dVenda.ToString.Replace(",", ".") & " * 100) / NULLIF(" & dCompra.ToString.Replace(",", ".") & ", 0)) - 100 END, PER_MARGEM), " & vbCrLf & _
 						" VALOR_VENDA = " & dVenda.ToString.Replace(",", ".") & ", " & vbCrLf & _
 						" DTA_ULT_ALTERACAO = GETDATE(), " & vbCrLf & _
 						" DTA_ALTERACAO_VALOR = GETDATE() " & vbCrLf
@@ -402,7 +402,7 @@ Public Class ClassComando
 				   " COD_CLASSIFICACAO " & _
 				   " FROM TB_CLASSIFICACAO (NOLOCK) " & _
 				   " WHERE " & _
-				   " DSC_CLASSIFICACAO = '" & sDscClassificacao & "'"
+				   " DSC_CLASSIFICACAO = '" & sDscClassificacao.Replace("'", "''") & "'"
 
 		Catch ex As Exception
 
@@ -502,7 +502,7 @@ Public Class ClassComando
                    " DTA_ULT_ALTERACAO) " & _
                    " VALUES ( " & _
                    " '" & sCodClas & "', " & _
-                   " '" & sDscClas & "', GETDATE())"
+                   " '" & sDscClas.Replace("'", "''") & "', GETDATE())"
 
         Catch ex As Exception
 
@@ -722,8 +722,8 @@ Public Class ClassComando
 				   "    DTA_INCLUSAO)" & vbCrLf &
 				   " VALUES" & vbCrLf &
 				   "  ( '" & sCodPrd & "'," & vbCrLf &
-				   "    '" & sDscPrd & "'," & vbCrLf &
-				   "    '" & sDscPrd & "'," & vbCrLf &
+				   "    '" & sDscPrd.Replace("'", "''") & "'," & vbCrLf &
+				   "    '" & sDscPrd.Replace("'", "''") & "'," & vbCrLf &
 				   "    'UN'," & vbCrLf &
 				   "    'N'," & vbCrLf &
 				   "    'N'," & vbCrLf &
@@ -842,7 +842,7 @@ Public Class ClassComando
 					" COD_PRODUTO = '" & sCodProd & "' AND " & vbCrLf & _
 					" FLG_INFO_ESTOQUE = '" & sflgInfo & "' AND " & vbCrLf & _
 					" COD_LOJA = '" & sCodLoja & "' AND " & vbCrLf & _
-					" DTA_INFO_ESTOQUE = GETDATE() " & vbCrLf
+					" CONVERT(VARCHAR,DTA_INFO_ESTOQUE,112) + ' ' + CONVERT(VARCHAR,DTA_INFO_ESTOQUE,108) = CONVERT(VARCHAR,GETDATE(),112) + ' ' + CONVERT(VARCHAR,GETDATE(),108) " & vbCrLf
 			sCmd += " END " & vbCrLf
 
 
@@ -959,12 +959,12 @@ Public Class ClassComando
 					"'" & sCodLoja & "', " & vbCrLf &
 					"'" & sCodRela & "', " & vbCrLf &
 					"'" & sCodFrete & "', " & vbCrLf &
-					"'" & sDscAdic & "', " & vbCrLf &
-					"'" & sDscEndTrans & "', " & vbCrLf &
-					"'" & sDscFantTrans & "', " & vbCrLf &
-					"'" & sDscInscTrans & "', " & vbCrLf &
-					"'" & sDscMarcaTrans & "', " & vbCrLf &
-					"'" & sDscMunicTrans & "', " & vbCrLf &
+					"'" & sDscAdic.Replace("'", "''") & "', " & vbCrLf &
+					"'" & sDscEndTrans.Replace("'", "''") & "', " & vbCrLf &
+					"'" & sDscFantTrans.Replace("'", "''") & "', " & vbCrLf &
+					"'" & sDscInscTrans.Replace("'", "''") & "', " & vbCrLf &
+					"'" & sDscMarcaTrans.Replace("'", "''") & "', " & vbCrLf &
+					"'" & sDscMunicTrans.Replace("'", "''") & "', " & vbCrLf &
 					"'" & sDtaEmissao & "', " & vbCrLf &
 					"'" & sDtaHraNota & "', " & vbCrLf &
 					"'" & sDtaVenc & "', " & vbCrLf &
@@ -1416,7 +1416,7 @@ Public Class ClassComando
         sCmd = " IF NOT EXISTS(SELECT COD_LOJA FROM TB_LOJAS WHERE COD_LOJA = '" & sCodLoja & "') " & vbCrLf & _
                " BEGIN " & vbCrLf
 
-        sCmd += " INSERT INTO TB_LOJAS(COD_LOJA, DSC_LOJA) VALUES ('" & sCodLoja & "','" & sDscLoja & "') " & vbCrLf
+        sCmd += " INSERT INTO TB_LOJAS(COD_LOJA, DSC_LOJA) VALUES ('" & sCodLoja & "','" & sDscLoja.Replace("'", "''") & "') " & vbCrLf
 
         sCmd += " END " & vbCrLf
         Return sCmd
@@ -1432,7 +1432,7 @@ Public Class ClassComando
 
 
 		sCmd += " INSERT INTO TB_FORNECEDORES(COD_FORNECEDOR, DSC_FORNECEDOR, NRO_CNPJ, COD_LOJA) VALUES " & vbCrLf & _
-				"('" & sCodFor & "','" & sDscFor & "','" & sNroCnpj & "','" & sCodLoja & "') " & vbCrLf
+				"('" & sCodFor & "','" & sDscFor.Replace("'", "''") & "','" & sNroCnpj & "','" & sCodLoja & "') " & vbCrLf
 
 		sCmd += " END " & vbCrLf
 
@@ -1467,7 +1467,7 @@ Public Class ClassComando
 				" COD_LOJA) " & vbCrLf &
 				" VALUES ( " & vbCrLf &
 				"'" & sCodProd & "', " & vbCrLf &
-				"'" & sDscProd & "', " & vbCrLf &
+				"'" & sDscProd.Replace("'", "''") & "', " & vbCrLf &
 				"'" & sDtaCompra & "', " & vbCrLf &
 				"" & dQtd.ToString.Replace(",", ".") & ", " & vbCrLf &
 				"" & dValor.ToString.Replace(",", ".") & ", " & vbCrLf &
@@ -1492,7 +1492,7 @@ Public Class ClassComando
 
 
 		sCmd += " INSERT INTO TB_PRODUTOS(COD_PRODUTO, DSC_PRODUTO) VALUES " & vbCrLf & _
-				"('" & sCodProd & "','" & sDscProd & "') " & vbCrLf
+				"('" & sCodProd & "','" & sDscProd.Replace("'", "''") & "') " & vbCrLf
 
 		sCmd += " END " & vbCrLf
 
