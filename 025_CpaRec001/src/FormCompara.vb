@@ -64,7 +64,7 @@ Public Class FormCompara
                 Dim ppeso_dif As Decimal = 0
                 '
                 ppeso_dif = 0
-                If dgvRow.Cells("VPEDIDO").Value = 0 Then
+                If dgvRow.Cells("VPEDIDO").Value = 0 OrElse dgvRow.Cells("UNITARIO").Value = 0 Then
                     ppeso_dif = 0
                 Else
                     ' Difference as a percentage of the purchase price. VPEDIDO 8 and UNITARIO 10
