@@ -42,19 +42,19 @@ Public Class FormComparacao
             ProdutoDataGridView.Columns("COMPRA").Width = 150
 
             ProdutoDataGridView.Columns("COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-            ProdutoDataGridView.Columns("COMPRA").ValueType = System.Type.GetType("Decimal")
+            ProdutoDataGridView.Columns("COMPRA").ValueType = GetType(Decimal)
 
             ProdutoDataGridView.Columns.Add("UNITARIO", "Nota")
             ProdutoDataGridView.Columns("UNITARIO").Width = 150
 
             ProdutoDataGridView.Columns("UNITARIO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-            ProdutoDataGridView.Columns("UNITARIO").ValueType = System.Type.GetType("Decimal")
+            ProdutoDataGridView.Columns("UNITARIO").ValueType = GetType(Decimal)
 
             ProdutoDataGridView.Columns.Add("DESCONTO", "Desconto %")
             ProdutoDataGridView.Columns("DESCONTO").Width = 150
 
             ProdutoDataGridView.Columns("DESCONTO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-            ProdutoDataGridView.Columns("DESCONTO").ValueType = System.Type.GetType("Decimal")
+            ProdutoDataGridView.Columns("DESCONTO").ValueType = GetType(Decimal)
 
         Catch ex As Exception
 
