@@ -107,6 +107,8 @@ Public Class FormPedido
                                     Continue For
                                 End If
                             End If
+                            sComando = String.Empty
+                            sSql = String.Empty
                             dtProd = New DataTable
                             ocomando.CommandText = Almevik.StringConexao.SelecionaProdPed(PedidosDataGridView.Rows.Item(iRw).Cells("numero").Value,
                                                                              PedidosDataGridView.Rows.Item(iRw).Cells("loja").Value,
@@ -128,6 +130,8 @@ Public Class FormPedido
                                                     dQta = CType(.Item("QTA_PENDENTE") - .Item("QTA_PEDIDA"), Decimal)
                                                 ElseIf .Item("QTA_PEDIDA") > 0 AndAlso .Item("QTA_PENDENTE") < .Item("QTA_PEDIDA") Then
                                                     dQta = CType(0, Decimal)
+                                                Else
+                                                    dQta = CType(.Item("QTA_PENDENTE"), Decimal)
                                                 End If
                                             Else
                                                 dQta = CType(0, Decimal)
@@ -303,7 +307,7 @@ Public Class FormPedido
                 .Columns("Numero").Visible = True
                 .Columns("Numero").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
                 .Columns("Numero").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
-                .Columns("Numero").ValueType = System.Type.GetType("Integer")
+                .Columns("Numero").ValueType = GetType(Integer)
                 .Columns.Add("Status", "Status")
                 .Columns("Status").Width = 110
                 .Columns("Status").Visible = True
@@ -314,7 +318,7 @@ Public Class FormPedido
                 .Columns("Valor").Visible = True
                 .Columns("Valor").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                 .Columns("Valor").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
-                .Columns("Valor").ValueType = System.Type.GetType("Decimal")
+                .Columns("Valor").ValueType = GetType(Decimal)
                 .Columns.Add("Data", "Data")
                 .Columns("Data").Width = 100
                 .Columns("Data").Visible = True
