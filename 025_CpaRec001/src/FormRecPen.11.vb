@@ -26,6 +26,8 @@ Partial Public Class FormRecPen
         Catch ex As Exception
 
             Throw New Exception("Comparar - " + vbCrLf + ex.Message)
+        Finally
+            oFCompara.Dispose()
         End Try
 
     End Sub
