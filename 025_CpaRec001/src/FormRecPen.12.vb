@@ -47,73 +47,73 @@ Partial Public Class FormRecPen
             oColDC.Name = "DESCONTO"
             oColDC.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             oColDC.DefaultCellStyle.Font = Me._oFontMin
-            oColDC.ValueType = System.Type.GetType("Decimal")
+            oColDC.ValueType = GetType(Decimal)
             oColREC.Name = "RECEBIDO"
             oColREC.HeaderText = "RECEBIDO"
             oColREC.Width = 73
             oColREC.DefaultCellStyle.Font = Me._oFontMin
             oColREC.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColREC.ValueType = System.Type.GetType("Decimal")
+            oColREC.ValueType = GetType(Decimal)
             oColUNIT.Name = "UNITARIO"
             oColUNIT.HeaderText = "UNITÁRIO"
             oColUNIT.Width = 73
             oColUNIT.DefaultCellStyle.Font = Me._oFontMin
             oColUNIT.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColUNIT.ValueType = System.Type.GetType("Decimal")
+            oColUNIT.ValueType = GetType(Decimal)
             oColLIQ.Name = "LIQUIDO"
             oColLIQ.HeaderText = "LÍQUIDO"
             oColLIQ.Width = 73
             oColLIQ.DefaultCellStyle.Font = Me._oFontMin
             oColLIQ.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColLIQ.ValueType = System.Type.GetType("Decimal")
+            oColLIQ.ValueType = GetType(Decimal)
             oColSUB.Name = "SUBSTITUICAO"
             oColSUB.HeaderText = "SUBSTITUIÇÃO"
             oColSUB.Width = 90
             oColSUB.DefaultCellStyle.Font = Me._oFontMin
             oColSUB.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColSUB.ValueType = System.Type.GetType("Decimal")
+            oColSUB.ValueType = GetType(Decimal)
             oColSUB.Visible = True
             oColOutros.Name = "Outros"
             oColOutros.HeaderText = "Outros"
             oColOutros.Width = 90
             oColOutros.DefaultCellStyle.Font = Me._oFontMin
             oColOutros.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColOutros.ValueType = System.Type.GetType("Decimal")
+            oColOutros.ValueType = GetType(Decimal)
             oColOutros.Visible = True
             oColFrete.Name = "Frete"
             oColFrete.HeaderText = "Frete"
             oColFrete.Width = 90
             oColFrete.DefaultCellStyle.Font = Me._oFontMin
             oColFrete.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColFrete.ValueType = System.Type.GetType("Decimal")
+            oColFrete.ValueType = GetType(Decimal)
             oColFrete.Visible = True
             oColMVA.Name = "MVA"
             oColMVA.HeaderText = "MVA"
             oColMVA.Width = 90
             oColMVA.DefaultCellStyle.Font = Me._oFontMin
             oColMVA.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColMVA.ValueType = System.Type.GetType("Decimal")
+            oColMVA.ValueType = GetType(Decimal)
             oColMVA.Visible = True
             oColBASE.Name = "BASE"
             oColBASE.HeaderText = "Base"
             oColBASE.Width = 90
             oColBASE.DefaultCellStyle.Font = Me._oFontMin
             oColBASE.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColBASE.ValueType = System.Type.GetType("Decimal")
+            oColBASE.ValueType = GetType(Decimal)
             oColBASE.Visible = True
             oColBASERET.Name = "BASERET"
             oColBASERET.HeaderText = "Base Retida"
             oColBASERET.Width = 90
             oColBASERET.DefaultCellStyle.Font = Me._oFontMin
             oColBASERET.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColBASERET.ValueType = System.Type.GetType("Decimal")
+            oColBASERET.ValueType = GetType(Decimal)
             oColBASERET.Visible = True
             oColBASEST.Name = "BASEST"
             oColBASEST.HeaderText = "Base ST"
             oColBASEST.Width = 90
             oColBASEST.DefaultCellStyle.Font = Me._oFontMin
             oColBASEST.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColBASEST.ValueType = System.Type.GetType("Decimal")
+            oColBASEST.ValueType = GetType(Decimal)
             oColBASEST.Visible = True
 
             oColPERFCP.Name = "PERFCP"
@@ -121,7 +121,7 @@ Partial Public Class FormRecPen
             oColPERFCP.Width = 90
             oColPERFCP.DefaultCellStyle.Font = Me._oFontMin
             oColPERFCP.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColPERFCP.ValueType = System.Type.GetType("Decimal")
+            oColPERFCP.ValueType = GetType(Decimal)
             oColPERFCP.Visible = True
 
             oColVLRFCP.Name = "VLRFCP"
@@ -129,7 +129,7 @@ Partial Public Class FormRecPen
             oColVLRFCP.Width = 90
             oColVLRFCP.DefaultCellStyle.Font = Me._oFontMin
             oColVLRFCP.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColVLRFCP.ValueType = System.Type.GetType("Decimal")
+            oColVLRFCP.ValueType = GetType(Decimal)
             oColVLRFCP.Visible = True
 
             oColPERREDUCAO.Name = "PERREDUCAO"
@@ -137,7 +137,7 @@ Partial Public Class FormRecPen
             oColPERREDUCAO.Width = 90
             oColPERREDUCAO.DefaultCellStyle.Font = Me._oFontMin
             oColPERREDUCAO.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColPERREDUCAO.ValueType = System.Type.GetType("Decimal")
+            oColPERREDUCAO.ValueType = GetType(Decimal)
             oColPERREDUCAO.Visible = True
 
             oColCONV.Name = "CONVERSOR"
@@ -145,7 +145,7 @@ Partial Public Class FormRecPen
             oColCONV.Width = 73
             oColCONV.DefaultCellStyle.Font = Me._oFontMin
             oColCONV.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColCONV.ValueType = System.Type.GetType("Decimal")
+            oColCONV.ValueType = GetType(Decimal)
             ' Hidden columns still exist and hold values. Other code can read and write them by
             ' name even though the user never sees them.
             oColCONV.Visible = False
@@ -182,21 +182,21 @@ Partial Public Class FormRecPen
             oColCMP.Width = 73
             oColCMP.DefaultCellStyle.Font = Me._oFontMin
             oColCMP.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColCMP.ValueType = System.Type.GetType("Decimal")
+            oColCMP.ValueType = GetType(Decimal)
             oColCMP.Visible = False
             oColICMSRET.Name = "ICMSRET"
             oColICMSRET.HeaderText = "ICMS Retida"
             oColICMSRET.Width = 90
             oColICMSRET.DefaultCellStyle.Font = Me._oFontMin
             oColICMSRET.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColICMSRET.ValueType = System.Type.GetType("Decimal")
+            oColICMSRET.ValueType = GetType(Decimal)
             oColICMSRET.Visible = True
             oColICMSSUB.Name = "ICMSSUBSTITUTO"
             oColICMSSUB.HeaderText = "ICMS SUBSTITUTO"
             oColICMSSUB.Width = 90
             oColICMSSUB.DefaultCellStyle.Font = Me._oFontMin
             oColICMSSUB.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColICMSSUB.ValueType = System.Type.GetType("Decimal")
+            oColICMSSUB.ValueType = GetType(Decimal)
             oColICMSSUB.Visible = True
             ' Columns.Add(name, header) creates a text box column. The column can only be looked
             ' up by that name once it has been added, which is why each of these columns is
@@ -218,7 +218,7 @@ Partial Public Class FormRecPen
             ProdutosDataGridView.Columns("PEDIDO").Width = 73
             ProdutosDataGridView.Columns("PEDIDO").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("PEDIDO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutosDataGridView.Columns("PEDIDO").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("PEDIDO").ValueType = GetType(Decimal)
             ' Visible order from here on: CODIGO, DESCRICAO, PEDIDO, RECEBIDO, FALTAS, DESCONTO,
             ' UNITARIO, LIQUIDO, ORDEM, TRIBUTADO, and so on. Any code that reads cells by index
             ' rather than by name depends on this sequence.
@@ -227,7 +227,7 @@ Partial Public Class FormRecPen
             ProdutosDataGridView.Columns("FALTAS").Width = 73
             ProdutosDataGridView.Columns("FALTAS").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("FALTAS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutosDataGridView.Columns("FALTAS").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("FALTAS").ValueType = GetType(Decimal)
             ' DESCONTO is configured first in the method but shows up only here, after FALTAS,
             ' because position follows the Add order.
             ProdutosDataGridView.Columns.Add(oColDC)
@@ -241,7 +241,7 @@ Partial Public Class FormRecPen
             ProdutosDataGridView.Columns("ORDEM").Width = 30
             ProdutosDataGridView.Columns("ORDEM").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("ORDEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutosDataGridView.Columns("ORDEM").ValueType = System.Type.GetType("Integer")
+            ProdutosDataGridView.Columns("ORDEM").ValueType = GetType(Integer)
             ' The dropdown sits between the SEQ. column and the separate TRIB. text column, and
             ' the two must not be confused: "TRIBUTADO" is the combo, "TRIBUTACAO" is text.
             ProdutosDataGridView.Columns.Add(oColtrib)
@@ -250,21 +250,21 @@ Partial Public Class FormRecPen
             ProdutosDataGridView.Columns("TRIBUTACAO").Width = 60
             ProdutosDataGridView.Columns("TRIBUTACAO").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("TRIBUTACAO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutosDataGridView.Columns("TRIBUTACAO").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("TRIBUTACAO").ValueType = GetType(Decimal)
             ProdutosDataGridView.Columns("TRIBUTACAO").Visible = True
             ProdutosDataGridView.Columns.Add("ICMS", "ICMS")
             ProdutosDataGridView.Columns("ICMS").Width = 70
             ProdutosDataGridView.Columns("ICMS").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("ICMS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutosDataGridView.Columns("ICMS").Visible = True
-            ProdutosDataGridView.Columns("ICMS").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("ICMS").ValueType = GetType(Decimal)
 
             ProdutosDataGridView.Columns.Add(oColSUB)
             ProdutosDataGridView.Columns.Add("EMBALAGEM", "EMBALAGEM")
             ProdutosDataGridView.Columns("EMBALAGEM").Width = 90
             ProdutosDataGridView.Columns("EMBALAGEM").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("EMBALAGEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutosDataGridView.Columns("EMBALAGEM").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("EMBALAGEM").ValueType = GetType(Decimal)
 
             ProdutosDataGridView.Columns.Add("UNIDADE", "UNIDADE")
             ProdutosDataGridView.Columns("UNIDADE").Width = 40
@@ -286,20 +286,20 @@ Partial Public Class FormRecPen
             ProdutosDataGridView.Columns("VALOR").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("VALOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutosDataGridView.Columns("VALOR").Visible = False
-            ProdutosDataGridView.Columns("VALOR").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("VALOR").ValueType = GetType(Decimal)
 
             ProdutosDataGridView.Columns.Add("IPI", "IPI")
             ProdutosDataGridView.Columns("IPI").Width = 70
             ProdutosDataGridView.Columns("IPI").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("IPI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutosDataGridView.Columns("IPI").Visible = True
-            ProdutosDataGridView.Columns("IPI").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("IPI").ValueType = GetType(Decimal)
             ProdutosDataGridView.Columns.Add("PIPI", "PIPI")
             ProdutosDataGridView.Columns("PIPI").Width = 40
             ProdutosDataGridView.Columns("PIPI").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("PIPI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutosDataGridView.Columns("PIPI").Visible = False
-            ProdutosDataGridView.Columns("PIPI").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("PIPI").ValueType = GetType(Decimal)
             ProdutosDataGridView.Columns.Add("CFOP", "CFOP")
             ProdutosDataGridView.Columns("CFOP").Width = 40
             ProdutosDataGridView.Columns("CFOP").DefaultCellStyle.Font = Me._oFontMin
@@ -320,34 +320,34 @@ Partial Public Class FormRecPen
             ProdutosDataGridView.Columns("ESTOQUE").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("ESTOQUE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutosDataGridView.Columns("ESTOQUE").Visible = False
-            ProdutosDataGridView.Columns("ESTOQUE").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("ESTOQUE").ValueType = GetType(Decimal)
 
             ProdutosDataGridView.Columns.Add("PMU", "PMU")
             ProdutosDataGridView.Columns("PMU").Width = 100
             ProdutosDataGridView.Columns("PMU").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutosDataGridView.Columns("PMU").Visible = False
-            ProdutosDataGridView.Columns("PMU").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("PMU").ValueType = GetType(Decimal)
 
             ProdutosDataGridView.Columns.Add("VENDA", "VENDA")
             ProdutosDataGridView.Columns("VENDA").Width = 100
             ProdutosDataGridView.Columns("VENDA").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("VENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutosDataGridView.Columns("VENDA").Visible = False
-            ProdutosDataGridView.Columns("VENDA").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("VENDA").ValueType = GetType(Decimal)
             ProdutosDataGridView.Columns.Add("MVAI", "MVAI")
             ProdutosDataGridView.Columns("MVAI").Width = 100
             ProdutosDataGridView.Columns("MVAI").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("MVAI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutosDataGridView.Columns("MVAI").Visible = False
-            ProdutosDataGridView.Columns("MVAI").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("MVAI").ValueType = GetType(Decimal)
 
             ProdutosDataGridView.Columns.Add("MVAE", "MVAE")
             ProdutosDataGridView.Columns("MVAE").Width = 100
             ProdutosDataGridView.Columns("MVAE").DefaultCellStyle.Font = Me._oFontMin
             ProdutosDataGridView.Columns("MVAE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutosDataGridView.Columns("MVAE").Visible = False
-            ProdutosDataGridView.Columns("MVAE").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("MVAE").ValueType = GetType(Decimal)
             ProdutosDataGridView.Columns.Add("PSICO", "Psico")
             ProdutosDataGridView.Columns("PSICO").Width = 100
             ProdutosDataGridView.Columns("PSICO").DefaultCellStyle.Font = Me._oFontMin
@@ -401,7 +401,7 @@ Partial Public Class FormRecPen
             ProdutosDataGridView.Columns("VPIS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
             ProdutosDataGridView.Columns("VPIS").Visible = False
-            ProdutosDataGridView.Columns("VPIS").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("VPIS").ValueType = GetType(Decimal)
             ProdutosDataGridView.Columns.Add("CCOFINS", "CCOFINS")
             ProdutosDataGridView.Columns("CCOFINS").Width = 70
             ProdutosDataGridView.Columns("CCOFINS").DefaultCellStyle.Font = Me._oFontMin
@@ -413,7 +413,7 @@ Partial Public Class FormRecPen
             ProdutosDataGridView.Columns("VCOFINS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
             ProdutosDataGridView.Columns("VCOFINS").Visible = False
-            ProdutosDataGridView.Columns("VCOFINS").ValueType = System.Type.GetType("Decimal")
+            ProdutosDataGridView.Columns("VCOFINS").ValueType = GetType(Decimal)
             ProdutosDataGridView.Columns.Add("NCM", "NCM")
             ProdutosDataGridView.Columns("NCM").Width = 70
             ProdutosDataGridView.Columns("NCM").DefaultCellStyle.Font = Me._oFontMin
