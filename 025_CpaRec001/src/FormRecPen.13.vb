@@ -177,7 +177,9 @@ Partial Public Class FormRecPen
                             dIcms = ProdutosDataGridView.Rows(i).Cells("LIQUIDO").Value
                             dLiquido = 0
                             _dItens -= ProdutosDataGridView.Rows(i).Cells("RECEBIDO").Value
-                            _dQtde -= 1
+                            If ProdutosDataGridView.Rows(i).Cells("RECEBIDO").Value > 0 Then
+                                _dQtde -= 1
+                            End If
                             dqtd = 0
                             ProdutosDataGridView.Rows(i).Cells("RECEBIDO").Value = Convert.ToDecimal(objAUX.FormatDec("0,000", Almevik.ProPublicas.iCasasQtd))
                             ProdutosDataGridView.Rows(i).Cells("VALOR").Value = Convert.ToDecimal(objAUX.FormatDec("0,000", Almevik.ProPublicas.iCasasVlr))
