@@ -10,10 +10,13 @@ Imports Almevik.ProPublicas
 Partial Public Class FormRecPen
   Inherits System.Windows.Forms.Form
 
+  Private _oFontG As Font
+
   Private Sub FormRec001_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
-    Dim oFontG As Font = New Font("Arial", Me.Size.Width \ 100, FontStyle.Bold)
+    Dim oFontG As Font = Nothing
     Try
       If ProdutosDataGridView.ColumnCount > 0 AndAlso Me.Size.Width > 800 Then
+        oFontG = New Font("Arial", Me.Size.Width \ 100, FontStyle.Bold)
         ProdutosDataGridView.Columns("CODIGO").DefaultCellStyle.Font = oFontG
         ProdutosDataGridView.Columns("CODIGO").Width = (Me.Size.Width \ 10) - 5
         ProdutosDataGridView.Columns("DESCRICAO").DefaultCellStyle.Font = oFontG
@@ -32,6 +35,8 @@ Partial Public Class FormRecPen
         ProdutosDataGridView.Columns("LIQUIDO").Width = (Me.Size.Width \ 10) - 7
         ProdutosDataGridView.Columns("ORDEM").DefaultCellStyle.Font = oFontG
         ProdutosDataGridView.Columns("ORDEM").Width = (Me.Size.Width \ 20) - 10
+        If _oFontG IsNot Nothing Then _oFontG.Dispose()
+        _oFontG = oFontG
       ElseIf ProdutosDataGridView.ColumnCount > 0 Then
         ProdutosDataGridView.Columns("CODIGO").DefaultCellStyle.Font = _oFontMin
         ProdutosDataGridView.Columns("CODIGO").Width = 75
