@@ -35,6 +35,9 @@ Partial Public Class FormRecPen
                         _sNroPed = 1
                     End If
                 End If
+            Else
+                InsertPedido = False
+                Exit Function
             End If
 
             _oComando.CommandText = StringConexao.InsertPedido()
