@@ -61,16 +61,16 @@ Partial Public Class FormRecPen
 
         Try
             PesquisaFabricante = False
-            ' This is cleared on every call, before the cached-supplier check, so an earlier
-            ' supplier's entry rate is never left behind after this method runs.
-            Me._drIcmsEnt = Nothing
-
             ' The supplier text matches the supplier already loaded, so the lookup, the tax check
             ' and the values question are all skipped.
             If Not Me._drFabricante Is Nothing AndAlso Me._drFabricante("DSC_FANTASIA") = Me.FabricanteTextBox.Text.Trim Then
                 PesquisaFabricante = True
                 Exit Function
             End If
+
+            ' This is cleared before a new supplier is looked up, so an earlier supplier's entry
+            ' rate is never left behind after this method runs.
+            Me._drIcmsEnt = Nothing
 
             ' When VerificaPesquisa rejects the text, the method returns False without a message.
             If VerificaPesquisa(Trim(Me.FabricanteTextBox.Text)) = True Then
@@ -167,6 +167,7 @@ Partial Public Class FormRecPen
 
             If Me._bValores = True AndAlso Me.ProdutosDataGridView.RowCount > 0 Then
                 Me._strValores = Nothing
+                If Not Me._frmValores Is Nothing Then Me._frmValores.Dispose()
                 Me._frmValores = New FormValores
 
                 iRow = Me.ProdutosDataGridView.CurrentRow.Index
@@ -254,6 +255,7 @@ Partial Public Class FormRecPen
 
                 If dQtd > 0 Then
 
+                    If Not Me._oVenc Is Nothing Then Me._oVenc.Dispose()
                     Me._oVenc = New Almevik.FormPrVcto
 
                     Me._oVenc.bPsicotropico = (Me._drProduto("FLAG_CONTROLE").ToString.ToUpper = "S")
