@@ -103,7 +103,7 @@ Partial Public Class FormRecPen
                             dPerc = _drOperacao("PER_TRIBUTACAO")
                             dValorTributo = dValorTotal * dPerc
                             dValorTributo = dValorTributo / 100
-                            PercTextBox.Text = objAUX.FormatDec(Val(BaseTextBox.Text.Replace(".", "").Replace(",", ".")) * _drOperacao("PER_TRIBUTACAO") / 100, ProPublicas.iCasasVlr, True)
+                            PercTextBox.Text = objAUX.FormatDec(dValorTributo, ProPublicas.iCasasVlr, True)
                             FormatVal.Valor(Nothing, PercTextBox, True, ProPublicas.iCasasVlr)
                         Else
                             dValorTributo = 0
@@ -263,19 +263,19 @@ Partial Public Class FormRecPen
                     ProdutosDataGridView.Enabled = False
 
                     'faz contas (rateio/proporcao)
-                    BaseTextBox.Text = objAUX.FormatDec((dQtd * _drProduto("VALOR_COMPRA")), ProPublicas.iCasasVlr, True)
+                    BaseTextBox.Text = objAUX.FormatDec((dQtd * Convert.ToDecimal(sValorUnitario)), ProPublicas.iCasasVlr, True)
                     FormatVal.Valor(Nothing, BaseTextBox, True, ProPublicas.iCasasVlr)
 
                     If Not _drOperacao Is Nothing Then
                         If _drOperacao("VLR_IPI") > 0 Then
                             ' The IPI box accumulates: each new line adds its IPI to the amount
                             ' already shown.
-                            IpiTextBox.Text = objAUX.FormatDec((Val(IpiTextBox.Text.Replace(".", "").Replace(",", ".")) + (dQtd * _drProduto("VALOR_COMPRA") * _drOperacao("VLR_IPI") / 100)), ProPublicas.iCasasVlr, True)
+                            IpiTextBox.Text = objAUX.FormatDec((Val(IpiTextBox.Text.Replace(".", "").Replace(",", ".")) + (dQtd * Convert.ToDecimal(sValorUnitario) * _drOperacao("VLR_IPI") / 100)), ProPublicas.iCasasVlr, True)
                             FormatVal.Valor(Nothing, IpiTextBox, True, ProPublicas.iCasasVlr)
                         End If
                     Else
                         If _drProduto("VALOR_IPI") > 0 Then
-                            IpiTextBox.Text = objAUX.FormatDec((Val(IpiTextBox.Text.Replace(".", "").Replace(",", ".")) + (dQtd * _drProduto("VALOR_COMPRA") * _drProduto("VALOR_IPI") / 100)), ProPublicas.iCasasVlr, True)
+                            IpiTextBox.Text = objAUX.FormatDec((Val(IpiTextBox.Text.Replace(".", "").Replace(",", ".")) + (dQtd * Convert.ToDecimal(sValorUnitario) * _drProduto("VALOR_IPI") / 100)), ProPublicas.iCasasVlr, True)
                             FormatVal.Valor(Nothing, IpiTextBox, True, ProPublicas.iCasasVlr)
                         End If
                     End If
