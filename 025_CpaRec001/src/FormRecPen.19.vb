@@ -70,7 +70,7 @@ Partial Public Class FormRecPen
             ' ";", for example "123;456;".
             If sNcm <> String.Empty AndAlso drProd IsNot Nothing AndAlso
                       drProd.Item("DSC_CLASSIFICACAO").ToString() <> sNcm AndAlso
-                      _sProdNcm.IndexOf(String.Concat(drProd.Item("COD_PRODUTO").ToString().Trim(), ";")) < 0 Then
+                      String.Concat(";", _sProdNcm).IndexOf(String.Concat(";", drProd.Item("COD_PRODUTO").ToString().Trim(), ";")) < 0 Then
 
                 ' The columns are created when the first divergence is found, so the table stays
                 ' column-less while no product diverges.
@@ -209,7 +209,7 @@ Partial Public Class FormRecPen
                             If sDuplicata <> String.Empty Then
                                 ' This check keeps a title that is repeated on several tabs from
                                 ' being listed twice.
-                                If sDuplicata.IndexOf(String.Concat(sDup.sTitulo, ",")) < 0 Then
+                                If String.Concat(",", sDuplicata).IndexOf(String.Concat(",", sDup.sTitulo, ",")) < 0 Then
                                     sDuplicata &= String.Concat(sDup.sTitulo, ",")
                                 End If
                             Else
@@ -218,7 +218,7 @@ Partial Public Class FormRecPen
 
                             VerificaDuplicata = True
                         Else
-                            VerificaDuplicata = False
+                            VerificaDuplicata = sDuplicata <> String.Empty
                         End If
                     Else
                         ' If the read fails, the function stops, and later tabs are not checked.
