@@ -190,10 +190,10 @@ Partial Public Class FormRecPen
                         If ChaveTextBox.Enabled Then
                             If ChaveTextBox.Text.Trim = String.Empty Then
                                 ' Builds a default access key only when the box is blank. Lengths
-                                ' are 2 + 4 + 14 + 2 + 3 + 9 + 10 = 44 characters. Substring(4, 4)
-                                ' raises if the converted entry date is shorter than 8 characters,
+                                ' are 2 + 4 + 14 + 2 + 3 + 9 + 10 = 44 characters. Substring(2, 4)
+                                ' raises if the converted entry date is shorter than 6 characters,
                                 ' and that error lands in the outer Catch.
-                                ChaveTextBox.Text = objSTR.PadL(_drFabricante("COD_UF").ToString, 2, "0") & _oData.CToS(DataMaskedTextBox.Text).Substring(4, 4) &
+                                ChaveTextBox.Text = objSTR.PadL(_drFabricante("COD_UF").ToString, 2, "0") & _oData.CToS(DataMaskedTextBox.Text).Substring(2, 4) &
                                     objSTR.PadL(CnpjTextBox.Text.Trim, 14, "0") & objSTR.PadL(ModeloTextBox.Text.Trim, 2, "0") &
                                     objSTR.PadL(SerieTextBox.Text.Trim, 3, "0") & objSTR.PadL(NotaTextBox.Text.Trim, 9, "0") & "1000000000"
                             End If
@@ -339,6 +339,7 @@ Partial Public Class FormRecPen
                         ' is what reaches PreencheDados.
                         If _bValores Then
                             _strValores = Nothing
+                            If _frmValores IsNot Nothing Then _frmValores.Dispose()
                             _frmValores = New FormValores
 
                             With _strValores
@@ -479,6 +480,8 @@ Partial Public Class FormRecPen
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro ProdutosDataGridView_KeyDown", MessageBoxButtons.OK, MessageBoxIcon.Error,
+                            MessageBoxDefaultButton.Button1)
 
         End Try
     End Sub
