@@ -14,6 +14,7 @@ Partial Public Class FormRecPen
         Dim oDr As New DataTable
         Dim sCEscopoRetorno As New String(String.Empty)
         Dim bRetorno As Boolean
+        Dim bFalha As Boolean = False
         Dim sTitulo As String = New String(String.Empty)
 
         Try
@@ -40,9 +41,9 @@ Partial Public Class FormRecPen
                             .AddWithValue("@NRODOCPG", _sNroPed)
                             .AddWithValue("@NROTITULOBANCARIO", _strNota.oDup(i).sTBancario)
                             .AddWithValue("@NROTITULO", _strNota.oDup(i).sTitulo)
-                            ' The installment count sent is the array length, which is one per tab
-                            ' page.
-                            .AddWithValue("@NROPARCELA", _strNota.oDup.Length)
+                            ' The installment count sent is the number of installments with a
+                            ' value above zero.
+                            .AddWithValue("@NROPARCELA", ContaParcelas())
                             .AddWithValue("@NROPARATU", _strNota.oDup(i).iDuplicata)
                             .AddWithValue("@NROPERIODO", 30)
                             .AddWithValue("@STATUSFINANCEIRO", "A")
@@ -61,15 +62,17 @@ Partial Public Class FormRecPen
                             .AddWithValue("@NROTITULOGERADO", NotaTextBox.Text)
                         End With
                         _oComando.CommandText = StringConexao.AtuaFinanceiro()
-                        ' bRetorno keeps only the result of the last insert. If no installment has
+                        ' Any failed insert makes the method return False. If no installment has
                         ' a value above zero, nothing runs and False is returned.
                         bRetorno = _oAdo.GenericExecSqlNonQuery(_oComando, True, True, True, True)
+                        If Not bRetorno Then bFalha = True
 
                         ' The log pairs the note total with this installment's value. The log date
                         ' is the company billing date, not sData.
                         Util.Registra_Ocor("Titulo: " & _strNota.oDup(i).sTitulo & " Data: " & sData & " Valor Titulo: " & _strNota.dTotal.ToString() & " Valor Pagamento: " & _strNota.oDup(i).dValor.ToString(), _oData.DToST(drEmpresa("DTA_FATURAMENTO"), False), _sCodLoja, "G", NotaTextBox.Text, ProPublicas.sUser, Nothing)
                     End If
                 Next
+                If bFalha Then bRetorno = False
             ElseIf (_strNota.oDup IsNot Nothing) And (iDup >= 0) Then
                 With _oComando.Parameters
                     sTitulo = _strNota.oDup(iDup).sTitulo
@@ -89,7 +92,7 @@ Partial Public Class FormRecPen
                     .AddWithValue("@NRODOCPG", _sNroPed)
                     .AddWithValue("@NROTITULOBANCARIO", _strNota.oDup(iDup).sTBancario)
                     .AddWithValue("@NROTITULO", _strNota.oDup(iDup).sTitulo)
-                    .AddWithValue("@NROPARCELA", _strNota.oDup.Length)
+                    .AddWithValue("@NROPARCELA", ContaParcelas())
                     .AddWithValue("@NROPARATU", _strNota.oDup(iDup).iDuplicata)
                     .AddWithValue("@NROPERIODO", 30)
                     .AddWithValue("@STATUSFINANCEIRO", "A")
@@ -131,6 +134,14 @@ Partial Public Class FormRecPen
         End Try
 
         Return bRetorno
+    End Function
+
+    Private Function ContaParcelas() As Integer
+        Dim iQtd As Integer = 0
+        For i As Integer = 0 To _strNota.oDup.Length - 1
+            If (_strNota.oDup(i).dValor > 0) Then iQtd += 1
+        Next
+        Return iQtd
     End Function
 #End Region
 
@@ -188,11 +199,11 @@ Partial Public Class FormRecPen
             LiquidoTextBox.Text = "0,00"
             FormatVal.Valor(Nothing, LiquidoTextBox, True, ProPublicas.iCasasVlr)
             SubsTextBox.Text = "0,00"
-            FormatVal.Valor(Nothing, SubstituicaoTextBox, True, ProPublicas.iCasasVlr)
+            FormatVal.Valor(Nothing, SubsTextBox, True, ProPublicas.iCasasVlr)
             OutTextBox.Text = "0,00"
-            FormatVal.Valor(Nothing, OutrosTextBox, True, ProPublicas.iCasasVlr)
+            FormatVal.Valor(Nothing, OutTextBox, True, ProPublicas.iCasasVlr)
             ImpTextBox.Text = "0,00"
-            FormatVal.Valor(Nothing, IpiTextBox, True, ProPublicas.iCasasVlr)
+            FormatVal.Valor(Nothing, ImpTextBox, True, ProPublicas.iCasasVlr)
             FreteNotaTextBox.Text = "0,00"
             FormatVal.Valor(Nothing, FreteNotaTextBox, True, ProPublicas.iCasasVlr)
             RetidoTextBox.Text = "0,00"
@@ -260,6 +271,7 @@ Partial Public Class FormRecPen
             BancoTextBox.Text = String.Empty
             CpfcnpjTextBox.Text = String.Empty
             BancarioTextBox.Text = String.Empty
+            ObservacaoTextBox.Text = String.Empty
             ' The installment total label takes the already formatted zero value.
             DtotalLabel.Text = ValorTextBox.Text
 
@@ -300,20 +312,20 @@ Partial Public Class FormRecPen
                 _strNota.dPercGeral = 0
             End If
 
-            If Val(SubstituicaoTextBox.Text.Replace(",", ".")) > 0 Then
+            If Val(SubstituicaoTextBox.Text.Replace(".", "").Replace(",", ".")) > 0 Then
                 _strNota.dPerSubs = Val(LiquidoTextBox.Text.Replace(".", "").Replace(",", "."))
                 ' The substitution amount is read from SubstituicaoTextBox and taken as a
                 ' percentage of LiquidoTextBox. For example, 30 over 600 gives 5.
-                _strNota.dPerSubs = (Val(SubstituicaoTextBox.Text.Replace(",", ".")) * 100) / _strNota.dPerSubs
+                _strNota.dPerSubs = (Val(SubstituicaoTextBox.Text.Replace(".", "").Replace(",", ".")) * 100) / _strNota.dPerSubs
             Else
                 _strNota.dPerSubs = 0
             End If
 
-            If Val(RepasseTextBox.Text.Replace(",", ".")) > 0 Then
+            If Val(RepasseTextBox.Text.Replace(".", "").Replace(",", ".")) > 0 Then
                 _strNota.dPerRepasse = Val(TNotaLabel.Text.Replace(".", "").Replace(",", "."))
                 ' The pass-through amount is taken as a percentage of the note total in
                 ' TNotaLabel. For example, 25 over 500 gives 5.
-                _strNota.dPerRepasse = (Val(RepasseTextBox.Text.Replace(",", ".")) * 100) / _strNota.dPerRepasse
+                _strNota.dPerRepasse = (Val(RepasseTextBox.Text.Replace(".", "").Replace(",", ".")) * 100) / _strNota.dPerRepasse
             Else
                 _strNota.dPerRepasse = 0
             End If
