@@ -36,12 +36,12 @@ Partial Public Class FormRecPen
 
                         bneTable = True
                         If dtLote.Rows.Count = 0 Then
-                            _dsLote.Tables.Remove(dtLote.TableName)
+                            _dsLote.Tables.Remove(dtLote.TableName & CStr(iSeq))
                             Exit For
                         End If
 
                         If bZera = True Then
-                            _dsLote.Tables(dtLote.TableName).Rows.Clear()
+                            _dsLote.Tables(I).Rows.Clear()
                         End If
 
                         For j As Integer = 0 To dtLote.Rows.Count - 1
