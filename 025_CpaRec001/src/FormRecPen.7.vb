@@ -70,8 +70,10 @@ Partial Public Class FormRecPen
                     sLote = .Item("LOTE")
                     iInd = CInt(.Item("INDICE"))
                 End With
-                ' Reset for each row so a cancel on one lot does not block the next.
+                ' Reset for each row so a cancel or the dates of one lot do not carry into the next.
                 bAltera = False
+                sVenc = String.Empty
+                sFabr = String.Empty
 
                 'verifica se o registro existe na tabela vencimento/qtd/lote/fabricacao
                 If sLote <> String.Empty Then
@@ -103,7 +105,7 @@ Partial Public Class FormRecPen
                                     Exit For
                                 Else
                                     'Se não existe vai ter que abrir o formulário para a consistência
-                                    If iTb = _dsLote.Tables.Count - 1 Then
+                                    If Not bAltera AndAlso sVenc = String.Empty Then
                                         _oVenc = New FormPrVcto
                                         _oVenc.sCodProd = sProduto
                                         _oVenc.dQtd = iQtd
