@@ -87,7 +87,7 @@ Partial Public Class FormRecPen
                             If sSqlFCP.ToUpper = "S" AndAlso ProdutosDataGridView.Rows(item).Cells("VLRFCP").Value IsNot DBNull.Value AndAlso ProdutosDataGridView.Rows(item).Cells("VLRFCP").Value IsNot Nothing AndAlso ProdutosDataGridView.Rows(item).Cells("VLRFCP").Value > 0 Then dValor += (ProdutosDataGridView.Rows(item).Cells("VLRFCP").Value / ProdutosDataGridView.Rows(item).Cells("RECEBIDO").Value)
 
                             If ProdutosDataGridView.Rows(item).Cells("FIXA").Value = "N" AndAlso Not dValor = ProdutosDataGridView.Rows(item).Cells("COMPRA").Value Then
-                                If dValor > ProdutosDataGridView.Rows(item).Cells("COMPRA").Value Then
+                                If dValor > ProdutosDataGridView.Rows(item).Cells("COMPRA").Value AndAlso ProdutosDataGridView.Rows(item).Cells("COMPRA").Value <> 0 Then
                                     dPercentual = CDec(Publicas.objAUX.FormatDec(CType(((((dValor * 100) / ProdutosDataGridView.Rows(item).Cells("COMPRA").Value) - 100)), String), 2, True))
                                 Else
                                     dPercentual = 0
@@ -204,7 +204,7 @@ Partial Public Class FormRecPen
                     _oComandoFiscal.CommandText = ClassComando.Pis(sCodPis, "E", Publicas.drEmpresa("UF").ToString)
                     If Not _oAdo.GenericReadSql(dtAuxiliar, _oComandoFiscal, "PIS", Nothing, True) OrElse dtAuxiliar.Rows.Count = 0 Then
                         _oComandoFiscal.CommandText = ClassComando.InsertPis(sCodPis, dPis, "E", Publicas.drEmpresa("UF").ToString)
-                        CadastraFiscal = _oAdo.GenericExecSqlNonQuery(_oComandoFiscal, False, False, True, True)
+                        If Not _oAdo.GenericExecSqlNonQuery(_oComandoFiscal, False, False, True, True) Then CadastraFiscal = False
                     End If
                 End If
 
@@ -214,7 +214,7 @@ Partial Public Class FormRecPen
                     _oComandoFiscal.CommandText = ClassComando.Cofins(sCodCofins, "E", Publicas.drEmpresa("UF").ToString)
                     If Not _oAdo.GenericReadSql(dtAuxiliar, _oComandoFiscal, "COFINS", Nothing, True) OrElse dtAuxiliar.Rows.Count = 0 Then
                         _oComandoFiscal.CommandText = ClassComando.InsertCofins(sCodCofins, dCofins, "E", Publicas.drEmpresa("UF").ToString)
-                        CadastraFiscal = _oAdo.GenericExecSqlNonQuery(_oComandoFiscal, False, False, True, True)
+                        If Not _oAdo.GenericExecSqlNonQuery(_oComandoFiscal, False, False, True, True) Then CadastraFiscal = False
                     End If
                 End If
 
@@ -222,7 +222,7 @@ Partial Public Class FormRecPen
 
                     If sCodPis <> String.Empty OrElse sCodCofins <> String.Empty Then
                         _oComandoFiscal.CommandText = ClassComando.DadosProduto(sCodProd, Publicas.drEmpresa("UF").ToString, "E", Publicas.drEmpresa("COD_REGIME").ToString, sCodPis, sCodCofins)
-                        CadastraFiscal = _oAdo.GenericExecSqlNonQuery(_oComandoFiscal, False, False, True, True)
+                        If Not _oAdo.GenericExecSqlNonQuery(_oComandoFiscal, False, False, True, True) Then CadastraFiscal = False
                     End If
 
                 End If
