@@ -483,7 +483,7 @@ Public Class ClassComandos
                             "  IM.COD_PRODUTO ='" & strMovControl.sProduto & "' AND                   " & vbCrLf & _
                             "  IM.IDE_SEQFIS = '" & strMovControl.iSeqfis & "' AND                    " & vbCrLf & _
                             "  IM.NRO_MOVIMENTACAO = '" & strMovControl.sMovimentacao & "' AND        " & vbCrLf & _
-                            "  (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' OR           " & vbCrLf & _
+                            "  (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' AND           " & vbCrLf & _
                             "   ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'D')             " & vbCrLf
             ElseIf strMovControl.sFlag = "T" Then
                 sComando &= "SELECT " & vbCrLf & _
@@ -926,7 +926,7 @@ Public Class ClassComandos
                  "		   	 FLG_MOVIMENTACAO IN ('" & strMovimentacao.sFlag & "'))				  " & vbCrLf & _
                  "                                                               " & vbCrLf & _
                  " UPDATE TB_ITENS_CONTROLADO                                    " & vbCrLf & _
-                 "        SET NRO_LOTE = '" & strMovimentacao.sLote & "'                        " & vbCrLf & _
+                 "        SET NRO_LOTE = '" & Texto(strMovimentacao.sLote) & "'                        " & vbCrLf & _
                  "  WHERE                                                        " & vbCrLf & _
                  "        COD_LOJA ='" & strMovimentacao.sLoja & "' AND                         " & vbCrLf & _
                  "        DTA_MOVIMENTACAO ='" & strMovimentacao.sDataMovimentacao & "' AND     " & vbCrLf & _
@@ -986,7 +986,7 @@ Public Class ClassComandos
                         "		      '',		                                            " & vbCrLf & _
                         "		      '',		                                            " & vbCrLf & _
                         "		      1,		                                               " & vbCrLf & _
-                        "		      '" & strMovimentacao.sLote & "',		                                " & vbCrLf & _
+                        "		      '" & Texto(strMovimentacao.sLote) & "',		                                " & vbCrLf & _
                         "		      '',		                                            " & vbCrLf & _
                         "		      '',		                                            " & vbCrLf & _
                         "		      '',		                                            " & vbCrLf & _
@@ -1444,10 +1444,10 @@ Public Class ClassComandos
                 sComando &= " AND (CASE WHEN ISNULL(ICO.NRO_MOVIMENTACAO,'') = '' AND IM.FLG_MOVIMENTACAO = 'V' THEN '*' WHEN ISNULL(IM.FLG_CONTROLE,'N') = 'N' THEN '*' ELSE '' END) <> '*' " & vbCrLf
             End If
             If sNroMov <> String.Empty Then    'Numero de movimentação
-                sComando &= " AND IM.NRO_MOVIMENTACAO = '" & sNroMov & "'"
+                sComando &= " AND IM.NRO_MOVIMENTACAO = '" & Texto(sNroMov) & "'"
             End If
             If sCodProd <> String.Empty Then    'Codigo do produto
-                sComando &= " AND IM.COD_PRODUTO = '" & sCodProd & "' " & vbCrLf
+                sComando &= " AND IM.COD_PRODUTO = '" & Texto(sCodProd) & "' " & vbCrLf
             End If
             If iIdeSeqfis > 0 Then   'Sequencial
                 sComando &= " AND IM.IDE_SEQFIS = " & iIdeSeqfis & vbCrLf
@@ -1618,7 +1618,7 @@ Public Class ClassComandos
                            "   (IM.FLG_MOVIMENTACAO ='R' OR (IM.FLG_MOVIMENTACAO = 'T' AND IM.FLG_OPERACAO = 'E') ) AND               " & vbCrLf & _
                            "   IM.DTA_MOVIMENTACAO >= @DTAMOVINICIAL AND  " & vbCrLf & _
                            "   IM.DTA_MOVIMENTACAO <= @DTAMOVFINAL   AND  " & vbCrLf & _
-                           "   (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' OR " & vbCrLf & _
+                           "   (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' AND " & vbCrLf & _
                            "   ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'D') AND  " & vbCrLf & _
                            "   CO.FLG_BMPO ='S' AND                          " & vbCrLf & _
                            "   ISNULL(IM.QTD_PEDIDO,0) > 0                " & vbCrLf & _
@@ -2023,8 +2023,8 @@ Public Class ClassComandos
                                     " ISNULL(CASE WHEN I.FLG_MOVIMENTACAO = 'R' THEN F.DSC_FANTASIA ELSE ISNULL(IC.DSC_PACIENTE,CLI.NOME_FANTASIA) END,'') AS DSC_FANTASIA," & vbCrLf & _
                                     " ISNULL(CASE WHEN I.FLG_MOVIMENTACAO = 'V' THEN ISNULL(IC.NRO_DOCUMENTO,CLI.CNPJ_CPF) ELSE '' END,'') AS NRO_CPF, " & vbCrLf & _
                                     " ISNULL(CASE WHEN I.FLG_MOVIMENTACAO = 'V' THEN ISNULL(IC.NOME_LOGRADOURO,CLI.NOME_LOGRADOURO) ELSE '' END,'') AS DSC_LOGRADOURO, " & vbCrLf & _
-                                    " ISNULL(SUM(CASE WHEN I.FLG_MOVIMENTACAO = 'R' OR (I.FLG_MOVIMENTACAO = 'R' AND I.FLG_OPERACAO = 'E') THEN (QTD_PEDIDO * QTD_EMBALAGEM) ELSE 0 END),0) AS QTD_ENTRADA," & vbCrLf & _
-                                    " ISNULL(SUM(CASE WHEN (I.FLG_MOVIMENTACAO = 'V' AND STS_ITEM_MOVIMENTACAO <> 'C') OR (I.FLG_MOVIMENTACAO = 'R' AND I.FLG_OPERACAO = 'S') THEN QTD_PEDIDO ELSE 0 END),0) AS QTD_SAIDA," & vbCrLf & _
+                                    " ISNULL(SUM(CASE WHEN I.FLG_MOVIMENTACAO = 'R' OR (I.FLG_MOVIMENTACAO = 'T' AND I.FLG_OPERACAO = 'E') THEN (QTD_PEDIDO * QTD_EMBALAGEM) ELSE 0 END),0) AS QTD_ENTRADA," & vbCrLf & _
+                                    " ISNULL(SUM(CASE WHEN (I.FLG_MOVIMENTACAO = 'V' AND STS_ITEM_MOVIMENTACAO <> 'C') OR (I.FLG_MOVIMENTACAO = 'T' AND I.FLG_OPERACAO = 'S') THEN QTD_PEDIDO ELSE 0 END),0) AS QTD_SAIDA," & vbCrLf & _
                                     " --SUM(CASE WHEN I.FLG_MOVIMENTACAO NOT IN ('R','V') AND FLG_OPERACAO = 'E' THEN QTD_PEDIDO ELSE 0 END) AS QTD_OUTRAS_ENTRADAS," & vbCrLf & _
                                     " --SUM(CASE WHEN I.FLG_MOVIMENTACAO NOT IN ('R','V') AND FLG_OPERACAO = 'S' THEN QTD_PEDIDO ELSE 0 END) AS QTD_OUTRAS_SAIDAS," & vbCrLf & _
                                     " --0 AS QTD_PERDA, " & vbCrLf & _
@@ -2806,7 +2806,7 @@ Public Class ClassComandos
                         "	  PE.FLAG_CONTROLE ='S' AND                                         	" & vbCrLf & _
                         "	  IM.FLG_MOVIMENTACAO IN ('V','R','M','T') AND                          	" & vbCrLf & _
                         "	  CO.FLG_SNGPC ='S' AND                                    	         " & vbCrLf & _
-                        "	  (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' OR                 	" & vbCrLf & _
+                        "	  (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' AND                 	" & vbCrLf & _
                         "	  ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'D')   AND              	" & vbCrLf & _
                         "	  IM.DTA_MOVIMENTACAO >= '" & sDtaInicial & "' AND  	               " & vbCrLf & _
                         "	  IM.DTA_MOVIMENTACAO <= '" & sDtaFinal & "'  AND                    " & vbCrLf & _
