@@ -425,6 +425,15 @@ Public Class FormBrowse
 
         Catch ex As Exception
             Throw New Exception("Relatorios -" & ControlChars.NewLine & ex.Message)
+        Finally
+            oMtz.Dispose()
+            oBMPO.Dispose()
+            oLvr.Dispose()
+            oRlt.Dispose()
+            oSld.Dispose()
+            oInvent.Dispose()
+            oData2.Dispose()
+            strCapaLivro.Dispose()
         End Try
 
     End Sub
@@ -455,6 +464,10 @@ Public Class FormBrowse
         _sResultado = String.Empty
         ' No mode means the form stays open and nothing is returned.
         If String.IsNullOrEmpty(_sOpcao) Then
+            Exit Sub
+        End If
+
+        If DGBrowse.CurrentRow Is Nothing Then
             Exit Sub
         End If
 
