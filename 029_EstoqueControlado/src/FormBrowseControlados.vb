@@ -201,6 +201,7 @@ Public Class FormBrowseControlados
                 End If
             End If
             BrowseTable = Nothing
+            Me._drProduto = Nothing
             ' This blocks until PsqProduto or Sair closes the form. _drProduto is Nothing after
             ' Escape or when the lookup finds no row.
             Me.ShowDialog()
@@ -279,7 +280,9 @@ Public Class FormBrowseControlados
 
                     ' PsqProduto runs before Sair(True), so the remembered choice is kept. Escape
                     ' passes False, and Sair then clears it.
-                    PsqProduto(Me.DGMovProdControl.CurrentRow.Index)
+                    If (Me.DGMovProdControl.CurrentRow IsNot Nothing) Then
+                        PsqProduto(Me.DGMovProdControl.CurrentRow.Index)
+                    End If
                     f9 = True
                     Sair(f9)
 
