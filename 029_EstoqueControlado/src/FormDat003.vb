@@ -81,13 +81,13 @@ Public Class FormDat003
 
                     iAno = 0
 
-                    iAno = Convert.ToInt32(sAux(1))
+                    Integer.TryParse(sAux(1), iAno)
 
                     ' Both bounds are exclusive: only 1951 to 2999 is accepted.
                     If iAno > 1950 AndAlso iAno < 3000 Then
 
-                        ' The typed text parts are passed on, not the parsed numbers.
-                        SelData(sAux(0), sAux(1))
+                        ' The parsed month is passed as two-digit text; the year text is passed as typed.
+                        SelData(iMes.ToString("00"), sAux(1))
 
                         Sair()
 
