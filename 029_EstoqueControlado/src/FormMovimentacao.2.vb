@@ -117,7 +117,7 @@ Partial Public Class FormMovimentacao
                     If dtItemMovimentacao.Rows(0)("VLR_LIQUIDO") IsNot DBNull.Value AndAlso dtItemMovimentacao.Rows(0)("VLR_LIQUIDO") > 0 Then
                         strMovimentacao.dVlrLiquido = (dtItemMovimentacao.Rows(0)("VLR_LIQUIDO") / dtItemMovimentacao.Rows(0)("QTD_PEDIDO")) * dQtdLote
                     Else
-                        strMovimentacao.dVlrLiquido = (dtItemMovimentacao.Rows(0)("VLR_ITEM") - (dtItemMovimentacao.Rows(0)("VLR_DESC_1") + dtItemMovimentacao.Rows(0)("VLR_DESC_2") + dtItemMovimentacao.Rows(0)("VLR_DESC_3") + dtItemMovimentacao.Rows(0)("VLR_DESC_CAIXA"))) * dQtdLote
+                        strMovimentacao.dVlrLiquido = (dtItemMovimentacao.Rows(0)("VLR_ITEM") - (dtItemMovimentacao.Rows(0)("VLR_DESC_1") + dtItemMovimentacao.Rows(0)("VLR_DESC_2") + dtItemMovimentacao.Rows(0)("VLR_DESC_3") + (dtItemMovimentacao.Rows(0)("VLR_DESC_CAIXA") / dtItemMovimentacao.Rows(0)("QTD_PEDIDO")))) * dQtdLote
                     End If
 
                     strMovimentacao.dQuantidade = dQtdLote
@@ -230,7 +230,8 @@ Partial Public Class FormMovimentacao
                 " NRO_MOVIMENTACAO = '" & TextoSql(strMov.sMovimentacao) & "' AND " & vbNewLine &
                 " COD_LOJA = '" & TextoSql(strMov.sLoja) & "' AND  " & vbNewLine &
                 " COD_PRODUTO = '" & TextoSql(strMov.sProduto) & "' AND " & vbNewLine &
-                " DTA_MOVIMENTACAO = '" & TextoSql(strMov.sDataMovimentacao) & "' " & vbNewLine
+                " DTA_MOVIMENTACAO = '" & TextoSql(strMov.sDataMovimentacao) & "' " & vbNewLine &
+                " ORDER BY IDE_SEQFIS " & vbNewLine
 
             If _oAdo.GenericReadSql(dt, Me._oComando, "Mov", Nothing, True) AndAlso dt.Rows.Count > 0 Then
                 If dt.Rows(0)("QTD_ESTOQUE_ANTERIOR") IsNot DBNull.Value Then dQtdAntes = dt.Rows(0)("QTD_ESTOQUE_ANTERIOR")
@@ -239,8 +240,7 @@ Partial Public Class FormMovimentacao
                     ' Each row's stock after equals its stock before minus its QTD_PEDIDO, and
                     ' that result becomes the next row's stock before. Only the first row's
                     ' QTD_ESTOQUE_ANTERIOR is read. For example, starting at 10 with orders of 3
-                    ' and 2 gives 10→7, then 7→5. Rows are chained in the order the query returns
-                    ' them.
+                    ' and 2 gives 10→7, then 7→5. Rows are chained in IDE_SEQFIS order.
                     Dim dQtdEstoque As Decimal = dQtdAntes - dt.Rows(i)("QTD_PEDIDO")
                     ' Decimal.ToString follows the current culture, so a comma separator is
                     ' swapped for a point to make the SQL literal valid. For example, 2,5 becomes
