@@ -390,7 +390,7 @@ Partial Public Class FormMovimentacao
                         sMsg = "L ORIGEM : " & _drPesquisa("NRO_LOTE").ToString & " Alterado Para L  : " & drow("NRO_LOTE").ToString
 
                         ' Without an EXISTE column, every target lot is logged as INEXISTENTE.
-                        If _dtLote.Columns.IndexOf("EXISTE") > 0 AndAlso CBool(drow("EXISTE")) Then
+                        If _dtLote.Columns.IndexOf("EXISTE") >= 0 AndAlso CBool(drow("EXISTE")) Then
                             sMsg = (sMsg & " EXISTENTE")
                         Else
                             sMsg = (sMsg & " INEXISTENTE")
