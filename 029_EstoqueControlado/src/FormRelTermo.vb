@@ -331,6 +331,7 @@ Public Class FormRelTermo
             ' The year is checked only when the period group is enabled, which happens only in
             ' cover-sheet mode.
             If gPeríodo.Enabled Then
+                _strRelatorio.sAno = String.Empty
                 If Trim(txt_Ano.Text) <> String.Empty Then
                     If Not IsNumeric(Trim(txt_Ano.Text)) Then
                         MessageBox.Show("Valor Inválido!", "Atenção", MessageBoxButtons.OK,
@@ -427,6 +428,11 @@ Public Class FormRelTermo
                         ' The change log is written only after the update succeeds. When no field
                         ' listed above differs, sMsg may be empty here.
                         Conexao.Util.Registra_Ocor(sMsg, _oData.DToS(drEmpresa("DTA_FATURAMENTO")), sCodLoja, "V", sCodLoja, sUser, Nothing)
+                        _sTabela = _sTela
+                        Dim dtLoja As DataTable = Pesquisa("E", sCodLoja)
+                        If dtLoja.Rows.Count > 0 Then
+                            _drLoja = dtLoja.Rows(0)
+                        End If
                     End If
                 Else
                     VerificaDados = True
@@ -743,7 +749,7 @@ Public Class FormRelTermo
                             If MessageBox.Show("CRF Não Localizado, Manter ? ", "Atenção", MessageBoxButtons.YesNo,
                                                MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Else
-                                txt_Farmaceutico.Text = String.Empty
+                                txt_Registro.Text = String.Empty
                             End If
                         End If
                     End If
