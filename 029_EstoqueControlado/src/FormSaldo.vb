@@ -89,6 +89,8 @@ Public Class FormSaldo
             rpvSaldo.RefreshReport()
         Catch ex As Exception
             Throw New Exception("FormSaldo_Load -" & vbNewLine & ex.Message)
+        Finally
+            If oShowAlert IsNot Nothing Then oShowAlert.Dispose()
         End Try
     End Sub
 End Class
