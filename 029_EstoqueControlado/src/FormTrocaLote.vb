@@ -295,7 +295,7 @@ Public Class FormTrocaLote
                                                 ' the warning. The row is then stored with EXISTE
                                                 ' False, and the available-quantity limit below does
                                                 ' not apply to it.
-                                                If MessageBox.Show(Me, "Esse Lote Está Inativo, Continua?", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning) Then
+                                                If MessageBox.Show(Me, "Esse Lote Está Inativo, Continua?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
                                                     bOK = True
                                                     _bExiste = False
                                                 Else
@@ -364,7 +364,7 @@ Public Class FormTrocaLote
                                             ' validated, and cells with no value are skipped.
                                             For nX As Integer = 0 To LoteDataGridView.Rows.Count - 1
                                                 With LoteDataGridView.Rows(nX)
-                                                    If .Cells(GRID_LOTE.QUANTIDADE).Value IsNot Nothing AndAlso .Cells(GRID_LOTE.QUANTIDADE).Value > 0 Then
+                                                    If .Cells(GRID_LOTE.QUANTIDADE).Value IsNot Nothing AndAlso .Cells(GRID_LOTE.QUANTIDADE).Value.ToString <> String.Empty AndAlso .Cells(GRID_LOTE.QUANTIDADE).Value > 0 Then
                                                         dQuantidade = dQuantidade + .Cells(GRID_LOTE.QUANTIDADE).Value
                                                     End If
                                                 End With
@@ -416,7 +416,7 @@ Public Class FormTrocaLote
             If LoteDataGridView.RowCount > 0 Then
                 For nX As Integer = 0 To LoteDataGridView.RowCount - 1
                     With LoteDataGridView.Rows(nX)
-                        dQtd = dQtd + .Cells(GRID_LOTE.QUANTIDADE).Value
+                        If .Cells(GRID_LOTE.QUANTIDADE).Value IsNot Nothing AndAlso .Cells(GRID_LOTE.QUANTIDADE).Value.ToString <> String.Empty Then dQtd = dQtd + .Cells(GRID_LOTE.QUANTIDADE).Value
                     End With
                 Next
                 ' The sum is compared with _dQtdPed, which the caller sets, while Valida checks
@@ -442,6 +442,7 @@ Public Class FormTrocaLote
                     Sair(True)
                     _bEsc = True
                 Case Keys.F12
+                    e.Handled = True
                     F12_Click(sender, New System.EventArgs)
             End Select
         Catch ex As Exception
