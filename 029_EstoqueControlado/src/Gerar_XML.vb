@@ -812,6 +812,7 @@ Public Class Gerar_XML
                 Do Until oStream.EndOfStream
                     sInsumos &= oStream.ReadLine & vbNewLine
                 Loop
+                oStream.Close()
                 If sInsumos <> String.Empty AndAlso sInsumos.IndexOf("<insumos>") >= 0 Then
                     Dim iPos1 As Integer = sInsumos.IndexOf("<insumos>")
                     ' +10 is the length of "</insumos>", so the cut ends after the closing tag.
@@ -1234,7 +1235,7 @@ Public Class Gerar_XML
                             sReturn &= "<prescritorMedicamento>" & vbNewLine
 
                             ' Nome do Médico
-                            sReturn &= "<nomePrescritor>" & rowAux("PREESCRITOR").ToString
+                            sReturn &= "<nomePrescritor>" & System.Security.SecurityElement.Escape(rowAux("PREESCRITOR").ToString)
                             sReturn &= "</nomePrescritor>" & vbNewLine
 
                             ' Nro Registro CRM / CRMV
@@ -1395,7 +1396,7 @@ Public Class Gerar_XML
             For iCont As Integer = 0 To _dtFarmaceutico.Rows.Count - 1
                 sMsg = ws.ValidarUsuario(_dtFarmaceutico.Rows(iCont)("EMAIL").ToString.Trim, _dtFarmaceutico.Rows(iCont)("PWD_SNGPC").ToString.Trim)
 
-                MessageBox.Show(sMsg & vbNewLine & "Email: " & _dtFarmaceutico.Rows(iCont)("EMAIL").ToString.Trim & vbNewLine & "Senha: " & _dtFarmaceutico.Rows(iCont)("PWD_SNGPC").ToString.Trim, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(sMsg & vbNewLine & "Email: " & _dtFarmaceutico.Rows(iCont)("EMAIL").ToString.Trim, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Next
             bReturn = True
 
