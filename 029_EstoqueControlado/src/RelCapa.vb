@@ -26,6 +26,9 @@ Public Class RelCapa
             rpvCapa.RefreshReport()
         Catch ex As Exception
             Throw New Exception("FormRelatCapa_Load -" + vbCrLf + ex.Message)
+        Finally
+            oShowAlert.Close()
+            oShowAlert.Dispose()
         End Try
     End Sub
 
