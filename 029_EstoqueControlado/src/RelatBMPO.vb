@@ -97,6 +97,8 @@ Public Class RelatBMPO
         Catch ex As Exception
             ' Only the message is kept, prefixed with the method name.
             Throw New Exception("AlimentaDatatable -" + vbCrLf + ex.Message)
+        Finally
+            frmDat002.Dispose()
         End Try
         Return oResul
     End Function
@@ -150,6 +152,7 @@ Public Class RelatBMPO
                 Exit Sub
             End If
         Catch ex As Exception
+            If oShowAlert IsNot Nothing Then oShowAlert.Dispose()
             Throw New Exception("FormBMPO_Load -" + vbCrLf + ex.Message)
         End Try
     End Sub
