@@ -209,7 +209,7 @@ Public Class RelatBMPO_Completo
             Dim dtDados As DataTable = AlimentaDataTable(_bEstoque)
             dtLoja = PsqLoja()
             ' When no store row is found, nothing is shown and no message appears. The progress
-            ' notice is closed only on the path that shows the report.
+            ' notice is closed before the report is shown, and on every other path when Load ends.
             If dtLoja.Rows.Count <= 0 Then
                 bMostraGrid = False
             Else
@@ -253,6 +253,11 @@ Public Class RelatBMPO_Completo
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro RelatBMPO_Completo_Load", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If _oShowAlert IsNot Nothing AndAlso Not _oShowAlert.IsDisposed Then
+                _oShowAlert.Close()
+                _oShowAlert.Dispose()
+            End If
         End Try
     End Sub
 
