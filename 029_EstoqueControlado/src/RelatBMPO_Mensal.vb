@@ -222,7 +222,7 @@ Public Class RelatBMPO_Mensal
                 oShowAlert.Dispose()
                 MessageBox.Show("Não Há Dados Para Gerar Relatório ! ", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Close()
-                bAchou = True
+                bAchou = False
             End If
 
         Catch ex As Exception
