@@ -136,13 +136,11 @@ Public Class RelatNotificao
                         Next
 
                     Next
-                    ' Two or more matches ask the user to pick one. With zero or one match, the
-                    ' whole unfiltered result in dtAux is returned.
+                    ' Two or more matches ask the user to pick one. With zero or one match, only
+                    ' the rows linked to this store are returned.
                     If dt.Rows.Count > 1 Then
 
                         dt = PsqResponsavelTec(dt)
-                    Else
-                        dt = dtAux
                     End If
                 Else
                     ' An empty query result gives this warning and an empty table, and Load then
@@ -234,6 +232,7 @@ Public Class RelatNotificao
             Throw New Exception("PsqResponsavelTec -" & vbNewLine & ex.Message)
         Finally
             oPsqLoja.Close()
+            oPsqLoja.Dispose()
         End Try
     End Function
 
