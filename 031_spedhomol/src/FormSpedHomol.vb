@@ -169,7 +169,7 @@ Public Class FormSpedHomol
                 If dtLoja.Rows.Count > 0 Then
                     ' Only with more than one company is the user asked. Otherwise drEmpresa and
                     ' sCodLoja keep the values set when the form loaded.
-                    If dtLoja(0)(0) > 1 Then
+                    If dtLoja.Rows(0)(0) > 1 Then
                         FormLojas.bUnico = True
                         FormLojas.ShowDialog(Me)
 
@@ -198,6 +198,8 @@ Public Class FormSpedHomol
 
         Catch ex As Exception
             Throw New Exception("Erro VerificaLoja" + vbCrLf + ex.Message)
+        Finally
+            FormLojas.Dispose()
         End Try
     End Sub
 
