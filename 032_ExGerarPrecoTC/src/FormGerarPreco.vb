@@ -58,7 +58,7 @@ Public Class FormGerarPreco
                     Me.cb_Loja.ValueMember = dtDados.Columns("COD_LOJA").ToString
                     cb_Loja.SelectedIndex = 0
                 Else
-                    cb_Loja.SelectedIndex = 0
+                    cb_Loja.SelectedIndex = -1
                 End If
             End If
         Catch ex As Exception
@@ -119,6 +119,7 @@ Public Class FormGerarPreco
             If Not VerDadosInicial(Me, _strDados, _oConexao, False, False, ProPublicas.sCodLoja, True, False, False, Auxiliares.Auxiliar.TipoConexao.OracleNativo, False) Then
                 MessageBox.Show(Me, "Não Foi Possível Conectar a Base de Dados !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Me.Close()
+                Exit Sub
             End If
             ' A first argument of "S" (any case) runs unattended. _bMostra is cleared before
             ' GerarTxt so no message box waits for a user, the file is written for the first store
