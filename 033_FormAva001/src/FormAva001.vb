@@ -69,9 +69,9 @@ Public Class FormAva001
 
             ' Counted 30 and stock 2 would give 1400, which is shown as 999, so the text never
             ' needs a group separator.
-            If CDbl(miVar) > 999.99 Then
+            If CDbl(miVar) > 999 Then
                 miVar = 999
-            ElseIf CDbl(miVar) < -999.99 Then
+            ElseIf CDbl(miVar) < -999 Then
                 miVar = -999
             End If
 
@@ -144,7 +144,7 @@ Public Class FormAva001
                 End If
             End If
 
-            objAUX.FormatDec(miVar, ProPublicas.iCasasQtd, True)
+            Return objAUX.FormatDec(miVar, ProPublicas.iCasasQtd, True)
 
             Return miVar
         Catch ex As Exception
@@ -162,7 +162,7 @@ Public Class FormAva001
 
             miVar = (qtdInformado * dVlrVenda) - (qtdEstoque * dVlrVenda)
 
-            objAUX.FormatDec(miVar, 2, True)
+            Return objAUX.FormatDec(miVar, 2, True)
 
             Return miVar
 
