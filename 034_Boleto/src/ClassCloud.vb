@@ -117,6 +117,8 @@ Public Class ClassCloud
             ' Only the message text reaches the caller; the original exception is not
             ' attached.
             Throw New Exception("Erro DownloadBoleto" & vbNewLine & ex.Message)
+        Finally
+            sMeus.Dispose()
         End Try
 
     End Function
@@ -207,7 +209,7 @@ Public Class ClassCloud
                 End If
             End If
 
-            If strSite.sUrl.IndexOf("//api") > 0 Then strSite.sUrl = strSite.sUrl.Replace("//api", "/api")
+            If strSite.sUrl.IndexOf("//api") > 0 Then strSite.sUrl = strSite.sUrl.Replace("//api", "/api").Replace(":/api", "://api")
 
             sHeader = New RestRequest(strSite.sUrl, Method.POST)
             sHeader.AddHeader("Authorization", "Basic " & System.Convert.ToBase64String(New UTF8Encoding().GetBytes(strSite.sTokenConta & ":token")))
