@@ -55,16 +55,16 @@ Public Class FormConfigurarCertificado
                 oDadosCertificado.Senha = TextBoxSenha.Text.Trim
             End If
 
-            ' The data is written before validation, so an incomplete A1 entry is still passed to
-            ' GetConfiguracao even though the dialog then ends as Cancel.
-            Call SefazDownLoad.GetConfiguracao(Me, oDadosCertificado, tpConexao, "W")
+            ' The data is written only after validation, so an incomplete A1 entry is not passed to
+            ' GetConfiguracao and the dialog ends as Cancel.
 
             ' The result is OK only when a type is set and, for A1, both file and password are
-            ' non-empty. It is checked after GetConfiguracao, which receives the same object.
+            ' non-empty. It is checked before GetConfiguracao, which receives the same object.
             If oDadosCertificado.Tipo = "" OrElse
                 (oDadosCertificado.Tipo = "A1" AndAlso (oDadosCertificado.Arquivo = "" OrElse oDadosCertificado.Senha = "")) Then
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
             Else
+                Call SefazDownLoad.GetConfiguracao(Me, oDadosCertificado, tpConexao, "W")
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             End If
 
@@ -232,9 +232,10 @@ Public Class FormConfigurarCertificado
                     Else
                         oControlSelectNext = oControlSel
                     End If
-                ' Escape is consumed here before any key event runs, whenever a control holds the
-                ' message.
+                ' Escape is handled here before any key event runs, whenever a control holds the
+                ' message, and cancels the dialog.
                 Case Keys.Escape
+                    F9Button_Click(F9Button, Nothing)
                     Return True
                 Case Keys.Space
                     If TypeOf oControlSel Is ComboBox Then
