@@ -23,9 +23,8 @@ Public Class FormDown
 
             Auxiliares.Auxiliar.FechaShowAndNull(frmShow)
 
-            ' Rethrown out of the click handler. Unlike the other handlers here, this one shows no
-            ' message of its own.
-            Throw
+            ' Shown here, like the other handlers, instead of leaving the click handler.
+            MessageBox.Show(Me, ex.Message, "Erro ", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
 
@@ -88,11 +87,11 @@ Public Class FormDown
                         If sCertificado = "S" And _sPath <> String.Empty Then
                             ' Shell waits for DistNfe.exe to exit, so F5 stays disabled for the
                             ' whole run.
-                            Shell(sAppDistNfe & " Entidade.xml", 1, True)
+                            Shell("""" & sAppDistNfe & """ Entidade.xml", 1, True)
                         ElseIf sCertificado = "N" And _sPath <> String.Empty Then
                             ' Dots, slashes and dashes are stripped, so "12.345.678/0001-90" is
                             ' passed as "12345678000190".
-                            Shell(sAppDistNfe & " " & _sPath & "|" & Auxiliares.Publicas.drEmpresa.Item("NRO_CNPJ").ToString.Trim.Replace(".", "").Replace("/", "").Replace("-", ""), 1, True)
+                            Shell("""" & sAppDistNfe & """ " & _sPath & "|" & Auxiliares.Publicas.drEmpresa.Item("NRO_CNPJ").ToString.Trim.Replace(".", "").Replace("/", "").Replace("-", ""), 1, True)
                         Else
                             MessageBox.Show(Me, "Não Existe Configuração Para Comunicação Com a Calrelia!", "Atenção",
                                             MessageBoxButtons.OK,
@@ -244,6 +243,8 @@ Public Class FormDown
                                 Else
                                     sMsg = "Arquivo XML Não Encontrado!"
                                 End If
+                            Else
+                                sMsg = "Arquivo XML Não Encontrado!"
                             End If
                         End If
                     ElseIf MigrateRadioButton.Checked Then
