@@ -12,13 +12,14 @@ Public Class SefazDownLoad
     Public Shared Function ConfigurarCertificado(oTela As Form, ByRef oDadosCertificado As DadosCertificado, tpConexao As Auxiliar.TipoConexao) As Boolean
         Dim result As Boolean = False
         Try
-            Dim FormConfigurarCertificado = New FormConfigurarCertificado()
-            If oDadosCertificado Is Nothing Then
-                Call GetConfiguracao(oTela, oDadosCertificado, tpConexao, "R")
-            End If
-            FormConfigurarCertificado.oDadosCertificado = oDadosCertificado
-            FormConfigurarCertificado.tpConexao = tpConexao
-            result = (FormConfigurarCertificado.ShowDialog(oTela) = DialogResult.OK)
+            Using FormConfigurarCertificado = New FormConfigurarCertificado()
+                If oDadosCertificado Is Nothing Then
+                    Call GetConfiguracao(oTela, oDadosCertificado, tpConexao, "R")
+                End If
+                FormConfigurarCertificado.oDadosCertificado = oDadosCertificado
+                FormConfigurarCertificado.tpConexao = tpConexao
+                result = (FormConfigurarCertificado.ShowDialog(oTela) = DialogResult.OK)
+            End Using
         Catch ex As Exception
             Throw New Exception("ConfigurarCertificado: " & vbCrLf & ex.Message)
         End Try
@@ -55,6 +56,7 @@ Public Class SefazDownLoad
             sFileXML = ""
             Configuracao(oTela, "XML", "PATH", PATH_XML_DOWNLOAD, ConfiguracaoEnum.Online, "", sCodLoja, tpConexao, "R")
             PATH_XML_DOWNLOAD = If(PATH_XML_DOWNLOAD, "").Trim
+            If PATH_XML_DOWNLOAD = "" Then PATH_XML_DOWNLOAD = CurDir()
             If PATH_XML_DOWNLOAD <> "" Then
                 If Not IO.Directory.Exists(PATH_XML_DOWNLOAD) Then
                     IO.Directory.CreateDirectory(PATH_XML_DOWNLOAD)
