@@ -119,6 +119,9 @@ Partial Public Class FormEcf
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro FormEcf_Load", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
+        Finally
+            frm.Dispose()
+
         End Try
 
     End Sub
