@@ -200,7 +200,7 @@ Partial Public Class FormEcf
             ' Setting Handled stops the character from reaching the box. Char.IsDigit also accepts
             ' digits from non-Latin scripts. KeyPress does not fire for pasted text, so a paste is
             ' not filtered here.
-            If Char.IsDigit(e.KeyChar) = False And Convert.ToInt32(e.KeyChar) <> Keys.Back And Convert.ToInt32(e.KeyChar) <> Keys.Delete Then e.Handled = True
+            If Char.IsDigit(e.KeyChar) = False And Convert.ToInt32(e.KeyChar) <> Keys.Back And Convert.ToInt32(e.KeyChar) <> 127 Then e.Handled = True
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro SomenteNumero_KeyPress", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -254,7 +254,7 @@ Partial Public Class FormEcf
                         sName = sName.Replace("ALIQ", "VLR")
                         ' Only the form's direct child controls are searched. A box placed inside
                         ' a panel or group box is not found.
-                        Dim ctrL As IEnumerable(Of TextBox) = From txt As TextBox In Me.Controls.OfType(Of TextBox)() Where txt.Name = sName
+                        Dim ctrL As IEnumerable(Of TextBox) = From txt As TextBox In Me.Controls.OfType(Of TextBox)() Where String.Equals(txt.Name, sName, StringComparison.OrdinalIgnoreCase)
                         If ctrL IsNot Nothing AndAlso ctrL.Count > 0 Then
                             ctrParalelo = ctrL(0)
                             sName = sName.Replace("VLR", "ICM")
@@ -262,7 +262,7 @@ Partial Public Class FormEcf
                     ElseIf sName.IndexOf("VLR") > -1 Then
                         ctrParalelo = sender
                         sName = sName.Replace("VLR", "ALIQ")
-                        Dim ctrL As IEnumerable(Of TextBox) = From txt As TextBox In Me.Controls.OfType(Of TextBox)() Where txt.Name = sName
+                        Dim ctrL As IEnumerable(Of TextBox) = From txt As TextBox In Me.Controls.OfType(Of TextBox)() Where String.Equals(txt.Name, sName, StringComparison.OrdinalIgnoreCase)
                         If ctrL IsNot Nothing AndAlso ctrL.Count > 0 Then
                             ctrParaCalculo = ctrL(0)
                             sName = sName.Replace("ALIQ", "ICM")
@@ -271,7 +271,7 @@ Partial Public Class FormEcf
                     ' Both boxes of the line must be found. If either is missing, nothing is
                     ' computed and the ICM box is left unchanged.
                     If Not ctrParaCalculo Is Nothing AndAlso Not ctrParalelo Is Nothing Then
-                        Dim ctrL As IEnumerable(Of TextBox) = From txt As TextBox In Me.Controls.OfType(Of TextBox)() Where txt.Name = sName
+                        Dim ctrL As IEnumerable(Of TextBox) = From txt As TextBox In Me.Controls.OfType(Of TextBox)() Where String.Equals(txt.Name, sName, StringComparison.OrdinalIgnoreCase)
                         If ctrL IsNot Nothing AndAlso ctrL.Count > 0 Then
                             Dim ctrSoma As TextBox = ctrL(0)
                             ' If TryParse fails, the value stays 0 and the resulting tax is 0.
