@@ -162,6 +162,18 @@ Namespace P019
         End Sub
 
         <Fact>
+        Public Sub RetomadaDeEtapaDesmarcadaSegueNaProximaEtapaMarcada()
+            ' The last run stopped in the curves step (marker 28), whose box is now unchecked; the
+            ' psychotropics (marker 39) come after it and are checked.
+            objINI.VarInis("Conversor", "Ultimo", "28", Path.Combine(sPasta, "cnvsql.ini"), "W")
+            Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '900100' " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, FLAG_CONTROLE) VALUES ('900100', '0001', 'N')")
+            Dbf.Grava(Path.Combine(sDbf, "PRDPSI.dbf"), {"CD_PRD,C,13", "ST_REG,C,1"}, {"900100", "A"})
+            Converte({37}, Passos.Responde("Na Ultima Execução do CNVSQL Não Foi concluida o Processo." & vbCrLf & "Deseja Continuar de Onde Parou?", "Yes"))
+            Assert.Equal("S", Le("SELECT FLAG_CONTROLE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '900100'").Rows(0)(0))
+        End Sub
+
+        <Fact>
         Public Sub PsicotropicosDoDbfMarcamOProdutoComoControladoNaLoja()
             Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('900100', '900200') " &
                     "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, FLAG_CONTROLE) VALUES ('900100', '0001', 'N') " &
@@ -171,6 +183,18 @@ Namespace P019
             Assert.False(sLog.Contains("PSICOTROPICO"), sLog)
             Dim dt = Le("SELECT COD_PRODUTO, FLAG_CONTROLE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('900100', '900200') ORDER BY COD_PRODUTO")
             Assert.Equal({"900100|S", "900200|N"}, dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1)).ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub UsuariosDoDbfEntramComAComissaoDoArquivo()
+            Executa("DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA IN ('U1', 'U2') DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA IN ('U1', 'U2')")
+            ' The commission is written with a decimal point, as dBASE keeps it.
+            Dbf.Grava(Path.Combine(sDbf, "dbUser.dbf"), {"CD_USER,C,5", "DS_FANTA,C,30", "CD_SENHA,C,10", "PC_CMS,N,5,2", "ST_REG,C,1", "TP_FUN,C,1"},
+                      {"U1", "ANA", "1", "12.50", "A", "N"}, {"U2", "BIA", "2", "2.5", "A", "N"})
+            Dim sLog As String = Converte({41})
+            Assert.False(sLog.ToUpper.Contains("DBUSER"), sLog)
+            Assert.Equal({"U1|12,5", "U2|2,5"}, Le("SELECT COD_USUARIO_SISTEMA, PC_CMS FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA IN ('U1', 'U2') ORDER BY COD_USUARIO_SISTEMA").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & CDec(r(1)).ToString("0.##")).ToArray)
         End Sub
 
         <Fact>
