@@ -94,14 +94,14 @@ Partial Public Class frmEnviar
                     .sCOD_SITUACAO = drKit(i).Item("cd_sittrib").ToString.Trim
                     .sDSC_PRODUTO = drKit(i).Item("ds_prd").ToString.Trim.Replace("'", "")
                     .sCOD_UNIDADE = drKit(i).Item("cd_unva").ToString.Trim
-                    .dQTD_EMBALAGEM = Convert.ToDecimal(drKit(i).Item("pc_cnvcp"))
+                    .dQTD_EMBALAGEM = If(drKit(i).Item("pc_cnvcp").ToString.Trim = "", 1, Convert.ToDecimal(drKit(i).Item("pc_cnvcp")))
                     .dVLR_COMPRA = Convert.ToDecimal(drKit(i).Item("vl_cpa"))
                     .dVLR_IPI = Convert.ToDecimal(drKit(i).Item("vl_ipi"))
                     .dVLR_ITEM = Convert.ToDecimal(drKit(i).Item("vl_prcat"))
                     .dVLR_BASE = .dVLR_ITEM
-                    ' A conversion factor of zero takes vl_pmu as it stands, so the division in
+                    ' A missing or zero conversion factor takes vl_pmu as it stands, so the division in
                     ' the next branch never runs with a zero divisor.
-                    If Convert.ToDecimal(drKit(i).Item("pc_cnvcp")) = 0 Then
+                    If drKit(i).Item("pc_cnvcp").ToString.Trim = "" OrElse Convert.ToDecimal(drKit(i).Item("pc_cnvcp")) = 0 Then
                         .dVLR_PMU = Convert.ToDecimal(drKit(i).Item("vl_pmu"))
                     ElseIf drKit(i).Item("vl_pmu").ToString.Trim <> String.Empty Then
                         ' The package price is spread over the units in the package. For example,
