@@ -128,7 +128,7 @@ Partial Public Class FormVALNEVIK
                                         MontaLote(.strItens(it).sSTS_ITEM_MOVIMENTACAO, .strItens(it).sCOD_LOJA, .strItens(it).sCOD_PRODUTO, .strItens(it).dQTD_PEDIDO, .strItens(it).sNRO_MOVIMENTACAO, .strItens(it).sDTA_MOVIMENTACAO, .strItens(it).iIDE_SEQFIS, sWeb.ToUpper, .strItens(it).sNRO_LOTE, sLote, .strItens(it).sDTA_VENCIMENTO, .strItens(it).sDTA_FABRICACAO)
                                     End If
 
-                                    If strPro.IndexOf(.strItens(it).sCOD_PRODUTO & ";") < 0 Then
+                                    If (";" & strPro).IndexOf(";" & .strItens(it).sCOD_PRODUTO & ";") < 0 Then
 
                                         strPro &= .strItens(it).sCOD_PRODUTO & ";"
 
