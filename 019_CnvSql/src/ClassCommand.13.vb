@@ -141,10 +141,9 @@ Partial Public Class ClassCommand
                 strNota.sCOD_LOJA = "'" & SqlTexto(strNota.sCOD_LOJA) & "'"
             End If
 
-            ' A Nothing related code or CNPJ becomes empty text, so nothing follows the "=" for
-            ' that column.
+            ' A Nothing related code or CNPJ is compared as empty text.
             If strNota.sCOD_RELACIONA Is Nothing Then
-                strNota.sCOD_RELACIONA = ""
+                strNota.sCOD_RELACIONA = "''"
             Else
                 strNota.sCOD_RELACIONA = "'" & SqlTexto(strNota.sCOD_RELACIONA) & "'"
             End If
@@ -156,7 +155,7 @@ Partial Public Class ClassCommand
             End If
 
             If strNota.sNRO_CNPJ Is Nothing Then
-                strNota.sNRO_CNPJ = ""
+                strNota.sNRO_CNPJ = "''"
             Else
                 strNota.sNRO_CNPJ = "'" & SqlTexto(strNota.sNRO_CNPJ) & "'"
             End If
