@@ -100,7 +100,7 @@ Partial Public Class frmEnviar
                         If Trim(dtconta.Rows(i).Item("nr_fax")) = String.Empty Then
                             .AddWithValue("@NRODDDFAX", "")
                         ElseIf Trim(dtconta.Rows(i).Item("nr_fax")).Substring(0, 1) = "0" Then
-                            .AddWithValue("@NRODDDFAX", Trim(dtconta.Rows(i).Item("nr_fax").Substring(0, 3)))
+                            .AddWithValue("@NRODDDFAX", Microsoft.VisualBasic.Left(Trim(dtconta.Rows(i).Item("nr_fax")), 3))
                         Else
                             .AddWithValue("@NRODDDFAX", "")
                         End If
