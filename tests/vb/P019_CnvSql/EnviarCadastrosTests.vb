@@ -1,0 +1,42 @@
+Imports System.IO
+Imports Auxiliares.Publicas
+Imports Xunit
+
+Namespace P019
+
+    ''' <summary>The converter's registers (customers, fiscal classes) as the screen sends them.</summary>
+    Partial Public Class CnvSqlTests
+
+        <Fact>
+        Public Sub ClienteComCepFormatadoECelularEntraComDddDeDoisDigitos()
+            Executa("DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = 'C02'")
+            ' The CEP as the legacy register keeps it, with its hyphen; the mobile with its area code.
+            Dbf.Grava(Path.Combine(sDbf, "CLIBAS.dbf"), {"CD_CLI,C,7", "ST_REG,C,1", "DS_RAZSC,C,50", "CD_UF,C,2", "NR_CEP,C,10"}, {"    C02", "A", "JOSE SOUZA", "SP", "01310-100"})
+            Dbf.Grava(Path.Combine(sDbf, "CLIDET.dbf"), {"ST_REG,C,1", "CD_CLI,C,7", "NR_CGCPF,C,14", "NR_FONE,C,15"}, {"A", "    C02", "98765432100", "(11)98765-4321"})
+            sDataConversao = "01/01/2024"
+            Dim sLog As String = Converte({7})
+            Assert.False(sLog.Contains("CLIENTE"), sLog)
+            Assert.Equal({"01310100|11|987654321"}, Le("SELECT NRO_CEP, NRO_DDD, NRO_FONE FROM TB_CLIENTE WHERE COD_CLIENTE = 'C02'").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & r(1) & "|" & r(2)).ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub ClasseSemProdutosTomaOCfopDoIniEGravaAsAliquotasDePisECofins()
+            Executa("DELETE FROM TB_OPERACAO_FISCAL WHERE COD_CLASSIFICACAO = '07' DELETE FROM TB_PIS WHERE COD_PIS = '51' DELETE FROM TB_COFINS WHERE COD_COFINS = '51'")
+            ' The store's CFOP for classes that no product of prdest.dbf uses.
+            objINI.VarInis("Tributacao", "Cfop", "5405", Path.Combine(sPasta, "cnvsql.ini"), "W")
+            ' The CFOP comes in with the store's CFOPs; the sale class's PIS (1,65%) and COFINS (7,6%)
+            ' codes are not in the database yet.
+            Dbf.Grava(Path.Combine(sDbf, "TABDIV.dbf"), {"CD_TAB,C,10", "TP_TAB,C,5", "DS_TAB,C,30", "CD_AUX1,C,10", "CD_AUX2,C,20"},
+                      {"cd_cfop", "5405", "VENDA ST", "", ""}, {"cd_clasfis", "07", "GENERICO", "", "S;51/0165;51/0760"})
+            Dim sLog As String = Converte({5, 6})
+            Assert.False(sLog.Contains("CLASFIS"), sLog)
+            Assert.Equal({"5405|51|51"}, Le("SELECT C.COD_CFOP, O.COD_PIS, O.COD_COFINS FROM TB_OPERACAO_FISCAL O INNER JOIN TB_CFOP C ON C.IDE_CFOP = O.IDE_CFOP WHERE O.COD_CLASSIFICACAO = '07' AND O.COD_LOJA = '0001'").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & r(1) & "|" & r(2)).ToArray)
+            Assert.Equal(1.65D, CDec(Le("SELECT PER_PIS FROM TB_PIS WHERE COD_PIS = '51' AND FLAG_PIS = 'S'").Rows(0)(0)))
+            Assert.Equal(7.6D, CDec(Le("SELECT PER_COFINS FROM TB_COFINS WHERE COD_COFINS = '51' AND FLAG_COFINS = 'S'").Rows(0)(0)))
+        End Sub
+
+    End Class
+
+End Namespace
