@@ -21,6 +21,18 @@ Namespace P019
         End Sub
 
         <Fact>
+        Public Sub ContaDoBancoGuardaOTelefoneEOFaxComDdd()
+            Executa("DELETE FROM TB_DADOS_BANCO")
+            Dbf.Grava(Path.Combine(sDbf, "TABADM.dbf"), {"CD_BCO,C,4", "DS_ADM,C,30", "ST_REG,C,1"}, {"0341", "ITAU", "A"})
+            ' The accounts are one of the daily files; the fields keep their padding, the fax typed after two spaces.
+            Dbf.Grava(Path.Combine(sPasta, "TABCTBCO.dbf"), {"CD_BCO,C,4", "NR_AGEN,C,6", "NR_CTA,C,10", "NR_FONE,C,15", "NR_FAX,C,15", "ST_REG,C,1", "VL_SLD,N,12,2", "NR_DIAS,N,3", "VL_INI,N,12,2", "DT_INI,C,8"},
+                      {"0341", "1234", "98765", "01133334444", "  01133335555", "A", "0", "0", "0", "20240101"})
+            Converte({24})
+            Assert.Equal({"341|011|33334444|011|33335555"}, Le("SELECT COD_BANCO, NRO_DDD, NRO_TELEFONE, NRO_DDD_FAX, NRO_FAX FROM TB_DADOS_BANCO WHERE NRO_CONTA = '98765'").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & r(1) & "|" & r(2) & "|" & r(3) & "|" & r(4)).ToArray)
+        End Sub
+
+        <Fact>
         Public Sub ClasseSemProdutosTomaOCfopDoIniEGravaAsAliquotasDePisECofins()
             Executa("DELETE FROM TB_OPERACAO_FISCAL WHERE COD_CLASSIFICACAO = '07' DELETE FROM TB_PIS WHERE COD_PIS = '51' DELETE FROM TB_COFINS WHERE COD_COFINS = '51'")
             ' The store's CFOP for classes that no product of prdest.dbf uses.
