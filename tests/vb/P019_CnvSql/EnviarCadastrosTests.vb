@@ -1,5 +1,7 @@
 Imports System.IO
+Imports System.Threading
 Imports Auxiliares.Publicas
+Imports Tests.P043
 Imports Xunit
 
 Namespace P019
@@ -30,6 +32,42 @@ Namespace P019
             Converte({24})
             Assert.Equal({"341|011|33334444|011|33335555"}, Le("SELECT COD_BANCO, NRO_DDD, NRO_TELEFONE, NRO_DDD_FAX, NRO_FAX FROM TB_DADOS_BANCO WHERE NRO_CONTA = '98765'").Rows.Cast(Of DataRow).
                          Select(Function(r) r(0) & "|" & r(1) & "|" & r(2) & "|" & r(3) & "|" & r(4)).ToArray)
+        End Sub
+
+        <Fact>
+        Public Sub CompraComTransportadoraEntraComAUfEODescontoDoItem()
+            Executa("DELETE FROM TB_NOTA DELETE FROM TB_ITENS_MOVIMENTACAO")
+            ' The day's invoice files (10/03/2024, the 70th day) in the DBF folder; the invoices of every
+            ' day in the program's folder. The item takes 10% off 50.
+            Dim N As Func(Of String, String) = Function(s) s & ",N,12,2"
+            Dbf.Grava(Path.Combine(sDbf, "ntfc0001.070"), {"NTF_CFOP,C,4", "NTF_CGC,C,14", "NTF_DAT,C,8", "NTF_NRO,C,9", "NTF_UF,C,2", N("NTF_ICM")}, {"1102", "11222333000181", "20240310", "555", "SP", "8.1"})
+            Dbf.Grava(Path.Combine(sDbf, "ntfd0001.070"), {"NTF_CFOP,C,4", "NTF_NRO,C,9", "NTF_PRD,C,13", "NTF_TRB,C,4", N("NTF_BAS"), N("NTF_DSC"), N("NTF_IPI"), N("NTF_QTD"), N("NTF_SUB"), N("NTF_VLICM"), N("NTF_VLP"), N("NTF_VLPL")},
+                      {"1102", "555", "100", "18", "45", "10", "0", "1", "0", "8.1", "50", "45"})
+            Dbf.Grava(Path.Combine(sPasta, "DB_NOTAS.dbf"), {"DT_EMIS,D,8", "NR_NOTA,C,9", "ST_REG,C,1", "CD_UF,C,2", "TR_ENDER,C,40", N("QT_ITENS"), N("VL_BRT"), N("VL_DSC"), N("VL_LIQ"), N("QT_PRD"),
+                                                        N("VL_FRET"), N("VL_SEGU"), N("VL_DESP"), N("TR_QTDE"), N("TR_PBRUT"), N("TR_PLIQ")},
+                      {"20240310", "555", "E", "SP", "RUA DAS FLORES 100", "1", "50", "5", "45", "1", "0", "0", "0", "1", "2", "2"})
+            Dim sLog As String = Nothing
+            Using oForm As New CnvSql.frmEnviar
+                Passos.Executar(Sub() oForm.ShowDialog(),
+                                Passos.Em(Of CnvSql.frmEnviar)(Sub(f)
+                                                                   Passos.Controle(Of TextBox)(f, "CaminhoTextBox").Text = sDbf
+                                                                   Passos.Controle(Of MaskedTextBox)(f, "CompradeMaskedTextBox").Text = "10/03/2024"
+                                                                   Passos.Controle(Of MaskedTextBox)(f, "CompraateMaskedTextBox").Text = "10/03/2024"
+                                                                   Passos.Controle(Of CheckedListBox)(f, "chkLstTabelas").SetItemChecked(50, True)
+                                                                   Passos.Clica(f, "btnEnviar")
+                                                               End Sub),
+                                Passos.Responde("Foi Verificado as Data de Faturamento Tanto do DBF Quanto da Base Online?", "Yes"),
+                                Function(oTopo)
+                                    If Not Passos.Controle(Of Button)(oTopo, "btnEnviar").Enabled OrElse CType(GetType(CnvSql.frmEnviar).GetField("thSql", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oTopo), Thread).IsAlive Then Return False
+                                    sLog = Passos.Controle(Of RichTextBox)(oTopo, "rtError").Text
+                                    Passos.Clica(oTopo, "btnSair")
+                                    Return True
+                                End Function)
+            End Using
+            Assert.False(sLog.Contains("Compra 555"), sLog)
+            Assert.Equal({"555|SP"}, Le("SELECT NRO_NOTA, UF_ENDERECO FROM TB_NOTA").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1)).ToArray)
+            Assert.Equal({"100|5"}, Le("SELECT COD_PRODUTO, VLR_DESC_TOTAL FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '555'").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & CDec(r(1)).ToString("0.##")).ToArray)
         End Sub
 
         <Fact>
