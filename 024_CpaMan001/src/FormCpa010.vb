@@ -267,9 +267,8 @@ Public Class FormCpa010
                                     bDeletouNota = DeletaNota(bVoltaEstoque)
                                     If bDeletouNota = True Then
                                         ' After the invoice is gone the order itself is deleted;
-                                        ' the log and reload below follow the invoice result, not
-                                        ' this one.
-                                        DeletaPedido(sNotaExc)
+                                        ' the log and reload below follow both results.
+                                        bDeletouNota = DeletaPedido(sNotaExc)
                                     End If
                                     sSqlMSG = " IDE_PEDIDO = " & Me.NotaDataGridView.Rows(iRow).Cells("IDE").Value & vbNewLine & _
                                             " Nro_Pedido = " & Me.NotaDataGridView.Rows(iRow).Cells("PEDIDO").Value & vbNewLine & _
@@ -595,9 +594,12 @@ Public Class FormCpa010
                         sSql = CommandManutencao.DeletaNota(.Cells("NOTA").Value, .Cells("DTA_HRA_NOTA").Value, .Cells("LOJA").Value, .Cells("RELACIONA").Value, .Cells("CNPJ").Value)
                         _oComando.CommandText = CommandManutencao.ItensNota(.Cells("NOTA").Value, .Cells("DTA_HRA_NOTA").Value, .Cells("LOJA").Value)
                     End With
-                    ' If the items cannot be read or there are none, only the header delete runs
-                    ' and no stock is returned.
-                    If _oAdo.GenericReadSql(dtItens, _oComando, "Itens", Nothing, True) AndAlso dtItens.Rows.Count > 0 Then
+                    ' If there are no items, only the header delete runs and no stock is returned;
+                    ' if they cannot be read, nothing runs.
+                    If Not _oAdo.GenericReadSql(dtItens, _oComando, "Itens", Nothing, True) Then
+                        Return False
+                    End If
+                    If dtItens.Rows.Count > 0 Then
                         For i As Integer = 0 To dtItens.Rows.Count - 1
                             With dtItens.Rows(i)
                                 'deleta os itens
@@ -652,7 +654,10 @@ Public Class FormCpa010
         Try
             iRow = NotaDataGridView.CurrentRow.Index
             _oComando.CommandText = Almevik.StringConexao.SelecionaProdPed(Me.NotaDataGridView.Rows(iRow).Cells("pedido").Value, Me.NotaDataGridView.Rows(iRow).Cells("loja").Value, Convert.ToInt32(Me.NotaDataGridView.Rows(iRow).Cells("ide").Value))
-            If _oAdo.GenericReadSql(dtProduto, _oComando, "Produto", Nothing, True) AndAlso dtProduto.Rows.Count > 0 Then
+            If Not _oAdo.GenericReadSql(dtProduto, _oComando, "Produto", Nothing, True) Then
+                Return False
+            End If
+            If dtProduto.Rows.Count > 0 Then
                 sAux = "Pedido: " & NotaDataGridView.Rows(iRow).Cells("pedido").Value & " ==> "
                 _oComando.CommandText = Almevik.StringConexao.DeletaPedido(Me.NotaDataGridView.Rows(iRow).Cells("pedido").Value, Me.NotaDataGridView.Rows(iRow).Cells("loja").Value, Convert.ToInt32(Me.NotaDataGridView.Rows(iRow).Cells("ide").Value))
                 For i As Integer = 0 To dtProduto.Rows.Count - 1
