@@ -203,6 +203,7 @@ Public Class FormCpa010
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F6Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.F6Button.Enabled = True
         End Try
     End Sub
     Private Sub F8Button_Click(sender As Object, e As EventArgs) Handles F8Button.Click
@@ -370,7 +371,7 @@ Public Class FormCpa010
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F9Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            Me.F9Button.Enabled = False
+            Me.F9Button.Enabled = True
         End Try
     End Sub
     Private Sub F12Button_Click(sender As Object, e As EventArgs) Handles F12Button.Click
