@@ -494,15 +494,15 @@ Partial Public Class FormCpa011
                 End If
 
 
-                ' Only the result of InsertPedido decides success. The result of InsertProdPed is
-                ' not checked before the new number is shown and the form closes.
+                ' The new number is shown only when the products were saved too; InsertProdPed
+                ' shows its own error otherwise. The form closes either way.
                 If Me.InsertPedido() Then
 
-                    Me.InsertProdPed(bGerar)
-
-                    MessageBox.Show("O Número do Novo Pedido é " & drPedidoNew.Item("NRO_PEDIDO").ToString,
-                            "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information,
-                            MessageBoxDefaultButton.Button1)
+                    If Me.InsertProdPed(bGerar) Then
+                        MessageBox.Show("O Número do Novo Pedido é " & drPedidoNew.Item("NRO_PEDIDO").ToString,
+                                "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information,
+                                MessageBoxDefaultButton.Button1)
+                    End If
 
                     Me.Close()
 
