@@ -171,6 +171,57 @@ Namespace P024
             Assert.Equal({"61|2401|G|2400001:3", "62|2402|G|2400002:1"}, Pedidos())
         End Sub
 
+        ''' <summary>
+        ''' F3's search lists deleted (E) orders after the generated ones; a deleted order shows no
+        ''' status of its own, so it is neither marked nor merged: one generated order is refused.
+        ''' </summary>
+        <Fact>
+        Public Sub PedidoExcluidoNaoEntraNaUnificacao()
+            Abrir({"81|2401|2400001:3", "82|2401|2400002:1"},
+                  "UPDATE TB_PEDIDO SET STATUS_PEDIDO = 'E' WHERE COD_LOJA = @LOJA AND NRO_PEDIDO = '82'",
+                  Lista(Nothing, Keys.F3),
+                  Roteiro.Na(Of CpaMan001.FormPsqNota)(Sub(f)
+                                                           Dim oFornecedor As Control = Roteiro.Controle(Of Control)(f, "FornecedorTextBox")
+                                                           oFornecedor.Text = "FORNECEDOR MAN"
+                                                           Roteiro.Tecla(oFornecedor, Keys.Enter)
+                                                           Roteiro.Tecla(f, Keys.F12)
+                                                       End Sub),
+                  Lista(Nothing, Keys.F6),
+                  Lista(Nothing, Keys.F2),
+                  Roteiro.Aviso("Confirma Unificação dos Pedidos Selecionados ?", "Yes"),
+                  Roteiro.Aviso("Mais Que Um Pedido Gerado"),
+                  Sair())
+            Assert.Equal({"81|2401|G|2400001:3", "82|2401|E|2400002:1"}, Pedidos())
+        End Sub
+
+        ''' <summary>
+        ''' A user who is not an administrator deletes, on the order screen (F6), an order that has
+        ''' an invoice: the invoice stays and the order is marked deleted (E).
+        ''' </summary>
+        <Fact>
+        Public Sub PedidoComNotaExcluidoSoNoStatus()
+            Dim aPedidos As String()
+            Try
+                Abrir({"101|2401|2400001:3", "102|2401|2400002:1"},
+                      "UPDATE TB_PEDIDO SET STATUS_PEDIDO = 'F' WHERE COD_LOJA = @LOJA AND NRO_PEDIDO = '101' " &
+                      "DELETE FROM TB_NOTA WHERE COD_LOJA = @LOJA DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA " &
+                      "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM) " &
+                      "VALUES (@LOJA, '2400001', '5501', 'R', '20240316 10:00:00', 1, 3, 5) " &
+                      "INSERT INTO TB_NOTA (COD_LOJA, IDE_PEDIDO, FLAG_RELACIONA, COD_RELACIONA, NRO_NOTA, NRO_CNPJ, DTA_HRA_NOTA, VLR_NOTA) " &
+                      "SELECT COD_LOJA, IDE_PEDIDO, 'F', COD_RELACIONA, '5501', '', '20240316 10:00:00', 15 FROM TB_PEDIDO WHERE COD_LOJA = @LOJA AND NRO_PEDIDO = '101'",
+                      Lista("101", Keys.Enter),
+                      Pedido(Sub(f) Roteiro.Controle(Of Button)(f, "F6Button").PerformClick()),
+                      Roteiro.Aviso("Confirma Exclusão do Pedido 101", "Yes"),
+                      Sair())
+                aPedidos = Pedidos()
+            Finally
+                Using oProg As New Programa(oBanco, Loja)
+                    oProg.Executar("DELETE FROM TB_NOTA WHERE COD_LOJA = @LOJA DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA", "@LOJA", Loja)
+                End Using
+            End Try
+            Assert.Equal({"101|2401|E|2400001:3", "102|2401|G|2400002:1"}, aPedidos)
+        End Sub
+
         ''' <summary>A step on the open order (FormCpa011) once its products are listed.</summary>
         Private Shared Function Pedido(ByVal acao As Action(Of Form)) As Roteiro.Passo
             Return New Roteiro.Passo With {
