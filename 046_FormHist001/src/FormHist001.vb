@@ -510,14 +510,10 @@ Public Class FormHist001
     Private Sub ProdutoDataGridView_SortCompare(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewSortCompareEventArgs) Handles ProdutoDataGridView.SortCompare
         Try
             If e.Column.Name = "Data" Then
+                ' Data holds display text, so its rows are compared by the hidden Date cells; the
+                ' grid applies the sort direction.
+                e.SortResult = System.Collections.Comparer.Default.Compare(ProdutoDataGridView.Rows(e.RowIndex1).Cells("Date").Value, ProdutoDataGridView.Rows(e.RowIndex2).Cells("Date").Value)
                 e.Handled = True
-                If _mdOrderm = 0 Then
-                    _mdOrderm = System.ComponentModel.ListSortDirection.Descending
-                Else
-                    _mdOrderm = System.ComponentModel.ListSortDirection.Ascending
-                End If
-
-                ProdutoDataGridView.Sort(ProdutoDataGridView.Columns("Date"), _mdOrderm)
                 Exit Try
             End If
         Catch ex As Exception
