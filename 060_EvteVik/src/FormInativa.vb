@@ -811,46 +811,16 @@ Public Class FormInativa
 
     Private Sub ProdutoDataGridView_SortCompare(sender As Object, e As DataGridViewSortCompareEventArgs) Handles ProdutoDataGridView.SortCompare
 
-        Dim column As String
-        Dim sColuna As String = New String(String.Empty)
-        Dim dirVda As System.ComponentModel.ListSortDirection
-        Dim dirCpa As System.ComponentModel.ListSortDirection
-
         Try
 
-            column = e.Column.Name
-            ' A click on the UltVda or UltCpa header is replaced, at the first comparison, by a
-            ' full Sort on the hidden date column. _sSort is set before the nested Sort so that a
-            ' re-raised comparison on this column is not intercepted again. Comparisons on any
-            ' other column, including the hidden ones, clear it.
-            If e.Column.Name = "UltVda" AndAlso _sSort = String.Empty Then
-
+            ' UltVda and UltCpa hold display text, so their rows are compared by the hidden venda
+            ' and compra date cells; the grid applies the sort direction.
+            If e.Column.Name = "UltVda" Then
+                e.SortResult = System.Collections.Comparer.Default.Compare(ProdutoDataGridView.Rows(e.RowIndex1).Cells("venda").Value, ProdutoDataGridView.Rows(e.RowIndex2).Cells("venda").Value)
                 e.Handled = True
-
-                ' dirVda and dirCpa are new locals on each call, and Ascending is 0, so the date
-                ' sort is always Descending.
-                If dirVda = 0 Then
-                    dirVda = System.ComponentModel.ListSortDirection.Descending
-                Else
-                    dirVda = System.ComponentModel.ListSortDirection.Ascending
-                End If
-                _sSort = "venda"
-                ProdutoDataGridView.Sort(ProdutoDataGridView.Columns("venda"), dirVda)
-            ElseIf e.Column.Name = "UltCpa" AndAlso _sSort = String.Empty Then
+            ElseIf e.Column.Name = "UltCpa" Then
+                e.SortResult = System.Collections.Comparer.Default.Compare(ProdutoDataGridView.Rows(e.RowIndex1).Cells("compra").Value, ProdutoDataGridView.Rows(e.RowIndex2).Cells("compra").Value)
                 e.Handled = True
-
-                If dirCpa = 0 Then
-                    dirCpa = System.ComponentModel.ListSortDirection.Descending
-                Else
-                    dirCpa = System.ComponentModel.ListSortDirection.Ascending
-                End If
-
-                _sSort = "compra"
-                ProdutoDataGridView.Sort(ProdutoDataGridView.Columns("compra"), dirCpa)
-            Else
-
-                _sSort = String.Empty
-
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro ProdutoDataGridView_SortCompare", MessageBoxButtons.OK, MessageBoxIcon.Error)
