@@ -268,7 +268,7 @@ Public Class CommandSped
                          " INSCRICAO_ESTADUAL," & Environment.NewLine & _
                          " DSC_RAZAO, " & Environment.NewLine & _
                          " COD_TIPO_FABRICANTE," & Environment.NewLine & _
-                         " FLAG_NOTA" & Environment.NewLine & _
+                         " FLAG_NOTA," & Environment.NewLine & _
                          " DSC_NOTA, " & Environment.NewLine & _
                          " (CNPJCPF) AS NRO_CNPJ," & Environment.NewLine & _
                          " UF " & Environment.NewLine & _
