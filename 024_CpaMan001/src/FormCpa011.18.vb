@@ -204,6 +204,7 @@ Partial Public Class FormCpa011
                             oVenc.ShowDialog()
 
                             Call AdicionaLote(oVenc.dtLote, False, "", "")
+                            oVenc.Dispose()
 
                         End If
 
