@@ -163,7 +163,7 @@ Partial Public Class FormRecPen
                                 dValorTributo = dValorTotal * dPerc
                             End If
                             dValorTributo = dValorTributo / 100
-                            PercTextBox.Text = objAUX.FormatDec(Val(BaseTextBox.Text.Replace(".", "").Replace(",", ".")) * _drProduto("TRIBUTACAO") / 100, ProPublicas.iCasasVlr, True)
+                            PercTextBox.Text = objAUX.FormatDec(dValorTotal * _drProduto("TRIBUTACAO") / 100, ProPublicas.iCasasVlr, True)
                             FormatVal.Valor(Nothing, PercTextBox, True, ProPublicas.iCasasVlr)
                         Else
                             dValorTributo = 0
