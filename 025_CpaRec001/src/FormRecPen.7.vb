@@ -106,6 +106,7 @@ Partial Public Class FormRecPen
                                 Else
                                     'Se não existe vai ter que abrir o formulário para a consistência
                                     If Not bAltera AndAlso sVenc = String.Empty Then
+                                        If Not _oVenc Is Nothing Then _oVenc.Dispose()
                                         _oVenc = New FormPrVcto
                                         _oVenc.sCodProd = sProduto
                                         _oVenc.dQtd = iQtd
