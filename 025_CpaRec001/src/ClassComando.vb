@@ -978,8 +978,8 @@ Public Class ClassComando
 					"'" & sNroModelo & "', " & vbCrLf &
 					"'" & sNroNota & "', " & vbCrLf &
 					"'" & sNroSerie & "', " & vbCrLf &
-					"'" & sNroTrans & "', " & vbCrLf &
-					"'" & sPlcVeiculo & "', " & vbCrLf &
+					"'" & sNroTrans.Replace("'", "''") & "', " & vbCrLf &
+					"'" & sPlcVeiculo.Replace("'", "''") & "', " & vbCrLf &
 					" " & dQtaProd.ToString.Replace(",", ".") & "," & vbCrLf &
 					" " & dQtaItens.ToString.Replace(",", ".") & "," & vbCrLf &
 					" " & dQtaParc.ToString.Replace(",", ".") & "," & vbCrLf &
