@@ -304,7 +304,7 @@ Partial Public Class FormRecPen
         .sPlcVeiculo = Trim(PlacaTextBox.Text)
         .dQtaProd = Val(QuantidadeLabel.Text.Replace(",", "."))
         .dQtaItens = Val(ItensLabel.Text.Replace(",", "."))
-        .dQtaParcel = DupTabControl.TabPages.Count
+        .dQtaParcel = If(_strNota.oDup Is Nothing, 0, ContaParcelas())
         .dQtaTrans = Val(QtdeTextBox.Text.Replace(",", "."))
         .dQtaPesoLiq = Val(PesoLiquidoTextBox.Text.Replace(",", "."))
         .dQtaPesoBruto = Val(PesoBrutoTextBox.Text.Replace(",", "."))
