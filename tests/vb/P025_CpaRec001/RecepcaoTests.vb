@@ -82,14 +82,46 @@ Namespace P025
                   Roteiro.Aviso("Cnpj/Cpf Inválido", "Yes"))
         End Sub
 
-        ''' <summary>The note, each item at its own price, the stock (10 + 4, 6 + 3), the order finished and attended, the payable of its installment, of that order.</summary>
+        ''' <summary>
+        ''' A note typed by hand (no order ticked, no XML chosen): Enter on its number with the access key blank
+        ''' proposes one whose year and month (its 3rd to 6th digits) are those of the entry date, today.
+        ''' </summary>
+        <Fact>
+        Public Sub ChaveDaNotaDigitadaTemAnoEMesDaEntrada()
+            Dim sChave As String = String.Empty
+            Abrir(Sub(p) p.Executar("DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = 'F251' DELETE FROM TB_PEDIDO WHERE COD_LOJA = '251' " &
+                                    "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, CNPJCPF, INSCRICAO_ESTADUAL, UF, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('F251', 'DISTRIBUIDORA', 'DISTRIBUIDORA LTDA', '44555666000181', '111222333', 'SP', 'A', 'F') " &
+                                    "INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, FLAG_RELACIONA, NRO_PEDIDO, STATUS_PEDIDO, DTA_EMISSAO, VLR_BRUTO, VLR_LIQUIDO) VALUES ('251', 'F251', 'F', '25001', 'G', '20240315', 23.5, 23.5)"),
+                  Sub(p) Assert.Equal(Date.Today.ToString("yyMM"), sChave.Substring(2, 4)),
+                  Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f)
+                                                        Campo(f, "FabricanteTextBox").Text = "DISTRIB"
+                                                        Roteiro.Tecla(Campo(f, "FabricanteTextBox"), Keys.Enter)
+                                                    End Sub),
+                  Roteiro.Aviso("Informa Valores de Cadastro ?", "No"),
+                  Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f) Roteiro.Tecla(Campo(f, "InscricaoTextBox"), Keys.Enter)),
+                  Roteiro.Na(Of CpaRec001.FormPedido)(Sub(f) Roteiro.Tecla(f, Keys.F12)),
+                  Roteiro.Na(Of XmlDown.FormDown)(Sub(f) Roteiro.Controle(Of Button)(f, "F9Button").PerformClick()),
+                  Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f)
+                                                        Roteiro.Tecla(f, Keys.F6)
+                                                        Campo(f, "NotaTextBox").Text = "1234"
+                                                        Roteiro.Tecla(Campo(f, "NotaTextBox"), Keys.Enter)
+                                                        sChave = Campo(f, "ChaveTextBox").Text
+                                                        Roteiro.Tecla(f, Keys.F9)
+                                                    End Sub),
+                  Roteiro.Aviso("Abandona a Recepção da Nota ?", "Yes"),
+                  Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                  Roteiro.Aviso("Cnpj/Cpf Inválido", "Yes"))
+        End Sub
+
+        ''' <summary>The note, its additional text as the supplier wrote it (an apostrophe in a town's name), each item at its own price, the stock (10 + 4, 6 + 3), the order finished and attended, the payable of its installment, of that order.</summary>
         Private Shared Sub NotaGravada(ByVal p As Programa)
             Assert.Equal(14D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000251'").Rows(0)(0)))
             Assert.Equal(9D, CDec(p.Executar("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000252'").Rows(0)(0)))
-            With p.Executar("SELECT NRO_NOTA, COD_RELACIONA, KEY_ELETRONICA FROM TB_NOTA WHERE COD_LOJA = '251'").Rows(0)
+            With p.Executar("SELECT NRO_NOTA, COD_RELACIONA, KEY_ELETRONICA, DSC_ADICIONAL FROM TB_NOTA WHERE COD_LOJA = '251'").Rows(0)
                 Assert.Equal("1234", .Item("NRO_NOTA").ToString.Trim)
                 Assert.Equal("F251", .Item("COD_RELACIONA").ToString.Trim)
                 Assert.Equal("35240344555666000181550010000012341000012345", .Item("KEY_ELETRONICA").ToString.Trim)
+                Assert.Equal("ENTREGA EM SANTA BARBARA D'OESTE", .Item("DSC_ADICIONAL").ToString.Trim)
             End With
             With p.Executar("SELECT QTD_PEDIDO, VLR_ITEM, FLG_OPERACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = '251' AND COD_PRODUTO = '7890000000251'").Rows(0)
                 Assert.Equal(4D, CDec(.Item("QTD_PEDIDO")))
@@ -134,7 +166,7 @@ Namespace P025
                                                                             IO.File.WriteAllText(sXml, "<nfeProc><NFe><infNFe Id=""NFe352403445556660001815500100000" & iNota & "1000012345""><ide><mod>55</mod><serie>1</serie><nNF>" & iNota & "</nNF><dhEmi>2024-03-18T10:00:00-03:00</dhEmi></ide>" &
                 "<emit><CNPJ>44555666000181</CNPJ><xNome>DISTRIBUIDORA</xNome><IE>111222333</IE><enderEmit><UF>SP</UF></enderEmit></emit><dest><CNPJ>11222333000181</CNPJ><xNome>CENTRO</xNome></dest>" & sDets &
                 "<total><ICMSTot><vProd>" & sTotal & "</vProd><vDesc>0</vDesc><vST>0</vST><vIPI>0</vIPI><vFrete>0</vFrete><vOutro>0</vOutro></ICMSTot></total>" &
-                "<cobr><dup><nDup>001</nDup><dVenc>2024-04-18</dVenc><vDup>" & sTotal & "</vDup></dup></cobr></infNFe></NFe></nfeProc>")
+                "<cobr><dup><nDup>001</nDup><dVenc>2024-04-18</dVenc><vDup>" & sTotal & "</vDup></dup></cobr><infAdic><infCpl>ENTREGA EM SANTA BARBARA D'OESTE</infCpl></infAdic></infNFe></NFe></nfeProc>")
                                                                             Return sXml
                                                                         End Function).ToArray
             Try
