@@ -89,9 +89,7 @@ Namespace P025
         <Fact>
         Public Sub ChaveDaNotaDigitadaTemAnoEMesDaEntrada()
             Dim sChave As String = String.Empty
-            Abrir(Sub(p) p.Executar("DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = 'F251' DELETE FROM TB_PEDIDO WHERE COD_LOJA = '251' " &
-                                    "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, CNPJCPF, INSCRICAO_ESTADUAL, UF, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('F251', 'DISTRIBUIDORA', 'DISTRIBUIDORA LTDA', '44555666000181', '111222333', 'SP', 'A', 'F') " &
-                                    "INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, FLAG_RELACIONA, NRO_PEDIDO, STATUS_PEDIDO, DTA_EMISSAO, VLR_BRUTO, VLR_LIQUIDO) VALUES ('251', 'F251', 'F', '25001', 'G', '20240315', 23.5, 23.5)"),
+            Abrir(Sub(p) Preparar(p, {}),
                   Sub(p) Assert.Equal(Date.Today.ToString("yyMM"), sChave.Substring(2, 4)),
                   Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f)
                                                         Campo(f, "FabricanteTextBox").Text = "DISTRIB"
@@ -171,16 +169,7 @@ Namespace P025
                                                                         End Function).ToArray
             Try
                 Abrir(Sub(p)
-                          p.Executar("DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = 'F251' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PEDIDO WHERE COD_LOJA = '251' DELETE FROM TB_PEDIDO_PRODUTO WHERE COD_LOJA = '251' " &
-                                     "DELETE FROM TB_NOTA WHERE COD_LOJA = '251' DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = '251' DELETE FROM TB_TITULO_FINANCEIRO WHERE COD_LOJA = '251' " &
-                                     "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, CNPJCPF, INSCRICAO_ESTADUAL, UF, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('F251', 'DISTRIBUIDORA', 'DISTRIBUIDORA LTDA', '44555666000181', '111222333', 'SP', 'A', 'F') " &
-                                     "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES ('7890000000251', 'DIPIRONA 500MG', 'UN'), ('7890000000252', 'PARACETAMOL 750MG', 'UN') " &
-                                     "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('251', '7890000000251', 2, 2, 5, 1, 10, 'A'), ('251', '7890000000252', 4, 4, 7.25, 1, 6, 'A') " &
-                                     "INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, FLAG_RELACIONA, NRO_PEDIDO, STATUS_PEDIDO, DTA_EMISSAO, VLR_BRUTO, VLR_LIQUIDO) VALUES ('251', 'F251', 'F', '25001', 'G', '20240315', 23.5, 23.5)")
-                          For Each sLinha As String In aLinhas
-                              p.Executar("INSERT INTO TB_PEDIDO_PRODUTO (COD_PRODUTO, DSC_PRODUTO, NRO_LINDT, IDE_PEDIDO, QTA_ATENDIDA, QTA_EMBALAGEM, QTA_PEDIDA, QTA_PENDENTE, STATUS_PEDIDO_PRODUTO, VLR_DESC1, VLR_DESC2, VLR_DESC3, VLR_VENDA, NRO_PEDIDO, COD_LOJA, NRO_CFOP) " &
-                                         "SELECT @PROD, 'PRODUTO', '001', IDE_PEDIDO, 0, 1, @QTD, @QTD, 'G', 0, 0, 0, 2, '25001', '251', '1102' FROM TB_PEDIDO WHERE COD_LOJA = '251'", "@PROD", sLinha.Split(":"c)(0), "@QTD", CDec(sLinha.Split(":"c)(1)))
-                          Next
+                          Preparar(p, aLinhas)
                           If antes IsNot Nothing Then antes()
                       End Sub,
                       verificar,
@@ -192,6 +181,20 @@ Namespace P025
                     IO.File.Delete(sXml)
                 Next
             End Try
+        End Sub
+
+        ''' <summary>Supplier F251 (DISTRIBUIDORA), the two products in store 251, and its order 25001 of the lines given (product:quantity), with what earlier tests left of them gone.</summary>
+        Private Shared Sub Preparar(ByVal p As Programa, ByVal aLinhas As String())
+            p.Executar("DELETE FROM TB_FABRICANTE WHERE COD_FABRICANTE = 'F251' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('7890000000251', '7890000000252') DELETE FROM TB_PEDIDO WHERE COD_LOJA = '251' DELETE FROM TB_PEDIDO_PRODUTO WHERE COD_LOJA = '251' " &
+                       "DELETE FROM TB_NOTA WHERE COD_LOJA = '251' DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = '251' DELETE FROM TB_TITULO_FINANCEIRO WHERE COD_LOJA = '251' " &
+                       "INSERT INTO TB_FABRICANTE (COD_FABRICANTE, DSC_FANTASIA, DSC_RAZAO, CNPJCPF, INSCRICAO_ESTADUAL, UF, STATUS_FABRICANTE, COD_TIPO_FABRICANTE) VALUES ('F251', 'DISTRIBUIDORA', 'DISTRIBUIDORA LTDA', '44555666000181', '111222333', 'SP', 'A', 'F') " &
+                       "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES ('7890000000251', 'DIPIRONA 500MG', 'UN'), ('7890000000252', 'PARACETAMOL 750MG', 'UN') " &
+                       "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('251', '7890000000251', 2, 2, 5, 1, 10, 'A'), ('251', '7890000000252', 4, 4, 7.25, 1, 6, 'A') " &
+                       "INSERT INTO TB_PEDIDO (COD_LOJA, COD_RELACIONA, FLAG_RELACIONA, NRO_PEDIDO, STATUS_PEDIDO, DTA_EMISSAO, VLR_BRUTO, VLR_LIQUIDO) VALUES ('251', 'F251', 'F', '25001', 'G', '20240315', 23.5, 23.5)")
+            For Each sLinha As String In aLinhas
+                p.Executar("INSERT INTO TB_PEDIDO_PRODUTO (COD_PRODUTO, DSC_PRODUTO, NRO_LINDT, IDE_PEDIDO, QTA_ATENDIDA, QTA_EMBALAGEM, QTA_PEDIDA, QTA_PENDENTE, STATUS_PEDIDO_PRODUTO, VLR_DESC1, VLR_DESC2, VLR_DESC3, VLR_VENDA, NRO_PEDIDO, COD_LOJA, NRO_CFOP) " &
+                           "SELECT @PROD, 'PRODUTO', '001', IDE_PEDIDO, 0, 1, @QTD, @QTD, 'G', 0, 0, 0, 2, '25001', '251', '1102' FROM TB_PEDIDO WHERE COD_LOJA = '251'", "@PROD", sLinha.Split(":"c)(0), "@QTD", CDec(sLinha.Split(":"c)(1)))
+            Next
         End Sub
 
         ''' <summary>One note on the screen: the supplier, order 25001 ticked or not, the XML sXml read, then F12.</summary>
@@ -275,6 +278,42 @@ Namespace P025
                             Assert.Equal({"AUTOMÁTICO", "G", "7890000000252", "5", "G"}, .Rows(0).ItemArray.Select(Function(o) If(TypeOf o Is String, o.ToString.Trim, CDec(o).ToString("0"))).ToArray())
                         End With
                     End Sub)
+        End Sub
+
+        ''' <summary>
+        ''' Order 25001 of 4 DIPIRONA and a line of PARACETAMOL for none, deleted from FormPedido (ticked, F8, Yes): its
+        ''' lines go, DIPIRONA's pending falls by the 4 (10 to 6) and PARACETAMOL's keeps its 7; FormPedido, left empty,
+        ''' closes and the screen goes on to a typed note, which is left.
+        ''' </summary>
+        <Fact>
+        Public Sub PedidoExcluidoTiraDoPendenteSoOPedido()
+            Abrir(Sub(p)
+                      Preparar(p, {"7890000000251:4", "7890000000252:0"})
+                      p.Executar("UPDATE TB_PRODUTO_ESTOQUE SET QTA_PENDENTE = 10 WHERE COD_PRODUTO = '7890000000251' UPDATE TB_PRODUTO_ESTOQUE SET QTA_PENDENTE = 7 WHERE COD_PRODUTO = '7890000000252'")
+                  End Sub,
+                  Sub(p)
+                      Assert.Equal(0, p.Executar("SELECT IDE_PEDIDO FROM TB_PEDIDO_PRODUTO WHERE NRO_PEDIDO = '25001'").Rows.Count)
+                      Assert.Equal({6D, 7D}, p.Executar("SELECT QTA_PENDENTE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '251' ORDER BY COD_PRODUTO").Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))).ToArray())
+                  End Sub,
+                  Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f)
+                                                        Campo(f, "FabricanteTextBox").Text = "DISTRIB"
+                                                        Roteiro.Tecla(Campo(f, "FabricanteTextBox"), Keys.Enter)
+                                                    End Sub),
+                  Roteiro.Aviso("Informa Valores de Cadastro ?", "No"),
+                  Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f) Roteiro.Tecla(Campo(f, "InscricaoTextBox"), Keys.Enter)),
+                  Roteiro.Na(Of CpaRec001.FormPedido)(Sub(f)
+                                                          Roteiro.Controle(Of DataGridView)(f, "PedidosDataGridView").Rows(0).Cells("Marca").Value = True
+                                                          Roteiro.Tecla(f, Keys.F8)
+                                                      End Sub),
+                  Roteiro.Aviso("Confirma Exclusão do Pedido ?", "Yes"),
+                  Roteiro.Na(Of XmlDown.FormDown)(Sub(f) Roteiro.Controle(Of Button)(f, "F9Button").PerformClick()),
+                  Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f)
+                                                        Roteiro.Tecla(f, Keys.F6)
+                                                        Roteiro.Tecla(f, Keys.F9)
+                                                    End Sub),
+                  Roteiro.Aviso("Abandona a Recepção da Nota ?", "Yes"),
+                  Roteiro.Na(Of CpaRec001.FormRecPen)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                  Roteiro.Aviso("Cnpj/Cpf Inválido", "Yes"))
         End Sub
 
     End Class
