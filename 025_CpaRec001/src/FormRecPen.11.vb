@@ -159,6 +159,8 @@ Partial Public Class FormRecPen
                                 dQtdPendente = dQtdPendente - _pDr.Item("QTA_PEDIDA")
                             ElseIf _pDr.Item("QTA_PEDIDA") > 0 AndAlso dQtdPendente < _pDr.Item("QTA_PEDIDA") Then
                                 dQtdPendente = 0
+                            Else
+                                dQtdPendente = _pDr.Item("QTA_PENDENTE")
                             End If
                         Else
                             dQtdPendente = 0
