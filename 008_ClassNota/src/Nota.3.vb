@@ -296,7 +296,7 @@ Sair:
                                 dQtf = drProd("QTA_PENDENTE") - drProd("QTA_PEDIDA")
                             Else
                                 '>se a qts pedida for menos que a qts pendente na cotação recalcula
-                                If drProd("QTA_PEDIDA") > 0 AndAlso dQtf < drProd("QTA_PEDIDA") Then dQtf = 0
+                                If drProd("QTA_PEDIDA") > 0 AndAlso dQtf < drProd("QTA_PEDIDA") Then dQtf = 0 Else dQtf = drProd("QTA_PENDENTE")
                             End If
                         Else
                             dQtf = 0
