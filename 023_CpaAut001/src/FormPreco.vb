@@ -242,12 +242,14 @@ Public Class FormPreco
         Dim sLoja As String = String.Empty
         Dim bRet As Boolean
         Dim drPedido As DataRow = Nothing
+        Dim bFalha As Boolean = False
 
         Try
             bRet = False
             ' One order is attempted for each supplier and store pair, with suppliers in the outer
             ' loop.
             For i As Integer = 0 To _drFab.Length - 1
+                Dim bFalhaFab As Boolean = False
                 For j As Integer = 0 To _arrCodLoja.Count - 1
                     sLoja = _arrCodLoja(j)
                     If InsertPedMult(drPedido, sLoja, _drFab(i).Item("COD_FORNECEDOR")) Then
@@ -264,10 +266,21 @@ Public Class FormPreco
                             MessageBox.Show(Me, "Não Foi Possível Gerar Pedido, Entre em Contato com seu Suporte !", _
                                                         "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                             bRet = False
+                            bFalhaFab = True
                         End If
                     End If
                 Next
+                ' As in InsertLoja: a supplier whose orders were all written loses its choices.
+                If bFalhaFab Then
+                    bFalha = True
+                Else
+                    For Each oRow As DataGridViewRow In ProdutoDataGridView.Rows
+                        oRow.Cells(_drFab(i).Item("COD_FORNECEDOR") & "FORNECEDOR").Style.ForeColor = Color.Black
+                    Next
+                End If
             Next
+            If bFalha Then bRet = False
+            verificaTotais()
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro Insert_Multiloja", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
