@@ -58,11 +58,11 @@ Namespace P023
             End Using
         End Sub
 
-        ''' <summary>The purchase selection: the product by its description.</summary>
-        Private Shared Function Selecao() As Roteiro.Passo
+        ''' <summary>The purchase selection: the products by their description, from the product's up to sAte.</summary>
+        Private Shared Function Selecao(Optional ByVal sAte As String = "COMPRA PRODUTO") As Roteiro.Passo
             Return Roteiro.Na(Of FrmSel001)(Sub(f)
                                                 Roteiro.Controle(Of Control)(f, "DescricaodeTextBox").Text = "COMPRA PRODUTO"
-                                                Roteiro.Controle(Of Control)(f, "descricaoateTextBox").Text = "COMPRA PRODUTO"
+                                                Roteiro.Controle(Of Control)(f, "descricaoateTextBox").Text = sAte
                                                 Roteiro.Tecla(f, Keys.F12)
                                             End Sub)
         End Function
@@ -200,6 +200,39 @@ Namespace P023
                 Dim dtItens As DataTable = oProg.Executar("SELECT P.COD_LOJA, I.QTA_PEDIDA FROM TB_PEDIDO P INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO " &
                                                           "WHERE I.COD_PRODUTO = @PROD ORDER BY P.COD_LOJA", "@PROD", Produto)
                 Assert.Equal({"231|8", "232|5"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim & "|" & CDbl(r(1))))
+            End Using
+        End Sub
+
+        ''' <summary>Several stores and two products: each store's order numbers its product lines 001 and 002.</summary>
+        <Fact>
+        Public Sub LinhasDoPedidoDeCadaLojaNumeradas()
+            Using oProg As New Programa(oBanco, "231")
+                oProg.Executar("DELETE FROM TB_PEDIDO_PRODUTO WHERE COD_PRODUTO = '2300003' DELETE FROM TB_PRODUTO_FORNECEDOR WHERE COD_PRODUTO = '2300003' " &
+                               "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '2300003' DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = '2300003' " &
+                               "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE, COD_FABRICANTE) VALUES ('2300003', 'COMPRA PRODUTO 2', 'UN', '2301') " &
+                               "INSERT INTO TB_PRODUTO_FORNECEDOR (COD_PRODUTO, COD_FABRICANTE, COD_LOJA, STATUS_PROFAB) VALUES ('2300003', '2301', '231', 'A') " &
+                               "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_ESTOQUE_MINIMO, QTA_DEMANDA_CALCULADA, QTA_DEMANDA_INFORMADA, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO) " &
+                               "VALUES ('231', '2300003', 0, 4, 0, 0, 1, 5, 5, 9, 'A') " &
+                               "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_ESTOQUE_MINIMO, QTA_DEMANDA_CALCULADA, QTA_DEMANDA_INFORMADA, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO) " &
+                               "VALUES ('232', '2300003', 0, 3, 0, 0, 1, 5, 5, 9, 'A')")
+            End Using
+            Abrir(True, {Lojas(),
+                         Selecao("COMPRA PRODUTO 2"),
+                         TelaLojas(Sub(f) Roteiro.Tecla(f, Keys.F12)),
+                         Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
+                                                                 Roteiro.Controle(Of Control)(f, "TEditData").Text = "30/03/2024"
+                                                                 Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                             End Sub),
+                         Roteiro.Na(Of FormCpa005)(Sub(f)
+                                                       Teclado.Digita(f, "2301")
+                                                       Teclado.Tecla(f, "Return")
+                                                   End Sub),
+                         Roteiro.Aviso("Pedido 1 Gerado Para a Loja"),
+                         Roteiro.Aviso("Pedido 1 Gerado Para a Loja")})
+            Using oProg As New Programa(oBanco, "231")
+                Dim dtItens As DataTable = oProg.Executar("SELECT P.COD_LOJA, I.NRO_LINDT FROM TB_PEDIDO P INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO " &
+                                                          "WHERE I.COD_PRODUTO IN (@PROD, '2300003') ORDER BY P.COD_LOJA, I.NRO_LINDT", "@PROD", Produto)
+                Assert.Equal({"231|001", "231|002", "232|001", "232|002"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim & "|" & CStr(r(1)).Trim))
             End Using
         End Sub
 
