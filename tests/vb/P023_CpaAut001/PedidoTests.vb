@@ -236,6 +236,39 @@ Namespace P023
             End Using
         End Sub
 
+        ''' <summary>
+        ''' Several stores with a supplier's 10% discount: F12 opens the price comparison, whose F12 writes each store's
+        ''' order at the discounted unit price, 4,50 (the 65,00 of both stores' 13 units, less 10%, over those 13 units).
+        ''' </summary>
+        <Fact>
+        Public Sub PrecoComDescontoDoFornecedorEmCadaLoja()
+            Using oProg As New Programa(oBanco, "231")
+                oProg.Executar("DELETE FROM TB_FORNECEDOR_DESCONTO WHERE COD_FORNECEDOR = '2301' " &
+                               "INSERT INTO TB_FORNECEDOR_DESCONTO (COD_FORNECEDOR, COD_FABRICANTE, PER_DESCONTO, COD_LOJA) VALUES ('2301', '2301', 10, '231')")
+            End Using
+            Try
+                Abrir(True, {Lojas(),
+                             Selecao(),
+                             TelaLojas(Sub(f) Roteiro.Tecla(f, Keys.F12)),
+                             Roteiro.Na(Of FormFornecedor)(Sub(f)
+                                                               Roteiro.Controle(Of DataGridView)(f, "FornecedorDataGridView").Rows(0).Cells("CHECK").Value = True
+                                                               Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                                                           End Sub),
+                             Roteiro.Na(Of CpaAut001.FormPreco)(Sub(f) Roteiro.Tecla(f, Keys.F12)),
+                             Roteiro.Aviso("Pedido 1 Gerado Para a Loja"),
+                             Roteiro.Aviso("Pedido 1 Gerado Para a Loja")})
+            Finally
+                Using oProg As New Programa(oBanco, "231")
+                    oProg.Executar("DELETE FROM TB_FORNECEDOR_DESCONTO WHERE COD_FORNECEDOR = '2301'")
+                End Using
+            End Try
+            Using oProg As New Programa(oBanco, "231")
+                Dim dtItens As DataTable = oProg.Executar("SELECT P.COD_LOJA, I.QTA_PEDIDA, I.VLR_VENDA FROM TB_PEDIDO P INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO " &
+                                                          "WHERE I.COD_PRODUTO = @PROD ORDER BY P.COD_LOJA", "@PROD", Produto)
+                Assert.Equal({"231|8|4,5", "232|5|4,5"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim & "|" & CDbl(r(1)) & "|" & CDbl(r(2))))
+            End Using
+        End Sub
+
         ''' <summary>Ctrl+M on a store's quantity with several stores: the minimum typed is saved for that store.</summary>
         <Fact>
         Public Sub MinimoDeUmaLojaAlterado()
