@@ -539,7 +539,7 @@ Public Class ClassComandos
                             " IM.NRO_MOVIMENTACAO = '" & strMovControl.sMovimentacao & "' AND        " & vbCrLf & _
                             " IM.DTA_MOVIMENTACAO  >= '" & strMovControl.sDataMovimentacao & " 00:00:00' AND " & vbCrLf & _
                             " IM.DTA_MOVIMENTACAO  <= '" & strMovControl.sDataMovimentacao & " 23:59:59' AND  " & vbCrLf & _
-                            " (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' OR           " & vbCrLf & _
+                            " (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' AND           " & vbCrLf & _
                             "  ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'D')             " & vbCrLf
             ElseIf strMovControl.sFlag = "R" Then
                 sComando &= "SELECT 	                                 " & vbCrLf & _
@@ -592,7 +592,7 @@ Public Class ClassComandos
                             "  IM.COD_PRODUTO ='" & strMovControl.sProduto & "' AND " & vbCrLf & _
                             "  IM.IDE_SEQFIS = '" & strMovControl.iSeqfis & "' AND  " & vbCrLf & _
                             "  IM.NRO_MOVIMENTACAO = '" & strMovControl.sMovimentacao & "' AND " & vbCrLf & _
-                            "  (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' OR " & vbCrLf & _
+                            "  (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' AND " & vbCrLf & _
                             "   ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'D') " & vbCrLf
             ElseIf strMovControl.sFlag = "V" Then
                 sComando &= "	SELECT                     	" & vbCrLf & _
@@ -666,7 +666,7 @@ Public Class ClassComandos
                             "   IM.NRO_MOVIMENTACAO = '" & strMovControl.sMovimentacao & "' AND   " & vbCrLf & _
                             "   IM.COD_PRODUTO ='" & strMovControl.sProduto & "' AND              " & vbCrLf & _
                             "   IM.IDE_SEQFIS = " & strMovControl.iSeqfis & " AND                 " & vbCrLf & _
-                            "   (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' OR      " & vbCrLf & _
+                            "   (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' AND      " & vbCrLf & _
                             "   ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'D')      " & vbCrLf
             End If
         Catch exc As Exception
@@ -1692,7 +1692,7 @@ Public Class ClassComandos
                    "   (IM.FLG_MOVIMENTACAO ='R' OR (IM.FLG_MOVIMENTACAO = 'T' AND IM.FLG_OPERACAO = 'E') ) AND               " & vbCrLf & _
                    "   IM.DTA_MOVIMENTACAO >= @DTAMOVINICIAL AND  " & vbCrLf & _
                    "   IM.DTA_MOVIMENTACAO <= @DTAMOVFINAL   AND  " & vbCrLf & _
-                   "   (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' OR " & vbCrLf & _
+                   "   (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' AND " & vbCrLf & _
                    "   ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'D') AND  " & vbCrLf & _
                    "   CO.FLG_BMPO ='S' AND                          " & vbCrLf & _
                    "   ISNULL(IM.QTD_PEDIDO,0) > 0                " & vbCrLf & _
@@ -1748,7 +1748,7 @@ Public Class ClassComandos
                        "   (IM.FLG_MOVIMENTACAO ='R' OR (IM.FLG_MOVIMENTACAO = 'T' AND IM.FLG_OPERACAO = 'E')) AND               " & vbCrLf & _
                        "   IM.DTA_MOVIMENTACAO >= @DTAMOVINICIAL AND  " & vbCrLf & _
                        "   IM.DTA_MOVIMENTACAO <= @DTAMOVFINAL   AND  " & vbCrLf & _
-                       "   (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' OR " & vbCrLf & _
+                       "   (ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' AND " & vbCrLf & _
                        "   ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'D') AND  " & vbCrLf & _
                        "   ISNULL(CO.FLG_MENSAL,'N') ='S' AND                          " & vbCrLf & _
                        "   ISNULL(IM.QTD_PEDIDO,0) > 0                " & vbCrLf & _
