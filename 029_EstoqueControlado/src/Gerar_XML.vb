@@ -439,7 +439,7 @@ Public Class Gerar_XML
                             sReturn &= "<registroMSMedicamento>" & rowAux("COD_MS").ToString
                             sReturn &= "</registroMSMedicamento>" & vbNewLine
 
-                            sReturn &= "<numeroLoteMedicamento>" & rowAux("NRO_LOTE").ToString
+                            sReturn &= "<numeroLoteMedicamento>" & System.Security.SecurityElement.Escape(rowAux("NRO_LOTE").ToString)
                             sReturn &= "</numeroLoteMedicamento>" & vbNewLine
 
                             sReturn &= "<quantidadeMedicamento>" & objAUX.FormatDec(rowAux("QTA_ENTRADA").ToString, 0, True)
@@ -608,7 +608,7 @@ Public Class Gerar_XML
                     _sLinha &= "<registroMSMedicamento>" & row("COD_MS").ToString.Trim
                     _sLinha &= "</registroMSMedicamento>" & vbNewLine
 
-                    _sLinha &= "<numeroLoteMedicamento>" & row("NRO_LOTE").ToString
+                    _sLinha &= "<numeroLoteMedicamento>" & System.Security.SecurityElement.Escape(row("NRO_LOTE").ToString)
                     _sLinha &= "</numeroLoteMedicamento>" & vbNewLine
 
                     _sLinha &= "<quantidadeMedicamento>" & objAUX.FormatDec(row("QTA_LOTE").ToString, 0, True)
@@ -1026,7 +1026,7 @@ Public Class Gerar_XML
                             sReturn &= "<registroMSMedicamento>" & rowAux("COD_MS").ToString
                             sReturn &= "</registroMSMedicamento>" & vbNewLine
 
-                            sReturn &= "<numeroLoteMedicamento>" & rowAux("NRO_LOTE").ToString
+                            sReturn &= "<numeroLoteMedicamento>" & System.Security.SecurityElement.Escape(rowAux("NRO_LOTE").ToString)
                             sReturn &= "</numeroLoteMedicamento>" & vbNewLine
 
                             sReturn &= "<quantidadeMedicamento>" & objAUX.FormatDec(rowAux("QTD_PEDIDO").ToString, 0, True)
@@ -1262,7 +1262,7 @@ Public Class Gerar_XML
                                 sReturn &= "<compradorMedicamento>" & vbNewLine
 
                                 ' Nome do Comprador
-                                sReturn &= "<nomeComprador>" & rowAux("COMPRADOR").ToString
+                                sReturn &= "<nomeComprador>" & System.Security.SecurityElement.Escape(rowAux("COMPRADOR").ToString)
                                 sReturn &= "</nomeComprador>" & vbNewLine
 
                                 ' Tipo do Documento
@@ -1290,7 +1290,7 @@ Public Class Gerar_XML
                                 sReturn &= "<pacienteMedicamento>" & vbNewLine
 
                                 '  Nome do Paciente
-                                sReturn &= "<nome>" & rowAux("DSC_PACIENTE").ToString
+                                sReturn &= "<nome>" & System.Security.SecurityElement.Escape(rowAux("DSC_PACIENTE").ToString)
                                 sReturn &= "</nome>" & vbNewLine
 
                                 ' Idade
@@ -1323,7 +1323,7 @@ Public Class Gerar_XML
                             sReturn &= "</registroMSMedicamento>" & vbNewLine
 
                             ' Numero do Lote
-                            sReturn &= "<numeroLoteMedicamento>" & rowAux("LOTE").ToString
+                            sReturn &= "<numeroLoteMedicamento>" & System.Security.SecurityElement.Escape(rowAux("LOTE").ToString)
                             sReturn &= "</numeroLoteMedicamento>" & vbNewLine
 
                             ' Quantidade
