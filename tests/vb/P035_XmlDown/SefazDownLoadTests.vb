@@ -201,8 +201,8 @@ Namespace P035
             Assert.Equal({"A1", sCertificado, "1234"}, {oDados.Tipo, oDados.Arquivo, oDados.Senha})
         End Sub
 
-        ' An A1 certificate needs file and password: without the password the screen ends as cancelled
-        ' (after storing what was typed) and nothing is downloaded.
+        ' An A1 certificate needs file and password: without the password the screen ends as cancelled,
+        ' storing nothing of what was typed, and nothing is downloaded.
         <Fact>
         Public Sub CertificadoA1SemSenha_CancelaSemBaixar()
             Dim sTexto As String = Nothing
@@ -213,7 +213,7 @@ Namespace P035
 
             Assert.Equal("", sArquivo)
             Dim oDados As DadosCertificado = Lida()
-            Assert.Equal({"A1", sCertificado, ""}, {oDados.Tipo, oDados.Arquivo, oDados.Senha})
+            Assert.Equal({"", "", ""}, {oDados.Tipo, oDados.Arquivo, oDados.Senha})
         End Sub
 
         ' The configuration screen (FormDown's "Configurar") shows what is stored; choosing A3 stores no file
