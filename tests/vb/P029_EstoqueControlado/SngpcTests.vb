@@ -136,6 +136,20 @@ Namespace P029
             Assert.Contains("Registro MS inválido", sEnviados)
         End Sub
 
+        ''' <summary>A lot holding an ampersand is written escaped: the file is accepted and gives the lot back as stored.</summary>
+        <Fact>
+        Public Sub LoteComEComercialViraXmlValido()
+            oLoja.Executa("UPDATE TB_ITENS_MOVIMENTACAO SET NRO_LOTE = 'L&2404' WHERE COD_PRODUTO = @P", "@P", Produto)
+
+            Dim lTextos As List(Of String) = Gerar("S", AddressOf Transmite)
+
+            Assert.Contains(lTextos, Function(s) s.ToLower.Contains("arquivo recebido com sucesso"))
+            Using oZip As ZipArchive = ZipFile.OpenRead(Path.Combine(Pasta(), "SNGPC_MV_20240401_20240430.zip")), oLeitor As New StreamReader(oZip.Entries.Single.Open)
+                Dim ns As XNamespace = "urn:sngpc-schema"
+                Assert.Equal("L&2404", XDocument.Parse(oLeitor.ReadToEnd).Descendants(ns + "numeroLoteMedicamento").Single.Value)
+            End Using
+        End Sub
+
         <Fact>
         Public Sub SemFarmaceuticoDaLojaOuComSenhaErradaNadaSeEnvia()
             oLoja.Executa("UPDATE TB_USUARIO_SISTEMA SET DSC_LOJAS = '0002;' WHERE COD_USUARIO_SISTEMA = '901'")
