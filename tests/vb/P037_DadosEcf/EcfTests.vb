@@ -111,6 +111,30 @@ Namespace P037
         End Sub
 
         ''' <summary>
+        ''' A tax line typed through the display: leaving its base box writes rate x base / 100 into the line's ICMS box
+        ''' (the boxes were looked for by the upper-cased name, which no box bears, so nothing was written).
+        ''' </summary>
+        <Fact>
+        Public Sub LinhaDigitadaCalculaOIcms()
+            Dim sIcm As String = Nothing
+            Abrir("20240429",
+                  {Roteiro.Aviso("Não Localizado Informações Ecf"),
+                   Tela(Sub(f)
+                            Dim oCod As Control = Roteiro.Controle(Of Control)(f, "Cod1TextBox")
+                            Teclado.Clica(oCod, oCod.ClientRectangle)
+                            Teclado.Digita(f, "T18")
+                            Teclado.Tecla(f, "Return")
+                            Teclado.Digita(f, "18,00")
+                            Teclado.Tecla(f, "Return")
+                            Teclado.Digita(f, "250,50")
+                            Teclado.Tecla(f, "Return")
+                            sIcm = Roteiro.Controle(Of TextBox)(f, "Icm1TextBox").Text
+                            f.DialogResult = DialogResult.Cancel
+                        End Sub)})
+            Assert.Equal("45,09", sIcm)
+        End Sub
+
+        ''' <summary>
         ''' A reading saved again with a tax line emptied: the day's lines are replaced, not added to, so the
         ''' emptied line is gone.
         ''' </summary>
