@@ -84,6 +84,35 @@ Namespace P029
             Assert.Equal(0, iLivros)
         End Sub
 
+        ''' <summary>
+        ''' F7's Notificação-Receita with a book chosen and only the month typed in the period: the year is refused with
+        ''' its warning (the blank year's conversion threw, an error box), and F9 then leaves without a period.
+        ''' </summary>
+        <Fact>
+        Public Sub NotificacaoComAnoEmBrancoAvisa()
+            Executa("UPDATE TB_EMPRESAS SET COD_RAMO = 'M' WHERE COD_LOJA = '0001' " &
+                    "INSERT INTO TB_TIPO_LIVRO (COD_TIPO_LIVRO, DSC_TIPO_LIVRO) VALUES ('B1', 'RECEITA B1')")
+            Try
+                AbreItem(Of EvteVik.FormEstoque)("EstoqueButton", "MovControladoButtonRedim",
+                     Pronta(Of Estoque_Controlado.FormMovimentacao)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "F7")))),
+                     Pronta(Of Estoque_Controlado.FormBrowse)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "Down", "Down", "Down", "Return")))),
+                     Pronta(Of Estoque_Controlado.FormLivro)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "F12")))),
+                     Pronta(Of Estoque_Controlado.FormDat003)(Sub(f) f.BeginInvoke(New Action(Sub()
+                                                                                                Teclado.Digita(f, "05")
+                                                                                                Teclado.Tecla(f, "Return")
+                                                                                            End Sub))),
+                     Passos.Responde("Formato Incorreto Para o Ano !", "OK"),
+                     Pronta(Of Estoque_Controlado.FormDat003)(Sub(f)
+                                                                  Dim oF9 As Control = Passos.Controle(Of Control)(f, "F9Button")
+                                                                  f.BeginInvoke(New Action(Sub() Teclado.Clica(oF9, oF9.ClientRectangle)))
+                                                              End Sub),
+                     Passos.Responde("Informe o Período !", "OK"),
+                     Pronta(Of Estoque_Controlado.FormMovimentacao)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "Escape")))))
+            Finally
+                Executa("UPDATE TB_EMPRESAS SET COD_RAMO = NULL WHERE COD_LOJA = '0001' DELETE FROM TB_TIPO_LIVRO WHERE COD_TIPO_LIVRO = 'B1'")
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
