@@ -339,9 +339,9 @@ Partial Public Class FormCpa011
 
                 AtualizaGrid(False, True)
 
-                ' The grid is sorted by the DESCRICAO column again after AtualizaGrid, which runs
+                ' The grid is sorted by the Descricao column again after AtualizaGrid, which runs
                 ' after Preencher's own sort.
-                ProdutosDataGridView.Sort(ProdutosDataGridView.Columns("DESCRICAO"), ListSortDirection.Ascending)
+                ProdutosDataGridView.Sort(ProdutosDataGridView.Columns("Descricao"), ListSortDirection.Ascending)
 
                 ProdutosDataGridView.Refresh()
                 F8Button_Click(New Object, New System.EventArgs)
