@@ -22,8 +22,6 @@ Public Class FormCpa010
     ''' </summary>
     Public _bAdmin As Boolean
     Public _bTotal As Boolean
-    Dim _mdEmissao As ComponentModel.ListSortDirection
-    Dim _mdEntrada As ComponentModel.ListSortDirection
     Dim _mdOrder As ComponentModel.ListSortDirection
     Dim _sOrderCol As String = String.Empty
     ''' <summary>

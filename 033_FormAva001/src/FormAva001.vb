@@ -145,8 +145,6 @@ Public Class FormAva001
             End If
 
             Return objAUX.FormatDec(miVar, ProPublicas.iCasasQtd, True)
-
-            Return miVar
         Catch ex As Exception
             Throw New Exception("CalculaVdaPer -" & vbNewLine & ex.Message)
         End Try
@@ -163,8 +161,6 @@ Public Class FormAva001
             miVar = (qtdInformado * dVlrVenda) - (qtdEstoque * dVlrVenda)
 
             Return objAUX.FormatDec(miVar, 2, True)
-
-            Return miVar
 
         Catch ex As Exception
             Throw New Exception("CalculaVdaMes -" & vbNewLine & ex.Message)

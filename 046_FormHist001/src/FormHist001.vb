@@ -28,8 +28,6 @@ Public Class FormHist001
     Private _oData As New Auxiliares.Data
     Private _oMsg As New Auxiliares.FrmShowAlert
 
-    Private _mdOrderm As System.ComponentModel.ListSortDirection
-
     Public _bMensal As Boolean
     Public _bTecnica As Boolean
     Public _bF2 As Boolean

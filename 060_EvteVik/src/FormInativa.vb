@@ -12,7 +12,6 @@ Public Class FormInativa
     Private _oComando As GenericCommand = New GenericCommand
     Private _oAdo As GenericSql = New GenericSql
     Private _sLoja As String = New String(String.Empty)
-    Private _sSort As String = New String(String.Empty)
     Private _frmLoja As FormLoja = New FormLoja
     Private _oData As Auxiliares.Data = New Auxiliares.Data
     Private _oMsg As FrmShowAlert = New FrmShowAlert
