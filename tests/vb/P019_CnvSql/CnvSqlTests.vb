@@ -26,6 +26,8 @@ Namespace P019
         Private sDataConversao As String = String.Empty
         ''' <summary>The sales range typed on the screen (Venda de and até).</summary>
         Private sVendas As String = String.Empty
+        ''' <summary>The purchases range typed on the screen (Compra de and até).</summary>
+        Private sCompras As String = String.Empty
 
         Public Sub New(ByVal oFixture As P021Banco.StandIn)
             oBanco = oFixture
@@ -86,6 +88,8 @@ Namespace P019
                                                    Passos.Controle(Of MaskedTextBox)(f, "DataMaskedTextBox").Text = sDataConversao
                                                    Passos.Controle(Of MaskedTextBox)(f, "VendadeMaskedTextBox").Text = sVendas
                                                    Passos.Controle(Of MaskedTextBox)(f, "VendaAteMaskedTextBox").Text = sVendas
+                                                   Passos.Controle(Of MaskedTextBox)(f, "CompradeMaskedTextBox").Text = sCompras
+                                                   Passos.Controle(Of MaskedTextBox)(f, "CompraateMaskedTextBox").Text = sCompras
                                                    For Each iItem As Integer In aItens
                                                        Passos.Controle(Of CheckedListBox)(f, "chkLstTabelas").SetItemChecked(iItem, True)
                                                    Next

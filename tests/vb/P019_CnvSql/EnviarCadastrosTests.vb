@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Threading
 Imports Auxiliares.Publicas
 Imports Tests.P043
 Imports Xunit
@@ -46,24 +45,8 @@ Namespace P019
             Dbf.Grava(Path.Combine(sPasta, "DB_NOTAS.dbf"), {"DT_EMIS,D,8", "NR_NOTA,C,9", "ST_REG,C,1", "CD_UF,C,2", "TR_ENDER,C,40", N("QT_ITENS"), N("VL_BRT"), N("VL_DSC"), N("VL_LIQ"), N("QT_PRD"),
                                                         N("VL_FRET"), N("VL_SEGU"), N("VL_DESP"), N("TR_QTDE"), N("TR_PBRUT"), N("TR_PLIQ")},
                       {"20240310", "555", "E", "SP", "RUA DAS FLORES 100", "1", "50", "5", "45", "1", "0", "0", "0", "1", "2", "2"})
-            Dim sLog As String = Nothing
-            Using oForm As New CnvSql.frmEnviar
-                Passos.Executar(Sub() oForm.ShowDialog(),
-                                Passos.Em(Of CnvSql.frmEnviar)(Sub(f)
-                                                                   Passos.Controle(Of TextBox)(f, "CaminhoTextBox").Text = sDbf
-                                                                   Passos.Controle(Of MaskedTextBox)(f, "CompradeMaskedTextBox").Text = "10/03/2024"
-                                                                   Passos.Controle(Of MaskedTextBox)(f, "CompraateMaskedTextBox").Text = "10/03/2024"
-                                                                   Passos.Controle(Of CheckedListBox)(f, "chkLstTabelas").SetItemChecked(50, True)
-                                                                   Passos.Clica(f, "btnEnviar")
-                                                               End Sub),
-                                Passos.Responde("Foi Verificado as Data de Faturamento Tanto do DBF Quanto da Base Online?", "Yes"),
-                                Function(oTopo)
-                                    If Not Passos.Controle(Of Button)(oTopo, "btnEnviar").Enabled OrElse CType(GetType(CnvSql.frmEnviar).GetField("thSql", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oTopo), Thread).IsAlive Then Return False
-                                    sLog = Passos.Controle(Of RichTextBox)(oTopo, "rtError").Text
-                                    Passos.Clica(oTopo, "btnSair")
-                                    Return True
-                                End Function)
-            End Using
+            sCompras = "10/03/2024"
+            Dim sLog As String = Converte({50})
             Assert.False(sLog.Contains("Compra 555"), sLog)
             Assert.Equal({"555|SP"}, Le("SELECT NRO_NOTA, UF_ENDERECO FROM TB_NOTA").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1)).ToArray)
             Assert.Equal({"100|5"}, Le("SELECT COD_PRODUTO, VLR_DESC_TOTAL FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '555'").Rows.Cast(Of DataRow).
