@@ -79,7 +79,7 @@ Partial Public Class FormEcf
 
                 ' Each hour, minute and second part goes through CDbl. A non-numeric part throws
                 ' and is reported by the Catch.
-                If CDbl(Publicas.objSTR.RetString(HoraEmissaoMaskedTextBox.Text.Trim, ":", 1)) > 24 OrElse _
+                If CDbl(Publicas.objSTR.RetString(HoraEmissaoMaskedTextBox.Text.Trim, ":", 1)) > 23 OrElse _
                     CDbl(Publicas.objSTR.RetString(HoraEmissaoMaskedTextBox.Text.Trim, ":", 2)) > 59 OrElse _
                     CDbl(Publicas.objSTR.RetString(HoraEmissaoMaskedTextBox.Text.Trim, ":", 3)) > 59 Then
 
