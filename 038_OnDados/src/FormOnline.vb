@@ -94,8 +94,8 @@ Public Class FormOnline
                 .sSenha = Trim(SenhaTextBox.Text)
                 .sSenhaMaster = Trim(SenhaMasterTextBox.Text)
                 .sUserMaster = Trim(UsuarioMasterTextBox.Text)
-                .iTimer = Convert.ToInt32(Trim(TimeTextBox.Text))
-                .iTimerConexao = Convert.ToInt32(Trim(TimeConexaoTextBox.Text))
+                Integer.TryParse(Trim(TimeTextBox.Text), .iTimer)
+                Integer.TryParse(Trim(TimeConexaoTextBox.Text), .iTimerConexao)
                 If .sIp <> String.Empty Then .sIp = objAUX.Cript(.sIp, "X")
                 If .sBanco <> String.Empty Then .sBanco = objAUX.Cript(.sBanco, "X")
                 If .sPorta <> String.Empty Then .sPorta = objAUX.Cript(.sPorta, "X")
@@ -135,8 +135,8 @@ Public Class FormOnline
                 .sSenha = Trim(SenhaoffTextBox.Text)
                 .sSenhaMaster = Trim(PwdMasteroffTextBox.Text)
                 .sUserMaster = Trim(UsermasteroffTextBox.Text)
-                .iTimer = Convert.ToInt32(Trim(TimeTextBox.Text))
-                .iTimerConexao = Convert.ToInt32(Trim(TimeConexaoTextBox.Text))
+                Integer.TryParse(Trim(TimeTextBox.Text), .iTimer)
+                Integer.TryParse(Trim(TimeConexaoTextBox.Text), .iTimerConexao)
                 If .sIp <> String.Empty Then .sIp = objAUX.Cript(.sIp, "X")
                 If .sBanco <> String.Empty Then .sBanco = objAUX.Cript(.sBanco, "X")
                 If .sPorta <> String.Empty Then .sPorta = objAUX.Cript(.sPorta, "X")
@@ -190,6 +190,7 @@ Public Class FormOnline
                                         If Not frmLojas._bCadastra Then
                                             objINI.oldDelChave("Contrato", "Loja", _sOnline)
                                             ContratoTextBox.Text = String.Empty
+                                            bAlert = False
                                         End If
                                     Else
                                         ContratoTextBox.Text = _sContrato
