@@ -578,6 +578,8 @@ Public Class FormCat001
 
                 End If
 
+                Auxiliar.FechaShow(_oMsg)
+
                 ' These cases must match the ones in the first Select, because any other value has
                 ' already returned.
                 Select Case sArqExterno.ToString.ToUpper.Trim
@@ -625,7 +627,7 @@ Public Class FormCat001
                 If sCritica.Trim <> String.Empty Then
                     sArq = "CRITICAINV.TXT"
                     If CriaEGrava(sArq, sCritica.Trim) Then
-                        MessageBox.Show(Me, "Arquivo de Crítica " & sDrive & "\" & sArq & " Gerado .", _
+                        MessageBox.Show(Me, "Arquivo de Crítica " & CurDir() & "\" & sArq & " Gerado .", _
                                         "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
 
@@ -860,6 +862,10 @@ Public Class FormCat001
                                 ' place of the classification and tax columns.
                                 sLinha &= sLinhaAut
                                 sLinha &= objSTR.PadL("", 13, " ")
+                                sLinha &= objSTR.PadC(objAUX.FormatDec(0, 4, True), 7, " ")
+                                sLinha &= objSTR.PadL("", 3, " ")
+                                sLinha &= objSTR.PadC(objAUX.FormatDec(0, 4, True), 7, " ")
+                                sLinha &= objSTR.PadL("", 4, " ")
                                 sLinha &= objSTR.PadC(objAUX.FormatDec(0, 4, True), 7, " ")
                                 sLinha &= objSTR.PadL("", 3, " ")
                                 sLinha &= objSTR.PadC(objAUX.FormatDec(0, 4, True), 7, " ")
