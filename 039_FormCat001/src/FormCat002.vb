@@ -149,6 +149,7 @@ Public Class FormCat002
             F12Button.Enabled = True
         Finally
             FechaShow(_oMsg)
+            frmReg.Dispose()
         End Try
     End Sub
 
@@ -185,7 +186,7 @@ Public Class FormCat002
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("QTA_ESTOQUE", "Estoque")
                 .Columns("QTA_ESTOQUE").Width = 100
-                .Columns("QTA_ESTOQUE").ValueType = System.Type.GetType("Decimal")
+                .Columns("QTA_ESTOQUE").ValueType = GetType(Decimal)
                 If Not _bFechaInv Then
                     .Columns("QTA_ESTOQUE").Visible = False
                     .Columns("DSC_PRODUTO").Width = 350
@@ -193,12 +194,12 @@ Public Class FormCat002
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("QTA_ESTOQUE_MINIMO", "Mínimo")
                 .Columns("QTA_ESTOQUE_MINIMO").Width = 100
-                .Columns("QTA_ESTOQUE_MINIMO").ValueType = System.Type.GetType("Decimal")
+                .Columns("QTA_ESTOQUE_MINIMO").ValueType = GetType(Decimal)
 
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("QTA_INFORMADO", "Informado")
                 .Columns("QTA_INFORMADO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("QTA_INFORMADO").ValueType = System.Type.GetType("Decimal")
+                .Columns("QTA_INFORMADO").ValueType = GetType(Decimal)
                 .Columns("QTA_INFORMADO").Visible = False
 
                 '------------------------------------------------------------------------------------------------
@@ -223,13 +224,13 @@ Public Class FormCat002
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("VALOR_COMPRA", "COMPRA")
                 .Columns("VALOR_COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("VALOR_COMPRA").ValueType = System.Type.GetType("Decimal")
+                .Columns("VALOR_COMPRA").ValueType = GetType(Decimal)
                 .Columns("VALOR_COMPRA").Visible = False
 
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("VALOR_VENDA", "VENDA")
                 .Columns("VALOR_VENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("VALOR_VENDA").ValueType = System.Type.GetType("Decimal")
+                .Columns("VALOR_VENDA").ValueType = GetType(Decimal)
                 .Columns("VALOR_VENDA").Visible = False
 
                 '------------------------------------------------------------------------------------------------
@@ -245,7 +246,7 @@ Public Class FormCat002
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("PER_TRIBUTACAO", "PER_TRIBUTACAO")
                 .Columns("PER_TRIBUTACAO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("PER_TRIBUTACAO").ValueType = System.Type.GetType("Decimal")
+                .Columns("PER_TRIBUTACAO").ValueType = GetType(Decimal)
                 .Columns("PER_TRIBUTACAO").Visible = False
 
                 '------------------------------------------------------------------------------------------------
@@ -261,46 +262,46 @@ Public Class FormCat002
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("QTA_EMBALAGEM", "QTA_EMBALAGEM")
                 .Columns("QTA_EMBALAGEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("QTA_EMBALAGEM").ValueType = System.Type.GetType("Decimal")
+                .Columns("QTA_EMBALAGEM").ValueType = GetType(Decimal)
                 .Columns("QTA_EMBALAGEM").Visible = False
 
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("VALOR_PMU", "VALOR_PMU")
                 .Columns("VALOR_PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("VALOR_PMU").ValueType = System.Type.GetType("Decimal")
+                .Columns("VALOR_PMU").ValueType = GetType(Decimal)
                 .Columns("VALOR_PMU").Visible = False
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("CODIGO", "CODIGO")
                 .Columns("CODIGO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("CODIGO").ValueType = System.Type.GetType("Decimal")
+                .Columns("CODIGO").ValueType = GetType(Decimal)
                 .Columns("CODIGO").Visible = False
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("ESTOQUE_MES", "ESTOQUE_MES")
                 .Columns("ESTOQUE_MES").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("ESTOQUE_MES").ValueType = System.Type.GetType("Decimal")
+                .Columns("ESTOQUE_MES").ValueType = GetType(Decimal)
                 .Columns("ESTOQUE_MES").Visible = False
 
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("VALOR_MES", "VALOR_MES")
                 .Columns("VALOR_MES").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("VALOR_MES").ValueType = System.Type.GetType("Decimal")
+                .Columns("VALOR_MES").ValueType = GetType(Decimal)
                 .Columns("VALOR_MES").Visible = False
 
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("PMU_MES", "PMU_MES")
                 .Columns("PMU_MES").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("PMU_MES").ValueType = System.Type.GetType("Decimal")
+                .Columns("PMU_MES").ValueType = GetType(Decimal)
                 .Columns("PMU_MES").Visible = False
 
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("EMBALAGEM_MES", "EMBALAGEM_MES")
                 .Columns("EMBALAGEM_MES").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
-                .Columns("EMBALAGEM_MES").ValueType = System.Type.GetType("Decimal")
+                .Columns("EMBALAGEM_MES").ValueType = GetType(Decimal)
                 .Columns("EMBALAGEM_MES").Visible = False
 
                 '------------------------------------------------------------------------------------------------
                 .Columns.Add("DSC_TECNICO", "Tencica")
-                .Columns("DSC_PRODUTO").Width = 300
+                .Columns("DSC_TECNICO").Width = 300
                 .Columns("DSC_TECNICO").Visible = False
 
 
@@ -392,6 +393,7 @@ Public Class FormCat002
                 Next
 
             End If
+            Duas_Colunas = True
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro Duas_Colunas", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Duas_Colunas = False
@@ -444,6 +446,7 @@ Public Class FormCat002
                 MessageBox.Show(Me, "Não foi Possível Inserir Cabeçalho do Inventário !" & vbNewLine &
                          "Por Favor Entre em Contato com seu Suporte", "Atenção",
                          MessageBoxButtons.OK, MessageBoxIcon.Information)
+                F12Button.Enabled = True
                 Exit Sub
             End If
             _oComando.CommandText = String.Empty
@@ -460,7 +463,7 @@ Public Class FormCat002
                     MessageBox.Show(Me, "Erro ao Gravar os Produtos do Inventário !",
                              "Atenção",
                              MessageBoxButtons.OK, MessageBoxIcon.Error)
-
+                    F12Button.Enabled = True
                     Exit Sub
                 End If
             Else
@@ -499,7 +502,7 @@ Public Class FormCat002
                     If Not MontaItens(iIniInv, iFimInv, bUnica) Then
                         MessageBox.Show(Me, "Não foi Possível Inserir Página " & iFimInv, "Atenção",
                                     MessageBoxButtons.OK, MessageBoxIcon.Error)
-
+                        F12Button.Enabled = True
                         Exit Sub
                     End If
                 Next
@@ -509,6 +512,7 @@ Public Class FormCat002
                 MessageBox.Show(Me, "Não foi Possível Atualizar Cabeçalho do Inventário !" & vbNewLine &
                          "Por Favor Entre em Contato com seu Suporte", "Atenção",
                          MessageBoxButtons.OK, MessageBoxIcon.Information)
+                F12Button.Enabled = True
                 Exit Sub
             End If
             If MessageBox.Show(Me, "Geração do Catálogo " & _sNroInv & " Realizada Com Sucesso !" & vbNewLine &
