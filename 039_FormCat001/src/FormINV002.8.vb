@@ -465,7 +465,10 @@ Partial Public Class FormInv002
         Try
             VerificaQtd = False
             If Me.QtdTextBox.Text.IndexOf(",") >= 0 Then
-                dQtd = Val(Me.QtdTextBox.Text)
+                Dim nfiQtd As New System.Globalization.NumberFormatInfo
+                nfiQtd.NumberDecimalSeparator = ","
+                nfiQtd.NumberGroupSeparator = "."
+                dQtd = Decimal.Parse(Me.QtdTextBox.Text, System.Globalization.NumberStyles.Number, nfiQtd)
             Else
                 dQtd = Convert.ToDecimal(Me.QtdTextBox.Text)
             End If
