@@ -354,6 +354,7 @@ Public Class FormImprimi
                 ' Hidden sort key for the "Data" column; it is typed DateTime so sorting compares
                 ' dates.
                 .Columns("DTA_INVENTARIO").ValueType = GetType(DateTime)
+                .Columns("DTA_INVENTARIO").Visible = False
                 .ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
             End With
         Catch ex As Exception
@@ -385,6 +386,7 @@ Public Class FormImprimi
         Try
             ' The inventory type picks the builder, the output file and the printer layout. E and
             ' F share INV101, G and H share INV104, L uses INV108.
+            _sLinha = String.Empty
             Select Case _sTipo
                 Case "L"
                     ' The user name is part of the file name, so users printing from the same
@@ -585,7 +587,7 @@ Public Class FormImprimi
             If sItens.Length > 0 Then
                 sLinha = "CAB=" & "GERAÇÃO DE CATÁLOGO" + objSTR.PadL("", 48, Chr(32)) + "Posição de: " & Me._sData & Space(2) & "Pág: " + objSTR.PadL(CStr(_iPage), 3, "0") & vbCrLf
                 sLinha += "CAB=" & "SISTEMA WELSAREL" + objSTR.PadL("", 30, Chr(32)) + ">INV101<" + objSTR.PadL("Inventário:  ", 40, Chr(32)) + objSTR.PadL(_dtProduto.Rows(0).Item("Nro_INVENTARIO"), 4, "0") & vbCrLf
-                sLinha += "CAB=" & objSTR.PadL("_", 100, Chr(32)) & vbCrLf
+                sLinha += "CAB=" & objSTR.PadL("_", 100, "_") & vbCrLf
                 sLinha += "CAB=" & objSTR.PadR("CÓDIGO", 14, Chr(32)) + objSTR.PadR("DESCRIÇÃO", 51, Chr(32))
                 sLinha += objSTR.PadR("END.", 5, Chr(32)) + objSTR.PadR("QTDE", 6, Chr(32)) + objSTR.PadL("ESTOQUE", 7, Chr(32)) + objSTR.PadL("COMPRA", 8, Chr(32)) + objSTR.PadL("VENDA", 8, Chr(32)) & vbCrLf
 
