@@ -142,7 +142,7 @@ Partial Public Class FormInv001
 
 
                 ' Text is converted implicitly to Integer. An empty or non-numeric page throws,
-                ' and the Catch then re-enables only F12Button.
+                ' and the Catch then re-enables the buttons and the catalog and page combos.
                 _iPage = PaginaComboBox.Text.Trim()
 
                 _sNroInv = CatalogoTextBox.Text
@@ -280,9 +280,11 @@ Partial Public Class FormInv001
 
 
         Catch ex As Exception
-            ' Only this button is restored; F9Button and the catalog and page combos stay
-            ' disabled.
+            ' This button, F9Button and the catalog and page combos are restored.
             F12Button.Enabled = True
+            F9Button.Enabled = True
+            CatalogoTextBox.Enabled = True
+            PaginaComboBox.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -319,9 +321,9 @@ Partial Public Class FormInv001
 
                 ExcluirButton.Enabled = False 'Desabilita Botão Excluir
 
-                ' Reads the first row, so the grid must hold at least one row. A visible cell 36
+                ' Reads the first row when the grid holds at least one row. A visible cell 36
                 ' is taken as the multiple-inventory mark.
-                If ProdutoDataGridView.Rows(0).Cells(36).Visible Then
+                If ProdutoDataGridView.RowCount > 0 AndAlso ProdutoDataGridView.Rows(0).Cells(36).Visible Then
                     MessageBox.Show(Me, "Inventário MULTIPLO Somente Produtos MARCADOS serão Atualizados !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
 
@@ -347,7 +349,10 @@ Partial Public Class FormInv001
                         End If
 
                         FinalizaInv(True)
-                        If Not _bGravouItens Then Return
+                        If Not _bGravouItens Then
+                            IniciarTimer()
+                            Return
+                        End If
 
                         'Fecha o Catalogo:
                         _oCommando.CommandText += SQLCommandClass.FechaInventario() & vbCrLf
@@ -480,7 +485,7 @@ Partial Public Class FormInv001
                                 Dim qtd As Decimal = qtdc - (.Item("QTA_ESTOQUE"))
                                 sLote = sLote & objSTR.PadR(.Item("COD_PRODUTO").ToString(), 14, Chr(32)) & Space(1) & objSTR.PadR(.Item("DSC_PRODUTO").ToString(), 40, Chr(32)) & Space(1) & objSTR.PadL(objAUX.FormatDec(qtdc, iCasasQtd, True), 12, Chr(32)) & Space(4) & objSTR.PadL(objAUX.FormatDec(.Item("QTA_ESTOQUE"), iCasasQtd, True), 12, Chr(32)) & Space(1)
                                 If qtdc > 0 Then
-                                    sLote = sLote & objSTR.PadL(objAUX.FormatDec(qtd, iCasasVlr, True), 12, Chr(32)) & Space(1) & vbCrLf
+                                    sLote = sLote & objSTR.PadL(objAUX.FormatDec(qtd, iCasasQtd, True), 12, Chr(32)) & Space(1) & vbCrLf
                                 Else
                                     sLote = sLote & Space(13) & vbCrLf
                                 End If
