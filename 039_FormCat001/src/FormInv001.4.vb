@@ -110,9 +110,8 @@ Partial Public Class FormInv001
                             sTexto &= "01;"
                             sTexto += ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim + ";"
                             sTexto += Convert.ToDecimal(ProdutoDataGridView.Rows(iCont).Cells(6).Value) & ";" & ControlChars.CrLf
-                            ' Errors while reading batches are ignored. Any "02" lines already
-                            ' appended stay in the text, and the loop goes on with the next
-                            ' product.
+                            ' Errors while reading batches are passed on, so no backup file is
+                            ' written from partial batch lines.
                             Try
                                 ' Batch tables are looked up by the trimmed product code. A
                                 ' product with no table gets only its "01" line.
@@ -128,6 +127,7 @@ Partial Public Class FormInv001
                                     Next
                                 End If
                             Catch ex As Exception
+                                Throw
                             End Try
                         End If
                     Else
@@ -148,6 +148,7 @@ Partial Public Class FormInv001
                                     Next
                                 End If
                             Catch ex As Exception
+                                Throw
                             End Try
                         End If
                     End If
@@ -302,11 +303,11 @@ Partial Public Class FormInv001
                 .Columns("Endereco").Visible = False
 
                 .Columns.Add("QTD_INFORMADA", "Digitado")
-                .Columns("QTD_INFORMADA").ValueType = Type.GetType("Decimal")
+                .Columns("QTD_INFORMADA").ValueType = GetType(Decimal)
                 .Columns("QTD_INFORMADA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("Estoque", "Est. Ant")
-                .Columns("Estoque").ValueType = Type.GetType("Decimal")
+                .Columns("Estoque").ValueType = GetType(Decimal)
                 .Columns("Estoque").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 ' Est. Ant is shown only when the inventory is being closed with differences.
                 ' _bFechaInv and _bDiferenca must therefore be set before Desenhar runs.
@@ -319,42 +320,42 @@ Partial Public Class FormInv001
                 .Columns("Status").Visible = False
 
                 .Columns.Add("DIF_QUANTIDADE", "Diferença")
-                .Columns("DIF_QUANTIDADE").ValueType = Type.GetType("Decimal")
+                .Columns("DIF_QUANTIDADE").ValueType = GetType(Decimal)
                 .Columns("DIF_QUANTIDADE").Width = 90
                 .Columns("DIF_QUANTIDADE").Visible = _bDiferenca
                 .Columns("DIF_QUANTIDADE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("NROSEQ", "NROSEQ")
-                .Columns("NROSEQ").ValueType = Type.GetType("Integer")
+                .Columns("NROSEQ").ValueType = GetType(Integer)
                 .Columns("NROSEQ").Visible = False
 
                 .Columns.Add("QTAESTOQUEATUAL", "Est. Atual")
-                .Columns("QTAESTOQUEATUAL").ValueType = Type.GetType("Decimal")
+                .Columns("QTAESTOQUEATUAL").ValueType = GetType(Decimal)
                 .Columns("QTAESTOQUEATUAL").Visible = True
                 .Columns("QTAESTOQUEATUAL").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("QTAESTOQUEMINIMO", "QTAESTOQUEMINIMO")
-                .Columns("QTAESTOQUEMINIMO").ValueType = Type.GetType("Decimal")
+                .Columns("QTAESTOQUEMINIMO").ValueType = GetType(Decimal)
                 .Columns("QTAESTOQUEMINIMO").Visible = False
 
                 .Columns.Add("QTADEMANDAINFORMADA", "QTADEMANDAINFORMADA")
-                .Columns("QTADEMANDAINFORMADA").ValueType = Type.GetType("Decimal")
+                .Columns("QTADEMANDAINFORMADA").ValueType = GetType(Decimal)
                 .Columns("QTADEMANDAINFORMADA").Visible = False
 
                 .Columns.Add("VALORVENDA", "VALORVENDA")
-                .Columns("VALORVENDA").ValueType = Type.GetType("Decimal")
+                .Columns("VALORVENDA").ValueType = GetType(Decimal)
                 .Columns("VALORVENDA").Visible = False
 
                 .Columns.Add("VALORCOMPRA", "VALORCOMPRA")
-                .Columns("VALORCOMPRA").ValueType = Type.GetType("Decimal")
+                .Columns("VALORCOMPRA").ValueType = GetType(Decimal)
                 .Columns("VALORCOMPRA").Visible = False
 
                 .Columns.Add("VALORPMU", "VALORPMU")
-                .Columns("VALORPMU").ValueType = Type.GetType("Decimal")
+                .Columns("VALORPMU").ValueType = GetType(Decimal)
                 .Columns("VALORPMU").Visible = False
 
                 .Columns.Add("QTDEMBALAGEM", "QTDEMBALAGEM")
-                .Columns("QTDEMBALAGEM").ValueType = Type.GetType("Decimal")
+                .Columns("QTDEMBALAGEM").ValueType = GetType(Decimal)
                 .Columns("QTDEMBALAGEM").Visible = False
 
                 .Columns.Add("DSCCLASSIFICACAO", "DSCCLASSIFICACAO")
@@ -367,22 +368,22 @@ Partial Public Class FormInv001
                 .Columns("IDECFOP").Visible = False
 
                 .Columns.Add("VLRIPI", "VLRIPI")
-                .Columns("VLRIPI").ValueType = Type.GetType("Decimal")
+                .Columns("VLRIPI").ValueType = GetType(Decimal)
                 .Columns("VLRIPI").Visible = False
 
                 .Columns.Add("CODTRIBUTACAO", "CODTRIBUTACAO")
                 .Columns("CODTRIBUTACAO").Visible = False
 
                 .Columns.Add("CODSITUACAO", "CODSITUACAO")
-                .Columns("CODSITUACAO").ValueType = Type.GetType("Decimal")
+                .Columns("CODSITUACAO").ValueType = GetType(Decimal)
                 .Columns("CODSITUACAO").Visible = False
 
                 .Columns.Add("PERTRIBUTACAO", "PERTRIBUTACAO")
-                .Columns("PERTRIBUTACAO").ValueType = Type.GetType("Decimal")
+                .Columns("PERTRIBUTACAO").ValueType = GetType(Decimal)
                 .Columns("PERTRIBUTACAO").Visible = False
 
                 .Columns.Add("PERSITUACAO", "PERSITUACAO")
-                .Columns("PERSITUACAO").ValueType = Type.GetType("Decimal")
+                .Columns("PERSITUACAO").ValueType = GetType(Decimal)
                 .Columns("PERSITUACAO").Visible = False
 
                 .Columns.Add("CODMVA", "CODMVA")
@@ -407,17 +408,17 @@ Partial Public Class FormInv001
                 .Columns("FLGCONTROLE").Visible = False
 
                 .Columns.Add("CODIGOINT", "CODIGOINT")
-                .Columns("CODIGOINT").ValueType = Type.GetType("Decimal")
+                .Columns("CODIGOINT").ValueType = GetType(Decimal)
                 .Columns("CODIGOINT").Visible = False
 
                 .Columns.Add("QTD_FINAL", "Final")
-                .Columns("QTD_FINAL").ValueType = Type.GetType("Decimal")
+                .Columns("QTD_FINAL").ValueType = GetType(Decimal)
                 .Columns("QTD_FINAL").Visible = _bDiferenca
                 .Columns("QTD_FINAL").DefaultCellStyle.ForeColor = Color.Blue
                 .Columns("QTD_FINAL").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("QTAESTOQUE", "QTAESTOQUE")
-                .Columns("QTAESTOQUE").ValueType = Type.GetType("Decimal")
+                .Columns("QTAESTOQUE").ValueType = GetType(Decimal)
                 .Columns("QTAESTOQUE").Visible = False
 
                 If _bDiferenca Then
