@@ -233,7 +233,7 @@ Partial Public Class FormInv001
                                                     ' A lot no larger than the remaining excess is used
                                                     ' up whole, and the excess shrinks by its quantity.
                                                     dEstNovo = dEstNovo - dtTmp.Rows(i4)("QTD")
-                                                    sbApoio.AppendLine(SQLCommandClass.DeleteLotePrd(.sCodProd))
+                                                    sbApoio.AppendLine(SQLCommandClass.UpdateLoteQtdPrd(.sCodProd, 0D, dtTmp.Rows(i4)("LOTE").ToString().Trim()))
                                                 End If
 
                                                 If dEstNovo = 0D Then Exit For
