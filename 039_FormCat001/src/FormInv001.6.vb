@@ -231,7 +231,7 @@ Partial Public Class FormInv001
             For indice_corrente As Integer = 0 To Me.ProdutoDataGridView.Rows.Count - 1
                 ' Column 36 holds the mark flag. Every grid row gets the same value.
                 Me.ProdutoDataGridView.Rows(indice_corrente).Cells(36).Value = bMarcar
-                _oMsg.lblMSG.Text = "Produto " & (indice_corrente + 1) & " de " & _dtInvPrd.Rows.Count
+                _oMsg.lblMSG.Text = "Produto " & (indice_corrente + 1) & " de " & Me.ProdutoDataGridView.Rows.Count
                 _oMsg.Refresh()
                 _oMsg.lblMSG.Refresh()
             Next
