@@ -162,7 +162,7 @@ Partial Public Class FormInv001
                     _oMsg.lblMSG.Text = "Recuperação Concluída !"
                     _oMsg.Refresh()
                     _oMsg.lblMSG.Refresh()
-                    MessageBox.Show("Restauração Concluida !" & vbNewLine & "Verifique Lotes Informados", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(sMsgRet, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     If _dsLote.Tables.Count > 0 Then VencCheckBox.Checked = True
                     ' The reader must be closed before File.Delete, because the open FileStream
                     ' holds the file.
@@ -183,10 +183,15 @@ Partial Public Class FormInv001
 
             If _dsLote.Tables.Count > 0 Then VencCheckBox.Checked = True
 
+            PegaBackup = True
         Catch ex As Exception
             PegaBackup = False
+            ' Only a failed restore is reported: the calls that only delete the file run after
+            ' IniciaTela has emptied the grid.
+            If bInicio Then MessageBox.Show(Me, ex.Message, "Erro PegaBackup", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' The progress window is closed on every path, including errors.
+            If Not sr Is Nothing Then sr.Close()
             FechaShowAndNull(_oMsg)
         End Try
     End Function
