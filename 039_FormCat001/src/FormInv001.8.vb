@@ -125,8 +125,8 @@ Partial Public Class FormInv001
                     End If
 
                     VlrEstoqueLabel.Text = objAUX.FormatDec(CStr(dVlrEstoque), ProPublicas.iCasasVlr, True)
-                    VlrInformadoLabel.Text = objAUX.FormatDec(CStr(dVlrdiferenca), ProPublicas.iCasasVlr, True)
-                    VlrDiferencaLabel.Text = objAUX.FormatDec(CStr(dVlrInformado), ProPublicas.iCasasVlr, True)
+                    VlrInformadoLabel.Text = objAUX.FormatDec(CStr(dVlrInformado), ProPublicas.iCasasVlr, True)
+                    VlrDiferencaLabel.Text = objAUX.FormatDec(CStr(dVlrdiferenca), ProPublicas.iCasasVlr, True)
 
                     PreencheGridManual = True
 
