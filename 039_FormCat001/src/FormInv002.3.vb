@@ -115,8 +115,8 @@ Partial Public Class FormInv002
             F9Button.Enabled = False
             CatalogoTextBox.Enabled = False
             PaginaComboBox.Enabled = False
-            ' CInt throws on an empty or non-numeric page, which lands in the catch with the
-            ' catalogue and page boxes still disabled.
+            ' CInt throws on an empty or non-numeric page, which lands in the catch, where the
+            ' catalogue and page boxes are enabled again.
             _iPage = CInt(PaginaComboBox.Text.Trim)
             _sNroInv = CatalogoTextBox.Text
 
@@ -197,6 +197,9 @@ Partial Public Class FormInv002
             End If
         Catch ex As Exception
             F12Button.Enabled = True
+            F9Button.Enabled = True
+            CatalogoTextBox.Enabled = True
+            PaginaComboBox.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -390,7 +393,7 @@ Partial Public Class FormInv002
                         ' The difference is printed only for counted products. Example: counted 5
                         ' against stock 8 prints -3, while counted 0 leaves the column blank.
                         If dQtde > 0 Then
-                            sTela &= objSTR.PadL(objAUX.FormatDec(dDiferenca, iCasasVlr, True), 12, " "c) &
+                            sTela &= objSTR.PadL(objAUX.FormatDec(dDiferenca, iCasasQtd, True), 12, " "c) &
                                  Space(1) & vbCrLf
                         Else
                             sTela &= Space(13) & vbCrLf
