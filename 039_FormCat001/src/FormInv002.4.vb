@@ -381,7 +381,7 @@ Partial Public Class FormInv002
                                     Next
                                 End If
                             Catch ex As Exception
-
+                                Throw
                             End Try
                         End If
                     Else
@@ -405,7 +405,7 @@ Partial Public Class FormInv002
                                     Next
                                 End If
                             Catch ex As Exception
-
+                                Throw
                             End Try
                         End If
                     End If
