@@ -361,6 +361,7 @@ Partial Public Class FormInv002
 
                                     If _dsLote.Tables.Count > 0 Then
                                         j = -1
+                                        bAtu = False
                                         For iTab As Integer = 0 To _dsLote.Tables.Count - 1
                                             For k As Integer = 0 To _dsLote.Tables(iTab).Rows.Count - 1
                                                 ' Table names are compared with "-" removed, because
@@ -450,11 +451,14 @@ Partial Public Class FormInv002
                     VencCheckBox.Checked = True
                 End If
 
-                Exit Function
+                Return True
 
         Catch ex As Exception
             Return False
         Finally
+            If Not oArquivo Is Nothing Then
+                oArquivo.Close()
+            End If
             Call FechaShowAndNull(_oMsg)
 
         End Try
