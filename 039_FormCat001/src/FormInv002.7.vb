@@ -513,10 +513,11 @@ Partial Public Class FormInv002
             _TelaVenc = New FormPrVcto
             With _TelaVenc
                 ' A non-numeric quantity throws and is reported by the Catch. A quantity of zero
-                ' or less closes without opening the dialog.
+                ' or less closes without opening the dialog. The dialog keeps a whole number, so
+                ' the typed quantity itself is tested.
                 .dQtd = CInt(QtdTextBox.Text)
 
-                If .dQtd <= 0 Then
+                If CDec(QtdTextBox.Text) <= 0 Then
                     Exit Sub
                 End If
 
@@ -569,7 +570,7 @@ Partial Public Class FormInv002
                 ' The dialog gets the same DataSet this form keeps, not a copy made here.
                 .dsLote = _dsLote
                 'FIM BUSCA LOTO
-                If .dQtd <= 0 Then
+                If CDec(QtdTextBox.Text) <= 0 Then
                     Exit Sub
                 End If
 
@@ -596,6 +597,10 @@ Partial Public Class FormInv002
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro TelaLote", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If _TelaVenc IsNot Nothing Then
+                _TelaVenc.Dispose()
+            End If
         End Try
     End Sub
 
