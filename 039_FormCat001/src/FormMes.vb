@@ -27,7 +27,7 @@ Public Class FormMes
         Try
             ' The text is converted to a number for both comparisons. A rejected month is replaced
             ' by _sMes, the value in force before this edit.
-            If MesTextBox.Text <= 0 OrElse MesTextBox.Text >= 13 Then
+            If Val(MesTextBox.Text) <= 0 OrElse Val(MesTextBox.Text) >= 13 Then
                 MessageBox.Show(Me, "Mês Informado Não é Válido", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 MesTextBox.Text = _sMes
                 BeginInvoke(New MethodInvoker(AddressOf MesTextBox.Select))
@@ -64,6 +64,11 @@ Public Class FormMes
                 Case Is = 13
                     ' _sMes is updated before the question, so answering No leaves the new month
                     ' stored while the dialog stays open.
+                    If Val(MesTextBox.Text) <= 0 OrElse Val(MesTextBox.Text) >= 13 Then
+                        MessageBox.Show(Me, "Mês Informado Não é Válido", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MesTextBox.SelectAll()
+                        Exit Select
+                    End If
                     _sMes = Trim(MesTextBox.Text)
                     Dim sAnoPeriodo As Integer
                     Dim dDtaFaturamento As Date
