@@ -102,8 +102,6 @@ Public Class FormRegInventario
             dr = Nothing
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro AlimentaTable", MessageBoxButtons.OK, MessageBoxIcon.Error)
-        Finally
-            FechaShow(_oMsg)
         End Try
 
     End Sub
