@@ -524,7 +524,7 @@ Public Class SQLCommandClass
                         " TB_PROMOCAO.COD_PROMOCAO = '" & SqlTexto(strSelecao.sCodPromo) & "' " & vbCrLf &
                         " LEFT OUTER JOIN TB_PROMO_LOJA ON " & vbCrLf &
                         " TB_PROMO_LOJA.COD_PROMOCAO = TB_PROMOCAO.COD_PROMOCAO " &
-                        " LEFT OUTER JOIN TB_PROMO_PRODUTO ON " & vbCrLf &
+                        " INNER JOIN TB_PROMO_PRODUTO ON " & vbCrLf &
                         " TB_PROMO_PRODUTO.COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO AND " & vbCrLf &
                         " TB_PROMO_PRODUTO.COD_PROMOCAO = TB_PROMOCAO.COD_PROMOCAO " & vbCrLf &
                         " WHERE " & vbCrLf &
@@ -755,7 +755,7 @@ Public Class SQLCommandClass
                    " COD_PRODUTO," & vbCrLf &
                    " DSC_PRODUTO," & vbCrLf &
                    " ISNULL(QTD_ESTOQUE,0) AS QTD_ESTOQUE," & vbCrLf &
-                   " ISNULL(VLR_ITEM,ISNULL(VLR_COMPRA,0)) / ISNULL(QTD_EMBALAGEM,1) AS VLR_ITEM, " & vbCrLf &
+                   " ISNULL(VLR_ITEM,ISNULL(VLR_COMPRA,0)) / ISNULL(NULLIF(QTD_EMBALAGEM,0),1) AS VLR_ITEM, " & vbCrLf &
                    " ISNULL(VLR_PMU,0) AS VLR_PMU, " & vbCrLf &
                    " ISNULL(QTD_EMBALAGEM,0) AS QTD_EMBALAGEM " & vbCrLf &
                    " FROM TB_ITENS_MOVIMENTACAO" & vbCrLf &
