@@ -138,13 +138,9 @@ Public Class FormBol001
                         PreencheTela()
                     End If
                 Else
-                    ' When permission is refused, the message shown depends only on the current
-                    ' row's checkbox, not on the other rows.
-                    If CBool(BoletoDataGridView.CurrentRow.Cells("coluna7").Value) Then
-                        MessageBox.Show("Acesso Não Permitido !")
-                    Else
-                        MessageBox.Show("Não Há Título Selecionado !")
-                    End If
+                    ' When permission is refused, access is reported as denied whatever the
+                    ' current row's checkbox holds.
+                    MessageBox.Show("Acesso Não Permitido !")
                 End If
             Catch ex As Exception
                 MessageBox.Show(Me, ex.Message, "Erro F11Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -221,7 +217,7 @@ Public Class FormBol001
                         oStream.Close()
                         ' The file path is passed as the only argument, and the program is started
                         ' without waiting for it to finish.
-                        Shell(sDiretorio & sExecutavel & " " & sNome, AppWinStyle.NormalFocus, False, 5000)
+                        Shell("""" & sDiretorio & sExecutavel & """ """ & sNome & """", AppWinStyle.NormalFocus, False, 5000)
                     Else
                         MessageBox.Show("Não Foi Possivel Inserir Informações no Arquivo : " & sNome, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
@@ -231,6 +227,8 @@ Public Class FormBol001
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If oStream IsNot Nothing Then oStream.Close()
         End Try
     End Sub
 
@@ -331,6 +329,7 @@ Public Class FormBol001
                 If frmData.bF9 Then
                     Me.Visible = False
                     F9Button_Click(sender, New System.EventArgs())
+                    Exit Sub
                 Else
                     If frmData.sDtInicio <> String.Empty Then sDtInicio = oData.CToS(frmData.sDtInicio) & " 00:00:00"
                     If frmData.sDtFinal <> String.Empty Then sDtFinal = oData.CToS(frmData.sDtFinal) & " 23:59:59"
@@ -366,8 +365,8 @@ Public Class FormBol001
                 If sDtInicio <> String.Empty Then oComando.CommandText &= " AND TB_TITULO_FINANCEIRO.DTA_VENCIMENTO >= '" & sDtInicio.Replace("'", "''") & "' "
                 If sDtFinal <> String.Empty Then oComando.CommandText &= " AND TB_TITULO_FINANCEIRO.DTA_VENCIMENTO <= '" & sDtFinal.Replace("'", "''") & "' "
             End If
-            ' Sorts by the due date as dd/mm/yyyy text (style 103), then by trade name.
-            oComando.CommandText &= " ORDER BY CONVERT (CHAR(10),TB_TITULO_FINANCEIRO.DTA_VENCIMENTO,103),TB_CLIENTE.NOME_FANTASIA"
+            ' Sorts by the due date as yyyymmdd text (style 112), then by trade name.
+            oComando.CommandText &= " ORDER BY CONVERT (CHAR(8),TB_TITULO_FINANCEIRO.DTA_VENCIMENTO,112),TB_CLIENTE.NOME_FANTASIA"
 
             BoletoDataGridView.Rows.Clear()
 
