@@ -82,10 +82,11 @@ Public Class FormClh001
             Next
 
             ' All appended statements go in one call. After a failure the message is shown and the
-            ' dialog still closes, so the ticks are lost.
+            ' dialog stays open, so the ticks are kept and the save can be tried again.
             If Not oAdo.GenericExecSqlNonQuery(oComando, True, False, True, True) Then
                 Auxiliares.Auxiliar.FechaShow(oMsg)
                 MessageBox.Show("Não Foi Possivel Atualização de Linhas Bloqueadas !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                Exit Sub
             End If
 
             Auxiliares.Auxiliar.FechaShow(oMsg)
@@ -228,6 +229,7 @@ Public Class FormClh001
 
             If ProPublicas.bMultiloja Then
                 form.bUnico = True
+                form.ShowDialog()
                 ' Falls back to ProPublicas.sCodLoja when FormLoja reports exit or holds no store.
                 If Not form.bSair AndAlso form.arrCodLojas.Count > 0 Then
                     sCodLoja = CStr(form.arrCodLojas(0))
