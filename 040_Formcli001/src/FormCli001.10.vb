@@ -59,6 +59,7 @@ Partial Public Class FormCli001
     Catch ex As Exception
       Throw New Exception("Erro Verifica " & vbNewLine & ex.Message)
     Finally
+      Call Auxiliar.FechaShow(oMsg)
       ' This runs after a save, a reload or an exception, so a form with bIden set always closes
       ' here.
       If bIden Then
@@ -292,7 +293,7 @@ Partial Public Class FormCli001
 
   ''' <summary>
   ''' Only Enter is handled. Each control can clear blSelect to keep focus where it is; otherwise
-  ''' focus moves to the next control. Any exception raised here is swallowed.
+  ''' focus moves to the next control. Any exception raised here is shown in a message.
   ''' </summary>
   Private Sub ENTER_keydown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
  Handles ComissaodeEntregaMaskedTextBox.KeyDown, ComissaodevendaMaskedTextBox.KeyDown, EncargosMaskedTextBox.KeyDown, JurosdiaMaskedTextBox.KeyDown,
@@ -317,6 +318,7 @@ ComboBoxCondicao.KeyDown, InscricaoTextBox.KeyDown, ComboBoxFlagindIEDest.KeyDow
           Select Case sender.name
 
             Case "CepTextBox"
+              If _frmCep IsNot Nothing Then _frmCep.Dispose()
               _frmCep = New Almevik.FormCep001
               _strCep = Nothing
               ' The lookup runs only when _sCep is "S" and no client is loaded or the postal code
@@ -391,14 +393,14 @@ ComboBoxCondicao.KeyDown, InscricaoTextBox.KeyDown, ComboBoxFlagindIEDest.KeyDow
               End If
             Case "GrupoComboBox"
               ' "ADICIONAR..." is the last item of the list. It is added again after the refill,
-              ' and the combo goes back to the loaded client's value.
+              ' and the combo goes back to the loaded client's value, or is cleared when none is loaded.
               If GrupoComboBox.Text = "ADICIONAR..." Then
                 frmTab = New FormTab001.AlterForm
                 frmTab.sCad = "GRUPO"
                 frmTab.ShowDialog()
                 Diversos.FillCombo(GrupoComboBox, "GRUPO")
                 GrupoComboBox.Items.Add("ADICIONAR...")
-                GrupoComboBox.Text = drpesquisar("DSC_GRUPO").ToString
+                If drpesquisar IsNot Nothing Then GrupoComboBox.Text = drpesquisar("DSC_GRUPO").ToString Else GrupoComboBox.Text = String.Empty
                 e.SuppressKeyPress = True
                 blSelect = False
               End If
@@ -419,7 +421,7 @@ ComboBoxCondicao.KeyDown, InscricaoTextBox.KeyDown, ComboBoxFlagindIEDest.KeyDow
                 frmTab.ShowDialog()
                 Diversos.FillCombo(SetorComboBox, "SETOR")
                 SetorComboBox.Items.Add("ADICIONAR...")
-                SetorComboBox.Text = drpesquisar("DSC_SETOR").ToString
+                If drpesquisar IsNot Nothing Then SetorComboBox.Text = drpesquisar("DSC_SETOR").ToString Else SetorComboBox.Text = String.Empty
                 blSelect = False
               End If
             Case "TipoContatoComboBox"
@@ -429,7 +431,7 @@ ComboBoxCondicao.KeyDown, InscricaoTextBox.KeyDown, ComboBoxFlagindIEDest.KeyDow
                 frmTab.ShowDialog()
                 Diversos.FillCombo(TipoContatoComboBox, "CONTATO")
                 TipoContatoComboBox.Items.Add("ADICIONAR...")
-                TipoContatoComboBox.Text = drpesquisar("DSC_TIPO_CONTATO").ToString
+                If drpesquisar IsNot Nothing Then TipoContatoComboBox.Text = drpesquisar("DSC_TIPO_CONTATO").ToString Else TipoContatoComboBox.Text = String.Empty
                 blSelect = False
               End If
             Case "TipoDocumentoComboBox"
@@ -439,7 +441,7 @@ ComboBoxCondicao.KeyDown, InscricaoTextBox.KeyDown, ComboBoxFlagindIEDest.KeyDow
                 frmTab.ShowDialog()
                 Diversos.FillCombo(TipoDocumentoComboBox, "DOCUMENTO")
                 TipoDocumentoComboBox.Items.Add("ADICIONAR...")
-                TipoDocumentoComboBox.Text = drpesquisar("DSC_TIPO_DOCUMENTO").ToString
+                If drpesquisar IsNot Nothing Then TipoDocumentoComboBox.Text = drpesquisar("DSC_TIPO_DOCUMENTO").ToString Else TipoDocumentoComboBox.Text = String.Empty
                 blSelect = False
               End If
             Case "TransportadorTextBox"
@@ -478,6 +480,7 @@ ComboBoxCondicao.KeyDown, InscricaoTextBox.KeyDown, ComboBoxFlagindIEDest.KeyDow
       End Select
 
     Catch ex As Exception
+      MessageBox.Show(Me, ex.Message, "Erro ENTER_keydown", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Try
   End Sub
 
