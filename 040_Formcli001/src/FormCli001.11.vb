@@ -155,7 +155,7 @@ Partial Public Class FormCli001
     Private Sub FormCli001_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         Dim oDevVen As New System.EventArgs
-        Dim oFornecedor As New FormFornecedor
+        Dim oFornecedor As FormFornecedor
 
         Select Case e.KeyCode
 
@@ -170,8 +170,13 @@ Partial Public Class FormCli001
 
                         VerificaComboAberta()
 
+                        oFornecedor = New FormFornecedor
                         oFornecedor._sCodCli = Me.CodigoTextBox.Text.Trim
-                        oFornecedor.ShowDialog(DirectCast(Me, IWin32Window))
+                        Try
+                            oFornecedor.ShowDialog(DirectCast(Me, IWin32Window))
+                        Finally
+                            oFornecedor.Dispose()
+                        End Try
 
                     End If
                 End If
