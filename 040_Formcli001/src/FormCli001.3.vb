@@ -141,6 +141,9 @@ Partial Public Class FormCli001
                     'OK05
                     frmSl004.ShowDialog(Me)
                     bFecha = frmSl004.bfecha
+                    If Not frmSl004.drdrpesquisar Is Nothing Then
+                        drpesquisar = frmSl004.drdrpesquisar
+                    End If
                     If bFecha = True Then
                         drpesquisar = drWk
                         ClienteTextBox.Focus()
@@ -153,6 +156,7 @@ Partial Public Class FormCli001
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F3Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F3Button.Enabled = True
         End Try
     End Sub
 #End Region
@@ -285,6 +289,11 @@ Partial Public Class FormCli001
         Try
             If F8Button.Enabled = True Then
                 F8Button.Enabled = False
+                If drpesquisar Is Nothing Then
+                    MessageBox.Show("Não Há Clientes Cadastrados !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                    F8Button.Enabled = True
+                    Exit Sub
+                End If
                 'O 'FLAG_MILHAGEM' na tabela de cliente - PR-0065481
                 If drpesquisar.Item("FLAG_MILHAGEM") IsNot DBNull.Value AndAlso drpesquisar.Item("FLAG_MILHAGEM") = "S" Then
                     bFlagMilhagem = True
@@ -558,6 +567,8 @@ Partial Public Class FormCli001
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro ExcluirButton", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ExcluirButton.Enabled = True
+        Finally
+            FrmlCliente.Dispose()
         End Try
     End Sub
 #End Region
