@@ -149,10 +149,19 @@ Partial Public Class FormCli001
                                         F12Button.Enabled = True
                                         Exit Sub
                                     End If
+                                Else
+                                    Auxiliares.Auxiliar.FechaShow(oMsg)
+                                    MessageBox.Show(Me, "Código e CNPJ/CPF Já Cadastrados Para o Cliente : " & _
+                                                    dtCnpj.Rows(0).Item("nome_fantasia").ToString & ".", _
+                                           "Atenção", MessageBoxButtons.OK, _
+                                           MessageBoxIcon.Information)
+                                    CodigoTextBox.Focus()
+                                    F12Button.Enabled = True
+                                    Exit Sub
                                 End If
                             End If
                         Case Else
-                            If DirectCast(drpesquisar, DataRow) Is System.DBNull.Value AndAlso _
+                            If Not DirectCast(drpesquisar, DataRow) Is Nothing AndAlso _
                             drpesquisar("cnpj_cpf").ToString <> CnpjCpfTextBox.Text AndAlso _
                             CnpjCpfTextBox.Text <> String.Empty Then
                                 strsql = TorneRia.ComandoTxt.selectClienteProperty & "where tb_cliente.cnpj_cpf = '" & Trim(CnpjCpfTextBox.Text).Replace("'", "''") & "'"
@@ -162,6 +171,7 @@ Partial Public Class FormCli001
                                 If dtCnpj.Rows.Count > 0 Then
                                     MessageBox.Show("CNPJ/CPF Já Cadastrado Para o Cliente : " & dtCnpj.Rows(0).Item("nome_fantasia").ToString & "!")
                                     CnpjCpfTextBox.Focus()
+                                    F12Button.Enabled = True
                                     Exit Sub
                                 End If
                             End If
@@ -283,6 +293,8 @@ Partial Public Class FormCli001
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro LimpezaButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             LimpezaButton.Enabled = True
+        Finally
+            objLimpeza.Dispose()
         End Try
     End Sub
 
