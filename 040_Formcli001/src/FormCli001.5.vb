@@ -226,24 +226,23 @@ Partial Public Class FormCli001
                     .AddWithValue("@PROMO", IIf(Trim(PromocaoTextBox.Text) = String.Empty, System.DBNull.Value, Trim(PromocaoTextBox.Text)))
                     ' An empty label is stored as "N".
                     .AddWithValue("@SOBREPOSICAODESCONTO", IIf(SobrepoeLabel.Text.ToString = "", "N", Trim(SobrepoeLabel.Text)))
-                    ' IIf evaluates both branches, so Decimal.Parse always runs on the raw text.
-                    ' An empty or non-numeric field throws, and the outer Catch abandons the rest
-                    ' of the save.
-                    .AddWithValue("@JUROS", IIf(Decimal.Parse(JurosdiaMaskedTextBox.Text) = 0, System.DBNull.Value, Decimal.Parse(JurosdiaMaskedTextBox.Text)))
-                    .AddWithValue("@ENC", IIf(Decimal.Parse(EncargosMaskedTextBox.Text) = 0, System.DBNull.Value, Decimal.Parse(EncargosMaskedTextBox.Text)))
+                    ' IIf evaluates both branches, so LerDecimal always runs on the raw text.
+                    ' An empty or non-numeric field is read as 0 and stored as DBNull.
+                    .AddWithValue("@JUROS", IIf(LerDecimal(JurosdiaMaskedTextBox.Text) = 0, System.DBNull.Value, LerDecimal(JurosdiaMaskedTextBox.Text)))
+                    .AddWithValue("@ENC", IIf(LerDecimal(EncargosMaskedTextBox.Text) = 0, System.DBNull.Value, LerDecimal(EncargosMaskedTextBox.Text)))
                     .AddWithValue("@LIMITECREDITO", IIf(LimiteCreditoCheckBox.Checked = True, "S", "N"))
                     ' Dots are removed before parsing the stored value, but the zero test parses
                     ' the raw text. Example: "1.500,00" becomes "1500,00", which parses to 1500.00
                     ' under a comma-decimal culture.
-                    .AddWithValue("@VLRLIMITE", IIf(Decimal.Parse(LimiteMaskedTextBox.Text) = 0, System.DBNull.Value, Decimal.Parse(Trim(LimiteMaskedTextBox.Text.Replace(".", "")))))
+                    .AddWithValue("@VLRLIMITE", IIf(LerDecimal(LimiteMaskedTextBox.Text) = 0, System.DBNull.Value, LerDecimal(Trim(LimiteMaskedTextBox.Text.Replace(".", "")))))
                     .AddWithValue("@VALORCORRIGIDO", IIf(ValorCorrigidoCheckBox.Checked = True, "S", "N"))
                     .AddWithValue("@DEBITOCUPOM", IIf(DebitonoCupomCheckBox.Checked = True, "S", "N"))
                     .AddWithValue("@BACKUP", IIf(Val(Trim(DiasBackupTextBox.Text)) = 0, System.DBNull.Value, Val(Trim(DiasBackupTextBox.Text))))
                     .AddWithValue("@RESPONSAVEL", IIf(ResponsavelTextBox.Text = String.Empty, System.DBNull.Value, Trim(ResponsavelTextBox.Text)))
 
-                    .AddWithValue("@COMISSAOVENDA", IIf(Decimal.Parse(ComissaodevendaMaskedTextBox.Text) = 0, System.DBNull.Value, Decimal.Parse(Trim(ComissaodevendaMaskedTextBox.Text.Replace(".", "")))))
-                    .AddWithValue("@COMISSAOENTREGA", IIf(Decimal.Parse(ComissaodeEntregaMaskedTextBox.Text) = 0, System.DBNull.Value,
-                      Decimal.Parse(Trim(ComissaodeEntregaMaskedTextBox.Text.Replace(".", "")))))
+                    .AddWithValue("@COMISSAOVENDA", IIf(LerDecimal(ComissaodevendaMaskedTextBox.Text) = 0, System.DBNull.Value, LerDecimal(Trim(ComissaodevendaMaskedTextBox.Text.Replace(".", "")))))
+                    .AddWithValue("@COMISSAOENTREGA", IIf(LerDecimal(ComissaodeEntregaMaskedTextBox.Text) = 0, System.DBNull.Value,
+                      LerDecimal(Trim(ComissaodeEntregaMaskedTextBox.Text.Replace(".", "")))))
                     .AddWithValue("@TICKETSIMPLIFICADO", IIf(TicketSimplificadoCheckBox.Checked = True, "S", "N"))
                     .AddWithValue("@SEN", CodigoTextBox.Text)
                     .AddWithValue("@FONE", IIf(FoneTextBox.Text.Trim() = String.Empty, System.DBNull.Value, FoneTextBox.Text.Trim()))
@@ -342,7 +341,7 @@ Partial Public Class FormCli001
 
                             End With
 
-                        ElseIf drpesquisar("nome_contato").ToString() IsNot DBNull.Value AndAlso
+                        ElseIf drpesquisar("nome_contato").ToString() <> String.Empty AndAlso
                                    drpesquisar("cod_tipo_contato") Is DBNull.Value Then
                             sErro = TorneRia.ComandoTxt.Atualizar_Cliente("F")
 
@@ -436,6 +435,12 @@ Partial Public Class FormCli001
 
         End Try
 
+    End Function
+
+    Private Function LerDecimal(ByVal sTexto As String) As Decimal
+        Dim nValor As Decimal = 0
+        Decimal.TryParse(Trim(sTexto), nValor)
+        Return nValor
     End Function
 #End Region
 
