@@ -532,11 +532,13 @@ Partial Public Class FormCli001
                         FormCodigo.ShowDialog()
 
                         If FormCodigo._sCodigo = String.Empty Then
+                            FormCodigo.Dispose()
                             Me.Close()
                             Exit Sub
                         Else
                             CodigoTextBox.Text = Trim(FormCodigo._sCodigo)
                         End If
+                        FormCodigo.Dispose()
                         'checa codigo digitado
                         sSelect = ComandoTxt.Nome_Cliente()
                         oComando.Parameters.Clear()
