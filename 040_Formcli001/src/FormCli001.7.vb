@@ -49,7 +49,7 @@ Partial Public Class FormCli001
                             .AddWithValue("@CODCLI", CodigoTextBox.Text.Trim)
                             ' Takes ns_contato from the first row the lookup returned, or 1 when
                             ' none came back; Val of an empty value gives 0.
-                            .AddWithValue("@nscont", IIf(odttabela.Rows.Count > 0, Val(odttabela.Rows(0).Item("ns_contato").ToString), Val("1")))
+                            .AddWithValue("@nscont", If(odttabela.Rows.Count > 0, Val(odttabela.Rows(0).Item("ns_contato").ToString), Val("1")))
                             .AddWithValue("@NOMECONT", ContatoTextBox.Text)
                             .AddWithValue("@DESCRICAO", TipoContatoComboBox.Text)
                             .AddWithValue("TPCONT", GetCodTab(TipoContatoComboBox.Text, "CONTATO", DBNull.Value))
@@ -90,7 +90,7 @@ Partial Public Class FormCli001
                 ' registration before anything is written.
                 If bCgCpfBranco = False Then
 
-                    Dim oCgCpf As New FormCgCpf
+                    Using oCgCpf As New FormCgCpf
 
                     oCgCpf.ShowDialog()
                     If oCgCpf._sCgCpf = String.Empty Then
@@ -99,6 +99,7 @@ Partial Public Class FormCli001
 
                     End If
                     CnpjCpfTextBox.Text = oCgCpf._sCgCpf.Trim
+                    End Using
 
                 End If
 
@@ -143,6 +144,7 @@ Partial Public Class FormCli001
             Dim sSqlA As String = String.Empty
             Dim sContem As String = String.Empty
             Dim sCod As String = String.Empty
+            Dim dLimite As Decimal = 0D
             Checkcodmax(sCod)
             ' If either field is empty nothing is written and no message is shown.
             If CodigoTextBox.Text <> String.Empty And ClienteTextBox.Text <> String.Empty Then
@@ -170,7 +172,7 @@ Partial Public Class FormCli001
                         .AddWithValue("@CPF ", Trim(CnpjCpfTextBox.Text))
                         .AddWithValue("@GRUPO", GetCodTab(CStr(GrupoComboBox.SelectedItem), "GRUPO", DBNull.Value))
                         .AddWithValue("@SETOR ", GetCodTab(CStr(SetorComboBox.SelectedItem), "SETOR", DBNull.Value))
-                        .AddWithValue("@DTAGEN", IIf(sContem = String.Empty, DBNull.Value, oData.CToS(DataMaskedTextBox.Text)))
+                        .AddWithValue("@DTAGEN", If(DataMaskedTextBox.MaskFull, CObj(oData.CToS(DataMaskedTextBox.Text)), DBNull.Value))
                         .AddWithValue("@TIPO", "teste")
                     Else
 
@@ -210,10 +212,10 @@ Partial Public Class FormCli001
                             .AddWithValue("@CONSUMIDOR ", Trim(ClienteTextBox.Text))
                             .AddWithValue("@TIPOCONSUMIDOR ", "X")
 
-                            ' Decimal.Parse uses the current culture and throws on empty or
-                            ' non-numeric text, so a limit left blank (including one cleared by
-                            ' IsNull) aborts here after the "A" row is already written.
-                            .AddWithValue("@VLRLIMITE ", Decimal.Parse(LimiteMaskedTextBox.Text))
+                            ' The limit is read in the current culture; empty or non-numeric
+                            ' text (including one cleared by IsNull) is stored as zero.
+                            Decimal.TryParse(LimiteMaskedTextBox.Text, dLimite)
+                            .AddWithValue("@VLRLIMITE ", dLimite)
                             .AddWithValue("@OBSERVACAO ", DBNull.Value)
                             .AddWithValue("@BLOQUEIO ", "A")
                             ''Tabela cliente serve função de  ClasseCliente.codcli
