@@ -69,7 +69,7 @@ Partial Public Class FormCli001
                     End If
                     .AddWithValue("@CARENCIA", IIf(DiasdeCarenciaTextBox.Text = String.Empty, DBNull.Value, Val(DiasdeCarenciaTextBox.Text)))
                     .AddWithValue("@FATURA", IIf(FaturaMaskedTextBox.Text = String.Empty, DBNull.Value, Val(FaturaMaskedTextBox.Text)))
-                    .AddWithValue("@DESC", IIf(DescontoMaskedTextBox.Text = String.Empty, DBNull.Value, Decimal.Parse(DescontoMaskedTextBox.Text)))
+                    .AddWithValue("@DESC", If(DescontoMaskedTextBox.Text = String.Empty, DirectCast(DBNull.Value, Object), Decimal.Parse(DescontoMaskedTextBox.Text)))
                     .AddWithValue("@TIPODESCONTO", TorneRia.Diversos.GetCodTab(SobreComboBox.Text, "SOBRE", DBNull.Value))
                     .AddWithValue("@TESTE", IIf(LimitadorLabel.Text = "N", "N", Trim(LimitadorLabel.Text)))
                     .AddWithValue("@PROMO", IIf(Trim(PromocaoTextBox.Text) = String.Empty, DBNull.Value, Trim(PromocaoTextBox.Text)))
