@@ -101,7 +101,7 @@ Public Class Formcliobs
             'verifica se algo foi alterado
             If tabela <> tela Then
                 If MessageBox.Show("Confirma Alterações ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-                    If atualiza() Then
+                    If conferencia("F12") Then
                         ' Moving the baseline to the saved text stops FormClosing, fired by
                         ' Me.Close below, from asking to confirm the same changes a second time.
                         tabela = observacaoTextBox.Text
@@ -171,21 +171,24 @@ Public Class Formcliobs
 
             'verifica o que vai executar
             observa = objtable.Select()
-            ' In "F12" mode the result is always False because it is never assigned; only "INICIO"
-            ' returns whether a row exists.
+            ' In "F12" mode the result tells whether the save succeeded; in "INICIO" it tells
+            ' whether a row exists.
             Select Case modo
                 Case "F12"
                     ' No row for this client and type means insert; an existing row is updated.
                     If observa.Length = 0 Then
                         inserir()
-
+                        bRetorno = conferencia("INICIO")
                     Else
-                        atualiza()
+                        bRetorno = atualiza()
                     End If
 
                     ' The current text becomes the saved baseline, so closing does not prompt for
                     ' it.
-                    tabela = observacaoTextBox.Text
+                    If bRetorno Then
+                        tabela = observacaoTextBox.Text
+                    End If
+                    conferencia = bRetorno
 
                 Case "INICIO"
                     If observa.Length <> 0 Then
@@ -213,7 +216,7 @@ Public Class Formcliobs
                 ' Closing goes ahead whatever the answer or the save result, since the event is
                 ' never cancelled.
                 If MessageBox.Show("Confirma Alterações ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-                    Call atualiza()
+                    Call conferencia("F12")
                 End If
             End If
 
@@ -284,6 +287,12 @@ Public Class Formcliobs
     Private Sub TipoComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TipoComboBox.SelectedIndexChanged
 
         Try
+
+            If observacaoTextBox.Text <> tabela Then
+                If MessageBox.Show("Confirma Alterações ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+                    conferencia("F12")
+                End If
+            End If
 
             'Pesquisar codigo da observação selecionada
             ObsCod = TorneRia.Diversos.GetCodTab(Me.TipoComboBox.Text, "OBSERVACAO", "")
