@@ -172,12 +172,12 @@ Partial Public Class FormLay002
     End Sub
     Private Sub drivetextbox_keypress(sender As Object, e As KeyPressEventArgs) Handles DriveTextBox.KeyPress
         If Char.IsNumber(e.KeyChar) Then
-            e = Nothing
+            e.Handled = True
         ElseIf Char.IsLetter(e.KeyChar) Then
             ' A letter replaces the whole text, so the drive always holds a single letter before
             ' focus moves to the file name.
             DriveTextBox.Text = e.KeyChar
-            e = Nothing
+            e.Handled = True
             ArquivoTextBox.Focus()
         Else
             If DriveTextBox.Text <> String.Empty Then
@@ -435,7 +435,7 @@ Partial Public Class FormLay002
     End Sub
     Private Sub InicioTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles InicioTextBox.KeyPress
         If Char.IsLetter(e.KeyChar) = True Then
-            e = Nothing
+            e.Handled = True
         End If
     End Sub
     Private Sub nadaradiobutton_keydown(sender As Object, e As KeyEventArgs) Handles NadaRadioButton.KeyDown
