@@ -336,7 +336,7 @@ Partial Public Class FormLay002
                     SimRadioButton.Checked = True
                 End If
 
-                If svalores = "TOTAL DE REGISTRO" Or svalores = "TOTAL DE LINHA" Or svalores = "CÓDIGO DO DEPENDENTE" Or svalores = "NÚMERO DO REGISTROS" Or svalores = "NÚMERO DA LINHA" Or svalores = "NÚMERO DA VENDA" Then
+                If svalores = "TOTAL DE REGISTRO" Or svalores = "TOTAL DA LINHA" Or svalores = "CÓDIGO DO DEPENDENTE" Or svalores = "NÚMERO DO REGISTRO" Or svalores = "NÚMERO DA LINHA" Or svalores = "NÚMERO DA VENDA" Then
 
                     simnao("SIM")
 
