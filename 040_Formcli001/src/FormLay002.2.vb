@@ -223,6 +223,9 @@ Partial Public Class FormLay002
                 MessageBox.Show(Me, "Não Há Layout de Entrada Para o Cliente " & DescricaoLabel.Text & " !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         Catch ax As Exception
+            If lMsg IsNot Nothing AndAlso lMsg.Visible = True Then
+                lMsg.Close()
+            End If
             MessageBox.Show(Me, ax.Message, "Erro F4Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
