@@ -174,14 +174,14 @@ Partial Public Class FormLay002
                                         sChaves &= armazena(i).ToString.Substring(pos, 1)
                                         pos += 1
                                     ElseIf z = 2 Then
-                                        ' Once the value read so far ends in "DATA=", everything
-                                        ' up to the next "|" is copied as is, so a date format
-                                        ' that contains "/" is not split into separate fields. The
-                                        ' closing "|" is appended here and then skipped by the pos
-                                        ' += 1 below.
+                                        ' Once the value read so far ends in "DATA=" or "CAMPO FIXO=",
+                                        ' everything up to the next "|" is copied as is, so a date
+                                        ' format or fixed content that contains "/" is not split
+                                        ' into separate fields. The closing "|" is appended here
+                                        ' and then skipped by the pos += 1 below.
                                         svalores &= armazena(i).ToString.Substring(pos, 1)
                                         If svalores.Length > 5 Then
-                                            If svalores.Substring(svalores.Length - 5, 5).ToString = "DATA=" Then
+                                            If svalores.Substring(svalores.Length - 5, 5).ToString = "DATA=" OrElse svalores.EndsWith("CAMPO FIXO=") Then
                                                 pos += 1
                                                 While armazena(i).ToString.Substring(pos, 1) <> "|"
                                                     svalores &= armazena(i).ToString.Substring(pos, 1)
@@ -196,7 +196,7 @@ Partial Public Class FormLay002
                                     ElseIf z = 3 Then
                                         arq &= armazena(i).ToString.Substring(pos, 1)
                                         pos += 1
-                                    ElseIf z = 4 Then
+                                    ElseIf z >= 4 Then
                                         valor &= armazena(i).ToString.Substring(pos, 1)
                                         pos += 1
                                     End If
