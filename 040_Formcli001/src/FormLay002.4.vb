@@ -117,6 +117,7 @@ Partial Public Class FormLay002
         Dim sDataPar As String = New String("")
         Dim sTexto As String = New String("")
         Dim salinha As Boolean = False
+        Dim iEditado As Integer = indice
         Try
             objini.oldLerSecao(ssecao, arr1, arq, True)
             consunaolidas = indice
@@ -196,10 +197,10 @@ Partial Public Class FormLay002
                         ' exactly.
                         If sCampoPar.Substring(3, (sCampoPar.Length - 3)) = "CAMPO FIXO" Then
                             If Val(sInicioPar.Substring(7, (sInicioPar.Length - 7))) > 1 Then
-                                ' With a start above 1, the content is inserted at the old end and
-                                ' nothing is removed. With a start of 1 or less, everything before
+                                ' With a start above 1, the text from the start to the old end is
+                                ' replaced by the content. With a start of 1 or less, everything before
                                 ' the old end is replaced by the content.
-                                strcampofixo = CorpoTextBox.Text.Substring(0, iTamPos) & Trim(ConteudoTextBox.Text) & CorpoTextBox.Text.Substring(iTamPos, (CorpoTextBox.Text.Length - iTamPos))
+                                strcampofixo = CorpoTextBox.Text.Substring(0, Val(sInicioPar.Substring(7, (sInicioPar.Length - 7)))) & Trim(ConteudoTextBox.Text) & CorpoTextBox.Text.Substring(iTamPos, (CorpoTextBox.Text.Length - iTamPos))
                                 CorpoTextBox.Text = strcampofixo
                             Else
                                 strcampofixo = Trim(ConteudoTextBox.Text) & CorpoTextBox.Text.Substring(iTamPos, (CorpoTextBox.Text.Length - iTamPos))
@@ -208,14 +209,15 @@ Partial Public Class FormLay002
                         Else
                             If sCampoPar.Substring(3, sCampoPar.Length - 3) = "DATA DA GERAÇÃO" OrElse sCampoPar.Substring(3, sCampoPar.Length - 3) = "DATA DA COMPRA" OrElse sCampoPar.Substring(3, sCampoPar.Length - 3) = "DATA DO DEPENDENTE" OrElse sCampoPar.Substring(3, sCampoPar.Length - 3) = "DATA DE ADMISSÃO" Then
                                 Dim iamont As Integer = 1
+                                strcampofixo = CorpoTextBox.Text
                                 ' The text at the old start is compared with the chosen date
                                 ' format, using the stored length. When they are equal, the format
                                 ' is unchanged and only the position is handled.
                                 If CorpoTextBox.Text.Substring(Val(sInicioPar.Substring(7, sInicioPar.Length - 7)), Val(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8))) = DataComboBox.Text Then
                                     If Val(sInicioPar.Substring(7, sInicioPar.Length - 7)) < Val(InicioTextBox.Text) Then
                                         If Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) < Integer.Parse(InicioTextBox.Text) Then
-                                            For tamrep = tamrep To (Integer.Parse(InicioTextBox.Text) - Val(sInicioPar.Substring(7, sInicioPar.Length - 7)))
-                                                strcampofixo = CorpoTextBox.Text.Substring(0, Val(sInicioPar.Substring(7, sInicioPar.Length - 7))) & " " & CorpoTextBox.Text.Substring(Val(sInicioPar.Substring(7, sInicioPar.Length - 7)), CorpoTextBox.Text.Length - (Val(sInicioPar.Substring(7, sInicioPar.Length - 7))))
+                                            For tamrep = tamrep + 1 To (Integer.Parse(InicioTextBox.Text) - Val(sInicioPar.Substring(7, sInicioPar.Length - 7)))
+                                                strcampofixo = strcampofixo.Substring(0, Val(sInicioPar.Substring(7, sInicioPar.Length - 7))) & " " & strcampofixo.Substring(Val(sInicioPar.Substring(7, sInicioPar.Length - 7)), strcampofixo.Length - (Val(sInicioPar.Substring(7, sInicioPar.Length - 7))))
                                             Next
                                             ' When the For loop runs, it leaves tamrep one past
                                             ' its bound. Subtracting one brings tamrep back to the
@@ -228,9 +230,9 @@ Partial Public Class FormLay002
 
 
                                             For iamont = 1 To (Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) - Integer.Parse(InicioTextBox.Text))
-                                                strcampofixo = CorpoTextBox.Text.Substring(0, Val(sInicioPar.Substring(7, sInicioPar.Length - 7)) - 1) & CorpoTextBox.Text.Substring(Val(sInicioPar.Substring(7, sInicioPar.Length - 7)) - 1, CorpoTextBox.Text.Length - Val(sInicioPar.Substring(7, sInicioPar.Length - 7)) - 1)
+                                                strcampofixo = strcampofixo.Substring(0, Val(sInicioPar.Substring(7, sInicioPar.Length - 7)) - iamont) & strcampofixo.Substring(Val(sInicioPar.Substring(7, sInicioPar.Length - 7)) - iamont + 1, strcampofixo.Length - (Val(sInicioPar.Substring(7, sInicioPar.Length - 7)) - iamont + 1))
                                             Next
-                                            tamrep = tamrep - 1
+                                            tamrep = tamrep - (Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) - Integer.Parse(InicioTextBox.Text))
                                         End If
                                     End If
                                 Else
@@ -246,25 +248,28 @@ Partial Public Class FormLay002
 
                                             End If
                                         Else
-                                            If sInicioPar.Substring(7, sInicioPar.Length - 7) < Trim(InicioTextBox.Text) Then
+                                            If Val(sInicioPar.Substring(7, sInicioPar.Length - 7)) < Val(InicioTextBox.Text) Then
                                                 Dim tamanhoinicio As Integer = Trim(InicioTextBox.Text) - sInicioPar.Substring(7, sInicioPar.Length - 7)
                                                 iamont = 1
                                                 While iamont <= tamanhoinicio
-                                                    If CorpoTextBox.Text.Substring(Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) - iamont, 1) <> " " Then
-                                                        ' Moving a date left is allowed only over blank
-                                                        ' columns. This runs on the first pass, before
-                                                        ' RemoveAt, so returning leaves both the text box
-                                                        ' and consu untouched.
+                                                    If CorpoTextBox.Text.PadRight(Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) + Integer.Parse(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8)) + tamanhoinicio).Substring(Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) + Integer.Parse(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8)) - 1 + iamont, 1) <> " " Then
+                                                        ' Moving a date right is allowed only over blank
+                                                        ' columns, or past the end of the line. This runs
+                                                        ' on the first pass, before RemoveAt, so returning
+                                                        ' leaves both the text box and consu untouched.
                                                         Exit Sub
 
                                                     End If
                                                     iamont = iamont + 1
                                                 End While
-                                                strcampofixo = CorpoTextBox.Text.Substring(0, Val(InicioTextBox.Text)) + Trim(DataComboBox.Text) + CorpoTextBox.Text.Substring(Val(sInicioPar.Substring(7, (sInicioPar.Length - 7))) + DataComboBox.Text.Length, (CorpoTextBox.Text.Length - (Val(sInicioPar.Substring(7, (sInicioPar.Length - 7))) + DataComboBox.Text.Length)))
-                                                ' The old start minus the new start becomes the
-                                                ' shift for later entries. A date moved from 12 to 8
-                                                ' gives tamrep 4.
-                                                tamrep = Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) - Integer.Parse(InicioTextBox.Text)
+                                                strcampofixo = CorpoTextBox.Text.Substring(0, Val(sInicioPar.Substring(7, (sInicioPar.Length - 7)))) + New String(" "c, tamanhoinicio) + Trim(DataComboBox.Text) + CorpoTextBox.Text.PadRight(Val(sInicioPar.Substring(7, (sInicioPar.Length - 7))) + Val(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8)) + tamanhoinicio).Substring(Val(sInicioPar.Substring(7, (sInicioPar.Length - 7))) + Val(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8)) + tamanhoinicio)
+                                                ' The new date length minus the old length becomes
+                                                ' the shift for later entries. A date of length 6
+                                                ' changed to 10 gives tamrep 4.
+                                                tamrep = Trim(DataComboBox.Text).Length - Integer.Parse(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8))
+                                            Else
+                                                strcampofixo = CorpoTextBox.Text.Substring(0, Val(InicioTextBox.Text)) + Trim(DataComboBox.Text) + CorpoTextBox.Text.Substring(Val(sInicioPar.Substring(7, (sInicioPar.Length - 7))) + Val(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8)), (CorpoTextBox.Text.Length - (Val(sInicioPar.Substring(7, (sInicioPar.Length - 7))) + Val(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8)))))
+                                                tamrep = Trim(DataComboBox.Text).Length - Integer.Parse(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8)) - (Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) - Integer.Parse(InicioTextBox.Text))
                                             End If
                                         End If
                                     End If
@@ -290,8 +295,8 @@ Partial Public Class FormLay002
                                         If Trim(CorpoTextBox.Text.Substring(Integer.Parse(InicioTextBox.Text), (Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) - Integer.Parse(InicioTextBox.Text)))) = "" Then
                                             Dim iDiferenca As Integer = 0
                                             iDiferenca = Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) - Integer.Parse(InicioTextBox.Text)
-                                            strcampofixo = CorpoTextBox.Text.Substring(0, iTamPos) + strcampofixo + CorpoTextBox.Text.Substring(iTamPos + iDiferenca, CorpoTextBox.Text.Length - (iTamPos + iDiferenca))
-                                            tamrep = tamrep - 1
+                                            strcampofixo = CorpoTextBox.Text.Substring(0, Integer.Parse(InicioTextBox.Text)) + CorpoTextBox.Text.Substring(Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)), iTamPos - Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7))) + strcampofixo + CorpoTextBox.Text.Substring(iTamPos, CorpoTextBox.Text.Length - iTamPos)
+                                            tamrep = tamrep - iDiferenca
                                         Else
                                             ' Same rule for other fields: the columns between the
                                             ' new and old start must be blank. Otherwise the edit
@@ -343,8 +348,8 @@ Partial Public Class FormLay002
 
                                     strcampofixo = CabecalhoTextBox.Text.Substring(0, iTamPos) & strcampofixo & CabecalhoTextBox.Text.Substring(iTamPos, (CabecalhoTextBox.Text.Length - iTamPos))
                                     If Integer.Parse(sInicioPar.Substring(7, (sInicioPar.Length - 7))) < Integer.Parse(InicioTextBox.Text) Then
-                                        While tamrep = tamrep + Integer.Parse(InicioTextBox.Text) - Val(sInicioPar.Substring(7, sInicioPar.Length - 7))
-                                            strcampofixo = CorpoTextBox.Text.Substring(0, Val(sInicioPar.Substring(7, sInicioPar.Length - 7))) & " " & CorpoTextBox.Text.Substring(Val(sInicioPar.Substring(7, sInicioPar.Length - 7)), (CorpoTextBox.Text.Length - Val(sInicioPar.Substring(7, sInicioPar.Length - 7))))
+                                        While tamrep < Integer.Parse(InicioTextBox.Text) - Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7))
+                                            strcampofixo = strcampofixo.Substring(0, Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) + tamrep) & " " & strcampofixo.Substring(Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) + tamrep, (strcampofixo.Length - (Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) + tamrep)))
                                             tamrep = tamrep + 1
                                         End While
                                     End If
@@ -382,8 +387,8 @@ Partial Public Class FormLay002
 
                                         strcampofixo = RodapeTextBox.Text.Substring(0, iTamPos) & strcampofixo & RodapeTextBox.Text.Substring(iTamPos, (RodapeTextBox.Text.Length - iTamPos))
                                         If Integer.Parse(sInicioPar.Substring(7, (sInicioPar.Length - 7))) < Integer.Parse(InicioTextBox.Text) Then
-                                            While tamrep = tamrep + Integer.Parse(InicioTextBox.Text) - Val(sInicioPar.Substring(7, sInicioPar.Length - 7))
-                                                strcampofixo = CorpoTextBox.Text.Substring(0, Val(sInicioPar.Substring(7, sInicioPar.Length - 7))) & " " & CorpoTextBox.Text.Substring(Val(sInicioPar.Substring(7, sInicioPar.Length - 7)), (CorpoTextBox.Text.Length - Val(sInicioPar.Substring(7, sInicioPar.Length - 7))))
+                                            While tamrep < Integer.Parse(InicioTextBox.Text) - Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7))
+                                                strcampofixo = strcampofixo.Substring(0, Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) + tamrep) & " " & strcampofixo.Substring(Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) + tamrep, (strcampofixo.Length - (Integer.Parse(sInicioPar.Substring(7, sInicioPar.Length - 7)) + tamrep)))
                                                 tamrep = tamrep + 1
                                             End While
                                         End If
@@ -424,9 +429,10 @@ Partial Public Class FormLay002
                             consu.Insert(indice, sCampoPar & "|" & sTamanhoPar & "|" & sInicioPar & "|" & sDataPar & "|")
                         Else
                             ' salinha is already True here for the edited entry and for every
-                            ' entry after it. Each of those whose date segment starts with DATA is
-                            ' rewritten with the chosen format when the combo box is not blank.
-                            If sDataPar.Substring(0, 4) = "DATA" And salinha = True Then
+                            ' entry after it. Only the edited entry, when its date segment starts
+                            ' with DATA, is rewritten with the chosen format when the combo box is
+                            ' not blank.
+                            If sDataPar.Substring(0, 4) = "DATA" And consunaolidas = iEditado Then
                                 sDataPar = "DATA=" & Trim(DataComboBox.Text)
                                 consu.Insert(indice, sCampoPar & "|" & sTamanhoPar & "|" & sInicioPar & "|" & sDataPar & "|")
                             Else
