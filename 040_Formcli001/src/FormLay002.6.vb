@@ -232,13 +232,13 @@ Partial Public Class FormLay002
 
         Try
             TbBuscaUFcod.Clear()
-            ' ISNUMERIC keeps non-numeric codes out of the BIGINT conversion. ISNULL makes an
-            ' empty table report 0, so the first generated code is 1.
+            ' ISNUMERIC and the digit-only pattern keep non-numeric codes out of the BIGINT
+            ' conversion. ISNULL makes an empty table report 0, so the first generated code is 1.
             sSql = " SELECT " & vbNewLine &
                 " ISNULL(MAX(CONVERT(BIGINT,cod_consumidor)),0) AS CODIGO " & vbNewLine &
                 " FROM TB_CONSUMIDOR_PRINC " & vbNewLine &
                 " WHERE " & vbNewLine &
-                " ISNUMERIC(COD_CONSUMIDOR) = 1"
+                " ISNUMERIC(COD_CONSUMIDOR) = 1 AND COD_CONSUMIDOR NOT LIKE '%[^0-9]%'"
 
             oComando.Connection = GenericConnection
             oComando.CommandText = sSql
@@ -248,12 +248,13 @@ Partial Public Class FormLay002
                 ' is stored as text, so a highest code of 41 gives "42".
                 codconsumidor = (Val(Dr(0).Item("codigo"))) + 1
             Else
-                ' A failed read yields an empty code. An exception leaves the caller's value
-                ' unchanged and only shows a message.
+                ' A failed read yields an empty code. An exception also yields an empty code
+                ' and shows a message.
                 codconsumidor = ""
             End If
 
         Catch ex As Exception
+            codconsumidor = ""
             MessageBox.Show(Me, ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
