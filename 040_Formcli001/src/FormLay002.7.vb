@@ -206,6 +206,7 @@ Partial Public Class FormLay002
                                             oComando.CommandText = n
                                             If oADOGeneric.GenericReadSql(oTbl, oComando, "Cliente", Nothing, True) = False Then
                                                 sGrupo1 = y
+                                                Exit For
                                             End If
                                         Next
                                         'Insere Dados
@@ -354,8 +355,8 @@ Partial Public Class FormLay002
                             ' Moves to the next "|" entry of the layout.
                             nContCpo += 1
                         End While
-                    ElseIf regex = String.Empty Then
-                        ' A line that is exactly empty is skipped without saving anything.
+                    ElseIf regex.Trim() = String.Empty Then
+                        ' A line that is empty or holds only spaces is skipped without saving anything.
                         Continue While
                     End If
 
@@ -381,6 +382,7 @@ Partial Public Class FormLay002
                         ' cod_consumidor then replaces the code read from the file before the
                         ' update.
                         If oADOGeneric.GenericReadSql(oTbl, oComando, "Cliente", Nothing, True) = True Then
+                            sVet.RemoveAt(sVet.Count - 1)
                             If oTbl.Rows.Count > 0 Then
                                 sCodigo = CStr(oTbl.Rows(0)!cod_consumidor)
                             End If
