@@ -540,9 +540,10 @@ Partial Public Class FormLay002
                 ' "TAMANHO=5|INICIO=10|ZEROS=S|". Tamanho goes through Val but Inicio is stored
                 ' exactly as typed.
                 sConteudo = "TAMANHO=" & Val(TamanhoTextBox.Text) & "|INICIO=" & InicioTextBox.Text & "|ZEROS=" & resp & "|"
-                ' The layout text is extended before the setting is saved.
-                preenchetext(sTp, Val(TamanhoTextBox.Text))
-                Grava(sConteudo, sSecao, svalores, sChaves)
+                ' The layout text is extended first, and the setting is only saved when that succeeds.
+                If preenchetext(sTp, Val(TamanhoTextBox.Text)) Then
+                    Grava(sConteudo, sSecao, svalores, sChaves)
+                End If
                 SimRadioButton.Checked = False
                 NaoRadioButton.Checked = False
 
