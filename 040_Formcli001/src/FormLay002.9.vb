@@ -62,7 +62,7 @@ Partial Public Class FormLay002
                 HorarioComboBox.Enabled = False
 
                 TamanhoTextBox.Enabled = False
-                TamanhoTextBox.Text = sTp.Length
+                If AlteracaoRadioButton.Checked = False Then TamanhoTextBox.Text = sTp.Length
                 InicioTextBox.Enabled = True
                 ZerosPanel.Enabled = False
                 CasaDecimalPanel.Enabled = False
@@ -76,7 +76,7 @@ Partial Public Class FormLay002
                 HorarioComboBox.Enabled = True
 
                 TamanhoTextBox.Enabled = False
-                TamanhoTextBox.Text = sTp.Length
+                If AlteracaoRadioButton.Checked = False Then TamanhoTextBox.Text = sTp.Length
                 InicioTextBox.Enabled = True
                 ZerosPanel.Enabled = False
                 CasaDecimalPanel.Enabled = False
@@ -130,7 +130,7 @@ Partial Public Class FormLay002
                 HorarioComboBox.Enabled = False
 
                 TamanhoTextBox.Enabled = False
-                TamanhoTextBox.Text = sTp.Length
+                If AlteracaoRadioButton.Checked = False Then TamanhoTextBox.Text = sTp.Length
                 InicioTextBox.Enabled = True
                 ZerosPanel.Enabled = False
                 CasaDecimalPanel.Enabled = False
@@ -173,7 +173,7 @@ Partial Public Class FormLay002
                 texto = "VALOR LÍQUIDO DA COMPRA") Then
                 tp = "9"
             ElseIf (texto = "TOTAL DE REGISTRO" OrElse
-                    texto = "TOTAL DE LINHA" OrElse
+                    texto = "TOTAL DA LINHA" OrElse
                     texto = "CEP DO DEPENDENTE" OrElse
                     texto = "TELEFONE DO DEPENDENTE" OrElse
                     texto = "CPF\CNPJ DO DEPENDENTE" OrElse
