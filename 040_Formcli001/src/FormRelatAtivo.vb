@@ -121,6 +121,19 @@ Public Class FormRelatAtivo
                         sData = String.Empty
                     End If
 
+                    If dtTable.Rows(i).Item("JUROS_DIA") IsNot System.DBNull.Value Then
+                        dTaxa = dtTable.Rows(i).Item("JUROS_DIA")
+                    Else
+                        dTaxa = 0
+                    End If
+
+                    ' A missing grace period becomes -1, kept apart from a real value of 0.
+                    If dtTable.Rows(i).Item("DIAS_CARENCIA") IsNot System.DBNull.Value Then
+                        dCarencia = dtTable.Rows(i).Item("DIAS_CARENCIA")
+                    Else
+                        dCarencia = -1
+                    End If
+
                     ' A balance is computed only for status A and for customer types other than
                     ' "1". Every other row shows 0,00.
                     If cStatus.ToString.ToUpper = "A" Then
@@ -139,19 +152,6 @@ Public Class FormRelatAtivo
                     ' Val reads only the period as the decimal separator, so the comma from the
                     ' formatted text is swapped first.
                     dJurosCliente = dJurosCliente + Val(dtTable.Rows(i).Item("VLR_VENDA").ToString.Replace(",", "."))
-
-                    If dtTable.Rows(i).Item("JUROS_DIA") IsNot System.DBNull.Value Then
-                        dTaxa = dtTable.Rows(i).Item("JUROS_DIA")
-                    Else
-                        dTaxa = 0
-                    End If
-
-                    ' A missing grace period becomes -1, kept apart from a real value of 0.
-                    If dtTable.Rows(i).Item("DIAS_CARENCIA") IsNot System.DBNull.Value Then
-                        dCarencia = dtTable.Rows(i).Item("DIAS_CARENCIA")
-                    Else
-                        dCarencia = -1
-                    End If
 
                     If dtTable.Rows(i).Item("ENCARGOS") IsNot System.DBNull.Value Then
                         Dim dEncargos As Decimal = CDec(dtTable.Rows(i).Item("ENCARGOS"))
