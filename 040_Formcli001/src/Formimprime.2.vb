@@ -107,7 +107,9 @@ Partial Public Class Formimprime
                             '' MESSAGEBOX PERGUNTANDO SE DESEJA REALIZAR APENAS O RELATORIO DA LOJA LOGADA
 
                             If MessageBox.Show(Me, "Gerar Relatório Somente da Loja?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
-                                _sCodLoja = ProPublicas.sCodLoja
+                                _sCodLoja = "'" & ProPublicas.sCodLoja & "'"
+                            Else
+                                _sCodLoja = String.Empty
                             End If
                         End If
                     Else
@@ -134,7 +136,7 @@ Partial Public Class Formimprime
                                         _sCodLoja &= "'" & _frmLoja.arrCodLojas(i) & "'"
                                     Next
                                 Else
-                                    _sCodLoja &= "'" & ProPublicas.sCodLoja & "'"
+                                    _sCodLoja = "'" & ProPublicas.sCodLoja & "'"
                                 End If
                             End If
                         End If
@@ -173,6 +175,8 @@ Partial Public Class Formimprime
                     ' x is a form field used as the parse position, so it must restart at 0 each
                     ' run.
                     x = 0
+                    sTotalGeral = String.Empty
+                    sItensGeral = String.Empty
                     dtTable = Nothing
 
                     Formrelcli.relatorio = True
@@ -275,6 +279,10 @@ Partial Public Class Formimprime
                     Formrelcli.relatorio = True
 
                     _frmRelcli.ShowDialog(Me)
+                    If Formrelcli.F9 Then
+                        Exit Sub
+                    End If
+                    dias = 0
                     _frmDia.ShowDialog(Me)
                     ' dias is Shared. A value of 0 after the day dialog stops the report.
                     If CInt(dias) = 0 Then
@@ -378,6 +386,9 @@ Partial Public Class Formimprime
                         Dim sArq As FileStream = Nothing
                         _frmDat.faturamentoLabel.Text = "Data do Faturamento"
                         _frmDat.ShowDialog()
+                        If _frmDat.bF9 Then
+                            Exit Sub
+                        End If
                         ''------------------------ DATA FORM -----------------------------
                         datainicio = oData.CToS(_frmDat.sDtInicio)
                         datafinal = oData.CToS(_frmDat.sDtFinal)
@@ -413,6 +424,7 @@ Partial Public Class Formimprime
                                         MessageBoxButtons.OK,
                                         MessageBoxIcon.Error,
                                         MessageBoxDefaultButton.Button1)
+                        Exit Sub
                     End Try
                 Case Is = 11 '' RELATORIO CATALOGO
 
@@ -565,7 +577,7 @@ Partial Public Class Formimprime
                     drPesquisa = dtTable.Select
                 End If
             Else
-                If Not excluido Then
+                If excluido Then
                     oFuncao.Consulta(sConsulta, sGrupo, sSetor, sCliente, sSexo)
 
                     sQuery = sConsulta & " and STATUS_CLIENTE <> 'E' order BY nome_fantasia "
