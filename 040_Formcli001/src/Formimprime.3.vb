@@ -274,8 +274,9 @@ Partial Public Class Formimprime
             End If
 
 
-            ' i is a form field, not a local. It is reset to 0 only after a successful run, so an
-            ' exception leaves it where the run stopped.
+            ' i is a form field, not a local. It is reset to 0 before the loop, so every run
+            ' starts from the first row.
+            i = 0
             While i < drPesquisa.Length
 
                 Dim IProgressBar As Integer
@@ -330,6 +331,10 @@ Partial Public Class Formimprime
                         RelCli002(sLinha, espec, fs, iTotPedido, i)
 
 
+                    Case 0, 8
+
+                        i = i + 1
+
                     Case 9
 
                         RelCli010(sLinha, espec, strLinha, fs, sPath, i)
@@ -367,6 +372,9 @@ Partial Public Class Formimprime
             Throw New Exception("Preenche" & vbNewLine & ex.Message)
 
         Finally
+            If fs IsNot Nothing Then
+                fs.Close()
+            End If
             oData.CultureChange("V"c)
         End Try
 
@@ -408,7 +416,7 @@ Partial Public Class Formimprime
                     For jLoj As Integer = 1 To dtLoja.Columns.Count - 1
                         If Not dtLoja.Rows(iLoj)(jLoj) Is DBNull.Value Then
                             If dtLoja.Rows(iLoj)(jLoj) > 0 Then
-                                If dtLoja.Columns(jLoj).ColumnName.IndexOf("Column") > 0 Then
+                                If dtLoja.Columns(jLoj).ColumnName.IndexOf("Column") >= 0 Then
                                     sLojaName = String.Empty
                                 Else
                                     sLojaName = dtLoja.Columns(jLoj).ColumnName
