@@ -72,16 +72,16 @@ Partial Public Class Formimprime
                     'logica com inicio no 0, ou seja, indice 1 = verificar se existe uma linha acima (comparar qtd de itens) e indice (x)= verificar se existe linha acima e abaixo (desempate, nao verifica soma)
                     If iAuxCount = 0 And dtTababc.Rows.Count > 0 Then
                         auxcurva = "A"
-                        CompCli008("depois", 0, "", 0)
+                        CompCli008("depois", 0, "", (iAuxCount))
                     ElseIf iAuxCount = 1 And dtTababc.Rows.Count > 1 Then
                         auxcurva = "B"
-                        CompCli008("depois", 0, "", 0)
+                        CompCli008("depois", 0, "", (iAuxCount))
                     ElseIf iAuxCount = 2 And dtTababc.Rows.Count > 2 Then
                         auxcurva = "C"
-                        CompCli008("depois", 0, "", 0)
+                        CompCli008("depois", 0, "", (iAuxCount))
                     ElseIf iAuxCount = 3 And dtTababc.Rows.Count > 3 Then
                         auxcurva = "D"
-                        CompCli008("depois", 0, "", 0)
+                        CompCli008("depois", 0, "", (iAuxCount))
                     End If
                     ' The code is quoted inside the filter expression, so a code containing a
                     ' quote makes Select raise, which ends in the message below.
@@ -238,8 +238,8 @@ Partial Public Class Formimprime
 
                     If drPesquisa(i).Item("DTA_VENCIMENTO").ToString.Length = 0 Then
                         sLinhaRel &= "__/__/____"
-                        ' bVenci is set only on a customer's first row, so all of that customer's
-                        ' rows follow the branch picked by that first row's due date.
+                        ' bVenci is set here for the header and again for each row before its
+                        ' sale line is written, following that row's own due date.
                         bVenci = False
                     Else
                         bVenci = True
@@ -251,6 +251,7 @@ Partial Public Class Formimprime
                     oSfile.AddText(sfile, sLinhaRel + vbNewLine)
                 End If
                 ' Adds the sale line and its amount to dAuxSoma and dValor.
+                bVenci = drPesquisa(i).Item("DTA_VENCIMENTO").ToString.Length > 0
                 complementocli009(espec, sfile)
 
             End If
