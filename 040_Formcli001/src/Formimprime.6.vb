@@ -367,7 +367,7 @@ Partial Public Class Formimprime
 
                 If sPesPro <> String.Empty Then
 
-                    slinha = "CAB=" & objSTR.PadC(sPesPro & " - " & sNomPro, 80)
+                    slinha = "CAB=" & objSTR.PadC(sPesPro & " - " & sNomPro, 102)
 
                 Else
 
