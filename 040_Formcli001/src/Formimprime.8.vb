@@ -53,6 +53,7 @@ Partial Public Class Formimprime
         Dim dtData As Date
         Dim dtProduto As New DataTable
         Dim oFileStream As FileStream = Nothing
+        Dim bLinha As Boolean = False
         Try
             bgrava = False
             ' Both day counts start at 10 before the configuration reads.
@@ -153,6 +154,7 @@ Partial Public Class Formimprime
                                     sRel = objSTR.PadR(dtProduto.Rows(iCount)("COD_LOJA").ToString, 5, " ") & objSTR.PadL(dtProduto.Rows(iCount)("COD_PRODUTO").ToString, 8, " ") & " " & objSTR.PadR(dtProduto.Rows(iCount)("DSC_PRODUTO").ToString, 25, " ") & " " & objSTR.PadR(oData.DToC(CDate(dtProduto.Rows(iCount)("DTA_HRA_VENDA"))), 10, " ") & " " & objSTR.PadL(dtProduto.Rows(iCount)("DIA_DURACAO").ToString, 4, " ") & " " & objSTR.PadL(dtProduto.Rows(iCount)("COD_VENDEDOR").ToString, 5, " ") & " " & objSTR.PadR(oData.DToC(dtDataFut), 10, " ") & " " & objSTR.PadR(dtProduto.Rows(iCount)("NOME_FANTASIA").ToString, 15, " ") & "  " & objSTR.PadL(sTelefone, 12, " ")
                                 End If
                                 oSfile.AddText(oFileStream, sRel & vbCrLf)
+                                bLinha = True
                             End If
                         End If
                     End If
@@ -162,6 +164,7 @@ Partial Public Class Formimprime
 
         Catch ex As Exception
             ' Prefixing the method name lets the caller see which report failed.
+            bLinha = False
             Throw New Exception("RelCli003" & vbCrLf & ex.Message)
         Finally
             ' The stream is closed before the path is handed to EnvImp. The Finally block also
@@ -172,7 +175,7 @@ Partial Public Class Formimprime
             End If
 
             If oShowAlert.Visible Then oShowAlert.Close()
-            If sPath <> String.Empty = True Then
+            If bLinha AndAlso sPath <> String.Empty = True Then
                 SReport.EnvImp("Relatório Gerado Com Sucesso !", sImp, sPath, Me)
             Else
                 MessageBox.Show("Não Há Relatório Para Esta Seleção !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
