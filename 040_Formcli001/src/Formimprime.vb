@@ -380,6 +380,7 @@ Partial Public Class Formimprime
             ' percent is set. Str always writes a period as the decimal separator and puts a
             ' leading space before non-negative values, so FormatDec gets that form.
             saldo = Auxiliares.Publicas.objAUX.FormatDec(Str(objvlr.dSaldo + objvlr.dTotal + objvlr.dTitulo - objvlr.dEncargo), 2, True)
+            Return True
 
         Catch ex As Exception
             ' Any failure is raised again with the method name in front of the message. In that
