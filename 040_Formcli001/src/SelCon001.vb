@@ -176,6 +176,7 @@ Public Class SelCon001
     ''' </summary>
     Private Sub FormGridConv_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown, F5.KeyDown, F6.KeyDown, F9.KeyDown, F12.KeyDown
         Try
+            If Me.KeyPreview AndAlso sender IsNot Me Then Exit Sub
             Select Case e.KeyCode
                 Case Keys.F5
                     F5_Click(sender, New EventArgs)
