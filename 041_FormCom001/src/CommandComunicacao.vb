@@ -497,7 +497,7 @@ Public Class CommandComunicacao
                        " QTA_ATENDIDA = " & dQtdRecebido.ToString.Replace(",", ".") & ", " & vbCrLf &
                        " QTA_PENDENTE = " & dQtdPendente.ToString.Replace(",", ".") & " " & vbCrLf &
                        " WHERE " & vbCrLf &
-                       " COD_PRODUTO =  ( SELECT COD_PRODUTO FROM TB_CODIGO_ALTERNATIVO " & vbCrLf &
+                       " COD_PRODUTO IN ( SELECT COD_PRODUTO FROM TB_CODIGO_ALTERNATIVO " & vbCrLf &
                        " WHERE " & vbCrLf &
                        " COD_FABRICANTE = '" & Aspas(sCodFabricante) & "' AND " & vbCrLf &
                        " COD_ALTERNATIVO = '" & Aspas(sCodAlternativo) & "' AND " & vbCrLf &
