@@ -93,7 +93,7 @@ Public Class FormCom001
 
 
                 For i = 0 To _dtFor.Rows.Count - 1
-                    .Add({_dtFor.Rows(i)("COD_FABRICANTE"), _dtFor.Rows(i)("DSC_FANTASIA"), _dtFor.Rows(i)("FLAG_CADASTRO"), _dtFor.Rows(i)("DSC_PEDIDO_ENVIAR"), _dtFor.Rows(i)("DSC_PEDIDO_RECEBER")})
+                    .Add({_dtFor.Rows(i)("COD_FABRICANTE"), _dtFor.Rows(i)("DSC_FANTASIA"), _dtFor.Rows(i)("FLAG_CADASTRO"), Nothing, _dtFor.Rows(i)("DSC_PEDIDO_ENVIAR"), _dtFor.Rows(i)("DSC_PEDIDO_RECEBER")})
                 Next
             End With
         Catch ex As Exception
@@ -105,7 +105,7 @@ Public Class FormCom001
 
     Private Function PreencheTable(ByVal dtCampos As DataTable, ByVal sArquivo As String, ByVal sTpReg As String, ByRef dtRegistro As DataTable, ByVal bVisualiza As Boolean, ByVal bPreco As Boolean) As Boolean
 
-        Dim objFile As New StreamReader(New FileStream(sArquivo, FileMode.Open), System.Text.Encoding.Default)
+        Dim objFile As StreamReader = Nothing
         Dim drCampo() As DataRow = Nothing
         Dim iBuffer As Integer = 0
         Dim iLinha As Integer = 0
@@ -117,6 +117,7 @@ Public Class FormCom001
         Dim bOK As Boolean = False
         PreencheTable = True
         Try
+            objFile = New StreamReader(New FileStream(sArquivo, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), System.Text.Encoding.Default)
             ' Every layout row of this record type is one field, and the first row's qta_registro
             ' gives the starting line. With no layout row for the type, the index fails and the
             ' function returns False.
@@ -237,6 +238,7 @@ Public Class FormCom001
                     Next
                 End If
             End While
+            dtRegistro = dtNew
         Catch ex As Exception
             PreencheTable = False
             MessageBox.Show(Me, ex.Message, "Erro PreencheCorpo", MessageBoxButtons.OK, MessageBoxIcon.Error)
