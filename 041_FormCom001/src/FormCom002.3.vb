@@ -71,7 +71,7 @@ Partial Public Class FormCom002
 
 
         Catch ex As Exception
-            bRetorno = True
+            bRetorno = False
             Dim Erro As String = ex.Message
 
             If drCorpo IsNot Nothing Then
