@@ -65,11 +65,13 @@ Partial Public Class FormCom002
                         If (Not (drFtp Is Nothing)) AndAlso (Not (drFtp("DSC_ARQUIVO_FTP").ToString = String.Empty)) _
                     AndAlso (Not (drFtp("DSC_USUARIO").ToString = String.Empty)) AndAlso (Not (drFtp("PWD_ARQUIVO_FTP").ToString = String.Empty)) Then
                             bEnviar = FtpFile("A", drFtp("DSC_ARQUIVO_FTP"), drFtp("DSC_USUARIO"), drFtp("PWD_ARQUIVO_FTP"), sArq, drFtp("PWD_ARQUIVO_FTP").ToString = "S")
-                            MessageBox.Show(Me, "Pedido Enviado, Verifique Situação em Manutenção !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            If bEnviar Then MessageBox.Show(Me, "Pedido Enviado, Verifique Situação em Manutenção !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         ElseIf (MessageBox.Show("Não Existem Dados de FTP Cadastrados. Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.No) Then
                             bEnviar = False
                         Else
-                            Exit Try
+                            ' Nothing was sent: the orders are marked and the file stays in its folder.
+                            bEnviar = True
+                            sArq = String.Empty
                         End If
                     End If
                     If bEnviar Then
@@ -233,6 +235,10 @@ Partial Public Class FormCom002
                                         End With
                                         _oAdo.GenericReadSql(dt, _oComando, "ftp")
                                     End If
+                                    If dt.Rows.Count = 0 Then
+                                        MessageBox.Show(Me, "Fornecedor Sem Configuração de Saida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                        Exit Sub
+                                    End If
                                     sProduto = Produto(iRow, dt.Rows(0))
                                     Alimenta_Dados(sArquivo, sConteudo, iRow, sProduto)
                                 End If
@@ -298,8 +304,8 @@ Partial Public Class FormCom002
                             End If
                             If Not (dt Is Nothing) AndAlso dt.Rows.Count > 0 Then
                                 sProduto = Produto(iRow, dt.Rows(0))
-                                bOK = (sProduto <> String.Empty)
-                                If bOK Then
+                                If sProduto <> String.Empty Then
+                                    bOK = True
                                     Alimenta_Dados(sArquivo, sConteudo, iRow, sProduto)
                                 End If
                             Else

@@ -125,10 +125,12 @@ Namespace P041
         Public Sub PedidoMontadoNoLayoutDoFornecedor()
             Pedido()
 
-            ' No FTP is set for the supplier: the file is kept in its folder when the user goes on.
+            ' No FTP is set for the supplier: when the user goes on, the order is marked
+            ' transmitted and the file is kept in its folder.
             Dim lAvisos = Comunicar(Nothing)
 
             Assert.Equal({"Atenção"}, lAvisos)
+            Assert.Equal("T", oLoja.Ler("SELECT FLAG_PEDIDO FROM TB_PEDIDO WHERE NRO_PEDIDO = '123'").Rows(0)(0).ToString)
             Assert.Equal({"PEDIDO.TXT"}, Arquivos())
             Assert.Equal("1" & "12345678000190" & "00000123" & "12345 " & vbCrLf &
                          "2" & "7891000000011" & "0002" & vbCrLf &
@@ -195,9 +197,12 @@ Namespace P041
             Comunicar(Nothing)
             Dim sArquivo As String = Nothing, sCodigo As String = Nothing
 
+            ' The order went out the first time, so it is resent; the outgoing file window opens first.
             Comunicar(Sub(f)
-                                            sArquivo = P003.Tela.Controle(Of TextBox)(f, "ArquivoTextBox").Text
-                                            sCodigo = P003.Tela.Controle(Of TextBox)(f, "CodigoTextBox").Text
+                                            If sArquivo Is Nothing Then
+                                                sArquivo = P003.Tela.Controle(Of TextBox)(f, "ArquivoTextBox").Text
+                                                sCodigo = P003.Tela.Controle(Of TextBox)(f, "CodigoTextBox").Text
+                                            End If
                                         End Sub)
 
             Assert.Equal("PEDIDO.TXT", sArquivo)
