@@ -91,12 +91,12 @@ Partial Public Class FormCom002
           End If
         Else
           sRetorno = Mid(sConteudo, iInicio, iTamanho)
-          If iCasas = 0 Then sConteudo = Convert.ToInt32(Convert.ToDecimal(sRetorno))
-          If sConteudo.Length < iTamanho Then sConteudo = objSTR.PadL(sRetorno, iTamanho, " "c)
+          If iCasas = 0 Then sRetorno = Convert.ToInt32(Convert.ToDecimal(sRetorno))
+          If sRetorno.Length < iTamanho Then sRetorno = objSTR.PadL(sRetorno, iTamanho, " "c)
         End If
         If iCasas > 0 Then
           For i As Integer = 0 To iCasas - 1
-            iTamanhoComp += 0
+            iTamanhoComp *= 10
           Next
           Dim decValor As Decimal = Convert.ToDecimal(sRetorno) / iTamanhoComp
           sRetorno = decValor.ToString()
@@ -175,7 +175,7 @@ Partial Public Class FormCom002
   End Function
 
   ''' <summary>
-  ''' Returns False only when dtFalta is empty or the header insert fails. With rows present it
+  ''' Returns False only when dtFalta is empty, no order number is read, or the header insert fails. With rows present it
   ''' returns True even when the totals are zero and nothing is written.
   ''' </summary>
   Private Function InsertPedido(dtFalta As DataTable, sCodLoja As String) As Boolean
@@ -206,6 +206,7 @@ Partial Public Class FormCom002
             sPedidoPed = 1
           End If
         End If
+        If sPedidoPed = String.Empty Then Return False
         _oComando.CommandText = StringConexao.InsertPedido
 
         ' Gross and net are the same sum, since no discounts are applied. For example, 10.50 x 3 +
