@@ -31,6 +31,9 @@ Partial Public Class FormCom002
             decQtdPedido = 0
             decQtdProduto = 0
             decTotalPedido = 0
+            If _frmTabela IsNot Nothing Then
+                _frmTabela.Dispose()
+            End If
             _frmTabela = New FormTabela()
 
             If dtProduto.Rows.Count > 0 AndAlso dtLayout.Rows.Count > 0 Then
@@ -201,12 +204,15 @@ Partial Public Class FormCom002
                                         sInfo = .Item("QTA_PEDIDA")
                                         If Not bPedido Then
                                             decQtdProduto += 1
+                                            bPedido = True
                                         End If
                                         If Not bTotal Then
                                             decQtdPedido += .Item("QTA_PEDIDA")
+                                            bTotal = True
                                         End If
                                         If Not bQtdLinha Then
                                             decTotalPedido += .Item("QTA_PEDIDA") * .Item("VLR_VENDA")
+                                            bQtdLinha = True
                                         End If
                                     Case Corpo_Saida.DESCRICAO_PRODUTO
                                         sInfo = .Item("DSC_PRODUTO").ToString
@@ -227,10 +233,10 @@ Partial Public Class FormCom002
                 Next
 
                 For iD As Integer = 0 To drRodape.Length - 1
-                    ' iValida still holds the last header QTA_REGISTRO here, so the first footer
-                    ' field opens a new line only when its QTA_REGISTRO differs from that value.
-                    If iValida <> drRodape(iD)("QTA_REGISTRO") Then
-                        If iValida >= 0 Then
+                    ' The first footer field always opens a new line when text was already built,
+                    ' since the last product or header line ends there.
+                    If iD = 0 OrElse iValida <> drRodape(iD)("QTA_REGISTRO") Then
+                        If iValida >= 0 OrElse MontaSaida <> String.Empty Then
                             MontaSaida &= ControlChars.CrLf
 
                             iRegistro += 1
@@ -292,6 +298,7 @@ Partial Public Class FormCom002
 
                     frmMsg.rtMensagem.Text = sTexto
                     frmMsg.ShowDialog(Me)
+                    frmMsg.Dispose()
                 End If
 
             End If
