@@ -76,6 +76,13 @@ Partial Public Class FormCom002
 
                 iPosArq = objSTR.RetString(sRecArq(i), ";", 2)
                 faltou = False
+                strFile = String.Empty
+                sNumPed = String.Empty
+                dtFaltaPedido.Rows.Clear()
+                dQtdAtendida = 0
+                dQtdNaoAtendida = 0
+                dTotalAtendidos = 0
+                dTotalNaoAtendidos = 0
                 DrCabe = Nothing
                 DrProd = Nothing
                 drRoda = Nothing
@@ -190,7 +197,7 @@ Partial Public Class FormCom002
                                                 End If
                                             Case "M"
                                                 ' Registro de Observações (mensagens)
-                                                sNumPed = sAuxRec.Substring(1, sAuxRec.Length() - 2) & vbCrLf
+                                                sNumPed &= sAuxRec.Substring(1, sAuxRec.Length() - 2) & vbCrLf
 
                                         End Select
 
@@ -294,9 +301,11 @@ Partial Public Class FormCom002
                                                         bOk = True
                                                     Else
                                                         If Not .sCodProduto.Trim = String.Empty Then
-                                                            _oComando.CommandText = CommandComunicacao.Pedido_Produto(dtPedido.Rows(0).Item("IDE_PEDIDO"), Convert.ToInt64(.sCodProduto), .sCodAlternativo)
+                                                            Dim lCodProduto As Long
+                                                            Dim bNumerico As Boolean = Long.TryParse(.sCodProduto, lCodProduto)
+                                                            If bNumerico Then _oComando.CommandText = CommandComunicacao.Pedido_Produto(dtPedido.Rows(0).Item("IDE_PEDIDO"), lCodProduto, .sCodAlternativo)
                                                             dtProduto = New DataTable
-                                                            If _oAdo.GenericReadSql(dtProduto, _oComando, "Produto") AndAlso dtProduto.Rows.Count > 0 AndAlso dtProduto.Rows(0).Item("QTD") > 0 Then
+                                                            If bNumerico AndAlso _oAdo.GenericReadSql(dtProduto, _oComando, "Produto") AndAlso dtProduto.Rows.Count > 0 AndAlso dtProduto.Rows(0).Item("QTD") > 0 Then
                                                                 bOk = True
                                                                 .sCodProduto = Convert.ToInt64(.sCodProduto)
                                                             ElseIf MessageBox.Show(Me, "Produto de Código " & .sCodProduto & " Não Localizado !" & vbCrLf & "Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.No Then
@@ -382,6 +391,7 @@ Partial Public Class FormCom002
                                                      vbCrLf & "Quantidade De Produto Não Atendido(s) " & dQtdNaoAtendida & _
                                                      vbCrLf & "Quantidade De Itens Atendido(s) " & dTotalAtendidos & _
                                                      vbCrLf & "Quantidade De Itens Não Atendido(s) " & dTotalNaoAtendidos & vbCrLf & "Motivo " & sNumPed, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                                    Receber = True
                                                 Else
                                                     FechaShow(_oMsg)
                                                     MessageBox.Show("Não Foi Possível Finalizar a Entrada dos Produtos !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
