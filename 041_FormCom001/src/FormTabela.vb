@@ -82,7 +82,9 @@ Public Class FormTabela
                         ' base name. Load adds the stamp again when the flag is "S", so saving it
                         ' here would stack another stamp on each reopening. String.Replace removes
                         ' every occurrence, so matching text inside the base name goes too.
-                        strInfo.sArquivo = Trim(strInfo.sArquivo.Replace(sDtPedido.Replace(":", "").Replace(" ", ""), ""))
+                        If sDtPedido <> String.Empty Then
+                            strInfo.sArquivo = Trim(strInfo.sArquivo.Replace(sDtPedido.Replace(":", "").Replace(" ", ""), ""))
+                        End If
                     End If
                     If NroPedNaoRadioButton.Checked = True Then
                         strInfo.sNroPed = "N"
@@ -90,7 +92,9 @@ Public Class FormTabela
                         strInfo.sNroPed = "S"
                         ' Same rule for the order number. With base "PED.txt" and order "123",
                         ' Load shows "PED123.txt" and this saves "PED.txt" again.
-                        strInfo.sArquivo = Trim(strInfo.sArquivo.Replace(sNroPedido, ""))
+                        If sNroPedido <> String.Empty Then
+                            strInfo.sArquivo = Trim(strInfo.sArquivo.Replace(sNroPedido, ""))
+                        End If
                     End If
                 Else
                     If NaoRadioButton.Checked = True Then
@@ -161,6 +165,7 @@ Public Class FormTabela
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F12Button.Enabled = True
         End Try
     End Sub
 
@@ -212,7 +217,7 @@ Public Class FormTabela
                         ' Turning the number off while the date is on removes both and re-adds
                         ' only the date stamp, leaving base, stamp, extension.
                         If SimRadioButton.Checked = True Then
-                            If ArquivoTextBox.Text.IndexOf(sDtPedido.Replace(":", "").Replace(" ", "")) >= 0 Then
+                            If sDtPedido <> String.Empty AndAlso ArquivoTextBox.Text.IndexOf(sDtPedido.Replace(":", "").Replace(" ", "")) >= 0 Then
                                 ArquivoTextBox.Text = ArquivoTextBox.Text.Replace(sDtPedido.Replace(":", "").Replace(" ", ""), "")
                             End If
                             ArquivoTextBox.Text = ArquivoTextBox.Text.Replace(sNroPedido, "")
@@ -237,7 +242,7 @@ Public Class FormTabela
                     ' "09:30", "PED0930.txt" becomes "PED.txt", then "PED123.txt", then
                     ' "PED1230930.txt".
                     If SimRadioButton.Checked = True Then
-                        If ArquivoTextBox.Text.IndexOf(sDtPedido.Replace(":", "").Replace(" ", "")) >= 0 Then
+                        If sDtPedido <> String.Empty AndAlso ArquivoTextBox.Text.IndexOf(sDtPedido.Replace(":", "").Replace(" ", "")) >= 0 Then
                             ArquivoTextBox.Text = ArquivoTextBox.Text.Replace(sDtPedido.Replace(":", "").Replace(" ", ""), "")
                         End If
                         If ArquivoTextBox.Text.IndexOf(sNroPedido) < 0 Then
