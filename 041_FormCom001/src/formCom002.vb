@@ -265,6 +265,7 @@ Partial Public Class FormCom002
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F12Button.Enabled = True
         End Try
     End Sub
 
