@@ -125,6 +125,7 @@ Public Class FormRelatControlados
 
                 rpvControlados.RefreshReport()
             Else
+                Me.oShowAlert.Close()
                 MessageBox.Show("Não Há Dados Para Gerar Relatório !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Me.Close()
             End If
@@ -133,7 +134,11 @@ Public Class FormRelatControlados
             rpvControlados.RefreshReport()
 
         Catch ex As Exception
-            MessageBox.Show("FormRelatControlados_Load", "Atenção!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            If Me.oShowAlert IsNot Nothing AndAlso Not Me.oShowAlert.IsDisposed Then
+                Me.oShowAlert.Close()
+            End If
+            MessageBox.Show(ex.Message, "Erro FormRelatControlados_Load", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Me.Close()
         End Try
 
         rpvControlados.RefreshReport()
