@@ -53,6 +53,7 @@ Partial Class FormDep001
 
     Private Sub DelButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles delButton.Click
         Dim sComandoText As String = Nothing
+        Dim bExcluido As Boolean = False
         Try
             If delButton.Enabled Then
 
@@ -87,6 +88,7 @@ Partial Class FormDep001
                     situLabel.Text = "EXCLUIDO"
                     redoButton.Enabled = True
                     delButton.Enabled = False
+                    bExcluido = True
                     LimpezaButton.Enabled = True
 
                 Else
@@ -98,19 +100,19 @@ Partial Class FormDep001
                 ' Runs after both a successful and a failed update.
                 Lertabela()
 
-                delButton.Enabled = True
+                delButton.Enabled = Not bExcluido
             End If
 
         Catch ex As Exception
 
-            delButton.Enabled = True
+            delButton.Enabled = Not bExcluido
             MessageBox.Show(ex.Message, "Erro DelButton_Click",
                             MessageBoxButtons.OK, MessageBoxIcon.Error,
                             MessageBoxDefaultButton.Button1)
 
         Finally
 
-            If Not delButton.Enabled Then
+            If Not delButton.Enabled AndAlso Not bExcluido Then
                 delButton.Enabled = True
             End If
 
@@ -229,6 +231,10 @@ Partial Class FormDep001
                     ' while the new dependent is pending.
                     bCadastro = True
 
+                Else
+
+                    f4Button.Enabled = True
+
                 End If
 
             End If
@@ -287,6 +293,8 @@ Partial Class FormDep001
         Catch ex As Exception
             f8Button.Enabled = True
             MessageBox.Show(ex.Message, "Erro F8Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oFormLimite.Dispose()
         End Try
 
     End Sub
@@ -408,6 +416,9 @@ Partial Class FormDep001
                 LimpezaButton.Enabled = True
             End If
 
+            MessageBox.Show(ex.Message, "Erro LimpezaButton_Click",
+                            MessageBoxButtons.OK, MessageBoxIcon.Error)
+
         Finally
 
             If Not LimpezaButton.Enabled Then
@@ -455,6 +466,7 @@ Partial Class FormDep001
     Private Sub RedoButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles redoButton.Click
 
         Dim sComandoText As String = Nothing
+        Dim bAtivo As Boolean = False
 
         Try
 
@@ -486,6 +498,7 @@ Partial Class FormDep001
                     situLabel.Text = "ATIVO"
                     delButton.Enabled = True
                     redoButton.Enabled = False
+                    bAtivo = True
                     LimpezaButton.Enabled = False
                 Else
 
@@ -496,10 +509,11 @@ Partial Class FormDep001
                 ' Runs after both a successful and a failed update.
                 Lertabela()
 
-                redoButton.Enabled = True
+                redoButton.Enabled = Not bAtivo
 
             End If
         Catch ex As Exception
+            redoButton.Enabled = Not bAtivo
             MessageBox.Show(ex.Message, "Erro RedoButton_Click",
                             MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         End Try
