@@ -471,6 +471,7 @@ Partial Class FormDep001
         Finally
             ' The wait window is closed even when the report fails.
             Auxiliares.Auxiliar.FechaShow(oMsg)
+            If oFileStream IsNot Nothing Then oFileStream.Close()
         End Try
     End Function
 
