@@ -81,15 +81,17 @@ Partial Friend Class FormDep001
                             '--------------------- Tratamento campo nome
                             sCab = sCab & Auxiliares.Publicas.objSTR.PadR(CStr(.Item("NOME_CONSUMIDOR")), 30, " ") & " "
                             '---------------------Tratamento campo status
-                            If .Item("FLAG_BLOQUEIO") = "A" Then
+                            If .Item("FLAG_BLOQUEIO").ToString = "A" Then
                                 sCab = sCab & Auxiliares.Publicas.objSTR.PadL(("ATIVO"), 9, " ") & " "
                                 iQtdImp = iQtdImp + 1
-                            ElseIf .Item("FLAG_BLOQUEIO") = "B" Then
+                            ElseIf .Item("FLAG_BLOQUEIO").ToString = "B" Then
                                 sCab = sCab & Auxiliares.Publicas.objSTR.PadL(("BLOQUEADO"), 9, " ") & " "
                                 iQtdBlo = iQtdBlo + 1
-                            ElseIf .Item("FLAG_BLOQUEIO") = "E" Then
+                            ElseIf .Item("FLAG_BLOQUEIO").ToString = "E" Then
                                 sCab = sCab & Auxiliares.Publicas.objSTR.PadL(("INATIVO"), 9, " ") & " "
                                 iQtdIna = iQtdIna + 1
+                            Else
+                                sCab = sCab & Space(10)
                             End If
 
                             '--------------------- Tratamento campo ultima compra
