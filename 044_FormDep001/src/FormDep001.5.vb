@@ -23,6 +23,8 @@ Partial Friend Class FormDep001
             ' instead.
             If codigoMaskEdit.Text <> String.Empty And nomeTextBox.Text <> String.Empty Then
 
+                Dim dLimite As Decimal = Decimal.Parse(Me.limiteMaskEdit.Text)
+
                 sTmpOpc = TorneRia.ComandoTxt.Inserir_Consumidor("A")
 
                 oComando.Parameters.Clear()
@@ -75,9 +77,9 @@ Partial Friend Class FormDep001
 
                         .AddWithValue("@CONSUMIDOR ", LTrim(Me.nomeTextBox.Text).Replace("'", ""))
                         .AddWithValue("@TIPOCONSUMIDOR ", "X")
-                        ' Decimal.Parse throws on a blank or non-numeric limit. The Catch below
-                        ' then shows the message, and insert "B" is not run.
-                        .AddWithValue("@VLRLIMITE ", Decimal.Parse(Me.limiteMaskEdit.Text))
+                        ' The limit was parsed before insert "A". A blank or non-numeric limit
+                        ' throws there, the Catch below shows the message, and nothing is written.
+                        .AddWithValue("@VLRLIMITE ", dLimite)
                         .AddWithValue("@OBSERVACAO ", Me.situacaoTextBox.Text.Replace("'", ""))
                         If Me.BloqueadoCheckBox.Checked Then
                             .AddWithValue("@BLOQUEIO ", "B")
@@ -476,11 +478,11 @@ Partial Friend Class FormDep001
     ''' if it is a digit or a control key such as Backspace.
     ''' </summary>
     Private Sub CepTextBox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles cepTextBox.KeyPress
-        Dim cep As FormCep001
-        cep = New FormCep001
+        Dim cep As FormCep001 = Nothing
 
         Try
             If e.KeyChar = ChrW(13) Then
+                cep = New FormCep001
 
                 ' The hyphen is removed before the postal code is passed to the dialog.
                 cep.CepTextBox.Text = Trim(cepTextBox.Text).Replace("-", "")
@@ -510,6 +512,10 @@ Partial Friend Class FormDep001
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro CepTextbox_KeyPress", MessageBoxButtons.OK, MessageBoxIcon.Stop)
+        Finally
+            If cep IsNot Nothing Then
+                cep.Dispose()
+            End If
         End Try
     End Sub
 
