@@ -242,7 +242,7 @@ Public Class Formdep002
 
                 Else
                     sCodigo = "Ver DEPDEP"
-                    If drdepdep.Length > 0 Then
+                    If drdepdep IsNot Nothing AndAlso drdepdep.Length > 0 Then
                         sCodigo = "Verifica Alteração"
                         If sTabela <> sTela Then
                             If MessageBox.Show("Gravar Alterações ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
@@ -692,6 +692,9 @@ Public Class Formdep002
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro imprime", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
+            If stream IsNot Nothing Then
+                stream.Close()
+            End If
             Auxiliar.FechaShow(ofrmshow)
         End Try
     End Sub
@@ -947,7 +950,7 @@ Public Class Formdep002
                     redoButton.Enabled = True
                 End If
 
-                Diversos.GetDebitoSaldoDependente(sCodigoCli, Trim(.Item("cod_consumidor").ToString), CDec(.Item("vlr_limite").ToString), debito, saldo, GenericCommand.GenericConnection, False)
+                Diversos.GetDebitoSaldoDependente(sCodigoCli, Trim(.Item("cod_consumidor").ToString), If(.Item("vlr_limite") Is DBNull.Value, 0D, CDec(.Item("vlr_limite").ToString)), debito, saldo, GenericCommand.GenericConnection, False)
 
                 debitoValorLabel.Text = debito
                 valor(nada, debitoValorLabel.Text, 8)
