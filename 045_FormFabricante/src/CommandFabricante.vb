@@ -42,7 +42,7 @@ Public Class CommandFabricante
                                       " TB_FABRICANTE.DSC_FANTASIA LIKE '" & Literal(Trim(sPesquisa)) & "%' "
                     End If
                     Fabricante += " AND TB_PRODUTO_FORNECEDOR.COD_PRODUTO = '" & Literal(Trim(sCodProduto)) & "' "
-                    Fabricante += " AND COD_FABRICANTE <> ' ' "
+                    Fabricante += " AND TB_PRODUTO_FORNECEDOR.COD_FABRICANTE <> ' ' "
                 Case "B"
                     Fabricante = " SELECT " & _
                                  " DSC_FANTASIA, " & _
@@ -406,15 +406,14 @@ Public Class CommandFabricante
 
     Public Shared Function SelectFtp() As String
         Try
-            ' Passwords are stored as VARBINARY and read back through CONVERT(VARCHAR). Neither
-            ' conversion gives a length, so SQL Server's default of 30 applies and only the first
-            ' 30 characters survive the round trip. A NULL timer, passive flag or communication
-            ' flag comes back as 0, 'N' or 'F'.
+            ' Passwords are converted to VARBINARY(MAX) and read back through CONVERT(VARCHAR(MAX)),
+            ' so the whole text survives the round trip. A NULL timer, passive flag or
+            ' communication flag comes back as 0, 'N' or 'F'.
             SelectFtp = " SELECT " & _
                         " IDE_ARQUIVO_FTP, " & _
                         " COD_FABRICANTE, " & _
                         " DSC_ARQUIVO_FTP, " & _
-                        " CONVERT(VARCHAR,PWD_ARQUIVO_FTP) AS PWD_ARQUIVO_FTP, " & _
+                        " CONVERT(VARCHAR(MAX),PWD_ARQUIVO_FTP) AS PWD_ARQUIVO_FTP, " & _
                         " DSC_ARQUIVO, " & _
                         " DSC_USUARIO, " & _
                         " FLAG_ARQUIVO_FTP, " & _
@@ -454,7 +453,7 @@ Public Class CommandFabricante
                         " VALUES( " & vbCrLf & _
                         "'" & Literal(sCodFab) & "', " & vbCrLf & _
                         "'" & Literal(sFtp) & "', " & vbCrLf & _
-                        " CONVERT(VARBINARY, '" & Literal(sPwd) & "'), " & vbCrLf & _
+                        " CONVERT(VARBINARY(MAX), '" & Literal(sPwd) & "'), " & vbCrLf & _
                         "'" & Literal(sArquivo) & "', " & vbCrLf & _
                         "'" & Literal(sFlag) & "', " & vbCrLf & _
                         "'" & Literal(sUsuario) & "', " & vbCrLf & _
@@ -478,7 +477,7 @@ Public Class CommandFabricante
             UpdateFtp = " UPDATE TB_ARQUIVO_FTP SET " & _
                         " COD_FABRICANTE = '" & Literal(sCodFab) & "' , " & _
                         " DSC_ARQUIVO_FTP = '" & Literal(sFtp) & "' , " & _
-                        " PWD_ARQUIVO_FTP = CONVERT(VARBINARY,'" & Literal(sPwd) & "') , " & _
+                        " PWD_ARQUIVO_FTP = CONVERT(VARBINARY(MAX),'" & Literal(sPwd) & "') , " & _
                         " DSC_ARQUIVO = '" & Literal(sArquivo) & "' , " & _
                         " FLAG_ARQUIVO_FTP = '" & Literal(sFlag) & "', " & _
                         " DSC_USUARIO = '" & Literal(sUsuario) & "', " & _
