@@ -153,6 +153,8 @@ Partial Public Class FormFor001
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Desconto Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             DescontoButton.Enabled = True
+        Finally
+            _frmDesc000.Dispose()
         End Try
     End Sub
 
@@ -179,6 +181,8 @@ Partial Public Class FormFor001
                         Preenche()
                     End If
 
+                Else
+                    ExcluirButton.Enabled = True
                 End If
             End If
         Catch ex As Exception
@@ -285,6 +289,8 @@ Partial Public Class FormFor001
         Catch ex As Exception
             MessageBox.Show(ex.Message, "F5 Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             F5Button.Enabled = True
+        Finally
+            _frmFor003.Dispose()
         End Try
     End Sub
 
