@@ -114,6 +114,7 @@ Partial Public Class FormFor001
             End If
             Almevik.ProPublicas.FillCombo(EstadoComboBox, "UF", False, "", Nothing)
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro Fillcombo", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
