@@ -153,18 +153,16 @@ Partial Public Class FormFor001
                 MessageBox.Show("Fábricante Não Cadastrado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             Else
+                LerTabela()
                 Return True
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro Inserir", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             Return False
         Finally
-            ' Runs whether the insert succeeded, returned False or threw. The saved snapshot is
-            ' therefore refreshed from the screen as it stands, and the screen then reads as
-            ' unchanged even after a save that did not go through.
-            LerTabela()
-            ' Closes the wait message opened above in every outcome, after the snapshot has been
-            ' refreshed.
+            ' The saved snapshot is refreshed only after a successful insert, so a save that did
+            ' not go through still leaves the screen marked as changed.
+            ' Closes the wait message opened above in every outcome.
             Auxiliar.FechaShow(_oMsg)
         End Try
 
@@ -383,6 +381,7 @@ Partial Public Class FormFor001
             PrecoTextBox.Text = String.Empty
             PedidoEnviarTextBox.Text = String.Empty
             PedidoReceberTextBox.Text = String.Empty
+            ProgramaTextBox.Text = String.Empty
             NotaTextBox.Text = String.Empty
             ParamEnviarTextBox.Text = String.Empty
             ParamReceberTextBox.Text = String.Empty
