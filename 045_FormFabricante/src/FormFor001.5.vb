@@ -223,8 +223,9 @@ Partial Public Class FormFor001
                 ' Several matches open the browser to pick one. If it returns Nothing, the screen
                 ' keeps what it already showed.
                 If _dtTable.Rows.Count > 1 Then
-                    _drFabricante = _oBrowser.BrowseTable(_dtTable, "FABRICANTE", "F", False, False, False, True, True, False, False)
-                    If _drFabricante IsNot Nothing Then
+                    Dim drEscolhido As DataRow = _oBrowser.BrowseTable(_dtTable, "FABRICANTE", "F", False, False, False, True, True, False, False)
+                    If drEscolhido IsNot Nothing Then
+                        _drFabricante = drEscolhido
                         Preenche()
                     End If
                 Else
@@ -267,9 +268,9 @@ Partial Public Class FormFor001
             If F4Button.Enabled = True Then
                 If _drFabricante IsNot Nothing Then
                     If _drFabricante("STATUS_FABRICANTE").ToString = "A" Then
-                        AtivaButton.Enabled = F4Button.Enabled
-                    Else
                         ExcluirButton.Enabled = F4Button.Enabled
+                    Else
+                        AtivaButton.Enabled = F4Button.Enabled
                     End If
                 End If
             End If
