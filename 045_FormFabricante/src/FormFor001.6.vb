@@ -219,7 +219,7 @@ Partial Public Class FormFor001
     ''' shows an error when Atualizar returns False.
     ''' </summary>
     Private Sub VerMudanca()
-        ' Any exception raised in this block, including one from Atualizar, is swallowed with no
+        ' Any exception raised in this block, including one from Atualizar, is shown in an error
         ' message.
         Try
             Call Lertela()
@@ -235,7 +235,7 @@ Partial Public Class FormFor001
                 End If
             End If
         Catch ex As Exception
-
+            MessageBox.Show(Me, ex.Message, "Erro VerMudanca", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
