@@ -12,7 +12,7 @@ Partial Public Class FormFor001
     Private Sub FormFab_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             ' Each function key is routed to the matching button handler with a fresh EventArgs.
-            ' Any exception raised by a handler is swallowed by the empty Catch.
+            ' Any exception raised by a handler is reported in a message box.
             Select Case e.KeyValue
                 Case Keys.F3
                     F3Button_Click(sender, New System.EventArgs)
@@ -32,6 +32,7 @@ Partial Public Class FormFor001
                     F12Button_Click(sender, New System.EventArgs)
             End Select
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro FormFab_KeyDown", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -138,6 +139,8 @@ Partial Public Class FormFor001
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro CepTextBox_Validated", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            Cep.Dispose()
         End Try
     End Sub
 
