@@ -90,6 +90,7 @@ Public Class FormImprime
         Finally
             ' The alert is closed on every path, including errors.
             Auxiliares.Auxiliar.FechaShow(oMsg)
+            frmLinha.Dispose()
         End Try
     End Sub
 
@@ -171,6 +172,8 @@ Public Class FormImprime
             Auxiliares.Auxiliar.FechaShow(oMsg)
             Auxiliares.SReport.EnvImp("Relatório Gerado Com Sucesso !", sImp, sPath, Me, "")
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro For001",
+                            MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         Finally
             If Not fFile Is Nothing Then
                 fFile.Close()
