@@ -200,7 +200,7 @@ Partial Public Class FormLay00
             ' nothing is read.
             _oComando.CommandText = CommandFabricante.SelectRegistroUnico(bRegistro)
             If (bRegistro) AndAlso (iQtaArquivoLayout <= 0) Then
-                Return False
+                Return String.Empty
             End If
             With _oComando.Parameters
                 .Clear()
