@@ -223,9 +223,9 @@ Partial Public Class FormLay00
                                     RegistroLabel.Text = RegistroLabel.Text.Substring(0, Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j))) + objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", j)), CChar(Trim(.Item("FLAG_TIPO")))) + RegistroLabel.Text.Substring(Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j)), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", j)))
                                 Else
                                     ' The piece starts inside the preview but ends past it, and
-                                    ' the gap is measured from its start to the current end.
-                                    ' Example: length 10, start 7 gives 3 spaces and length 13.
-                                    iEspaco = RegistroLabel.Text.Length - Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j))
+                                    ' the gap is measured from the current end to the piece's end.
+                                    ' Example: length 10, start 7, size 6 gives 3 spaces and length 13.
+                                    iEspaco = Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", j)) - RegistroLabel.Text.Length
                                     If iEspaco > 0 Then
                                         RegistroLabel.Text += objSTR.PadL(CStr(""), iEspaco, Chr(32))
                                     End If
@@ -309,8 +309,9 @@ Partial Public Class FormLay00
     Private Sub CarregaRegistro()
         Dim dtReg As New DataTable
         Try
-            ' Records belong to the FTP row, so without _drFtp nothing is queried and the list is
-            ' not cleared.
+            ' Records belong to the FTP row, so without _drFtp nothing is queried and the list
+            ' holds only ADICIONAR.
+            RegistrosComboBox.Items.Clear()
             If Not _drFtp Is Nothing Then
                 _oComando.CommandText = CommandFabricante.SelectRegistroUnico(False)
                 With _oComando.Parameters
@@ -343,6 +344,7 @@ Partial Public Class FormLay00
     Private Function DeletaCampos() As Boolean
         Try
             Dim bExclui As Boolean = False
+            _oComando.CommandText = String.Empty
             If _dtDelete.Rows.Count > 0 Then
                 PegaQtaRegistro(False)
                 ' Cleared so the batch holds only the delete statements built in the loop.
