@@ -86,12 +86,12 @@ Partial Public Class FormLay00
 
                 .Columns.Add("QTACAMPO", "TAMANHO")
                 .Columns("QTACAMPO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("QTACAMPO").ValueType = Type.GetType("Integer")
+                .Columns("QTACAMPO").ValueType = GetType(Integer)
                 .Columns("QTACAMPO").Visible = False
 
                 .Columns.Add("IDE_CAMPO", "")
                 .Columns("IDE_CAMPO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("IDE_CAMPO").ValueType = Type.GetType("Integer")
+                .Columns("IDE_CAMPO").ValueType = GetType(Integer)
                 .Columns("IDE_CAMPO").Visible = False
 
                 .Columns.Add("Fixo", "Fixo")
@@ -120,7 +120,7 @@ Partial Public Class FormLay00
 
                 .Columns.Add("Casas", "Casas")
                 .Columns("Casas").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Casas").ValueType = Type.GetType("Integer")
+                .Columns("Casas").ValueType = GetType(Integer)
                 .Columns("Casas").Visible = False
 
                 .Columns.Add("Separador", "Separador")
@@ -129,7 +129,7 @@ Partial Public Class FormLay00
 
                 .Columns.Add("Seq", "Seq.")
                 .Columns("Seq").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Seq").ValueType = Type.GetType("Integer")
+                .Columns("Seq").ValueType = GetType(Integer)
                 .Columns("Seq").Visible = False
 
                 .Columns.Add("Alteracao", "Alt.")
@@ -138,12 +138,12 @@ Partial Public Class FormLay00
 
                 .Columns.Add("InicioAnt", "Inicio")
                 .Columns("InicioAnt").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("InicioAnt").ValueType = Type.GetType("Integer")
+                .Columns("InicioAnt").ValueType = GetType(Integer)
                 .Columns("InicioAnt").Visible = False
 
                 .Columns.Add("FinalAnt", "Final")
                 .Columns("FinalAnt").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("FinalAnt").ValueType = Type.GetType("Integer")
+                .Columns("FinalAnt").ValueType = GetType(Integer)
                 .Columns("FinalAnt").Visible = False
 
             End With
@@ -396,6 +396,7 @@ Partial Public Class FormLay00
                                 sAuxiliar = String.Empty
                             End If
                         Next
+                        sAuxiliar = RegistroLabel.Text
                     Else
                         sAuxiliar = RegistroLabel.Text
                         ' If the preview is not long enough to reach Inicio, it is padded with
@@ -463,7 +464,7 @@ Partial Public Class FormLay00
 
                             If .Item("Tamanho").ToString.IndexOf(";") >= 0 Then
                                 For iParte As Integer = 1 To objSTR.Occurs(.Item("Tamanho").ToString, ";")
-                                    sAuxiliar = RegistroLabel.Text & objSTR.PadL(sTipo, Convert.ToInt32(objSTR.RetString(.Item("Tamanho").ToString, ";", iParte)), CChar(sTipo))
+                                    sAuxiliar = sAuxiliar & objSTR.PadL(sTipo, Convert.ToInt32(objSTR.RetString(.Item("Tamanho").ToString, ";", iParte)), CChar(sTipo))
                                 Next
                             Else
                                 sAuxiliar = sAuxiliar & objSTR.PadL(sTipo, Convert.ToInt32(.Item("Tamanho")), CChar(sTipo))
@@ -559,7 +560,7 @@ Partial Public Class FormLay00
 
                 With _drFtp
 
-                    If Trim(FtpSenhaTextBox.Text) <> .Item("DSC_ARQUIVO_FTP").ToString _
+                    If Trim(FtpTextBox.Text) <> .Item("DSC_ARQUIVO_FTP").ToString _
                     OrElse Trim(FtpSenhaTextBox.Text) <> .Item("PWD_ARQUIVO_FTP").ToString _
                     OrElse Trim(ArquivoTextBox.Text) <> .Item("DSC_ARQUIVO").ToString _
                     OrElse Trim(UsuarioTextBox.Text) <> .Item("DSC_USUARIO").ToString _
