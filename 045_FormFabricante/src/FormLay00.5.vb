@@ -238,6 +238,10 @@ Partial Public Class FormLay00
                 ' This must run before the command text is cleared, because PegaQtaRegistro may
                 ' replace _oComando's text and parameters with its own query.
                 iQta = PegaQtaRegistro()
+                If iQta < 0 Then
+                    MessageBox.Show("Registro Não Gravado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Exit Function
+                End If
                 _oComando.CommandText = String.Empty
                 For Each drReg As DataRow In _dtReg.Rows
                     If drReg("INICIO").ToString <> String.Empty AndAlso
