@@ -31,6 +31,7 @@ Partial Public Class FormLay00
                     FinalTextBox.Text = String.Empty
                     CompletarTextBox.Text = String.Empty
                     TamanhoTextBox.Text = String.Empty
+                    CasasTextBox.Text = String.Empty
                     ' FIXO is routed by FLAGTIPO: H goes to the time box, A to the date box,
                     ' anything else to the description.
                     If .Cells("FLAGTIPO").Value <> "H" AndAlso .Cells("FLAGTIPO").Value <> "A" Then
