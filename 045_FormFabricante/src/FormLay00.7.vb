@@ -102,7 +102,7 @@ Partial Public Class FormLay00
                             MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         ElseIf Convert.ToInt32(FinalTextBox.Text) < RegistroLabel.Text.Length AndAlso Trim(RegistroLabel.Text.Substring(Convert.ToInt32(InicioTextBox.Text), Convert.ToInt32(TamanhoTextBox.Text))) <> String.Empty Then
                             MessageBox.Show("Registro Já Existente na Posição !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        ElseIf Convert.ToInt32(FinalTextBox.Text) > RegistroLabel.Text.Length AndAlso Convert.ToInt32(InicioTextBox.Text) < RegistroLabel.Text.Length AndAlso Trim(RegistroLabel.Text.Substring(Convert.ToInt32(InicioTextBox.Text), (RegistroLabel.Text.Length - Convert.ToInt32(InicioTextBox.Text)))) <> String.Empty Then
+                        ElseIf Convert.ToInt32(FinalTextBox.Text) >= RegistroLabel.Text.Length AndAlso Convert.ToInt32(InicioTextBox.Text) < RegistroLabel.Text.Length AndAlso Trim(RegistroLabel.Text.Substring(Convert.ToInt32(InicioTextBox.Text), (RegistroLabel.Text.Length - Convert.ToInt32(InicioTextBox.Text)))) <> String.Empty Then
                             MessageBox.Show("Registro Já Existente na Posição !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Else
                             _accepted = True
@@ -168,9 +168,9 @@ Partial Public Class FormLay00
                     Else
                         VerificaRegistro = UpdateRegistro()
                         ' Fields removed with Delete in the grid wait in _dtDelete and are only
-                        ' removed here. The result of DeletaCampos replaces that of
-                        ' UpdateRegistro.
-                        If _dtDelete.Rows.Count > 0 Then
+                        ' removed here. When the update succeeds, the result of DeletaCampos
+                        ' replaces that of UpdateRegistro.
+                        If VerificaRegistro AndAlso _dtDelete.Rows.Count > 0 Then
                             VerificaRegistro = DeletaCampos()
                         End If
                     End If
@@ -212,6 +212,7 @@ Partial Public Class FormLay00
                                 _sModifica = "N"
 
                             Case Else
+                                _sModifica = String.Empty
                                 RegistrosComboBox.Select()
                         End Select
 
@@ -428,6 +429,7 @@ Partial Public Class FormLay00
                         _oVerifica = New FormVerifica
                         _oVerifica.dtReg = _dtReg
                         _oVerifica.ShowDialog()
+                        _oVerifica.Dispose()
                     End If
 
                 Case Keys.F12
