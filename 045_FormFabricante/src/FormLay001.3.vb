@@ -34,9 +34,9 @@ Partial Public Class FormLay001
                 ' keeps its previous rows and the message is shown.
                 If _sql.GenericReadSql(dtTemp, _oComando, "Campos") = True AndAlso dtTemp.Rows.Count > 0 Then
                     Me.CampoDataGridView.Rows.Clear()
-                    ' DoEvents lets the emptied grid repaint before the rows are added. It also
-                    ' runs any queued user input at this point.
-                    Application.DoEvents()
+                    ' Update lets the emptied grid repaint before the rows are added, without
+                    ' running any queued user input at this point.
+                    Me.CampoDataGridView.Update()
                     Me.CampoDataGridView.Refresh()
                     For iLinha As Integer = 0 To dtTemp.Rows.Count - 1
                         With dtTemp.Rows(iLinha)
@@ -232,7 +232,7 @@ Partial Public Class FormLay001
                                 ElseIf Convert.ToInt32(objSTR.RetString(.Item("NUM_FINAL"), ";", index)) <= Me.RegistroLabel.Text.Length Then
                                     Me.RegistroLabel.Text = Me.RegistroLabel.Text.Substring(0, Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index))) &
                            objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)), Trim(.Item("FLAG_TIPO"))) &
-                           Me.RegistroLabel.Text.Substring(Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index)), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)))
+                           Me.RegistroLabel.Text.Substring(Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)))
                                 Else
                                     iTamanho = Me.RegistroLabel.Text.Length - Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index))
                                     If iTamanho > 0 Then
@@ -264,7 +264,7 @@ Partial Public Class FormLay001
                             ElseIf Convert.ToInt32(.Item("NUM_FINAL")) <= Me.RegistroLabel.Text.Length Then
                                 Me.RegistroLabel.Text = Me.RegistroLabel.Text.Substring(0, Convert.ToInt32(.Item("NUM_INICIO"))) &
                                objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(.Item("NUM_TAMANHO")), Trim(.Item("FLAG_TIPO"))) &
-                               Me.RegistroLabel.Text.Substring(Convert.ToInt32(.Item("NUM_INICIO")), Convert.ToInt32(.Item("NUM_TAMANHO")))
+                               Me.RegistroLabel.Text.Substring(Convert.ToInt32(.Item("NUM_INICIO")) + Convert.ToInt32(.Item("NUM_TAMANHO")))
                             Else
                                 ' NUM_FINAL lies past the end of the preview here, so spaces are
                                 ' added up to one position beyond it. That keeps the
@@ -375,6 +375,7 @@ Partial Public Class FormLay001
         Try
             Dim bRet As Boolean = False
 
+            _oComando.CommandText = String.Empty
             If _dtDelete.Rows.Count > 0 Then
                 PegaQtaRegistro(False)
 
