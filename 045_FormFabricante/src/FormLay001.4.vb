@@ -461,7 +461,7 @@ Partial Public Class FormLay001
 
                             If .Item("Tamanho").ToString.IndexOf(";") >= 0 Then
                                 For k As Integer = 1 To objSTR.Occurs(.Item("Tamanho").ToString, ";")
-                                    sLayout = RegistroLabel.Text & objSTR.PadL(sTipo, Convert.ToInt32(objSTR.RetString(.Item("Tamanho").ToString, ";", k)), sTipo)
+                                    sLayout = sLayout & objSTR.PadL(sTipo, Convert.ToInt32(objSTR.RetString(.Item("Tamanho").ToString, ";", k)), sTipo)
                                 Next
                             Else
                                 sLayout = sLayout & objSTR.PadL(sTipo, Convert.ToInt32(.Item("Tamanho")), sTipo)
@@ -548,7 +548,7 @@ Partial Public Class FormLay001
 
                 With _drFtp
 
-                    If Not Trim(FtpSenhaTextBox.Text) = .Item("DSC_ARQUIVO_FTP").ToString OrElse
+                    If Not Trim(FtpTextBox.Text) = .Item("DSC_ARQUIVO_FTP").ToString OrElse
                        Not Trim(FtpSenhaTextBox.Text) = .Item("PWD_ARQUIVO_FTP").ToString OrElse
                        Not Trim(ArquivoTextBox.Text) = .Item("DSC_ARQUIVO").ToString OrElse
                        Not Trim(UsuarioTextBox.Text) = .Item("DSC_USUARIO").ToString OrElse
