@@ -24,6 +24,7 @@ Partial Public Class FormLay001
                         FinalTextBox.Text = String.Empty
                         CompletarTextBox.Text = String.Empty
                         TamanhoTextBox.Text = String.Empty
+                        CasasTextBox.Text = String.Empty
                         ' FIXO is routed by FLAGTIPO: "H" to the time box, "A" to the date box,
                         ' and anything else to the description box.
                         If .Cells("FLAGTIPO").Value <> "H" AndAlso .Cells("FLAGTIPO").Value <> "A" Then
@@ -54,8 +55,8 @@ Partial Public Class FormLay001
                         ElseIf .Cells("Separador").Value = "V" Then
                             VirgulaRadioButton.Checked = True
                         End If
-                        ' CasasTextBox is written only when CASAS is above zero and is not cleared
-                        ' above.
+                        ' CasasTextBox is cleared above and written only when CASAS is above
+                        ' zero.
                         If .Cells("CASAS").Value > 0 Then
                             CasasTextBox.Text = CStr(.Cells("CASAS").Value)
                         End If
