@@ -62,11 +62,11 @@ Partial Public Class FormLay001
                     End If
                     Dim iCont As Integer = objSTR.Occurs(TamanhoTextBox.Text, ";")
                     Dim iLoop As Integer
-                    ' Runs once per ';' in TamanhoTextBox, with RetString indexed from 1. A zero
-                    ' size is rejected, and a positive size must equal end - start + 1 for that
+                    ' Runs once per ';' in TamanhoTextBox, with RetString indexed from 1. A zero or
+                    ' negative size is rejected, and a positive size must equal end - start + 1 for that
                     ' segment.
                     For iLoop = 1 To iCont
-                        If Convert.ToInt32(objSTR.RetString(TamanhoTextBox.Text, ";", iLoop)) = 0 OrElse
+                        If Convert.ToInt32(objSTR.RetString(TamanhoTextBox.Text, ";", iLoop)) <= 0 OrElse
                             (Convert.ToInt32(objSTR.RetString(TamanhoTextBox.Text, ";", iLoop)) > 0 AndAlso
                              Convert.ToInt32(objSTR.RetString(TamanhoTextBox.Text, ";", iLoop)) <> (Convert.ToInt32(objSTR.RetString(FinalTextBox.Text, ";", iLoop)) - Convert.ToInt32(objSTR.RetString(InicioTextBox.Text, ";", iLoop)) + 1)) Then
                             MessageBox.Show("Valor Inválido !" & iLoop & ".", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -86,7 +86,7 @@ Partial Public Class FormLay001
                             MessageBox.Show("Valor Inválido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         ElseIf Convert.ToInt32(FinalTextBox.Text) < RegistroLabel.Text.Length AndAlso Trim(RegistroLabel.Text.Substring(Convert.ToInt32(InicioTextBox.Text), Convert.ToInt32(TamanhoTextBox.Text))) <> String.Empty Then
                             MessageBox.Show("Registro Já Existente na Posição !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        ElseIf Convert.ToInt32(FinalTextBox.Text) > RegistroLabel.Text.Length AndAlso
+                        ElseIf Convert.ToInt32(FinalTextBox.Text) >= RegistroLabel.Text.Length AndAlso
                             Convert.ToInt32(InicioTextBox.Text) < RegistroLabel.Text.Length AndAlso
                             Trim(RegistroLabel.Text.Substring(Convert.ToInt32(InicioTextBox.Text), RegistroLabel.Text.Length - Convert.ToInt32(InicioTextBox.Text))) <> String.Empty Then
                             MessageBox.Show("Registro Já Existente na Posição !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -144,7 +144,7 @@ Partial Public Class FormLay001
                         bRetorno = InsertRegistro()
                     Else
                         bRetorno = UpdateRegistro()
-                        If _dtDelete.Rows.Count > 0 Then
+                        If bRetorno AndAlso _dtDelete.Rows.Count > 0 Then
                             ' When fields were queued for deletion, bRetorno takes the delete
                             ' result.
                             bRetorno = DeletaCampos()
@@ -258,8 +258,10 @@ Partial Public Class FormLay001
             If e.KeyValue = Keys.Enter Then
                 _bFinaliza = False
                 ' The grid stays disabled while the field is being edited. Escape re-enables it.
-                CampoDataGridView.Enabled = False
-                HabTipo(CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("FLAGTIPO").Value)
+                If CampoDataGridView.CurrentRow IsNot Nothing Then
+                    CampoDataGridView.Enabled = False
+                    HabTipo(CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("FLAGTIPO").Value)
+                End If
                 e.SuppressKeyPress = True
             ElseIf e.KeyValue = Keys.Delete Then
                 ' Deleting is allowed only in modify mode. Other rows are never removed from the
@@ -500,8 +502,8 @@ Partial Public Class FormLay001
                         TamanhoTextBox.Enabled OrElse CompletarTextBox.Enabled OrElse
                         DataComboBox.Enabled OrElse HoraComboBox.Enabled Then
                         ' The prompt names the description of the current grid row. With no
-                        ' current row the call throws, and the catch below reports it.
-                        If MessageBox.Show("Confirma Cancelar ? " & CampoDataGridView.Rows(CampoDataGridView.CurrentRow.Index).Cells("Descricao").Value & "?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
+                        ' current row the description is left out.
+                        If MessageBox.Show("Confirma Cancelar ? " & If(CampoDataGridView.CurrentRow Is Nothing, String.Empty, CampoDataGridView.CurrentRow.Cells("Descricao").Value) & "?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
                             _bVerifica = True
                             LimpaRegistro(False)
                             CamposInformacao(False)
