@@ -54,7 +54,7 @@ Public Class FormSelHist
                                 dQtdDia -= .Item("QTD_PEDIDO")
                             End If
                         Else
-                            Exit Sub
+                            Continue For
                         End If
                     End With
                 Next
@@ -169,20 +169,25 @@ Public Class FormSelHist
                         ' Totals are then reset and the new key is taken from this row before its
                         ' values are counted.
                         CalcAcerto()
-                        PreencheLinha(dtProd.Rows(a))
+                        PreencheLinha(dtProd.Rows(a - 1))
                         IniVariaveis()
                         If sData = String.Empty Then sData = Trim(.Item("DTA_MOVIMENTACAO").ToString)
                         If sCodProd = String.Empty Then sCodProd = Trim(.Item("COD_PRODUTO").ToString)
                         CalcValores(dtProd.Rows(a))
+                        If a = dtProd.Rows.Count - 1 Then
+                            CalcAcerto()
+                            PreencheLinha(dtProd.Rows(a))
+                        End If
                     End If
                 End With
             Next
             MontaCabecalho()
+            Auxiliar.FechaShow(oMsg)
             Imprimir = True
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F7ImprimirButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ' The alert is closed only on failure.
+            ' On failure the alert is closed here.
             Auxiliar.FechaShow(oMsg)
             Imprimir = False
         End Try
@@ -230,6 +235,7 @@ Public Class FormSelHist
                 sLinha &= sAux
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -262,6 +268,7 @@ Public Class FormSelHist
                 IniVariaveis()
             End With
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
