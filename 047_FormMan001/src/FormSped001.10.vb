@@ -123,7 +123,7 @@ Partial Public Class FormSped001
             ' discarded.
             If Char.IsDigit(e.KeyChar) = False AndAlso Char.IsControl(e.KeyChar) = False AndAlso e.KeyChar <> ChrW(Keys.Enter) AndAlso e.KeyChar <> "," Then
                 e.Handled = True
-            ElseIf sender.name.ToString.ToUpper <> "CFOPTEXTBOX" AndAlso sender.name.ToString.ToUpper <> "CNPJTEXTBOX" AndAlso sender.name.ToString.ToUpper <> "NOTATEXTBOX" Then
+            ElseIf sender.name.ToString.ToUpper <> "CFOPTEXTBOX" AndAlso sender.name.ToString.ToUpper <> "CNPJTEXTBOX" AndAlso sender.name.ToString.ToUpper <> "CNPJCPFTRANSTEXTBOX" AndAlso sender.name.ToString.ToUpper <> "NOTATEXTBOX" Then
                 Select Case sender.name.toupper
                     Case "BASETEXTBOX"
                         ' Dots are dropped as thousands separators and the comma becomes a decimal
@@ -304,7 +304,7 @@ Partial Public Class FormSped001
                                     _bCalc = True
 
                                 End If
-                            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 27 Then
+                            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 Then
                                 FormatVal.Valor(e, oTextBox, False, 2)
 
                                 If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 Then
