@@ -250,6 +250,12 @@ Partial Public Class FormSped001
                                     RelacionadoTextBox.Select()
                                 End If
                             Else
+                                Select Case _sTipoRel
+                                    Case "F" : sTipo = "Fabricante"
+                                    Case "L" : sTipo = "Loja"
+                                    Case "C" : sTipo = "Cliente"
+                                End Select
+
                                 MessageBox.Show(sTipo & " Não Localizado !", "Atenção", MessageBoxButtons.OK,
                                                 MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                                 _drRelacionado = Nothing
