@@ -314,7 +314,7 @@ Partial Public Class FormSped001
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F9SairButton", MessageBoxButtons.OK,
                 MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            F9SairButton.Enabled = False
+            F9SairButton.Enabled = True
         End Try
     End Sub
 
@@ -458,7 +458,7 @@ Partial Public Class FormSped001
 
     ''' <summary>
     ''' Appends one insert statement per grid row to sComand, which the caller executes. Errors are
-    ''' shown here and not rethrown.
+    ''' shown here and then rethrown.
     ''' </summary>
     Private Sub AddProdNota(ByRef sComand As String)
 
@@ -496,6 +496,7 @@ Partial Public Class FormSped001
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro addProd", MessageBoxButtons.OK,
                MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+            Throw
         End Try
     End Sub
 
