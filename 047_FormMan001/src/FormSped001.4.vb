@@ -130,21 +130,21 @@ Partial Public Class FormSped001
             oColDesconto.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ' If _oFontMin has not been set, the cells fall back to the grid's own font.
             oColDesconto.DefaultCellStyle.Font = _oFontMin
-            oColDesconto.ValueType = Type.GetType("Decimal")
+            oColDesconto.ValueType = GetType(Decimal)
 
             oColReceb.Name = "RECEBIDO"
             oColReceb.HeaderText = "RECEBIDO"
             oColReceb.Width = 73
             oColReceb.DefaultCellStyle.Font = _oFontMin
             oColReceb.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColReceb.ValueType = Type.GetType("Decimal")
+            oColReceb.ValueType = GetType(Decimal)
 
             oColUnit.Name = "UNITARIO"
             oColUnit.HeaderText = "UNITÁRIO"
             oColUnit.Width = 73
             oColUnit.DefaultCellStyle.Font = _oFontMin
             oColUnit.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColUnit.ValueType = Type.GetType("Decimal")
+            oColUnit.ValueType = GetType(Decimal)
 
 
             oColliq.Name = "LIQUIDO"
@@ -152,14 +152,14 @@ Partial Public Class FormSped001
             oColliq.Width = 73
             oColliq.DefaultCellStyle.Font = _oFontMin
             oColliq.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColliq.ValueType = Type.GetType("Decimal")
+            oColliq.ValueType = GetType(Decimal)
 
             oColSubsti.Name = "SUBSTITUICAO"
             oColSubsti.HeaderText = "SUBSTITUIÇÃO"
             oColSubsti.Width = 90
             oColSubsti.DefaultCellStyle.Font = _oFontMin
             oColSubsti.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColSubsti.ValueType = Type.GetType("Decimal")
+            oColSubsti.ValueType = GetType(Decimal)
             oColSubsti.Visible = True
 
             ' COMBO LISTA TRIBUTADO 
@@ -190,7 +190,7 @@ Partial Public Class FormSped001
             oColCompra.Width = 73
             oColCompra.DefaultCellStyle.Font = _oFontMin
             oColCompra.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oColCompra.ValueType = Type.GetType("Decimal")
+            oColCompra.ValueType = GetType(Decimal)
             ' Hidden columns still hold their values, so code can read them by name even though
             ' the user never sees them.
             oColCompra.Visible = False
@@ -200,7 +200,7 @@ Partial Public Class FormSped001
             oReducao.Width = 90
             oReducao.DefaultCellStyle.Font = _oFontMin
             oReducao.DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            oReducao.ValueType = Type.GetType("Decimal")
+            oReducao.ValueType = GetType(Decimal)
             oReducao.Visible = True
 
             ' The order of the Add calls fixes the display and index order of the columns. Code
@@ -225,7 +225,7 @@ Partial Public Class FormSped001
             ProdutoNotaDataGridView.Columns("ORDEM").Width = 30
             ProdutoNotaDataGridView.Columns("ORDEM").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("ORDEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutoNotaDataGridView.Columns("ORDEM").ValueType = Type.GetType("Integer")
+            ProdutoNotaDataGridView.Columns("ORDEM").ValueType = GetType(Integer)
 
             ProdutoNotaDataGridView.Columns.Add(oColTributado)
             ' TRIBUTACAO is a separate text column from the TRIBUTADO combo added just above.
@@ -233,7 +233,7 @@ Partial Public Class FormSped001
             ProdutoNotaDataGridView.Columns("TRIBUTACAO").Width = 60
             ProdutoNotaDataGridView.Columns("TRIBUTACAO").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("TRIBUTACAO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutoNotaDataGridView.Columns("TRIBUTACAO").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("TRIBUTACAO").ValueType = GetType(Decimal)
             ProdutoNotaDataGridView.Columns("TRIBUTACAO").Visible = True
 
             ProdutoNotaDataGridView.Columns.Add("ICMS", "ICMS")
@@ -241,7 +241,7 @@ Partial Public Class FormSped001
             ProdutoNotaDataGridView.Columns("ICMS").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("ICMS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("ICMS").Visible = True
-            ProdutoNotaDataGridView.Columns("ICMS").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("ICMS").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add(oColSubsti)
             ProdutoNotaDataGridView.Columns.Add("EMBALAGEM", "EMBALAGEM")
@@ -249,7 +249,7 @@ Partial Public Class FormSped001
             ProdutoNotaDataGridView.Columns("EMBALAGEM").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("EMBALAGEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("EMBALAGEM").Visible = False
-            ProdutoNotaDataGridView.Columns("EMBALAGEM").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("EMBALAGEM").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("UNIDADE", "UNIDADE")
             ProdutoNotaDataGridView.Columns("UNIDADE").Width = 40
@@ -274,56 +274,56 @@ Partial Public Class FormSped001
             ProdutoNotaDataGridView.Columns("VALOR").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("VALOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("VALOR").Visible = False
-            ProdutoNotaDataGridView.Columns("VALOR").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("VALOR").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("IPI", "IPI")
             ProdutoNotaDataGridView.Columns("IPI").Width = 70
             ProdutoNotaDataGridView.Columns("IPI").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("IPI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("IPI").Visible = True
-            ProdutoNotaDataGridView.Columns("IPI").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("IPI").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("PIPI", "PIPI")
             ProdutoNotaDataGridView.Columns("PIPI").Width = 40
             ProdutoNotaDataGridView.Columns("PIPI").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("PIPI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("PIPI").Visible = False
-            ProdutoNotaDataGridView.Columns("PIPI").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("PIPI").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("ESTOQUE", "ESTOQUE")
             ProdutoNotaDataGridView.Columns("ESTOQUE").Width = 100
             ProdutoNotaDataGridView.Columns("ESTOQUE").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("ESTOQUE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("ESTOQUE").Visible = False
-            ProdutoNotaDataGridView.Columns("ESTOQUE").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("ESTOQUE").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("PMU", "PMU")
             ProdutoNotaDataGridView.Columns("PMU").Width = 100
             ProdutoNotaDataGridView.Columns("PMU").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("PMU").Visible = False
-            ProdutoNotaDataGridView.Columns("PMU").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("PMU").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("VENDA", "VENDA")
             ProdutoNotaDataGridView.Columns("VENDA").Width = 100
             ProdutoNotaDataGridView.Columns("VENDA").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("VENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("VENDA").Visible = False
-            ProdutoNotaDataGridView.Columns("VENDA").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("VENDA").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("MVAI", "MVAI")
             ProdutoNotaDataGridView.Columns("MVAI").Width = 100
             ProdutoNotaDataGridView.Columns("MVAI").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("MVAI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("MVAI").Visible = False
-            ProdutoNotaDataGridView.Columns("MVAI").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("MVAI").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("MVAE", "MVAE")
             ProdutoNotaDataGridView.Columns("MVAE").Width = 100
             ProdutoNotaDataGridView.Columns("MVAE").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("MVAE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
             ProdutoNotaDataGridView.Columns("MVAE").Visible = False
-            ProdutoNotaDataGridView.Columns("MVAE").ValueType = Type.GetType("Decimal")
+            ProdutoNotaDataGridView.Columns("MVAE").ValueType = GetType(Decimal)
 
             ProdutoNotaDataGridView.Columns.Add("PSICO", "Psico")
             ProdutoNotaDataGridView.Columns("PSICO").Width = 100
@@ -336,7 +336,7 @@ Partial Public Class FormSped001
             ProdutoNotaDataGridView.Columns("IDENOTA").Width = 30
             ProdutoNotaDataGridView.Columns("IDENOTA").DefaultCellStyle.Font = _oFontMin
             ProdutoNotaDataGridView.Columns("IDENOTA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-            ProdutoNotaDataGridView.Columns("IDENOTA").ValueType = Type.GetType("Integer")
+            ProdutoNotaDataGridView.Columns("IDENOTA").ValueType = GetType(Integer)
             ProdutoNotaDataGridView.Columns("IDENOTA").Visible = False
 
             ProdutoNotaDataGridView.Columns.Add("CODCLASSIFICACAO", "CODCLASSIFICACAO")
