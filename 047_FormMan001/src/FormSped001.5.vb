@@ -479,14 +479,14 @@ Partial Public Class FormSped001
                             dRetido = ProdutoNotaDataGridView.Rows(ii).Cells("LIQUIDO").Value
 
                             ' A line that had no received quantity now starts counting toward
-                            ' _quantity.
-                            If ProdutoNotaDataGridView.Rows(ii).Cells("RECEBIDO").Value = 0 Then _quantity += 1
+                            ' _dItens.
+                            If ProdutoNotaDataGridView.Rows(ii).Cells("RECEBIDO").Value = 0 Then _dItens += 1
 
                             ' Received quantities add up across entries. A line already holding 2
                             ' that receives a typed 3 ends with 5, not 3.
                             dVlrPro = Val(RecebidoTextBox.Text.Replace(".", "").Replace(",", ".")) + ProdutoNotaDataGridView.Rows(ii).Cells("RECEBIDO").Value
 
-                            _dItens += dVlrPro
+                            _quantity += Val(RecebidoTextBox.Text.Replace(".", "").Replace(",", "."))
 
                             oTxtProduto.Text = dVlrPro
 
@@ -559,11 +559,11 @@ Partial Public Class FormSped001
                         If dVlrPro > 0 Then
                             If ProdutoNotaDataGridView.Rows(ii).Cells("TRIBUTADO").Value = "T" Then
 
-                                dRetido = dVlrPro * ProdutoNotaDataGridView.Rows(ii).Cells("TRIBUTACAO").Value \ 100
+                                dRetido = dVlrPro * ProdutoNotaDataGridView.Rows(ii).Cells("TRIBUTACAO").Value / 100
 
                                 ProdutoNotaDataGridView.Rows(ii).Cells("ICMS").Value = Convert.ToDecimal(objAUX.FormatDec(dRetido, 3, True))
 
-                                dRetido = dVlrPro * ProdutoNotaDataGridView.Rows(ii).Cells("PIPI").Value \ 100
+                                dRetido = dVlrPro * ProdutoNotaDataGridView.Rows(ii).Cells("PIPI").Value / 100
 
                                 ProdutoNotaDataGridView.Rows(ii).Cells("IPI").Value = Convert.ToDecimal(objAUX.FormatDec(dRetido, 3, True))
 
@@ -602,7 +602,7 @@ Partial Public Class FormSped001
 
                         Encontrou = True
 
-                        iLin = ProdutoNotaDataGridView.CurrentRow.Selected
+                        iLin = ii
 
                         Call AtualizaGridNota(iLin)
 
