@@ -103,20 +103,20 @@ Partial Public Class FormSped001
             ' These blanks become "0" because IIf below evaluates both branches, so
             ' Convert.ToDecimal runs even when the text is empty and would throw. As a result
             ' QTATRANS and the two weights are stored as 0, never null.
-            If QtdeTextBox.Text = String.Empty Then
+            If Trim(QtdeTextBox.Text) = String.Empty Then
                 QtdeTextBox.Text = "0"
             End If
 
-            If PesoLiquidoTextBox.Text = String.Empty Then
+            If Trim(PesoLiquidoTextBox.Text) = String.Empty Then
                 PesoLiquidoTextBox.Text = "0"
             End If
 
-            If PesoBrutoTextBox.Text = String.Empty Then
+            If Trim(PesoBrutoTextBox.Text) = String.Empty Then
                 PesoBrutoTextBox.Text = "0"
             End If
 
             ' Same as above: an empty freight value is sent as 0, not as null.
-            If FreteTransTextBox.Text = String.Empty Then
+            If Trim(FreteTransTextBox.Text) = String.Empty Then
                 FreteTransTextBox.Text = "0"
             End If
 
