@@ -75,7 +75,7 @@ Partial Public Class FormSped001
                         ' a line value of 200 at 18 gives 3600 / 100 = 36.
                         dIpi = dIpi / 100
 
-                        PercTextBox.Text = objAUX.FormatDec((Val(BaseTextBox.Text.Replace(".", "").Replace(",", ".")) * _drProduto("TRIBUTACAO") / 100), ProPublicas.iCasasVlr, True)
+                        PercTextBox.Text = objAUX.FormatDec(dIpi, ProPublicas.iCasasVlr, True)
                         Auxiliares.FormatVal.Valor(Nothing, PercTextBox, True, ProPublicas.iCasasVlr)
                     Else
                         dIpi = 0
