@@ -13,7 +13,7 @@ Partial Public Class FormSped001
 
         Try
             ' Stays True while rows are added and the follow-up calculations run. It is cleared
-            ' only at the end of the Try, so an exception leaves it True.
+            ' at the end of the Try, and also in the Catch when an exception occurs.
             _bPrimeiro = True
             ' Rows(0) is read before the loop, so an empty table throws here and the Catch only
             ' shows a message; the grid is left unfilled.
@@ -133,6 +133,7 @@ Partial Public Class FormSped001
 
 
         Catch ex As Exception
+            _bPrimeiro = False
             MessageBox.Show(Me, ex.Message, "Erro PreencheProdutoNota", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         End Try
 
