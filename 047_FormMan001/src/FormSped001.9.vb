@@ -67,9 +67,9 @@ Partial Public Class FormSped001
                     Calcula()
                 End If
             ElseIf (ProdutoNotaDataGridView.Enabled _
-                AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 10 _
+                AndAlso (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 10 _
                 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 16 _
-                OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 9) Then
+                OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 9)) Then
                 ' Columns 9, 10 and 16 get value formatting only; Calcula is not run for them.
                 iRow = ProdutoNotaDataGridView.CurrentCell.RowIndex
                 iColumn = ProdutoNotaDataGridView.CurrentCell.ColumnIndex
