@@ -53,7 +53,7 @@ Partial Public Class CommandMovimentacao
                 & "'" & Txt(sStatus) & "', " & ControlChars.NewLine _
                 & " (SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = '" & Txt(sCodLoja) & "' AND COD_PRODUTO = '" & Txt(sCodProduto) & "') + " & dQtaLote.ToString.Replace(",", ".") & ", " & ControlChars.NewLine _
                 & "'" & _dto.DToST(dtVencimento, False) & "', " & ControlChars.NewLine _
-                & "'" & IIf(dtFabricacao = Nothing, DBNull.Value, _dto.DToST(dtFabricacao, False)) & "', " & ControlChars.NewLine _
+                & IIf(dtFabricacao = Nothing, "NULL", "'" & _dto.DToST(dtFabricacao, False) & "'") & ", " & ControlChars.NewLine _
                 & "'" & Txt(sCodLoja) & "', " & ControlChars.NewLine _
                 & "'" & Txt(sNroMov) & "', " & ControlChars.NewLine _
                 & "'" & Txt(sDtMov) & "', " & ControlChars.NewLine _
@@ -92,7 +92,7 @@ Partial Public Class CommandMovimentacao
                 & "'" & Txt(sStatus) & "', " & ControlChars.NewLine _
                 & "" & dQtaLote.ToString.Replace(",", ".") & ", " & ControlChars.NewLine _
                 & "'" & _dto.DToST(dtVencimento, False) & "', " & ControlChars.NewLine _
-                & "'" & IIf(dtFabricacao = Nothing, DBNull.Value, _dto.DToST(dtFabricacao, False)) & "', " & ControlChars.NewLine _
+                & IIf(dtFabricacao = Nothing, "NULL", "'" & _dto.DToST(dtFabricacao, False) & "'") & ", " & ControlChars.NewLine _
                 & "'" & Txt(sCodLoja) & "', " & ControlChars.NewLine _
                 & "'" & Txt(sNroMov) & "', " & ControlChars.NewLine _
                 & "'" & Txt(sDtMov) & "', " & ControlChars.NewLine _
