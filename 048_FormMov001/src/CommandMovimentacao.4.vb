@@ -61,7 +61,7 @@ Partial Public Class CommandMovimentacao
                     " FROM TB_ITENS_MOVIMENTACAO I " & vbNewLine &
                     " WHERE " & vbNewLine &
                     " I.FLG_MOVIMENTACAO = 'T' and " & vbNewLine &
-                    " I.NRO_MOVIMENTACAO in ('" & sNroTrans & "')" & vbNewLine &
+                    " I.NRO_MOVIMENTACAO in ('" & TextoSql(sNroTrans) & "')" & vbNewLine &
                     " GROUP BY NRO_MOVIMENTACAO, IDE_SEQFIS,COD_PRODUTO, DSC_PRODUTO " & vbNewLine
 
         Catch ex As Exception
