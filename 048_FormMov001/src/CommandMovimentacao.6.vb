@@ -13,7 +13,7 @@ Partial Public Class CommandMovimentacao
 
         Try
             ' Purchase cost is given per unit. A cost of 12.00 with QTA_EMBALAGEM 6 gives 2.00,
-            ' and a null pack quantity divides by 1.
+            ' and a null or zero pack quantity divides by 1.
             ssql = " SELECT " & vbCrLf &
              " TB_PRODUTO_BASICO.COD_PRODUTO, " & vbCrLf &
              " TB_PRODUTO_BASICO.COD_PRODUTO, " & vbCrLf &
@@ -24,7 +24,7 @@ Partial Public Class CommandMovimentacao
              " ISNULL(TB_PRODUTO_ESTOQUE.VALOR_VENDA,0) AS VALOR_VENDA, " & vbCrLf &
              " ISNULL(TB_PRODUTO_ESTOQUE.VALOR_PMU,0) AS VALOR_PMU, " & vbCrLf &
              " (ISNULL(TB_PRODUTO_ESTOQUE.VALOR_COMPRA,0) / " & vbCrLf &
-             " ISNULL(TB_PRODUTO_ESTOQUE.QTA_EMBALAGEM,1)) AS VALOR_COMPRA, " & vbCrLf &
+             " ISNULL(NULLIF(TB_PRODUTO_ESTOQUE.QTA_EMBALAGEM,0),1)) AS VALOR_COMPRA, " & vbCrLf &
              " ISNULL(TB_PRODUTO_ESTOQUE.QTA_ESTOQUE,0) AS QTA_ESTOQUE, " & vbCrLf &
              " ISNULL(TB_PRODUTO_ESTOQUE.QTA_EMBALAGEM,0) AS QTA_EMBALAGEM, " & vbCrLf &
              " ISNULL(TB_PRODUTO_ESTOQUE.PER_MARGEM,0) AS PER_MARGEM, " & vbCrLf &
