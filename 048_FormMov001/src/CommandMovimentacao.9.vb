@@ -150,7 +150,7 @@ Partial Public Class CommandMovimentacao
                         " COD_PRODUTO = '" & sProduto & "' AND " &
                         " FLG_INFO_ESTOQUE = 'M' AND " &
                         " COD_LOJA = '" & sLoja & "' AND " &
-                        " DTA_INFO_ESTOQUE = GETDATE() AND " &
+                        " CONVERT(DATE, DTA_INFO_ESTOQUE) = CONVERT(DATE, GETDATE()) AND " &
                         " DTA_DOWN IS NULL) " & vbCrLf &
                         " BEGIN " & vbCrLf
 
@@ -183,7 +183,8 @@ Partial Public Class CommandMovimentacao
                         " COD_PRODUTO = '" & sProduto & "' AND " & vbCrLf &
                         " FLG_INFO_ESTOQUE = 'M' AND " & vbCrLf &
                         " COD_LOJA = '" & sLoja & "' AND " & vbCrLf &
-                        " DTA_INFO_ESTOQUE = GETDATE() " & vbCrLf
+                        " CONVERT(DATE, DTA_INFO_ESTOQUE) = CONVERT(DATE, GETDATE()) AND " & vbCrLf &
+                        " DTA_DOWN IS NULL " & vbCrLf
 
         VoltaEstoque += " END " & vbCrLf
 
