@@ -133,6 +133,9 @@ Proximo:
             If ex.Number = 2627 Then
                 MessageBox.Show(Me, "Código da Ocorrência já Cadastrado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 F12Button.Enabled = True
+            Else
+                F12Button.Enabled = True
+                MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             End If
         Catch ex As Exception
             F12Button.Enabled = True
@@ -376,11 +379,11 @@ Proximo:
     Private Sub TextBox5_Validated(sender As Object, e As EventArgs) Handles TextBox5.Validated
         Try
             If _sTipo.ToUpper = "H" Then
-                If Not Trim(TextBox3.Text) = "C" Then
-                    If Not Trim(TextBox3.Text) = "D" Then
-                        If Not Trim(TextBox3.Text) = "I" Then
-                            If Not Trim(TextBox3.Text) = "N" Then
-                                If Not Trim(TextBox3.Text) = String.Empty Then
+                If Not Trim(TextBox5.Text) = "C" Then
+                    If Not Trim(TextBox5.Text) = "D" Then
+                        If Not Trim(TextBox5.Text) = "I" Then
+                            If Not Trim(TextBox5.Text) = "N" Then
+                                If Not Trim(TextBox5.Text) = String.Empty Then
                                     MessageBox.Show(Me, "Informação Inválida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                                     BeginInvoke(New MethodInvoker(AddressOf TextBox5.Select))
                                 End If
