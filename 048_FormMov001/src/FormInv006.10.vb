@@ -281,10 +281,12 @@ Partial Public Class FormInv006
                 _oMsg.Refresh()
 
                 If Not _oAdo.GenericExecSqlNonQuery(_oComando) Then
+                    MovComun = False
                     MessageBox.Show(Me, "Não Foi Possível Efetuar  Movimentação !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
 
             Else
+                MovComun = False
                 MessageBox.Show(Me, "Não Foi Possível Gravar  Movimentação !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
@@ -369,7 +371,7 @@ Partial Public Class FormInv006
                                 _drOcor("TIP_OCORRENCIA_ESTOQUE").ToString.ToUpper) & vbNewLine
 
                         If Convert.ToDecimal(ProdMovDataGridView.Rows(i).Cells("DEVOLVIDO").Value) <> 0 AndAlso ProdMovDataGridView.Rows(i).Cells("LOTE").Value <> String.Empty Then
-                            UpdateLote(ProdMovDataGridView.Rows(i).Cells("Codigo").Value, sNroMovDev, _sDtMov, _
+                            UpdateLote(ProdMovDataGridView.Rows(i).Cells("Codigo").Value, sNroMovDev, sDtaMovDev, _
                                    _drOcor("TIP_OCORRENCIA_ESTOQUE").ToString.ToUpper, ProdMovDataGridView.Rows(i).Cells("LOTE").Value, i, strSql)
                         End If
                     End If
