@@ -70,6 +70,7 @@ Partial Public Class FormInv006
                                         strCodFab = String.Empty
                                     End If
                                     dblQtd = Me.ProdMovDataGridView.Rows(I).Cells("RECEBIDO").Value
+                                    dblPmu = 0
                                     ' The average is recomputed only when something was received.
                                     If Me.ProdMovDataGridView.Rows(I).Cells("RECEBIDO").Value > 0 Then
                                         dblPmu = PMU(Me, Me.ProdMovDataGridView.Rows(I).Cells("VENDA").Value, Me.ProdMovDataGridView.Rows(I).Cells("RECEBIDO").Value, 1, "", 0, 0, 0, 0, Me.ProdMovDataGridView.Rows(I).Cells("CODIGO").Value.ToString, strCodFab, _sLoja, Auxiliar.TipoConexao.BdMovel)
