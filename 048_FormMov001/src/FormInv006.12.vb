@@ -329,6 +329,8 @@ Partial Public Class FormInv006
 
             MessageBox.Show(Me, ex.Message, "Erro PreencheGridE", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
+        Finally
+            _Fproduto.Dispose()
         End Try
     End Sub
 
@@ -405,6 +407,8 @@ Partial Public Class FormInv006
 
             MessageBox.Show(Me, ex.Message, "Erro PreencheGridS", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
+        Finally
+            _Fproduto.Dispose()
         End Try
     End Sub
 
@@ -499,8 +503,8 @@ Partial Public Class FormInv006
 
             Almevik.ProPublicas.PsqProdutoMov(Trim(DescricaoTextBox.Text), String.Empty, "A", _oComando, _drProduto, _sLoja, 1, bTecnica, _bTecnica, "P", False, sCodProduto)
 
-            ' The alert is closed only if it is still visible. If the search throws, this line is
-            ' skipped.
+            ' The alert is closed only if it is still visible. If the search throws, the Catch
+            ' below closes it.
             If _oMsg.Visible Then
                 _oMsg.Close()
             End If
@@ -518,6 +522,9 @@ Partial Public Class FormInv006
 
         Catch ex As Exception
 
+            If _oMsg IsNot Nothing AndAlso _oMsg.Visible Then
+                _oMsg.Close()
+            End If
             Throw New Exception("Erro Produto" & vbCrLf _
                                 & ex.Message)
 
