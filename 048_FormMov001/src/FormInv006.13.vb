@@ -33,12 +33,12 @@ Partial Public Class FormInv006
             Else
                 If Convert.ToDecimal(QtdeTextBox.Text) >= 0 Then
                     If _drOcor.Item("FLAG_OPERACAO").ToString = "D" Then
-                        If _dtDevNota.Rows(_iAux).Item("QTD_PEDIDO") - ProdMovDataGridView.Rows(_iAux).Cells(3).Value < Val(QtdeTextBox.Text) Then
+                        If _dtDevNota.Rows(_iAux).Item("QTD_PEDIDO") - ProdMovDataGridView.Rows(_iAux).Cells(3).Value < Convert.ToDecimal(QtdeTextBox.Text) Then
                             bCerto = False
                             For i As Integer = 0 To _dtDevNota.Rows.Count - 1
                                 If _drProduto.Item("COD_PRODUTO") = _dtDevNota.Rows(i).Item("COD_PRODUTO") Then
                                     If _iAux <> i Then
-                                        If _dtDevNota.Rows(i).Item("QTD_PEDIDO") - ProdMovDataGridView.Rows(i).Cells(3).Value >= Val(QtdeTextBox.Text) Then
+                                        If _dtDevNota.Rows(i).Item("QTD_PEDIDO") - ProdMovDataGridView.Rows(i).Cells(3).Value >= Convert.ToDecimal(QtdeTextBox.Text) Then
                                             _iAux = i
                                             bCerto = True
                                             GoTo Proximo
@@ -299,8 +299,9 @@ Proximo:
                             sFabricacao = _oData.CToST(dtLote.Rows(x).Item("FABRICACAO").ToString)
                             sVencimento = _oData.CToST(dtLote.Rows(x).Item("VENCIMENTO").ToString)
 
-                            If dQtaLote <= 0 Then
-                                sComando = sComando & CommandMovimentacao.UpdateQtdLote(dQtdMovLote, sCodProd, sLote, _sLoja, sNroMov, sDtMov, sTipoMov, sVencimento, sFabricacao)
+                            If dQtaLote < 0 Then
+                                sComando = sComando & CommandMovimentacao.UpdateQtdLote(dQtdMovLote + dQtaLote, sCodProd, sLote, _sLoja, sNroMov, sDtMov, sTipoMov, sVencimento, sFabricacao)
+                                dQtdMovLote = -dQtaLote
                             Else
                                 sComando = sComando & CommandMovimentacao.UpdateQtdLote(dQtdMovLote, sCodProd, sLote, _sLoja, sNroMov, sDtMov, sTipoMov, sVencimento, sFabricacao)
                                 Exit For
@@ -360,7 +361,7 @@ Proximo:
             ProPublicas.Configuracao(Me, "GERAL", "Descricao Tecnica", sTecnica, ConfiguracaoEnum.SolnoviaString, Nothing, ProPublicas.sCodLoja, TipoConexao.DefaultX64, "R")
             _bTecnica = sTecnica.ToUpper = "S"
             _bLote = Trim(sLote).ToString.ToUpper = "S"
-            _bNfe = sArqPrinc.ToUpper.IndexOf("SHPNFe") >= 0
+            _bNfe = sArqPrinc.ToUpper.IndexOf("SHPNFE") >= 0
             _bClien = Trim(sClientes) <> String.Empty
 
 
@@ -388,6 +389,7 @@ Proximo:
                 Next
             End If
         Catch ex As Exception
+            VerificaAcerto = False
             MessageBox.Show(Me, ex.Message, "Erro VerificaAcerto", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Function
