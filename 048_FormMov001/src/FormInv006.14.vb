@@ -46,6 +46,8 @@ Partial Public Class FormInv006
                         End If
                     End If
 
+                    If _drOcor Is Nothing Then Exit Sub
+
                     ' Codes other than A, E, P and S leave the label unchanged.
                     Select Case _drOcor.Item("TIP_OCORRENCIA_ESTOQUE").ToString.ToUpper
                         Case "A"
@@ -354,7 +356,7 @@ Partial Public Class FormInv006
                             ' Types C and N set no box column, so their value goes straight into
                             ' the product.
                             If iCaixa >= 0 Then
-                                dValor = CDec(Publicas.objAUX.FormatDec(dValor \ .Cells(iCaixa).Value, ProPublicas.iCasasVlr))
+                                dValor = CDec(Publicas.objAUX.FormatDec(dValor / .Cells(iCaixa).Value, ProPublicas.iCasasVlr))
                             End If
                             dTotal = dTotal + (dValor * .Cells(iCalc).Value)
                         End With
@@ -451,6 +453,7 @@ Partial Public Class FormInv006
                 End If
             Next
         Catch ex As Exception
+            VerificaPsico = False
             MessageBox.Show(Me, ex.Message, "Erro VerificaPsico", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Function
