@@ -531,7 +531,6 @@ Partial Public Class FormInv006
                             tb.SelectionStart = _iPosicao
 
                             FormatVal.Valor(e, tb, False, iCasasQtd)
-                            _iPosicao += 1
 
                             Me.ProdMovDataGridView.CurrentRow.Cells(Me.ProdMovDataGridView.CurrentCell.ColumnIndex).Value = tb.Text
 
