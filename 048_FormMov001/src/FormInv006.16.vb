@@ -351,7 +351,7 @@ Partial Public Class FormInv006
                 ' An empty quantity is shown as zero with a comma decimal as soon as the box gets
                 ' focus.
                 QtdeTextBox.Text = "0,000"
-                Auxiliares.FormatVal.Valor(Nothing, QtdeTextBox.Text, -1, ProPublicas.iCasasQtd)
+                Auxiliares.FormatVal.Valor(Nothing, QtdeTextBox, True, ProPublicas.iCasasQtd)
             End If
         Catch ex As Exception
 
