@@ -46,13 +46,13 @@ Partial Public Class FormInv006
                         bFound = True
 
                         If dtLote.Rows.Count = 0 Then
-                            _dsLote.Tables.Remove(dtLote.TableName)
+                            _dsLote.Tables.Remove(dtLote.TableName & iSeq)
 
                             Exit For
                         End If
 
                         If bZera Then
-                            _dsLote.Tables(dtLote.TableName).Rows.Clear()
+                            _dsLote.Tables(i).Rows.Clear()
                         End If
 
                         For a As Integer = 0 To dtLote.Rows.Count - 1
@@ -106,7 +106,7 @@ Partial Public Class FormInv006
 
                         _dsLote.Tables.Add(dtLote)
 
-                        Exit Function
+                        Return True
 
                     Else
                         dtEstq = New DataTable
@@ -177,10 +177,9 @@ Partial Public Class FormInv006
                 End If
 
                 For i = 0 To _dsLote.Tables.Count - 1
-                    ' Table names are the product code followed by the sequence. The suffix is cut
-                    ' by the digit count of iSeq, so "123" & 7 gives "1237" and then "123" again.
-                    ' The first table of this product that holds the lot is used.
-                    If _dsLote.Tables(i).TableName.Substring(0, _dsLote.Tables(i).TableName.Length - iSeq.ToString.Length) = Trim(sCodProd) Then
+                    ' Table names are the product code followed by the sequence, so "123" & 7 gives
+                    ' "1237". Only the table of this product and sequence that holds the lot is used.
+                    If _dsLote.Tables(i).TableName = Trim(sCodProd) & iSeq Then
                         ' Doubling apostrophes keeps a lot name containing a quote from breaking
                         ' the Select filter.
                         If _dsLote.Tables(i).Select("LOTE ='" & lote.Replace("'", "''") & "'").Length > 0 Then
@@ -455,6 +454,8 @@ Partial Public Class FormInv006
             ' PIS, COFINS and the trigger step run only when the product update reports success,
             ' and only for a store with a UF.
             If Me._oAdo.GenericExecSqlNonQuery(Me._oComandoFiscal) Then
+
+                CadastraFiscal = True
 
                 '3.Cadastro PIS / Cofins
                 If drEmpresa("UF").ToString <> String.Empty Then
