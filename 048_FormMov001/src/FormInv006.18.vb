@@ -214,6 +214,7 @@ Partial Public Class FormInv006
                                 End If
 
                                 iPosicao = i
+                                MudarStrClasse = Me._strProd(i)
                                 ' The typed quantity is added to the quantity already on the
                                 ' entry. The sum goes through Valor using a TextBox, and dqtd and
                                 ' dQtaPed take the text read back.
@@ -240,6 +241,7 @@ Partial Public Class FormInv006
                                     End If
                                 End If
 
+                                MudarStrClasse = Me._strProd(i)
                                 dNewICMS = Me._strProd(i).dVlrLiquido
                                 dBase = 0.0
                                 dqtd = 0.0
