@@ -120,7 +120,7 @@ Partial Public Class FormInv006
 		Dim iIndexProduto As Integer
 		Dim iNrNota As Integer
 		Dim iVezTot As Integer
-		Dim iNrItem As Integer
+		Dim iNrItem As Decimal
 		Dim iColCount As Integer
 		Dim iColsDup As Integer
 		Dim sCodPis As String = ""
@@ -475,11 +475,9 @@ Partial Public Class FormInv006
 												_dsPedido.Tables(iNrNota).Rows(b)("CEAN") <> String.Empty AndAlso objAUX.TestNumeroInt64(_dsPedido.Tables(iNrNota).Rows(b)("CEAN")) = True Then
 
 												sGuardaLote = _dsPedido.Tables(iNrNota).Rows(b)("CEAN")
-												' Val(QCOM) is stored in an Integer, so it is
-												' rounded to even: 2.5 gives 2 and 3.5 gives 4. A
-												' quantity of 0.5 or less gives zero, and the
-												' divisions by iNrItem below then throw and end the
-												' read.
+												' Val(QCOM) is stored in a Decimal, so a fractional
+												' quantity such as 2.5 or 0.4 is kept as given for
+												' the divisions by iNrItem below.
 												iNrItem = Val(_dsPedido.Tables(iNrNota).Rows(b)("QCOM"))
 												Exit For
 
@@ -865,6 +863,7 @@ Partial Public Class FormInv006
 									If iIndexProduto < 0 Then
 
 										drLocate = Nothing
+										drPesquisa = Nothing
 
 										If _dsPedido.Tables("PROD").Columns.IndexOf("CEAN") >= 0 AndAlso _dsPedido.Tables("PROD").Rows(iIndexProd)("CEAN").trim <> String.Empty AndAlso objAUX.TestNumeroInt64(_dsPedido.Tables("PROD").Rows(iIndexProd)("CEAN")) = True Then
 											sProduto = _dsPedido.Tables("PROD").Rows(iIndexProd)("CEAN")
@@ -1593,7 +1592,6 @@ Partial Public Class FormInv006
 														End If
 
 														dTotMerc = dTotMerc + dVlrSubst
-														dVlrBruto = dVlrBruto + dVlrSubst
 
 														strProd = _strProd(iIndexProduto)
 
@@ -1644,7 +1642,7 @@ Partial Public Class FormInv006
 
 														strProd.dVlrICMS += Convert.ToDecimal(objAUX.FormatDec(dVlrIcms, iCasasVlr, True))
 														strProd.dVLrIPI += Convert.ToDecimal(objAUX.FormatDec(dVlrIPI, iCasasVlr, True))
-														strProd.dVLrPIPI += _drProduto("VALOR_IPI")
+														strProd.dVLrPIPI = _drProduto("VALOR_IPI")
 														strProd.sNroCFOP = sNroCFOP
 														strProd.dVlrSubst += Convert.ToDecimal(objAUX.FormatDec(dVlrSubst, iCasasVlr, True))
 														strProd.dQtaEst = _drProduto("QTA_ESTOQUE")
@@ -2038,6 +2036,7 @@ Partial Public Class FormInv006
 									' An error while reading items stops the read here with this
 									' message.
 									MessageBox.Show(Me, ex.Message, "Erro LerXml Produto", MessageBoxButtons.OK, MessageBoxIcon.Error)
+									LerXml = False
 
 									Exit Function
 
