@@ -42,7 +42,8 @@ Partial Public Class FormInv006
                 F2Button.Enabled = True
             End If
         Catch ex As Exception
-            MessageBox.Show(Me, ex.Message, "Erro F5Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F2Button.Enabled = True
+            MessageBox.Show(Me, ex.Message, "Erro F2Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -60,7 +61,10 @@ Partial Public Class FormInv006
                 F6Button.Enabled = True
             End If
         Catch ex As Exception
+            F6Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F6Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oColetor.Dispose()
         End Try
     End Sub
 
@@ -81,7 +85,11 @@ Partial Public Class FormInv006
                 F7Button.Enabled = True
             End If
         Catch ex As Exception
+            F7Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F7Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oImp.Dispose()
+            oGrid.Dispose()
         End Try
 
     End Sub
@@ -189,6 +197,7 @@ Partial Public Class FormInv006
                         If VerificaAcerto() = False Then
                             ' Leaving here still passes through Finally, which closes the alert
                             ' shown above.
+                            F12Button.Enabled = True
                             Exit Sub
                         End If
                     End If
