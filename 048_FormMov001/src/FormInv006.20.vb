@@ -187,12 +187,16 @@ Partial Public Class FormInv006
                     Else
                         If VerificaProdLote(_strProd(iPosicao).sCodProd, _oVenc.dtLote.Rows(iAux).Item("LOTE").ToString(), iPosLote) Then
                             dNovo.TableName = _strProd(iPosLote).sCodProd
-                            dNovo.ImportRow(dtLote.Rows(0))
+                            dNovo.ImportRow(dtLote.Rows(iAux))
                             AdicionarLote(dNovo, False, _strProd(iPosLote).sCodProd, False, False, _strProd(iPosLote).sIdeSeqFis, "")
                             oPr = _strProd(iPosLote)
                             oPr.sLote = _oVenc.dtLote.Rows(iAux).Item("LOTE").ToString()
                             dVlrUnitarioPr = oPr.dVlrSubst / oPr.dQtaPed
-                            oPr.dVlrSubst = objAUX.FormatDec(dVlrUnitarioPr * dtLote.Rows(iAux).Item("QTD"), iCasasVlr, True)
+                            If iPosLote = iPosicao Then
+                                oPr.dVlrSubst = objAUX.FormatDec(dVlrUnitarioPr * dtLote.Rows(iAux).Item("QTD"), iCasasVlr, True)
+                            Else
+                                oPr.dVlrSubst += CDec(objAUX.FormatDec(dVlrUnitarioPr * dtLote.Rows(iAux).Item("QTD"), iCasasVlr, True))
+                            End If
 
                             ' On the item's own entry the lot quantity replaces the ordered
                             ' quantity. On a different entry that already holds this lot, the
@@ -260,6 +264,9 @@ Partial Public Class FormInv006
                                 oPr.dVlrBase = objAUX.FormatDec(dVlrBase, iCasasVlr, True)
                             End If
 
+                            If dVlrUnitarioPr = 0 AndAlso _strProd(iAux2).dQtaPed <> 0 Then
+                                dVlrUnitarioPr = _strProd(iAux2).dVlrSubst / _strProd(iAux2).dQtaPed
+                            End If
                             oPr.dVlrSubst = objAUX.FormatDec(dVlrUnitarioPr * dtLote.Rows(iAux).Item("QTD"), iCasasVlr, True)
 
                             oPr.dVLrIPI = objAUX.FormatDec(_drProduto.Item("VALOR_IPI"), iCasasVlr, True)
