@@ -115,11 +115,11 @@ Partial Public Class FormInv002
                 .Columns.Item("Endereco").Visible = False
 
                 .Columns.Add("QTD_INFORMADA", "Digitado")
-                .Columns.Item("QTD_INFORMADA").ValueType = Type.GetType("Decimal")
+                .Columns.Item("QTD_INFORMADA").ValueType = GetType(Decimal)
                 .Columns.Item("QTD_INFORMADA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("Estoque", "Est. Ant")
-                .Columns.Item("Estoque").ValueType = Type.GetType("Decimal")
+                .Columns.Item("Estoque").ValueType = GetType(Decimal)
                 .Columns.Item("Estoque").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 ' Previous stock is shown only when closing the inventory with differences on.
                 If Not _bFechaInv OrElse Not _bDiferenca Then
@@ -131,42 +131,42 @@ Partial Public Class FormInv002
                 .Columns.Add("Status", "S")
                 .Columns.Item("Status").Visible = False
                 .Columns.Add("DIF_QUANTIDADE", "Diferença")
-                .Columns.Item("DIF_QUANTIDADE").ValueType = Type.GetType("Decimal")
+                .Columns.Item("DIF_QUANTIDADE").ValueType = GetType(Decimal)
                 .Columns.Item("DIF_QUANTIDADE").Width = 90
                 .Columns.Item("DIF_QUANTIDADE").Visible = _bDiferenca
                 .Columns.Item("DIF_QUANTIDADE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("NROSEQ", "NROSEQ")
-                .Columns.Item("NROSEQ").ValueType = Type.GetType("Integer")
+                .Columns.Item("NROSEQ").ValueType = GetType(Integer)
                 .Columns.Item("NROSEQ").Visible = False
 
                 .Columns.Add("QTAESTOQUEATUAL", "Est. Atual")
-                .Columns.Item("QTAESTOQUEATUAL").ValueType = Type.GetType("Decimal")
+                .Columns.Item("QTAESTOQUEATUAL").ValueType = GetType(Decimal)
                 .Columns.Item("QTAESTOQUEATUAL").Visible = True
                 .Columns.Item("QTAESTOQUEATUAL").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("QTAESTOQUEMINIMO", "QTAESTOQUEMINIMO")
-                .Columns.Item("QTAESTOQUEMINIMO").ValueType = Type.GetType("Decimal")
+                .Columns.Item("QTAESTOQUEMINIMO").ValueType = GetType(Decimal)
                 .Columns.Item("QTAESTOQUEMINIMO").Visible = False
 
                 .Columns.Add("QTADEMANDAINFORMADA", "QTADEMANDAINFORMADA")
-                .Columns.Item("QTADEMANDAINFORMADA").ValueType = Type.GetType("Decimal")
+                .Columns.Item("QTADEMANDAINFORMADA").ValueType = GetType(Decimal)
                 .Columns.Item("QTADEMANDAINFORMADA").Visible = False
 
                 .Columns.Add("VALORVENDA", "VALORVENDA")
-                .Columns.Item("VALORVENDA").ValueType = Type.GetType("Decimal")
+                .Columns.Item("VALORVENDA").ValueType = GetType(Decimal)
                 .Columns.Item("VALORVENDA").Visible = False
 
                 .Columns.Add("VALORCOMPRA", "VALORCOMPRA")
-                .Columns.Item("VALORCOMPRA").ValueType = Type.GetType("Decimal")
+                .Columns.Item("VALORCOMPRA").ValueType = GetType(Decimal)
                 .Columns.Item("VALORCOMPRA").Visible = False
 
                 .Columns.Add("VALORPMU", "VALORPMU")
-                .Columns.Item("VALORPMU").ValueType = Type.GetType("Decimal")
+                .Columns.Item("VALORPMU").ValueType = GetType(Decimal)
                 .Columns.Item("VALORPMU").Visible = False
 
                 .Columns.Add("QTDEMBALAGEM", "QTDEMBALAGEM")
-                .Columns.Item("QTDEMBALAGEM").ValueType = Type.GetType("Decimal")
+                .Columns.Item("QTDEMBALAGEM").ValueType = GetType(Decimal)
                 .Columns.Item("QTDEMBALAGEM").Visible = False
 
                 .Columns.Add("DSCCLASSIFICACAO", "DSCCLASSIFICACAO")
@@ -179,22 +179,22 @@ Partial Public Class FormInv002
                 .Columns.Item("IDECFOP").Visible = False
 
                 .Columns.Add("VLRIPI", "VLRIPI")
-                .Columns.Item("VLRIPI").ValueType = Type.GetType("Decimal")
+                .Columns.Item("VLRIPI").ValueType = GetType(Decimal)
                 .Columns.Item("VLRIPI").Visible = False
 
                 .Columns.Add("CODTRIBUTACAO", "CODTRIBUTACAO")
                 .Columns.Item("CODTRIBUTACAO").Visible = False
 
                 .Columns.Add("CODSITUACAO", "CODSITUACAO")
-                .Columns.Item("CODSITUACAO").ValueType = Type.GetType("Decimal")
+                .Columns.Item("CODSITUACAO").ValueType = GetType(Decimal)
                 .Columns.Item("CODSITUACAO").Visible = False
 
                 .Columns.Add("PERTRIBUTACAO", "PERTRIBUTACAO")
-                .Columns.Item("PERTRIBUTACAO").ValueType = Type.GetType("Decimal")
+                .Columns.Item("PERTRIBUTACAO").ValueType = GetType(Decimal)
                 .Columns.Item("PERTRIBUTACAO").Visible = False
 
                 .Columns.Add("PERSITUACAO", "PERSITUACAO")
-                .Columns.Item("PERSITUACAO").ValueType = Type.GetType("Decimal")
+                .Columns.Item("PERSITUACAO").ValueType = GetType(Decimal)
                 .Columns.Item("PERSITUACAO").Visible = False
 
                 .Columns.Add("CODMVA", "CODMVA")
@@ -219,17 +219,17 @@ Partial Public Class FormInv002
                 .Columns.Item("FLGCONTROLE").Visible = False
 
                 .Columns.Add("CODIGOINT", "CODIGOINT")
-                .Columns.Item("CODIGOINT").ValueType = Type.GetType("Decimal")
+                .Columns.Item("CODIGOINT").ValueType = GetType(Decimal)
                 .Columns.Item("CODIGOINT").Visible = False
 
                 .Columns.Add("QTD_FINAL", "Final")
-                .Columns.Item("QTD_FINAL").ValueType = Type.GetType("Decimal")
+                .Columns.Item("QTD_FINAL").ValueType = GetType(Decimal)
                 .Columns.Item("QTD_FINAL").Visible = _bDiferenca
                 .Columns.Item("QTD_FINAL").DefaultCellStyle.ForeColor = Color.Blue
                 .Columns.Item("QTD_FINAL").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("QTAESTOQUE", "QTAESTOQUE")
-                .Columns.Item("QTAESTOQUE").ValueType = Type.GetType("Decimal")
+                .Columns.Item("QTAESTOQUE").ValueType = GetType(Decimal)
                 .Columns.Item("QTAESTOQUE").Visible = False
 
                 If _bDiferenca Then
