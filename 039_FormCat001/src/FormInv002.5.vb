@@ -214,7 +214,7 @@ Partial Public Class FormInv002
                                                     dSobraLote = 0
                                                 Else
                                                     dSobraLote = dSobraLote - _dtConsulta.Rows(intLote).Item("QTD")
-                                                    strSql.AppendLine(SQLCommandClass.DeleteLotePrd(.sCodProd))
+                                                    strSql.AppendLine(SQLCommandClass.UpdateLoteQtdPrd(.sCodProd, 0D, _dtConsulta.Rows(intLote).Item("LOTE").ToString.Trim))
                                                 End If
                                                 If dSobraLote = 0 Then Exit For
                                             Next
