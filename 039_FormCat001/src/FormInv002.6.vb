@@ -420,7 +420,7 @@ Partial Public Class FormInv002
                         _oMsg.Refresh()
                         _oMsg.lblMSG.Refresh()
 
-                        MessageBox.Show("Restauração Concluida. Verifique Lotes Informados !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show(sRestauracao, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
                         ' When any lots were restored, lot mode is switched on so that they get
                         ' checked.
@@ -454,6 +454,9 @@ Partial Public Class FormInv002
                 Return True
 
         Catch ex As Exception
+            ' Only a failed restore is reported: the calls that only delete the file run after
+            ' IniciaTela has emptied the grid.
+            If bInicio Then MessageBox.Show(Me, ex.Message, "Erro PegaBackup", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         Finally
             If Not oArquivo Is Nothing Then
