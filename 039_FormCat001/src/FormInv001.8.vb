@@ -459,7 +459,8 @@ Partial Public Class FormInv001
             _TelaVenc = New FormPrVcto
             _TelaVenc.dQtd = CType(QtdTextBox.Text, Integer)
 
-            If _TelaVenc.dQtd <= 0 Then
+            ' The dialog keeps a whole number, so the typed quantity itself is tested.
+            If CDec(QtdTextBox.Text) <= 0 Then
                 Exit Sub
             End If
 
@@ -501,7 +502,7 @@ Partial Public Class FormInv001
             _TelaVenc.sCodProd = CodProdutoTextBox.Text.Trim
             _TelaVenc.dsLote = _dsLote
 
-            If _TelaVenc.dQtd <= 0 Then
+            If CDec(QtdTextBox.Text) <= 0 Then
                 Exit Sub
             End If
 
@@ -525,6 +526,10 @@ Partial Public Class FormInv001
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro TelaLote", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If _TelaVenc IsNot Nothing Then
+                _TelaVenc.Dispose()
+            End If
         End Try
     End Sub
 
