@@ -154,7 +154,7 @@ Namespace P037
         End Sub
 
         ''' <summary>
-        ''' A wrong reading is refused with its reason and nothing is saved: gross sales that differ from the
+        ''' A wrong reading is refused with its reason and nothing is saved: an hour of 24, gross sales that differ from the
         ''' grand total's growth, an initial COO above the final one, a day after the store's billing day.
         ''' The terminal has no reading yet, so the screen opens on the store's previous billing day.
         ''' </summary>
@@ -163,7 +163,12 @@ Namespace P037
             Abrir(Nothing,
                   {Tela(Sub(f)
                             Preencher(f, aLeitura)
-                            Preencher(f, "VendaBrutaTextBox", "3000,00")
+                            Preencher(f, "HoraEmissaoMaskedTextBox", "24:10:00")
+                            Roteiro.Tecla(f, Keys.F12)
+                        End Sub),
+                   Roteiro.Aviso("Horário Inválido"),
+                   Tela(Sub(f)
+                            Preencher(f, "HoraEmissaoMaskedTextBox", "22:10:00", "VendaBrutaTextBox", "3000,00")
                             Roteiro.Tecla(f, Keys.F12)
                         End Sub),
                    Roteiro.Aviso("Confirma Dados ?", "Yes"),
