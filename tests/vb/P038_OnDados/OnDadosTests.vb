@@ -62,9 +62,14 @@ Namespace P038
             Roteiro.Durante(Function() New FormOnline().ShowDialog(),
                             Tela(Sub(f)
                                      Preencher(f, "1")
+                                     ' Emptied, the connection time-out is saved as the default of 30 s.
+                                     Roteiro.Controle(Of TextBox)(f, "TimeConexaoTextBox").Text = String.Empty
                                      Roteiro.Tecla(f, Keys.F12)
                                  End Sub))
 
+            Dim sTempo As String = String.Empty
+            Publicas.objINI.VarIni("Online", "TimeConexao", sTempo, Path.Combine(sPasta, "Dados.cfg"))
+            Assert.Equal("30", sTempo)
             Dim oDados As New Util.Server
             Dim oCn As Object = Nothing
             Dim sLoja As String = String.Empty
