@@ -151,6 +151,8 @@ Namespace P039
             Dim lsLinhas = sFolha.Split({vbCrLf}, StringSplitOptions.None)
             Assert.Contains(lsLinhas, Function(s) s.Contains(Produto) AndAlso s.Contains("DIPIRONA 500MG 10 CP") AndAlso s.Contains("10"))
             Assert.Contains(lsLinhas, Function(s) s.Contains(Outro) AndAlso s.Contains("DIPIRONA GOTAS 20ML"))
+            ' The header's rule is a full line of underscores.
+            Assert.Contains(lsLinhas, Function(s) s.Contains(New String("_"c, 100)))
         End Sub
 
         ''' <summary>The catalogue's product selection (description from DIPIRONA on) and the list of catalogue types.</summary>
