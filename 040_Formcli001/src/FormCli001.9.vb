@@ -77,18 +77,18 @@ Partial Public Class FormCli001
                     .AddWithValue("@SOBREPOSICAODESCONTO", IIf(msgSobr = MsgBoxResult.Yes, "S", "N"))
                     ' A zero rate is stored as NULL, not 0, and the same rule holds for the other
                     ' money fields below.
-                    .AddWithValue("@JUROS", IIf(CDbl(Decimal.Parse(JurosdiaMaskedTextBox.Text)) = 0, DBNull.Value, Decimal.Parse(JurosdiaMaskedTextBox.Text)))
-                    .AddWithValue("@ENC", IIf(CDbl(Decimal.Parse(EncargosMaskedTextBox.Text)) = 0, DBNull.Value, Decimal.Parse(EncargosMaskedTextBox.Text)))
+                    .AddWithValue("@JUROS", IIf(LerDecimal(JurosdiaMaskedTextBox.Text) = 0, DBNull.Value, LerDecimal(JurosdiaMaskedTextBox.Text)))
+                    .AddWithValue("@ENC", IIf(LerDecimal(EncargosMaskedTextBox.Text) = 0, DBNull.Value, LerDecimal(EncargosMaskedTextBox.Text)))
                     .AddWithValue("@LIMITECREDITO", IIf(LimiteCreditoCheckBox.Checked, "S", "N"))
-                    .AddWithValue("@VLRLIMITE", IIf(CDbl(Decimal.Parse(LimiteMaskedTextBox.Text)) = 0, DBNull.Value, Decimal.Parse(LimiteMaskedTextBox.Text)))
+                    .AddWithValue("@VLRLIMITE", IIf(LerDecimal(LimiteMaskedTextBox.Text) = 0, DBNull.Value, LerDecimal(LimiteMaskedTextBox.Text)))
                     .AddWithValue("@VALORCORRIGIDO", IIf(ValorCorrigidoCheckBox.Checked, "S", "N"))
                     .AddWithValue("@DEBITOCUPOM", IIf(DebitonoCupomCheckBox.Checked, "S", "N"))
                     .AddWithValue("@BACKUP", IIf(Val(DiasBackupTextBox.Text) = 0, DBNull.Value, Val(Trim(DiasBackupTextBox.Text))))
                     ' An empty responsible name is stored as an empty string, not NULL, unlike the
                     ' other text fields.
                     .AddWithValue("@RESPONSAVEL", IIf(ResponsavelTextBox.Text = String.Empty, "", ResponsavelTextBox.Text))
-                    .AddWithValue("@COMISSAOVENDA", IIf(CDbl(Decimal.Parse(ComissaodevendaMaskedTextBox.Text)) = 0, DBNull.Value, Decimal.Parse(ComissaodevendaMaskedTextBox.Text)))
-                    .AddWithValue("@COMISSAOENTREGA", IIf(CDbl(Decimal.Parse(ComissaodeEntregaMaskedTextBox.Text)) = 0, DBNull.Value, Decimal.Parse(ComissaodeEntregaMaskedTextBox.Text)))
+                    .AddWithValue("@COMISSAOVENDA", IIf(LerDecimal(ComissaodevendaMaskedTextBox.Text) = 0, DBNull.Value, LerDecimal(ComissaodevendaMaskedTextBox.Text)))
+                    .AddWithValue("@COMISSAOENTREGA", IIf(LerDecimal(ComissaodeEntregaMaskedTextBox.Text) = 0, DBNull.Value, LerDecimal(ComissaodeEntregaMaskedTextBox.Text)))
                     .AddWithValue("@TICKETSIMPLIFICADO", IIf(TicketSimplificadoCheckBox.Checked, "S", "N"))
                     ' @SEN receives the trimmed customer code.
                     .AddWithValue("@SEN", Trim(CodigoTextBox.Text))
