@@ -225,6 +225,27 @@ Namespace P040
         End Sub
 
         <Fact>
+        Public Sub AlteracaoComCpfDeOutroClienteRecusada()
+            Dim bF12 As Boolean = False
+            Cliente("4009", "PRIMEIRO LTDA")
+            Cliente("4010", "SEGUNDO LTDA")
+            oLoja.Executa("UPDATE TB_CLIENTE SET CNPJ_CPF = '12345678909' WHERE COD_CLIENTE = '4009'")
+            Cadastro("4010", New Dictionary(Of String, DialogResult), Nothing,
+                     Function(f)
+                         Campo(f, "CnpjCpfTextBox").Text = "12345678909"
+                         Return True
+                     End Function,
+                     Clica("F12Button"),
+                     Function(f)
+                         bF12 = Passos.Controle(Of Button)(f, "F12Button").Enabled
+                         Return True
+                     End Function)
+            Assert.Contains("CNPJ/CPF Já Cadastrado Para o Cliente : PRIMEIRO LTDA!", oLog.ToString)
+            Assert.True(bF12, oLog.ToString)
+            Assert.Empty(oLoja.Ler("SELECT COD_CLIENTE FROM TB_CLIENTE WHERE COD_CLIENTE = '4010' AND CNPJ_CPF = '12345678909'").Rows)
+        End Sub
+
+        <Fact>
         Public Sub ObservacaoDoClienteGravada()
             Cliente("4002", "NOTA LTDA")
             Cadastro("4002", New Dictionary(Of String, DialogResult),
@@ -237,6 +258,20 @@ Namespace P040
             Dim dt As DataTable = oLoja.Ler("SELECT TEXTO FROM TB_CLI_OBS WHERE COD_CLIENTE = '4002'")
             Assert.True(dt.Rows.Count = 1, oLog.ToString)
             Assert.Equal("ENTREGAR SO A TARDE", dt.Rows(0)(0).ToString)
+        End Sub
+
+        <Fact>
+        Public Sub ObservacaoNovaGravadaAoSairComF9()
+            Cliente("4011", "NOTA F9 LTDA")
+            Cadastro("4011", New Dictionary(Of String, DialogResult) From {{"Confirma Alterações ?", DialogResult.Yes}},
+                     Em("Formcliobs", Sub(f)
+                                          Campo(f, "observacaoTextBox").Text = "LIGAR ANTES"
+                                          Passos.Clica(f, "F9Button")
+                                      End Sub),
+                     Clica("F6Button"))
+            Dim dt As DataTable = oLoja.Ler("SELECT TEXTO FROM TB_CLI_OBS WHERE COD_CLIENTE = '4011'")
+            Assert.True(dt.Rows.Count = 1, oLog.ToString)
+            Assert.Equal("LIGAR ANTES", dt.Rows(0)(0).ToString)
         End Sub
 
         <Fact>
