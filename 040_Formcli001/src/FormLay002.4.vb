@@ -326,7 +326,7 @@ Partial Public Class FormLay002
                         If CabecalhoRadioButton.Checked = True Then
                             If sCampoPar.Substring(3, (sCampoPar.Length - 3)) = "CAMPO FIXO" Then
                                 If Val(sInicioPar.Substring(7, (sInicioPar.Length - 7))) > 1 Then
-                                    strcampofixo = CabecalhoTextBox.Text.Substring(0, iTamPos) & Trim(ConteudoTextBox.Text) & CabecalhoTextBox.Text.Substring(iTamPos, (CabecalhoTextBox.Text.Length - iTamPos))
+                                    strcampofixo = CabecalhoTextBox.Text.Substring(0, Val(sInicioPar.Substring(7, (sInicioPar.Length - 7)))) & Trim(ConteudoTextBox.Text) & CabecalhoTextBox.Text.Substring(iTamPos, (CabecalhoTextBox.Text.Length - iTamPos))
                                     CabecalhoTextBox.Text = strcampofixo
                                 Else
                                     strcampofixo = Trim(ConteudoTextBox.Text) & CabecalhoTextBox.Text.Substring(iTamPos, (CabecalhoTextBox.Text.Length - iTamPos))
@@ -366,7 +366,7 @@ Partial Public Class FormLay002
                                 If sCampoPar.Substring(3, sCampoPar.Length - 3) = "CAMPO FIXO" Then
 
                                     If Val(sInicioPar.Substring(7, (sInicioPar.Length - 7))) > 1 Then
-                                        strcampofixo = RodapeTextBox.Text.Substring(0, iTamPos) & Trim(ConteudoTextBox.Text) & RodapeTextBox.Text.Substring(iTamPos, (RodapeTextBox.Text.Length - iTamPos))
+                                        strcampofixo = RodapeTextBox.Text.Substring(0, Val(sInicioPar.Substring(7, (sInicioPar.Length - 7)))) & Trim(ConteudoTextBox.Text) & RodapeTextBox.Text.Substring(iTamPos, (RodapeTextBox.Text.Length - iTamPos))
                                         RodapeTextBox.Text = strcampofixo
                                     Else
                                         strcampofixo = Trim(ConteudoTextBox.Text) & RodapeTextBox.Text.Substring(iTamPos, (RodapeTextBox.Text.Length - iTamPos))
