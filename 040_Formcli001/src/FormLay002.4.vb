@@ -244,7 +244,7 @@ Partial Public Class FormLay002
                                         If sInicioPar.Substring(7, (sInicioPar.Length - 7)) = Trim(InicioTextBox.Text) Then
                                             strcampofixo = CorpoTextBox.Text.Substring(0, Val(sInicioPar.Substring(7, sInicioPar.Length - 7))) + Trim(DataComboBox.Text) + CorpoTextBox.Text.Substring((Val(sInicioPar.Substring(7, sInicioPar.Length - 7)) + Integer.Parse(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8))), CorpoTextBox.Text.Length - (Integer.Parse(sInicioPar.Substring(7, (sInicioPar.Length - 7))) + Integer.Parse(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8))))
                                             If tamrep > 0 Then
-                                                tamrep = Integer.Parse(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8)) - Integer.Parse(TamanhoTextBox.Text)
+                                                tamrep = Integer.Parse(TamanhoTextBox.Text) - Integer.Parse(sTamanhoPar.Substring(8, sTamanhoPar.Length - 8))
 
                                             End If
                                         Else
