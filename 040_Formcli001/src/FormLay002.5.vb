@@ -406,12 +406,14 @@ Partial Public Class FormLay002
                 ' Example: "TAMANHO=11|INICIO=5|ZEROS=SIM|CASAS DECIMAIS=,|". campoexistente reads
                 ' these parts back in this exact order.
                 sConteudo &= "INICIO=" & InicioTextBox.Text & "|" & "ZEROS=" & IIf(SimRadioButton.Checked, "SIM", "NAO") & "|" & "CASAS DECIMAIS=" & resp & "|"
-                ' preenchetext gets the typed size, without the separator position.
-                preenchetext(sTp, Val(TamanhoTextBox.Text))
                 ' The section name joins client number, direction and part, e.g.
                 ' "123-SAIDA-CORPO".
                 sSecao = Trim(NumeroLabel.Text) & "-" & IIf(SaidaRadioButton.Checked, "SAIDA", "ENTRADA") & "-" & sCampo
-                Grava(sConteudo, sSecao, svalores, sChaves)
+                ' preenchetext gets the typed size, without the separator position. The setting is
+                ' only saved when the layout text was extended.
+                If preenchetext(sTp, Val(TamanhoTextBox.Text)) Then
+                    Grava(sConteudo, sSecao, svalores, sChaves)
+                End If
                 ' The options are cleared after saving, so the next field starts with none chosen.
                 SimRadioButton.Checked = False
                 NaoRadioButton.Checked = False
