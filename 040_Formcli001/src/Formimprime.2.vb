@@ -349,6 +349,9 @@ Partial Public Class Formimprime
 
                     Formrelcli.relatorio = True
                     _frmRelcli.ShowDialog(Me)
+                    If Formrelcli.F9 Then
+                        Exit Sub
+                    End If
 
                     ' The selector runs in mode "C". Its result is taken before the Sair check, so
                     ' _oSele is also set when the user leaves.
@@ -440,6 +443,9 @@ Partial Public Class Formimprime
 
                             _frmDat.faturamentoLabel.Text = "Data do Faturamento"
                             _frmDat.ShowDialog()
+                            If _frmDat.bF9 Then
+                                Exit Sub
+                            End If
                             ''------------------------ DATA FORM -----------------------------
 
                             datainicio = oData.CToS(_frmDat.sDtInicio)
