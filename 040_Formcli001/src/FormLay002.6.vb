@@ -15,8 +15,9 @@ Partial Public Class FormLay002
             armazena = New ArrayList
             consu = New ArrayList
             ' CurDir is the process working directory, so which layout.ini is used depends on
-            ' where the program was started from.
-            arq = CurDir()
+            ' where the program was started from. Its "/" (Mono's folders) turn into "\", which
+            ' Mono maps back, so the "/" that splits F12's saved entries stays out of the path.
+            arq = CurDir().Replace("/", "\")
             sConteudo = String.Empty
             sExistente = String.Empty
             exist = False
