@@ -505,7 +505,7 @@ Public Class CommandFabricante
                                  " COD_FABRICANTE) " & vbCrLf & _
                                  " VALUES( " & vbCrLf & _
                                  " '" & Literal(sEmail) & "' , " & vbCrLf & _
-                                 " CONVERT(VARBINARY, '" & Literal(sPwd) & "') , " & vbCrLf & _
+                                 " CONVERT(VARBINARY(MAX), '" & Literal(sPwd) & "') , " & vbCrLf & _
                                  " '" & Literal(sSmtp) & "' , " & vbCrLf & _
                                  " '" & Literal(sDest) & "' , " & vbCrLf & _
                                  " '" & Literal(sCodFab) & "' ) " & vbCrLf
@@ -514,7 +514,7 @@ Public Class CommandFabricante
                                   " BEGIN " & vbCrLf
             InsertArquivoEmail += " UPDATE TB_ARQUIVO_EMAIL SET " & vbCrLf & _
                                   " DSC_ARQUIVO_EMAIL = '" & Literal(sEmail) & "' , " & vbCrLf & _
-                                  " PWD_ARQUIVO_EMAIL = CONVERT(VARBINARY,'" & Literal(sPwd) & "') , " & vbCrLf & _
+                                  " PWD_ARQUIVO_EMAIL = CONVERT(VARBINARY(MAX),'" & Literal(sPwd) & "') , " & vbCrLf & _
                                   " SMTP_ARQUIVO_EMAIL = '" & Literal(sSmtp) & "' , " & vbCrLf & _
                                   " DSC_DESTINATARIO_EMAIL = '" & Literal(sDest) & "' " & vbCrLf & _
                                   " WHERE " & vbCrLf & _
@@ -529,7 +529,7 @@ Public Class CommandFabricante
         Try
             SelectArquivoEmail = " SELECT " & _
                                  " DSC_ARQUIVO_EMAIL, " & _
-                                 " CONVERT(VARCHAR,PWD_ARQUIVO_EMAIL) AS PWD_ARQUIVO_EMAIL, " & _
+                                 " CONVERT(VARCHAR(MAX),PWD_ARQUIVO_EMAIL) AS PWD_ARQUIVO_EMAIL, " & _
                                  " SMTP_ARQUIVO_EMAIL " & _
                                  " FROM TB_ARQUIVO_EMAIL " & _
                                  " WHERE " & _
