@@ -187,7 +187,7 @@ Partial Public Class FormLay001
             nCont = CInt(RegistrosComboBox.Text.Replace("REGISTRO ", ""))
             _oComando.CommandText = SelectRegistroUnico(bRegistro)
             If bRegistro AndAlso nCont <= 0 Then
-                AlteraRegistro = False
+                AlteraRegistro = String.Empty
                 Exit Function
             Else
                 ' _oComando is shared across calls, so parameters left by earlier commands are
