@@ -91,12 +91,12 @@ Partial Public Class FormLay001
 
                 .Columns.Add("QTACAMPO", "TAMANHO")
                 .Columns("QTACAMPO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("QTACAMPO").ValueType = Type.GetType("Integer")
+                .Columns("QTACAMPO").ValueType = GetType(Integer)
                 .Columns("QTACAMPO").Visible = False
 
                 .Columns.Add("IDE_CAMPO", "")
                 .Columns("IDE_CAMPO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("IDE_CAMPO").ValueType = Type.GetType("Integer")
+                .Columns("IDE_CAMPO").ValueType = GetType(Integer)
                 .Columns("IDE_CAMPO").Visible = False
 
                 .Columns.Add("Fixo", "Fixo")
@@ -125,7 +125,7 @@ Partial Public Class FormLay001
 
                 .Columns.Add("Casas", "Casas")
                 .Columns("Casas").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Casas").ValueType = Type.GetType("Integer")
+                .Columns("Casas").ValueType = GetType(Integer)
                 .Columns("Casas").Visible = False
 
                 .Columns.Add("Separador", "Separador")
@@ -134,7 +134,7 @@ Partial Public Class FormLay001
 
                 .Columns.Add("Seq", "Seq.")
                 .Columns("Seq").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Seq").ValueType = Type.GetType("Integer")
+                .Columns("Seq").ValueType = GetType(Integer)
                 .Columns("Seq").Visible = False
 
                 .Columns.Add("Alteracao", "Alt.")
@@ -143,12 +143,12 @@ Partial Public Class FormLay001
 
                 .Columns.Add("InicioAnt", "Inicio")
                 .Columns("InicioAnt").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("InicioAnt").ValueType = Type.GetType("Integer")
+                .Columns("InicioAnt").ValueType = GetType(Integer)
                 .Columns("InicioAnt").Visible = False
 
                 .Columns.Add("FinalAnt", "Final")
                 .Columns("FinalAnt").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("FinalAnt").ValueType = Type.GetType("Integer")
+                .Columns("FinalAnt").ValueType = GetType(Integer)
                 .Columns("FinalAnt").Visible = False
 
             End With
@@ -384,6 +384,7 @@ Partial Public Class FormLay001
                                 sLayout = String.Empty
                             End If
                         Next
+                        sLayout = RegistroLabel.Text
 
                     Else
                         sLayout = RegistroLabel.Text
