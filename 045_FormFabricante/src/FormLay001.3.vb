@@ -234,18 +234,17 @@ Partial Public Class FormLay001
                            objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)), Trim(.Item("FLAG_TIPO"))) &
                            Me.RegistroLabel.Text.Substring(Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)))
                                 Else
-                                    iTamanho = Me.RegistroLabel.Text.Length - Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index))
+                                    iTamanho = Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)) - Me.RegistroLabel.Text.Length
                                     If iTamanho > 0 Then
                                         Me.RegistroLabel.Text &= objSTR.PadL("", iTamanho, " "c)
                                     End If
-                                    ' The old characters are spliced back only when start + size
+                                    ' The text after the segment is kept only when start + size
                                     ' still fits in the text, because Substring would throw
-                                    ' otherwise. In the other case the text after the segment is
-                                    ' dropped.
+                                    ' otherwise. In the other case it is dropped.
                                     If Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)) <= Me.RegistroLabel.Text.Length Then
                                         Me.RegistroLabel.Text = Me.RegistroLabel.Text.Substring(0, Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index))) &
                              objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)), Trim(.Item("FLAG_TIPO"))) &
-                             Me.RegistroLabel.Text.Substring(Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index)), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)))
+                             Me.RegistroLabel.Text.Substring(Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)))
                                     Else
                                         Me.RegistroLabel.Text = Me.RegistroLabel.Text.Substring(0, Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index))) &
                              objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)), Trim(.Item("FLAG_TIPO")))
@@ -268,7 +267,7 @@ Partial Public Class FormLay001
                             Else
                                 ' NUM_FINAL lies past the end of the preview here, so spaces are
                                 ' added up to one position beyond it. That keeps the
-                                ' Substring(NUM_INICIO, NUM_TAMANHO) below inside the string when
+                                ' Substring(NUM_INICIO + NUM_TAMANHO) below inside the string when
                                 ' NUM_TAMANHO = NUM_FINAL - NUM_INICIO + 1. Example: length 10,
                                 ' start 8, final 12, size 5 gives 3 spaces and length 13, and 8 +
                                 ' 5 = 13.
@@ -278,7 +277,7 @@ Partial Public Class FormLay001
                                 End If
                                 Me.RegistroLabel.Text = Me.RegistroLabel.Text.Substring(0, Convert.ToInt32(.Item("NUM_INICIO"))) &
                                objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(.Item("NUM_TAMANHO")), Trim(.Item("FLAG_TIPO"))) &
-                               Me.RegistroLabel.Text.Substring(Convert.ToInt32(.Item("NUM_INICIO")), Convert.ToInt32(.Item("NUM_TAMANHO")))
+                               Me.RegistroLabel.Text.Substring(Convert.ToInt32(.Item("NUM_INICIO")) + Convert.ToInt32(.Item("NUM_TAMANHO")))
                             End If
                         End If
 
