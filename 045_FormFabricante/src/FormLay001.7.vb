@@ -176,10 +176,11 @@ Partial Public Class FormLay001
                             Case Windows.Forms.DialogResult.No
                                 _sModifica = "N"
                             Case Else
+                                _sModifica = String.Empty
                                 RegistrosComboBox.Select()
                         End Select
-                        ' Cancelling the dialog keeps the previous _sModifica, so
-                        ' CarregaInformacao still runs if a mode was already set.
+                        ' Cancelling the dialog clears _sModifica, so CarregaInformacao
+                        ' runs only after a choice.
                         If _sModifica <> String.Empty Then
                             CarregaInformacao()
                         End If
@@ -492,6 +493,7 @@ Partial Public Class FormLay001
                         _oVerifica = New FormVerifica()
                         _oVerifica.dtReg = _dtReg
                         _oVerifica.ShowDialog()
+                        _oVerifica.Dispose()
                     End If
                 Case Keys.F12
                     F12Button_Click(sender, New EventArgs)
