@@ -75,6 +75,7 @@ Namespace P045
                                       "TelNroTextBox", "33334444", "EstadoComboBox", "SANTA CATARINA")
                             Roteiro.Tecla(f, Keys.F12)
                             Assert.Equal("ATIVO", Texto(f, "StatusLabel"))
+                            Assert.False(Roteiro.Controle(Of Button)(f, "AtivaButton").Enabled)
                             Roteiro.Tecla(f, Keys.F9)
                         End Sub)},
                   Sub(p)
@@ -108,11 +109,13 @@ Namespace P045
                   End Sub)
         End Sub
 
-        ''' <summary>Excluir, confirmed, marks the manufacturer inactive (E); the row stays.</summary>
+        ''' <summary>Excluir answered No leaves the button usable; confirmed, it marks the manufacturer inactive (E) and the row stays.</summary>
         <Fact>
         Public Sub FabricanteExcluidoFicaInativo()
             Abrir(False, "S", {({"1", "ACHE", "A", "A"})}, Sair,
                   {Tela(Sub(f) Roteiro.Controle(Of Button)(f, "ExcluirButton").PerformClick()),
+                   Roteiro.Aviso("Confirma Exclusão ? 1 - ACHE", "No"),
+                   Tela(Sub(f) Roteiro.Controle(Of Button)(f, "ExcluirButton").PerformClick()),
                    Roteiro.Aviso("Confirma Exclusão ? 1 - ACHE", "Yes"),
                    Tela(Sub(f)
                             Assert.Equal("INATIVO", Texto(f, "StatusLabel"))
@@ -249,7 +252,7 @@ Namespace P045
         ''' </summary>
         Private Shared Sub DigitarCampo(ByVal f As Form, ByVal sDescricao As String, ByVal sFixo As String, Optional ByVal sTamanho As String = "3")
             Evento(Roteiro.Controle(Of Control)(f, "EntradaRadioButton"), "OnMouseClick")
-            Preencher(f, "FtpTextBox", "ftp.fornecedor.local", "UsuarioTextBox", "loja", "TimerTextBox", "5")
+            Preencher(f, "FtpTextBox", "ftp.fornecedor.local", "UsuarioTextBox", "loja", "TimerTextBox", "5", "FtpSenhaTextBox", SenhaLonga)
             Roteiro.Tecla(f, Keys.F12)
             Evento(Roteiro.Controle(Of Control)(f, "CabecalhoRadioButton"), "OnMouseClick")
             Dim oGrade = Roteiro.Controle(Of DataGridView)(f, "CampoDataGridView")
@@ -265,6 +268,9 @@ Namespace P045
             Next
         End Sub
 
+        ''' <summary>An FTP password longer than 30 characters, typed in DigitarCampo.</summary>
+        Private Const SenhaLonga As String = "senha-do-fornecedor-com-40-caracteres-ok"
+
         ''' <summary>A header with its identifier field is saved with F12: the transfer settings and the record's field in its place.</summary>
         <Fact>
         Public Sub LayoutDoArquivoGravadoComIdentificador()
@@ -279,8 +285,9 @@ Namespace P045
                                              End Sub),
                    Tela(Sub(f) Roteiro.Tecla(f, Keys.F9))},
                   Sub(p)
-                      With p.Executar("SELECT DSC_ARQUIVO_FTP, DSC_USUARIO, TMP_COMUNICACAO FROM TB_ARQUIVO_FTP WHERE COD_FABRICANTE = '1' AND FLAG_ARQUIVO_FTP = 'E'").Rows(0)
+                      With p.Executar("SELECT DSC_ARQUIVO_FTP, DSC_USUARIO, TMP_COMUNICACAO, CONVERT(VARCHAR(MAX), PWD_ARQUIVO_FTP) AS SENHA FROM TB_ARQUIVO_FTP WHERE COD_FABRICANTE = '1' AND FLAG_ARQUIVO_FTP = 'E'").Rows(0)
                           Assert.Equal("ftp.fornecedor.local", .Item("DSC_ARQUIVO_FTP"))
+                          Assert.Equal(SenhaLonga, .Item("SENHA"))
                           Assert.Equal("loja", .Item("DSC_USUARIO"))
                           Assert.Equal(5, CInt(.Item("TMP_COMUNICACAO")))
                       End With
