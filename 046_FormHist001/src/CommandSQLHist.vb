@@ -293,13 +293,13 @@ Public Class CommandSQLHist
                 sSQL += " AND " + "ISNULL(I.NRO_LOTE,'') = '" & SqlTexto(sNroLote) & "' "
             End If
 
-            ' Rows group by year and month but sort by month number alone. Over a range spanning
-            ' two years, the same month of each year sits side by side.
+            ' Rows group by year and month and sort by year and month, so over a range spanning
+            ' two years the months stay in chronological order.
             sSQL += " GROUP BY I.COD_PRODUTO,  " + vbNewLine +
                     "       substring(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),1,6), " + vbNewLine +
                     " 		 SUBSTRING(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),5,2),  " + vbNewLine +
                     " 		 ISNULL(PE.QTA_ESTOQUE,0) " + vbNewLine +
-                    " ORDER BY CONVERT(INT,SUBSTRING(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),5,2)) " + vbNewLine
+                    " ORDER BY SUBSTRING(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),1,6) " + vbNewLine
         End If
 
         Return sSQL
