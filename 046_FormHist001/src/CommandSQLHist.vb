@@ -567,7 +567,7 @@ Public Class CommandSQLHist
                     " TB_ITENS_MOVIMENTACAO.COD_PRODUTO," + vbNewLine +
                     " ISNULL(TB_ITENS_MOVIMENTACAO.QTD_PEDIDO, 0) AS QTD_PEDIDO, " + vbNewLine +
                     " ISNULL(TB_ITENS_MOVIMENTACAO.QTD_ESTOQUE, 0) AS QTD_ESTOQUE, " + vbNewLine +
-                    " ISNULL(TB_ITENS_MOVIMENTACAO.QTD_ESTOQUE_ANTERIOR, 0) AS QTD_ESTOQUE, " + vbNewLine +
+                    " ISNULL(TB_ITENS_MOVIMENTACAO.QTD_ESTOQUE_ANTERIOR, 0) AS QTD_ESTOQUE_ANTERIOR, " + vbNewLine +
                     " TB_ITENS_MOVIMENTACAO.FLG_MOVIMENTACAO, " + vbNewLine +
                     " TB_ITENS_MOVIMENTACAO.DTA_MOVIMENTACAO, " + vbNewLine +
                     " TB_ITENS_MOVIMENTACAO.FLG_OPERACAO, " + vbNewLine +
@@ -578,7 +578,8 @@ Public Class CommandSQLHist
                     " LEFT OUTER JOIN TB_PRODUTO_BASICO ON " + vbNewLine +
                     " TB_PRODUTO_BASICO.COD_PRODUTO = TB_ITENS_MOVIMENTACAO.COD_PRODUTO " + vbNewLine +
                     " LEFT OUTER JOIN TB_PRODUTO_ESTOQUE ON " + vbNewLine +
-                    " TB_PRODUTO_ESTOQUE.COD_PRODUTO = TB_ITENS_MOVIMENTACAO.COD_PRODUTO " + vbNewLine +
+                    " TB_PRODUTO_ESTOQUE.COD_PRODUTO = TB_ITENS_MOVIMENTACAO.COD_PRODUTO AND " + vbNewLine +
+                    " TB_PRODUTO_ESTOQUE.COD_LOJA = TB_ITENS_MOVIMENTACAO.COD_LOJA " + vbNewLine +
                     " LEFT OUTER JOIN TB_OPERACAO_FISCAL ON " + vbNewLine +
                     " TB_OPERACAO_FISCAL.COD_CLASSIFICACAO = TB_PRODUTO_BASICO.COD_CLASSIFICACAO AND " + vbNewLine +
                     " TB_OPERACAO_FISCAL.FLG_PRINCIPAL = 'S' AND " + vbNewLine +
