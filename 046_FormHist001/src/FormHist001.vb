@@ -181,7 +181,7 @@ Public Class FormHist001
             End If
 
             sMsg = "N"
-            Configuracao(Me, "GERAL", "Descricao Tecnica", sMsg, ConfiguracaoEnum.RetornarConfiguracao, String.Empty, sCodLoja, , "R")
+            Configuracao(Me, "GERAL", "Descricao Tecnica", sMsg, ConfiguracaoEnum.RetornarConfiguracao, String.Empty, _sCodLoja, , "R")
             _bTecnica = sMsg.ToUpper = "S"
 
         Catch ex As Exception
@@ -345,7 +345,7 @@ Public Class FormHist001
                     End If
                 Else
 
-                    _oCmd.CommandText = CommandSQLHist.Produto(Trim(DescricaoTextBox.Text), sCodLoja, False, True)
+                    _oCmd.CommandText = CommandSQLHist.Produto(Trim(DescricaoTextBox.Text), _sCodLoja, False, True)
                     If _oAdo.GenericReadSql(dtProduto, _oCmd, "Produto", Nothing, True) Then
                         If dtProduto.Rows.Count > 0 Then
                             If dtProduto.Rows.Count = 1 Then
