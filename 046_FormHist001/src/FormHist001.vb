@@ -220,6 +220,7 @@ Public Class FormHist001
                 For Each drProd As DataRow In dtProd.Rows
 
                     If cProduto = -9999 Then
+                        cProduto = 0
                         _oCmd.CommandText = CommandSQLHist.EstoqueInicial(_sCodLoja, _sCodProd, _frmData.sDtInicio)
 
                         If _oAdo.GenericReadSql(dtEstInicial, _oCmd, "Inicial", Nothing, True) Then
