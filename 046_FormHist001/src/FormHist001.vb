@@ -246,7 +246,7 @@ Public Class FormHist001
                     End If
 
                     cProduto += drProd("QTD_COMPRA")
-                    cProduto += drProd("QTD_ENTRADA") + drProd("QTD_VENDA_DEVOL")
+                    cProduto += drProd("QTD_ENTRADA") + drProd("QTD_VENDA_DEVOL") + drProd("QTD_TROCA")
                     cProduto -= drProd("QTD_SAIDA")
                     cProduto -= drProd("QTD_VENDA")
 
