@@ -571,7 +571,7 @@ Partial Public Class FormSped001
                                 ' substitution percentage and the line has a received quantity.
                                 If _strNota.dPerSubs > 0 And ProdutoNotaDataGridView.Rows(ii).Cells("RECEBIDO").Value > 0 Then
 
-                                    dRetido = CType(CType((dVlrPro * _strNota.dPerSubs), Int64) \ 100, Decimal)
+                                    dRetido = dVlrPro * _strNota.dPerSubs / 100
 
                                     ProdutoNotaDataGridView.Rows(ii).Cells("SUBSTITUICAO").Value = Convert.ToDecimal(objAUX.FormatDec(dRetido, 3, True))
 
