@@ -243,8 +243,8 @@ Public Class CommandSQLHist
                     " ORDER BY CONVERT(DATE,CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112)) " + vbNewLine
         Else
             ' NRO_MES keeps yyyymm, the first six characters of yyyymmdd, and DSC_MES names the
-            ' month from characters 5 and 6. Unlike the daily branch, QTD_VENDA here does not test
-            ' FLG_TROCA, and QTD_TROCA tests an empty FLG_KIT instead of FLG_TROCA.
+            ' month from characters 5 and 6. Exchanges count as in the daily branch: out of
+            ' QTD_VENDA, in QTD_TROCA.
             sSQL = " SELECT " + vbNewLine +
                     " I.COD_PRODUTO, " + vbNewLine +
                     " SUBSTRING(CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,112),1,6) AS NRO_MES, " + vbNewLine +
@@ -264,9 +264,9 @@ Public Class CommandSQLHist
                     " SUM(CASE WHEN FLG_OPERACAO = 'A' AND FLG_MOVIMENTACAO = 'M' AND ISNULL(QTD_ESTOQUE_ANTERIOR,0) < ISNULL(QTD_ESTOQUE,0)  THEN ISNULL(QTD_ESTOQUE,0) - ISNULL(QTD_ESTOQUE_ANTERIOR,0) ELSE 0 END) AS QTD_ENTRADA, " + vbNewLine +
                     " SUM(CASE WHEN FLG_OPERACAO = 'S' AND FLG_MOVIMENTACAO NOT IN ('V','R') THEN ISNULL(QTD_PEDIDO,0) ELSE 0 END) + " + vbNewLine +
                     " SUM(CASE WHEN FLG_OPERACAO = 'A' AND FLG_MOVIMENTACAO = 'M' AND ISNULL(QTD_ESTOQUE_ANTERIOR,0) > ISNULL(QTD_ESTOQUE,0)  THEN ISNULL(QTD_ESTOQUE_ANTERIOR,0) - ISNULL(QTD_ESTOQUE,0) ELSE 0 END) AS QTD_SAIDA, " + vbNewLine +
-                    " SUM(CASE WHEN FLG_MOVIMENTACAO = 'V' AND STS_ITEM_MOVIMENTACAO NOT IN ('C','D') AND ISNULL(V.STS_DEVOLUCAO,'X') <> 'D' THEN ISNULL(QTD_PEDIDO,0) ELSE 0 END) AS QTD_VENDA, " + vbNewLine +
+                    " SUM(CASE WHEN FLG_MOVIMENTACAO = 'V' AND STS_ITEM_MOVIMENTACAO NOT IN ('C','D') AND ISNULL(V.STS_DEVOLUCAO,'X') <> 'D' AND ISNULL(FLG_TROCA,'') <> 'S' THEN ISNULL(QTD_PEDIDO,0) ELSE 0 END) AS QTD_VENDA, " + vbNewLine +
                     " SUM(CASE WHEN FLG_MOVIMENTACAO = 'V' AND STS_ITEM_MOVIMENTACAO = 'D' OR V.STS_DEVOLUCAO ='D' THEN ISNULL(QTD_PEDIDO,0) ELSE 0 END) AS QTD_VENDA_DEVOL, " + vbNewLine +
-                    " SUM(CASE WHEN FLG_MOVIMENTACAO = 'V' AND IDE_SEQFIS < 0 AND ISNULL(FLG_KIT,'') = '' THEN ISNULL(QTD_PEDIDO,0) * -1 ELSE 0 END) AS QTD_TROCA, " + vbNewLine +
+                    " SUM(CASE WHEN FLG_MOVIMENTACAO = 'V' AND IDE_SEQFIS < 0 AND ISNULL(FLG_TROCA,'') = 'S' THEN ISNULL(QTD_PEDIDO,0) * -1 ELSE 0 END) AS QTD_TROCA, " + vbNewLine +
                     " SUM(CASE WHEN FLG_MOVIMENTACAO = 'V' AND STS_ITEM_MOVIMENTACAO = 'C' THEN QTD_PEDIDO ELSE 0 END) AS QTD_VENDA_CANC, " + vbNewLine +
                     " SUM(CASE WHEN FLG_OPERACAO = 'E' AND FLG_MOVIMENTACAO = 'R'  THEN (ISNULL(QTD_PEDIDO,0) * ISNULL(QTD_EMBALAGEM,PE.QTA_EMBALAGEM)) ELSE 0 END) AS QTD_COMPRA, " + vbNewLine +
                     " ISNULL(PE.QTA_ESTOQUE,0) AS QTA_ESTOQUE " + vbNewLine +
