@@ -24,6 +24,11 @@ Namespace P046
         ''' of 2 boxes of 6 on 18/03/2024, from a stock of 5, and a sale of 5 on 19/03/2024.
         ''' </summary>
         Private Sub Abrir(ByVal bMensal As Boolean, ByVal iEstoque As Integer, ParamArray aPassos() As Roteiro.Passo)
+            Abrir(bMensal, iEstoque, String.Empty, aPassos)
+        End Sub
+
+        ''' <summary>As above, with the movements of sMais (further rows of the same insert) added.</summary>
+        Private Sub Abrir(ByVal bMensal As Boolean, ByVal iEstoque As Integer, ByVal sMais As String, ParamArray aPassos() As Roteiro.Passo)
             Dim oForm As New Global.FormHist001.FormHist001 With {._bMensal = bMensal}
             Using oPrograma As New Programa(oBanco, "1")
                 oPrograma.Executar("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = '4601' " &
@@ -32,8 +37,8 @@ Namespace P046
                                    "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO) VALUES ('4601', 'HISTORICO TESTE') " &
                                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, QTA_ESTOQUE, QTA_EMBALAGEM, STATUS_PRODUTO) VALUES ('4601', '1', @EST, 1, 'A') " &
                                    "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, FLG_OPERACAO, " &
-                                   "QTD_PEDIDO, QTD_EMBALAGEM, QTD_ESTOQUE_ANTERIOR, QTD_ESTOQUE, STS_ITEM_MOVIMENTACAO) VALUES " &
-                                   "('1', '4601', '100', 'R', @COMPRA, 1, 'E', 2, 6, 5, 17, 'A'), ('1', '4601', '200', 'V', @VENDA, 2, 'S', 5, 1, 17, 12, 'A')",
+                                   "QTD_PEDIDO, QTD_EMBALAGEM, QTD_ESTOQUE_ANTERIOR, QTD_ESTOQUE, STS_ITEM_MOVIMENTACAO, FLG_TROCA) VALUES " &
+                                   "('1', '4601', '100', 'R', @COMPRA, 1, 'E', 2, 6, 5, 17, 'A', ''), ('1', '4601', '200', 'V', @VENDA, 2, 'S', 5, 1, 17, 12, 'A', '')" & sMais,
                                    "@EST", iEstoque, "@COMPRA", New Date(2024, 3, 18, 10, 0, 0), "@VENDA", New Date(2024, 3, 19, 11, 0, 0))
                 Roteiro.Durante(Function() oForm.ShowDialog(), aPassos)
             End Using
@@ -77,6 +82,26 @@ Namespace P046
             Dim aLinhas As New List(Of String)
             Abrir(False, 12, Produto("4601"), Periodo("18/03/2024", "20/03/2024"), Ler(aLinhas))
             Assert.Equal({"18/03/2024: 5 12 0 0 0 OK", "19/03/2024: 17 0 0 0 5 OK"}, aLinhas)
+        End Sub
+
+        ''' <summary>An exchange on 19/03/2024: one unit comes back, kept apart from the sales.</summary>
+        Private Const Troca As String = ", ('1', '4601', '201', 'V', '20240319 12:00:00', -1, 'E', -1, 1, 12, 13, 'A', 'S')"
+
+        ''' <summary>The exchange enters the day's entries and its closing stock, which then matches the current stock.</summary>
+        <Fact>
+        Public Sub HistoricoDiarioContaATrocaNoSaldo()
+            Dim aLinhas As New List(Of String)
+            Abrir(False, 13, Troca, Produto("4601"), Periodo("18/03/2024", "20/03/2024"), Ler(aLinhas))
+            Assert.Equal({"18/03/2024: 5 12 0 0 0 OK", "19/03/2024: 17 0 1 0 5 OK"}, aLinhas)
+        End Sub
+
+        ''' <summary>A period over two years lists its months in order, each opening where the one before closed, the exchange counted once.</summary>
+        <Fact>
+        Public Sub HistoricoMensalDeDoisAnosEmOrdem()
+            Dim aLinhas As New List(Of String)
+            Abrir(True, 13, ", ('1', '4601', '50', 'V', '20231220 09:00:00', 3, 'S', 1, 1, 6, 5, 'A', '')" & Troca,
+                  Produto("4601"), Periodo("01/12/2023", "31/03/2024"), Ler(aLinhas))
+            Assert.Equal({"DEZEMBRO: 6 0 0 0 1 OK", "MARÇO: 5 12 1 0 5 OK"}, aLinhas)
         End Sub
 
         ''' <summary>A product not found, also among the deleted ones, and a period without movements are each told and leave the grid empty.</summary>
