@@ -152,6 +152,22 @@ Namespace P047
                   End Sub)
         End Sub
 
+        ''' <summary>The carrier's CNPJ, typed on its tab, stays the document number typed, not a value with decimals.</summary>
+        <Fact>
+        Public Sub CnpjDoTransportadorFicaComoDigitado()
+            Abrir({Busca("1234"),
+                   Tela(Sub(f)
+                            Dim oAbas As TabControl = Roteiro.Controle(Of TabControl)(f, "NotaTabControl")
+                            Teclado.Clica(oAbas, oAbas.GetTabRect(oAbas.TabPages.IndexOfKey("TransTabPage")))
+                            Dim oCnpj As TextBox = Roteiro.Controle(Of TextBox)(f, "CnpjCpfTransTextBox")
+                            Teclado.Clica(oCnpj, oCnpj.ClientRectangle)
+                            Teclado.Digita(f, "11222333000181")
+                            Assert.Equal("11222333000181", oCnpj.Text)
+                            f.DialogResult = DialogResult.Cancel
+                        End Sub)},
+                  AddressOf NadaGravado)
+        End Sub
+
         ''' <summary>What the note and item 1234 hold after a run that must not have saved.</summary>
         Private Sub NadaGravado(ByVal p As Programa)
             With p.Executar("SELECT N.NRO_CNPJ, N.VLR_BASE, I.VLR_ITEM, I.VLR_LIQUIDO FROM TB_NOTA N, TB_ITENS_MOVIMENTACAO I " &
