@@ -115,28 +115,28 @@ Public Class FormHist001
                 End If
 
                 .Columns.Add("Anterior", "Anterior")
-                .Columns("Anterior").ValueType = Type.GetType("Decimal")
+                .Columns("Anterior").ValueType = GetType(Decimal)
                 .Columns("Anterior").Width = 118
                 .Columns("Anterior").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("Anterior").Visible = False
 
                 .Columns.Add("Compras", "Compras")
-                .Columns("Compras").ValueType = Type.GetType("Decimal")
+                .Columns("Compras").ValueType = GetType(Decimal)
                 .Columns("Compras").Width = 150
                 .Columns("Compras").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("Entradas", "Entradas")
-                .Columns("Entradas").ValueType = Type.GetType("Decimal")
+                .Columns("Entradas").ValueType = GetType(Decimal)
                 .Columns("Entradas").Width = 150
                 .Columns("Entradas").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("Saidas", "Saídas")
-                .Columns("Saidas").ValueType = Type.GetType("Decimal")
+                .Columns("Saidas").ValueType = GetType(Decimal)
                 .Columns("Saidas").Width = 150
                 .Columns("Saidas").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
                 .Columns.Add("Vendas", "Vendas")
-                .Columns("Vendas").ValueType = Type.GetType("Decimal")
+                .Columns("Vendas").ValueType = GetType(Decimal)
                 .Columns("Vendas").Width = 150
                 .Columns("Vendas").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
@@ -147,7 +147,7 @@ Public Class FormHist001
 
                 If Not _bMensal Then
                     .Columns.Add("Date", "Data")
-                    .Columns("Date").ValueType = Type.GetType("Date")
+                    .Columns("Date").ValueType = GetType(Date)
                     .Columns("Date").Visible = False
                 End If
 
