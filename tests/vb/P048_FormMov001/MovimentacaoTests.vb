@@ -545,6 +545,27 @@ Namespace P048
             End Try
         End Sub
 
+        ''' <summary>
+        ''' A cancelled note's products back in stock: each return of the day adds to the one manual stock-info row not
+        ''' yet sent, and a row already sent keeps its quantity.
+        ''' </summary>
+        <Fact>
+        Public Sub DevolucoesDoDiaSomamNaMesmaInformacao()
+            Using p As New Programa(oBanco, sLoja)
+                Try
+                    p.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'DIPIRONA 500MG', 'UN')", "@PROD", sProd)
+                    p.Executar("INSERT INTO TB_INFO_ESTOQUE (COD_PRODUTO, FLG_MOVIMENTACAO, QTA_INFO_ESTOQUE, FLG_INFO_ESTOQUE, FLG_STATUS, COD_LOJA, DTA_INFO_ESTOQUE, COD_USUARIO, DTA_DOWN) " &
+                               "VALUES (@PROD, 'E', 7, 'M', 'A', @LOJA, CAST(CONVERT(DATE, GETDATE()) AS DATETIME), '00001', GETDATE())", "@PROD", sProd, "@LOJA", sLoja)
+                    p.Executar(CommandMovimentacao.VoltaEstoque(sLoja, sProd, "S", 2D, "00001"))
+                    p.Executar(CommandMovimentacao.VoltaEstoque(sLoja, sProd, "S", 3D, "00001"))
+                    Dim dt As DataTable = p.Executar("SELECT QTA_INFO_ESTOQUE FROM TB_INFO_ESTOQUE WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD ORDER BY DTA_DOWN DESC", "@PROD", sProd, "@LOJA", sLoja)
+                    Assert.Equal({7D, 5D}, dt.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))).ToArray)
+                Finally
+                    p.Executar("DELETE FROM TB_INFO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD", "@PROD", sProd)
+                End Try
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
