@@ -316,7 +316,7 @@ Partial Public Class CommandMovimentacao
                           " ISNULL(I.FLG_CONTROLE,'N') AS FLG_CONTROLE, " & vbNewLine &
                           " ISNULL(I.FLG_KIT,'N') AS FLG_KIT, " & vbNewLine &
                           " ISNULL(PE.QTA_ESTOQUE,0) AS QTA_ESTOQUE, " & vbNewLine &
-                          " (ISNULL(PE.VALOR_PMU,0) / ISNULL(PE.QTA_EMBALAGEM,1) ) AS VLR_PMU," & vbNewLine &
+                          " (ISNULL(PE.VALOR_PMU,0) / ISNULL(NULLIF(PE.QTA_EMBALAGEM,0),1) ) AS VLR_PMU," & vbNewLine &
                           " I.NRO_LOTE " & vbNewLine &
                           " FROM TB_NOTA N " & vbNewLine &
                           " LEFT OUTER JOIN TB_VENDAS V ON" & vbNewLine &
