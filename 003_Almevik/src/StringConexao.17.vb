@@ -619,10 +619,10 @@ Partial Public Class StringConexao
                    " TB_ARQUIVO_EMAIL.DSC_ARQUIVO_EMAIL, " & vbCrLf & _
                    " TB_ARQUIVO_EMAIL.DSC_DESTINATARIO_EMAIL, " & vbCrLf & _
                    " TB_ARQUIVO_EMAIL.SMTP_ARQUIVO_EMAIL, " & vbCrLf & _
-                   " CONVERT(VARCHAR,TB_ARQUIVO_EMAIL.PWD_ARQUIVO_EMAIL) AS PWD_ARQUIVO_EMAIL, " & vbCrLf & _
+                   " CONVERT(VARCHAR(MAX),TB_ARQUIVO_EMAIL.PWD_ARQUIVO_EMAIL) AS PWD_ARQUIVO_EMAIL, " & vbCrLf & _
                    " TB_ARQUIVO_FTP.IDE_ARQUIVO_FTP, " & vbCrLf & _
                    " TB_ARQUIVO_FTP.DSC_ARQUIVO_FTP, " & vbCrLf & _
-                   " CONVERT(VARCHAR,TB_ARQUIVO_FTP.PWD_ARQUIVO_FTP) AS PWD_ARQUIVO_FTP, " & vbCrLf & _
+                   " CONVERT(VARCHAR(MAX),TB_ARQUIVO_FTP.PWD_ARQUIVO_FTP) AS PWD_ARQUIVO_FTP, " & vbCrLf & _
                    " TB_ARQUIVO_FTP.DSC_ARQUIVO, " & vbCrLf & _
                    " TB_ARQUIVO_FTP.DSC_USUARIO, " & vbCrLf & _
                    " TB_ARQUIVO_FTP.DSC_CAMINHO, " & vbCrLf & _
