@@ -1693,15 +1693,15 @@ Public Class ClassComando
                    " COD_LOJA = '" & SqlTexto(sLoja) & "' " & vbCrLf
 
         ' The change is also logged in TB_INFO_ESTOQUE as an 'M' row. A row for the same product
-        ' and store with DTA_INFO_ESTOQUE equal to GETDATE() and DTA_DOWN still NULL has dQtd
-        ' added. Otherwise a new row is inserted.
+        ' and store dated today with DTA_DOWN still NULL has dQtd added. Otherwise a new row is
+        ' inserted.
         sTxtSql &= " IF NOT EXISTS( " &
                    "SELECT COD_PRODUTO FROM TB_INFO_ESTOQUE " &
                    " WHERE " &
                    " COD_PRODUTO = '" & SqlTexto(sProduto) & "' AND " &
                    " FLG_INFO_ESTOQUE = 'M' AND " &
                    " COD_LOJA = '" & SqlTexto(sLoja) & "' AND " &
-                   " DTA_INFO_ESTOQUE = GETDATE() AND " &
+                   " CONVERT(DATE, DTA_INFO_ESTOQUE) = CONVERT(DATE, GETDATE()) AND " &
                    " DTA_DOWN IS NULL" &
                    ") " & vbCrLf &
                     " BEGIN " & vbCrLf
@@ -1737,7 +1737,8 @@ Public Class ClassComando
                    " COD_PRODUTO = '" & SqlTexto(sProduto) & "' AND " & vbCrLf &
                    " FLG_INFO_ESTOQUE = 'M' AND " & vbCrLf &
                    " COD_LOJA = '" & SqlTexto(sLoja) & "' AND " & vbCrLf &
-                   " DTA_INFO_ESTOQUE = GETDATE() " & vbCrLf
+                   " CONVERT(DATE, DTA_INFO_ESTOQUE) = CONVERT(DATE, GETDATE()) AND " & vbCrLf &
+                   " DTA_DOWN IS NULL " & vbCrLf
 
         sTxtSql &= " END " & vbCrLf
 
