@@ -31,7 +31,7 @@ Public Class FormLdep001
             If SomenteRadioButton.Checked Then
                 If Me.CodCon IsNot String.Empty AndAlso Me.CodCli IsNot String.Empty Then
                     ' False means the dependent still has data in the database and was kept.
-                    If oLimpeza.LimpezaDependente(CodCli, CodCon, "", False) = False Then
+                    If oLimpeza.LimpezaDependente(CodCli, sUser, CodCon, False) = False Then
                         MessageBox.Show(Me, "Dependente Possui Informações no Banco de Dados !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     End If
                 Else
@@ -45,7 +45,7 @@ Public Class FormLdep001
                     Exit Sub
                 End If
             ElseIf TodosRadioButton.Checked Then
-                oLimpeza.LimpezaDependente("", "", True, False)
+                oLimpeza.LimpezaDependente("", sUser, "", True)
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
