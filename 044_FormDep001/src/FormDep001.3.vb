@@ -421,11 +421,11 @@ Partial Class FormDep001
                         st = st & objSTR.PadR(nomcon, 30, " ") & " "
                     End If
 
-                    If Me.objtable.Rows(ct).Item("FLAG_BLOQUEIO") = "A" Then
+                    If Me.objtable.Rows(ct).Item("FLAG_BLOQUEIO").ToString = "A" Then
                         situacao = "ATIVO"
-                    ElseIf Me.objtable.Rows(ct).Item("FLAG_BLOQUEIO") = "B" Then
+                    ElseIf Me.objtable.Rows(ct).Item("FLAG_BLOQUEIO").ToString = "B" Then
                         situacao = "BLOQUEADO"
-                    ElseIf Me.objtable.Rows(ct).Item("FLAG_BLOQUEIO") = "E" Then
+                    ElseIf Me.objtable.Rows(ct).Item("FLAG_BLOQUEIO").ToString = "E" Then
                         ' In this report "E" prints as INATIVO, while the form label shows
                         ' EXCLUÍDO; any other flag leaves the status blank.
                         situacao = "INATIVO"
