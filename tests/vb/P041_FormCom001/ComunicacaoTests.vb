@@ -140,6 +140,21 @@ Namespace P041
         End Sub
 
         <Fact>
+        Public Sub QuantidadeRepetidaNoProdutoERodapeSemCabecalho()
+            Pedido()
+            ' The quantity is written twice on each product line, and the file has no header.
+            Layout(CInt(oLoja.Ler("SELECT IDE_ARQUIVO_FTP FROM TB_ARQUIVO_FTP WHERE COD_FABRICANTE = '41'").Rows(0)(0)), "S",
+                   New Object() {"P", 2, "SP", 4, "", 19, 4, "0", "E"})
+            oLoja.Executa("DELETE FROM TB_ARQUIVO_LAYOUT WHERE FLAG_REGISTRO = 'C'")
+
+            Comunicar(Nothing)
+
+            ' Each product counts once in the footer, which starts its own line.
+            Assert.EndsWith("2" & "7891000000028" & "0003" & "0003" & vbCrLf & "9" & "02" & "0005" & "000033",
+                            File.ReadAllText(Path.Combine(sSaida, "PEDIDO.TXT"), Text.Encoding.Default))
+        End Sub
+
+        <Fact>
         Public Sub PedidoGeradoPelaCompraSaiEmArquivoSemEnvio()
             Pedido()
             Dim lAvisos As New List(Of String)
