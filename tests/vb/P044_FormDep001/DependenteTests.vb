@@ -88,6 +88,18 @@ Namespace P044
             Assert.Equal(0, Dependentes().Rows.Count)
         End Sub
 
+        ''' <summary>The purge of the dependent on screen leaves the customer's other excluded dependents.</summary>
+        <Fact>
+        Public Sub LimpezaDoDependenteApagaSoEle()
+            For Each aDep As String() In {({"0000201", "ANA", "1"}), ({"0000202", "RUI", "2"})}
+                oLoja.Executa("INSERT INTO TB_CONSUMIDOR_SEC (COD_CLIENTE, COD_CONSUMIDOR, COD_CONSUMIDOR_RELAC, NOME_CONSUMIDOR, COD_TIPO_CONSUMIDOR, VLR_LIMITE, FLAG_BLOQUEIO, COD_DEPENDENTE) " &
+                              "VALUES (@CLI, @CONS, @CONS, @NOME, 'X', 0, 'E', @DEP)", "@CLI", sCliente, "@CONS", aDep(0), "@NOME", aDep(1), "@DEP", aDep(2))
+            Next
+            Dim oForm As New FormDep001.FormLdep001 With {.CodCli = sCliente, .CodCon = "0000201", .sUser = "ADMIN"}
+            P043.Passos.Executar(Sub() oForm.ShowDialog(), P043.Passos.Em(Of FormDep001.FormLdep001)(Sub(f) P043.Passos.Clica(f, "F12Button")))
+            Assert.Equal({"0000202"}, Dependentes().Rows.Cast(Of DataRow).Select(Function(r) r("COD_CONSUMIDOR").ToString))
+        End Sub
+
         ''' <summary>The debit column of the dependents' report: the consumer's open sales less their discounts, not another consumer's.</summary>
         <Fact>
         Public Sub DebitoDoDependenteSaoAsVendasEmAbertoMenosOsDescontos()
