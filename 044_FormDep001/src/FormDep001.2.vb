@@ -191,6 +191,7 @@ Partial Class FormDep001
             If Not f3Button.Enabled Then
                 f3Button.Enabled = True
             End If
+            oFormsl.Dispose()
         End Try
 
     End Sub
@@ -424,6 +425,7 @@ Partial Class FormDep001
             If Not LimpezaButton.Enabled Then
                 LimpezaButton.Enabled = True
             End If
+            Fld001Limpeza.Dispose()
 
         End Try
 
