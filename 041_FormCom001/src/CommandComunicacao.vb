@@ -313,7 +313,7 @@ Public Class CommandComunicacao
             Return " SELECT " & vbCrLf &
            " TB_ARQUIVO_FTP.IDE_ARQUIVO_FTP, " & vbCrLf &
            " TB_ARQUIVO_FTP.DSC_ARQUIVO_FTP, " & vbCrLf &
-           " CONVERT(VARCHAR,TB_ARQUIVO_FTP.PWD_ARQUIVO_FTP) AS PWD_ARQUIVO_FTP, " & vbCrLf &
+           " CONVERT(VARCHAR(MAX),TB_ARQUIVO_FTP.PWD_ARQUIVO_FTP) AS PWD_ARQUIVO_FTP, " & vbCrLf &
            " TB_ARQUIVO_FTP.DSC_ARQUIVO, " & vbCrLf &
            " TB_ARQUIVO_FTP.DSC_USUARIO, " & vbCrLf &
            " TB_ARQUIVO_FTP.DSC_CAMINHO, " & vbCrLf &
