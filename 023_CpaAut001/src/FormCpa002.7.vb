@@ -195,7 +195,7 @@ Partial Public Class FormCpa002
                     _oComando.Parameters.AddWithValue("@NROPEDIDO", sNroPed)
                     dt = New DataTable
                     _drPedidoNew = Nothing
-                    If _oAdo.GenericReadSql(dt, _oComando, "Pedido", Nothing, False) AndAlso dt.Rows.Count >= 0 Then
+                    If _oAdo.GenericReadSql(dt, _oComando, "Pedido", Nothing, False) AndAlso dt.Rows.Count > 0 Then
                         _drPedidoNew = dt.Rows(0)
                     End If
                 End If
