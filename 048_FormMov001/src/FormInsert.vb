@@ -127,16 +127,11 @@ Proximo:
                 Me.Close()
             End If
             F12Button.Enabled = True
-        Catch ex As SqlException
+        Catch ex As SqlException When ex.Number = 2627
             ' SQL Server error 2627 is a primary key or unique constraint violation, meaning the
-            ' occurrence code already exists.
-            If ex.Number = 2627 Then
-                MessageBox.Show(Me, "Código da Ocorrência já Cadastrado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                F12Button.Enabled = True
-            Else
-                F12Button.Enabled = True
-                MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            End If
+            ' occurrence code already exists. Any other error goes to the general Catch below.
+            MessageBox.Show(Me, "Código da Ocorrência já Cadastrado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            F12Button.Enabled = True
         Catch ex As Exception
             F12Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)

@@ -70,7 +70,6 @@ Partial Public Class FormInv006
 
     Private Sub F7Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles F7Button.Click
         Dim oImp As New FormMovPrint
-        Dim oGrid As New DataGridView
         Try
             If F7Button.Enabled Then
                 F7Button.Select()
@@ -89,7 +88,6 @@ Partial Public Class FormInv006
             MessageBox.Show(Me, ex.Message, "Erro F7Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             oImp.Dispose()
-            oGrid.Dispose()
         End Try
 
     End Sub
