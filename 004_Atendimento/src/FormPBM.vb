@@ -156,8 +156,7 @@ Public Class FormPBM
         End Try
     End Sub
     Private Function PesquisaAutorizacao() As Boolean
-        Dim frmBrowser As Almevik.Formbrowser
-        frmBrowser = New Almevik.Formbrowser
+        Dim frmBrowser As Almevik.Formbrowser = Nothing
 
         PesquisaAutorizacao = False
 
@@ -171,7 +170,6 @@ Public Class FormPBM
                 ' The browser lets the cashier pick. Its selection replaces _dtOrc, and the result
                 ' is accepted only if exactly one row remains.
                 If _dtOrc.Rows.Count > 1 Then
-                    frmBrowser.Dispose()
                     frmBrowser = New Almevik.Formbrowser
                     frmBrowser._sTipo = "O"
                     frmBrowser._sTitulo = "Autorização Pbm"
@@ -200,7 +198,7 @@ Public Class FormPBM
             Throw New Exception("Erro PesquisaAutorizacao" + vbNewLine + ex.Message)
 
         Finally
-            frmBrowser.Dispose()
+            If frmBrowser IsNot Nothing Then frmBrowser.Dispose()
 
         End Try
     End Function

@@ -279,8 +279,6 @@ Partial Public Class FormReceita
                     ' stays open for them and is closed only afterwards.
                     _ReadFileImprimir = New StreamReader(ArquivoGerado)
                     prtDoc.Print()
-                    _ReadFileImprimir.Close()
-                    _ReadFileImprimir.Dispose()
 
                 Else
                     File.Copy(ArquivoGerado, sxPortaImpr)

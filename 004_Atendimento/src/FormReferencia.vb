@@ -107,7 +107,7 @@ Public Class FormReferencia
 
     Private Sub VendaTextBox_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles VendaTextBox.KeyDown
         Dim dt As New DataTable
-        Dim oFormB As New Almevik.Formbrowser
+        Dim oFormB As Almevik.Formbrowser = Nothing
         Dim oMostrando As New Auxiliares.FrmShowAlert
         Try
 
@@ -126,7 +126,6 @@ Public Class FormReferencia
 
                         FechaShow(oMostrando)
 
-                        oFormB.Dispose()
                         oFormB = New Almevik.Formbrowser()
                         oFormB._sTipo = "V"
                         oFormB._sTitulo = "Vendas"
@@ -173,7 +172,7 @@ Public Class FormReferencia
         Finally
             ' Closes the alert on every path, including exceptions.
             FechaShow(oMostrando)
-            oFormB.Dispose()
+            If oFormB IsNot Nothing Then oFormB.Dispose()
         End Try
     End Sub
 End Class

@@ -287,7 +287,6 @@ Public Class SAT
                 End If
 
                 ex = Nothing
-                sContinua = "N"
 
                 objWork.CommandText = StringConexao.UpdateCfe(strVenda.sStReg)
 
