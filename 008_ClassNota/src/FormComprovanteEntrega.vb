@@ -789,8 +789,6 @@ ETR:
             oComando.CommandText = oComando.CommandText.Parametro("nronota", TEditNroNota.Text.Trim, False, False)
             oComando.CommandText = oComando.CommandText.Parametro("nrocnpj", drEmpresa("nro_cnpj").ToString, True, False)
 
-            If Me.oAdo Is Nothing Then Me.oAdo = New Conexao.ADOSeven.GenericSql
-
             Dim oErro As Exception = Nothing
             With Me.oAdo
                 ' Several matches open a picker. Closing it without a choice returns False and the

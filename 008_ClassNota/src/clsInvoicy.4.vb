@@ -358,19 +358,13 @@ Partial Public Class clsInvoicy
 
             Next
 
-            dDescAplicar = 0
             'DESCONTO
-            If dDescontoTotal - dDescApli <> 0 Then
-                ' This is the remainder left by rounding and by items skipped above. The second
-                ' pass places it.
-                dDescAplicar = dDescontoTotal - dDescApli
-            End If
+            ' This is the remainder left by rounding and by items skipped above. The second
+            ' pass places it.
+            dDescAplicar = dDescontoTotal - dDescApli
 
-            dFreteAplicar = 0
             'FRETE
-            If strTrans.dFreteValor - dFreteApli <> 0 Then
-                dFreteAplicar = strTrans.dFreteValor - dFreteApli
-            End If
+            dFreteAplicar = strTrans.dFreteValor - dFreteApli
 
             ' The remainder goes whole onto the first item that can take it. A negative remainder
             ' is only taken from an item that already has discount or freight. If no item fits,

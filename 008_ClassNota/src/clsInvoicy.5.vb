@@ -151,22 +151,20 @@ Partial Public Class clsInvoicy
                     If i = 1 Then
                         'verificar status
                         bRet = bRet AndAlso Not String.IsNullOrEmpty(strRetorno.sXMLNFe) AndAlso Not strRetorno.byDanfePDF Is Nothing AndAlso strRetorno.byDanfePDF.Length > 0
-                        If Not bRet Then Exit For
                         'ver se tem retorno
-                        If bRet Then
-                            ' In direct mode the processed XML and the DANFE are saved as
-                            ' "<key>-nfeProc.xml" and "<key>.pdf". Existing files with those names
-                            ' are overwritten.
-                            If Not IsConector(_enumTipoIntegracao) Then
-                                strRetorno.sFileXML = Path.Combine(WS._strCfg.sPathXMLPDF, strRetorno.sChave.Trim + "-nfeProc.xml")
-                                strRetorno.sFilePDF = Path.Combine(WS._strCfg.sPathXMLPDF, strRetorno.sChave.Trim + ".pdf")
-                                File.WriteAllText(strRetorno.sFileXML, strRetorno.sXMLNFe)
-                                File.WriteAllBytes(strRetorno.sFilePDF, strRetorno.byDanfePDF)
-                            End If
-                            ' "999999" is the success status. "-777" marks a service start failure
-                            ' and "-999999" an exception.
-                            strRetorno.Status = "999999"
+                        If Not bRet Then Exit For
+                        ' In direct mode the processed XML and the DANFE are saved as
+                        ' "<key>-nfeProc.xml" and "<key>.pdf". Existing files with those names
+                        ' are overwritten.
+                        If Not IsConector(_enumTipoIntegracao) Then
+                            strRetorno.sFileXML = Path.Combine(WS._strCfg.sPathXMLPDF, strRetorno.sChave.Trim + "-nfeProc.xml")
+                            strRetorno.sFilePDF = Path.Combine(WS._strCfg.sPathXMLPDF, strRetorno.sChave.Trim + ".pdf")
+                            File.WriteAllText(strRetorno.sFileXML, strRetorno.sXMLNFe)
+                            File.WriteAllBytes(strRetorno.sFilePDF, strRetorno.byDanfePDF)
                         End If
+                        ' "999999" is the success status. "-777" marks a service start failure
+                        ' and "-999999" an exception.
+                        strRetorno.Status = "999999"
                     End If
                     ' Cleared after each pass, so the substitution parameter travels only with the
                     ' first message.

@@ -430,11 +430,8 @@ Partial Public Class ClassDbf
             dtPrdbas.Columns.Add("ds_prd")
             dtPrdbas.Columns.Add("ds_tec")
             dtPrdbas.Columns.Add("pc_cnvcp")
-            dtPrdbas.Columns("pc_cnvcp").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("pc_cnprc")
-            dtPrdbas.Columns("pc_cnprc").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("pc_mark")
-            dtPrdbas.Columns("pc_mark").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("st_reg")
             dtPrdbas.Columns.Add("dt_prcan")
             dtPrdbas.Columns.Add("dt_prcat")
@@ -443,17 +440,11 @@ Partial Public Class ClassDbf
             dtPrdbas.Columns.Add("id_prctl")
             dtPrdbas.Columns.Add("id_dscmax")
             dtPrdbas.Columns.Add("pc_prdsc1")
-            dtPrdbas.Columns("pc_prdsc1").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("pc_dscmax")
-            dtPrdbas.Columns("pc_dscmax").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("vl_prcan")
-            dtPrdbas.Columns("vl_prcan").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("vl_prcat")
-            dtPrdbas.Columns("vl_prcat").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("vl_prdsc1")
-            dtPrdbas.Columns("vl_prdsc1").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("vl_cpa")
-            dtPrdbas.Columns("vl_cpa").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("cd_endpr")
             dtPrdbas.Columns.Add("cd_sittrib")
             dtPrdbas.Columns.Add("cd_clasfis")
@@ -470,23 +461,14 @@ Partial Public Class ClassDbf
             dtPrdbas.Columns.Add("gr_fis")
             dtPrdbas.Columns.Add("id_apres")
             dtPrdbas.Columns.Add("qt_demc")
-            dtPrdbas.Columns("qt_demc").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("qt_demf")
-            dtPrdbas.Columns("qt_demf").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("qt_empe")
-            dtPrdbas.Columns("qt_empe").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("qt_falta")
-            dtPrdbas.Columns("qt_falta").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("qt_est")
-            dtPrdbas.Columns("qt_est").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("qt_estmi")
-            dtPrdbas.Columns("qt_estmi").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("qt_pend")
-            dtPrdbas.Columns("qt_pend").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("vl_pmu")
-            dtPrdbas.Columns("vl_pmu").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("vl_ipi")
-            dtPrdbas.Columns("vl_ipi").DefaultValue = DBNull.Value
             dtPrdbas.Columns.Add("cd_cest")
         Catch ex As Exception
             dtPrdbas = New DataTable

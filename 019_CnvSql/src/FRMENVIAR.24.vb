@@ -133,13 +133,10 @@ Partial Public Class frmEnviar
                         ' must see this insert, or two dependents of one client would get the same
                         ' number.
                         _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
-                        oComando.CommandText = String.Empty
 
                     End If
 
                 Next
-
-                If Not oComando.CommandText = String.Empty Then _sqlAdapter.GenericExecSqlNonQuery(oComando, True, False, True, True)
 
             End If
 

@@ -145,12 +145,10 @@ Partial Public Class frmEnviar
                                 ' reports success or not.
                                 If sL_Insert.ToString() <> String.Empty Then
                                     _oComandoLocal.CommandText = sL_Insert.ToString() + vbNewLine
-                                    If _sqlAdapter.GenericExecSqlNonQuery(_oComandoLocal, True, bExisteOrcamento, True, True) Then
-                                        sL_Insert.Clear()
-                                    Else
+                                    If Not _sqlAdapter.GenericExecSqlNonQuery(_oComandoLocal, True, bExisteOrcamento, True, True) Then
                                         Mensagem("Não Foi Possivel Gravar Orcamento " & strOr.sNRO_ORCAMENTO & " " & strOr.sDTA_ORCAMENTO, False)
-                                        sL_Insert.Clear()
                                     End If
+                                    sL_Insert.Clear()
                                 End If
 
                             End If
