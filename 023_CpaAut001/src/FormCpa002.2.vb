@@ -368,15 +368,11 @@ Partial Public Class FormCpa002
 
                         Else
 
-                            If InsertTrans() Then
-                                ' The transfer message and the exit happen only when InsertTrans
-                                ' succeeded and left a row in _drTrans.
-                                If Not _drTrans Is Nothing Then
-                                    MessageBox.Show(Me, "Transferência " & _drTrans("NRO_TRANSLOJA").ToString & "Gerada !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                    Call Sair(False, False)
-                                Else
-                                    BackupTimer.Enabled = True
-                                End If
+                            ' The transfer message and the exit happen only when InsertTrans
+                            ' succeeded and left a row in _drTrans.
+                            If InsertTrans() AndAlso Not _drTrans Is Nothing Then
+                                MessageBox.Show(Me, "Transferência " & _drTrans("NRO_TRANSLOJA").ToString & "Gerada !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                Call Sair(False, False)
                             Else
                                 BackupTimer.Enabled = True
                             End If

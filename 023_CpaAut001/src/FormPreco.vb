@@ -195,7 +195,6 @@ Public Class FormPreco
                     bFalha = True
                     If bBruto = True Then
                         MessageBox.Show(Me, "Não Foi Possivel Gerar Pedido.Entre em Contato com Seu Suporte !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        bRet = False
                     End If
                 End If
             Next
@@ -265,7 +264,6 @@ Public Class FormPreco
                         If sLoja.Trim <> String.Empty Then
                             MessageBox.Show(Me, "Não Foi Possível Gerar Pedido, Entre em Contato com seu Suporte !", _
                                                         "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                            bRet = False
                             bFalhaFab = True
                         End If
                     End If

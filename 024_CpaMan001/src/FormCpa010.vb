@@ -943,9 +943,6 @@ Public Class FormCpa010
                 NotaDataGridView.Rows.Add(_dtNota.Rows(x).Item("NRO_PEDIDO"), sDtaEmissao, _dtNota.Rows(x).Item("DSC_FANTASIA").ToString, _dtNota.Rows(x).Item("DSC_CABECARIO").ToString, Convert.ToDecimal(Auxiliares.Publicas.objAUX.FormatDec(dVlrNota, Almevik.ProPublicas.iCasasVlr, True)), sStatus, sDtaEntrada, _dtNota.Rows(x).Item("NRO_NOTA").ToString, _dtNota.Rows(x).Item("COD_LOJA"), Convert.ToInt32(_dtNota.Rows(x).Item("IDE_PEDIDO")), _dtNota.Rows(x).Item("COD_RELACIONA").ToString, _dtNota.Rows(x).Item("NRO_CNPJ").ToString, _dtNota.Rows(x).Item("CNPJLOJA").ToString, _dtNota.Rows(x).Item("FLAG_PEDIDO").ToString, _oData.CToD(sDtaEmissao), _oData.CToD(sDtaEntrada), sHrEntrada, sDtaPrazoEntrada)
             Next x
 
-            If _mdOrder <> ComponentModel.ListSortDirection.Ascending AndAlso Not _mdOrder = ComponentModel.ListSortDirection.Descending Then
-                _mdOrder = ComponentModel.ListSortDirection.Ascending
-            End If
             ' Re-applies the last column the user sorted by, since clearing and refilling the grid
             ' does not keep the order.
             If _sOrderCol <> String.Empty Then

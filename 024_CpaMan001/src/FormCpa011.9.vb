@@ -287,7 +287,7 @@ Partial Public Class FormCpa011
                                 ' Selection happens when the grid has more than one row. A
                                 ' product that is not found leaves nLinha at 0, so the first
                                 ' row is selected.
-                                If ProdutosDataGridView.RowCount > 1 AndAlso nLinha >= 0 Then
+                                If ProdutosDataGridView.RowCount > 1 Then
                                     ' Cell 9 holds nQta_Atendida, which is 1 when _bForca is set,
                                     ' so focus lands on the quantity the user is expected to edit.
                                     ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(nLinha).Cells(9)
@@ -368,9 +368,7 @@ Partial Public Class FormCpa011
 
 
         Catch ex As Exception
-            If oMsg IsNot Nothing AndAlso Not oMsg.IsDisposed Then
-                Auxiliares.Auxiliar.FechaShow(oMsg)
-            End If
+            Auxiliares.Auxiliar.FechaShow(oMsg)
             ' Callers receive the error text prefixed with "Produto".
             Throw New Exception("Produto" & vbNewLine & ex.Message)
         End Try

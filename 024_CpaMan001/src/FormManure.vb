@@ -348,22 +348,18 @@ Public Class FormManure
                         sr.WriteLine(sCab)
                         sr.Close()
                         oFormEmail.EmailTextBox.Text = String.Empty
-                        ' The supplier address is pre-filled with a trailing ';', so even a single
-                        ' address takes the split branch below.
+                        ' The supplier address is pre-filled with a trailing ';', whose empty
+                        ' last part the split below skips.
                         If _drPedido.Item("EMAIL_FABRICANTE").ToString <> String.Empty Then
                             oFormEmail.EmailTextBox.Text = _drPedido.Item("EMAIL_FABRICANTE").ToString & ";"
                         End If
                         oFormEmail.ShowDialog()
                         If oFormEmail.EmailTextBox.Text.Trim <> String.Empty Then
-                            If oFormEmail.EmailTextBox.Text.IndexOf(";") >= 0 Then
-                                ' Adds one entry per non-empty part between ';': "a@x;b@y;" and
-                                ' "a@x;b@y" both yield two recipients. Text with no ';' is taken whole.
-                                For Each sEmail As String In oFormEmail.EmailTextBox.Text.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
-                                    If sEmail.Trim <> String.Empty Then ArrayEmail.Add(sEmail.Trim)
-                                Next
-                            Else
-                                ArrayEmail.Add(oFormEmail.EmailTextBox.Text.Trim)
-                            End If
+                            ' Adds one entry per non-empty part between ';': "a@x;b@y;" and
+                            ' "a@x;b@y" both yield two recipients. Text with no ';' is taken whole.
+                            For Each sEmail As String In oFormEmail.EmailTextBox.Text.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
+                                If sEmail.Trim <> String.Empty Then ArrayEmail.Add(sEmail.Trim)
+                            Next
                             If Publicas.objAUX.EnviarEmail(oFormEmail.AssuntoTextBox.Text, oFormEmail.MsgTextBox.Text.Trim, ArrayEmail, _drPedido.Item("DSC_EMAIL").ToString, _
                                                            _drPedido.Item("PWD_EMAIL").ToString, _drPedido.Item("SMTP_EMAIL").ToString, sArquivo, _
                                                            CType(_drPedido.Item("NRO_PORTA"), Integer), True, False) Then

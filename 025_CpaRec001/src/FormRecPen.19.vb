@@ -206,19 +206,13 @@ Partial Public Class FormRecPen
                     _oComando.CommandText = ClassComando.Duplicata(sDup.sTitulo, sCodLoja, _drFabricante.Item("COD_FABRICANTE").ToString())
                     If _oAdo.GenericReadSql(dtBuscaDup, _oComando, True) Then
                         If dtBuscaDup.Rows.Count > 0 Then
-                            If sDuplicata <> String.Empty Then
-                                ' This check keeps a title that is repeated on several tabs from
-                                ' being listed twice.
-                                If String.Concat(",", sDuplicata).IndexOf(String.Concat(",", sDup.sTitulo, ",")) < 0 Then
-                                    sDuplicata &= String.Concat(sDup.sTitulo, ",")
-                                End If
-                            Else
+                            ' This check keeps a title that is repeated on several tabs from
+                            ' being listed twice.
+                            If String.Concat(",", sDuplicata).IndexOf(String.Concat(",", sDup.sTitulo, ",")) < 0 Then
                                 sDuplicata &= String.Concat(sDup.sTitulo, ",")
                             End If
 
                             VerificaDuplicata = True
-                        Else
-                            VerificaDuplicata = sDuplicata <> String.Empty
                         End If
                     Else
                         ' If the read fails, the function stops, and later tabs are not checked.

@@ -229,20 +229,16 @@ Public Class FormDown
                             Dim Arquivos() As String
                             Arquivos = IO.Directory.GetFiles(_sPath)
                             sNome = String.Empty
-                            If Arquivos.Length > 0 Then
-                                ' Matches the key as a substring of the full path. When several
-                                ' files match, the last one listed wins.
-                                For X As Integer = 0 To Arquivos.Length - 1
-                                    If Arquivos(X).IndexOf(ChaveTextBox.Text.Trim.Replace(".", "").Replace("-", "")) >= 0 Then
-                                        sNome = Arquivos(X)
-                                    End If
-                                Next
-                                If sNome <> String.Empty Then
-                                    _sPath = sNome
-                                    sair(True)
-                                Else
-                                    sMsg = "Arquivo XML Não Encontrado!"
+                            ' Matches the key as a substring of the full path. When several
+                            ' files match, the last one listed wins.
+                            For X As Integer = 0 To Arquivos.Length - 1
+                                If Arquivos(X).IndexOf(ChaveTextBox.Text.Trim.Replace(".", "").Replace("-", "")) >= 0 Then
+                                    sNome = Arquivos(X)
                                 End If
+                            Next
+                            If sNome <> String.Empty Then
+                                _sPath = sNome
+                                sair(True)
                             Else
                                 sMsg = "Arquivo XML Não Encontrado!"
                             End If

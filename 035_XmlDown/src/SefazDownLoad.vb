@@ -57,10 +57,8 @@ Public Class SefazDownLoad
             Configuracao(oTela, "XML", "PATH", PATH_XML_DOWNLOAD, ConfiguracaoEnum.Online, "", sCodLoja, tpConexao, "R")
             PATH_XML_DOWNLOAD = If(PATH_XML_DOWNLOAD, "").Trim
             If PATH_XML_DOWNLOAD = "" Then PATH_XML_DOWNLOAD = CurDir()
-            If PATH_XML_DOWNLOAD <> "" Then
-                If Not IO.Directory.Exists(PATH_XML_DOWNLOAD) Then
-                    IO.Directory.CreateDirectory(PATH_XML_DOWNLOAD)
-                End If
+            If Not IO.Directory.Exists(PATH_XML_DOWNLOAD) Then
+                IO.Directory.CreateDirectory(PATH_XML_DOWNLOAD)
             End If
             ' A file counts as cached when its name contains the key anywhere, not only
             ' "<key>.xml". The first match is returned and the authority is not contacted.
