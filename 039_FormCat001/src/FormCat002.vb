@@ -437,7 +437,6 @@ Public Class FormCat002
                 MessageBox.Show(Me, "Não foi Possível Gerar Número de Inventário !" & vbNewLine &
                          "Por Favor Entre em Contato com seu Suporte", "Atenção",
                          MessageBoxButtons.OK, MessageBoxIcon.Information)
-                F12Button.Enabled = True
                 Exit Sub
             End If
             sTipoDig = TipoDigitacao.Simples
@@ -446,7 +445,6 @@ Public Class FormCat002
                 MessageBox.Show(Me, "Não foi Possível Inserir Cabeçalho do Inventário !" & vbNewLine &
                          "Por Favor Entre em Contato com seu Suporte", "Atenção",
                          MessageBoxButtons.OK, MessageBoxIcon.Information)
-                F12Button.Enabled = True
                 Exit Sub
             End If
             _oComando.CommandText = String.Empty
@@ -463,7 +461,6 @@ Public Class FormCat002
                     MessageBox.Show(Me, "Erro ao Gravar os Produtos do Inventário !",
                              "Atenção",
                              MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    F12Button.Enabled = True
                     Exit Sub
                 End If
             Else
@@ -502,7 +499,6 @@ Public Class FormCat002
                     If Not MontaItens(iIniInv, iFimInv, bUnica) Then
                         MessageBox.Show(Me, "Não foi Possível Inserir Página " & iFimInv, "Atenção",
                                     MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        F12Button.Enabled = True
                         Exit Sub
                     End If
                 Next
@@ -512,7 +508,6 @@ Public Class FormCat002
                 MessageBox.Show(Me, "Não foi Possível Atualizar Cabeçalho do Inventário !" & vbNewLine &
                          "Por Favor Entre em Contato com seu Suporte", "Atenção",
                          MessageBoxButtons.OK, MessageBoxIcon.Information)
-                F12Button.Enabled = True
                 Exit Sub
             End If
             If MessageBox.Show(Me, "Geração do Catálogo " & _sNroInv & " Realizada Com Sucesso !" & vbNewLine &
@@ -536,8 +531,8 @@ Public Class FormCat002
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro GeraInventario", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            F12Button.Enabled = True
         Finally
+            F12Button.Enabled = True
             FechaShow(_oMsg)
         End Try
 

@@ -112,7 +112,6 @@ Partial Public Class FormInv001
                             sTexto += Convert.ToDecimal(ProdutoDataGridView.Rows(iCont).Cells(6).Value) & ";" & ControlChars.CrLf
                             ' Errors while reading batches are passed on, so no backup file is
                             ' written from partial batch lines.
-                            Try
                                 ' Batch tables are looked up by the trimmed product code. A
                                 ' product with no table gets only its "01" line.
                                 If dsDadosLote.Tables.IndexOf(ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim) >= 0 Then
@@ -126,16 +125,12 @@ Partial Public Class FormInv001
                                         sTexto += _oData.CToS(dt.Rows(iCont1)("FABRICACAO").ToString) & ";" & ControlChars.CrLf
                                     Next
                                 End If
-                            Catch ex As Exception
-                                Throw
-                            End Try
                         End If
                     Else
                         If ProdutoDataGridView.Rows(iCont).Cells(6).Value > 0 Then
                             sTexto &= "01;"
                             sTexto += ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim + ";"
                             sTexto += Convert.ToDecimal(ProdutoDataGridView.Rows(iCont).Cells(6).Value) & ";" & ControlChars.CrLf
-                            Try
                                 If dsDadosLote.Tables.IndexOf(ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim) >= 0 Then
                                     dt = dsDadosLote.Tables(ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim)
                                     For iCont1 As Integer = 0 To dt.Rows.Count - 1
@@ -147,9 +142,6 @@ Partial Public Class FormInv001
                                         sTexto += _oData.CToS(dt.Rows(iCont1)("FABRICACAO").ToString) & ";" & ControlChars.CrLf
                                     Next
                                 End If
-                            Catch ex As Exception
-                                Throw
-                            End Try
                         End If
                     End If
 

@@ -502,10 +502,6 @@ Partial Public Class FormInv001
             _TelaVenc.sCodProd = CodProdutoTextBox.Text.Trim
             _TelaVenc.dsLote = _dsLote
 
-            If CDec(QtdTextBox.Text) <= 0 Then
-                Exit Sub
-            End If
-
             If _dsLote.Tables.Count > 0 Then
                 PreencheLote(CodProdutoTextBox.Text.Trim)
             End If

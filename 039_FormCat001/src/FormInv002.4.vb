@@ -366,7 +366,6 @@ Partial Public Class FormInv002
                             sDados += ProdutoDataGridView.Rows(iProd).Cells(0).Value.ToString.Trim & ";"
                             sDados += _
                                 Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(6).Value) & ";" & vbNewLine
-                            Try
                                 If dsLote.Tables.IndexOf(ProdutoDataGridView.Rows(iProd).Cells(0).Value.ToString.Trim) >= 0 Then
                                     dtLote = _
                                         dsLote.Tables(ProdutoDataGridView.Rows(iProd).Cells(0).Value.ToString.Trim)
@@ -380,9 +379,6 @@ Partial Public Class FormInv002
                                         sDados += _oData.CToS(dtLote.Rows(iLote)("FABRICACAO").ToString) & ";" & vbNewLine
                                     Next
                                 End If
-                            Catch ex As Exception
-                                Throw
-                            End Try
                         End If
                     Else
                         If (ProdutoDataGridView.Rows(iProd).Cells(6).Value > 0) Then
@@ -390,7 +386,6 @@ Partial Public Class FormInv002
                             sDados += ProdutoDataGridView.Rows(iProd).Cells(0).Value.ToString.Trim & ";"
                             sDados += _
                                 Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(6).Value) & ";" & vbNewLine
-                            Try
                                 If dsLote.Tables.IndexOf(ProdutoDataGridView.Rows(iProd).Cells(0).Value.ToString.Trim) >= 0 Then
                                     dtLote = _
                                         dsLote.Tables(ProdutoDataGridView.Rows(iProd).Cells(0).Value.ToString.Trim)
@@ -404,9 +399,6 @@ Partial Public Class FormInv002
                                         sDados += _oData.CToS(dtLote.Rows(iLote)("FABRICACAO").ToString) & ";" & vbNewLine
                                     Next
                                 End If
-                            Catch ex As Exception
-                                Throw
-                            End Try
                         End If
                     End If
                 Next

@@ -570,9 +570,6 @@ Partial Public Class FormInv002
                 ' The dialog gets the same DataSet this form keeps, not a copy made here.
                 .dsLote = _dsLote
                 'FIM BUSCA LOTO
-                If CDec(QtdTextBox.Text) <= 0 Then
-                    Exit Sub
-                End If
 
                 'VERIFICA SE A COLLECTION ESTA PREENCHIDA
                 If _dsLote.Tables.Count > 0 Then

@@ -55,7 +55,6 @@ Partial Public Class FormCli001
         End If
       End If
 
-      Call Auxiliar.FechaShow(oMsg)
     Catch ex As Exception
       Throw New Exception("Erro Verifica " & vbNewLine & ex.Message)
     Finally

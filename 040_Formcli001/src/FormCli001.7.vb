@@ -142,9 +142,7 @@ Partial Public Class FormCli001
 
             Dim sSQL As String = String.Empty
             Dim sSqlA As String = String.Empty
-            Dim sContem As String = String.Empty
             Dim sCod As String = String.Empty
-            Dim dLimite As Decimal = 0D
             Checkcodmax(sCod)
             ' If either field is empty nothing is written and no message is shown.
             If CodigoTextBox.Text <> String.Empty And ClienteTextBox.Text <> String.Empty Then
@@ -214,8 +212,7 @@ Partial Public Class FormCli001
 
                             ' The limit is read in the current culture; empty or non-numeric
                             ' text (including one cleared by IsNull) is stored as zero.
-                            Decimal.TryParse(LimiteMaskedTextBox.Text, dLimite)
-                            .AddWithValue("@VLRLIMITE ", dLimite)
+                            .AddWithValue("@VLRLIMITE ", LerDecimal(LimiteMaskedTextBox.Text))
                             .AddWithValue("@OBSERVACAO ", DBNull.Value)
                             .AddWithValue("@BLOQUEIO ", "A")
                             ''Tabela cliente serve função de  ClasseCliente.codcli

@@ -101,11 +101,10 @@ Public Class Formcliobs
             'verifica se algo foi alterado
             If tabela <> tela Then
                 If MessageBox.Show("Confirma Alterações ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-                    If conferencia("F12") Then
-                        ' Moving the baseline to the saved text stops FormClosing, fired by
-                        ' Me.Close below, from asking to confirm the same changes a second time.
-                        tabela = observacaoTextBox.Text
-                    End If
+                    ' A successful save moves the baseline to the saved text, which stops
+                    ' FormClosing, fired by Me.Close below, from asking to confirm the same
+                    ' changes a second time.
+                    Call conferencia("F12")
                 End If
             End If
             Me.Close()

@@ -360,10 +360,6 @@ Partial Public Class Formimprime
             End While
 
             oShowAlert.Close()
-            ' fs stays Nothing unless one of the report routines opened a file.
-            If fs IsNot Nothing Then
-                fs.Close()
-            End If
             i = 0
 
 
@@ -372,6 +368,7 @@ Partial Public Class Formimprime
             Throw New Exception("Preenche" & vbNewLine & ex.Message)
 
         Finally
+            ' fs stays Nothing unless one of the report routines opened a file.
             If fs IsNot Nothing Then
                 fs.Close()
             End If

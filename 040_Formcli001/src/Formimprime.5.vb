@@ -238,11 +238,7 @@ Partial Public Class Formimprime
 
                     If drPesquisa(i).Item("DTA_VENCIMENTO").ToString.Length = 0 Then
                         sLinhaRel &= "__/__/____"
-                        ' bVenci is set here for the header and again for each row before its
-                        ' sale line is written, following that row's own due date.
-                        bVenci = False
                     Else
-                        bVenci = True
                         sLinhaRel = sLinhaRel & oData.DToC(CDate(drPesquisa(i).Item("DTA_VENCIMENTO").ToString()))
                     End If
                     oSfile.AddText(sfile, sLinhaRel + vbNewLine)
@@ -250,8 +246,10 @@ Partial Public Class Formimprime
                     sLinhaRel = Space(7) + "Loja      Venda/Titulo      Data                      Valor"
                     oSfile.AddText(sfile, sLinhaRel + vbNewLine)
                 End If
-                ' Adds the sale line and its amount to dAuxSoma and dValor.
+                ' bVenci is set for each row before its sale line is written, following that
+                ' row's own due date.
                 bVenci = drPesquisa(i).Item("DTA_VENCIMENTO").ToString.Length > 0
+                ' Adds the sale line and its amount to dAuxSoma and dValor.
                 complementocli009(espec, sfile)
 
             End If

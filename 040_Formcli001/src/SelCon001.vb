@@ -174,9 +174,8 @@ Public Class SelCon001
     ''' The form has KeyPreview on, so function keys reach this handler whichever control has focus.
     ''' Escape goes straight to Sair, like F9.
     ''' </summary>
-    Private Sub FormGridConv_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown, F5.KeyDown, F6.KeyDown, F9.KeyDown, F12.KeyDown
+    Private Sub FormGridConv_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         Try
-            If Me.KeyPreview AndAlso sender IsNot Me Then Exit Sub
             Select Case e.KeyCode
                 Case Keys.F5
                     F5_Click(sender, New EventArgs)

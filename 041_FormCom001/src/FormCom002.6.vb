@@ -152,9 +152,7 @@ Partial Public Class FormCom002
 
                         iRegistro += 1
 
-                        Dim bQtdLinha As Boolean = False
-                        Dim bPedido As Boolean = False
-                        Dim bTotal As Boolean = False
+                        Dim bContado As Boolean = False
 
                         With dtProduto.Rows(iDP)
                             For iD As Integer = 0 To drProduto.Length - 1
@@ -202,17 +200,11 @@ Partial Public Class FormCom002
                                     ' give 2 products, 5 items and a value of 33.00.
                                     Case Corpo_Saida.QUANTIDADE_PEDIDA
                                         sInfo = .Item("QTA_PEDIDA")
-                                        If Not bPedido Then
+                                        If Not bContado Then
                                             decQtdProduto += 1
-                                            bPedido = True
-                                        End If
-                                        If Not bTotal Then
                                             decQtdPedido += .Item("QTA_PEDIDA")
-                                            bTotal = True
-                                        End If
-                                        If Not bQtdLinha Then
                                             decTotalPedido += .Item("QTA_PEDIDA") * .Item("VLR_VENDA")
-                                            bQtdLinha = True
+                                            bContado = True
                                         End If
                                     Case Corpo_Saida.DESCRICAO_PRODUTO
                                         sInfo = .Item("DSC_PRODUTO").ToString

@@ -36,10 +36,6 @@ Partial Public Class FormCom002
         Dim iPosReg, iPosArq As Integer
         Dim dQtd, dQtdAtendida, dQtdNaoAtendida, dTotalAtendidos, dTotalNaoAtendidos As Decimal
         Try
-            dQtdAtendida = 0
-            dQtdNaoAtendida = 0
-            dTotalAtendidos = 0
-            dTotalNaoAtendidos = 0
             Receber = False
 
             _oMsg = New Auxiliares.FrmShowAlert
