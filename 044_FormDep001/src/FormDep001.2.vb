@@ -99,8 +99,6 @@ Partial Class FormDep001
 
                 ' Runs after both a successful and a failed update.
                 Lertabela()
-
-                delButton.Enabled = Not bExcluido
             End If
 
         Catch ex As Exception
@@ -510,8 +508,6 @@ Partial Class FormDep001
 
                 ' Runs after both a successful and a failed update.
                 Lertabela()
-
-                redoButton.Enabled = Not bAtivo
 
             End If
         Catch ex As Exception

@@ -51,8 +51,9 @@ Public Class FormImprime
     End Sub
 
     Private Sub FormImprime_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
-        ' This local instance opens a new selection dialog on each Enter.
-        Dim frmLinha As New FormLinha
+        ' A new selection dialog is created only when Enter starts the Lista report, and it is
+        ' disposed in the Finally below.
+        Dim frmLinha As FormLinha = Nothing
         Try
             Select Case e.KeyCode
                 Case Keys.F9, Keys.Escape
@@ -66,6 +67,7 @@ Public Class FormImprime
                     ' Only the first grid row starts this report, because Desenhar adds the single
                     ' row "Lista" at index 0, matching Rel.Lista.
                     If iRow = Rel.Lista Then
+                        frmLinha = New FormLinha
                         If Not bPessoas Then
                             frmLinha.sTipo = "F"
                         Else
@@ -90,7 +92,9 @@ Public Class FormImprime
         Finally
             ' The alert is closed on every path, including errors.
             Auxiliares.Auxiliar.FechaShow(oMsg)
-            frmLinha.Dispose()
+            If Not frmLinha Is Nothing Then
+                frmLinha.Dispose()
+            End If
         End Try
     End Sub
 

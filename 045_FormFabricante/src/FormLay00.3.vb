@@ -229,14 +229,10 @@ Partial Public Class FormLay00
                                     If iEspaco > 0 Then
                                         RegistroLabel.Text += objSTR.PadL(CStr(""), iEspaco, Chr(32))
                                     End If
-                                    ' With that example and size 6, 7 + 6 = 13 fits, so the text
-                                    ' from the start onward is kept. Otherwise it is dropped so
-                                    ' Substring never reads past the end.
-                                    If Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", j)) <= RegistroLabel.Text.Length Then
-                                        RegistroLabel.Text = RegistroLabel.Text.Substring(0, Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j))) + objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", j)), CChar(Trim(.Item("FLAG_TIPO")))) + RegistroLabel.Text.Substring(Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j)), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", j)))
-                                    Else
-                                        RegistroLabel.Text = RegistroLabel.Text.Substring(0, Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j))) + objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", j)), CChar(Trim(.Item("FLAG_TIPO"))))
-                                    End If
+                                    ' With that example, 7 + 6 = 13 fits. The padding always makes
+                                    ' start + size fit, so Substring(start, size) never reads past
+                                    ' the end.
+                                    RegistroLabel.Text = RegistroLabel.Text.Substring(0, Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j))) + objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", j)), CChar(Trim(.Item("FLAG_TIPO")))) + RegistroLabel.Text.Substring(Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j)), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", j)))
                                 End If
                             Next
                         Else
@@ -322,7 +318,6 @@ Partial Public Class FormLay00
                     .AddWithValue("@FLAGARQUIVOFTP", VerificaFlag(False))
                 End With
                 With RegistrosComboBox
-                    .Items.Clear()
                     If _sqlAccess.GenericReadSql(dtReg, _oComando, "Registro", Nothing, True) AndAlso dtReg.Rows.Count > 0 Then
                         For i As Integer = 0 To dtReg.Rows.Count - 1
                             .Items.Add("REGISTRO " & Trim(dtReg.Rows(i).Item("QTA_REGISTRO")))

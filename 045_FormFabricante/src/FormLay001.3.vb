@@ -34,9 +34,8 @@ Partial Public Class FormLay001
                 ' keeps its previous rows and the message is shown.
                 If _sql.GenericReadSql(dtTemp, _oComando, "Campos") = True AndAlso dtTemp.Rows.Count > 0 Then
                     Me.CampoDataGridView.Rows.Clear()
-                    ' Update lets the emptied grid repaint before the rows are added, without
+                    ' Refresh repaints the emptied grid before the rows are added, without
                     ' running any queued user input at this point.
-                    Me.CampoDataGridView.Update()
                     Me.CampoDataGridView.Refresh()
                     For iLinha As Integer = 0 To dtTemp.Rows.Count - 1
                         With dtTemp.Rows(iLinha)
@@ -238,17 +237,12 @@ Partial Public Class FormLay001
                                     If iTamanho > 0 Then
                                         Me.RegistroLabel.Text &= objSTR.PadL("", iTamanho, " "c)
                                     End If
-                                    ' The text after the segment is kept only when start + size
-                                    ' still fits in the text, because Substring would throw
-                                    ' otherwise. In the other case it is dropped.
-                                    If Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)) <= Me.RegistroLabel.Text.Length Then
-                                        Me.RegistroLabel.Text = Me.RegistroLabel.Text.Substring(0, Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index))) &
-                             objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)), Trim(.Item("FLAG_TIPO"))) &
-                             Me.RegistroLabel.Text.Substring(Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)))
-                                    Else
-                                        Me.RegistroLabel.Text = Me.RegistroLabel.Text.Substring(0, Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index))) &
-                             objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)), Trim(.Item("FLAG_TIPO")))
-                                    End If
+                                    ' The padding above makes start + size fit in the text, so
+                                    ' Substring cannot throw and the text after the segment is
+                                    ' kept.
+                                    Me.RegistroLabel.Text = Me.RegistroLabel.Text.Substring(0, Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index))) &
+                         objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)), Trim(.Item("FLAG_TIPO"))) &
+                         Me.RegistroLabel.Text.Substring(Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", index)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", index)))
                                 End If
                             Next
                         Else

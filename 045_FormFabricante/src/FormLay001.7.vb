@@ -67,8 +67,7 @@ Partial Public Class FormLay001
                     ' segment.
                     For iLoop = 1 To iCont
                         If Convert.ToInt32(objSTR.RetString(TamanhoTextBox.Text, ";", iLoop)) <= 0 OrElse
-                            (Convert.ToInt32(objSTR.RetString(TamanhoTextBox.Text, ";", iLoop)) > 0 AndAlso
-                             Convert.ToInt32(objSTR.RetString(TamanhoTextBox.Text, ";", iLoop)) <> (Convert.ToInt32(objSTR.RetString(FinalTextBox.Text, ";", iLoop)) - Convert.ToInt32(objSTR.RetString(InicioTextBox.Text, ";", iLoop)) + 1)) Then
+                            Convert.ToInt32(objSTR.RetString(TamanhoTextBox.Text, ";", iLoop)) <> (Convert.ToInt32(objSTR.RetString(FinalTextBox.Text, ";", iLoop)) - Convert.ToInt32(objSTR.RetString(InicioTextBox.Text, ";", iLoop)) + 1) Then
                             MessageBox.Show("Valor Inválido !" & iLoop & ".", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             _auxFlag = False
                             ' Leaving with _auxFlag False sends focus back to TamanhoTextBox

@@ -53,8 +53,6 @@ Public Class FormSelHist
                                 dSaida += .Item("QTD_PEDIDO")
                                 dQtdDia -= .Item("QTD_PEDIDO")
                             End If
-                        Else
-                            Continue For
                         End If
                     End With
                 Next
@@ -158,12 +156,6 @@ Public Class FormSelHist
                     If sData = .Item("DTA_MOVIMENTACAO").ToString AndAlso _
                                    sCodProd = .Item("COD_PRODUTO").ToString Then
                         CalcValores(dtProd.Rows(a))
-                        ' The last row has no following row to trigger a flush, so its group is
-                        ' closed and written here after its values are added.
-                        If a = dtProd.Rows.Count - 1 Then
-                            CalcAcerto()
-                            PreencheLinha(dtProd.Rows(a))
-                        End If
                     Else
                         ' A row with a new date or product first closes the group built so far.
                         ' Totals are then reset and the new key is taken from this row before its
@@ -174,22 +166,23 @@ Public Class FormSelHist
                         If sData = String.Empty Then sData = Trim(.Item("DTA_MOVIMENTACAO").ToString)
                         If sCodProd = String.Empty Then sCodProd = Trim(.Item("COD_PRODUTO").ToString)
                         CalcValores(dtProd.Rows(a))
-                        If a = dtProd.Rows.Count - 1 Then
-                            CalcAcerto()
-                            PreencheLinha(dtProd.Rows(a))
-                        End If
+                    End If
+                    ' The last row has no following row to trigger a flush, so its group is
+                    ' closed and written here after its values are added.
+                    If a = dtProd.Rows.Count - 1 Then
+                        CalcAcerto()
+                        PreencheLinha(dtProd.Rows(a))
                     End If
                 End With
             Next
             MontaCabecalho()
-            Auxiliar.FechaShow(oMsg)
             Imprimir = True
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F7ImprimirButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ' On failure the alert is closed here.
-            Auxiliar.FechaShow(oMsg)
             Imprimir = False
+        Finally
+            Auxiliar.FechaShow(oMsg)
         End Try
     End Function
 

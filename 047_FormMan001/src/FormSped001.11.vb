@@ -225,6 +225,13 @@ Partial Public Class FormSped001
                             _oComando.Parameters.Clear()
                             oDt = New DataTable
 
+                            ' sTipo names the kind of record for the "not found" messages below.
+                            Select Case _sTipoRel
+                                Case "F" : sTipo = "Fabricante"
+                                Case "L" : sTipo = "Loja"
+                                Case "C" : sTipo = "Cliente"
+                            End Select
+
                             If _adoSql.GenericReadSql(oDt, _oComando, "Relacionado") AndAlso oDt.Rows.Count > 0 Then
 
                                 TaxIdBox.Text = String.Empty
@@ -237,12 +244,6 @@ Partial Public Class FormSped001
                                 ElseIf oDt.Rows.Count = 1 Then
                                     _drRelacionado = oDt.Rows(0)
                                 Else
-                                    Select Case _sTipoRel
-                                        Case "F" : sTipo = "Fabricante"
-                                        Case "L" : sTipo = "Loja"
-                                        Case "C" : sTipo = "Cliente"
-                                    End Select
-
                                     MessageBox.Show(sTipo & " Não Localizado !", "Atenção", MessageBoxButtons.OK,
                                                     MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                                     _drRelacionado = Nothing
@@ -250,12 +251,6 @@ Partial Public Class FormSped001
                                     RelacionadoTextBox.Select()
                                 End If
                             Else
-                                Select Case _sTipoRel
-                                    Case "F" : sTipo = "Fabricante"
-                                    Case "L" : sTipo = "Loja"
-                                    Case "C" : sTipo = "Cliente"
-                                End Select
-
                                 MessageBox.Show(sTipo & " Não Localizado !", "Atenção", MessageBoxButtons.OK,
                                                 MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                                 _drRelacionado = Nothing

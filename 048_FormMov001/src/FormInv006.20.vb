@@ -192,18 +192,15 @@ Partial Public Class FormInv006
                             oPr = _strProd(iPosLote)
                             oPr.sLote = _oVenc.dtLote.Rows(iAux).Item("LOTE").ToString()
                             dVlrUnitarioPr = oPr.dVlrSubst / oPr.dQtaPed
+
+                            ' On the item's own entry the lot's value and quantity replace the
+                            ' substitution value and the ordered quantity. On a different entry
+                            ' that already holds this lot, they are added to them.
                             If iPosLote = iPosicao Then
                                 oPr.dVlrSubst = objAUX.FormatDec(dVlrUnitarioPr * dtLote.Rows(iAux).Item("QTD"), iCasasVlr, True)
-                            Else
-                                oPr.dVlrSubst += CDec(objAUX.FormatDec(dVlrUnitarioPr * dtLote.Rows(iAux).Item("QTD"), iCasasVlr, True))
-                            End If
-
-                            ' On the item's own entry the lot quantity replaces the ordered
-                            ' quantity. On a different entry that already holds this lot, the
-                            ' quantity is added to it.
-                            If iPosLote = iPosicao Then
                                 oPr.dQtaPed = _oVenc.dtLote.Rows(iAux).Item("QTD")
                             Else
+                                oPr.dVlrSubst += CDec(objAUX.FormatDec(dVlrUnitarioPr * dtLote.Rows(iAux).Item("QTD"), iCasasVlr, True))
                                 oPr.dQtaPed += _oVenc.dtLote.Rows(iAux).Item("QTD")
                             End If
                             _strProd(iPosLote) = oPr
