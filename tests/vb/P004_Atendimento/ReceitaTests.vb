@@ -47,6 +47,33 @@ Namespace P004
         End Function
 
         ''' <summary>
+        ''' The counter: controlled product 401 typed opens the prescription, where naReceita (if any) acts first; filled in
+        ''' with prescriber 5544 and confirmed, the product enters the quote, the quote is saved (F12) and the module abandoned.
+        ''' </summary>
+        Private Sub OrcamentoComReceita(Optional ByVal naReceita As Action(Of Form) = Nothing)
+            Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
+                                                                              Controle(Of TextBox)(f, "ProdutoTextBox").Text = "401"
+                                                                              Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
+                                                                          End Sub),
+                 Aviso("CONTROLADO, " & vbCrLf & "Sem Identificação de Cliente e/ou Receita !"),
+                 Na(Of Atendimento.FormReceita)(Sub(f)
+                                                    If naReceita IsNot Nothing Then naReceita(f)
+                                                    PreencheReceita(f, "5544")
+                                                    Tecla(f, Keys.F12)
+                                                End Sub),
+                 Aviso("Confirma Dados?", "Yes"),
+                 Na(Of Atendimento.FormDuracao)(Sub(f) Tecla(f, Keys.F12)),
+                 Aviso("Confirma Dados Informados?", "Yes"),
+                 Aviso("Produto CONTROLADO Confirma Lote Em Branco ?", "Yes"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
+                 Aviso("Gerada com Sucesso!"),
+                 Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                 Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+        End Sub
+
+        ''' <summary>
         ''' A controlled product typed at the checkout opens the prescription (F10); filled in and
         ''' confirmed, the sale is paid in cash and the item's prescription and its controlled
         ''' movement are written with the prescriber, the buyer and the notification.
@@ -89,25 +116,7 @@ Namespace P004
         Public Sub ControladoComReceitaNoBalcaoGravaOOrcamento()
             Controlado()
             Try
-                Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
-                     Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
-                                                                                  Controle(Of TextBox)(f, "ProdutoTextBox").Text = "401"
-                                                                                  Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                              End Sub),
-                     Aviso("CONTROLADO, " & vbCrLf & "Sem Identificação de Cliente e/ou Receita !"),
-                     Na(Of Atendimento.FormReceita)(Sub(f)
-                                                        PreencheReceita(f, "5544")
-                                                        Tecla(f, Keys.F12)
-                                                    End Sub),
-                     Aviso("Confirma Dados?", "Yes"),
-                     Na(Of Atendimento.FormDuracao)(Sub(f) Tecla(f, Keys.F12)),
-                     Aviso("Confirma Dados Informados?", "Yes"),
-                     Aviso("Produto CONTROLADO Confirma Lote Em Branco ?", "Yes"),
-                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
-                     Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
-                     Aviso("Gerada com Sucesso!"),
-                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                     Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+                OrcamentoComReceita()
                 Dim drReceita As DataRow = Assert.Single(oLoja.Ler("SELECT R.* FROM TB_ITENS_RECEITA R JOIN TB_ORCAMENTOS O ON O.NRO_ORCAMENTO = R.NRO_ORCAMENTO").Rows.Cast(Of DataRow))
                 Assert.Equal({"401", "5544", "MARIA COMPRADORA", "SP1234567"},
                              {"COD_PRODUTO", "NRO_CRM", "DSC_COMPRADOR", "DSC_NOTIFICACAO"}.Select(Function(c) drReceita(c).ToString.Trim))
@@ -151,26 +160,7 @@ Namespace P004
             Try
                 Auxiliares.Publicas.objINI.VarIni("Geral", "OnLine", "N", IO.Path.Combine(oLoja.Pasta, "Clien.ini"), "W")
                 Dim sTitulo As String = Nothing
-                Abre("A", Na(Of Atendimento.FormInfo)(Sub(f) Tecla(f, Keys.F12)),
-                     Quando(Of Atendimento.FormAtendimento)(AddressOf Pronta, Sub(f)
-                                                                                  Controle(Of TextBox)(f, "ProdutoTextBox").Text = "401"
-                                                                                  Tecla(Controle(Of Control)(f, "ProdutoTextBox"), Keys.Enter)
-                                                                              End Sub),
-                     Aviso("CONTROLADO, " & vbCrLf & "Sem Identificação de Cliente e/ou Receita !"),
-                     Na(Of Atendimento.FormReceita)(Sub(f)
-                                                        sTitulo = f.Text
-                                                        PreencheReceita(f, "5544")
-                                                        Tecla(f, Keys.F12)
-                                                    End Sub),
-                     Aviso("Confirma Dados?", "Yes"),
-                     Na(Of Atendimento.FormDuracao)(Sub(f) Tecla(f, Keys.F12)),
-                     Aviso("Confirma Dados Informados?", "Yes"),
-                     Aviso("Produto CONTROLADO Confirma Lote Em Branco ?", "Yes"),
-                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 1, Sub(f) Tecla(f, Keys.F12)),
-                     Quando(Of Atendimento.FormAtendimento)(Function(f) Ativo(f, "PerDescTotTextBox"), Sub(f) Tecla(f.ActiveControl, Keys.Enter)),
-                     Aviso("Gerada com Sucesso!"),
-                     Quando(Of Atendimento.FormAtendimento)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
-                     Aviso("Confirma Abandono Do Módulo Atendimento ?", "Yes"))
+                OrcamentoComReceita(Sub(f) sTitulo = f.Text)
                 Assert.Equal("Identificação (Local)", sTitulo)
                 Assert.Equal("5544", Assert.Single(oLoja.Ler("SELECT R.NRO_CRM FROM TB_ITENS_RECEITA R JOIN TB_ORCAMENTOS O ON O.NRO_ORCAMENTO = R.NRO_ORCAMENTO").Rows.Cast(Of DataRow))(0).ToString.Trim)
             Finally

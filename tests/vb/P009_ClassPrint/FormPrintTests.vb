@@ -46,27 +46,19 @@ Namespace P009
             Assert.Equal(4, lsLinhas.Length)
         End Sub
 
-        <Fact>
-        Public Sub ModeloDePrecoUsaOLayoutDaGondola()
+        ' Model 13 binds the table through its own source under the name that the viewer
+        ' already holds from its design.
+        <Theory>
+        <InlineData(1)>
+        <InlineData(13)>
+        Public Sub ModeloDePrecoUsaOLayoutDaGondola(ByVal iModelo As Integer)
             Dim dt As New DataTable
             For Each sColuna As String In {"DSC_PRODUTO1", "COD_PRODUTO1", "VALOR_VENDA1"}
                 dt.Columns.Add(sColuna)
             Next
             dt.Rows.Add("DIPIRONA 500MG", "7891000000011", "9,90")
-            Dim sTexto As String = Visualizar(1, dt)
+            Dim sTexto As String = Visualizar(iModelo, dt)
             Assert.Contains("DIPIRONA 500MG | 7891000000011 | 9,90", sTexto)
-        End Sub
-
-        <Fact>
-        Public Sub ModeloTrezeMostraAsLinhasDoChamadorNoLayoutDaGondola()
-            ' Model 13 binds the table through its own source under the name that the viewer
-            ' already holds from its design.
-            Dim dt As New DataTable
-            For Each sColuna As String In {"DSC_PRODUTO1", "COD_PRODUTO1", "VALOR_VENDA1"}
-                dt.Columns.Add(sColuna)
-            Next
-            dt.Rows.Add("DIPIRONA 500MG", "7891000000011", "9,90")
-            Assert.Contains("DIPIRONA 500MG | 7891000000011 | 9,90", Visualizar(13, dt))
         End Sub
 
         <Fact>

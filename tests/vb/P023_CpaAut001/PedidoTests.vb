@@ -183,19 +183,7 @@ Namespace P023
         ''' </summary>
         <Fact>
         Public Sub PedidoDeCadaLojaComSeusProdutos()
-            Abrir(True, {Lojas(),
-                         Selecao(),
-                         TelaLojas(Sub(f) Roteiro.Tecla(f, Keys.F12)),
-                         Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
-                                                                 Roteiro.Controle(Of Control)(f, "TEditData").Text = "30/03/2024"
-                                                                 Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
-                                                             End Sub),
-                         Roteiro.Na(Of FormCpa005)(Sub(f)
-                                                       Teclado.Digita(f, "2301")
-                                                       Teclado.Tecla(f, "Return")
-                                                   End Sub),
-                         Roteiro.Aviso("Pedido 1 Gerado Para a Loja"),
-                         Roteiro.Aviso("Pedido 1 Gerado Para a Loja")})
+            PedidosDasLojas()
             Using oProg As New Programa(oBanco, "231")
                 Dim dtItens As DataTable = oProg.Executar("SELECT P.COD_LOJA, I.QTA_PEDIDA FROM TB_PEDIDO P INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO " &
                                                           "WHERE I.COD_PRODUTO = @PROD ORDER BY P.COD_LOJA", "@PROD", Produto)
@@ -216,8 +204,21 @@ Namespace P023
                                "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_ESTOQUE_MINIMO, QTA_DEMANDA_CALCULADA, QTA_DEMANDA_INFORMADA, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO) " &
                                "VALUES ('232', '2300003', 0, 3, 0, 0, 1, 5, 5, 9, 'A')")
             End Using
+            PedidosDasLojas("COMPRA PRODUTO 2")
+            Using oProg As New Programa(oBanco, "231")
+                Dim dtItens As DataTable = oProg.Executar("SELECT P.COD_LOJA, I.NRO_LINDT FROM TB_PEDIDO P INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO " &
+                                                          "WHERE I.COD_PRODUTO IN (@PROD, '2300003') ORDER BY P.COD_LOJA, I.NRO_LINDT", "@PROD", Produto)
+                Assert.Equal({"231|001", "231|002", "232|001", "232|002"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim & "|" & CStr(r(1)).Trim))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Several stores, the selection up to sAte: F12 on the order screen, delivery on 30/03/2024 and supplier 2301, and
+        ''' an order generated for each store.
+        ''' </summary>
+        Private Sub PedidosDasLojas(Optional ByVal sAte As String = "COMPRA PRODUTO")
             Abrir(True, {Lojas(),
-                         Selecao("COMPRA PRODUTO 2"),
+                         Selecao(sAte),
                          TelaLojas(Sub(f) Roteiro.Tecla(f, Keys.F12)),
                          Roteiro.Na(Of CpaAut001.FormEntrega)(Sub(f)
                                                                  Roteiro.Controle(Of Control)(f, "TEditData").Text = "30/03/2024"
@@ -229,11 +230,6 @@ Namespace P023
                                                    End Sub),
                          Roteiro.Aviso("Pedido 1 Gerado Para a Loja"),
                          Roteiro.Aviso("Pedido 1 Gerado Para a Loja")})
-            Using oProg As New Programa(oBanco, "231")
-                Dim dtItens As DataTable = oProg.Executar("SELECT P.COD_LOJA, I.NRO_LINDT FROM TB_PEDIDO P INNER JOIN TB_PEDIDO_PRODUTO I ON I.IDE_PEDIDO = P.IDE_PEDIDO " &
-                                                          "WHERE I.COD_PRODUTO IN (@PROD, '2300003') ORDER BY P.COD_LOJA, I.NRO_LINDT", "@PROD", Produto)
-                Assert.Equal({"231|001", "231|002", "232|001", "232|002"}, dtItens.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim & "|" & CStr(r(1)).Trim))
-            End Using
         End Sub
 
         ''' <summary>

@@ -65,34 +65,7 @@ Namespace P029
         <Fact>
         Public Sub BmpoAquisicoesListaACompra()
             Cadastra()
-            Dim sLinhas As String = Nothing
-            Try
-                AbreItem(Of EvteVik.FormEstoque)("EstoqueButton", "MovControladoButtonRedim",
-                     Pronta(Of Estoque_Controlado.FormMovimentacao)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "F7")))),
-                     Pronta(Of Estoque_Controlado.FormBrowse)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "Down", "Down", "Return")))),
-                     Pronta(Of Estoque_Controlado.FormBMPO)(Sub(f)
-                                                                Dim oAquisicoes As Control = Passos.Controle(Of Control)(f, "rb_Aquisicoes"), oSegundo As Control = Passos.Controle(Of Control)(f, "rb_Segundo"), oAno As Control = Passos.Controle(Of Control)(f, "txt_Ano")
-                                                                f.BeginInvoke(New Action(Sub()
-                                                                                             Teclado.Clica(oAquisicoes, oAquisicoes.ClientRectangle)
-                                                                                             Teclado.Clica(oSegundo, oSegundo.ClientRectangle)
-                                                                                             Teclado.Clica(oAno, oAno.ClientRectangle)
-                                                                                             Teclado.Digita(f, "2024")
-                                                                                             Teclado.Tecla(f, "F12")
-                                                                                         End Sub))
-                                                            End Sub),
-                     Passos.Responde("Relatório BMPO com Movimentados ?", "No"),
-                     Pronta(Of Estoque_Controlado.RelatBMPO)(Sub(f)
-                                                                 Dim oViewer = Passos.Controle(Of Microsoft.Reporting.WinForms.ReportViewer)(f, "rpvBMPO")
-                                                                 Dim dt As DataTable = CType(oViewer.LocalReport.DataSources(0).Value, DataTable)
-                                                                 sLinhas = String.Join("/", dt.Rows.Cast(Of DataRow).Select(Function(r) r("DSC_PRODUTO") & "|" & CInt(r("QTD_PEDIDO"))))
-                                                                 f.BeginInvoke(New Action(Sub() f.DialogResult = DialogResult.Cancel))
-                                                             End Sub),
-                     Passos.Responde("Imprime Capa ?", "No"),
-                     Pronta(Of Estoque_Controlado.FormMovimentacao)(Sub(f) f.BeginInvoke(New Action(Sub() Teclado.Tecla(f, "Escape")))))
-            Finally
-                Limpa()
-            End Try
-            Assert.Equal("CLONAZEPAM 2MG|10", sLinhas)
+            Assert.Equal("CLONAZEPAM 2MG|10", Aquisicoes())
         End Sub
 
         ''' <summary>
@@ -104,6 +77,14 @@ Namespace P029
             Cadastra()
             Executa("INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_PRODUTO, DSC_PRODUTO, IDE_SEQFIS, FLG_MOVIMENTACAO, FLG_OPERACAO, FLG_CONTROLE, QTD_PEDIDO, STS_ITEM_MOVIMENTACAO) " &
                     "VALUES ('0001', '5502', '20240512 09:00:00', @P, 'CLONAZEPAM 2MG', 1, 'R', 'E', 'S', 5, 'C')", "@P", Produto)
+            Assert.Equal("CLONAZEPAM 2MG|10", Aquisicoes())
+        End Sub
+
+        ''' <summary>
+        ''' The BMPO Aquisições of the second quarter of 2024 typed through F7, its lines as product|quantity; Limpa
+        ''' runs after it whether or not the walk got through.
+        ''' </summary>
+        Private Function Aquisicoes() As String
             Dim sLinhas As String = Nothing
             Try
                 AbreItem(Of EvteVik.FormEstoque)("EstoqueButton", "MovControladoButtonRedim",
@@ -131,8 +112,8 @@ Namespace P029
             Finally
                 Limpa()
             End Try
-            Assert.Equal("CLONAZEPAM 2MG|10", sLinhas)
-        End Sub
+            Return sLinhas
+        End Function
 
         ''' <summary>A controlled product with no stock figure, bought (10) and sold (1) in the second quarter of 2024.</summary>
         Private Sub Cadastra()
