@@ -9,6 +9,8 @@ Imports Almevik.CnsProd
 Partial Public Class FormInv006
     Inherits Form
 
+    Private Shared ReadOnly FonteCab As New Font("Arial", 8, FontStyle.Bold)
+
     ''' <summary>
     ''' Rebuilds the product grid for one kind of movement. The layouts do not share a column set
     ''' (Qtd here, Qtde there, RECEBIDO and DEVOLVIDO only for returns), so code that reads or
@@ -49,7 +51,7 @@ Partial Public Class FormInv006
 
         Dim Fonte As Font
 
-        Fonte = New Font("Arial", 8, FontStyle.Bold)
+        Fonte = FonteCab
 
         Try
 
@@ -74,17 +76,17 @@ Partial Public Class FormInv006
                 .Columns.Add("Qtd", "Qtd.")
                 .Columns("Qtd").Width = 90
                 .Columns("Qtd").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                .Columns("Qtd").ValueType = System.Type.GetType("Decimal")
+                .Columns("Qtd").ValueType = GetType(Decimal)
 
                 .Columns.Add("Valor", "Valor")
                 .Columns("Valor").Width = 90
                 .Columns("Valor").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                .Columns("Valor").ValueType = System.Type.GetType("Decimal")
+                .Columns("Valor").ValueType = GetType(Decimal)
 
                 .Columns.Add("Desconto", "Desconto")
                 .Columns("Desconto").Width = 90
                 .Columns("Desconto").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                .Columns("Desconto").ValueType = System.Type.GetType("Decimal")
+                .Columns("Desconto").ValueType = GetType(Decimal)
 
                 .Columns.Add("Operacao", "Operação")
                 .Columns("Operacao").Width = 60
@@ -95,7 +97,7 @@ Partial Public Class FormInv006
                 .Columns.Add("DESPESAS", "DESPESAS")
                 .Columns("DESPESAS").Width = 75
                 .Columns("DESPESAS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DESPESAS").ValueType = System.Type.GetType("Decimal")
+                .Columns("DESPESAS").ValueType = GetType(Decimal)
                 .Columns("DESPESAS").Visible = False
 
                 .Columns.Add("KIT", "KIT")
@@ -173,7 +175,7 @@ Partial Public Class FormInv006
 
         Dim Fonte As Font
 
-        Fonte = New Font("Arial", 8, FontStyle.Bold)
+        Fonte = FonteCab
         Try
 
 
@@ -220,44 +222,44 @@ Partial Public Class FormInv006
                 .Columns.Add("Compra", "Compra")
                 .Columns("Compra").Width = 70
                 .Columns("Compra").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Compra").ValueType = System.Type.GetType("Decimal")
+                .Columns("Compra").ValueType = GetType(Decimal)
 
                 .Columns.Add("EMBALAGEM", "Embalagem")
                 .Columns("EMBALAGEM").Width = 80
                 .Columns("EMBALAGEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("EMBALAGEM").ValueType = System.Type.GetType("Decimal")
+                .Columns("EMBALAGEM").ValueType = GetType(Decimal)
 
                 .Columns.Add("Conversao", "Conversão")
                 .Columns("Conversao").Width = 70
                 .Columns("Conversao").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Conversao").ValueType = System.Type.GetType("Decimal")
+                .Columns("Conversao").ValueType = GetType(Decimal)
 
                 .Columns.Add("Margem", "Margem")
                 .Columns("Margem").Width = 70
                 .Columns("Margem").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Margem").ValueType = System.Type.GetType("Decimal")
+                .Columns("Margem").ValueType = GetType(Decimal)
 
                 ' The name Venda carries the caption "Valor Mov.", while the column captioned
                 ' "Venda" is Venda1. Code must address them by name, not by the caption shown.
                 .Columns.Add("Venda", "Valor Mov.")
                 .Columns("Venda").Width = 70
                 .Columns("Venda").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Venda").ValueType = System.Type.GetType("Decimal")
+                .Columns("Venda").ValueType = GetType(Decimal)
 
                 .Columns.Add("Venda1", "Venda")
                 .Columns("Venda1").Width = 70
                 .Columns("Venda1").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Venda1").ValueType = System.Type.GetType("Decimal")
+                .Columns("Venda1").ValueType = GetType(Decimal)
 
                 .Columns.Add("DescPerc", "Desc. %")
                 .Columns("DescPerc").Width = 80
                 .Columns("DescPerc").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DescPerc").ValueType = System.Type.GetType("Decimal")
+                .Columns("DescPerc").ValueType = GetType(Decimal)
 
                 .Columns.Add("DescVlr", "Desc. $")
                 .Columns("DescVlr").Width = 80
                 .Columns("DescVlr").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DescVlr").ValueType = System.Type.GetType("Decimal")
+                .Columns("DescVlr").ValueType = GetType(Decimal)
 
                 .Columns.Add("Validade", "Validade")
                 .Columns("Validade").Width = 80
@@ -266,17 +268,17 @@ Partial Public Class FormInv006
                 .Columns.Add("Maximo", "Máximo")
                 .Columns("Maximo").Width = 70
                 .Columns("Maximo").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Maximo").ValueType = System.Type.GetType("Decimal")
+                .Columns("Maximo").ValueType = GetType(Decimal)
 
                 .Columns.Add("Estoque", "Estoque")
                 .Columns("Estoque").Width = 80
                 .Columns("Estoque").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Estoque").ValueType = System.Type.GetType("Decimal")
+                .Columns("Estoque").ValueType = GetType(Decimal)
 
                 .Columns.Add("Total", "Total")
                 .Columns("Total").Width = 80
                 .Columns("Total").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Total").ValueType = System.Type.GetType("Decimal")
+                .Columns("Total").ValueType = GetType(Decimal)
 
                 ' The names Operacao and Movimentacao are kept this narrow (40 pixels) because
                 ' they hold short codes. Their captions are abbreviated to fit.
@@ -291,12 +293,12 @@ Partial Public Class FormInv006
                 .Columns.Add("Qtde", "Qtde.")
                 .Columns("Qtde").Width = 75
                 .Columns("Qtde").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Qtde").ValueType = System.Type.GetType("Decimal")
+                .Columns("Qtde").ValueType = GetType(Decimal)
 
                 .Columns.Add("PMU", "PMU")
                 .Columns("PMU").Width = 75
                 .Columns("PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("PMU").ValueType = System.Type.GetType("Decimal")
+                .Columns("PMU").ValueType = GetType(Decimal)
 
                 .Columns.Add("CODFAB", "CODFAB")
                 .Columns("CODFAB").Width = 75
@@ -311,7 +313,7 @@ Partial Public Class FormInv006
                 .Columns.Add("TRIBUTACAO", "TRIBUTACAO")
                 .Columns("TRIBUTACAO").Width = 70
                 .Columns("TRIBUTACAO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("TRIBUTACAO").ValueType = System.Type.GetType("Decimal")
+                .Columns("TRIBUTACAO").ValueType = GetType(Decimal)
                 .Columns("TRIBUTACAO").Visible = False
 
                 .Columns.Add("TRIBUTADO", "TRIBUTADO")
@@ -322,7 +324,7 @@ Partial Public Class FormInv006
                 .Columns.Add("IPI", "IPI")
                 .Columns("IPI").Width = 70
                 .Columns("IPI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("IPI").ValueType = System.Type.GetType("Decimal")
+                .Columns("IPI").ValueType = GetType(Decimal)
                 .Columns("IPI").Visible = False
 
                 .Columns.Add("CODSIT", "CODSIT")
@@ -344,7 +346,7 @@ Partial Public Class FormInv006
                 .Columns.Add("DESPESAS", "DESPESAS")
                 .Columns("DESPESAS").Width = 75
                 .Columns("DESPESAS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DESPESAS").ValueType = System.Type.GetType("Decimal")
+                .Columns("DESPESAS").ValueType = GetType(Decimal)
                 .Columns("DESPESAS").Visible = False
 
                 .Columns.Add("KIT", "KIT")
@@ -381,7 +383,7 @@ Partial Public Class FormInv006
 
         Dim Fonte As Font
 
-        Fonte = New Font("Arial", 8, FontStyle.Bold)
+        Fonte = FonteCab
         Try
 
 
@@ -413,18 +415,18 @@ Partial Public Class FormInv006
                 .Columns.Add("RECEBIDO", "Recebido")
                 .Columns("RECEBIDO").Width = 100
                 .Columns("RECEBIDO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("RECEBIDO").ValueType = System.Type.GetType("Decimal")
+                .Columns("RECEBIDO").ValueType = GetType(Decimal)
 
                 .Columns.Add("DEVOLVIDO", "Devolvido")
                 .Columns("DEVOLVIDO").Width = 100
                 .Columns("DEVOLVIDO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DEVOLVIDO").ValueType = System.Type.GetType("Decimal")
+                .Columns("DEVOLVIDO").ValueType = GetType(Decimal)
 
                 .Columns.Add("IDE", "IDE")
                 .Columns("IDE").Width = 100
                 .Columns("IDE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("IDE").Visible = False
-                .Columns("IDE").ValueType = System.Type.GetType("Decimal")
+                .Columns("IDE").ValueType = GetType(Decimal)
 
                 ' SEQ sets no Visible value, so it stays visible by default, unlike its hidden
                 ' neighbours.
@@ -435,7 +437,7 @@ Partial Public Class FormInv006
                 .Columns.Add("VENDA", "VENDA")
                 .Columns("VENDA").Width = 70
                 .Columns("VENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("VENDA").ValueType = System.Type.GetType("Decimal")
+                .Columns("VENDA").ValueType = GetType(Decimal)
                 .Columns("VENDA").Visible = False
 
 
@@ -448,19 +450,19 @@ Partial Public Class FormInv006
                 .Columns.Add("DESC", "DESC1")
                 .Columns("DESC").Width = 70
                 .Columns("DESC").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DESC").ValueType = System.Type.GetType("Decimal")
+                .Columns("DESC").ValueType = GetType(Decimal)
                 .Columns("DESC").Visible = False
 
                 .Columns.Add("SUBSTITUICAO", "SUBSTITUICAO")
                 .Columns("SUBSTITUICAO").Width = 70
                 .Columns("SUBSTITUICAO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("SUBSTITUICAO").ValueType = System.Type.GetType("Decimal")
+                .Columns("SUBSTITUICAO").ValueType = GetType(Decimal)
                 .Columns("SUBSTITUICAO").Visible = False
 
                 .Columns.Add("TRIBUTACAO", "TRIBUTACAO")
                 .Columns("TRIBUTACAO").Width = 70
                 .Columns("TRIBUTACAO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("TRIBUTACAO").ValueType = System.Type.GetType("Decimal")
+                .Columns("TRIBUTACAO").ValueType = GetType(Decimal)
                 .Columns("TRIBUTACAO").Visible = False
 
                 .Columns.Add("TRIBUTADO", "TRIBUTADO")
@@ -471,7 +473,7 @@ Partial Public Class FormInv006
                 .Columns.Add("IPI", "IPI")
                 .Columns("IPI").Width = 70
                 .Columns("IPI").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("IPI").ValueType = System.Type.GetType("Decimal")
+                .Columns("IPI").ValueType = GetType(Decimal)
                 .Columns("IPI").Visible = False
 
                 .Columns.Add("CFOP", "CFOP")
@@ -502,19 +504,19 @@ Partial Public Class FormInv006
                 .Columns.Add("ESTOQUE", "ESTOQUE")
                 .Columns("ESTOQUE").Width = 70
                 .Columns("ESTOQUE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("ESTOQUE").ValueType = System.Type.GetType("Decimal")
+                .Columns("ESTOQUE").ValueType = GetType(Decimal)
                 .Columns("ESTOQUE").Visible = False
 
                 .Columns.Add("COMPRA", "COMPRA")
                 .Columns("COMPRA").Width = 70
                 .Columns("COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("COMPRA").ValueType = System.Type.GetType("Decimal")
+                .Columns("COMPRA").ValueType = GetType(Decimal)
                 .Columns("COMPRA").Visible = False
 
                 .Columns.Add("PMU", "PMU")
                 .Columns("PMU").Width = 75
                 .Columns("PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("PMU").ValueType = System.Type.GetType("Decimal")
+                .Columns("PMU").ValueType = GetType(Decimal)
                 .Columns("PMU").Visible = False
 
 
@@ -550,13 +552,13 @@ Partial Public Class FormInv006
                 .Columns.Add("EMBALAGEM", "EMBALAGEM")
                 .Columns("EMBALAGEM").Width = 75
                 .Columns("EMBALAGEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("EMBALAGEM").ValueType = System.Type.GetType("Decimal")
+                .Columns("EMBALAGEM").ValueType = GetType(Decimal)
                 .Columns("EMBALAGEM").Visible = False
 
                 .Columns.Add("DESPESAS", "DESPESAS")
                 .Columns("DESPESAS").Width = 75
                 .Columns("DESPESAS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DESPESAS").ValueType = System.Type.GetType("Decimal")
+                .Columns("DESPESAS").ValueType = GetType(Decimal)
                 .Columns("DESPESAS").Visible = False
 
                 .Columns.Add("KIT", "KIT")
@@ -567,7 +569,7 @@ Partial Public Class FormInv006
                 .Columns.Add("BASE", "BASE")
                 .Columns("BASE").Width = 75
                 .Columns("BASE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("BASE").ValueType = System.Type.GetType("Decimal")
+                .Columns("BASE").ValueType = GetType(Decimal)
                 .Columns("BASE").Visible = False
 
                 ' BASE, BASERET and BASEST are hidden value holders that exist only in the return
@@ -575,13 +577,13 @@ Partial Public Class FormInv006
                 .Columns.Add("BASERET", "BASE RETIDA")
                 .Columns("BASERET").Width = 75
                 .Columns("BASERET").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("BASERET").ValueType = System.Type.GetType("Decimal")
+                .Columns("BASERET").ValueType = GetType(Decimal)
                 .Columns("BASERET").Visible = False
 
                 .Columns.Add("BASEST", "BASE ST")
                 .Columns("BASEST").Width = 75
                 .Columns("BASEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("BASEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("BASEST").ValueType = GetType(Decimal)
                 .Columns("BASEST").Visible = False
 
                 .Columns.Add("DTA_FABRICACAO", "DTA_FABRICACAO")
