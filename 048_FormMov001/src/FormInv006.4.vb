@@ -38,17 +38,17 @@ Partial Public Class FormInv006
                 .Columns("Qtde").Width = 100
                 ' Numeric columns are aligned right so that amounts line up by their units.
                 .Columns("Qtde").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Qtde").ValueType = Type.GetType("Decimal")
+                .Columns("Qtde").ValueType = GetType(Decimal)
                 'COMPRA
                 .Columns.Add("Compra", "Compra")
                 .Columns("Compra").Width = 100
                 .Columns("Compra").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Compra").ValueType = Type.GetType("Decimal")
+                .Columns("Compra").ValueType = GetType(Decimal)
                 'DESC
                 .Columns.Add("Desc", "Desc.")
                 .Columns("Desc").Width = 100
                 .Columns("Desc").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("Desc").ValueType = Type.GetType("Decimal")
+                .Columns("Desc").ValueType = GetType(Decimal)
 
                 'PSICO
                 .Columns.Add("PSICO", "PSICO")
@@ -70,18 +70,18 @@ Partial Public Class FormInv006
                 .Columns.Add("PMU", "PMU")
                 .Columns("PMU").Width = 70
                 .Columns("PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("PMU").ValueType = Type.GetType("Decimal")
+                .Columns("PMU").ValueType = GetType(Decimal)
                 .Columns("PMU").Visible = False
 
                 .Columns.Add("EMBALAGEM", "EMBALAGEM")
                 .Columns("EMBALAGEM").Width = 70
                 .Columns("EMBALAGEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("EMBALAGEM").ValueType = Type.GetType("Decimal")
+                .Columns("EMBALAGEM").ValueType = GetType(Decimal)
                 .Columns("EMBALAGEM").Visible = False
                 .Columns.Add("DESPESAS", "DESPESAS")
                 .Columns("DESPESAS").Width = 70
                 .Columns("DESPESAS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DESPESAS").ValueType = Type.GetType("Decimal")
+                .Columns("DESPESAS").ValueType = GetType(Decimal)
                 .Columns("DESPESAS").Visible = False
                 .Columns.Add("KIT", "KIT")
                 .Columns("KIT").Width = 70
@@ -137,17 +137,17 @@ Partial Public Class FormInv006
                 ' stage of the transfer can be compared side by side on one row.
                 .Columns("PEDIDO").Width = 100
                 .Columns("PEDIDO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("PEDIDO").ValueType = Type.GetType("Decimal")
+                .Columns("PEDIDO").ValueType = GetType(Decimal)
                 'ATENDIDA
                 .Columns.Add("ATENDIDO", "Atendido")
                 .Columns("ATENDIDO").Width = 100
                 .Columns("ATENDIDO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("ATENDIDO").ValueType = Type.GetType("Decimal")
+                .Columns("ATENDIDO").ValueType = GetType(Decimal)
                 'RECEBIDA
                 .Columns.Add("RECEBIDO", "Recebido")
                 .Columns("RECEBIDO").Width = 100
                 .Columns("RECEBIDO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("RECEBIDO").ValueType = Type.GetType("Decimal")
+                .Columns("RECEBIDO").ValueType = GetType(Decimal)
                 'ORIGEM
                 .Columns.Add("ORIGEM", "Solicitante")
                 ' The column named ORIGEM is labelled "Solicitante" and DESTINO is labelled
@@ -171,7 +171,7 @@ Partial Public Class FormInv006
                 .Columns("IDE").Width = 100
                 .Columns("IDE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("IDE").Visible = False
-                .Columns("IDE").ValueType = Type.GetType("Decimal")
+                .Columns("IDE").ValueType = GetType(Decimal)
 
                 'SEQ
                 .Columns.Add("SEQ", "SEQ")
@@ -182,7 +182,7 @@ Partial Public Class FormInv006
                 .Columns.Add("ESTOQUE", "Estoque")
                 .Columns("ESTOQUE").Width = 80
                 .Columns("ESTOQUE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("ESTOQUE").ValueType = Type.GetType("Decimal")
+                .Columns("ESTOQUE").ValueType = GetType(Decimal)
                 ' Stock, cost, PMU and sale price are kept hidden so they travel with the row
                 ' without being displayed.
                 .Columns("ESTOQUE").Visible = False
@@ -191,21 +191,21 @@ Partial Public Class FormInv006
                 .Columns.Add("COMPRA", "COMPRA")
                 .Columns("COMPRA").Width = 70
                 .Columns("COMPRA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("COMPRA").ValueType = Type.GetType("Decimal")
+                .Columns("COMPRA").ValueType = GetType(Decimal)
                 .Columns("COMPRA").Visible = False
 
                 'PMU
                 .Columns.Add("PMU", "PMU")
                 .Columns("PMU").Width = 75
                 .Columns("PMU").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("PMU").ValueType = Type.GetType("Decimal")
+                .Columns("PMU").ValueType = GetType(Decimal)
                 .Columns("PMU").Visible = False
 
                 'VENDA
                 .Columns.Add("VENDA", "Venda")
                 .Columns("VENDA").Width = 70
                 .Columns("VENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("VENDA").ValueType = Type.GetType("Decimal")
+                .Columns("VENDA").ValueType = GetType(Decimal)
                 .Columns("VENDA").Visible = False
 
                 'CODFAB
@@ -237,12 +237,12 @@ Partial Public Class FormInv006
                 .Columns.Add("EMBALAGEM", "EMBALAGEM")
                 .Columns("EMBALAGEM").Width = 70
                 .Columns("EMBALAGEM").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("EMBALAGEM").ValueType = Type.GetType("Decimal")
+                .Columns("EMBALAGEM").ValueType = GetType(Decimal)
                 .Columns("EMBALAGEM").Visible = False
                 .Columns.Add("DESPESAS", "DESPESAS")
                 .Columns("DESPESAS").Width = 70
                 .Columns("DESPESAS").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DESPESAS").ValueType = Type.GetType("Decimal")
+                .Columns("DESPESAS").ValueType = GetType(Decimal)
                 .Columns("DESPESAS").Visible = False
                 .Columns.Add("KIT", "KIT")
                 .Columns("KIT").Width = 70
