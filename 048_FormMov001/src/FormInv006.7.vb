@@ -268,10 +268,10 @@ Partial Public Class FormInv006
                                 bAchou = True
                             ElseIf _drOcor("TIP_OCORRENCIA_ESTOQUE").ToString = "S" Then
                                 If dblQtde > 0 Then
-                                    dblQtde += ProdMovDataGridView.Rows(iCont).Cells("PEDIDO").Value
+                                    dblQtde += ProdMovDataGridView.Rows(iCont).Cells("ATENDIDO").Value
                                 End If
 
-                                ProdMovDataGridView.Rows(iCont).Cells("PEDIDO").Value = Convert.ToDecimal(Publicas.objAUX.FormatDec(dblQtde, Almevik.ProPublicas.iCasasQtd, True))
+                                ProdMovDataGridView.Rows(iCont).Cells("ATENDIDO").Value = Convert.ToDecimal(Publicas.objAUX.FormatDec(dblQtde, Almevik.ProPublicas.iCasasQtd, True))
                                 bAchou = True
                             End If
                         ElseIf _drOcor("FLAG_OPERACAO").ToString() = "D" AndAlso drBusca("seq") = ProdMovDataGridView.Rows(iCont).Cells("SEQ").Value Then
