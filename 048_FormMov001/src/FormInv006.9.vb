@@ -300,7 +300,7 @@ Partial Public Class FormInv006
                     ' Zero rows, or more than one row with the same store, date and user, leaves
                     ' _drTrans as Nothing, so the function returns False.
                     If oDt.Rows.Count = 1 Then
-                        _drTrans = oDt(0)
+                        _drTrans = oDt.Rows(0)
                     End If
                 End If
             End If
