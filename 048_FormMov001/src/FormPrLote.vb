@@ -30,6 +30,11 @@ Public Class FormPrLote
     Private oComando As New Conexao.GenericCommand
     Private oAdo As New Conexao.ADOSeven.GenericSql
     Private oData As New Auxiliares.Data
+    ''' <summary>
+    ''' True while Enter in a batch box opens the next row, so Lote_Validated still checks that
+    ''' batch.
+    ''' </summary>
+    Private bEnterLote As Boolean = False
 #Region "Eventos"
     ''' <summary>
     ''' Disabling the button first blocks re-entry. The F9 key calls this handler directly, and the
@@ -227,6 +232,7 @@ Public Class FormPrLote
                 ' moves to its quantity. Row 10 has no next row, so it stays on itself. When the
                 ' sum is over the expected total, Enter does nothing.
                 If Val(DigitadoLabel.Text) < Val(InformadoLabel.Text) Then
+                    bEnterLote = True
                     Select Case sender.name
                         Case "Lote1TextBox"
                             Qtd2TextBox.Enabled = True
@@ -269,6 +275,7 @@ Public Class FormPrLote
                             Lote10TextBox.Enabled = True
                             Qtd10TextBox.Select()
                     End Select
+                    bEnterLote = False
                 ElseIf Val(DigitadoLabel.Text) = Val(InformadoLabel.Text) Then
                     F12Button_Click(sender, New System.EventArgs) 'vai para enter 
                 End If
@@ -339,9 +346,10 @@ Public Class FormPrLote
                         If Trim(Qtd1TextBox.Text) <> String.Empty Then
                             If Trim(Lote1TextBox.Text) <> String.Empty Then
                                 ' The check runs only while the next row is still disabled, that
-                                ' is, when this is the last open row. Row 10 has no next row, so
+                                ' is, when this is the last open row, or when Enter in this box
+                                ' has just opened the next row. Row 10 has no next row, so
                                 ' it is always checked.
-                                If Not Lote2TextBox.Enabled Then
+                                If Not Lote2TextBox.Enabled OrElse bEnterLote Then
                                     ' Not found means the lookup returned no rows or failed. The
                                     ' focus goes back to the batch box.
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd1TextBox.Text), dQtaLote, sVenc, sFab) Then
@@ -364,7 +372,7 @@ Public Class FormPrLote
                         End If
                         If Trim(Qtd2TextBox.Text) <> String.Empty Then
                             If Trim(Lote2TextBox.Text) <> String.Empty Then
-                                If Not Lote3TextBox.Enabled Then
+                                If Not Lote3TextBox.Enabled OrElse bEnterLote Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd2TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         BeginInvoke(New MethodInvoker(AddressOf Lote2TextBox.Select))
@@ -385,7 +393,7 @@ Public Class FormPrLote
                         End If
                         If Trim(Qtd3TextBox.Text) <> String.Empty Then
                             If Trim(Lote3TextBox.Text) <> String.Empty Then
-                                If Not Lote4TextBox.Enabled Then
+                                If Not Lote4TextBox.Enabled OrElse bEnterLote Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd3TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         BeginInvoke(New MethodInvoker(AddressOf Lote3TextBox.Select))
@@ -406,7 +414,7 @@ Public Class FormPrLote
                         End If
                         If Trim(Qtd4TextBox.Text) <> String.Empty Then
                             If Trim(Lote4TextBox.Text) <> String.Empty Then
-                                If Not Lote5TextBox.Enabled Then
+                                If Not Lote5TextBox.Enabled OrElse bEnterLote Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd4TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         BeginInvoke(New MethodInvoker(AddressOf Lote4TextBox.Select))
@@ -427,7 +435,7 @@ Public Class FormPrLote
                         End If
                         If Trim(Qtd5TextBox.Text) <> String.Empty Then
                             If Trim(Lote5TextBox.Text) <> String.Empty Then
-                                If Not Lote6TextBox.Enabled Then
+                                If Not Lote6TextBox.Enabled OrElse bEnterLote Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd5TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         BeginInvoke(New MethodInvoker(AddressOf Lote5TextBox.Select))
@@ -448,7 +456,7 @@ Public Class FormPrLote
                         End If
                         If Trim(Qtd6TextBox.Text) <> String.Empty Then
                             If Trim(Lote6TextBox.Text) <> String.Empty Then
-                                If Not Lote7TextBox.Enabled Then
+                                If Not Lote7TextBox.Enabled OrElse bEnterLote Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd6TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         BeginInvoke(New MethodInvoker(AddressOf Lote6TextBox.Select))
@@ -469,7 +477,7 @@ Public Class FormPrLote
                         End If
                         If Trim(Qtd7TextBox.Text) <> String.Empty Then
                             If Trim(Lote7TextBox.Text) <> String.Empty Then
-                                If Not Lote8TextBox.Enabled Then
+                                If Not Lote8TextBox.Enabled OrElse bEnterLote Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd7TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         BeginInvoke(New MethodInvoker(AddressOf Lote7TextBox.Select))
@@ -490,7 +498,7 @@ Public Class FormPrLote
                         End If
                         If Trim(Qtd8TextBox.Text) <> String.Empty Then
                             If Trim(Lote8TextBox.Text) <> String.Empty Then
-                                If Not Lote9TextBox.Enabled Then
+                                If Not Lote9TextBox.Enabled OrElse bEnterLote Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd8TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         BeginInvoke(New MethodInvoker(AddressOf Lote8TextBox.Select))
@@ -511,7 +519,7 @@ Public Class FormPrLote
                         End If
                         If Trim(Qtd9TextBox.Text) <> String.Empty Then
                             If Trim(Lote9TextBox.Text) <> String.Empty Then
-                                If Not Lote10TextBox.Enabled Then
+                                If Not Lote10TextBox.Enabled OrElse bEnterLote Then
                                     If Not SelecionaLote(sCodProd, sLote, Trim(Qtd9TextBox.Text), dQtaLote, sVenc, sFab) Then
                                         MessageBox.Show(Me, "Lote Não Localizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         BeginInvoke(New MethodInvoker(AddressOf Lote9TextBox.Select))
@@ -701,7 +709,7 @@ Public Class FormPrLote
                             End If
                         End If
                 End Select
-                ' A quantity of 0 or an empty batch ends the loop.
+                ' A quantity of 0 or an empty batch skips the row.
                 If dQta > 0 AndAlso sLote <> String.Empty Then  'verifica se os campos foram preenchidos 
                     ' Both dates are cleared for each row because SelecionaLote passes the current
                     ' values on to the query builder. The dates of the previous row would
@@ -714,7 +722,7 @@ Public Class FormPrLote
                     ' still saved, with empty dates.
                     dtLote.Rows.Add(dQta, sLote, sVenc, sFab)
                 Else
-                    Exit For
+                    Continue For
                 End If
             Next
         Catch ex As Exception
@@ -860,8 +868,8 @@ Public Class FormPrLote
 
     ''' <summary>
     ''' True when at least one row has both fields and no enabled row is missing one. The first
-    ''' enabled row with a gap ends the scan with False. sCampo is set only when that row has a
-    ''' batch but no quantity.
+    ''' enabled row with only one of the two fields ends the scan with False and names the missing
+    ''' field in sCampo. Enabled rows with both fields empty are skipped.
     ''' </summary>
     Private Function VerificaDados(ByRef sCampo As String) As Boolean
         Try
@@ -874,12 +882,15 @@ Public Class FormPrLote
                 If Me.Controls("Qtd" & i & "TextBox").Text.Trim <> String.Empty AndAlso Me.Controls("Lote" & i & "TextBox").Text.Trim <> String.Empty Then
                     VerificaDados = True
                 ElseIf Me.Controls("Qtd" & i & "TextBox").Enabled Then
-                    ' A row with a quantity but no batch returns False with sCampo empty, which
-                    ' Saida treats as nothing to report.
+                    ' A row with a quantity but no batch returns False with sCampo naming the
+                    ' batch, so Saida reports it.
                     If Me.Controls("Lote" & i & "TextBox").Text.Trim <> String.Empty AndAlso Me.Controls("Qtd" & i & "TextBox").Text.Trim = String.Empty Then
                         sCampo = "Quantidade Linha " & i
+                        Return False
+                    ElseIf Me.Controls("Qtd" & i & "TextBox").Text.Trim <> String.Empty Then
+                        sCampo = "Lote Linha " & i
+                        Return False
                     End If
-                    Return False
                 End If
             Next
         Catch ex As Exception
