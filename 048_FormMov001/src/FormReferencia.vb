@@ -82,7 +82,7 @@ Public Class FormReferencia
 
                     If Msg = String.Empty Then
                         ' Dashes are mask literals. Only exactly 44 digits are accepted.
-                        If ChaveMaskedTextBox.Text.Trim.Replace("-", "") <> String.Empty AndAlso ChaveMaskedTextBox.Text.Trim.Replace("-", "").Length = 44 Then
+                        If ChaveMaskedTextBox.Text.Trim.Replace("-", "") <> String.Empty AndAlso ChaveMaskedTextBox.Text.Trim.Replace("-", "").Replace(" ", "").Length = 44 Then
                             .sChave = ChaveMaskedTextBox.Text.Trim.Replace("-", "")
                         Else
                             Msg = "Preencha o Campo Chave de Acesso Corretamente."
@@ -217,9 +217,9 @@ Public Class FormReferencia
 
                 If .sChave <> String.Empty Then
                     ChaveMaskedTextBox.Text = .sChave
+                Else
+                    MontaChave()
                 End If
-
-                MontaChave()
 
                 ' When the caller fixed number, series and date, only the key is left to fill in.
                 If NotaTextBox.Enabled = False AndAlso SerieTextBox.Enabled = False AndAlso EmissaoMaskedTextBox.Enabled = False Then
