@@ -201,7 +201,7 @@ Public Class FormPre003
 
                     With FornecedorDataGridView.Rows(n)
 
-                        LerTela &= .Cells("DESCRICAO").Value & ";"
+                        LerTela &= .Cells("DESCRICAO").Value & CStr(.Cells("CHK").Value) & ";"
 
                     End With
                 Next
@@ -264,11 +264,11 @@ Public Class FormPre003
 
             _oComando.CommandText = ClassParametros.Seleciona_Preco(ProPublicas.sCodLoja)
 
+            Desenhar()
+
             If _oAdo.GenericReadSql(dt, _oComando, "Preco", Nothing, True) Then
 
                 If dt.Rows.Count > 0 Then
-
-                    Desenhar()
 
                     For n As Int32 = 0 To dt.Rows.Count - 1
 
@@ -283,11 +283,11 @@ Public Class FormPre003
 
                     Next
 
-                    _sTabela = LerTela()
-
                 End If
 
             End If
+
+            _sTabela = LerTela()
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro Preenche", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -371,7 +371,7 @@ Public Class FormPre003
 
             If _sTela <> _sTabela Then
                 If MessageBox.Show(Me, "Confirma Alterações ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
-                    F12Button_Click(New Object, New EventArgs)
+                    F8Button_Click(New Object, New EventArgs)
                 End If
             End If
 

@@ -112,6 +112,19 @@ Namespace P049
                       End Sub))
         End Sub
 
+        ''' <summary>A supplier marked and the screen left with F9: the change is confirmed and the marked supplier is dropped.</summary>
+        <Fact>
+        Public Sub FornecedorMarcadoExcluidoAoSair()
+            Executar("INSERT INTO TB_PRECO_FORNECEDOR (COD_LOJA, COD_FABRICANTE) VALUES (@COD, @DSC)", sLoja, sFab)
+            Abrir(Passos.Em(Of Configuracao_Parametro.FormPre003)(
+                      Sub(oForm)
+                          Grade(oForm).Rows(0).Cells("CHK").Value = True
+                          Passos.Clica(oForm, "F9Button")
+                      End Sub),
+                  Passos.Responde("Confirma Alterações ?", "Yes"))
+            Assert.Empty(Fornecedores())
+        End Sub
+
     End Class
 
 End Namespace
