@@ -85,7 +85,7 @@ Partial Public Class FormPre001
                     If File.Exists(sArquivo) Then File.Delete(sArquivo)
                     wClient.Headers(HttpRequestHeader.ContentType) = "application/x-www-form-urlencoded"
                     sUser = FornecedorDataGridView.Rows(_iRow).Cells("DSC_ARQUIVO_FTP").Value
-                    sPassword = "cnpj_cpf=" & drEmpresa("NRO_CNPJ").ToString & "&senha=" & FornecedorDataGridView.Rows(_iRow).Cells("PWD_ARQUIVO_FTP").Value & "&cnpj_sh=00000000000000&pagina=1"
+                    sPassword = "cnpj_cpf=" & drEmpresa("NRO_CNPJ").ToString & "&senha=" & WebUtility.UrlEncode(Convert.ToString(FornecedorDataGridView.Rows(_iRow).Cells("PWD_ARQUIVO_FTP").Value)) & "&cnpj_sh=00000000000000&pagina=1"
                     sCommand.Clear()
                     sCommand.AppendLine(wClient.UploadString(sUser, sPassword))
                     ' Page 1 is checked only when the reply is non-empty and has no "HTML". If
@@ -106,11 +106,12 @@ Partial Public Class FormPre001
                         objAUX.AjeitaPath(sPath, "\")
                         sPath = sPath & Path.GetFileNameWithoutExtension(FornecedorDataGridView.Rows(_iRow).Cells("DSC_ARQUIVO").Value) & iCont.ToString & ".xml"
                         ' Each page gets a new client, with the form content type set again.
+                        wClient.Dispose()
                         wClient = New WebClient
                         wClient.Headers(HttpRequestHeader.ContentType) = "application/x-www-form-urlencoded"
                         sUser = FornecedorDataGridView.Rows(_iRow).Cells("DSC_ARQUIVO_FTP").Value
                         sCommand.Clear()
-                        sPassword = "cnpj_cpf=" & drEmpresa("NRO_CNPJ").ToString & "&senha=" & FornecedorDataGridView.Rows(_iRow).Cells("PWD_ARQUIVO_FTP").Value & "&cnpj_sh=00000000000000&pagina=" & iCont
+                        sPassword = "cnpj_cpf=" & drEmpresa("NRO_CNPJ").ToString & "&senha=" & WebUtility.UrlEncode(Convert.ToString(FornecedorDataGridView.Rows(_iRow).Cells("PWD_ARQUIVO_FTP").Value)) & "&cnpj_sh=00000000000000&pagina=" & iCont
                         sCommand.AppendLine(wClient.UploadString(sUser, sPassword))
                         If VerRetorno(sPath, sArquivo, sCommand, iCont, dTable, sDebug) = False Then Exit Function
                     Next iCont
@@ -124,6 +125,8 @@ Partial Public Class FormPre001
             Throw New Exception("WS" & vbCrLf & ex.Message)
         Finally
             FechaShow(_oMsg)
+            wClient.Dispose()
+            oAliq.Dispose()
         End Try
     End Function
     Private Sub FormPre001_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
