@@ -386,7 +386,7 @@ Partial Public Class FormPre001
                     If sFixa.ToUpper <> "S" Then 'UTILIZADA NA VERIFICAÇÃO DE PREÇO E VALOR DO SELECT DOS PRODUTOS
 
                         If dCompra > 0 AndAlso dVenda > 0 Then
-                            dMargem = objAUX.FormatDec((((dVenda * 100) / dCompra) - 100), 4, True)
+                            dMargem = objAUX.FormatDec((((dVenda * 100) / (dCompra / dEmbalagem)) - 100), 4, True)
                         ElseIf dCompra > 0 AndAlso dVendaCadastro > 0 Then
                             dMargem = objAUX.FormatDec((((dVendaCadastro * 100) / (dCompra / dEmbalagem)) - 100), 4, True)
                         ElseIf dCompraCad > 0 AndAlso dVenda > 0 Then
@@ -455,8 +455,8 @@ Partial Public Class FormPre001
                                     + sAux.Substring(iPos, sAux.Length - iPos)
 
                                 iPos += dVenda.ToString.Replace(",", ".").Length + 18
-                                iPos = iPos + 49 + dVenda.ToString.Replace(",", ".").Length + 49
-                                iPos = iPos + 48 + dVenda.ToString.Replace(",", ".").Length + 46
+                                iPos = iPos + 49 + dVenda.ToString.Replace(",", ".").Length + 49 + vbNewLine.Length
+                                iPos = iPos + 48 + dVenda.ToString.Replace(",", ".").Length + 46 + vbNewLine.Length
                             ElseIf dVendaCadastro > 0 Then
                                 sAux = sAux.Substring(0, iPos) + " VALOR_VENDA = " + dVendaCadastro.ToString.Replace(",", ".") + " , " + sAux.Substring(iPos, sAux.Length - iPos)
                                 iPos += dVendaCadastro.ToString.Replace(",", ".").Length + 18
