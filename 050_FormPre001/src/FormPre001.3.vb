@@ -65,6 +65,7 @@ Partial Public Class FormPre001
             End If
 
         Catch ex As Exception
+            FechaShow(_oMsg)
             MessageBox.Show(Me, ex.Message, "Erro CarregaProd", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
@@ -253,6 +254,8 @@ Partial Public Class FormPre001
                      ) As Boolean
 
         Dim iPos As Integer = -1
+        Dim iIni As Integer = -1
+        Dim iFim As Integer = -1
         Dim sTabela As String = New String(CType(String.Empty, Char()))
         Dim sCampo As String = New String(CType(String.Empty, Char()))
         Dim dr As DataRow
@@ -278,10 +281,10 @@ Partial Public Class FormPre001
             For Each dr In drcampos
                 If dr.Item("DSC_TABELA") IsNot DBNull.Value AndAlso
                     dr.Item("DSC_TABELA").ToString <> String.Empty Then
-                    ' Any substring match of the table name counts as an existing statement, so
-                    ' later fields are merged into it. This includes the TB_PROMO_PRODUTO header
+                    ' An existing INSERT INTO statement for the table means later fields are
+                    ' merged into it. This includes the TB_PROMO_PRODUTO header
                     ' seeded above.
-                    If sInsert.IndexOf(dr.Item("DSC_TABELA").ToString) < 0 Then
+                    If sInsert.IndexOf(" INSERT INTO " & dr.Item("DSC_TABELA").ToString & " ( ") < 0 Then
                         ' NRO_DESCONTO gets a bare @ placeholder; every other field gets a quoted
                         ' '@FIELD' placeholder.
                         If dr.Item("DSC_CAMPO_TABELA").ToString = "NRO_DESCONTO" Then
@@ -305,12 +308,12 @@ Partial Public Class FormPre001
                             iPos = -1
                             ' " ) VALUES ( " is 12 characters, so the new value goes first in the
                             ' list, matching the column just prepended to the column list.
-                            iPos = sInsert.IndexOf(" ) VALUES ( ") + 12
+                            iPos = sInsert.IndexOf(" ) VALUES ( ", sInsert.IndexOf(" INSERT INTO " & dr.Item("DSC_TABELA").ToString & " ( ")) + 12
                             sInsert = sInsert.Substring(0, iPos) &
                                 "@" & dr.Item("DSC_CAMPO_TABELA").ToString & ", " & sInsert.Substring(iPos, sInsert.Length - iPos)
                         Else
                             iPos = -1
-                            iPos = sInsert.IndexOf(" ) VALUES ( ") + 12
+                            iPos = sInsert.IndexOf(" ) VALUES ( ", sInsert.IndexOf(" INSERT INTO " & dr.Item("DSC_TABELA").ToString & " ( ")) + 12
                             sInsert = sInsert.Substring(0, iPos) &
                                 "'@" & dr.Item("DSC_CAMPO_TABELA").ToString & "', " & sInsert.Substring(iPos, sInsert.Length - iPos)
                         End If
@@ -337,31 +340,34 @@ Partial Public Class FormPre001
                         End If
                     End If
 
+                    iIni = sUpdate.IndexOf(" UPDATE " & dr.Item("DSC_TABELA").ToString & " SET ")
+                    iFim = sUpdate.IndexOf(" UPDATE ", iIni + 1)
+                    If iFim < 0 Then iFim = sUpdate.Length
                     ' A COD_PRODUTO field also passes through the SET branch above; here it is
                     ' additionally made a key condition.
                     If dr.Item("DSC_CAMPO_TABELA").ToString = "COD_PRODUTO" Then
-                        If sUpdate.IndexOf("WHERE") >= 0 Then
+                        If sUpdate.IndexOf("WHERE", iIni, iFim - iIni) >= 0 Then
                             iPos = -1
                             ' "WHERE " is 6 characters. The key condition is inserted right after
                             ' it and joined with AND, so earlier conditions stay in place.
-                            iPos = sUpdate.IndexOf("WHERE ") + 6
+                            iPos = sUpdate.IndexOf("WHERE ", iIni, iFim - iIni) + 6
                             sUpdate = sUpdate.Substring(0, iPos) & " COD_PRODUTO = '@COD_PRODUTO' AND " &
                                       sUpdate.Substring(iPos, sUpdate.Length - iPos)
 
                         Else
-                            sUpdate &= " WHERE COD_PRODUTO = '@COD_PRODUTO' "
+                            sUpdate = sUpdate.Substring(0, iFim) & " WHERE COD_PRODUTO = '@COD_PRODUTO' " & sUpdate.Substring(iFim)
                         End If
                     End If
 
                     If dr.Item("DSC_CAMPO_TABELA").ToString = "COD_PROMOCAO" Then
-                        If sUpdate.IndexOf("WHERE") >= 0 Then
+                        If sUpdate.IndexOf("WHERE", iIni, iFim - iIni) >= 0 Then
                             iPos = -1
-                            iPos = sUpdate.IndexOf("WHERE ") + 6
+                            iPos = sUpdate.IndexOf("WHERE ", iIni, iFim - iIni) + 6
                             sUpdate = sUpdate.Substring(0, iPos) & " COD_PROMOCAO = '@COD_PROMOCAO' AND " &
                                       sUpdate.Substring(iPos, sUpdate.Length - iPos)
 
                         Else
-                            sUpdate &= " WHERE COD_PROMOCAO = '@COD_PROMOCAO' "
+                            sUpdate = sUpdate.Substring(0, iFim) & " WHERE COD_PROMOCAO = '@COD_PROMOCAO' " & sUpdate.Substring(iFim)
                         End If
 
                     End If
