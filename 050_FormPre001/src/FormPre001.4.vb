@@ -165,7 +165,8 @@ Partial Public Class FormPre001
                                 If sValor.IndexOf("TB_PRODUTO_ESTOQUE") >= 0 Then
                                     If sValor.IndexOf("STATUS_PRODUTO") < 0 Then
                                         iPos = sValor.IndexOf("UPDATE TB_PRODUTO_ESTOQUE SET") + 30
-                                        dtNewAll.Rows(iCampos).Item("UPDATE") = sValor.Substring(0, iPos) & " STATUS_PRODUTO = 'A', " & sValor.Substring(iPos, sValor.Length - iPos)
+                                        sValor = sValor.Substring(0, iPos) & " STATUS_PRODUTO = 'A', " & sValor.Substring(iPos, sValor.Length - iPos)
+                                        dtNewAll.Rows(iCampos).Item("UPDATE") = sValor
                                     End If
                                 End If
                                 sUpdateColumn &= sValor & vbNewLine
@@ -362,13 +363,13 @@ Partial Public Class FormPre001
                                             Field = Trim(_dtCorpo.Rows(iRow).Item(cod.ColumnName))
                                             sValor &= AdicionaFornecedor(Trim(_dtCorpo.Rows(iRow).Item(cod.ColumnName)))
                                             Dim dPromoPreco As Decimal
-                                            If cod.ColumnName.ToString.IndexOf("VALOR_VENDA") >= 0 Then
+                                            If _dtCorpo.Columns.IndexOf("VALOR_VENDA") >= 0 Then
                                                 dPromoPreco = 0
-                                            ElseIf cod.ColumnName.ToString.IndexOf("VALOR_COMPRA") >= 0 Then
+                                            ElseIf _dtCorpo.Columns.IndexOf("VALOR_COMPRA") >= 0 Then
                                                 Dim drProduto As DataRow() = _dtProdutos.Select("COD_PRODUTO = '" & Field & "'")
                                                 If drProduto.Count > 0 Then
                                                     If sPrecoFixa = "N" AndAlso dPrecoCompra <> drProduto(0).Item("VALOR_COMPRA") Then
-                                                        If dPrecoCompra > drProduto(0).Item("VALOR_COMPRA") Then
+                                                        If dPrecoCompra > drProduto(0).Item("VALOR_COMPRA") AndAlso drProduto(0).Item("VALOR_COMPRA") > 0 Then
                                                             dPromoPreco = objAUX.FormatDec((((dPrecoCompra * 100) / drProduto(0).Item("VALOR_COMPRA")) - 100), 2, True)
                                                         Else
                                                             dPromoPreco = 0
@@ -404,6 +405,7 @@ Partial Public Class FormPre001
                                     _sTime = "Gravando Produtos " & iRow & " De " & _dtCorpo.Rows.Count - 1
 
                                     sUpdatePreco &= sValor & vbNewLine
+                                    sValor = String.Empty
                                     _oComando.CommandText = sHeader & vbNewLine & sUpdatePreco
                                     Threading.Thread.Sleep(100)
                                     If _oAdo.GenericExecSqlNonQuery(_oComando, True, True, False, True) Then
@@ -440,6 +442,7 @@ Partial Public Class FormPre001
                         Application.DoEvents()
                         Me.Refresh()
                         If _oAdo.GenericExecSqlNonQuery(_oComando, True, False, False, True) Then
+                            MontaPreco = True
                             sCodPro = ""
                             Configuracao(Me, "Preco", FornecedorDataGridView.Rows(_iRow).Cells("CODIGO").Value, sCodPro, 5, String.Empty, sCodLoja, 1, "W")
                         End If
