@@ -197,13 +197,13 @@ Partial Public Class FormPre001
                                         dtAuxTab.Rows.Item(x).Item("INSERIR") &= " INSERT INTO " + .Item("DSC_TABELA_AUXILIAR").ToString + "( " & vbCrLf & _
                                             " COD_" & .Item("DSC_TABELA_AUXILIAR").ToString.Replace("TB_", "") & "," & vbCrLf & _
                                             .Item("DSC_CAMPO_TABELA").ToString & ", DTA_ULT_ALTERACAO, STATUS_FABRICANTE, COD_TIPO_FABRICANTE ) VALUES ( " & vbCrLf & _
-                                            "(Select MAX(CONVERT(BIGINT,COD_" & .Item("DSC_TABELA_AUXILIAR").ToString.Replace("TB_", "") & ")) + 1 FROM " & .Item("DSC_TABELA_AUXILIAR").ToString & " WHERE ISNUMERIC(COD_" & .Item("DSC_TABELA_AUXILIAR").ToString.Replace("TB_", "") & ")=1 ), " & vbCrLf & _
+                                            "(Select ISNULL(MAX(CONVERT(BIGINT,COD_" & .Item("DSC_TABELA_AUXILIAR").ToString.Replace("TB_", "") & ")), 0) + 1 FROM " & .Item("DSC_TABELA_AUXILIAR").ToString & " WHERE ISNUMERIC(COD_" & .Item("DSC_TABELA_AUXILIAR").ToString.Replace("TB_", "") & ")=1 ), " & vbCrLf & _
                                             sValor & ", GETDATE(), 'A', 'A' )" & vbCrLf
                                     Else
                                         dtAuxTab.Rows.Item(x).Item("INSERIR") &= " INSERT INTO " + .Item("DSC_TABELA_AUXILIAR").ToString + "( " & vbCrLf & _
                                                            " COD_" & .Item("DSC_TABELA_AUXILIAR").ToString.Replace("TB_", "") & "," & vbCrLf & _
                                                            .Item("DSC_CAMPO_TABELA").ToString & ", DTA_ULT_ALTERACAO ) VALUES ( " & vbCrLf & _
-                                                           "(SELECT MAX(CONVERT(BIGINT,COD_" & .Item("DSC_TABELA_AUXILIAR").ToString.Replace("TB_", "") & ")) + 1 FROM " & .Item("DSC_TABELA_AUXILIAR").ToString & " WHERE ISNUMERIC(COD_" & .Item("DSC_TABELA_AUXILIAR").ToString.Replace("TB_", "") & ")=1 ), " & vbCrLf & _
+                                                           "(SELECT ISNULL(MAX(CONVERT(BIGINT,COD_" & .Item("DSC_TABELA_AUXILIAR").ToString.Replace("TB_", "") & ")), 0) + 1 FROM " & .Item("DSC_TABELA_AUXILIAR").ToString & " WHERE ISNUMERIC(COD_" & .Item("DSC_TABELA_AUXILIAR").ToString.Replace("TB_", "") & ")=1 ), " & vbCrLf & _
                                                            sValor & ", GETDATE() )" & vbCrLf
                                     End If
 
