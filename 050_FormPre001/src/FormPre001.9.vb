@@ -15,7 +15,11 @@ Partial Public Class FormPre001
         Dim _Aux As String = String.Empty
         Dim iPos As Integer
         Dim iIndice As Integer
+        Dim dtOriginal As DataTable = Nothing
+        Dim bProdutoOriginal As Boolean = bProduto
+        Dim bVerDtUpdateOriginal As Boolean = bVerDtUpdate
         Try
+            dtOriginal = dtUpdate.Copy()
             iPos = 0
             iIndice = 0
             With drAux
@@ -142,11 +146,16 @@ Partial Public Class FormPre001
             End With
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro StringUpdate", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            dtUpdate = dtOriginal
+            bProduto = bProdutoOriginal
+            bVerDtUpdate = bVerDtUpdateOriginal
         End Try
     End Sub
 
     Private Sub VerificaCmd(ByRef sInsert As String, ByRef sUpdate As String, ByVal sTable As String)
         Dim iPos As Integer = -1
+        Dim sInsertOriginal As String = sInsert
+        Dim sUpdateOriginal As String = sUpdate
         Try
             If sTable = "TB_PROMOCAO" Then
                 If sUpdate.IndexOf("FLAG_PROMOCAO") < 0 Then
@@ -236,6 +245,8 @@ Partial Public Class FormPre001
                 & sUpdate.Substring(iPos, sUpdate.Length - iPos)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro VerificaCmd", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            sInsert = sInsertOriginal
+            sUpdate = sUpdateOriginal
         End Try
     End Sub
 
