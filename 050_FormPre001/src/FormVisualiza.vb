@@ -26,7 +26,9 @@ Public Class FormVisualiza
     ''' </summary>
     Private Sub DadosDataGridView_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DadosDataGridView.CellContentClick
         Try
-            F5Button_Click(sender, New System.EventArgs)
+            If e.RowIndex >= 0 Then
+                F5Button_Click(sender, New System.EventArgs)
+            End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro DadosDataGridView_CellContentClick", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -272,7 +274,7 @@ Public Class FormVisualiza
                                 DadosDataGridView.Columns("MARGEM").ValueType = GetType(System.Decimal)
                                 sColunasGrid &= "MARGEM" & ";"
                                 DadosDataGridView.Columns("MARGEM").Visible = False
-                                DadosDataGridView.Columns("MARGEM").ValueType = Type.GetType("Decimal")
+                                DadosDataGridView.Columns("MARGEM").ValueType = GetType(System.Decimal)
                             Case "CADASTRO_VENDA"
                                 DadosDataGridView.Columns.Add("CADASTRO_VENDA", "CADASTRO VENDA")
                                 DadosDataGridView.Columns("CADASTRO_VENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -287,7 +289,7 @@ Public Class FormVisualiza
                                 DadosDataGridView.Columns("VALOR_COMPRA").ValueType = GetType(System.Decimal)
                                 sColunasGrid &= "VALOR_COMPRA" & ";"
                                 iColunas = iColunas + 100
-                                DadosDataGridView.Columns("VALOR_COMPRA").ValueType = Type.GetType("Decimal")
+                                DadosDataGridView.Columns("VALOR_COMPRA").ValueType = GetType(System.Decimal)
                             Case "VALOR_VENDA"
                                 DadosDataGridView.Columns.Add("VALOR_VENDA", "VENDA")
                                 DadosDataGridView.Columns("VALOR_VENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
@@ -295,7 +297,7 @@ Public Class FormVisualiza
                                 DadosDataGridView.Columns("VALOR_VENDA").ValueType = GetType(System.Decimal)
                                 sColunasGrid &= "VALOR_VENDA" & ";"
                                 iColunas = iColunas + 100
-                                DadosDataGridView.Columns("VALOR_VENDA").ValueType = Type.GetType("Decimal")
+                                DadosDataGridView.Columns("VALOR_VENDA").ValueType = GetType(System.Decimal)
                             Case "FIXA"
                                 DadosDataGridView.Columns.Add("FIXA", "F")
                                 DadosDataGridView.Columns("FIXA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
