@@ -234,7 +234,7 @@ Public Class FormPre002
                         'Atualização de vlr_preco_promocao
                         If .Cells(Colunas.Fixa).Value = "N" Then
                             If .Cells(Colunas.Compra).Value <> .Cells(Colunas.CompraAnt).Value Then
-                                If .Cells(Colunas.Compra).Value > .Cells(Colunas.CompraAnt).Value Then
+                                If .Cells(Colunas.CompraAnt).Value > 0 AndAlso .Cells(Colunas.Compra).Value > .Cells(Colunas.CompraAnt).Value Then
                                     dVlrPromo = publicas.objAUX.FormatDec((((.Cells(Colunas.Compra).Value * 100) / .Cells(Colunas.CompraAnt).Value) - 100), 2, True)
                                 Else
                                     dVlrPromo = 0
@@ -840,7 +840,7 @@ Sair:
                 End If
             End If
 
-            PrecoVal = True
+            PrecoVal = (oComando.Length = 0)
         Catch ex As Exception
             Throw New Exception("Erro PrecoVal" & vbCrLf & ex.Message)
         Finally
@@ -1054,9 +1054,11 @@ Final:
     ''' Switches focus between the grid and the product search box.
     ''' </summary>
     Private Sub F3Button_Click(sender As Object, e As EventArgs) Handles F3Button.Click
+        Dim blReabilita As Boolean = False
         Try
             If F3Button.Enabled Then
                 F3Button.Enabled = False
+                blReabilita = True
                 Habilita("B", Not ProdutosDataGridView.Enabled)
                 If ProdutosDataGridView.RowCount > 0 Then
                     ProdutosDataGridView.CurrentCell.Selected = ProdutosDataGridView.Enabled
@@ -1072,7 +1074,9 @@ Final:
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F3Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            F3Button.Enabled = True
+            If blReabilita Then
+                F3Button.Enabled = True
+            End If
         End Try
     End Sub
 
@@ -1196,6 +1200,7 @@ Final:
                                     For i As Integer = 0 To _frmLoja.arrCodLojas.Count - 1
                                         sCodEmp = Trim(_frmLoja.arrCodLojas.Item(i))
                                         blSalvar = AtuValor(sCodEmp)
+                                        If Not blSalvar Then Exit For
                                     Next
                                 Else
                                     blSalvar = False
@@ -1214,6 +1219,7 @@ Final:
                                     For i As Integer = 0 To _frmLoja.arrCodLojas.Count - 1
                                         sCodEmp = Trim(_frmLoja.arrCodLojas.Item(i))
                                         blSalvar = PrecoVal(sCodEmp)
+                                        If Not blSalvar Then Exit For
                                     Next
                                 Else
                                     blSalvar = False
@@ -1222,6 +1228,8 @@ Final:
                                 sCodEmp = Trim(publicas.drEmpresa.Item("COD_LOJA").ToString)
                                 blSalvar = PrecoVal(sCodEmp)
                             End If
+                        Else
+                            blSalvar = False
                         End If
                         If Not blSalvar Then
                             MessageBox.Show(Me, "Os Dados não Foram Alterados !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -1239,6 +1247,7 @@ Final:
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F12Button.Enabled = True
         Finally
             FechaShow(_oMsg)
         End Try

@@ -130,6 +130,27 @@ Namespace P051
             Assert.Equal("M", CStr(oPreco("FLG_VALOR")))
         End Sub
 
+        ''' <summary>A change dated before the store's day: F12 says nothing was changed, and nothing is.</summary>
+        <Fact>
+        Public Sub MudancaComDataPassadaNaoGrava()
+            Abrir(Pronto("ValorTextBox",
+                      Sub(oForm)
+                          Passos.Controle(Of RadioButton)(oForm, "ValorRadioButton").Checked = True
+                          Passos.Controle(Of RadioButton)(oForm, "MargemRadioButton").Checked = True
+                          Passos.Controle(Of TextBox)(oForm, "ValorTextBox").Text = "100"
+                          Dim oData As MaskedTextBox = Passos.Controle(Of MaskedTextBox)(oForm, "ValidadeMaskedTextBox")
+                          oData.Text = Date.Today.AddDays(-3).ToString("dd/MM/yyyy")
+                          Passos.Tecla(oData, Keys.Enter)
+                      End Sub),
+                  Pronto("F12Button", Sub(oForm) Passos.Clica(oForm, "F12Button")),
+                  Passos.Responde("Confirma Alterações ?", "Yes"),
+                  Passos.Responde("Os Dados não Foram Alterados !", "OK"),
+                  Pronto("F12Button", Sub(oForm) oForm.DialogResult = DialogResult.Cancel))
+
+            Assert.Equal(15D, CDec(Ler("SELECT VALOR_VENDA FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD")("VALOR_VENDA")))
+            Assert.Null(Ler("SELECT VLR_VENDA FROM TB_PRECO WHERE COD_LOJA = @LOJA AND COD_PRODUTO = @PROD"))
+        End Sub
+
     End Class
 
 End Namespace
