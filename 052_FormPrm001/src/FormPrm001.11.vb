@@ -296,7 +296,7 @@ SAI:
             ' For this kind of table the general discount may not drop below the one saved in the
             ' promotion, so the saved value is put back.
             If _bRenvotra AndAlso
-                (_drPromo IsNot Nothing AndAlso objAUX.FormatDec(CType(_drPromo.Item("PER_INDICE"), String), 2, True) > PercTextBox.Text) Then
+                (_drPromo IsNot Nothing AndAlso Convert.ToDecimal(_drPromo.Item("PER_INDICE")) > Val(PercTextBox.Text.Replace(",", "."))) Then
                 MessageBox.Show(Me, "Informe Desconto Maior ou Igual ao Anterior !", "Informação", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 PercTextBox.Text = objAUX.FormatDec(CType(_drPromo.Item("PER_INDICE"), String), 2, True)
             End If
@@ -417,7 +417,7 @@ SAI:
                             Valida()
 
                             If ProdutoDataGridView.Rows(_iLinha).Cells(10).Value > 99.99 Then
-                                ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value = 99.99
+                                ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 99.99
                                 ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = True
                             ElseIf ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 0 OrElse ProdutoDataGridView.Rows(_iLinha).Cells(11).Value = 0 Then
                                 ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = EcommCheckBox.Checked
@@ -434,7 +434,9 @@ SAI:
                                 ' In quantity mode column 12 holds the price per unit: the total
                                 ' in column 11 divided by the quantity in column 8. For example,
                                 ' 30,00 for 3 units gives 10,00.
-                                ProdutoDataGridView.Rows(_iLinha).Cells(12).Value = Convert.ToDecimal(msk.Text) / ProdutoDataGridView.Rows(_iLinha).Cells(8).Value
+                                If IsNumeric(ProdutoDataGridView.Rows(_iLinha).Cells(8).Value) AndAlso ProdutoDataGridView.Rows(_iLinha).Cells(8).Value <> 0 Then
+                                    ProdutoDataGridView.Rows(_iLinha).Cells(12).Value = Convert.ToDecimal(msk.Text) / ProdutoDataGridView.Rows(_iLinha).Cells(8).Value
+                                End If
                             End If
 
                             ' Valida runs only when this cell was typed over and its value
@@ -465,7 +467,7 @@ SAI:
                         End If
 
                         If ProdutoDataGridView.Rows(_iLinha).Cells(10).Value > 99.99 Then
-                            ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value = 99.99
+                            ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 99.99
                             ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = True
                         ElseIf ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 0 OrElse ProdutoDataGridView.Rows(_iLinha).Cells(11).Value = 0 Then
                             ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = EcommCheckBox.Checked

@@ -465,6 +465,25 @@ Namespace P052
                   Sai()}).ToArray)
         End Sub
 
+        ''' <summary>A quantity table whose Compre was left at 0: a total typed and the cell left is kept, with no error.</summary>
+        <Fact>
+        Public Sub PromocaoPorQuantidadeTotalComCompreZero()
+            Abrir(Nothing,
+                  NovaTabela("532").Concat({
+                  Selecao(),
+                  Tela(Sub(f)
+                           Cabecalho(f)
+                           Clica(f, "QtdRadionButton")
+                           Roteiro.Tecla(f, Keys.F4)
+                           Assert.Equal(11, Grade(f).CurrentCell.ColumnIndex)
+                           Grade(f).Rows(0).Cells("Compre").Value = 0
+                           Grade(f).CurrentCell.Value = 20D
+                           Grade(f).CurrentCell = Grade(f).Rows(0).Cells("Desconto")
+                           Assert.Equal(20D, CDec(Grade(f).Rows(0).Cells("Final_visual").Value))
+                       End Sub),
+                  Sai()}).ToArray)
+        End Sub
+
     End Class
 
 End Namespace
