@@ -189,6 +189,7 @@ Partial Public Class FormPrm001
             End If
         Catch exF4 As Exception
             MessageBox.Show(Me, exF4.Message, "Erro F4Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            F4Button.Enabled = True
         End Try
     End Sub
 
@@ -301,6 +302,8 @@ Partial Public Class FormPrm001
             End If
         Catch exF7 As Exception
             MessageBox.Show(Me, exF7.Message, "Erro F7Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            form.Dispose()
         End Try
     End Sub
 
