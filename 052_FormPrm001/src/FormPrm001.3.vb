@@ -61,6 +61,7 @@ Partial Public Class FormPrm001
 
                                         FechaShowAndNull(_oMsg)
                                     Else
+                                        F12Button.Enabled = True
                                         Exit Sub
                                     End If
                                 Else
@@ -377,7 +378,7 @@ Partial Public Class FormPrm001
                     Next
 
                 Catch ex As Exception
-
+                    Throw
                 Finally
                     ' _dtProduto is reset after the additions, whether or not an error occurred.
                     _dtProduto = New DataTable
@@ -470,22 +471,20 @@ Partial Public Class FormPrm001
                 If Not MultilojaRadioButton.Checked Then
                     SelecionaLoja(arrAux, True)
                     If arrAux.Count > 0 Then
-                        If arrAux.Count > 0 Then
-                            _oComando.CommandText = String.Empty
-                            For c As Integer = 0 To arrAux.Count - 1
+                        _oComando.CommandText = String.Empty
+                        For c As Integer = 0 To arrAux.Count - 1
 
-                                ' COMPREANT and PAGUEANT hold the quantities before editing, so
-                                ' removal targets the stored row.
-                                sbComando.AppendLine(CommandPromocao.DeletePromoProd(ProdutoDataGridView.Rows(iProd).Cells("CODIGO").Value, _drPromo("COD_PROMOCAO"), arrAux(c), bIniciaWhile, ProdutoDataGridView.Rows(iProd).Cells("COMPREANT").Value, ProdutoDataGridView.Rows(iProd).Cells("PAGUEANT").Value, objDATA.DToS(drEmpresa("DTA_FATURAMENTO"))))
-                                If bIniciaWhile Then
-                                    bIniciaWhile = False
-                                End If
+                            ' COMPREANT and PAGUEANT hold the quantities before editing, so
+                            ' removal targets the stored row.
+                            sbComando.AppendLine(CommandPromocao.DeletePromoProd(ProdutoDataGridView.Rows(iProd).Cells("CODIGO").Value, _drPromo("COD_PROMOCAO"), arrAux(c), bIniciaWhile, ProdutoDataGridView.Rows(iProd).Cells("COMPREANT").Value, ProdutoDataGridView.Rows(iProd).Cells("PAGUEANT").Value, objDATA.DToS(drEmpresa("DTA_FATURAMENTO"))))
+                            If bIniciaWhile Then
+                                bIniciaWhile = False
+                            End If
 
-                            Next
+                        Next
 
-                        Else
-                            MessageBox.Show(Me, "Não Existe Loja Selecionada Para Deleção de Produtos !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        End If
+                    Else
+                        MessageBox.Show(Me, "Não Existe Loja Selecionada Para Deleção de Produtos !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 Else
                     ' With the multistore option checked, one removal is built for every store
