@@ -58,6 +58,7 @@ Partial Public Class FormPrm001
                             Next
                         Else
                             MessageBox.Show(Me, "Não Existe Loja Selecionada Para Deleção de Tabela de Promoção !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            Return False
                         End If
 
                     Else
@@ -71,8 +72,8 @@ Partial Public Class FormPrm001
                     End If
                 Else
 
-                    ' Lists every company store. If the read fails, nothing is appended in this
-                    ' branch.
+                    ' Lists every company store. If the read fails, nothing is run and the
+                    ' function returns False.
                     _oComando.CommandText = CommandPromocao.Empresas
                     If _oAdo.GenericReadSql(dt,
                                             _oComando,
@@ -80,6 +81,7 @@ Partial Public Class FormPrm001
                                             Nothing,
                                             True) Then
 
+                        _oComando.CommandText = String.Empty
                         For x = 0 To dt.Rows.Count - 1
                             ' COD_LOJA is trimmed so padded codes match in the generated SQL.
                             sSql = dt.Rows(x)("COD_LOJA").TRIM
@@ -90,6 +92,8 @@ Partial Public Class FormPrm001
                             End If
                         Next
 
+                    Else
+                        Return False
                     End If
 
                 End If
@@ -174,7 +178,7 @@ Partial Public Class FormPrm001
 
                     .Columns.Add("ESTOQUE", "Estoque")
                     .Columns("ESTOQUE").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("ESTOQUE").ValueType = Type.GetType("Decimal")
+                    .Columns("ESTOQUE").ValueType = GetType(Decimal)
                     .Columns("ESTOQUE").Width = 70
                     .Columns("ESTOQUE").Visible = False
 
@@ -185,52 +189,52 @@ Partial Public Class FormPrm001
 
                     .Columns.Add("CUSTO", "Custo")
                     .Columns("CUSTO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("CUSTO").ValueType = Type.GetType("Decimal")
+                    .Columns("CUSTO").ValueType = GetType(Decimal)
                     .Columns("CUSTO").Width = 70
                     .Columns("CUSTO").Visible = True
 
                     .Columns.Add("Compra", "%Compra")
                     .Columns("Compra").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("Compra").ValueType = Type.GetType("Decimal")
+                    .Columns("Compra").ValueType = GetType(Decimal)
                     .Columns("Compra").Width = 80
 
                     .Columns.Add("Margem", "%Margem")
                     .Columns("Margem").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("Margem").ValueType = Type.GetType("Decimal")
+                    .Columns("Margem").ValueType = GetType(Decimal)
                     .Columns("Margem").Width = 80
 
                     .Columns.Add("Venda", "$Venda")
                     .Columns("Venda").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("Venda").ValueType = Type.GetType("Decimal")
+                    .Columns("Venda").ValueType = GetType(Decimal)
                     .Columns("Venda").Width = 80
 
                     .Columns.Add("Compre", "Compre")
                     .Columns("Compre").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("Compre").ValueType = Type.GetType("Integer")
+                    .Columns("Compre").ValueType = GetType(Integer)
                     .Columns("Compre").Width = 80
                     .Columns("Compre").Visible = False
 
                     .Columns.Add("Pague", "Pague")
                     .Columns("Pague").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("Pague").ValueType = Type.GetType("Integer")
+                    .Columns("Pague").ValueType = GetType(Integer)
                     .Columns("Pague").Width = 80
                     .Columns("Pague").Visible = False
 
                     .Columns.Add("Desconto", "% Desconto")
                     .Columns("Desconto").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("Desconto").ValueType = Type.GetType("Decimal")
+                    .Columns("Desconto").ValueType = GetType(Decimal)
                     .Columns("Desconto").Width = 80
 
                     ' Final_visual is the shown column. Final has the same header but stays
                     ' hidden.
                     .Columns.Add("Final_visual", "$ Final")
                     .Columns("Final_visual").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("Final_visual").ValueType = Type.GetType("Decimal")
+                    .Columns("Final_visual").ValueType = GetType(Decimal)
                     .Columns("Final_visual").Width = 80
 
                     .Columns.Add("Final", "$ Final")
                     .Columns("Final").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("Final").ValueType = Type.GetType("Decimal")
+                    .Columns("Final").ValueType = GetType(Decimal)
                     .Columns("Final").Width = 80
                     .Columns("Final").Visible = False
 
@@ -255,13 +259,13 @@ Partial Public Class FormPrm001
 
                     .Columns.Add("CompreAnt", "CompreAnt")
                     .Columns("CompreAnt").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("CompreAnt").ValueType = Type.GetType("Integer")
+                    .Columns("CompreAnt").ValueType = GetType(Integer)
                     .Columns("CompreAnt").Width = 80
                     .Columns("CompreAnt").Visible = False
 
                     .Columns.Add("PagueAnt", "PagueAnt")
                     .Columns("PagueAnt").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("PagueAnt").ValueType = Type.GetType("Integer")
+                    .Columns("PagueAnt").ValueType = GetType(Integer)
                     .Columns("PagueAnt").Width = 80
                     .Columns("PagueAnt").Visible = False
 
