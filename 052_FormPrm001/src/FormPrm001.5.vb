@@ -288,6 +288,7 @@ Partial Public Class FormPrm001
                     bLimp = False
                 End If
             End If
+            PesquisaLinha = True
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro PesquisaLinha", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         End Try
@@ -358,6 +359,7 @@ Partial Public Class FormPrm001
                     bLimp = False
                 End If
             End If
+            PesquisaProduto = True
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro PesquisaProduto", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         Finally
