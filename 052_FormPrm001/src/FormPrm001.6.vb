@@ -53,6 +53,7 @@ Partial Public Class FormPrm001
                 _drPromo = ofrmBrowse.BrowseTable(dTbArquivos, "Promoção", "M")
                 If _drPromo Is Nothing Then
                     Tabela1TextBox.Select()
+                    Return False
                 Else
                     ' A multi-store promotion is refused unless bMultiloja is set; the early
                     ' return leaves the screen cleared and _bPreenche untouched.
@@ -274,7 +275,7 @@ Partial Public Class FormPrm001
                                         Next
                                     Next
                                 Catch ex As Exception
-
+                                    Throw
                                 Finally
                                     _dtProduto = New DataTable
                                     PreencheProdutoFim(sProduto)
@@ -478,7 +479,7 @@ Partial Public Class FormPrm001
                         PreencheProduto(dr, True)
 
                     Catch ex As Exception
-
+                        Throw
                     Finally
                         PreencheProdutoFim(CodProd)
                         ProdutoDataGridView.ResumeLayout()
