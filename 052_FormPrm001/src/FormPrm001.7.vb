@@ -188,6 +188,7 @@ Partial Public Class FormPrm001
             If bDesconto Then ProdutoDataGridView.Enabled = False
 
         Catch ex As Exception
+            If bDesconto Then ProdutoDataGridView.Enabled = False
             'Conv
             MessageBox.Show(ex.Message & If(sCodigo <> String.Empty, vbNewLine & "Código: " & sCodigo, "") & If(sDescricao <> String.Empty, vbNewLine & "Descrição: " & sDescricao, ""), "Erro PreencheProduto", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             'Fim conv
