@@ -168,8 +168,9 @@ Partial Public Class FormPrm001
     ''' the read fails or returns no tables.
     ''' </summary>
     Private Function SelecaodeProdutos() As DataSet
+        Dim FrmSelecao As Sel001.FrmSel001 = Nothing
         Try
-            Dim FrmSelecao As New Sel001.FrmSel001
+            FrmSelecao = New Sel001.FrmSel001
             Dim vPadrao As New Almevik.ProPublicas.PadraoSelecao
             Dim sCommand As New String(String.Empty)
             SelecaodeProdutos = Nothing
@@ -280,6 +281,7 @@ Partial Public Class FormPrm001
         Finally
             'FECHA FORMULARIO DE WAIT
             FechaShowAndNull(_oMsg)
+            If FrmSelecao IsNot Nothing Then FrmSelecao.Dispose()
         End Try
     End Function
 
@@ -289,8 +291,9 @@ Partial Public Class FormPrm001
     ''' are returned.
     ''' </summary>
     Private Sub SelecionaLoja(ByRef arrSelect As ArrayList, ByVal bDeleta As Boolean)
+        Dim frmLoja As Almevik.FormLoja = Nothing
         Try
-            Dim frmLoja As New Almevik.FormLoja
+            frmLoja = New Almevik.FormLoja
             Dim dtLoja As New DataTable
 
             arrSelect = New ArrayList
@@ -322,6 +325,8 @@ Partial Public Class FormPrm001
         Catch ex As Exception
             ' Errors are shown, not rethrown. The caller may get an empty or partly filled list.
             MessageBox.Show(ex.Message, "Erro SelecionaLoja", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+        Finally
+            If frmLoja IsNot Nothing Then frmLoja.Dispose()
         End Try
     End Sub
 
