@@ -55,12 +55,12 @@ Partial Public Class FormPrm001
 
         If DescontoRadioButton.Checked Then
           With ProdutoDataGridView.CurrentRow
-            If .Cells(10).Value < 100 Then
-              If Convert.ToDecimal(.Cells(10).Value) > 100 Then
-                .Cells(10).Value = Convert.ToDecimal("100")
-              ElseIf Convert.ToDecimal(.Cells("Desconto").Value) < 0 Then
-                .Cells(10).Value = Convert.ToDecimal("0")
-              End If
+            If Convert.ToDecimal(.Cells(10).Value) > 100 Then
+              .Cells(10).Value = Convert.ToDecimal("100")
+            ElseIf Convert.ToDecimal(.Cells("Desconto").Value) < 0 Then
+              .Cells(10).Value = Convert.ToDecimal("0")
+            End If
+            If .Cells(10).Value <= 100 Then
 
               ' Final = sale - sale*discount/100. For example, 10.00 at 15% gives 8.50, which is
               ' written to both columns 11 and 12.
@@ -87,10 +87,10 @@ Partial Public Class FormPrm001
 
           If iSel = 10 AndAlso deDesconto > 0 Then
             deDesconto = .Cells(7).Value - (.Cells(7).Value * .Cells(10).Value / 100)
-            deDesconto = deDesconto * .Cells(8).Value
+            deCusto = deDesconto * .Cells(8).Value
             .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(10).Value, iCasasVlr, True))
             .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
-            .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto * .Cells(9).Value, iCasasVlr, True))
+            .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(deCusto, iCasasVlr, True))
 
             ' The total in column 11 may not exceed sale times column 8. On failure the row is
             ' reset to the sale price with no discount and both quantities set to 1.
@@ -169,7 +169,7 @@ Partial Public Class FormPrm001
             If Convert.ToDecimal(.Cells(11).Value / .Cells(8).Value) < Convert.ToDecimal(objAUX.FormatDec(.Cells(4).Value, 2, True)) Then
               MessageBox.Show(Me,
                               "Valor Final R$ " &
-                              objAUX.FormatDec(.Cells(12).Value / .Cells(8).Value, 2, True) &
+                              objAUX.FormatDec(.Cells(11).Value / .Cells(8).Value, 2, True) &
                               " do Produto Menor que Valor de Custo R$ " &
                               objAUX.FormatDec(.Cells(4).Value, 2, True) & "!", "Atenção", MessageBoxButtons.OK,
                               MessageBoxIcon.Exclamation)

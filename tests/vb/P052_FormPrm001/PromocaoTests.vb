@@ -335,6 +335,37 @@ Namespace P052
             Assert.Equal(10D, CDec(dtProd.Rows(0).Item("VLR_FINAL")))
         End Sub
 
+        ''' <summary>A quantity table with a discount typed over the rule: buy 2 at 10% off keeps the unit price, 13,50, and the total of the two, 27,00.</summary>
+        <Fact>
+        Public Sub PromocaoPorQuantidadeComDescontoDigitado()
+            Abrir(Nothing,
+                  NovaTabela("531").Concat({
+                  Selecao(),
+                  Tela(Sub(f)
+                           Cabecalho(f)
+                           Clica(f, "QtdRadionButton")
+                           ' F4 enters the grid on the total: three columns back is Compre, 2 typed there (Pague stays 1),
+                           ' then the discount two columns on.
+                           Teclado.Tecla(f, "F4", "Left", "Left", "Left")
+                           Assert.Equal(8, Grade(f).CurrentCell.ColumnIndex)
+                           Teclado.Digita(f, "2")
+                           Teclado.Tecla(f, "Return", "Right", "Right")
+                           Assert.Equal(10, Grade(f).CurrentCell.ColumnIndex)
+                           Teclado.Digita(f, "10")
+                           Teclado.Tecla(f, "Return")
+                           Assert.Equal(13.5D, CDec(Grade(f).Rows(0).Cells("Final").Value))
+                           Assert.Equal(27D, CDec(Grade(f).Rows(0).Cells("Final_visual").Value))
+                           Teclado.Tecla(f, "F12")
+                       End Sub),
+                  Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                  Sai()}).ToArray)
+            Dim dtProd As DataTable = Ler("SELECT QTD_COMPRE, QTD_PAGUE, NRO_DESCONTO, VLR_FINAL FROM TB_PROMO_PRODUTO WHERE COD_PROMOCAO = '531'")
+            Assert.Equal(1, dtProd.Rows.Count)
+            Assert.Equal("2|1", String.Join("|", CInt(dtProd.Rows(0).Item(0)), CInt(dtProd.Rows(0).Item(1))))
+            Assert.Equal(10D, CDec(dtProd.Rows(0).Item("NRO_DESCONTO")))
+            Assert.Equal(13.5D, CDec(dtProd.Rows(0).Item("VLR_FINAL")))
+        End Sub
+
         ''' <summary>
         ''' The e-commerce price (014's active platforms): a table for the store's NAPP channel at final price, with a
         ''' surcharge over every product; it is kept with the channel's code even above the sale price.
