@@ -291,6 +291,9 @@ Quit:
                 oMsg.Refresh()
 
                 'Monta Nome Arquivo
+                If Not Directory.Exists(CurDir() & "\Promo\") Then
+                    Directory.CreateDirectory(CurDir() & "\Promo\")
+                End If
                 sNomeArq = CurDir() & "\Promo\" & Trim(drPromoImp("DSC_PROMOCAO")) & ".TXT"
 
                 If File.Exists(sNomeArq) Then

@@ -437,6 +437,30 @@ Namespace P052
             Assert.Contains(Produto.PadRight(14) & " " & "PROMO PRODUTO".PadRight(35) & " " & "15,00".PadLeft(10) & " " & "20,00".PadLeft(10) & " " & "12,00".PadLeft(10), sLista)
         End Sub
 
+        ''' <summary>The promotion list asked for first, before any text file of prices: it makes the folder it writes in.</summary>
+        <Fact>
+        Public Sub ListaDePromocaoSemArquivoAntes()
+            Dim sLista As String = Nothing
+            Abrir(Sub(p) Existente(p, "A"),
+                  Carrega().Concat({
+                  Tela(Sub(f) Roteiro.Tecla(f, Keys.F7)),
+                  Roteiro.Na(Of FormPrm001.FormPromoImp)(Sub(f)
+                                                             Dim oGrade = Roteiro.Controle(Of DataGridView)(f, "RelDataGridView")
+                                                             oGrade.CurrentCell = oGrade.Rows(1).Cells(0)
+                                                             Roteiro.Tecla(oGrade, Keys.Enter)
+                                                         End Sub),
+                  New Roteiro.Passo With {.Quando = Function(f) f.Name = "FormRelatorio",
+                                          .Faz = Sub(f)
+                                                     sLista = Roteiro.Controle(Of Control)(f, "RelatorioTextBox").Text
+                                                     Roteiro.Tecla(f, Keys.F9)
+                                                 End Sub},
+                  Roteiro.Na(Of FormPrm001.FormPromoImp)(Sub(f) Roteiro.Tecla(Roteiro.Controle(Of DataGridView)(f, "RelDataGridView"), Keys.Escape)),
+                  Tela(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                  Roteiro.Aviso("Confirma Abandono das Alterações ?", "Yes"),
+                  Sai()}).ToArray)
+            Assert.Contains("522-QUINZENA", sLista)
+        End Sub
+
         ''' <summary>F12 checks the validity dates, then that the table has products: neither case writes the table.</summary>
         <Fact>
         Public Sub SemDataOuSemProdutoNadaEGravado()
