@@ -218,6 +218,12 @@ Public Class ClassFiscal
             End If
         Catch EX As Exception
             Throw New Exception("CorpoXml" & vbCrLf & EX.Message)
+        Finally
+            If ws.State = System.ServiceModel.CommunicationState.Faulted Then
+                ws.Abort()
+            Else
+                ws.Close()
+            End If
         End Try
 
     End Function
@@ -298,8 +304,7 @@ Public Class ClassFiscal
                 ' The reader can reject a declared encoding that does not match the file, which is
                 ' written in UTF-8. Removing the declaration leaves "<?xml
                 ' version=...?>" and the file is read again. Without a utf-8 or utf-16 declaration
-                ' the XmlException is swallowed, the DataSet stays empty and the function returns
-                ' True having registered nothing.
+                ' the XmlException is rethrown.
                 If (sXmlRet.IndexOf("encoding=""utf-8""?") >= 0 OrElse sXmlRet.IndexOf("encoding=""utf-16""?") >= 0) Then
                     sXmlRet = sXmlRet.Replace("encoding=""utf-16""?", "?")
                     sXmlRet = sXmlRet.Replace("encoding=""utf-8""?", "?")
@@ -312,6 +317,8 @@ Public Class ClassFiscal
                     oFsWrite.Dispose()
                     oDsXml.ReadXmlSchema(sArqRetorno)
                     oDsXml.ReadXml(sArqRetorno)
+                Else
+                    Throw
                 End If
 
             Catch ex As Exception
@@ -392,6 +399,12 @@ Public Class ClassFiscal
                             ' It runs before the rates are registered because it may open a modal
                             ' classification form for an unknown NCM.
                             VerificaClassificacao(strCalrelia.sNcm.Trim, drClasf)
+                            ' With no classification found or created (the form cancelled, or no
+                            ' next code), nothing is registered for the row and False comes back.
+                            If drClasf Is Nothing Then
+                                VerificaXmlFiscal = False
+                                Continue For
+                            End If
                             If strCalrelia.sPisSaida IsNot Nothing AndAlso strCalrelia.sPisSaida <> String.Empty Then
                                 If drEmpresa("COD_REGIME").ToString.Trim = regime_Base.Simples_Nacional Then
                                     If objAUX.TestNumero(strCalrelia.sPisSaida) Then
@@ -445,7 +458,7 @@ Public Class ClassFiscal
                             ' is not Simples Nacional, so Lucro Presumido also enters here.
                             If sCodRegime = regime_Base.Lucro_real Then
                                 If strCalrelia.sCofinsSaida IsNot Nothing Then
-                                    If objAUX.TestNumeroInt(strCalrelia.sCofinsSaida) AndAlso Convert.ToInt32(strCalrelia.sCofinsSaida) = 1 AndAlso sCodRegime = regime_Base.Lucro_real Then
+                                    If Not (objAUX.TestNumeroInt(strCalrelia.sCofinsSaida) AndAlso Convert.ToInt32(strCalrelia.sCofinsSaida) = 1 AndAlso sCodRegime = regime_Base.Lucro_real) Then
                                         ' These rates, not the ones computed above, go into
                                         ' @PERPIS and @PERCOFINS further down. CadastraPis and
                                         ' CadastraCofins have already run with the earlier values.
@@ -588,9 +601,6 @@ Public Class ClassFiscal
                             sSql.AppendLine(CommandProduto.UpdateProdutoBasico(iR))
                             sSql.AppendLine(CommandProduto.UpdateProdutoRemoto(iR))
                             oQuery.Parameters.AddWithValue("@CODPRODUTO" & iR, strCalrelia.sCodProduto.Trim)
-                            ' drClasf is Nothing when VerificaClassificacao found or created no
-                            ' classification. This line then throws, and the exception aborts the
-                            ' remaining rows.
                             oQuery.Parameters.AddWithValue("@CODCLASSIFICACAO" & iR, drClasf("COD_CLASSIFICACAO"))
                             oQuery.Parameters.AddWithValue("@FLGSTATUSREMOTO" & iR, "S")
                             oQuery.Parameters.AddWithValue("@DSCCLASSIFICACAO" & iR, strCalrelia.sNcm)
@@ -687,6 +697,9 @@ Public Class ClassFiscal
             End If
         Catch ex As Exception
             Throw New Exception("VerificaClassificacao" & vbCrLf & ex.Message)
+        Finally
+            oFrmClassFis.Dispose()
+            oFrmBrowsePrd.Dispose()
         End Try
     End Sub
 
