@@ -289,16 +289,18 @@ Public Class FormDet003
             If Not atualizar() Then
               MessageBox.Show(Me, "Não Foi Possível Atualizar Detalhe !" & vbCrLf &
                 "Entre em Contato com Seu Suporte.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+              Exit Sub
             End If
           Else
             If Not Inserir() Then
               MessageBox.Show(Me, "Não Foi Possível Inserir Detalhe !" & vbCrLf &
                 "Entre em Contato com Seu Suporte.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+              Exit Sub
             End If
           End If
 
-          ' The baseline is refreshed only after the user answers Yes. If they answer No, the next
-          ' check asks again.
+          ' The baseline is refreshed only after the user answers Yes and the save succeeds. If they
+          ' answer No or the save fails, the next check asks again.
           LerTela(sTabela)
         End If
       End If
