@@ -76,7 +76,7 @@ Public Class FormKit001
                 If _oComando.CommandText <> String.Empty AndAlso Not _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True) Then
                     MessageBox.Show(Me, "Não Foi Possível Deletar Produto!", "ATENÇÃO", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Else
-                    GravaOcor(sBuffer)
+                    If sBuffer <> String.Empty Then GravaOcor(sBuffer)
                     Inicio()
                 End If
                 F8Button.Enabled = True
@@ -93,6 +93,7 @@ Public Class FormKit001
                 F9Button.Select()
                 F9Button.Enabled = False
                 Verifica()
+                Inicio()
                 Sair()
                 F9Button.Enabled = True
             End If
@@ -462,13 +463,15 @@ Public Class FormKit001
 
     ''' <summary>
     ''' KeyPreview is on, so these keys fire from any control, including both text boxes. Space
-    ''' toggles the mark just like F5.
+    ''' in the grid toggles the mark just like F5.
     ''' </summary>
     Private Sub FormKit001_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Try
             Select Case e.KeyValue
-                Case Keys.F5, Keys.Space
+                Case Keys.F5
                     F5Button_Click(sender, New EventArgs)
+                Case Keys.Space
+                    If ProdDataGridView.Focused Then F5Button_Click(sender, New EventArgs)
                 Case Keys.F6
                     F6Button_Click(sender, New EventArgs)
                 Case Keys.F8

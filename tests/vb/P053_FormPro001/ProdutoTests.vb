@@ -14,7 +14,7 @@ Namespace P053
         Implements IClassFixture(Of StandIn)
 
         Private ReadOnly oBanco As StandIn
-        Private ReadOnly sLoja As String = "P" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
+        Private sLoja As String = "P" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
         Private bAtivacao As Boolean = True
 
         Public Sub New(ByVal oFixture As StandIn)
@@ -142,6 +142,44 @@ Namespace P053
                       oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, DSC_TECNICO, COD_LINHA_PRODUTO) VALUES (@PROD, 'CREME TESTE', 'CREME TESTE', '53')", "@PROD", sCodigo)
                       oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, FLG_MARGEM, STATUS_PRODUTO) " &
                                          "VALUES (@LOJA, @PROD, 10, 50, 15, 1, 'S', 'A')", "@LOJA", sLoja, "@PROD", sCodigo)
+                  End Sub)
+        End Sub
+
+        ''' <summary>
+        ''' The Kit box on a product of the store opens its kit (FormKit001): a component found by a search typed through
+        ''' the display with a space in it, its quantity and F12 are kept as the product's kit in the store.
+        ''' </summary>
+        <Fact>
+        Public Sub KitComComponentePesquisadoPeloNome()
+            Dim sCodigo As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            Dim sComponente As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            ' TB_KIT keeps store codes of four characters, as the program's stores have.
+            sLoja = "K" & Guid.NewGuid.ToString("N").Substring(0, 3).ToUpper
+            bAtivacao = False
+            Abrir(Entrada.Concat({
+                      Tela(Sub(f) Roteiro.Controle(Of CheckBox)(f, "KitCheckBox").Checked = True),
+                      Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                      New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormPro001.FormKit001 AndAlso Roteiro.Mostrada(f),
+                                              .Faz = Sub(f)
+                                                         Teclado.Digita(f, "SABONETE L")
+                                                         Teclado.Tecla(f, "Return")
+                                                         Teclado.Digita(f, "2")
+                                                         Teclado.Envia(f, "Return", "F12")
+                                                     End Sub},
+                      Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                      Tela(Sub(f) f.Close())}).ToArray,
+                  Sub(oPrograma)
+                      Dim dt As DataTable = oPrograma.Executar("SELECT COD_PRODUTO, QTA_PEDIDO FROM TB_KIT WHERE COD_KIT = @PROD AND COD_LOJA = @LOJA", "@PROD", sCodigo, "@LOJA", sLoja)
+                      Assert.Equal(1, dt.Rows.Count)
+                      Assert.Equal(sComponente, dt.Rows(0)("COD_PRODUTO").ToString.Trim)
+                      Assert.Equal(2D, CDec(dt.Rows(0)("QTA_PEDIDO")))
+                  End Sub,
+                  Sub(oPrograma)
+                      For Each aProduto In {({sCodigo, "CREME TESTE"}), ({sComponente, "SABONETE LIQUIDO"})}
+                          oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, DSC_TECNICO, COD_LINHA_PRODUTO) VALUES (@PROD, @DSC, @DSC, '53')", "@PROD", aProduto(0), "@DSC", aProduto(1))
+                          oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, FLG_MARGEM, STATUS_PRODUTO) " &
+                                             "VALUES (@LOJA, @PROD, 10, 50, 15, 1, 'S', 'A')", "@LOJA", sLoja, "@PROD", aProduto(0))
+                      Next
                   End Sub)
         End Sub
 
