@@ -86,7 +86,7 @@ Public Class FormPrm003
                             ReDim vRepeat(0)
                             vRepeat(0) = ProPublicas.sCodLoja
                         End If
-                        .CommandText = CommandProduto.DelPromoProd(vRepeat, Dts.Tables(0).Rows(0)("FLAG_TABELA") = "Q")
+                        .CommandText = CommandProduto.DelPromoProd(vRepeat, Dts.Tables.Count > 0 AndAlso Dts.Tables(0).Rows.Count > 0 AndAlso Dts.Tables(0).Rows(0)("FLAG_TABELA") = "Q")
                         With .Parameters
                             .Clear()
                             .AddWithValue("@CODPRO", sCodPrd)
@@ -142,6 +142,8 @@ Public Class FormPrm003
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F3Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             F3Button.Enabled = True
+        Finally
+            oBrowse.Dispose()
         End Try
     End Sub
 
@@ -186,9 +188,9 @@ Public Class FormPrm003
     Private Sub F12Button_Click(sender As Object, e As EventArgs) Handles F12Button.Click
         Try
             If F12Button.Enabled = True AndAlso Trim(TabelaTextBox.Text) <> String.Empty Then
-                ' There is no comma swap here, so Val stops at the comma and only the integer part
-                ' counts. For example, "0,50" reads as 0.
-                If Val(DescontoTextBox.Text) > 0 OrElse Val(PrecoTextBox.Text) > 0 Then
+                ' The comma is swapped for a point first, so Val reads the decimal part too. For
+                ' example, "0,50" reads as 0.5.
+                If Val(DescontoTextBox.Text.Replace(",", ".")) > 0 OrElse Val(PrecoTextBox.Text.Replace(",", ".")) > 0 Then
                     F12Button.Select()
                     F12Button.Enabled = False
                     Call verifica()
@@ -468,7 +470,7 @@ Public Class FormPrm003
                     Exit Sub
                 End If
             ElseIf bF4 = True AndAlso Trim(TabelaTextBox.Text) <> String.Empty Then
-                If Val(DescontoTextBox.Text) > 0 OrElse Val(PrecoTextBox.Text) > 0 Then
+                If Val(DescontoTextBox.Text.Replace(",", ".")) > 0 OrElse Val(PrecoTextBox.Text.Replace(",", ".")) > 0 Then
                     oComando.CommandText = StringConexao.PromoProduto(Trim(TabelaTextBox.Text), False)
                     With oComando.Parameters
                         .Clear()
@@ -500,9 +502,9 @@ Public Class FormPrm003
                             .AddWithValue("@vlrfinal", Val(PrecoTextBox.Text.Replace(",", ".")))
                             .AddWithValue("@nrodesc", Val(DescontoTextBox.Text.Replace(",", ".")))
                             .AddWithValue("@DTAULTALTERACAO", Publicas.drEmpresa("DTA_FATURAMENTO"))
-                            ' drPesquisa is checked for Nothing because in new-table mode no row
-                            ' may be loaded.
-                            If Not drPesquisa Is Nothing AndAlso drPesquisa("FLAG_TABELA") = "Q" Then
+                            ' The table chosen in VerificaTabela is checked for Nothing because
+                            ' none may have been resolved.
+                            If Not Me.drAux Is Nothing AndAlso Me.drAux("FLAG_TABELA") = "Q" Then
                                 .AddWithValue("@QTDCOMPRE", 1)
                                 .AddWithValue("@QTDPAGUE", 1)
                             Else
