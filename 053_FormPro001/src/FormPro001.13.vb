@@ -281,6 +281,7 @@ Partial Public Class FormPro001
             VerificaFabricante(Nothing)
 
         Catch ex As Exception
+            VerificaCampos = False
             MessageBox.Show(Me, ex.Message, "Erro VerificaCampos", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         End Try
     End Function
@@ -350,6 +351,7 @@ Partial Public Class FormPro001
                         ' bContinua False keeps PreencheFiscais from running without a principal
                         ' operation.
                         bContinua = False
+                        _drClasfis = Nothing
                         If bPesquisa Then sMsg = "Não Existe NCM em Operação Fiscal Como Principal Cadastrada." Else sMsg = "NCM Não Tem Uma Operação Fiscal Como Principal Cadastrada."
                     End If
                     If sMsg <> String.Empty Then MessageBox.Show(Me, sMsg, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -416,6 +418,8 @@ Partial Public Class FormPro001
             End If
         Catch ex As Exception
             Throw New Exception("VerificaClasfis" & Chr(13) & Chr(10) & ex.Message)
+        Finally
+            oAltera.Dispose()
         End Try
     End Sub
 
