@@ -230,6 +230,7 @@ Partial Public Class FormPro001
             Throw New Exception("VerificaLote" & vbNewLine & ex.Message)
         Finally
             Auxiliar.FechaShow(oEspera)
+            _Lote.Dispose()
         End Try
     End Function
 
