@@ -260,6 +260,7 @@ Partial Public Class FormPro001
                         If _frmCadtab.sDescricao <> String.Empty Then
                             Atributo1ComboBox.Text = _frmCadtab.sDescricao
                         End If
+                        _frmCadtab.Dispose()
                     End If
                     ' Enter is suppressed on every press, not only for the sentinel, so the combo
                     ' never receives it as a keypress.
@@ -286,6 +287,7 @@ Partial Public Class FormPro001
                         If _frmCadtab.sDescricao <> String.Empty Then
                             Atributo2ComboBox.Text = _frmCadtab.sDescricao
                         End If
+                        _frmCadtab.Dispose()
                     End If
                     e.SuppressKeyPress = True
             End Select
