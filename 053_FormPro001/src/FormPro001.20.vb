@@ -202,6 +202,10 @@ Partial Public Class FormPro001
 
                         End If
 
+                    Else
+
+                        PesquisaRemota = True
+
                     End If
 
                 Else
