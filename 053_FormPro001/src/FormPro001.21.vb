@@ -316,7 +316,7 @@ Partial Public Class FormPro001
             ' and the percentage is cleared and locked. Otherwise the amount is zeroed and the
             ' percentage is unlocked again.
             If Val(ValorDescontoTextBox.Text.Replace(",", ".")) > 0 Then
-                If Val(ValorDescontoTextBox.Text) < Val(PrecoVendaTextBox.Text) Then
+                If Val(ValorDescontoTextBox.Text.Replace(",", ".")) < Val(PrecoVendaTextBox.Text.Replace(",", ".")) Then
                     DescontoTextBox.Enabled = False
                     DescontoTextBox.Text = "0,00"
                 Else
