@@ -191,6 +191,7 @@ Partial Public Class FormPro001
                                     ControleCheckBox.ForeColor = Color.Red
                                 End If
                             End With
+                            FormControlados.Dispose()
 
                         ElseIf _bPreenche Then
 
@@ -409,15 +410,19 @@ TributacaoTextBox.Click
                             Next
                             If _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True) Then
                                 Primeiro()
+                                Exit Sub
                             End If
                         End If
                     End If
+                    ExcluirButton.Enabled = True
+                    MessageBox.Show(Me, "Exclusão Não Realizada!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
                 End If
 
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
+            ExcluirButton.Enabled = True
         Finally
             ' Closes the alert on every path, including the early exit for stock.
             Auxiliar.FechaShow(_oMsg)
