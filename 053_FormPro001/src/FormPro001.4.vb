@@ -324,11 +324,13 @@ Partial Public Class FormPro001
                                 ' right away, before stock, navigation and reception steps.
                                 If Not _frmLoja.arrCodLojas Is Nothing AndAlso _frmLoja.arrCodLojas.Count > 0 Then
                                     If Not Insert() Then
+                                        F12Button.Enabled = True
                                         Exit Sub
                                     End If
                                 End If
                             Else
                                 If Not Insert() Then
+                                    F12Button.Enabled = True
                                     Exit Sub
                                 End If
                             End If

@@ -104,6 +104,53 @@ Namespace P053
                   End Sub)
         End Sub
 
+        ''' <summary>
+        ''' A new product (F4) whose code is another product's alternate code in the store is refused at F12; with
+        ''' the code corrected, F12 saves it.
+        ''' </summary>
+        <Fact>
+        Public Sub CodigoAlternativoRecusadoECorrigidoGrava()
+            Dim sExistente As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            Dim sAlternativo As String = "7" & Guid.NewGuid.ToString("N").Substring(0, 9).ToUpper
+            Dim sCodigo As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            bAtivacao = False
+            Abrir(Entrada.Concat({
+                      Tela(Sub(f) Roteiro.Controle(Of Button)(f, "F4Button").PerformClick()),
+                      Roteiro.Aviso("Cadastrar Novo Produto ?", "Yes"),
+                      Roteiro.Aviso("Manter Dados do Produto Visualizado ?", "No"),
+                      Tela(Sub(f)
+                               Texto(f, "CodigoTextBox", sAlternativo)
+                               Roteiro.Tecla(Roteiro.Controle(Of Control)(f, "CodigoTextBox"), Keys.Enter)
+                           End Sub),
+                      Tela(Sub(f)
+                               Texto(f, "DescricaoTextBox", "SABONETE TESTE")
+                               Texto(f, "LinhaComboBox", "PERFUMARIA")
+                               Texto(f, "EmbalagemTextBox", "12")
+                               Texto(f, "PrecocompraTextBox", "10,00")
+                               Texto(f, "MargemTextBox", "50,0000")
+                               Texto(f, "PrecoVendaTextBox", "15,00")
+                               Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                           End Sub),
+                      Roteiro.Aviso("Certifique-se que o Campo Embalagem"),
+                      Roteiro.Aviso("Código de Produto já Cadastrado Como Alternativo Para o Produto " & sExistente),
+                      Tela(Sub(f)
+                               Texto(f, "CodigoTextBox", sCodigo)
+                               Roteiro.Controle(Of Button)(f, "F12Button").PerformClick()
+                           End Sub),
+                      Roteiro.Aviso("Certifique-se que o Campo Embalagem"),
+                      Tela(Sub(f) f.Close()),
+                      Roteiro.Aviso("Permitir Desconto na Venda ?", "No")}).ToArray,
+                  Sub(oPrograma) Assert.Equal(1, oPrograma.Executar("SELECT COD_PRODUTO FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD AND COD_LOJA = @LOJA",
+                                                                    "@PROD", sCodigo, "@LOJA", sLoja).Rows.Count),
+                  Sub(oPrograma)
+                      oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, DSC_TECNICO, COD_LINHA_PRODUTO) VALUES (@PROD, 'CREME TESTE', 'CREME TESTE', '53')", "@PROD", sExistente)
+                      oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, FLG_MARGEM, STATUS_PRODUTO) " &
+                                         "VALUES (@LOJA, @PROD, 10, 50, 15, 1, 'S', 'A')", "@LOJA", sLoja, "@PROD", sExistente)
+                      oPrograma.Executar("INSERT INTO TB_CODIGO_ALTERNATIVO (COD_PRODUTO, COD_ALTERNATIVO, COD_FABRICANTE, COD_LOJA, STATUS_ALTERNATIVO) VALUES (@PROD, @ALT, '530', @LOJA, 'A')",
+                                         "@PROD", sExistente, "@ALT", sAlternativo, "@LOJA", sLoja)
+                  End Sub)
+        End Sub
+
         ''' <summary>With the line forced (the store's default), a product without one is refused and not saved.</summary>
         <Fact>
         Public Sub SemLinhaNaoGrava()
