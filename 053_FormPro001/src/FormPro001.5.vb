@@ -70,6 +70,7 @@ Partial Public Class FormPro001
                             Registra_Ocor("Usuario " & ProPublicas.sUser & " Alterou Codigo " & _drPesquisa.Item("COD_PRODUTO") & " Para " & CodigoTextBox.Text.Trim, _sData, sCodLoja, "P", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
                             _drPesquisa.Item("COD_PRODUTO") = CodigoTextBox.Text.Trim
                             LerTabela()
+                            AlteraCodigo = True
 
                         Else
                             Registra_Ocor("Usuario Tentou Alterou Codigo " & _drPesquisa.Item("COD_PRODUTO") & " Para " & CodigoTextBox.Text.Trim, _sData, sCodLoja, "P", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
