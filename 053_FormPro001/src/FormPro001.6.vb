@@ -207,13 +207,11 @@ Partial Public Class FormPro001
                         If ProPublicas.bMultiloja AndAlso _frmLoja.arrCodLojas.Count > 1 Then
                             _oComando.CommandText = String.Empty
                             For x As Integer = 0 To _frmLoja.arrCodLojas.Count - 1
-                                ' The discount step is the one place that adds to
-                                ' ProPublicas.sCodLoja instead of replacing it, so after this
-                                ' loop it holds its earlier value with every selected store
-                                ' code appended. That combined text is what the log line below
-                                ' reports after "Loja:". FormPro001_FormClosing puts back the
-                                ' value saved in _sCodAux.
-                                ProPublicas.sCodLoja += _frmLoja.arrCodLojas(x)
+                                ' Each pass replaces ProPublicas.sCodLoja, so after this loop it
+                                ' holds the last selected store code. That code is what the log
+                                ' line below reports after "Loja:". FormPro001_FormClosing puts
+                                ' back the value saved in _sCodAux.
+                                ProPublicas.sCodLoja = _frmLoja.arrCodLojas(x)
                                 ' Each store gets its own Altera_Maximo command, and they are
                                 ' joined into one CommandText. The single execute below runs
                                 ' them all, and a failure reports one warning for the whole
@@ -291,10 +289,10 @@ Partial Public Class FormPro001
                 ProPublicas.dtLoja = New DataTable
                 _oComando.CommandText = StringConexao.Loja("")
                 If (_oAdo.GenericReadSql(ProPublicas.dtLoja, _oComando, "Loja", Nothing, True)) Then
-                    For w As Integer = 0 To ProPublicas.dtLoja.Rows.Count - 1
-                        ' Every pass uses the first entry of arrCodLojas. With an empty list
-                        ' this index throws, and the error is rethrown by the Catch below.
-                        sLoja = _frmLoja.arrCodLojas(0)
+                    For w As Integer = 0 To _frmLoja.arrCodLojas.Count - 1
+                        ' Each pass uses the next entry of arrCodLojas. With an empty list
+                        ' the loop does not run.
+                        sLoja = _frmLoja.arrCodLojas(w)
                         sNInv = PegaNroInv(sLoja)
                         ' An empty inventory number means nothing is recorded for that store.
                         If sNInv <> String.Empty Then
