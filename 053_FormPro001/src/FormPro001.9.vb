@@ -213,7 +213,7 @@ Partial Public Class FormPro001
     Private Function Lote() As Boolean
 
         Dim dtGrid As DataSet = New DataSet
-        Dim dQtd As Integer = 0
+        Dim dQtd As Decimal = 0
         Dim oFormGrid As New FormPrVcto
         Dim frmShow As New Auxiliares.FrmShowAlert
         Dim dtGridBase As DataTable = New DataTable
@@ -288,7 +288,7 @@ Partial Public Class FormPro001
                             ' VENCIMENTO and FABRICACAO and the same QTD, or the whole set is
                             ' rewritten.
                             For i = 0 To dtGridBase.Rows.Count - 1
-                                Dim result() As DataRow = oFormGrid.dtLote.Select("LOTE = '" & dtGridBase.Rows(i).Item("LOTE") &
+                                Dim result() As DataRow = oFormGrid.dtLote.Select("LOTE = '" & dtGridBase.Rows(i).Item("LOTE").ToString.Replace("'", "''") &
                                                                                   "' AND VENCIMENTO = '" & _oData.DToCT(CDate(dtGrid.Tables(0).Rows(i).Item("VENCIMENTO"))) &
                                                                                   "' AND FABRICACAO = '" & _oData.DToCT(CDate(dtGrid.Tables(0).Rows(i).Item("FABRICACAO"))) & "'")
 
@@ -342,7 +342,7 @@ Partial Public Class FormPro001
                             End If
                         End If
 
-                        Lote = True
+                        If Not bRet Then Lote = True
 
                     Else
                         ' Totals differ, so Lote stays False and nothing is written.
@@ -361,6 +361,7 @@ Partial Public Class FormPro001
             ' The alert may already be closed on some paths, so FechaShow is called here again to
             ' cover every exit, including exceptions.
             FechaShow(frmShow)
+            oFormGrid.Dispose()
         End Try
 
     End Function
