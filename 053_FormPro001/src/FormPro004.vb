@@ -104,6 +104,8 @@ Public Class FormPro004
         Catch ex As Exception
             Me.F3Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F3Button_click", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+        Finally
+            oSl11.Dispose()
         End Try
     End Sub
     Dim bF4 As Boolean = False
@@ -221,10 +223,19 @@ Public Class FormPro004
             End If
         Catch sqlex As SqlClient.SqlException
             ' 2627 is SQL Server's primary key or unique constraint violation. A supplier already
-            ' linked counts as success, and the existing link is reloaded.
+            ' linked counts as success, and the existing link is set active and reloaded.
             If sqlex.Number = 2627 Then
                 MessageBox.Show(Me, "Fornecedor Já Cadastrado Para Este Produto.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
-                Inserir = True
+                oSqlCmd.CommandText = Almevik.StringConexao.StringProdFornecStatus
+                With oSqlCmd.Parameters
+                    .Clear()
+                    .AddWithValue("@STATUSPROFAB", "A")
+                    .AddWithValue("@CODPRODUTO", Me.sCodPro)
+                    .AddWithValue("@CODFABRICANTE", Me.drFabricante("COD_FABRICANTE"))
+                    .AddWithValue("@CODLOJA", Almevik.ProPublicas.sCodLoja)
+                    .AddWithValue("@DTAULTALTERACAO", Publicas.drEmpresa("DTA_FATURAMENTO"))
+                End With
+                Inserir = oAdoSeven.GenericExecSqlNonQuery(oSqlCmd, True, False, True, True)
                 Preencher(True)
             End If
         Catch ex As Exception
