@@ -41,11 +41,11 @@ Public Class FormRed001
                 If ProPublicas.bMultiloja Then
                     For iCont = 0 To aLojas.arrCodLojas.Count - 1
                         If Not AtualizaReducao(aLojas.arrCodLojas(iCont)) Then
-                            MessageBox.Show(Me, "Erro ao Salvar Informação de Redução de Base Referente a Loja " & aLojas.arrCodLojas(iCont) & ".", 0, vbCritical)
+                            MessageBox.Show(Me, "Erro ao Salvar Informação de Redução de Base Referente a Loja " & aLojas.arrCodLojas(iCont) & ".", "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End If
                     Next
                 Else
-                    If Not AtualizaReducao(sCodLoja) Then MessageBox.Show(Me, "Erro ao Salvar Informação de Redução de Base.", 0, vbCritical)
+                    If Not AtualizaReducao(sCodLoja) Then MessageBox.Show(Me, "Erro ao Salvar Informação de Redução de Base.", "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
 
                 ' The dialog closes even when some or all saves failed.
