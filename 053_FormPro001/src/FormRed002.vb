@@ -392,10 +392,10 @@ Public Class FormRed002
                If dPerRed > 0 Then
                   sInsert &= GetSelectReducao(Me.sCodProduto, sCodLoja, Me.DataGridViewUF.Rows(iUF).Cells(0).Value.ToString.Trim, dPerRed)
                Else
-                  ' A delete is only issued for UFs that already had a row in dtDadosRed. That
-                  ' table was read for the first store in asCodLoja only, and that answer is used
-                  ' for every store.
-                  If InUF(Me.DataGridViewUF.Rows(iUF).Cells(0).Value.ToString.Trim, Me.dtDadosRed) Then
+                  ' With a single store, a delete is only issued for UFs that already had a row
+                  ' in dtDadosRed. That table was read for the first store in asCodLoja only, so
+                  ' with several stores every zero UF gets a delete.
+                  If Me.asCodLoja.Count > 1 OrElse InUF(Me.DataGridViewUF.Rows(iUF).Cells(0).Value.ToString.Trim, Me.dtDadosRed) Then
                      ' Builds the quoted, comma-separated list for the IN clause, for example
                      ' 'SP', 'RJ'.
                      sDelete &= If(sDelete = String.Empty, "", ", ") & Auxiliares.Publicas.objSTR.QuotedStr(Me.DataGridViewUF.Rows(iUF).Cells(0).Value.ToString.Trim, True)
