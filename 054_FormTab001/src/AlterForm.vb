@@ -686,6 +686,7 @@ Public Partial Class AlterForm
                 Me.descricaoTextBox.Text = Me.oTable.Rows(Me.ObjBrowse._iIndex).Item("dsc_" & Me.sAuxTab).ToString
 
                 Me.ManagerControls(True)
+                Me.codigoTextBox.Enabled = False
                 Me.LerTabela()
             End If
 
@@ -972,8 +973,8 @@ Public Partial Class AlterForm
                         Me.GetTable()
                 End Select
             ElseIf bAuxCad = True Then
-                ' Answering No leaves add mode and opens the browse. Yes keeps the typed entry.
-                If MessageBox.Show(" Confirma Deleção de  Cadastro ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = DialogResult.No Then
+                ' Answering Yes leaves add mode and opens the browse. No keeps the typed entry.
+                If MessageBox.Show(" Confirma Deleção de  Cadastro ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
                     bAuxCad = False
                     Select Case UCase(tabelasComboBox.SelectedItem)
                         Case "GRUPOS"
@@ -1061,14 +1062,14 @@ Public Partial Class AlterForm
 
         Try
             ' Setting KeyChar to Char.MinValue discards the key. Contact types refuse letters, and
-            ' promotions accept only digits.
+            ' promotions accept only digits and control keys such as Backspace.
             If Me.sCad = "TIPO_CONTATO" Then
                 Dim bLetra As Boolean = Char.IsLetter(e.KeyChar)
                 If bLetra = bExpressao Then
                     e.KeyChar = Char.MinValue
                 End If
             ElseIf Me.sCad = "PROMOCAO" Then
-                If Not Char.IsDigit(e.KeyChar) Then
+                If Not Char.IsDigit(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) Then
                     e.KeyChar = Char.MinValue
                 End If
             End If
