@@ -98,6 +98,8 @@ Public Class DetalheProdutoForm
                     ExcluirButton.Enabled = True
                     StatusLabel.Text = "ATIVO"
                     Atualiza()
+                Else
+                    DesfazerButton.Enabled = True
                 End If
             Else
                 DesfazerButton.Enabled = True
@@ -264,7 +266,7 @@ Public Class DetalheProdutoForm
             SReport.EnvImp("Relatório Gerado com Sucesso !", "tktdbcli", CurDir() & "\DETALHEPRODUTO.txt", Me, "")
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Erro ImprimirButton", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -553,7 +555,7 @@ Public Class DetalheProdutoForm
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Erro PegaDados", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
