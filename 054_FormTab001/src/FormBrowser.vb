@@ -127,7 +127,7 @@ Public Class FormBrowser
         Try
             Select Case iTipo
 
-                Case 1, 4, 5, 10, 11, 12, 14, 15, 16, 24, 25, 29, 30, 31, 32, 33, 34, 35, 36, 37, 38, 39
+                Case 4, 5, 10, 11, 12, 14, 15, 16, 24, 25, 29, 30, 31, 32, 33, 34, 35, 36, 37, 38, 39
                     With BrowserDataGridView
                         ' 150 + 340 = 490 pixels, which fits inside the 497-pixel grid without a
                         ' horizontal scrollbar.
@@ -148,7 +148,7 @@ Public Class FormBrowser
                     End With
                 ' Four columns add up to 980 pixels, far wider than the 497-pixel grid, so the
                 ' user scrolls sideways to see Auxiliar.
-                Case 8, 13, 20, 21, 22, 26, 28, 40, 41
+                Case 1, 8, 13, 20, 21, 22, 26, 28, 40, 41
                     With BrowserDataGridView
                         .Columns.Add("Codigo", "Código")
                         .Columns("Codigo").Width = 150
@@ -543,7 +543,7 @@ Public Class FormBrowser
         Try
             ' Guards against an empty grid. The Enter path reads CurrentRow, which the mouse-down
             ' on a cell has already moved to the clicked row.
-            If BrowserDataGridView.RowCount > 0 Then
+            If BrowserDataGridView.RowCount > 0 AndAlso BrowserDataGridView.HitTest(e.X, e.Y).Type = DataGridViewHitTestType.Cell Then
                 BrowserDataGridView_KeyDown(sender, New KeyEventArgs(Keys.Enter))
             End If
         Catch ex As Exception
