@@ -166,19 +166,21 @@ Public Class FormContabeis
     End Sub
 
     ''' <summary>
-    ''' Builds the snapshot that dirty checks compare: the six trimmed field values joined in screen
-    ''' order. _sTabela holds the snapshot taken after a load, save or clear, and _sTela holds the
+    ''' Builds the snapshot that dirty checks compare: the six trimmed field values, each followed by
+    ''' a separator, in screen order, or an empty string when all six are empty. _sTabela holds the
+    ''' snapshot taken after a load, save or clear, and _sTela holds the
     ''' one taken at the time of a check.
     ''' </summary>
     Private Sub VerTela(ByRef sTela As String)
         Try
             sTela = String.Empty
-            sTela = sTela & ContaTextBox.Text.Trim
-            sTela = sTela & TpContaTextBox.Text.Trim
-            sTela = sTela & NroAnaliTextBox.Text.Trim
-            sTela = sTela & CodAnaliTextBox.Text.Trim
-            sTela = sTela & AnaliticaTextBox.Text.Trim
-            sTela = sTela & CorrelaTextBox.Text.Trim
+            sTela = sTela & ContaTextBox.Text.Trim & vbNullChar
+            sTela = sTela & TpContaTextBox.Text.Trim & vbNullChar
+            sTela = sTela & NroAnaliTextBox.Text.Trim & vbNullChar
+            sTela = sTela & CodAnaliTextBox.Text.Trim & vbNullChar
+            sTela = sTela & AnaliticaTextBox.Text.Trim & vbNullChar
+            sTela = sTela & CorrelaTextBox.Text.Trim & vbNullChar
+            If sTela.Length = 6 Then sTela = String.Empty
         Catch ex As Exception
             Throw New Exception("Erro VerTela" & vbCrLf & ex.Message)
         End Try
