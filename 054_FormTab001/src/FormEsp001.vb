@@ -63,10 +63,11 @@ Public Class FormEsp001
 
             MessageBox.Show(Me, ex.Message, "Erro F4Button_Click", MessageBoxButtons.OK,
             MessageBoxIcon.Error)
+            F3Button.Enabled = True
         End Try
     End Sub
     Private Sub F4Button_Click(sender As Object, e As EventArgs) Handles F4Button.Click
-        Dim frmPro001 As New Formsl001
+        Dim frmPro001 As Formsl001 = Nothing
         Try
             If F4Button.Enabled Then
                 F4Button.Enabled = False
@@ -97,6 +98,8 @@ Public Class FormEsp001
 
             MessageBox.Show(Me, ex.Message, "Erro F4Button_Click", MessageBoxButtons.OK,
             MessageBoxIcon.Error)
+        Finally
+            If frmPro001 IsNot Nothing Then frmPro001.Dispose()
         End Try
     End Sub
     Private Sub F8button_Click(sender As Object, e As EventArgs) Handles F8button.Click
