@@ -135,6 +135,8 @@ Partial Public Class FormFiscal001
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F6Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             F6Button.Enabled = True
+        Finally
+            objICMS.Dispose()
         End Try
     End Sub
 
