@@ -151,7 +151,7 @@ Partial Public Class FormFiscal001
 
 
                     ' The reductions keep whatever the loaded operation row holds when that column
-                    ' exists. Otherwise they are 0. The alteration path always sends 0 for both.
+                    ' exists. Otherwise they are 0. The alteration path keeps the stored ones.
                     If _drOperacao IsNot Nothing Then
                         If _drOperacao.Table.Columns.IndexOf("PER_REDUCAO") >= 0 Then
                             _oComando.Parameters.AddWithValue("@PERREDUCAO", _drOperacao("PER_REDUCAO"))
@@ -260,9 +260,10 @@ Partial Public Class FormFiscal001
                                             _oMsg.Refresh()
 
                                             ' Each NCM reuses every parameter of the original rule
-                                            ' and swaps only @CODCLASSIFICACAO. The result of each
-                                            ' execution is not checked, so one failing NCM neither
-                                            ' stops the loop nor shows a message.
+                                            ' and swaps only @CODCLASSIFICACAO. One failing NCM
+                                            ' does not stop the loop; the failures are counted and
+                                            ' shown in one message at the end.
+                                            Dim iFalhas As Integer = 0
                                             For y As Integer = 0 To oDt12.Rows.Count - 1
                                                 ' y starts at 0, so y + 1 shows a count that starts
                                                 ' at 1.
@@ -271,10 +272,15 @@ Partial Public Class FormFiscal001
                                                 _oMsg.lblMSG.Refresh()
                                                 _oComando.Parameters.RemoveAt("@CODCLASSIFICACAO")
                                                 _oComando.Parameters.AddWithValue("@CODCLASSIFICACAO", oDt12.Rows(y).Item("COD_CLASSIFICACAO"))
-                                                _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True)
+                                                If Not _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True) Then
+                                                    iFalhas += 1
+                                                End If
                                             Next
 
                                             Call Auxiliar.FechaShow(_oMsg)
+                                            If iFalhas > 0 Then
+                                                MessageBox.Show(Me, "Não Foi Possível Copiar Operação Fiscal Para " & iFalhas & " NCM." & vbNewLine & "Entre Em Contato com Seu Suporte !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                            End If
                                         End If
                                     End If
                                 End If
@@ -377,13 +383,13 @@ Partial Public Class FormFiscal001
                             End If
                             _oComando.Parameters.AddWithValue("@FLAGESTADO", sDentroForaEstado)
 
-                            If PiscomboBox.Text <> String.Empty Then
+                            If PiscomboBox.Text <> String.Empty AndAlso PiscomboBox.Text <> "Adicionar" Then
                                 _oComando.Parameters.AddWithValue("@CODPIS", PiscomboBox.Text)
                             Else
                                 _oComando.Parameters.AddWithValue("@CODPIS", DBNull.Value)
                             End If
 
-                            If CofinscomboBox.Text <> String.Empty Then
+                            If CofinscomboBox.Text <> String.Empty AndAlso CofinscomboBox.Text <> "Adicionar" Then
                                 _oComando.Parameters.AddWithValue("@CODCOFINS", CofinscomboBox.Text)
                             Else
                                 _oComando.Parameters.AddWithValue("@CODCOFINS", DBNull.Value)
@@ -408,6 +414,20 @@ Partial Public Class FormFiscal001
                             _oComando.Parameters.AddWithValue("@FLAGESTADOANT", _dtOpera.Rows(0)("FLG_ESTADO"))
                             _oComando.Parameters.AddWithValue("@FLAGOPERACAOANT", _dtOpera.Rows(0)("FLG_OPERACAO"))
                             _oComando.Parameters.AddWithValue("@FLAGTIPOOPERACAOANT", _dtOpera.Rows(0)("FLG_TIPO_OPERACAO"))
+
+                            ' The screen has no reduction fields, so the stored reductions are read
+                            ' with the parameters above and written back unchanged.
+                            Dim sOperacao As String = _oComando.CommandText
+                            Dim dtReducao As New DataTable
+                            _oComando.CommandText = "SELECT PER_REDUCAO, PER_REDUCAOST FROM TB_OPERACAO_FISCAL WHERE COD_CLASSIFICACAO = @CODCLASSIFICACAO AND COD_LOJA = @CODLOJA AND " &
+                                                    "FLG_TIPO_OPERACAO = @FLAGTIPOOPERACAOANT AND FLG_OPERACAO = @FLAGOPERACAOANT AND FLG_CGCPF = @FLAGCGCPFANT AND FLG_ESTADO = @FLAGESTADOANT"
+                            If _oAdo.GenericReadSql(dtReducao, _oComando, "Reducao", Nothing, True) Then
+                                _oComando.Parameters.RemoveAt("@PERREDUCAO")
+                                _oComando.Parameters.AddWithValue("@PERREDUCAO", dtReducao.Rows(0)("PER_REDUCAO"))
+                                _oComando.Parameters.RemoveAt("@PERREDUCAOST")
+                                _oComando.Parameters.AddWithValue("@PERREDUCAOST", dtReducao.Rows(0)("PER_REDUCAOST"))
+                            End If
+                            _oComando.CommandText = sOperacao
 
                             If ProPublicas.bMultiloja AndAlso _arrLojas.Count > 0 Then
                                 For i As Integer = 0 To _arrLojas.Count - 1
