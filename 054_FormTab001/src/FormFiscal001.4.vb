@@ -147,7 +147,7 @@ Partial Public Class FormFiscal001
             DesoneradoComboBox.SelectedIndex = 0
 
         Catch ex As Exception
-
+            MessageBox.Show(Me, ex.Message, "Erro CarregaCombo", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
 
             ' The alert is closed on every path, including when a load throws.
