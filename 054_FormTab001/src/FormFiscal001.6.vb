@@ -10,6 +10,7 @@ Partial Public Class FormFiscal001
                                                                            OperacaocomboBox.KeyDown, _
                                                                            TributacaotextBox.KeyDown, _
                                                                            SituacaocomboBox.KeyDown, _
+                                                                           SituacaoTextBox.KeyDown, _
                                                                            DentroradioButton.KeyDown, _
                                                                            SaidaradioButton.KeyDown, _
                                                                            CpfradioButton.KeyDown, _
@@ -145,7 +146,7 @@ Partial Public Class FormFiscal001
                         PiscomboBox.Select()
                     Case "SituacaocomboBox"
                         SituacaoTextBox.Select()
-                    Case "SituacaotextBox"
+                    Case "SituacaoTextBox"
                         DesoneradoComboBox.Select()
                     Case "TipoComboBox"
                         sControle = TipoComboBox.Text
@@ -364,7 +365,7 @@ Partial Public Class FormFiscal001
         Dim tbContatos As New DataTable
 
         Try
-            If Me.CofinscomboBox.Text <> String.Empty Then
+            If Me.MvacomboBox.Text <> String.Empty Then
                 ' The MVA code is the part of the combo text that RetString extracts using "-" as
                 ' separator.
                 _oComando.CommandText = Almevik.StringConexao.Mva(ProPublicas.sCodLoja, Publicas.objSTR.RetString(MvacomboBox.Text, "-", 1))
