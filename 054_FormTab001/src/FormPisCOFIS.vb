@@ -204,6 +204,8 @@ Public Class FormPisCOFIS
                     MessageBox.Show(Me, "Registro Deletado com Sucesso !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     LimpaTela()
                     Primeiro()
+                Else
+                    f8Button.Enabled = True
                 End If
             End If
         Catch sqlex As SqlException
@@ -216,9 +218,11 @@ Public Class FormPisCOFIS
                 Exit Sub
             Else
                 MessageBox.Show(sqlex.Message)
+                f8Button.Enabled = True
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro Procurar", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            f8Button.Enabled = True
         End Try
     End Sub
 
