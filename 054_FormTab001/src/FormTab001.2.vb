@@ -29,6 +29,7 @@ Partial Public Class FormTab001
                 If _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True) Then
                     PreencheTela()
                 Else
+                    CancelarButton.Enabled = True
                     Exit Sub
                 End If
 
@@ -122,6 +123,8 @@ Partial Public Class FormTab001
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F7Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             F7Button.Enabled = True
+        Finally
+            frmFiscal.Dispose()
         End Try
 
     End Sub
@@ -146,6 +149,8 @@ Partial Public Class FormTab001
 
                     Inativar()
 
+                Else
+                    ExcluirButton.Enabled = True
                 End If
             Else
                 ExcluirButton.Enabled = True
@@ -154,6 +159,7 @@ Partial Public Class FormTab001
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro ExcluirButton", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ExcluirButton.Enabled = True
 
 
         End Try
@@ -223,6 +229,8 @@ Partial Public Class FormTab001
                     ProcurarButton.Enabled = True
 
                 End If
+
+                m_frmPesquisaForm.Dispose()
             End If
 
         Catch ex As Exception
