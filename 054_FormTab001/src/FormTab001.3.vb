@@ -528,6 +528,7 @@ Partial Public Class FormTab001
 
                 Case 36
                     MessageBox.Show(Me, "Operação Não Permitida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Exit Function
 
                 Case 37
                     _oComando.CommandText = Comando.UnidadeProdutoDelete
