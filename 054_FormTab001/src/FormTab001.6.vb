@@ -407,6 +407,9 @@ Partial Public Class FormTab001
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro Procurar", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oForm.Dispose()
+            oForm2.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -482,6 +485,8 @@ Partial Public Class FormTab001
                     End If
                     Exit Function
                 End If
+            Else
+                Return True
             End If
 
         Catch ex As Exception
