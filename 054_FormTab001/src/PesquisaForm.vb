@@ -269,6 +269,8 @@ Public Class PesquisaForm
             End Select
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro ProcuraTextBox_KeyDown", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oForm.Dispose()
         End Try
     End Sub
 
