@@ -16,7 +16,7 @@ Partial Public Class FormTrans001
         With ColumnCheck
             .FalseValue = False
             .TrueValue = True
-            .ValueType = System.Type.GetType("Boolean")
+            .ValueType = GetType(Boolean)
             .Name = "Sel"
             .HeaderText = ""
             .Width = 25
@@ -37,19 +37,19 @@ Partial Public Class FormTrans001
                 .Columns.Add("ESTOQUELOJAOR", "Estoque")
                 .Columns("ESTOQUELOJAOR").Width = 55
                 .Columns("ESTOQUELOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("ESTOQUELOJAOR").ValueType = System.Type.GetType("Decimal")
+                .Columns("ESTOQUELOJAOR").ValueType = GetType(Decimal)
                 .Columns("ESTOQUELOJAOR").DefaultCellStyle.Font = _oFont
 
                 .Columns.Add("PENDENTELOJAOR", "Pendente")
                 .Columns("PENDENTELOJAOR").Width = 62
                 .Columns("PENDENTELOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("PENDENTELOJAOR").ValueType = System.Type.GetType("Decimal")
+                .Columns("PENDENTELOJAOR").ValueType = GetType(Decimal)
                 .Columns("PENDENTELOJAOR").DefaultCellStyle.Font = _oFont
 
                 .Columns.Add("ESTOQUEMINIMOLOJAOR", "Mínimo")
                 .Columns("ESTOQUEMINIMOLOJAOR").Width = 55
                 .Columns("ESTOQUEMINIMOLOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("ESTOQUEMINIMOLOJAOR").ValueType = System.Type.GetType("Decimal")
+                .Columns("ESTOQUEMINIMOLOJAOR").ValueType = GetType(Decimal)
                 .Columns("ESTOQUEMINIMOLOJAOR").DefaultCellStyle.Font = _oFont
 
                 ' The whole-period demand pair is hidden. The visible "Informada" and "Calculada"
@@ -58,14 +58,14 @@ Partial Public Class FormTrans001
                 .Columns.Add("DEMANDAINFORMADALOJAOR", "Informada")
                 .Columns("DEMANDAINFORMADALOJAOR").Width = 72
                 .Columns("DEMANDAINFORMADALOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DEMANDAINFORMADALOJAOR").ValueType = System.Type.GetType("Decimal")
+                .Columns("DEMANDAINFORMADALOJAOR").ValueType = GetType(Decimal)
                 .Columns("DEMANDAINFORMADALOJAOR").DefaultCellStyle.Font = _oFont
                 .Columns("DEMANDAINFORMADALOJAOR").Visible = False
 
                 .Columns.Add("DEMANDACALCULADALOJAOR", "Calculada")
                 .Columns("DEMANDACALCULADALOJAOR").Width = 60
                 .Columns("DEMANDACALCULADALOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DEMANDACALCULADALOJAOR").ValueType = System.Type.GetType("Decimal")
+                .Columns("DEMANDACALCULADALOJAOR").ValueType = GetType(Decimal)
                 .Columns("DEMANDACALCULADALOJAOR").DefaultCellStyle.Font = _oFont
                 .Columns("DEMANDACALCULADALOJAOR").Visible = False
 
@@ -73,13 +73,13 @@ Partial Public Class FormTrans001
                 .Columns.Add("DEMANDAINFORMADADIALOJAOR", "Informada")
                 .Columns("DEMANDAINFORMADADIALOJAOR").Width = 65
                 .Columns("DEMANDAINFORMADADIALOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DEMANDAINFORMADADIALOJAOR").ValueType = System.Type.GetType("Decimal")
+                .Columns("DEMANDAINFORMADADIALOJAOR").ValueType = GetType(Decimal)
                 .Columns("DEMANDAINFORMADADIALOJAOR").DefaultCellStyle.Font = _oFont
 
                 .Columns.Add("DEMANDACALCULADADIALOJAOR", "Calculada")
                 .Columns("DEMANDACALCULADADIALOJAOR").Width = 60
                 .Columns("DEMANDACALCULADADIALOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DEMANDACALCULADADIALOJAOR").ValueType = System.Type.GetType("Decimal")
+                .Columns("DEMANDACALCULADADIALOJAOR").ValueType = GetType(Decimal)
                 .Columns("DEMANDACALCULADADIALOJAOR").DefaultCellStyle.Font = _oFont
 
                 .Columns.Add("ULTIMACOMPRALOJAOR", "Ultima Compra")
@@ -87,32 +87,32 @@ Partial Public Class FormTrans001
                 .Columns("ULTIMACOMPRALOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("ULTIMACOMPRALOJAOR").DefaultCellStyle.Font = _oFont
                 ' Typed as Date so the cell sorts and formats as a date rather than as text.
-                .Columns("ULTIMACOMPRALOJAOR").ValueType = System.Type.GetType("Date")
+                .Columns("ULTIMACOMPRALOJAOR").ValueType = GetType(Date)
 
                 .Columns.Add("ULTIMAVENDALOJAOR", "Ultima Venda")
                 .Columns("ULTIMAVENDALOJAOR").Width = 65
                 .Columns("ULTIMAVENDALOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("ULTIMAVENDALOJAOR").DefaultCellStyle.Font = _oFont
-                .Columns("ULTIMAVENDALOJAOR").ValueType = System.Type.GetType("Date")
+                .Columns("ULTIMAVENDALOJAOR").ValueType = GetType(Date)
 
                 ' PMU, package and purchase for the requesting store are kept hidden. They carry
                 ' row data without taking grid width.
                 .Columns.Add("PMULOJAOR", "PMULOJAOR")
                 .Columns("PMULOJAOR").Width = 70
                 .Columns("PMULOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("PMULOJAOR").ValueType = System.Type.GetType("Decimal")
+                .Columns("PMULOJAOR").ValueType = GetType(Decimal)
                 .Columns("PMULOJAOR").Visible = False
 
                 .Columns.Add("EMBALAGEMLOJAOR", "EMBALAGEMLOJAOR")
                 .Columns("EMBALAGEMLOJAOR").Width = 70
                 .Columns("EMBALAGEMLOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("EMBALAGEMLOJAOR").ValueType = System.Type.GetType("Decimal")
+                .Columns("EMBALAGEMLOJAOR").ValueType = GetType(Decimal)
                 .Columns("EMBALAGEMLOJAOR").Visible = False
 
                 .Columns.Add("COMPRALOJAOR", "COMPRALOJAOR")
                 .Columns("COMPRALOJAOR").Width = 70
                 .Columns("COMPRALOJAOR").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("COMPRALOJAOR").ValueType = System.Type.GetType("Decimal")
+                .Columns("COMPRALOJAOR").ValueType = GetType(Decimal)
                 .Columns("COMPRALOJAOR").Visible = False
 
                 ' The transfer quantity. It is typed Decimal, like the stock columns, so entries
@@ -120,7 +120,7 @@ Partial Public Class FormTrans001
                 .Columns.Add("QTD_PEDIDO", "Transferir")
                 .Columns("QTD_PEDIDO").Width = 63
                 .Columns("QTD_PEDIDO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("QTD_PEDIDO").ValueType = System.Type.GetType("Decimal")
+                .Columns("QTD_PEDIDO").ValueType = GetType(Decimal)
                 .Columns("QTD_PEDIDO").DefaultCellStyle.Font = _oFont
 
                 .Font = _oFont
@@ -136,28 +136,28 @@ Partial Public Class FormTrans001
                 .Columns.Add("EXCESSOLOJADEST", "Excesso")
                 .Columns("EXCESSOLOJADEST").Width = 60
                 .Columns("EXCESSOLOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("EXCESSOLOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("EXCESSOLOJADEST").ValueType = GetType(Decimal)
                 .Columns("EXCESSOLOJADEST").DefaultCellStyle.Font = _oFont
                 .Columns("EXCESSOLOJADEST").Visible = False
 
                 .Columns.Add("UNITARIOLOJADEST", "Unitario")
                 .Columns("UNITARIOLOJADEST").Width = 60
                 .Columns("UNITARIOLOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("UNITARIOLOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("UNITARIOLOJADEST").ValueType = GetType(Decimal)
                 .Columns("UNITARIOLOJADEST").DefaultCellStyle.Font = _oFont
                 .Columns("UNITARIOLOJADEST").Visible = False
 
                 .Columns.Add("COMPRALOJADEST", "Compra")
                 .Columns("COMPRALOJADEST").Width = 80
                 .Columns("COMPRALOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("COMPRALOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("COMPRALOJADEST").ValueType = GetType(Decimal)
                 .Columns("COMPRALOJADEST").DefaultCellStyle.Font = _oFont
                 .Columns("COMPRALOJADEST").Visible = False
 
                 .Columns.Add("TOTAL", "Total")
                 .Columns("TOTAL").Width = 100
                 .Columns("TOTAL").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("TOTAL").ValueType = System.Type.GetType("Decimal")
+                .Columns("TOTAL").ValueType = GetType(Decimal)
                 .Columns("TOTAL").DefaultCellStyle.Font = _oFont
                 .Columns("TOTAL").Visible = False
 
@@ -177,7 +177,7 @@ Partial Public Class FormTrans001
                 .Columns("TRIBUTACAOLOJADEST").Width = 80
                 .Columns("TRIBUTACAOLOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("TRIBUTACAOLOJADEST").Visible = False
-                .Columns("TRIBUTACAOLOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("TRIBUTACAOLOJADEST").ValueType = GetType(Decimal)
                 .Columns("TRIBUTACAOLOJADEST").DefaultCellStyle.Font = _oFont
 
                 .Columns.Add("ATRIBUTO1", "Atributo1")
@@ -222,14 +222,14 @@ Partial Public Class FormTrans001
                 .Columns("VALORCOMPRALOJADEST").Width = 80
                 .Columns("VALORCOMPRALOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("VALORCOMPRALOJADEST").Visible = False
-                .Columns("VALORCOMPRALOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("VALORCOMPRALOJADEST").ValueType = GetType(Decimal)
                 .Columns("VALORCOMPRALOJADEST").DefaultCellStyle.Font = _oFont
 
                 .Columns.Add("VALORVENDALOJADEST", "Vlr Venda")
                 .Columns("VALORVENDALOJADEST").Width = 80
                 .Columns("VALORVENDALOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("VALORVENDALOJADEST").Visible = False
-                .Columns("VALORVENDALOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("VALORVENDALOJADEST").ValueType = GetType(Decimal)
                 .Columns("VALORVENDALOJADEST").DefaultCellStyle.Font = _oFont
 
                 .Columns.Add("TRIBUTADO", "TRIBUTADO")
@@ -253,7 +253,7 @@ Partial Public Class FormTrans001
                 .Columns.Add("PMULOJADEST", "PMU")
                 .Columns("PMULOJADEST").Width = 70
                 .Columns("PMULOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("PMULOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("PMULOJADEST").ValueType = GetType(Decimal)
                 .Columns("PMULOJADEST").DefaultCellStyle.Font = _oFont
                 .Columns("PMULOJADEST").Visible = False
 
@@ -264,28 +264,28 @@ Partial Public Class FormTrans001
                 .Columns.Add("DEMANDAINFORMADALOJADEST", "Dem. Info.")
                 .Columns("DEMANDAINFORMADALOJADEST").Width = 70
                 .Columns("DEMANDAINFORMADALOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DEMANDAINFORMADALOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("DEMANDAINFORMADALOJADEST").ValueType = GetType(Decimal)
                 .Columns("DEMANDAINFORMADALOJADEST").DefaultCellStyle.Font = _oFont
                 .Columns("DEMANDAINFORMADALOJADEST").Visible = False
 
                 .Columns.Add("DEMANDACALCULADALOJADEST", "Dem. Calc.")
                 .Columns("DEMANDACALCULADALOJADEST").Width = 70
                 .Columns("DEMANDACALCULADALOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DEMANDACALCULADALOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("DEMANDACALCULADALOJADEST").ValueType = GetType(Decimal)
                 .Columns("DEMANDACALCULADALOJADEST").DefaultCellStyle.Font = _oFont
                 .Columns("DEMANDACALCULADALOJADEST").Visible = False
 
                 .Columns.Add("DEMANDAINFORMADADIALOJADEST", "Dem. Info. Dia")
                 .Columns("DEMANDAINFORMADADIALOJADEST").Width = 70
                 .Columns("DEMANDAINFORMADADIALOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DEMANDAINFORMADADIALOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("DEMANDAINFORMADADIALOJADEST").ValueType = GetType(Decimal)
                 .Columns("DEMANDAINFORMADADIALOJADEST").DefaultCellStyle.Font = _oFont
                 .Columns("DEMANDAINFORMADADIALOJADEST").Visible = False
 
                 .Columns.Add("DEMANDACALCULADADIALOJADEST", "Dem. Calc. Dia")
                 .Columns("DEMANDACALCULADADIALOJADEST").Width = 70
                 .Columns("DEMANDACALCULADADIALOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("DEMANDACALCULADADIALOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("DEMANDACALCULADADIALOJADEST").ValueType = GetType(Decimal)
                 .Columns("DEMANDACALCULADADIALOJADEST").DefaultCellStyle.Font = _oFont
                 .Columns("DEMANDACALCULADADIALOJADEST").Visible = False
                 .Font = _oFont
@@ -300,14 +300,14 @@ Partial Public Class FormTrans001
                 .Columns.Add("ESTOQUELOJADEST", "Estoque")
                 .Columns("ESTOQUELOJADEST").Width = 70
                 .Columns("ESTOQUELOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("ESTOQUELOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("ESTOQUELOJADEST").ValueType = GetType(Decimal)
                 .Columns("ESTOQUELOJADEST").Visible = False
 
 
                 .Columns.Add("PENDENTELOJADEST", "Pendente")
                 .Columns("PENDENTELOJADEST").Width = 60
                 .Columns("PENDENTELOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("PENDENTELOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("PENDENTELOJADEST").ValueType = GetType(Decimal)
                 .Columns("PENDENTELOJADEST").DefaultCellStyle.Font = _oFont
                 .Columns("PENDENTELOJADEST").Visible = False
 
@@ -315,20 +315,20 @@ Partial Public Class FormTrans001
                 .Columns("MARGEMLOJADEST").Width = 80
                 .Columns("MARGEMLOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("MARGEMLOJADEST").Visible = False
-                .Columns("MARGEMLOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("MARGEMLOJADEST").ValueType = GetType(Decimal)
                 .Columns("MARGEMLOJADEST").DefaultCellStyle.Font = _oFont
 
                 .Columns.Add("EMBALAGEMLOJADEST", "Embalagem")
                 .Columns("EMBALAGEMLOJADEST").Width = 80
                 .Columns("EMBALAGEMLOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
                 .Columns("EMBALAGEMLOJADEST").Visible = False
-                .Columns("EMBALAGEMLOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("EMBALAGEMLOJADEST").ValueType = GetType(Decimal)
                 .Columns("EMBALAGEMLOJADEST").DefaultCellStyle.Font = _oFont
 
                 .Columns.Add("ESTOQUEMINIMOLOJADEST", "Estoq. Min")
                 .Columns("ESTOQUEMINIMOLOJADEST").Width = 70
                 .Columns("ESTOQUEMINIMOLOJADEST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
-                .Columns("ESTOQUEMINIMOLOJADEST").ValueType = System.Type.GetType("Decimal")
+                .Columns("ESTOQUEMINIMOLOJADEST").ValueType = GetType(Decimal)
                 .Columns("ESTOQUEMINIMOLOJADEST").DefaultCellStyle.Font = _oFont
                 .Columns("ESTOQUEMINIMOLOJADEST").Visible = False
 
@@ -421,6 +421,7 @@ Partial Public Class FormTrans001
                             .sDias = DiasLabel.Text.Trim
                             .sDscLoja = DscLojaLabel.Text.Trim
                         End If
+                        sRelAux = String.Empty
                         For j As Integer = 0 To _dsLoja.Tables.Item(i).Rows.Count - 1
                             If bDescarte Then
                                 AlimentaVariaveis(bTodas, j, i)
@@ -437,6 +438,7 @@ Partial Public Class FormTrans001
                         ' The header is built only once the body is known to be non-empty, then
                         ' the body is appended after it, so the header always comes first.
                         If Not sRelAux = String.Empty Then
+                            sRelatorio = String.Empty
                             AlimentaString(True, sRelatorio, 0)
                             sRelatorio = sRelatorio + sRelAux
                             Imprimir(sRelatorio)
