@@ -276,7 +276,7 @@ Partial Public Class FormTrans001
 
     ''' <summary>
     ''' With bTodoas False and a current cell, only that cell is toggled. Otherwise every row is set
-    ''' to the opposite of the first row's column 35. Nothing changes unless the grid is enabled,
+    ''' to the opposite of the first markable row's column 35. Nothing changes unless the grid is enabled,
     ''' has rows, and VerificaLojas passes.
     ''' </summary>
     Private Sub Marcar(ByVal bTodoas As Boolean)
@@ -298,7 +298,13 @@ Partial Public Class FormTrans001
                         bMarcar = Not ProdutosDataGridView.CurrentCell.Value
                         ProdutosDataGridView.CurrentCell.Value = bMarcar
                     Else
-                        bMarcar = Not ProdutosDataGridView.Rows(0).Cells(35).Value
+                        Dim iPrimeira As Integer = 0
+                        Do While iPrimeira < ProdutosDataGridView.RowCount - 1 AndAlso
+                            (ProdutosDataGridView.Rows(iPrimeira).Cells(15).Value.ToString.IndexOf("Descarte/Promoção") >= 0 OrElse
+                            ProdutosDataGridView.Rows(iPrimeira).Cells(40).Value.ToString.IndexOf("Descarte/Promoção") >= 0)
+                            iPrimeira += 1
+                        Loop
+                        bMarcar = Not ProdutosDataGridView.Rows(iPrimeira).Cells(35).Value
                         For iLinha As Integer = 0 To ProdutosDataGridView.RowCount - 1
                             With ProdutosDataGridView.Rows(iLinha)
                                 If .Cells(15).Value.ToString.IndexOf("Descarte/Promoção") < 0 AndAlso
