@@ -209,7 +209,11 @@ Partial Public Class FormTrans001
                                 dQtaDemandaCaldia = .Item("QTA_DEMANDA_CALCULADA_DIA")
                                 dQtaDemandaInfDia = .Item("QTA_DEMANDA_INFORMADA_DIA")
                                 ' Purchase value per unit. Example: 60 for a pack of 6 gives 10.
-                                dQtaVlrCompra = .Item("VALOR_COMPRA") / .Item("QTA_EMBALAGEM")
+                                If .Item("QTA_EMBALAGEM") > 0 Then
+                                    dQtaVlrCompra = .Item("VALOR_COMPRA") / .Item("QTA_EMBALAGEM")
+                                Else
+                                    dQtaVlrCompra = .Item("VALOR_COMPRA")
+                                End If
                                 dQtaPendente = .Item("QTA_PENDENTE")
                                 ' Need is the largest gap to minimum stock, calculated demand or
                                 ' informed demand. Example: minimum 10, stock 4, calculated 15,
@@ -356,7 +360,9 @@ Partial Public Class FormTrans001
                 End If
             End If
 
-            oRow = ProdutosDataGridView.Rows(iSel)
+            If iSel >= 0 AndAlso iSel < Me.ProdutosDataGridView.Rows.Count Then
+                oRow = ProdutosDataGridView.Rows(iSel)
+            End If
             If iSel >= 0 Then
 
                 Me.DiasLabel.Text = _sNroDia & " / " & _sNroDiasVda
