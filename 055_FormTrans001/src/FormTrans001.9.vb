@@ -196,7 +196,7 @@ Partial Public Class FormTrans001
 
         Try
 
-            objAUX.FormatDec(0, iCasasQtd, True)
+            TransferirTextBox.Text = objAUX.FormatDec(TransferirTextBox.Text, iCasasQtd, True)
 
         Catch ex
 
