@@ -25,7 +25,7 @@ Public Class FormAcomp002
     Private Sub pesquisaTextBox_KeyDown(sender As Object, e As KeyEventArgs) Handles pesquisaTextBox.KeyDown
         Dim iSel As Integer = -1
         Dim dtTabela As DataTable = New DataTable
-        Dim oFormAcomp003 As New FormAcomp003
+        Dim oFormAcomp003 As FormAcomp003 = Nothing
         Try
             Select Case e.KeyCode
                 Case Keys.Enter
@@ -118,13 +118,16 @@ Public Class FormAcomp002
                         MessageBox.Show("Acompanhamento Não Localizado.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                         Exit Sub
                     Else
-                        With oFormAcomp003
-                            .dtTabela = dtTabela
-                            .ShowDialog()
-                            ' iSel indexes dtTabela. A value of -1 means the grid was closed
-                            ' without a match.
-                            iSel = .iSel
-                        End With
+                        oFormAcomp003 = New FormAcomp003
+                        Using oFormAcomp003
+                            With oFormAcomp003
+                                .dtTabela = dtTabela
+                                .ShowDialog()
+                                ' iSel indexes dtTabela. A value of -1 means the grid was closed
+                                ' without a match.
+                                iSel = .iSel
+                            End With
+                        End Using
                         If iSel >= 0 Then
                             ' drResultado is set before Close so the caller finds it after
                             ' ShowDialog.
