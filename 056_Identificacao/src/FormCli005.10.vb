@@ -39,9 +39,9 @@ Partial Public Class FormCli005
                         End If
 
                         If sFlag = "N" Then
-                            If sTipo = "A" Then
+                            If sTipo.ToUpper = "A" Then
                                 bAutorizaDep = Conexao.Permissao.Autoriza_Modulo_Funcao(564, Almevik.ProPublicas.sUser, drEmpresa("COD_LOJA"), Conexao.GenericCommand.GenericConnection, False, "", False)
-                            ElseIf sTipo = "C" Then
+                            ElseIf sTipo.ToUpper = "C" Then
                                 bAutorizaDep = Conexao.Permissao.Autoriza_Modulo_Funcao(351, Almevik.ProPublicas.sUser, drEmpresa("COD_LOJA"), Conexao.GenericCommand.GenericConnection, False, "", False)
                             End If
                         End If
@@ -329,7 +329,9 @@ Partial Public Class FormCli005
                         '--------------------------------
                         .AddWithValue("@nsContato", "1")
                     End With
-                    _oADO.GenericExecSqlNonQuery(oSql, True, False, True, True)
+                    If _oADO.GenericExecSqlNonQuery(oSql, True, False, True, True) Then
+                        publica.oCliDataRow("NS_CONTATO") = 1
+                    End If
 
                 ElseIf contatoTextBox.Text = "" OrElse contatoTextBox.Text = String.Empty Then
 
