@@ -35,7 +35,7 @@ Partial Public Class FormCli005
     End Function
     Private Sub clienteTextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles clienteTextBox.KeyDown
         Dim sMsgObs As String = New String(String.Empty)
-        Dim msg As New FormObs()
+        Dim msg As FormObs = Nothing
         Try
             If e.KeyValue = Keys.Enter Then
                 ' The field is disabled before the search so a second Enter cannot start
@@ -65,6 +65,7 @@ Partial Public Class FormCli005
                         ' current client with "1". ShowDialog is modal, so encomenda does not
                         ' start until the dialog is closed.
                         If CheckObs(publica.sCodCliente, "1", sMsgObs) Then
+                            msg = New FormObs()
                             msg.textObs.Text = sMsgObs
                             msg.ShowDialog(Me)
                             msg.Dispose()
@@ -344,7 +345,7 @@ Partial Public Class FormCli005
 
     Private Sub dt_nscMaskedTextBox_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dt_nscMaskedTextBox.Validated
         Try
-            If nr_celTextBox.Text.Replace("/", "") <> String.Empty AndAlso nr_celTextBox.Text.Replace("/", "") <> "" Then
+            If dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> String.Empty AndAlso dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> "" Then
                 If VerdtNasc() = True Then
                     nr_celTextBox.Focus()
                 Else
