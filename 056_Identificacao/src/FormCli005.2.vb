@@ -17,11 +17,13 @@ Partial Public Class FormCli005
                 ' runs only after the user leaves the cheque screen.
                 frmDCH001.ShowDialog(Me)
             End If
-            f3Button.Enabled = True
         Catch ex As Exception
             ' Each handler uses its own caption, which tells the user which button raised the
             ' error.
             MessageBox.Show(Me, ex.Message, "Erro f3Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            f3Button.Enabled = True
+            frmDCH001.Dispose()
         End Try
     End Sub
     '-----------------------------------------------------------------------------------
@@ -47,9 +49,10 @@ Partial Public Class FormCli005
                 frmObs001.textObs.Text = String.Empty
                 frmObs001.ShowDialog(Me)
             End If
-            F6Button.Enabled = True
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f6Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            F6Button.Enabled = True
         End Try
     End Sub
     '-----------------------------------------------------------------------------
