@@ -42,6 +42,8 @@ Partial Public Class FormCli005
             Me.f7Button.Enabled = True
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f7Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oProduto.Dispose()
         End Try
     End Sub
 
