@@ -70,6 +70,7 @@ Partial Public Class FormCli005
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro CoPesquisa", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            bfaz = False
             ' Marks the failure so the Finally block does not refill the form from a row that may
             ' be half-loaded.
             bRetFun = True
