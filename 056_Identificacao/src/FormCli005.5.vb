@@ -140,7 +140,7 @@ Partial Public Class FormCli005
             ProPublicas.Resize(TamTela, PosTela, 0, Me, dpnSldLabel)
             PosTela.X = 675
             PosTela.Y = 157
-            ProPublicas.Resize(TamTela, PosTela, 38, Me, funSldLabel)
+            ProPublicas.Resize(TamTela, PosTela, 110, Me, funSldLabel)
 
             PosTela.X = 5
             PosTela.Y = 191
