@@ -69,9 +69,9 @@ Proximo:
 Proximo2:
                     If sPermite = "N" Then
 
-                        ' Select Case matches only uppercase "A" and "C". For any other sTipo,
+                        ' Select Case compares the uppercase sTipo with "A" and "C". For any other sTipo,
                         ' bAtivo keeps its default False.
-                        Select Case sTipo
+                        Select Case sTipo.ToUpper
                             Case "A"
                                 bAtivo = Permissao.Autoriza_Modulo_Funcao(564, ProPublicas.sUser, Auxiliares.Publicas.drEmpresa.Item("COD_LOJA"), GenericCommand.GenericConnection, False, "", False)
                             Case "C"
@@ -174,7 +174,7 @@ Proximo2:
                                     End If
                                 End If
 
-                                Dim frmHandleDep As New FormDep001.FormHandle(Me, publica.oCliDataRow.Item("COD_CLIENTE"), publica.oDepDataRow.Item("COD_DEPENDENTE"), "WRITE", sSenhaLiberar, vlrLimite2, False, BlLimite, "O"c)
+                                Dim frmHandleDep As New FormDep001.FormHandle(Me, If(publica.oCliDataRow Is Nothing, codClienteString, publica.oCliDataRow.Item("COD_CLIENTE")), publica.oDepDataRow.Item("COD_DEPENDENTE"), "WRITE", sSenhaLiberar, vlrLimite2, False, BlLimite, "O"c)
 
                                 ' The dependent is read again after the maintenance screen so the
                                 ' row and the form show the stored values rather than the ones
@@ -231,7 +231,7 @@ Proximo2:
                                         End If
                                     End If
 
-                                    Dim frmHandleDep As New FormDep001.FormHandle(Me, publica.oCliDataRow.Item("COD_CLIENTE"), publica.oDepDataRow.Item("COD_DEPENDENTE"), "WRITE", sSenhaLiberar, vlrLimite2, False, BlLimite, "O"c)
+                                    Dim frmHandleDep As New FormDep001.FormHandle(Me, If(publica.oCliDataRow Is Nothing, codClienteString, publica.oCliDataRow.Item("COD_CLIENTE")), publica.oDepDataRow.Item("COD_DEPENDENTE"), "WRITE", sSenhaLiberar, vlrLimite2, False, BlLimite, "O"c)
 
                                     Diversos.pesquisadepe(codClienteString, publica.oDepDataRow.Item("COD_DEPENDENTE"), publica.oDepDataRow, GenericCommand.GenericConnection, CodDep, False)
                                     PreencheForm(publica.oDepDataRow, "D"c)
@@ -273,6 +273,7 @@ Proximo2:
                     End If
 
                     publica.sCodDepDep = CodDep
+                    Frm_Dep001.Dispose()
                     pesquisardep = True
                     f12Button.Enabled = True
                     f12Button.Focus()
