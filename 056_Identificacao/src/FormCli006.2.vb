@@ -31,6 +31,8 @@ Partial Public Class FormCli006
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f3Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oUsuario.Dispose()
         End Try
     End Sub
 
@@ -46,6 +48,8 @@ Partial Public Class FormCli006
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f5Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oAcompanhamento.Dispose()
         End Try
     End Sub
 
@@ -69,6 +73,8 @@ Partial Public Class FormCli006
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f6Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oObs.Dispose()
         End Try
     End Sub
 
@@ -99,6 +105,8 @@ Partial Public Class FormCli006
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f7Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oProdutos.Dispose()
         End Try
 
     End Sub
@@ -230,6 +238,7 @@ Partial Public Class FormCli006
                 f12Button.Enabled = True
             End If
         Catch ex As Exception
+            f12Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro f12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
