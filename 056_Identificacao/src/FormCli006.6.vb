@@ -162,7 +162,7 @@ Partial Public Class FormCli006
 
                             End If
 
-                            fHandle = New FormDep001.FormHandle(publica.oCliDataRow.Item("COD_CLIENTE"), _
+                            fHandle = New FormDep001.FormHandle(codClienteString, _
                                                                 publica.oDepDataRow.Item("COD_DEPENDENTE"), _
                                                                 "WRITE", _
                                                                 sPermite, _
@@ -253,7 +253,7 @@ Partial Public Class FormCli006
 
                                 End If
 
-                                fHandle = New FormDep001.FormHandle(publica.oCliDataRow.Item("COD_CLIENTE"), publica.oDepDataRow.Item("COD_DEPENDENTE"), "WRITE", sPermite, lLimiteDoCliente, 0D, bMilhagem, False, "O"c)
+                                fHandle = New FormDep001.FormHandle(codClienteString, publica.oDepDataRow.Item("COD_DEPENDENTE"), "WRITE", sPermite, lLimiteDoCliente, 0D, bMilhagem, False, "O"c)
 
                                 pesquisadepe(codClienteString, publica.oDepDataRow.Item("COD_DEPENDENTE"), publica.oDepDataRow, GenericCommand.GenericConnection, sCodDep, False)
                             End If
@@ -294,11 +294,11 @@ Partial Public Class FormCli006
                 ' In the offline path the typed code is taken as the dependent code without any
                 ' lookup.
                 sCodDep = pesquisaDepString.Trim
-                publica.sCodDependente = sCodDep.Trim
 
                 If objAUX.TestNumero(pesquisaDepString, "C"c, "S"c) = True Then
 
                     sCodDep = Trim(pesquisaDepString)
+                    publica.sCodDependente = sCodDep.Trim
                     dependTextBox.Enabled = False
 
                     'abre a seleçao para selecionar o dependenet do dependete
@@ -325,6 +325,8 @@ Partial Public Class FormCli006
             ' Callers get a plain Exception whose message starts with "PesquisaDep" followed by
             ' the inner message.
             Throw New Exception("PesquisaDep" & vbCrLf & ex.Message)
+        Finally
+            objDepDep.Dispose()
         End Try
 
         ' Only the offline path sets bRetorno, and the online branches return directly, so
