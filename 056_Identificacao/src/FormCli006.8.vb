@@ -168,7 +168,9 @@ Partial Public Class FormCli006
                         .AddWithValue("@nsContato", "1")
                     End With
 
-                    _oADO.GenericExecSqlNonQuery(oComando, True, False, True, True)
+                    If _oADO.GenericExecSqlNonQuery(oComando, True, False, True, True) Then
+                        publica.oCliDataRow.Item("NS_CONTATO") = "1"
+                    End If
 
                 ElseIf contatoTextBox.Text = "" OrElse contatoTextBox.Text = String.Empty Then
                     If publica.oCliDataRow.Item("NOME_CONTATO") IsNot DBNull.Value Then
@@ -250,7 +252,7 @@ Partial Public Class FormCli006
     ByVal e As System.Windows.Forms.KeyEventArgs) Handles clienteTextBox.KeyDown
 
         Dim sObs As String
-        Dim frmObs As New FormObs
+        Dim frmObs As FormObs
 
         sObs = New String("")
         If e.KeyValue = Keys.Enter Then
@@ -273,6 +275,7 @@ Partial Public Class FormCli006
                     ' is 6.
                     If _sOnline <> "2" AndAlso publica.oCliDataRow.Item("COD_TIPO_CLIENTE") <> 6 Then
                         If TorneRia.Publicas.CheckObs(publica.sCodCliente, "1", sObs) Then
+                            frmObs = New FormObs
                             frmObs.textObs.Text = sObs
                             frmObs.ShowDialog(Me)
                             frmObs.Dispose()
