@@ -139,7 +139,7 @@ Partial Public Class FormCli010
 #Region " Eventos "
     Private Sub clienteTextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles clienteTextBox.KeyDown
         Dim sObs As String = New String(String.Empty)
-        Dim fObs As FormObs = New FormObs()
+        Dim fObs As FormObs = Nothing
         Try
             ' Enter starts the search. The box is disabled so a second Enter cannot start another
             ' search while this one runs.
@@ -165,6 +165,7 @@ Partial Public Class FormCli010
                         ' box.
                         If publica.oCliDataRow.Item("COD_TIPO_CLIENTE") <> 6 Then
                             If TorneRia.Publicas.CheckObs(publica.sCodCliente, "1", sObs) Then
+                                fObs = New FormObs()
                                 fObs.textObs.Text = sObs
                                 fObs.ShowDialog(Me)
                                 fObs.Dispose()
@@ -379,11 +380,11 @@ Partial Public Class FormCli010
     End Sub
     Private Sub dt_nscMaskedTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles dt_nscMaskedTextBox.Validated
         Try
-            If nr_celTextBox.Text.Replace("/", "") <> String.Empty AndAlso nr_celTextBox.Text.Replace("/", "") <> "" Then
+            If dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> String.Empty AndAlso dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> "" Then
                 If VerdtNasc() Then
                     nr_celTextBox.Focus()
                 Else
-                    dt_nscMaskedTextBox.Focus()
+                    BeginInvoke(New MethodInvoker(AddressOf dt_nscMaskedTextBox.Select))
                 End If
             End If
         Catch ex As Exception
