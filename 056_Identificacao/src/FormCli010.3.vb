@@ -39,6 +39,8 @@ Partial Public Class FormCli010
             f3Button.Enabled = True
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f3Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oForm.Dispose()
         End Try
     End Sub
 
@@ -48,6 +50,8 @@ Partial Public Class FormCli010
             oForm.ShowDialog(Me)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f5Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oForm.Dispose()
         End Try
     End Sub
 
@@ -63,6 +67,8 @@ Partial Public Class FormCli010
             F6Button.Enabled = True
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f6Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oForm.Dispose()
         End Try
     End Sub
 
@@ -85,6 +91,8 @@ Partial Public Class FormCli010
             f7Button.Enabled = True
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f7Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            oForm.Dispose()
         End Try
     End Sub
 
@@ -117,8 +125,8 @@ Partial Public Class FormCli010
                 f8Button.Enabled = False
 
                 ' Asks for confirmation before clearing.
-                cancelaOperacao(True)
                 f8Button.Enabled = True
+                cancelaOperacao(True)
             End If
 
         Catch ex As Exception
@@ -186,12 +194,13 @@ Partial Public Class FormCli010
                 ElseIf publica.oCliDataRow Is Nothing Then
                     Sair()
                 End If
-                ' If any step above throws, the catch shows the message and the button stays
-                ' disabled.
+                ' If any step above throws, the catch shows the message and enables the button
+                ' again.
                 f12Button.Enabled = True
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            f12Button.Enabled = True
         End Try
     End Sub
 
