@@ -55,6 +55,7 @@ Partial Public Class FormCli010
 
             ' Preselects the document type returned by Tipo_Documento("2").
             If tpDocComboBox.Items.Count > 0 Then
+                dtTable = New DataTable
                 _oComando.CommandText = TorneRia.ComandoTxt.Tipo_Documento("2")
 
                 If _oADO.GenericReadSql(dtTable, _oComando, "Documento") AndAlso dtTable.Rows.Count > 0 Then
