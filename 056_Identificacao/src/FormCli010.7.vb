@@ -140,7 +140,7 @@ Partial Public Class FormCli010
                                 End If
                                 ' Creating FormHandle opens the dependent's edit screen in WRITE
                                 ' mode, with the client's limit and milhagem flag.
-                                Dim oFormHandle As New FormDep001.FormHandle(Me, TorneRia.publica.oCliDataRow("COD_CLIENTE"), TorneRia.publica.oDepDataRow("COD_DEPENDENTE"), "WRITE", sUsuario, dLimiteCodDep, False, bLimiteDep, "O"c)
+                                Dim oFormHandle As New FormDep001.FormHandle(Me, codClienteString, TorneRia.publica.oDepDataRow("COD_DEPENDENTE"), "WRITE", sUsuario, dLimiteCodDep, False, bLimiteDep, "O"c)
                                 ' The row is read again after editing, so the form shows the saved
                                 ' changes and not the row loaded before.
                                 TorneRia.Diversos.pesquisadepe(codClienteString, TorneRia.publica.oDepDataRow("COD_DEPENDENTE"), TorneRia.publica.oDepDataRow, Conexao.GenericCommand.GenericConnection, sCodDepString, False)
@@ -195,7 +195,7 @@ Partial Public Class FormCli010
                                         End If
                                     End If
 
-                                    Dim oFormHandle As New FormDep001.FormHandle(Me, TorneRia.publica.oCliDataRow("COD_CLIENTE"), TorneRia.publica.oDepDataRow("COD_DEPENDENTE"), "WRITE", sUsuario, dLimiteCodDep, False, bLimiteDep, "O"c)
+                                    Dim oFormHandle As New FormDep001.FormHandle(Me, codClienteString, TorneRia.publica.oDepDataRow("COD_DEPENDENTE"), "WRITE", sUsuario, dLimiteCodDep, False, bLimiteDep, "O"c)
                                     TorneRia.Diversos.pesquisadepe(codClienteString, TorneRia.publica.oDepDataRow("COD_DEPENDENTE"), TorneRia.publica.oDepDataRow, Conexao.GenericCommand.GenericConnection, sCodDepString, False)
                                     Call PreencheForm(TorneRia.publica.oDepDataRow, "D"c)
 
@@ -233,6 +233,7 @@ Partial Public Class FormCli010
                     Else
                         sCodDepString = String.Empty
                     End If
+                    oIdentifica.Dispose()
                     TorneRia.publica.sCodDepDep = sCodDepString
 
                     bRetStatus = True
