@@ -332,7 +332,9 @@ Partial Public Class FormCli010
                         .AddWithValue("@dscContato", tpContComboBox.Text)
                         .AddWithValue("@nsContato", "1")
                     End With
-                    _oADO.GenericExecSqlNonQuery(oSqlCommand2, True, False, True, True)
+                    If _oADO.GenericExecSqlNonQuery(oSqlCommand2, True, False, True, True) Then
+                        TorneRia.publica.oCliDataRow("NS_CONTATO") = "1"
+                    End If
                 ElseIf contatoTextBox.Text = "" OrElse contatoTextBox.Text = String.Empty Then
                     If TorneRia.publica.oCliDataRow("NOME_CONTATO") IsNot DBNull.Value Then
 
