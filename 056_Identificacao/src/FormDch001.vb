@@ -28,6 +28,7 @@ Public Class FormDch001
             prtimp.ShowDialog()
 
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro f7Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -328,9 +329,10 @@ Public Class FormDch001
 
 
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro FormDch001_Load", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Closing here flushes the file before the print handler reads it from sPath.
-            stFile.Dispose()
+            If stFile IsNot Nothing Then stFile.Dispose()
         End Try
 
     End Sub
@@ -441,6 +443,10 @@ Public Class FormDch001
 
 
         Catch ex As Exception
+            e.HasMorePages = False
+            If srImpressao IsNot Nothing Then srImpressao.Dispose()
+            srImpressao = Nothing
+            MessageBox.Show(Me, ex.Message, "Erro prtDoc_PrintPage", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
