@@ -56,6 +56,7 @@ Public Class FormObs
             ' Reached only if the save did not throw; otherwise the window stays open.
             Call f9Button_Click(f9Button, New EventArgs())
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro f12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
