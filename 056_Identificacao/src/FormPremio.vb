@@ -249,7 +249,8 @@ Public Class FormPremio
 
     Private Sub PremioDataGridView_KeyDown(sender As Object, e As KeyEventArgs) Handles PremioDataGridView.KeyDown
         Try
-            If PremioDataGridView.Rows.Count > 0 Then
+            If PremioDataGridView.Rows.Count > 0 AndAlso e.KeyCode = Keys.Space Then
+                e.Handled = True
                 If Not Marcar() Then e = Nothing
             End If
         Catch ex As Exception
