@@ -465,6 +465,7 @@ PULA:
                                     Dim frmCliente As New Formcli001.FormCli001 With {.bIden = True, .bCgCpfBranco = Autoriza_Modulo_Funcao(616, ProPublicas.sUser, ProPublicas.sCodLoja, GenericCommand.GenericConnection, False, "", False)}
                                     frmCliente.sNomeIden = clienteTextBox.Text
                                     frmCliente.ShowDialog(Me)
+                                    frmCliente.Dispose()
 
                                     ' The search runs again after the registration form closes, so
                                     ' a customer just created is loaded into the screen.
