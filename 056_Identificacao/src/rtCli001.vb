@@ -370,7 +370,7 @@ Public Class rtCli001
                                False, False, _
                                Almevik.ProPublicas.sCodLoja, True, True, False, _tpConexao, False) = False Then
                 MessageBox.Show(Me, "Não Foi Possível Conectar ao Banco de Dados !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                f9Button_Click(sender, New EventArgs)
+                f9Button_Click(f9Button, New EventArgs)
                 Exit Sub
             End If
 
@@ -531,14 +531,14 @@ Public Class rtCli001
                         Label4.Visible = False
                     Else
 
-                        '----- Tira o Saldo da Tela
-                        sldCliLabel.Visible = False
-                        debCliLabel.Visible = False
-                        limCliLabel.Visible = False
+                        '----- Exibe o Saldo na Tela
+                        sldCliLabel.Visible = True
+                        debCliLabel.Visible = True
+                        limCliLabel.Visible = True
 
-                        Label2.Visible = False
-                        Label3.Visible = False
-                        Label4.Visible = False
+                        Label2.Visible = True
+                        Label3.Visible = True
+                        Label4.Visible = True
                     End If
                 End If
 
@@ -605,7 +605,7 @@ Public Class rtCli001
                                 MessageBox.Show(Me, "Verificando Vencimento do Cliente")
                             End If
 
-                            If TorneRia.publica.oCliDataRow("DTA_VENCIMENTO") IsNot Nothing OrElse CDbl(TorneRia.publica.oDadosCli.cliDebito) > 0 Then
+                            If TorneRia.publica.oCliDataRow("DTA_VENCIMENTO") IsNot DBNull.Value OrElse CDbl(TorneRia.publica.oDadosCli.cliDebito) > 0 Then
 
                                 Thread.Sleep(500)
                                 If sDebug = "S" Then
@@ -863,6 +863,7 @@ Public Class rtCli001
                     If Not TorneRia.publica.oCliDataRow Is Nothing AndAlso _sCliente <> TorneRia.publica.oCliDataRow("COD_CLIENTE") Then
                         habilitaDesabilita(False)
                         TorneRia.publica.oDepDataRow = Nothing
+                        TorneRia.publica.oDepDepDataRow = Nothing
                         _bMudouCli = True
                         f12Button.Enabled = False
                         LimpaTela()
@@ -998,7 +999,7 @@ Public Class rtCli001
                         '----- Verifica se não está Excluido Dependente
                         If TorneRia.publica.oDepDataRow("FLAG_BLOQUEIO") = "A" Then
 
-                            Diversos.pesquisaDepDep(_sCodClienteString, _sCodDependente, String.Empty, TorneRia.publica.oDepDepDataRow, Conexao.GenericCommand.GenericConnection, Me._oADO, _temDepDep, "")
+                            Diversos.pesquisaDepDep(TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString, _sCodDependente, String.Empty, TorneRia.publica.oDepDepDataRow, Conexao.GenericCommand.GenericConnection, Me._oADO, _temDepDep, "")
 
                             If TorneRia.publica.oDepDepDataRow IsNot Nothing Then
                                 _oPub.StructureManager("I", "E", TorneRia.publica.oDepDepDataRow)
@@ -1044,6 +1045,8 @@ Public Class rtCli001
                                 obsTextBox.Enabled = True
                                 obsTextBox.Focus()
                             Else
+                                TorneRia.publica.oDepDataRow = Nothing
+                                f12Button.Enabled = False
                                 depTextBox.Select()
                             End If
                         Else
