@@ -99,11 +99,10 @@ Namespace BLL
                   "       isnull(max(cast(nro_titulo_financeiro as bigint)), 0) + 1 " & vbCrLf & _
                   "    from tb_titulo_financeiro with (updlock) " & vbCrLf & _
                   "    where " & vbCrLf & _
-                  "       cod_loja = @codloja " & vbCrLf & _
+                  "       cod_loja = @codloja and " & vbCrLf & _
                   "       cod_relacionado = @codrelacionado and " & vbCrLf & _
                   "       dta_titulo_financeiro = @dtatitulofinanceiro and " & vbCrLf & _
-                  "       nro_parcela_atual = @nroparcelaatual and " & vbCrLf & _
-                  "       nro_titulo_financeiro = @nrotitulofinanceiro " & vbCrLf & _
+                  "       nro_parcela_atual = @nroparcelaatual " & vbCrLf & _
                   " " & vbCrLf
             Return retorno
 
