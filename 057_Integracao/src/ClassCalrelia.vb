@@ -137,6 +137,8 @@ Public Class ClassCalrelia
             sbAux.AppendLine(sJson)
 
             sJson = String.Empty
+            dtPerfil.Columns.Remove("uf")
+            dtPerfil.Columns.Remove("caracTrib")
             sJson = sJson & Auxiliares.Publicas.objAUX.MontaJson(dtPerfil.Rows(0), False)
             sJson = sJson.Replace("}", ",")
 
