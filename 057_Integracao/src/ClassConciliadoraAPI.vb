@@ -152,6 +152,9 @@ Public Class ClassConciliadoraAPI
             ' Execute reports HTTP errors through the response instead of throwing, so non-200
             ' codes flow on to the caller's Select.
             oResponse = oClient.Execute(oRequest)
+            If oResponse.ResponseStatus <> ResponseStatus.Completed AndAlso oResponse.ErrorException IsNot Nothing Then
+                Throw oResponse.ErrorException
+            End If
             oRet.APIRestResult = oResponse.Content
             oRet.RetornoCodigo = oResponse.StatusCode
             oRet.RetornoMensagem = oResponse.StatusDescription
