@@ -201,7 +201,7 @@ Public Class ClassLocAPP
                 ' The next checkpoint is the newest dta_alteracao in this fetch, stored as
                 ' yyyyMMdd HH:mm:ss.fff. It is saved only after all sends succeed.
                 Dim oCalc = dtClientesBKP.Compute("max(dta_alteracao)", "")
-                If oCalc IsNot Nothing Then
+                If oCalc IsNot Nothing AndAlso oCalc IsNot DBNull.Value Then
                     Dim dta_ult_alteracao As DateTime = oCalc
 
                     sultData = dta_ult_alteracao.ToString("yyyyMMdd HH:mm:ss.fff")
@@ -304,7 +304,7 @@ Public Class ClassLocAPP
                                 ' e-mail, and the last such row wins. The padding lets Substring
                                 ' take 256 characters even from a short value.
                                 If drContato("nome_contato").ToString.IndexOf("@") > 0 Then
-                                    oPostClientes(nRegsEnv).Email = drContato("nome_contato").ToString.Trim.PadRight(300).Substring(0, 256)
+                                    oPostClientes(nRegsEnv).Email = drContato("nome_contato").ToString.Trim.PadRight(300).Substring(0, 256).Trim
                                 Else
                                     If oPostClientes(nRegsEnv).Contatos Is Nothing Then
                                         nContato = 1
@@ -364,6 +364,7 @@ Public Class ClassLocAPP
                 ' checkpoint is not advanced.
                 If oClassIntegracoes.tsStatus > 10 Then
                     oPostClientes = Nothing
+                    sultData = ""
                 End If
 
                 If (oPostClientes IsNot Nothing AndAlso oPostClientes.Count > 0) AndAlso (sbJSON.ToString.Trim <> "") Then

@@ -224,6 +224,21 @@ Namespace P057
             Assert.Equal("R", dr("FLG_CTA").ToString.Trim)
         End Sub
 
+        ''' <summary>A first sending whose customers have no change date on record: they go all the same, the e-mail among their contacts as it is kept.</summary>
+        <Fact>
+        Public Sub ClientesSemDataDeAlteracaoEnviados()
+            Dim sCodigo As String = "N" & sCpf.Substring(5)
+            Cliente(sCodigo, sCpf, "CENTRO")
+            Executa("UPDATE TB_CLIENTE SET DTA_ALTERACAO = NULL " &
+                    "DELETE FROM TB_CONTATO WHERE COD_CLIENTE = @COD " &
+                    "INSERT INTO TB_CONTATO (COD_CLIENTE, NS_CONTATO, NOME_CONTATO, COD_TIPO_CONTATO, DSC_CONTATO, DTA_ULT_ALTERACAO) VALUES (@COD, '1', 'maria@exemplo.com.br', 2, 'EMAIL', GETDATE())",
+                    "@COD", sCodigo)
+            Dim sMsg As String = Rodar(Integracoes("segredo"), "U", Function() oApi.Chamar("GET", "ApiPessoa/Get", Nothing, "cpfcnpj", sCpf).Contains("""Sucesso"":true"))
+            Dim sPessoa As String = oApi.Chamar("GET", "ApiPessoa/Get", Nothing, "cpfcnpj", sCpf)
+            Assert.True(sPessoa.Contains("""Sucesso"":true"), sMsg & sPessoa)
+            Assert.Contains("""Email"":""maria@exemplo.com.br""", sPessoa)
+        End Sub
+
         ''' <summary>The back-office's "other integrations" link (060 FormSistema): ClassIntegracoes.Configurar opens the settings screen, where LocAPP is edited and saved (F12) and the screen closed (F9).</summary>
         <Fact>
         Public Sub ConfigurarGravaAIntegracaoAtiva()
