@@ -650,7 +650,7 @@ Public Class ClassMarka
 " <atributo11></atributo11>" & vbCrLf &
 " <atributo12></atributo12>" & vbCrLf &
 " <atributo13></atributo13>" & vbCrLf &
-" <codatendente>" & strItem.sCodAtendente & "</codatendente>" & vbCrLf &
+" <codatendente>" & XmlTexto(strItem.sCodAtendente) & "</codatendente>" & vbCrLf &
 " <envioGenerico>" & vbCrLf &
 "       <param1></param1>" & vbCrLf &
 "       <param2></param2>" & vbCrLf &
@@ -833,7 +833,7 @@ Public Class ClassMarka
 " <atributo11></atributo11>" & vbCrLf &
 " <atributo12></atributo12>" & vbCrLf &
 " <atributo13></atributo13>" & vbCrLf &
-" <codatendente>" & strItem.sCodAtendente & "</codatendente>" & vbCrLf &
+" <codatendente>" & XmlTexto(strItem.sCodAtendente) & "</codatendente>" & vbCrLf &
 " <envioGenerico>" & vbCrLf &
 "       <param1></param1>" & vbCrLf &
 "       <param2></param2>" & vbCrLf &
