@@ -144,8 +144,8 @@ Public Class ClassSolleNixAPI
             Dim oRequest As New RestRequest(Method.POST)
             Dim oClient As New RestClient(New Uri(New Uri(oIntegracoesDados.URL), sEndereco))
 
-            ' -1 sets no client timeout here, unlike the 15-second limit in Comunicar.
-            oClient.Timeout = -1
+            ' Same 15-second limit as in Comunicar.
+            oClient.Timeout = 15000
             oRequest.AddHeader("Authorization", "Bearer " & oIntegracoesDados.Chave)
             oRequest.AddParameter("application/json", sDadosEnvio, "application/json", ParameterType.RequestBody)
 
