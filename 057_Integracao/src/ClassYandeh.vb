@@ -392,8 +392,8 @@ Public Class ClassYandeh
 
                         sDataNasc = String.Empty
 
-                        If Not strClientes(i).sDataVenc Is Nothing AndAlso strClientes(i).sDataVenc <> String.Empty Then
-                            sDataNasc = strClientes(i).sDataVenc.ToString.Substring(0, 4) & "-" & strClientes(i).sDataVenc.ToString.Substring(4, 2) & "-" & strClientes(i).sDataVenc.ToString.Substring(6, 2)
+                        If Not strClientes(i).sDataNasc Is Nothing AndAlso strClientes(i).sDataNasc <> String.Empty Then
+                            sDataNasc = strClientes(i).sDataNasc.ToString.Substring(0, 4) & "-" & strClientes(i).sDataNasc.ToString.Substring(4, 2) & "-" & strClientes(i).sDataNasc.ToString.Substring(6, 2)
                         End If
 
                         sLog += " DATA " + vbNewLine
@@ -1243,15 +1243,13 @@ tentanovamente:
                         sbComando.Append("""installments""" & ":  [")
 
 
+                        bLimpaRow = False
                         For iParc As Integer = 0 To strSellin.strPagamento(i).strParcela.Count - 1
-                            bLimpaRow = False
                             If strSellin.strPagamento(i).sCodPagto = strSellin.strPagamento(i).strParcela(iParc).sCodPagto Then
-                                bLimpaRow = True
-                                If sbComando.ToString.IndexOf("installment_number") >= 0 Then
-                                    If iParc > 0 Then
-                                        sbComando.Append(",")
-                                    End If
+                                If bLimpaRow Then
+                                    sbComando.Append(",")
                                 End If
+                                bLimpaRow = True
 
                                 sbComando.Append("    {" & vbNewLine & _
                                     "      ""installment_number"":" & strSellin.strPagamento(i).strParcela(iParc).iParcela & "," & vbNewLine & _
@@ -1885,15 +1883,13 @@ tentanovamente:
                             sbComando.AppendLine("""installments""" & ":  [" & vbNewLine)
 
 
+                            bLimpaRow = False
                             For iParc As Integer = 0 To strSellout(i).strPagamento(iPag).strParcela.Count - 1
-                                bLimpaRow = False
                                 If strSellout(i).strPagamento(iPag).sCodPagto = strSellout(i).strPagamento(iPag).strParcela(iParc).sCodPagto Then
-                                    bLimpaRow = True
-                                    If sbComando.ToString.IndexOf("installment_number") >= 0 Then
-                                        If iParc > 0 Then
-                                            sbComando.Append(",")
-                                        End If
+                                    If bLimpaRow Then
+                                        sbComando.Append(",")
                                     End If
+                                    bLimpaRow = True
 
                                     sbComando.AppendLine("    {" & vbNewLine & _
                                         "      ""installment_number"":" & strSellout(i).strPagamento(iPag).strParcela(iParc).iParcela & "," & vbNewLine & _
