@@ -279,7 +279,8 @@ Public Class FormConfigIntegracoes
 
     Private Sub DesenharTela(bExibir As Boolean)
         ' Draws from a clone, so drawing and editing never touch the list entry until GravarDados.
-        Call DesenharTela(FindIntegracao.Clone, bExibir)
+        Dim oFound As ICloneable = FindIntegracao()
+        If oFound IsNot Nothing Then Call DesenharTela(oFound.Clone, bExibir)
     End Sub
 
     Private Sub Executar_llbl001()
@@ -443,11 +444,14 @@ Public Class FormConfigIntegracoes
     Private Sub GravarDados()
         '
         Auxiliar.IniciaShow(oMSG, "Gravando Informações da Integração !", Me, 0, True)
+        Dim oIntegracao As IntegracoesAtivas = Nothing
+        Dim oOriginal As IntegracoesAtivas = Nothing
 
         Try
 
             ' Works on the live entry, so the list reflects the saved values afterwards.
-            Dim oIntegracao As IntegracoesAtivas = FindIntegracao()
+            oIntegracao = FindIntegracao()
+            oOriginal = oIntegracao.Clone
 
             Select Case clsEnum.ToEnumFromString(Of enumIntegracao)(oIntegracao.Descricao)
                 Case enumIntegracao.Conciliadora
@@ -526,6 +530,19 @@ Public Class FormConfigIntegracoes
             oClassIntegracoes.PutIntegracoes(oIntegracao)
             '
         Catch ex As Exception
+            If oOriginal IsNot Nothing Then
+                With oIntegracao
+                    .URL = oOriginal.URL
+                    .ClientId = oOriginal.ClientId
+                    .Senha = oOriginal.Senha
+                    .Chave = oOriginal.Chave
+                    .Token = oOriginal.Token
+                    .TimeOutVendas = oOriginal.TimeOutVendas
+                    .TimeOutUP = oOriginal.TimeOutUP
+                    .TimeOutDN = oOriginal.TimeOutDN
+                    .Status = oOriginal.Status
+                End With
+            End If
             MessageBox.Show(Me, "GravarDados: " & vbNewLine & ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
