@@ -179,7 +179,7 @@ Public Class FormProdutos
         End If
     End Sub
     Private Sub DeletarProdutoCell(ByVal bControl As Boolean)
-        If Me.ActiveControl Is dgvGrupos Then
+        If Me.ActiveControl Is dgvGrupos AndAlso Not (dgvGrupos.CurrentCell Is Nothing) Then
             ' Acts only when the grid has focus and the product column is current. Ctrl+Delete
             ' clears every row, Delete only the current one. The colour goes back to black,
             ' removing red suggestion marks.
@@ -321,6 +321,7 @@ Public Class FormProdutos
     Private Sub FormProdutos_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         _bClose = False
         F12Button.Enabled = (tpConexao = Auxiliar.TipoConexao.DataBase)
+        ButtonSugestao.Enabled = F12Button.Enabled
         DesenharTela(dtADM)
     End Sub
     Private Sub GravarDados()
@@ -374,10 +375,11 @@ Public Class FormProdutos
             oClassIntegracoes.PutIntegracoesDadosProdutos(oDadosProdutos)
         Catch ex As Exception
             MessageBox.Show(Me, "GravarDados: " & vbCrLf & ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         Finally
             Auxiliar.FechaShowAndNull(oMSG)
         End Try
-        ' Retaken after the Finally, so it also runs when the save raised an error.
+        ' Retaken after the Finally, only when the save completed without an error.
         _sGuardaDados = MontaDadosString()
     End Sub
     ''' <summary>
@@ -434,7 +436,7 @@ Public Class FormProdutos
                         ' "VISA-PAR" becomes "VISA PAR" plus spaces, then "VISA PARC" after the
                         ' replace and Trim.
                         sMandante = sMandante.Replace("-", " ").PadRight(200)
-                        sMandante = sMandante.Replace(" PAR ", " PARC").Trim
+                        sMandante = sMandante.Replace(" PAR ", " PARC ").Trim
                         ' Only products whose Modalidade equals the accent-free, upper-case type
                         ' of the row are candidates.
                         oItems = oProdutos.value.FindAll(Function(oItem) oItem.Modalidade = sDesc)
@@ -540,7 +542,7 @@ Public Class FormProdutos
             Case Keys.F9
                 F9Button_Click(sender, New EventArgs())
             Case Keys.F3
-                ButtonSugestao_Click(Nothing, Nothing)
+                If ButtonSugestao.Enabled Then ButtonSugestao_Click(Nothing, Nothing)
             Case Keys.Delete
                 DeletarProdutoCell(e.Modifiers = Keys.Control)
         End Select
