@@ -290,7 +290,7 @@ Public Class ClassComandosSQL
         sSQL = sSQL & "    join tb_banco bco with(nolock) on                                                                    " & vbCrLf
         sSQL = sSQL & "       pag.cod_relacionado = bco.cod_banco                                                               " & vbCrLf
         sSQL = sSQL & "    where                                                                                                " & vbCrLf
-        sSQL = sSQL & "       pag.cod_loja >= @codloja and                                                                      " & vbCrLf
+        sSQL = sSQL & "       pag.cod_loja = @codloja and                                                                       " & vbCrLf
         sSQL = sSQL & "       pag.dta_hra_movimentacao >= @dtahramovimentacao and                                               " & vbCrLf
         ' The "--" makes the rest of this fragment an SQL comment, and that comment ends only at
         ' the line break added here. Every fragment must keep its trailing line break, or the
