@@ -16,7 +16,7 @@ Module MyExtensions
             If bSemAspas Then
                 sTexto = sTexto.Replace("@" & sParam, objData.DToST(CDate(oConteudo), False))
             Else
-                sTexto = sTexto.Replace("@" & sParam, CDate(oConteudo).ToString("HH:mm:ss "))
+                sTexto = sTexto.Replace("@" & sParam, Auxiliares.Publicas.objSTR.QuotedStr(objData.DToST(CDate(oConteudo), False), True))
             End If
             objData = Nothing
 
