@@ -104,8 +104,8 @@ Public Class ClassComando
            "JOIN Tb_Usuario_Sistema As USR On ORC.COD_USUARIO = USR.Cod_Usuario_Sistema " & _
            "WHERE ITEM.COD_LOJA         = " & StringToSql(sCODLOJA) & " AND " & _
                     "ORC.FLG_SERVICO_ENTREGA = " & StringToSql("V") & " AND " & _
-                    "ORC.STS_ORCAMENTO IN " & StringToSql("A") & " AND " & _
-                    "CON.STS_SITUACAO IN " & StringToSql("A")
+                    "ORC.STS_ORCAMENTO IN (" & StringToSql("A") & ") AND " & _
+                    "CON.STS_SITUACAO IN (" & StringToSql("A") & ")"
 
         ' The number is compared in its 7-character form, the same form the form builds by
         ' left-padding with zeros.
@@ -232,7 +232,7 @@ Public Class ClassComando
                 "tb_orcamento.dta_vigencia, " & _
                 "tb_orcamento.dta_entrega, " & _
                 "tb_orcamento.nro_carrinho, " & _
-                "CONVERT(int, ORC.NRO_COD_AUTORIZACAO) AS NRO_COD_AUTORIZACAO, " & _
+                "CONVERT(int, tb_orcamento.NRO_COD_AUTORIZACAO) AS NRO_COD_AUTORIZACAO, " & _
                 "CON.COD_CLIENTE, " & _
                 "DEP.NOME_CONSUMIDOR, " & _
                 "CON.COD_CONTRATO, " & _
@@ -244,11 +244,11 @@ Public Class ClassComando
                 "DEP.NRO_CELULAR, " & _
                 "USR.DSC_USUARIO_SISTEMA, " & _
                 "OBS.DSC_OBSERVACAO AS 'OBSERVACAO', " & _
-                "ORC.FLG_EXPEDICAO, " & _
-                "ORC.tra_nvol, " & _
-                "ORC.tra_pesob, " & _
-                "ORC.tra_pesol, " & _
-                "ORC.tra_qvol, " & _
+                "tb_orcamento.FLG_EXPEDICAO, " & _
+                "tb_orcamento.tra_nvol, " & _
+                "tb_orcamento.tra_pesob, " & _
+                "tb_orcamento.tra_pesol, " & _
+                "tb_orcamento.tra_qvol, " & _
                 "CON.cod_configuracao_fatura, " & _
                 "FAT.per_iof, " & _
                 "FAT.dia_base_fat, " & _
@@ -258,7 +258,7 @@ Public Class ClassComando
                 "FAT.ANA_SERVICO, " & _
                 "FAT.tip_repasse, " & _
                 "USR.dsc_usuario_sistema, " & _
-                "ORC.NRO_MESA, " & _
+                "tb_orcamento.NRO_MESA, " & _
                 "ITEM.COD_PRODUTO, " & _
                 "CASE  WHEN ISNULL(PRO.DSC_TECNICO,'') = '' " & _
                     "Then '' " & _
@@ -266,7 +266,7 @@ Public Class ClassComando
                 "END DSC_TECNICO, " & _
                 "PRO.DSC_DETALHE, " & _
                 "PRO.DSC_FANTASIA, " & _
-                "CASE WHEN ISNULL(PRO.IDE_PROD_MEDICAMENTO,'') = '' " & _
+                "CASE ISNULL(CONVERT(VARCHAR,PRO.IDE_PROD_MEDICAMENTO),'') WHEN '' " & _
                    "THEN (SELECT DEP.DSC_DEPTO FROM TB_DEPARTAMENTO DEP " & _
                                        "WHERE DEP.COD_LOJA         = " & StringToSql(sCodLoja) & " AND " & _
                                        "      DEP.TIP_FUNCIONARIO  = " & StringToSql("V") & " AND " & _
