@@ -943,7 +943,7 @@ Public Class ClassComando
         If strItemOrc.sDSC_PRODUTO Is Nothing OrElse strItemOrc.sDSC_PRODUTO = String.Empty Then
             strItemOrc.sDSC_PRODUTO = "NULL"
         Else
-            strItemOrc.sDSC_PRODUTO = "'" & strItemOrc.sDSC_PRODUTO & "'"
+            strItemOrc.sDSC_PRODUTO = "'" & strItemOrc.sDSC_PRODUTO.Replace("'", "''") & "'"
         End If
 
         If strItemOrc.sDTA_DURACAO Is Nothing OrElse strItemOrc.sDTA_DURACAO = String.Empty Then
@@ -1152,32 +1152,32 @@ Public Class ClassComando
                     " COD_LOJA ='" & sCodloja & "' " & vbNewLine
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ITENS_ORCAMENTO " & vbNewLine & _
                     " WHERE " & vbNewLine & _
-                    " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbNewLine & _
-                    " WHERE " & vbNewLine & _
+                    " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbNewLine & _
+                    " WHERE O.NRO_ORCAMENTO = TB_ITENS_ORCAMENTO.NRO_ORCAMENTO AND O.DTA_ORCAMENTO = TB_ITENS_ORCAMENTO.DTA_ORCAMENTO AND " & vbNewLine & _
                     " STS_ORCAMENTO IN('U','X') AND " & vbNewLine & _
                     " COD_LOJA='" & sCodloja & "' AND  " & vbNewLine & _
                     " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbNewLine & _
                     " COD_LOJA= '" & sCodloja & "' " & vbNewLine
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ITENS_RECEITA " & vbNewLine & _
                     " WHERE " & vbNewLine & _
-                    " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbNewLine & _
-                    " WHERE " & vbNewLine & _
+                    " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbNewLine & _
+                    " WHERE O.NRO_ORCAMENTO = TB_ITENS_RECEITA.NRO_ORCAMENTO AND O.DTA_ORCAMENTO = TB_ITENS_RECEITA.DTA_ORCAMENTO AND " & vbNewLine & _
                     " STS_ORCAMENTO IN('U','X') AND " & vbNewLine & _
                     " COD_LOJA='" & sCodloja & "' AND  " & vbNewLine & _
                     " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbNewLine & _
                     " COD_LOJA='" & sCodloja & "' " & vbNewLine
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ORCAMENTO_PBM " & vbNewLine & _
                     " WHERE " & vbNewLine & _
-                    " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbNewLine & _
-                    " WHERE " & vbNewLine & _
+                    " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbNewLine & _
+                    " WHERE O.NRO_ORCAMENTO = TB_ORCAMENTO_PBM.NRO_ORCAMENTO AND O.DTA_ORCAMENTO = TB_ORCAMENTO_PBM.DTA_ORCAMENTO AND " & vbNewLine & _
                     " STS_ORCAMENTO IN('U','X') AND " & vbNewLine & _
                     " COD_LOJA='" & sCodloja & "' AND  " & vbNewLine & _
                     " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbNewLine & _
                     " COD_LOJA='" & sCodloja & "' " & vbNewLine
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_PAGTO_ORCAMENTO " & vbNewLine & _
                     " WHERE " & vbNewLine & _
-                    " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbNewLine & _
-                    " WHERE " & vbNewLine & _
+                    " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbNewLine & _
+                    " WHERE O.NRO_ORCAMENTO = TB_PAGTO_ORCAMENTO.NRO_ORCAMENTO AND O.DTA_ORCAMENTO = TB_PAGTO_ORCAMENTO.DTA_ORCAMENTO AND " & vbNewLine & _
                     " STS_ORCAMENTO IN('U','X') AND " & vbNewLine & _
                     " COD_LOJA='" & sCodloja & "' AND  " & vbNewLine & _
                     " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbNewLine & _
@@ -1861,17 +1861,17 @@ Public Class ClassComando
                                         "     @CODUSUARIO," & vbNewLine & _
                                         "     GETDATE()," & vbNewLine & _
                                         "     @CODUSUARIO)" & vbNewLine
-            Restauracao = Restauracao & "  DELETE TB_ITENS_ORCAMENTO " & _
+            Restauracao = Restauracao & "  UPDATE TB_CARTAO_ORCAMENTO" & _
+                                        " SET NRO_ORCAMENTO=NULL, DTA_ORCAMENTO=NULL, DTA_ULT_ALTERACAO=GETDATE()" & _
+                                        " WHERE  DTA_ORCAMENTO>@DATA AND EXISTS (SELECT 1 FROM TB_ORCAMENTOS O WHERE O.NRO_ORCAMENTO = TB_CARTAO_ORCAMENTO.NRO_ORCAMENTO AND O.DTA_ORCAMENTO = TB_CARTAO_ORCAMENTO.DTA_ORCAMENTO AND O.COD_LOJA =@CODLOJA)" & vbNewLine & _
+                                        "  DELETE TB_ITENS_ORCAMENTO " & _
                                         " WHERE DTA_ORCAMENTO>@DATA AND COD_LOJA =@CODLOJA" & vbNewLine & _
                                         "  DELETE TB_ITENS_RECEITA " & _
                                         " WHERE DTA_ORCAMENTO>@DATA AND COD_LOJA =@CODLOJA " & vbNewLine & _
                                         "  DELETE TB_ENTREGAS" & _
                                         " WHERE DTA_ORCAMENTO>@DATA AND COD_LOJA =@CODLOJA" & vbNewLine & _
                                         "  DELETE TB_ORCAMENTOS" & _
-                                        " WHERE DTA_ORCAMENTO>@DATA AND COD_LOJA =@CODLOJA" & vbNewLine & _
-                                        "  UPDATE TB_CARTAO_ORCAMENTO" & _
-                                        " SET NRO_ORCAMENTO=NULL, DTA_ORCAMENTO=NULL, DTA_ULT_ALTERACAO=GETDATE()" & _
-                                        " WHERE  DTA_ORCAMENTO>@DATA"
+                                        " WHERE DTA_ORCAMENTO>@DATA AND COD_LOJA =@CODLOJA"
         Catch ex As Exception
             Restauracao = String.Empty
         End Try
