@@ -314,7 +314,7 @@ Public Class ClassSevAux
                                                 Space(1) & objSTR.PadL(objAUX.FormatDec(.Item("QTD_MEDIA_VENDA"), 2, True), 9, " ") &
                                                 Space(1) & objSTR.PadL(objAUX.FormatDec(.Item("QTD_PEDIDO"), ProPublicas.iCasasQtd, True), 9, " ") &
                                                 Space(1) & objSTR.PadL(objAUX.FormatDec(.Item("QTD_MEDIA_ITENS"), 2, True), 8, " ") &
-                                                Space(1) & objSTR.PadL(objAUX.FormatDec(.Item("QTD_ITENS_VENDA") / .Item("QTD_VENDA"), 2, True), 10, " ") &
+                                                Space(1) & objSTR.PadL(objAUX.FormatDec(If(.Item("QTD_VENDA") <> 0, .Item("QTD_ITENS_VENDA") / .Item("QTD_VENDA"), 0), 2, True), 10, " ") &
                                                 Space(1))
 
                             dLinhaLiquido += .Item("VLR_LIQUIDO")
@@ -333,7 +333,7 @@ Public Class ClassSevAux
                                                 Space(1) & objSTR.PadL(objAUX.FormatDec(dLinhaMedia, 2, True), 9, " ") &
                                                 Space(1) & objSTR.PadL(objAUX.FormatDec(dLinhaItens, ProPublicas.iCasasQtd, True), 9, " ") &
                                                 Space(1) & objSTR.PadL(objAUX.FormatDec(dLinha, 2, True), 8, " ") &
-                                                Space(1) & objSTR.PadL(objAUX.FormatDec(dLinhaItensVenda / dLinhaVendas, 2, True), 10, " ") &
+                                                Space(1) & objSTR.PadL(objAUX.FormatDec(If(dLinhaVendas <> 0, dLinhaItensVenda / dLinhaVendas, 0), 2, True), 10, " ") &
                                                 Space(1))
                     sBuilder.AppendLine("")
                     sBuilder.AppendLine("")
