@@ -218,6 +218,7 @@ Public Class FormCaixa
                 If _bBloqueio = False Then
                     If Conectar(True, False) Then
                         If sCodLoja = String.Empty Then
+                            Me.OperacaoButton.Enabled = True
                             Exit Sub
                         End If
                         _oLogin = New Conexao.FormLogSql()
