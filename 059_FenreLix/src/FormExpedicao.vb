@@ -109,7 +109,7 @@ Public Class FormExpedicao
     Private Sub F7Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles F7Button.Click
 
 
-        Dim frmrel As New FormReport
+        Dim frmrel As FormReport = Nothing
         Dim dt As New DataTable
         Dim ds As New DataSet
         Try
@@ -182,6 +182,7 @@ Public Class FormExpedicao
                                     End If
 
 
+                                    frmrel = New FormReport
                                     frmrel._dtReport = dt
                                     frmrel._bTecnica = (_sTecnica.ToUpper() = "S")
                                     frmrel._iRel = FormRelatorio.Relatorio.Expedicao
@@ -223,6 +224,7 @@ Public Class FormExpedicao
         Finally
             ' Makes sure the alert never outlives an exception.
             Auxiliar.FechaShowAndNull(_oMsg)
+            If frmrel IsNot Nothing Then frmrel.Dispose()
         End Try
 
     End Sub
@@ -374,7 +376,7 @@ Public Class FormExpedicao
     ''' <summary>
     ''' Shows the volume and weight dialog, prefilled from the quote. It returns True only when the
     ''' dialog closes with OK, and on OK it writes the values back into _drOrc, where UpdateOrc
-    ''' reads them. Any exception makes it return False without a message.
+    ''' reads them. Any exception is reported and makes it return False.
     ''' </summary>
     Private Function DadosAntesConfirmacao()
 
@@ -406,6 +408,7 @@ Public Class FormExpedicao
 
         Catch ex As Exception
             DadosAntesConfirmacao = False
+            MessageBox.Show(Me, ex.Message, "Erro DadosAntesConfirmacao", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 
@@ -925,14 +928,15 @@ Public Class FormExpedicao
     End Function
 
     ''' <summary>
-    ''' Applies an entered quantity to the first grid row of the product. If it fits, it fills or
-    ''' splits by batch. If it does not fit, it warns. A quantity of zero or less offers to clear
+    ''' Applies an entered quantity to the first grid row of the product where it fits, filling or
+    ''' splitting by batch. If it fits in none, it warns. A quantity of zero or less offers to clear
     ''' the row. It returns True when the grid was changed or the clear was asked.
     ''' </summary>
     Private Function Preenchegrid(ByVal drProd As DataRow, ByVal dQtd As Decimal, ByVal dtLote As DataTable) As Boolean
         Dim sCodLote As String = New String(String.Empty)
         Dim bAchou As Boolean
         Dim dVlrLiq As Decimal = New Decimal
+        Dim bMaior As Boolean
         Try
             Preenchegrid = False
             If Not drProd Is Nothing Then
@@ -1063,12 +1067,15 @@ Public Class FormExpedicao
                                         ' With no batch given, the quantity is added and the batch
                                         ' and dates are left unchanged.
                                         .Cells("QTD_ATENDIDO").Value = objAUX.FormatDec(.Cells("QTD_ATENDIDO").Value + dQtd, ProPublicas.iCasasQtd, True)
+                                        dVlrLiq = .Cells("QTD_ATENDIDO").Value * .Cells("VLR_ITEM").Value
+                                        dVlrLiq -= (.Cells("QTD_ATENDIDO").Value * (Convert.ToDecimal(.Cells("VLR_DESC_1").Value) + Convert.ToDecimal(.Cells("VLR_DESC_2").Value) + Convert.ToDecimal(.Cells("VLR_DESC_3").Value)))
+                                        .Cells("VLR_LIQUIDO").Value = objAUX.FormatDec(dVlrLiq, ProPublicas.iCasasVlr, True)
                                     End If
                                     Preenchegrid = True
                                     bAchou = True
                                 Else
                                     bAchou = True
-                                    MessageBox.Show(Me, "Quantidade Informada Maior que a Solicitada !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                    bMaior = True
                                 End If
                             Else
                                 If MessageBox.Show(Me, "Deseja Zerar a Quantidade do Produto " & drProd("DSC_PRODUTO").ToString() & "?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
@@ -1082,10 +1089,15 @@ Public Class FormExpedicao
                                 End If
                                 Preenchegrid = True
                                 bAchou = True
+                                Exit For
                             End If
                         End If
                     End With
                 Next
+
+                If bMaior AndAlso Not Preenchegrid Then
+                    MessageBox.Show(Me, "Quantidade Informada Maior que a Solicitada !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                End If
 
                 ' Shown only when no row of this product exists in the grid.
                 If Not bAchou Then
@@ -1130,7 +1142,7 @@ Public Class FormExpedicao
     End Function
 
     ''' <summary>
-    ''' True as soon as any grid row's met quantity differs from the loaded one for the same product
+    ''' True as soon as any grid row's met or ordered quantity differs from the loaded one for the same product
     ''' and sequence. Rows with no loaded match, such as split rows, are not counted.
     ''' </summary>
     Private Function VerificaItensOrc() As Boolean
@@ -1157,7 +1169,7 @@ Public Class FormExpedicao
                             ' matching the column types of _dtItens.
                             drItens = _dtItens.Select("COD_PRODUTO = '" & .Cells("COD_PRODUTO").Value & "' AND IDE_SEQFIS = " & .Cells("IDE_SEQFIS").Value)
                             If Not drItens Is Nothing AndAlso drItens.Length > 0 AndAlso _
-                                (drItens(0)("QTD_ATENDIDO") <> .Cells("QTD_ATENDIDO").Value) Then
+                                (drItens(0)("QTD_ATENDIDO") <> .Cells("QTD_ATENDIDO").Value OrElse drItens(0)("QTD_PEDIDO") <> .Cells("QTD_PEDIDO").Value) Then
                                 VerificaItensOrc = True
                                 Exit Function
                             End If
