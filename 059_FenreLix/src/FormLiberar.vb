@@ -54,13 +54,16 @@ Public Class FormLiberar
                 ' Doubling single quotes keeps the typed code inside the SQL literal.
                 If sMsg <> String.Empty Then Me._oComando.CommandText &= " AND COD_USUARIO_SISTEMA = '" & sMsg.Replace("'", "''") & "'" & vbNewLine
 
-                ' Both statements go in one command text. With no user typed, this one has no
-                ' WHERE and clears the login of every system user.
+                ' Both statements go in one command text. With no user typed, this one clears the
+                ' login of the system users logged into this store.
                 Me._oComando.CommandText &= " UPDATE TB_USUARIO_SISTEMA SET " & vbNewLine &
                                                " ID_MODULO_LOGADO = NULL," & vbNewLine &
                                                " COD_LOJA_LOGADO = NULL "
 
                 If sMsg <> String.Empty Then Me._oComando.CommandText &= " WHERE COD_USUARIO_SISTEMA = '" & sMsg.Replace("'", "''") & "'" & vbNewLine
+                If sMsg = String.Empty Then Me._oComando.CommandText &= " WHERE COD_LOJA_LOGADO = @CODLOJA" & vbNewLine
+                Me._oComando.Parameters.Clear()
+                Me._oComando.Parameters.AddWithValue("@CODLOJA", Almevik.ProPublicas.sCodLoja)
 
                 If Me._oAdo.GenericExecSqlNonQuery(Me._oComando, False, False, True, True) Then
 
