@@ -63,7 +63,7 @@ Public Class FormLote
             Me.F12Button.Enabled = False
             ' Cleared first so that pressing F12 again after a mismatch does not add the same
             ' batches twice.
-            _dtLote.Rows.Clear()
+            If _dtLote IsNot Nothing Then _dtLote.Rows.Clear()
             For i = 0 To Me.LoteDataGridView.RowCount - 1
                 With Me.LoteDataGridView.Rows(i)
                     ' Batches with zero taken are left out of the result. Example: requested 10
@@ -228,7 +228,6 @@ Public Class FormLote
                             If _iPosicao = 0 Then tx.SelectAll()
                             tx.SelectionStart = _iPosicao
                             Auxiliares.FormatVal.Valor(e, tx, False, iCasasQtd)
-                            _iPosicao += 1
 
                             .CurrentRow.Cells(.CurrentCell.ColumnIndex).Value = tx.Text
 
