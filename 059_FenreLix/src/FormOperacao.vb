@@ -367,6 +367,7 @@ Public Class FormOperacao
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro RelatoriosButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            RelatoriosButtonRedim.Enabled = True
         End Try
 
     End Sub
@@ -989,9 +990,9 @@ Public Class FormOperacao
                                         oNotaProduto.dFCPUF = 0
                                         oNotaProduto.dValorFCPUF = 0
 
-                                        ' Also rounded to an integer; a reduction of 33.33 becomes
-                                        ' 33.
-                                        oNotaProduto.dPER_REDUCAO = Convert.ToInt32(dtProdutoDados.Rows(0)("PER_REDUCAO"))
+                                        ' Kept as a decimal; a reduction of 33.33 stays
+                                        ' 33.33.
+                                        oNotaProduto.dPER_REDUCAO = CType(dtProdutoDados.Rows(0)("PER_REDUCAO"), Decimal)
 
                                     Else
                                         ' A product without a fiscal operation row also aborts the
