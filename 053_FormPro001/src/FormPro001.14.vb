@@ -151,7 +151,7 @@ Partial Public Class FormPro001
 
     Private Function VerificaLote() As Boolean
         Dim dsLoteEst As New DataSet
-        Dim _iQtdTotal As Integer = 0
+        Dim _iQtdTotal As Decimal = 0
         Dim _Lote As New Almevik.FormPrVcto
         Dim oEspera As New FrmShowAlert
         Try
