@@ -1443,15 +1443,13 @@ tentanovamente:
                             sbComando.Append("""installments""" & ":  [")
 
 
+                            bLimpaRow = False
                             For iParc As Integer = 0 To strSellin(i).strPagamento(iPag).strParcela.Count - 1
-                                bLimpaRow = False
                                 If strSellin(i).strPagamento(iPag).sCodPagto = strSellin(i).strPagamento(iPag).strParcela(iParc).sCodPagto Then
-                                    bLimpaRow = True
-                                    If sbComando.ToString.IndexOf("installment_number") >= 0 Then
-                                        If iParc > 0 Then
-                                            sbComando.Append(",")
-                                        End If
+                                    If bLimpaRow Then
+                                        sbComando.Append(",")
                                     End If
+                                    bLimpaRow = True
 
                                     sbComando.Append("    {" & vbNewLine & _
                                         "      ""installment_number"":" & strSellin(i).strPagamento(iPag).strParcela(iParc).iParcela & "," & vbNewLine & _
@@ -1655,15 +1653,13 @@ tentanovamente:
                         sbComando.AppendLine("""installments""" & ":  [" & vbNewLine)
 
 
+                        bLimpaRow = False
                         For iParc As Integer = 0 To strSellout.strPagamento(i).strParcela.Count - 1
-                            bLimpaRow = False
                             If strSellout.strPagamento(i).sCodPagto = strSellout.strPagamento(i).strParcela(iParc).sCodPagto Then
-                                bLimpaRow = True
-                                If sbComando.ToString.IndexOf("installment_number") >= 0 Then
-                                    If iParc > 0 Then
-                                        sbComando.Append(",")
-                                    End If
+                                If bLimpaRow Then
+                                    sbComando.Append(",")
                                 End If
+                                bLimpaRow = True
 
                                 sbComando.AppendLine("    {" & vbNewLine & _
                                     "      ""installment_number"":" & strSellout.strPagamento(i).strParcela(iParc).iParcela & "," & vbNewLine & _
