@@ -149,9 +149,12 @@ Public Class ClassSolleNixAPI
             oRequest.AddHeader("Authorization", "Bearer " & oIntegracoesDados.Chave)
             oRequest.AddParameter("application/json", sDadosEnvio, "application/json", ParameterType.RequestBody)
 
-            ' Execute reports transport failures in the response rather than throwing, so a failed
-            ' connection arrives as status 0 with empty content.
+            ' Execute reports transport failures in the response rather than throwing: they are
+            ' thrown here, so the catch below reports them with their cause.
             oResult = oClient.Execute(oRequest)
+            If oResult.ResponseStatus <> ResponseStatus.Completed AndAlso oResult.ErrorException IsNot Nothing Then
+                Throw oResult.ErrorException
+            End If
 
             oAPIRespostaRetorno.APIRestResult = oResult.Content
             oAPIRespostaRetorno.RetornoCodigo = oResult.StatusCode
