@@ -144,8 +144,8 @@ Public Class ClassConciliadoraAPI
             Dim oRequest As RestRequest = New RestRequest(Method.POST)
             Dim oClient As RestClient = New RestClient(New Uri(New Uri(oIntegracoesDados.URL), sURL))
 
-            ' Unlike the 15-second limit in Comunicar, this upload has no client timeout.
-            oClient.Timeout = -1
+            ' Same 15-second limit as in Comunicar.
+            oClient.Timeout = 15000
             oRequest.AddParameter("senha", oIntegracoesDados.Senha)
             oRequest.AddParameter("idEmpresa", oIntegracoesDados.ClientId)
             oRequest.AddFile("file", sFile, Nothing)
