@@ -319,7 +319,7 @@ Partial Public Class FormPre001
                         End If
                     End If
 
-                    If sUpdate.IndexOf(dr.Item("DSC_TABELA").ToString) < 0 Then
+                    If sUpdate.IndexOf(" UPDATE " & dr.Item("DSC_TABELA").ToString & " SET ") < 0 Then
                         sUpdate &= " UPDATE " & dr.Item("DSC_TABELA").ToString & " SET " & dr.Item("DSC_CAMPO_TABELA").ToString &
                                    " = '@" & dr.Item("DSC_CAMPO_TABELA").ToString & "' "
                     Else
