@@ -13,7 +13,7 @@ Partial Public Class FormInv006
     Private Sub DesNormal()
         ' The header style applies to every column added afterwards, including hidden ones, so it
         ' is set before the columns are created.
-        Dim FonteCabeca As New Font("Arial", 8, FontStyle.Bold)
+        Dim FonteCabeca As Font = FonteCab
         Try
             With ProdMovDataGridView
                 .ColumnHeadersDefaultCellStyle.Font = FonteCabeca
@@ -113,7 +113,7 @@ Partial Public Class FormInv006
     ''' </summary>
     Private Sub DesTrans()
         ' The header font is set first so that it also covers the columns added below.
-        Dim FonteCabeca As New Font("Arial", 8, FontStyle.Bold)
+        Dim FonteCabeca As Font = FonteCab
         Try
             With ProdMovDataGridView
                 .ColumnHeadersDefaultCellStyle.Font = FonteCabeca
