@@ -218,9 +218,9 @@ Partial Public Class FormCli010
 
             Else
                 sCodDepString = pesquisaDepString.Trim()
-                TorneRia.publica.sCodDependente = sCodDepString.Trim()
                 If objAUX.TestNumero(pesquisaDepString, "C"c, "S"c) Then
                     sCodDepString = Trim(pesquisaDepString)
+                    TorneRia.publica.sCodDependente = sCodDepString.Trim()
                     ' Disabled so the dependent code cannot change while the sub-dependent code is
                     ' asked for.
                     dependTextBox.Enabled = False
