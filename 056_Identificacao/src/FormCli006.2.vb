@@ -147,9 +147,9 @@ Partial Public Class FormCli006
             If f8Button.Enabled Then
                 f8Button.Enabled = False
 
-                cancelaOperacao(True)
-
                 f8Button.Enabled = True
+
+                cancelaOperacao(True)
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f8Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
