@@ -442,17 +442,17 @@ Partial Public Class FormCli006
     End Sub
 
     ''' <summary>
-    ''' Same check as on Enter, so leaving the field with the mouse or Tab is validated too.
+    ''' A typed birth date is checked when the field is left with the mouse or Tab.
     ''' </summary>
     Private Sub dt_nscMaskedTextBox_Validated(sender As Object, e As EventArgs) Handles dt_nscMaskedTextBox.Validated
         Try
 
-            If nr_celTextBox.Text.Replace("/", "") <> String.Empty AndAlso nr_celTextBox.Text.Replace("/", "") <> "" Then
+            If dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> String.Empty AndAlso dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> "" Then
                 If Me.VerdtNasc = True Then
                     nr_celTextBox.Focus()
 
                 Else
-                    dt_nscMaskedTextBox.Focus()
+                    BeginInvoke(New MethodInvoker(AddressOf dt_nscMaskedTextBox.Select))
                 End If
             End If
         Catch ex As Exception
