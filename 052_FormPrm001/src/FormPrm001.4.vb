@@ -313,7 +313,7 @@ Partial Public Class FormPrm001
 
                     .Columns.Add("Desconto", "% Desconto")
                     .Columns("Desconto").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                    .Columns("Desconto").ValueType = Type.GetType("Decimal")
+                    .Columns("Desconto").ValueType = GetType(Decimal)
                     .Columns("Desconto").Width = 80
 
                     .Columns.Add(chkColumn)
