@@ -449,7 +449,7 @@ SAI:
                             End If
 
                             If ProdutoDataGridView.Rows(_iLinha).Cells(10).Value > 99.99 Then
-                                ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value = 99.99
+                                ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 99.99
                                 ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = True
                             ElseIf ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 0 OrElse ProdutoDataGridView.Rows(_iLinha).Cells(11).Value = 0 Then
                                 ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = EcommCheckBox.Checked
