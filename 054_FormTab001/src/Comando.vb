@@ -220,7 +220,7 @@ Public Class Comando
     Public Shared Function DetalheProdutoDelete() As String
         Try
             DetalheProdutoDelete = "DELETE  TB_PRODUTO_DETALHE " &
-                                   " WHERE  COD_PRODUTO_DETALHE=@CODPRODUTODETALHE "
+                                   " WHERE  COD_DETALHE=@CODDETALHE "
 
         Catch ex As Exception
             DetalheProdutoDelete = String.Empty
