@@ -380,6 +380,7 @@ Partial Public Class FormTab001
 
                         _drPesquisa = Nothing
                         _drPesquisa = _oBrownser.drPesquisa
+                        _oBrownser.Dispose()
 
                         If Not _drPesquisa Is Nothing Then
                             Me.PreencheTela()
