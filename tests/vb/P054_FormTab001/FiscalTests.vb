@@ -25,7 +25,7 @@ Namespace P054
 
         ''' <summary>
         ''' Opens the screen on a classification of its own, with no operation yet or (bVenda) with its sale
-        ''' operation (CPF buyer inside the state, taxed 18% under CFOP 5102), plays aPassos and checks the database.
+        ''' operation (CPF buyer inside the state, taxed 18% under CFOP 5102, reduced 10% and 5% ST), plays aPassos and checks the database.
         ''' </summary>
         Private Sub Abrir(ByVal bVenda As Boolean, ByVal aPassos() As Roteiro.Passo, ByVal verificar As Action(Of Programa), Optional ByVal sProduto As String = "")
             Using oPrograma As New Programa(oBanco, sLoja)
@@ -35,9 +35,9 @@ Namespace P054
                 sCodClasse = CStr(oPrograma.Executar(StringConexao.CodClassfis()).Rows(0)("Codigo"))
                 oPrograma.Executar("INSERT INTO TB_CLASSIFICACAO (COD_CLASSIFICACAO, DSC_CLASSIFICACAO, DTA_ULT_ALTERACAO) VALUES (@COD, @DSC, GETDATE())", "@COD", sCodClasse, "@DSC", sClasse)
                 If bVenda Then
-                    oPrograma.Executar("INSERT INTO TB_OPERACAO_FISCAL (COD_CLASSIFICACAO, IDE_CFOP, COD_TRIBUTACAO, PER_TRIBUTACAO, COD_SITUACAO, PER_SITUACAO, FLG_TIPO_OPERACAO, FLG_OPERACAO, FLG_CGCPF, FLG_ESTADO, " &
+                    oPrograma.Executar("INSERT INTO TB_OPERACAO_FISCAL (COD_CLASSIFICACAO, IDE_CFOP, COD_TRIBUTACAO, PER_TRIBUTACAO, COD_SITUACAO, PER_SITUACAO, PER_REDUCAO, PER_REDUCAOST, FLG_TIPO_OPERACAO, FLG_OPERACAO, FLG_CGCPF, FLG_ESTADO, " &
                                        "COD_LOJA, VLR_IPI, DSC_OPERACAO, FLG_DEFAULT, FLG_PRINCIPAL, PER_DESONERADO, FLG_DESONERADO, DTA_ULT_ALTERACAO) " &
-                                       "SELECT @COD, IDE_CFOP, 'T', 18, '000', 0, 'V', 'S', 'N', 'D', @LOJA, 0, 'VENDA CONSUMIDOR', 'N', 'N', 0, '0', GETDATE() FROM TB_CFOP WHERE COD_CFOP = '5102'",
+                                       "SELECT @COD, IDE_CFOP, 'T', 18, '000', 0, 10, 5, 'V', 'S', 'N', 'D', @LOJA, 0, 'VENDA CONSUMIDOR', 'N', 'N', 0, '0', GETDATE() FROM TB_CFOP WHERE COD_CFOP = '5102'",
                                        "@COD", sCodClasse, "@LOJA", sLoja)
                 End If
                 Try
@@ -131,6 +131,25 @@ Namespace P054
                                     End Sub),
                           Roteiro.Aviso("Confirma Alterações?", "Yes")},
                   Sub(p) Assert.Equal(12D, CDec(p.Executar("SELECT PER_TRIBUTACAO FROM TB_OPERACAO_FISCAL WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)(0))))
+        End Sub
+
+        ''' <summary>The loaded operation's description changed and saved: the reductions, which the screen does not show, stay as stored.</summary>
+        <Fact>
+        Public Sub AlteracaoGuardaAsReducoes()
+            Abrir(True, {Classe(),
+                          Carregada(Sub(f)
+                                        Roteiro.Controle(Of TextBox)(f, "DescricaotextBox").Text = "VENDA BALCAO"
+                                        Roteiro.Tecla(f, Keys.F12)
+                                        f.DialogResult = DialogResult.Cancel
+                                    End Sub),
+                          Roteiro.Aviso("Confirma Alterações?", "Yes")},
+                  Sub(p)
+                      With p.Executar("SELECT DSC_OPERACAO, PER_REDUCAO, PER_REDUCAOST FROM TB_OPERACAO_FISCAL WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)
+                          Assert.Equal("VENDA BALCAO", .Item("DSC_OPERACAO"))
+                          Assert.Equal(10D, CDec(.Item("PER_REDUCAO")))
+                          Assert.Equal(5D, CDec(.Item("PER_REDUCAOST")))
+                      End With
+                  End Sub)
         End Sub
 
         ''' <summary>Opened from a product, the sale operation marked principal and saved for that product alone: the operation is the classification's principal.</summary>
