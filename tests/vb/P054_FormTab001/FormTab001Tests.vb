@@ -109,6 +109,27 @@ Namespace P054
             Assert.Equal("TIPO TESTE", CStr(Assert.Single(dt.Rows.Cast(Of DataRow))(0)).Trim)
         End Sub
 
+        ''' <summary>In the search's list a click on a column header sorts it: the list stays open and no row is taken.</summary>
+        <Fact>
+        Public Sub CliqueNoCabecalhoNaoEscolhe()
+            Dim oCmd As New GenericCommand("INSERT INTO TB_GRUPO (COD_GRUPO, DSC_GRUPO, DTA_ULT_ALTERACAO) VALUES (@COD, 'GRUPO TESTE', GETDATE())", oCn)
+            oCmd.Parameters.AddWithValue("@COD", sCodigo)
+            Assert.True(oSql.GenericExecSqlNonQuery(oCmd, False))
+            Abrir(Passos.Em(Of FormTab001.FormTab001)(
+                      Sub(oForm)
+                          Dim oCombo = Passos.Controle(Of ComboBox)(oForm, "TabelaComboBox")
+                          oCombo.SelectedValue = Tab.Grupo_de_Clientes
+                          Passos.Tecla(oCombo, Keys.Enter)
+                      End Sub),
+                  Passos.Em(Of FormTab001.FormBrowser)(
+                      Sub(oForm)
+                          Dim oGrade = Passos.Controle(Of DataGridView)(oForm, "BrowserDataGridView")
+                          GetType(Control).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oGrade, {New MouseEventArgs(MouseButtons.Left, 1, 20, 5, 0)})
+                      End Sub),
+                  Passos.Em(Of FormTab001.FormBrowser)(Sub(oForm) oForm.DialogResult = DialogResult.Cancel),
+                  Fechar())
+        End Sub
+
         <Fact>
         Public Sub NaoConfirmarNaoGrava()
             Abrir(Novo(Tab.Grupo_de_Clientes, "GRUPO TESTE"),
