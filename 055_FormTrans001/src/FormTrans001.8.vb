@@ -41,9 +41,12 @@ Partial Public Class FormTrans001
                     sCodProduto = .Rows(l).Item("COD_PRODUTO").ToString
                     If dEstoque > 0 Then
                         ' Unit cost is pack price divided by pack size, e.g. 12.00 / 6 = 2.00. A
-                        ' pack size of zero raises an exception. The Catch below then reports it,
-                        ' and no table is added.
-                        dPMU = .Rows(l).Item("VALOR_COMPRA") / .Rows(l).Item("QTA_EMBALAGEM")
+                        ' pack size of zero or less leaves the pack price, as NecessidadeLojas does.
+                        If .Rows(l).Item("QTA_EMBALAGEM") > 0 Then
+                            dPMU = .Rows(l).Item("VALOR_COMPRA") / .Rows(l).Item("QTA_EMBALAGEM")
+                        Else
+                            dPMU = .Rows(l).Item("VALOR_COMPRA")
+                        End If
                         dEmbalagem = .Rows(l).Item("QTA_PENDENTE")
                         dQtdAjuste = .Rows(l).Item("QTA_DEMANDA_CALCULADA") - dEstoque
                         dQtdAjuste2 = .Rows(l).Item("QTA_DEMANDA_INFORMADA") - dEstoque
