@@ -1138,14 +1138,14 @@ Public Class ClassComando
                     " DTA_ORCAMENTO=NULL, " & vbNewLine & _
                     " DTA_ULT_ALTERACAO=GETDATE() " & vbNewLine & _
                     " WHERE  " & vbNewLine & _
-                    " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS " & vbNewLine & _
-                    " WHERE " & vbNewLine & _
+                    " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O " & vbNewLine & _
+                    " WHERE O.NRO_ORCAMENTO = TB_CARTAO_ORCAMENTO.NRO_ORCAMENTO AND O.DTA_ORCAMENTO = TB_CARTAO_ORCAMENTO.DTA_ORCAMENTO AND " & vbNewLine & _
                     " STS_ORCAMENTO IN('U','X') AND " & vbNewLine & _
                     " COD_LOJA='" & sCodloja & "' AND  " & vbNewLine & _
                     " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') " & vbNewLine
         DeletaOrcamentoUso = DeletaOrcamentoUso & " DELETE TB_ENTREGAS " & vbNewLine & _
                     " WHERE " & vbNewLine & _
-                    " NRO_ORCAMENTO IN (SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS  WHERE " & vbNewLine & _
+                    " EXISTS (SELECT 1 FROM TB_ORCAMENTOS O WHERE O.NRO_ORCAMENTO = TB_ENTREGAS.NRO_ORCAMENTO AND O.DTA_ORCAMENTO = TB_ENTREGAS.DTA_ORCAMENTO AND " & vbNewLine & _
                     " STS_ORCAMENTO IN('U','X') AND " & vbNewLine & _
                     " COD_LOJA= '" & sCodloja & "' AND  " & vbNewLine & _
                     " DTA_ORCAMENTO <= '" & sDtaOrcamento & "') AND " & vbNewLine & _
