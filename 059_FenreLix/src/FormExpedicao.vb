@@ -1073,6 +1073,7 @@ Public Class FormExpedicao
                                     End If
                                     Preenchegrid = True
                                     bAchou = True
+                                    Exit For
                                 Else
                                     bAchou = True
                                     bMaior = True
