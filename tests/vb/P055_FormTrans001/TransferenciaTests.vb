@@ -20,6 +20,8 @@ Namespace P055
         Private Const Dipirona As String = "5500001"
         Private Const Paracetamol As String = "5500002"
         Private ReadOnly oBanco As StandIn
+        ''' <summary>The pack size of both products in both stores.</summary>
+        Private dEmbalagem As Decimal = 1D
 
         Public Sub New(ByVal oFixture As StandIn)
             oBanco = oFixture
@@ -38,9 +40,9 @@ Namespace P055
                                "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN (@DIP, @PAR) DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN (@DIP, @PAR) " &
                                "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@DIP, 'TRANSF DIPIRONA', 'UN'), (@PAR, 'TRANSF PARACETAMOL', 'UN') " &
                                "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_ESTOQUE_MINIMO, QTA_EMBALAGEM, VALOR_COMPRA, VALOR_PMU, VALOR_VENDA, STATUS_PRODUTO, DTA_ULTIMA_VENDA) " &
-                               "VALUES ('551', @DIP, @EST, 10, 1, 10, 10, 15, 'A', '20200101'), ('552', @DIP, 5, 20, 1, 10, 10, 15, 'A', '20200101'), " &
-                               "('551', @PAR, @EST, 5, 1, 4, 4, 7.25, 'A', '20200101'), ('552', @PAR, 0, 40, 1, 4, 4, 7.25, 'A', '20200101')",
-                               "@DIP", Dipirona, "@PAR", Paracetamol, "@EST", dEstoque551)
+                               "VALUES ('551', @DIP, @EST, 10, @EMB, 10, 10, 15, 'A', '20200101'), ('552', @DIP, 5, 20, @EMB, 10, 10, 15, 'A', '20200101'), " &
+                               "('551', @PAR, @EST, 5, @EMB, 4, 4, 7.25, 'A', '20200101'), ('552', @PAR, 0, 40, @EMB, 4, 4, 7.25, 'A', '20200101')",
+                               "@DIP", Dipirona, "@PAR", Paracetamol, "@EST", dEstoque551, "@EMB", dEmbalagem)
                 Roteiro.Durante(Function()
                                     Call New FormTrans001.Transferencia().Inicializa(Nothing)
                                     Return True
@@ -111,6 +113,22 @@ Namespace P055
             Next
             Assert.Equal({Dipirona & "|1|15|10", Paracetamol & "|2|25|4"},
                          dtItem.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r("COD_PRODUTO").ToString.Trim, r("IDE_SEQFIS"), CDbl(r("QTD_PEDIDO")), CDbl(r("VLR_COMPRA")))).ToArray)
+        End Sub
+
+        ''' <summary>
+        ''' The products registered in both stores with no pack size (0): the need and the cost are taken in
+        ''' units, and the suggestion is the one of packs of one.
+        ''' </summary>
+        <Fact>
+        Public Sub ProdutoSemEmbalagemDaAMesmaSugestao()
+            Dim aSugestao As String() = Nothing
+            dEmbalagem = 0D
+            Abrir(30D, Lojas(), Selecao(),
+                  Tela(Sub(f)
+                           aSugestao = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("LOJAOR").Value, r.Cells("LOJADEST").Value, CDbl(r.Cells("QTD_PEDIDO").Value), r.Cells("Sel").Value)).ToArray
+                           Roteiro.Tecla(f, Keys.F9)
+                       End Sub))
+            Assert.Equal({"552|551|15|True", "Descarte/Promoção|551|5|False", "552|551|25|True", "Descarte/Promoção|551|0|False"}, aSugestao)
         End Sub
 
         ''' <summary>
