@@ -121,6 +121,27 @@ Namespace P059
         End Sub
 
         ''' <summary>
+        ''' Product 5903 with no batch in stock: the unit checked goes in without a batch, and the items saved
+        ''' on leaving carry the net value of what was met, one unit at 5,00.
+        ''' </summary>
+        <Fact>
+        Public Sub ExpedicaoSemLoteGravaOValorLiquidoDoAtendido()
+            OrcamentoDoBalcao()
+            oLoja.Executa("DELETE FROM TB_LOTE WHERE COD_PRODUTO = '5903'")
+            Expede(0, Passos.Em(Of FormExpedicao)(Sub(f)
+                                                      Passos.Controle(Of TextBox)(f, "ProdutoTextBox").Text = "5903"
+                                                      Passos.Tecla(Passos.Controle(Of TextBox)(f, "ProdutoTextBox"), Keys.Enter)
+                                                  End Sub),
+                   Passos.Em(Of FormExpedicao)(Sub(f) Passos.Tecla(f, Keys.F9)),
+                   Passos.Responde("Abandonar Conferência ?", "Yes"),
+                   Passos.Responde("Grava as Alterações ?", "Yes"),
+                   Passos.Em(Of FormExpedicao)(Sub(f) Passos.Tecla(f, Keys.F9)))
+            Dim drItem As DataRow = oLoja.Ler("SELECT QTD_ATENDIDO, VLR_LIQUIDO FROM TB_ITENS_ORCAMENTO WHERE NRO_ORCAMENTO = '0005903'").Rows(0)
+            Assert.Equal(1D, CDec(drItem("QTD_ATENDIDO")))
+            Assert.Equal(5D, CDec(drItem("VLR_LIQUIDO")))
+        End Sub
+
+        ''' <summary>
         ''' The quote once sold with an NF-e (status "Q", its sale pointing at note 4567 carried by
         ''' RAPIDO SUL in 3 volumes): Expedição shows it read-only, and F7 opens the note's volume
         ''' labels (002) with the carrier and the volumes of the note.
