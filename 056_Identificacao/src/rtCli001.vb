@@ -905,6 +905,7 @@ Public Class rtCli001
                                 fCli001.sNomeIden = cliTextBox.Text
 
                                 fCli001.ShowDialog(Me)
+                                fCli001.Dispose()
                             Else
                                 cliTextBox.Select()
                             End If
@@ -1012,7 +1013,7 @@ Public Class rtCli001
                         ElseIf TorneRia.publica.oDepDataRow("FLAG_BLOQUEIO") = "B" Then
                             If AutorizarClienteBloqueado(Almevik.ProPublicas.sUser, Auxiliares.Publicas.drEmpresa("COD_LOJA"), True) Then
 
-                                Diversos.pesquisaDepDep(_sCodClienteString, _sCodDependente, String.Empty, TorneRia.publica.oDepDepDataRow, Conexao.GenericCommand.GenericConnection, Me._oADO, _temDepDep, "")
+                                Diversos.pesquisaDepDep(TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString, _sCodDependente, String.Empty, TorneRia.publica.oDepDepDataRow, Conexao.GenericCommand.GenericConnection, Me._oADO, _temDepDep, "")
 
                                 If TorneRia.publica.oDepDepDataRow IsNot Nothing Then
                                     _oPub.StructureManager("I", "E", TorneRia.publica.oDepDepDataRow)
@@ -1023,6 +1024,8 @@ Public Class rtCli001
                                 obsTextBox.Enabled = True
                                 obsTextBox.Focus()
                             Else
+                                TorneRia.publica.oDepDataRow = Nothing
+                                f12Button.Enabled = False
                                 depTextBox.Select()
                             End If
                         Else
@@ -1034,7 +1037,7 @@ Public Class rtCli001
                         If TorneRia.publica.oDepDataRow("FLAG_BLOQUEIO") = "B" Then
                             If AutorizarClienteBloqueado(Almevik.ProPublicas.sUser, Auxiliares.Publicas.drEmpresa("COD_LOJA"), True) Then
 
-                                Diversos.pesquisaDepDep(_sCodClienteString, _sCodDependente, String.Empty, TorneRia.publica.oDepDepDataRow, Conexao.GenericCommand.GenericConnection, Me._oADO, _temDepDep, "")
+                                Diversos.pesquisaDepDep(TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString, _sCodDependente, String.Empty, TorneRia.publica.oDepDepDataRow, Conexao.GenericCommand.GenericConnection, Me._oADO, _temDepDep, "")
 
                                 If TorneRia.publica.oDepDepDataRow IsNot Nothing Then
                                     _oPub.StructureManager("I", "E", TorneRia.publica.oDepDepDataRow)
@@ -1054,7 +1057,7 @@ Public Class rtCli001
                             TorneRia.publica.oDepDataRow = dr
                             dr = Nothing
 
-                            Diversos.pesquisaDepDep(_sCodClienteString, TorneRia.publica.oDepDataRow("COD_CONSUMIDOR"), String.Empty, TorneRia.publica.oDepDepDataRow, Conexao.GenericCommand.GenericConnection, Me._oADO, _temDepDep, "")
+                            Diversos.pesquisaDepDep(TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString, TorneRia.publica.oDepDataRow("COD_CONSUMIDOR"), String.Empty, TorneRia.publica.oDepDepDataRow, Conexao.GenericCommand.GenericConnection, Me._oADO, _temDepDep, "")
                             If TorneRia.publica.oDepDepDataRow IsNot Nothing Then
                                 _oPub.StructureManager("I", "E", TorneRia.publica.oDepDepDataRow)
                                 PreencheForm("E")
