@@ -35,6 +35,8 @@ Partial Public Class FormCli005
             frmAcomp001.ShowDialog(Me)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro f5Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            frmAcomp001.Dispose()
         End Try
     End Sub
 
@@ -53,6 +55,7 @@ Partial Public Class FormCli005
             MessageBox.Show(Me, ex.Message, "Erro f6Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             F6Button.Enabled = True
+            frmObs001.Dispose()
         End Try
     End Sub
     '-----------------------------------------------------------------------------
