@@ -247,6 +247,13 @@ Public Class FormPremio
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The rewards are ticked by code alone (Marcar): no cell opens an editing box.
+    ''' </summary>
+    Private Sub PremioDataGridView_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles PremioDataGridView.CellBeginEdit
+        e.Cancel = True
+    End Sub
+
     Private Sub PremioDataGridView_KeyDown(sender As Object, e As KeyEventArgs) Handles PremioDataGridView.KeyDown
         Try
             If PremioDataGridView.Rows.Count > 0 AndAlso e.KeyCode = Keys.Space Then
