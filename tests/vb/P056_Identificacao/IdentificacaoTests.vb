@@ -297,6 +297,33 @@ Namespace P056
             Assert.StartsWith("Você Possui 150", sPontos)
         End Sub
 
+        ''' <summary>
+        ''' On the prizes screen the arrow keys only move along the rewards and the space bar ticks the current one: F12
+        ''' redeems that reward alone and saves the points left.
+        ''' </summary>
+        <Fact>
+        Public Sub SoOPremioMarcadoComEspacoEResgatado()
+            Cliente("5610", "JOSE PREMIOS", 1, "A")
+            oLoja.Executa("UPDATE TB_CLIENTE SET FLAG_MILHAGEM = 'S' WHERE COD_CLIENTE = '5610' DELETE FROM TB_BRINDE_PREMIO WHERE IDE_BRINDE IN (SELECT IDE_BRINDE FROM TB_BRINDE WHERE COD_CLIENTE = '5610') " &
+                          "DELETE FROM TB_BRINDE WHERE COD_CLIENTE = '5610' " &
+                          "INSERT INTO TB_BRINDE (COD_CLIENTE, COD_CONSUMIDOR, QTD_PONTO) VALUES ('5610', '', 150) DELETE FROM TB_MILHAGEM_PREMIO " &
+                          "INSERT INTO TB_MILHAGEM_PREMIO (COD_MILHAGEM_PREMIO, DSC_MILHAGEM_PREMIO, QTD_MILHAGEM_PREMIO) VALUES ('561', 'CANETA', 50) " &
+                          "INSERT INTO TB_MILHAGEM_PREMIO (COD_MILHAGEM_PREMIO, DSC_MILHAGEM_PREMIO, QTD_MILHAGEM_PREMIO) VALUES ('562', 'CANECA', 100)")
+            Dim bResgatou As Boolean = False
+            Identifica(Function(f)
+                           If f.GetType().Name <> "FormPremio" OrElse bResgatou Then Return False
+                           ' The rewards grid holds the focus as the screen opens.
+                           Teclado.Tecla(f, "Down", "space", "F12")
+                           bResgatou = True
+                           Return True
+                       End Function,
+                       Digita("5610"),
+                       Function(w) bResgatou)
+            Dim dtResgates As DataTable = oLoja.Ler("SELECT COD_BRINDE_PREMIO FROM TB_BRINDE_PREMIO WHERE IDE_BRINDE IN (SELECT IDE_BRINDE FROM TB_BRINDE WHERE COD_CLIENTE = '5610')")
+            Assert.Equal({"562"}, dtResgates.Rows.Cast(Of DataRow).Select(Function(dr) dr("COD_BRINDE_PREMIO").ToString).ToArray)
+            Assert.Equal(50D, CDec(oLoja.Ler("SELECT QTD_PONTO FROM TB_BRINDE WHERE COD_CLIENTE = '5610'").Rows(0)(0)))
+        End Sub
+
     End Class
 
 End Namespace
