@@ -33,6 +33,34 @@ Namespace P056
             Assert.Equal("5606", TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString.Trim)
         End Sub
 
+        ''' <summary>
+        ''' A birth date that is no date is refused as Enter leaves the field, though the cell phone that follows is
+        ''' still empty; the date typed again passes.
+        ''' </summary>
+        <Fact>
+        Public Sub DataDeNascimentoInvalidaRecusada()
+            Cliente("5611", "BETO DATA", 1, "A")
+            Dim oTela As New Identificacao.FormCli005 With {._sOnline = False}
+            Dim Digita As Func(Of String, Action(Of Form)) = Function(sData) Sub(f)
+                                                                                 Dim oData As Control = Controle(Of Control)(f, "dt_nscMaskedTextBox")
+                                                                                 Teclado.Clica(oData, oData.ClientRectangle)
+                                                                                 Teclado.Tecla(f, "End", "shift+Home", "BackSpace")
+                                                                                 Teclado.Digita(f, sData)
+                                                                                 Teclado.Tecla(f, "Return")
+                                                                             End Sub
+            Durante(Function() oTela.ShowDialog(),
+                    New Passo With {.Quando = Function(f) f Is oTela AndAlso Controle(Of Control)(f, "clienteTextBox").Enabled,
+                                    .Faz = Sub(f)
+                                               Teclado.Digita(f, "5611")
+                                               Teclado.Tecla(f, "Return")
+                                           End Sub},
+                    New Passo With {.Quando = Function(f) f Is oTela AndAlso Controle(Of Control)(f, "dt_nscMaskedTextBox").Enabled, .Faz = Digita("31/02/2020")},
+                    Aviso("Data inválida."),
+                    Na(oTela, Digita("28/02/2020")),
+                    Na(oTela, Sub(f) Teclado.Tecla(f, "F9")))
+            Assert.True(oTela._bSair)
+        End Sub
+
     End Class
 
 End Namespace
