@@ -322,9 +322,10 @@ Partial Public Class FormInv006
                                             If _drProduto IsNot Nothing Then
                                                 ' IndexOf returns -1 when the product row has no
                                                 ' STATUS_DESTINO column, so the activation check is
-                                                ' skipped for such rows.
+                                                ' skipped for such rows, as it is for a product the
+                                                ' destination store has no stock row of (NULL).
                                                 If _drProduto.Table.Columns.IndexOf("STATUS_DESTINO") >= 0 Then
-                                                    If _drProduto("STATUS_DESTINO") <> "A" Then
+                                                    If _drProduto("STATUS_DESTINO") IsNot DBNull.Value AndAlso _drProduto("STATUS_DESTINO") <> "A" Then
                                                         MessageBox.Show(Me,
                                                                         "Produto " & _drProduto("COD_PRODUTO") & " " & sDescricao & "." & vbNewLine & "Será ATIVADO Para Receber a Transferência de Estoque !",
                                                                         "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -155,9 +155,12 @@ Namespace P048
                   End Sub)
         End Sub
 
-        ''' <summary>A transfer to another store: the store picked from the list, 5 units leave this one's stock as a transfer item.</summary>
-        <Fact>
-        Public Sub TransferenciaParaOutraLoja()
+        ''' <summary>
+        ''' A transfer to another store: the store picked from the list, 5 units leave this one's stock as a transfer item,
+        ''' also of a product the other store has no stock row of.
+        ''' </summary>
+        <Theory, InlineData(True), InlineData(False)>
+        Public Sub TransferenciaParaOutraLoja(ByVal bEstoqueNoDestino As Boolean)
             Abrir(True, {Tela(Sub(f)
                                   ' Mono validates the store field when the store list takes the focus, which Windows doesn't do.
                                   Roteiro.Controle(Of TextBox)(f, "CodigoTextBox").CausesValidation = False
@@ -181,7 +184,8 @@ Namespace P048
                           Assert.Equal("T", .Item("FLG_MOVIMENTACAO"))
                           Assert.Equal("S", .Item("FLG_OPERACAO"))
                       End With
-                  End Sub)
+                  End Sub,
+                  Sub(p) If Not bEstoqueNoDestino Then p.Executar("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_LOJA = @LOJA + 'D'", "@LOJA", sLoja))
         End Sub
 
         ''' <summary>
