@@ -721,8 +721,6 @@ Public Class FormPrLote
                     ' QTD holds the typed quantity, not the stock. A batch that is not found is
                     ' still saved, with empty dates.
                     dtLote.Rows.Add(dQta, sLote, sVenc, sFab)
-                Else
-                    Continue For
                 End If
             Next
         Catch ex As Exception

@@ -274,7 +274,6 @@ Public Class FormVisualiza
                                 DadosDataGridView.Columns("MARGEM").ValueType = GetType(System.Decimal)
                                 sColunasGrid &= "MARGEM" & ";"
                                 DadosDataGridView.Columns("MARGEM").Visible = False
-                                DadosDataGridView.Columns("MARGEM").ValueType = GetType(System.Decimal)
                             Case "CADASTRO_VENDA"
                                 DadosDataGridView.Columns.Add("CADASTRO_VENDA", "CADASTRO VENDA")
                                 DadosDataGridView.Columns("CADASTRO_VENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -289,7 +288,6 @@ Public Class FormVisualiza
                                 DadosDataGridView.Columns("VALOR_COMPRA").ValueType = GetType(System.Decimal)
                                 sColunasGrid &= "VALOR_COMPRA" & ";"
                                 iColunas = iColunas + 100
-                                DadosDataGridView.Columns("VALOR_COMPRA").ValueType = GetType(System.Decimal)
                             Case "VALOR_VENDA"
                                 DadosDataGridView.Columns.Add("VALOR_VENDA", "VENDA")
                                 DadosDataGridView.Columns("VALOR_VENDA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
@@ -297,7 +295,6 @@ Public Class FormVisualiza
                                 DadosDataGridView.Columns("VALOR_VENDA").ValueType = GetType(System.Decimal)
                                 sColunasGrid &= "VALOR_VENDA" & ";"
                                 iColunas = iColunas + 100
-                                DadosDataGridView.Columns("VALOR_VENDA").ValueType = GetType(System.Decimal)
                             Case "FIXA"
                                 DadosDataGridView.Columns.Add("FIXA", "F")
                                 DadosDataGridView.Columns("FIXA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter

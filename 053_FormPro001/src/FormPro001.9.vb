@@ -340,9 +340,9 @@ Partial Public Class FormPro001
                                     Lote = True
                                 End If
                             End If
+                        Else
+                            Lote = True
                         End If
-
-                        If Not bRet Then Lote = True
 
                     Else
                         ' Totals differ, so Lote stays False and nothing is written.

@@ -936,7 +936,6 @@ Public Class FormExpedicao
         Dim sCodLote As String = New String(String.Empty)
         Dim bAchou As Boolean
         Dim dVlrLiq As Decimal = New Decimal
-        Dim bMaior As Boolean
         Try
             Preenchegrid = False
             If Not drProd Is Nothing Then
@@ -1076,7 +1075,6 @@ Public Class FormExpedicao
                                     Exit For
                                 Else
                                     bAchou = True
-                                    bMaior = True
                                 End If
                             Else
                                 If MessageBox.Show(Me, "Deseja Zerar a Quantidade do Produto " & drProd("DSC_PRODUTO").ToString() & "?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
@@ -1096,7 +1094,8 @@ Public Class FormExpedicao
                     End With
                 Next
 
-                If bMaior AndAlso Not Preenchegrid Then
+                ' A row of the product found without a fill means the quantity fitted in none.
+                If bAchou AndAlso Not Preenchegrid Then
                     MessageBox.Show(Me, "Quantidade Informada Maior que a Solicitada !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
 
