@@ -653,7 +653,6 @@ Public Class ClassFiscal
     ''' </summary>
     Private Shared Sub VerificaClassificacao(sDscClas As String, ByRef drClasfis As DataRow)
         Dim dtTable As New DataTable
-        Dim oFrmBrowsePrd As New FormbrowsePrd
         Dim oQuery As New GenericCommand
         Dim oFrmClassFis As New FormTab001.AlterForm
         Try
@@ -699,7 +698,6 @@ Public Class ClassFiscal
             Throw New Exception("VerificaClassificacao" & vbCrLf & ex.Message)
         Finally
             oFrmClassFis.Dispose()
-            oFrmBrowsePrd.Dispose()
         End Try
     End Sub
 

@@ -345,7 +345,7 @@ Partial Public Class FormCli005
 
     Private Sub dt_nscMaskedTextBox_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dt_nscMaskedTextBox.Validated
         Try
-            If dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> String.Empty AndAlso dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> "" Then
+            If dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> String.Empty Then
                 If VerdtNasc() = True Then
                     nr_celTextBox.Focus()
                 Else

@@ -255,7 +255,7 @@ Partial Public Class FormCli005
 
                             ' A new FormPremio is built each time. ShowDialog is modal, so
                             ' AlterarCor runs only after the dialog closes.
-                            If _frmMilhas IsNot Nothing Then _frmMilhas.Dispose()
+                            _frmMilhas.Dispose()
                             _frmMilhas = New FormPremio
 
                             _frmMilhas._sCodCliente = publica.oCliDataRow.Item("COD_CLIENTE").ToString

@@ -151,7 +151,7 @@ Partial Public Class FormCli006
                                 ' "S", and it is modal.
                                 If oCliDataRow("flag_milhagem").ToString() = "S" Then
                                     If oCliDataRow("COD_TIPO_CLIENTE") = Auxiliar.tipoClienteEnum.ClisitefSemCGC Then
-                                        If _frmMilhas IsNot Nothing Then _frmMilhas.Dispose()
+                                        _frmMilhas.Dispose()
                                         _frmMilhas = New FormPremio
                                         _frmMilhas._sCodCliente = oCliDataRow("COD_CLIENTE").ToString()
                                         _frmMilhas._sNomeCliente = oCliDataRow("NOME_FANTASIA").ToString()

@@ -173,7 +173,7 @@ Partial Public Class FormCli006
 						' It runs again on every "D" fill for a dependent with the flag. Customer
 						' code and name come from publica.oCliDataRow, not from this row.
 						If .Item("FLAG_MILHAGEM").ToString() = "S" Then
-							If _frmMilhas IsNot Nothing Then _frmMilhas.Dispose()
+							_frmMilhas.Dispose()
 							_frmMilhas = New FormPremio
 							_frmMilhas._sCodCliente = publica.oCliDataRow("COD_CLIENTE").ToString()
 							_frmMilhas._sNomeCliente = publica.oCliDataRow("NOME_FANTASIA").ToString()

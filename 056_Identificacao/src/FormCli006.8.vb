@@ -447,7 +447,7 @@ Partial Public Class FormCli006
     Private Sub dt_nscMaskedTextBox_Validated(sender As Object, e As EventArgs) Handles dt_nscMaskedTextBox.Validated
         Try
 
-            If dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> String.Empty AndAlso dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> "" Then
+            If dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> String.Empty Then
                 If Me.VerdtNasc = True Then
                     nr_celTextBox.Focus()
 

@@ -380,7 +380,7 @@ Partial Public Class FormCli010
     End Sub
     Private Sub dt_nscMaskedTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles dt_nscMaskedTextBox.Validated
         Try
-            If dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> String.Empty AndAlso dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> "" Then
+            If dt_nscMaskedTextBox.Text.Replace("/", "").Trim() <> String.Empty Then
                 If VerdtNasc() Then
                     nr_celTextBox.Focus()
                 Else

@@ -351,7 +351,7 @@ Partial Public Class FormCli010
                                     ' The rewards dialog opens only for normal customers with
                                     ' FLAG_MILHAGEM "S" and only while _bFidelidade is False.
                                     If publica.oCliDataRow.Item("flag_milhagem").ToString = "S" AndAlso publica.oCliDataRow.Item("COD_TIPO_CLIENTE") = Auxiliar.tipoClienteEnum.NORMAL AndAlso _bFidelidade = False Then
-                                        If _frmMilhas IsNot Nothing Then _frmMilhas.Dispose()
+                                        _frmMilhas.Dispose()
                                         _frmMilhas = New FormPremio
                                         _frmMilhas._sCodCliente = publica.oCliDataRow.Item("COD_CLIENTE").ToString
                                         _frmMilhas._sNomeCliente = publica.oCliDataRow.Item("NOME_FANTASIA").ToString

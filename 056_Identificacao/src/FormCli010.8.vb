@@ -231,9 +231,7 @@ Partial Public Class FormCli010
                                                 ' A new FormPremio is created on every qualifying
                                                 ' fill. ShowDialog blocks this method until it is
                                                 ' closed, so AlterarCor runs only afterwards.
-                                                If _frmMilhas IsNot Nothing Then
-                                                    _frmMilhas.Dispose()
-                                                End If
+                                                _frmMilhas.Dispose()
                                                 _frmMilhas = New FormPremio
                                                 _frmMilhas._sCodCliente = TorneRia.publica.oCliDataRow("COD_CLIENTE").ToString
                                                 _frmMilhas._sNomeCliente = TorneRia.publica.oCliDataRow("NOME_FANTASIA").ToString

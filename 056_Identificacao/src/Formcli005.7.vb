@@ -401,7 +401,7 @@ Partial Public Class FormCli005
                                     ' The loyalty form opens only for type 1 customers with
                                     ' milhagem "S", and only while _bFidelidade is False.
                                     If (publica.oCliDataRow("flag_milhagem").ToString = "S" AndAlso publica.oCliDataRow("COD_TIPO_CLIENTE") = 1) AndAlso Not _bFidelidade Then
-                                        If _frmMilhas IsNot Nothing Then _frmMilhas.Dispose()
+                                        _frmMilhas.Dispose()
                                         _frmMilhas = New FormPremio
 
                                         _frmMilhas._sCodCliente = publica.oCliDataRow("COD_CLIENTE").ToString
