@@ -95,7 +95,7 @@ Public Class ClassComando
               " I.COD_PRODUTO = PE.COD_PRODUTO AND " &
               " I.FLG_MOVIMENTACAO = 'V' AND " &
               " I.DTA_MOVIMENTACAO >= '" & sDtInicio & "' AND " &
-              " I.DTA_MOVIMENTACAO < '" & sDtFinal & "'),0) AS QTD_VENDIDO, " & vbNewLine &
+              " I.DTA_MOVIMENTACAO < '" & sDtFinal & "' AND V.STS_VENDA <> 'C'),0) AS QTD_VENDIDO, " & vbNewLine &
               " ISNULL((SELECT SUM(VLR_LIQUIDO)  FROM TB_VENDAS V  " & vbNewLine &
               " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO I ON  " & vbNewLine &
               " I.DTA_MOVIMENTACAO = V.DTA_HRA_VENDA AND  " & vbNewLine &
@@ -106,7 +106,7 @@ Public Class ClassComando
               " I.COD_PRODUTO = PE.COD_PRODUTO AND " &
               " I.FLG_MOVIMENTACAO = 'V' AND " &
               " I.DTA_MOVIMENTACAO >= '" & sDtInicio & "' AND " &
-              " I.DTA_MOVIMENTACAO < '" & sDtFinal & "'),0) AS VLR_VENDIDO " & vbNewLine &
+              " I.DTA_MOVIMENTACAO < '" & sDtFinal & "' AND V.STS_VENDA <> 'C'),0) AS VLR_VENDIDO " & vbNewLine &
               " FROM TB_PRODUTO_BASICO PB " & vbNewLine &
               " LEFT OUTER JOIN TB_PRODUTO_ESTOQUE PE ON " & vbNewLine &
               " PE.COD_PRODUTO = PB.COD_PRODUTO " & vbNewLine &
@@ -859,13 +859,15 @@ Public Class ClassComando
                    "  DELETE TB_ENTREGAS" &
                    " WHERE DTA_ORCAMENTO>@DATA" &
                    " AND COD_LOJA =@CODLOJA" & vbNewLine &
-                   "  DELETE TB_ORCAMENTOS" &
-                   " WHERE DTA_ORCAMENTO>@DATA" &
-                   " AND COD_LOJA =@CODLOJA" & vbNewLine &
                    "  UPDATE TB_CARTAO_ORCAMENTO" &
                    " SET NRO_ORCAMENTO=NULL," &
                    " DTA_ORCAMENTO=NULL," &
-                   " DTA_ULT_ALTERACAO=GETDATE() WHERE  DTA_ORCAMENTO>@DATA"
+                   " DTA_ULT_ALTERACAO=GETDATE() WHERE  DTA_ORCAMENTO>@DATA" &
+                   " AND EXISTS (SELECT 1 FROM TB_ORCAMENTOS O WHERE O.NRO_ORCAMENTO = TB_CARTAO_ORCAMENTO.NRO_ORCAMENTO" &
+                   " AND O.DTA_ORCAMENTO = TB_CARTAO_ORCAMENTO.DTA_ORCAMENTO AND O.COD_LOJA =@CODLOJA)" & vbNewLine &
+                   "  DELETE TB_ORCAMENTOS" &
+                   " WHERE DTA_ORCAMENTO>@DATA" &
+                   " AND COD_LOJA =@CODLOJA" & vbNewLine
         Catch ex As Exception
             Sql = String.Empty
         End Try
@@ -1169,8 +1171,8 @@ Public Class ClassComando
                   "  WHERE I.STS_ITEM_ORCAMENTO ='C'" & vbNewLine &
                   "     AND V.STS_VENDA <> 'C'" & vbNewLine &
                   "     AND I.COD_LOJA='" & sLoja & "'" & vbNewLine &
-                  "     AND V.DTA_HRA_VENDA >'" & sDataIni & " 00:00:00'" & vbNewLine &
-                  "     AND V.DTA_HRA_VENDA <'" & sDataFim & " 23:59:59'" & vbNewLine &
+                  "     AND V.DTA_HRA_VENDA >='" & sDataIni & " 00:00:00'" & vbNewLine &
+                  "     AND V.DTA_HRA_VENDA <='" & sDataFim & " 23:59:59'" & vbNewLine &
                   "     AND V.STS_VENDA <> 'D' " & vbNewLine &
                   "     AND ISNULL(V.STS_DEVOLUCAO,'') <> 'D' " & vbNewLine &
                   " GROUP BY V.COD_LOJA, V.NRO_VENDA, V.DTA_ORCAMENTO," & vbNewLine &
