@@ -275,7 +275,7 @@ Partial Public Class ClassRemota
                             ' shows up after one product. After that a batch is sent each time
                             ' iTotal is a multiple of QTD. With QTD 500, sends happen at 1, 500
                             ' and 1000, so the second batch holds 499 products.
-                            If iTotal = 1 OrElse (iTotal > 1 AndAlso iTotal Mod Convert.ToInt32(sQtd) = 0 AndAlso sbXml.ToString.IndexOf("</Produto>") > 0) Then
+                            If bEanValido AndAlso (iTotal = 1 OrElse (iTotal > 1 AndAlso iTotal Mod Convert.ToInt32(sQtd) = 0 AndAlso sbXml.ToString.IndexOf("</Produto>") > 0)) Then
                                 sbXml.AppendLine("</EnvioDados>")
                                 sbRetorno = New StringBuilder
                                 _oMsg.lblMSG.Text = "Enviando Dados"
@@ -308,7 +308,7 @@ Partial Public Class ClassRemota
                                         IO.File.Delete(sArquivo)
                                     End If
                                     sbLog.AppendLine("Iniciou: " & sInicio & " e Terminou: " & _oData.DToCT(Now))
-                                    sbLog.AppendLine("Produtos Enviados " & CStr(dTotal))
+                                    sbLog.AppendLine("Produtos Enviados " & CStr(iTotal))
                                     sbLog.AppendLine("Mensagem Retorno " & sbRetorno.ToString)
                                     Dim oWriter As New IO.StreamWriter(New IO.FileStream(sArquivo, IO.FileMode.OpenOrCreate), Encoding.Default)
                                     oWriter.WriteLine(sbLog.ToString)
@@ -322,6 +322,9 @@ Partial Public Class ClassRemota
                                 End If
 
                                 If sbRetorno.ToString.IndexOf("XML sem produto(s)") >= 0 Then
+                                    iContador = 0
+                                    sbXml = New StringBuilder
+                                    sbXml.AppendLine(CabecalhoXml(sRegime))
                                     Continue For
                                 End If
 
@@ -341,6 +344,8 @@ Partial Public Class ClassRemota
                                     _oMsg.lblMSG.Refresh()
                                     _oMsg.Refresh()
                                     sbXml.AppendLine(CabecalhoXml(sRegime))
+                                Else
+                                    sbXml.Replace("</EnvioDados>" & Environment.NewLine, String.Empty)
                                 End If
                             ElseIf sbRetorno.ToString.IndexOf("CNPJ Inválido.") >= 0 OrElse sbRetorno.ToString.IndexOf("CNPJ não encontrado na base de dados") >= 0 Then
                                 LaudoCalrelia(wTela)
@@ -370,7 +375,7 @@ Partial Public Class ClassRemota
                             IO.File.Delete(sArquivo)
                         End If
                         sbLog.AppendLine("Iniciou: " & sInicio & " e Terminou: " & _oData.DToCT(Now))
-                        sbLog.AppendLine("Produtos Enviados " & CStr(dTotal))
+                        sbLog.AppendLine("Produtos Enviados " & CStr(iTotal))
                         sbLog.AppendLine("Mensagem Retorno " & sbRetorno.ToString)
                         Dim oWriter As New IO.StreamWriter(New IO.FileStream(sArquivo, IO.FileMode.OpenOrCreate), Encoding.Default)
                         oWriter.WriteLine(sbLog.ToString)
