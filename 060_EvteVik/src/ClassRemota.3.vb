@@ -241,7 +241,7 @@ Proximo:
             ' With FLG_FISCAL set, "B" must connect first, "I" goes on, and any other value ends
             ' silently. An empty or null flag skips this block and later reaches the "no
             ' configuration" message.
-            If drEmpresa("FLG_FISCAL") IsNot DBNull.Value AndAlso drEmpresa("FLG_FISCAL").ToString <> String.Empty Then
+            If drEmpresa IsNot Nothing AndAlso drEmpresa("FLG_FISCAL") IsNot DBNull.Value AndAlso drEmpresa("FLG_FISCAL").ToString <> String.Empty Then
                 If drEmpresa("FLG_FISCAL").ToString = "B" Then
                     If Not ConectarRemoto(cn, bMatriz) Then Exit Sub
                 ElseIf drEmpresa("FLG_FISCAL").ToString = "I" Then
