@@ -68,8 +68,8 @@ Partial Public Class ClassRemota
             Catch ex As XmlException
                 ' The file is written in UTF-8, so a utf-16 declaration makes the
                 ' reader fail. Removing the attribute leaves "<?xml version=... ?>" and the file
-                ' is read again. Without that declaration the exception is swallowed and the
-                ' method carries on with whatever tables were read.
+                ' is read again. Without that declaration the read error is raised to the
+                ' caller.
                 If sXmlRet.IndexOf("encoding=""utf-16""?") >= 0 Then
                     sXmlRet = sXmlRet.Replace("encoding=""utf-16""?", "?")
                     If File.Exists(sArquivo) Then
@@ -81,6 +81,8 @@ Partial Public Class ClassRemota
                     Arquivo.Dispose()
                     TabProList.ReadXmlSchema(sArquivo)
                     TabProList.ReadXml(sArquivo)
+                Else
+                    Throw New Exception("VerificaXml-Leitura" & vbCrLf & ex.Message)
                 End If
             Catch ex As Exception
                 Throw New Exception("VerificaXml-Leitura" & vbCrLf & ex.Message)
