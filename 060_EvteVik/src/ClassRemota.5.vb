@@ -337,7 +337,7 @@ Partial Public Class ClassRemota
                             ' ContEnv reaches a multiple of QTD. With QTD 500 the batches hold 1,
                             ' 499, then 500 products. Rows that fail the EAN check do not advance
                             ' ContEnv.
-                            If ContEnv = 1 OrElse (ContEnv > 1 AndAlso (ContEnv Mod Convert.ToInt32(sQTD)) = 0 AndAlso strDados.strProd.Count > 0) Then
+                            If blnValido AndAlso (ContEnv = 1 OrElse (ContEnv > 1 AndAlso (ContEnv Mod Convert.ToInt32(sQTD)) = 0 AndAlso strDados.strProd.Count > 0)) Then
                                 sbDebug = New StringBuilder
                                 sbResult = New StringBuilder
 
@@ -375,6 +375,7 @@ Partial Public Class ClassRemota
 
                                         sProduto = New StringBuilder
 
+                                        Auxiliares.Auxiliar.FechaShow(_oMsg)
                                         _oMsg = New Auxiliares.FrmShowAlert
                                         _oMsg.Show(wTela)
 
