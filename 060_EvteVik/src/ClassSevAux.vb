@@ -111,9 +111,7 @@ Public Class ClassSevAux
         Dim QtdTotVenda As Decimal
         Dim QtdTotItens As Decimal
         Dim QtdTotGeral As Decimal
-        Dim MediaVlrTotVenda As Decimal
         Dim TotStatusGeral As Decimal
-        Dim MediaGeral As Decimal
 
         Try
 
@@ -155,7 +153,7 @@ Public Class ClassSevAux
 
                                 ' A group whose values sum to zero prints no SubTotal line.
                                 If SubTotal <> 0 Then
-                                    relatorio.AppendLine(objSTR.PadR("SubTotal", 56, ControlChars.NullChar) & objSTR.PadL(objAUX.FormatDec(CStr(SubTotal), 2, True), 14, " "))
+                                    relatorio.AppendLine(objSTR.PadR("SubTotal", 56, " ") & objSTR.PadL(objAUX.FormatDec(CStr(SubTotal), 2, True), 14, " "))
                                     relatorio.AppendLine("")
                                     SubTotal = 0
                                 End If
@@ -186,7 +184,7 @@ Public Class ClassSevAux
                         ' further name change will trigger it.
                         If i1 = dsReport.Tables(0).Rows.Count - 1 Then
                             If SubTotal <> 0 Then
-                                relatorio.AppendLine(objSTR.PadR("SubTotal", 56, ControlChars.NullChar) & objSTR.PadL(objAUX.FormatDec(CStr(SubTotal), 2, True), 14, " "))
+                                relatorio.AppendLine(objSTR.PadR("SubTotal", 56, " ") & objSTR.PadL(objAUX.FormatDec(CStr(SubTotal), 2, True), 14, " "))
                                 relatorio.AppendLine("")
                                 SubTotal = 0
                             End If
@@ -194,7 +192,7 @@ Public Class ClassSevAux
 
                     Next
 
-                    relatorio.AppendLine(objSTR.PadR("Total", 56, ControlChars.NullChar) & objSTR.PadL(objAUX.FormatDec(CStr(Total), 2, True), 14, " "))
+                    relatorio.AppendLine(objSTR.PadR("Total", 56, " ") & objSTR.PadL(objAUX.FormatDec(CStr(Total), 2, True), 14, " "))
                     relatorio.AppendLine("")
 
                     relatorio.AppendLine("")
@@ -221,18 +219,14 @@ Public Class ClassSevAux
                                              objSTR.PadL(objAUX.FormatDec(CStr(.Item("VLR_LIQUIDO")), ProPublicas.iCasasVlr, True), 10, " ") & Space(1) &
                                              objSTR.PadL(objAUX.FormatDec(CStr(.Item("QTD_VENDA")), ProPublicas.iCasasQtd, True), 10, " ") & Space(1) &
                                              objSTR.PadL(objAUX.FormatDec(CStr(.Item("QTD_MEDIA_VENDA")), 2, True), 9, " ") & Space(1) &
-                                             objSTR.PadL(objAUX.FormatDec(CStr(.Item("QTD_PEDIDO")), ProPublicas.iCasasQtd, True), 9, " ") & Space(1) &
+                                             objSTR.PadL(objAUX.FormatDec(CStr(.Item("QTD_ITENS_VENDA")), ProPublicas.iCasasQtd, True), 9, " ") & Space(1) &
                                              objSTR.PadL(objAUX.FormatDec(CStr(.Item("QTD_MEDIA_ITENS")), 2, True), 8, " ") & Space(1) &
-                                             objSTR.PadL(objAUX.FormatDec(CStr(.Item("QTD_ITENS_VENDA") / .Item("QTD_VENDA")), 2, True), 10, " ") & Space(1))
+                                             objSTR.PadL(objAUX.FormatDec(CStr(If(.Item("QTD_VENDA") <> 0, .Item("QTD_ITENS_VENDA") / .Item("QTD_VENDA"), 0)), 2, True), 10, " ") & Space(1))
                             QtdTotVenda += .Item("VLR_LIQUIDO")
                             ' QtdTotItens sums the sales counts (B). It is the divisor for the
                             ' overall items per sale in the total row.
                             QtdTotItens += .Item("QTD_VENDA")
-                            ' These totals add the per-line averages. Lines averaging 50 and 30
-                            ' give 80, not an overall mean.
-                            MediaVlrTotVenda += .Item("QTD_MEDIA_VENDA")
-                            TotStatusGeral += .Item("QTD_PEDIDO")
-                            MediaGeral += .Item("QTD_MEDIA_ITENS")
+                            TotStatusGeral += .Item("QTD_ITENS_VENDA")
                             QtdTotGeral += .Item("QTD_ITENS_VENDA")
                         End With
 
@@ -241,10 +235,10 @@ Public Class ClassSevAux
                     relatorio.AppendLine(objSTR.PadR("Total", 17, " ") & Space(1) &
                                              objSTR.PadL(objAUX.FormatDec(CStr(QtdTotVenda), ProPublicas.iCasasVlr, True), 10, " ") & Space(1) &
                                              objSTR.PadL(objAUX.FormatDec(CStr(QtdTotItens), ProPublicas.iCasasQtd, True), 10, " ") & Space(1) &
-                                             objSTR.PadL(objAUX.FormatDec(CStr(MediaVlrTotVenda), 2, True), 9, " ") & Space(1) &
+                                             objSTR.PadL(objAUX.FormatDec(CStr(If(QtdTotItens <> 0, QtdTotVenda / QtdTotItens, 0)), 2, True), 9, " ") & Space(1) &
                                              objSTR.PadL(objAUX.FormatDec(CStr(TotStatusGeral), ProPublicas.iCasasQtd, True), 9, " ") & Space(1) &
-                                             objSTR.PadL(objAUX.FormatDec(CStr(MediaGeral), 2, True), 8, " ") & Space(1) &
-                                             objSTR.PadL(objAUX.FormatDec(CStr(QtdTotGeral / QtdTotItens), 2, True), 10, " ") & Space(1))
+                                             objSTR.PadL(objAUX.FormatDec(CStr(If(QtdTotGeral <> 0, QtdTotVenda / QtdTotGeral, 0)), 2, True), 8, " ") & Space(1) &
+                                             objSTR.PadL(objAUX.FormatDec(CStr(If(QtdTotItens <> 0, QtdTotGeral / QtdTotItens, 0)), 2, True), 10, " ") & Space(1))
 
                     relatorio.AppendLine("")
                     relatorio.AppendLine("")
@@ -474,7 +468,7 @@ Public Class ClassSevAux
 
         ' Ordering by TabIndex makes the resize layout follow tab order, whatever order the
         ' controls were added in.
-        lstButtons = lstButtons.OrderBy(Function(x) x.TabIndex).ToList
+        If lstButtons IsNot Nothing Then lstButtons = lstButtons.OrderBy(Function(x) x.TabIndex).ToList
 
     End Sub
 
