@@ -43,6 +43,7 @@ Public Class FormAcerto
                 F7Button.Enabled = True
             End If
         Catch ex As Exception
+            F7Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F7Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -927,7 +928,7 @@ Public Class FormAcerto
 
                                     ' The timestamp line comes first, then one line per product
                                     ' with a difference.
-                                    oSW = New StreamWriter(New FileStream((CurDir() & "\Conciliacao.txt"), FileMode.OpenOrCreate), System.Text.Encoding.Default)
+                                    oSW = New StreamWriter(New FileStream((CurDir() & "\Conciliacao.txt"), FileMode.Append), System.Text.Encoding.Default)
                                     oSW.WriteLine(_oData.DToCT(DateTime.Now))
                                     oSW.WriteLine(oSBAcerto.ToString())
                                     oSW.Close()
@@ -1309,7 +1310,9 @@ Public Class FormAcerto
 
                     If oSB.ToString().Trim <> String.Empty Then
                         oComando.CommandText = oSB.ToString()
-                        oAdo.GenericExecSqlNonQuery(oComando, True, False, False, True)
+                        If Not oAdo.GenericExecSqlNonQuery(oComando, True, False, False, True) Then
+                            Throw New Exception("Não Foi Possível Gravar os Itens do Inventário!")
+                        End If
                         oComando.CommandText = String.Empty
                         oSB.Clear()
                     End If
@@ -1582,12 +1585,13 @@ Public Class FormAcerto
                             ' Progress is saved after each product so an interrupted run can offer
                             ' to resume.
                             sLoteProduto = .Item("COD_PRODUTO").ToString().Trim()
-                            Publicas.objINI.VarIni("Conciliacao", "Produto", sLoteProduto, CurDir() & "\ONLINE.INI", "RW")
+                            Publicas.objINI.VarIni("Conciliacao", "ProdutoLote", sLoteProduto, CurDir() & "\ONLINE.INI", "W")
                             sLoteProduto = String.Empty
                         End If 'Last Produto
                     End With
 
                 Next 'Produto
+                Publicas.objINI.DelChave("Conciliacao", "ProdutoLote", CurDir() & "\ONLINE.INI")
 
                 If sbSemLote.ToString() <> String.Empty OrElse sbMenorEst.ToString() <> String.Empty OrElse
                    sbZerado.ToString() <> String.Empty OrElse sbArrumadoLote.ToString() <> String.Empty OrElse
@@ -1900,7 +1904,7 @@ Public Class FormAcerto
                                             obj.Refresh()
 
                                             sbLogEstoque.AppendLine("COD_PRODUTO = " & dtGridLote.Rows(iIx)("COD_PRODUTO").ToString() & " Estoque Anterior = " & dtGridLote.Rows(iIx)("QTD_ESTOQUE_LOCAL").ToString() & " Estoque Atual = " & dtGridLote.Rows(iIx)("QTD_ESTOQUE_ONLINE").ToString())
-                                            oComandoLocal.CommandText &= LandeZaOn.UpdateProdEstoq(CStr(dtGridLote.Rows(iIx)("COD_LOJA")),
+                                            oComandoLocal.CommandText &= LandeZaOn.UpdateProdEstoq(CStr(If(dtGridLote.Rows(iIx)("COD_LOJA") Is DBNull.Value, ProPublicas.sCodLoja, dtGridLote.Rows(iIx)("COD_LOJA"))),
                                                                                                      CStr(dtGridLote.Rows(iIx)("COD_PRODUTO")),
                                                                                                      CDec(dtGridLote.Rows(iIx)("QTD_ESTOQUE_ONLINE")))
 
@@ -2007,9 +2011,10 @@ Public Class FormAcerto
                 ' Lots are touched only when their total is above the reconciled stock dEst.
                 If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 AndAlso dQtd > dEst Then
                     oComando.CommandText = String.Empty
+                    dQtd -= dEst
                     For iIx As Integer = 0 To ds.Tables(0).Rows.Count - 1
                         With ds.Tables(0).Rows(iIx)
-                            If dQtd <= .Item("QTA_LOTE") Then
+                            If dQtd > 0 Then
 
                                 dQtd -= .Item("QTA_LOTE")
                                 If dQtd >= 0 Then
@@ -2039,9 +2044,9 @@ Public Class FormAcerto
                     Next
 
                     ' Runs only when the loop queued at least one lot change. The statement
-                    ' assigned here stamps DTA_ULT_ALTERACAO on the product's active lots.
+                    ' appended here stamps DTA_ULT_ALTERACAO on the product's active lots.
                     If oComando.CommandText <> String.Empty Then
-                        oComando.CommandText = " UPDATE TB_LOTE SET " &
+                        oComando.CommandText &= " UPDATE TB_LOTE SET " &
                                                " DTA_ULT_ALTERACAO = GETDATE() " &
                                                " FROM TB_LOTE " & vbCrLf &
                                                " WHERE " & vbCrLf &
@@ -2091,9 +2096,9 @@ Public Class FormAcerto
                     oComando.CommandText = LandeZaOn.InvMensalZera(sNroInventario, sDtaAnterior, ProPublicas.sCodLoja, Trim(CodigoTextBox.Text), Not ControleCheckBox.Checked)
 
                     If Not oAdo.GenericExecSqlNonQuery(oComando, False, False, True, True) Then
-                        If Not oComando.CommandText = LandeZaOn.DeletaInv(ProPublicas.sCodLoja, sNroInventario) Then
-
-                        End If
+                        oComando.CommandText = LandeZaOn.DeletaInv(ProPublicas.sCodLoja, sNroInventario)
+                        oAdo.GenericExecSqlNonQuery(oComando, True, False, False, True)
+                        Throw New Exception("Não Foi Possível Zerar o Estoque!")
                     End If
                 End If
 
@@ -2106,7 +2111,7 @@ Public Class FormAcerto
             Mensagem(ex.Message, False, True, MessageBoxIcon.Error)
         Finally
             Mensagem("Fim ZeraEstoque", True, False, MessageBoxIcon.None)
-            Util.Registra_Ocor("ZeraEstoque!", oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO"))), ProPublicas.sCodLoja, "J", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
+            Util.Registra_Ocor("ZeraEstoque!", If(Publicas.drEmpresa("DTA_FATURAMENTO") Is DBNull.Value, String.Empty, oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO")))), ProPublicas.sCodLoja, "J", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
         End Try
     End Sub
 
