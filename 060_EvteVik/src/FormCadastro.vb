@@ -141,7 +141,7 @@ Public Class FormCadastro
             End If
 
         Catch ex As Exception
-            MessageBox.Show(Me, "Erro FormCadastro_Load", ex.Message, MessageBoxButtons.OK)
+            MessageBox.Show(Me, ex.Message, "Erro FormCadastro_Load", MessageBoxButtons.OK)
         End Try
     End Sub
 
