@@ -40,6 +40,9 @@ Public Class FormCliente
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro ClienteButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Visible = True
+        Finally
+            Formrelcli.Dispose()
+            FormCli001.Dispose()
         End Try
     End Sub
 
@@ -66,6 +69,9 @@ Public Class FormCliente
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro BancoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Visible = True
+        Finally
+            FormSl003.Dispose()
+            FormQui001.Dispose()
         End Try
     End Sub
 
