@@ -44,6 +44,7 @@ Public Class FormComunica
         Dim sCommand As New String(String.Empty)
         Dim sCommand1 As New String(String.Empty)
         Dim sCodloja As New String(String.Empty)
+        Dim sLojaAtual As String = Almevik.ProPublicas.sCodLoja
 
         Dim dtData As New DataTable
 
@@ -171,6 +172,8 @@ Public Class FormComunica
 
         Catch ex As Exception
             Throw New Exception("CarregaRel - " & vbNewLine & ex.Message)
+        Finally
+            Almevik.ProPublicas.sCodLoja = sLojaAtual
         End Try
     End Sub
 #End Region
