@@ -121,7 +121,7 @@ Public Class FormConfigPIX
 
             Auxiliar.IniciaShow(oMSG, "Gravando Dados !", Me, 0, True)
 
-            For Each Terminal As String In lstTerminais
+            For Each Terminal As String In If(lstTerminais, New List(Of String) From {sTerminal})
                 ' Without replication, only the terminal equal to sTerminal is written. The loop
                 ' stops right after it.
                 If bUpDateCadastros OrElse Terminal.Trim = sTerminal Then
