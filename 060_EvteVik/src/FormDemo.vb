@@ -54,9 +54,9 @@ Public Class FormDemo
 
                 'acerta perIMP
                 dPerImp = _dImposto
-                ' On load the tax percentage uses _dBruto alone as its base; a zero base is
-                ' replaced by 1 to avoid dividing by zero.
-                dPerImp = (dPerImp * 100) / IIf(_dBruto = 0, 1, _dBruto)
+                ' On load the tax percentage uses revenue net of discount and returns as its base, as
+                ' the edit handlers do; a zero base is replaced by 1 to avoid dividing by zero.
+                dPerImp = (dPerImp * 100) / IIf(_dBruto - _dDesc - _dDevol = 0, 1, _dBruto - _dDesc - _dDevol)
                 PerImpTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(dPerImp, 2, True)
 
             End If
@@ -230,7 +230,7 @@ Public Class FormDemo
                 dImp = Convert.ToDecimal(ImpostoTextBox.Text)
 
                 'BUSCA VALOR PERCENTUAL DO IMPOSTO
-                dImp = (dImp * 100) / IIf(_dBruto = 0, 1, _dBruto - _dDesc - _dDevol)
+                dImp = (dImp * 100) / IIf(_dBruto - _dDesc - _dDevol = 0, 1, _dBruto - _dDesc - _dDevol)
                 ' Keeps the percentage box in step when the tax value is typed.
                 PerImpTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(dImp, 2, True)
 
