@@ -154,6 +154,7 @@ Public Class FormEstoque
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro MovControladoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.Visible = True
         Finally
             'Desconecta Servidor Local
             Call DesconectarBase(oConexaoLocal)
