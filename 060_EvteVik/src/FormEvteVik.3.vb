@@ -298,6 +298,7 @@ Partial Public Class FormEvteVik
             MessageBox.Show(Me, ex.Message, "Erro EntregasButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Me.Visible = True
+            Desconectar()
         End Try
     End Sub
     Private Sub EstoqueButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EstoqueButton.Click
@@ -374,7 +375,10 @@ Partial Public Class FormEvteVik
 
             End If
         Catch ex As Exception
-
+            MessageBox.Show(Me, ex.Message, "Erro FiscalButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.Visible = True
+        Finally
+            Desconectar()
         End Try
 
 
@@ -405,6 +409,9 @@ Partial Public Class FormEvteVik
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro GerenciaButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.Visible = True
+        Finally
+            Desconectar()
         End Try
     End Sub
     Private Sub MalaButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MalaButton.Click
