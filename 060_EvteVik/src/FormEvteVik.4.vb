@@ -82,6 +82,8 @@ Partial Public Class FormEvteVik
             ' Runs on every exit path, including the Exit Sub branches and a failed Conectar, so
             ' the connection is always released here.
             Desconectar()
+            oForm.Dispose()
+            If _oLogin IsNot Nothing Then _oLogin.Dispose()
         End Try
 
     End Sub
