@@ -331,6 +331,9 @@ Partial Public Class FormEvteVik
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro GravaDados", MessageBoxButtons.OK, MessageBoxIcon.Error)
             bRetorno = False
+        Finally
+            oContratoWeb.Dispose()
+            oForm.Dispose()
         End Try
 
         Return bRetorno
