@@ -227,8 +227,6 @@ Partial Public Class FormEvteVik
                         _oControlUltimoPrior.Focus()
                         _oControlUltimoNext = Me.ActiveControl
                     Else
-                        _oControlUltimoPrior = Me.ActiveControl
-
                         If _oControlUltimoNext IsNot Nothing Then
                             SetarBotao_A = True
                             _oControlUltimoNext.Focus()
@@ -418,7 +416,7 @@ Partial Public Class FormEvteVik
                         _oControlUltimoNext = Me.ActiveControl
 
                     Else
-                        _oControlUltimoPrior = Me.ActiveControl
+                        _oControlUltimoPrior = Nothing
 
                         If FinanceiroButton.Focused Then
 
