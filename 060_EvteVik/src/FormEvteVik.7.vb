@@ -287,6 +287,7 @@ Partial Public Class FormEvteVik
         Finally
             ' This also runs on Exit Sub, so the _bF9 and "MRV" exits close any open alert too.
             FechaShow(_oMsg)
+            oOnline.Dispose()
         End Try
 
     End Sub
