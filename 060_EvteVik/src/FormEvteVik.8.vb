@@ -122,12 +122,14 @@ Partial Public Class FormEvteVik
                         Throw New Exception("ProgramasInstaladosAsync: " & vbCrLf & ex.Message)
                     Finally
                         RemoveHandler wc.DownloadProgressChanged, AddressOf wc_ProgressChanged
+                        wc.Dispose()
                         Auxiliares.Auxiliar.FechaShowAndNull(_oMsg)
                     End Try
-
-                    sExibir = If(frmMsg.CheckBoxMensagem.Checked, "N", "S")
-                    Auxiliares.Publicas.objINI.VarInis("CheckBox Mensagem", "ReportViewer Instalado", sExibir, Path.Combine(CurDir(), "online.ini"), "W")
                 End If
+
+                sExibir = If(frmMsg.CheckBoxMensagem.Checked, "N", "S")
+                Auxiliares.Publicas.objINI.VarInis("CheckBox Mensagem", "ReportViewer Instalado", sExibir, Path.Combine(CurDir(), "online.ini"), "W")
+                frmMsg.Dispose()
             End If
         End If
     End Function
