@@ -72,7 +72,7 @@ Public Class FormFiltraControles
     Private Sub ComponentsListOrderChild(ByRef oControles As List(Of Controle))
         For Each oItem In oControles
             If oItem.oComponentChild IsNot Nothing AndAlso oItem.oComponentChild.Count > 0 Then
-                ComponentsListOrderChild(oItem.oComponentChild)
+                ComponentsListOrder(oItem.oComponentChild)
             End If
         Next
     End Sub
