@@ -13,6 +13,7 @@ Public Class FormFiscal
             Else
                 MessageBox.Show("Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
+            frm.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro DadosTerminaisButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -21,9 +22,9 @@ Public Class FormFiscal
     Private Sub btn_Contribuicao_Click(sender As Object, e As EventArgs) Handles btn_ContribuicaoRedim.Click
         Dim frm As New Sped.EFD_PIS_COFINS
         Try
-            ' The pumping during Main can deliver another click on this button. Disabling it plus
-            ' this check stops a second generator from starting on top of the first.
-            If btn_ContribuicaoRedim.Enabled Then
+            ' The pumping during Main can deliver another click on any generator's button. Each
+            ' generator disables its own, and this check stops a second one starting on top of it.
+            If btn_ContribuicaoRedim.Enabled AndAlso btn_ICMS_IPIRedim.Enabled AndAlso btn_SintegraRedim.Enabled Then
                 btn_ContribuicaoRedim.Enabled = False : Timer1.Enabled = True
                 frm.Main(Me, String.Empty, False)
                 Timer1.Enabled = False
@@ -40,7 +41,7 @@ Public Class FormFiscal
     Private Sub btn_ICMS_IPI_Click(sender As Object, e As EventArgs) Handles btn_ICMS_IPIRedim.Click
         Dim frm As New Sped.EFD_ICMS_IPI
         Try
-            If btn_ICMS_IPIRedim.Enabled Then
+            If btn_ICMS_IPIRedim.Enabled AndAlso btn_ContribuicaoRedim.Enabled AndAlso btn_SintegraRedim.Enabled Then
                 btn_ICMS_IPIRedim.Enabled = False : Timer1.Enabled = True
                 frm.Main(Me, String.Empty, False)
                 Timer1.Enabled = False
@@ -55,7 +56,7 @@ Public Class FormFiscal
     Private Sub btn_Sintegra_Click(sender As Object, e As EventArgs) Handles btn_SintegraRedim.Click
         Dim frm As New Sped.Sintegra
         Try
-            If btn_SintegraRedim.Enabled Then
+            If btn_SintegraRedim.Enabled AndAlso btn_ContribuicaoRedim.Enabled AndAlso btn_ICMS_IPIRedim.Enabled Then
                 btn_SintegraRedim.Enabled = False : Timer1.Enabled = True
                 frm.Main(Me, String.Empty, False)
                 btn_SintegraRedim.Enabled = True : Timer1.Enabled = False
