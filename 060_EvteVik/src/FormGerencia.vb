@@ -55,6 +55,8 @@ Public Class FormGerencia
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro RelatorioButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Visible = True
+        Finally
+            Frm.Dispose()
         End Try
     End Sub
 
@@ -69,6 +71,8 @@ Public Class FormGerencia
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro RelatorioButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Visible = True
+        Finally
+            Frm.Dispose()
         End Try
     End Sub
 
@@ -79,8 +83,12 @@ Public Class FormGerencia
                 Dim Frm_ As New Rentabilidade.frm_rent
                 ' Tela(True, Me) and Tela(False, Me) bracket the modal dialog; keep them paired.
                 Tela(True, Me)
-                Frm_.ShowDialog()
-                Tela(False, Me)
+                Try
+                    Frm_.ShowDialog()
+                Finally
+                    Tela(False, Me)
+                    Frm_.Dispose()
+                End Try
             Else
                 MessageBox.Show("Usuário Não Autorizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -97,7 +105,7 @@ Public Class FormGerencia
             ' This overrides the designer text, so the version shown comes from here.
             Me.VersaoLabel.Text = "VERSÃO 2.0 01/04/2024"
         Catch ex As Exception
-            MessageBox.Show(Me, "Erro FormCadastro_Load", ex.Message, MessageBoxButtons.OK)
+            MessageBox.Show(Me, ex.Message, "Erro FormCadastro_Load", MessageBoxButtons.OK)
         End Try
     End Sub
 
