@@ -450,6 +450,7 @@ Public Class FormProduto
                     _oMsg.Refresh()
 
                     If sUltimo = String.Empty OrElse sUltimo = DtTable.Rows(I).Item(0).ToString Then
+                        sUltimo = String.Empty
                         _oComando.CommandText = String.Empty
                     With DtTable.Rows(I)
                         If .Item(3).ToString.Trim <> String.Empty Then
@@ -613,6 +614,7 @@ Public Class FormProduto
                                 sUltimo = String.Empty
                                 sCondInsert = String.Empty
                             Catch ex As Exception
+                                sCondInsert = String.Empty
                                 sbError.AppendLine(.Item(0).ToString.Trim & ", ")
                             End Try
 
@@ -620,6 +622,8 @@ Public Class FormProduto
                     End With
                     End If
                 Next
+                sUltimo = String.Empty
+                Publicas.objINI.VarInis("ULTIMO", "PRODUTO", sUltimo, CurDir() & "\LOG.INI", "W")
             End If
 
             If sbError.ToString <> String.Empty Then
@@ -628,7 +632,7 @@ Public Class FormProduto
                     IO.File.Delete("C:\LEREXCEL.TXT")
                 End If
 
-                Dim SW As New StreamWriter(New FileStream("C:\LERXML.TXT", FileMode.OpenOrCreate))
+                Dim SW As New StreamWriter(New FileStream("C:\LERXML.TXT", FileMode.Create))
                 SW.WriteLine(sbError)
                 SW.Close()
             End If
