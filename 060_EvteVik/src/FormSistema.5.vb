@@ -78,7 +78,7 @@ Partial Public Class FormSistema
                 PerComissaoDTextBox.Text = String.Empty
             End If
         Catch ex As Exception
-            MessageBox.Show(Me, "Erro AddDescButton_Click", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Me, ex.Message, "Erro AddDescButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -106,7 +106,7 @@ Partial Public Class FormSistema
                 PerComissaoETextBox.Text = String.Empty
             End If
         Catch ex As Exception
-            MessageBox.Show(Me, "Erro AddEnderButton_Click", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Me, ex.Message, "Erro AddEnderButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -134,7 +134,7 @@ Partial Public Class FormSistema
                 PerComissaoMTextBox.Text = String.Empty
             End If
         Catch ex As Exception
-            MessageBox.Show(Me, "Erro AddMargemButton_Click", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Me, ex.Message, "Erro AddMargemButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -162,7 +162,7 @@ Partial Public Class FormSistema
                 ImpressoraTextBox.Text = String.Empty
             End If
         Catch ex As Exception
-            MessageBox.Show(Me, "Erro ImpressaoButton_Click", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Me, ex.Message, "Erro ImpressaoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -435,7 +435,7 @@ Partial Public Class FormSistema
                 _sTerminal = _sTerminal.Substring(0, _sTerminal.IndexOf("-")).Replace("-", "")
             End If
         Catch ex As Exception
-            MessageBox.Show(Me, "Erro TerminalComboBox_Click", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Me, ex.Message, "Erro TerminalComboBox_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -448,7 +448,7 @@ Partial Public Class FormSistema
 
             End If
         Catch ex As Exception
-            MessageBox.Show(Me, "Erro TerminalComboBox_SelectedIndexChanged", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Me, ex.Message, "Erro TerminalComboBox_SelectedIndexChanged", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
