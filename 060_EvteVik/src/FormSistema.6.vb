@@ -237,7 +237,12 @@ Partial Public Class FormSistema
             _oComando.CommandText = SqlBuild.ToString
             bRet = _oAdo.GenericExecSqlNonQuery(_oComando)
             If bRet Then SqlBuild.Clear()
-            If Alterou("Diretorio", "Diretorio Default", 8, String.Empty, DiretorioDefaultTextBox.Text.Trim) Then SqlBuild.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "Diretorio", "Diretorio Default", ClasseConfiguracao.TipoCampo.TpC, String.Empty, DiretorioDefaultTextBox.Text.Trim, ProPublicas.sUser))
+            If Alterou("Diretorio", "Diretorio Default", 8, String.Empty, DiretorioDefaultTextBox.Text.Trim) Then
+                SqlBuild.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "Diretorio", "Diretorio Default", ClasseConfiguracao.TipoCampo.TpC, String.Empty, DiretorioDefaultTextBox.Text.Trim, ProPublicas.sUser))
+                _oComando.CommandText = SqlBuild.ToString
+                bRet = _oAdo.GenericExecSqlNonQuery(_oComando)
+                If bRet Then SqlBuild.Clear()
+            End If
         Catch ex As Exception
             Throw New Exception("Erro GravaDados - " & vbCrLf & ex.Message)
         Finally
