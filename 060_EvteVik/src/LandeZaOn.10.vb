@@ -336,7 +336,7 @@ Partial Public Class LandeZaOn
                   " PE.COD_LOJA, " & vbCrLf & _
                   " ISNULL(LP.DSC_LINHA_PRODUTO, 'INDETERMINADA') AS DSC_LINHA_PRODUTO,  " & vbCrLf & _
                   " ISNULL(PB.COD_LINHA_PRODUTO,'') AS COD_LINHA_PRODUTO, " & vbCrLf & _
-                  " SUM(ISNULL(CASE WHEN I.STS_ITEM_MOVIMENTACAO = 'D'  THEN  VLR_LIQUIDO * 1  ELSE  VLR_LIQUIDO END, 0)) AS VENDAS,  " & vbCrLf & _
+                  " SUM(ISNULL(CASE WHEN I.STS_ITEM_MOVIMENTACAO = 'D'  THEN  VLR_LIQUIDO * -1  ELSE  VLR_LIQUIDO END, 0)) AS VENDAS,  " & vbCrLf & _
                   " SUM((ISNULL(PE.QTA_ESTOQUE,0) / (CASE WHEN ISNULL(PE.QTA_DEMANDA_CALCULADA,0) = 0 THEN 0.01 ELSE PE.QTA_DEMANDA_CALCULADA END ))) AS DIAS, " & vbCrLf & _
                   " 0 AS QTD_ITENS, " & vbCrLf & _
                   " 0.00 AS QTA_ESTOQUE, " & vbCrLf & _
