@@ -11,6 +11,12 @@ Partial Public Class LandeZaOn
                                        sDtFinal As String) As String
 
         Dim Select_Vendas_Divisao_Teste As String
+        sCodLoja = ListaLiteral(sCodLoja)
+        sAtributo1 = ListaLiteral(sAtributo1)
+        sFabricante = ListaLiteral(sFabricante)
+        sCodLinha = ListaLiteral(sCodLinha)
+        sDtInicial = Literal(sDtInicial)
+        sDtFinal = Literal(sDtFinal)
         Dim sCTE As String = ""
 
         Try
@@ -27,13 +33,6 @@ Partial Public Class LandeZaOn
             "       PB.COD_LINHA_PRODUTO = LP.COD_LINHA_PRODUTO " & vbCrLf & _
             "    LEFT OUTER JOIN TB_PRODUTO_ESTOQUE PE (NOLOCK) ON " & vbCrLf & _
             "       PE.COD_PRODUTO = PB.COD_PRODUTO " & vbCrLf & _
-            "    LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO I (NOLOCK) ON " & vbCrLf & _
-            "       I.COD_PRODUTO = PE.COD_PRODUTO AND " & vbCrLf & _
-            "       I.COD_LOJA = PE.COD_LOJA AND " & vbCrLf & _
-            "       I.DTA_MOVIMENTACAO >= '" & sDtInicial & " 00:00:00' AND  " & vbCrLf & _
-            "       I.DTA_MOVIMENTACAO <= '" & sDtFinal & " 23:59:59' AND " & vbCrLf & _
-            "       I.FLG_MOVIMENTACAO = 'V' AND " & vbCrLf & _
-            "       I.STS_ITEM_MOVIMENTACAO <> 'C' " & vbCrLf & _
             "    LEFT OUTER JOIN TB_EMPRESAS E (NOLOCK) ON  " & vbCrLf & _
             "       E.COD_LOJA = PE.COD_LOJA " & vbCrLf & _
             "    WHERE " & vbCrLf & _
@@ -128,6 +127,16 @@ Partial Public Class LandeZaOn
                 "      AND LP.COD_LINHA_PRODUTO IN ('" & sCodLinha & "') " & vbCrLf
             End If
 
+            If sFabricante <> String.Empty Then
+                Select_Vendas_Divisao_Teste &= _
+                "       AND PB.COD_FABRICANTE IN ('" & sFabricante & "') " & vbCrLf
+            End If
+
+            If sAtributo1 <> String.Empty Then
+                Select_Vendas_Divisao_Teste &= _
+                "       AND PB.COD_ATRIBUTO_1 IN ('" & sAtributo1 & "') " & vbCrLf
+            End If
+
             Select_Vendas_Divisao_Teste &= _
             "    GROUP BY " & vbCrLf & _
             "       IM.COD_LOJA, " & vbCrLf & _
@@ -193,6 +202,12 @@ Partial Public Class LandeZaOn
                                        sDtFinal As String) As String
 
         Dim Select_Vendas_Linha_V14 As String
+        sCodLoja = ListaLiteral(sCodLoja)
+        sAtributo1 = ListaLiteral(sAtributo1)
+        sFabricante = ListaLiteral(sFabricante)
+        sCodLinha = ListaLiteral(sCodLinha)
+        sDtInicial = Literal(sDtInicial)
+        sDtFinal = Literal(sDtFinal)
 
         Select_Vendas_Linha_V14 = _
          " SELECT " & vbCrLf & _
@@ -202,7 +217,7 @@ Partial Public Class LandeZaOn
             " ISNULL(PB.COD_LINHA_PRODUTO,'') AS COD_LINHA_PRODUTO, " & vbCrLf & _
             " SUM(ISNULL(CASE WHEN I.STS_ITEM_MOVIMENTACAO = 'D' " & _
             " THEN " & _
-            " VLR_LIQUIDO * 1 " & _
+            " VLR_LIQUIDO * -1 " & _
             " ELSE " & _
             " VLR_LIQUIDO " & _
             "END, " & _
