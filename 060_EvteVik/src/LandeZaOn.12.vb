@@ -6,6 +6,10 @@ Partial Public Class LandeZaOn
 
         Dim sSql As String
 
+        sLoja = Replace(sLoja, "'", "''")
+        sDtInicio = Replace(sDtInicio, "'", "''")
+        sDtFinal = Replace(sDtFinal, "'", "''")
+
         sSql = " SELECT" & vbNewLine &
                " V.NRO_VENDA," & vbNewLine &
                " V.DTA_HRA_VENDA," & vbNewLine &
@@ -173,6 +177,10 @@ Partial Public Class LandeZaOn
 
         Dim sSql As String
 
+        sLoja = Replace(sLoja, "'", "''")
+        sDtInicio = Replace(sDtInicio, "'", "''")
+        sDtFinal = Replace(sDtFinal, "'", "''")
+
         sSql = " SELECT" & vbNewLine &
                " SUBSTRING(CONVERT(VARCHAR,DTA_HRA_VENDA,108),1,2) + ':00' AS HORA," & vbNewLine &
                " COUNT(*) as QTD_VENDA" & vbNewLine &
@@ -263,6 +271,9 @@ Partial Public Class LandeZaOn
     Public Shared Function NivelServico(ByVal sCodLoja As String, ByVal sDtFinal As String) As String
 
         Dim sSql As String
+
+        sCodLoja = Replace(sCodLoja, "'", "''")
+        sDtFinal = Replace(sDtFinal, "'", "''")
 
         sSql = " DECLARE @CURVAQ VARCHAR(2), @CURVAV VARCHAR(2), @DTAINV VARCHAR(20)" & vbNewLine &
                " SELECT @CURVAQ = (SELECT TOP 1 FLG_ABC FROM TB_CURVAS " & vbNewLine &
