@@ -544,7 +544,7 @@ Partial Public Class LandeZaOn
 				& vbTab & vbTab & "   @TOTAL AS INT," & vbCrLf _
 				& vbTab & vbTab & "   @TABELA AS VARCHAR(100)" & vbCrLf _
 				& vbCrLf _
-				& " IF EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME = '#TESTE')" & vbCrLf _
+				& " IF OBJECT_ID('tempdb..#TESTE') IS NOT NULL" & vbCrLf _
 				& " BEGIN" & vbCrLf _
 				& vbTab & " DROP TABLE #TESTE" & vbCrLf _
 				& " END" & vbCrLf _
@@ -594,7 +594,7 @@ Partial Public Class LandeZaOn
 		' correctly.
 		sSql = " use [" & Replace(sBanco, "]", "]]") & "] " & vbCrLf & _
 				" begin transaction " & vbCrLf & _
-				" EXEC ('ALTER INDEX ALL ON " & sTabela & vbCrLf & _
+				" EXEC ('ALTER INDEX ALL ON [" & Replace(Replace(sTabela, "]", "]]"), "'", "''") & "]" & vbCrLf & _
 				"    REBUILD WITH " & vbCrLf & _
 				"       (FILLFACTOR = 99, SORT_IN_TEMPDB = ON," & vbCrLf & _
 				"       STATISTICS_NORECOMPUTE = ON);')" & vbCrLf & _
