@@ -68,6 +68,8 @@ Public Class FormCompras
             ' An exception skips Tela(False, Me), so Visible = True keeps the menu on screen after
             ' a failed task.
             Visible = True
+        Finally
+            frmComTela.Dispose()
         End Try
 
     End Sub
@@ -95,6 +97,8 @@ Public Class FormCompras
             MessageBox.Show(oExcept.Message, "Erro CondicaoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Visible = True
+        Finally
+            frmComTela.Dispose()
         End Try
 
     End Sub
@@ -128,6 +132,8 @@ Public Class FormCompras
             MessageBox.Show(oExcept.Message, "Erro ManutençãoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Visible = True
+        Finally
+            frmComTela.Dispose()
         End Try
 
     End Sub
@@ -199,6 +205,8 @@ Public Class FormCompras
             MessageBox.Show(oExcept.Message, "Erro RecepcaoButton_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Visible = True
+        Finally
+            frmComTela.Dispose()
         End Try
 
     End Sub
