@@ -93,6 +93,7 @@ Public Class FormLojas
                     _bControlado = False
                 Else
                     _bOperacao = MessageBox.Show("Confirma Cadastro de  Operações Fiscais Para a Nova Loja ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes
+                    _sCodSel = String.Empty
                     If _bOperacao Then
 
                         _frmLoja.bUnico = True
@@ -271,7 +272,7 @@ Public Class FormLojas
             RegimeComboBox.Items.Add("")
             _oComando.CommandText = CommandLojas.Regime()
             If _oAdo.GenericReadSql(dt, _oComando, "Regime", Nothing, True) Then
-                If dt.Rows.Count - 1 <> 0 Then
+                If dt.Rows.Count > 0 Then
                     For Each dr In dt.Rows
                         RegimeComboBox.Items.Add(dr("DSC_REGIME").ToString)
                     Next
@@ -372,7 +373,7 @@ Public Class FormLojas
 
     ''' <summary>
     ''' Inserts the store row, then optionally copies data from a source store. It returns False
-    ''' when it refuses, when the insert fails, when the copy fails, or when it throws.
+    ''' when it refuses, when the insert fails, or when it throws.
     ''' </summary>
     Private Function InsertLoja() As Boolean
         Dim sFlag As String = "L"
@@ -538,12 +539,9 @@ Public Class FormLojas
                                 .AddWithValue("@DATA", Date.Now)
                             End If
                         End With
-                        ' The result of the copy overwrites the result of the insert. If the copy
-                        ' fails, the function returns False even though the store row is already
-                        ' saved. F12Button_Click then stays in insert mode, and saving again with
-                        ' the same code stops at "Código já Utilizado".
-                        InsertLoja = _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True)
-                        If Not InsertLoja Then
+                        ' A failed copy is reported, but the store row is already saved, so the
+                        ' insert still counts as success and F12Button_Click switches to edit mode.
+                        If Not _oAdo.GenericExecSqlNonQuery(_oComando, True, False, True, True) Then
                             MessageBox.Show(Me, "Não Foi Possivel Adicionar Produtos a Esta Loja !", "Erro Produto", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End If
                     End If
@@ -638,6 +636,8 @@ Public Class FormLojas
             FaxTextBox.Text = String.Empty
             dddfaxTextBox.Text = String.Empty
             VersaoTextBox.Text = String.Empty
+            VersaoCofinsTextBox.Text = String.Empty
+            PortaTextBox.Text = String.Empty
             SuframaTextBox.Text = String.Empty
             AtividadeTextBox.Text = String.Empty
             PerfilTextBox.Text = String.Empty
@@ -785,6 +785,8 @@ Public Class FormLojas
                             RamoComboBox.Text = "Combustíveis"
                         Case "V"
                             RamoComboBox.Text = "Automotivo"
+                        Case "X"
+                            RamoComboBox.Text = "Móveis"
                     End Select
                     If .Item("NRO_PORTA") > 0 Then
                         PortaTextBox.Text = .Item("NRO_PORTA").ToString
@@ -1068,6 +1070,8 @@ Public Class FormLojas
                         .AddWithValue("@CODRAMO", "U")
                     Case "AUTOMOTIVO"
                         .AddWithValue("@CODRAMO", "V")
+                    Case "MÓVEIS"
+                        .AddWithValue("@CODRAMO", "X")
                     Case Else
                         .AddWithValue("@CODRAMO", "O")
                 End Select
@@ -1140,7 +1144,7 @@ Public Class FormLojas
     ''' <summary>
     ''' Enter moves focus to the next field in screen order. The Ramo combo wraps back to the code.
     ''' </summary>
-    Private Sub CodigoTextBox_KeyDown(sender As Object, e As KeyEventArgs) Handles CodigoTextBox.KeyDown, CodigoTextBox.KeyDown, CepTextBox.KeyDown, CnpjTextBox.KeyDown, RamoComboBox.KeyDown, BairroTextBox.KeyDown, EnderecoTextBox.KeyDown, MunicipioTextBox.KeyDown, UFComboBox.KeyDown, EmailTextBox.KeyDown, SmtpTextBox.KeyDown, SenhaSmtpTextBox.KeyDown, RazaoTextBox.KeyDown, NumeroTextBox.KeyDown, InscricaoTextBox.KeyDown, FantasiaTextBox.KeyDown, dddTextBox.KeyDown, DescricaoTextBox.KeyDown
+    Private Sub CodigoTextBox_KeyDown(sender As Object, e As KeyEventArgs) Handles CodigoTextBox.KeyDown, TelefoneTextBox.KeyDown, CepTextBox.KeyDown, CnpjTextBox.KeyDown, RamoComboBox.KeyDown, BairroTextBox.KeyDown, EnderecoTextBox.KeyDown, MunicipioTextBox.KeyDown, UFComboBox.KeyDown, EmailTextBox.KeyDown, SmtpTextBox.KeyDown, SenhaSmtpTextBox.KeyDown, RazaoTextBox.KeyDown, NumeroTextBox.KeyDown, InscricaoTextBox.KeyDown, FantasiaTextBox.KeyDown, dddTextBox.KeyDown, DescricaoTextBox.KeyDown
         Try
             If e.KeyValue = Keys.Enter Then
                 Select Case sender.name
