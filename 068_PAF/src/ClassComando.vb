@@ -584,7 +584,8 @@ Public Class ClassComando
                    & " V.DTA_HRA_VENDA = P.DTA_HRA_MOVIMENTACAO AND " & vbNewLine _
                    & " V.COD_LOJA = P.COD_LOJA " & vbNewLine _
                    & " LEFT OUTER JOIN TB_TERMINAL T ON " & vbNewLine _
-                   & " T.COD_TERMINAL = V.COD_TERMINAL " & vbNewLine _
+                   & " T.COD_TERMINAL = V.COD_TERMINAL AND " & vbNewLine _
+                   & " T.COD_LOJA = V.COD_LOJA " & vbNewLine _
                    & " LEFT OUTER JOIN TB_TIPO_TERMINAL TT ON " & vbNewLine _
                    & " TT.COD_TIPO_TERMINAL = T.FLG_TIPO_TERMINAL " & vbNewLine _
                    & " LEFT OUTER JOIN TB_MEIOS_PAGTO MP ON " & vbNewLine _
@@ -1066,7 +1067,7 @@ Public Class ClassComando
             & " N.NRO_NOTA, " & vbNewLine _
             & " N.NRO_SERIE, " & vbNewLine _
             & " N.KEY_ELETRONICA, " & vbNewLine _
-            & " CASE WHEN ISNULL(N.NRO_MODELO,'55') = '' THEN '3' WHEN ISNULL(N.NRO_MODELO,'') = '55' THEN '2' ELSE '1' END AS NRO_MODELO " & vbNewLine _
+            & " CASE WHEN ISNULL(N.NRO_MODELO,'') = '65' THEN '3' WHEN ISNULL(N.NRO_MODELO,'') = '55' THEN '2' ELSE '1' END AS NRO_MODELO " & vbNewLine _
             & " FROM TB_VENDAS V " & vbNewLine _
             & " LEFT OUTER JOIN TB_NOTA N ON " & vbNewLine _
             & " N.IDE_NOTA = V.IDE_NOTA " & vbNewLine _
