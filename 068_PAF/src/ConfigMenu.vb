@@ -161,10 +161,8 @@ Public Class ConfigMenu
             Dim sArqCertificado As String = TextBoxArqCertificado.Text.Trim
             Dim sSenhaCertificado As String = TextBoxSenhaCertificado.Text.Trim
 
-            Auxiliares.Publicas.objINI.VarInis(_sSecao, "Uso do Sitema Interno NumeroCredenciamento", Nothing, _sFileINI, "W")
-            ' This key is always read ("R") whatever sFuncao is, so a save with "W" never writes
-            ' the credenciamento number to the file.
-            Auxiliares.Publicas.objINI.VarInis(_sSecao, "Uso do Sistema Interno NumeroCredenciamento", TextBoxNrCredenciamento.Text, _sFileINI, "R")
+            ' This key is read or written according to sFuncao, like the keys below.
+            Auxiliares.Publicas.objINI.VarInis(_sSecao, "Uso do Sistema Interno NumeroCredenciamento", TextBoxNrCredenciamento.Text, _sFileINI, sFuncao)
 
             Auxiliares.Publicas.objINI.VarInis(_sSecao, "URL Envio", TextBoxUrlSefaz.Text, _sFileINI, sFuncao)
 
@@ -271,7 +269,7 @@ Public Class ConfigMenu
             Try
                 ' Any failure while reading the connection state counts as not connected, so a new
                 ' connection is attempted.
-                bJaConectado = (_oComando.Connection = ConnectionState.Open)
+                bJaConectado = (_oComando.Connection.State = ConnectionState.Open)
             Catch ex As Exception
             End Try
             If bJaConectado = False Then
