@@ -219,8 +219,9 @@ Public Class FormExibirPendencias
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro ListarDetalhes", MessageBoxButtons.OK)
         Finally
-            ' This runs even after an error, which the empty Catch discards. The box is shown only
+            ' This runs even after an error, which the Catch reports. The box is shown only
             ' if some text was actually written.
             Me.RichTextBoxReducaoZ.Visible = Me.RichTextBoxReducaoZ.Text.Trim <> String.Empty
         End Try
@@ -365,9 +366,14 @@ Public Class FormExibirPendencias
             tabFont = New Drawing.Font(tabFont, Drawing.FontStyle.Bold)
             ' Marked tabs are drawn bold in the colour stored for them. Others use the plain black
             ' brush.
+            solidBrushObj.Dispose()
             solidBrushObj = New SolidBrush(asColors(e.Index - 1))
         End If
         '
         graphicsObj.DrawString(tabMp.TabPages(e.Index).Text, tabFont, solidBrushObj, layoutRectangleObj)
+        solidBrushObj.Dispose()
+        If tabFont IsNot tabMp.Font Then
+            tabFont.Dispose()
+        End If
     End Sub
 End Class
