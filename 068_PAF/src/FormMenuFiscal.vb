@@ -666,6 +666,7 @@ Public Class FormMenuFiscal
         Dim oFrmMFr001 As New FormMfr001
 
         Try
+            If _bExecuta OrElse Not VerificaThread() Then Exit Sub
             ret = _oMessage.SvMsgBox("Atenção", "Leitura de Memória Fiscal", MessageBoxIcon.Question,
                                      "Yes;No;Cancel;", "Completa;Simplificada;Cancelar;", Me, DialogResult.Yes, ContentAlignment.MiddleCenter)
 
@@ -922,7 +923,7 @@ Public Class FormMenuFiscal
                 If Not sPath = String.Empty Then Call Publicas.objAUX.AjeitaPath(sPath, "\")
 
                 MF = ImpressoraFiscal.Fiscal.ArquivoMF(sChave, sArquivo)
-                If Not MF AndAlso Not ImpressoraFiscal.Fiscal._sbErro.ToString = String.Empty Then 'se ocorrer erro na geracao do arquivo.
+                If Not MF Then 'se ocorrer erro na geracao do arquivo.
                     Call Mensagem(ImpressoraFiscal.Fiscal._sbErro.ToString)
 
                 ElseIf clsEAD.AssinaturaEAD(sArquivo, False, sChvPublica) Then
@@ -1301,12 +1302,13 @@ Public Class FormMenuFiscal
                 Dim d As New _dlThread(AddressOf VerificaThread)
                 Me.Invoke(d)
             Else
-                ' _bFinaliza True means a previous run ended or was stopped. ParaThread then makes
+                ' _bFinaliza True means a previous run ended or was stopped, and a live worker
+                ' means a run in progress. ParaThread then makes
                 ' sure no worker is alive, asking the user if one is. Only after that is
                 ' _bFinaliza cleared, so the next polling loop waits for the new worker. Before
                 ' the first run _bFinaliza is False and ParaThread is skipped.
                 _bExecuta = False
-                If _bFinaliza Then
+                If _bFinaliza OrElse _thExecuta.IsAlive Then
                     VerificaThread = ParaThread(True)
                 End If
                 If VerificaThread AndAlso _bFinaliza Then
