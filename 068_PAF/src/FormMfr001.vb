@@ -56,6 +56,7 @@ Public Class FormMfr001
             End If
             F12Button.Enabled = True
         Catch ex As Exception
+            F12Button.Enabled = True
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
