@@ -36,10 +36,10 @@ Public Class FormPaf022
                     PeriodoMaskedTextBox.Select()
                     Exit Sub
                 Else
-                    ' Rejects a month above 12 or a year of 1900 or earlier, but only where that
+                    ' Rejects a month outside 1 to 12 or a year of 1900 or earlier, but only where that
                     ' part is numeric. If the mask is left incomplete, Substring throws and the
                     ' Catch below shows the error and re-enables the button.
-                    If (Auxiliares.Publicas.objAUX.TestNumero(_sPeriodo.Substring(0, 2)) AndAlso Convert.ToInt32(_sPeriodo.Substring(0, 2)) > 12) OrElse (Auxiliares.Publicas.objAUX.TestNumero(_sPeriodo.Substring(2, 4)) AndAlso Convert.ToInt32(_sPeriodo.Substring(2, 4)) <= 1900) Then
+                    If (Auxiliares.Publicas.objAUX.TestNumero(_sPeriodo.Substring(0, 2)) AndAlso (Convert.ToInt32(_sPeriodo.Substring(0, 2)) > 12 OrElse Convert.ToInt32(_sPeriodo.Substring(0, 2)) < 1)) OrElse (Auxiliares.Publicas.objAUX.TestNumero(_sPeriodo.Substring(2, 4)) AndAlso Convert.ToInt32(_sPeriodo.Substring(2, 4)) <= 1900) Then
                         MessageBox.Show(Me, "Periodo Inválido!", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         F12Button.Enabled = True
                         PeriodoMaskedTextBox.Select()
