@@ -29,7 +29,7 @@ Public Class clsEAD
 
 						sEad = sRegTemp
 
-						Res = Not (String.IsNullOrEmpty(sRegTemp))
+						Res = Not (String.IsNullOrWhiteSpace(sRegTemp))
 					End If
 				Else
 					Throw New Exception("Arquivo Para Assinar Não Localizado: " & sFile & " !")
