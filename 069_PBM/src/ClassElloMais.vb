@@ -191,9 +191,10 @@ Public Class ClassElloMais
                 End With
             Next
 
-            ' Every "}" in the access JSON is stripped so the object stays open for the "produtos"
-            ' array. The "]" and "}" appended below close it again.
-            sbVenda.Append(ClassElloMais.IniciaVda(strVda.strAcesso, ClassElloMais.DadosAcesso.AutorizaVda).ToString.Replace("}", ""))
+            ' The last "}" of the access JSON is removed so the object stays open for the "produtos"
+            ' array, and a comma separates them. The "]" and "}" appended below close it again.
+            Dim sAcesso As String = ClassElloMais.IniciaVda(strVda.strAcesso, ClassElloMais.DadosAcesso.AutorizaVda).ToString
+            sbVenda.Append(sAcesso.Substring(0, sAcesso.LastIndexOf("}")) & ",")
             sbVenda.AppendLine("""produtos"": [")
             sbVenda.AppendLine(Auxiliares.Publicas.objAUX.MontaJson(dtDados, String.Empty, True).ToString)
             sbVenda.Append("]")
@@ -415,13 +416,14 @@ Public Class ClassElloMais
                         iQtdLinha += 1
                     End If
 
-                Else
+                ElseIf sTexto.IndexOf("""" & ":") >= 0 Then
                     structRetorno.sTabela = sTabela
+                    structRetorno.iLinha = iQtdLinha - 1
 
                     structRetorno.sCampo = sTexto.Substring(0, sTexto.IndexOf("""" & ":")).Replace("""", "")
                     structRetorno.sValor = sTexto.Substring(sTexto.IndexOf("""" & ":") + 2, sTexto.Length - (sTexto.IndexOf("""" & ":") + 2))
-                    If structRetorno.sValor.Substring(structRetorno.sValor.Length - 2, 1) = "," Then
-                        structRetorno.sValor = structRetorno.sValor.Substring(structRetorno.sValor.Length - 2, 1)
+                    If structRetorno.sValor.Substring(structRetorno.sValor.Length - 1, 1) = "," Then
+                        structRetorno.sValor = structRetorno.sValor.Substring(0, structRetorno.sValor.Length - 1)
                     End If
                     lstDados.Add(structRetorno)
                 End If
@@ -429,8 +431,11 @@ Public Class ClassElloMais
             Next
 
             For i = 0 To lstDados.Count - 1
-                If VerificaRetorno.Tables.Item(lstDados(i).sTabela).Rows.Count < lstDados(i).iLinha Then
+                If VerificaRetorno.Tables.Item(lstDados(i).sTabela).Rows.Count <= lstDados(i).iLinha Then
                     VerificaRetorno.Tables.Item(lstDados(i).sTabela).Rows.Add()
+                End If
+                If Not VerificaRetorno.Tables.Item(lstDados(i).sTabela).Columns.Contains(lstDados(i).sCampo) Then
+                    VerificaRetorno.Tables.Item(lstDados(i).sTabela).Columns.Add(lstDados(i).sCampo)
                 End If
                 VerificaRetorno.Tables.Item(lstDados(i).sTabela).Rows(lstDados(i).iLinha).Item(lstDados(i).sCampo) = lstDados(i).sValor
             Next
