@@ -681,6 +681,7 @@ Public Class ClassPBM
         Catch ex As Exception
             Throw New Exception("Erro PreAutorizacao" & vbNewLine & ex.Message)
         Finally
+            If fFontePag IsNot Nothing Then fFontePag.Dispose()
             If frmVidaLink IsNot Nothing Then frmVidaLink.Dispose()
             If frmAguarde IsNot Nothing Then frmAguarde.Dispose()
             frmAguarde = Nothing
@@ -795,6 +796,7 @@ Public Class ClassPBM
 
 
             End Select
+            EncerrarPreAutorizacao = True
 
         Catch ex As Exception
             strAutorizacao.bTrnOk = False
@@ -897,7 +899,7 @@ Public Class ClassPBM
     ''' </summary>
     Public Function ConfirmaPreAutorizacao(wTela As System.Windows.Forms.IWin32Window, sTipo As String, _
                                            strAutorizacao As Autorizacao, ByRef strRetorno As ConfirmacaoAutorizacao) As Boolean
-        Dim frmVidaLink As FormVidaLink
+        Dim frmVidaLink As FormVidaLink = Nothing
         Dim frmEpharma As FormEpharmaCapturaPreAutorizacao = Nothing
         Dim frmFuncionalCard As FormFuncionalCardCapturaPreAutorizacao = Nothing
         Dim frmAguarde As FormAguarde = Nothing
@@ -1000,6 +1002,10 @@ Public Class ClassPBM
             If frmEpharma IsNot Nothing Then frmEpharma.Dispose()
 
             If frmFuncionalCard IsNot Nothing Then frmFuncionalCard.Dispose()
+
+            If frmAguarde IsNot Nothing Then frmAguarde.Dispose()
+
+            If frmVidaLink IsNot Nothing Then frmVidaLink.Dispose()
 
         End Try
 
@@ -1403,16 +1409,15 @@ Public Class ClassPBM
                 frmAguarde.ShowDialog(wTela)
 
                 strRetorno = frmAguarde._strResposta
-                EncerrarTransacao = True
+                EncerrarTransacao = strRetorno.bTrnOk
             End If
 
         Catch ex As Exception
             strRetorno.sMsg = "ClassPBM.EncerrarTransacao: " & ex.Message
             EncerrarTransacao = False
         Finally
-            ' bTrnOk is overwritten here with this method's own result, so any bTrnOk set by the
-            ' dialog does not survive. Afterwards it only says whether the method ran without an
-            ' exception, and sMsg is cleared whenever that is True.
+            ' bTrnOk is set here to this method's own result, which follows the dialog's bTrnOk
+            ' when the dialog ran, and sMsg is cleared whenever that is True.
             strRetorno.bTrnOk = EncerrarTransacao
             If strRetorno.bTrnOk = True Then
                 strRetorno.sMsg = ""
