@@ -675,14 +675,14 @@ Public Class Epharma
                                 For idx As Integer = 0 To .strItemPbm.Count - 1
                                     With .strItemPbm(idx).strItemEpharma
 
-                                        ' Separators are stripped from the decimal's own text,
-                                        ' so a price held as 12.50 goes out as 0001250.
+                                        ' Prices are formatted to two decimals before separators
+                                        ' are stripped, so a price of 12.5 goes out as 0001250.
                                         sGrava = String.Concat(sGrava, objSTR.PadR(.sPRD_EAN.Trim, 13, " "), _
                                                                   objSTR.PadL(.sPRD_TPR_COD.Trim, 7, "0"), _
                                                                   objSTR.PadL(.sPRD_CAT_COD.Trim, 8, "0"), _
                                                                   objSTR.PadL(.dPRD_QTD, 2, "0"), _
-                                                                  objSTR.PadL(.dPRD_PMC.ToString.Replace(",", "").Replace(".", ""), 7, "0"), _
-                                                                  objSTR.PadL(.dPRD_PLOJA.ToString.Replace(",", "").Replace(".", ""), 7, "0"), _
+                                                                  objSTR.PadL(objAUX.FormatDec(.dPRD_PMC, 2, True).Replace(",", "").Replace(".", ""), 7, "0"), _
+                                                                  objSTR.PadL(objAUX.FormatDec(.dPRD_PLOJA, 2, True).Replace(",", "").Replace(".", ""), 7, "0"), _
                                                                   vbNewLine
                                              )
 
@@ -728,7 +728,7 @@ Public Class Epharma
                             sDEBMONT_TIPO = _oData.DToS(.dateReceita)
                             sData = sDEBMONT_TIPO.Substring(2, 2) & sDEBMONT_TIPO.Substring(4, 2) & sDEBMONT_TIPO.Substring(6, 2)
 
-                            sGrava = objSTR.PadL(.sNroAut, 4, "0") & _
+                            sGrava = objSTR.PadL(_strEnvio.sNroSeq, 4, "0") & _
                                                 objSTR.PadL(.sIdeFuncao, 2, "0") & _
                                                 objSTR.PadL(.sNroCpf, 19, " ") & _
                                                 sData & _
@@ -796,9 +796,9 @@ Public Class Epharma
                                                       )
                             Else
                                 ' In the older layout, a missing fiscal number is taken from
-                                ' six characters of the NFC-e key starting at position 31.
+                                ' six characters of the NFC-e key starting at position 28.
                                 If String.IsNullOrEmpty(_strEnvio.sNUMFISCAL) AndAlso Not String.IsNullOrEmpty(_strEnvio.sNFCE_CHAV.Trim) Then
-                                    _strEnvio.sNUMFISCAL = _strEnvio.sNFCE_CHAV.Substring(31, 6)
+                                    _strEnvio.sNUMFISCAL = _strEnvio.sNFCE_CHAV.Substring(28, 6)
                                 End If
                                 sGrava = String.Concat(sGrava,
                                                        objSTR.PadL(.sCodTerminal, 4, "0"),
@@ -874,7 +874,7 @@ Public Class Epharma
                     If sCodigo <> String.Empty AndAlso objAUX.TestNumeroInt(sCodigo) Then
                         If Convert.ToInt32(sCodigo) = eInic Then
                             oDT.Rows.Add(Convert.ToInt32(Registro.Substring(2, 12)), Registro.Substring(14, 30))
-                        Else
+                        ElseIf oDT.Rows.Count > 0 Then
                             Exit While
                         End If
                     End If
@@ -889,6 +889,8 @@ Public Class Epharma
 
         Catch ex As Exception
             Throw New Exception("TrazInfoInicializacao - " & vbCr & ex.Message)
+        Finally
+            If Not sr Is Nothing Then sr.Close()
         End Try
         Return bRetorno
     End Function
