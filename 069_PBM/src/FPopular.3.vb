@@ -5,7 +5,7 @@ Partial Public Class FPopular
     ''' and "01" count as success.
     ''' </summary>
     Private Shared Function RetornoOk(ByVal sCodigo As String) As Boolean
-        Return sCodigo IsNot Nothing AndAlso (sCodigo.Substring(0, 2) = "00" OrElse sCodigo.Substring(0, 2) = "01")
+        Return sCodigo IsNot Nothing AndAlso sCodigo.Length >= 2 AndAlso (sCodigo.Substring(0, 2) = "00" OrElse sCodigo.Substring(0, 2) = "01")
     End Function
     ''' <summary>
     ''' Null or empty input gives False. Unlike RetornoOk, only "00" is accepted here, not "01".
@@ -27,7 +27,7 @@ Partial Public Class FPopular
     ''' starts with "Solicitacao - ".
     ''' </summary>
     Private Shared Function Solicitacao(ByVal sTerminal As String, ByVal sCpf As String, ByVal sCnpj As String, ByVal sCrm As String, ByVal sUfCrm As String, ByVal sDtEmis As String) As String
-        Dim oGBA As PBM.gbas
+        Dim oGBA As PBM.gbas = Nothing
         Try
 
             'Verificando se existe DNA
@@ -60,8 +60,9 @@ Partial Public Class FPopular
 
         Catch Ex As Exception
             Throw New Exception("Solicitacao - " & vbNewLine & Ex.Message)
+        Finally
+            If oGBA IsNot Nothing Then oGBA.Dispose()
         End Try
-        If oGBA IsNot Nothing Then oGBA.Dispose()
     End Function
 
 #Region " Funções Auxiliares "
