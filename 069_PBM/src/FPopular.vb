@@ -267,7 +267,7 @@ Partial Public Class FPopular
 
             ClassPBM.CriaLog(sRet, "K"c, sTerminal, "F"c)
 
-            If strPar.strItem.Count > 0 Then
+            If Not strPar.strItem Is Nothing AndAlso strPar.strItem.Count > 0 Then
                 For iMed As Integer = 0 To strPar.strItem.Count - 1
                     Med = New wsFPopular.MedicamentoDTO()
                     With strPar.strItem(iMed)
