@@ -26,6 +26,10 @@ Public Class FormAutorizarVendaExibir
     ''' again.
     ''' </summary>
     Private _bPodeSair As Boolean
+    ''' <summary>
+    ''' Bold font for refused rows, created once and released when the form closes.
+    ''' </summary>
+    Private _fonteDestaque As Font
     '
     '   Cria o Form
     '
@@ -123,11 +127,12 @@ Public Class FormAutorizarVendaExibir
         If e.Value IsNot Nothing AndAlso e.RowIndex >= 0 Then
             With dgvProdutos
                 If Not .Rows(e.RowIndex).Cells("status").Value Is Nothing AndAlso Not String.IsNullOrEmpty(.Rows(e.RowIndex).Cells("status").Value.ToString()) Then
-                    ' Only the first character is tested, so "05" is not highlighted, while
-                    ' DesenharTela blocks F12 for any status other than exactly "0".
-                    If .Rows(e.RowIndex).Cells("status").Value.ToString.Substring(0, 1) <> "0" Then
+                    ' Same rule as DesenharTela, which blocks F12 for any status other than
+                    ' exactly "0".
+                    If .Rows(e.RowIndex).Cells("status").Value.ToString() <> "0" Then
                         e.CellStyle.ForeColor = Color.Red
-                        e.CellStyle.Font = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+                        If _fonteDestaque Is Nothing Then _fonteDestaque = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+                        e.CellStyle.Font = _fonteDestaque
                     End If
                 End If
             End With
@@ -272,6 +277,13 @@ Public Class FormAutorizarVendaExibir
         ' confirmation. Answering No keeps the form open.
         If Not _bPodeSair AndAlso Not Sair("OU") Then
             e.Cancel = True
+        End If
+    End Sub
+
+    Private Sub FormAutorizarVendaExibir_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        If _fonteDestaque IsNot Nothing Then
+            _fonteDestaque.Dispose()
+            _fonteDestaque = Nothing
         End If
     End Sub
 
