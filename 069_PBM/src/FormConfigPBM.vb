@@ -226,10 +226,11 @@ Public Class FormConfigPBM
 
                 ' sCampo holds the stored promotion code. It becomes "COD-DSC" only when that code
                 ' exists in _dtPromocoes, and that is the exact item text, so assigning Text
-                ' selects it. An unknown or blank code leaves the combo's selection as it was,
-                ' because ComboBox001 is not cleared when drawing.
+                ' selects it. An unknown or blank code selects the blank first entry.
                 If RetornaPromocao(_dtPromocoes, sCampo, sCampo) Then
                     If ComboBox001.Items.Count > 0 Then ComboBox001.Text = sCampo
+                ElseIf ComboBox001.Items.Count > 0 Then
+                    ComboBox001.SelectedIndex = 0
                 End If
 
                 Call Visivel(5, bExibir)
@@ -468,7 +469,7 @@ Public Class FormConfigPBM
                     _oCAD.ListarConfiguracao(CfgPbmPublic._dtDados, Me)
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
             Case "N"
@@ -510,10 +511,11 @@ Public Class FormConfigPBM
                     fAg = New FormAguarde With {._sPBM = "B", ._sFuncoes = clsWSConvenio.enumWSConvenio_ADM.Grupos_de_Produtos.ToString, ._sQuemChama = "M", ._strEnvio = _oConvenioE, ._strResposta = _oConvenioR}
                     fAg.ShowDialog(Me)
                     _oConvenioR = fAg._strResposta
+                    fAg.Dispose()
                     _oCAD.ListarConfiguracao(CfgPbmPublic._dtDados, Me)
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
             Case "U", "O"
@@ -547,7 +549,7 @@ Public Class FormConfigPBM
                     _oCAD.ListarConfiguracao(CfgPbmPublic._dtDados, Me)
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
 
