@@ -47,6 +47,12 @@ Public Class FormEpharmaCapturaPreAutorizacao
                 VendedorTextBox.Select()
                 Exit Sub
             End If
+            If Conexao.Permissao.Autoriza_Modulo_Funcao(560, VendedorTextBox.Text.Trim, sCodLoja, CType(_oComando.Connection, System.Data.SqlClient.SqlConnection), False) = False Then
+                MessageBox.Show(Me, "Usuário Informado Não é Um Vendedor Válido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                VendedorTextBox.Select()
+                VendedorTextBox.SelectAll()
+                Exit Sub
+            End If
             '-------------------------------------------------------------------
             With Epharma._strEnvio
                 .sIdeFuncao = 4
