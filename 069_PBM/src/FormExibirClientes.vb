@@ -48,8 +48,8 @@ Public Class FormExibirClientes
                     'DADOS DO CONVENIADO CARREGADOS E VALIDADOS
                     _strEnvio.sCartao = _oClientes.codigoCliente
                     If _oClientes.dependentes IsNot Nothing Then
-                        If ComboBoxDependentes.SelectedIndex >= 0 Then
-                            _strEnvio.strDadosPadrao.sCOD_DEPENDENTE = _oClientes.dependentes(ComboBoxDependentes.SelectedIndex).codigo.ToString
+                        If ComboBoxDependentes.SelectedIndex >= 1 Then
+                            _strEnvio.strDadosPadrao.sCOD_DEPENDENTE = _oClientes.dependentes(ComboBoxDependentes.SelectedIndex - 1).codigo.ToString
                         End If
                     End If
                     If _oClientes.subsidios IsNot Nothing Then
@@ -180,7 +180,7 @@ Public Class FormExibirClientes
         'CONSULTAR OS UNDERLINE E BUSCAR OS DADOS NOVAMENTE
         Dim cErro As String = String.Empty
         Try
-            Me.Hide()
+            Me.Opacity = 0
 
             ' The query uses the code of the selected name-selection entry, and a non-Nothing
             ' response replaces _oClientes entirely.
@@ -197,6 +197,7 @@ Public Class FormExibirClientes
         Finally
             ' The form is shown again even when the query failed, so the error box always has a
             ' visible owner.
+            Me.Opacity = 1
             If Me.Visible = False Then Me.Show()
             If cErro <> "" Then MessageBox.Show(Me, cErro, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
