@@ -17,6 +17,7 @@ Public Class FormExibirProdutos
     Private _bAllPRDBLQ As Boolean
     Private _bBloquear As Boolean
     Private _bPodeSair As Boolean  'Para evitar que vá voltar na tela Produtos
+    Private _fonteNegrito As Font
 
     Public Sub New()
 
@@ -116,14 +117,15 @@ Public Class FormExibirProdutos
 
                 ' Status 4, or status 3 with a discount, is red; these are the cases that block
                 ' F12. Status 3 without a discount is blue. Other statuses keep the row colours.
+                If _fonteNegrito Is Nothing Then _fonteNegrito = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
                 If statusProdutoCodigo = "4" OrElse temDesconto Then
                     'Fonte vermelha, negrito
                     e.CellStyle.ForeColor = Color.Red
-                    e.CellStyle.Font = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+                    e.CellStyle.Font = _fonteNegrito
                 Else
                     'Fonte azul, negrito
                     e.CellStyle.ForeColor = Color.Blue
-                    e.CellStyle.Font = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+                    e.CellStyle.Font = _fonteNegrito
                 End If
             End If
         End If
@@ -295,7 +297,7 @@ Public Class FormExibirProdutos
             LabelTransacao.Text = _strRetorno.sNroAutorizacao
 
             If Economizou > 0 Then
-                LabelEconomizou.Text = "Você Economizou: R$ " & objAUX.FormatDec(Economizou.ToString(), 2, True)
+                LabelEconomizou.Text = "Você Economizou: R$ " & objAUX.FormatDec(Economizou.ToString(), 2, True).Replace(".", ",")
                 LabelEconomizou.Visible = True
             End If
         End If
@@ -353,6 +355,13 @@ Public Class FormExibirProdutos
 
         Sair = bRet
     End Function
+
+    Private Sub FormExibirProdutos_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If _fonteNegrito IsNot Nothing Then
+            _fonteNegrito.Dispose()
+            _fonteNegrito = Nothing
+        End If
+    End Sub
 
     Private Sub FormExibirProdutos_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Select Case e.KeyValue
