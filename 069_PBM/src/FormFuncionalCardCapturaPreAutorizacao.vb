@@ -37,6 +37,17 @@ Public Class FormFuncionalCardCapturaPreAutorizacao
                 Exit Sub
             End If
 
+            If Not Conexao.Permissao.Autoriza_Modulo_Funcao(560,
+                                                            VendedorTextBox.Text.Trim,
+                                                            Almevik.ProPublicas.sCodLoja,
+                                                            _oComando.Connection,
+                                                            False, "") Then
+                MessageBox.Show(Me, "Usuário Informado Não é Um Vendedor Válido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                VendedorTextBox.Select()
+                VendedorTextBox.SelectAll()
+                Exit Sub
+            End If
+
             With FuncionalCard._strEnvio
                 .sIdeFuncao = 4
                 ' The mask's prompt character is a space, so unfilled positions of the 12-digit
