@@ -44,6 +44,7 @@ Public Class FormFuncionalCardConsulta
                     _sCodTerminal = _sTerminal
                     _strEnvio = _strEpharmaE
                     f.ShowDialog(Me)
+                    f.Dispose()
                     ' The outcome is read from _strRetorno once the modal dialog returns.
                     If _strRetorno.bTrnOk Then
                         Sair()
