@@ -169,13 +169,14 @@ Public Class FormFuncionalCardWSCapturaPreAutorizacao
     Private Function ValidaVendedor() As Boolean
         ValidaVendedor = False
         Try
-            ' Any exception leaves the result False without showing a message.
+            ' Any exception leaves the result False and is reported in an error message.
             If Not Autoriza_Modulo_Funcao(560, VendedorTextBox.Text.Trim(), sCodLoja, _oComando.Connection, False, "", False) Then 'Funcao Peermitir pedidos de cartao
                 MessageBox.Show(Me, "Usuário Informado não é um Vendedor Válido", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Function
             End If
             ValidaVendedor = True
         Catch ex As Exception
+            MessageBox.Show(Me, "ValidaVendedor - " & vbCr & ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Function
     Private Sub AutorizacaoMaskedTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AutorizacaoMaskedTextBox.KeyPress, TextBoxCartao.KeyPress
