@@ -95,6 +95,7 @@ Public Class FormMListarEmpresas
                 _oRetornoCartoes = Nothing
                 Throw
             Finally
+                If _oCartoes IsNot Nothing Then _oCartoes.Dispose()
                 If _oRetornoCartoes Is Nothing Then Me.Show()
                 Me.Refresh()
                 Application.DoEvents()
@@ -116,9 +117,11 @@ Public Class FormMListarEmpresas
             If Not String.IsNullOrEmpty(sEmpresa) Then
                 sEmpresa = objSTR.RetString(sEmpresa, " - ", 1)
                 If Not String.IsNullOrEmpty(sEmpresa) AndAlso sEmpresa <> "0" Then
-                    Dim oTokenConsulta As New System.Net.WebClient
-                    ClassPBM.CriaLog("CAD CART (" & clsWSConvenio._oData.DToCT(DateTime.Now) & ")" & vbCrLf & "   URL TOKEN >> " & clsWSConvenio._strWSCfg.sURLToken, "Y", clsWSConvenio._sTerminal, "B")
-                    Dim sTokenRetorno As String = oTokenConsulta.DownloadString(clsWSConvenio._strWSCfg.sURLToken)
+                    Dim sTokenRetorno As String
+                    Using oTokenConsulta As New System.Net.WebClient
+                        ClassPBM.CriaLog("CAD CART (" & clsWSConvenio._oData.DToCT(DateTime.Now) & ")" & vbCrLf & "   URL TOKEN >> " & clsWSConvenio._strWSCfg.sURLToken, "Y", clsWSConvenio._sTerminal, "B")
+                        sTokenRetorno = oTokenConsulta.DownloadString(clsWSConvenio._strWSCfg.sURLToken)
+                    End Using
                     Dim sToken As String = clsWSConvenio.GetMD5(clsWSConvenio._sSENHA & sTokenRetorno).ToLower
                     ClassPBM.CriaLog("   MD5 ## " & sToken & " (" & sTokenRetorno & ")", "Y", clsWSConvenio._sTerminal, "B")
 
