@@ -90,7 +90,7 @@ Public Class FormMObterGruposProd
                 RetornoMSG = MessageBox.Show(Me, "Os Dados Alterados Serão Ignorados !" & vbCr & "Confirma ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
             End If
 
-            ' This is the only path that sets _bClose, so F9 is the only way this form closes.
+            ' This is the only path that sets _bClose, so F9 is the only way the user can close this form.
             If RetornoMSG = DialogResult.Yes Then
                 _bClose = True
                 Me.Close()
@@ -115,6 +115,8 @@ Public Class FormMObterGruposProd
             If F12Button.Enabled Then
                 F9Button.Enabled = False
                 F12Button.Enabled = False
+
+                dgvGrupos.EndEdit()
 
                 ' Nothing is written when the grid still matches the snapshot.
                 If _sGuardaDados <> MontaDadosString() Then
@@ -256,7 +258,7 @@ Public Class FormMObterGruposProd
 
     Private Sub FormMObterGruposProd_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Closing from the title bar or with Alt+F4 is cancelled unless F9 has set _bClose.
-        If Not _bClose Then e.Cancel = True
+        If Not _bClose AndAlso e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
     End Sub
 
     Private Sub FormMObterGruposProd_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
