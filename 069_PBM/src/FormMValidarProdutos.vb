@@ -7,6 +7,7 @@ Public Class FormMValidarProdutos
     Private _bAllPRDBLQ As Boolean
     Private _bBloquear As Boolean  'apos cancelar nao pode F12
     Private _bPodeSair As Boolean  'sair sem perguntar caso seja o F12
+    Private _fontNegrito As Font
 
     Public Sub New()
         ' This call is required by the designer.
@@ -97,7 +98,8 @@ Public Class FormMValidarProdutos
 
             ' Only the first character of the status text is checked.
             e.CellStyle.ForeColor = Color.Red
-            e.CellStyle.Font = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+            If _fontNegrito Is Nothing Then _fontNegrito = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+            e.CellStyle.Font = _fontNegrito
 
             ' Exiting here keeps blocked rows red and bold in every column, including Rec.
             Exit Sub
@@ -116,7 +118,8 @@ Public Class FormMValidarProdutos
                 e.CellStyle.ForeColor = Color.Blue
             End If
 
-            e.CellStyle.Font = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+            If _fontNegrito Is Nothing Then _fontNegrito = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+            e.CellStyle.Font = _fontNegrito
 
         End If
 
@@ -312,6 +315,13 @@ Public Class FormMValidarProdutos
     Private Sub FormMValidarProdutos_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If Not (_bPodeSair) Then
             If Not (Sair("OU")) Then e.Cancel = True
+        End If
+    End Sub
+
+    Private Sub FormMValidarProdutos_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If _fontNegrito IsNot Nothing Then
+            _fontNegrito.Dispose()
+            _fontNegrito = Nothing
         End If
     End Sub
 
