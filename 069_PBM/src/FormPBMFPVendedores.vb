@@ -91,12 +91,14 @@ Public Class FormPBMFPVendedores
     End Sub
 
     Private Sub F12Button_Click(sender As Object, e As EventArgs) Handles F12Button.Click
+        Dim bGravando As Boolean = False
         Try
 
             If Me.F12Button.Enabled Then
                 Me.F9Button.Enabled = False
                 Me.F12Button.Enabled = False
                 If _sGuardaDados <> MontaDadosString() Then
+                    bGravando = True
                     GravarDados()
                 End If
             End If
@@ -107,8 +109,10 @@ Public Class FormPBMFPVendedores
 
         Finally
 
-            Me.F9Button.Enabled = True
-            Me.F12Button.Enabled = True
+            If Not bGravando Then
+                Me.F9Button.Enabled = True
+                Me.F12Button.Enabled = True
+            End If
 
         End Try
     End Sub
@@ -154,9 +158,9 @@ Public Class FormPBMFPVendedores
             Next
 
             For i As Integer = 0 To dtUsers.Rows.Count - 1
-                sId = dtUsers(i)("COD_USUARIO_SISTEMA").ToString.Trim
+                sId = dtUsers.Rows(i)("COD_USUARIO_SISTEMA").ToString.Trim
                 dgvVendedores.Rows(i).Cells("COD_USUARIO_SISTEMA").Value = sId
-                dgvVendedores.Rows(i).Cells("DSC_USUARIO_SISTEMA").Value = dtUsers(i)("DSC_USUARIO_SISTEMA").ToString()
+                dgvVendedores.Rows(i).Cells("DSC_USUARIO_SISTEMA").Value = dtUsers.Rows(i)("DSC_USUARIO_SISTEMA").ToString()
                 RetornaInf(CfgPbmPublic._dtDados, _sDsPBM, "Usuario FP " & sId, dgvVendedores.Rows(i).Cells("COD_USUARIO_FP").Value, 1, "")
                 RetornaInf(CfgPbmPublic._dtDados, _sDsPBM, "Senha FP " & sId, dgvVendedores.Rows(i).Cells("SEN_USUARIO_FP").Value, 1, "")
             Next
@@ -215,32 +219,41 @@ Public Class FormPBMFPVendedores
         sMsg.Mensagem("Aguarde ! Gravando Dados", 500, Nothing)
         Try
 
-            Await Task.Run(Sub()
-                               With Me.dgvVendedores
-                                   For Each dgvLin As DataGridViewRow In .Rows
-                                       iCont = iCont + 1
-                                       sCod = dgvLin.Cells("COD_USUARIO_SISTEMA").Value.ToString.Trim
-                                       sNome = dgvLin.Cells("DSC_USUARIO_SISTEMA").Value.ToString.Trim
-                                       sMsg.Display("Usuário " & sCod + " - " + sNome)
-                                       DeletarInfFPVendedores(iCont, "FARMACIA POPULAR", "Usuario FP " & sCod)
-                                       iCont = iCont + 1
-                                       DeletarInfFPVendedores(iCont, "FARMACIA POPULAR", "Senha FP " & sCod)
-                                       If Not dgvLin.Cells("COD_USUARIO_FP").Value.ToString.Trim = String.Empty AndAlso _
-                                           Not dgvLin.Cells("SEN_USUARIO_FP").Value.ToString.Trim = String.Empty Then
+            Dim sDados As String = MontaDadosString()
+            Dim lLinhas As New List(Of String())
+            For Each dgvLin As DataGridViewRow In Me.dgvVendedores.Rows
+                lLinhas.Add(New String() {dgvLin.Cells("COD_USUARIO_SISTEMA").Value.ToString.Trim, _
+                                          dgvLin.Cells("DSC_USUARIO_SISTEMA").Value.ToString.Trim, _
+                                          dgvLin.Cells("COD_USUARIO_FP").Value.ToString.Trim, _
+                                          dgvLin.Cells("SEN_USUARIO_FP").Value.ToString.Trim})
+            Next
 
-                                           ProPublicas.Configuracao(Me, _sDsPBM, "Usuario FP " & sCod, dgvLin.Cells("COD_USUARIO_FP").Value.ToString.Trim, ProPublicas.ConfiguracaoEnum.ChaveSimples, "", ProPublicas.sCodLoja, Auxiliar.TipoConexao.Servidor, "W")
-                                           ProPublicas.Configuracao(Me, _sDsPBM, "Senha FP " & sCod, dgvLin.Cells("SEN_USUARIO_FP").Value.ToString.Trim, ProPublicas.ConfiguracaoEnum.ChaveSimples, "", ProPublicas.sCodLoja, Auxiliar.TipoConexao.Servidor, "W")
-                                       End If
-                                   Next
-                               End With
+            Await Task.Run(Sub()
+                               For Each aLin As String() In lLinhas
+                                   iCont = iCont + 1
+                                   sCod = aLin(0)
+                                   sNome = aLin(1)
+                                   sMsg.Display("Usuário " & sCod + " - " + sNome)
+                                   DeletarInfFPVendedores(iCont, "FARMACIA POPULAR", "Usuario FP " & sCod)
+                                   iCont = iCont + 1
+                                   DeletarInfFPVendedores(iCont, "FARMACIA POPULAR", "Senha FP " & sCod)
+                                   If Not aLin(2) = String.Empty AndAlso _
+                                       Not aLin(3) = String.Empty Then
+
+                                       ProPublicas.Configuracao(Me, _sDsPBM, "Usuario FP " & sCod, aLin(2), ProPublicas.ConfiguracaoEnum.ChaveSimples, "", ProPublicas.sCodLoja, Auxiliar.TipoConexao.Servidor, "W")
+                                       ProPublicas.Configuracao(Me, _sDsPBM, "Senha FP " & sCod, aLin(3), ProPublicas.ConfiguracaoEnum.ChaveSimples, "", ProPublicas.sCodLoja, Auxiliar.TipoConexao.Servidor, "W")
+                                   End If
+                               Next
                            End Sub)
 
-            _sGuardaDados = MontaDadosString()
+            _sGuardaDados = sDados
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro GravarDados", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             sMsg.ReleaseWindow()
+            Me.F9Button.Enabled = True
+            Me.F12Button.Enabled = True
         End Try
 
 
