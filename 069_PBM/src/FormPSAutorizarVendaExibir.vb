@@ -4,6 +4,7 @@ Public Class FormPSAutorizarVendaExibir
     Public _strPar As ClassPBM.Solicitacao
     Dim _bBloquear As Boolean
     Dim _bPodeSair As Boolean
+    Dim _fonteNegrito As Font
     Public Sub New()
         ' This call is required by the designer.
         InitializeComponent()
@@ -89,7 +90,16 @@ Public Class FormPSAutorizarVendaExibir
         ' cells and rows with no status are left as they are.
         If (e.Value IsNot Nothing AndAlso e.RowIndex >= 0 AndAlso dgvProdutos.Rows(e.RowIndex).Cells("status").Value IsNot Nothing AndAlso Not String.IsNullOrEmpty(dgvProdutos.Rows(e.RowIndex).Cells("status").Value.ToString) AndAlso dgvProdutos.Rows(e.RowIndex).Cells("status").Value.ToString.Substring(0, 1) <> "0") Then
             e.CellStyle.ForeColor = Color.Red
-            e.CellStyle.Font = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+            If _fonteNegrito Is Nothing Then
+                _fonteNegrito = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+            End If
+            e.CellStyle.Font = _fonteNegrito
+        End If
+    End Sub
+    Private Sub FormPSAutorizarVendaExibir_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If _fonteNegrito IsNot Nothing Then
+            _fonteNegrito.Dispose()
+            _fonteNegrito = Nothing
         End If
     End Sub
     Private Sub DesenharTela()
@@ -219,7 +229,7 @@ Public Class FormPSAutorizarVendaExibir
             Me.F12Button.Enabled = Not _bBloquear
             ' With no discount, or a net discount of zero or less, the label stays hidden.
             If dEconomizou > 0 Then
-                LabelEconomizou.Text = "Você Economizou: R$ " & Auxiliares.Publicas.objAUX.FormatDec(dEconomizou.ToString, 2, True)
+                LabelEconomizou.Text = "Você Economizou: R$ " & Auxiliares.Publicas.objAUX.FormatDec(dEconomizou.ToString, 2, True).Replace(".", ",")
                 LabelEconomizou.Visible = True
             End If
         End If
