@@ -88,7 +88,7 @@ Public Class FormParcelamento
                 F12Button.Enabled = False
 
                 ' OK is set only when a row is current, so the dialog stays open otherwise.
-                If dgvFormaPagto.CurrentCell.RowIndex <> -1 Then
+                If dgvFormaPagto.CurrentCell IsNot Nothing AndAlso dgvFormaPagto.CurrentCell.RowIndex <> -1 Then
                     ' Turns the row text back into a number, e.g. "3x" becomes 3. Setting
                     ' DialogResult closes a modal dialog with OK.
                     _iQtMaxParcelas = CInt(dgvFormaPagto.Rows(dgvFormaPagto.CurrentCell.RowIndex).Cells("PARCELA").Value.ToString.Replace("x", ""))
