@@ -183,7 +183,7 @@ Public Class FormPbmCancelamento
             ' Checked before the item table is built.
             If Almevik.ProPublicas.VerDadosInicial(Nothing, oServer, _oComandoLocal.Connection, False, False, Almevik.ProPublicas.sCodLoja, False, False, False, CType(0, Auxiliares.Auxiliar.TipoConexao), False) = False Then
                 MessageBox.Show(Me, "Conexão Com a Base Local Fechada .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Sair(True)
+                Sair(False)
                 Exit Sub
             End If
 
