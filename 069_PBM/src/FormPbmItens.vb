@@ -201,6 +201,8 @@ Public Class FormPbmItens
                                                 strItemPbm = strEstorno.strItem(iIndex)
                                             End If
                                         End If
+                                        dQtdCaixa = 1
+                                        bCaixa = False
                                         ClassPBM.VerificaQtdCaixa(.Cells("COD_PRODUTO").Value.trim, dQtdCaixa, bCaixa)
                                         ' Net unit price is the line value divided by its
                                         ' quantity, for example 59.70 / 3 = 19.90. A zero quantity
@@ -212,10 +214,11 @@ Public Class FormPbmItens
                                         ' The requested quantity is packs times units per pack.
                                         ' When bCaixa is set it is then divided by 20, for example
                                         ' 2 packs × 30 = 60, and 60 / 20 = 3.
-                                        strItemPbm.strItemPopular.dFqtSolicitada += .Cells("QTD_PEDIDO").Value * dQtdCaixa
+                                        Dim dQtdSolLinha As Decimal = .Cells("QTD_PEDIDO").Value * dQtdCaixa
                                         If bCaixa Then
-                                            strItemPbm.strItemPopular.dFqtSolicitada = strItemPbm.strItemPopular.dFqtSolicitada / 20
+                                            dQtdSolLinha = dQtdSolLinha / 20
                                         End If
+                                        strItemPbm.strItemPopular.dFqtSolicitada += dQtdSolLinha
                                         ' The returned quantity equals the requested quantity, so
                                         ' each marked item is returned in full.
                                         strItemPbm.strItemPopular.dFqtDevolvida = strItemPbm.strItemPopular.dFqtSolicitada
@@ -263,6 +266,7 @@ Public Class FormPbmItens
                                 If Not _oPbm.EstornoPbm(Me, "F", strEstorno, strRetCancSucesso) Then
                                     If strRetCancSucesso.sMsg = String.Empty Then
                                         MessageBox.Show(Me, "Não Foi Possível Cancelar Venda Entre em Contato Com o Seu Suporte.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        F12Button.Enabled = True
                                         Exit Sub
                                     End If
                                 Else
@@ -296,14 +300,17 @@ Public Class FormPbmItens
                                                 strItemPbm = strEstorno.strItem(iIndex)
                                             End If
                                         End If
+                                        dQtdCaixa = 1
+                                        bCaixa = False
                                         ClassPBM.VerificaQtdCaixa(.Cells("COD_PRODUTO").Value.trim, dQtdCaixa, bCaixa)
                                         ' Forced cancellation sends only returned quantities, with
                                         ' no prices, reimbursement or coupon number, using the
                                         ' same pack conversion as the normal cancellation.
-                                        strItemPbm.strItemPopular.dFqtDevolvida += .Cells("QTD_PEDIDO").Value * dQtdCaixa
+                                        Dim dQtdDevLinha As Decimal = .Cells("QTD_PEDIDO").Value * dQtdCaixa
                                         If bCaixa Then
-                                            strItemPbm.strItemPopular.dFqtDevolvida = strItemPbm.strItemPopular.dFqtDevolvida / 20
+                                            dQtdDevLinha = dQtdDevLinha / 20
                                         End If
+                                        strItemPbm.strItemPopular.dFqtDevolvida += dQtdDevLinha
 
                                         If strEstorno.strItem Is Nothing Then
                                             strEstorno.strItem = New List(Of ClassPBM.Medicamento)
@@ -1097,7 +1104,7 @@ Public Class FormPbmItens
                                             .DefaultCellStyle.ForeColor = Color.White
                                             .DefaultCellStyle.BackColor = Color.Red
                                         Else
-                                            dQtdCaixa = 0
+                                            dQtdCaixa = 1
                                             Dim dVlrUnitBrutClient As Decimal = .Cells("VALOR_TOTAL").Value / .Cells("QTD_PEDIDO").Value
 
                                             .Cells("VLR_REEMBOLSO").Value = _strAutorizacao.strItem(iRowsAut).strItemPopular.dFvlPrecoSubsidiado
@@ -1115,7 +1122,7 @@ Public Class FormPbmItens
                                             Dim sQtdPdo As Decimal = _strAutorizacao.strItem(iRowsAut).dQtdAutorizada / dQtdCaixa
 
                                             If bCaixa = True Then
-                                                sQtdPdo = sQtdPdo / 20
+                                                sQtdPdo = sQtdPdo * 20
                                             End If
                                             ' When the operator authorizes a different quantity,
                                             ' the row takes the authorized quantity and the
@@ -1161,7 +1168,7 @@ Public Class FormPbmItens
 
 
                         For irowitens = 0 To ProdutoDataGridView.Rows.Count - 1
-                            If Me.ProdutoDataGridView.Rows(irowitens).Cells("COD_PROMOCAO").Value = "F" Then
+                            If Me.ProdutoDataGridView.Rows(irowitens).Cells("COD_PROMOCAO").Value = sCodPromocao Then
                                 DescontoPopular(0, irowitens, String.Empty)
                             End If
                         Next
@@ -1640,6 +1647,7 @@ Public Class FormPbmItens
                                         ' no line matches, dQtdeDestino stays 0.
                                         If .Cells("COD_PRODUTO").Value = _dtItens.Rows(i).Item("COD_PRODUTO").ToString AndAlso .Cells("IDE_SEQFIS").Value = _dtItens.Rows(i).Item("IDE_SEQFIS") Then
                                             dQtdeDestino = _dtItens.Rows(i).Item("QTD_PEDIDO")
+                                            dVl_Unitario = _dtItens.Rows(i).Item("VLR_LIQUIDO") / dQtdeDestino
                                             Exit For
                                         End If
                                     Next
@@ -1668,10 +1676,9 @@ Public Class FormPbmItens
 
                                     dQtde = Convert.ToDecimal(.Cells("QTD_PEDIDO").Value)
                                     .Cells("QTD_PEDIDO").Value = Publicas.objAUX.FormatDec(dQtde, ProPublicas.iCasasQtd, True)
-                                    ' The unit value is the line value divided by the original
-                                    ' quantity, then multiplied by the chosen quantity. For
-                                    ' example, 30.00 for 3 with 2 entered gives 10.00 × 2 = 20.00.
-                                    dVl_Unitario = .Cells("VALOR_TOTAL").Value / dQtdeDestino
+                                    ' The unit value is the original line value divided by the
+                                    ' original quantity, then multiplied by the chosen quantity.
+                                    ' For example, 30.00 for 3 with 2 entered gives 10.00 × 2 = 20.00.
                                     dVl_TotalLq = dVl_Unitario * dQtde
 
 
