@@ -130,7 +130,7 @@ CartaoRadioButton.CheckedChanged, NsuRadioButton.CheckedChanged
                     If _drOper("Minimo_Complementar2").ToString.Trim = String.Empty Then  ' ajustar variavel minimo para campo vazio
                         _drOper("Minimo_Complementar2") = "0"
                     End If
-                    If Not VerificaDados(_drOper("Tipo_Complementar2"), Complemento2TextBox.Text,
+                    If Not VerificaDados(_drOper("Tipo_Complementar2").ToString, Complemento2TextBox.Text,
                                     Convert.ToInt32(_drOper("Minimo_Complementar2"))) Then
                         MessageBox.Show(Me, "Dados Inválidos Para Tipo de Complemento (" & _drOper("Tipo_Complementar2") & " / " &
                                     Convert.ToInt32(_drOper("Minimo_Complementar2")) & ")!", "Atenção",
@@ -177,7 +177,7 @@ CartaoRadioButton.CheckedChanged, NsuRadioButton.CheckedChanged
             If File.Exists(sCaminho) Then  'le arquivo de Integracao
                 ' The reader detects the encoding from a byte-order mark and otherwise reads
                 ' UTF-8; Finally closes it, which also closes the FileStream.
-                objFile = New StreamReader(New FileStream(sCaminho, FileMode.Open), True)
+                objFile = New StreamReader(New FileStream(sCaminho, FileMode.Open, FileAccess.Read), True)
                 While Not objFile.EndOfStream  ' até o fim do arquivo
                     sLinha = objFile.ReadLine
                     If sLinha.Trim <> String.Empty Then 'sLinha * layout ultimos campos
@@ -513,6 +513,9 @@ CartaoRadioButton.CheckedChanged, NsuRadioButton.CheckedChanged
             ' back.
             If _drOper IsNot Nothing AndAlso Complemento1TextBox.Text.Trim <> String.Empty Then
                 'teste tipo/qtdad
+                If _drOper("Minimo_Complementar1").ToString.Trim = String.Empty Then  ' ajustar variavel minimo para campo vazio
+                    _drOper("Minimo_Complementar1") = "0"
+                End If
                 If Not VerificaDados(_drOper("Tipo_Complementar1"), Complemento1TextBox.Text,
                                         Convert.ToInt32(_drOper("Minimo_Complementar1"))) Then
                     MessageBox.Show(Me, "Dados Inválidos Para Tipo de Complemento (" & _drOper("Tipo_Complementar1") &
@@ -530,6 +533,9 @@ CartaoRadioButton.CheckedChanged, NsuRadioButton.CheckedChanged
         Try
             If _drOper IsNot Nothing AndAlso Complemento2TextBox.Text.Trim <> String.Empty Then
                 'teste tipo/qtdad
+                If _drOper("Minimo_Complementar2").ToString.Trim = String.Empty Then  ' ajustar variavel minimo para campo vazio
+                    _drOper("Minimo_Complementar2") = "0"
+                End If
                 If Not VerificaDados(_drOper("Tipo_Complementar2"), Complemento2TextBox.Text,
                                         Convert.ToInt32(_drOper("Minimo_Complementar2"))) Then
                     MessageBox.Show(Me, "Dados Inválidos Para Tipo de Complemento (" & _drOper("Tipo_Complementar2") &
@@ -559,7 +565,7 @@ CartaoRadioButton.CheckedChanged, NsuRadioButton.CheckedChanged
                     If _drOper("Tipo_Complementar1").ToString.Trim <> String.Empty Then
                         Compl1Label.Text = _drOper("Nome_Complementar1").ToString.Trim
                         Complemento1TextBox.Enabled = True
-                        Complemento1TextBox.MaxLength = Convert.ToInt32(_drOper("Maximo_Complementar1").ToString.Trim)
+                        Complemento1TextBox.MaxLength = If(_drOper("Maximo_Complementar1").ToString.Trim = String.Empty, 0, Convert.ToInt32(_drOper("Maximo_Complementar1").ToString.Trim))
                     Else
                         Complemento1TextBox.Enabled = False
                         Compl1Label.Text = "Complemento1"
