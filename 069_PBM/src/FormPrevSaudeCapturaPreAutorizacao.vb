@@ -38,6 +38,13 @@ Public Class FormPrevSaudeCapturaPreAutorizacao
                 Exit Sub
             End If
 
+            If Not Conexao.Permissao.Autoriza_Modulo_Funcao(560, VendedorTextBox.Text.Trim, ProPublicas.sCodLoja, _oComando.Connection) Then
+                MessageBox.Show(Me, "Usuário Informado Não é Um Vendedor Válido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                VendedorTextBox.Select()
+                VendedorTextBox.SelectAll()
+                Exit Sub
+            End If
+
             With PrevSaude._strEnvio
                 .sIdeFuncao = CStr(4)
                 ' PromptChar is a space, so unfilled mask positions appear as spaces in Text.
@@ -154,7 +161,7 @@ Public Class FormPrevSaudeCapturaPreAutorizacao
 
             If Not String.IsNullOrEmpty(VendedorTextBox.Text.Trim) Then
                 ' This check runs only when focus leaves the field. On failure it refocuses the
-                ' field but keeps the text, and F12 only tests for empty.
+                ' field but keeps the text, and F12 repeats the check before sending.
                 If Not Conexao.Permissao.Autoriza_Modulo_Funcao(560, VendedorTextBox.Text.Trim, ProPublicas.sCodLoja, _oComando.Connection) Then
                     MessageBox.Show(Me, "Usuário Informado Não é Um Vendedor Válido.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     BeginInvoke(New MethodInvoker(AddressOf Me.VendedorTextBox.Select))
