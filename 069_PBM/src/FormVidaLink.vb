@@ -49,6 +49,13 @@ Public Class FormVidaLink
                 Exit Sub
             End If
 
+            If Not Conexao.Permissao.Autoriza_Modulo_Funcao(560, VendedorTextBox.Text.Trim, ProPublicas.sCodLoja, _oComando.Connection, False, "", False) Then
+                MessageBox.Show(Me, "Usuário Informado Não é Um Vendedor Válido .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                VendedorTextBox.Select()
+                VendedorTextBox.SelectAll()
+                Exit Sub
+            End If
+
             With _strAutorizacao.strVidaLink
                 ' The mask's prompt character is a space, so spaces are stripped before padding. A
                 ' partly filled box then yields only the typed digits.
