@@ -61,12 +61,13 @@ Partial Public Class PrevSaude
         Catch ex As Exception
             Throw New Exception("Confirma - " & vbNewLine & ex.Message)
 
-        End Try
+        Finally
+            ' A form shown with ShowDialog is not disposed when it closes, so it is released here.
+            If _frmPrevSaude IsNot Nothing Then
+                _frmPrevSaude.Dispose()
+            End If
 
-        ' A form shown with ShowDialog is not disposed when it closes, so it is released here.
-        If _frmPrevSaude IsNot Nothing Then
-            _frmPrevSaude.Dispose()
-        End If
+        End Try
 
         Return bTrnOK
 
