@@ -53,11 +53,11 @@ Partial Public Class PrevSaude
         Catch ex As Exception
             Throw New Exception("ConfirmaPre - " & vbNewLine & ex.Message)
 
+        Finally
+            If _frmPrevSaude IsNot Nothing Then
+                _frmPrevSaude.Dispose()
+            End If
         End Try
-
-        If _frmPrevSaude IsNot Nothing Then
-            _frmPrevSaude.Dispose()
-        End If
 
         Return bTrnOK
 
