@@ -67,13 +67,12 @@ Partial Public Class PrevSaude
                                     With .strPrevSaude.strItem(d).strItemPrevSaude
                                         ' Item line layout: EAN 13, quantity 2, price 7, a
                                         ' space, category 8, seven zeros, and description 40.
-                                        ' The price only has its separators removed, so 12.50
-                                        ' becomes "0001250". The value therefore needs exactly
-                                        ' two decimal places.
+                                        ' The price is written with two decimal places and its
+                                        ' separators removed, so 12.50 becomes "0001250".
                                         sConteudo = sConteudo &
                                                  objSTR.PadR(.sCOD_EAN.Trim, 13, " ") &
                                                  objSTR.PadL(.dQTDE, 2, "0") &
-                                                 objSTR.PadL(.dPRD_PLOJA.ToString.Replace(",", "").Replace(".", ""), 7, "0") & " " &
+                                                 objSTR.PadL(.dPRD_PLOJA.ToString("0.00").Replace(",", "").Replace(".", ""), 7, "0") & " " &
                                                  objSTR.PadL(Trim(.sPRD_CAT_COD), 8, "0") &
                                                  objSTR.PadL("0", 7, "0") &
                                                  objSTR.PadR(.sDsPrd, 40, " ") & vbNewLine
