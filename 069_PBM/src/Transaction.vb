@@ -151,9 +151,9 @@ Public Class Transaction
             If strInfo.sNroDocFiscal <> String.Empty Then strDados.s002_000 = strInfo.sNroDocFiscal
 
             ' Both separators are removed so the amount becomes digits only, whatever the
-            ' culture's decimal mark. The digit count follows the Decimal's stored scale: 12.50
-            ' becomes "1250", while 12.5 becomes "125".
-            If strInfo.dVlrPagamento > 0 Then strDados.s003_000 = strInfo.dVlrPagamento.ToString.Replace(".", "").Replace(",", "")
+            ' culture's decimal mark. The amount is formatted with two decimals first, so 12,
+            ' 12.5 and 12.50 become "1200", "1250" and "1250".
+            If strInfo.dVlrPagamento > 0 Then strDados.s003_000 = strInfo.dVlrPagamento.ToString("0.00").Replace(".", "").Replace(",", "")
 
             If strInfo.sCheque <> String.Empty Then strDados.s005_000 = strInfo.sCheque
 
@@ -371,6 +371,10 @@ Public Class Transaction
 
             If (Not strDados.s002_000 Is Nothing) AndAlso (strDados.s002_000 <> String.Empty) Then sb.AppendLine("002-000 = " & objSTR.PadL(strDados.s002_000, 10, " "c).Trim)
 
+            If (Not strDados.s003_000 Is Nothing) AndAlso (strDados.s003_000 <> String.Empty) Then sb.AppendLine("003-000 = " & objSTR.PadL(strDados.s003_000, 12, " "c).Trim)
+
+            If (Not strDados.s005_000 Is Nothing) AndAlso (strDados.s005_000 <> String.Empty) Then sb.AppendLine("005-000 = " & objSTR.PadL(strDados.s005_000, 70, " "c).Trim)
+
             If (Not strDados.s004_000 Is Nothing) AndAlso (strDados.s004_000 <> String.Empty) Then sb.AppendLine("004-000 = " & objSTR.PadL(strDados.s004_000, 3, " "c).Trim)
 
             If (Not strDados.s949_000 Is Nothing) AndAlso (strDados.s949_000 <> String.Empty) Then sb.AppendLine("949-000 = " & objSTR.PadL(strDados.s949_000, 999, " "c).Trim)
@@ -493,7 +497,7 @@ Public Class Transaction
 
                     ' A product is open from its 902 line until a 919 line, the next 902 line, or
                     ' any non-product tag. Whichever comes first adds it to the list. A product
-                    ' still open when the file ends is not added.
+                    ' still open when the file ends is added after the last line.
                     If bAddProd Then
                         If sTag.Substring(0, 4) <> "902-" AndAlso sTag.Substring(0, 4) <> "905-" AndAlso sTag.Substring(0, 4) <> "906-" AndAlso sTag.Substring(0, 4) <> "909-" AndAlso sTag.Substring(0, 4) <> "910-" AndAlso sTag.Substring(0, 4) <> "911-" AndAlso sTag.Substring(0, 4) <> "912-" AndAlso sTag.Substring(0, 4) <> "914-" AndAlso sTag.Substring(0, 4) <> "919-" Then
                             strDados.strProduto.Add(prProd)
@@ -594,6 +598,11 @@ Public Class Transaction
                     End Select
 
                 End While
+
+                If bAddProd Then
+                    strDados.strProduto.Add(prProd)
+                    bAddProd = False
+                End If
 
                 oStreamReader.Close()
                 oStreamReader.Dispose()
@@ -703,7 +712,7 @@ Public Class Transaction
                 MontaMsg.Append("953-000 = " & strDados.s953_000.Trim & ";")
             End If
             If (Not strDados.s004_000 Is Nothing) AndAlso (strDados.s004_000 <> String.Empty) Then MontaMsg.Append("004-000 = " & objSTR.PadL(strDados.s004_000, 3, " "c).Trim & ";")
-            If (Not strDados.s003_000 Is Nothing) AndAlso (strDados.s003_000 <> String.Empty) Then MontaMsg.Append("003-000 = " & objSTR.PadR(strDados.s003_000, 12, "0"c) & ";")
+            If (Not strDados.s003_000 Is Nothing) AndAlso (strDados.s003_000 <> String.Empty) Then MontaMsg.Append("003-000 = " & objSTR.PadL(strDados.s003_000, 12, "0"c) & ";")
             If (Not strDados.s002_000 Is Nothing) AndAlso (strDados.s002_000 <> String.Empty) Then
                 If strDados.s002_000.Trim.Length > 10 Then strDados.s002_000 = objSTR.PadL(strDados.s002_000, 10, " "c)
                 MontaMsg.Append("002-000 = " & strDados.s002_000.Trim & ";")
@@ -723,13 +732,13 @@ Public Class Transaction
                 ' 900-000 is always present and defaults to "0" when it is empty.
                 MontaMsg.Append("900-000 = 0;")
             End If
-            If (Not strDados.s901_000 Is Nothing) AndAlso (strDados.s901_000 <> String.Empty) Then MontaMsg.Append("900-001 = " & objSTR.PadL(strDados.s901_000, 2, "0"c).Trim & ";")
+            If (Not strDados.s901_000 Is Nothing) AndAlso (strDados.s901_000 <> String.Empty) Then MontaMsg.Append("901-000 = " & objSTR.PadL(strDados.s901_000, 2, "0"c).Trim & ";")
 
             If Not strDados.strProduto Is Nothing Then
                 For iCont As Integer = 0 To strDados.strProduto.Count - 1
                     Dim prProd As ProdComunicacao = strDados.strProduto.Item(iCont)
 
-                    If (Not prProd.s902_000 Is Nothing) AndAlso (prProd.s902_000 <> String.Empty) Then MontaMsg.Append("902_00" & CStr(iCont + 1) & " = " & objSTR.PadL(prProd.s902_000, 13, " "c).Trim & ";")
+                    If (Not prProd.s902_000 Is Nothing) AndAlso (prProd.s902_000 <> String.Empty) Then MontaMsg.Append("902-00" & CStr(iCont + 1) & " = " & objSTR.PadL(prProd.s902_000, 13, " "c).Trim & ";")
 
                     If (Not prProd.s906_000 Is Nothing) AndAlso (prProd.s906_000 <> String.Empty) Then MontaMsg.Append("906-00" & CStr(iCont + 1) & " = " & objSTR.PadL(prProd.s906_000, 1, " "c).Trim & ";")
 
@@ -887,6 +896,7 @@ Public Class Transaction
             ' set, or more than 60 seconds have passed. Only cancellation and timeout fill sMsg;
             ' refusals are shown by VerStatusRet instead.
             Do
+                System.Windows.Forms.Application.DoEvents()
                 If oFrm._bSair Then
                     bRet = False
                     sMsg = "Operação Cancelada Pelo Usuário"
