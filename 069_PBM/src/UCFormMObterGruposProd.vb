@@ -389,8 +389,8 @@ Public Class UCFormMObterGruposProd
                     RetornaInf = True
                     ' The stored value is kept only while it is still one of the ids in oGP.
                     ' Otherwise the cell stays empty, counts as unset, and is dropped on the next
-                    ' save. oGP must not be Nothing whenever a matching row exists.
-                    If oGP.ToList.FindIndex(Function(lstkey) lstkey.id = dr(0)("DSC_VALOR").ToString) >= 0 Then
+                    ' save. When oGP is Nothing, the cell stays empty as well.
+                    If oGP IsNot Nothing AndAlso oGP.ToList.FindIndex(Function(lstkey) lstkey.id = dr(0)("DSC_VALOR").ToString) >= 0 Then
                         iValor = dr(0)("DSC_VALOR").ToString
                     End If
                 End If
