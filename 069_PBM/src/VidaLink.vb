@@ -123,7 +123,7 @@ Public Class VidaLink
             ' user; Yes restarts the count, and No deletes both files and makes Confirma return
             ' False.
             Do While Not bEn
-               bEn = File.Exists(_sPathResposta & _sNomeArquivo)
+               bEn = File.Exists(_sPathResposta & _sNomeArquivo) AndAlso ArquivoLivre(_sPathResposta & _sNomeArquivo)
                If bEn Then
                   Exit Do
                End If
@@ -227,6 +227,20 @@ Public Class VidaLink
          File.Delete(_sPathResposta & _sNomeArquivo)
       End If
    End Sub
+
+   ''' <summary>
+   ''' This returns True only when the file can be opened exclusively, meaning the external
+   ''' program has finished writing it.
+   ''' </summary>
+   Private Shared Function ArquivoLivre(ByVal sArquivo As String) As Boolean
+      Try
+         Using fs As New FileStream(sArquivo, FileMode.Open, FileAccess.Read, FileShare.None)
+         End Using
+         Return True
+      Catch ex As IOException
+         Return False
+      End Try
+   End Function
 
 
    ''' <summary>
