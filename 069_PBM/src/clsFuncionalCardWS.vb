@@ -398,8 +398,8 @@ Public Class clsFuncionalCardWS
                                 End If
                             Else
                                 ' The EAN is padded to 14 columns so the description lines up.
-                                ' Each rejected product replaces the previous text.
-                                sProdErro = If(oProduto.ean, "").PadRight(14) & " " & oProduto.description
+                                ' Each rejected product adds its own line to the text.
+                                sProdErro &= If(sProdErro <> String.Empty, vbCrLf, "") & If(oProduto.ean, "").PadRight(14) & " " & oProduto.description
                             End If
                             strRetorno.strItemPadrao.Add(oItem)
                         Next
@@ -467,17 +467,17 @@ Public Class clsFuncionalCardWS
                 If (String.IsNullOrEmpty(_sTOKEN)) Then
                     sCaminho = "PBM_" & "C".ToString & "_TOKEN.TXT"
                     _sTOKEN = Querys.clsquerys.createToken
-                    Call ClassPBM.CriaLog("Comunicar: " & vbCrLf & "   " & _oData.DToCT(Date.Now) & " >> " & LimparSpaces(_sTOKEN).Replace(vbCrLf, " ") & vbCrLf, "K", _sTerminal, "C")
+                    Call ClassPBM.CriaLog("Comunicar: " & vbCrLf & "   " & _oData.DToCT(Date.Now) & " >> " & enumFuncionalCardWS_METODOS.createToken.ToString & vbCrLf, "K", _sTerminal, "C")
                     request.AddJsonBody(New With {.query = _sTOKEN})
                     ' _sTOKEN briefly held the query text; it is cleared so that a failed token
                     ' request leaves no token behind.
                     _sTOKEN = ""
                     hr = _hrFuncionalCardWS.Execute(request)
                     sRet = hr.Content
-                    Call ClassPBM.CriaLog("   " & _oData.DToCT(Date.Now) & " << " & sRet.Replace(vbLf, " ").Replace(vbCr, "") & vbCrLf, "K", _sTerminal, "C")
+                    Call ClassPBM.CriaLog("   " & _oData.DToCT(Date.Now) & " << (" & hr.StatusCode.ToString & ")" & vbCrLf, "K", _sTerminal, "C")
                     ' With Debug set to "S", an existing PBM_C_<method>.TXT file in the working
-                    ' directory replaces the server's reply. The real reply has already been
-                    ' logged above.
+                    ' directory replaces the server's reply. The real reply's status has already
+                    ' been logged above.
                     If (sLOG = "S") Then
                         If (File.Exists(sCaminho)) Then
                             sRet = File.ReadAllText(sCaminho)
