@@ -518,6 +518,7 @@ Public Class clsUltraCard
                     }
 
                     oForm.ShowDialog(oAguarde)
+                    oForm.Dispose()
 
                     strRetorno.bTrnOk = True
                     strRetorno.sMsg = ""
@@ -607,7 +608,7 @@ Public Class clsUltraCard
             oAguarde.Display("Iniciando Serviço (UltraCard)")
             If clsUltraCard.WS.IniciarWS(wTela) Then
 
-                WS_FecharVenda(strPar, strRetorno, oAguarde)
+                bRetorno = WS_FecharVenda(strPar, strRetorno, oAguarde)
 
             Else
                 strRetorno.bTrnOk = False
