@@ -132,9 +132,9 @@ Public Class gbas
         Me.sMensagem = String.Empty
 
         Me.sBatName = "gerdnae.bat"
-        ' The batch output is redirected to this fixed path, and GetDNAInFile reads it back from
-        ' there.
-        Me.sFiledna = "c:\testegerdna.txt"
+        ' The batch output is redirected to this file in the user's temporary folder, which a
+        ' standard user can write, and GetDNAInFile reads it back from there.
+        Me.sFiledna = Path.Combine(Path.GetTempPath(), "testegerdna.txt")
 
     End Sub
 
@@ -254,7 +254,7 @@ Public Class gbas
                 ' parameters.
                 Try
                     'Executando o Script
-                    iErr = Shell(sBatName & " " & ArgSeguro(sCPF) & " " & ArgSeguro(sCNPJ) & " " & ArgSeguro(sCRM) & " " & ArgSeguro(sUFCRM) & " " & ArgSeguro(sDTEMISSAO) & " > " & sFiledna, AppWinStyle.Hide, True, -1)
+                    iErr = Shell(sBatName & " " & ArgSeguro(sCPF) & " " & ArgSeguro(sCNPJ) & " " & ArgSeguro(sCRM) & " " & ArgSeguro(sUFCRM) & " " & ArgSeguro(sDTEMISSAO) & " > """ & sFiledna & """", AppWinStyle.Hide, True, -1)
                     'Verificando se foi Criado o Arquivo com o DNA
                     PegarSolicitacaoExe = GetDNAInFile(sFiledna)
 
