@@ -333,7 +333,7 @@ Public Class FormManutencao
                         Saida4MaskedTextBox.SelectAll()
                     Case "F9Button"
                         F9Button_Click(sender, New EventArgs)
-                    Case "F12Button"
+                    Case "f12Button"
                         f12Button_Click(sender, New EventArgs)
                     Case "MotivoTextBox"
                         UsuarioTextBox.Select()
@@ -356,6 +356,7 @@ Public Class FormManutencao
                             UsuarioTextBox.Select()
                             UsuarioTextBox.SelectAll()
                         Else
+                            _drUsuario = Nothing
                             _oComando.CommandText = ClassComando.SelectUsuario(UsuarioTextBox.Text, "A")
                             If _oAdo.GenericReadSql(dt, _oComando, "Usuario", Nothing, True) AndAlso dt.Rows.Count > 0 Then
                                 _drUsuario = _oBrowser.BrowseTable(dt, "Usuários", "U1", False, False, False, True, True, False, False)
