@@ -111,6 +111,7 @@ Public Class FormPonto
                 ' Each step goes ahead only while the dialog's _bF9 is False, so declining either
                 ' dialog skips the report.
                 If Not oFormPesquisa._bF9 Then
+                    oDatas.faturamentoLabel.Text = "Data de Faturamento"
                     oDatas.ShowDialog(Me)
                     If Not oDatas._bF9 Then
                         oFormRelatorio._sUser = oFormPesquisa._sUser
@@ -118,7 +119,6 @@ Public Class FormPonto
                         oFormRelatorio._sDtAte = oDatas.sDtFinal
                         oFormRelatorio.ShowDialog(Me)
 
-                        oDatas.faturamentoLabel.Text = "Data de Faturamento"
                     End If
                 End If
 
