@@ -16,7 +16,9 @@ Public Class Formrelatorio
 
         Catch ex As Exception
 
-            MessageBox.Show(Me, "Não Existe Dados Para a Geração de Relatório !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(Me, ex.Message, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
+
+            Sair()
 
         End Try
 
