@@ -70,6 +70,7 @@ Partial Public Class FormEtq001
             _txAux.Text = ProdutoDataGridView.Rows(_iSel).Cells(colunas.qtd).Value
 
             FormatVal.Valor(Nothing, _txAux, True, 0)
+            ProdutoDataGridView.Rows(_iSel).Cells(colunas.qtd).Value = _txAux.Text
          End If
       Catch ex As Exception
          MessageBox.Show(ex.Message, "Erro ProdutoDataGridView_CellValidated", MessageBoxButtons.OK, MessageBoxIcon.Error)
