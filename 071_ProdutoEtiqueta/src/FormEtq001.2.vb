@@ -482,6 +482,8 @@ Partial Public Class FormEtq001
             ' This also runs after the early returns. The alert may already have been closed by
             ' the calls above.
             FechaShow(_oMsg)
+            formEtq02.Dispose()
+            If form IsNot Nothing Then form.Dispose()
         End Try
     End Sub
 
