@@ -25,6 +25,7 @@ Partial Public Class FormEtq001
         Dim TxtBarraAuxLoad As New TextBox
 
         Try
+            _Img.Dispose()
             Dim fs As FileStream
             Dim TxtCaminho As String = "c:\Barra\"
 
@@ -141,7 +142,9 @@ Partial Public Class FormEtq001
 
                                 ' The saved file is read back and stored as bytes in the row, so
                                 ' the sheet carries the barcode image itself.
-                                _form.dtEtiqueta.Rows(iLine).Item("COD_BARRA1") = ImageToByteArray(Image.FromFile(TxtCaminho & .Cells("CODIGO").Value & ii & ".jpeg"))
+                                Using _ImgArq As Image = Image.FromFile(TxtCaminho & .Cells("CODIGO").Value & ii & ".jpeg")
+                                    _form.dtEtiqueta.Rows(iLine).Item("COD_BARRA1") = ImageToByteArray(_ImgArq)
+                                End Using
 
                                 System.Threading.Thread.Sleep(50)
                             Else
@@ -164,7 +167,9 @@ Partial Public Class FormEtq001
                                 _Graf.Dispose()
                                 _Img.Dispose()
                                 fs.Close()
-                                _form.dtEtiqueta.Rows(iLine).Item("COD_BARRA" & iItem) = ImageToByteArray(Image.FromFile(TxtCaminho & .Cells("CODIGO").Value & ii & ".jpeg"))
+                                Using _ImgArq As Image = Image.FromFile(TxtCaminho & .Cells("CODIGO").Value & ii & ".jpeg")
+                                    _form.dtEtiqueta.Rows(iLine).Item("COD_BARRA" & iItem) = ImageToByteArray(_ImgArq)
+                                End Using
 
                                 System.Threading.Thread.Sleep(50)
                                 iItem += 1
