@@ -197,7 +197,8 @@ Partial Public Class FormEtq001
 
             binEANCode = ConvertToBin(strEANCode)
 
-            If FontForText Is Nothing Then FontForText = New Font("Courier New", 10.0)
+            Dim bFontPadrao As Boolean = FontForText Is Nothing
+            If bFontPadrao Then FontForText = New Font("Courier New", 10.0)
 
             ' -1 means "not given", so -1 can never be used as a real coordinate. The default box
             ' runs from 0,0 to 10,10.
@@ -210,21 +211,26 @@ Partial Public Class FormEtq001
             ' The height passed for the bars is y2 minus 1.5 font heights, counted from y1. With
             ' y1 = 0, this leaves that strip free under the bars.
             sngCurY = sngY2 - (1.5 * FontForText.Height)
+            If bFontPadrao Then FontForText.Dispose()
 
-            objDraw.FillRectangle(New SolidBrush(Color.White), sngX1, sngY1, sngX2 - sngX1, sngY2 - sngY1)
+            Using oBranco As New SolidBrush(Color.White)
+                objDraw.FillRectangle(oBranco, sngX1, sngY1, sngX2 - sngX1, sngY2 - sngY1)
+            End Using
             ' One character of the converted code is one module. For example, 95 modules across
             ' 190 units gives bars 2 units wide. An empty code draws only the white box, because
             ' the loop does not run.
             sngWidthEachBar = (sngX2 - sngX1) / binEANCode.Length
 
-            For i = 1 To Len(binEANCode)
-                If Mid(binEANCode, i, 1) = "1" Then
-                    objDraw.FillRectangle(New SolidBrush(Color.Black), sngCurX, sngY1, sngWidthEachBar, sngCurY)
-                End If
-                ' The X position is recomputed from sngX1 rather than added up bar by bar, so
-                ' rounding does not build up along the code.
-                sngCurX = sngX1 + i * sngWidthEachBar
-            Next
+            Using oPreto As New SolidBrush(Color.Black)
+                For i = 1 To Len(binEANCode)
+                    If Mid(binEANCode, i, 1) = "1" Then
+                        objDraw.FillRectangle(oPreto, sngCurX, sngY1, sngWidthEachBar, sngCurY)
+                    End If
+                    ' The X position is recomputed from sngX1 rather than added up bar by bar, so
+                    ' rounding does not build up along the code.
+                    sngCurX = sngX1 + i * sngWidthEachBar
+                Next
+            End Using
 
             StringFormatParam.Alignment = StringAlignment.Center
             StringFormatParam.FormatFlags = StringFormatFlags.NoWrap
@@ -275,9 +281,8 @@ Partial Public Class FormEtq001
                 Else
                     bCheck = Not CBool(ProdutoDataGridView.Rows(_iSel).Cells("SEL").Value)
                     If Not bCheck Then
-                        ' Only Yes clears the grid. Any other answer leaves bCheck True, and the
-                        ' loop below then runs the marking branch.
-                        bCheck = MessageBox.Show(Me, "As Quantidades serão Zeradas !" & vbNewLine & "Continuar mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.Yes
+                        ' Only Yes clears the grid. Any other answer leaves the grid as it is.
+                        If MessageBox.Show(Me, "As Quantidades serão Zeradas !" & vbNewLine & "Continuar mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.Yes Then Exit Sub
                     End If
 
                     For i As Integer = 0 To ProdutoDataGridView.Rows.Count - 1
@@ -486,7 +491,8 @@ Partial Public Class FormEtq001
 
         binEANCode = ConvertToBin(strEANCode)
 
-        If FontForText Is Nothing Then FontForText = New Font("Courier New", 10.0)
+        Dim bFontPadrao As Boolean = FontForText Is Nothing
+        If bFontPadrao Then FontForText = New Font("Courier New", 10.0)
 
         If sngX1 = -1 Then sngX1 = 0
         If sngY1 = -1 Then sngY1 = 0
@@ -495,17 +501,20 @@ Partial Public Class FormEtq001
 
         sngCurX = sngX1
         sngCurY = sngY2 - (1.5 * FontForText.Height)
+        If bFontPadrao Then FontForText.Dispose()
 
         ' Drawing through CreateGraphics is not kept: the next repaint of the control covers it.
-        objPicBox.CreateGraphics.FillRectangle(New SolidBrush(objPicBox.BackColor), sngX1, sngY1, sngX2 - sngX1, sngY2 - sngY1)
-        sngWidthEachBar = (sngX2 - sngX1) / binEANCode.Length
+        Using oGraf As Graphics = objPicBox.CreateGraphics, oFundo As New SolidBrush(objPicBox.BackColor), oFrente As New SolidBrush(objPicBox.ForeColor)
+            oGraf.FillRectangle(oFundo, sngX1, sngY1, sngX2 - sngX1, sngY2 - sngY1)
+            sngWidthEachBar = (sngX2 - sngX1) / binEANCode.Length
 
-        For i = 1 To Len(binEANCode)
-            If Mid(binEANCode, i, 1) = "1" Then
-                objPicBox.CreateGraphics.FillRectangle(New SolidBrush(objPicBox.ForeColor), sngCurX, sngY1, sngWidthEachBar, sngCurY)
-            End If
-            sngCurX = sngX1 + i * sngWidthEachBar
-        Next
+            For i = 1 To Len(binEANCode)
+                If Mid(binEANCode, i, 1) = "1" Then
+                    oGraf.FillRectangle(oFrente, sngCurX, sngY1, sngWidthEachBar, sngCurY)
+                End If
+                sngCurX = sngX1 + i * sngWidthEachBar
+            Next
+        End Using
         StringFormatParam.Alignment = StringAlignment.Center
         StringFormatParam.FormatFlags = StringFormatFlags.NoWrap
     End Sub
