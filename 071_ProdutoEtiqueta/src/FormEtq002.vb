@@ -40,10 +40,10 @@ Public Class FormEtq002
                         ' The table is replaced before the read, so if the read fails it stays
                         ' empty and the next selection reloads.
                         _dtEtq = New DataTable
+                        CamposTextBox.Text = String.Empty
                         _oComando.CommandText = ComandoEtq.Etiqueta_Campos(sNumeroEtiqueta)
                         If _oAdo.GenericReadSql(_dtEtq, _oComando, "Campos") Then
-                            ' If the layout has no field rows, the text box keeps the previous
-                            ' layout's fields.
+                            ' If the layout has no field rows, the text box stays empty.
                             If _dtEtq.Rows.Count > 0 Then
                                 sNumeroEtiqueta = String.Empty
                                 For iCont As Integer = 0 To _dtEtq.Rows.Count - 1
@@ -62,12 +62,19 @@ Public Class FormEtq002
                             ' folder. For example, layout 7 gives CurDir()\Etiqueta\7.jpg, and the
                             ' picture is cleared when that file is missing.
                             sImagem = CurDir() & "\Etiqueta\" & sImagem & ".jpg"
+                            Dim oImagemAnterior As Image = EtiquetaPictureBox.Image
                             If File.Exists(sImagem) Then
-                                EtiquetaPictureBox.Image = New Bitmap(sImagem)
+                                ' Read through a stream, as Mono's GDI+ does not map the backslashes of the path; the copy leaves the file free.
+                                Using oArquivo As New FileStream(sImagem, FileMode.Open, FileAccess.Read), oImagem As New Bitmap(oArquivo)
+                                    EtiquetaPictureBox.Image = New Bitmap(oImagem)
+                                End Using
                                 EtiquetaPictureBox.Refresh()
                             Else
                                 EtiquetaPictureBox.Image = Nothing
                                 EtiquetaPictureBox.Refresh()
+                            End If
+                            If oImagemAnterior IsNot Nothing Then
+                                oImagemAnterior.Dispose()
                             End If
                         End If
                     End If
