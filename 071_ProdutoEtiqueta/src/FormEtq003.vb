@@ -140,9 +140,9 @@ Public Class FormEtq003
                     tbx_Imp.Text = CStr(dtProduto.Rows(0)("QTA_ESTOQUE"))
                 End If
                 lbl_dtaAtu.Text = DateTime.Now().ToString("dd/MM/yyyy")
-                ' Both label texts go through CInt, so fractional values are rounded before
+                ' Both label texts go through CDec, so fractional values are kept when
                 ' multiplying, e.g. 4 × 12 = 48.
-                lbl_Tot.Text = CStr(CInt(lbl_estq.Text) * CInt(lbl_uni.Text))
+                lbl_Tot.Text = CStr(CDec(lbl_estq.Text) * CDec(lbl_uni.Text))
                 lbl_Final.Text = CStr(dtProduto.Rows(0)("DSC_PRODUTO") + "   IMPRIME : " + tbx_Imp.Text)
             Else
                 MessageBox.Show(Me, "Não Foram Encontrados Dados Para Este Produto !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -400,10 +400,17 @@ Public Class FormEtq003
                         Array.Resize(arrSeq, arrSeq.Length + 3)
                         iQtdEtq = arrEtiquetas.Length
                     End If
-                    sQuery &= "'" + dtProduto.Rows(0)("COD_PRODUTO") + "'"
-                    arrProdutos(iAux) = dtProduto.Rows(0)("COD_PRODUTO")
-                    arrEtiquetas(iAux) = tbx_Imp.Text
-                    arrSeq(iAux) = iAux + 1
+                    If Not VerificaProd(CStr(dtProduto.Rows(0)("COD_PRODUTO")), CInt(tbx_Imp.Text)) Then
+                        sQuery &= "'" + dtProduto.Rows(0)("COD_PRODUTO") + "'"
+                        arrProdutos(iAux) = dtProduto.Rows(0)("COD_PRODUTO")
+                        arrEtiquetas(iAux) = tbx_Imp.Text
+                        arrSeq(iAux) = iAux + 1
+                    Else
+                        sQuery = sQuery.Substring(0, sQuery.Length - 1)
+                    End If
+                Else
+                    MessageBox.Show("Valor inválido no campo 'Imprimir'", "Atenção!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Exit Sub
                 End If
                 ' Mode 2 passes the list of quoted codes. Mode 1 in PreencheCampos passes a single
                 ' code.
