@@ -84,6 +84,7 @@ Public Class AlterForm
 
         Try
             GetSelectTable(sTable, sField1, sField2)
+            sSQL = "SELECT " + sField1 + " FROM " + sTable + " WHERE " + sField1 + "=@codTable"
             Comm.CommandText = sSQL
             Comm.Connection = Conexao.GenericCommand.GenericConnection
             Comm.Parameters.AddWithValue("@codTable", SToBeChecked)
@@ -122,7 +123,7 @@ Public Class AlterForm
                 Case TipoDocumento
                     sTable = "TB_TIPO_DOCUMENTO"
                     sField1 = "COD_TIPO_DOCUMENTO"
-                    sField2 = "TIPO_DOCUMENTO"
+                    sField2 = "DSC_TIPO_DOCUMENTO"
             End Select
 
         Catch ex As Exception
@@ -193,6 +194,7 @@ Public Class AlterForm
                     ' constants added below. SelectedIndex 0 selects Grupos.
                     .DropDownStyle = ComboBoxStyle.DropDownList
                     .Items.Add(Grupo)
+                    .Items.Add(Promocao)
                     .Items.Add(Setor)
                     .Items.Add(TipoDocumento)
                     .SelectedIndex = 0
@@ -244,8 +246,8 @@ Public Class AlterForm
                     For Each sCampo In Campos
                         ' IIf evaluates both branches. Val returns 0 for non-numeric text, so the
                         ' Convert branch does not throw. When TestNumero accepts a value, it is
-                        ' stored as Integer, so "05" would show as 5.
-                        .Rows(lx).Cells("coluna" + Str(i)).Value = IIf(objAUX.TestNumero(oTable.Rows(lx).Item(sCampo)), Convert.ToInt32(Val(oTable.Rows(lx).Item(sCampo))), oTable.Rows(lx).Item(sCampo))
+                        ' stored as Integer, unless it starts with "0", so "05" stays as text.
+                        .Rows(lx).Cells("coluna" + Str(i)).Value = IIf(objAUX.TestNumero(oTable.Rows(lx).Item(sCampo)) AndAlso Not Convert.ToString(oTable.Rows(lx).Item(sCampo)).StartsWith("0"), Convert.ToInt32(Val(oTable.Rows(lx).Item(sCampo))), oTable.Rows(lx).Item(sCampo))
                         i = i + 1
                     Next
                 Next
