@@ -4,6 +4,7 @@ Public Class BrowseTable
 
     Public Sub ShowBrowse(ByRef oGridRow As DataGridViewRow)
 
+        BrowseRow = Nothing
         Me.ShowDialog()
         oGridRow = BrowseRow
 
