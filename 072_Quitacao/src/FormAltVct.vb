@@ -79,7 +79,7 @@ Public Class FormAltVct
                         ' first. Without that, a comma-formatted value would be cut at the comma.
                         GravaAlteracao(Val(ParcelaTextBox.Text), New Decimal(Val(Val(_arrParcelas(0).ToString.Replace(",", ".")))), _
                                        New Decimal(Val(Val(_arrParcelas(1).ToString.Replace(",", ".")))), _dgvVenda.SelectedRows(0).Cells("coluna1").Value)
-                        ' GravaAlteracao catches its own errors, so this flag means the user
+                        ' GravaAlteracao catches most of its own errors, so this flag means the user
                         ' confirmed, not that every row was written.
                         _bAlterar = True
                         Me.Close()
@@ -275,9 +275,9 @@ Public Class FormAltVct
                         End If
 
                     Else
-                        ' This date advances from the previous month's value, so month-end
-                        ' clamping carries over. Jan 31 gives Feb 28, then Mar 28.
-                        dData = dData.AddMonths(1)
+                        ' This date is computed from the sale date, so month-end clamping
+                        ' does not carry over. Jan 31 gives Feb 28, then Mar 31.
+                        dData = CDate(_dgvVenda.SelectedRows(0).Cells("coluna4").Value).AddMonths(i)
 
                         oComando.Parameters.Clear()
 
@@ -307,11 +307,13 @@ Public Class FormAltVct
                 Next
             End If
         Catch ex As SqlClient.SqlException
-            ' 2627 is the SQL Server primary or unique key violation. Other SQL error numbers show
-            ' no message.
+            ' 2627 is the SQL Server primary or unique key violation. Other SQL error numbers are
+            ' passed on to the caller.
             If ex.Number = 2627 Then
                 MessageBox.Show("Já Existe Venda Com Estas Informações !", "Atenção",
                             MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Else
+                Throw
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro GravaAlteracao",
