@@ -61,8 +61,7 @@ Public Class FormDatPgt
 
         Catch ex As Exception
 
-            MessageBox.Show(ex.Message, "Erro Atualizando Data", MessageBoxButtons.OK,
-                            MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+            Throw New Exception("Erro Atualizando Data" & vbCrLf & ex.Message)
 
         End Try
 
@@ -100,6 +99,9 @@ Public Class FormDatPgt
         Catch ex As Exception
 
             MessageBox.Show(ex.Message, "Erro FormDatPgt_Load", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+
+            Me.DialogResult = DialogResult.Abort
+            Me.Close()
 
         End Try
 
@@ -170,7 +172,11 @@ Public Class FormDatPgt
 
             ' Passing Text ByRef copies the result back into the property after the call, so the
             ' mask shows the stored closing date, or stays empty when there is none.
-            GetDataFechamento(maskProFec.Text, dDtaFec)
+            If Not GetDataFechamento(maskProFec.Text, dDtaFec) Then
+
+                Throw New Exception("Erro Lendo Data de Fechamento")
+
+            End If
 
             ' For billing-store clients the due date is fixed to the billing date and locked. For
             ' other clients the closing date stays disabled until Enter is pressed in the due date
@@ -289,6 +295,10 @@ Public Class FormDatPgt
                         ' date on the billing day itself does not count as earlier than a billing
                         ' date with no later time.
                         dDtaFec = Convert.ToDateTime(maskProFec.Text & " 23:59:59")
+
+                    Else
+
+                        dDtaFec = Nothing
 
                     End If
 
