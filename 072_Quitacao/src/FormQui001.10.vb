@@ -48,6 +48,9 @@ Partial Public Class FormQui001
                             If n >= 0 Then
                                 ' A new payment screen is built on every F1, so no data carries
                                 ' over from the previous sale.
+                                If Me.frmPagto IsNot Nothing Then
+                                    Me.frmPagto.Dispose()
+                                End If
                                 Me.frmPagto = New FormPagto
                                 With Me.vendaDataGridView.Rows(n)
                                     Me.frmPagto.oDados.sCodCliente = .Cells("COD_CLIENTE").Value.ToString()
