@@ -140,6 +140,8 @@ Partial Public Class FormQui001
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F7Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
             F7Button.Enabled = True
+        Finally
+            outfor.Dispose()
         End Try
     End Sub
 
@@ -155,7 +157,7 @@ Partial Public Class FormQui001
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F9Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            F9Button.Enabled = False
+            F9Button.Enabled = True
         End Try
     End Sub
 
