@@ -97,7 +97,7 @@ Partial Public Class FormQui001
 
             ' oValores.dPrazo here still holds the per-row interest summed in
             ' AtualizaSaldoEncargoCompras.
-            oValores.dTotal = dPrazo + oValores.dPrazo - oValores.dDesc
+            oValores.dTotal = dPrazo + oValores.dAcresc + oValores.dPrazo - oValores.dDesc
 
             If oValores.dPrazo > 0 Then
                 dJuros = oValores.dPrazo
