@@ -52,6 +52,7 @@ Partial Public Class FormQui001
             '----------------------------------------------------------------
             If Not oADOSeven.GenericExecSqlNonQuery(oComando) Then
                 MessageBox.Show(Me, "Erro ao Cancelar o Titulo", "Erro CancelaTitulo", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
             End If
             '------------------------------------------------------------------
 
