@@ -173,6 +173,7 @@ Partial Public Class FormQui001
         Dim lTitulo As New List(Of String)
         Dim oSB As New System.Text.StringBuilder
         Dim oDt As New DataTable
+        Dim oFrmDtaPgto As FormDatPgt = Nothing
         Try
             dTitCre = 0
             dTitDeb = 0
@@ -183,7 +184,7 @@ Partial Public Class FormQui001
                 ' No is the default button, so pressing Enter cancels the settlement.
                 If MessageBox.Show("Confirma Fechamento de Conta ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
 
-                    Dim oFrmDtaPgto As New FormDatPgt
+                    oFrmDtaPgto = New FormDatPgt
 
                     If oFrmDtaPgto.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
@@ -318,6 +319,7 @@ Partial Public Class FormQui001
                                 FechaShow(oMsg)
                                 MessageBox.Show(Me, "Número de Titulo " & sVendas & " em Uso! Tente Novamente.", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
+                                TorneRia.Publicas.Quitacao = False
                                 Exit Sub
                             End If
                         End If
@@ -382,6 +384,7 @@ Partial Public Class FormQui001
 
         Finally
             FechaShow(oMsg)
+            If oFrmDtaPgto IsNot Nothing Then oFrmDtaPgto.Dispose()
         End Try
     End Sub
 
