@@ -162,8 +162,7 @@ Partial Public Class FormQui001
                                         If Me.DeletaVenda(oDtV.Rows(iCont1 + bDelete)("NRO_VENDA"), oDtV.Rows(iCont1 + bDelete)("COD_LOJA"), oData.DToST(CDate(oDtV.Rows(iCont1 + bDelete)("DTA_HRA_VENDA")), False), oDtV.Rows(iCont1 + bDelete)("COD_CLIENTE"), oDtV.Rows(iCont1 + bDelete)("COD_CONSUMIDOR").ToString) Then
                                             ' This records the grid row to drop once every row has
                                             ' been filled.
-                                            vListaExcluir.Add(iCont1)
-                                            iCont1 = iCont1 + bDelete
+                                            vListaExcluir.Add(iCont1 + bDelete)
                                         End If
                                     End If
 
@@ -175,6 +174,7 @@ Partial Public Class FormQui001
                         valTotDasVendas = CDec(TorneRia.Publicas.GetValueDBNull(oDtV.Rows(iCont1)("VLR_VENDA"), 0))
                         valDescTDasVendas = Auxiliares.Publicas.objAUX.FormatDec((oDtV.Rows(iCont1)("DESCONTO") * valTotDasVendas) / 100, 2)
                         valLiquido = CDec(oDtV.Rows(iCont1)("LIQUIDO"))
+                        vDescAplicar = 0
                         If valTotDasVendas <> 0 Then
                             ' When the sale value equals LIQUIDO, the percentage is taken over the
                             ' gross value. For example, 9 * 100 / (90 + 9) = 9.09, while the else
@@ -208,7 +208,7 @@ Partial Public Class FormQui001
                     If vListaExcluir.Count > 0 Then
                         ' Rows are removed only after the loop so the indices used while filling
                         ' still point at the pre-created rows.
-                        For iCont1 = 0 To vListaExcluir.Count - 1
+                        For iCont1 = vListaExcluir.Count - 1 To 0 Step -1
                             Me.vendaDataGridView.Rows.RemoveAt(vListaExcluir.Item(iCont1))
                         Next
                     End If
@@ -246,7 +246,7 @@ Final:
             ' title dated any time on dateAte falls inside. For example, dateAte 10th gives a
             ' bound of the 11th.
             If CDate(dateAte) <> CDate(Nothing) AndAlso CDate(dateAte) > CDate("1900/01/01") Then
-                sCmdTxt += " And DTA_TITULO_FINANCEIRO <= @dtaAte"
+                sCmdTxt += " And DTA_TITULO_FINANCEIRO < @dtaAte"
                 sDtaBase = oData.DToS(dateAte.AddDays(1))
                 oCmd.Parameters.AddWithValue("@dtaAte", sDtaBase)
             End If
@@ -291,6 +291,7 @@ Final:
                             valLiquido = CDec(TorneRia.Publicas.GetValueDBNull(oDtT.Rows(iCont1)("VLR_JUROS"), 0))
                             ' The percentage is the discount over title plus addition plus
                             ' interest. For example, 11 * 100 / (100 + 5 + 5) = 10.00.
+                            vDescAplicar = 0
                             If (valTotDosTitulos + valDescTDosTitulos + valLiquido) <> 0 Then
                                 vDescAplicar = Math.Round((valDescTDasVendas * 100) / (valTotDosTitulos + valDescTDosTitulos + valLiquido), 2)
                             End If
