@@ -159,21 +159,21 @@ Partial Public Class FormQui001
                         dtT.Clear()
                         If oADOSeven.GenericReadSql(dtT, oCommand, "Tit_Venda", oErro, True) Then
                             For y = 0 To dtT.Rows.Count - 1
-                                produtoDataGridView.Rows.Add()
+                                i = produtoDataGridView.Rows.Add()
                                 TotalLinha = GetValueDBNull(dtT.Rows(y).Item("VLR_VENDA"), 0)
                                 DescontoTotalLinha = GetValueDBNull(dtT.Rows(y).Item("DESCONTO"), 0)
                                 TotalLinha = TotalLinha + DescontoTotalLinha
 
-                                produtoDataGridView.Rows(y).Cells("coluna1").Value = dtT.Rows(y).Item("NRO_VENDA")
-                                produtoDataGridView.Rows(y).Cells("coluna2").Value = Trim(dtT.Rows(y).Item("COD_CAIXA").ToString)
-                                produtoDataGridView.Rows(y).Cells("coluna3").Value = objAUX.FormatDec(Str(TotalLinha), ProPublicas.iCasasVlr, True)
-                                produtoDataGridView.Rows(y).Cells("coluna4").Value = objAUX.FormatDec(Str(DescontoTotalLinha), 2, True)
-                                produtoDataGridView.Rows(y).Cells("coluna5").Value = objAUX.FormatDec(0, 2, True)
-                                produtoDataGridView.Rows(y).Cells("coluna6").Value = objAUX.FormatDec(0, 2, True)
-                                produtoDataGridView.Rows(y).Cells("coluna7").Value = Convert.ToDecimal(objAUX.FormatDec(dtT.Rows(y).Item("VLR_PAGAMENTO"), ProPublicas.iCasasVlr, True))
-                                produtoDataGridView.Rows(y).Cells("coluna8").Value = IIf(dtT.Rows(y).Item("VLR_VENDA") > 0, "V", "D") 'valor positivo Faturavel
-                                produtoDataGridView.Rows(y).Cells("MARCARPRD").Value = True
-                                produtoDataGridView.Rows(y).Cells("TIPO").Value = "VT"
+                                produtoDataGridView.Rows(i).Cells("coluna1").Value = dtT.Rows(y).Item("NRO_VENDA")
+                                produtoDataGridView.Rows(i).Cells("coluna2").Value = Trim(dtT.Rows(y).Item("COD_CAIXA").ToString)
+                                produtoDataGridView.Rows(i).Cells("coluna3").Value = objAUX.FormatDec(Str(TotalLinha), ProPublicas.iCasasVlr, True)
+                                produtoDataGridView.Rows(i).Cells("coluna4").Value = objAUX.FormatDec(Str(DescontoTotalLinha), 2, True)
+                                produtoDataGridView.Rows(i).Cells("coluna5").Value = objAUX.FormatDec(0, 2, True)
+                                produtoDataGridView.Rows(i).Cells("coluna6").Value = objAUX.FormatDec(0, 2, True)
+                                produtoDataGridView.Rows(i).Cells("coluna7").Value = Convert.ToDecimal(objAUX.FormatDec(dtT.Rows(y).Item("VLR_PAGAMENTO"), ProPublicas.iCasasVlr, True))
+                                produtoDataGridView.Rows(i).Cells("coluna8").Value = IIf(dtT.Rows(y).Item("VLR_VENDA") > 0, "V", "D") 'valor positivo Faturavel
+                                produtoDataGridView.Rows(i).Cells("MARCARPRD").Value = True
+                                produtoDataGridView.Rows(i).Cells("TIPO").Value = "VT"
 
                             Next
                         End If
