@@ -55,7 +55,7 @@ Partial Public Class FormQui001
         Try
             DepLabel.Text = String.Empty
             ' The grid is disabled while loading so selection cannot change mid-load. It is
-            ' re-enabled only at the end of the try block.
+            ' re-enabled when the load finishes, exits early or fails.
             vendaDataGridView.Enabled = False
             If vendaDataGridView.Rows.Count = 0 Then
                 Exit Sub
@@ -115,6 +115,8 @@ Partial Public Class FormQui001
             vendaDataGridView.Focus()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro VendaSelecionada", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            vendaDataGridView.Enabled = True
         End Try
     End Sub
 
