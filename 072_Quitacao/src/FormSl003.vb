@@ -66,10 +66,10 @@ Public Class FormSl003
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            ' The Finally block runs on every path, including after Sair, so both buttons end
-            ' enabled whatever Confirmar returned.
+            ' The Finally block runs on every path, including after Sair. F9 ends enabled, and F12
+            ' stays disabled when Confirmar reset the client selection.
             Me.F9Button.Enabled = True
-            Me.F12Button.Enabled = True
+            Me.F12Button.Enabled = (sParam1 = "P" OrElse publica.oCliDataRow IsNot Nothing)
         End Try
 
     End Sub
@@ -252,9 +252,11 @@ Public Class FormSl003
             End Select
 
         Catch ex As Exception
+            _oData.CultureChange("V")
+            MessageBox.Show(Me, ex.Message, "Erro Confirmar", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
-        ' Any exception inside Confirmar is swallowed and reported as False, so the dialog stays
+        ' Any exception inside Confirmar is shown and reported as False, so the dialog stays
         ' open.
         Return bRet
 
@@ -478,9 +480,11 @@ Public Class FormSl003
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro LojaTextBox_Validated", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            LojaTextBox.Text = String.Empty
 
         Finally
-            ' Closes the "Verificando Loja" alert on every path, including after a swallowed
+            ' Closes the "Verificando Loja" alert on every path, including after an
             ' exception.
             Auxiliar.FechaShow(frm)
         End Try
@@ -519,8 +523,7 @@ Public Class FormSl003
 
             If oAdo.GenericReadSql(oTable, oCmd, "venda", Nothing, True) Then
 
-                ' Rows(0) assumes the query returned at least one row. An empty result ends in the
-                ' error box below.
+                ' GenericReadSql answers True only when a row was read, so Rows(0) is there.
                 If GetValueDBNull(oTable.Rows(0).Item("data"), Nothing) <> Nothing Then
                     sUlt = _oData.DToS(CDate(GetValueDBNull(oTable.Rows(0).Item("data"), Nothing)))
                 Else
