@@ -229,6 +229,7 @@ Public Class formRelatorio
                     Me.Close()
             End Select
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Erro formRelatorio_KeyDown", MessageBoxButtons.OK, MessageBoxIcon.Hand)
         Finally
             ' Runs on every exit, including Cancel and errors.
             Call Auxiliar.FechaShow(oShow)
