@@ -54,11 +54,11 @@ Public Class FormPBM
 
                             If CBool(PBMDataGridView.Rows(iRow).Cells("CHK").Value) Then
 
-                                _sCodPbm &= PBMDataGridView.Rows(iRow).Cells("COD_PBM").Value
-
-                                If iRow < PBMDataGridView.Rows.Count - 1 AndAlso String.Equals(_sCodPbm, String.Empty) = False Then
+                                If String.Equals(_sCodPbm, String.Empty) = False Then
                                     _sCodPbm += ";"
                                 End If
+
+                                _sCodPbm &= PBMDataGridView.Rows(iRow).Cells("COD_PBM").Value
 
                             End If
 
