@@ -116,6 +116,7 @@ Partial Public Class FrmSel001
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro F5Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error, _
                 MessageBoxDefaultButton.Button1)
+            F6Button.Enabled = True
             F6Button.Select()
         End Try
 
