@@ -146,7 +146,6 @@ Partial Public Class FrmSel001
                 oSelecionado.dValoripi = IIf(Trim(ValorIpiTextBox.Text) = "0,00", 0, Val(ValorIpiTextBox.Text.Replace(",", ".")))
                 oSelecionado.sVencimento = IIf(Trim(VencimentoMaskedTextBox.Text.Replace("/", "").Trim) = "", "", _oData.CToS(VencimentoMaskedTextBox.Text))
                 oSelecionado.dMin = Val(MinimoTextBox.Text.Replace(",", "."))
-                oSelecionado.dValoripi = Convert.ToDecimal(ValorIpiTextBox.Text)
 
                 ' The promotion is cleared after it is copied, so it applies to this confirm only.
                 If drPromo IsNot Nothing AndAlso Trim(drPromo("cod_promocao").ToString) <> String.Empty Then
