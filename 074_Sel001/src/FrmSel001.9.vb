@@ -69,6 +69,8 @@ Partial Public Class FrmSel001
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro AteMaskedTextBox_MarginChanged", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            cFormPBM.Dispose()
         End Try
 
     End Sub
