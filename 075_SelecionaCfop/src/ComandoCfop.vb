@@ -82,7 +82,7 @@ Public Class ComandoCfop
                       " LEFT OUTER JOIN TB_CFOP ON " & vbCrLf &
                       " TB_CFOP.IDE_CFOP = TB_OPERACAO_FISCAL.IDE_CFOP " & vbCrLf &
                       " LEFT OUTER JOIN TB_CLASSIFICACAO ON " & vbCrLf &
-                      " TB_CLASSIFICACAO.OCD_CLASSIFICACAO = TB_PRODUTO_BASICO.COD_CLASSIFICACAO " & vbCrLf &
+                      " TB_CLASSIFICACAO.COD_CLASSIFICACAO = TB_PRODUTO_BASICO.COD_CLASSIFICACAO " & vbCrLf &
                       " WHERE  " & vbCrLf &
                       " TB_PRODUTO_ESTOQUE.COD_LOJA = @CODLOJA AND " & vbCrLf &
                       " TB_OPERACAO_FISCAL.FLG_ESTADO = @FLGESTADO AND " & vbCrLf &
