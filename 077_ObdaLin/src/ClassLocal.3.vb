@@ -320,6 +320,7 @@ Partial Public Class ClassLocal
                     _oComandoIxrovel.CommandText = CommandSql.UpdateDadosOperacao()
 
                     bVerifica = _oAdo.GenericExecSqlNonQuery(_oComandoIxrovel, False, False, True, True)
+                    If Not bVerifica Then Exit For
 
                 Next
             End If
