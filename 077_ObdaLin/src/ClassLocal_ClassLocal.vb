@@ -43,7 +43,7 @@ Partial Public Class ClassLocal
 
             Dim bRamoSuper As Boolean = False
             If Not Auxiliares.Publicas.drEmpresa Is Nothing Then
-               If Not Auxiliares.Publicas.drEmpresa.Table.Columns.IndexOf("COD_RAMO") = 0 Then
+               If Not Auxiliares.Publicas.drEmpresa.Table.Columns.IndexOf("COD_RAMO") = -1 Then
                   ' Branch code M or T sets bRamoSuper, which Alimenta_Tabelas receives to build
                   ' the table-loading script.
                   If Auxiliares.Publicas.drEmpresa!COD_RAMO = "M" OrElse
@@ -61,7 +61,7 @@ Partial Public Class ClassLocal
                .AddWithValue("@CODLOJA", Trim(ProPublicas.sCodLoja))
             End With
             ' The first flag is True here, unlike the single-row saves.
-            _oAdo.GenericExecSqlNonQuery(_oComandoIxrovel, True, False, True, True)
+            Script = _oAdo.GenericExecSqlNonQuery(_oComandoIxrovel, True, False, True, True)
          End If
       Catch ex As Exception
          Throw New Exception("Erro Script" & vbNewLine & ex.Message)
