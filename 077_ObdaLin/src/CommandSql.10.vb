@@ -93,16 +93,16 @@ Partial Public Class CommandSql
         ' NOLOCK reads without shared locks, so the result can include rows from transactions that
         ' have not committed yet.
         sSql = sSql & " FROM TB_ITENS_ORCAMENTO_REMOTO (NOLOCK) IT " & vbCrLf
-        ' Because this is a LEFT OUTER JOIN, an item with no matching header has O.DTA_DOW_REMOTO
+        ' Because this is a LEFT OUTER JOIN, an item with no matching header has O.DTA_DOWN_REMOTO
         ' as NULL and passes the filter below. The join needs all three keys (number, date and
         ' store) to match, since a quote number alone is not assumed unique.
-        sSql = sSql & " LEFT OUTER JOIN TB_ORCAMENTO_REMOTO O (NOLOCK) ON " & vbCrLf
+        sSql = sSql & " LEFT OUTER JOIN TB_ORCAMENTOS_REMOTO O (NOLOCK) ON " & vbCrLf
         sSql = sSql & " O.NRO_ORCAMENTO = IT.NRO_ORCAMENTO AND " & vbCrLf
         sSql = sSql & " O.DTA_ORCAMENTO = IT.DTA_ORCAMENTO AND " & vbCrLf
         sSql = sSql & " O.COD_LOJA = IT.COD_LOJA " & vbCrLf
         sSql = sSql & " WHERE" & vbCrLf
         sSql = sSql & " IT.COD_LOJA = '" & Replace(sCodLoja, "'", "''") & "' AND " & vbCrLf
-        sSql = sSql & " O.DTA_DOW_REMOTO IS NULL" & vbCrLf
+        sSql = sSql & " O.DTA_DOWN_REMOTO IS NULL" & vbCrLf
         sSql = sSql & " ORDER BY IDE_SEQFIS " & vbCrLf
 
         Return sSql
