@@ -38,8 +38,8 @@ Partial Public Class CommandSql
                 "IF EXISTS(SELECT NAME FROM sys.objects WHERE name = 'TB_ITENS_CONTROLADO_TB_ITENS_MOVIMENTACAO_FK')" & vbCrLf &
                 "BEGIN" & vbCrLf &
                 vbTab & vbTab & "ALTER TABLE TB_ITENS_CONTROLADO DROP CONSTRAINT TB_ITENS_CONTROLADO_TB_ITENS_MOVIMENTACAO_FK" & vbCrLf &
-                "        UPDATE TB_ITENS_CONTROLADO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf &
-                "END" & vbCrLf
+                "END" & vbCrLf &
+                "        UPDATE TB_ITENS_CONTROLADO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf
 
         sSql += "UPDATE TB_ITENS_MOVIMENTACAO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf &
                 "UPDATE TB_PRODUTO_FISCAL_REMOTO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf &
@@ -52,34 +52,34 @@ Partial Public Class CommandSql
                 "UPDATE TB_DADOS_OPERACAO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf
 
         ' Each guarded block drops the constraint and then updates the child table. The child
-        ' update sits inside the same IF.
+        ' update follows the IF, so it runs whether or not the constraint exists.
         sSql += "--info_estoque" & vbCrLf &
                 "IF EXISTS(SELECT NAME FROM sys.objects WHERE name = 'TB_INFO_ESTOQUE_TB_PRODUTO_BASICO_FK')" & vbCrLf &
                 "BEGIN" & vbCrLf &
                 vbTab & vbTab & "ALTER TABLE TB_INFO_ESTOQUE DROP CONSTRAINT TB_INFO_ESTOQUE_TB_PRODUTO_BASICO_FK" & vbCrLf &
-                "        UPDATE TB_INFO_ESTOQUE SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf &
-                "END" & vbCrLf
+                "END" & vbCrLf &
+                "        UPDATE TB_INFO_ESTOQUE SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf
 
         sSql += "--controlado" & vbCrLf &
                 "IF EXISTS(SELECT NAME FROM sys.objects WHERE name = 'TB_CONTROLADO_TB_PRODUTO_BASICO_FK')" & vbCrLf &
                 "BEGIN" & vbCrLf &
                 vbTab & vbTab & "ALTER TABLE TB_CONTROLADO DROP CONSTRAINT TB_CONTROLADO_TB_PRODUTO_BASICO_FK" & vbCrLf &
-                vbTab & vbTab & "UPDATE TB_CONTROLADO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf &
-                "END" & vbCrLf
+                "END" & vbCrLf &
+                vbTab & vbTab & "UPDATE TB_CONTROLADO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf
 
         sSql += "--kit" & vbCrLf &
                 "IF EXISTS(SELECT NAME FROM sys.objects WHERE name = 'TB_KIT_TB_PRODUTO_BASICO_FK')" & vbCrLf &
                 "BEGIN" & vbCrLf &
                 vbTab & vbTab & "ALTER TABLE TB_KIT DROP CONSTRAINT TB_KIT_TB_PRODUTO_BASICO_FK" & vbCrLf &
-                "        UPDATE TB_KIT SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf &
-                "END" & vbCrLf
+                "END" & vbCrLf &
+                "        UPDATE TB_KIT SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf
 
         sSql += "--fcp" & vbCrLf &
                 "IF EXISTS(SELECT NAME FROM sys.objects WHERE name = 'TB_FCP_UF_TB_PRODUTO_FK')" & vbCrLf &
                 "BEGIN" & vbCrLf &
                 vbTab & vbTab & "ALTER TABLE TB_FCP_UF DROP CONSTRAINT TB_FCP_UF_TB_PRODUTO_FK" & vbCrLf &
-                "        UPDATE TB_FCP_UF SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf &
-                "END" & vbCrLf
+                "END" & vbCrLf &
+                "        UPDATE TB_FCP_UF SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf
 
         ' Unlike the other child tables, TB_PRODUTO_ESTOQUE also gets FLAG_CODIGO = 'S' and a
         ' fresh DTA_ULT_ALTERACAO when its code changes.
@@ -87,20 +87,20 @@ Partial Public Class CommandSql
                 "IF EXISTS(SELECT NAME FROM sys.objects WHERE name = 'TB_PRODUTO_ESTOQUE_TB_PRODUTO_BASICO_FK')" & vbCrLf &
                 "BEGIN" & vbCrLf &
                 vbTab & vbTab & "ALTER TABLE TB_PRODUTO_ESTOQUE DROP CONSTRAINT TB_PRODUTO_ESTOQUE_TB_PRODUTO_BASICO_FK" & vbCrLf &
-                vbTab & vbTab & "UPDATE TB_PRODUTO_ESTOQUE SET COD_PRODUTO = '" & sCodNovo & "', FLAG_CODIGO = 'S', DTA_ULT_ALTERACAO = GETDATE() " & " WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf &
-                "END" & vbCrLf
+                "END" & vbCrLf &
+                vbTab & vbTab & "UPDATE TB_PRODUTO_ESTOQUE SET COD_PRODUTO = '" & sCodNovo & "', FLAG_CODIGO = 'S', DTA_ULT_ALTERACAO = GETDATE() " & " WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf
 
         sSql += "IF EXISTS(SELECT NAME FROM sys.objects WHERE name = 'TB_PROMO_PRODUTO_TB_PRODUTO_BASICO_FK')" & vbCrLf &
                 "BEGIN" & vbCrLf & vbCrLf &
                 vbTab & vbTab & "ALTER TABLE TB_PROMO_PRODUTO DROP CONSTRAINT TB_PROMO_PRODUTO_TB_PRODUTO_BASICO_FK" & vbCrLf &
-                vbTab & vbTab & "UPDATE TB_PROMO_PRODUTO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf &
-                "END" & vbCrLf
+                "END" & vbCrLf &
+                vbTab & vbTab & "UPDATE TB_PROMO_PRODUTO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf
 
         sSql += "IF EXISTS(SELECT NAME FROM sys.objects WHERE name = 'TB_INVENTARIO_PRODUTO_TB_PRODUTO_BASICO_FK')" & vbCrLf &
                 "BEGIN" & vbCrLf &
                 vbTab & vbTab & "ALTER TABLE TB_INVENTARIO_PRODUTO DROP CONSTRAINT TB_INVENTARIO_PRODUTO_TB_PRODUTO_BASICO_FK" & vbCrLf &
-                vbTab & vbTab & "UPDATE TB_INVENTARIO_PRODUTO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf &
-                "END" & vbCrLf
+                "END" & vbCrLf &
+                vbTab & vbTab & "UPDATE TB_INVENTARIO_PRODUTO SET COD_PRODUTO = '" & sCodNovo & "' WHERE COD_PRODUTO = '" & sCodAntigo & "'" & vbCrLf
 
         ' The parent key changes only after every child above already holds sCodNovo and the
         ' guarded constraints are gone. No constraint in those blocks then points at sCodAntigo.
@@ -390,7 +390,7 @@ Partial Public Class CommandSql
         Dim sSql As String
 
         Try
-            sSql = " IF EXISTS(SELECT COD_BALANCA FROM TB_BALANCA WHERE  COD_BALANCA = @CODBALANCA) " & vbCrLf &
+            sSql = " IF EXISTS(SELECT COD_BALANCA FROM TB_BALANCA WHERE  COD_BALANCA = @CODBALANCA AND COD_LOJA = @CODLOJA) " & vbCrLf &
                     " BEGIN" & vbCrLf &
                     "     UPDATE TB_BALANCA SET  " & vbCrLf &
                     "            DSC_BALANCA=@DSCBALANCA," & vbCrLf &
