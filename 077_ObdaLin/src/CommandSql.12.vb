@@ -6,9 +6,9 @@ Partial Public Class CommandSql
     Public Shared Function UpdateClassificacao() As String
         Dim strSql As String
         Try
-            ' The branch is chosen by matching the description, while the UPDATE targets the row
-            ' with the given code.
-            strSql = " IF EXISTS(SELECT DSC_CLASSIFICACAO FROM TB_CLASSIFICACAO WHERE DSC_CLASSIFICACAO=@DSCCLASSIFICACAO)
+            ' The branch is chosen by matching the code, and the UPDATE targets the row
+            ' with that same code.
+            strSql = " IF EXISTS(SELECT DSC_CLASSIFICACAO FROM TB_CLASSIFICACAO WHERE COD_CLASSIFICACAO=@CODCLASSIFICACAO)
   BEGIN
        UPDATE TB_CLASSIFICACAO SET 
           DSC_CLASSIFICACAO=@DSCCLASSIFICACAO,
@@ -458,7 +458,8 @@ Partial Public Class CommandSql
          UF,         NRO_CEP,
          COD_SETOR,         COD_GRUPO,
          DTA_GENERICA,         DTA_ADMISSAO, 
-         FLAG_MILHAGEM,         TIPO_DATA)
+         FLAG_MILHAGEM,         TIPO_DATA,
+         NRO_FONE,         CPF)
         VALUES
         (" & strDep.sCOD_CLIENTE & ",         " & strDep.sCOD_CONSUMIDOR & ", 
          " & strDep.sDTA_CADASTRO & ",         " & strDep.sNOME_LOGRADOURO & ",
@@ -467,7 +468,8 @@ Partial Public Class CommandSql
          " & strDep.sUF & ",         " & strDep.sNRO_CEP & ",
          " & strDep.sCOD_SETOR & ",         " & strDep.sCOD_GRUPO & ",
          " & strDep.sDTA_GENERICA & ",         " & strDep.sDTA_ADMISSAO & ",
-         " & strDep.sFLAG_MILHAGEM & ",         " & strDep.sTIPO_DATA & ")
+         " & strDep.sFLAG_MILHAGEM & ",         " & strDep.sTIPO_DATA & ",
+         " & strDep.sNRO_FONE & ",         " & strDep.sCPF & ")
   END 
 "
             ' This closes the BEGIN opened after the client check. Removing or moving it leaves
