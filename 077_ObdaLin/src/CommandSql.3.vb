@@ -172,7 +172,7 @@ Partial Public Class CommandSql
 
         Dim strBuider As String = " IF NOT EXISTS(SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS (NOLOCK) 
  								   WHERE  
- 								   NRO_ORCAMENTO = " & strOrc.sNRO_ORCAMENTO & "AND  
+ 								   NRO_ORCAMENTO = " & strOrc.sNRO_ORCAMENTO & " AND  
  								   CONVERT(VARCHAR,DTA_ORCAMENTO,112) = '" & strOrc.sDTA_ORCAMENTO.Replace("'", "").Substring(0, 8) & "' AND  
  								   COD_LOJA = " & strOrc.sCOD_LOJA & ") 
  BEGIN 
