@@ -303,8 +303,7 @@ Partial Public Class CommandSql
  WHERE  
  NRO_ORCAMENTO = " & strOrc.sNRO_ORCAMENTO & " And  
  CONVERT(VARCHAR,DTA_ORCAMENTO,112) = '" & strOrc.sDTA_ORCAMENTO.Replace("'", "").Substring(0, 8) & "' AND  
- COD_LOJA = " & strOrc.sCOD_LOJA & " AND 
- COD_LOJA_ORIGEM = " & strOrc.sCOD_LOJA_ORIGEM & " 
+ COD_LOJA = " & strOrc.sCOD_LOJA & " 
  END 
 "
 
