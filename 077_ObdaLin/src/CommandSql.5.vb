@@ -330,7 +330,9 @@ Partial Public Class CommandSql
 
                     oSQL &= " UPDATE TB_EMPRESAS SET COD_TABELA_PADRAO = NULL WHERE COD_TABELA_PADRAO = '" & EscapaTexto(sPromo) & "'" & vbNewLine
 
-                    oSQL &= " DELETE TB_PROMO_LOJA WHERE COD_PROMOCAO='" & EscapaTexto(sPromo) & "' AND COD_LOJA='" & EscapaTexto(sAux) & "'" & vbNewLine
+                    oSQL &= " DELETE TB_PROMO_LOJA WHERE COD_PROMOCAO='" & EscapaTexto(sPromo) & "'" & vbNewLine
+
+                    oSQL &= " DELETE TB_PROMO_LINHA WHERE COD_PROMOCAO='" & EscapaTexto(sPromo) & "'" & vbNewLine
 
                     oSQL &= " DELETE TB_PROMO_PRODUTO WHERE COD_PROMOCAO='" & EscapaTexto(sPromo) & "'" & vbNewLine
 
