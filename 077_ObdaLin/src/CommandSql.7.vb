@@ -375,7 +375,7 @@ Partial Public Class CommandSql
             "                        SENHA, " & vbNewLine & _
             "                        FLAG_GERA_COD_DEPENDENTE) " & vbNewLine & _
             "                        VALUES (" & vbNewLine & _
-            "                        ISNULL((SELECT MAX(COD_CLIENTE) + 1 FROM TB_CLIENTE WHERE  ISNUMERIC(COD_CLIENTE) = 1),1) , " & vbNewLine & _
+            "                        ISNULL((SELECT MAX(CASE WHEN ISNUMERIC(COD_CLIENTE) = 1 THEN CAST(COD_CLIENTE AS INT) END) + 1 FROM TB_CLIENTE WHERE  ISNUMERIC(COD_CLIENTE) = 1),1) , " & vbNewLine & _
             "                        '" & Replace(sNome, "'", "''") & "', " & vbNewLine & _
             "                        '" & Replace(sNome, "'", "''") & "', " & vbNewLine & _
             "                        '" & Replace(sCpf, "'", "''") & "', " & vbNewLine & _
