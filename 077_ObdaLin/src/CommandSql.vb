@@ -194,7 +194,7 @@ Partial Public Class CommandSql
 
         ' Chooses between INSERT and UPDATE inside one batch, so the caller sends a single
         ' command. NOLOCK lets the existence check read uncommitted rows.
-        Dim sCmd As String = " IF NOT EXISTS(SELECT DSC_CLASSIFICACAO FROM TB_IMPOSTO (NOLOCK) WHERE DSC_CLASSIFICACAO = " & strImp.sDSC_CLASSIFICACAO & ") " & vbNewLine
+        Dim sCmd As String = " IF NOT EXISTS(SELECT DSC_CLASSIFICACAO FROM TB_IMPOSTO (NOLOCK) WHERE DSC_CLASSIFICACAO = " & strImp.sDSC_CLASSIFICACAO & " AND UF = " & strImp.sUF & ") " & vbNewLine
         sCmd += " BEGIN " & vbNewLine
         sCmd += " 			INSERT INTO TB_IMPOSTO( " & vbNewLine
         sCmd += " 						IDE_EXCECAO, " & vbNewLine
