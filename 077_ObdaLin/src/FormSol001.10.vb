@@ -124,7 +124,7 @@ Partial Public Class FormSol001
     ''' Downloads product lines. Unlike AtuLinhaBloq, this method marks nothing on the server after
     ''' the rows are saved.
     ''' </summary>
-    Private Function AtuLinhaPrd(ByVal sLinha As String, ByVal sDtOnline As String) As Boolean
+    Private Function AtuLinhaPrd(ByRef sLinha As String, ByVal sDtOnline As String) As Boolean
 
         Dim dt As New DataTable
         Dim oLinhaPrd As New ClassEstrutura.TB_LINHA_PRODUTO
@@ -345,7 +345,7 @@ Partial Public Class FormSol001
     ''' Downloads loyalty-mile prizes. There is no message-pump pause in this loop, and nothing is
     ''' marked on the server afterwards.
     ''' </summary>
-    Private Function AtuMilhagemPremio(ByVal sLinha As String, ByVal sDtOnline As String) As Boolean
+    Private Function AtuMilhagemPremio(ByRef sLinha As String, ByVal sDtOnline As String) As Boolean
 
         Dim dt As New DataTable
         Dim oMILPREMIO As New ClassEstrutura.TB_MILHAGEM_PREMIO
@@ -571,6 +571,8 @@ Partial Public Class FormSol001
 
                 End If
             End If
+
+            AtuNfe = True
 
         Catch tae As System.Threading.ThreadAbortException
         Catch e As Exception
