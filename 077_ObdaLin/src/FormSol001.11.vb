@@ -114,15 +114,16 @@ Partial Public Class FormSol001
                         Call Mensagem("Operação Fiscal " & i + 1 & " De " & infoClassifica.Rows.Count, False, False)
                         With infoClassifica.Rows(i)
                             If Not .Item("COD_CLASSIFICACAO") Is DBNull.Value Then
-                                ' bOk is overwritten for each row, so it ends up holding the
-                                ' result of the last row with a classification code. Null-code
+                                ' bOk holds the result of the latest row with a classification
+                                ' code, and the loop stops at the first failure. Null-code
                                 ' rows do not change it.
                                 bOk = ClassLocal.VerificaOperacaoFiscal(infoClassifica.Rows(i))
+                                If Not bOk Then Exit For
                             End If
                         End With
                     Next
 
-                    ' The second phase runs only when that last result is True. With no rows at
+                    ' The second phase runs only when no row failed. With no rows at
                     ' all, bOk stays False and the method returns False.
                     If bOk Then
                         ' @CODLOJA is not cleared and is still bound for this query and the
@@ -141,9 +142,10 @@ Partial Public Class FormSol001
 
                                         If _oAdo.GenericReadSql(infoProduto, _oComandoOnline, "TB_DADOS_OPERACAO", Nothing, True) Then
                                             If infoProduto.Rows.Count > 0 Then
-                                                ' As above, the returned value reflects only the
-                                                ' last classification that had data.
+                                                ' As above, the loop stops at the first
+                                                ' classification whose data fails to save.
                                                 bOk = ClassLocal.VerificaDadosOperacao(.Item("COD_CLASSIFICACAO"), infoProduto)
+                                                If Not bOk Then Exit For
                                             End If
                                         End If
                                     End With
