@@ -320,8 +320,8 @@ Partial Public Class FormSol001
 
     ''' <summary>
     ''' Downloads this store's stock rows, queues reconciliation SQL for flagged rows, flushes it in
-    ''' batches and records sGetDate as the PRDEST date. Returns False only when not connected;
-    ''' other failures are rethrown.
+    ''' batches and records sGetDate as the PRDEST date. Returns False when not connected or when
+    ''' the final reconciliation flush fails; other failures are rethrown.
     ''' </summary>
     Private Function AtuPrdEst(ByRef sLinha As String, ByVal sGetDate As String, ByVal sDtOnline As String, Optional ByVal sCodProd As String = "") As Boolean
 
@@ -468,13 +468,12 @@ Partial Public Class FormSol001
                                 regPrdEs.dVALOR_ICMS_RETIDA = CStr(.Item("VALOR_ICMS_RETIDA"))
                                 regPrdEs.dVALOR_ICMS_SUBSTITUTO = CStr(.Item("VALOR_ICMS_SUBSTITUTO"))
 
-                                ' bContinua is never reset inside the loop. With no date it is
-                                ' True from the start; otherwise the first row flagged "S" turns
-                                ' it on. From then on every later row takes its central
-                                ' QTA_ESTOQUE and queues a Conciliacao statement, while earlier
-                                ' unflagged rows keep quantity 0.
-                                If bContinua OrElse .Item("FLG_CONCILIACAO").ToString.ToUpper = "S" Then
-                                    bContinua = True
+                                ' bContinua is set for each row. With no date it is always
+                                ' True; otherwise only rows flagged "S" take their central
+                                ' QTA_ESTOQUE and queue a Conciliacao statement, while unflagged
+                                ' rows keep quantity 0.
+                                bContinua = (sDtOnline = String.Empty) OrElse .Item("FLG_CONCILIACAO").ToString.ToUpper = "S"
+                                If bContinua Then
                                     regPrdEs.dQTA_ESTOQUE = CStr(.Item("QTA_ESTOQUE"))
                                     ' The store code here comes from Publicas.drEmpresa, trimmed,
                                     ' not from the row's COD_LOJA.
@@ -522,6 +521,9 @@ Partial Public Class FormSol001
                     If oComando.ToString <> String.Empty Then
                         _oComandoOnline.CommandText = oComando.ToString
                         AtuPrdEst = _oAdo.GenericExecSqlNonQuery(_oComandoOnline, True, False, False, True)
+                        If Not AtuPrdEst Then
+                            Exit Function
+                        End If
                     End If
 
                     If Not bAtuRapida Then
