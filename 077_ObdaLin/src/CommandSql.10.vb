@@ -160,7 +160,7 @@ Partial Public Class CommandSql
         sSql = sSql & " TRA_PESOL, " & vbCrLf
         sSql = sSql & " TRA_PESOB, " & vbCrLf
         sSql = sSql & " COD_LOJA_ORIGEM " & vbCrLf
-        sSql = sSql & " FROM TB_ORCAMENTOS_REMOTA (NOLOCK) " & vbCrLf
+        sSql = sSql & " FROM TB_ORCAMENTOS_REMOTO (NOLOCK) " & vbCrLf
         sSql = sSql & " WHERE" & vbCrLf
         sSql = sSql & " COD_LOJA = '" & Replace(sCodLoja, "'", "''") & "' AND " & vbCrLf
         sSql = sSql & " DTA_DOWN_REMOTO IS NULL " & vbCrLf
