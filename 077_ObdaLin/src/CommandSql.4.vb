@@ -174,7 +174,7 @@ Partial Public Class CommandSql
 		' fields are concatenated as they are.
 		Dim _sSql As String = " IF NOT EXISTS(SELECT NRO_ORCAMENTO FROM TB_ORCAMENTOS_REMOTO (NOLOCK) 
  								   WHERE  
- 								   NRO_ORCAMENTO = " & strOrc.sNRO_ORCAMENTO & "AND  
+ 								   NRO_ORCAMENTO = " & strOrc.sNRO_ORCAMENTO & " AND  
  								   CONVERT(VARCHAR,DTA_ORCAMENTO,112) = '" & strOrc.sDTA_ORCAMENTO.Replace("'", "").Substring(0, 8) & "' AND  
  								   COD_LOJA = " & strOrc.sCOD_LOJA & ") 
  BEGIN 
