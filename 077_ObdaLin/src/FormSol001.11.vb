@@ -9,7 +9,7 @@ Partial Public Class FormSol001
     ''' otherwise only rows changed since that date. Returns False as soon as one row fails to save,
     ''' and True otherwise, including when nothing is found.
     ''' </summary>
-    Private Function AtuOcorrenciaEstoque(ByVal sLinha As String, ByVal sDtOnline As String) As Boolean
+    Private Function AtuOcorrenciaEstoque(ByRef sLinha As String, ByVal sDtOnline As String) As Boolean
 
         Dim bOk As Boolean
         Dim info As New DataTable
@@ -77,8 +77,7 @@ Partial Public Class FormSol001
 
     ''' <summary>
     ''' Loads fiscal operation classifications for the current store, then the operation data for
-    ''' each classification. This is the only Atu method that takes sLinha ByRef, so its log text
-    ''' reaches the caller.
+    ''' each classification.
     ''' </summary>
     Private Function AtuOperacaoFiscal(ByRef sLinha As String, ByVal sDtOnline As String) As Boolean
 
@@ -169,7 +168,7 @@ Partial Public Class FormSol001
     ''' Copies document origins. It follows the same full or incremental rules as
     ''' AtuOcorrenciaEstoque.
     ''' </summary>
-    Private Function AtuOrigemDocumento(ByVal sLinha As String, ByVal sDtOnline As String) As Boolean
+    Private Function AtuOrigemDocumento(ByRef sLinha As String, ByVal sDtOnline As String) As Boolean
 
         Dim bOk As Boolean
         Dim info As New DataTable
@@ -230,7 +229,7 @@ Partial Public Class FormSol001
     ''' Copies pharmacy benefit programs. The date filter is embedded by CommandSql.PBM, so no
     ''' parameters are set.
     ''' </summary>
-    Private Function AtuPBM(ByVal sLinha As String, ByVal sDtOnline As String) As Boolean
+    Private Function AtuPBM(ByRef sLinha As String, ByVal sDtOnline As String) As Boolean
 
         Dim bOk As Boolean
         Dim info As New DataTable
@@ -280,7 +279,7 @@ Partial Public Class FormSol001
     ''' Copies PIS tax codes. It follows the same full or incremental WHERE handling as
     ''' AtuOcorrenciaEstoque.
     ''' </summary>
-    Private Function AtuPIS(ByVal sLinha As String, ByVal sDtOnline As String) As Boolean
+    Private Function AtuPIS(ByRef sLinha As String, ByVal sDtOnline As String) As Boolean
 
         Dim bOk As Boolean
         Dim info As New DataTable
@@ -343,7 +342,7 @@ Partial Public Class FormSol001
     ''' Rebuilds the chart of accounts. Account types are loaded before accounts, because each
     ''' account carries COD_TIPO_PLANO_CONTAS.
     ''' </summary>
-    Private Function AtuPlanoContas(ByVal sLinha As String, ByVal sDtOnline As String) As Boolean
+    Private Function AtuPlanoContas(ByRef sLinha As String, ByVal sDtOnline As String) As Boolean
 
         Dim bOk As Boolean
         Dim info As New DataTable

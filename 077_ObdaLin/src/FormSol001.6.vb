@@ -354,7 +354,7 @@ Partial Public Class FormSol001
     ''' Downloads online-shop settings for the store. Only COD_ECOMMERCE must be present. Every
     ''' other column goes through ToString, so nulls become empty strings.
     ''' </summary>
-    Private Function AtueCommerceConfiguracao(ByVal sLinha As String, ByVal sDtOnline As String) As Boolean
+    Private Function AtueCommerceConfiguracao(ByRef sLinha As String, ByVal sDtOnline As String) As Boolean
         Dim dt As New DataTable
         Dim OecommerceConfig As New ClassEstrutura.TB_ECOMMERCE_CONFIG
 
