@@ -112,7 +112,7 @@ Partial Public Class FormSol001
         End Try
     End Function
 
-    Private Function AtuCofins(sLinha As String, sDtOnline As String) As Boolean
+    Private Function AtuCofins(ByRef sLinha As String, sDtOnline As String) As Boolean
         Dim dtvLoc As New DataTable
         Dim oEst As New ClassEstrutura.TB_COFINS
         Try

@@ -24,7 +24,7 @@ Partial Public Class FormSol001
     ''' Copies product groups from the server into the local database. An empty sDtOnline means a
     ''' full load; otherwise only rows changed since that date are read.
     ''' </summary>
-    Private Function AtuGrupoPrd(sLinha As String, sDtOnline As String) As Boolean
+    Private Function AtuGrupoPrd(ByRef sLinha As String, sDtOnline As String) As Boolean
         Dim dtGrupoPrd As New DataTable
         Dim strGrupoPrd As New TB_GRUPO_PRODUTO
 
@@ -97,7 +97,7 @@ Partial Public Class FormSol001
     ''' Reloads tax rules for the product classifications known on the server and the company's
     ''' state (UF). Returns False when no classification is found.
     ''' </summary>
-    Private Function AtuImposto(sLinha As String, sGetDate As String, sDtOnline As String) As Boolean
+    Private Function AtuImposto(ByRef sLinha As String, sGetDate As String, sDtOnline As String) As Boolean
         Dim dtImposto As New DataTable
         Dim SqlCon As New SqlConnection
         Dim sCod As New String(String.Empty)
@@ -160,7 +160,7 @@ Partial Public Class FormSol001
     ''' Copies the store's cheque printers. The incremental filter is removed on a full load, and
     ''' the store filter always stays.
     ''' </summary>
-    Private Function AtuImpressorasCheque(sLinha As String, sDtOnline As String) As Boolean
+    Private Function AtuImpressorasCheque(ByRef sLinha As String, sDtOnline As String) As Boolean
         Dim dtImpCheque As New DataTable
         Dim strImpCheque As New TB_IMPRESSORAS_CHEQUE
 
@@ -222,7 +222,7 @@ Partial Public Class FormSol001
     ''' <summary>
     ''' Copies the store's fiscal printers, then applies deletions recorded on the server.
     ''' </summary>
-    Private Function AtuImpressorasFiscal(sLinha As String, sDtOnline As String) As Boolean
+    Private Function AtuImpressorasFiscal(ByRef sLinha As String, sDtOnline As String) As Boolean
         Dim dtImpFiscal As New DataTable
         Dim strImpFiscal As New TB_IMPRESSORAS_FISCAL
         Dim oData As New Auxiliares.Data
@@ -308,7 +308,7 @@ Partial Public Class FormSol001
     ''' <summary>
     ''' Copies related ICMS rates for the store. Rows need UF and COD_LOJA to be written.
     ''' </summary>
-    Private Function AtuICMSRelacionado(sLinha As String, sDtOnline As String) As Boolean
+    Private Function AtuICMSRelacionado(ByRef sLinha As String, sDtOnline As String) As Boolean
         Dim dtICMSRelacionado As New DataTable
         Dim strICMSRelacionado As New TB_ICMS_RELACIONADO
 
@@ -373,7 +373,7 @@ Partial Public Class FormSol001
     ''' Copies interstate tax rules for the store, keyed by IDE_INTER_ESTADUAL, COD_INTER_ESTADUAL
     ''' and COD_LOJA.
     ''' </summary>
-    Private Function AtuInterEstadual(sLinha As String, sDtOnline As String) As Boolean
+    Private Function AtuInterEstadual(ByRef sLinha As String, sDtOnline As String) As Boolean
         Dim dtInterEstadual As New DataTable
         Dim strInterEstadual As New TB_INTER_ESTADUAL
 
