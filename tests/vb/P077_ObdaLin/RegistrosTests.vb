@@ -71,6 +71,26 @@ Namespace P077
             Assert.Equal(5D, CDec(Valor("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7772' AND COD_LOJA = '0001'")))
         End Sub
 
+        ''' <summary>
+        ''' A product code changed at the head office (its deletion row, as AtuPrdbas reads it) moves the
+        ''' store's stock row to the new code also where the store's database lacks the stock table's key.
+        ''' </summary>
+        <Fact>
+        Public Sub TrocaDeCodigoLevaOEstoqueSemAChaveDaTabela()
+            Executar(oLocal, "DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO IN ('7781', '7782') DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO IN ('7781', '7782') " &
+                             "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO) VALUES ('7781', 'CODIGO ANTIGO') " &
+                             "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, QTA_ESTOQUE) VALUES ('7781', '0001', 3) " &
+                             "IF EXISTS(SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_PRODUTO_ESTOQUE_TB_PRODUTO_BASICO_FK') ALTER TABLE TB_PRODUTO_ESTOQUE DROP CONSTRAINT TB_PRODUTO_ESTOQUE_TB_PRODUTO_BASICO_FK")
+            Dim dtTroca As New DataTable
+            dtTroca.Columns.Add("COD_DELETADO") : dtTroca.Columns.Add("COD_AUXILIAR")
+            dtTroca.Rows.Add("7781", "7782")
+
+            Assert.True(ObdaLin.ClassLocal.AlteraCodigo(dtTroca))
+
+            Assert.Equal(3D, CDec(Valor("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7782' AND COD_LOJA = '0001'")))
+            Assert.Equal(0, CInt(Valor("SELECT COUNT(*) FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7781'")))
+        End Sub
+
     End Class
 
 End Namespace
