@@ -60,10 +60,10 @@ Partial Public Class FormSol001
                                     oImp.dPER_MUNICIPAL = CType(.Item("PER_MUNICIPAL"), Decimal)
                                     oImp.dPER_NACIONAL = CType(.Item("PER_NACIONAL"), Decimal)
 
-                                    ' Only the result of the last saved row is kept as the return
-                                    ' value. A failure on an earlier row is hidden if the final
-                                    ' row succeeds.
+                                    ' The first row that fails to save stops the load, and its
+                                    ' False is the return value.
                                     CadastraImp = ClassLocal.VerificaImp(oImp)
+                                    If Not CadastraImp Then Exit For
                                 End If
                             End With
                         Next
