@@ -342,6 +342,7 @@ Partial Public Class FormSol001
                         ' ClassLocal.VerificaConsumidor receives the whole DataRow. Column checks
                         ' happen there, not here.
                         AtuConsumidor = ClassLocal.VerificaConsumidor(dtvLoc.Rows(i))
+                        If Not AtuConsumidor Then Exit For
                     Next
                 End If
             End If
