@@ -347,9 +347,11 @@ Partial Public Class CommandSql
 
                 oSQL &= " UPDATE TB_EMPRESAS SET COD_TABELA_PADRAO = NULL WHERE COD_TABELA_PADRAO <> '' OR COD_TABELA_PADRAO IS NOT NULL " & vbNewLine
 
-                ' Only the store link for sAux is filtered by store. Promotion products and
+                ' Only the store link for sAux is filtered by store. Promotion lines, products and
                 ' promotions are then deleted for every store.
                 oSQL &= " DELETE TB_PROMO_LOJA WHERE COD_LOJA='" & EscapaTexto(sAux) & "'" & vbNewLine
+
+                oSQL &= " DELETE TB_PROMO_LINHA " & vbNewLine
 
                 oSQL &= " DELETE TB_PROMO_PRODUTO " & vbNewLine
 
