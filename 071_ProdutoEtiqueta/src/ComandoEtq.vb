@@ -150,7 +150,7 @@ Public Class ComandoEtq
                                  " TB_PROMO_PRODUTO.COD_PROMOCAO = TB_PROMOCAO.COD_PROMOCAO " & vbCrLf &
                                  " WHERE " & vbCrLf &
                                  " TB_PROMOCAO.COD_PROMOCAO = '" & Replace(oSel.sCodPromo, "'", "''") & "' AND " & vbCrLf &
-                                 " (TB_PROMOCAO.FLAG_SHARE = 'M' OR TB_PROMO_LOJA.COD_LOJA = '@CODLOJA' ) AND " & vbCrLf &
+                                 " (TB_PROMOCAO.FLAG_SHARE = 'M' OR TB_PROMO_LOJA.COD_LOJA = @CODLOJA ) AND " & vbCrLf &
                                  " TB_PRODUTO_ESTOQUE.COD_LOJA = @CODLOJA " & vbCrLf
             Else
                 ' Filtering on a TB_PRODUTO_ESTOQUE column drops the rows the LEFT JOIN kept
