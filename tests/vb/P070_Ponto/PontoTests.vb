@@ -183,6 +183,21 @@ Namespace P070
             Assert.Equal(0, Cartao().Rows.Count)
         End Sub
 
+        ''' <summary>A name that finds no user drops the one chosen before: the card asked for next is nobody's, not the last user's.</summary>
+        <Fact>
+        Public Sub ManutencaoComNomeSemUsuarioNaoFicaComOAnterior()
+            Manutencao(Passos.Responde("Não Existe Registro de Ponto! Deseja Incluir?", "No"),
+                       Passos.Em(Of ponto.FormManutencao)(Sub(f)
+                                                               Tela.Controle(Of TextBox)(f, "UsuarioTextBox").Text = "NINGUEM CADASTRADO"
+                                                               f.BeginInvoke(New Action(Sub()
+                                                                                            Tela.Tecla(Tela.Controle(Of TextBox)(f, "UsuarioTextBox"), Keys.Enter)
+                                                                                            Tela.Tecla(Tela.Controle(Of MaskedTextBox)(f, "DataMaskedTextBox"), Keys.Enter)
+                                                                                        End Sub))
+                                                           End Sub),
+                       Passos.Responde("Digite Um Usuário!", "OK"),
+                       Passos.Em(Of ponto.FormManutencao)(Sub(f) f.Close()))
+        End Sub
+
     End Class
 
 End Namespace
