@@ -290,7 +290,7 @@ Public Class FormLojas
         Try
             _oComando.CommandText = CommandLojas.Ramo()
             If _oAdo.GenericReadSql(dt, _oComando, "ramo", Nothing, True) Then
-                If dt.Rows.Count - 1 <> 0 Then
+                If dt.Rows.Count > 0 Then
                     For Each dr In dt.Rows
                         RamoComboBox.Items.Add(dr("DSC_RAMO").ToString)
                     Next
@@ -313,7 +313,7 @@ Public Class FormLojas
             UFComboBox.Items.Add("")
             _oComando.CommandText = CommandLojas.UF()
             If _oAdo.GenericReadSql(dt, _oComando, "UF", Nothing, True) Then
-                If dt.Rows.Count - 1 <> 0 Then
+                If dt.Rows.Count > 0 Then
                     For Each dr In dt.Rows
                         UFComboBox.Items.Add(dr("UF").ToString)
                     Next
