@@ -161,10 +161,6 @@ Partial Public Class FrmSel001
                     oSalvando.sTipoPromo = drPromo("FLAG_TABELA").ToString
                     drPromo = Nothing
                 End If
-                ' This replaces the value taken with Val above. Convert.ToDecimal parses with the
-                ' current culture, and empty text throws.
-                oSalvando.dValoripi = Convert.ToDecimal(ValorIpiTextBox.Text)
-
                 ' campos para o relatorio: vendas /orcamento
                 If VendasRadioButton.Checked = True Then
                     oSalvando.bVenda = True
