@@ -104,6 +104,33 @@ Namespace P061
                   End Sub)
         End Sub
 
+        ''' <summary>A furniture store (X) keeps its branch through an edit; F4 then starts the new store with no port or COFINS version.</summary>
+        <Fact>
+        Public Sub LojaDeMoveisGuardaORamoEF4LimpaAPorta()
+            Dim sNova As String = Nothing
+            Dim oForm As New FormLojas With {._bAdmin = True}
+            Using oPrograma As New Programa(oBanco, "2")
+                oPrograma.Executar("DELETE FROM TB_PRODUTO_ESTOQUE DELETE FROM TB_EMPRESAS " &
+                                   "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, DSC_FANTASIA, NRO_CNPJ, UF, COD_RAMO, NRO_PORTA, COD_VERSAO_COFINS) " &
+                                   "VALUES ('2', 'LOJA 2', 'MOVEIS', '11222333000181', 'SC', 'X', 587, '3')")
+                Roteiro.Durante(Function() oForm.ShowDialog(),
+                                {Tela(Sub(f)
+                                          Roteiro.Controle(Of Control)(f, "FantasiaTextBox").Text = "MOVEIS CENTRO"
+                                          Roteiro.Tecla(f, Keys.F12)
+                                          Roteiro.Tecla(f, Keys.F4)
+                                      End Sub)}.Concat(aPerguntas).Concat(
+                                {Tela(Sub(f)
+                                          sNova = Roteiro.Controle(Of Control)(f, "PortaTextBox").Text & "|" & Roteiro.Controle(Of Control)(f, "VersaoCofinsTextBox").Text
+                                          Roteiro.Tecla(f, Keys.F9)
+                                      End Sub)}).ToArray)
+                With oPrograma.Executar("SELECT DSC_FANTASIA, COD_RAMO FROM TB_EMPRESAS WHERE COD_LOJA = '2'").Rows(0)
+                    Assert.Equal("MOVEIS CENTRO", .Item("DSC_FANTASIA"))
+                    Assert.Equal("X", .Item("COD_RAMO"))
+                End With
+            End Using
+            Assert.Equal("|", sNova)
+        End Sub
+
         ''' <summary>A code or CNPJ already in use, or an invalid CNPJ, stops the insert at its message.</summary>
         <Fact>
         Public Sub CodigoOuCnpjRepetidoNaoGrava()
