@@ -188,6 +188,20 @@ Namespace P068
             End Using
         End Sub
 
+        ''' <summary>The period of the identified sales refuses month 00 and stays open.</summary>
+        <Fact>
+        Public Sub PeriodoDoMesZeroERecusado()
+            Dim oForm As New FormPaf022
+            P074.Roteiro.Durante(Function() oForm.ShowDialog(),
+                                 P074.Roteiro.Na(Of FormPaf022)(Sub(f)
+                                                                    P074.Roteiro.Controle(Of MaskedTextBox)(f, "PeriodoMaskedTextBox").Text = "002024"
+                                                                    P074.Roteiro.Tecla(f, Keys.F12)
+                                                                End Sub),
+                                 P074.Roteiro.Aviso("Periodo Inválido"),
+                                 P074.Roteiro.Na(Of FormPaf022)(Sub(f) P074.Roteiro.Tecla(f, Keys.F9)))
+            Assert.True(oForm._bSair)
+        End Sub
+
     End Class
 
 End Namespace
