@@ -164,6 +164,38 @@ Namespace P074
             Assert.Equal("A;C", oForm.dtSel.Rows(0).Item("COD_PBM"))
         End Sub
 
+        ''' <summary>With the last programme left unticked, the ticked ones join with no separator after them.</summary>
+        <Fact>
+        Public Sub UltimoProgramaDesmarcadoNaoDeixaSeparador()
+            Dim oPbm As New FormPBM
+            Using oPrograma As New Programa(oBanco, "1")
+                oPrograma.Executar("DELETE FROM TB_PBM INSERT INTO TB_PBM (COD_PBM, DSC_PBM, STATUS_PBM) VALUES ('A', 'PROGRAMA A', 'A'), ('B', 'PROGRAMA B', 'A'), ('C', 'PROGRAMA C', 'A')")
+                Roteiro.Durante(Function() oPbm.ShowDialog(),
+                                Roteiro.Na(Of FormPBM)(Sub(f)
+                                                           Roteiro.Controle(Of CheckBox)(f, "TodasCheckBox").Checked = False
+                                                           Roteiro.Controle(Of RadioButton)(f, "ComRadioButton").Checked = True
+                                                           For Each oLinha As DataGridViewRow In Roteiro.Controle(Of DataGridView)(f, "PBMDataGridView").Rows
+                                                               oLinha.Cells("CHK").Value = CStr(oLinha.Cells("COD_PBM").Value) <> "C"
+                                                           Next
+                                                           Roteiro.Tecla(f, Keys.F12)
+                                                       End Sub))
+            End Using
+            Assert.Equal("A;B", oPbm._sCodPbm)
+        End Sub
+
+        ''' <summary>An IPI value box emptied (select all, Delete) confirms with no IPI filter.</summary>
+        <Fact>
+        Public Sub ValorIpiVazioConfirma()
+            Dim oForm = Abrir("C", "1",
+                              Tela(Sub(f)
+                                       Texto(f, "DescricaodeTextBox", "A")
+                                       Texto(f, "ValorIpiTextBox", "")
+                                       Roteiro.Tecla(f, Keys.F12)
+                                   End Sub))
+            Assert.Equal(1, oForm.dtSel.Rows.Count)
+            Assert.Equal(0D, oForm.oSelecionado.dValoripi)
+        End Sub
+
         Private Shared Function Linhas(ByVal oForm As Form) As DataTable
             Return CType(oForm, FrmSel001).dtSel
         End Function
