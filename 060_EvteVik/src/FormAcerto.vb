@@ -1402,7 +1402,7 @@ Public Class FormAcerto
             ' Returns the products with lots together with their stock, lot total and control
             ' flag. CodigoTextBox may narrow it to one product.
             oComando.CommandText = LandeZaOn.InicializaLote(ProPublicas.sCodLoja, CodigoTextBox.Text.Trim)
-            Util.Registra_Ocor("Inicializou Conciliação de Lote", oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO"))), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
+            Util.Registra_Ocor("Inicializou Conciliação de Lote", If(Publicas.drEmpresa("DTA_FATURAMENTO") Is DBNull.Value, String.Empty, oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO")))), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
 
             Mensagem("Inicializando Lotes", False, False, MessageBoxIcon.None)
 
@@ -1647,7 +1647,7 @@ Public Class FormAcerto
                     If CodigoTextBox.Text <> String.Empty Then
                         sObs &= " Produto " & CodigoTextBox.Text.Trim
                     End If
-                    Util.Registra_Ocor(sObs, oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO"))), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
+                    Util.Registra_Ocor(sObs, If(Publicas.drEmpresa("DTA_FATURAMENTO") Is DBNull.Value, String.Empty, oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO")))), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
 
                 End If
             Else
@@ -1656,7 +1656,7 @@ Public Class FormAcerto
         Catch ta As ThreadAbortException
         Catch ex As Exception
             Mensagem(ex.Message, False, True, MessageBoxIcon.Error)
-            Util.Registra_Ocor("Erro Conciliação Lote Porudto: " & CodigoTextBox.Text.Trim() & vbCrLf & ex.Message, oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO"))), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
+            Util.Registra_Ocor("Erro Conciliação Lote Porudto: " & CodigoTextBox.Text.Trim() & vbCrLf & ex.Message, If(Publicas.drEmpresa("DTA_FATURAMENTO") Is DBNull.Value, String.Empty, oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO")))), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
         Finally
             If Not sw Is Nothing Then sw.Close()
             Mensagem("Finalizou Lote", True, False, MessageBoxIcon.None)
