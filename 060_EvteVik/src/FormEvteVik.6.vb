@@ -287,8 +287,6 @@ Partial Public Class FormEvteVik
                         _oControlUltimoPrior.Focus()
                         _oControlUltimoNext = Me.ActiveControl
                     Else
-                        _oControlUltimoPrior = Me.ActiveControl
-
                         If _oControlUltimoNext IsNot Nothing Then
                             SetarBotao_E = True
                             _oControlUltimoNext.Focus()
@@ -346,8 +344,6 @@ Partial Public Class FormEvteVik
                         _oControlUltimoPrior.Focus()
                         _oControlUltimoNext = Me.ActiveControl
                     Else
-                        _oControlUltimoPrior = Me.ActiveControl
-
                         If _oControlUltimoNext IsNot Nothing Then
                             SetarBotao_C = True
                             _oControlUltimoNext.Focus()
