@@ -160,6 +160,30 @@ Namespace P060
                   Sair())
         End Sub
 
+        ''' <summary>
+        ''' sTecla pressed on the display with the focus on the menu's sDe, left to the menu's own message loop (the
+        ''' arrows and Tab are dialog keys); once the focus has left sDe, it stands on sPara.
+        ''' </summary>
+        Private Shared Function Seta(ByVal sTecla As String, ByVal sDe As String, ByVal sPara As String) As Func(Of Form, Boolean)()
+            Return {Menu(Sub(oMenu)
+                             Assert.Same(Passos.Controle(Of Button)(oMenu, sDe), oMenu.ActiveControl)
+                             Teclado.Envia(oMenu, sTecla)
+                         End Sub),
+                    Function(oTopo) TypeOf oTopo Is EvteVik.FormEvteVik AndAlso oTopo.ActiveControl IsNot Passos.Controle(Of Button)(oTopo, sDe) AndAlso
+                                    Passos.Em(Of EvteVik.FormEvteVik)(Sub(oMenu) Assert.Same(Passos.Controle(Of Button)(oMenu, sPara), oMenu.ActiveControl))(oTopo)}
+        End Function
+
+        ''' <summary>
+        ''' The arrows between the menu's two columns: from Checkout, Shift+Tab reaches Sair and Left its
+        ''' row's Fiscal; Tab goes on to Financeiro, where Left comes back to the left column, to Checkout,
+        ''' its row's pair, and not to Sair.
+        ''' </summary>
+        <Fact>
+        Public Sub SetaEsquerdaVoltaAColunaDaEsquerda()
+            Abrir({Liberado()}.Concat(Seta("shift+Tab", "CheckoutButton", "SairButton")).Concat(Seta("Left", "SairButton", "FiscalButton")).
+                  Concat(Seta("Tab", "FiscalButton", "FinanceiroButton")).Concat(Seta("Left", "FinanceiroButton", "CheckoutButton")).Concat({Sair()}).ToArray)
+        End Sub
+
     End Class
 
 End Namespace
