@@ -747,8 +747,8 @@ Public Class Epharma
                                                                        objSTR.PadL(.sPRD_TPR_COD.Trim, 7, "0"), _
                                                                        objSTR.PadL(.dPRD_QTD_REC.ToString.Replace(",", "").Replace(".", ""), 8, "0"), _
                                                                        objSTR.PadL(.dPRD_QTD.ToString.Replace(",", "").Replace(".", ""), 2, "0"), _
-                                                                       objSTR.PadL(.dPRD_PMC.ToString.Replace(",", "").Replace(".", ""), 7, "0"), _
-                                                                       objSTR.PadL(.dPRD_PLOJA.ToString.Replace(",", "").Replace(".", ""), 7, "0"), _
+                                                                       objSTR.PadL(objAUX.FormatDec(.dPRD_PMC, 2, True).Replace(",", "").Replace(".", ""), 7, "0"), _
+                                                                       objSTR.PadL(objAUX.FormatDec(.dPRD_PLOJA, 2, True).Replace(",", "").Replace(".", ""), 7, "0"), _
                                                                        vbNewLine
                                                      )
 
