@@ -464,6 +464,7 @@ Public Class FormConfigPBM
                 Try
                     Dim fPBMFPVendedores As New FormPBMFPVendedores
                     fPBMFPVendedores.ShowDialog(Me)
+                    fPBMFPVendedores.Dispose()
                     ' Reloaded so that later draws and saves in this form read the current
                     ' configuration rows.
                     _oCAD.ListarConfiguracao(CfgPbmPublic._dtDados, Me)
@@ -546,6 +547,7 @@ Public Class FormConfigPBM
                     fAg = New FormAguarde With {._sPBM = sPBM, ._sFuncoes = clsUltraCard.enumUltraCard_ADM.Grupos_de_Produtos.ToString, ._sQuemChama = "M", ._strEnvio = _oUltraCardE, ._strResposta = _oUltraCardR}
                     fAg.ShowDialog(Me)
                     _oUltraCardR = fAg._strResposta
+                    fAg.Dispose()
                     _oCAD.ListarConfiguracao(CfgPbmPublic._dtDados, Me)
 
                 Catch ex As Exception
