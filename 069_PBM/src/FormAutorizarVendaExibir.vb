@@ -265,7 +265,7 @@ Public Class FormAutorizarVendaExibir
                 LabelID.Text = _strRetorno.sNroAutorizacao
 
                 If desconto > 0 Then
-                    LabelEconomizou.Text = "Você Economizou: R$ " & objAUX.FormatDec(desconto.ToString, 2, True)
+                    LabelEconomizou.Text = "Você Economizou: R$ " & objAUX.FormatDec(desconto.ToString, 2, True).Replace(".", ",")
                     LabelEconomizou.Visible = True
                 End If
             End If

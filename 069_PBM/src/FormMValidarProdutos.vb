@@ -300,7 +300,7 @@ Public Class FormMValidarProdutos
             LabelID.Text = _strRetorno.sNroAutorizacao
 
             If decPontosEconomizados > 0 Then
-                LabelEconomizou.Text = "Você Economizou: R$ " & Publicas.objAUX.FormatDec(decPontosEconomizados.ToString, 2, True)
+                LabelEconomizou.Text = "Você Economizou: R$ " & Publicas.objAUX.FormatDec(decPontosEconomizados.ToString, 2, True).Replace(".", ",")
                 LabelEconomizou.Visible = True
             End If
 
