@@ -45,6 +45,7 @@ Public Class FormConsulta
                     Epharma._sCodTerminal = Me._sTerminal
                     Epharma._strEnvio = Me._strEpharmaE
                     oFrm.ShowDialog(Me)
+                    oFrm.Dispose()
 
                     ' A successful transaction closes this dialog. Otherwise the request is
                     ' cleared and the dialog is shown again for another attempt.
