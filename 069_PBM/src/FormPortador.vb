@@ -118,7 +118,7 @@ CartaoRadioButton.CheckedChanged, NsuRadioButton.CheckedChanged
                     If _drOper("Minimo_Complementar1").ToString.Trim = String.Empty Then  ' ajustar variavel minimo para campo vazio
                         _drOper("Minimo_Complementar1") = "0"
                     End If
-                    If Not VerificaDados(_drOper("Tipo_Complementar1"), Complemento1TextBox.Text,
+                    If Not VerificaDados(_drOper("Tipo_Complementar1").ToString, Complemento1TextBox.Text,
                                     Convert.ToInt32(_drOper("Minimo_Complementar1"))) Then
                         MessageBox.Show(Me, "Dados Inválidos Para Tipo de Complemento (" & _drOper("Tipo_Complementar1") & " / " &
                                     Convert.ToInt32(_drOper("Minimo_Complementar1")) & " )!", "Atenção",
@@ -573,7 +573,7 @@ CartaoRadioButton.CheckedChanged, NsuRadioButton.CheckedChanged
                     If _drOper("Tipo_Complementar2").ToString.Trim <> String.Empty Then
                         Compl2Label.Text = _drOper("Nome_Complementar2").ToString.Trim
                         Complemento2TextBox.Enabled = True
-                        Complemento2TextBox.MaxLength = Convert.ToInt32(_drOper("Maximo_Complementar2").ToString.Trim)
+                        Complemento2TextBox.MaxLength = If(_drOper("Maximo_Complementar2").ToString.Trim = String.Empty, 0, Convert.ToInt32(_drOper("Maximo_Complementar2").ToString.Trim))
                     Else
                         Complemento2TextBox.Enabled = False
                         Compl2Label.Text = "Complemento2"
