@@ -100,7 +100,7 @@ Public Class FormVidaLink
                 ' folders and leaves with _bReturno still False.
                 While _bReturno = False
 
-                    _bReturno = File.Exists(VidaLink._sPathResposta & VidaLink._sNomeArquivo)
+                    _bReturno = File.Exists(VidaLink._sPathResposta & VidaLink._sNomeArquivo) AndAlso VidaLink.ArquivoLivre(VidaLink._sPathResposta & VidaLink._sNomeArquivo)
 
                     If _bReturno = True Then Exit While
 

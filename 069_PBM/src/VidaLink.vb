@@ -232,7 +232,7 @@ Public Class VidaLink
    ''' This returns True only when the file can be opened exclusively, meaning the external
    ''' program has finished writing it.
    ''' </summary>
-   Private Shared Function ArquivoLivre(ByVal sArquivo As String) As Boolean
+   Friend Shared Function ArquivoLivre(ByVal sArquivo As String) As Boolean
       Try
          Using fs As New FileStream(sArquivo, FileMode.Open, FileAccess.Read, FileShare.None)
          End Using
