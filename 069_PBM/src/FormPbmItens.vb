@@ -1545,9 +1545,11 @@ Public Class FormPbmItens
 
     ''' <summary>
     ''' Recalculates a row after its quantity is edited: discounts and totals in authorization mode,
-    ''' clamping and the prorated value in cancellation mode.
+    ''' clamping and the prorated value in cancellation mode. It runs as an edit ends and as the cell
+    ''' is left, where .NET raises CellValidated: Mono raises that only inside the edit's commit,
+    ''' before the cell takes the typed value.
     ''' </summary>
-    Private Sub ProdutoDataGridView_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles ProdutoDataGridView.CellValidated
+    Private Sub ProdutoDataGridView_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles ProdutoDataGridView.CellEndEdit, ProdutoDataGridView.CellLeave
         Dim irowindex As Integer = -1
         Dim dQtde As Decimal = 0
         Dim dVl_Unitario As Decimal = 0
