@@ -281,13 +281,13 @@ Public Class FormInativa
                 .Columns.Add("venda", "venda")
                 .Columns("venda").Width = 70
                 .Columns("venda").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-                .Columns("venda").ValueType = Type.GetType("Date")
+                .Columns("venda").ValueType = GetType(Date)
                 .Columns("venda").Visible = False
 
                 .Columns.Add("compra", "compra")
                 .Columns("compra").Width = 70
                 .Columns("compra").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-                .Columns("compra").ValueType = Type.GetType("Date")
+                .Columns("compra").ValueType = GetType(Date)
                 .Columns("compra").Visible = False
 
             End With
@@ -601,7 +601,6 @@ Public Class FormInativa
     Private Sub Preenche(ByVal dtProduto As DataTable)
         Dim sUltVda As String = New String(String.Empty)
         Dim sUltCpa As String = New String(String.Empty)
-        Dim iQtd As Int32 = 0
         Dim dtVda As Date
         Dim dtCpa As Date
 
@@ -632,7 +631,6 @@ Public Class FormInativa
                         ' hidden column, the oldest value in a date sort.
                         dtVda = _oData.SToD("19000101")
                         dtCpa = _oData.SToD("19000101")
-                        iQtd = iQtd + 1
                         If oRow("DTA_ULTIMA_VENDA") IsNot DBNull.Value Then
                             sUltVda = _oData.DToC(oRow("DTA_ULTIMA_VENDA"))
                             dtVda = oRow("DTA_ULTIMA_VENDA")
@@ -650,9 +648,9 @@ Public Class FormInativa
 
                 Next
 
-                ' Both counts reflect only the rows added from this table.
-                QtdProdutoLabel1.Text = iQtd
-                QtdSelecionadoLabel.Text = iQtd
+                ' Both counts reflect all rows in the grid, which start marked.
+                QtdProdutoLabel1.Text = ProdutoDataGridView.Rows.Count
+                QtdSelecionadoLabel.Text = ProdutoDataGridView.Rows.Count
 
             End If
 
@@ -725,6 +723,15 @@ Public Class FormInativa
                         End With
                     Next
                 End If
+
+                ' The marks changed above, so the selected count is taken again from the rows.
+                Dim iSel As Integer = 0
+                For i As Integer = 0 To ProdutoDataGridView.RowCount - 1
+                    If ProdutoDataGridView.Rows(i).Cells("SEL").Value Then
+                        iSel = iSel + 1
+                    End If
+                Next
+                QtdSelecionadoLabel.Text = iSel
 
             End If
 
