@@ -249,7 +249,7 @@ Partial Public Class FormSistema
 
                     ' No terminal filter here, so the first matching row for the store is used,
                     ' whatever its terminal.
-                    _drConfig = _dtConfig.Select("COD_LOJA = '" & ProPublicas.sCodLoja & "' AND DSC_SECAO = 'Diretorio' AND DSC_CHAVE = 'Diretorio Default' AND FLG_TIPO = '" & RalraRo.Constantes.FLG_TIPO_CAMPO.LISTA & "'")
+                    _drConfig = _dtConfig.Select("COD_LOJA = '" & ProPublicas.sCodLoja & "' AND DSC_SECAO = 'Diretorio' AND DSC_CHAVE = 'Diretorio Default' AND FLG_TIPO = '" & ClasseConfiguracao.TipoCampo.TpC & "'")
                     If (_drConfig.Length > 0) Then
                         DiretorioDefaultTextBox.Text = _drConfig(0)("DSC_VALOR").ToString()
                     Else
