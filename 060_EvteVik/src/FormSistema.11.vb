@@ -452,9 +452,8 @@ Partial Public Class FormSistema
             drEmp = RetornaRow(dtConfig, "FIDELIDADE", "TIPO")
             If drEmp.Length > 0 Then
                 sNota = drEmp(0)("DSC_VALOR").ToString
-                ' sNota is a String compared with Integer cases, so the text is converted to a
-                ' number first. "2" and "02" both match Case 2. A non-numeric value raises an
-                ' InvalidCastException, which ends the whole load through the Catch below.
+                ' sNota is a String, so the Integer cases are turned into text and compared as
+                ' text: only "2" and "3" match. Any other value, blank or not a number, is kept.
                 Select Case sNota
                     Case 2
                         sNota = "BRPOUPA"
