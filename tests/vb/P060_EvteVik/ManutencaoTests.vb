@@ -100,6 +100,33 @@ Namespace P060
         End Sub
 
         ''' <summary>
+        ''' Inativação, Data em Branco: the listed product, with neither sale nor purchase, is unmarked and the
+        ''' selected count follows it down to 0.
+        ''' </summary>
+        <Fact>
+        Public Sub InativacaoDataEmBrancoDesmarcaEConta()
+            Dim sProduto As String = "I60" & Guid.NewGuid.ToString("N").Substring(0, 9)
+            Executa("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO) VALUES (@PROD, 'INATIVO DATA') " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('0001', @PROD, 0, 'A')", "@PROD", sProduto)
+            Try
+                Abre("InativaButtonRedim",
+                     Passos.Em(Of Sel001.FrmSel001)(Sub(f)
+                                                        Passos.Controle(Of Control)(f, "DescricaodeTextBox").Text = "INATIVO DATA"
+                                                        Passos.Controle(Of Control)(f, "DiasNVdaTextBox").Text = "30"
+                                                        Passos.Controle(Of Control)(f, "DiasCpaTextBox").Text = "30"
+                                                        Passos.Tecla(f, Keys.F12)
+                                                    End Sub),
+                     Pronta(Of EvteVik.FormInativa)(Sub(oTela) Passos.Clica(oTela, "DataButton")),
+                     Fecha(Of EvteVik.FormInativa)(Sub(oTela)
+                                                       Assert.False(CBool(Passos.Controle(Of DataGridView)(oTela, "ProdutoDataGridView").Rows(0).Cells(4).Value))
+                                                       Assert.Equal("0", Passos.Controle(Of Label)(oTela, "QtdSelecionadoLabel").Text)
+                                                   End Sub))
+            Finally
+                Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD", "@PROD", sProduto)
+            End Try
+        End Sub
+
+        ''' <summary>
         ''' Exportar: the FEBRAFAR file for the day, written in the folder of the store's FEBRAFAR setting,
         ''' holds the store's sale of that day: its line begins with the store (no customer) and the product sold.
         ''' </summary>
