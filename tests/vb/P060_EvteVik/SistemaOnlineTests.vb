@@ -44,6 +44,13 @@ Namespace P060
             Assert.Equal({"4500", "7800", "NOTAS"}, SistemaOnline.Mostra("CodIniCliTextBox", "CodIniProdTextBox", "CaminhoxmlTextBox"))
         End Sub
 
+        ''' <summary>The default folder (tab Cobrança) typed and saved: the screen reopened shows it.</summary>
+        <Fact>
+        Public Sub DiretorioDefaultGravadoVoltaAoReabrir()
+            P004.AtendimentoTests.NoSistema({"DiretorioDefaultTextBox", "PADRAO"})
+            Assert.Equal({"PADRAO"}, SistemaOnline.Mostra("DiretorioDefaultTextBox"))
+        End Sub
+
         ''' <summary>
         ''' Produto x Quantidade (tab Empresa 2) saved as N, then in one opening typed S and saved, typed N and saved again:
         ''' the second save, back to the value the screen opened with, is written, and the screen reopened shows it.
