@@ -182,6 +182,29 @@ Namespace P060
             Assert.Equal("1|" & sProduto & ";2;40;16", sDetalhe)
         End Sub
 
+        ''' <summary>
+        ''' Relatórios' stock by line (EstLinhaCTE, and EstLinhaCurva by curve): a product of the line with 10 in stock and a
+        ''' demand of 2, sold for 30 and returned for 10 in the period, gives 5 days of stock once, and sales of 30 - 10 = 20.
+        ''' </summary>
+        <Fact>
+        Public Sub EstoquePorLinhaContaOsDiasUmaVezEDescontaADevolucao()
+            Dim sProduto As String = "E60" & Guid.NewGuid.ToString("N").Substring(0, 9)
+            Dim sDia As String = Date.Today.ToString("yyyyMMdd")
+            Executa("INSERT INTO TB_LINHA_PRODUTO (COD_LINHA_PRODUTO, DSC_LINHA_PRODUTO) VALUES ('Z9', 'LINHA TESTE') " &
+                    "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_LINHA_PRODUTO) VALUES (@PROD, 'LINHA TESTE', 'Z9') " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, QTA_ESTOQUE, QTA_DEMANDA_CALCULADA, STATUS_PRODUTO, QTA_EMBALAGEM) VALUES ('0001', @PROD, 10, 2, 'A', 1) " &
+                    "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, STS_ITEM_MOVIMENTACAO) " &
+                    "VALUES ('0001', @PROD, @PROD, 'V', @DATA, 1, 3, 10, 30, 'A'), ('0001', @PROD, @PROD, 'V', @DATA, 2, 1, 10, 10, 'D')",
+                    "@PROD", sProduto, "@DATA", Date.Today.AddHours(10))
+            Try
+                Assert.Equal(5D, CDec(Ler(EvteVik.LandeZaOn.EstLinhaCTE("0001", "", "", "", sDia, sDia)).Select("COD_LINHA_PRODUTO = 'Z9'").Single()("DIAS")))
+                Assert.Equal(20D, CDec(Ler(EvteVik.LandeZaOn.EstLinhaCurva("0001", "", "", "", sDia, sDia)).Select("COD_LINHA_PRODUTO = 'Z9'").Single()("VENDAS")))
+            Finally
+                Executa("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD " &
+                        "DELETE FROM TB_LINHA_PRODUTO WHERE COD_LINHA_PRODUTO = 'Z9'", "@PROD", sProduto)
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
