@@ -215,13 +215,7 @@ Partial Public Class LandeZaOn
             " PE.COD_LOJA, " & vbCrLf & _
             " ISNULL(LP.DSC_LINHA_PRODUTO, 'INDETERMINADA') AS DSC_LINHA_PRODUTO,  " & vbCrLf & _
             " ISNULL(PB.COD_LINHA_PRODUTO,'') AS COD_LINHA_PRODUTO, " & vbCrLf & _
-            " SUM(ISNULL(CASE WHEN I.STS_ITEM_MOVIMENTACAO = 'D' " & _
-            " THEN " & _
-            " VLR_LIQUIDO * -1 " & _
-            " ELSE " & _
-            " VLR_LIQUIDO " & _
-            "END, " & _
-            "0)) AS VENDAS,  " & vbCrLf & _
+            " SUM(ISNULL(I.VENDAS, 0)) AS VENDAS,  " & vbCrLf & _
             " SUM((ISNULL(PE.QTA_ESTOQUE,0) / (CASE WHEN ISNULL(PE.QTA_DEMANDA_CALCULADA,0) = 0 THEN 0.01 ELSE PE.QTA_DEMANDA_CALCULADA END ))) AS DIAS, " & vbCrLf & _
             " 0 AS QTD_ITENS, " & vbCrLf & _
             " 0.00 AS QTA_ESTOQUE, " & vbCrLf & _
@@ -235,13 +229,17 @@ Partial Public Class LandeZaOn
             " PB.COD_LINHA_PRODUTO = LP.COD_LINHA_PRODUTO " & vbCrLf & _
             " LEFT OUTER JOIN TB_PRODUTO_ESTOQUE PE (NOLOCK) ON " & vbCrLf & _
             " PE.COD_PRODUTO = PB.COD_PRODUTO " & vbCrLf & _
-            " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO I (NOLOCK) ON " & vbCrLf & _
+            " LEFT OUTER JOIN (SELECT COD_PRODUTO, COD_LOJA, " & vbCrLf & _
+            " SUM(CASE WHEN STS_ITEM_MOVIMENTACAO = 'D' THEN VLR_LIQUIDO * -1 ELSE VLR_LIQUIDO END) AS VENDAS " & vbCrLf & _
+            " FROM TB_ITENS_MOVIMENTACAO (NOLOCK) " & vbCrLf & _
+            " WHERE " & vbCrLf & _
+            " DTA_MOVIMENTACAO >= '" & sDtInicial & " 00:00:00' AND  " & vbCrLf & _
+            " DTA_MOVIMENTACAO <= '" & sDtFinal & " 23:59:59' AND " & vbCrLf & _
+            " FLG_MOVIMENTACAO = 'V' AND " & vbCrLf & _
+            " STS_ITEM_MOVIMENTACAO <> 'C' " & vbCrLf & _
+            " GROUP BY COD_PRODUTO, COD_LOJA) I ON " & vbCrLf & _
             " I.COD_PRODUTO = PE.COD_PRODUTO AND " & vbCrLf & _
-            " I.COD_LOJA = PE.COD_LOJA AND " & vbCrLf & _
-            " I.DTA_MOVIMENTACAO >= '" & sDtInicial & " 00:00:00' AND  " & vbCrLf & _
-            " I.DTA_MOVIMENTACAO <= '" & sDtFinal & " 23:59:59' AND " & vbCrLf & _
-            " I.FLG_MOVIMENTACAO = 'V' AND " & vbCrLf & _
-            " I.STS_ITEM_MOVIMENTACAO <> 'C' " & vbCrLf & _
+            " I.COD_LOJA = PE.COD_LOJA " & vbCrLf & _
             " LEFT OUTER JOIN TB_EMPRESAS E (NOLOCK) ON  " & vbCrLf & _
             " E.COD_LOJA = PE.COD_LOJA " & vbCrLf & _
             " WHERE " & vbCrLf & _
