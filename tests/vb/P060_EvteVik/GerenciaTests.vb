@@ -184,7 +184,7 @@ Namespace P060
 
         ''' <summary>
         ''' Relatórios' stock by line (EstLinhaCTE, and EstLinhaCurva by curve): a product of the line with 10 in stock and a
-        ''' demand of 2, sold for 30 and returned for 10 in the period, gives 5 days of stock once, and sales of 30 - 10 = 20.
+        ''' demand of 2, sold for 30 and returned for 10 in the period, gives 5 days of stock once in each, and sales of 30 - 10 = 20.
         ''' </summary>
         <Fact>
         Public Sub EstoquePorLinhaContaOsDiasUmaVezEDescontaADevolucao()
@@ -198,7 +198,8 @@ Namespace P060
                     "@PROD", sProduto, "@DATA", Date.Today.AddHours(10))
             Try
                 Assert.Equal(5D, CDec(Ler(EvteVik.LandeZaOn.EstLinhaCTE("0001", "", "", "", sDia, sDia)).Select("COD_LINHA_PRODUTO = 'Z9'").Single()("DIAS")))
-                Assert.Equal(20D, CDec(Ler(EvteVik.LandeZaOn.EstLinhaCurva("0001", "", "", "", sDia, sDia)).Select("COD_LINHA_PRODUTO = 'Z9'").Single()("VENDAS")))
+                Dim oCurva As DataRow = Ler(EvteVik.LandeZaOn.EstLinhaCurva("0001", "", "", "", sDia, sDia)).Select("COD_LINHA_PRODUTO = 'Z9'").Single()
+                Assert.Equal({20D, 5D}, {CDec(oCurva("VENDAS")), CDec(oCurva("DIAS"))})
             Finally
                 Executa("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = @PROD DELETE FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = @PROD " &
                         "DELETE FROM TB_LINHA_PRODUTO WHERE COD_LINHA_PRODUTO = 'Z9'", "@PROD", sProduto)
