@@ -353,6 +353,7 @@ Partial Public Class FormQui001
             Case Keys.Enter
                 Try
                     VerificaAcrescimo()
+                    AtualizaValores(False)
                     Auxiliares.Publicas.objAUX.EnterTAB(e)
                     ' Suppressing the key stops Enter reaching the text box after focus has moved
                     ' on.
