@@ -123,10 +123,10 @@ Namespace P072
         Public Sub TitulosQuitadosComAcrescimo()
             Quita("AcrescimoTextBox", "10,00")
             Dim dr As DataRow = Titulo()
-            ' The surcharge is kept beside the title; the amount paid is the sales' total the screen asked for.
+            ' The surcharge is kept beside the title and added to the amount paid, as the discount is taken from it.
             Assert.Equal(5D, CDec(dr("VLR_ACRESCIMO")))
             Assert.Equal(0D, CDec(dr("VLR_DESCONTO")))
-            Assert.Equal(50D, CDec(dr("VLR_PAGAMENTO")))
+            Assert.Equal(55D, CDec(dr("VLR_PAGAMENTO")))
         End Sub
 
         <Fact>
