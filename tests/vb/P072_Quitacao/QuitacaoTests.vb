@@ -130,6 +130,41 @@ Namespace P072
         End Sub
 
         <Fact>
+        Public Sub DataDeFechamentoApagadaSemAvisoDeDataMenor()
+            ' The customer's closing date, 10/04/2024, is before the store's billing date, 29/04/2024.
+            oLoja.Executa("UPDATE TB_CLIENTE SET DTA_VENCIMENTO = '20240410' WHERE COD_CLIENTE = @C", "@C", Cliente)
+            Dim sMostrada As String = Nothing
+            ' From the Enter on, any message box is noted and answered Yes, so the settlement goes on.
+            Dim lsAvisos As New List(Of String)
+            Dim oVigia As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler oVigia.Tick, Sub()
+                                        For Each oAviso As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) Passos.Mensagem(f) IsNot Nothing).ToList
+                                            lsAvisos.Add(Passos.Mensagem(oAviso))
+                                            oAviso.DialogResult = DialogResult.Yes
+                                        Next
+                                    End Sub
+            ' The user empties the closing date that the dialog shows and confirms with Enter.
+            Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f) Passos.Clica(f, "f12Button")),
+                       Passos.Responde("Confirma Fechamento de Conta ?", "Yes"),
+                       Passos.Em(Of Quitacao.FormDatPgt)(Sub(f)
+                                                             Passos.Controle(Of MaskedTextBox)(f, "maskVencTit").Text = "31/05/2024"
+                                                             Passos.Tecla(Passos.Controle(Of MaskedTextBox)(f, "maskVencTit"), Keys.Enter)
+                                                         End Sub),
+                       Passos.Em(Of Quitacao.FormDatPgt)(Sub(f)
+                                                             Dim oFechamento As MaskedTextBox = Passos.Controle(Of MaskedTextBox)(f, "maskProFec")
+                                                             sMostrada = oFechamento.Text
+                                                             oFechamento.Text = String.Empty
+                                                             oVigia.Start()
+                                                             Passos.Tecla(oFechamento, Keys.Enter)
+                                                         End Sub))
+            oVigia.Dispose()
+            Assert.Equal("10/04/2024", sMostrada)
+            Assert.Empty(lsAvisos)
+            Titulo()
+            Assert.Equal(DBNull.Value, oLoja.Ler("SELECT DTA_VENCIMENTO FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", Cliente).Rows(0)(0))
+        End Sub
+
+        <Fact>
         Public Sub RelatorioDeComprasDoClienteMostraAsVendas()
             Dim sTexto As String = Nothing
             Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f) Passos.Clica(f, "F7Button")),
