@@ -295,6 +295,26 @@ Namespace P072
         End Sub
 
         <Fact>
+        Public Sub VendaDuplicadaEliminadaSaiDaTela()
+            ' Sale 000701 stands twice on 10/04/2024; the user deletes the second, of 25,00 at 15:00.
+            Venda("000701", "20240410 15:00:00", 25D)
+            Dim aValores As Decimal() = Nothing
+            Fechamento(Passos.Responde("Existem vendas duplicadas. Venda 000701 - 10/04/2024" & vbCrLf & Auxiliares.Publicas.objSTR.PadC("Deseja eliminar uma delas?", 54, " "c), "Yes"),
+                       Passos.Em(Of Auxiliares.browseForm)(Sub(f)
+                                                               Dim dg As DataGridView = f.Controls.OfType(Of DataGridView).First
+                                                               dg.CurrentCell = dg.Rows(1).Cells(0)
+                                                               Passos.Tecla(f, Keys.Enter)
+                                                           End Sub),
+                       Passos.Em(Of Quitacao.FormQui001)(Sub(f)
+                                                             aValores = Passos.Controle(Of DataGridView)(f, "vendaDataGridView").Rows.Cast(Of DataGridViewRow).Select(Function(r) CDec(r.Cells("coluna2").Value)).ToArray
+                                                             Passos.Clica(f, "F9Button")
+                                                         End Sub))
+            ' The sale kept, of 30,00, stays on the screen beside 000702.
+            Assert.Equal({30D, 20D}, aValores)
+            Assert.Equal(0, oLoja.Ler("SELECT NRO_VENDA FROM TB_VENDAS WHERE VLR_VENDA = 25").Rows.Count)
+        End Sub
+
+        <Fact>
         Public Sub DescontoComCentavosDigitadoNaTelaEQuitado()
             oLoja.Executa("UPDATE TB_USUARIO_SISTEMA SET LIM_DESC_DIGITADO = 15 WHERE COD_USUARIO_SISTEMA = 'Q1'")
             Dim sDigitado As String = Nothing
