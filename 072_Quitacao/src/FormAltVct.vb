@@ -82,7 +82,9 @@ Public Class FormAltVct
                         ' GravaAlteracao catches most of its own errors, so this flag means the user
                         ' confirmed, not that every row was written.
                         _bAlterar = True
-                        Me.Close()
+                        ' The dialog ends through its DialogResult: Mono refuses its Close while the
+                        ' confirmation box that just ended is still the active modal form.
+                        Me.DialogResult = DialogResult.OK
                     End If
                 End If
             End If
