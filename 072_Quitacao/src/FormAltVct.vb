@@ -175,6 +175,9 @@ Public Class FormAltVct
                                  _dgvVenda.SelectedRows(0).Cells("COD_LOJA").Value, "T", _
                                  _dgvVenda.SelectedRows(0).Cells("TIPO").Value, _
                                  _oComando) Then
+                    ' AtualizaVenda only adds the sale's new status to _oComando's text, so it goes with
+                    ' the first installment's statements.
+                    sSqlQuita = _oComando.CommandText
                     For i As Integer = 0 To Iparcelas - 1
 
                         ' The seed is reset to the client code before every call, so each
