@@ -315,6 +315,30 @@ Namespace P072
         End Sub
 
         <Fact>
+        Public Sub VendaDivididaEmTitulosSaiDasVendasAbertas()
+            Dim asLinhas As String() = Nothing
+            ' Alt+P on sale 000702, of 20,00, splits it into two titles of 10,00.
+            Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
+                                                             Dim dg As DataGridView = Passos.Controle(Of DataGridView)(f, "vendaDataGridView")
+                                                             Teclado.Clica(dg, dg.GetCellDisplayRectangle(dg.Columns("coluna1").Index, 1, False))
+                                                             Teclado.Envia(f, "alt+p")
+                                                         End Sub),
+                       Passos.Em(Of Quitacao.FormAltVct)(Sub(f)
+                                                             Passos.Controle(Of TextBox)(f, "ParcelaTextBox").Text = "2"
+                                                             Passos.Clica(f, "F12Button")
+                                                         End Sub),
+                       Passos.Responde("Confirma Alteração da Venda 000702 Para 2 Parcelas De  R$ 10,00?", "Yes"),
+                       Passos.Em(Of Quitacao.FormQui001)(Sub(f)
+                                                             asLinhas = Passos.Controle(Of DataGridView)(f, "vendaDataGridView").Rows.Cast(Of DataGridViewRow).Select(Function(r) Convert.ToString(r.Cells("coluna1").Value)).ToArray
+                                                             Passos.Clica(f, "F9Button")
+                                                         End Sub))
+            ' The sale passes to its titles and leaves the open sales, so its amount is not counted twice.
+            Assert.Equal("T", oLoja.Ler("SELECT STS_VENDA FROM TB_VENDAS WHERE NRO_VENDA = '000702'").Rows(0)(0).ToString)
+            Assert.Equal(2, oLoja.Ler("SELECT NRO_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = @C AND VLR_TITULO = 10", "@C", Cliente).Rows.Count)
+            Assert.DoesNotContain("000702", asLinhas)
+        End Sub
+
+        <Fact>
         Public Sub DescontoComCentavosDigitadoNaTelaEQuitado()
             oLoja.Executa("UPDATE TB_USUARIO_SISTEMA SET LIM_DESC_DIGITADO = 15 WHERE COD_USUARIO_SISTEMA = 'Q1'")
             Dim sDigitado As String = Nothing
