@@ -328,10 +328,13 @@ Namespace P072
                                                              Passos.Clica(f, "F12Button")
                                                          End Sub),
                        Passos.Responde("Confirma Alteração da Venda 000702 Para 2 Parcelas De  R$ 10,00?", "Yes"),
-                       Passos.Em(Of Quitacao.FormQui001)(Sub(f)
-                                                             asLinhas = Passos.Controle(Of DataGridView)(f, "vendaDataGridView").Rows.Cast(Of DataGridViewRow).Select(Function(r) Convert.ToString(r.Cells("coluna1").Value)).ToArray
-                                                             Passos.Clica(f, "F9Button")
-                                                         End Sub))
+                       Function(f)
+                           ' The screen once Parcela has reloaded it and closed the dialog.
+                           If Not TypeOf f Is Quitacao.FormQui001 OrElse Application.OpenForms.OfType(Of Quitacao.FormAltVct).Any Then Return False
+                           asLinhas = Passos.Controle(Of DataGridView)(f, "vendaDataGridView").Rows.Cast(Of DataGridViewRow).Select(Function(r) Convert.ToString(r.Cells("coluna1").Value)).ToArray
+                           Passos.Clica(f, "F9Button")
+                           Return True
+                       End Function)
             ' The sale passes to its titles and leaves the open sales, so its amount is not counted twice.
             Assert.Equal("T", oLoja.Ler("SELECT STS_VENDA FROM TB_VENDAS WHERE NRO_VENDA = '000702'").Rows(0)(0).ToString)
             Assert.Equal(2, oLoja.Ler("SELECT NRO_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO WHERE COD_RELACIONADO = @C AND VLR_TITULO = 10", "@C", Cliente).Rows.Count)
