@@ -111,7 +111,6 @@ Public Class ClassSevAux
         Dim QtdTotVenda As Decimal
         Dim QtdTotItens As Decimal
         Dim QtdTotGeral As Decimal
-        Dim TotStatusGeral As Decimal
 
         Try
 
@@ -226,7 +225,6 @@ Public Class ClassSevAux
                             ' QtdTotItens sums the sales counts (B). It is the divisor for the
                             ' overall items per sale in the total row.
                             QtdTotItens += .Item("QTD_VENDA")
-                            TotStatusGeral += .Item("QTD_ITENS_VENDA")
                             QtdTotGeral += .Item("QTD_ITENS_VENDA")
                         End With
 
@@ -236,7 +234,7 @@ Public Class ClassSevAux
                                              objSTR.PadL(objAUX.FormatDec(CStr(QtdTotVenda), ProPublicas.iCasasVlr, True), 10, " ") & Space(1) &
                                              objSTR.PadL(objAUX.FormatDec(CStr(QtdTotItens), ProPublicas.iCasasQtd, True), 10, " ") & Space(1) &
                                              objSTR.PadL(objAUX.FormatDec(CStr(If(QtdTotItens <> 0, QtdTotVenda / QtdTotItens, 0)), 2, True), 9, " ") & Space(1) &
-                                             objSTR.PadL(objAUX.FormatDec(CStr(TotStatusGeral), ProPublicas.iCasasQtd, True), 9, " ") & Space(1) &
+                                             objSTR.PadL(objAUX.FormatDec(CStr(QtdTotGeral), ProPublicas.iCasasQtd, True), 9, " ") & Space(1) &
                                              objSTR.PadL(objAUX.FormatDec(CStr(If(QtdTotGeral <> 0, QtdTotVenda / QtdTotGeral, 0)), 2, True), 8, " ") & Space(1) &
                                              objSTR.PadL(objAUX.FormatDec(CStr(If(QtdTotItens <> 0, QtdTotGeral / QtdTotItens, 0)), 2, True), 10, " ") & Space(1))
 

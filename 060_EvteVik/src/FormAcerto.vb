@@ -1402,7 +1402,7 @@ Public Class FormAcerto
             ' Returns the products with lots together with their stock, lot total and control
             ' flag. CodigoTextBox may narrow it to one product.
             oComando.CommandText = LandeZaOn.InicializaLote(ProPublicas.sCodLoja, CodigoTextBox.Text.Trim)
-            Util.Registra_Ocor("Inicializou Conciliação de Lote", If(Publicas.drEmpresa("DTA_FATURAMENTO") Is DBNull.Value, String.Empty, oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO")))), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
+            Util.Registra_Ocor("Inicializou Conciliação de Lote", DtaFaturamentoOcor(), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
 
             Mensagem("Inicializando Lotes", False, False, MessageBoxIcon.None)
 
@@ -1647,7 +1647,7 @@ Public Class FormAcerto
                     If CodigoTextBox.Text <> String.Empty Then
                         sObs &= " Produto " & CodigoTextBox.Text.Trim
                     End If
-                    Util.Registra_Ocor(sObs, If(Publicas.drEmpresa("DTA_FATURAMENTO") Is DBNull.Value, String.Empty, oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO")))), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
+                    Util.Registra_Ocor(sObs, DtaFaturamentoOcor(), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
 
                 End If
             Else
@@ -1656,7 +1656,7 @@ Public Class FormAcerto
         Catch ta As ThreadAbortException
         Catch ex As Exception
             Mensagem(ex.Message, False, True, MessageBoxIcon.Error)
-            Util.Registra_Ocor("Erro Conciliação Lote Porudto: " & CodigoTextBox.Text.Trim() & vbCrLf & ex.Message, If(Publicas.drEmpresa("DTA_FATURAMENTO") Is DBNull.Value, String.Empty, oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO")))), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
+            Util.Registra_Ocor("Erro Conciliação Lote Porudto: " & CodigoTextBox.Text.Trim() & vbCrLf & ex.Message, DtaFaturamentoOcor(), ProPublicas.sCodLoja, "J", String.Empty, ProPublicas.sUser, Nothing)
         Finally
             If Not sw Is Nothing Then sw.Close()
             Mensagem("Finalizou Lote", True, False, MessageBoxIcon.None)
@@ -2064,6 +2064,13 @@ Public Class FormAcerto
     End Sub
 
 
+    ''' <summary>
+    ''' The store's billing date as the occurrences take it; empty for a store with none.
+    ''' </summary>
+    Private Function DtaFaturamentoOcor() As String
+        Return If(Publicas.drEmpresa("DTA_FATURAMENTO") Is DBNull.Value, String.Empty, _oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO"))))
+    End Function
+
     Private Sub ZeraEstoque()
         Dim oServer As Util.Server
         Dim oData As New Auxiliares.Data
@@ -2111,7 +2118,7 @@ Public Class FormAcerto
             Mensagem(ex.Message, False, True, MessageBoxIcon.Error)
         Finally
             Mensagem("Fim ZeraEstoque", True, False, MessageBoxIcon.None)
-            Util.Registra_Ocor("ZeraEstoque!", If(Publicas.drEmpresa("DTA_FATURAMENTO") Is DBNull.Value, String.Empty, oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO")))), ProPublicas.sCodLoja, "J", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
+            Util.Registra_Ocor("ZeraEstoque!", DtaFaturamentoOcor(), ProPublicas.sCodLoja, "J", Trim(CodigoTextBox.Text), ProPublicas.sUser, Nothing)
         End Try
     End Sub
 

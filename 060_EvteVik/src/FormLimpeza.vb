@@ -395,23 +395,12 @@ Public Class FormLimpeza
                 F12Button_Click(sender, New System.EventArgs)
             ' A run turns F9 and F12 off as F12's own does, so no other run starts on top of it
             ' while its messages are pumped.
-            Case Keys.I
+            Case Keys.I, Keys.L
                 If Control.ModifierKeys = Keys.Control AndAlso F12Button.Enabled Then
                     F9Button.Enabled = False : F12Button.Enabled = False
                     Try
                         DisplayList("INICIO", True, "")
-                        Indexar(iTamanho, True)
-                        DisplayList("FIM", True, "")
-                    Finally
-                        F9Button.Enabled = True : F12Button.Enabled = True
-                    End Try
-                End If
-            Case Keys.L
-                If Control.ModifierKeys = Keys.Control AndAlso F12Button.Enabled Then
-                    F9Button.Enabled = False : F12Button.Enabled = False
-                    Try
-                        DisplayList("INICIO", True, "")
-                        LimpaInvMensal(True)
+                        If e.KeyCode = Keys.L Then LimpaInvMensal(True)
                         Indexar(iTamanho, True)
                         DisplayList("FIM", True, "")
                     Finally

@@ -612,11 +612,10 @@ Public Class FormProduto
                                 sUltimo = .Item(0).ToString.Trim
                                 Publicas.objINI.VarInis("ULTIMO", "PRODUTO", sUltimo, CurDir() & "\LOG.INI", "W")
                                 sUltimo = String.Empty
-                                sCondInsert = String.Empty
                             Catch ex As Exception
-                                sCondInsert = String.Empty
                                 sbError.AppendLine(.Item(0).ToString.Trim & ", ")
                             End Try
+                            sCondInsert = String.Empty
 
                         End If
                     End With

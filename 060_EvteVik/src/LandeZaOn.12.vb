@@ -6,9 +6,9 @@ Partial Public Class LandeZaOn
 
         Dim sSql As String
 
-        sLoja = Replace(sLoja, "'", "''")
-        sDtInicio = Replace(sDtInicio, "'", "''")
-        sDtFinal = Replace(sDtFinal, "'", "''")
+        sLoja = Literal(sLoja)
+        sDtInicio = Literal(sDtInicio)
+        sDtFinal = Literal(sDtFinal)
 
         sSql = " SELECT" & vbNewLine &
                " V.NRO_VENDA," & vbNewLine &
@@ -177,9 +177,9 @@ Partial Public Class LandeZaOn
 
         Dim sSql As String
 
-        sLoja = Replace(sLoja, "'", "''")
-        sDtInicio = Replace(sDtInicio, "'", "''")
-        sDtFinal = Replace(sDtFinal, "'", "''")
+        sLoja = Literal(sLoja)
+        sDtInicio = Literal(sDtInicio)
+        sDtFinal = Literal(sDtFinal)
 
         sSql = " SELECT" & vbNewLine &
                " SUBSTRING(CONVERT(VARCHAR,DTA_HRA_VENDA,108),1,2) + ':00' AS HORA," & vbNewLine &
@@ -272,8 +272,8 @@ Partial Public Class LandeZaOn
 
         Dim sSql As String
 
-        sCodLoja = Replace(sCodLoja, "'", "''")
-        sDtFinal = Replace(sDtFinal, "'", "''")
+        sCodLoja = Literal(sCodLoja)
+        sDtFinal = Literal(sDtFinal)
 
         sSql = " DECLARE @CURVAQ VARCHAR(2), @CURVAV VARCHAR(2), @DTAINV VARCHAR(20)" & vbNewLine &
                " SELECT @CURVAQ = (SELECT TOP 1 FLG_ABC FROM TB_CURVAS " & vbNewLine &
