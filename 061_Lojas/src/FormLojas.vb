@@ -103,8 +103,6 @@ Public Class FormLojas
                         ' code is used.
                         If (Not _frmLoja.bSair) AndAlso _frmLoja.arrCodLojas.Count > 0 Then
                             _sCodSel = _frmLoja.arrCodLojas(0).ToString
-                        Else
-                            _sCodSel = String.Empty
                         End If
                     End If
                     ' Defaults to No. The answer is only read by Inicial when products are copied.
@@ -1047,34 +1045,7 @@ Public Class FormLojas
                 Else
                     .AddWithValue("@NROPORTA", Convert.ToInt32(Trim(PortaTextBox.Text)))
                 End If
-                ' Same text-to-code mapping as RetornaRamo. Empty text gives "M", and anything not
-                ' listed gives "O".
-                Select Case RamoComboBox.Text.ToUpper
-                    Case "ALIMENTOS"
-                        .AddWithValue("@CODRAMO", "A")
-                    Case "CALÇADOS/ROUPAS/ACES"
-                        .AddWithValue("@CODRAMO", "C")
-                    Case "FOTOGRAFIA"
-                        .AddWithValue("@CODRAMO", "F")
-                    Case "PAPELARIA/LIVRARIA"
-                        .AddWithValue("@CODRAMO", "L")
-                    Case "MEDICAMENTOS", ""
-                        .AddWithValue("@CODRAMO", "M")
-                    Case "OUTROS"
-                        .AddWithValue("@CODRAMO", "O")
-                    Case "RESTAURANTE"
-                        .AddWithValue("@CODRAMO", "R")
-                    Case "MAT. DE CONSTRUÇÃO"
-                        .AddWithValue("@CODRAMO", "T")
-                    Case "COMBUSTÍVEIS"
-                        .AddWithValue("@CODRAMO", "U")
-                    Case "AUTOMOTIVO"
-                        .AddWithValue("@CODRAMO", "V")
-                    Case "MÓVEIS"
-                        .AddWithValue("@CODRAMO", "X")
-                    Case Else
-                        .AddWithValue("@CODRAMO", "O")
-                End Select
+                .AddWithValue("@CODRAMO", RetornaRamo())
                 .AddWithValue("@NROIP", Trim(IpTextBox.Text))
                 .AddWithValue("@DSCUSUARIO", Trim(UsuarioTextBox.Text))
                 .AddWithValue("@DSCBANCO", Trim(BancoTextBox.Text))

@@ -366,8 +366,7 @@ Public Class FormExibirPendencias
             tabFont = New Drawing.Font(tabFont, Drawing.FontStyle.Bold)
             ' Marked tabs are drawn bold in the colour stored for them. Others use the plain black
             ' brush.
-            solidBrushObj.Dispose()
-            solidBrushObj = New SolidBrush(asColors(e.Index - 1))
+            solidBrushObj.Color = asColors(e.Index - 1)
         End If
         '
         graphicsObj.DrawString(tabMp.TabPages(e.Index).Text, tabFont, solidBrushObj, layoutRectangleObj)

@@ -879,7 +879,6 @@ Public Class Epharma
                         End If
                     End If
                 End While
-                sr.Close()
                 bRetorno = True
             Else
                 sMsg = "Arquivo de Inicialização Não Localizado !" & _

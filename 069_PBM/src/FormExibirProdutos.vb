@@ -118,14 +118,13 @@ Public Class FormExibirProdutos
                 ' Status 4, or status 3 with a discount, is red; these are the cases that block
                 ' F12. Status 3 without a discount is blue. Other statuses keep the row colours.
                 If _fonteNegrito Is Nothing Then _fonteNegrito = New Font(e.CellStyle.Font.Name, e.CellStyle.Font.Size, FontStyle.Bold)
+                e.CellStyle.Font = _fonteNegrito
                 If statusProdutoCodigo = "4" OrElse temDesconto Then
                     'Fonte vermelha, negrito
                     e.CellStyle.ForeColor = Color.Red
-                    e.CellStyle.Font = _fonteNegrito
                 Else
                     'Fonte azul, negrito
                     e.CellStyle.ForeColor = Color.Blue
-                    e.CellStyle.Font = _fonteNegrito
                 End If
             End If
         End If

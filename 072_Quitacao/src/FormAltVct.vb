@@ -282,12 +282,10 @@ Public Class FormAltVct
                     Else
                         ' This date is computed from the sale date, so month-end clamping
                         ' does not carry over. Jan 31 gives Feb 28, then Mar 31.
-                        dData = CDate(_dgvVenda.SelectedRows(0).Cells("coluna4").Value).AddMonths(i)
-
                         oComando.Parameters.Clear()
 
                         With oComando.Parameters
-                            .AddWithValue("@DTAVENDA", oDta.DToST(dData, False))
+                            .AddWithValue("@DTAVENDA", oDta.DToST(dData.AddMonths(i), False))
                             .AddWithValue("@CODCLI", _dgvVenda.SelectedRows(0).Cells("COD_CLIENTE").Value)
                             .AddWithValue("@NROVENDA", _dgvVenda.SelectedRows(0).Cells("coluna1").Value)
                             .AddWithValue("@DTA", oDta.DToST(_dgvVenda.SelectedRows(0).Cells("coluna4").Value, False))

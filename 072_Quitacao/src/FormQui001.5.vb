@@ -344,7 +344,6 @@ Partial Public Class FormQui001
                                 oMsg.Refresh()
                                 oMsg.lblMSG.Refresh()
                             End If
-                            oFrmDtaPgto.Dispose()
                             ' The form closes only after the batch was written.
                             Me.Close()
                         Else

@@ -58,9 +58,6 @@ Public Class FormSl003
                 Me.F12Button.Enabled = False
                 If Confirmar() Then
                     Sair(True)
-                Else
-                    Me.F9Button.Enabled = True
-                    Me.F12Button.Enabled = True
                 End If
             End If
         Catch ex As Exception
