@@ -343,7 +343,6 @@ Partial Public Class FormSol001
             AtuPrdEst = False
 
             bAtuRapida = False
-            bContinua = False
 
             Mensagem("Produto Estoque", False, False)
             _strGeral = Nothing
@@ -371,10 +370,6 @@ Partial Public Class FormSol001
                         .Clear()
                         .AddWithValue("@DTAULTALTERACAO", sDtOnline)
                     End With
-
-                Else
-                    bContinua = True
-
                 End If
 
                 If _oAdo.GenericReadSql(drArray, _oComandoOnline, "TB_PRODUTO_ESTOQUE", Nothing, True) AndAlso drArray.Rows.Count > 0 Then
@@ -520,10 +515,7 @@ Partial Public Class FormSol001
 
                     If oComando.ToString <> String.Empty Then
                         _oComandoOnline.CommandText = oComando.ToString
-                        AtuPrdEst = _oAdo.GenericExecSqlNonQuery(_oComandoOnline, True, False, False, True)
-                        If Not AtuPrdEst Then
-                            Exit Function
-                        End If
+                        If Not _oAdo.GenericExecSqlNonQuery(_oComandoOnline, True, False, False, True) Then Exit Function
                     End If
 
                     If Not bAtuRapida Then
