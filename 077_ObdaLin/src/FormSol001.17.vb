@@ -601,6 +601,7 @@ Partial Public Class FormSol001
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro LimpaDados", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
+            frmD.Dispose()
             ' The threads are recreated even when the user declines or an error occurs.
             _thGeral = New Thread(AddressOf Geral)
             _thGeral.IsBackground = True
