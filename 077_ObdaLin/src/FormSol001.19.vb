@@ -283,7 +283,9 @@ Partial Public Class FormSol001
             server = New Server
 
             'True esta Ok False Esta com falha
-            Return VerDadosInicial(Me, server, tConexao, False, False, sMsg, True, False, False, TipoConexao.Online, False)
+            Dim bOk As Boolean = VerDadosInicial(Me, server, tConexao, False, False, sMsg, True, False, False, TipoConexao.Online, False)
+            If bOk Then _oAdo.GenericDisconnect(tConexao)
+            Return bOk
 
         Catch ThEX As Threading.ThreadAbortException
             Exit Function
