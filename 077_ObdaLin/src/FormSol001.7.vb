@@ -355,6 +355,7 @@ Fim:
                         _oAdo.GenericExecSqlNonQuery(_oComandoOnline, False, False, True, True)
                     End If
                 End If
+                AtuEst = True
             End If
         Catch ex As ThreadAbortException
         Catch ex As Exception
