@@ -349,9 +349,9 @@ Partial Public Class FormSol001
                             End If
                         End With
                     Next
-                    AtuGrupoCli = True
                 End If
             End If
+            AtuGrupoCli = True
         Catch eX As System.Threading.ThreadAbortException
 
         Catch ex As Exception
