@@ -216,12 +216,13 @@ Partial Public Class FormSol001
 
             End With
 
-            ' The local rights are deleted before the server is read. A user with no rows on the
-            ' server therefore ends up with no local rights. If the read fails after this point,
-            ' the user is left with none.
+            ' The server is read before the local rights are deleted, so a failed read leaves them
+            ' as they were. A user with no rows on the server ends up with no local rights.
+            Dim bLido As Boolean = _oAdo.GenericReadSql(dtTable, _oComandoOnline, "TB_ACESSOS", Nothing, True)
+
             ClassLocal.DeletaAcessos(ProPublicas.sCodLoja, sCodUser)
 
-            If _oAdo.GenericReadSql(dtTable, _oComandoOnline, "TB_ACESSOS", Nothing, True) AndAlso dtTable.Rows.Count > 0 Then
+            If bLido AndAlso dtTable.Rows.Count > 0 Then
 
                 AtuAcessos = False
 
