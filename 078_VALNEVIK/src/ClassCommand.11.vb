@@ -333,7 +333,7 @@ Partial Public Class ClassCommand
                            "         " & strNota.sNRO_CNPJ_TRANS & ",          " & strNota.sNRO_FONE_TRANS & ",          " & strNota.sNRO_MODELO & "," & vbCrLf & _
                            "         0,          " & strNota.sNRO_SERIE & ",          " & strNota.sNRO_SSERIE & "," & vbCrLf & _
                            "         " & strNota.sNRO_TRANS & ",          " & strNota.sPLC_VEICULO & ",          " & strNota.dQTA_PRODUTO.ToString.Replace(",", ".") & "," & vbCrLf & _
-                           "         " & strNota.dQTA_ITENS.ToString.Replace(",", ".") & ",          0,          " & strNota.dQTA_TRANS.ToString.Replace(",", ".") & "," & vbCrLf & _
+                           "         " & strNota.dQTA_ITENS.ToString.Replace(",", ".") & ",          " & strNota.iQTA_PARCELA & ",          " & strNota.dQTA_TRANS.ToString.Replace(",", ".") & "," & vbCrLf & _
                            "         " & strNota.dQTA_PESO_LIQUIDO.ToString.Replace(",", ".") & ",          " & strNota.dQTA_PESO_BRUTO.ToString.Replace(",", ".") & ",          " & strNota.sUF_NOTA & "," & vbCrLf & _
                            "         " & strNota.sUF_TRANS & ",          " & strNota.sUF_ENDERECO & ",          " & strNota.dVLR_BASE.ToString.Replace(",", ".") & "," & vbCrLf & _
                            "         " & strNota.dVLR_BASE_RETIDA.ToString.Replace(",", ".") & ",          " & strNota.dVLR_BRUTO.ToString.Replace(",", ".") & ",          " & strNota.dVLR_DESCONTO.ToString.Replace(",", ".") & "," & vbCrLf & _
