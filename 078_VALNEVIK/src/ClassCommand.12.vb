@@ -8,7 +8,7 @@ Partial Public Class ClassCommand
         If strOrc.sCOD_CLIENTE Is Nothing OrElse strOrc.sCOD_CLIENTE = String.Empty Then
             strOrc.sCOD_CLIENTE = "NULL"
         Else
-            strOrc.sCOD_CLIENTE = "'" & strOrc.sCOD_CLIENTE.Replace("'", "") & "'"
+            strOrc.sCOD_CLIENTE = "'" & strOrc.sCOD_CLIENTE.Replace("'", "''") & "'"
         End If
         If strOrc.sCOD_DEPENDENTE Is Nothing OrElse strOrc.sCOD_DEPENDENTE = String.Empty Then
             strOrc.sCOD_DEPENDENTE = "NULL"
@@ -58,7 +58,7 @@ Partial Public Class ClassCommand
         If strOrc.sDSC_ARQUIVO Is Nothing OrElse strOrc.sDSC_ARQUIVO = String.Empty Then
             strOrc.sDSC_ARQUIVO = "NULL"
         Else
-            strOrc.sDSC_ARQUIVO = "'" & strOrc.sDSC_ARQUIVO.Replace("'", "") & "'"
+            strOrc.sDSC_ARQUIVO = "'" & strOrc.sDSC_ARQUIVO.Replace("'", "''") & "'"
         End If
         If strOrc.sNRO_PEDIDO Is Nothing OrElse strOrc.sNRO_PEDIDO = String.Empty Then
             strOrc.sNRO_PEDIDO = "NULL"
