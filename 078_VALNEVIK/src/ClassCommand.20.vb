@@ -90,6 +90,7 @@ Partial Public Class ClassCommand
                 " DTA_FABRICACAO = '" & sDtFab & "' AND " & vbNewLine &
                 " NRO_MOVIMENTACAO =  (SELECT TOP 1 NRO_MOVIMENTACAO FROM TB_LOTE " & vbNewLine &
                 " WHERE " &
+                " COD_LOJA = '" & sCodLoja & "' AND " &
                 " NRO_LOTE = '" & sNroLote & "' AND " &
                 " COD_PRODUTO = '" & sCodProd & "' AND " & vbNewLine &
                 " DTA_VENCIMENTO = '" & sDtVenc & "' AND " &
@@ -228,7 +229,7 @@ Partial Public Class ClassCommand
     Public Shared Function Venda(ByVal sdtInicio As String, ByVal sDtFinal As String, ByVal sCodLoja As String) As String
         Dim sSql As String
         Try
-            sSql = " SELECT " & vbNewLine &
+            sSql = " SELECT * FROM ( SELECT " & vbNewLine &
                 " TB_VENDAS.NRO_VENDA, " & vbNewLine &
                 " CONVERT(VARCHAR,TB_VENDAS.DTA_HRA_VENDA,103) + ' ' + CONVERT(VARCHAR,TB_VENDAS.DTA_HRA_VENDA,108) AS DTA_HRA_VENDA," & vbNewLine &
                 " TB_VENDAS.COD_LOJA, " & vbNewLine &
@@ -299,7 +300,7 @@ Partial Public Class ClassCommand
                 "C.DTA_HRA_VENDA >= '" & sdtInicio & "' AND " & vbNewLine &
                 "C.DTA_HRA_VENDA <= '" & sDtFinal & "'  AND " & vbNewLine &
                 "C.COD_LOJA = '" & sCodLoja & "'" & vbNewLine &
-                "ORDER BY DTA_HRA_VENDA, NRO_VENDA, COD_CAIXA" & vbNewLine
+                ") V ORDER BY CONVERT(DATETIME, V.DTA_HRA_VENDA, 103), V.NRO_VENDA, V.COD_CAIXA" & vbNewLine
         Catch ex As Exception
             sSql = String.Empty
         End Try
