@@ -148,7 +148,7 @@ Partial Public Class ClassCommand
         Else
             ' With no start date, only sales from the server's current day are read. Style 112
             ' compares calendar days and drops the time.
-            sql += "  CONVERT(VARCHAR,V.DTA_HRA_VENDA,112) = CONVERT(VARCHAR,GETDATE(),112) "
+            sql += " AND  CONVERT(VARCHAR,V.DTA_HRA_VENDA,112) = CONVERT(VARCHAR,GETDATE(),112) "
         End If
 
         If sDtFinal <> String.Empty Then
