@@ -158,12 +158,18 @@ Partial Public Class ClassCommand
             Dim sSQL As String = String.Empty
             If strEntrega.sCOD_LOJA Is Nothing OrElse strEntrega.sCOD_LOJA = String.Empty Then
                 strEntrega.sCOD_LOJA = "NULL"
+            Else
+                strEntrega.sCOD_LOJA = "'" & SqlTexto(strEntrega.sCOD_LOJA) & "'"
             End If
             If strEntrega.sDTA_ORCAMENTO Is Nothing OrElse strEntrega.sDTA_ORCAMENTO = String.Empty Then
                 strEntrega.sDTA_ORCAMENTO = "NULL"
+            Else
+                strEntrega.sDTA_ORCAMENTO = "'" & SqlTexto(strEntrega.sDTA_ORCAMENTO) & "'"
             End If
             If strEntrega.sNRO_ORCAMENTO Is Nothing OrElse strEntrega.sNRO_ORCAMENTO = String.Empty Then
                 strEntrega.sNRO_ORCAMENTO = "NULL"
+            Else
+                strEntrega.sNRO_ORCAMENTO = "'" & SqlTexto(strEntrega.sNRO_ORCAMENTO) & "'"
             End If
             If strEntrega.sDTA_ENTREGA Is Nothing OrElse strEntrega.sDTA_ENTREGA = String.Empty Then
                 strEntrega.sDTA_ENTREGA = "NULL"
@@ -171,9 +177,9 @@ Partial Public Class ClassCommand
                 strEntrega.sDTA_ENTREGA = "'" & SqlTexto(strEntrega.sDTA_ENTREGA) & "'"
             End If
             sSQL = " IF NOT EXISTS (SELECT NRO_ORCAMENTO FROM TB_ENTREGAS 
- WHERE  COD_LOJA='" & SqlTexto(strEntrega.sCOD_LOJA) & "' AND 
- DTA_ORCAMENTO ='" & SqlTexto(strEntrega.sDTA_ORCAMENTO) & "' AND
- NRO_ORCAMENTO ='" & SqlTexto(strEntrega.sNRO_ORCAMENTO) & "')
+ WHERE  COD_LOJA=" & strEntrega.sCOD_LOJA & " AND 
+ DTA_ORCAMENTO =" & strEntrega.sDTA_ORCAMENTO & " AND
+ NRO_ORCAMENTO =" & strEntrega.sNRO_ORCAMENTO & ")
   BEGIN
         INSERT INTO TB_ENTREGAS( 
  DSC_VEICULO, 
@@ -203,9 +209,9 @@ Partial Public Class ClassCommand
 '" & SqlTexto(strEntrega.sDSC_MUNICIPIO) & "',
 '" & SqlTexto(strEntrega.sUF) & "',
 '" & SqlTexto(strEntrega.sDSC_REFERENCIA) & "',
-'" & SqlTexto(strEntrega.sCOD_LOJA) & "',
-'" & SqlTexto(strEntrega.sNRO_ORCAMENTO) & "',
-'" & SqlTexto(strEntrega.sDTA_ORCAMENTO) & "', 
+" & strEntrega.sCOD_LOJA & ",
+" & strEntrega.sNRO_ORCAMENTO & ",
+" & strEntrega.sDTA_ORCAMENTO & ", 
 " & strEntrega.sDTA_ENTREGA & ")
   END
   ELSE
@@ -224,9 +230,9 @@ Partial Public Class ClassCommand
  DSC_REFERENCIA='" & SqlTexto(strEntrega.sDSC_REFERENCIA) & "',
  DTA_ENTREGA = " & strEntrega.sDTA_ENTREGA & " 
  WHERE 
- COD_LOJA='" & SqlTexto(strEntrega.sCOD_LOJA) & "' AND 
- DTA_ORCAMENTO ='" & SqlTexto(strEntrega.sDTA_ORCAMENTO) & "' AND 
- NRO_ORCAMENTO ='" & SqlTexto(strEntrega.sNRO_ORCAMENTO) & "'
+ COD_LOJA=" & strEntrega.sCOD_LOJA & " AND 
+ DTA_ORCAMENTO =" & strEntrega.sDTA_ORCAMENTO & " AND 
+ NRO_ORCAMENTO =" & strEntrega.sNRO_ORCAMENTO & "
   END
 "
             Return sSQL
