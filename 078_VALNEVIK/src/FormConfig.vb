@@ -79,16 +79,16 @@ Public Class FormConfig
                         ' Nothing or empty Padrao counts as a user row.
                         If .Cells("Padrao").Value = "N" OrElse .Cells("Padrao").Value Is Nothing _
                             OrElse .Cells("Padrao").Value = String.Empty Then
-                            ' Rows missing IP or Banco are skipped without a message and take no
-                            ' slot number.
+                            ' Rows missing IP, Banco, login or password are skipped without a message
+                            ' and take no slot number, as the reading of WEB.CFG ends at such a slot.
                             If .Cells("Ip").Value IsNot Nothing AndAlso .Cells("Ip").Value <> String.Empty Then
-                                If .Cells("Banco").Value IsNot Nothing AndAlso .Cells("Banco").Value <> String.Empty Then
+                                If .Cells("Banco").Value IsNot Nothing AndAlso .Cells("Banco").Value <> String.Empty AndAlso .Cells("usuario").Value <> String.Empty AndAlso .Cells("Password").Value <> String.Empty Then
                                     _sIp = .Cells("Ip").Value
                                     _sBanco = .Cells("Banco").Value
                                     _sUser = .Cells("usuario").Value
                                     _sSenha = .Cells("Password").Value
                                     _sWeb = .Cells("WEB").Value
-                                    If .Cells("Porta").Value IsNot Nothing Then _sPorta = .Cells("Porta").Value
+                                    If .Cells("Porta").Value IsNot Nothing Then _sPorta = .Cells("Porta").Value Else _sPorta = String.Empty
                                     _sSenha = objAUX.Cript(_sSenha, "X")
                                     _sSenha = objSTR.QuotedStr(_sSenha, False)
                                     objINI.VarIni("CON", "IP" & CStr(iSec), _sIp, CurDir() + "\WEB.CFG", "W")
@@ -276,7 +276,7 @@ Public Class FormConfig
                                     .Cells(0).Selected = True
                             End Select
                         Case 46 'delete
-                            If .Cells(iPadrao).Value = "N" Then
+                            If .Cells(iPadrao).Value = "N" OrElse .Cells(iPadrao).Value Is Nothing Then
                                 ' Clearing Senha also clears the hidden Password, so the two stay
                                 ' the same length.
                                 If nC = iSenha Then
