@@ -194,7 +194,7 @@ Public Class FormImp001
 
                     VendasReportViewer.LocalReport.ReportEmbeddedResource = "VALNEVIK.Comparativo.rdlc"
 
-                    VendasReportViewer.Name = "DataSet1"
+                    rds.Name = "DataSet1"
 
                     VendasBindingSource.DataSource = dtVendas
 
