@@ -324,6 +324,8 @@ Partial Public Class FormVALNEVIK
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro Relatório", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            Tela.Dispose()
         End Try
     End Sub
 
