@@ -116,6 +116,10 @@ Partial Public Class FormVALNEVIK
                     ' The integration timer is enabled only when a type is set.
                     Me.IntegracaoTimer.Enabled = Not Me._sTipo.Trim = String.Empty
 
+                Else
+
+                    Me.IntegracaoTimer.Enabled = False
+
                 End If
 
                 If Me.IntegracaoTimer.Enabled Then
@@ -189,7 +193,7 @@ Partial Public Class FormVALNEVIK
 
     ''' <summary>
     ''' Ranks the products of one line into ABC classes. drVlr holds the class bands in order, each
-    ''' with a cumulative share PER_ABC and a flag FLG_ABC. dTotal is the line's total sold value.
+    ''' with its own share PER_ABC and a flag FLG_ABC. dTotal is the line's total sold value.
     ''' The SQL that updates the line's curve is appended to sbLinha.
     ''' </summary>
     Private Sub Valor(ByRef dtResult As DataTable, ByRef sbLinha As Text.StringBuilder, ByVal drProd() As DataRow, ByVal drVlr() As DataRow, ByVal dTotal As Decimal, ByVal sQtd As String, ByVal sVlr As String, ByVal sCodLinha As String)
