@@ -76,7 +76,7 @@ Partial Public Class FormVALNEVIK
             ' run on day 3 and today being day 20 runs by the second, and a last run on day 3 and
             ' today being day 10 is skipped. If either day is unknown (zero), it always runs.
             If iNumDiaAtua > 0 AndAlso iNumDiaAnte > 0 Then
-                If iNumDiaAnte >= 15 AndAlso iNumDiaAtua <= 16 Then
+                If iNumDiaAnte >= 16 AndAlso iNumDiaAtua < 16 Then
                     bValor = True
                 ElseIf iNumDiaAnte < 16 AndAlso iNumDiaAtua >= 16 Then
                     bValor = True
@@ -135,9 +135,9 @@ Partial Public Class FormVALNEVIK
                                     oComadConsulta.CommandText = String.Empty
                                     For j As Integer = 0 To dtEmpresa.Rows.Count - 1
 
-                                        ' Rows are processed only when the PRODUTO setting read at
-                                        ' start is empty. It is cleared only after a full
-                                        ' successful pass.
+                                        ' Rows are processed once the PRODUTO setting read at
+                                        ' start is empty, or after the row holding that product.
+                                        ' The setting is cleared only after a full successful pass.
                                         If sCodProduto = String.Empty Then
                                             If j > 0 AndAlso j Mod Convert.ToInt32(sNumVez) = 0 Then
                                                 GravaMsg("Demanda " & j, False, False)
@@ -216,6 +216,9 @@ Partial Public Class FormVALNEVIK
                                             End If
 
 
+                                        ElseIf dtEmpresa.Rows(j)("COD_PRODUTO").ToString = sCodProduto Then
+                                            sCodProduto = String.Empty
+                                            CalcDemanda = True
                                         End If
 
 
