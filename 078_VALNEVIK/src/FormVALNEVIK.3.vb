@@ -41,6 +41,7 @@ Partial Public Class FormVALNEVIK
         Dim dtTmp As Date
         Dim oStr As StringBuilder = New StringBuilder
         Dim bFaz As Boolean
+        Dim bFalhaProduto As Boolean
         Dim oCommand As New GenericCommand
         Try
 
@@ -91,6 +92,11 @@ Partial Public Class FormVALNEVIK
                         End If
                         If ProPublicas.VerDadosInicial(Me, _strServer(I), GenericCommand.GenericConnection, True, False, ProPublicas.sCodLoja, True) Then
                             oCommand.Connection = GenericCommand.GenericConnection
+                            oStr.Clear()
+                            dtQuantidade.Rows.Clear()
+                            dtCurva.Rows.Clear()
+                            dtLinhaCurva.Rows.Clear()
+                            dtProdutoCurva.Rows.Clear()
                             oCommand.CommandText = ClassCommand.Curva(ProPublicas.sCodLoja)
                             If _adoSql.GenericReadSql(dtCurva, oCommand, "Curva") AndAlso dtCurva.Rows.Count > 0 Then
                                 ' Rows with PER_ABC > 0 are the class bands, ordered from the
@@ -182,10 +188,10 @@ Partial Public Class FormVALNEVIK
                                                 End With
                                             Next
                                         End If
-                                        ' Sends the rows after the last full batch. Its result is
-                                        ' not checked and the checkpoint does not move for these
+                                        ' Sends the rows after the last full batch. A failure keeps
+                                        ' the month open, and the checkpoint does not move for these
                                         ' rows.
-                                        If oCommand.CommandText <> String.Empty Then _adoSql.GenericExecSqlNonQuery(oCommand, True, False, True, True)
+                                        If oCommand.CommandText <> String.Empty AndAlso Not _adoSql.GenericExecSqlNonQuery(oCommand, True, False, True, True) Then bFalhaProduto = True
                                     Else
                                         GravaMsg("Não Foi Possível Verifica Produtos(curva)", False, True)
                                     End If
@@ -227,9 +233,9 @@ Partial Public Class FormVALNEVIK
                         End If
                         oCommand.CommandText = ClassCommand.InvMensal(sNroInventario, sDtaFinal, ProPublicas.sCodLoja)
                         ' The month is recorded in MENSAL/DATA and the checkpoint cleared only
-                        ' when the snapshot succeeds. Otherwise the next run repeats the ranking
-                        ' and resumes after the checkpoint.
-                        If _adoSql.GenericExecSqlNonQuery(oCommand, False, False, True, True) Then
+                        ' when the last product rows and the snapshot succeed. Otherwise the next
+                        ' run repeats the ranking and resumes after the checkpoint.
+                        If Not bFalhaProduto AndAlso _adoSql.GenericExecSqlNonQuery(oCommand, False, False, True, True) Then
                             sDtaFaturamento = _oData.DToS(drEmpresa("DTA_FATURAMENTO"))
                             ProPublicas.Configuracao(Me, "MENSAL", "DATA", sDtaFaturamento, ProPublicas.ConfiguracaoEnum.USUARIO_MAQUINA,
                                                                     String.Empty, ProPublicas.sCodLoja, , "W")
