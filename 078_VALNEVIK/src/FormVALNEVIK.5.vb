@@ -194,7 +194,7 @@ Partial Public Class FormVALNEVIK
                                                     End If
                                                 End If
                                             End If
-                                        ElseIf CDbl(sDataAnt) >= 8 Then
+                                        ElseIf sDataAnt.Length >= 8 Then
                                             sData = sDataAnt
                                             objINI.DelChave("VDA", "Data", String.Concat(CurDir, "\web.cfg"))
                                             ApagaCaixa(sDataAnt)
@@ -313,7 +313,7 @@ Partial Public Class FormVALNEVIK
                                 ' VerificaFalEco after the loop.
                                 drComprasAte.Add(sDtVerEnvio)
                                 If bApagaCaixa AndAlso sDtVerEnvio = oData.DToS(drEmpresa("DTA_FATURAMENTO")) AndAlso nLimite >= 1 Then
-                                    ApagaCaixa(_oData.DToS(_oData.SToD(sDtVerEnvio).AddDays(i - 1)))
+                                    ApagaCaixa(_oData.DToS(_oData.SToD(sDtVerEnvio).AddDays(-1)))
                                 End If
                                 GravaMsg("Verificando Orçamentos", False, False)
                                 ' F6 bounds the quotes to the end of the day. A normal run passes
