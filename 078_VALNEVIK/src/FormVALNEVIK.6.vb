@@ -589,6 +589,7 @@ Partial Public Class FormVALNEVIK
                                                             Try
                                                                 iRet = ClassYandeh.AtuEstoque(Me, strDadosApi, strEstoque, sTrace = "S", strvda(xEst).strVenda.sDTA_HRA_VENDA)
                                                             Catch ex As Exception
+                                                                iRet = False
                                                                 GravaMsg("Não Foi Possível Atualizar Estoque (" & strEstoque.sEan & ")!", False, True)
                                                             End Try
                                                             If Not iRet Then
@@ -893,6 +894,7 @@ Partial Public Class FormVALNEVIK
                                                                 ' For nfce, the series is 3 characters from position
                                                                 ' 21 of the key, taken only when the key is longer
                                                                 ' than 24. It is then joined with the terminal code.
+                                                                sSerieTerm = String.Empty
                                                                 If strDadosVda.sChave.Length > 24 Then
                                                                     sSerieTerm = strDadosVda.sChave.Substring(21, 3)
                                                                 End If
@@ -904,6 +906,7 @@ Partial Public Class FormVALNEVIK
                                                                 ' For nfce, CCF is 9 characters from position 24 of
                                                                 ' the key, taken only when the key is longer than
                                                                 ' 34.
+                                                                sSerieTerm = String.Empty
                                                                 If strDadosVda.sChave.Length > 34 Then
                                                                     sSerieTerm = strDadosVda.sChave.Substring(24, 9)
                                                                 End If
@@ -921,6 +924,7 @@ Partial Public Class FormVALNEVIK
                                                                 ' For sat, the series is 9 characters from position
                                                                 ' 21 of the key (key longer than 34), and CCF is 6
                                                                 ' characters from position 30 (key longer than 37).
+                                                                sSerieTerm = String.Empty
                                                                 If strDadosVda.sChave.Length > 34 Then
                                                                     sSerieTerm = strDadosVda.sChave.Substring(21, 9)
                                                                 End If
@@ -929,6 +933,7 @@ Partial Public Class FormVALNEVIK
                                                                 End If
                                                                 strDadosVda.sCoo = strvda(xVda).strVenda.sNRO_VENDA
 
+                                                                sSerieTerm = String.Empty
                                                                 If strDadosVda.sChave.Length > 37 Then
                                                                     sSerieTerm = strDadosVda.sChave.Substring(30, 6)
                                                                 End If
