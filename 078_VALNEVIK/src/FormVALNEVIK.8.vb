@@ -329,6 +329,7 @@ Partial Public Class FormVALNEVIK
                             End With
 
                             'CRIA ARQUIVO DE COMANDO PARA GRAVACAO
+                            sSQL.Clear()
                             sSQL.AppendLine(ClassCommand.InsertOrcamentos(oOrcamento))
 
                             'PEGA O PRODUTOS DO ORCAMENTO
@@ -484,7 +485,7 @@ Partial Public Class FormVALNEVIK
                                         ' one command text, each statement on its own line.
                                         _oComandoGrava.CommandText = sSQL.ToString & vbNewLine
                                         If _adoSql.GenericExecSqlNonQuery(_oComandoGrava, True, bOk, True, True) Then
-                                            ' The buffer is cleared only after a successful write.
+                                            ' The buffer is also cleared after a successful write.
                                             sSQL.Clear()
                                         Else
                                             Me.GravaMsg("Não Foi Possivel Gravar Orcamento " & oOrcamento.sNRO_ORCAMENTO, False, True)
