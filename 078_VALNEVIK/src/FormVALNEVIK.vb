@@ -287,7 +287,7 @@ Partial Public Class FormVALNEVIK
                         _oLogin.ShowDialog()
                         ' Any one of the three access flags is enough to authorise.
                         If _oLogin._bAcesso = True OrElse _oLogin._bTotal = True OrElse _oLogin._bMaster = True Then
-                            Call Registra_Ocor("Usuario " & _oLogin.UsuarioTextBox.Text & " Saiu Do ValneVik.", _oData.DToST(drEmpresa("DTA_FATURAMENTO"), False), Trim(drEmpresa("COD_LOJA").ToString), "U", ProPublicas.sCodLoja, ProPublicas.sUser, Nothing)
+                            If bFechamento = True Then Call Registra_Ocor("Usuario " & _oLogin.UsuarioTextBox.Text & " Saiu Do ValneVik.", _oData.DToST(drEmpresa("DTA_FATURAMENTO"), False), Trim(drEmpresa("COD_LOJA").ToString), "U", ProPublicas.sCodLoja, ProPublicas.sUser, Nothing)
                             bAch = True
                         Else
                             ' When _bF9 is set, the denial message is not shown, but the result is
