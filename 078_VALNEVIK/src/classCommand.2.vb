@@ -129,7 +129,7 @@ Partial Public Class ClassCommand
             sSQL = "SELECT COD_LOJA," & vbCrLf &
                    "  COD_RELACIONA," & vbCrLf &
                    "  COD_FRETE," & vbCrLf &
-                   "  COD_MAQ,," & vbCrLf &
+                   "  COD_MAQ," & vbCrLf &
                    "  COD_USUARIO_SISTEMA," & vbCrLf &
                    "  DSC_ADICIONAL," & vbCrLf &
                    "  DSC_BAIRRO," & vbCrLf &
@@ -635,7 +635,7 @@ Partial Public Class ClassCommand
 
             ' With no start date, only sales on the database server's current day are returned,
             ' compared as yyyymmdd text (style 112).
-            sSQL += "  CONVERT(VARCHAR,V.DTA_HRA_VENDA,112) = CONVERT(VARCHAR,GETDATE(),112) "
+            sSQL += " AND  CONVERT(VARCHAR,V.DTA_HRA_VENDA,112) = CONVERT(VARCHAR,GETDATE(),112) "
 
         End If
 
