@@ -129,7 +129,7 @@ Partial Public Class Comandos_ICMS_IPI
                 "						  WHERE " & vbNewLine &
                 "						  COD_PRODUTO = PE.COD_PRODUTO AND " & vbNewLine &
                 "						  COD_LOJA = PE.COD_LOJA AND " & vbNewLine &
-                "						  DTA_MOVIMENTACAO <= '" & sDtaFinal & "' " & vbNewLine &
+                "						  DTA_MOVIMENTACAO <= '" & sDtaFinal & " 23:59:59' " & vbNewLine &
                 "						  ORDER BY DTA_MOVIMENTACAO DESC),ISNULL(PE.QTA_ESTOQUE,0)) > 0 ) " & vbNewLine
             End If
 
