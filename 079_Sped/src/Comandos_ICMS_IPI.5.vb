@@ -20,7 +20,7 @@ Partial Public Class Comandos_ICMS_IPI
     ''' <summary>
     ''' Builds the C170 item query for one store. Each optional filter is appended only when its
     ''' argument is not empty, so passing empty note, date and range strings selects every 'R' and
-    ''' 'N' movement of the store. The ByRef arguments are only read here.
+    ''' 'N' movement of the store, apart from cancelled items. The ByRef arguments are only read here.
     ''' </summary>
     Public Shared Function RegC170(ByVal sNumNota As String, ByRef sDtaNota As String, ByRef sCodLoja As String,
                                    Optional ByVal sDtInicio As String = "", Optional ByVal sDtFinal As String = "") As String
@@ -109,7 +109,7 @@ Partial Public Class Comandos_ICMS_IPI
           " PC.COD_LOJA = IM.COD_LOJA " & vbNewLine &
           " WHERE                                      " & vbNewLine &
           "   IM.COD_LOJA ='" & SqlTexto(sCodLoja) & "' AND      " & vbNewLine &
-          "   IM.FLG_MOVIMENTACAO in ('R', 'N')        " & vbNewLine
+          "   IM.FLG_MOVIMENTACAO in ('R', 'N') AND ISNULL(IM.STS_ITEM_MOVIMENTACAO,'Q') <> 'C' " & vbNewLine
             ' Only the last nine characters of the movement number are compared. The note number
             ' must therefore equal those nine characters exactly.
             If sNumNota <> String.Empty Then
@@ -344,7 +344,7 @@ Partial Public Class Comandos_ICMS_IPI
                   " V.COD_LOJA = I.COD_LOJA AND" & vbNewLine &
                   " V.DTA_HRA_VENDA = I.DTA_MOVIMENTACAO" & vbNewLine &
                   " LEFT OUTER JOIN TB_TERMINAL T ON" & vbNewLine &
-                  " T.COD_TERMINAL = V.COD_TERMINAL " & vbNewLine &
+                  " T.COD_TERMINAL = V.COD_TERMINAL AND T.COD_LOJA = V.COD_LOJA " & vbNewLine &
                   " LEFT OUTER JOIN TB_PIS P ON" & vbNewLine &
                   " P.COD_PIS = I.COD_PIS AND" & vbNewLine &
                   " P.FLAG_PIS = I.FLG_OPERACAO" & vbNewLine &
