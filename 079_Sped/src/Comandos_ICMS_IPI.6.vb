@@ -162,7 +162,8 @@ Partial Public Class Comandos_ICMS_IPI
                     " LEFT OUTER JOIN TB_PRODUTO_BASICO PB (NOLOCK) ON " & vbNewLine &
                     " PB.COD_PRODUTO = I.COD_PRODUTO " & vbNewLine &
                     " LEFT OUTER JOIN TB_TERMINAL T ON" & vbNewLine &
-                    " T.COD_TERMINAL = V.COD_TERMINAL " & vbNewLine &
+                    " T.COD_TERMINAL = V.COD_TERMINAL AND " & vbNewLine &
+                    " T.COD_LOJA = V.COD_LOJA " & vbNewLine &
                     " LEFT OUTER JOIN TB_PIS P ON" & vbNewLine &
                     " P.COD_PIS = I.COD_PIS AND" & vbNewLine &
                     " P.FLAG_PIS = I.FLG_OPERACAO" & vbNewLine &
@@ -186,7 +187,7 @@ Partial Public Class Comandos_ICMS_IPI
                     " WHEN ISNULL(I.COD_TRIBUTACAO,'F') = 'N' THEN 'N1' " &
                     " WHEN ISNULL(I.COD_TRIBUTACAO,'F') = 'I' THEN 'I1' " &
                     " ELSE 'T' END = '" & Replace(sCodTrib, "'", "''") & "' AND " & vbNewLine &
-                    " I.PER_TRIBUTACAO = " & dPerTrib.ToString().Replace(",", ".") &
+                    " ISNULL(I.PER_TRIBUTACAO,0) = " & dPerTrib.ToString().Replace(",", ".") &
                     vbNewLine & " GROUP BY I.COD_PRODUTO, ISNULL(PB.COD_UNIDADE,'UN') " & vbNewLine
         Catch ex As Exception
             ' Same failure contract as REGC420: an empty string instead of an exception.
@@ -287,20 +288,21 @@ Partial Public Class Comandos_ICMS_IPI
                     " I.COD_PRODUTO," & vbNewLine &
                     " CASE WHEN ISNULL(I.COD_UNIDADE,'UN') = '' THEN 'UN' ELSE ISNULL(I.COD_UNIDADE,'UN') END AS COD_UNIDADE," & vbNewLine &
                     " CASE WHEN ISNULL(I.COD_SITUACAO,'') = '' THEN (CASE WHEN ISNULL(E.COD_REGIME,'1') = '1' THEN '500' ELSE '060' END) ELSE ISNULL(I.COD_SITUACAO,'') END AS COD_SITUACAO, " & vbNewLine &
-                    " CASE WHEN ISNULL(I.NRO_CFOP,'') = '' THEN ISNULL(CO.DSC_CFOP,'') ELSE ISNULL(I.NRO_CFOP,'') END AS NRO_CFOP," & vbNewLine &
+                    " CASE WHEN ISNULL(I.NRO_CFOP,'') = '' THEN ISNULL(CO.COD_CFOP,'') ELSE ISNULL(I.NRO_CFOP,'') END AS NRO_CFOP," & vbNewLine &
                     " ISNULL(I.PER_TRIBUTACAO,0) AS PER_TRIBUTACAO," & vbNewLine &
                     " SUM(CASE WHEN I.STS_ITEM_MOVIMENTACAO <> 'C' THEN ISNULL(I.QTD_PEDIDO,0) ELSE 0 END) AS QTD_PEDIDO," & vbNewLine &
                     " SUM(CASE WHEN I.STS_ITEM_MOVIMENTACAO = 'C' THEN ISNULL(I.QTD_PEDIDO,0) ELSE 0 END) AS QTD_CANCELADO," & vbNewLine &
-                    " SUM(ISNULL(VLR_LIQUIDO,0)) AS VLR_LIQUIDO," & vbNewLine &
-                    " SUM((ISNULL(VLR_LIQUIDO,0) * ISNULL(P.PER_PIS,0))/100) AS VLR_PIS," & vbNewLine &
-                    " SUM((ISNULL(VLR_LIQUIDO,0) * ISNULL(C.PER_COFINS,0)) / 100) AS VLR_COFINS" & vbNewLine &
+                    " SUM(CASE WHEN I.STS_ITEM_MOVIMENTACAO <> 'C' THEN ISNULL(VLR_LIQUIDO,0) ELSE 0 END) AS VLR_LIQUIDO," & vbNewLine &
+                    " SUM(CASE WHEN I.STS_ITEM_MOVIMENTACAO <> 'C' THEN (ISNULL(VLR_LIQUIDO,0) * ISNULL(P.PER_PIS,0))/100 ELSE 0 END) AS VLR_PIS," & vbNewLine &
+                    " SUM(CASE WHEN I.STS_ITEM_MOVIMENTACAO <> 'C' THEN (ISNULL(VLR_LIQUIDO,0) * ISNULL(C.PER_COFINS,0)) / 100 ELSE 0 END) AS VLR_COFINS" & vbNewLine &
                     " FROM TB_ITENS_MOVIMENTACAO I " & vbNewLine &
                     " LEFT OUTER JOIN TB_VENDAS V ON" & vbNewLine &
                     " V.NRO_VENDA = I.NRO_MOVIMENTACAO AND" & vbNewLine &
                     " V.COD_LOJA = I.COD_LOJA AND" & vbNewLine &
                     " V.DTA_HRA_VENDA = I.DTA_MOVIMENTACAO" & vbNewLine &
                     " LEFT OUTER JOIN TB_TERMINAL T ON" & vbNewLine &
-                    " T.COD_TERMINAL = V.COD_TERMINAL " & vbNewLine &
+                    " T.COD_TERMINAL = V.COD_TERMINAL AND " & vbNewLine &
+                    " T.COD_LOJA = V.COD_LOJA " & vbNewLine &
                     " LEFT OUTER JOIN TB_PIS P ON" & vbNewLine &
                     " P.COD_PIS = I.COD_PIS AND" & vbNewLine &
                     " P.FLAG_PIS = I.FLG_OPERACAO" & vbNewLine &
@@ -327,12 +329,12 @@ Partial Public Class Comandos_ICMS_IPI
                     " T.FLG_TIPO_TERMINAL = 'F' AND" & vbNewLine &
                     " V.COD_TERMINAL = '" & Replace(sTerminal, "'", "''") & "' AND" & vbNewLine &
                     " V.NRO_VENDA = '" & Replace(sNroVenda, "'", "''") & "' AND" & vbNewLine &
-                    " I.STS_ITEM_MOVIMENTACAO NOT IN ('C','D') AND " & vbNewLine &
+                    " I.STS_ITEM_MOVIMENTACAO NOT IN ('D') AND " & vbNewLine &
                     " ISNULL(V.STS_DEVOLUCAO,'') <> 'D' " & vbNewLine &
                     " GROUP BY I.COD_PRODUTO," & vbNewLine &
                     vbTab & vbTab & " CASE WHEN ISNULL(I.COD_UNIDADE,'UN') = '' THEN 'UN' ELSE ISNULL(I.COD_UNIDADE,'UN') END," & vbNewLine &
                     vbTab & vbTab & " CASE WHEN ISNULL(I.COD_SITUACAO,'') = '' THEN (CASE WHEN ISNULL(E.COD_REGIME,'1') = '1' THEN '500' ELSE '060' END) ELSE ISNULL(I.COD_SITUACAO,'') END ," & vbNewLine &
-                    vbTab & vbTab & " CASE WHEN ISNULL(I.NRO_CFOP,'') = '' THEN ISNULL(CO.DSC_CFOP,'') ELSE ISNULL(I.NRO_CFOP,'') END," & vbNewLine &
+                    vbTab & vbTab & " CASE WHEN ISNULL(I.NRO_CFOP,'') = '' THEN ISNULL(CO.COD_CFOP,'') ELSE ISNULL(I.NRO_CFOP,'') END," & vbNewLine &
                     vbTab & vbTab & " ISNULL(I.PER_TRIBUTACAO,0)" & vbNewLine
 
             ' Grouping is by product, unit, situation, CFOP and rate. Items sharing all five
@@ -371,7 +373,8 @@ Partial Public Class Comandos_ICMS_IPI
                    " V.COD_LOJA = I.COD_LOJA AND" & vbNewLine &
                    " V.DTA_HRA_VENDA = I.DTA_MOVIMENTACAO" & vbNewLine &
                    " LEFT OUTER JOIN TB_TERMINAL T ON" & vbNewLine &
-                   " T.COD_TERMINAL = V.COD_TERMINAL " & vbNewLine &
+                   " T.COD_TERMINAL = V.COD_TERMINAL AND " & vbNewLine &
+                   " T.COD_LOJA = V.COD_LOJA " & vbNewLine &
                    " LEFT OUTER JOIN TB_PIS P ON" & vbNewLine &
                    " P.COD_PIS = I.COD_PIS AND" & vbNewLine &
                    " P.FLAG_PIS = I.FLG_OPERACAO" & vbNewLine &
