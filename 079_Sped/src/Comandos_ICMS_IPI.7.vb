@@ -273,7 +273,7 @@ Partial Public Class Comandos_ICMS_IPI
                       " ISNULL(CF.NRO_CNPJ,'') AS  CNPJ_CPF,                                  " & vbCrLf &
                       "  SUBSTRING(CF.KEY_ACESSO,4,LEN(CF.KEY_ACESSO)) AS NR_SAT,             " & vbCrLf &
                       "  SUBSTRING(CF.KEY_ACESSO,4,LEN(CF.KEY_ACESSO)) AS CHV_CFE,            " & vbCrLf &
-                      " SUM(CF.VLR_DESC) AS VL_DESC,                                          " & vbCrLf &
+                      " MAX(CF.VLR_DESC) AS VL_DESC,                                          " & vbCrLf &
                       " SUM(IM.VLR_ITEM * IM.QTD_PEDIDO) AS VL_MERC,                          " & vbCrLf &
                       " 0 AS VL_OUT_DA,                                                       " & vbCrLf &
                       " SUM(IM.VLR_ICMS) AS VL_ICMS,                                          " & vbCrLf &
@@ -408,8 +408,8 @@ Partial Public Class Comandos_ICMS_IPI
     Public Shared Function RegC860(Optional sNroSat As String = "") As String
 
         Try
-            ' DOC_INI and DOC_FIM are the lowest and highest control numbers of all the store's
-            ' model 59 coupons on that calendar day. They ignore the series and the period
+            ' DOC_INI and DOC_FIM are the lowest and highest control numbers of the store's
+            ' model 59 coupons of the same series on that calendar day. They ignore the period
             ' filters. For example, coupons 101 to 140 on one day give 101 and 140. DISTINCT
             ' collapses the result to one row per series and day.
             RegC860 = " SELECT DISTINCT                             " & vbCrLf &
@@ -422,12 +422,14 @@ Partial Public Class Comandos_ICMS_IPI
                       "     WHERE                                             " & vbCrLf &
                       "     CC.COD_LOJA =@CODLOJA AND                         " & vbCrLf &
                       "     CC.NRO_MODELO ='59' AND                           " & vbCrLf &
+                      "     CC.NRO_SERIE = CFE.NRO_SERIE AND                  " & vbCrLf &
                       "     CONVERT(VARCHAR(10),CC.DTA_HRA_VENDA,112) = CONVERT(VARCHAR(10),CFE.DTA_HRA_VENDA,112)) AS DOC_INI," & vbCrLf &
                       "     (SELECT MAX(CC.NRO_CONTROLE)                      " & vbCrLf &
                       "     FROM TB_CFEC CC                                   " & vbCrLf &
                       "     WHERE                                             " & vbCrLf &
                       "     CC.COD_LOJA =@CODLOJA AND                         " & vbCrLf &
                       "     CC.NRO_MODELO ='59' AND                           " & vbCrLf &
+                      "     CC.NRO_SERIE = CFE.NRO_SERIE AND                  " & vbCrLf &
                       "     CONVERT(VARCHAR(10),CC.DTA_HRA_VENDA,112) = CONVERT(VARCHAR(10),CFE.DTA_HRA_VENDA,112)) AS DOC_FIM" & vbCrLf &
                       "     FROM TB_CFEC CFE                                  " & vbCrLf &
                       " WHERE                                                 " & vbCrLf &
