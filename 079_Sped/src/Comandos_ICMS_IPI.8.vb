@@ -7,7 +7,7 @@ Partial Public Class Comandos_ICMS_IPI
             sSQL.Append("  SELECT                                                " & vbNewLine)
             sSQL.Append(" 'C890' AS REG_C890,                                    " & vbNewLine)
             sSQL.Append(" IM.COD_SITUACAO  AS CST_ICMS,                          " & vbNewLine)
-            sSQL.Append(" CONVERT(DECIMAL(12,2),SUM(IM.PER_TRIBUTACAO )) AS ALIQ_ICMS," & vbNewLine)
+            sSQL.Append(" CONVERT(DECIMAL(12,2),IM.PER_TRIBUTACAO ) AS ALIQ_ICMS," & vbNewLine)
             sSQL.Append(" CONVERT(DECIMAL(12,2),SUM(IM.VLR_LIQUIDO))  AS VL_OPR, " & vbNewLine)
             sSQL.Append(" CONVERT(DECIMAL(12,2),SUM(IM.VLR_BASE)) AS VL_BC_ICMS, " & vbNewLine)
             sSQL.Append(" CONVERT(DECIMAL(12,2),SUM(IM.VLR_ICMS)) AS VL_ICMS     " & vbNewLine)
@@ -29,7 +29,8 @@ Partial Public Class Comandos_ICMS_IPI
             End If
 
             sSQL.Append(" GROUP BY                                               " & vbNewLine)
-            sSQL.Append(" IM.COD_SITUACAO                                        " & vbNewLine)
+            sSQL.Append(" IM.COD_SITUACAO,                                       " & vbNewLine)
+            sSQL.Append(" IM.PER_TRIBUTACAO                                      " & vbNewLine)
 
             Return sSQL.ToString
         Catch ex As Exception
@@ -100,7 +101,7 @@ Partial Public Class Comandos_ICMS_IPI
             sSQL.Append(" CONVERT(DECIMAL(12,2),ISNULL(NTA.VLR_SEGU,0)) AS VL_SEG,   " & vbNewLine)
             sSQL.Append(" CONVERT(DECIMAL(12,2),ISNULL(NTA.VLR_OUTROS,0)) AS VL_OUT_DA,        " & vbNewLine)
             sSQL.Append(" SUM(CASE WHEN ISNULL(IM.COD_TRIBUTACAO,'F') = 'F' OR  ISNULL(IM.PER_TRIBUTACAO,0) = 0 THEN 0 ELSE ISNULL(IM.VLR_LIQUIDO,0) END) AS VL_BC_ICMS, " & vbNewLine)
-            sSQL.Append(" CONVERT(DECIMAL(12,2),ISNULL(NTA.VLR_ICMS,SUM(CASE WHEN IM.COD_TRIBUTACAO = 'T' THEN IM.VLR_LIQUIDO ELSE 0 END))) AS VL_ICMS,            " & vbNewLine)
+            sSQL.Append(" CONVERT(DECIMAL(12,2),ISNULL(NTA.VLR_ICMS,SUM(CASE WHEN IM.COD_TRIBUTACAO = 'T' THEN CASE WHEN ISNULL(IM.COD_SITUACAO,'') = '051' THEN (IM.VLR_LIQUIDO * 12 / 100) ELSE (IM.VLR_LIQUIDO * ISNULL(IM.PER_TRIBUTACAO,0)) / 100 END ELSE 0 END))) AS VL_ICMS,            " & vbNewLine)
             ' CST '051' uses a fixed 12% instead of PER_TRIBUTACAO, so a net of 200 gives 24.
             ' Items not taxed 'T' yield NULL, which SUM skips.
             sSQL.Append(" SUM(CASE WHEN IM.COD_TRIBUTACAO = 'T' THEN CASE WHEN ISNULL(IM.COD_SITUACAO,'') = '051' THEN (IM.VLR_LIQUIDO * 12 / 100) ELSE (IM.VLR_LIQUIDO * ISNULL(IM.PER_TRIBUTACAO,0)) / 100 END END) AS VL_ICMS2,            " & vbNewLine)
@@ -337,7 +338,7 @@ Partial Public Class Comandos_ICMS_IPI
         sSQL = sSQL & "						  COD_PRODUTO = PE.COD_PRODUTO AND " & vbNewLine
         sSQL = sSQL & "						  COD_LOJA = PE.COD_LOJA AND " & vbNewLine
         sSQL = sSQL & "						  DTA_MOVIMENTACAO <= '" & sDtaEstSeguro & "' " & vbNewLine
-        sSQL = sSQL & "						  ORDER BY DTA_MOVIMENTACAO DESC),ISNULL(PE.VALOR_PMU,0) / ISNULL(PE.QTA_EMBALAGEM,0)) AS VALOR_PMU," & vbNewLine
+        sSQL = sSQL & "						  ORDER BY DTA_MOVIMENTACAO DESC),ISNULL(PE.VALOR_PMU,0) / (CASE WHEN ISNULL(PE.QTA_EMBALAGEM,0) = 0 THEN 1 ELSE ISNULL(PE.QTA_EMBALAGEM,0) END)) AS VALOR_PMU," & vbNewLine
         sSQL = sSQL & " ISNULL(PE.VALOR_PMU,0) AS VALOR_PMU1," & vbNewLine
         ' Without a matching sale operation row, the code is '500' for regime 1 or null and '060'
         ' otherwise. RegH020 uses the same expression, and the two must stay identical for their
