@@ -1418,9 +1418,9 @@ Public Class Comandos_PIS_COFINS
                       " 'C405' AS REG_C405,                                   " & vbCrLf &
                       " CONVERT(VARCHAR(10),EF.DTA_REDUCAO,112) AS DT_DOC,    " & vbCrLf &
                       " SUBSTRING(EF.NRO_REINICIO, 2,4) AS CRO,               " & vbCrLf &
-                      " EF.COO_FINAL   AS CRZ,                                " & vbCrLf &
-                      " EF.NRO_REDUCAOZ AS NUM_COO_FIN,                       " & vbCrLf &
-                      " SUM(EF.NRO_GTFINAL) AS GT_FIN,                        " & vbCrLf &
+                      " EF.NRO_REDUCAOZ AS CRZ,                               " & vbCrLf &
+                      " EF.COO_FINAL   AS NUM_COO_FIN,                        " & vbCrLf &
+                      " MAX(EF.NRO_GTFINAL) AS GT_FIN,                        " & vbCrLf &
                       " SUM(DAE.VLR_VENDA) AS VL_BRT                          " & vbCrLf &
                       " FROM TB_ECF (NOLOCK)  EF                              " & vbCrLf &
                       "  LEFT OUTER JOIN TB_DADOS_ECF DAE ON                  " & vbCrLf &
@@ -1479,7 +1479,7 @@ Public Class Comandos_PIS_COFINS
                       "  EF.COD_LOJA = DAE.COD_LOJA                     " & vbCrLf
             Regc481 = Regc481 & "LEFT OUTER JOIN TB_PIS (NOLOCK) PS ON            " & vbCrLf &
                       "  PS.COD_PIS = IM.COD_PIS And                   " & vbCrLf &
-                      "  PS.FLAG_PIS = IM.FLG_COFINS                   " & vbCrLf &
+                      "  PS.FLAG_PIS = IM.FLG_PIS                      " & vbCrLf &
                       " LEFT OUTER JOIN TB_PLANO_CONTABEIS (NOLOCK) PC ON " & vbCrLf &
                       " PC.IDE_CFOP = (SELECT TOP 1 IDE_CFOP FROM TB_CFOP WHERE COD_CFOP = IM.NRO_CFOP) AND " & vbCrLf &
                       " PC.COD_LOJA = IM.COD_LOJA " & vbCrLf &
@@ -2109,7 +2109,10 @@ Public Class Comandos_PIS_COFINS
                       " IM.STS_ITEM_MOVIMENTACAO NOT IN ('C','D') AND " & vbCrLf &
                       " IM.DTA_MOVIMENTACAO >='" & sDtaInicial & " 00:00:00' AND" & vbCrLf &
                       " IM.DTA_MOVIMENTACAO <='" & sDtaFinal & " 23:59:59' and" & vbCrLf &
-                      " IM.COD_PIS ='" & sCodPis & "'   " & vbCrLf
+                      " IM.COD_PIS ='" & sCodPis & "'   " & vbCrLf &
+                      " GROUP BY                                     " & vbCrLf &
+                      " ISNULL(IM.NRO_CFOP,''), " & vbCrLf &
+                      " ISNULL(PC.COD_CONTA_ANALITICA,'') " & vbCrLf
         Catch ex As Exception
             Return String.Empty
         End Try
@@ -2184,7 +2187,10 @@ Public Class Comandos_PIS_COFINS
                       " IM.DTA_MOVIMENTACAO <='" & sDtaFinal & " 23:59:59' AND " & vbCrLf &
                       " IM.FLG_MOVIMENTACAO IN ('V') AND                   " & vbCrLf &
                       " IM.STS_ITEM_MOVIMENTACAO NOT IN ('C','D') AND      " & vbCrLf &
-                      " OPF.COD_COFINS ='" & sCodCofins & "'              " & vbCrLf
+                      " OPF.COD_COFINS ='" & sCodCofins & "'              " & vbCrLf &
+                      " GROUP BY                                           " & vbCrLf &
+                      " ISNULL(IM.NRO_CFOP,''), " & vbCrLf &
+                      " ISNULL(PC.COD_CONTA_ANALITICA,'') " & vbCrLf
         Catch ex As Exception
             Return String.Empty
         End Try

@@ -1498,10 +1498,10 @@ Public Class EFD_PIS_COFINS
                               objAUX.FormatDec(.Item("VL_BRT").ToString, 2, True) & "|" & vbCrLf)
 
 
-                            ' NUM_COO_FIN is passed as the key for C481 and C485. PIS lines are
+                            ' CRZ, the reduction number, is the key for C481 and C485. PIS lines are
                             ' written first, then COFINS lines, under each C405.
-                            sBuilder.Append(RegC481(.Item("NUM_COO_FIN").ToString))  'Método para criar filhos
-                            sBuilder.Append(RegC485(.Item("NUM_COO_FIN").ToString))  'Método para criar filhos
+                            sBuilder.Append(RegC481(.Item("CRZ").ToString))  'Método para criar filhos
+                            sBuilder.Append(RegC485(.Item("CRZ").ToString))  'Método para criar filhos
 
                         End With
                     Next
