@@ -176,9 +176,6 @@ Public Class Comandos_SINTEGRA
             sSQL = sSQL & "		NTA.DTA_HRA_NOTA  <='" & sDataFinal & " 23:59:59' AND	  " & vbCrLf
             sSQL = sSQL & "		NTA.FLAG_OPERACAO ='S' AND " & vbCrLf
             sSQL = sSQL & "     I.FLG_MOVIMENTACAO = 'V' " & vbCrLf
-            If sForne <> String.Empty Then
-                sSQL = sSQL & " AND NTA.COD_RELACIONA NOT IN (" & sForne & ")" & vbCrLf
-            End If
 
             sSQL = sSQL & "	ORDER BY CONVERT(VARCHAR(10),NTA.DTA_EMISSAO,112) ASC	" & vbCrLf
 
@@ -977,7 +974,7 @@ Public Class Comandos_SINTEGRA
                 End If
 
                 If sForne <> String.Empty Then
-                    sSQL = sSQL & " AND NTA.COD_RELACIONA NOT IN (" & sForne & ")" & vbCrLf
+                    sSQL = sSQL & " AND (IM.FLG_MOVIMENTACAO <> 'R' OR NTA.COD_RELACIONA NOT IN (" & sForne & "))" & vbCrLf
                 End If
 
                 ' The two filters are built separately and combined below. At least one of bCompra
@@ -1188,7 +1185,7 @@ Public Class Comandos_SINTEGRA
                        "	IM.COD_LOJA ='" & sCodLoja & "' AND        " & vbCrLf & _
                        "	IM.QTD_ESTOQUE_ANTERIOR > 0 AND	          " & vbCrLf & _
                        "	IM.DTA_MOVIMENTACAO >='" & sDtaInicial & " 00:00:00'AND	 " & vbCrLf & _
-                       "	IM.DTA_MOVIMENTACAO <='" & sDtaFinal & " 23:59:00' AND	 " & vbCrLf & _
+                       "	IM.DTA_MOVIMENTACAO <='" & sDtaFinal & " 23:59:59' AND	 " & vbCrLf & _
                        "	IM.FLG_MOVIMENTACAO in ('V','R') AND	    " & vbCrLf & _
                        "	PE.STATUS_PRODUTO='A'                   	 " & vbCrLf & _
                        "	ORDER BY IM.DSC_PRODUTO  ASC	             " & vbCrLf
