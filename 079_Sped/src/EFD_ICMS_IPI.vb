@@ -333,11 +333,13 @@ Public Class EFD_ICMS_IPI
                 oShowAlert.lblMSG.Text = "Gerando Registro H005 !"
                 oShowAlert.lblMSG.Refresh()
                 oShowAlert.Refresh()
-                _sbDados.Append(RegH005(dtRegh, iRegH))
+                Dim sH005 As String = RegH005(dtRegh, iRegH)
+                _sbDados.Append(sH005)
                 Application.DoEvents()
-                ' H005 is tallied as one line even when RegH005 returned nothing because the stock
-                ' query was empty.
-                _dtItem.Rows.Add("H005", 1, "ZF1")
+                ' H005 is tallied only when RegH005 returned a line; an empty stock query gives
+                ' none.
+                Dim iH005 As Integer = If(sH005 <> String.Empty, 1, 0)
+                If iH005 > 0 Then _dtItem.Rows.Add("H005", 1, "ZF1")
 
                 ' Registro H010
                 oShowAlert.lblMSG.Text = "Gerando Registro H010 !"
@@ -358,10 +360,10 @@ Public Class EFD_ICMS_IPI
                     ' H990 counts H001, H005, each H010, each H020 and itself. With 40 items in
                     ' stock and a motive other than 01 that is 40 * 2 + 3 = 83. With motive 01 no
                     ' H020 is written, and it is 40 + 3 = 43.
-                    _sbDados.AppendLine("|H990|" & iTmp * 2 + 3 & "|")
+                    _sbDados.AppendLine("|H990|" & iTmp * 2 + 2 + iH005 & "|")
                 Else
                     _dtItem.Rows.Add("H990", 1, "ZH")
-                    _sbDados.AppendLine("|H990|" & iTmp + 3 & "|")
+                    _sbDados.AppendLine("|H990|" & iTmp + 2 + iH005 & "|")
                 End If
 
             End If
@@ -1143,7 +1145,7 @@ Public Class EFD_ICMS_IPI
                                 If (Not dtRows Is Nothing) AndAlso dtRows.Count > 0 Then
                                     sbTmp.Append(RegC190(dtRows, sMes12))
                                 Else
-                                    sbTmp.Append(RegC190(_sNota, DtaSaida))
+                                    sbTmp.Append(RegC190(_sNota, DtaSaida, sMes12))
                                 End If
 
                                 ' Each note's C100, C170 and C190 lines are built in sbTmp and
@@ -1261,13 +1263,13 @@ Public Class EFD_ICMS_IPI
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_BC_PIS").ToString, 2, True) _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("ALIQ_PIS").ToString, 2, True) _
                                             & "|" & drItemNota("QUANT_BC_PIS").ToString _
-                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("ALIQ_PIS").ToString, 2, True) _
+                                            & "|" & drItemNota("ALIQ_PIS_QUANT").ToString _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_PIS").ToString, 2, True) _
                                             & "|" & drItemNota("CST_COFINS").ToString _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_BC_COFINS").ToString, 2, True) _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("ALIQ_COFINS").ToString, 2, True) _
                                             & "|" & drItemNota("QUANT_BC_COFINS").ToString _
-                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("ALIQ_COFINS").ToString, 2, True) _
+                                            & "|" & drItemNota("ALIQ_COFINS_QUANT").ToString _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_COFINS").ToString, 2, True) _
                                             & "|" & drItemNota("COD_CTA").ToString & "|"
                         ' From 2019 on, each C170 line carries one more field, written as zero
@@ -1353,13 +1355,13 @@ Public Class EFD_ICMS_IPI
                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drX("VL_BC_PIS").ToString, 2, True) _
                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drX("ALIQ_PIS").ToString, 2, True) _
                             & "|" & drX("QUANT_BC_PIS").ToString _
-                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(drX("ALIQ_PIS").ToString, 2, True) _
+                            & "|" & drX("ALIQ_PIS_QUANT").ToString _
                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drX("VL_PIS").ToString, 2, True) _
                             & "|" & drX("CST_COFINS").ToString _
                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drX("VL_BC_COFINS").ToString, 2, True) _
                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drX("ALIQ_COFINS").ToString, 2, True) _
                             & "|" & drX("QUANT_BC_COFINS").ToString _
-                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(drX("ALIQ_COFINS").ToString, 2, True) _
+                            & "|" & drX("ALIQ_COFINS_QUANT").ToString _
                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drX("VL_COFINS").ToString, 2, True) _
                             & "|" & drX("COD_CTA").ToString & "|"
                     If oData.SToD(_sDtaInicial).Year >= 2019 Then
@@ -1388,7 +1390,7 @@ Public Class EFD_ICMS_IPI
     ''' <param name="sDtaNota">Recebe a Data da Nota</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Protected Function RegC190(ByVal sNumNota As String, ByVal sDtaNota As String) As String
+    Protected Function RegC190(ByVal sNumNota As String, ByVal sDtaNota As String, ByVal sIpi As String) As String
 
         Dim dtItemNota As New DataTable
         Dim sbRegItem As String = New String(String.Empty)
@@ -1407,13 +1409,13 @@ Public Class EFD_ICMS_IPI
                                             & "|" & drItemNota("CST_ICMS").ToString.PadLeft(3, "0"c) _
                                             & "|" & drItemNota("CFOP").ToString _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("ALIQ_ICMS").ToString, 2, True) _
-                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_OPR").ToString, 2, True) _
+                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(If(sIpi = "N", drItemNota("VL_OPR1").ToString, drItemNota("VL_OPR").ToString), 2, True) _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_BC_ICMS").ToString, 2, True) _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_ICMS2").ToString, 2, True) _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_BC_ICMS_ST").ToString, 2, True) _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_ICMS_ST").ToString, 2, True) _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_RED_BC").ToString, 2, True) _
-                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_IPI").ToString, 2, True) _
+                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(If(sIpi = "N", "0", drItemNota("VL_IPI").ToString), 2, True) _
                                             & "|" & drItemNota("COD_OBS").ToString & "|" & vbCrLf
                         drItemNota = Nothing
                     Next iCont
@@ -2449,8 +2451,7 @@ Public Class EFD_ICMS_IPI
             End If
             Return sbC850.ToString
         Catch ex As Exception
-            ' Any error here gives an empty string, and generation continues without these lines.
-            Return String.Empty
+            Throw New Exception("RegC850 -" & vbCrLf & ex.Message)
         End Try
 
     End Function
@@ -2490,7 +2491,7 @@ Public Class EFD_ICMS_IPI
             End If
             Return sbC850.ToString
         Catch ex As Exception
-            Return String.Empty
+            Throw New Exception("RegC850 (datarow)-" & vbCrLf & ex.Message)
         End Try
 
     End Function
