@@ -892,7 +892,7 @@ Public Class EFD_PIS_COFINS
 
             ' iLinha counts rows across all result sets, while _iLinha is the block total.
             If iLinha > 0 Then
-                _dtItem.Rows.Add("0500", iLinha, "L2")
+                _dtItem.Rows.Add("0500", iLinha, "J")
             End If
 
             Return sBuilder.ToString
@@ -1786,7 +1786,7 @@ Public Class EFD_PIS_COFINS
                     With drItem(iLinha)
 
                         sBuilder.Append("|" & .Item("REG_C501").ToString & "|" &
-                                            .Item("CST_COFINS").ToString & "|" &
+                                            .Item("CST_PIS").ToString & "|" &
                                             objAUX.FormatDec(.Item("VL_ITEM").ToString, 2, True) & "|" &
                                             .Item("NAT_BC_CRED").ToString & "|" &
                                             objAUX.FormatDec(.Item("VL_BC_PIS").ToString, 2, True) & "|" &
@@ -1847,7 +1847,7 @@ Public Class EFD_PIS_COFINS
                         With dtRegistro.Rows(iLinha)
 
                             sBuilder.Append("|" & .Item("REG_C501").ToString & "|" &
-                                                .Item("CST_COFINS").ToString & "|" &
+                                                .Item("CST_PIS").ToString & "|" &
                                                 objAUX.FormatDec(.Item("VL_ITEM").ToString, 2, True) & "|" &
                                                 .Item("NAT_BC_CRED").ToString & "|" &
                                                 objAUX.FormatDec(.Item("VL_BC_PIS").ToString, 2, True) & "|" &
@@ -1936,7 +1936,7 @@ Public Class EFD_PIS_COFINS
             _oComando = New Conexao.GenericCommand
             _oComando.Connection = Conexao.GenericCommand.GenericConnection()
 
-            _oComando.CommandText = Comandos_PIS_COFINS.RegC501(_sDtaInicial, _sDtaFinal, _sLoja, sNumMov, sDtMov)
+            _oComando.CommandText = Comandos_PIS_COFINS.RegC501(sNumMov, sDtMov, _sLoja, _sDtaInicial, _sDtaFinal)
             If _oAdo.GenericReadSql(dtRegistro, _oComando, "REGC505", Nothing, True) Then
 
                 If dtRegistro.Rows.Count > 0 Then
@@ -2405,9 +2405,8 @@ Public Class EFD_PIS_COFINS
             Return sBuilder.ToString
 
         Catch ex As Exception
-            ' Any error returns an empty string rather than stopping the file. Rows already added
-            ' to _iLinha and _dtItem before the error stay counted.
-            Return String.Empty
+            ' Any error stops the generation, as in the other record functions.
+            Throw New Exception("RegM400 -" & vbCrLf & ex.Message)
         End Try
 
     End Function
@@ -2455,9 +2454,8 @@ Public Class EFD_PIS_COFINS
             Return sBuilder.ToString
 
         Catch ex As Exception
-            ' Errors are swallowed here too, so a failing M410 leaves its M400 line without
-            ' children.
-            Return String.Empty
+            ' Errors stop the generation here too.
+            Throw New Exception("RegM410 -" & vbCrLf & ex.Message)
         End Try
 
     End Function
@@ -2510,9 +2508,8 @@ Public Class EFD_PIS_COFINS
 
 
         Catch ex As Exception
-            ' Same rule as M400: failures give an empty block section, and counts added before the
-            ' failure remain.
-            Return String.Empty
+            ' Same rule as M400: failures stop the generation.
+            Throw New Exception("RegM800 -" & vbCrLf & ex.Message)
         End Try
 
     End Function
@@ -2561,7 +2558,7 @@ Public Class EFD_PIS_COFINS
 
 
         Catch ex As Exception
-            Return String.Empty
+            Throw New Exception("RegM810 -" & vbCrLf & ex.Message)
         End Try
 
     End Function
