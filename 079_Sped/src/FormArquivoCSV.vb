@@ -195,7 +195,7 @@ Public Class FormArquivoCSV
                         If Not oItem Is Nothing Then
                             If oItem.SefazCodigo = "101" Then
                                 oItem.Situacao = "C"
-                            ElseIf oItem.SefazCodigo = "100" Then
+                            ElseIf oItem.SefazCodigo = "100" OrElse oItem.SefazCodigo = "150" Then
                                 oItem.Situacao = "A"
                             Else
                                 oItem.Situacao = "X"
@@ -267,7 +267,8 @@ Public Class FormArquivoCSV
                             Auxiliar.IniciaShow(oFrmAlert, "Conciliando NFCe !" & vbCrLf & (nCont + 1).ToString & " / " & nTotal.ToString, Me, 0, True)
                         End If
                         Dim oItem As NFes = Nothing
-                        Dim nIndex As Integer = opDadosArquivo.oNFCes.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO))
+                        Dim nIndex As Integer = opDadosArquivo.oNFCes.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO AndAlso (oItem1.SefazCodigo = "100" OrElse oItem1.SefazCodigo = "150" OrElse oItem1.SefazCodigo = "101")))
+                        If nIndex < 0 Then nIndex = opDadosArquivo.oNFCes.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO))
                         If nIndex > -1 Then
                             oItemBase.Situacao = "L"
                             oItem = opDadosArquivo.oNFCes.Item(nIndex)
@@ -275,7 +276,7 @@ Public Class FormArquivoCSV
                         If Not oItem Is Nothing Then
                             If oItem.SefazCodigo = "101" Then
                                 oItem.Situacao = "C"
-                            ElseIf oItem.SefazCodigo = "100" Then
+                            ElseIf oItem.SefazCodigo = "100" OrElse oItem.SefazCodigo = "150" Then
                                 oItem.Situacao = "A"
                             Else
                                 oItem.Situacao = "X"
