@@ -302,6 +302,7 @@ Public Class FormData001
                         fPvTabCtrlWrk = fCtrl
                     End If
                 Case Keys.Escape
+                    F9Button_Click(Me.F9Button, Nothing)
                     Return True
                 Case Keys.Space
                     If TypeOf fCtrl Is ComboBox Then
