@@ -15,7 +15,7 @@ Public Class FormFiltro
         Dim CNS_COLUNA As Integer = 2
 
         Try
-            If DataGrid.Columns(2).Selected = CNS_COLUNA Then F5_Click(sender, New System.EventArgs)
+            If e.ColumnIndex = CNS_COLUNA AndAlso e.RowIndex > -1 Then F5_Click(sender, New System.EventArgs)
         Catch ex As Exception
             Throw New Exception("DataGrid_CellMouseClick -" & vbCrLf & ex.Message)
         End Try
@@ -98,8 +98,8 @@ Public Class FormFiltro
             ' Clearing first makes the bound columns indexes 0 and 1, so the checkbox column added
             ' below lands at index 2, which every Cells(2) relies on.
             DataGrid.Columns.Clear()
-            ' The grid shows a copy, and F12 maps grid rows back to _objData by index, so grid row
-            ' order must match table order.
+            ' The grid shows a copy, and F12 takes each marked row from the grid's bound item, so
+            ' grid row order need not match table order.
             DataGrid.DataSource = _objData.Copy
 
             With DataGrid
@@ -181,11 +181,11 @@ Public Class FormFiltro
     Private Sub F12_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles F12.Click
 
         Try
-            ' Clone copies only the schema, and marked rows are then imported by index.
+            ' Clone copies only the schema, and marked rows are then imported from their bound items.
             _dtSel = _objData.Clone
             For nIndex As Integer = 0 To DataGrid.Rows.Count - 1
                 If DataGrid.Rows(nIndex).Cells(2).Value = True Then
-                    _dtSel.ImportRow(_objData.Rows(nIndex))
+                    _dtSel.ImportRow(CType(DataGrid.Rows(nIndex).DataBoundItem, DataRowView).Row)
                 End If
             Next
 
