@@ -254,8 +254,8 @@ Public Class FormImp001
             MessageBox.Show(Me, ex.Message, "Erro F12Button_Click", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Finally also runs after the Return statements above, so a new-record screen switches
-            ' back to edit mode on every F12 press.
-            If Not F4Button.Enabled Then
+            ' back to edit mode once a saved row has been loaded.
+            If Not F4Button.Enabled AndAlso _drTerminal IsNot Nothing Then
                 HabBotoes(True)
             End If
             F12Button.Enabled = True
@@ -673,6 +673,9 @@ Public Class FormImp001
                 End If
             Else
                 bRetorno = MessageBox.Show(Me, "Deseja Abandonar o Cadastro do Terminal?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes
+                If Not bRetorno Then
+                    bSair = False
+                End If
             End If
         Catch ex As Exception
             Throw New Exception("Verificar" & vbCrLf & ex.Message)
