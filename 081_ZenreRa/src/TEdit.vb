@@ -129,10 +129,9 @@ Partial Public Class TEdit
             Return _InputType
         End Get
         Set(ByVal value As _ITipo)
-            ' Leaving Decimal, separators are stripped before the integer conversion.
+            ' Leaving Decimal, the value is cut to its integer part before the integer conversion.
             If _InputType = _ITipo.Decimal AndAlso value <> _ITipo.Decimal Then
-                Text = Text.Replace(",", "").Replace(".", "")
-                Text = CInt(IXROVELStrToFloat(Text)).ToString
+                Text = CInt(MyTrunc(CDec(IXROVELStrToFloat(Text)))).ToString
             End If
             _InputType = value
             _FormatarDadosEntrada(1) = "S"
@@ -171,6 +170,7 @@ Partial Public Class TEdit
                     Text = "0"
                 End If
                 If _InputType = _ITipo.Decimal Then
+                    If _Decimais <= 0 Then _Decimais = 2
                     ' Decimal keeps room for the decimals and the comma, so MaxLength 17 with 2
                     ' places cuts the text to 14 characters before formatting.
                     Text = Text.PadRight(250).Substring(0, MaxLength - _Decimais - 1).Trim
@@ -249,7 +249,7 @@ Partial Public Class TEdit
                     Case Asc("C")
                         ' The whole Text is copied, not only the selection, and the TextBox's own
                         ' copy is suppressed.
-                        Windows.Forms.Clipboard.SetText(Text)
+                        If Text <> String.Empty Then Windows.Forms.Clipboard.SetText(Text)
                         e.SuppressKeyPress = True
                     Case Asc("V")
                         'VALIDAR O QUE PODE SER COLADO DENTRO DO BOX
@@ -386,7 +386,7 @@ Partial Public Class TEdit
                                     ' gives "12,04".
                                     If SelectionStart = iPosPonto Then
                                         e.SuppressKeyPress = True
-                                        SelectionStart = 2
+                                        SelectionStart = iPosPonto + 1
                                     ElseIf SelectionStart > iPosPonto Then : If SelectionStart < Text.Count Then : Dim iCurSel As Integer
                                             iCurSel = SelectionStart
                                             Text = Text.Remove(SelectionStart, 1).Insert(SelectionStart, "0")
@@ -793,7 +793,7 @@ Partial Public Class TEdit
                     _IniciarEntrada = True
                     SelectionStart = Text.IndexOf(",")
                     SelectionLength = 0
-                ElseIf SelectionLength = Text.Count Then
+                ElseIf SelectionLength = Text.Count OrElse Text.IndexOf(",") < 0 Then
                     Text = FormatDec(Text, _Decimais)
                 Else
                     ' This relies on the comma still being present. An integer part emptied by
