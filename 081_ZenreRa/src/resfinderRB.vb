@@ -60,6 +60,7 @@ Public Class TRadioButton3D
         End Get
         Set(ByVal value As Color)
             Me._unCheckedColor = value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -145,15 +146,17 @@ Public Class TRadioButton3D
                     g.Clear(Me.BackColor)
 
                     ' outer background fill 
-                    g.FillEllipse(New SolidBrush(Color.White), outer_rect)
+                    g.FillEllipse(Brushes.White, outer_rect)
 
                     ' draw drop shadow
                     If _borderColor = Color.Empty OrElse (Not Checked AndAlso _unCheckedColor = Color.Empty) Then
                         ' Raised look: a white ring, then a dark half-ring from 135° clockwise
                         ' through the top. It is drawn when no border colour is set, or when
                         ' unchecked with no unchecked colour.
-                        g.DrawEllipse(New Pen(Color.White, 1.6F), outer_rect)
-                        g.DrawArc(New Pen(SystemColors.ControlDarkDark, 1.6F), outer_rect, 135, 180)
+                        Using whitePen As New Pen(Color.White, 1.6F), darkPen As New Pen(SystemColors.ControlDarkDark, 1.6F)
+                            g.DrawEllipse(whitePen, outer_rect)
+                            g.DrawArc(darkPen, outer_rect, 135, 180)
+                        End Using
                     End If
 
                     ' draw border and background circle
@@ -177,8 +180,10 @@ Public Class TRadioButton3D
                         Dim textSize As Single = CSng((Me.Height - TextRenderer.MeasureText(Me.Text, Me.Font).Height) / 2)
                         ' The dotted focus box begins 1px above the caption and is 1px taller than
                         ' the measured text.
-                        g.DrawRectangle(New Pen(Color.Black) With {.DashStyle = DashStyle.Dot}, radio_width + 5.0F + 3.5F, CSng((Me.Height - TextRenderer.MeasureText(Me.Text, Me.Font).Height) / 2 - 1),
+                        Using focusPen As New Pen(Color.Black) With {.DashStyle = DashStyle.Dot}
+                            g.DrawRectangle(focusPen, radio_width + 5.0F + 3.5F, CSng((Me.Height - TextRenderer.MeasureText(Me.Text, Me.Font).Height) / 2 - 1),
                                                                 CSng(TextRenderer.MeasureText(Me.Text, Me.Font).Width), TextRenderer.MeasureText(Me.Text, Me.Font).Height + 1.0F)
+                        End Using
                     End If
 
                 End Using
