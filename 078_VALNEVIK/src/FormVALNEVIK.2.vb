@@ -111,6 +111,7 @@ Partial Public Class FormVALNEVIK
                             ' From here iNumDiaAtua holds the count of working days in the last 60
                             ' days, not a day of the month.
                             iNumDiaAtua = 0
+                            dtItemPedido = New DataTable
                             sDias = ado.DToS(DateAdd(DateInterval.Day, -60, CDate(Publicas.drEmpresa("DTA_FATURAMENTO"))))
                             oComadConsulta.CommandText = ClassCommand.DiasTrabalhados(ProPublicas.sCodLoja, sDias)
 
@@ -129,6 +130,7 @@ Partial Public Class FormVALNEVIK
                             ' Starts False so a failed or empty demand read leaves the run date
                             ' unsaved below. The next run then retries.
                             CalcDemanda = False
+                            dtEmpresa = New DataTable
                             oComadConsulta.CommandText = ClassCommand.Demanda(ProPublicas.sCodLoja, sDias, _oData.DToS(CDate(Publicas.drEmpresa("DTA_FATURAMENTO"))), Convert.ToInt32(sProduEspe))
                             If _adoSql.GenericReadSql(dtEmpresa, oComadConsulta, "TB_ITENS_MOVIMENTACAO", Nothing, True) Then
                                 If dtEmpresa.Rows.Count > 0 Then
