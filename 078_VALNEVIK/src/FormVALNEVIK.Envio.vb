@@ -137,9 +137,9 @@ Partial Public Class FormVALNEVIK
         Catch ex As ThreadAbortException
         Catch ex As Exception
             GravaMsg(ex.Message & " --> Integracao", False, True)
-        Finally
-            NaTela(Sub() IntegracaoTimer.Enabled = True)
         End Try
+        ' Not reached when StopThreads aborts the thread: the abort goes on past its Catch, so the timer stays off.
+        NaTela(Sub() IntegracaoTimer.Enabled = True)
     End Sub
 
     Private Sub IniciarOutrasTH()
