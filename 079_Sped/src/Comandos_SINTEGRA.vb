@@ -169,7 +169,7 @@ Public Class Comandos_SINTEGRA
             sSQL = sSQL & "	LEFT OUTER JOIN TB_CLIENTE CL ON				   " & vbCrLf
             sSQL = sSQL & "		CL.COD_CLIENTE = NTA.COD_RELACIONA		   " & vbCrLf
             sSQL = sSQL & "	LEFT OUTER JOIN TB_TERMINAL TM ON			   " & vbCrLf
-            sSQL = sSQL & "		TM.COD_TERMINAL = VD.COD_TERMINAL 		   " & vbCrLf
+            sSQL = sSQL & "		TM.COD_TERMINAL = VD.COD_TERMINAL AND TM.COD_LOJA = VD.COD_LOJA 		   " & vbCrLf
             sSQL = sSQL & "	WHERE												                    " & vbCrLf
             sSQL = sSQL & "		NTA.COD_LOJA ='" & sLoja & "' AND	      " & vbCrLf
             sSQL = sSQL & "		NTA.DTA_HRA_NOTA  >='" & sDataInicial & " 00:00:00' AND	" & vbCrLf
@@ -264,7 +264,7 @@ Public Class Comandos_SINTEGRA
             sSQL = sSQL & "	LEFT OUTER JOIN TB_CLIENTE CL ON	" & vbCrLf
             sSQL = sSQL & "		CL.COD_CLIENTE = NTA.COD_RELACIONA " & vbCrLf
             sSQL = sSQL & "	LEFT OUTER JOIN TB_TERMINAL TM ON	 " & vbCrLf
-            sSQL = sSQL & "		TM.COD_TERMINAL = VD.COD_TERMINAL  " & vbCrLf
+            sSQL = sSQL & "		TM.COD_TERMINAL = VD.COD_TERMINAL AND TM.COD_LOJA = VD.COD_LOJA  " & vbCrLf
             sSQL = sSQL & "	WHERE												     " & vbCrLf
             sSQL = sSQL & "		NTA.COD_LOJA ='" & sCodLoja & "' AND " & vbCrLf
             sSQL = sSQL & "		NTA.DTA_HRA_NOTA  >='" & sDtaInicial & " 00:00:00' AND " & vbCrLf
@@ -362,7 +362,7 @@ Public Class Comandos_SINTEGRA
             sSQL = sSQL & "	LEFT OUTER JOIN TB_CLIENTE CL ON		  " & vbCrLf
             sSQL = sSQL & "		CL.COD_CLIENTE = NTA.COD_RELACIONA " & vbCrLf
             sSQL = sSQL & "	LEFT OUTER JOIN TB_TERMINAL TM ON	  " & vbCrLf
-            sSQL = sSQL & "		TM.COD_TERMINAL = VD.COD_TERMINAL  " & vbCrLf
+            sSQL = sSQL & "		TM.COD_TERMINAL = VD.COD_TERMINAL AND TM.COD_LOJA = VD.COD_LOJA  " & vbCrLf
             sSQL = sSQL & "	WHERE												  " & vbCrLf
             sSQL = sSQL & "		NTA.COD_LOJA ='" & sCodLoja & "' AND			  " & vbCrLf
             sSQL = sSQL & "		NTA.DTA_HRA_NOTA  >='" & sDtaInicial & " 00:00:00' AND	 " & vbCrLf
@@ -475,7 +475,7 @@ Public Class Comandos_SINTEGRA
             sSQL = sSQL & "		VD.NRO_VENDA = IM.NRO_MOVIMENTACAO AND   " & vbCrLf
             sSQL = sSQL & "		VD.DTA_HRA_VENDA = IM.DTA_MOVIMENTACAO	 " & vbCrLf
             sSQL = sSQL & "	LEFT OUTER JOIN TB_TERMINAL TM ON			 " & vbCrLf
-            sSQL = sSQL & "		TM.COD_TERMINAL = VD.COD_TERMINAL 		 " & vbCrLf
+            sSQL = sSQL & "		TM.COD_TERMINAL = VD.COD_TERMINAL AND TM.COD_LOJA = VD.COD_LOJA 		 " & vbCrLf
             sSQL = sSQL & "	LEFT OUTER JOIN TB_DADOS_VENDAS(NOLOCK) DV ON " & vbCrLf
             sSQL = sSQL & "		DV.COD_LOJA = VD.COD_LOJA AND            " & vbCrLf
             sSQL = sSQL & "		DV.DTA_HRA_VENDA = VD.DTA_HRA_VENDA AND  " & vbCrLf
