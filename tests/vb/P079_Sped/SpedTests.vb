@@ -73,6 +73,40 @@ Namespace P079
         End Sub
 
         ''' <summary>
+        ''' Block H and 0190 at the edges of the period: a product (unit CX) whose only movement is a sale on the
+        ''' afternoon of the last day, which left 4 in stock, and one (unit PC, 3 in stock at 2,00) never moved,
+        ''' with no packing quantity. The stock query runs, H010 values both, and 0190 lists their units.
+        ''' </summary>
+        <Fact>
+        Public Sub IcmsIpiInventarioNasBordasDoPeriodo()
+            Using oLoja As New Escrituracao(oBanco)
+                Dim sVendido As String = "V" & oLoja.Produto.Substring(1)
+                Dim sParado As String = "P" & oLoja.Produto.Substring(1)
+                oLoja.Programa.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'ALGODAO 50G', 'CX')", "@PROD", sVendido)
+                oLoja.Programa.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'GAZE ESTERIL', 'PC')", "@PROD", sParado)
+                oLoja.Programa.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_VENDA, VALOR_PMU, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES (@LOJA, @PROD, 5, 8, 6, 1, 0, 'A')",
+                                        "@LOJA", oLoja.Loja, "@PROD", sVendido)
+                oLoja.Programa.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_VENDA, VALOR_PMU, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES (@LOJA, @PROD, 2, 4, 3, NULL, 3, 'A')",
+                                        "@LOJA", oLoja.Loja, "@PROD", sParado)
+                oLoja.Programa.Executar("INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, DSC_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, COD_TRIBUTACAO, FLG_OPERACAO, QTD_EMBALAGEM, QTD_ESTOQUE) " &
+                                        "VALUES (@LOJA, @PROD, '555', 'V', @DATA, 1, 'ALGODAO 50G', 1, 8, 8, 'F', 'S', 1, 4)",
+                                        "@LOJA", oLoja.Loja, "@PROD", sVendido, "@DATA", New Date(2026, 3, 31, 15, 0, 0))
+                Roteiro.Durante(Function() Executa(Sub() Call New EFD_ICMS_IPI().Main(Nothing, String.Empty, False)),
+                                Escrituracao.Marco(),
+                                Roteiro.Aviso("Geração de SPED ICMS/IPI:", "Gerar"),
+                                Roteiro.Aviso("Geração de Inventário:", "Compra"),
+                                Roteiro.Aviso("Motivo do Inventário:", "01"),
+                                Roteiro.Aviso("Arquivo Sped Gerado com Sucesso"))
+                Dim aLinhas As String() = oLoja.Linhas("SPED", "SPED.txt")
+                Dim aH010 = Escrituracao.Registros(aLinhas, "H010")
+                Assert.Equal({"CX", "4,000", "5,00", "20,00"}, aH010.Single(Function(r) r(2) = sVendido).Skip(3).Take(4))
+                Assert.Equal({"PC", "3,000", "2,00", "6,00"}, aH010.Single(Function(r) r(2) = sParado).Skip(3).Take(4))
+                Assert.Equal({"CX", "PC", "UN"}, Escrituracao.Registros(aLinhas, "0190").Select(Function(r) r(2)).OrderBy(Function(s) s))
+                Escrituracao.ConfereTotais(aLinhas)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' EFD-PIS/COFINS: the company (0140) and its establishment (C010) own the March note (C100)
         ''' and its item (C170); the counts close.
         ''' </summary>
@@ -126,6 +160,37 @@ Namespace P079
                 Assert.DoesNotMatch("[^\r]\n", sTexto)
                 Assert.EndsWith(ChrW(26) & vbCrLf, sTexto)
                 Assert.Equal("JOSÉ".PadRight(28), sTexto.Split({vbCrLf}, StringSplitOptions.None)(1).Substring(86, 28))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' SINTEGRA without record 74, as the test program runs it with a supplier left out: a product whose
+        ''' only movement is a sale in the last minute of the period, 5 in stock before it, has its record 75
+        ''' beside the note's product and its record 88.
+        ''' </summary>
+        <Fact>
+        Public Sub SintegraSemInventarioComFornecedorExcluido()
+            Using oLoja As New Escrituracao(oBanco)
+                Dim sVendido As String = "V" & oLoja.Produto.Substring(1)
+                oLoja.Programa.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'ALGODAO 50G', 'CX')", "@PROD", sVendido)
+                oLoja.Programa.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_VENDA, VALOR_PMU, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES (@LOJA, @PROD, 5, 8, 6, 1, 4, 'A')",
+                                        "@LOJA", oLoja.Loja, "@PROD", sVendido)
+                oLoja.Programa.Executar("INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, DSC_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, COD_TRIBUTACAO, FLG_OPERACAO, QTD_EMBALAGEM, QTD_ESTOQUE_ANTERIOR, QTD_ESTOQUE) " &
+                                        "VALUES (@LOJA, @PROD, '555', 'V', @DATA, 1, 'ALGODAO 50G', 1, 8, 8, 'F', 'S', 1, 5, 4)",
+                                        "@LOJA", oLoja.Loja, "@PROD", sVendido, "@DATA", New Date(2026, 3, 31, 23, 59, 30))
+                Roteiro.Durante(Function() Executa(Sub() Call New Sintegra().Main(Nothing, "X" & oLoja.Fornecedor.Substring(1), False)),
+                                Escrituracao.Marco(),
+                                Roteiro.Na(Of FormFiltro)(
+                                    Sub(f)
+                                        Dim oGrade = Roteiro.Controle(Of DataGridView)(f, "DataGrid")
+                                        oGrade.CurrentCell = oGrade.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("REGISTRO").Value) = "74").Cells(2)
+                                        Roteiro.Tecla(oGrade, Keys.F5)
+                                        Roteiro.Tecla(oGrade, Keys.F12)
+                                    End Sub),
+                                Roteiro.Aviso("Arquivo Sintegra Gerado com Sucesso"))
+                Dim aLinhas As String() = oLoja.Linhas("SINTEGRA", "Sintegra.txt")
+                Assert.Equal({oLoja.Produto, sVendido}, aLinhas.Where(Function(s) s.StartsWith("75")).Select(Function(s) s.Substring(18, 14).Trim))
+                Assert.Equal({sVendido}, aLinhas.Where(Function(s) s.StartsWith("88")).Select(Function(s) s.Substring(7, 14).Trim))
             End Using
         End Sub
 
