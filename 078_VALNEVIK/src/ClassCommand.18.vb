@@ -425,6 +425,10 @@ Partial Public Class ClassCommand
 
             Dim strCommand As String
 
+            sCodProduto = SqlTexto(sCodProduto)
+            sNroMovimentaca = SqlTexto(sNroMovimentaca)
+            sCodloja = SqlTexto(sCodloja)
+            sDtMovimentacao = SqlTexto(sDtMovimentacao)
 
             strCommand = " SELECT " & vbCrLf & _
                          " I.NRO_LOTE, " & vbCrLf & _

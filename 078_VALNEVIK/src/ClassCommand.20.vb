@@ -73,6 +73,11 @@ Partial Public Class ClassCommand
                                       ByVal sStsAnt As String) As String
         Dim sSql As String
         Try
+            sCodLoja = SqlTexto(sCodLoja)
+            sCodProd = SqlTexto(sCodProd)
+            sNroLote = SqlTexto(sNroLote)
+            sDtFab = SqlTexto(sDtFab)
+            sDtVenc = SqlTexto(sDtVenc)
             sSql = " UPDATE TB_LOTE SET " & vbNewLine
             If bSoma Then
                 sSql &= " QTA_LOTE = ISNULL(QTA_LOTE,0) + " & dQtaMov.ToString.Replace(",", ".") & vbNewLine
