@@ -4,25 +4,25 @@ Partial Public Class ClassCommand
         Dim strCOMMAND As String
 
         Try
-            If strTitulo.sCOD_BAIXA Is Nothing Then strTitulo.sCOD_BAIXA = String.Empty
-            If strTitulo.sCOD_BANCO Is Nothing Then strTitulo.sCOD_BANCO = String.Empty
-            If strTitulo.sCOD_CAIXA Is Nothing Then strTitulo.sCOD_CAIXA = String.Empty
-            If strTitulo.sCOD_ESTADO_TITULO Is Nothing Then strTitulo.sCOD_ESTADO_TITULO = String.Empty
-            If strTitulo.sCOD_LOJA Is Nothing Then strTitulo.sCOD_LOJA = String.Empty
+            strTitulo.sCOD_BAIXA = SqlTexto(strTitulo.sCOD_BAIXA)
+            strTitulo.sCOD_BANCO = SqlTexto(strTitulo.sCOD_BANCO)
+            strTitulo.sCOD_CAIXA = SqlTexto(strTitulo.sCOD_CAIXA)
+            strTitulo.sCOD_ESTADO_TITULO = SqlTexto(strTitulo.sCOD_ESTADO_TITULO)
+            strTitulo.sCOD_LOJA = SqlTexto(strTitulo.sCOD_LOJA)
             If strTitulo.sCOD_MOTIVO_ESTORNO Is Nothing OrElse strTitulo.sCOD_MOTIVO_ESTORNO = String.Empty Then
                 strTitulo.sCOD_MOTIVO_ESTORNO = "NULL"
             Else
                 strTitulo.sCOD_MOTIVO_ESTORNO = "'" & strTitulo.sCOD_MOTIVO_ESTORNO & "'"
             End If
-            If strTitulo.sCOD_PLANO_CONTAS Is Nothing Then strTitulo.sCOD_PLANO_CONTAS = String.Empty
-            If strTitulo.sCOD_RELACIONADO Is Nothing Then strTitulo.sCOD_RELACIONADO = String.Empty
-            If strTitulo.sCOD_SALDO Is Nothing Then strTitulo.sCOD_SALDO = String.Empty
-            If strTitulo.sCOD_TIPO_DOCUMENTO Is Nothing Then strTitulo.sCOD_TIPO_DOCUMENTO = String.Empty
-            If strTitulo.sDDD_TELEFONE Is Nothing Then strTitulo.sDDD_TELEFONE = String.Empty
-            If strTitulo.sDSC_CARTAO Is Nothing Then strTitulo.sDSC_CARTAO = String.Empty
-            If strTitulo.sDSC_OBSERVACAO Is Nothing Then strTitulo.sDSC_OBSERVACAO = String.Empty
-            If strTitulo.sDTA_EMISSAO Is Nothing Then strTitulo.sDTA_EMISSAO = String.Empty
-            If strTitulo.sDTA_HRA_MOVIMENTACAO Is Nothing Then strTitulo.sDTA_HRA_MOVIMENTACAO = String.Empty
+            strTitulo.sCOD_PLANO_CONTAS = SqlTexto(strTitulo.sCOD_PLANO_CONTAS)
+            strTitulo.sCOD_RELACIONADO = SqlTexto(strTitulo.sCOD_RELACIONADO)
+            strTitulo.sCOD_SALDO = SqlTexto(strTitulo.sCOD_SALDO)
+            strTitulo.sCOD_TIPO_DOCUMENTO = SqlTexto(strTitulo.sCOD_TIPO_DOCUMENTO)
+            strTitulo.sDDD_TELEFONE = SqlTexto(strTitulo.sDDD_TELEFONE)
+            strTitulo.sDSC_CARTAO = SqlTexto(strTitulo.sDSC_CARTAO)
+            strTitulo.sDSC_OBSERVACAO = SqlTexto(strTitulo.sDSC_OBSERVACAO)
+            strTitulo.sDTA_EMISSAO = SqlTexto(strTitulo.sDTA_EMISSAO)
+            strTitulo.sDTA_HRA_MOVIMENTACAO = SqlTexto(strTitulo.sDTA_HRA_MOVIMENTACAO)
             If strTitulo.sDTA_PAGAMENTO Is Nothing OrElse strTitulo.sDTA_PAGAMENTO = String.Empty Then
                 strTitulo.sDTA_PAGAMENTO = "NULL"
             Else
@@ -33,30 +33,30 @@ Partial Public Class ClassCommand
             Else
                 strTitulo.sDTA_PAGAMENTO_ANTERIOR = "'" & strTitulo.sDTA_PAGAMENTO_ANTERIOR & "'"
             End If
-            If strTitulo.sDTA_TITULO_FINANCEIRO Is Nothing Then strTitulo.sDTA_TITULO_FINANCEIRO = String.Empty
-            If strTitulo.sDTA_VENCIMENTO Is Nothing Then strTitulo.sDTA_VENCIMENTO = String.Empty
-            If strTitulo.sFLG_CTA Is Nothing Then strTitulo.sFLG_CTA = String.Empty
-            If strTitulo.sFLG_DATA_FIXA Is Nothing Then strTitulo.sFLG_DATA_FIXA = String.Empty
-            If strTitulo.sFLG_PAGAMENTO Is Nothing Then strTitulo.sFLG_PAGAMENTO = String.Empty
-            If strTitulo.sFLG_SERVICO Is Nothing Then strTitulo.sFLG_SERVICO = String.Empty
-            If strTitulo.sFLG_TITULO_FINANCEIRO Is Nothing Then strTitulo.sFLG_TITULO_FINANCEIRO = String.Empty
-            If strTitulo.sNRO_AGENCIA Is Nothing Then strTitulo.sNRO_AGENCIA = String.Empty
-            If strTitulo.sNRO_AUTORIZACAO Is Nothing Then strTitulo.sNRO_AUTORIZACAO = String.Empty
-            If strTitulo.sNRO_CGCPF Is Nothing Then strTitulo.sNRO_CGCPF = String.Empty
-            If strTitulo.sNRO_CHEQUE Is Nothing Then strTitulo.sNRO_CHEQUE = String.Empty
-            If strTitulo.sNRO_CONTA Is Nothing Then strTitulo.sNRO_CONTA = String.Empty
-            If strTitulo.sNRO_CONTROLE Is Nothing Then strTitulo.sNRO_CONTROLE = String.Empty
-            If strTitulo.sNRO_DOCUMENTO Is Nothing Then strTitulo.sNRO_DOCUMENTO = String.Empty
-            If strTitulo.sNRO_DOCUMENTO_PAGO Is Nothing Then strTitulo.sNRO_DOCUMENTO_PAGO = String.Empty
-            If strTitulo.sNRO_PAGAMENTO Is Nothing Then strTitulo.sNRO_PAGAMENTO = String.Empty
-            If strTitulo.sNRO_PEDIDO Is Nothing Then strTitulo.sNRO_PEDIDO = String.Empty
-            If strTitulo.sNRO_PRACA Is Nothing Then strTitulo.sNRO_PRACA = String.Empty
-            If strTitulo.sNRO_TELEFONE Is Nothing Then strTitulo.sNRO_TELEFONE = String.Empty
-            If strTitulo.sNRO_TITULO_BANCARIO Is Nothing Then strTitulo.sNRO_TITULO_BANCARIO = String.Empty
-            If strTitulo.sNRO_TITULO_FINANCEIRO Is Nothing Then strTitulo.sNRO_TITULO_FINANCEIRO = String.Empty
-            If strTitulo.sNRO_TITULO_GERADO Is Nothing Then strTitulo.sNRO_TITULO_GERADO = String.Empty
-            If strTitulo.sSTS_TITULO_FINANCEIRO Is Nothing Then strTitulo.sSTS_TITULO_FINANCEIRO = String.Empty
-            If strTitulo.sFLG_BOLETO Is Nothing Then strTitulo.sFLG_BOLETO = String.Empty
+            strTitulo.sDTA_TITULO_FINANCEIRO = SqlTexto(strTitulo.sDTA_TITULO_FINANCEIRO)
+            strTitulo.sDTA_VENCIMENTO = SqlTexto(strTitulo.sDTA_VENCIMENTO)
+            strTitulo.sFLG_CTA = SqlTexto(strTitulo.sFLG_CTA)
+            strTitulo.sFLG_DATA_FIXA = SqlTexto(strTitulo.sFLG_DATA_FIXA)
+            strTitulo.sFLG_PAGAMENTO = SqlTexto(strTitulo.sFLG_PAGAMENTO)
+            strTitulo.sFLG_SERVICO = SqlTexto(strTitulo.sFLG_SERVICO)
+            strTitulo.sFLG_TITULO_FINANCEIRO = SqlTexto(strTitulo.sFLG_TITULO_FINANCEIRO)
+            strTitulo.sNRO_AGENCIA = SqlTexto(strTitulo.sNRO_AGENCIA)
+            strTitulo.sNRO_AUTORIZACAO = SqlTexto(strTitulo.sNRO_AUTORIZACAO)
+            strTitulo.sNRO_CGCPF = SqlTexto(strTitulo.sNRO_CGCPF)
+            strTitulo.sNRO_CHEQUE = SqlTexto(strTitulo.sNRO_CHEQUE)
+            strTitulo.sNRO_CONTA = SqlTexto(strTitulo.sNRO_CONTA)
+            strTitulo.sNRO_CONTROLE = SqlTexto(strTitulo.sNRO_CONTROLE)
+            strTitulo.sNRO_DOCUMENTO = SqlTexto(strTitulo.sNRO_DOCUMENTO)
+            strTitulo.sNRO_DOCUMENTO_PAGO = SqlTexto(strTitulo.sNRO_DOCUMENTO_PAGO)
+            strTitulo.sNRO_PAGAMENTO = SqlTexto(strTitulo.sNRO_PAGAMENTO)
+            strTitulo.sNRO_PEDIDO = SqlTexto(strTitulo.sNRO_PEDIDO)
+            strTitulo.sNRO_PRACA = SqlTexto(strTitulo.sNRO_PRACA)
+            strTitulo.sNRO_TELEFONE = SqlTexto(strTitulo.sNRO_TELEFONE)
+            strTitulo.sNRO_TITULO_BANCARIO = SqlTexto(strTitulo.sNRO_TITULO_BANCARIO)
+            strTitulo.sNRO_TITULO_FINANCEIRO = SqlTexto(strTitulo.sNRO_TITULO_FINANCEIRO)
+            strTitulo.sNRO_TITULO_GERADO = SqlTexto(strTitulo.sNRO_TITULO_GERADO)
+            strTitulo.sSTS_TITULO_FINANCEIRO = SqlTexto(strTitulo.sSTS_TITULO_FINANCEIRO)
+            strTitulo.sFLG_BOLETO = SqlTexto(strTitulo.sFLG_BOLETO)
 
             strCOMMAND = " IF NOT EXISTS(SELECT NRO_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO (NOLOCK) " & vbNewLine & _
                                         "										   WHERE " & vbNewLine & _
