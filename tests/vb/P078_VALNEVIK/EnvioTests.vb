@@ -133,6 +133,40 @@ Namespace P078
         End Sub
 
         ''' <summary>
+        ''' A day whose sale takes one unit of lot L78, which the online database holds for this store and for store 0002, the
+        ''' other store's row altered last, and whose settled title carries an observation with an apostrophe: this store's lot
+        ''' goes down by the unit, the other store's stays, and the title goes up with its observation.
+        ''' </summary>
+        <Fact>
+        Public Sub LoteDaLojaETituloComApostrofoEnviados()
+            DiaNosDoisBancos()
+            Executa(P021Banco.StandIn.Loja,
+                    "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA, COD_CAIXA, COD_TERMINAL, PER_FATURA, PER_DSC_CAIXA) VALUES ('000579', '20240429 16:40:00', '0001', 'A', 8, '01', '01', 0, 0) " &
+                    "INSERT INTO TB_ITENS_MOVIMENTACAO (NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_LOJA, COD_PRODUTO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, STS_ITEM_MOVIMENTACAO, FLG_MOVIMENTACAO, QTD_EMBALAGEM, DIA_DURACAO, NRO_LOTE, DTA_VENCIMENTO, DTA_FABRICACAO) " &
+                    "VALUES ('000579', '20240429 16:40:00', '0001', '7890000000579', 1, 1, 8, 'A', 'V', 1, 0, 'L78', '20250131', '20240105') " &
+                    "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, COD_LOJA, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, STS_PAGAMENTO, IDE_SEQFIS) VALUES ('000579', '20240429 16:40:00', '0001', '01', 8, 'Q', 1) " &
+                    "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, DTA_TITULO_FINANCEIRO, COD_RELACIONADO, VLR_TITULO, VLR_PAGAMENTO, VLR_DESCONTO, VLR_ACRESCIMO, VLR_JUROS, STS_TITULO_FINANCEIRO, FLG_TITULO_FINANCEIRO, COD_LOJA, NRO_PARCELA_ATUAL, DTA_PAGAMENTO, DSC_OBSERVACAO) " &
+                    "VALUES ('79', '20240401', '000124', 20, 20, 0, 0, 0, 'Q', 'C', '0001', 1, '20240429 16:50:00', 'PAGO NA D''AJUDA')")
+            Executa(Web, "INSERT INTO TB_LOTE (NRO_LOTE, COD_PRODUTO, COD_LOJA, STATUS_LOTE, QTA_LOTE, DTA_VENCIMENTO, DTA_FABRICACAO, NRO_MOVIMENTACAO, DTA_ULT_ALTERACAO) VALUES " &
+                         "('L78', '7890000000579', '0001', 'A', 10, '20250131', '20240105', '000100', '20240401'), ('L78', '7890000000579', '0002', 'A', 10, '20250131', '20240105', '000200', '20240420')")
+            Try
+                Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, Web, Function(s) s.Contains("Envio de Venda Finalizado."))
+                With Ler(Web, "SELECT COD_LOJA, QTA_LOTE FROM TB_LOTE WHERE NRO_LOTE = 'L78' ORDER BY COD_LOJA")
+                    Assert.Equal({"0001 9", "0002 10"}, .Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString.Trim & " " & CDec(r(1)).ToString("0")).ToArray)
+                End With
+                With Ler(Web, "SELECT DSC_OBSERVACAO FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO = '79'")
+                    Assert.True(.Rows.Count = 1, sMensagens)
+                    Assert.StartsWith("PAGO NA D'AJUDA", .Rows(0)(0).ToString)
+                End With
+            Finally
+                For Each sBanco As String In {P021Banco.StandIn.Loja, Web}
+                    Executa(sBanco, "DELETE FROM TB_VENDAS WHERE NRO_VENDA = '000579' DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '000579' " &
+                                    "DELETE FROM TB_PAGAMENTOS WHERE NRO_PAGAMENTO = '000579' DELETE FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO = '79' DELETE FROM TB_LOTE WHERE NRO_LOTE = 'L78'")
+                Next
+            End Try
+        End Sub
+
+        ''' <summary>
         ''' The online database can't be reached (nothing listens on its port, held bound for the test so that no server
         ''' started beside it takes it): the cycle ends in its error, naming the connection, and sends nothing.
         ''' </summary>
