@@ -269,6 +269,54 @@ Namespace P078
         End Sub
 
         ''' <summary>
+        ''' Three servers added with F4 on the settings screen and typed through the display (Right to the next cell, Home back to the first): one with its port, one with no
+        ''' login or password, one with no port. F12 writes the complete ones to WEB.CFG in slots 1 and 2, the last with no
+        ''' port, and the screen reads both back.
+        ''' </summary>
+        <Fact>
+        Public Sub ConfiguracaoGravaOsServidoresCompletos()
+            Assert.True(oBanco.Estruturar())
+            Executa(P021Banco.StandIn.Loja,
+                    "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
+                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
+                    "IF NOT EXISTS (SELECT COD_USUARIO_SISTEMA FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'T78') " &
+                    "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES ('T78', 'TESTE', '" &
+                    objSTR.PadL(Trim(Cifra(objSTR.PadL("78787", 5, " "c))), 5, " "c) & "', 'A', 'S')")
+            Dim aGravados(3) As String, iLidos As Integer = -1
+            Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, P021Banco.StandIn.Loja, Function(s) s.Contains("Configuração de Banco Finalizada."),
+                  Menu("Configuração", "Banco de Dados"),
+                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormLogSql AndAlso Roteiro.Mostrada(f),
+                                          .Faz = Sub(f)
+                                                     Teclado.Digita(f, "T78")
+                                                     Teclado.Tecla(f, "Return")
+                                                     Teclado.Digita(f, "78787")
+                                                     Teclado.Tecla(f, "Return", "F12")
+                                                 End Sub},
+                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormConfig AndAlso Roteiro.Mostrada(f),
+                                          .Faz = Sub(f)
+                                                     Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DadosDataGridView")
+                                                     For Each aServidor As String() In {({"10.0.0.1", "WEBA", "a", "pa", "1444"}), ({"10.0.0.2", "WEBB", "", "", ""}), ({"10.0.0.3", "WEBC", "c", "pc", ""})}
+                                                         Teclado.Tecla(f, "F4")
+                                                         Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(0, oGrade.Rows.Count - 1, True))
+                                                         For iColuna As Integer = 0 To 4
+                                                             If iColuna > 0 Then Teclado.Tecla(f, "Right")
+                                                             If aServidor(iColuna) <> "" Then Teclado.Digita(f, aServidor(iColuna))
+                                                         Next
+                                                         Teclado.Tecla(f, "Home")
+                                                     Next
+                                                     Teclado.Tecla(f, "F12")
+                                                     For i As Integer = 0 To 3
+                                                         objINI.VarIni("CON", {"IP2", "BANCO2", "PORTA1", "PORTA2"}(i), aGravados(i), CurDir() & "\WEB.CFG", "R")
+                                                     Next
+                                                     iLidos = oGrade.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells("Padrao").Value) = "N")
+                                                     Teclado.Tecla(f, "F9")
+                                                 End Sub})
+            Assert.True(iLidos >= 0, sMensagens)
+            Assert.Equal({"10.0.0.3", "WEBC", "1444", ""}, aGravados)
+            Assert.Equal(2, iLidos)
+        End Sub
+
+        ''' <summary>
         ''' Relatório clicked on the window: the report screen (FormImp001) asks for the period, the store's billing day taken
         ''' with Enter on both dates, and shows that day's sales of the store (Comparativo) with the office's mark.
         ''' </summary>
