@@ -255,7 +255,7 @@ Partial Public Class FormSol001
                                 strImpFiscal.sCOD_LOJA = .Item("COD_LOJA")
                                 strImpFiscal.sCOD_IMPRESSORAS_FISCAL = .Item("COD_IMPRESSORAS_FISCAL")
                                 strImpFiscal.sDSC_IMPRESSORAS_FISCAL = .Item("DSC_IMPRESSORAS_FISCAL").ToString
-                                strImpFiscal.sDSC_COMPLEMENTO = .Item("COD_IMPRESSORAS_FISCAL").ToString
+                                strImpFiscal.sDSC_COMPLEMENTO = .Item("DSC_COMPLEMENTO").ToString
                                 strImpFiscal.sDSC_AUXILIAR = .Item("DSC_AUXILIAR").ToString
 
                                 If ClassLocal.VerificaImpFiscal(strImpFiscal) = False Then
