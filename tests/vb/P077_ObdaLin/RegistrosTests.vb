@@ -1,4 +1,6 @@
 Imports System.Data.SqlClient
+Imports System.Net
+Imports System.Net.Sockets
 Imports System.Reflection
 Imports Xunit
 
@@ -89,6 +91,46 @@ Namespace P077
 
             Assert.Equal(3D, CDec(Valor("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7782' AND COD_LOJA = '0001'")))
             Assert.Equal(0, CInt(Valor("SELECT COUNT(*) FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7781'")))
+        End Sub
+
+        ''' <summary>A fiscal printer downloaded from the head office keeps its complement in the store.</summary>
+        <Fact>
+        Public Sub ImpressoraFiscalDesceComOComplemento()
+            For Each oCn As SqlConnection In {oLocal, oWeb}
+                Executar(oCn, "DELETE FROM TB_IMPRESSORAS_FISCAL WHERE COD_IMPRESSORAS_FISCAL = 'Z'")
+            Next
+            Executar(oWeb, "INSERT INTO TB_IMPRESSORAS_FISCAL (COD_IMPRESSORAS_FISCAL, DSC_IMPRESSORAS_FISCAL, DSC_COMPLEMENTO, DSC_AUXILIAR, COD_LOJA, DTA_ULT_ALTERACAO) " &
+                           "VALUES ('Z', 'BEMATECH MP4000', 'S', '9600;8;0;0;16393', '0001', GETDATE())")
+
+            Dim sLinha As String = String.Empty
+            Assert.True(Atualizar("AtuImpressorasFiscal", sLinha, Date.Today.AddDays(-1).ToString("yyyyMMdd HH:mm:ss")), sLinha)
+
+            Assert.Equal("S", Valor("SELECT DSC_COMPLEMENTO FROM TB_IMPRESSORAS_FISCAL WHERE COD_IMPRESSORAS_FISCAL = 'Z' AND COD_LOJA = '0001'"))
+        End Sub
+
+        ''' <summary>
+        ''' A user's access rights refreshed while the online database can't be read (its connection dropped) stay in
+        ''' the store as they were; read again, the rights the head office no longer holds for the user go.
+        ''' </summary>
+        <Fact>
+        Public Sub AcessosFicamSeOOnlineCaiESaemQuandoOOnlineNaoOsTem()
+            Executar(oLocal, "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA = 'A7' DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'A7' " &
+                             "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG) VALUES ('A7', 'ANA', 'A') " &
+                             "INSERT INTO TB_ACESSOS (COD_LOJA, COD_USUARIO_SISTEMA, ID_MODULO) VALUES ('0001', 'A7', 601)")
+            Executar(oWeb, "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA = 'A7'")
+            Dim oComando As Conexao.GenericCommand = CType(GetType(ObdaLin.FormSol001).GetField("_oComandoOnline", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(oForm), Conexao.GenericCommand)
+            Dim oAcessos As MethodInfo = GetType(ObdaLin.FormSol001).GetMethod("AtuAcessos", BindingFlags.Instance Or BindingFlags.NonPublic)
+
+            Dim oFechada As Socket = P021Banco.StandIn.PortaFechada()
+            oComando.Connection = New SqlConnection("Data Source=127.0.0.1," & CType(oFechada.LocalEndPoint, IPEndPoint).Port & ";Initial Catalog=" & Online & ";User ID=sa;Password=senha;Connect Timeout=5")
+            Dim ex = Assert.Throws(Of TargetInvocationException)(Function() oAcessos.Invoke(oForm, {"A7"}))
+            Assert.StartsWith("Erro AtuAcessos", ex.InnerException.Message)
+            Assert.Equal(1, CInt(Valor("SELECT COUNT(*) FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA = 'A7'")))
+            oFechada.Close()
+
+            oComando.Connection = oWeb
+            Assert.True(CBool(oAcessos.Invoke(oForm, {"A7"})))
+            Assert.Equal(0, CInt(Valor("SELECT COUNT(*) FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA = 'A7'")))
         End Sub
 
     End Class
