@@ -999,7 +999,7 @@ Public Class EFD_ICMS_IPI
 
                     ' The IPI flag comes from online.ini. N zeroes IPI and uses VL_DOC1 as the
                     ' document total; anything else uses VL_IPI and VL_DOC. The same flag goes to
-                    ' the C170 and C190 row overloads. The test against N is case-sensitive here.
+                    ' the C170 and C190 writers. The test against N is case-sensitive here.
                     sMes12 = "N"
                     Auxiliares.Publicas.objINI.VarInis("EFD PIS/COFINS", "Empresa Contribuinte do IPI", sMes12, CurDir() & "\online.ini", "RW")
 
@@ -1127,7 +1127,7 @@ Public Class EFD_ICMS_IPI
                                     If (Not dtRows Is Nothing) AndAlso dtRows.Count > 0 Then
                                         sbTmp.Append(RegC170(dtRows, sMes12))
                                     Else
-                                        sbTmp.Append(RegC170(_sNota, DtaSaida))
+                                        sbTmp.Append(RegC170(_sNota, DtaSaida, sMes12))
                                     End If
                                 End If
 
@@ -1215,7 +1215,7 @@ Public Class EFD_ICMS_IPI
     ''' <param name="sDtaNota">Recebe a Data da Nota</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Protected Function RegC170(ByVal sNumNota As String, ByVal sDtaNota As String) As String
+    Protected Function RegC170(ByVal sNumNota As String, ByVal sDtaNota As String, ByVal sIpi As String) As String
 
         Dim dtItemNota As New DataTable
         Dim sbRegItem As String = New String(String.Empty)
@@ -1254,11 +1254,11 @@ Public Class EFD_ICMS_IPI
                                             & "|" & drItemNota("ALIQ_ST").ToString _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_ICMS_ST").ToString, 2, True) _
                                             & "|" & drItemNota("IND_APUR").ToString _
-                                            & "|" & drItemNota("CST_IPI").ToString _
+                                            & "|" & If(sIpi.ToUpper = "N", "00", drItemNota("CST_IPI").ToString) _
                                             & "|" & drItemNota("COD_ENQ").ToString _
-                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_BC_IPI").ToString, 2, True) _
-                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("ALIQ_IPI").ToString, 2, True) _
-                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_IPI").ToString, 2, True) _
+                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(If(sIpi.ToUpper = "N", "0", drItemNota("VL_BC_IPI").ToString), 2, True) _
+                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(If(sIpi.ToUpper = "N", "0", drItemNota("ALIQ_IPI").ToString), 2, True) _
+                                            & "|" & Auxiliares.Publicas.objAUX.FormatDec(If(sIpi.ToUpper = "N", "0", drItemNota("VL_IPI").ToString), 2, True) _
                                             & "|" & drItemNota("CST_PIS").ToString _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("VL_BC_PIS").ToString, 2, True) _
                                             & "|" & Auxiliares.Publicas.objAUX.FormatDec(drItemNota("ALIQ_PIS").ToString, 2, True) _
