@@ -947,7 +947,7 @@ Public Class EFD_ICMS_IPI
             End If
 
             If iTotal > 0 Then
-                _dtItem.Rows.Add("0500", iTotal, "L2")
+                _dtItem.Rows.Add("0500", iTotal, "H1")
             End If
 
             Return sbRegs.ToString
