@@ -1837,7 +1837,7 @@ Public Class EFD_PIS_COFINS
             _oComando = New Conexao.GenericCommand
             _oComando.Connection = Conexao.GenericCommand.GenericConnection()
 
-            _oComando.CommandText = Comandos_PIS_COFINS.RegC501(sNumMov, sDtMov, _sLoja, String.Empty, String.Empty)
+            _oComando.CommandText = Comandos_PIS_COFINS.RegC501(sNumMov, sDtMov, _sLoja, _sDtaInicial, _sDtaFinal)
             If _oAdo.GenericReadSql(dtRegistro, _oComando, "REGC501", Nothing, True) Then
 
                 If dtRegistro.Rows.Count > 0 Then
