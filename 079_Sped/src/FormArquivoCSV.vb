@@ -183,9 +183,10 @@ Public Class FormArquivoCSV
                         End If
                         Dim oItem As NFes = Nothing
                         ' Invoices are matched on Serie and COO only; model, date and access key
-                        ' are not compared. When the file holds the same pair twice, FindIndex
-                        ' returns the first.
-                        Dim nIndex As Integer = opDadosArquivo.oNFes.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO))
+                        ' are not compared. When the file holds the same pair twice, an authorized
+                        ' or cancelled record is taken before a rejected attempt.
+                        Dim nIndex As Integer = opDadosArquivo.oNFes.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO AndAlso (oItem1.SefazCodigo = "100" OrElse oItem1.SefazCodigo = "150" OrElse oItem1.SefazCodigo = "101")))
+                        If nIndex < 0 Then nIndex = opDadosArquivo.oNFes.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO))
                         If nIndex > -1 Then
                             ' "L" marks the base invoice as found, so the later "N" query lists
                             ' only base invoices missing from the file.
