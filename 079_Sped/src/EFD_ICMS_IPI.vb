@@ -348,14 +348,14 @@ Public Class EFD_ICMS_IPI
                 iRegH = 0
                 _sbDados.Append(RegH010(dtRegh, iRegH))
                 Application.DoEvents()
-                _dtItem.Rows.Add("H010", iRegH, "ZF2")
+                If iRegH > 0 Then _dtItem.Rows.Add("H010", iRegH, "ZF2")
 
                 Dim iTmp As Integer = iRegH
 
                 ' This test must stay identical to the one in RegH010 that decides whether H020
                 ' lines are written, or the H020 tally and H990 will not match the file.
                 If _sMotivo <> String.Empty AndAlso _sMotivo <> "01" Then
-                    _dtItem.Rows.Add("H020", iRegH, "ZF3")
+                    If iRegH > 0 Then _dtItem.Rows.Add("H020", iRegH, "ZF3")
                     _dtItem.Rows.Add("H990", 1, "ZH")
                     ' H990 counts H001, H005, each H010, each H020 and itself. With 40 items in
                     ' stock and a motive other than 01 that is 40 * 2 + 3 = 83. With motive 01 no
