@@ -62,6 +62,35 @@ Namespace P080
         End Sub
 
         ''' <summary>
+        ''' A new terminal without its description: F12 asks for it and the screen stays a new one, its
+        ''' number still open; F9 with the abandon answered No keeps the typed terminal on the screen,
+        ''' and with the description typed F12 saves it.
+        ''' </summary>
+        <Fact>
+        Public Sub TerminalNovoIncompletoFicaNaTela()
+            Dim oNovo As Func(Of Form, Boolean) = Function(f) TypeOf f Is FormImp001 AndAlso Roteiro.Mostrada(f) AndAlso Texto(f, "TerminalTextBox").Enabled
+            Abrir(Sub(oLoja)
+                  End Sub,
+                  {New Roteiro.Passo With {.Quando = oNovo,
+                                           .Faz = Sub(f)
+                                                      Texto(f, "TerminalTextBox").Text = "01"
+                                                      Roteiro.Tecla(f, Keys.F12)
+                                                  End Sub},
+                   Roteiro.Aviso("Por Favor Informe Uma Descrição Para o Terminal !"),
+                   New Roteiro.Passo With {.Quando = oNovo, .Faz = Sub(f) Roteiro.Tecla(f, Keys.F9)},
+                   Roteiro.Aviso("Deseja Abandonar o Cadastro do Terminal?", "No"),
+                   New Roteiro.Passo With {.Quando = oNovo,
+                                           .Faz = Sub(f)
+                                                      Assert.Equal("01", Texto(f, "TerminalTextBox").Text)
+                                                      Texto(f, "DescricaoTextBox").Text = "CAIXA 1"
+                                                      Roteiro.Tecla(f, Keys.F12)
+                                                  End Sub},
+                   New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormImp001 AndAlso Not Texto(f, "TerminalTextBox").Enabled,
+                                           .Faz = Sub(f) Roteiro.Tecla(f, Keys.F9)}},
+                  Sub(oLoja) Assert.Equal("CAIXA 1", oLoja.Ler("SELECT DSC_TERMINAL FROM TB_TERMINAL WHERE COD_LOJA = '0001' AND COD_TERMINAL = '01'").Rows(0)("DSC_TERMINAL")))
+        End Sub
+
+        ''' <summary>
         ''' A terminal with its ECF file: Menu Fiscal / Impressora shows its printer; the printer is
         ''' changed, with two receipt copies and text-file mode, F12 there and F12 on the terminal with
         ''' the change confirmed save them into TB_TERMINAL.
