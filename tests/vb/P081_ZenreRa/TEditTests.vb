@@ -52,6 +52,12 @@ Namespace P081
                     OnKeyUp(New KeyEventArgs(eTecla))
                 Next
             End Sub
+
+            ''' <summary>Ctrl with the key, down and up.</summary>
+            Public Sub Atalho(ByVal eTecla As Keys)
+                OnKeyDown(New KeyEventArgs(Keys.Control Or eTecla))
+                OnKeyUp(New KeyEventArgs(Keys.Control Or eTecla))
+            End Sub
         End Class
 
         <Fact>
@@ -98,6 +104,30 @@ Namespace P081
             Assert.Equal("0", oCaixa.Text)
             oCaixa.Teclar("42")
             Assert.Equal("42", oCaixa.Text)
+        End Sub
+
+        ''' <summary>
+        ''' Edits that leave a box without its comma or its text: Ctrl+C on an empty box copies
+        ''' nothing and goes on; a value whose comma was cut away is formatted again on key up; a
+        ''' decimal box turned to Integer keeps the integer part.
+        ''' </summary>
+        <Fact>
+        Public Sub CopiaVaziaVirgulaCortadaETrocaParaInteiro()
+            Dim oVazia As New Caixa(TEdit._ITipo.SomenteNumero, 0, False)
+            oVazia.Atalho(Keys.C)
+            Assert.Equal("", oVazia.Text)
+
+            Dim oCaixa As New Caixa(TEdit._ITipo.Decimal, 2, False)
+            oCaixa.Teclar("12,5")
+            oCaixa.SelectionStart = 1
+            oCaixa.SelectionLength = 3
+            oCaixa.SelectedText = ""
+            oCaixa.Atalho(Keys.X)
+            Assert.Equal("10,00", oCaixa.Text)
+
+            oCaixa.Text = "12,50"
+            oCaixa.InputType = TEdit._ITipo.Integer
+            Assert.Equal("12", oCaixa.Text)
         End Sub
 
         <Fact>
