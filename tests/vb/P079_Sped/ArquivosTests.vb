@@ -69,6 +69,50 @@ Namespace P079
             End Using
         End Sub
 
+        ''' <summary>
+        ''' EFD-PIS/COFINS' check (Crítica) against the exporter's file: a consumer invoice (NFCe 55 of
+        ''' series 1) that SEFAZ authorized out of time (code 150), after a rejected attempt of the same
+        ''' number, agrees with the store's sale, and the sale, its items and the invoice stay valid.
+        ''' </summary>
+        <Fact>
+        Public Sub CriticaAceitaNfceAutorizadaForaDePrazo()
+            ' TB_CFEC keeps a store code of four characters.
+            Dim sLoja As String = "N" & Guid.NewGuid.ToString("N").Substring(0, 3).ToUpper
+            Using oPrograma As New Programa(oBanco, sLoja)
+                Dim dVenda As New Date(2026, 3, 5, 10, 0, 0)
+                Dim sProduto As String = Guid.NewGuid.ToString("N").Substring(0, 12).ToUpper
+                oPrograma.Executar("INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, DSC_RAZAO_SOCIAL, NRO_CNPJ, FLAG_EMPRESA, UF, DTA_FATURAMENTO) VALUES (@LOJA, 'CENTRO', 'FARMACIA CENTRO LTDA', '11222333000181', 'M', 'SP', @FAT) " &
+                                   "INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, COD_UNIDADE) VALUES (@PROD, 'DIPIRONA 500MG', 'UN') " &
+                                   "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('000100', @DATA, @LOJA, 'A', 20) " &
+                                   "INSERT INTO TB_CFEC (COD_LOJA, DTA_HRA_VENDA, NRO_VENDA, NRO_SERIE, NRO_MODELO, NRO_CONTROLE, KEY_ACESSO, STS_CFEC) VALUES (@LOJA, @DATA, '000100', '001', '65', '55', '35260311222333000181650010000000551000000010', 'A') " &
+                                   "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, DSC_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, COD_TRIBUTACAO, PER_TRIBUTACAO, FLG_OPERACAO, STS_ITEM_MOVIMENTACAO) " &
+                                   "VALUES (@LOJA, @PROD, '000100', 'V', @DATA, 1, 'DIPIRONA 500MG', 2, 10, 20, 'T', 18, 'S', 'A')",
+                                   "@LOJA", sLoja, "@DATA", dVenda, "@FAT", New Date(2026, 4, 10), "@PROD", sProduto)
+                Auxiliares.Publicas.drEmpresa = oPrograma.Executar("SELECT * FROM TB_EMPRESAS WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)
+                IO.Directory.CreateDirectory(IO.Path.Combine(CurDir(), "sped"))
+                IO.File.WriteAllLines(IO.Path.Combine(CurDir(), "sped", "nfce.csv"),
+                                      {"1;65;55;1;;2026-03-05 09:58:00;;;;20,00;35260311222333000181650010000000551000000010;204;Rejeicao: Duplicidade",
+                                       "2;65;55;1;;2026-03-05 10:00:00;;;;20,00;35260311222333000181650010000000551000000010;150;Autorizado o uso da NF-e, autorizacao concedida fora de prazo"})
+                Roteiro.Durante(Function() Executa(Sub() Call New EFD_PIS_COFINS().Main(Nothing, String.Empty, False)),
+                                Escrituracao.Marco(),
+                                Roteiro.Aviso("Geração de SPED PIS/COFINS:", "Crítica"),
+                                New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormArquivoCSV AndAlso Roteiro.Mostrada(f),
+                                                        .Faz = Sub(f)
+                                                                   Roteiro.Controle(Of RadioButton)(f, "RadioButtonMigrate").Checked = True
+                                                                   Roteiro.Controle(Of Button)(f, "ButtonArquivo").PerformClick()
+                                                               End Sub},
+                                New Roteiro.Passo With {.Quando = Function(f) f.GetType.FullName.EndsWith("CommonDialog+DialogForm") AndAlso Roteiro.Mostrada(f),
+                                                        .Faz = Sub(f)
+                                                                   Teclado.Digita(f, "nfce.csv")
+                                                                   Dim oAbrir As Control = CType(f.AcceptButton, Control)
+                                                                   Teclado.Clica(oAbrir, oAbrir.ClientRectangle)
+                                                               End Sub},
+                                Roteiro.Aviso("Dados Validados com Sucesso !"))
+                Assert.Equal("A", oPrograma.Executar("SELECT STS_VENDA FROM TB_VENDAS WHERE COD_LOJA = @LOJA AND NRO_VENDA = '000100'", "@LOJA", sLoja).Rows(0)(0))
+                Assert.Equal("A", oPrograma.Executar("SELECT STS_ITEM_MOVIMENTACAO FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA AND NRO_MOVIMENTACAO = '000100'", "@LOJA", sLoja).Rows(0)(0))
+            End Using
+        End Sub
+
         ''' <summary>The menu's call (a Sub) as the function Roteiro.Durante runs.</summary>
         Private Shared Function Executa(ByVal chamada As Action) As Boolean
             chamada()
