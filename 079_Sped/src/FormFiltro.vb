@@ -119,6 +119,8 @@ Public Class FormFiltro
             DataGrid.Columns.Add(obCol)
             With DataGrid
                 .Columns(2).Width = 45
+                ' Marks change only through F5 and F6 writing Value; a click on the box itself edits nothing.
+                .Columns(2).ReadOnly = True
                 .Columns(2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomCenter
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
             End With
