@@ -44,8 +44,8 @@ Namespace P079
 
         ''' <summary>
         ''' SINTEGRA: on the record types' grid the user sorts by description (a click on its header,
-        ''' which clears the marks) and clicks the mark of the inventory (74): the file holds type 74
-        ''' and none of the notes' types.
+        ''' which clears the marks) and clicks the marks of the inventory (74) and of the EAN codes (88):
+        ''' the file holds both types and none of the notes' types.
         ''' </summary>
         <Fact>
         Public Sub SintegraComTiposEscolhidosNaGradeOrdenada()
@@ -57,13 +57,16 @@ Namespace P079
                                                                    Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DataGrid")
                                                                    Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(0, -1, False))
                                                                    Assert.NotEqual("50", oGrade.Rows(0).Cells("REGISTRO").Value)
-                                                                   Dim oLinha As DataGridViewRow = oGrade.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("REGISTRO").Value) = "74")
-                                                                   Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(2, oLinha.Index, False))
+                                                                   For Each sTipo As String In {"74", "88"}
+                                                                       Dim oLinha As DataGridViewRow = oGrade.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("REGISTRO").Value) = sTipo)
+                                                                       Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(2, oLinha.Index, False))
+                                                                   Next
                                                                    Teclado.Tecla(f, "F12")
                                                                End Sub},
                                 Roteiro.Aviso("Arquivo Sintegra Gerado com Sucesso"))
                 Dim aTipos = oLoja.Linhas("SINTEGRA", "Sintegra.txt").Where(Function(s) s <> ChrW(26)).Select(Function(s) s.Substring(0, 2)).ToArray
                 Assert.Contains("74", aTipos)
+                Assert.Contains("88", aTipos)
                 Assert.DoesNotContain("50", aTipos)
                 Assert.DoesNotContain("54", aTipos)
             End Using
