@@ -178,7 +178,7 @@ Partial Public Class Script
                       vbTab & vbTab & vbTab & "         STATUS_INVENTARIO VARCHAR(1)," & vbNewLine &
                       vbTab & vbTab & vbTab & "         TIP_INVENTARIO VARCHAR(1)," & vbNewLine &
                       vbTab & vbTab & vbTab & "         DTA_MOVIMENTACAO DATETIME," & vbNewLine &
-                      vbTab & vbTab & vbTab & "         COD_USUARIO VARCHAR(5)," & vbNewLine &
+                      vbTab & vbTab & vbTab & "         COD_USUARIO VARCHAR(10)," & vbNewLine &
                       vbTab & vbTab & vbTab & "         VLR_ESTOQUE DECIMAL(13,3)," & vbNewLine &
                       vbTab & vbTab & vbTab & "         VLR_INFORMADO DECIMAL(13,3), " & vbNewLine &
                       vbTab & vbTab & vbTab & "         DTA_ULT_ALTERACAO DATETIME, " & vbNewLine &
@@ -215,7 +215,7 @@ Partial Public Class Script
                       vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_INVENTARIO'))" & vbNewLine &
                       vbTab & "      BEGIN" & vbNewLine &
                       vbTab & "            ALTER TABLE TB_INVENTARIO" & vbNewLine &
-                      vbTab & vbTab & "            ADD COD_USUARIO VARCHAR(5)" & vbNewLine &
+                      vbTab & vbTab & "            ADD COD_USUARIO VARCHAR(10)" & vbNewLine &
                       vbTab & "      END" & vbNewLine &
                       vbTab & "      IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'VLR_ESTOQUE' AND " & vbNewLine &
                       vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_INVENTARIO'))" & vbNewLine &
@@ -264,6 +264,8 @@ Partial Public Class Script
                        vbTab & "      ALTER TABLE TB_INVENTARIO" & vbNewLine &
                        vbTab & vbTab & "      ADD CONSTRAINT TB_INVENTARIO_PK PRIMARY KEY (NRO_INVENTARIO, COD_LOJA)" & vbNewLine &
                        " END" & vbNewLine
+            ' 078's monthly snapshot records its header as user "VALNEVIK".
+            Retorno &= AlterColumnName.AlterarTamanhoColuna("TB_INVENTARIO", New List(Of AlterColumnName) From {New AlterColumnName("cod_usuario", "varchar(10)", "", "", 5, 0)})
             ' Going by the key added below, TB_INVENTARIO_PRODUTO holds one row per product per
             ' count per store. Its NRO_INVENTARIO and COD_LOJA match the key of TB_INVENTARIO, but
             ' no foreign key between the two tables is declared here. QTD_ESTOQUE and
