@@ -39,6 +39,29 @@ Namespace P078
             End Try
         End Sub
 
+        ''' <summary>
+        ''' The month's first cycle ranks the curves and leaves the month's stock snapshot on the online database under the
+        ''' program's own user, VALNEVIK, then keeps the month in MENSAL DATA so the next cycle doesn't run it again.
+        ''' </summary>
+        <Fact>
+        Public Sub InventarioMensalGravadoNoOnline()
+            DiaNosDoisBancos()
+            Const sInventarios As String = "SELECT COUNT(*) FROM TB_INVENTARIO WHERE COD_USUARIO = 'VALNEVIK' AND COD_LOJA = '0001'"
+            Dim iAntes As Integer = CInt(Ler(Web, sInventarios).Rows(0)(0))
+            Executa(P021Banco.StandIn.Loja,
+                    "DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'MENSAL' " &
+                    "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA, COD_CAIXA, COD_TERMINAL, PER_FATURA, PER_DSC_CAIXA) VALUES ('000703', '20240429 09:00:00', '0001', 'A', 10, '01', '01', 0, 0)")
+            Try
+                Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, Web, Function(s) s.Contains("Mensal Finalizado"))
+                Assert.True(CInt(Ler(Web, sInventarios).Rows(0)(0)) = iAntes + 1, sMensagens)
+                Assert.Equal("20240429", Ler(P021Banco.StandIn.Loja, "SELECT DSC_VALOR FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'MENSAL' AND DSC_CHAVE = 'DATA'").Rows(0)(0).ToString)
+            Finally
+                For Each sBanco As String In {P021Banco.StandIn.Loja, Web}
+                    Executa(sBanco, "DELETE FROM TB_VENDAS WHERE NRO_VENDA = '000703'")
+                Next
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
