@@ -375,7 +375,6 @@ Partial Public Class ClassRemota
 
                                         sProduto = New StringBuilder
 
-                                        Auxiliares.Auxiliar.FechaShow(_oMsg)
                                         _oMsg = New Auxiliares.FrmShowAlert
                                         _oMsg.Show(wTela)
 

@@ -19,12 +19,18 @@ Public Class FormFiscal
         End Try
     End Sub
 
+    ''' <summary>
+    ''' No generator is running. The pumping during Main can deliver another click on any generator's
+    ''' button; each generator disables its own, so all three enabled means none has started.
+    ''' </summary>
+    Private Function NenhumGerando() As Boolean
+        Return btn_ContribuicaoRedim.Enabled AndAlso btn_ICMS_IPIRedim.Enabled AndAlso btn_SintegraRedim.Enabled
+    End Function
+
     Private Sub btn_Contribuicao_Click(sender As Object, e As EventArgs) Handles btn_ContribuicaoRedim.Click
         Dim frm As New Sped.EFD_PIS_COFINS
         Try
-            ' The pumping during Main can deliver another click on any generator's button. Each
-            ' generator disables its own, and this check stops a second one starting on top of it.
-            If btn_ContribuicaoRedim.Enabled AndAlso btn_ICMS_IPIRedim.Enabled AndAlso btn_SintegraRedim.Enabled Then
+            If NenhumGerando() Then
                 btn_ContribuicaoRedim.Enabled = False : Timer1.Enabled = True
                 frm.Main(Me, String.Empty, False)
                 Timer1.Enabled = False
@@ -41,7 +47,7 @@ Public Class FormFiscal
     Private Sub btn_ICMS_IPI_Click(sender As Object, e As EventArgs) Handles btn_ICMS_IPIRedim.Click
         Dim frm As New Sped.EFD_ICMS_IPI
         Try
-            If btn_ICMS_IPIRedim.Enabled AndAlso btn_ContribuicaoRedim.Enabled AndAlso btn_SintegraRedim.Enabled Then
+            If NenhumGerando() Then
                 btn_ICMS_IPIRedim.Enabled = False : Timer1.Enabled = True
                 frm.Main(Me, String.Empty, False)
                 Timer1.Enabled = False
@@ -56,7 +62,7 @@ Public Class FormFiscal
     Private Sub btn_Sintegra_Click(sender As Object, e As EventArgs) Handles btn_SintegraRedim.Click
         Dim frm As New Sped.Sintegra
         Try
-            If btn_SintegraRedim.Enabled AndAlso btn_ContribuicaoRedim.Enabled AndAlso btn_ICMS_IPIRedim.Enabled Then
+            If NenhumGerando() Then
                 btn_SintegraRedim.Enabled = False : Timer1.Enabled = True
                 frm.Main(Me, String.Empty, False)
                 btn_SintegraRedim.Enabled = True : Timer1.Enabled = False

@@ -97,9 +97,10 @@ Public Class FormPBMFPVendedores
             If Me.F12Button.Enabled Then
                 Me.F9Button.Enabled = False
                 Me.F12Button.Enabled = False
-                If _sGuardaDados <> MontaDadosString() Then
+                Dim sDados As String = MontaDadosString()
+                If _sGuardaDados <> sDados Then
                     bGravando = True
-                    GravarDados()
+                    GravarDados(sDados)
                 End If
             End If
 
@@ -211,7 +212,7 @@ Public Class FormPBMFPVendedores
         End Select
     End Sub
 
-    Private Async Sub GravarDados()
+    Private Async Sub GravarDados(ByVal sDados As String)
         Dim iCont As Integer = 0
         Dim sCod As String
         Dim sNome As String
@@ -219,7 +220,6 @@ Public Class FormPBMFPVendedores
         sMsg.Mensagem("Aguarde ! Gravando Dados", 500, Nothing)
         Try
 
-            Dim sDados As String = MontaDadosString()
             Dim lLinhas As New List(Of String())
             For Each dgvLin As DataGridViewRow In Me.dgvVendedores.Rows
                 lLinhas.Add(New String() {dgvLin.Cells("COD_USUARIO_SISTEMA").Value.ToString.Trim, _
