@@ -321,31 +321,31 @@ Partial Public Class ClassCommand
         Try
 
 
-            Dim sNroTit As String = SqlTexto(strTit.sNRO_TITULO_FINANCEIRO)
-            Dim sFlgTit As String = SqlTexto(strTit.sFLG_TITULO_FINANCEIRO)
-            Dim sCodRel As String = SqlTexto(strTit.sCOD_RELACIONADO)
-            Dim sDtaPag As String = SqlTexto(strTit.sDTA_PAGAMENTO)
-            Dim sStsTit As String = SqlTexto(strTit.sSTS_TITULO_FINANCEIRO)
-            Dim sDscObs As String = SqlTexto(strTit.sDSC_OBSERVACAO)
-            Dim sCodLj As String = SqlTexto(strTit.sCOD_LOJA)
+            strTit.sNRO_TITULO_FINANCEIRO = SqlTexto(strTit.sNRO_TITULO_FINANCEIRO)
+            strTit.sFLG_TITULO_FINANCEIRO = SqlTexto(strTit.sFLG_TITULO_FINANCEIRO)
+            strTit.sCOD_RELACIONADO = SqlTexto(strTit.sCOD_RELACIONADO)
+            strTit.sDTA_PAGAMENTO = SqlTexto(strTit.sDTA_PAGAMENTO)
+            strTit.sSTS_TITULO_FINANCEIRO = SqlTexto(strTit.sSTS_TITULO_FINANCEIRO)
+            strTit.sDSC_OBSERVACAO = SqlTexto(strTit.sDSC_OBSERVACAO)
+            strTit.sCOD_LOJA = SqlTexto(strTit.sCOD_LOJA)
 
             strCommand = " IF EXISTS(SELECT NRO_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO (NOLOCK) " & vbCrLf & _
                          " WHERE " & vbCrLf & _
-                         " NRO_TITULO_FINANCEIRO = '" & sNroTit & "' AND " & vbCrLf & _
-                         " FLG_TITULO_FINANCEIRO = '" & sFlgTit & "' AND " & vbCrLf & _
-                         " COD_RELACIONADO = '" & sCodRel & "') " & vbCrLf & _
+                         " NRO_TITULO_FINANCEIRO = '" & strTit.sNRO_TITULO_FINANCEIRO & "' AND " & vbCrLf & _
+                         " FLG_TITULO_FINANCEIRO = '" & strTit.sFLG_TITULO_FINANCEIRO & "' AND " & vbCrLf & _
+                         " COD_RELACIONADO = '" & strTit.sCOD_RELACIONADO & "') " & vbCrLf & _
                          " BEGIN " & vbCrLf
 
             strCommand = strCommand & " UPDATE TB_TITULO_FINANCEIRO SET " & vbCrLf & _
-                                      " DTA_PAGAMENTO = '" & sDtaPag & "', " & vbCrLf & _
-                                      " STS_TITULO_FINANCEIRO = '" & sStsTit & "', " & vbCrLf & _
-                                      " DSC_OBSERVACAO = '" & sDscObs & "', " & vbCrLf & _
+                                      " DTA_PAGAMENTO = '" & strTit.sDTA_PAGAMENTO & "', " & vbCrLf & _
+                                      " STS_TITULO_FINANCEIRO = '" & strTit.sSTS_TITULO_FINANCEIRO & "', " & vbCrLf & _
+                                      " DSC_OBSERVACAO = '" & strTit.sDSC_OBSERVACAO & "', " & vbCrLf & _
                                       " VLR_PAGAMENTO = " & strTit.dVLR_PAGAMENTO.ToString.Replace(",", ".") & "," & vbCrLf & _
                                       " VLR_DESCONTO = " & strTit.dVLR_DESCONTO.ToString.Replace(",", ".") & "" & vbCrLf & _
                                       " WHERE " & vbCrLf & _
-                                      " NRO_TITULO_FINANCEIRO = '" & sNroTit & "' AND " & vbCrLf & _
-                                      " FLG_TITULO_FINANCEIRO = '" & sFlgTit & "' AND " & vbCrLf & _
-                                      " COD_RELACIONADO = '" & sCodRel & "' " & vbCrLf
+                                      " NRO_TITULO_FINANCEIRO = '" & strTit.sNRO_TITULO_FINANCEIRO & "' AND " & vbCrLf & _
+                                      " FLG_TITULO_FINANCEIRO = '" & strTit.sFLG_TITULO_FINANCEIRO & "' AND " & vbCrLf & _
+                                      " COD_RELACIONADO = '" & strTit.sCOD_RELACIONADO & "' " & vbCrLf
 
             strCommand = strCommand & " END " & vbCrLf
 
@@ -369,14 +369,14 @@ Partial Public Class ClassCommand
                                       " VLR_JUROS, " & vbCrLf & _
                                       " NRO_PARCELA_ATUAL) " & vbCrLf & _
                                       " VALUES( " & vbCrLf & _
-                                      "'" & sCodLj & "', " & vbCrLf & _
+                                      "'" & strTit.sCOD_LOJA & "', " & vbCrLf & _
                                       "GETDATE(), " & vbCrLf & _
-                                      "'" & sDtaPag & "', " & vbCrLf & _
-                                      "'" & sNroTit & "', " & vbCrLf & _
-                                      "'" & sFlgTit & "', " & vbCrLf & _
-                                      "'" & sCodRel & "' ," & vbCrLf & _
-                                      "'" & sStsTit & "', " & vbCrLf & _
-                                      "'" & sDscObs & " ** ', " & strTit.dVLR_PAGAMENTO.ToString.Replace(",", ".") & ", " & vbCrLf & _
+                                      "'" & strTit.sDTA_PAGAMENTO & "', " & vbCrLf & _
+                                      "'" & strTit.sNRO_TITULO_FINANCEIRO & "', " & vbCrLf & _
+                                      "'" & strTit.sFLG_TITULO_FINANCEIRO & "', " & vbCrLf & _
+                                      "'" & strTit.sCOD_RELACIONADO & "' ," & vbCrLf & _
+                                      "'" & strTit.sSTS_TITULO_FINANCEIRO & "', " & vbCrLf & _
+                                      "'" & strTit.sDSC_OBSERVACAO & " ** ', " & strTit.dVLR_PAGAMENTO.ToString.Replace(",", ".") & ", " & vbCrLf & _
                                        strTit.dVLR_PAGAMENTO.ToString.Replace(",", ".") & ", " & vbCrLf & _
                                        strTit.dVLR_DESCONTO.ToString.Replace(",", ".") & ", " & vbCrLf & _
                                        strTit.dVLR_ACRESCIMO.ToString.Replace(",", ".") & ", " & vbCrLf & _

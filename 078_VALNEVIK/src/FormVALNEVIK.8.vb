@@ -484,10 +484,7 @@ Partial Public Class FormVALNEVIK
                                         ' Header, items and prescriptions go to the database in
                                         ' one command text, each statement on its own line.
                                         _oComandoGrava.CommandText = sSQL.ToString & vbNewLine
-                                        If _adoSql.GenericExecSqlNonQuery(_oComandoGrava, True, bOk, True, True) Then
-                                            ' The buffer is also cleared after a successful write.
-                                            sSQL.Clear()
-                                        Else
+                                        If Not _adoSql.GenericExecSqlNonQuery(_oComandoGrava, True, bOk, True, True) Then
                                             Me.GravaMsg("Não Foi Possivel Gravar Orcamento " & oOrcamento.sNRO_ORCAMENTO, False, True)
                                         End If
                                     End If
