@@ -30,10 +30,10 @@ Partial Public Class Comandos_ICMS_IPI
 				   " LEFT OUTER JOIN TB_BANCO BC ON                                     " & vbCrLf &
 				   "         BC.COD_BANCO = TF.COD_BANCO                                " & vbCrLf &
 				   " WHERE                                                              " & vbCrLf &
-				   " IM.COD_LOJA ='" & Replace(sCodLoja, "'", "''") & "' AND                                " & vbCrLf &
+				   " IM.COD_LOJA ='" & SqlTexto(sCodLoja) & "' AND                                " & vbCrLf &
 				   " IM.FLG_MOVIMENTACAO ='V' AND                                       " & vbCrLf &
-				   " IM.DTA_MOVIMENTACAO >= '" & Replace(sDtaInicial, "'", "''") & " 00:00:00' AND          " & vbCrLf &
-				   " IM.DTA_MOVIMENTACAO <= '" & Replace(sDtaFinal, "'", "''") & " 23:59:59' AND            " & vbCrLf &
+				   " IM.DTA_MOVIMENTACAO >= '" & SqlTexto(sDtaInicial) & " 00:00:00' AND          " & vbCrLf &
+				   " IM.DTA_MOVIMENTACAO <= '" & SqlTexto(sDtaFinal) & " 23:59:59' AND            " & vbCrLf &
 				   " IM.STS_ITEM_MOVIMENTACAO NOT IN ('C') AND                          " & vbCrLf &
 				   " TF.FLG_SERVICO ='CA'                                               " & vbCrLf &
 				   " GROUP BY                                                           " & vbCrLf &

@@ -185,8 +185,7 @@ Public Class FormArquivoCSV
                         ' Invoices are matched on Serie and COO only; model, date and access key
                         ' are not compared. When the file holds the same pair twice, an authorized
                         ' or cancelled record is taken before a rejected attempt.
-                        Dim nIndex As Integer = opDadosArquivo.oNFes.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO AndAlso (oItem1.SefazCodigo = "100" OrElse oItem1.SefazCodigo = "150" OrElse oItem1.SefazCodigo = "101")))
-                        If nIndex < 0 Then nIndex = opDadosArquivo.oNFes.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO))
+                        Dim nIndex As Integer = IndiceNoArquivo(opDadosArquivo.oNFes, oItemBase)
                         If nIndex > -1 Then
                             ' "L" marks the base invoice as found, so the later "N" query lists
                             ' only base invoices missing from the file.
@@ -268,8 +267,7 @@ Public Class FormArquivoCSV
                             Auxiliar.IniciaShow(oFrmAlert, "Conciliando NFCe !" & vbCrLf & (nCont + 1).ToString & " / " & nTotal.ToString, Me, 0, True)
                         End If
                         Dim oItem As NFes = Nothing
-                        Dim nIndex As Integer = opDadosArquivo.oNFCes.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO AndAlso (oItem1.SefazCodigo = "100" OrElse oItem1.SefazCodigo = "150" OrElse oItem1.SefazCodigo = "101")))
-                        If nIndex < 0 Then nIndex = opDadosArquivo.oNFCes.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO))
+                        Dim nIndex As Integer = IndiceNoArquivo(opDadosArquivo.oNFCes, oItemBase)
                         If nIndex > -1 Then
                             oItemBase.Situacao = "L"
                             oItem = opDadosArquivo.oNFCes.Item(nIndex)
@@ -781,6 +779,16 @@ Public Class FormArquivoCSV
         sSQLCommand += " end" & vbCrLf &
             " " & vbCrLf
         Return sSQLCommand
+    End Function
+
+    ''' <summary>
+    ''' The file's record of a base invoice, matched on Serie and COO: an authorized (100, 150) or
+    ''' cancelled (101) record before a rejected attempt of the same pair; -1 when none matches.
+    ''' </summary>
+    Private Shared Function IndiceNoArquivo(ByVal oLista As List(Of NFes), ByVal oItemBase As NFes) As Integer
+        Dim nIndex As Integer = oLista.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO AndAlso (oItem1.SefazCodigo = "100" OrElse oItem1.SefazCodigo = "150" OrElse oItem1.SefazCodigo = "101")))
+        If nIndex < 0 Then nIndex = oLista.FindIndex(Function(oItem1) (oItem1.Serie = oItemBase.Serie AndAlso oItem1.COO = oItemBase.COO))
+        Return nIndex
     End Function
 
     ''' <summary>

@@ -157,10 +157,6 @@ Partial Public Class TEdit
                     Text = Text.PadRight(250).Substring(0, MaxLength).Trim
                     TextAlign = System.Windows.Forms.HorizontalAlignment.Right
                 ElseIf _InputType = _ITipo.Decimal Then
-                    If _Decimais <= 0 Then
-                        ' Decimal defaults to 2 places when none were set.
-                        _Decimais = 2
-                    End If
                     TextAlign = System.Windows.Forms.HorizontalAlignment.Right
                 End If
             End If
@@ -170,6 +166,7 @@ Partial Public Class TEdit
                     Text = "0"
                 End If
                 If _InputType = _ITipo.Decimal Then
+                    ' Decimal defaults to 2 places when none were set.
                     If _Decimais <= 0 Then _Decimais = 2
                     ' Decimal keeps room for the decimals and the comma, so MaxLength 17 with 2
                     ' places cuts the text to 14 characters before formatting.

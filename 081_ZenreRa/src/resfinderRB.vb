@@ -181,7 +181,7 @@ Public Class TRadioButton3D
                         ' The dotted focus box begins 1px above the caption and is 1px taller than
                         ' the measured text.
                         Using focusPen As New Pen(Color.Black) With {.DashStyle = DashStyle.Dot}
-                            g.DrawRectangle(focusPen, radio_width + 5.0F + 3.5F, CSng((Me.Height - TextRenderer.MeasureText(Me.Text, Me.Font).Height) / 2 - 1),
+                            g.DrawRectangle(focusPen, radio_width + 5.0F + 3.5F, textSize - 1,
                                                                 CSng(TextRenderer.MeasureText(Me.Text, Me.Font).Width), TextRenderer.MeasureText(Me.Text, Me.Font).Height + 1.0F)
                         End Using
                     End If
