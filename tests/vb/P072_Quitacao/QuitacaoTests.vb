@@ -317,6 +317,7 @@ Namespace P072
         <Fact>
         Public Sub VendaDivididaEmTitulosSaiDasVendasAbertas()
             Dim asLinhas As String() = Nothing
+            Dim oAltVct As Quitacao.FormAltVct = Nothing
             ' Alt+P on sale 000702, of 20,00, splits it into two titles of 10,00.
             Fechamento(Passos.Em(Of Quitacao.FormQui001)(Sub(f)
                                                              Dim dg As DataGridView = Passos.Controle(Of DataGridView)(f, "vendaDataGridView")
@@ -324,13 +325,15 @@ Namespace P072
                                                              Teclado.Envia(f, "alt+p")
                                                          End Sub),
                        Passos.Em(Of Quitacao.FormAltVct)(Sub(f)
+                                                             oAltVct = f
                                                              Passos.Controle(Of TextBox)(f, "ParcelaTextBox").Text = "2"
                                                              Passos.Clica(f, "F12Button")
                                                          End Sub),
                        Passos.Responde("Confirma Alteração da Venda 000702 Para 2 Parcelas De  R$ 10,00?", "Yes"),
                        Function(f)
-                           ' The screen once Parcela has reloaded it and closed the dialog.
-                           If Not TypeOf f Is Quitacao.FormQui001 OrElse Application.OpenForms.OfType(Of Quitacao.FormAltVct).Any Then Return False
+                           ' The screen once Parcela has reloaded it and disposed of the dialog (Mono may tick a timer
+                           ' between the dialog's end and the reload).
+                           If Not TypeOf f Is Quitacao.FormQui001 OrElse Not oAltVct.IsDisposed Then Return False
                            asLinhas = Passos.Controle(Of DataGridView)(f, "vendaDataGridView").Rows.Cast(Of DataGridViewRow).Select(Function(r) Convert.ToString(r.Cells("coluna1").Value)).ToArray
                            Passos.Clica(f, "F9Button")
                            Return True
