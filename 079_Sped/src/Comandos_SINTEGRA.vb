@@ -923,8 +923,8 @@ Public Class Comandos_SINTEGRA
         ' sSQL starts empty and the Return sits after the Try. The Catch always rethrows, so this
         ' empty value is never returned for a failure.
         Dim sSQL As String = New String("")
-        Dim sFiltroV As String = New String("")
-        Dim sFiltroC As String = New String("")
+        Dim sFiltroV As String = " 1 = 0 "
+        Dim sFiltroC As String = " 1 = 0 "
         Try
             sCodLoja = Replace(sCodLoja, "'", "''")
             sDtaInicial = Replace(sDtaInicial, "'", "''")
@@ -977,8 +977,8 @@ Public Class Comandos_SINTEGRA
                     sSQL = sSQL & " AND (IM.FLG_MOVIMENTACAO <> 'R' OR NTA.COD_RELACIONA NOT IN (" & sForne & "))" & vbCrLf
                 End If
 
-                ' The two filters are built separately and combined below. At least one of bCompra
-                ' and bVenda must be true, because the last branch joins both strings with OR.
+                ' The two filters are built separately and combined below. A filter not chosen
+                ' stays 1 = 0, so with neither bCompra nor bVenda no movement counts.
                 If bVenda = True Then
                     sFiltroV = " (IM.DTA_MOVIMENTACAO   >='" & sDtaInicial & " 00:00:00' AND  " & vbCrLf
                     sFiltroV = sFiltroV & " IM.DTA_MOVIMENTACAO   <='" & sDtaFinal & " 23:59:59' AND    	 " & vbCrLf
