@@ -73,6 +73,31 @@ Namespace P079
         End Sub
 
         ''' <summary>
+        ''' SINTEGRA with the inventory (74) and the product codes (75) marked, and neither the notes (50) nor
+        ''' the ECF sales (60): no movement counts, and record 75 lists the product of record 74, the one in stock.
+        ''' </summary>
+        <Fact>
+        Public Sub SintegraCodigosDoInventarioSemMovimentoEscolhido()
+            Using oLoja As New Escrituracao(oBanco)
+                Roteiro.Durante(Function() Executa(Sub() Call New Sintegra().Main(Nothing, String.Empty, False)),
+                                Escrituracao.Marco(),
+                                New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormFiltro AndAlso Roteiro.Mostrada(f),
+                                                        .Faz = Sub(f)
+                                                                   Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DataGrid")
+                                                                   Teclado.Tecla(f, "F6")
+                                                                   For Each oLinha As DataGridViewRow In oGrade.Rows.Cast(Of DataGridViewRow).Where(Function(r) {"74", "75"}.Contains(CStr(r.Cells("REGISTRO").Value)))
+                                                                       Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(2, oLinha.Index, False))
+                                                                   Next
+                                                                   Teclado.Tecla(f, "F12")
+                                                               End Sub},
+                                Roteiro.Aviso("Arquivo Sintegra Gerado com Sucesso"))
+                Dim aLinhas As String() = oLoja.Linhas("SINTEGRA", "Sintegra.txt")
+                Assert.Equal({"74", "75"}, aLinhas.Where(Function(s) s.StartsWith("7")).Select(Function(s) s.Substring(0, 2)))
+                Assert.Equal({oLoja.Produto}, aLinhas.Where(Function(s) s.StartsWith("75")).Select(Function(s) s.Substring(18, 14).Trim))
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' EFD-PIS/COFINS' check (Crítica) against the exporter's file: a consumer invoice (NFCe 55 of
         ''' series 1) that SEFAZ authorized out of time (code 150), after a rejected attempt of the same
         ''' number, agrees with the store's sale, and the sale, its items and the invoice stay valid.
