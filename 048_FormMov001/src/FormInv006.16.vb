@@ -14,7 +14,13 @@ Partial Public Class FormInv006
         End Try
     End Sub
 
-    Private Sub CodigoTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodigoTextBox.Validated
+    ' Mono raises Validated before the control taking the focus holds it (F9Button, clicked or through its key): the check
+    ' runs once that move is over, while the screen is still shown, as it does on Windows.
+    Private Sub CodigoTextBox_Deixado(ByVal sender As Object, ByVal e As System.EventArgs) Handles CodigoTextBox.Validated
+        BeginInvoke(New MethodInvoker(Sub() If Visible Then CodigoTextBox_Validated(sender, e)))
+    End Sub
+
+    Private Sub CodigoTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             ' Validation runs only when focus has not moved to F9Button.
             If F9Button.Focused = False Then
