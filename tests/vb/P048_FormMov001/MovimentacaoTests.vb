@@ -162,9 +162,6 @@ Namespace P048
         <Theory, InlineData(True), InlineData(False)>
         Public Sub TransferenciaParaOutraLoja(ByVal bEstoqueNoDestino As Boolean)
             Abrir(True, {Tela(Sub(f)
-                                  ' Mono validates the store field when the store list takes the focus, which Windows doesn't do.
-                                  Roteiro.Controle(Of TextBox)(f, "CodigoTextBox").CausesValidation = False
-                                  f.AutoValidate = AutoValidate.Disable
                                   Ocorrencia(f, "TRANSF SAIDA " & sLoja)
                                   Historico(f)
                                   Roteiro.Controle(Of TextBox)(f, "CodigoTextBox").Text = "BAIRRO " & sLoja
@@ -231,6 +228,17 @@ Namespace P048
         Private Sub NadaGravado(ByVal p As Programa)
             Assert.Equal(30D, Estoque(p))
             Assert.Equal(0, p.Executar("SELECT NRO_MOVIMENTACAO FROM TB_MOVIMENTACAO WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows.Count)
+        End Sub
+
+        ''' <summary>A transfer begun and left by F9 from the store field before a store is chosen: the screen closes, no store is asked for, nothing is written.</summary>
+        <Fact>
+        Public Sub TransferenciaAbandonadaPeloF9()
+            Abrir(True, {Tela(Sub(f)
+                                  Ocorrencia(f, "TRANSF SAIDA " & sLoja)
+                                  Historico(f)
+                                  Roteiro.Tecla(f, Keys.F9)
+                              End Sub)},
+                  AddressOf NadaGravado)
         End Sub
 
         ''' <summary>F12 with no product in the grid asks for one; nothing is written.</summary>
