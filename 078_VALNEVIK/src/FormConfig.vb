@@ -254,7 +254,7 @@ Public Class FormConfig
         Try
             Dim nC As Integer
             Dim nR As Integer
-            If DadosDataGridView.ColumnCount > 0 Then
+            If DadosDataGridView.CurrentCell IsNot Nothing Then
                 nC = DadosDataGridView.CurrentCell.ColumnIndex
                 nR = DadosDataGridView.CurrentRow.Index
                 With DadosDataGridView.Rows(nR)
@@ -302,7 +302,7 @@ Public Class FormConfig
             Dim nC As Integer
             Dim nR As Integer
 
-            If DadosDataGridView.ColumnCount > 0 Then
+            If DadosDataGridView.CurrentCell IsNot Nothing Then
                 If DadosDataGridView.Enabled Then
                     nC = DadosDataGridView.CurrentCell.ColumnIndex
                     nR = DadosDataGridView.CurrentRow.Index
