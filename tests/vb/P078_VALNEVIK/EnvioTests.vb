@@ -317,6 +317,46 @@ Namespace P078
         End Sub
 
         ''' <summary>
+        ''' A server added with F4 on the settings screen, its IP cell clicked and End pressed through the display (Mono moves the
+        ''' current cell onto the hidden columns, so the grid has none): the key typed then shows no box, and the IP typed after a
+        ''' click on its cell is kept.
+        ''' </summary>
+        <Fact>
+        Public Sub ConfiguracaoTeclaSemCelulaAtual()
+            Assert.True(oBanco.Estruturar())
+            Executa(P021Banco.StandIn.Loja,
+                    "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
+                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
+                    "IF NOT EXISTS (SELECT COD_USUARIO_SISTEMA FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'T78') " &
+                    "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES ('T78', 'TESTE', '" &
+                    objSTR.PadL(Trim(Cifra(objSTR.PadL("78787", 5, " "c))), 5, " "c) & "', 'A', 'S')")
+            Dim sIp As String = Nothing
+            Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, P021Banco.StandIn.Loja, Function(s) s.Contains("Configuração de Banco Finalizada."),
+                  Menu("Configuração", "Banco de Dados"),
+                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormLogSql AndAlso Roteiro.Mostrada(f),
+                                          .Faz = Sub(f)
+                                                     Teclado.Digita(f, "T78")
+                                                     Teclado.Tecla(f, "Return")
+                                                     Teclado.Digita(f, "78787")
+                                                     Teclado.Tecla(f, "Return", "F12")
+                                                 End Sub},
+                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormConfig AndAlso Roteiro.Mostrada(f),
+                                          .Faz = Sub(f)
+                                                     Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DadosDataGridView")
+                                                     Teclado.Tecla(f, "F4")
+                                                     Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(0, oGrade.Rows.Count - 1, True))
+                                                     Teclado.Tecla(f, "End")
+                                                     Teclado.Digita(f, "9")
+                                                     Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(0, oGrade.Rows.Count - 1, True))
+                                                     Teclado.Digita(f, "10.0.0.7")
+                                                     sIp = CStr(oGrade.Rows(oGrade.Rows.Count - 1).Cells("IP").Value)
+                                                     Teclado.Tecla(f, "F9")
+                                                 End Sub})
+            Assert.True(sIp IsNot Nothing, sMensagens)
+            Assert.Equal("10.0.0.7", sIp)
+        End Sub
+
+        ''' <summary>
         ''' Relatório clicked on the window: the report screen (FormImp001) asks for the period, the store's billing day taken
         ''' with Enter on both dates, and shows that day's sales of the store (Comparativo) with the office's mark.
         ''' </summary>
