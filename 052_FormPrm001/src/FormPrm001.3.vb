@@ -340,6 +340,8 @@ Partial Public Class FormPrm001
                 _oMsg.lblMSG.Text = "Aguarde"
                 _oMsg.Show(Me)
                 _oMsg.Refresh()
+                ' The grid's columns first, where none are drawn yet (a new table whose own selection was left empty).
+                VerificaCampo()
 
                 Dim CodProd As String = ""
                 Dim dtProduto As New DataTable
