@@ -116,6 +116,12 @@ Public Class FormPromoImp
 
     End Sub
 
+    ' The menu is read only (EditProgrammatically): Mono opened an editing box on a typed key or a click on the current
+    ' row all the same, which took Enter and Escape from RelDataGridView_KeyDown, so no edit begins.
+    Private Sub RelDataGridView_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles RelDataGridView.CellBeginEdit
+        e.Cancel = True
+    End Sub
+
     ''' <summary>
     ''' Gera Arquivo Texto
     ''' </summary>
