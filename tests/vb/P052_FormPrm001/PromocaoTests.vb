@@ -539,6 +539,43 @@ Namespace P052
                   Sai()}).ToArray)
         End Sub
 
+        ''' <summary>A new table whose selection was left empty: F3's Seleção brings the product picked there into the grid.</summary>
+        <Fact>
+        Public Sub SelecaoDoF3NaTabelaNovaSemProdutos()
+            Dim sCodigo As String = Nothing
+            Abrir(Nothing,
+                  NovaTabela("533").Concat({
+                  Roteiro.Na(Of FrmSel001)(Sub(f) Roteiro.Tecla(f, Keys.F9)),
+                  Tela(Sub(f) Roteiro.Tecla(f, Keys.F3)),
+                  Roteiro.Aviso("Incluir Produtos!", "Yes"),
+                  Selecao(),
+                  Tela(Sub(f)
+                           sCodigo = CStr(Grade(f).Rows(0).Cells("Codigo").Value).Trim
+                           f.Close()
+                       End Sub)}).ToArray)
+            Assert.Equal(Produto, sCodigo)
+        End Sub
+
+        ''' <summary>A key typed on the print menu opens no editing box in its grid: Enter after it still makes the text file.</summary>
+        <Fact>
+        Public Sub TeclaNoMenuDeImpressaoNaoEditaAGrade()
+            Dim sItem As String = Nothing
+            Abrir(Sub(p) Existente(p, "A"),
+                  Carrega().Concat({
+                  Tela(Sub(f) Roteiro.Tecla(f, Keys.F7)),
+                  Roteiro.Na(Of FormPrm001.FormPromoImp)(Sub(f)
+                                                             Teclado.Digita(f, "x")
+                                                             Teclado.Tecla(f, "Return")
+                                                         End Sub),
+                  Roteiro.Aviso("Gerado com Sucesso !"),
+                  Roteiro.Na(Of FormPrm001.FormPromoImp)(Sub(f)
+                                                             sItem = CStr(Roteiro.Controle(Of DataGridView)(f, "RelDataGridView").Rows(0).Cells(0).Value)
+                                                             Roteiro.Tecla(Roteiro.Controle(Of DataGridView)(f, "RelDataGridView"), Keys.Escape)
+                                                         End Sub),
+                  Tela(Sub(f) f.Close())}).ToArray)
+            Assert.Equal("Arquivo Texto", sItem)
+        End Sub
+
     End Class
 
 End Namespace
