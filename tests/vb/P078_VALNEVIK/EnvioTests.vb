@@ -224,12 +224,10 @@ Namespace P078
         End Function
 
         ''' <summary>
-        ''' Configuração → Banco de Dados clicked on the window: the login of a master user typed on the display opens the
-        ''' settings screen (FormConfig, its buttons' images from its resources); F4 adds a server, its cells clicked and
-        ''' typed through the display (the password shown as asterisks), F12 writes it to WEB.CFG, password whole, and F9 leaves.
+        ''' Configuração → Banco de Dados clicked on the window, master user T78 logged in on the display; faz plays the settings
+        ''' screen (FormConfig) and leaves it. The window's messages.
         ''' </summary>
-        <Fact>
-        Public Sub ConfiguracaoAbertaPeloMenu()
+        Private Function Configuracao(ByVal faz As Action(Of Form)) As String
             Assert.True(oBanco.Estruturar())
             Executa(P021Banco.StandIn.Loja,
                     "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
@@ -237,9 +235,7 @@ Namespace P078
                     "IF NOT EXISTS (SELECT COD_USUARIO_SISTEMA FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'T78') " &
                     "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES ('T78', 'TESTE', '" &
                     objSTR.PadL(Trim(Cifra(objSTR.PadL("78787", 5, " "c))), 5, " "c) & "', 'A', 'S')")
-            Dim bAberta As Boolean = False
-            Dim sSenha As String = Nothing, sGravada As String = String.Empty
-            Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, P021Banco.StandIn.Loja, Function(s) s.Contains("Configuração de Banco Finalizada."),
+            Return Rodar("127.0.0.1," & oBanco.Porta, P021Banco.StandIn.Loja, Function(s) s.Contains("Configuração de Banco Finalizada."),
                   Menu("Configuração", "Banco de Dados"),
                   New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormLogSql AndAlso Roteiro.Mostrada(f),
                                           .Faz = Sub(f)
@@ -248,21 +244,32 @@ Namespace P078
                                                      Teclado.Digita(f, "78787")
                                                      Teclado.Tecla(f, "Return", "F12")
                                                  End Sub},
-                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormConfig AndAlso Roteiro.Mostrada(f),
-                                          .Faz = Sub(f)
-                                                     bAberta = Roteiro.Controle(Of Button)(f, "F12Button").Image IsNot Nothing
-                                                     Teclado.Tecla(f, "F4")
-                                                     Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DadosDataGridView")
-                                                     Dim iLinha As Integer = oGrade.Rows.Count - 1
-                                                     For Each aCelula As String() In {({"IP", "10.0.0.9"}), ({"Banco", "WEB2"}), ({"Usuario", "web"}), ({"Senha", "web2pw"})}
-                                                         Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns(aCelula(0)).Index, iLinha, True))
-                                                         Teclado.Digita(f, aCelula(1))
-                                                     Next
-                                                     sSenha = CStr(oGrade.Rows(iLinha).Cells("Senha").Value)
-                                                     Teclado.Tecla(f, "F12")
-                                                     objINI.VarIni("CON", "SENHA1", sGravada, CurDir() & "\WEB.CFG", "R")
-                                                     Teclado.Tecla(f, "F9")
-                                                 End Sub})
+                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormConfig AndAlso Roteiro.Mostrada(f), .Faz = faz})
+        End Function
+
+        ''' <summary>
+        ''' Configuração → Banco de Dados clicked on the window: the login of a master user typed on the display opens the
+        ''' settings screen (FormConfig, its buttons' images from its resources); F4 adds a server, its cells clicked and
+        ''' typed through the display (the password shown as asterisks), F12 writes it to WEB.CFG, password whole, and F9 leaves.
+        ''' </summary>
+        <Fact>
+        Public Sub ConfiguracaoAbertaPeloMenu()
+            Dim bAberta As Boolean = False
+            Dim sSenha As String = Nothing, sGravada As String = String.Empty
+            Dim sMensagens As String = Configuracao(Sub(f)
+                                                        bAberta = Roteiro.Controle(Of Button)(f, "F12Button").Image IsNot Nothing
+                                                        Teclado.Tecla(f, "F4")
+                                                        Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DadosDataGridView")
+                                                        Dim iLinha As Integer = oGrade.Rows.Count - 1
+                                                        For Each aCelula As String() In {({"IP", "10.0.0.9"}), ({"Banco", "WEB2"}), ({"Usuario", "web"}), ({"Senha", "web2pw"})}
+                                                            Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns(aCelula(0)).Index, iLinha, True))
+                                                            Teclado.Digita(f, aCelula(1))
+                                                        Next
+                                                        sSenha = CStr(oGrade.Rows(iLinha).Cells("Senha").Value)
+                                                        Teclado.Tecla(f, "F12")
+                                                        objINI.VarIni("CON", "SENHA1", sGravada, CurDir() & "\WEB.CFG", "R")
+                                                        Teclado.Tecla(f, "F9")
+                                                    End Sub)
             Assert.True(bAberta, sMensagens)
             Assert.Equal("******", sSenha)
             Assert.Equal("web2pw", Cifra(objSTR.RetQuotedStr(sGravada, False)))
@@ -275,42 +282,25 @@ Namespace P078
         ''' </summary>
         <Fact>
         Public Sub ConfiguracaoGravaOsServidoresCompletos()
-            Assert.True(oBanco.Estruturar())
-            Executa(P021Banco.StandIn.Loja,
-                    "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
-                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
-                    "IF NOT EXISTS (SELECT COD_USUARIO_SISTEMA FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'T78') " &
-                    "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES ('T78', 'TESTE', '" &
-                    objSTR.PadL(Trim(Cifra(objSTR.PadL("78787", 5, " "c))), 5, " "c) & "', 'A', 'S')")
             Dim aGravados(3) As String, iLidos As Integer = -1
-            Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, P021Banco.StandIn.Loja, Function(s) s.Contains("Configuração de Banco Finalizada."),
-                  Menu("Configuração", "Banco de Dados"),
-                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormLogSql AndAlso Roteiro.Mostrada(f),
-                                          .Faz = Sub(f)
-                                                     Teclado.Digita(f, "T78")
-                                                     Teclado.Tecla(f, "Return")
-                                                     Teclado.Digita(f, "78787")
-                                                     Teclado.Tecla(f, "Return", "F12")
-                                                 End Sub},
-                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormConfig AndAlso Roteiro.Mostrada(f),
-                                          .Faz = Sub(f)
-                                                     Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DadosDataGridView")
-                                                     For Each aServidor As String() In {({"10.0.0.1", "WEBA", "a", "pa", "1444"}), ({"10.0.0.2", "WEBB", "", "", ""}), ({"10.0.0.3", "WEBC", "c", "pc", ""})}
-                                                         Teclado.Tecla(f, "F4")
-                                                         Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(0, oGrade.Rows.Count - 1, True))
-                                                         For iColuna As Integer = 0 To 4
-                                                             If iColuna > 0 Then Teclado.Tecla(f, "Right")
-                                                             If aServidor(iColuna) <> "" Then Teclado.Digita(f, aServidor(iColuna))
-                                                         Next
-                                                         Teclado.Tecla(f, "Home")
-                                                     Next
-                                                     Teclado.Tecla(f, "F12")
-                                                     For i As Integer = 0 To 3
-                                                         objINI.VarIni("CON", {"IP2", "BANCO2", "PORTA1", "PORTA2"}(i), aGravados(i), CurDir() & "\WEB.CFG", "R")
-                                                     Next
-                                                     iLidos = oGrade.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells("Padrao").Value) = "N")
-                                                     Teclado.Tecla(f, "F9")
-                                                 End Sub})
+            Dim sMensagens As String = Configuracao(Sub(f)
+                                                        Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DadosDataGridView")
+                                                        For Each aServidor As String() In {({"10.0.0.1", "WEBA", "a", "pa", "1444"}), ({"10.0.0.2", "WEBB", "", "", ""}), ({"10.0.0.3", "WEBC", "c", "pc", ""})}
+                                                            Teclado.Tecla(f, "F4")
+                                                            Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(0, oGrade.Rows.Count - 1, True))
+                                                            For iColuna As Integer = 0 To 4
+                                                                If iColuna > 0 Then Teclado.Tecla(f, "Right")
+                                                                If aServidor(iColuna) <> "" Then Teclado.Digita(f, aServidor(iColuna))
+                                                            Next
+                                                            Teclado.Tecla(f, "Home")
+                                                        Next
+                                                        Teclado.Tecla(f, "F12")
+                                                        For i As Integer = 0 To 3
+                                                            objINI.VarIni("CON", {"IP2", "BANCO2", "PORTA1", "PORTA2"}(i), aGravados(i), CurDir() & "\WEB.CFG", "R")
+                                                        Next
+                                                        iLidos = oGrade.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells("Padrao").Value) = "N")
+                                                        Teclado.Tecla(f, "F9")
+                                                    End Sub)
             Assert.True(iLidos >= 0, sMensagens)
             Assert.Equal({"10.0.0.3", "WEBC", "1444", ""}, aGravados)
             Assert.Equal(2, iLidos)
@@ -323,35 +313,18 @@ Namespace P078
         ''' </summary>
         <Fact>
         Public Sub ConfiguracaoTeclaSemCelulaAtual()
-            Assert.True(oBanco.Estruturar())
-            Executa(P021Banco.StandIn.Loja,
-                    "IF NOT EXISTS (SELECT COD_LOJA FROM TB_EMPRESAS WHERE COD_LOJA = '0001') " &
-                    "INSERT INTO TB_EMPRESAS (COD_LOJA, DSC_LOJA, FLAG_EMPRESA, UF) VALUES ('0001', 'CENTRO', 'M', 'SP') " &
-                    "IF NOT EXISTS (SELECT COD_USUARIO_SISTEMA FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'T78') " &
-                    "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, CD_SENHA, ST_REG, MASTER) VALUES ('T78', 'TESTE', '" &
-                    objSTR.PadL(Trim(Cifra(objSTR.PadL("78787", 5, " "c))), 5, " "c) & "', 'A', 'S')")
             Dim sIp As String = Nothing
-            Dim sMensagens As String = Rodar("127.0.0.1," & oBanco.Porta, P021Banco.StandIn.Loja, Function(s) s.Contains("Configuração de Banco Finalizada."),
-                  Menu("Configuração", "Banco de Dados"),
-                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormLogSql AndAlso Roteiro.Mostrada(f),
-                                          .Faz = Sub(f)
-                                                     Teclado.Digita(f, "T78")
-                                                     Teclado.Tecla(f, "Return")
-                                                     Teclado.Digita(f, "78787")
-                                                     Teclado.Tecla(f, "Return", "F12")
-                                                 End Sub},
-                  New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormConfig AndAlso Roteiro.Mostrada(f),
-                                          .Faz = Sub(f)
-                                                     Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DadosDataGridView")
-                                                     Teclado.Tecla(f, "F4")
-                                                     Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(0, oGrade.Rows.Count - 1, True))
-                                                     Teclado.Tecla(f, "End")
-                                                     Teclado.Digita(f, "9")
-                                                     Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(0, oGrade.Rows.Count - 1, True))
-                                                     Teclado.Digita(f, "10.0.0.7")
-                                                     sIp = CStr(oGrade.Rows(oGrade.Rows.Count - 1).Cells("IP").Value)
-                                                     Teclado.Tecla(f, "F9")
-                                                 End Sub})
+            Dim sMensagens As String = Configuracao(Sub(f)
+                                                        Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "DadosDataGridView")
+                                                        Teclado.Tecla(f, "F4")
+                                                        Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(0, oGrade.Rows.Count - 1, True))
+                                                        Teclado.Tecla(f, "End")
+                                                        Teclado.Digita(f, "9")
+                                                        Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(0, oGrade.Rows.Count - 1, True))
+                                                        Teclado.Digita(f, "10.0.0.7")
+                                                        sIp = CStr(oGrade.Rows(oGrade.Rows.Count - 1).Cells("IP").Value)
+                                                        Teclado.Tecla(f, "F9")
+                                                    End Sub)
             Assert.True(sIp IsNot Nothing, sMensagens)
             Assert.Equal("10.0.0.7", sIp)
         End Sub
