@@ -7,7 +7,7 @@ Imports Auxiliares
 Partial Public Class clsInvoicy
 #Region "Declarações"
 #Region "Enum"
-    ' An older set of these enums: clsInvoicy.7.vb holds the set that FormAguarde and the callers use.
+    ' An older set of these enums: clsInvoicy.Configuracao.vb holds the set that FormAguarde and the callers use.
 #If False Then
 
     ''' <summary>
