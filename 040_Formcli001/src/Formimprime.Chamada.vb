@@ -164,8 +164,8 @@ Partial Public Class Formimprime
                     ' This default is used when the setting is missing or comes back empty.
                     sAuxiliar = "50;30;20;"  ''PADRAO
 
-                    ProPublicas.Configuracao(Me, CStr("CURVAS - CLIENTES"),
-                                            CStr("VALORES"), sAuxiliar,
+                    ProPublicas.Configuracao(Me, "CURVAS - CLIENTES",
+                                            "VALORES", sAuxiliar,
                                             ProPublicas.ConfiguracaoEnum.Configuracao, String.Empty, ProPublicas.sCodLoja, Auxiliar.TipoConexao.usuario,
                                             "RW")
 
@@ -568,7 +568,7 @@ Partial Public Class Formimprime
                 oComando.Connection = GenericConnection
                 oComando.CommandText = sQuery
 
-                oAdo.GenericReadSql(dtTable, oComando, CStr("Cliente"), Nothing, True)
+                oAdo.GenericReadSql(dtTable, oComando, "Cliente", Nothing, True)
 
                 drPesquisa = dtTable.Select
 
@@ -578,7 +578,7 @@ Partial Public Class Formimprime
                     oComando.Connection = GenericConnection
                     oComando.CommandText = sQuery
 
-                    oAdo.GenericReadSql(dtTable, oComando, CStr("Cliente"), Nothing, True)
+                    oAdo.GenericReadSql(dtTable, oComando, "Cliente", Nothing, True)
 
                     drPesquisa = dtTable.Select
                 End If
@@ -591,7 +591,7 @@ Partial Public Class Formimprime
                     oComando.Connection = GenericConnection
                     oComando.CommandText = sQuery
 
-                    oAdo.GenericReadSql(dtTable, oComando, CStr("Cliente"), Nothing, True)
+                    oAdo.GenericReadSql(dtTable, oComando, "Cliente", Nothing, True)
                     drPesquisa = dtTable.Select
 
                     sQuery = sConsulta & " AND STATUS_CLIENTE = 'E' order by nome_fantasia "
@@ -599,7 +599,7 @@ Partial Public Class Formimprime
                     oComando.Connection = GenericConnection
                     oComando.CommandText = sQuery
 
-                    oAdo.GenericReadSql(dtTable, oComando, CStr("Cliente"), Nothing, True)
+                    oAdo.GenericReadSql(dtTable, oComando, "Cliente", Nothing, True)
                     drPesquisa = dtTable.Select
                 Else
                     oFuncao.Consulta(sConsulta, sGrupo, sSetor, sCliente, sSexo)
@@ -609,7 +609,7 @@ Partial Public Class Formimprime
                     oComando.Connection = GenericConnection
                     oComando.CommandText = sQuery
 
-                    oAdo.GenericReadSql(dtTable, oComando, CStr("Cliente"), Nothing, True)
+                    oAdo.GenericReadSql(dtTable, oComando, "Cliente", Nothing, True)
                     drPesquisa = dtTable.Select
                 End If
             End If
