@@ -21,7 +21,7 @@ Public Class FormAguarde
     ''' <summary>
     ''' Set fields after New, because the constructor's subStop resets the timeout and message.
     ''' </summary>
-    Public _sQuemChama As String = CStr(0)
+    Public _sQuemChama As String = "0"
 
     ''' <summary>
     ''' These values match the literals tested in Load and tmrMsg_Tick.

@@ -176,12 +176,12 @@ Partial Public Class clsInvoicy
         oXMLDestino.ide.tpNf = oXMLOrigem.infNFe.ide.tpNF
 
         If strLoja.sUF <> strCliente.sUF Then
-            oXMLDestino.ide.idDest = Auxiliares.clsEnum.ToEnumFromXmlAttrName(Of EnvioIdeIdDest)(CStr(2))
+            oXMLDestino.ide.idDest = Auxiliares.clsEnum.ToEnumFromXmlAttrName(Of EnvioIdeIdDest)("2")
         Else
-            oXMLDestino.ide.idDest = Auxiliares.clsEnum.ToEnumFromXmlAttrName(Of EnvioIdeIdDest)(CStr(1))
+            oXMLDestino.ide.idDest = Auxiliares.clsEnum.ToEnumFromXmlAttrName(Of EnvioIdeIdDest)("1")
         End If
 
-        oXMLDestino.ide.indPres = Auxiliares.clsEnum.ToEnumFromXmlAttrName(Of EnvioIdeIndPres)(CStr(1))
+        oXMLDestino.ide.indPres = Auxiliares.clsEnum.ToEnumFromXmlAttrName(Of EnvioIdeIndPres)("1")
         oXMLDestino.ide.indIntermed = EnvioIdeIndIntermed.Item0
         oXMLDestino.ide.indIntermedSpecified = True
 

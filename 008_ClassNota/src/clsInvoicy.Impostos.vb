@@ -123,7 +123,7 @@ Partial Public Class clsInvoicy
 
                         ' finNFe 4 is a return invoice. There the IPI value is also sent under
                         ' impostoDevol.
-                        If Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(oXMLDestino.ide.finNFe) = CStr(4) Then
+                        If Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(oXMLDestino.ide.finNFe) = "4" Then
                             oXMLDestino.det(iItem).impostoDevol = New Invoicy.EnvioDetItemImpostoDevol
                             oXMLDestino.det(iItem).impostoDevol.IPIDevol = New Invoicy.EnvioDetItemImpostoDevolIPIDevol
                             oXMLDestino.det(iItem).impostoDevol.pDevol = dAliq

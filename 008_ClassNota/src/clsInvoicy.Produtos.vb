@@ -42,9 +42,9 @@ Partial Public Class clsInvoicy
             oEnvio.vTroco = strDadosNota.vTroco
         Else
             If lstPagamento Is Nothing OrElse lstPagamento.Count <= 0 OrElse
-               Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oEnvio.ide.finNFe) = CStr(2) OrElse
-               Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oEnvio.ide.finNFe) = CStr(3) OrElse
-               Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oEnvio.ide.finNFe) = CStr(4) Then
+               Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oEnvio.ide.finNFe) = "2" OrElse
+               Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oEnvio.ide.finNFe) = "3" OrElse
+               Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oEnvio.ide.finNFe) = "4" Then
 
                 If Not oEnvio.pag Is Nothing Then
                     nCnt = oEnvio.pag.Count
@@ -56,7 +56,7 @@ Partial Public Class clsInvoicy
                 ' A single payment of code "90" is added. Its value is the invoice total only for
                 ' finNFe "1"; otherwise it is zero.
                 oEnvio.pag(nCnt).tPag = Auxiliares.clsEnum.ToEnumFromXmlAttrName(Of Invoicy.EnvioPagItemTPag)(90.ToString)
-                If Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oEnvio.ide.finNFe) = CStr(1) Then
+                If Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oEnvio.ide.finNFe) = "1" Then
                     ' This reads vNF as filled by PutDadosProdutosFromXML, so that method has to
                     ' run first.
                     oEnvio.pag(nCnt).vPag = Auxiliares.Publicas.objAUX.FormatDec(oEnvio.total.ICMStot.vNF.Arredondar, 2, True)
@@ -138,8 +138,8 @@ Partial Public Class clsInvoicy
 
                     ' For finNFe 2 and 3, indTot is set to 0, so the item value does not add into
                     ' the invoice total.
-                    If Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oXMLDestino.ide.finNFe) = CStr(2) OrElse
-                       Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oXMLDestino.ide.finNFe) = CStr(3) Then
+                    If Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oXMLDestino.ide.finNFe) = "2" OrElse
+                       Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oXMLDestino.ide.finNFe) = "3" Then
 
                         oXMLDestino.det(i).prod.indTot = Invoicy.EnvioDetItemProdIndTot.Item0
                     Else
@@ -154,8 +154,8 @@ Partial Public Class clsInvoicy
 
                     ' The fiscal codes are only checked for finNFe 1 and 4. A short CFOP (under 4
                     ' characters), CEST (under 2) or NCM (under 8) stops the whole invoice.
-                    If Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oXMLDestino.ide.finNFe) = CStr(1) OrElse
-                       Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oXMLDestino.ide.finNFe) = CStr(4) Then
+                    If Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oXMLDestino.ide.finNFe) = "1" OrElse
+                       Auxiliares.clsEnum.ToNameXmlAttrNameFromEnum(Of Invoicy.EnvioIdeFinNFe)(oXMLDestino.ide.finNFe) = "4" Then
 
                         If String.IsNullOrEmpty(oXMLDestino.det(i).prod.CFOP) OrElse
                            oXMLDestino.det(i).prod.CFOP.Count < 4 Then
