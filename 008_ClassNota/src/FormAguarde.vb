@@ -7,7 +7,7 @@ Public Class FormAguarde
     ''' Read only by subStop, so a change in Load affects the interval only after the next subStop.
     ''' </summary>
     Private _iTimerInterval As Integer = 100
-    Private _sTpMsg As String = "0"
+    Private _sTpMsg As String = strTipoMensagem.strFixo
     Public _dtInicio As Date
     Public _iTimeOut As Integer = -1
     Public _sMsgPadrao As String = String.Empty
@@ -24,7 +24,7 @@ Public Class FormAguarde
     Public _sQuemChama As String = "0"
 
     ''' <summary>
-    ''' These values match the literals tested in Load and tmrMsg_Tick.
+    ''' The values of sTpMsg, tested in Load and tmrMsg_Tick.
     ''' </summary>
     Public Structure strTipoMensagem
         Public Const strFixo As String = "0"
@@ -116,7 +116,7 @@ Public Class FormAguarde
     Private Sub FormAguarde_Load(sender As Object, e As EventArgs) Handles Me.Load
         KeyPreview = True
         _bShow = False
-        If _sTpMsg = "3" Then
+        If _sTpMsg = strTipoMensagem.strPisca Then
             _iTimerInterval = 500
         End If
         Display(_sMsgPadrao)
@@ -149,21 +149,21 @@ Public Class FormAguarde
                 Exit Sub
             End If
             Select Case _sTpMsg
-                Case "0"
+                Case strTipoMensagem.strFixo
                     lblMsg.Visible = True
                     Display(_sMsgPadrao)
-                Case "1"
+                Case strTipoMensagem.strHoras
                     lblMsg.Visible = True
                     Display("(" & Int(dSegundos).ToString() & ") " & _sMsgPadrao)
-                Case "2"
+                Case strTipoMensagem.strRegressivo
                     lblMsg.Visible = True
                     Dim tsRestante As TimeSpan = _dtInicio - Date.Now
                     Display(tsRestante.ToString("hh\:mm\:ss") & Environment.NewLine & _sMsgPadrao)
-                Case "3"
+                Case strTipoMensagem.strPisca
                     Display(_sMsgPadrao)
                     lblMsg.Visible = Not lblMsg.Visible
                     tmrMsg.Interval = 500
-                Case "4"
+                Case strTipoMensagem.strPiscaSemMsgDefault
                     lblMsg.Visible = Not lblMsg.Visible
                     tmrMsg.Interval = 500
                 Case Else
