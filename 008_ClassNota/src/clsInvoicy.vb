@@ -436,8 +436,7 @@ Partial Public Class clsInvoicy
 
     Public Shared Function IsConector(enumIntegracaoTipo As enumIntegracao) As Boolean
         ' Only ConectorInvoicy and ConectorInvoicySS count as connectors.
-        Dim bRetorno As Boolean = EnumExtensions.IsAny(Of enumIntegracao)(enumIntegracaoTipo, New enumIntegracao() {enumIntegracao.ConectorInvoicy, enumIntegracao.ConectorInvoicySS})
-        Return bRetorno
+        Return EnumExtensions.IsAny(Of enumIntegracao)(enumIntegracaoTipo, New enumIntegracao() {enumIntegracao.ConectorInvoicy, enumIntegracao.ConectorInvoicySS})
     End Function
 
     Friend Shared Sub LimparMensagens(ByRef strResposta As ClassPublicas.strResposta)
