@@ -83,7 +83,7 @@ Partial Public Class FormPagamentoPix
                             _sLog &= "- ADICIONOU FORMA DE PAGAMENTO" & vbCrLf
                         End If
                     End If
-                    AtualizaCampo(sender, 1)
+                    AtualizaCampo(sender, MeioPagamento.Dinheiro)
                     VerificaFocusDown(FormPagamentoPix.MeioPagamento.Dinheiro)
                 Case "CHEQUETEXTBOX"
                     _sLog &= "SELECIONOU TIPO DE PAGAMENTO CHEQUE" & vbCrLf
@@ -144,7 +144,7 @@ Partial Public Class FormPagamentoPix
                         Next
                         _sLog &= "- REMOVEU INFORMAÇOES DO PAGAMENTO" & vbCrLf
                     End If
-                    AtualizaCampo(sender, 2)
+                    AtualizaCampo(sender, MeioPagamento.Cheque)
                     VerificaFocusDown(FormPagamentoPix.MeioPagamento.Cheque)
                 Case "CARTAOTEXTBOX"
                     _sLog &= "SELECIONOU TIPO DE PAGAMENTO CARTAO" & vbCrLf
@@ -212,7 +212,7 @@ Partial Public Class FormPagamentoPix
                         Next
                         _sLog &= "- SOMA PGT " & CStr(dValor) & vbCrLf
                     End If
-                    AtualizaCampo(sender, 3)
+                    AtualizaCampo(sender, MeioPagamento.Cartao)
                     VerificaFocusDown(FormPagamentoPix.MeioPagamento.Cartao)
                 Case "CARTAOONTEXTBOX"
                     Dim posPagto As Integer = 0, dValorCartao As Decimal, oParamet As clsVenderCartao,
@@ -336,7 +336,7 @@ Partial Public Class FormPagamentoPix
                                                             sCodSisAdm, sCodEcf, "0,00", String.Empty, String.Empty, String.Empty, String.Empty, String.Empty})
                         End If
                     End If
-                    AtualizaCampo(sender, 6)
+                    AtualizaCampo(sender, MeioPagamento.TEF)
                     VerificaFocusDown(MeioPagamento.TEF)
                 Case "PRAZOTEXTBOX"
                     _sLog &= "SELECIONOU TIPO DE PAGAMENTO PRAZO" & vbCrLf
@@ -655,7 +655,7 @@ Partial Public Class FormPagamentoPix
                                                                 String.Empty, String.Empty, String.Empty, String.Empty, String.Empty})
                         End If
                     End If
-                    AtualizaCampo(sender, 5)
+                    AtualizaCampo(sender, MeioPagamento.Outros)
                     VerificaFocusDown(FormPagamentoPix.MeioPagamento.Outros)
                 Case "PIXTEXTBOX"
                     _sLog &= "SELECIONOU TIPO DE PAGAMENTO PIX" & vbCrLf
@@ -693,7 +693,7 @@ Partial Public Class FormPagamentoPix
                             End If
                         End If
                     End If
-                    AtualizaCampo(sender, 12)
+                    AtualizaCampo(sender, MeioPagamento.PIX)
                     VerificaFocusDown(FormPagamentoPix.MeioPagamento.PIX)
             End Select
             _sLog &= "---------------------------------------" & vbCrLf

@@ -210,7 +210,7 @@ Partial Public Class FormPagamentoPix
                         _dtPagamento.Rows.Add(MeioPagamento.Outros.GetHashCode, objAUX.FormatDec(_strPbm.dValorPbm, ProPublicas.iCasasVlr), "Q", String.Empty,
                                               String.Empty, "0,00", String.Empty, String.Empty, String.Empty,
                                               String.Empty, String.Empty)
-                        Call AtualizaCampo(OutrosTextBox, 5)
+                        Call AtualizaCampo(OutrosTextBox, MeioPagamento.Outros)
 
                     End If
 
