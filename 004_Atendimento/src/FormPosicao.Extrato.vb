@@ -8,7 +8,7 @@ Partial Public Class FormPosicao
 
     Private Sub F2Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles F2Button.Click
 
-        Dim dsRetailViewer As DataTable = New DataTable
+        Dim dsExtratoVenda As DataTable = New DataTable
         Dim dsAberFech As DataTable = New DataTable
 
         Dim sExtrato As String = (New [String](String.Empty))
@@ -42,7 +42,7 @@ Partial Public Class FormPosicao
 
                     _oComando.CommandText = ComandoClass.SelectExtratoVenda(Almevik.ProPublicas.sCodLoja, CaixaLabel.Text.Trim,
                                                              _oData.CToS(frmFiltro.InicioMaskedTextBox.Text), _oData.CToS(frmFiltro.FinalMaskedTextBox.Text))
-                    _oAdo.GenericReadSql(dsRetailViewer, _oComando, "TB_CAIXA")
+                    _oAdo.GenericReadSql(dsExtratoVenda, _oComando, "TB_CAIXA")
 
                     _oComando.CommandText = ComandoClass.SelectAberturaFechamentoCx(Almevik.ProPublicas.sCodLoja, CaixaLabel.Text.Trim,
                                                              _oData.CToS(frmFiltro.InicioMaskedTextBox.Text), _oData.CToS(frmFiltro.FinalMaskedTextBox.Text))
@@ -51,7 +51,7 @@ Partial Public Class FormPosicao
 
                     ' Only the sales rows decide whether anything is printed; the opening and
                     ' closing rows may be empty.
-                    If dsRetailViewer.Rows.Count > 0 Then
+                    If dsExtratoVenda.Rows.Count > 0 Then
 
                         Select Case Trim(_drTerminal.Item(("COD_IMPRESSORA_FISCAL")).ToString)
                             ' Code "0" is the non-fiscal printer, and a terminal flagged "S"
@@ -59,9 +59,9 @@ Partial Public Class FormPosicao
                             Case "0"
                                 ' impressora não fiscal
                                 If _drCaixa.Item(("FLG_TIPO_TERMINAL")).ToString.ToUpper.Trim = "S" Then
-                                    ExtratoSAT(dsRetailViewer, dsAberFech, CaixaLabel.Text.Trim)
+                                    ExtratoSAT(dsExtratoVenda, dsAberFech, CaixaLabel.Text.Trim)
                                 Else
-                                    sExtrato = Extrato(dsRetailViewer, dsAberFech, CaixaLabel.Text.Trim, "|")
+                                    sExtrato = Extrato(dsExtratoVenda, dsAberFech, CaixaLabel.Text.Trim, "|")
 
                                     If Not sExtrato.Trim = String.Empty Then
                                         ImpressoraFiscal.Nfce.oTela = Me
@@ -77,7 +77,7 @@ Partial Public Class FormPosicao
                             Case "M", "N"
                                 ' These printers take the statement with vbNewLine as line
                                 ' separator, while the other paths use "|".
-                                sExtrato = Extrato(dsRetailViewer, dsAberFech, CaixaLabel.Text.Trim, vbNewLine)
+                                sExtrato = Extrato(dsExtratoVenda, dsAberFech, CaixaLabel.Text.Trim, vbNewLine)
 
                                 If sExtrato = String.Empty Then
                                     Exit Select
@@ -91,7 +91,7 @@ Partial Public Class FormPosicao
                                 ' _bEcf is set.
                                 If _bEcf Then
 
-                                    sExtrato = Extrato(dsRetailViewer, dsAberFech, CaixaLabel.Text.Trim, "|")
+                                    sExtrato = Extrato(dsExtratoVenda, dsAberFech, CaixaLabel.Text.Trim, "|")
 
                                     If sExtrato.Trim <> String.Empty Then
 
@@ -123,7 +123,7 @@ Partial Public Class FormPosicao
                                                     ' string is compared with numbers, so a non-numeric
                                                     ' value throws and ends in the Catch. Codes not
                                                     ' listed leave sMeioPgto empty.
-                                                    Select Case dsRetailViewer.Rows(0).Item(("COD_MEIO_PAGAMENTO")).ToString
+                                                    Select Case dsExtratoVenda.Rows(0).Item(("COD_MEIO_PAGAMENTO")).ToString
                                                         Case 1 : sMeioPgto = "DINHEIRO"
                                                         Case 9, 10, 11 : sMeioPgto = "PRAZO"
                                                         Case 2 : sMeioPgto = "CHEQUE"
@@ -134,10 +134,10 @@ Partial Public Class FormPosicao
                                                     ' Date, movement number and value also come from the
                                                     ' first row only, recorded as type "RG".
                                                     FuncoesClass.GravaCupom(Almevik.ProPublicas.sCodLoja, _drCaixa.Item("COD_TERMINAL").ToString,
-                                                                            _oData.DToST(dsRetailViewer.Rows(0).Item("DTA_ATUAL"), False),
-                                                                            "RG", sMeioPgto, dsRetailViewer.Rows(0).Item("NRO_MOVCAIXA").ToString,
-                                                                            dsRetailViewer.Rows(0).Item("DATA"), NumCupom.sCOO, NumCupom.sCCF, NumCupom.sCDC, NumCupom.sGRG,
-                                                                            NumCupom.sGNF, "N", 0, Convert.ToDecimal(dsRetailViewer.Rows(0).Item("VLR_MOVCAIXA")))
+                                                                            _oData.DToST(dsExtratoVenda.Rows(0).Item("DTA_ATUAL"), False),
+                                                                            "RG", sMeioPgto, dsExtratoVenda.Rows(0).Item("NRO_MOVCAIXA").ToString,
+                                                                            dsExtratoVenda.Rows(0).Item("DATA"), NumCupom.sCOO, NumCupom.sCCF, NumCupom.sCDC, NumCupom.sGRG,
+                                                                            NumCupom.sGNF, "N", 0, Convert.ToDecimal(dsExtratoVenda.Rows(0).Item("VLR_MOVCAIXA")))
 
                                                 End If
                                             End If

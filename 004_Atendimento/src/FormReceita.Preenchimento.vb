@@ -90,14 +90,14 @@ Partial Public Class FormReceita
     Private Sub PreencheReceita(ByRef icount As Integer)
         Dim dr As DataRow
         Dim _dt As New DataTable
-        Dim beTb As Boolean
+        Dim bAchou As Boolean
 
         Try
 
             dr = _dtReceita.Rows(icount)
             With dr
                 CRTextBox.Text = .Item("NRO_CRM")
-                PreencheCR(beTb)
+                PreencheCR(bAchou)
 
                 NroTextBox.Text = Trim(.Item("NRO_IMOVEL").ToString)
                 BairroTextBox.Text = Trim(.Item("BAIRRO").ToString)
