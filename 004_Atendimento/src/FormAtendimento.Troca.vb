@@ -472,7 +472,7 @@ Partial Public Class FormAtendimento
                     Next
 
                     ' The queued updates run even for a key whose copy the user gave up on.
-                    If CStr(sbUpdate.ToString) <> String.Empty Then
+                    If sbUpdate.ToString <> String.Empty Then
                         oCommand.CommandText = sbUpdate.ToString
                         _oAdo.GenericExecSqlNonQuery(oCommand, True, False, True, True)
                     End If

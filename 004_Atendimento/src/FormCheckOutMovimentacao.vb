@@ -228,7 +228,6 @@ Partial Public Class FormCheckOut
                     ' 30.00 and 60.00 to pay later.
                     dPago = CDec(LiquidoLabel.Text)
                     dDsc = dTotal - dPago
-                    dPago = CDec(dPago)
 
                     ' With no qualifying rows dTotal is 0, this division throws and the Catch
                     ' returns False.

@@ -35,7 +35,7 @@ Partial Public Class FormPosicao
     ''' runs the fiscal reports on ECF terminals, records the partial closing and leaves the screen.
     ''' </summary>
     Private Sub F3Button_Click(sender As Object, e As EventArgs) Handles F3Button.Click
-        Dim sIdDevice As String = New String(CStr(String.Empty))
+        Dim sIdDevice As String = New String(String.Empty)
         Dim dtTotaliza As New DataTable
         ' sFechamento marks that at least one withdrawal ran, so the till data must be reloaded.
         ' bSaida3 marks a negative balance, which blocks every later withdrawal and the closing
@@ -349,7 +349,7 @@ Partial Public Class FormPosicao
         Dim oLog As New FormLogSql
 
         Dim sResposta As Boolean
-        Dim sCoduser As String = New String(CStr(String.Empty))
+        Dim sCoduser As String = New String(String.Empty)
 
         Try
             If F4Button.Enabled = True Then
@@ -372,7 +372,7 @@ Partial Public Class FormPosicao
                     ' _drUsuario.
                     If oLog._bF9 = True Then
                         sResposta = False
-                        sCoduser = CStr(String.Empty)
+                        sCoduser = String.Empty
                     Else
                         ' A successful login alone is not enough; only master or total access
                         ' opens the parameters.

@@ -280,9 +280,9 @@ Partial Public Class FuncoesClass
 
         Dim FormAutorizacao As New FormLogSql
 
-        Dim sUsuario As New String(CStr(String.Empty))
-        Dim sCodigo As New String(CStr(String.Empty))
-        Dim sFlgTipo As New String(CStr(String.Empty))
+        Dim sUsuario As New String(String.Empty)
+        Dim sCodigo As New String(String.Empty)
+        Dim sFlgTipo As New String(String.Empty)
         Dim bRetorno As New Boolean
 
         Try
@@ -541,7 +541,7 @@ Partial Public Class FuncoesClass
     Public Shared Function ConectarRemoto(ByRef oComando As GenericCommand, Optional ByRef bOnline As Boolean = False) As Boolean
         Dim oServerLocal As Server = Nothing
         Dim frmShow As New FrmShowAlert
-        Dim sTipoBanco As String = New String(CStr(String.Empty))
+        Dim sTipoBanco As String = New String(String.Empty)
 
         Try
             With frmShow

@@ -46,8 +46,8 @@ Partial Public Class FuncoesClass
                                              ByVal sVendedor As String,
                                              ByVal bCheckout As Boolean) As Boolean
         Dim bRet, bRecDelimitada As Boolean, nSeqRec As Integer = 0, iSeqGrid As Integer = 0
-        Dim sFlgTabela As String = New String(CStr(String.Empty))
-        Dim sFlgComissao As String = New String(CStr(String.Empty))
+        Dim sFlgTabela As String = New String(String.Empty)
+        Dim sFlgComissao As String = New String(String.Empty)
         Dim vlrBase As Decimal = 0, vlrLista As Decimal = 0, vlrDescT As Decimal = 0, vlrPercent As Decimal = 0
         Try
             bRet = False
@@ -402,7 +402,7 @@ Partial Public Class FuncoesClass
                                                            ByRef iSeq As String,
                                                            ByRef dPerDescontoT As Decimal,
                                                            ByRef dVlrDescontoT As Decimal, ByVal bReceita As Boolean)
-        Dim sDtaRecAux As New String(CStr(String.Empty)),
+        Dim sDtaRecAux As New String(String.Empty),
                                    nSeq As Integer = 0
         Dim iSeqGrid As Integer = dgvAux.Rows.Count - 1
         AlimentaGridItensF3 = False

@@ -73,7 +73,7 @@ Partial Public Class FuncoesClass
 
                     parms.Clear()
 
-                    parms.AddWithValue("@NROORCAMENTO", CStr(sNroOrc))
+                    parms.AddWithValue("@NROORCAMENTO", sNroOrc)
                     parms.AddWithValue("@DTAORCAMENTO", sDtaOrc)
                     parms.AddWithValue("@CODLOJA", sCodLoja)
                     parms.AddWithValue("@STSORCAMENTO", sTipoOrc)
