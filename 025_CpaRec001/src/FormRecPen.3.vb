@@ -1,4 +1,0 @@
-Partial Public Class FormRecPen
-    Inherits System.Windows.Forms.Form
-
-End Class
