@@ -12,7 +12,6 @@ Partial Public Class FormRecPen
     'Grava Financeiro
     Private Function GravaFinanceiro(ByVal sData As String, Optional ByVal iDup As Integer = -1) As Boolean
         Dim oDr As New DataTable
-        Dim sCEscopoRetorno As New String(String.Empty)
         Dim bRetorno As Boolean
         Dim bFalha As Boolean = False
         Dim sTitulo As String = New String(String.Empty)

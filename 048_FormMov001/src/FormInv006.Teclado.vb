@@ -28,7 +28,6 @@ Partial Public Class FormInv006
 
         Dim sCodP As String = New String(String.Empty)
         Dim sLote As String = New String(String.Empty)
-        Dim SCodL As String = New String(String.Empty)
         Dim sLote1 As String = New String(String.Empty)
         Dim oPrVcto As New FormPrVcto
         Dim dEstoque As Decimal
