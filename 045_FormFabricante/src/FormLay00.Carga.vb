@@ -214,7 +214,7 @@ Partial Public Class FormLay00
                                 If Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j)) >= RegistroLabel.Text.Length Then
                                     ' A piece starting exactly at the end needs no padding.
                                     If Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j)) > RegistroLabel.Text.Length Then
-                                        RegistroLabel.Text += objSTR.PadL(CStr(" "), Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j)) - RegistroLabel.Text.Length, Chr(32))
+                                        RegistroLabel.Text += objSTR.PadL(" ", Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j)) - RegistroLabel.Text.Length, Chr(32))
                                     End If
                                     ' The width comes from the piece's NUM_TAMANHO and the fill
                                     ' character from the first character of FLAG_TIPO.
@@ -227,7 +227,7 @@ Partial Public Class FormLay00
                                     ' Example: length 10, start 7, size 6 gives 3 spaces and length 13.
                                     iEspaco = Convert.ToInt32(objSTR.RetString(.Item("NUM_INICIO"), ";", j)) + Convert.ToInt32(objSTR.RetString(.Item("NUM_TAMANHO"), ";", j)) - RegistroLabel.Text.Length
                                     If iEspaco > 0 Then
-                                        RegistroLabel.Text += objSTR.PadL(CStr(""), iEspaco, Chr(32))
+                                        RegistroLabel.Text += objSTR.PadL("", iEspaco, Chr(32))
                                     End If
                                     ' With that example, 7 + 6 = 13 fits. The padding always makes
                                     ' start + size fit, so Substring(start, size) never reads past
@@ -240,7 +240,7 @@ Partial Public Class FormLay00
                             ' pieces above.
                             If Convert.ToInt32(.Item("NUM_INICIO")) >= RegistroLabel.Text.Length Then
                                 If Convert.ToInt32(.Item("NUM_INICIO")) > RegistroLabel.Text.Length Then
-                                    RegistroLabel.Text += objSTR.PadL(CStr(" "), Convert.ToInt32(.Item("NUM_INICIO")) - RegistroLabel.Text.Length, Chr(32))
+                                    RegistroLabel.Text += objSTR.PadL(" ", Convert.ToInt32(.Item("NUM_INICIO")) - RegistroLabel.Text.Length, Chr(32))
                                 End If
                                 RegistroLabel.Text += objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(.Item("NUM_TAMANHO")), CChar(Trim(.Item("FLAG_TIPO"))))
                             ElseIf Convert.ToInt32(.Item("NUM_FINAL")) <= RegistroLabel.Text.Length Then
@@ -252,7 +252,7 @@ Partial Public Class FormLay00
                                 ' 13, enough for Substring(8, 5).
                                 iEspaco = Convert.ToInt32(.Item("NUM_FINAL")) - RegistroLabel.Text.Length
                                 If iEspaco > 0 Then
-                                    RegistroLabel.Text += objSTR.PadL(CStr(""), iEspaco + 1, Chr(32))
+                                    RegistroLabel.Text += objSTR.PadL("", iEspaco + 1, Chr(32))
                                 End If
                                 RegistroLabel.Text = RegistroLabel.Text.Substring(0, Convert.ToInt32(.Item("NUM_INICIO"))) + objSTR.PadL(Trim(.Item("FLAG_TIPO")), Convert.ToInt32(.Item("NUM_TAMANHO")), CChar(Trim(.Item("FLAG_TIPO")))) + RegistroLabel.Text.Substring(Convert.ToInt32(.Item("NUM_INICIO")), Convert.ToInt32(.Item("NUM_TAMANHO")))
                             End If

@@ -501,7 +501,7 @@ Partial Public Class FormInv006
         Catch ex2 As SqlException
             Throw New Exception("Erro Insert Prod Nota(sql)" & vbCrLf & "Mensagem: " & ex2.Message & vbCrLf _
                                 & "Código De Erro: " & CStr(ex2.ErrorCode) & vbCrLf _
-                                & "Erro: " & CStr(ex2.Errors.ToString) & vbCrLf _
+                                & "Erro: " & ex2.Errors.ToString & vbCrLf _
                                 & "Linha: " & CStr(ex2.LineNumber) & vbCrLf _
                                 & "Exceção: " & If(ex2.InnerException Is Nothing, String.Empty, ex2.InnerException.Message) & vbCrLf _
                                 & "Class: " & ex2.Class & vbCrLf)

@@ -63,7 +63,7 @@ Partial Public Class FormPro001
                 .AddWithValue("@FLAGCONTROLE", IIf(ControleCheckBox.Checked, "S", "N"))
                 ' Only the first character of the label is stored. An empty label stores NULL.
                 If Trim(MaxSimNaoLabel.Text) <> String.Empty Then
-                    .AddWithValue("@FLAGMAXIMO", MaxSimNaoLabel.Text.ToString.Substring(0, 1))
+                    .AddWithValue("@FLAGMAXIMO", MaxSimNaoLabel.Text.Substring(0, 1))
                 Else
                     .AddWithValue("@FLAGMAXIMO", DBNull.Value)
                 End If
@@ -122,7 +122,7 @@ Partial Public Class FormPro001
                 ' of from _sData.
                 .AddWithValue("@DTAESTZR", _oData.DToST(Date.Now, False))
                 If Trim(EndSimNaoLabel.Text) <> String.Empty Then
-                    .AddWithValue("@FLAGENDERECO", EndSimNaoLabel.Text.ToString.Substring(0, 1))
+                    .AddWithValue("@FLAGENDERECO", EndSimNaoLabel.Text.Substring(0, 1))
                 Else
                     .AddWithValue("@FLAGENDERECO", DBNull.Value)
                 End If
@@ -138,7 +138,7 @@ Partial Public Class FormPro001
                 .AddWithValue("@FLAGPROPRIO", IIf(ProprioCheckBox.Checked, "S", "N"))
                 .AddWithValue("@FLGMARGEM", IIf(MargemCheckBox.Checked, "S", "N"))
                 ' Index 1 or an empty selection means no label printing.
-                If EtiquetaComboBox.SelectedIndex = 1 OrElse EtiquetaComboBox.Text.ToString = "" Then
+                If EtiquetaComboBox.SelectedIndex = 1 OrElse EtiquetaComboBox.Text = "" Then
                     .AddWithValue("@IMPRIME", "N")
                 Else
                     .AddWithValue("@IMPRIME", "S")
@@ -331,7 +331,7 @@ Partial Public Class FormPro001
                                 .AddWithValue("@CODMED", GetCodTab(ComplComboBox.Text, "MEDIDA", DBNull.Value, Nothing))
                                 .AddWithValue("@DTAULT", _sData)
                                 .AddWithValue("@DTAVLRVENDA", _sData)
-                                If EtiquetaComboBox.SelectedIndex = 1 OrElse EtiquetaComboBox.Text.ToString = "" Then
+                                If EtiquetaComboBox.SelectedIndex = 1 OrElse EtiquetaComboBox.Text = "" Then
                                     .AddWithValue("@IMPRIME", "N")
                                 Else
                                     .AddWithValue("@IMPRIME", "S")

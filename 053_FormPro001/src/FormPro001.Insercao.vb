@@ -157,7 +157,7 @@ Partial Public Class FormPro001
                 .AddWithValue("@DTAVLRVENDA", _sData)
 
                 ' Labels are not printed when the second option is chosen or nothing is chosen.
-                If EtiquetaComboBox.SelectedIndex = 1 OrElse EtiquetaComboBox.Text.ToString = "" Then
+                If EtiquetaComboBox.SelectedIndex = 1 OrElse EtiquetaComboBox.Text = "" Then
                     .AddWithValue("@IMPRIME", "N")
                 Else
                     .AddWithValue("@IMPRIME", "S")
