@@ -217,7 +217,7 @@ Partial Public Class FormLay00
         Dim sDecimal As String = New String("")
         Dim sComplemAnt As String = New String("")
         Dim sFinal As String = New String("")
-        Dim sMTAM As String = New String("")
+        Dim sTamanhoAnt As String = New String("")
 
         Try
 
@@ -312,7 +312,7 @@ Partial Public Class FormLay00
                             sInicioAnt = _dtReg.Rows(iCampo).Item("Inicio")
                             sFinal = _dtReg.Rows(iCampo).Item("Final")
                             sComplemAnt = _dtReg.Rows(iCampo).Item("Complemento")
-                            sMTAM = _dtReg.Rows(iCampo).Item("Tamanho")
+                            sTamanhoAnt = _dtReg.Rows(iCampo).Item("Tamanho")
 
                             _dtReg.Rows(iCampo).Item("Fixo") = sFixo
                             _dtReg.Rows(iCampo).Item("Inicio") = InicioTextBox.Text
@@ -433,7 +433,7 @@ Partial Public Class FormLay00
             Else
                 ' In edit mode the whole preview is rebuilt from every row of _dtReg. This happens
                 ' only when a matching row was found and it had a Final and a Tamanho.
-                If sMTAM <> String.Empty AndAlso sFinal <> String.Empty Then
+                If sTamanhoAnt <> String.Empty AndAlso sFinal <> String.Empty Then
                     sAuxiliar = String.Empty
                     For iReg As Integer = 0 To _dtReg.Rows.Count - 1
                         With _dtReg.Rows(iReg)

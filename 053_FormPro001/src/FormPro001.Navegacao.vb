@@ -202,7 +202,7 @@ Partial Public Class FormPro001
 
     Private Function Primeiro() As Boolean
         Dim sSelect As String
-        Dim uSSello As String
+        Dim sSelectEmpresa As String
         Dim blnSelect As Boolean
         Try
             ' Multi-store mode filters by the current store code. Single-store mode filters by the
@@ -222,9 +222,9 @@ Partial Public Class FormPro001
                 End If
             Else
                 If SelectSelecao(_oComando.CommandText, _oSele, Trim(Auxiliares.Publicas.drEmpresa("COD_LOJA").ToString), False, False, "", False, False, "", False) Then
-                    uSSello = String.Empty
-                    uSSello = _oComando.CommandText.ToUpper
-                    _oComando.CommandText = "SELECT TOP 1 " & uSSello.Substring(8, uSSello.Length - 8)
+                    sSelectEmpresa = String.Empty
+                    sSelectEmpresa = _oComando.CommandText.ToUpper
+                    _oComando.CommandText = "SELECT TOP 1 " & sSelectEmpresa.Substring(8, sSelectEmpresa.Length - 8)
                 Else
                     _oComando.CommandText = "select top 1 TB_PRODUTO_BASICO.*,TB_PRODUTO_ESTOQUE.*  " & _
                                             " from tb_produto_BASICO LEFT OUTER JOIN TB_PRODUTO_ESTOQUE ON  " & _

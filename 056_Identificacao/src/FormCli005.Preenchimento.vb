@@ -273,9 +273,9 @@ Partial Public Class FormCli005
                         ' "Ana\ Bia", and each repeated "E" call adds another name.
                         dependTextBox.Text &= "\ " & GetValueDBNull(.Item("NOME_CONSUMIDOR"), "")
 
-                        Dim sCOD_DEPENDENTENsAo As String
+                        Dim sCodDependente As String
 
-                        sCOD_DEPENDENTENsAo = .Item("COD_DEPENDENTE")
+                        sCodDependente = .Item("COD_DEPENDENTE")
 
                         ' Debit and balance here come from the depdep fields, not the dependent's
                         ' own.
