@@ -267,9 +267,9 @@ Proximo:
                 ProPublicas.Configuracao(wTela, "CALRELIA", "COMUNICACAO", sProvedor, ProPublicas.ConfiguracaoEnum.CadastroLoja, String.Empty, sCodLoja)
                 If Not objAUX.TestNumero(sProvedor) Then sProvedor = "1"
                 Select Case Convert.ToInt32(sProvedor)
-                    Case 1
+                    Case Modo_Calrelia.XML
                         Calrelia(iTipo, wTela)
-                    Case 2
+                    Case Modo_Calrelia.JSON
                         CalreliaJson(iTipo, wTela)
                     Case Else
                         Exit Sub

@@ -588,7 +588,7 @@ Partial Public Class FormSistema
             If drEmp.Length > 0 Then
                 ' CInt raises an exception for empty or non-numeric text, which aborts every read
                 ' after this one and the invoice lookup.
-                If CInt(drEmp(0)("DSC_VALOR").ToString) = 1 Then
+                If CInt(drEmp(0)("DSC_VALOR").ToString) = ModoCalrelia.XML Then
                     CalreliaXmlRadioButton.Checked = True
                 Else
                     CalreliaJsonRadioButton.Checked = True
