@@ -29,8 +29,8 @@ Partial Public Class FormSistema
             Dim sSqlTemp As String
             ' Starts empty. The loyalty block below relies on this when the combo index is neither
             ' 1 nor 2.
-            Dim sFidelTipo = New String(CStr(""))
-            Dim sCost = New String(CStr(""))
+            Dim sFidelTipo = New String("")
+            Dim sCost = New String("")
             Dim bContinuar As Boolean
             ' Reused for both invoice queries and replaced between them.
             Dim dtNota As New DataTable
