@@ -30,7 +30,7 @@ Partial Public Class FormSistema
             ' Starts empty. The loyalty block below relies on this when the combo index is neither
             ' 1 nor 2.
             Dim sFidelTipo = New String("")
-            Dim sCost = New String("")
+            Dim sOpcao = New String("")
             Dim bContinuar As Boolean
             ' Reused for both invoice queries and replaced between them.
             Dim dtNota As New DataTable
@@ -381,14 +381,14 @@ Partial Public Class FormSistema
             If CalreliaXmlRadioButton.Checked Then
                 ' With neither radio button checked, "1" is stored, the same value as the XML
                 ' choice.
-                sCost = "1" '// XML
+                sOpcao = "1" '// XML
             ElseIf CalreliaJsonRadioButton.Checked Then
-                sCost = "2" '// JSON
+                sOpcao = "2" '// JSON
             Else
-                sCost = "1" '// XML
+                sOpcao = "1" '// XML
             End If
-            If Alterou("CALRELIA", "COMUNICACAO", 1, "", sCost) Then
-                sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "CALRELIA", "COMUNICACAO", 1, "", sCost, ProPublicas.sUser))
+            If Alterou("CALRELIA", "COMUNICACAO", 1, "", sOpcao) Then
+                sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "CALRELIA", "COMUNICACAO", 1, "", sOpcao, ProPublicas.sUser))
             End If
             If Alterou("CALRELIA", "URL", 1, "", CalreliaURLTextBox.Text.Trim) Then
                 sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "CALRELIA", "URL", 1, "", CalreliaURLTextBox.Text.Trim, ProPublicas.sUser))
@@ -476,17 +476,17 @@ Partial Public Class FormSistema
                 sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "NOTA FISCAL", "Dados Especiais", 1, "", DadosEspecialTextBox.Text.Trim, ProPublicas.sUser))
             End If
 
-            ' sCost is shared by several settings and is reassigned right before each use. Any new
+            ' sOpcao is shared by several settings and is reassigned right before each use. Any new
             ' block that reads it must set it first, or it will save the previous setting's value.
             If SimSelCFOPRadioButton.Checked Then
-                sCost = "S"
+                sOpcao = "S"
 
             Else
-                sCost = "N"
+                sOpcao = "N"
             End If
 
-            If Alterou("NOTA FISCAL", "SELECIONA CFOP", 1, "", sCost) Then
-                sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "NOTA FISCAL", "SELECIONA CFOP", 1, "", sCost, ProPublicas.sUser))
+            If Alterou("NOTA FISCAL", "SELECIONA CFOP", 1, "", sOpcao) Then
+                sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "NOTA FISCAL", "SELECIONA CFOP", 1, "", sOpcao, ProPublicas.sUser))
             End If
 
             If Alterou("NOTA FISCAL", "Dados do Dependente", 1, "", DepNotaTextBox.Text.Trim) Then
@@ -509,14 +509,14 @@ Partial Public Class FormSistema
 
             ' An unchecked Sim button stores "N", whatever the other buttons in the group show.
             If SimPbmRadioButton.Checked Then
-                sCost = "S"
+                sOpcao = "S"
 
             Else
-                sCost = "N"
+                sOpcao = "N"
             End If
 
-            If Alterou("PBM", "MARCA PRODUTOS", 1, "", sCost) Then
-                sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "PBM", "MARCA PRODUTOS", 1, "", sCost, ProPublicas.sUser))
+            If Alterou("PBM", "MARCA PRODUTOS", 1, "", sOpcao) Then
+                sSql.AppendLine(LandeZaOn.GravaConfig(ProPublicas.sCodLoja, "PBM", "MARCA PRODUTOS", 1, "", sOpcao, ProPublicas.sUser))
             End If
 
             If Alterou("PROMOCAO", "QUANTIDADE", 1, "", QuantidadeTextBox.Text.Trim) Then
