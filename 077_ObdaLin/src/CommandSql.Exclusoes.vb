@@ -77,9 +77,7 @@ Partial Public Class CommandSql
     ''' No WHERE clause, so the whole table is emptied.
     ''' </summary>
     Public Shared Function DeletaImposto() As String
-        Dim oCMD As String = " DELETE TB_IMPOSTO "
-
-        Return oCMD
+        Return " DELETE TB_IMPOSTO "
     End Function
 
     Public Shared Function DeletaImpFiscal(sImpFiscal As String) As String
@@ -125,9 +123,7 @@ Partial Public Class CommandSql
     ''' </summary>
     Public Shared Function DeletaKitTotal() As String
 
-        Dim sSQL As String = " DELETE TB_KIT " & vbNewLine
-
-        Return sSQL
+        Return " DELETE TB_KIT " & vbNewLine
     End Function
 
     ''' <summary>
@@ -393,9 +389,7 @@ Partial Public Class CommandSql
     ''' </summary>
     Public Shared Function DeletaUnidadeMedida() As String
         Try
-            Dim oSQL As String = "DELETE TB_UNIDADE_MEDIDA "
-
-            Return oSQL
+            Return "DELETE TB_UNIDADE_MEDIDA "
         Catch ex As Exception
             Return String.Empty
         End Try

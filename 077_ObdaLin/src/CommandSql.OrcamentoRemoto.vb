@@ -488,8 +488,7 @@ Partial Public Class CommandSql
 	''' </summary>
 	Public Shared Function DeletaCep() As String
 
-		Dim _sSql As String = " DELETE TB_CEP "
-		Return _sSql
+		Return " DELETE TB_CEP "
 
 	End Function
 	''' <summary>
@@ -498,8 +497,7 @@ Partial Public Class CommandSql
 	''' </summary>
 	Public Shared Function DeletaClassificacao() As String
 
-		Dim _sSql As String = " DELETE TB_CLASSIFICACAO  WHERE (SELECT TOP 1 COD_CLASSIFICACAO FROM TB_PRODUTO_BASICO WHERE COD_CLASSIFICACAO = TB_CLASSIFICACAO.COD_CLASSIFICACAO ) IS NULL"
-		Return _sSql
+		Return " DELETE TB_CLASSIFICACAO  WHERE (SELECT TOP 1 COD_CLASSIFICACAO FROM TB_PRODUTO_BASICO WHERE COD_CLASSIFICACAO = TB_CLASSIFICACAO.COD_CLASSIFICACAO ) IS NULL"
 
 	End Function
 	''' <summary>
