@@ -487,7 +487,6 @@ Partial Public Class StringConexao
 
     Public Shared Function SelecionaNfe() As String
         Dim _Stb As New System.Text.StringBuilder
-        Dim _stringSql As String = ""
 
         _Stb.AppendLine(" SELECT ")
         _Stb.AppendLine(" COUNT(*) AS QTD_NFE ")
@@ -496,8 +495,7 @@ Partial Public Class StringConexao
         _Stb.AppendLine(" COD_LOJA = @CODLOJA AND ")
         _Stb.AppendLine(" NRO_MODELO = @NROMODELO AND ")
         _Stb.AppendLine(" NRO_SERIE = @NROSERIE ")
-        _stringSql = _Stb.ToString
-        Return _stringSql
+        Return _Stb.ToString
 
     End Function
 
