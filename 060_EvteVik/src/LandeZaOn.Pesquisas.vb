@@ -251,9 +251,7 @@ Partial Public Class LandeZaOn
         End Try
     End Function
     Public Shared Function PesquisaRemota(ByVal sCodProd As String) As String
-        Dim sSql As String
-        sSql = " SELECT  P.COD_PRODUTO,  P.DSC_PRODUTO,  P.DSC_TECNICO,  P.COD_CLASSIFICACAO,  CL.DSC_CLASSIFICACAO  FROM TB_PRODUTOS P (NOLOCK) LEFT OUTER JOIN TB_CLASSIFICACAO CL (NOLOCK) ON  CL.COD_CLASSIFICACAO = P.COD_CLASSIFICACAO  WHERE  P.COD_PRODUTO = '" & EscapaAspas(sCodProd) & "'"
-        Return sSql
+        Return " SELECT  P.COD_PRODUTO,  P.DSC_PRODUTO,  P.DSC_TECNICO,  P.COD_CLASSIFICACAO,  CL.DSC_CLASSIFICACAO  FROM TB_PRODUTOS P (NOLOCK) LEFT OUTER JOIN TB_CLASSIFICACAO CL (NOLOCK) ON  CL.COD_CLASSIFICACAO = P.COD_CLASSIFICACAO  WHERE  P.COD_PRODUTO = '" & EscapaAspas(sCodProd) & "'"
     End Function
     ''' <summary>
     ''' TB_PRODUTO_BASICO has no store column here, so the classification changes for every store.
