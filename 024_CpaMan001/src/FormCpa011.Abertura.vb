@@ -134,7 +134,7 @@ Partial Public Class FormCpa011
                 If Me.ProdutosDataGridView.RowCount > 0 Then
                     ' Sorting is done only when there are rows, ascending by the column at index
                     ' 1.
-                    Me.ProdutosDataGridView.Sort(Me.ProdutosDataGridView.Columns(1), ListSortDirection.Ascending)
+                    Me.ProdutosDataGridView.Sort(Me.ProdutosDataGridView.Columns(Colunas.Descricao), ListSortDirection.Ascending)
                 End If
                 Call AtualizaGrid(True, False)
                 Me.ProdutosDataGridView.Enabled = False

@@ -387,11 +387,11 @@ Partial Public Class FormCpa011
                         ' ended. Row 0 and the first entry both fall to the Else branch, which
                         ' gives the same result.
                         If _selectedRowIndex > 0 Then
-                            ProdutosDataGridView.Rows(_selectedRowIndex).Cells(9).Selected = True
-                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(_selectedRowIndex).Cells(9)
+                            ProdutosDataGridView.Rows(_selectedRowIndex).Cells(Colunas.Compra).Selected = True
+                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(_selectedRowIndex).Cells(Colunas.Compra)
                         Else
-                            ProdutosDataGridView.Rows(0).Cells(9).Selected = True
-                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(0).Cells(9)
+                            ProdutosDataGridView.Rows(0).Cells(Colunas.Compra).Selected = True
+                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(0).Cells(Colunas.Compra)
                         End If
                     End If
 

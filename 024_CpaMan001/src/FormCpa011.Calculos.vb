@@ -25,16 +25,16 @@ Partial Public Class FormCpa011
             dcValor = 0
             ' Edits in columns 5, 8, 13 and 14 never trigger the net recompute; column 8 has its
             ' own ICMS branch below.
-            If Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 5 _
-                AndAlso Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 13 _
-                AndAlso Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 14 _
-                AndAlso Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 8 Then
+            If Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.LIQUIDO _
+                AndAlso Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.ICMS _
+                AndAlso Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.IPI _
+                AndAlso Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.TRIBUTACAO Then
 
 
                 dcValor = CDec(Me.ProdutoNotaDataGridView.CurrentRow.Cells("LIQUIDO").Value)
                 ' Quantity or price edits (columns 2 to 4) recompute net only while bCalc is set,
                 ' and it is cleared afterwards, so each edit recalculates once.
-                If (Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 OrElse Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 OrElse Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 4) AndAlso bCalc Then 'Quantidade
+                If (Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO OrElse Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO OrElse Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.UNITARIO) AndAlso bCalc Then 'Quantidade
                     ' Net is received quantity times unit price, less the percentage discount: 10
                     ' × 2,50 = 25,00, and a 10% discount gives 22,50.
                     dcValor = Me.ProdutoNotaDataGridView.Rows(iRow).Cells("RECEBIDO").Value * Me.ProdutoNotaDataGridView.Rows(iRow).Cells("UNITARIO").Value
@@ -51,7 +51,7 @@ Partial Public Class FormCpa011
                     bCalc = False
                     bMudou = False
                 End If  'Quantidade
-            ElseIf Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 Then
+            ElseIf Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTACAO Then
                 ' ICMS is computed only when the row's tax code is neither "F" nor "I"; for those
                 ' codes the ICMS cell keeps its value.
                 sTribut = CStr(ProPublicas.GetCodTab(CStr(Me.ProdutoNotaDataGridView.Rows(Me.ProdutoNotaDataGridView.CurrentCell.RowIndex).Cells("TRIBUTADO").Value), "TRIBUTACAO", "", Nothing))
@@ -68,7 +68,7 @@ Partial Public Class FormCpa011
 
                 bMudou = False
 
-            ElseIf Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 5 AndAlso _isNetValue Then
+            ElseIf Me.ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.LIQUIDO AndAlso _isNetValue Then
                 dcValor = _auxLiquid
                 _isNetValue = False
             End If

@@ -99,12 +99,12 @@ Partial Public Class FormCpa011
         Try
             ' Columns 2, 3, 4, 5 and 8 are numeric edits that change totals; only these lead to
             ' Calcula.
-            If ProdutoNotaDataGridView.Enabled AndAlso (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 4 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 5 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8) AndAlso ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected Then
+            If ProdutoNotaDataGridView.Enabled AndAlso (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.UNITARIO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.LIQUIDO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTACAO) AndAlso ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected Then
                 iRow = ProdutoNotaDataGridView.CurrentCell.RowIndex
                 iCol = ProdutoNotaDataGridView.CurrentCell.ColumnIndex
                 oTexto.Text = ProdutoNotaDataGridView.Rows(iRow).Cells(iCol).Value
                 If CStr(oTexto.Text) = String.Empty Then oTexto.Text = "0"
-                If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 Then
+                If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO Then
                     ' Column 2 is the received quantity, rounded to iCasasQtd places; the other
                     ' numeric columns use 2 or iCasasVlr places.
                     Call Valor(Nothing, oTexto, True, iCasasQtd)
@@ -145,7 +145,7 @@ Partial Public Class FormCpa011
                         End If
                     End If
                 Else
-                    If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 Then
+                    If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTACAO Then
                         Call Valor(Nothing, oTexto, True, 2)
                     Else
                         Call Valor(Nothing, oTexto, True, iCasasVlr)
@@ -155,14 +155,14 @@ Partial Public Class FormCpa011
                 ' new value.
                 ProdutoNotaDataGridView.Rows(iRow).Cells(iCol).Value = Convert.ToDecimal(oTexto.Text)
                 Call Calcula()
-            ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 17 OrElse (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 14 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 13) Then
+            ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.SUBSTITUICAO OrElse (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.IPI OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.ICMS) Then
                 iRow = ProdutoNotaDataGridView.CurrentCell.RowIndex
                 iCol = ProdutoNotaDataGridView.CurrentCell.ColumnIndex
                 oTexto.Text = ProdutoNotaDataGridView.Rows(iRow).Cells(iCol).Value
                 If CStr(oTexto.Text) = String.Empty Then oTexto.Text = "0"
                 Call Valor(Nothing, oTexto, True, iCasasVlr)
                 ProdutoNotaDataGridView.Rows(iRow).Cells(iCol).Value = Convert.ToDecimal(oTexto.Text)
-            ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 7 Then
+            ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTADO Then
                 ' sSubs is a ";"-separated value whose field 1 is a row index; the pending change
                 ' runs at most once because bSubs and sSubs are cleared first.
                 If bSubs AndAlso sSubs <> String.Empty AndAlso ProdutoNotaDataGridView.CurrentCell.RowIndex = objSTR.RetString(sSubs, ";", 1) AndAlso ProdutoNotaDataGridView.Rows(objSTR.RetString(sSubs, ";", 1)).Cells("TRIBUTADO").Value <> objSTR.RetString(sSubs, ";", 1) Then
@@ -187,7 +187,7 @@ Partial Public Class FormCpa011
                         End If
                     End If
                 End If
-            ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 16 AndAlso ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected Then
+            ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.CFOP AndAlso ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected Then
                 ' bGridCfop marks a CFOP edit; a match with another row of the same product lets
                 ' the user merge the two lines.
                 If bGridCfop AndAlso VerificaCfopB(ProdutoNotaDataGridView.Rows(ProdutoNotaDataGridView.CurrentCell.RowIndex).Cells("CODIGO").Value, ProdutoNotaDataGridView.Rows(ProdutoNotaDataGridView.CurrentCell.RowIndex).Cells("CFOP").EditedFormattedValue, ProdutoNotaDataGridView.CurrentCell.RowIndex) Then

@@ -159,7 +159,7 @@ Partial Public Class FormCpa011
         Dim sDado As String = String.Empty
         Try
 
-            If ProdutosDataGridView.Enabled AndAlso ProdutosDataGridView.RowCount > 0 AndAlso ProdutosDataGridView.CurrentRow.Cells(ProdutosDataGridView.CurrentCell.ColumnIndex).Selected AndAlso (ProdutosDataGridView.CurrentCell.ColumnIndex = 9 OrElse ProdutosDataGridView.CurrentCell.ColumnIndex = 10) Then
+            If ProdutosDataGridView.Enabled AndAlso ProdutosDataGridView.RowCount > 0 AndAlso ProdutosDataGridView.CurrentRow.Cells(ProdutosDataGridView.CurrentCell.ColumnIndex).Selected AndAlso (ProdutosDataGridView.CurrentCell.ColumnIndex = Colunas.Compra OrElse ProdutosDataGridView.CurrentCell.ColumnIndex = Colunas.Unitario) Then
                 bFoco = ProdutosDataGridView.CurrentCell.ColumnIndex
                 oTxbInt.Text = ProdutosDataGridView.CurrentRow.Cells(ProdutosDataGridView.CurrentCell.ColumnIndex).Value
                 ' The first key after entering a cell selects the whole text, so typing replaces
@@ -173,7 +173,7 @@ Partial Public Class FormCpa011
                 Else
                     oTxbInt.SelectionStart = iPosicao
                 End If
-                If ProdutosDataGridView.CurrentCell.ColumnIndex = 9 Then
+                If ProdutosDataGridView.CurrentCell.ColumnIndex = Colunas.Compra Then
                     Call FormatVal.Valor(e, oTxbInt, False, ProPublicas.iCasasQtd)
                 Else
                     Call FormatVal.Valor(e, oTxbInt, False, ProPublicas.iCasasVlr)
@@ -301,18 +301,18 @@ Partial Public Class FormCpa011
                 Case 13
                     iLin = ProdutosDataGridView.CurrentCell.RowIndex
                     iCol = ProdutosDataGridView.CurrentCell.ColumnIndex
-                    If ProdutosDataGridView.CurrentCell.ColumnIndex = 9 Then
+                    If ProdutosDataGridView.CurrentCell.ColumnIndex = Colunas.Compra Then
                         If iLin + 1 <= ProdutosDataGridView.RowCount - 1 Then
-                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iLin + 1).Cells(9)
-                            ProdutosDataGridView.Rows(iLin + 1).Cells(9).Selected = True
+                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iLin + 1).Cells(Colunas.Compra)
+                            ProdutosDataGridView.Rows(iLin + 1).Cells(Colunas.Compra).Selected = True
                             AtualizaGrid(False, False)
                             e.Handled = True
                         End If
 
-                    ElseIf ProdutosDataGridView.CurrentCell.ColumnIndex = 10 Then
+                    ElseIf ProdutosDataGridView.CurrentCell.ColumnIndex = Colunas.Unitario Then
                         If iLin + 1 <= ProdutosDataGridView.RowCount - 1 Then
-                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iLin + 1).Cells(10)
-                            ProdutosDataGridView.Rows(iLin + 1).Cells(10).Selected = True
+                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iLin + 1).Cells(Colunas.Unitario)
+                            ProdutosDataGridView.Rows(iLin + 1).Cells(Colunas.Unitario).Selected = True
                             AtualizaGrid(False, False)
                             e.Handled = True
                         End If
@@ -375,12 +375,12 @@ Partial Public Class FormCpa011
         Try
 
             If ProdutosDataGridView.Enabled Then
-                If ProdutosDataGridView.CurrentCell.ColumnIndex = 9 OrElse ProdutosDataGridView.CurrentCell.ColumnIndex = 10 Then
+                If ProdutosDataGridView.CurrentCell.ColumnIndex = Colunas.Compra OrElse ProdutosDataGridView.CurrentCell.ColumnIndex = Colunas.Unitario Then
                     If ProdutosDataGridView.CurrentRow.Cells(ProdutosDataGridView.CurrentCell.ColumnIndex).Selected Then
                         iLin = ProdutosDataGridView.CurrentCell.RowIndex
                         iCol = ProdutosDataGridView.CurrentCell.ColumnIndex
                         oTextBusca.Text = ProdutosDataGridView.Rows(iLin).Cells(iCol).EditedFormattedValue
-                        If ProdutosDataGridView.CurrentCell.ColumnIndex = 9 Then
+                        If ProdutosDataGridView.CurrentCell.ColumnIndex = Colunas.Compra Then
                             Call FormatVal.Valor(Nothing, oTextBusca, True, ProPublicas.iCasasQtd)
                         Else
                             Call FormatVal.Valor(Nothing, oTextBusca, True, ProPublicas.iCasasVlr)
@@ -559,7 +559,7 @@ Partial Public Class FormCpa011
                     ProdutoNotaDataGridView.Enabled = bLib
                     ProdutoNotaDataGridView.Focus()
                     ProdutoNotaDataGridView.Select()
-                    ProdutoNotaDataGridView.Rows(0).Cells(0).Selected = True
+                    ProdutoNotaDataGridView.Rows(0).Cells(Coluns.CODIGO).Selected = True
                 Else
                     Application.DoEvents()
                     ProdutoNotaDataGridView.Enabled = bLib

@@ -271,10 +271,10 @@ Partial Public Class FormCpa011
     Private Sub ProdutoNotaDataGridView_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles ProdutoNotaDataGridView.CellBeginEdit
         Try
 
-            If e.ColumnIndex = 0 OrElse e.ColumnIndex = 1 OrElse e.ColumnIndex = 2 OrElse e.ColumnIndex = 6 Then
+            If e.ColumnIndex = Coluns.CODIGO OrElse e.ColumnIndex = Coluns.DESCRICAO OrElse e.ColumnIndex = Coluns.RECEBIDO OrElse e.ColumnIndex = Coluns.ORDEM Then
                 e.Cancel = True
             Else
-                If e.ColumnIndex = 7 AndAlso bSubs = False Then
+                If e.ColumnIndex = Coluns.TRIBUTADO AndAlso bSubs = False Then
                     sSubs = CStr(e.RowIndex) & ";" & ProdutoNotaDataGridView.Rows(e.RowIndex).Cells("TRIBUTADO").Value & ";"
                     bSubs = True
                 End If

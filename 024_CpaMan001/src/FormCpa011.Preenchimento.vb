@@ -274,10 +274,10 @@ Partial Public Class FormCpa011
                         ' The grid is sorted by description, so the new row's index is found again
                         ' by code in column 0.
                         If ProdutosDataGridView.RowCount > 0 Then
-                            ProdutosDataGridView.Sort(ProdutosDataGridView.Columns(1), ListSortDirection.Ascending)
+                            ProdutosDataGridView.Sort(ProdutosDataGridView.Columns(Colunas.Descricao), ListSortDirection.Ascending)
                             For nLinhas As Integer = 0 To ProdutosDataGridView.RowCount - 1
                                 With ProdutosDataGridView.Rows(nLinhas)
-                                    If drProduto("COD_PRODUTO").ToString = .Cells(0).Value Then
+                                    If drProduto("COD_PRODUTO").ToString = .Cells(Colunas.Codigo).Value Then
                                         nLinha = nLinhas
                                         Exit For
                                     End If
@@ -290,8 +290,8 @@ Partial Public Class FormCpa011
                                 If ProdutosDataGridView.RowCount > 1 Then
                                     ' Cell 9 holds nQta_Atendida, which is 1 when _bForca is set,
                                     ' so focus lands on the quantity the user is expected to edit.
-                                    ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(nLinha).Cells(9)
-                                    ProdutosDataGridView.Rows(nLinha).Cells(9).Selected = True
+                                    ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(nLinha).Cells(Colunas.Compra)
+                                    ProdutosDataGridView.Rows(nLinha).Cells(Colunas.Compra).Selected = True
                                     ProdutosDataGridView.FirstDisplayedScrollingRowIndex = nLinha
                                 End If
                             Catch ex As Exception

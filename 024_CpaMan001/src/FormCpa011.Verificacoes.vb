@@ -324,7 +324,7 @@ Partial Public Class FormCpa011
             If ProdutoNotaDataGridView.Enabled Then
                 If ProdutoNotaDataGridView.CurrentCell IsNot Nothing Then
                     ' Column 2 of a PSICO row rejects every key.
-                    If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 Then
+                    If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO Then
                         If ProdutoNotaDataGridView.CurrentRow.Cells("PSICO").Value = "S" Then
                             e.Handled = True
                             Return
@@ -340,15 +340,15 @@ Partial Public Class FormCpa011
             ' RECEBIDO above zero, and only when the cell is selected. The text is rebuilt in a
             ' scratch TextBox and written back to the cell.
             If ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.Rows(ProdutoNotaDataGridView.CurrentRow.Index).Cells("RECEBIDO").Value > 0 _
-               AndAlso (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 _
-               OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 4 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 5 _
-               OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 13 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 14 _
-               OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 17) _
+               AndAlso (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO _
+               OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.UNITARIO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.LIQUIDO _
+               OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.ICMS OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.IPI _
+               OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTACAO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.SUBSTITUICAO) _
                AndAlso ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected Then
 
                 ' Only the first keystroke in column 5 stores the value that was there before
                 ' editing; _isNetValue stops later keys from overwriting that saved value.
-                If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 5 AndAlso Not _isNetValue Then
+                If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.LIQUIDO AndAlso Not _isNetValue Then
                     _auxLiquid = CDec(ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Value)
                     _isNetValue = True
                 End If
@@ -373,7 +373,7 @@ Partial Public Class FormCpa011
                     End If
                 End If
 
-                If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 Then
+                If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO Then
                     FormatVal.Valor(e, sTexto, False, Almevik.ProPublicas.iCasasQtd)
                     ' bRec keeps the current cell value from being subtracted from dItens more
                     ' than once during the same edit; a second subtraction would undercount the
@@ -387,12 +387,12 @@ Partial Public Class FormCpa011
                     If Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar) Then
                         bCalc = True
                     End If
-                ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 Then
+                ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTACAO Then
                     FormatVal.Valor(e, sTexto, False, 2)
-                    If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 AndAlso (Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar)) Then
+                    If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO AndAlso (Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar)) Then
                         bCalc = True
                     End If
-                ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 4 Then
+                ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.UNITARIO Then
                     FormatVal.Valor(e, sTexto, False, Almevik.ProPublicas.iCasasVlr)
                     If Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar) Then
                         bCalc = True
@@ -419,7 +419,7 @@ Partial Public Class FormCpa011
                     iPosicao = 0
                 End If
 
-            ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 16 _
+            ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.CFOP _
                AndAlso ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected Then
                 If Char.IsLetter(e.KeyChar) Then
                     e.Handled = True
@@ -432,7 +432,7 @@ Partial Public Class FormCpa011
 
                 End If
 
-            ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 18 _
+            ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.ALTERNATIVO _
                AndAlso ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected Then
 
                 e.Handled = True
