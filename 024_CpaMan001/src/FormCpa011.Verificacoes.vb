@@ -204,8 +204,7 @@ Partial Public Class FormCpa011
 
             ' The result codes and the captions are listed in the same order: 3 (Abort) for
             ' Acerta, 1 (OK) and 2 (Cancel).
-            Return oAlerta.SvMsgBox("Atenção", sMsg1, MessageBoxIcon.Information, CStr(3) & ";" & CStr(1) &
-                                         ";" & CStr(2) & ";", "Acerta" & ";OK" & ";Cancela", Me, DialogResult.None, ContentAlignment.MiddleCenter)
+            Return oAlerta.SvMsgBox("Atenção", sMsg1, MessageBoxIcon.Information, "3;1;2;", "Acerta" & ";OK" & ";Cancela", Me, DialogResult.None, ContentAlignment.MiddleCenter)
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro Verifica Informação", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
