@@ -272,7 +272,7 @@ Partial Public Class FormSped001
                         ProdutoNotaDataGridView.Select()
 
                         ' Safe to index row 0 because this branch requires at least one row.
-                        ProdutoNotaDataGridView.Rows(0).Cells(0).Selected = True
+                        ProdutoNotaDataGridView.Rows(0).Cells(Coluns.CODIGO).Selected = True
                     Else
                         Application.DoEvents()
                         ProdutoNotaDataGridView.Enabled = bStatus

@@ -83,16 +83,16 @@ Partial Public Class FormSped001
 
             dLiq = 0
 
-            If ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 5 AndAlso
-               ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 9 AndAlso
-               ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 16 AndAlso
-               ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 8 Then
+            If ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.LIQUIDO AndAlso
+               ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.ICMS AndAlso
+               ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.IPI AndAlso
+               ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.TRIBUTACAO Then
 
                 dLiq = ProdutoNotaDataGridView.CurrentRow.Cells("LIQUIDO").Value
 
-                If (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 OrElse
-                    ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 OrElse
-                    ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 4) AndAlso
+                If (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO OrElse
+                    ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO OrElse
+                    ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.UNITARIO) AndAlso
                     _bCalc Then
 
                     ' Recomputes the item's net value from quantity times unit price, less the
@@ -114,7 +114,7 @@ Partial Public Class FormSped001
                     _bMudou = False
                 End If
 
-            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 Then 'Imposto
+            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTACAO Then 'Imposto
 
                 sTipo = Almevik.ProPublicas.GetCodTab(ProdutoNotaDataGridView.Rows(ProdutoNotaDataGridView.CurrentCell.RowIndex).Cells("TRIBUTADO").Value, "TRIBUTACAO", "", Nothing)
 
@@ -148,7 +148,7 @@ Partial Public Class FormSped001
 
                 _bMudou = False
 
-            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 5 AndAlso _liquidAdjusted Then
+            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.LIQUIDO AndAlso _liquidAdjusted Then
                 dLiq = _auxLiquid
                 _liquidAdjusted = False
             End If

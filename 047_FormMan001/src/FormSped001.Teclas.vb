@@ -248,7 +248,7 @@ Partial Public Class FormSped001
             If ProdutoNotaDataGridView.Enabled = True Then
                 If ProdutoNotaDataGridView.CurrentCell IsNot Nothing Then
                     ' Rows flagged PSICO "S" cannot have column 2 typed into.
-                    If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 Then
+                    If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO Then
                         If ProdutoNotaDataGridView.CurrentRow.Cells("PSICO").Value = "S" Then
                             e.Handled = True
                             Exit Sub
@@ -265,12 +265,12 @@ Partial Public Class FormSped001
                 ' Only rows with RECEBIDO above zero reach this formatting path. Keys on other
                 ' rows fall through to the checks below and may be swallowed there.
                 If ProdutoNotaDataGridView.Rows(ProdutoNotaDataGridView.CurrentRow.Index).Cells("RECEBIDO").Value > 0 Then
-                    If (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 AndAlso _bNovo = True) OrElse (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 OrElse _
-                     ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 4 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 5 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 9 _
-                      OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 16 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 10 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 27) Then
+                    If (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO AndAlso _bNovo = True) OrElse (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO OrElse _
+                     ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.UNITARIO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.LIQUIDO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.ICMS _
+                      OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.IPI OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTACAO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.SUBSTITUICAO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.REDUCAO) Then
                         If ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected = True Then
                             'apenas grava valor TOTAL se não houver falor liquido anterior
-                            If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 5 AndAlso _liquidAdjusted = False Then
+                            If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.LIQUIDO AndAlso _liquidAdjusted = False Then
                                 _auxLiquid = ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Value
                                 _liquidAdjusted = True
                             End If
@@ -289,7 +289,7 @@ Partial Public Class FormSped001
                                     oTextBox.SelectAll()
                                 End If
                             End If
-                            If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 Then
+                            If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO Then
                                 FormatVal.Valor(e, oTextBox, False, ProPublicas.iCasasQtd)
                                 If _bRec = False Then
                                     ' The row's quantity before editing is subtracted from the
@@ -304,22 +304,22 @@ Partial Public Class FormSped001
                                     _bCalc = True
 
                                 End If
-                            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 Then
+                            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTACAO Then
                                 FormatVal.Valor(e, oTextBox, False, 2)
 
-                                If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 Then
+                                If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO Then
                                     If Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar) Then
                                         _bCalc = True
 
                                     End If
                                 End If
-                            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 4 Then
+                            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.UNITARIO Then
                                 FormatVal.Valor(e, oTextBox, False, ProPublicas.iCasasVlr)
                                 If Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar) Then
                                     _bCalc = True
 
                                 End If
-                            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 27 Then
+                            ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.REDUCAO Then
                                 FormatVal.Valor(e, oTextBox, False, 4)
                             Else
                                 FormatVal.Valor(e, oTextBox, False, ProPublicas.iCasasVlr)
@@ -354,7 +354,7 @@ Partial Public Class FormSped001
 
             ' In the CFOP column letters are blocked. Any other key saves the cell's current value
             ' in _sCfop and flags the change with _bGridCfop.
-            If ProdutoNotaDataGridView.Enabled = True AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 14 Then
+            If ProdutoNotaDataGridView.Enabled = True AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.CFOP Then
                 If ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected = True Then
                     If Char.IsLetter(e.KeyChar) Then
 
@@ -366,7 +366,7 @@ Partial Public Class FormSped001
 
                     End If
                 End If
-            ElseIf ProdutoNotaDataGridView.Enabled = True AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 28 AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> 13 AndAlso ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected = True Then
+            ElseIf ProdutoNotaDataGridView.Enabled = True AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.ALTERNATIVO AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex <> Coluns.SITUACAO AndAlso ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected = True Then
                 e.Handled = True
 
             End If

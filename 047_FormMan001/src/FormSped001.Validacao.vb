@@ -29,9 +29,9 @@ Partial Public Class FormSped001
 
         Try
             ' Editing of columns 0, 1, 2 and 6 is cancelled, so they act as read-only.
-            If e.ColumnIndex = 0 OrElse e.ColumnIndex = 1 OrElse e.ColumnIndex = 2 OrElse e.ColumnIndex = 6 Then
+            If e.ColumnIndex = Coluns.CODIGO OrElse e.ColumnIndex = Coluns.DESCRICAO OrElse e.ColumnIndex = Coluns.RECEBIDO OrElse e.ColumnIndex = Coluns.ORDEM Then
                 e.Cancel = True
-            ElseIf e.ColumnIndex = 7 Then
+            ElseIf e.ColumnIndex = Coluns.TRIBUTADO Then
                 If Not _bSubs Then
                     ' Saves the row index and that row's TRIBUTADO cell as "row;value;" before
                     ' column 7 is edited. Only the first edit is recorded while _bSubs stays True.
@@ -109,13 +109,13 @@ Partial Public Class FormSped001
     Private Sub ProdutoNotaDataGridView_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ProdutoNotaDataGridView.CellValidated
         Dim drCfopCortesia As New DataTable
         Try
-            If e.ColumnIndex = 14 Then
+            If e.ColumnIndex = Coluns.CFOP Then
                 If _sTipoOper <> "R" Then
                     If ProdutoNotaDataGridView.CurrentRow.Cells("CFOP").Value <> String.Empty Then
 
                     End If
                 End If
-            ElseIf e.ColumnIndex = 7 Then
+            ElseIf e.ColumnIndex = Coluns.TRIBUTADO Then
                 ' The situation code set depends on COD_REGIME. Regime "1" uses 102/500/400 and
                 ' every other regime uses 000/060/040, so both branches must list the same tax
                 ' types.
@@ -123,42 +123,42 @@ Partial Public Class FormSped001
                     ' Both the tax type (column 7) and the situation code (column 13) are
                     ' addressed by position. Reordering the grid columns changes which cells are
                     ' read and written.
-                    Select Case ProdutoNotaDataGridView.CurrentRow.Cells(7).Value
+                    Select Case ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.TRIBUTADO).Value
                         Case "TRIBUTADO"
-                            ProdutoNotaDataGridView.CurrentRow.Cells(13).Value = "000"
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.SITUACAO).Value = "000"
                         Case "NÃO TRIBUTADO"
-                            ProdutoNotaDataGridView.CurrentRow.Cells(13).Value = "000"
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.SITUACAO).Value = "000"
                         Case "SUBSTITUIÇÃO - FONTE"
-                            ProdutoNotaDataGridView.CurrentRow.Cells(13).Value = "060"
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.SITUACAO).Value = "060"
                             ' Substitution at source zeroes column 8, formatted with 2 decimals.
-                            ProdutoNotaDataGridView.CurrentRow.Cells(8).Value = objAUX.FormatDec("0", 2, True)
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.TRIBUTACAO).Value = objAUX.FormatDec("0", 2, True)
 
                         Case "ISENTO"
-                            ProdutoNotaDataGridView.CurrentRow.Cells(13).Value = "040"
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.SITUACAO).Value = "040"
                             ' Exempt items also get column 8 zeroed.
-                            ProdutoNotaDataGridView.CurrentRow.Cells(8).Value = objAUX.FormatDec("0", 2, True)
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.TRIBUTACAO).Value = objAUX.FormatDec("0", 2, True)
 
                         ' Any tax type not listed falls back to the same code as TRIBUTADO.
                         Case Else
-                            ProdutoNotaDataGridView.CurrentRow.Cells(13).Value = "000"
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.SITUACAO).Value = "000"
                     End Select
                 Else
-                    Select Case ProdutoNotaDataGridView.CurrentRow.Cells(7).Value
+                    Select Case ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.TRIBUTADO).Value
                         Case "TRIBUTADO"
-                            ProdutoNotaDataGridView.CurrentRow.Cells(13).Value = "102"
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.SITUACAO).Value = "102"
                         Case "NÃO TRIBUTADO"
-                            ProdutoNotaDataGridView.CurrentRow.Cells(13).Value = "102"
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.SITUACAO).Value = "102"
                         Case "SUBSTITUIÇÃO - FONTE"
-                            ProdutoNotaDataGridView.CurrentRow.Cells(13).Value = "500"
-                            ProdutoNotaDataGridView.CurrentRow.Cells(8).Value = objAUX.FormatDec("0", 2, True)
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.SITUACAO).Value = "500"
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.TRIBUTACAO).Value = objAUX.FormatDec("0", 2, True)
 
                         Case "ISENTO"
-                            ProdutoNotaDataGridView.CurrentRow.Cells(13).Value = "400"
-                            ProdutoNotaDataGridView.CurrentRow.Cells(8).Value = objAUX.FormatDec("0", 2, True)
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.SITUACAO).Value = "400"
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.TRIBUTACAO).Value = objAUX.FormatDec("0", 2, True)
 
                         ' Unlisted tax types default to 102 in this regime as well.
                         Case Else
-                            ProdutoNotaDataGridView.CurrentRow.Cells(13).Value = "102"
+                            ProdutoNotaDataGridView.CurrentRow.Cells(Coluns.SITUACAO).Value = "102"
                     End Select
                 End If
             End If

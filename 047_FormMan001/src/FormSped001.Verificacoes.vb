@@ -23,12 +23,12 @@ Partial Public Class FormSped001
             'Grid de Produto
             If ProdutoNotaDataGridView.Enabled _
                 AndAlso
-                (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 OrElse
-                 ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 OrElse
-                 ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 4 OrElse
-                 ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 5 OrElse
-                 ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 OrElse
-                 ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 27) Then
+                (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO OrElse
+                 ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO OrElse
+                 ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.UNITARIO OrElse
+                 ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.LIQUIDO OrElse
+                 ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTACAO OrElse
+                 ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.REDUCAO) Then
 
                 If ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected _
                     Then
@@ -40,7 +40,7 @@ Partial Public Class FormSped001
                     If cet.Text = String.Empty Then cet.Text = "0"
                     ' Column 2 uses quantity decimals, 3 and 8 use two, 27 uses four, and 4 and 5
                     ' use value decimals.
-                    If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 2 Then
+                    If ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.RECEBIDO Then
                         FormatVal.Valor(Nothing, cet, True, ProPublicas.iCasasQtd)
                         AtuValor()
                         ' The running total grows only while _bRec is set, and the flag is cleared
@@ -52,10 +52,10 @@ Partial Public Class FormSped001
                             QtdeLabel.Text = Publicas.objAUX.FormatDec(_quantity, ProPublicas.iCasasQtd, True)
                             _bRec = False
                         End If
-                    ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 3 _
-                        OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 8 Then
+                    ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.DESCONTO _
+                        OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTACAO Then
                         FormatVal.Valor(Nothing, cet, True, 2)
-                    ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 27 Then
+                    ElseIf ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.REDUCAO Then
                         FormatVal.Valor(Nothing, cet, True, 4)
 
                     Else
@@ -67,9 +67,9 @@ Partial Public Class FormSped001
                     Calcula()
                 End If
             ElseIf (ProdutoNotaDataGridView.Enabled _
-                AndAlso (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 10 _
-                OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 16 _
-                OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 9)) Then
+                AndAlso (ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.SUBSTITUICAO _
+                OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.IPI _
+                OrElse ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.ICMS)) Then
                 ' Columns 9, 10 and 16 get value formatting only; Calcula is not run for them.
                 iRow = ProdutoNotaDataGridView.CurrentCell.RowIndex
                 iColumn = ProdutoNotaDataGridView.CurrentCell.ColumnIndex
@@ -79,7 +79,7 @@ Partial Public Class FormSped001
                 ProdutoNotaDataGridView.Rows(iRow).Cells(iColumn).Value = Convert.ToDecimal(cet.Text)
 
             ElseIf (ProdutoNotaDataGridView.Enabled _
-                AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 7) Then
+                AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTADO) Then
                 If _bSubs AndAlso Not _sSubs = String.Empty _
                     AndAlso ProdutoNotaDataGridView.CurrentCell.RowIndex = CDbl(Publicas.objSTR.RetString(_sSubs, ";",
                                                                                                           1)) _
@@ -116,7 +116,7 @@ Partial Public Class FormSped001
                     End If
                 End If
             ElseIf (ProdutoNotaDataGridView.Enabled AndAlso _
-                ProdutoNotaDataGridView.CurrentCell.ColumnIndex = 14) Then
+                ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.CFOP) Then
                 If _
                     ProdutoNotaDataGridView.CurrentRow.Cells( _
                         ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected Then
