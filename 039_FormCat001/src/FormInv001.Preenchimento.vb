@@ -94,7 +94,7 @@ Partial Public Class FormInv001
                     ProdutoDataGridView.Rows.Add(.Item("COD_PRODUTO").ToString(), .Item("DSC_PRODUTO").ToString(),
                                                   .Item("DSC_FANTASIA").ToString(), .Item("DSC_ATRIBUTO_1").ToString(),
                                                   .Item("DSC_ATRIBUTO_2").ToString(), .Item("DSC_ENDERECO_PRODUTO").ToString(),
-                                                  objAUX.FormatDec(CStr(0), ProPublicas.iCasasQtd, True),
+                                                  objAUX.FormatDec("0", ProPublicas.iCasasQtd, True),
                                                   objAUX.FormatDec(.Item(sCampo).ToString(), ProPublicas.iCasasQtd, True), "A", objAUX.FormatDec(CStr(dQtdInformado), ProPublicas.iCasasQtd, True),
                                                   ProdutoDataGridView.RowCount + 1, objAUX.FormatDec(CStr(.Item("QTA_ESTOQUE")), ProPublicas.iCasasQtd, True),
                                                   .Item("QTA_ESTOQUE_MINIMO"), .Item("QTA_DEMANDA_INFORMADA"), .Item("VALOR_VENDA"), .Item("VALOR_COMPRA"),
