@@ -117,7 +117,7 @@ Partial Public Class FormCpa002
     End Function
     Private Function InsertPedMult(ByRef sLoja As String) As Boolean
         Dim sDtaEmi As String = String.Empty
-        Dim dTotal As Decimal = CDec(0)
+        Dim dTotal As Decimal = 0
         Dim sNroPed As String = String.Empty
         Dim dt As New DataTable
         Try
@@ -137,7 +137,7 @@ Partial Public Class FormCpa002
                 If dt.Rows.Count > 0 Then
                     sNroPed = CStr(dt.Rows(0).Item("NRO_PEDIDO"))
                 Else
-                    sNroPed = CStr(1)
+                    sNroPed = "1"
                 End If
 
             End If
@@ -149,7 +149,7 @@ Partial Public Class FormCpa002
                 dTotal += ProdutosDataGridView.Rows(iCont).Cells("TOTAL" & sLoja).Value
                 _dQtdPedido += ProdutosDataGridView.Rows(iCont).Cells("COMPRA" & sLoja).Value
             Next
-            If dTotal > CDec(0) AndAlso _dQtdPedido > 0 Then
+            If dTotal > 0 AndAlso _dQtdPedido > 0 Then
                 With _oComando.Parameters
                     .Clear()
                     .AddWithValue("@NROPEDIDO", sNroPed)
