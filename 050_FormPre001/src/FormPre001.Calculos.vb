@@ -113,10 +113,10 @@ Partial Public Class FormPre001
         '============================================
 
         Dim iPos As Integer = 0
-        Dim sEmbalagem As New String(CStr(String.Empty))
-        Dim sMargem As New String(CStr(String.Empty))
-        Dim sVlrVenda As New String(CStr(String.Empty))
-        Dim sAuxVendU As New String(CStr(String.Empty))
+        Dim sEmbalagem As New String(String.Empty)
+        Dim sMargem As New String(String.Empty)
+        Dim sVlrVenda As New String(String.Empty)
+        Dim sAuxVendU As New String(String.Empty)
         Dim dValor As Decimal = 0
 
         Try
