@@ -161,20 +161,20 @@ Partial Public Class FormPrm001
                         ' mode. Reordering the columns moves the cursor to the wrong field.
                         If ProdutoDataGridView.RowCount > 0 Then
                             If LinhaRadioButton.Checked = True Then
-                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iRow).Cells(2)
-                                ProdutoDataGridView.Rows(iRow).Cells(2).Selected = True
+                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iRow).Cells(ColunasLinha.Desconto)
+                                ProdutoDataGridView.Rows(iRow).Cells(ColunasLinha.Desconto).Selected = True
                             ElseIf DescontoRadioButton.Checked = True Then
-                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iRow).Cells(10)
-                                ProdutoDataGridView.Rows(iRow).Cells(10).Selected = True
+                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iRow).Cells(Colunas.Desconto)
+                                ProdutoDataGridView.Rows(iRow).Cells(Colunas.Desconto).Selected = True
                             ElseIf PrecoFinalRadioButton.Checked = True Then
-                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iRow).Cells(11)
-                                ProdutoDataGridView.Rows(iRow).Cells(11).Selected = True
+                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iRow).Cells(Colunas.Final_visual)
+                                ProdutoDataGridView.Rows(iRow).Cells(Colunas.Final_visual).Selected = True
                             ElseIf QtdRadionButton.Checked = True Then
-                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iRow).Cells(8)
-                                ProdutoDataGridView.Rows(iRow).Cells(8).Selected = True
+                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iRow).Cells(Colunas.Compre)
+                                ProdutoDataGridView.Rows(iRow).Cells(Colunas.Compre).Selected = True
                             Else
-                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iRow).Cells(11)
-                                ProdutoDataGridView.Rows(iRow).Cells(11).Selected = True
+                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(iRow).Cells(Colunas.Final_visual)
+                                ProdutoDataGridView.Rows(iRow).Cells(Colunas.Final_visual).Selected = True
                             End If
                         End If
                     ElseIf _bF3 AndAlso DescricaoTextBox.Enabled Then

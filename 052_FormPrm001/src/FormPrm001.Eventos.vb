@@ -25,11 +25,11 @@ Partial Public Class FormPrm001
                 GoTo TRATAMENTO_QTD
             End If
 
-            If (Not LinhaRadioButton.Checked) AndAlso (iCol = 10 OrElse iCol = 11) Then
+            If (Not LinhaRadioButton.Checked) AndAlso (iCol = Colunas.Desconto OrElse iCol = Colunas.Final_visual) Then
                 GoTo TRATAMENTO_PRECO
             End If
 
-            If LinhaRadioButton.Checked AndAlso iCol = 2 Then
+            If LinhaRadioButton.Checked AndAlso iCol = ColunasLinha.Desconto Then
                 GoTo TRATAMENTO_PRECO
             End If
 
@@ -38,7 +38,7 @@ Partial Public Class FormPrm001
 TRATAMENTO_PRECO:
 
             '*** Trata Campo Preço
-            If PrecoFinalRadioButton.Checked AndAlso iCol = 11 Then
+            If PrecoFinalRadioButton.Checked AndAlso iCol = Colunas.Final_visual Then
 
                 ' The cell text is copied into a scratch TextBox so Valor can edit it as if typing
                 ' in a text box. The result is written back to the cell.
@@ -84,7 +84,7 @@ TRATAMENTO_PRECO:
                     _iPosicao = 0
                 End If
             ElseIf DescontoRadioButton.Checked AndAlso
-                (((Not LinhaRadioButton.Checked) AndAlso iCol = 10) OrElse (LinhaRadioButton.Checked AndAlso iCol = 2)) Then
+                (((Not LinhaRadioButton.Checked) AndAlso iCol = Colunas.Desconto) OrElse (LinhaRadioButton.Checked AndAlso iCol = ColunasLinha.Desconto)) Then
 
                 msk.Text = CType((ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(iCol).Value), String)
 
@@ -138,10 +138,10 @@ TRATAMENTO_PRECO:
 TRATAMENTO_QTD:
 
             '*** Verifica Se Grid Mexe
-            If (Not QtdRadionButton.Checked OrElse iCol <> 8) AndAlso
-                iCol <> 9 AndAlso
-                iCol <> 11 AndAlso
-                iCol <> 10 Then
+            If (Not QtdRadionButton.Checked OrElse iCol <> Colunas.Compre) AndAlso
+                iCol <> Colunas.Pague AndAlso
+                iCol <> Colunas.Final_visual AndAlso
+                iCol <> Colunas.Desconto Then
                 e.Handled = True
                 GoTo SAI
             End If
@@ -175,11 +175,11 @@ TRATAMENTO_QTD:
 
             ' Quantities use the quantity decimal places, the total value uses the value decimal
             ' places, and the discount percentage always uses two.
-            If iCol = 8 OrElse iCol = 9 Then
+            If iCol = Colunas.Compre OrElse iCol = Colunas.Pague Then
                 Valor(e, msk, False, ProPublicas.iCasasQtd)
-            ElseIf iCol = 11 Then
+            ElseIf iCol = Colunas.Final_visual Then
                 Valor(e, msk, False, ProPublicas.iCasasVlr)
-            ElseIf iCol = 10 Then
+            ElseIf iCol = Colunas.Desconto Then
                 Valor(e, msk, False, 2)
             End If
 
@@ -315,14 +315,14 @@ SAI:
                 For iPos As Integer = 0 To ProdutoDataGridView.Rows.Count - 1
                     With ProdutoDataGridView.Rows(iPos)
                         dValor = 0
-                        .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec(dIndice.ToString(), 2, True))
+                        .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec(dIndice.ToString(), 2, True))
                         ' Final price is the base price in column 7 less the percentage, e.g.
                         ' 50,00 at 10% gives 45,00. Column 12 receives the same value, and column
                         ' 13 flags whether it fell below the base.
-                        dValor = CType(.Cells(7).Value - ((.Cells(7).Value * dIndice) / 100), Decimal)
-                        .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(dValor.ToString(), 2, True))
-                        .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(dValor.ToString(), 2, True))
-                        .Cells(13).Value = dValor < .Cells(7).Value
+                        dValor = CType(.Cells(Colunas.venda).Value - ((.Cells(Colunas.venda).Value * dIndice) / 100), Decimal)
+                        .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(dValor.ToString(), 2, True))
+                        .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(dValor.ToString(), 2, True))
+                        .Cells(Colunas.Sel).Value = dValor < .Cells(Colunas.venda).Value
                     End With
                 Next
 
@@ -360,7 +360,7 @@ SAI:
                 _bTrocou = True
 
                 If LinhaRadioButton.Checked Then
-                    If _iColuna = 2 Then
+                    If _iColuna = ColunasLinha.Desconto Then
 
                         ' Product-line discounts are capped at 99.99%. A zero discount leaves the
                         ' row's mark following EcommCheckBox; any other discount marks the row.
@@ -377,7 +377,7 @@ SAI:
                         ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value = msk.Text
                     End If
                 Else
-                    If _iColuna = 10 OrElse _iColuna = 11 Then
+                    If _iColuna = Colunas.Desconto OrElse _iColuna = Colunas.Final_visual Then
 
                         If Not QtdRadionButton.Checked Then
 
@@ -389,10 +389,10 @@ SAI:
                                 ' its final price only fall. The check pairs grid row N with
                                 ' _dtProduto row N, so both must stay in the same order. Rows past
                                 ' the end of _dtProduto are not checked.
-                                If _iColuna = 10 AndAlso _iLinha < _dtProduto.Rows.Count AndAlso ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value < _dtProduto.Rows(_iLinha).Item("NRO_DESCONTO") Then
+                                If _iColuna = Colunas.Desconto AndAlso _iLinha < _dtProduto.Rows.Count AndAlso ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value < _dtProduto.Rows(_iLinha).Item("NRO_DESCONTO") Then
                                     MessageBox.Show(Me, "Informe Desconto Maior ou Igual ao Anterior !", "Informação", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     msk.Text = CType((_dtProduto.Rows(_iLinha).Item("NRO_DESCONTO")), String)
-                                ElseIf _iColuna = 11 AndAlso _iLinha < _dtProduto.Rows.Count AndAlso ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value > _dtProduto.Rows(_iLinha).Item("VLR_FINAL") Then
+                                ElseIf _iColuna = Colunas.Final_visual AndAlso _iLinha < _dtProduto.Rows.Count AndAlso ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value > _dtProduto.Rows(_iLinha).Item("VLR_FINAL") Then
                                     MessageBox.Show(Me, "Informe Valor Menor ou Igual ao Anterior !", "Informação", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     msk.Text = CType((_dtProduto.Rows(_iLinha).Item("VLR_FINAL")), String)
                                 End If
@@ -402,7 +402,7 @@ SAI:
 
                             ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value = Convert.ToDecimal(msk.Text)
 
-                            If _iColuna = 11 Then
+                            If _iColuna = Colunas.Final_visual Then
                                 ' A zero final price is replaced by 0,01, so a product is never
                                 ' left with a price of zero.
                                 If Convert.ToDecimal(msk.Text) = 0 Then
@@ -411,15 +411,15 @@ SAI:
                                     ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value = Convert.ToDecimal(msk.Text)
                                 End If
 
-                                ProdutoDataGridView.Rows(_iLinha).Cells(12).Value = Convert.ToDecimal(msk.Text)
+                                ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Final).Value = Convert.ToDecimal(msk.Text)
                             End If
 
                             Valida()
 
-                            If ProdutoDataGridView.Rows(_iLinha).Cells(10).Value > 99.99 Then
-                                ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 99.99
+                            If ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Desconto).Value > 99.99 Then
+                                ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Desconto).Value = 99.99
                                 ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = True
-                            ElseIf ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 0 OrElse ProdutoDataGridView.Rows(_iLinha).Cells(11).Value = 0 Then
+                            ElseIf ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Desconto).Value = 0 OrElse ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Final_visual).Value = 0 Then
                                 ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = EcommCheckBox.Checked
                             Else
                                 ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = True
@@ -430,12 +430,12 @@ SAI:
                             Valor(Nothing, msk, True, 2)
                             ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value = Convert.ToDecimal(msk.Text)
 
-                            If _iColuna = 11 Then
+                            If _iColuna = Colunas.Final_visual Then
                                 ' In quantity mode column 12 holds the price per unit: the total
                                 ' in column 11 divided by the quantity in column 8. For example,
                                 ' 30,00 for 3 units gives 10,00.
-                                If IsNumeric(ProdutoDataGridView.Rows(_iLinha).Cells(8).Value) AndAlso ProdutoDataGridView.Rows(_iLinha).Cells(8).Value <> 0 Then
-                                    ProdutoDataGridView.Rows(_iLinha).Cells(12).Value = Convert.ToDecimal(msk.Text) / ProdutoDataGridView.Rows(_iLinha).Cells(8).Value
+                                If IsNumeric(ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Compre).Value) AndAlso ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Compre).Value <> 0 Then
+                                    ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Final).Value = Convert.ToDecimal(msk.Text) / ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Compre).Value
                                 End If
                             End If
 
@@ -448,17 +448,17 @@ SAI:
                                 End If
                             End If
 
-                            If ProdutoDataGridView.Rows(_iLinha).Cells(10).Value > 99.99 Then
-                                ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 99.99
+                            If ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Desconto).Value > 99.99 Then
+                                ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Desconto).Value = 99.99
                                 ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = True
-                            ElseIf ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 0 OrElse ProdutoDataGridView.Rows(_iLinha).Cells(11).Value = 0 Then
+                            ElseIf ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Desconto).Value = 0 OrElse ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Final_visual).Value = 0 Then
                                 ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = EcommCheckBox.Checked
                             Else
                                 ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = True
                             End If
 
                         End If
-                    ElseIf _iColuna = 8 OrElse _iColuna = 9 Then
+                    ElseIf _iColuna = Colunas.Compre OrElse _iColuna = Colunas.Pague Then
                         If _sValor <> String.Empty Then
                             If _sValor <> ProdutoDataGridView.Rows(_iLinha).Cells(_iColuna).Value.ToString Then
                                 Valida()
@@ -466,10 +466,10 @@ SAI:
                             End If
                         End If
 
-                        If ProdutoDataGridView.Rows(_iLinha).Cells(10).Value > 99.99 Then
-                            ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 99.99
+                        If ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Desconto).Value > 99.99 Then
+                            ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Desconto).Value = 99.99
                             ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = True
-                        ElseIf ProdutoDataGridView.Rows(_iLinha).Cells(10).Value = 0 OrElse ProdutoDataGridView.Rows(_iLinha).Cells(11).Value = 0 Then
+                        ElseIf ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Desconto).Value = 0 OrElse ProdutoDataGridView.Rows(_iLinha).Cells(Colunas.Final_visual).Value = 0 Then
                             ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = EcommCheckBox.Checked
                         Else
                             ProdutoDataGridView.Rows(_iLinha).Cells("CHK").Value = True

@@ -217,9 +217,9 @@ Partial Public Class FormPrm001
                 If LinhaRadioButton.Checked Then
                     ' The action column is index 3 in the line grid and 13 in the other grids.
                     ' These indexes must follow the grid layout.
-                    iColIndexe = 3
+                    iColIndexe = ColunasLinha.Sel
                 Else
-                    iColIndexe = 13
+                    iColIndexe = Colunas.Sel
                 End If
                 If ProdutoDataGridView.CurrentRow.Index >= 0 AndAlso ProdutoDataGridView.CurrentCell.ColumnIndex = iColIndexe Then
                     Call F5Button_Click(sender, New EventArgs)

@@ -202,14 +202,14 @@ Partial Public Class FormPrm001
             If ProdutoDataGridView.RowCount > 0 Then
                 ' Sorts by description, then selects the row whose code matches. If no row
                 ' matches, the first row stays selected.
-                ProdutoDataGridView.Sort(ProdutoDataGridView.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
+                ProdutoDataGridView.Sort(ProdutoDataGridView.Columns(Colunas.Descricao), System.ComponentModel.ListSortDirection.Ascending)
                 If sCodProduto <> String.Empty Then
                     'Coloca a primeira linha como Cursor
                     ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells("DESCONTO")
                     ProdutoDataGridView.Rows(0).Cells("DESCONTO").Selected = True
 
                     For Each oRow As DataGridViewRow In ProdutoDataGridView.Rows
-                        If oRow.Cells(0).Value.ToString().Trim() = sCodProduto Then
+                        If oRow.Cells(Colunas.Codigo).Value.ToString().Trim() = sCodProduto Then
                             ProdutoDataGridView.CurrentCell = oRow.Cells("DESCONTO")
                             oRow.Cells("DESCONTO").Selected = True
                             Exit For
@@ -327,10 +327,10 @@ Partial Public Class FormPrm001
                             Else
                                 sNovaTabela = Tabela1TextBox.Text.Trim
                             End If
-                            sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(10).Value), Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(12).Value), "A", ProdutoDataGridView.Rows(iRow).Cells("CODIGO").Value, sNovaTabela, iQtdPague, iQtdCompre, iQtdAntPague, iQtdAntCompre))
+                            sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(Colunas.Desconto).Value), Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(Colunas.Final).Value), "A", ProdutoDataGridView.Rows(iRow).Cells("CODIGO").Value, sNovaTabela, iQtdPague, iQtdCompre, iQtdAntPague, iQtdAntCompre))
                         End If
                     Else
-                        sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(10).Value), Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(12).Value), "A", ProdutoDataGridView.Rows(iRow).Cells(0).Value, _drPromo("COD_PROMOCAO"), iQtdPague, iQtdCompre, iQtdAntPague, iQtdAntCompre))
+                        sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(Colunas.Desconto).Value), Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(Colunas.Final).Value), "A", ProdutoDataGridView.Rows(iRow).Cells(Colunas.Codigo).Value, _drPromo("COD_PROMOCAO"), iQtdPague, iQtdCompre, iQtdAntPague, iQtdAntCompre))
                         ' When the buy or pay quantity differs from the value loaded with the row,
                         ' a delete for the previous quantity pair is appended as well as the
                         ' update.
@@ -338,7 +338,7 @@ Partial Public Class FormPrm001
                             ' The flag is true only while the builder does not yet contain
                             ' "DECLARE @MAX", so it is true at most until that text is first
                             ' appended in this batch.
-                            sbComando.AppendLine(CommandPromocao.DeletePromoProd(ProdutoDataGridView.Rows(iRow).Cells(0).Value, _drPromo("COD_PROMOCAO"), Almevik.ProPublicas.sCodLoja, sbComando.ToString.IndexOf("DECLARE @MAX") < 0, iQtdAntCompre, iQtdAntPague, objDATA.DToS(CDate(drEmpresa("DTA_FATURAMENTO")))))
+                            sbComando.AppendLine(CommandPromocao.DeletePromoProd(ProdutoDataGridView.Rows(iRow).Cells(Colunas.Codigo).Value, _drPromo("COD_PROMOCAO"), Almevik.ProPublicas.sCodLoja, sbComando.ToString.IndexOf("DECLARE @MAX") < 0, iQtdAntCompre, iQtdAntPague, objDATA.DToS(CDate(drEmpresa("DTA_FATURAMENTO")))))
                         End If
                     End If
 
@@ -355,7 +355,7 @@ Partial Public Class FormPrm001
                         Else
 
                             ' On No, the row is kept and rewritten with previous quantities of 0.
-                            sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(10).Value), Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(12).Value), "A", ProdutoDataGridView.Rows(iRow).Cells("CODIGO").Value, _drPromo("COD_PROMOCAO"), iQtdPague, iQtdCompre, 0, 0))
+                            sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(Colunas.Desconto).Value), Convert.ToDecimal(ProdutoDataGridView.Rows(iRow).Cells(Colunas.Final).Value), "A", ProdutoDataGridView.Rows(iRow).Cells("CODIGO").Value, _drPromo("COD_PROMOCAO"), iQtdPague, iQtdCompre, 0, 0))
                         End If
                     End If
                 End If

@@ -90,22 +90,22 @@ Partial Public Class FormPrm001
                         sCodTab = Tabela1TextBox.Text.Trim
                     End If
 
-                    sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(10).Value) _
-                                                                  , Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(12).Value) _
-                                                                  , "A", ProdutoDataGridView.Rows(iProd).Cells(0).Value _
+                    sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(Colunas.Desconto).Value) _
+                                                                  , Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(Colunas.Final).Value) _
+                                                                  , "A", ProdutoDataGridView.Rows(iProd).Cells(Colunas.Codigo).Value _
                                                                   , sCodTab, iPaguKitCab, iCompreKitCab, iPaguKitCabAnt, iCompreKitCabAnt))
                 Else
                     ' An existing product reads _drPromo directly. If it is Nothing, the call
                     ' raises and the error is rethrown as "Erro Produtos".
-                    sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(10).Value) _
-                                                                   , Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(12).Value) _
-                                                                   , "A", ProdutoDataGridView.Rows(iProd).Cells(0).Value _
+                    sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(Colunas.Desconto).Value) _
+                                                                   , Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(Colunas.Final).Value) _
+                                                                   , "A", ProdutoDataGridView.Rows(iProd).Cells(Colunas.Codigo).Value _
                                                                    , _drPromo("COD_PROMOCAO"), iPaguKitCab, iCompreKitCab, iPaguKitCabAnt, iCompreKitCabAnt))
                     ' When the buy/pay pair changed, the old pair is also removed. The fourth
                     ' argument is True only while no command in the batch contains "DECLARE @MAX"
                     ' yet.
                     If iPaguKitCab <> iPaguKitCabAnt OrElse iCompreKitCab <> iCompreKitCabAnt Then
-                        sbComando.AppendLine(CommandPromocao.DeletePromoProd(ProdutoDataGridView.Rows(iProd).Cells(0).Value _
+                        sbComando.AppendLine(CommandPromocao.DeletePromoProd(ProdutoDataGridView.Rows(iProd).Cells(Colunas.Codigo).Value _
                                                , _drPromo("COD_PROMOCAO") _
                                                , sCodLoja _
                                                , sbComando.ToString.IndexOf("DECLARE @MAX") < 0, iCompreKitCabAnt, iPaguKitCabAnt _
@@ -148,9 +148,9 @@ Partial Public Class FormPrm001
                     sAux &= ProdutoDataGridView.Rows(iProd).Cells("CODIGO").Value & " , "
                 Else
                     ' A kept product is rewritten with its previous kit quantities set to 0, 0.
-                    sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(10).Value) _
-                                             , Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(12).Value) _
-                                             , "A", ProdutoDataGridView.Rows(iProd).Cells(0).Value _
+                    sbComando.AppendLine(CommandPromocao.UpdateProdPromocao(Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(Colunas.Desconto).Value) _
+                                             , Convert.ToDecimal(ProdutoDataGridView.Rows(iProd).Cells(Colunas.Final).Value) _
+                                             , "A", ProdutoDataGridView.Rows(iProd).Cells(Colunas.Codigo).Value _
                                              , _drPromo("COD_PROMOCAO"), iPaguKitCab, iCompreKitCab, 0, 0))
                 End If
 

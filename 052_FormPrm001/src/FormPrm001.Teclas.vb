@@ -258,12 +258,12 @@ Partial Public Class FormPrm001
                                             ' percentage derived from the rounded final price, not
                                             ' the typed one. Columns 11 and 12 both receive the
                                             ' final price.
-                                            decValtot = (.Cells(7).Value * decPerc) / 100
-                                            decValFinal = Convert.ToDecimal(objAUX.FormatDec(CStr(.Cells(7).Value + decValtot), 3, False).ToString)
-                                            decValtot = ((decValFinal - .Cells(7).Value) / .Cells(7).Value) * 100
-                                            .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec(decValtot.ToString, 3, False))
-                                            .Cells(11).Value = decValFinal
-                                            .Cells(12).Value = .Cells(11).Value
+                                            decValtot = (.Cells(Colunas.venda).Value * decPerc) / 100
+                                            decValFinal = Convert.ToDecimal(objAUX.FormatDec(CStr(.Cells(Colunas.venda).Value + decValtot), 3, False).ToString)
+                                            decValtot = ((decValFinal - .Cells(Colunas.venda).Value) / .Cells(Colunas.venda).Value) * 100
+                                            .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec(decValtot.ToString, 3, False))
+                                            .Cells(Colunas.Final_visual).Value = decValFinal
+                                            .Cells(Colunas.Final).Value = .Cells(Colunas.Final_visual).Value
                                         End With
                                     Next
                                 End With
@@ -541,7 +541,7 @@ Partial Public Class FormPrm001
                 Else
                     iColuna = ProdutoDataGridView.CurrentCell.ColumnIndex
 
-                    If ProdutoDataGridView.CurrentRow.Index = ProdutoDataGridView.RowCount - 1 AndAlso iColuna = 2 Then
+                    If ProdutoDataGridView.CurrentRow.Index = ProdutoDataGridView.RowCount - 1 AndAlso iColuna = ColunasLinha.Desconto Then
                         ProdutoDataGridView_CellValidated(sender, Nothing)
                     End If
                 End If
@@ -558,7 +558,7 @@ Partial Public Class FormPrm001
 
                                 ProdutoDataGridView.Rows(Iii).Selected = True
 
-                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(Iii).Cells(11)
+                                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(Iii).Cells(Colunas.Final_visual)
 
                                 Valida()
 
@@ -566,7 +566,7 @@ Partial Public Class FormPrm001
 
                             ProdutoDataGridView.Rows(0).Selected = True
 
-                            ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(11)
+                            ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(Colunas.Final_visual)
 
                         End If
 

@@ -66,7 +66,7 @@ Partial Public Class FormPrm001
             ' The grid back to its first column while a row stands: the radios below (a line table's) and
             ' LimpaGrid clear its columns, and Mono's grid, scrolled sideways by F4, would then paint the
             ' columns before the first one shown, which are gone.
-            If ProdutoDataGridView.RowCount > 0 Then ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(0)
+            If ProdutoDataGridView.RowCount > 0 Then ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(Colunas.Codigo)
             CompraRadioButton.Checked = False
             NormalRadioButton.Checked = True
             PrecoFixoRadioButton.Checked = False
@@ -155,7 +155,7 @@ Partial Public Class FormPrm001
                 Tabela1TextBox.Text = String.Empty
                 Tabela2TextBox.Text = String.Empty
                 ' Back to the first column while a row stands, as in IniciarTela.
-                If ProdutoDataGridView.RowCount > 0 Then ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(0)
+                If ProdutoDataGridView.RowCount > 0 Then ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(Colunas.Codigo)
                 ProdutoDataGridView.Rows.Clear()
                 _drPromo = Nothing
                 _dtProduto = New DataTable

@@ -27,27 +27,27 @@ Partial Public Class FormPrm001
 
         If PrecoFinalRadioButton.Checked Then
           With ProdutoDataGridView.CurrentRow
-            If .Cells(11).Selected Then
+            If .Cells(Colunas.Final_visual).Selected Then
               ' A final price above the sale price is rejected unless VerificarEcommerce is true.
               ' When rejected, the row returns to the sale price with a zero discount.
-              If ProdutoDataGridView.Rows(.Index).Cells(11).Value > ProdutoDataGridView.Rows(.Index).Cells(7).Value AndAlso
+              If ProdutoDataGridView.Rows(.Index).Cells(Colunas.Final_visual).Value > ProdutoDataGridView.Rows(.Index).Cells(Colunas.venda).Value AndAlso
                     Not VerificarEcommerce() Then
                 MessageBox.Show(Me, "Valor Final Maior que Valor de Venda !", "Atenção", MessageBoxButtons.OK,
                                 MessageBoxIcon.Exclamation)
-                .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(7).Value, iCasasVlr, True))
-                .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(7).Value, iCasasVlr, True))
-                .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec("0", iCasasVlr, True))
+                .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.venda).Value, iCasasVlr, True))
+                .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.venda).Value, iCasasVlr, True))
+                .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec("0", iCasasVlr, True))
               Else
-                deDesconto = 100 * ProdutoDataGridView.Rows(.Index).Cells(11).Value / ProdutoDataGridView.Rows(.Index).Cells(7).Value
+                deDesconto = 100 * ProdutoDataGridView.Rows(.Index).Cells(Colunas.Final_visual).Value / ProdutoDataGridView.Rows(.Index).Cells(Colunas.venda).Value
 
                 ' The result is the discount percent implied by the final price. With sale 10.00
                 ' and final 7.50, 100*7.50/10 = 75, and 100 - 75 + 0.004 = 25.004, which is then
                 ' formatted to iCasasVlr places.
                 deDesconto = 100 - deDesconto + 0.004
 
-                .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(11).Value, iCasasVlr, True))
-                .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(12).Value, iCasasVlr, True))
-                .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
+                .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Final_visual).Value, iCasasVlr, True))
+                .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Final).Value, iCasasVlr, True))
+                .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
               End If
             End If
           End With
@@ -55,21 +55,21 @@ Partial Public Class FormPrm001
 
         If DescontoRadioButton.Checked Then
           With ProdutoDataGridView.CurrentRow
-            If Convert.ToDecimal(.Cells(10).Value) > 100 Then
-              .Cells(10).Value = Convert.ToDecimal("100")
+            If Convert.ToDecimal(.Cells(Colunas.Desconto).Value) > 100 Then
+              .Cells(Colunas.Desconto).Value = Convert.ToDecimal("100")
             ElseIf Convert.ToDecimal(.Cells("Desconto").Value) < 0 Then
-              .Cells(10).Value = Convert.ToDecimal("0")
+              .Cells(Colunas.Desconto).Value = Convert.ToDecimal("0")
             End If
-            If .Cells(10).Value <= 100 Then
+            If .Cells(Colunas.Desconto).Value <= 100 Then
 
               ' Final = sale - sale*discount/100. For example, 10.00 at 15% gives 8.50, which is
               ' written to both columns 11 and 12.
-              deDesconto = ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(7).Value -
-                           (ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(7).Value *
-                            ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(10).Value) / 100
-              .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(10).Value, iCasasVlr, True))
-              .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
-              .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
+              deDesconto = ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(Colunas.venda).Value -
+                           (ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(Colunas.venda).Value *
+                            ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(Colunas.Desconto).Value) / 100
+              .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Desconto).Value, iCasasVlr, True))
+              .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
+              .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
             End If
           End With
         End If
@@ -86,61 +86,61 @@ Partial Public Class FormPrm001
           End If
 
           If iSel = 10 AndAlso deDesconto > 0 Then
-            deDesconto = .Cells(7).Value - (.Cells(7).Value * .Cells(10).Value / 100)
-            deCusto = deDesconto * .Cells(8).Value
-            .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(10).Value, iCasasVlr, True))
-            .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
-            .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(deCusto, iCasasVlr, True))
+            deDesconto = .Cells(Colunas.venda).Value - (.Cells(Colunas.venda).Value * .Cells(Colunas.Desconto).Value / 100)
+            deCusto = deDesconto * .Cells(Colunas.Compre).Value
+            .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Desconto).Value, iCasasVlr, True))
+            .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
+            .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(deCusto, iCasasVlr, True))
 
             ' The total in column 11 may not exceed sale times column 8. On failure the row is
             ' reset to the sale price with no discount and both quantities set to 1.
-            If .Cells(11).Value > .Cells(7).Value * .Cells(8).Value Then
+            If .Cells(Colunas.Final_visual).Value > .Cells(Colunas.venda).Value * .Cells(Colunas.Compre).Value Then
               MessageBox.Show(Me, "Valor Final Maior que Valor de Venda !", "Atenção", MessageBoxButtons.OK,
                               MessageBoxIcon.Exclamation)
-              .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(7).Value * .Cells(9).Value, iCasasVlr, True))
-              .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(7).Value, iCasasVlr, True))
-              .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec("0", iCasasVlr, True))
-              .Cells(8).Value = "1"
-              .Cells(9).Value = "1"
+              .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.venda).Value * .Cells(Colunas.Pague).Value, iCasasVlr, True))
+              .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.venda).Value, iCasasVlr, True))
+              .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec("0", iCasasVlr, True))
+              .Cells(Colunas.Compre).Value = "1"
+              .Cells(Colunas.Pague).Value = "1"
             End If
 
           ElseIf iSel = 11 Then
             deDesconto = .Cells(iSel).Value
 
-            If .Cells(11).Value > .Cells(7).Value * .Cells(8).Value Then
+            If .Cells(Colunas.Final_visual).Value > .Cells(Colunas.venda).Value * .Cells(Colunas.Compre).Value Then
               MessageBox.Show(Me, "Valor Final Maior que Valor de Venda !", "Atenção", MessageBoxButtons.OK,
                               MessageBoxIcon.Exclamation)
-              .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(7).Value * .Cells(9).Value, iCasasVlr, True))
-              .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(7).Value, iCasasVlr, True))
-              .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec("0", iCasasVlr, True))
-              .Cells(8).Value = "1"
-              .Cells(9).Value = "1"
+              .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.venda).Value * .Cells(Colunas.Pague).Value, iCasasVlr, True))
+              .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.venda).Value, iCasasVlr, True))
+              .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec("0", iCasasVlr, True))
+              .Cells(Colunas.Compre).Value = "1"
+              .Cells(Colunas.Pague).Value = "1"
             Else
               ' Example: total 16.00, column 8 = 2 and sale 10.00 give a unit price of 8.00. That
               ' is 80% of the sale price, so the discount is 20.004 before formatting.
-              deDesconto = (100 * (.Cells(11).Value / .Cells(8).Value)) / ProdutoDataGridView.Rows(.Index).Cells(7).Value
+              deDesconto = (100 * (.Cells(Colunas.Final_visual).Value / .Cells(Colunas.Compre).Value)) / ProdutoDataGridView.Rows(.Index).Cells(Colunas.venda).Value
               deDesconto = 100 - deDesconto + 0.004
-              .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(11).Value, iCasasVlr, True))
-              .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(11).Value / .Cells(8).Value, iCasasVlr, True))
+              .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Final_visual).Value, iCasasVlr, True))
+              .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Final_visual).Value / .Cells(Colunas.Compre).Value, iCasasVlr, True))
               .Cells("Desconto").Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
             End If
           ElseIf iSel = 9 OrElse iSel = 8 Then
-            If .Cells(9).Value > .Cells(8).Value Then
+            If .Cells(Colunas.Pague).Value > .Cells(Colunas.Compre).Value Then
               MessageBox.Show(Me, "Valor Compre Menor que Valor Pague Verifique !", "Informação", MessageBoxButtons.OK,
                               MessageBoxIcon.Information)
             ' A zero pay quantity leaves the row unchanged. The division is by the "Compre" value.
-            ElseIf .Cells(9).Value >= 1 Then
+            ElseIf .Cells(Colunas.Pague).Value >= 1 Then
               ' Example: sale 10.00 with Pague 2 and Compre 3 gives (1 - 2/3)*100 = 33.33%. The
               ' unit price is then 6.67, and column 11 gets the unit price times column 8.
               deDesconto =
                 (1 - ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells("Pague").Value /
                  ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells("Compre").Value) * 100
               deCusto =
-                ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(7).Value -
-                ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(7).Value * (deDesconto / 100)
-              .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
-              .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(deCusto, iCasasVlr, True))
-              .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(deCusto * .Cells(8).Value, iCasasVlr, True))
+                ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(Colunas.venda).Value -
+                ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index).Cells(Colunas.venda).Value * (deDesconto / 100)
+              .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
+              .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(deCusto, iCasasVlr, True))
+              .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(deCusto * .Cells(Colunas.Compre).Value, iCasasVlr, True))
             End If
           End If
         End With
@@ -151,35 +151,35 @@ Partial Public Class FormPrm001
       If _bDescCusto Then
         With ProdutoDataGridView.Rows(ProdutoDataGridView.CurrentRow.Index)
           If Not QtdRadionButton.Checked Then
-            If Convert.ToDecimal(.Cells(11).Value) < Convert.ToDecimal(objAUX.FormatDec(.Cells(4).Value, 2, True)) Then
+            If Convert.ToDecimal(.Cells(Colunas.Final_visual).Value) < Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Custo).Value, 2, True)) Then
               MessageBox.Show(Me,
-                              "Valor Final R$ " & .Cells(11).Value & " do Produto Menor que Valor de Custo R$ " &
-                              objAUX.FormatDec(.Cells(4).Value, 2, True) & "!", "Atenção", MessageBoxButtons.OK,
+                              "Valor Final R$ " & .Cells(Colunas.Final_visual).Value & " do Produto Menor que Valor de Custo R$ " &
+                              objAUX.FormatDec(.Cells(Colunas.Custo).Value, 2, True) & "!", "Atenção", MessageBoxButtons.OK,
                               MessageBoxIcon.Exclamation)
-              deDesconto = (100 * Convert.ToDecimal(objAUX.FormatDec(.Cells(4).Value, 2, True))) /
-                           ProdutoDataGridView.Rows(.Index).Cells(7).Value
+              deDesconto = (100 * Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Custo).Value, 2, True))) /
+                           ProdutoDataGridView.Rows(.Index).Cells(Colunas.venda).Value
               deDesconto = 100 - deDesconto + 0.004
-              .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(4).Value, iCasasVlr, True))
-              .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(4).Value, iCasasVlr, True))
-              .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
+              .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Custo).Value, iCasasVlr, True))
+              .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Custo).Value, iCasasVlr, True))
+              .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
             End If
           Else
             ' In quantity mode the per-unit price (column 11 / column 8) is compared with cost. On
             ' failure column 12 becomes cost and column 11 becomes cost times column 9.
-            If Convert.ToDecimal(.Cells(11).Value / .Cells(8).Value) < Convert.ToDecimal(objAUX.FormatDec(.Cells(4).Value, 2, True)) Then
+            If Convert.ToDecimal(.Cells(Colunas.Final_visual).Value / .Cells(Colunas.Compre).Value) < Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Custo).Value, 2, True)) Then
               MessageBox.Show(Me,
                               "Valor Final R$ " &
-                              objAUX.FormatDec(.Cells(11).Value / .Cells(8).Value, 2, True) &
+                              objAUX.FormatDec(.Cells(Colunas.Final_visual).Value / .Cells(Colunas.Compre).Value, 2, True) &
                               " do Produto Menor que Valor de Custo R$ " &
-                              objAUX.FormatDec(.Cells(4).Value, 2, True) & "!", "Atenção", MessageBoxButtons.OK,
+                              objAUX.FormatDec(.Cells(Colunas.Custo).Value, 2, True) & "!", "Atenção", MessageBoxButtons.OK,
                               MessageBoxIcon.Exclamation)
-              deDesconto = (100 * Convert.ToDecimal(objAUX.FormatDec(.Cells(4).Value, 2, True))) /
-                           ProdutoDataGridView.Rows(.Index).Cells(7).Value
+              deDesconto = (100 * Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Custo).Value, 2, True))) /
+                           ProdutoDataGridView.Rows(.Index).Cells(Colunas.venda).Value
               deDesconto = 100 - deDesconto + 0.004
-              .Cells(11).Value = Convert.ToDecimal(objAUX.FormatDec(Convert.ToDecimal(objAUX.FormatDec(.Cells(4).Value, 2, False)) * .Cells(9).Value,
+              .Cells(Colunas.Final_visual).Value = Convert.ToDecimal(objAUX.FormatDec(Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Custo).Value, 2, False)) * .Cells(Colunas.Pague).Value,
                                                        iCasasVlr, True))
-              .Cells(12).Value = Convert.ToDecimal(objAUX.FormatDec(Convert.ToDecimal(objAUX.FormatDec(.Cells(4).Value, 2, False)), iCasasVlr, True))
-              .Cells(10).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
+              .Cells(Colunas.Final).Value = Convert.ToDecimal(objAUX.FormatDec(Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.Custo).Value, 2, False)), iCasasVlr, True))
+              .Cells(Colunas.Desconto).Value = Convert.ToDecimal(objAUX.FormatDec(deDesconto, iCasasVlr, True))
             End If
           End If
         End With
@@ -348,7 +348,7 @@ Partial Public Class FormPrm001
 
       For iLin As Integer = 0 To ProdutoDataGridView.RowCount - 1
         ' The cell is compared as stored, without trimming. VerificaProd trims both sides instead.
-        If ProdutoDataGridView.Rows(iLin).Cells(0).Value = sCodLinha Then
+        If ProdutoDataGridView.Rows(iLin).Cells(ColunasLinha.Codigo).Value = sCodLinha Then
           VerificaLinha = True
           Exit For
         End If
@@ -365,7 +365,7 @@ Partial Public Class FormPrm001
 
       For Each oLinha As DataGridViewRow In ProdutoDataGridView.Rows
         ' A row whose cell 0 is Nothing throws here, and the error is rethrown wrapped.
-        If oLinha.Cells(0).Value.ToString.Trim = sCodProd Then
+        If oLinha.Cells(Colunas.Codigo).Value.ToString.Trim = sCodProd Then
           VerificaProd = True
           Exit For
         End If
