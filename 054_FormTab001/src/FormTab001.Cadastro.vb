@@ -49,7 +49,7 @@ Partial Public Class FormTab001
             ' The cases are table ids taken from the combo value and are not in numeric order.
             ' Tables 17 and 18 share one statement.
             Select Case CInt(TabelaComboBox.SelectedValue)
-                Case 1
+                Case Tb_Auxiliares.Acompanhamento
                     ' Tables 1 and 2 need an existing product group. The field that is cleared and
                     ' focused differs: auxiliary for 1, complement for 2.
                     If Not VerGrupoProd() Then
@@ -61,7 +61,7 @@ Partial Public Class FormTab001
 
                     _oComando.CommandText = Comando.AcompanhamentoUpdate
 
-                Case 2
+                Case Tb_Auxiliares.Apresentacao_do_Produto
                     If Not VerGrupoProd() Then
                         MessageBox.Show("Grupo Não Cadastrado, Informe um Grupo Válido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         ComplementoMaskedTextBox.Text = String.Empty
@@ -71,119 +71,119 @@ Partial Public Class FormTab001
 
                     _oComando.CommandText = Comando.ApresentaProdutoUpdate
 
-                Case 3
+                Case Tb_Auxiliares.Arquivo_Magnetico
                     _oComando.CommandText = Comando.ArquivoMagneticoUpdate
 
-                Case 4
+                Case Tb_Auxiliares.Atributo_1
                     _oComando.CommandText = Comando.Atributo1Update
 
-                Case 5
+                Case Tb_Auxiliares.Atributo_2
                     _oComando.CommandText = Comando.Atributo2Update
 
-                Case 40
+                Case Tb_Auxiliares.Balancas
                     _oComando.CommandText = Comando.BalancaUpdate
 
-                Case 7
+                Case Tb_Auxiliares.Classificacao_Fiscal
                     _oComando.CommandText = Comando.ClassificacaoFiscalUpdate
 
-                Case 8
+                Case Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP
                     _oComando.CommandText = Comando.CFOPUpdate
 
-                Case 9
+                Case Tb_Auxiliares.Consulta_de_Cheque
                     _oComando.CommandText = Comando.ConsultaChequeUpdate
 
-                Case 10
+                Case Tb_Auxiliares.Detalhes_de_Produtos
                     _oComando.CommandText = Comando.DetalheProdutoUpdate
 
-                Case 42
+                Case Tb_Auxiliares.eCommerce
                     _oComando.CommandText = Comando.eCommerceUpdate
 
-                Case 11
+                Case Tb_Auxiliares.Endereços_de_Produtos
                     _oComando.CommandText = Comando.EnderecoProdutoUpdate
 
-                Case 12
+                Case Tb_Auxiliares.Gavetas
                     _oComando.CommandText = Comando.GavetasUpdate
 
-                Case 41
+                Case Tb_Auxiliares.Gerenciador_NFe
                     _oComando.CommandText = Comando.GerenciadorNFeUpdate
 
-                Case 13
+                Case Tb_Auxiliares.Gerenciador_Tef
                     _oComando.CommandText = Comando.GerenciadorTEFUpdate
 
-                Case 14
+                Case Tb_Auxiliares.Grupo_de_Clientes
                     _oComando.CommandText = Comando.GrupoClienteUpdate
 
-                Case 16
+                Case Tb_Auxiliares.Grupos_de_Comissao
                     _oComando.CommandText = Comando.GrupoComissaoUpdate
 
-                Case 15
+                Case Tb_Auxiliares.Grupo_de_Produtos
                     _oComando.CommandText = Comando.GrupoProdutoUpdate
 
-                Case 17, 18
+                Case Tb_Auxiliares.ICMS_Interestadual_ENTRADA, Tb_Auxiliares.ICMS_Interestadual_SAIDA
                     _oComando.CommandText = Comando.ICMSEntradaSaidaUpdate
 
-                Case 19
+                Case Tb_Auxiliares.ICMS_Relacionado
                     _oComando.CommandText = Comando.ICMSRelacionadoUpdate
 
-                Case 20
+                Case Tb_Auxiliares.Impressoras_de_Cheques
                     _oComando.CommandText = Comando.ImpressorasChequeUpdate
 
-                Case 21
+                Case Tb_Auxiliares.Impressoras_Fiscais
                     _oComando.CommandText = Comando.ImpressorasFiscalUpdate
 
-                Case 22
+                Case Tb_Auxiliares.Linhas_de_Produto
                     _oComando.CommandText = Comando.LinhaProdutoUpdate
 
-                Case 23
+                Case Tb_Auxiliares.Milhagem_Premios
                     _oComando.CommandText = Comando.MilhagemPremiosUpdate
 
-                Case 25
+                Case Tb_Auxiliares.MVA
                     _oComando.CommandText = Comando.MvaInsert
 
-                Case 26
+                Case Tb_Auxiliares.Ocorrencias_de_Estoque
                     _oComando.CommandText = Comando.OcorrenciaEstoqueUpdate
 
-                Case 27
+                Case Tb_Auxiliares.PBM
                     _oComando.CommandText = Comando.PBMUpdate
 
-                Case 28
+                Case Tb_Auxiliares.Setor_de_Clientes
                     _oComando.CommandText = Comando.SetorClientesUpdate
 
-                Case 29
+                Case Tb_Auxiliares.Situacao_Tributaria
                     _oComando.CommandText = Comando.SituacaoTribUpdate
 
-                Case 30
+                Case Tb_Auxiliares.Tipo_de_Documento
                     _oComando.CommandText = Comando.TipoDocumentoUpdate
 
-                Case 31
+                Case Tb_Auxiliares.Tipo_de_Livro
                     _oComando.CommandText = Comando.TipoLivroUpdate
 
-                Case 32
+                Case Tb_Auxiliares.Tipo_de_Receituario
                     _oComando.CommandText = Comando.TipoReceituarioUpdate
 
-                Case 33
+                Case Tb_Auxiliares.Tipos_de_Produtos
                     _oComando.CommandText = Comando.TipoProdutoUpdate
 
-                Case 34
+                Case Tb_Auxiliares.Tipos_de_Clientes
                     _oComando.CommandText = Comando.TipoClienteUpdate
 
-                Case 35
+                Case Tb_Auxiliares.Tipos_de_Fornecedor
                     _oComando.CommandText = Comando.TipoFabricanteUpdate
 
-                Case 36
+                Case Tb_Auxiliares.Tributos
                     ' Table 36 cannot be changed from here, so the edit is cancelled before
                     ' returning.
                     MessageBox.Show(Me, "Operação Não Permitida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     CancelarButton_Click(New Object, New EventArgs)
                     Return False
 
-                Case 37
+                Case Tb_Auxiliares.Unidade_de_Produto
                     _oComando.CommandText = Comando.UnidadeProdutoUpdate
 
-                Case 38
+                Case Tb_Auxiliares.Unidades_da_Federacao
                     _oComando.CommandText = Comando.UFUpdate
 
-                Case 39
+                Case Tb_Auxiliares.Via_Aplicacao_Injetaveis
                     _oComando.CommandText = Comando.ViaAplicacaoUpdate
 
             End Select
@@ -218,7 +218,7 @@ Partial Public Class FormTab001
             If Not ParametrosCadastra() Then Exit Function
 
             Select Case CInt(TabelaComboBox.SelectedValue)
-                Case 1
+                Case Tb_Auxiliares.Acompanhamento
 
                     If Not VerGrupoProd() Then
                         MessageBox.Show("Grupo Não Cadastrado, Informe um Grupo Válido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -229,7 +229,7 @@ Partial Public Class FormTab001
 
                     _oComando.CommandText = Comando.AcompProdutoInsert
 
-                Case 2
+                Case Tb_Auxiliares.Apresentacao_do_Produto
 
                     If Not VerGrupoProd() Then
                         MessageBox.Show("Grupo Não Cadastrado, Informe um Grupo Válido !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -240,52 +240,52 @@ Partial Public Class FormTab001
 
                     _oComando.CommandText = Comando.ApresentaProdutoInsert
 
-                Case 3
+                Case Tb_Auxiliares.Arquivo_Magnetico
                     _oComando.CommandText = Comando.ArqMagneticaoInsert
 
-                Case 4
+                Case Tb_Auxiliares.Atributo_1
                     _oComando.CommandText = Comando.Atributo1Insert
 
-                Case 5
+                Case Tb_Auxiliares.Atributo_2
                     _oComando.CommandText = Comando.Atributo2Insert
 
-                Case 40
+                Case Tb_Auxiliares.Balancas
                     _oComando.CommandText = Comando.BalancaInsert
 
-                Case 7
+                Case Tb_Auxiliares.Classificacao_Fiscal
                     _oComando.CommandText = Comando.ClassificacaoFiscalInsert
 
-                Case 8
+                Case Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP
                     _oComando.CommandText = Comando.CFOPInsert
 
-                Case 9
+                Case Tb_Auxiliares.Consulta_de_Cheque
                     _oComando.CommandText = StringConexao.InsertConsultaCheque
 
-                Case 42
+                Case Tb_Auxiliares.eCommerce
                     _oComando.CommandText = Comando.eCommerceInsert
 
-                Case 11
+                Case Tb_Auxiliares.Endereços_de_Produtos
                     _oComando.CommandText = Comando.EnderecoProdutoInsert
 
-                Case 12
+                Case Tb_Auxiliares.Gavetas
                     _oComando.CommandText = Comando.GavetasInsert
 
-                Case 41
+                Case Tb_Auxiliares.Gerenciador_NFe
                     _oComando.CommandText = Comando.GerenciadorNFeInsert
 
-                Case 13
+                Case Tb_Auxiliares.Gerenciador_Tef
                     _oComando.CommandText = Comando.GerenciadorTEFInsert
 
-                Case 14
+                Case Tb_Auxiliares.Grupo_de_Clientes
                     _oComando.CommandText = Comando.GrupoClienteInsert
 
-                Case 16
+                Case Tb_Auxiliares.Grupos_de_Comissao
                     _oComando.CommandText = Comando.GrupoComissaoInsert
 
-                Case 15
+                Case Tb_Auxiliares.Grupo_de_Produtos
                     _oComando.CommandText = Comando.GrupoProdutoInsert
 
-                Case 17, 18
+                Case Tb_Auxiliares.ICMS_Interestadual_ENTRADA, Tb_Auxiliares.ICMS_Interestadual_SAIDA
                     ' For 17 and 18 the code field holds a state. It must exist in the UF table
                     ' before the ICMS row is inserted. Otherwise nothing is written and focus
                     ' returns to the code.
@@ -300,68 +300,68 @@ Partial Public Class FormTab001
                         Exit Function
                     End If
 
-                Case 19
+                Case Tb_Auxiliares.ICMS_Relacionado
                     _oComando.CommandText = Comando.ICMSRelacionadoUpdate
 
-                Case 20
+                Case Tb_Auxiliares.Impressoras_de_Cheques
                     _oComando.CommandText = Comando.ImpressorasChequeInsert
 
-                Case 21
+                Case Tb_Auxiliares.Impressoras_Fiscais
                     _oComando.CommandText = Comando.ImpressorasFiscalInsert
 
-                Case 22
+                Case Tb_Auxiliares.Linhas_de_Produto
                     _oComando.CommandText = Comando.LinhaProdutoInsert
 
-                Case 24
+                Case Tb_Auxiliares.Motivo_do_Estorno
                     _oComando.CommandText = Comando.MotivoEstornoInsert
 
-                Case 23
+                Case Tb_Auxiliares.Milhagem_Premios
                     _oComando.CommandText = Comando.MilhagemPremioInsert
 
-                Case 25
+                Case Tb_Auxiliares.MVA
                     _oComando.CommandText = Comando.MvaInsert
 
-                Case 26
+                Case Tb_Auxiliares.Ocorrencias_de_Estoque
                     _oComando.CommandText = Comando.OcorrenciaEstoqueInsert
 
-                Case 27
+                Case Tb_Auxiliares.PBM
                     _oComando.CommandText = Comando.PBMInsert
 
-                Case 28
+                Case Tb_Auxiliares.Setor_de_Clientes
                     _oComando.CommandText = Comando.SetorClientesInsert
 
-                Case 29
+                Case Tb_Auxiliares.Situacao_Tributaria
                     _oComando.CommandText = Comando.SituacaoTributariaInsert
 
-                Case 36
+                Case Tb_Auxiliares.Tributos
                     MessageBox.Show(Me, "Operação Não Permitida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Function
 
-                Case 34
+                Case Tb_Auxiliares.Tipos_de_Clientes
                     _oComando.CommandText = Comando.TipoClienteInsert
 
-                Case 30
+                Case Tb_Auxiliares.Tipo_de_Documento
                     _oComando.CommandText = Comando.TipoDocumentoInsert
 
-                Case 32
+                Case Tb_Auxiliares.Tipo_de_Receituario
                     _oComando.CommandText = Comando.TipoReceituarioInsert
 
-                Case 35
+                Case Tb_Auxiliares.Tipos_de_Fornecedor
                     _oComando.CommandText = Comando.TipoFornecedorInsert
 
-                Case 31
+                Case Tb_Auxiliares.Tipo_de_Livro
                     _oComando.CommandText = Comando.TipoLivroInsert
 
-                Case 33
+                Case Tb_Auxiliares.Tipos_de_Produtos
                     _oComando.CommandText = Comando.TipoProdutoInsert
 
-                Case 37
+                Case Tb_Auxiliares.Unidade_de_Produto
                     _oComando.CommandText = Comando.UnidadeProdutoInsert
 
-                Case 38
+                Case Tb_Auxiliares.Unidades_da_Federacao
                     _oComando.CommandText = Comando.UFInsert
 
-                Case 39
+                Case Tb_Auxiliares.Via_Aplicacao_Injetaveis
                     _oComando.CommandText = Comando.ViaAplicacaoInsert
 
             End Select
@@ -403,79 +403,79 @@ Partial Public Class FormTab001
             ParametrosCadastra()
 
             Select Case CInt(TabelaComboBox.SelectedValue)
-                Case 1
+                Case Tb_Auxiliares.Acompanhamento
                     _oComando.CommandText = Comando.AcompanhamentoDelete
 
-                Case 2
+                Case Tb_Auxiliares.Apresentacao_do_Produto
                     _oComando.CommandText = Comando.ApresentaProdutoDelete
 
-                Case 3
+                Case Tb_Auxiliares.Arquivo_Magnetico
                     _oComando.CommandText = Comando.ArquivoMagneticoDelete
 
-                Case 4
+                Case Tb_Auxiliares.Atributo_1
                     _oComando.CommandText = Comando.Atributo1Delete
                     ' The DeletaTabdiv script is appended to the same command text, so the row and
                     ' its companion entries for _dtLojas go out in one execution.
                     _oComando.CommandText += Comando.DeletaTabdiv(CodigoTextBox.Text, "T", 1, "TB_ATRIBUTO_1", _dtLojas)
 
-                Case 5
+                Case Tb_Auxiliares.Atributo_2
                     _oComando.CommandText = Comando.Atributo2Delete
                     _oComando.CommandText += Comando.DeletaTabdiv(CodigoTextBox.Text, "T", 1, "TB_ATRIBUTO_2", _dtLojas)
 
-                Case 7
+                Case Tb_Auxiliares.Classificacao_Fiscal
                     _oComando.CommandText = Comando.ClassificacaoFiscalDelete
                     _oComando.CommandText += Comando.DeletaTabdiv(CodigoTextBox.Text, "T", 1, "TB_CLASSIFICACAO", _dtLojas)
 
-                Case 8
+                Case Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP
                     _oComando.CommandText = Comando.CFOPDelete
 
-                Case 9
+                Case Tb_Auxiliares.Consulta_de_Cheque
                     _oComando.CommandText = Comando.ConsultaChequeDelete
 
-                Case 10
+                Case Tb_Auxiliares.Detalhes_de_Produtos
                     _oComando.CommandText = Comando.DetalheProdutoDelete
 
-                Case 42
+                Case Tb_Auxiliares.eCommerce
                     _oComando.CommandText = Comando.eCommerceDelete
 
-                Case 11
+                Case Tb_Auxiliares.Endereços_de_Produtos
                     _oComando.CommandText = Comando.EndProdutoDelete
                     _oComando.CommandText += Comando.DeletaTabdiv(CodigoTextBox.Text, "T", 1, "TB_ENDERECO_PRODUTO", _dtLojas)
 
-                Case 12
+                Case Tb_Auxiliares.Gavetas
                     _oComando.CommandText = Comando.GavetasDelete
 
-                Case 41
+                Case Tb_Auxiliares.Gerenciador_NFe
                     _oComando.CommandText = Comando.GerenciadorNFeDelete
 
-                Case 13
+                Case Tb_Auxiliares.Gerenciador_Tef
                     _oComando.CommandText = Comando.GerenciadorTEFDelete
 
-                Case 14
+                Case Tb_Auxiliares.Grupo_de_Clientes
                     _oComando.CommandText = Comando.GrupoClienteDelete
 
-                Case 16
+                Case Tb_Auxiliares.Grupos_de_Comissao
                     _oComando.CommandText = Comando.GrupoComissaoDelete
 
-                Case 15
+                Case Tb_Auxiliares.Grupo_de_Produtos
                     _oComando.CommandText = Comando.GrupoProdutoDelete
                     _oComando.CommandText += Comando.DeletaTabdiv(CodigoTextBox.Text, "T", 1, "TB_GRUPO_PRODUTO", _dtLojas)
 
-                Case 17, 18
+                Case Tb_Auxiliares.ICMS_Interestadual_ENTRADA, Tb_Auxiliares.ICMS_Interestadual_SAIDA
                     _oComando.CommandText = Comando.ICMSInterestadualDelete
 
-                Case 19
+                Case Tb_Auxiliares.ICMS_Relacionado
                     _oComando.CommandText = Comando.ICMSRelacionadoDelete
 
-                Case 20
+                Case Tb_Auxiliares.Impressoras_de_Cheques
                     _oComando.CommandText = Comando.ImpressorasChequeDelete
 
-                Case 21
+                Case Tb_Auxiliares.Impressoras_Fiscais
                     _oComando.CommandText = Comando.ImpressorasFiscalDelete
                     ' Fiscal printers also pass the current store code to DeletaTabdiv.
                     _oComando.CommandText += Comando.DeletaTabdiv(CodigoTextBox.Text, "T", 1, "TB_IMPRESSORAS_FISCAL", _dtLojas, ProPublicas.sCodLoja)
 
-                Case 22
+                Case Tb_Auxiliares.Linhas_de_Produto
 
                     ' VerificaLinha supplies a script in strErrorNCM that runs ahead of the
                     ' delete. When it returns False nothing is deleted and the delete button is
@@ -489,54 +489,54 @@ Partial Public Class FormTab001
                         Exit Function
                     End If
 
-                Case 23
+                Case Tb_Auxiliares.Milhagem_Premios
                     _oComando.CommandText = Comando.MilhagemPremiosDelete
 
-                Case 24
+                Case Tb_Auxiliares.Motivo_do_Estorno
                     _oComando.CommandText = Comando.MotivoEstornoDelete
 
-                Case 26
+                Case Tb_Auxiliares.Ocorrencias_de_Estoque
                     _oComando.CommandText = Comando.OcorrenciaEstoqueDelete
 
-                Case 27
+                Case Tb_Auxiliares.PBM
                     _oComando.CommandText = Comando.PBMDelete
                     _oComando.CommandText += Comando.DeletaTabdiv(CodigoTextBox.Text, "T", 1, "TB_PBM", _dtLojas)
 
-                Case 28
+                Case Tb_Auxiliares.Setor_de_Clientes
                     _oComando.CommandText = Comando.SetorClienteDelete
 
-                Case 29
+                Case Tb_Auxiliares.Situacao_Tributaria
                     _oComando.CommandText = Comando.SituacaoTribDelete
 
-                Case 30
+                Case Tb_Auxiliares.Tipo_de_Documento
                     _oComando.CommandText = Comando.TipoDocumentoDelete
 
-                Case 31
+                Case Tb_Auxiliares.Tipo_de_Livro
                     _oComando.CommandText = Comando.TipoLivroDelete
 
-                Case 32
+                Case Tb_Auxiliares.Tipo_de_Receituario
                     _oComando.CommandText = Comando.TipoReceituarioDelete
 
-                Case 33
+                Case Tb_Auxiliares.Tipos_de_Produtos
                     _oComando.CommandText = Comando.TipoProdutoDelete
 
-                Case 34
+                Case Tb_Auxiliares.Tipos_de_Clientes
                     _oComando.CommandText = Comando.TipoClienteDelete
 
-                Case 35
+                Case Tb_Auxiliares.Tipos_de_Fornecedor
                     _oComando.CommandText = Comando.TipoFabricanteDelete
 
-                Case 36
+                Case Tb_Auxiliares.Tributos
                     MessageBox.Show(Me, "Operação Não Permitida !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Function
 
-                Case 37
+                Case Tb_Auxiliares.Unidade_de_Produto
                     _oComando.CommandText = Comando.UnidadeProdutoDelete
 
-                Case 38
+                Case Tb_Auxiliares.Unidades_da_Federacao
                     _oComando.CommandText = Comando.UFDelete
 
-                Case 39
+                Case Tb_Auxiliares.Via_Aplicacao_Injetaveis
                     _oComando.CommandText = Comando.ViaAplicacaoInjetavelDelete
 
             End Select
@@ -578,7 +578,7 @@ Partial Public Class FormTab001
         Try
             Select Case CInt(TabelaComboBox.SelectedValue)
 
-                Case 7
+                Case Tb_Auxiliares.Classificacao_Fiscal
                     ' The alert is shown and refreshed before the command runs, so its text is
                     ' painted while the UI thread is busy.
                     frm.Show(Me)

@@ -23,7 +23,7 @@ Partial Public Class FormTab001
             ' nor refilled, and the function still returns True with whatever the previous call
             ' left.
             Select Case CInt(TabelaComboBox.SelectedValue)
-                Case 1 '----------------------------------------------------------------------------> ACO
+                Case Tb_Auxiliares.Acompanhamento '----------------------------------------------------------------------------> ACO
                     With _oComando.Parameters
                         ' Clear runs first in every case so parameters from the previously chosen
                         ' table never reach this table's command.
@@ -41,7 +41,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 2 '----------------------------------------------------------------------------> APRESENTACAO
+                Case Tb_Auxiliares.Apresentacao_do_Produto '----------------------------------------------------------------------------> APRESENTACAO
                     With _oComando.Parameters
                         .Clear()
 
@@ -52,7 +52,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 3 '----------------------------------------------------------------------------> ARQUIVOS MAGNETICOS
+                Case Tb_Auxiliares.Arquivo_Magnetico '----------------------------------------------------------------------------> ARQUIVOS MAGNETICOS
                     With _oComando.Parameters
                         .Clear()
 
@@ -66,7 +66,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 4 '----------------------------------------------------------------------------> ATRIBUTO1
+                Case Tb_Auxiliares.Atributo_1 '----------------------------------------------------------------------------> ATRIBUTO1
                     With _oComando.Parameters
                         .Clear()
 
@@ -78,7 +78,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 5 '----------------------------------------------------------------------------> ATRIBUTO2
+                Case Tb_Auxiliares.Atributo_2 '----------------------------------------------------------------------------> ATRIBUTO2
                     With _oComando.Parameters
                         .Clear()
 
@@ -90,7 +90,7 @@ Partial Public Class FormTab001
 
                 ' Case values are matched against SelectedValue, so their order in this Select has
                 ' no effect.
-                Case 40 '----------------------------------------------------------------------------> BALANCA
+                Case Tb_Auxiliares.Balancas '----------------------------------------------------------------------------> BALANCA
                     With _oComando.Parameters
                         .Clear()
 
@@ -103,7 +103,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 7 '----------------------------------------------------------------------------> CLASSIFICACOES
+                Case Tb_Auxiliares.Classificacao_Fiscal '----------------------------------------------------------------------------> CLASSIFICACOES
                     With _oComando.Parameters
                         .Clear()
 
@@ -113,7 +113,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 8 '----------------------------------------------------------------------------> CFOP
+                Case Tb_Auxiliares.Código_Fiscal_de_Operação_CFOP '----------------------------------------------------------------------------> CFOP
                     With _oComando.Parameters
                         .Clear()
 
@@ -128,7 +128,7 @@ Partial Public Class FormTab001
                         If _drPesquisa IsNot Nothing Then .AddWithValue("@IDECFOP", _drPesquisa.Item("IDE_CFOP"))
                     End With
 
-                Case 9 '----------------------------------------------------------------------------> CONSULTA CHEQUE
+                Case Tb_Auxiliares.Consulta_de_Cheque '----------------------------------------------------------------------------> CONSULTA CHEQUE
                     With _oComando.Parameters
                         .Clear()
 
@@ -140,7 +140,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 42 '----------------------------------------------------------------------------> E-COMMERCE
+                Case Tb_Auxiliares.eCommerce '----------------------------------------------------------------------------> E-COMMERCE
                     With _oComando.Parameters
                         .Clear()
 
@@ -152,7 +152,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 11 '---------------------------------------------------------------------------> ENDERECOS PRODUTO
+                Case Tb_Auxiliares.Endereços_de_Produtos '---------------------------------------------------------------------------> ENDERECOS PRODUTO
                     With _oComando.Parameters
                         .Clear()
 
@@ -162,7 +162,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 12 '---------------------------------------------------------------------------> GAVETAS
+                Case Tb_Auxiliares.Gavetas '---------------------------------------------------------------------------> GAVETAS
                     With _oComando.Parameters
                         .Clear()
 
@@ -172,7 +172,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 41 '----------------------------------------------------------------------------> NFE
+                Case Tb_Auxiliares.Gerenciador_NFe '----------------------------------------------------------------------------> NFE
                     With _oComando.Parameters
                         .Clear()
 
@@ -185,7 +185,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 13 '---------------------------------------------------------------------------> TEF
+                Case Tb_Auxiliares.Gerenciador_Tef '---------------------------------------------------------------------------> TEF
                     With _oComando.Parameters
                         .Clear()
 
@@ -198,7 +198,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 14 '---------------------------------------------------------------------------> GRUPO
+                Case Tb_Auxiliares.Grupo_de_Clientes '---------------------------------------------------------------------------> GRUPO
                     With _oComando.Parameters
                         .Clear()
 
@@ -208,7 +208,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 15 '---------------------------------------------------------------------------> GRUPO PRODUTO
+                Case Tb_Auxiliares.Grupo_de_Produtos '---------------------------------------------------------------------------> GRUPO PRODUTO
                     With _oComando.Parameters
                         .Clear()
 
@@ -218,7 +218,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 16 '---------------------------------------------------------------------------> GRUPO COMISSAO
+                Case Tb_Auxiliares.Grupos_de_Comissao '---------------------------------------------------------------------------> GRUPO COMISSAO
                     With _oComando.Parameters
                         .Clear()
 
@@ -228,7 +228,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 17 '---------------------------------------------------------------------------> INTERESTADUAL
+                Case Tb_Auxiliares.ICMS_Interestadual_ENTRADA '---------------------------------------------------------------------------> INTERESTADUAL
                     With _oComando.Parameters
                         .Clear()
 
@@ -249,7 +249,7 @@ Partial Public Class FormTab001
                         If _drPesquisa IsNot Nothing Then .AddWithValue("@IDEINTERESTADUAL", _drPesquisa.Item("IDE_INTER_ESTADUAL").ToString)
                     End With
 
-                Case 18 '---------------------------------------------------------------------------> INTERESTADUAL
+                Case Tb_Auxiliares.ICMS_Interestadual_SAIDA '---------------------------------------------------------------------------> INTERESTADUAL
                     With _oComando.Parameters
                         .Clear()
 
@@ -263,7 +263,7 @@ Partial Public Class FormTab001
                         If _drPesquisa IsNot Nothing Then .AddWithValue("@IDEINTERESTADUAL", _drPesquisa.Item("IDE_INTER_ESTADUAL").ToString)
                     End With
 
-                Case 19 '---------------------------------------------------------------------------> INTER LOJA 
+                Case Tb_Auxiliares.ICMS_Relacionado '---------------------------------------------------------------------------> INTER LOJA 
                     With _oComando.Parameters
                         .Clear()
 
@@ -275,7 +275,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@UF", ComplementoMaskedTextBox.Text.Trim)
                     End With
 
-                Case 20 '---------------------------------------------------------------------------> IMPRESSORAS DE CHEQUE
+                Case Tb_Auxiliares.Impressoras_de_Cheques '---------------------------------------------------------------------------> IMPRESSORAS DE CHEQUE
                     With _oComando.Parameters
                         .Clear()
 
@@ -288,7 +288,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 21 '---------------------------------------------------------------------------> IMPRESSORAS FISCAIS
+                Case Tb_Auxiliares.Impressoras_Fiscais '---------------------------------------------------------------------------> IMPRESSORAS FISCAIS
                     With _oComando.Parameters
                         .Clear()
 
@@ -301,7 +301,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 22 '---------------------------------------------------------------------------> LINHA PRODUTO
+                Case Tb_Auxiliares.Linhas_de_Produto '---------------------------------------------------------------------------> LINHA PRODUTO
                     With _oComando.Parameters
                         .Clear()
 
@@ -319,7 +319,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 23 '---------------------------------------------------------------------------> MILHAGEM PREMIO
+                Case Tb_Auxiliares.Milhagem_Premios '---------------------------------------------------------------------------> MILHAGEM PREMIO
                     With _oComando.Parameters
                         .Clear()
 
@@ -335,7 +335,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 24 '---------------------------------------------------------------------------> MOTIVO ESTORNO
+                Case Tb_Auxiliares.Motivo_do_Estorno '---------------------------------------------------------------------------> MOTIVO ESTORNO
                     With _oComando.Parameters
                         .Clear()
 
@@ -345,7 +345,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 25 '---------------------------------------------------------------------------> MVA
+                Case Tb_Auxiliares.MVA '---------------------------------------------------------------------------> MVA
                     With _oComando.Parameters
                         .Clear()
 
@@ -359,7 +359,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@CODLOJA", drEmpresa.Item("COD_LOJA"))
                     End With
 
-                Case 26 '---------------------------------------------------------------------------> OCORRENCIAS DE ESTOQUE
+                Case Tb_Auxiliares.Ocorrencias_de_Estoque '---------------------------------------------------------------------------> OCORRENCIAS DE ESTOQUE
                     With _oComando.Parameters
                         .Clear()
 
@@ -374,7 +374,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 27 '---------------------------------------------------------------------------> PBM
+                Case Tb_Auxiliares.PBM '---------------------------------------------------------------------------> PBM
                     With _oComando.Parameters
                         .Clear()
 
@@ -386,7 +386,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 28 '---------------------------------------------------------------------------> SETOR
+                Case Tb_Auxiliares.Setor_de_Clientes '---------------------------------------------------------------------------> SETOR
                     With _oComando.Parameters
                         .Clear()
 
@@ -396,7 +396,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 29 '---------------------------------------------------------------------------> SITUACAO
+                Case Tb_Auxiliares.Situacao_Tributaria '---------------------------------------------------------------------------> SITUACAO
                     With _oComando.Parameters
                         .Clear()
 
@@ -406,7 +406,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 30 '---------------------------------------------------------------------------> TIPO DOCUMENTO
+                Case Tb_Auxiliares.Tipo_de_Documento '---------------------------------------------------------------------------> TIPO DOCUMENTO
                     With _oComando.Parameters
                         .Clear()
 
@@ -416,7 +416,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 31 '---------------------------------------------------------------------------> TIPO LIVRO
+                Case Tb_Auxiliares.Tipo_de_Livro '---------------------------------------------------------------------------> TIPO LIVRO
                     With _oComando.Parameters
                         .Clear()
 
@@ -426,7 +426,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 32 '---------------------------------------------------------------------------> RECEITUÁRIO 
+                Case Tb_Auxiliares.Tipo_de_Receituario '---------------------------------------------------------------------------> RECEITUÁRIO 
                     With _oComando.Parameters
                         .Clear()
 
@@ -440,7 +440,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 33 '---------------------------------------------------------------------------> TIPO PRODUTO
+                Case Tb_Auxiliares.Tipos_de_Produtos '---------------------------------------------------------------------------> TIPO PRODUTO
                     With _oComando.Parameters
                         .Clear()
 
@@ -450,7 +450,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 34 '---------------------------------------------------------------------------> TIPO CLIENTE
+                Case Tb_Auxiliares.Tipos_de_Clientes '---------------------------------------------------------------------------> TIPO CLIENTE
                     With _oComando.Parameters
                         .Clear()
 
@@ -460,7 +460,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 35 '---------------------------------------------------------------------------> TIPO FABRICANTE
+                Case Tb_Auxiliares.Tipos_de_Fornecedor '---------------------------------------------------------------------------> TIPO FABRICANTE
                     With _oComando.Parameters
                         .Clear()
 
@@ -470,7 +470,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 36 '---------------------------------------------------------------------------> TRIBUTACAO
+                Case Tb_Auxiliares.Tributos '---------------------------------------------------------------------------> TRIBUTACAO
                     With _oComando.Parameters
                         .Clear()
 
@@ -480,7 +480,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 37 '---------------------------------------------------------------------------> UNIDADE
+                Case Tb_Auxiliares.Unidade_de_Produto '---------------------------------------------------------------------------> UNIDADE
                     With _oComando.Parameters
                         .Clear()
 
@@ -490,7 +490,7 @@ Partial Public Class FormTab001
                         .AddWithValue("@DTAULTALTERACAO", oDta.DToST(drEmpresa.Item("DTA_FATURAMENTO"), False))
                     End With
 
-                Case 38 '---------------------------------------------------------------------------> UF
+                Case Tb_Auxiliares.Unidades_da_Federacao '---------------------------------------------------------------------------> UF
                     With _oComando.Parameters
                         .Clear()
 
@@ -501,7 +501,7 @@ Partial Public Class FormTab001
                     End With
 
                 ' Same code, description and billing-date shape as the other plain lookup tables.
-                Case 39
+                Case Tb_Auxiliares.Via_Aplicacao_Injetaveis
                     With _oComando.Parameters
                         .Clear()
 
