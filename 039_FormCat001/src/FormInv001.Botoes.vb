@@ -323,7 +323,7 @@ Partial Public Class FormInv001
 
                 ' Reads the first row when the grid holds at least one row. A visible cell 36
                 ' is taken as the multiple-inventory mark.
-                If ProdutoDataGridView.RowCount > 0 AndAlso ProdutoDataGridView.Rows(0).Cells(36).Visible Then
+                If ProdutoDataGridView.RowCount > 0 AndAlso ProdutoDataGridView.Rows(0).Cells(Colunas.SEL).Visible Then
                     MessageBox.Show(Me, "Inventário MULTIPLO Somente Produtos MARCADOS serão Atualizados !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
 
@@ -435,7 +435,7 @@ Partial Public Class FormInv001
             ' Any click on the first header sorts by CODIGOINT. _sOrder holds the opposite of the
             ' order applied: starting from Nothing, the first click sorts descending and stores
             ' "A", the next sorts ascending and stores "D".
-            If e.ColumnIndex = 0 Then
+            If e.ColumnIndex = Colunas.COD_PRODUTO Then
                 If _sOrder = "A" Then
                     _sOrder = "D"
                     ProdutoDataGridView.Sort(ProdutoDataGridView.Columns("CODIGOINT"), System.ComponentModel.ListSortDirection.Ascending)

@@ -230,7 +230,7 @@ Partial Public Class FormInv001
             Me.Enabled = False
             For indice_corrente As Integer = 0 To Me.ProdutoDataGridView.Rows.Count - 1
                 ' Column 36 holds the mark flag. Every grid row gets the same value.
-                Me.ProdutoDataGridView.Rows(indice_corrente).Cells(36).Value = bMarcar
+                Me.ProdutoDataGridView.Rows(indice_corrente).Cells(Colunas.SEL).Value = bMarcar
                 _oMsg.lblMSG.Text = "Produto " & (indice_corrente + 1) & " de " & Me.ProdutoDataGridView.Rows.Count
                 _oMsg.Refresh()
                 _oMsg.lblMSG.Refresh()
@@ -355,10 +355,10 @@ Partial Public Class FormInv001
 
                         ' The current cell becomes column 34 when it is visible and column 6
                         ' otherwise, so the grid never points to a hidden cell.
-                        If .Rows(_iSel).Cells(34).Visible Then
-                            .CurrentCell = .Rows(_iSel).Cells(34)
+                        If .Rows(_iSel).Cells(Colunas.QTD_FINAL).Visible Then
+                            .CurrentCell = .Rows(_iSel).Cells(Colunas.QTD_FINAL)
                         Else
-                            .CurrentCell = .Rows(_iSel).Cells(6)
+                            .CurrentCell = .Rows(_iSel).Cells(Colunas.QTD_INFORMADA)
                         End If
 
                         If CodProdutoTextBox.Enabled Then

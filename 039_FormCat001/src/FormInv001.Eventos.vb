@@ -318,8 +318,8 @@ Partial Public Class FormInv001
                         Dim oRow As DataGridViewRow = ProdutoDataGridView.Rows(I)
                         ' Column 0 is COD_PRODUTO, so the match is made on the resolved product
                         ' code, not on the typed text.
-                        If sCodProd = oRow.Cells(0).Value Then
-                            ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(I).Cells(1)
+                        If sCodProd = oRow.Cells(Colunas.COD_PRODUTO).Value Then
+                            ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(I).Cells(Colunas.DSC_PRODUTO)
                             PreencheCampos()
                             If bBarra Then
                                 _bSalva = True
@@ -646,7 +646,7 @@ Partial Public Class FormInv001
             ' rows come from individual lookups.
             If (_dtInvPrd.Rows.Count = 0) AndAlso Not _bManual Then Exit Sub
             ' Mono raises SelectionChanged inside Rows.Add before the row's values are set.
-            If ProdutoDataGridView.CurrentRow.Cells(0).Value Is Nothing Then Exit Sub
+            If ProdutoDataGridView.CurrentRow.Cells(Colunas.COD_PRODUTO).Value Is Nothing Then Exit Sub
 
             PreencheCampos()
 

@@ -91,14 +91,14 @@ Partial Public Class FormInv001
 
                 ' When the selection column is visible, only checked rows are posted. When it is
                 ' hidden, every row is posted.
-                If (ProdutoDataGridView.Rows(iX1).Cells(36).Visible AndAlso CBool(ProdutoDataGridView.Rows(iX1).Cells(36).Value)) OrElse ProdutoDataGridView.Rows(iX1).Cells(36).Visible = False Then
+                If (ProdutoDataGridView.Rows(iX1).Cells(Colunas.SEL).Visible AndAlso CBool(ProdutoDataGridView.Rows(iX1).Cells(Colunas.SEL).Value)) OrElse ProdutoDataGridView.Rows(iX1).Cells(Colunas.SEL).Visible = False Then
                     With _strDados
-                        .sCodProd = ProdutoDataGridView.Rows(iX1).Cells(0).Value.trim()
+                        .sCodProd = ProdutoDataGridView.Rows(iX1).Cells(Colunas.COD_PRODUTO).Value.trim()
                         ' The difference is the counted quantity minus the previous stock in cell
                         ' 35. The counted column is QTD_FINAL when _bDiferenca is set and
                         ' QTD_INFORMADA otherwise. For example, counted 8 against previous 10
                         ' gives -2, which becomes an "S" movement of quantity 2.
-                        dEstAtu = Convert.ToDecimal(ProdutoDataGridView.Rows(iX1).Cells(sFlgCtrlProduto).Value) - Convert.ToDecimal(ProdutoDataGridView.Rows(iX1).Cells(35).Value)
+                        dEstAtu = Convert.ToDecimal(ProdutoDataGridView.Rows(iX1).Cells(sFlgCtrlProduto).Value) - Convert.ToDecimal(ProdutoDataGridView.Rows(iX1).Cells(Colunas.QTD_ESTOQUE).Value)
 
                         If dEstAtu < 0 Then
                             .sFlgOpe = "S"
@@ -153,38 +153,38 @@ Partial Public Class FormInv001
                         ' fields are named in full.
                         With ProdutoDataGridView.Rows(iX1)
 
-                            _strDados.sDscProd = .Cells(1).Value.ToString().Trim()
-                            _strDados.iIdeSeq = CInt(.Cells(10).Value)
-                            _strDados.dDemInf = CDec(.Cells(13).Value)
-                            _strDados.dEstMin = CDec(.Cells(12).Value)
+                            _strDados.sDscProd = .Cells(Colunas.DSC_PRODUTO).Value.ToString().Trim()
+                            _strDados.iIdeSeq = CInt(.Cells(Colunas.NRO_SEQ).Value)
+                            _strDados.dDemInf = CDec(.Cells(Colunas.QTA_DEMANDA_INFORMADA).Value)
+                            _strDados.dEstMin = CDec(.Cells(Colunas.QTD_ESTOQUE_MINIMO).Value)
                             _strDados.dEsqInf = CDec(.Cells(sFlgCtrlProduto).Value)
-                            _strDados.dEstAnt = CDec(.Cells(35).Value)
-                            _strDados.dEstInv = CDec(.Cells(7).Value)
-                            _strDados.dVlrItem = CDec(.Cells(14).Value)
+                            _strDados.dEstAnt = CDec(.Cells(Colunas.QTD_ESTOQUE).Value)
+                            _strDados.dEstInv = CDec(.Cells(Colunas.QTD_ESTOQUE_ANT).Value)
+                            _strDados.dVlrItem = CDec(.Cells(Colunas.VLR_VENDA).Value)
                             ' The unit value is held within ±99,999,999.9999 before it is written.
                             If _strDados.dVlrItem > 99999999.9999# Then
                                 _strDados.dVlrItem = 99999999.9999D
                             ElseIf _strDados.dVlrItem < -99999999.9999# Then
                                 _strDados.dVlrItem = -99999999.9999D
                             End If
-                            _strDados.dVlrPmu = CDec(.Cells(16).Value)
-                            _strDados.dVlrCmp = CDec(.Cells(15).Value)
-                            _strDados.dQtdEmb = CDec(.Cells(17).Value)
-                            _strDados.sClafis = .Cells(18).Value.ToString.Trim
-                            _strDados.sNroCfop = .Cells(20).Value.ToString.Trim
-                            _strDados.dVlrIpi = CDec(.Cells(21).Value)
-                            _strDados.sCodTri = .Cells(22).Value.ToString().Trim()
-                            _strDados.sCodUni = .Cells(19).Value.ToString.Trim()
-                            _strDados.sCodSit = .Cells(23).Value.ToString().Trim()
-                            _strDados.dPertri = CDec(.Cells(24).Value)
-                            _strDados.dPerSit = CDec(.Cells(25).Value)
-                            _strDados.sCodMva = .Cells(26).Value.ToString().Trim()
-                            _strDados.sCodOrigem = .Cells(27).Value.ToString().Trim()
-                            _strDados.sCodPis = .Cells(30).Value.ToString().Trim()
-                            _strDados.sCodCfs = .Cells(28).Value.ToString().Trim()
-                            _strDados.sFlgPis = .Cells(31).Value.ToString().Trim()
-                            _strDados.sFlgCfs = .Cells(29).Value.ToString().Trim()
-                            _strDados.sFlgCtrl = .Cells(32).Value.ToString().Trim()
+                            _strDados.dVlrPmu = CDec(.Cells(Colunas.VLR_PMU).Value)
+                            _strDados.dVlrCmp = CDec(.Cells(Colunas.VLR_COMPRA).Value)
+                            _strDados.dQtdEmb = CDec(.Cells(Colunas.QTD_EMBALAGEM).Value)
+                            _strDados.sClafis = .Cells(Colunas.DSC_CLASSIFICACAO).Value.ToString.Trim
+                            _strDados.sNroCfop = .Cells(Colunas.IDE_CFOP).Value.ToString.Trim
+                            _strDados.dVlrIpi = CDec(.Cells(Colunas.VLR_IPI).Value)
+                            _strDados.sCodTri = .Cells(Colunas.COD_TRIBUTACAO).Value.ToString().Trim()
+                            _strDados.sCodUni = .Cells(Colunas.COD_UNIDADE).Value.ToString.Trim()
+                            _strDados.sCodSit = .Cells(Colunas.COD_SITUACAO).Value.ToString().Trim()
+                            _strDados.dPertri = CDec(.Cells(Colunas.PER_TRIBUTACAO).Value)
+                            _strDados.dPerSit = CDec(.Cells(Colunas.PER_SITUACAO).Value)
+                            _strDados.sCodMva = .Cells(Colunas.COD_MVA).Value.ToString().Trim()
+                            _strDados.sCodOrigem = .Cells(Colunas.COD_ORIGEM).Value.ToString().Trim()
+                            _strDados.sCodPis = .Cells(Colunas.COD_PIS).Value.ToString().Trim()
+                            _strDados.sCodCfs = .Cells(Colunas.COD_COFINS).Value.ToString().Trim()
+                            _strDados.sFlgPis = .Cells(Colunas.FLG_PIS).Value.ToString().Trim()
+                            _strDados.sFlgCfs = .Cells(Colunas.FLG_COFINS).Value.ToString().Trim()
+                            _strDados.sFlgCtrl = .Cells(Colunas.FLG_CONTROLE).Value.ToString().Trim()
                             ' The net value uses the absolute difference. For example, 12.50 × 2
                             ' gives 25.00. Like the unit value, it is then held within
                             ' ±99,999,999.9999.

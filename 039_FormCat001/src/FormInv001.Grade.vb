@@ -23,34 +23,34 @@ Partial Public Class FormInv001
             End If
 
             If ProdutoDataGridView.RowCount > 0 Then
-                ProdutoDataGridView.CurrentRow.Cells(6).Value = objAUX.FormatDec(QtdTextBox.Text, iCasasQtd, True)
+                ProdutoDataGridView.CurrentRow.Cells(Colunas.QTD_INFORMADA).Value = objAUX.FormatDec(QtdTextBox.Text, iCasasQtd, True)
                 If _bDiferenca Then
                     With ProdutoDataGridView.CurrentRow
                         Dim dDiferenca As Decimal
                         Dim dFinal As Decimal
                         ' A typed quantity above zero resets Est. Ant to QTAESTOQUE. A zero leaves
                         ' the previous Est. Ant in place.
-                        If .Cells(6).Value > 0 Then
-                            .Cells(7).Value = objAUX.FormatDec(.Cells(35).Value, iCasasQtd, True)
+                        If .Cells(Colunas.QTD_INFORMADA).Value > 0 Then
+                            .Cells(Colunas.QTD_ESTOQUE_ANT).Value = objAUX.FormatDec(.Cells(Colunas.QTD_ESTOQUE).Value, iCasasQtd, True)
                         End If
                         ' With 8 typed and QTAESTOQUE 10, Est. Ant becomes 10, the difference is
                         ' -2 and the final is 8, so the final equals the typed value. With 0 typed
                         ' and Est. Ant and QTAESTOQUE both 10, the difference is -10 and the final
                         ' is 0.
-                        dDiferenca = .Cells(6).Value - .Cells(7).Value
-                        dFinal = dDiferenca + .Cells(35).Value
-                        .Cells(9).Value = objAUX.FormatDec(dDiferenca, iCasasQtd, True)
-                        .Cells(34).Value = objAUX.FormatDec(dFinal, iCasasQtd, True)
+                        dDiferenca = .Cells(Colunas.QTD_INFORMADA).Value - .Cells(Colunas.QTD_ESTOQUE_ANT).Value
+                        dFinal = dDiferenca + .Cells(Colunas.QTD_ESTOQUE).Value
+                        .Cells(Colunas.QTD_DIFERENCA).Value = objAUX.FormatDec(dDiferenca, iCasasQtd, True)
+                        .Cells(Colunas.QTD_FINAL).Value = objAUX.FormatDec(dFinal, iCasasQtd, True)
                         ' Focus moves to QTD_FINAL so the user sees the recalculated value.
-                        ProdutoDataGridView.CurrentCell = .Cells(34)
+                        ProdutoDataGridView.CurrentCell = .Cells(Colunas.QTD_FINAL)
                     End With
                 End If
                 'Para otimizar o tempo de atualização só atualiza as demais colunas se valor estiver diferente
-                If ProdutoDataGridView.CurrentRow.Cells(12).Value <> MinTextBox.Text Then
-                    ProdutoDataGridView.CurrentRow.Cells(12).Value = objAUX.FormatDec(MinTextBox.Text, iCasasQtd, True)
+                If ProdutoDataGridView.CurrentRow.Cells(Colunas.QTD_ESTOQUE_MINIMO).Value <> MinTextBox.Text Then
+                    ProdutoDataGridView.CurrentRow.Cells(Colunas.QTD_ESTOQUE_MINIMO).Value = objAUX.FormatDec(MinTextBox.Text, iCasasQtd, True)
                 End If
-                If ProdutoDataGridView.CurrentRow.Cells(13).Value <> DemTextBox.Text Then
-                    ProdutoDataGridView.CurrentRow.Cells(13).Value = objAUX.FormatDec(DemTextBox.Text, iCasasQtd, True)
+                If ProdutoDataGridView.CurrentRow.Cells(Colunas.QTA_DEMANDA_INFORMADA).Value <> DemTextBox.Text Then
+                    ProdutoDataGridView.CurrentRow.Cells(Colunas.QTA_DEMANDA_INFORMADA).Value = objAUX.FormatDec(DemTextBox.Text, iCasasQtd, True)
                 End If
 
             End If
@@ -72,8 +72,8 @@ Partial Public Class FormInv001
                 oRow = ProdutoDataGridView.Rows(iCont)
                 ' Both totals are weighted by VALORVENDA. A difference of -2 at 5.00 adds -10.00
                 ' to the difference total. Empty cells convert to 0.
-                dTotEstoque += Convert.ToDecimal(oRow.Cells(9).Value) * Convert.ToDecimal(oRow.Cells(14).Value)
-                dTotCatalogo += Convert.ToDecimal(oRow.Cells(6).Value) * Convert.ToDecimal(oRow.Cells(14).Value)
+                dTotEstoque += Convert.ToDecimal(oRow.Cells(Colunas.QTD_DIFERENCA).Value) * Convert.ToDecimal(oRow.Cells(Colunas.VLR_VENDA).Value)
+                dTotCatalogo += Convert.ToDecimal(oRow.Cells(Colunas.QTD_INFORMADA).Value) * Convert.ToDecimal(oRow.Cells(Colunas.VLR_VENDA).Value)
             Next
             VlrInformadoLabel.Text = objAUX.FormatDec(dTotCatalogo, iCasasVlr, True)
             VlrDiferencaLabel.Text = objAUX.FormatDec(dTotEstoque, iCasasVlr, True)
@@ -105,20 +105,20 @@ Partial Public Class FormInv001
                     ' The mode is chosen by whether the CHK column is shown. When it is shown,
                     ' only ticked rows with a quantity above zero are written. Otherwise every row
                     ' above zero is written.
-                    If ProdutoDataGridView.Rows(0).Cells(36).Visible = True Then
-                        If ProdutoDataGridView.Rows(iCont).Cells(6).Value > 0 AndAlso ProdutoDataGridView.Rows(iCont).Cells(36).Value Then
+                    If ProdutoDataGridView.Rows(0).Cells(Colunas.SEL).Visible = True Then
+                        If ProdutoDataGridView.Rows(iCont).Cells(Colunas.QTD_INFORMADA).Value > 0 AndAlso ProdutoDataGridView.Rows(iCont).Cells(Colunas.SEL).Value Then
                             sTexto &= "01;"
-                            sTexto += ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim + ";"
-                            sTexto += Convert.ToDecimal(ProdutoDataGridView.Rows(iCont).Cells(6).Value) & ";" & ControlChars.CrLf
+                            sTexto += ProdutoDataGridView.Rows(iCont).Cells(Colunas.COD_PRODUTO).Value.ToString.Trim + ";"
+                            sTexto += Convert.ToDecimal(ProdutoDataGridView.Rows(iCont).Cells(Colunas.QTD_INFORMADA).Value) & ";" & ControlChars.CrLf
                             ' Errors while reading batches are passed on, so no backup file is
                             ' written from partial batch lines.
                                 ' Batch tables are looked up by the trimmed product code. A
                                 ' product with no table gets only its "01" line.
-                                If dsDadosLote.Tables.IndexOf(ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim) >= 0 Then
-                                    dt = dsDadosLote.Tables(ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim)
+                                If dsDadosLote.Tables.IndexOf(ProdutoDataGridView.Rows(iCont).Cells(Colunas.COD_PRODUTO).Value.ToString.Trim) >= 0 Then
+                                    dt = dsDadosLote.Tables(ProdutoDataGridView.Rows(iCont).Cells(Colunas.COD_PRODUTO).Value.ToString.Trim)
                                     For iCont1 As Integer = 0 To dt.Rows.Count - 1
                                         sTexto &= "02;"
-                                        sTexto += ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim + ";"
+                                        sTexto += ProdutoDataGridView.Rows(iCont).Cells(Colunas.COD_PRODUTO).Value.ToString.Trim + ";"
                                         sTexto += dt.Rows(iCont1)("LOTE").ToString & ";"
                                         sTexto += Convert.ToDecimal(dt.Rows(iCont1)("QTD")) & ";"
                                         sTexto += _oData.CToS(dt.Rows(iCont1)("VENCIMENTO").ToString) & ";"
@@ -127,15 +127,15 @@ Partial Public Class FormInv001
                                 End If
                         End If
                     Else
-                        If ProdutoDataGridView.Rows(iCont).Cells(6).Value > 0 Then
+                        If ProdutoDataGridView.Rows(iCont).Cells(Colunas.QTD_INFORMADA).Value > 0 Then
                             sTexto &= "01;"
-                            sTexto += ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim + ";"
-                            sTexto += Convert.ToDecimal(ProdutoDataGridView.Rows(iCont).Cells(6).Value) & ";" & ControlChars.CrLf
-                                If dsDadosLote.Tables.IndexOf(ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim) >= 0 Then
-                                    dt = dsDadosLote.Tables(ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim)
+                            sTexto += ProdutoDataGridView.Rows(iCont).Cells(Colunas.COD_PRODUTO).Value.ToString.Trim + ";"
+                            sTexto += Convert.ToDecimal(ProdutoDataGridView.Rows(iCont).Cells(Colunas.QTD_INFORMADA).Value) & ";" & ControlChars.CrLf
+                                If dsDadosLote.Tables.IndexOf(ProdutoDataGridView.Rows(iCont).Cells(Colunas.COD_PRODUTO).Value.ToString.Trim) >= 0 Then
+                                    dt = dsDadosLote.Tables(ProdutoDataGridView.Rows(iCont).Cells(Colunas.COD_PRODUTO).Value.ToString.Trim)
                                     For iCont1 As Integer = 0 To dt.Rows.Count - 1
                                         sTexto &= "02;"
-                                        sTexto += ProdutoDataGridView.Rows(iCont).Cells(0).Value.ToString.Trim + ";"
+                                        sTexto += ProdutoDataGridView.Rows(iCont).Cells(Colunas.COD_PRODUTO).Value.ToString.Trim + ";"
                                         sTexto += dt.Rows(iCont1)("LOTE").ToString & ";"
                                         sTexto += Convert.ToDecimal(dt.Rows(iCont1)("QTD")) & ";"
                                         sTexto += _oData.CToS(dt.Rows(iCont1)("VENCIMENTO").ToString) & ";"
@@ -148,7 +148,7 @@ Partial Public Class FormInv001
                 Next
 
                 If sTexto <> String.Empty Then
-                    If ProdutoDataGridView.Rows(0).Cells(36).Visible = True Then
+                    If ProdutoDataGridView.Rows(0).Cells(Colunas.SEL).Visible = True Then
                         ' In checkbox mode the user is part of the name. For example, _sNroInv
                         ' "12" and page 3 give INV123.BKP and INV12.3 when no user is added. Both
                         ' files go to the process's current directory.

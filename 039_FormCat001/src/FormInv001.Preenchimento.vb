@@ -42,7 +42,7 @@ Partial Public Class FormInv001
             'VALIDA SE PRODUTO JÁ NO GRID !
             For i As Integer = 0 To ProdutoDataGridView.Rows.Count - 1
                 Dim row As DataGridViewRow = ProdutoDataGridView.Rows(i)
-                If sCodProduto = row.Cells(0).Value Then
+                If sCodProduto = row.Cells(Colunas.COD_PRODUTO).Value Then
                     bEncontrou = True
                     Exit For
                 End If
@@ -321,9 +321,9 @@ Partial Public Class FormInv001
                     With _strDados
 
                         ' Rows with a counted quantity of zero or less are not saved.
-                        If ProdutoDataGridView.Rows(i).Cells(6).Value > 0 Then
+                        If ProdutoDataGridView.Rows(i).Cells(Colunas.QTD_INFORMADA).Value > 0 Then
                             .sCodProd = String.Empty
-                            .sCodProd = ProdutoDataGridView.Rows(i).Cells(0).Value.trim
+                            .sCodProd = ProdutoDataGridView.Rows(i).Cells(Colunas.COD_PRODUTO).Value.trim
 
                             ' Progress is shown every 10 counted rows.
                             If i > 0 AndAlso i Mod 10 = 0 Then
@@ -331,10 +331,10 @@ Partial Public Class FormInv001
                             End If
 
                             With ProdutoDataGridView.Rows(i)
-                                _strDados.iIdeSeq = System.Convert.ToInt32(.Cells(10).Value)
-                                _strDados.dEstMin = System.Convert.ToDecimal(.Cells(12).Value)
-                                _strDados.dEsqInf = System.Convert.ToDecimal(.Cells(6).Value)
-                                _strDados.dEstInv = System.Convert.ToDecimal(.Cells(7).Value)
+                                _strDados.iIdeSeq = System.Convert.ToInt32(.Cells(Colunas.NRO_SEQ).Value)
+                                _strDados.dEstMin = System.Convert.ToDecimal(.Cells(Colunas.QTD_ESTOQUE_MINIMO).Value)
+                                _strDados.dEsqInf = System.Convert.ToDecimal(.Cells(Colunas.QTD_INFORMADA).Value)
+                                _strDados.dEstInv = System.Convert.ToDecimal(.Cells(Colunas.QTD_ESTOQUE_ANT).Value)
                             End With
 
                             sListSql.AppendLine(SQLCommandClass.UpDateInventario(.sCodProd, .dEstMin, CType(.iIdeSeq, String), .dEsqInf,

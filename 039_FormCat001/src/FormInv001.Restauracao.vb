@@ -27,7 +27,7 @@ Partial Public Class FormInv001
         Dim sr As StreamReader = Nothing, sMsgRet As String = String.Empty
 
         Try
-            If ProdutoDataGridView.Rows(0).Cells(36).Visible Then
+            If ProdutoDataGridView.Rows(0).Cells(Colunas.SEL).Visible Then
                 ' The backup file name includes the user only when column 36 is visible. For
                 ' example, count "15" on page 2 without the user gives "INV15.2" in the current
                 ' directory.
@@ -77,11 +77,11 @@ Partial Public Class FormInv001
                                 ' is replayed through the normal edit path: select the row, set
                                 ' the quantity, then AtualizaGrid.
                                 For Each drProd As DataGridViewRow In ProdutoDataGridView.Rows
-                                    If sCodProduto = drProd.Cells(0).Value Then
-                                        ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(drProd.Index).Cells(1)
+                                    If sCodProduto = drProd.Cells(Colunas.COD_PRODUTO).Value Then
+                                        ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(drProd.Index).Cells(Colunas.DSC_PRODUTO)
                                         QtdTextBox.Text = objAUX.FormatDec(sQtd, iCasasQtd, True)
-                                        If ProdutoDataGridView.Rows(drProd.Index).Cells(36).Visible Then
-                                            ProdutoDataGridView.Rows(drProd.Index).Cells(36).Value = True
+                                        If ProdutoDataGridView.Rows(drProd.Index).Cells(Colunas.SEL).Visible Then
+                                            ProdutoDataGridView.Rows(drProd.Index).Cells(Colunas.SEL).Value = True
                                         End If
                                         AtualizaGrid(True)
                                         Exit For
@@ -173,10 +173,10 @@ Partial Public Class FormInv001
 
             ' Focus goes to column 34 when it is visible, otherwise to the description in column
             ' 1. Row 0 must exist.
-            If ProdutoDataGridView.Rows(0).Cells(34).Visible Then
-                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(34)
+            If ProdutoDataGridView.Rows(0).Cells(Colunas.QTD_FINAL).Visible Then
+                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(Colunas.QTD_FINAL)
             Else
-                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(1)
+                ProdutoDataGridView.CurrentCell = ProdutoDataGridView.Rows(0).Cells(Colunas.DSC_PRODUTO)
             End If
 
             Call PreencheCampos()
@@ -278,17 +278,17 @@ Partial Public Class FormInv001
             If Not _bSel Then _iSel = ProdutoDataGridView.CurrentRow.Index
 
             With ProdutoDataGridView.Rows(_iSel)
-                CodProdutoTextBox.Text = .Cells(0).Value.ToString
-                ProdutoLabel.Text = .Cells(1).Value.ToString
-                Atributo1Label.Text = .Cells(3).Value.ToString
-                Atributo2Label.Text = .Cells(4).Value.ToString
-                EnderecoLabel.Text = .Cells(5).Value.ToString
+                CodProdutoTextBox.Text = .Cells(Colunas.COD_PRODUTO).Value.ToString
+                ProdutoLabel.Text = .Cells(Colunas.DSC_PRODUTO).Value.ToString
+                Atributo1Label.Text = .Cells(Colunas.DSC_ATRIBUTO1).Value.ToString
+                Atributo2Label.Text = .Cells(Colunas.DSC_ATRIBUTO2).Value.ToString
+                EnderecoLabel.Text = .Cells(Colunas.DSC_ENDERECO).Value.ToString
                 ' Column 11 holds QTA_ESTOQUE and column 6 the counted quantity, as filled by
                 ' PreencherGrid.
-                EstoqueLabel.Text = Convert.ToDecimal(objAUX.FormatDec(.Cells(11).Value, iCasasQtd, True))
-                QtdTextBox.Text = Convert.ToDecimal(objAUX.FormatDec(.Cells(6).Value, iCasasQtd, True))
-                MinTextBox.Text = .Cells(12).Value.ToString
-                DemTextBox.Text = .Cells(13).Value.ToString
+                EstoqueLabel.Text = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.QTD_ESTOQUE_ATUAL).Value, iCasasQtd, True))
+                QtdTextBox.Text = Convert.ToDecimal(objAUX.FormatDec(.Cells(Colunas.QTD_INFORMADA).Value, iCasasQtd, True))
+                MinTextBox.Text = .Cells(Colunas.QTD_ESTOQUE_MINIMO).Value.ToString
+                DemTextBox.Text = .Cells(Colunas.QTA_DEMANDA_INFORMADA).Value.ToString
             End With
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro PreencheCampos", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -398,9 +398,9 @@ Partial Public Class FormInv001
                     ' Totals use VALOR_VENDA1, the unit price the grid holds in VALORVENDA. Only
                     ' positive values add, so shortages never reduce the difference total. For
                     ' example, stock 10 at 2.50 adds 25.00.
-                    If Convert.ToDecimal(.Cells(7).Value) > Decimal.Zero Then dTotPosQtd += Convert.ToDecimal(.Cells(7).Value) * Convert.ToDecimal(_dtInvPrd.Rows(i)("VALOR_VENDA1"))
-                    If Convert.ToDecimal(.Cells(9).Value) > Decimal.Zero Then dTotNegQtd += Convert.ToDecimal(.Cells(9).Value) * Convert.ToDecimal(_dtInvPrd.Rows(i)("VALOR_VENDA1"))
-                    If Convert.ToDecimal(.Cells(6).Value) > Decimal.Zero Then dTotZeraQtd += Convert.ToDecimal(.Cells(6).Value) * Convert.ToDecimal(_dtInvPrd.Rows(i)("VALOR_VENDA1"))
+                    If Convert.ToDecimal(.Cells(Colunas.QTD_ESTOQUE_ANT).Value) > Decimal.Zero Then dTotPosQtd += Convert.ToDecimal(.Cells(Colunas.QTD_ESTOQUE_ANT).Value) * Convert.ToDecimal(_dtInvPrd.Rows(i)("VALOR_VENDA1"))
+                    If Convert.ToDecimal(.Cells(Colunas.QTD_DIFERENCA).Value) > Decimal.Zero Then dTotNegQtd += Convert.ToDecimal(.Cells(Colunas.QTD_DIFERENCA).Value) * Convert.ToDecimal(_dtInvPrd.Rows(i)("VALOR_VENDA1"))
+                    If Convert.ToDecimal(.Cells(Colunas.QTD_INFORMADA).Value) > Decimal.Zero Then dTotZeraQtd += Convert.ToDecimal(.Cells(Colunas.QTD_INFORMADA).Value) * Convert.ToDecimal(_dtInvPrd.Rows(i)("VALOR_VENDA1"))
                 End With
             Next
 
