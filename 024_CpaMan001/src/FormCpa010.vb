@@ -420,7 +420,7 @@ Public Class FormCpa010
                                 Trim(drPedido("COD_RELACIONA")) = Trim(Me.NotaDataGridView.Rows(i).Cells("RELACIONA").Value) AndAlso
                                 Trim(drPedido("COD_LOJA")) = Trim(Me.NotaDataGridView.Rows(i).Cells("LOJA").Value) Then
                                 Me.NotaDataGridView.Rows(i).Selected = True
-                                Me.NotaDataGridView.CurrentCell = Me.NotaDataGridView.Rows(i).Cells(0)
+                                Me.NotaDataGridView.CurrentCell = Me.NotaDataGridView.Rows(i).Cells(ColunaGrid.pedido)
                                 bFoundPed = True
                                 Exit For
                             End If
@@ -433,7 +433,7 @@ Public Class FormCpa010
                         If bFoundPed = False Then
                             If iRow < Me.NotaDataGridView.RowCount - 1 Then
                                 Me.NotaDataGridView.Rows(iRow).Selected = True
-                                Me.NotaDataGridView.CurrentCell = Me.NotaDataGridView.Rows(iRow).Cells(0)
+                                Me.NotaDataGridView.CurrentCell = Me.NotaDataGridView.Rows(iRow).Cells(ColunaGrid.pedido)
                             Else
                                 Me.NotaDataGridView.Rows(0).Selected = True
                             End If
@@ -954,7 +954,7 @@ Public Class FormCpa010
                 If _iCol > Me.NotaDataGridView.Rows.Count - 1 Then
                     _iCol = Me.NotaDataGridView.Rows.Count - 1
                 End If
-                Me.NotaDataGridView.CurrentCell = Me.NotaDataGridView.Rows(_iCol).Cells(0)
+                Me.NotaDataGridView.CurrentCell = Me.NotaDataGridView.Rows(_iCol).Cells(ColunaGrid.pedido)
                 Me.NotaDataGridView.Rows(_iCol).Selected = True
             End If
         Catch ex As Exception
@@ -1020,7 +1020,7 @@ Public Class FormCpa010
                     ' Cells(7) is the invoice column. With an invoice, occurrences are looked up
                     ' by store, invoice, supplier and invoice date; without one, by store,
                     ' supplier in both places and the emission date.
-                    If Me.NotaDataGridView.Rows(iRow).Cells(7).Value <> String.Empty Then
+                    If Me.NotaDataGridView.Rows(iRow).Cells(ColunaGrid.Nota).Value <> String.Empty Then
                         _oComando.CommandText = CommandManutencao.Ocorrencia(.Cells(ColunaGrid.Loja).Value, .Cells(ColunaGrid.Nota).Value, .Cells(ColunaGrid.Relaciona).Value, _oData.DToS(.Cells(ColunaGrid.datanota).Value))
                         ' The viewer opens only when something is found.
                         If _oAdo.GenericReadSql(dtOcor, _oComando, "Ocorrencia", Nothing, True) AndAlso dtOcor.Rows.Count > 0 Then
@@ -1142,13 +1142,13 @@ Public Class FormCpa010
                 Case Keys.E
                     If Windows.Forms.Control.ModifierKeys = Keys.Alt Then
                         ' Cells 5 and 17 are the status and delivery-due columns.
-                        If Me.NotaDataGridView.Rows(Me.NotaDataGridView.CurrentRow.Index).Cells(5).Value = "GERADO" OrElse Me.NotaDataGridView.Rows(Me.NotaDataGridView.CurrentRow.Index).Cells(5).Value = "TRANSMITIDO" Then
-                            If Me.NotaDataGridView.Rows(Me.NotaDataGridView.CurrentRow.Index).Cells(17).Value.ToString.Replace("/", "").Replace("_", "").Trim <> String.Empty Then
-                                MessageBox.Show(Me, "Data Prevista Para Entrega " & Me.NotaDataGridView.Rows(Me.NotaDataGridView.CurrentRow.Index).Cells(17).Value & " !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                        If Me.NotaDataGridView.Rows(Me.NotaDataGridView.CurrentRow.Index).Cells(ColunaGrid.status).Value = "GERADO" OrElse Me.NotaDataGridView.Rows(Me.NotaDataGridView.CurrentRow.Index).Cells(ColunaGrid.status).Value = "TRANSMITIDO" Then
+                            If Me.NotaDataGridView.Rows(Me.NotaDataGridView.CurrentRow.Index).Cells(ColunaGrid.dta_prazo_entrega).Value.ToString.Replace("/", "").Replace("_", "").Trim <> String.Empty Then
+                                MessageBox.Show(Me, "Data Prevista Para Entrega " & Me.NotaDataGridView.Rows(Me.NotaDataGridView.CurrentRow.Index).Cells(ColunaGrid.dta_prazo_entrega).Value & " !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                             Else
                                 MessageBox.Show(Me, "Pedido Sem Data de Entrega !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                             End If
-                        ElseIf Me.NotaDataGridView.Rows(Me.NotaDataGridView.CurrentRow.Index).Cells(5).Value = "FINALIZADO" Then
+                        ElseIf Me.NotaDataGridView.Rows(Me.NotaDataGridView.CurrentRow.Index).Cells(ColunaGrid.status).Value = "FINALIZADO" Then
                             MessageBox.Show(Me, "Pedido Finalizado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                         End If
                     End If
