@@ -101,10 +101,10 @@ Public Class FormVenc
 
                     For Each gRow As DataGridViewRow In VencimentodataGridView.Rows
                         strVencto = New Vencimento
-                        strVencto.dVLR_VALOR = gRow.Cells(3).Value
-                        strVencto.iIDE_SEQFIS = gRow.Cells(0).Value
-                        strVencto.iNRO_PARCELA = gRow.Cells(2).Value
-                        strVencto.sDTA_VENCIMENTO = _oData.CToS(gRow.Cells(1).Value)
+                        strVencto.dVLR_VALOR = gRow.Cells(Colunas.VLR_VALOR).Value
+                        strVencto.iIDE_SEQFIS = gRow.Cells(Colunas.IDE_SEQFIS).Value
+                        strVencto.iNRO_PARCELA = gRow.Cells(Colunas.NRO_PARCELA).Value
+                        strVencto.sDTA_VENCIMENTO = _oData.CToS(gRow.Cells(Colunas.DTA_VENCIMENTO).Value)
 
                         ' When _sFab or _sIdePed is empty, the field keeps its structure default.
                         If _sFab <> String.Empty Then strVencto.sCOD_RELACIONA = _sFab
