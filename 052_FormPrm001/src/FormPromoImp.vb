@@ -94,9 +94,9 @@ Public Class FormPromoImp
                     ' Indexes 0 and 1 must match the order of the rows added in Desenhar.
                     ' Reordering those rows changes which report Enter runs.
                     Select Case Me.RelDataGridView.CurrentRow.Index
-                        Case 0 'Arquivo Texto
+                        Case Relatorio.Arquivo_Texto 'Arquivo Texto
                             Arquivo()
-                        Case 1 'Lista de Promoção
+                        Case Relatorio.Lista_De_Promocao 'Lista de Promoção
                             Pre103()
                     End Select
 
