@@ -82,7 +82,7 @@ Public Class FormCat001
                         Select Case iSel
                             ' Row 7, "Arquivo Texto", exports a file instead of opening the report
                             ' form.
-                            Case 7
+                            Case Selecao.Arquivo_Texto
                                 GeraArquivoDAT()
                                 sair()
 
