@@ -123,21 +123,20 @@ Partial Public Class FormTrans001
             _bHabF12 = False
             dSaldo = 0
             If bInfo Then
-                ' Cells 15 and 40 hold LOJAOR and LOJADEST, in the order of Rows.Add. A
-                ' "Descarte/Promoção" row on either side cannot be edited.
-                If ProdutosDataGridView.Rows(iSel).Cells(15).Value.ToString.IndexOf("Descarte/Promoção") >= 0 OrElse ProdutosDataGridView.Rows(iSel).Cells(40).Value.ToString.IndexOf("Descarte/Promoção") >= 0 Then
+                ' A "Descarte/Promoção" row on either side cannot be edited.
+                If ProdutosDataGridView.Rows(iSel).Cells(ColunasGrid.LOJAOR).Value.ToString.IndexOf("Descarte/Promoção") >= 0 OrElse ProdutosDataGridView.Rows(iSel).Cells(ColunasGrid.LOJADEST).Value.ToString.IndexOf("Descarte/Promoção") >= 0 Then
                     Return
                 End If
                 If Convert.ToDecimal(txtTransf.Text) > Convert.ToDecimal(ExcessoLabel.Text) Then
                     MessageBox.Show(Me, "Por Favor Informe um Valor Menor ou Igual ao Estoque em Excesso !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Return
                 ElseIf Convert.ToDecimal(txtTransf.Text) = Convert.ToDecimal(ExcessoLabel.Text) Then
-                    ' Column 35 receives the bHab value in Rows.Add. Entering exactly the whole
+                    ' The Sel column receives the bHab value in Rows.Add. Entering exactly the whole
                     ' excess sets it False. Entering any other quantity on a row where it is False
                     ' sets it True.
-                    ProdutosDataGridView.Rows(iSel).Cells(35).Value = False
-                ElseIf Convert.ToDecimal(txtTransf.Text) <> ProdutosDataGridView.Rows(iSel).Cells("QTD_PEDIDO").Value AndAlso Not ProdutosDataGridView.Rows(iSel).Cells(35).Value Then
-                    ProdutosDataGridView.Rows(iSel).Cells(35).Value = True
+                    ProdutosDataGridView.Rows(iSel).Cells(ColunasGrid.Sel).Value = False
+                ElseIf Convert.ToDecimal(txtTransf.Text) <> ProdutosDataGridView.Rows(iSel).Cells("QTD_PEDIDO").Value AndAlso Not ProdutosDataGridView.Rows(iSel).Cells(ColunasGrid.Sel).Value Then
+                    ProdutosDataGridView.Rows(iSel).Cells(ColunasGrid.Sel).Value = True
                 End If
 
                 ' Skipped until the grid has columns.

@@ -288,11 +288,10 @@ Partial Public Class FormTrans001
                     bMarcar = False
                     If bTodoas = False AndAlso ProdutosDataGridView.CurrentCell IsNot Nothing Then
                         iPosAtual = ProdutosDataGridView.CurrentRow.Index
-                        ' Rows whose column 15 or 40 text contains "Descarte/Promoção" cannot be
-                        ' marked. Cells are read by position, so the grid's column order must stay
-                        ' as it is.
-                        If ProdutosDataGridView.Rows(iPosAtual).Cells(15).Value.ToString.IndexOf("Descarte/Promoção") >= 0 OrElse
-                            ProdutosDataGridView.Rows(iPosAtual).Cells(40).Value.ToString.IndexOf("Descarte/Promoção") >= 0 Then
+                        ' Rows whose LOJAOR or LOJADEST text contains "Descarte/Promoção" cannot be
+                        ' marked.
+                        If ProdutosDataGridView.Rows(iPosAtual).Cells(ColunasGrid.LOJAOR).Value.ToString.IndexOf("Descarte/Promoção") >= 0 OrElse
+                            ProdutosDataGridView.Rows(iPosAtual).Cells(ColunasGrid.LOJADEST).Value.ToString.IndexOf("Descarte/Promoção") >= 0 Then
                             Exit Sub
                         End If
                         bMarcar = Not ProdutosDataGridView.CurrentCell.Value
@@ -300,20 +299,20 @@ Partial Public Class FormTrans001
                     Else
                         Dim iPrimeira As Integer = 0
                         Do While iPrimeira < ProdutosDataGridView.RowCount - 1 AndAlso
-                            (ProdutosDataGridView.Rows(iPrimeira).Cells(15).Value.ToString.IndexOf("Descarte/Promoção") >= 0 OrElse
-                            ProdutosDataGridView.Rows(iPrimeira).Cells(40).Value.ToString.IndexOf("Descarte/Promoção") >= 0)
+                            (ProdutosDataGridView.Rows(iPrimeira).Cells(ColunasGrid.LOJAOR).Value.ToString.IndexOf("Descarte/Promoção") >= 0 OrElse
+                            ProdutosDataGridView.Rows(iPrimeira).Cells(ColunasGrid.LOJADEST).Value.ToString.IndexOf("Descarte/Promoção") >= 0)
                             iPrimeira += 1
                         Loop
-                        bMarcar = Not ProdutosDataGridView.Rows(iPrimeira).Cells(35).Value
+                        bMarcar = Not ProdutosDataGridView.Rows(iPrimeira).Cells(ColunasGrid.Sel).Value
                         For iLinha As Integer = 0 To ProdutosDataGridView.RowCount - 1
                             With ProdutosDataGridView.Rows(iLinha)
-                                If .Cells(15).Value.ToString.IndexOf("Descarte/Promoção") < 0 AndAlso
-                                    .Cells(40).Value.ToString.IndexOf("Descarte/Promoção") < 0 Then
-                                    .Cells(35).Value = bMarcar
+                                If .Cells(ColunasGrid.LOJAOR).Value.ToString.IndexOf("Descarte/Promoção") < 0 AndAlso
+                                    .Cells(ColunasGrid.LOJADEST).Value.ToString.IndexOf("Descarte/Promoção") < 0 Then
+                                    .Cells(ColunasGrid.Sel).Value = bMarcar
                                 Else
                                     ' Discard or promotion rows are forced to False even when
                                     ' marking all, so they are never left selected.
-                                    .Cells(35).Value = False
+                                    .Cells(ColunasGrid.Sel).Value = False
                                 End If
                             End With
                         Next

@@ -130,7 +130,7 @@ Partial Public Class FormTrans001
                     .Rows(iSel).Selected = True
                     ' Setting CurrentCell is what moves CurrentRow. Changing Selected alone would
                     ' leave it on the old row.
-                    .CurrentCell = .Rows(iSel).Cells(1)
+                    .CurrentCell = .Rows(iSel).Cells(ColunasGrid.DESCRICAO)
                 End With
 
             Else
