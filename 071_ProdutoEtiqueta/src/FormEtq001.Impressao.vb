@@ -65,7 +65,7 @@ Partial Public Class FormEtq001
 
             ' FLG_ETIQUETA 0 means the layout has its own routine, selected by NRO_ETIQUETA. The
             ' table-building code below is not used for it.
-            If Convert.ToInt32(_drEtiqueta("FLG_ETIQUETA")) = 0 Then
+            If Convert.ToInt32(_drEtiqueta("FLG_ETIQUETA")) = TipoImpressao.Windows Then
                 FechaShow(_oMsg)
 
                 iNroEtiqueta = Convert.ToInt32(_drEtiqueta("NRO_ETIQUETA"))
@@ -177,7 +177,7 @@ Partial Public Class FormEtq001
 
             ' FLG_ETIQUETA 2 goes to the Pplb routines and 1 to the Ppla routines. Any other
             ' nonzero value builds nothing and prints nothing.
-            If Convert.ToInt32(_drEtiqueta("FLG_ETIQUETA")) = 2 Then
+            If Convert.ToInt32(_drEtiqueta("FLG_ETIQUETA")) = TipoImpressao.PPLB Then
                 MontaTable(dt)
 
                 ' Without a barcode, each copy becomes its own row with quantity 1. With a
@@ -335,7 +335,7 @@ Partial Public Class FormEtq001
                                          Auxiliar.TipoConexao.ConexaoPadrao)
                 End If
 
-            ElseIf Convert.ToInt32(_drEtiqueta("FLG_ETIQUETA")) = 1 Then
+            ElseIf Convert.ToInt32(_drEtiqueta("FLG_ETIQUETA")) = TipoImpressao.PPLA Then
                 ' This branch builds the same rows as the FLG_ETIQUETA 2 branch and differs only
                 ' in sending them to the Ppla routines.
                 MontaTable(dt)
