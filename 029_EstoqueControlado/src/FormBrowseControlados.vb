@@ -235,12 +235,12 @@ Public Class FormBrowseControlados
 
             With Me.DGMovProdControl.Rows(iCurrenRow)
 
-                oMov.sLoja = CStr(.Cells(Colunas.LOJA).Value.ToString)
-                Me._strUltimo.sCodLoja = CStr(.Cells(Colunas.LOJA).Value.ToString)
-                oMov.sMovimentacao = CStr(.Cells(Colunas.MOVIMENTACAO).Value.ToString)
-                Me._strUltimo.sNroMov = CStr(.Cells(Colunas.MOVIMENTACAO).Value.ToString)
-                oMov.sProduto = CStr(.Cells(Colunas.COD_PRODUTO).Value.ToString)
-                Me._strUltimo.sCodProd = CStr(.Cells(Colunas.COD_PRODUTO).Value.ToString)
+                oMov.sLoja = .Cells(Colunas.LOJA).Value.ToString
+                Me._strUltimo.sCodLoja = .Cells(Colunas.LOJA).Value.ToString
+                oMov.sMovimentacao = .Cells(Colunas.MOVIMENTACAO).Value.ToString
+                Me._strUltimo.sNroMov = .Cells(Colunas.MOVIMENTACAO).Value.ToString
+                oMov.sProduto = .Cells(Colunas.COD_PRODUTO).Value.ToString
+                Me._strUltimo.sCodProd = .Cells(Colunas.COD_PRODUTO).Value.ToString
                 ' CDate parses the cell text with the current culture, which BrowseTable sets
                 ' while the dialog is open.
                 oMov.sDataMovimentacao = objDATA.DToS(CDate(.Cells(Colunas.DATA).Value.ToString))
@@ -249,8 +249,8 @@ Public Class FormBrowseControlados
                 ' the method name added.
                 oMov.iSeqfis = CInt(.Cells(Colunas.ISEQFIS).Value.ToString)
                 Me._strUltimo.iSeqfis = CInt(.Cells(Colunas.ISEQFIS).Value.ToString)
-                oMov.sFlag = CStr(.Cells(Colunas.FLG).Value.ToString)
-                oMov.sLote = CStr(.Cells(Colunas.LOTE).Value.ToString)
+                oMov.sFlag = .Cells(Colunas.FLG).Value.ToString
+                oMov.sLote = .Cells(Colunas.LOTE).Value.ToString
             End With
 
             _oComando = New Conexao.GenericCommand

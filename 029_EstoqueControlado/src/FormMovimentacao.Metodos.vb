@@ -511,7 +511,7 @@ Partial Public Class FormMovimentacao
                     ' _strUltimo keeps the key of the movement on screen, with the date in DToS
                     ' form and not the DToST form used elsewhere.
                     If Not _drPesquisa Is Nothing Then
-                        _strUltimo.sCodLoja = CStr(_drPesquisa("COD_LOJA").ToString)
+                        _strUltimo.sCodLoja = _drPesquisa("COD_LOJA").ToString
                         _strUltimo.sNroMov = _drPesquisa("NRO_MOVIMENTACAO").ToString
                         _strUltimo.sCodProd = _drPesquisa("COD_PRODUTO").ToString
                         _strUltimo.sDtaMov = _oData.DToS(CDate(_drPesquisa("DTA_MOVIMENTACAO")))
