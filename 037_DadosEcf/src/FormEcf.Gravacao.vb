@@ -385,7 +385,7 @@ Partial Public Class FormEcf
             ' Changing the terminal clears the screen before the new description is shown.
             Limpatela(False)
 
-            DscTerminalLabel.Text = TerminalComboBox.SelectedValue.ToString.Trim.Trim()
+            DscTerminalLabel.Text = TerminalComboBox.SelectedValue.ToString.Trim()
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, "Erro TerminalComboBox_SelectedIndexChanged",
