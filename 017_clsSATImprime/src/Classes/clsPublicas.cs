@@ -340,8 +340,7 @@ namespace clsSATImprime.Classes
                 result = Tag.Replace(">", "") + result + ">";
             }
 
-            string sRet = InBetween(StrSource, result, StrEnd, ref Starting);
-            return sRet;
+            return InBetween(StrSource, result, StrEnd, ref Starting);
         }
 
         /// <summary>
