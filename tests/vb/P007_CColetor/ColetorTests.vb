@@ -9,7 +9,7 @@ Imports Xunit
 Namespace P007
 
     ''' <summary>
-    ''' The collector import as the inventory screen opens it (048 FormInv006.2 F6): FormColetor
+    ''' The collector import as the inventory screen opens it (048 FormInv006.Botoes F6): FormColetor
     ''' with the store handed in, the file path typed and F12 pressed; FormVisualiza then shows
     ''' the products and F12 posts the movement.
     ''' </summary>

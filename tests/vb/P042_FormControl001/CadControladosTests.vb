@@ -7,7 +7,7 @@ Imports Xunit
 Namespace P042
 
     ''' <summary>
-    ''' The controlled-product register as the product screen opens it (053 FormPro001.3): the
+    ''' The controlled-product register as the product screen opens it (053 FormPro001.Comandos): the
     ''' product's code and row handed in, the dialog filled and saved with F12, bExiste read back.
     ''' </summary>
     Public Class CadControladosTests

@@ -7,7 +7,7 @@ Imports Xunit
 Namespace P075
 
     ''' <summary>
-    ''' The CFOP picker as the note emission opens it (008 Nota.6 / NotaParceiros), on CFOPs of an
+    ''' The CFOP picker as the note emission opens it (008 Nota.GravaNota / NotaParceiros), on CFOPs of an
     ''' operation flag of the test's own, against the SQL Server stand-in.
     ''' </summary>
     Public Class FormBrowserTests
