@@ -383,10 +383,10 @@ namespace clseCommerce.Classes
                     nroBase = MyExtensions.Parametro(nroBase, "codproduto", item.sku, false);
                     nroBase = MyExtensions.Parametro(nroBase, "ideproduto", item.product_id + "_" + num17.ToString(), false);
                     nroBase = MyExtensions.Parametro(nroBase, "qtdproduto", item.quantity, false);
-                    nroBase = MyExtensions.Parametro(nroBase, "vlritem", (decimal)ProPublicas.Arredondar("V", (decimal)produtoId_Retorno.base_price, (decimal)item.quantity, "", 'S'), false);
-                    nroBase = MyExtensions.Parametro(nroBase, "vlrdesc2", (decimal)ProPublicas.Arredondar("V", num10, (decimal)item.quantity, "", 'S'), false);
-                    nroBase = MyExtensions.Parametro(nroBase, "vlrdesc3", (decimal)vlrItem, false);
-                    nroBase = MyExtensions.Parametro(nroBase, "vlrvenda", (decimal)ProPublicas.Arredondar("V", num13, (decimal)item.quantity, "", 'S'), false);
+                    nroBase = MyExtensions.Parametro(nroBase, "vlritem", ProPublicas.Arredondar("V", (decimal)produtoId_Retorno.base_price, (decimal)item.quantity, "", 'S'), false);
+                    nroBase = MyExtensions.Parametro(nroBase, "vlrdesc2", ProPublicas.Arredondar("V", num10, (decimal)item.quantity, "", 'S'), false);
+                    nroBase = MyExtensions.Parametro(nroBase, "vlrdesc3", vlrItem, false);
+                    nroBase = MyExtensions.Parametro(nroBase, "vlrvenda", ProPublicas.Arredondar("V", num13, (decimal)item.quantity, "", 'S'), false);
                     if (lines != null)
                     {
                         if (lines.package != null)
@@ -406,7 +406,7 @@ namespace clseCommerce.Classes
                         }
                     }
                     vlrTroco = num11 + num12;
-                    nroBase = MyExtensions.Parametro(nroBase, "vlrfrete", (decimal)vlrTroco, false);
+                    nroBase = MyExtensions.Parametro(nroBase, "vlrfrete", vlrTroco, false);
                     nroBase = MyExtensions.Parametro(nroBase, "vlrtaxa", (decimal)0, false);
                     nroBase = MyExtensions.Parametro(nroBase, "qtdpeso", peso, false);
                     nroBase = MyExtensions.Parametro(nroBase, "dsctransportadora", service_name, false);
@@ -419,13 +419,13 @@ namespace clseCommerce.Classes
                     str2 = MyExtensions.Parametro(str2, "dscproduto", str5, false);
                     str2 = MyExtensions.Parametro(str2, "perdesc1", (decimal)0, false);
                     str2 = MyExtensions.Parametro(str2, "perdesc2", (decimal)0, false);
-                    str2 = MyExtensions.Parametro(str2, "perdesc3", (decimal)ProPublicas.Arredondar("V", 1M, ((vlrItem / ((decimal)produtoId_Retorno.base_price)) * 100M), "", 'S'), false);
-                    str2 = MyExtensions.Parametro(str2, "vlrdesc1", (decimal)num7, false);
-                    str2 = MyExtensions.Parametro(str2, "vlrdesc2", (decimal)num10, false);
-                    str2 = MyExtensions.Parametro(str2, "vlrdesc3", (decimal)vlrItem, false);
+                    str2 = MyExtensions.Parametro(str2, "perdesc3", ProPublicas.Arredondar("V", 1M, ((vlrItem / ((decimal)produtoId_Retorno.base_price)) * 100M), "", 'S'), false);
+                    str2 = MyExtensions.Parametro(str2, "vlrdesc1", num7, false);
+                    str2 = MyExtensions.Parametro(str2, "vlrdesc2", num10, false);
+                    str2 = MyExtensions.Parametro(str2, "vlrdesc3", vlrItem, false);
                     str2 = MyExtensions.Parametro(str2, "vlritem", (decimal)produtoId_Retorno.base_price, false);
-                    str2 = MyExtensions.Parametro(str2, "vlrliquido", (decimal)ProPublicas.Arredondar("V", num13, (decimal)item.quantity, "", 'S'), false);
-                    str2 = MyExtensions.Parametro(str2, "qtdatendido", (int)0, false);
+                    str2 = MyExtensions.Parametro(str2, "vlrliquido", ProPublicas.Arredondar("V", num13, (decimal)item.quantity, "", 'S'), false);
+                    str2 = MyExtensions.Parametro(str2, "qtdatendido", 0, false);
                     str2 = MyExtensions.Parametro(str2, "qtdpedido", item.quantity, false);
                     num12 = 0M;
                     num17++;
@@ -445,11 +445,11 @@ namespace clseCommerce.Classes
                 nroBase = MyExtensions.Parametro(nroBase, "idepedido", oPedNew.number, false);
                 nroBase = MyExtensions.Parametro(nroBase, "nrocontrole", "", false);
                 nroBase = MyExtensions.Parametro(nroBase, "codatendente", this.oDadoseCommerce.VendedorPadrao, false);
-                nroBase = MyExtensions.Parametro(nroBase, "vlrfrete", (decimal)num9, false);
+                nroBase = MyExtensions.Parametro(nroBase, "vlrfrete", num9, false);
                 nroBase = MyExtensions.Parametro(nroBase, "vlritens", (decimal)oPedNew.amount.subtotal, false);
                 nroBase = MyExtensions.Parametro(nroBase, "vlrdescontos", (decimal)oPedNew.amount.discount, false);
-                nroBase = MyExtensions.Parametro(nroBase, "vlrorcamento", (decimal)num5, false);
-                nroBase = MyExtensions.Parametro(nroBase, "perdesconto", (decimal)ProPublicas.Arredondar("V", 1M, ((num6 / num4) * 100M), "", 'S'), false);
+                nroBase = MyExtensions.Parametro(nroBase, "vlrorcamento", num5, false);
+                nroBase = MyExtensions.Parametro(nroBase, "perdesconto", ProPublicas.Arredondar("V", 1M, ((num6 / num4) * 100M), "", 'S'), false);
                 nroBase = nroBase + clsComandos.InsertEntregas();
                 DTOEntrega.ParameterReplace(ref nroBase, oENT);
                 nroBase = MyExtensions.Parametro(nroBase, "codloja", ProPublicas.sCodLoja, false);
@@ -1331,7 +1331,7 @@ namespace clseCommerce.Classes
                 if (File.Exists(str2))
                 {
                     string xml = File.ReadAllText(str2);
-                    oTXTPromoProdutos = (eCommerce.TXT_PromoProdutos)this.oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(xml);
+                    oTXTPromoProdutos = this.oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(xml);
                     oTXTPromoProdutos.oProdutos.ForEach(delegate (eCommerce.TXT_PromoProdutos.DadosProdutosMD5 oItem)
                     {
                         if (oItem.Status != "E")
@@ -1370,7 +1370,7 @@ namespace clseCommerce.Classes
                 if (File.Exists(str2))
                 {
                     string xml = File.ReadAllText(str2);
-                    oJasperPrint = (jasperPrint)this.oJSONAux.GerarXMLToClass01<jasperPrint>(xml);
+                    oJasperPrint = this.oJSONAux.GerarXMLToClass01<jasperPrint>(xml);
                 }
                 if (((oJasperPrint != null) && (oJasperPrint.page != null)) && (oJasperPrint.page.Count<jasperPrintPage>() > 0))
                 {

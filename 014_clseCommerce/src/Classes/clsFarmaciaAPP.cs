@@ -478,7 +478,7 @@ namespace clseCommerce.Classes
                 dTotDesconto = 0;
                 sSQLProd = "";
 
-                sDtEmissao = _oData.DToST((DateTime)oPed.creationDate.DateTime);
+                sDtEmissao = _oData.DToST(oPed.creationDate.DateTime);
                 sSQL += clsComandos.GerarNroVenda();
 
                 iConta = 1;
@@ -749,7 +749,7 @@ namespace clseCommerce.Classes
                 else
                     sURL = oDadoseCommerce.URLToken;
 
-                sURLComp = (string)clsEnum.ToDescriptionFromEnum(clsEnum.ToEnumFromString<enumFarmaciaAPP_Metodos>(enumFuncao.ToString()));
+                sURLComp = clsEnum.ToDescriptionFromEnum(clsEnum.ToEnumFromString<enumFarmaciaAPP_Metodos>(enumFuncao.ToString()));
                 sMethod = Publicas.objSTR.RetString(sURLComp, " ", 1).Trim();
                 sURLComp = Publicas.objSTR.RetString(sURLComp, " ", 2).Trim();
 

@@ -1400,7 +1400,7 @@ namespace clseCommerce.Classes
                         }
                         oeComm.onDisplayMessage("iFoodMercado\nAtualizando Pedidos Fechado: " + drVenda["ide_pedido"].ToString(), false);
                         sRecibo = "";
-                        if (JSONPostPedidosProntoParaManuseio(drVenda["ide_pedido_remessa"].ToString().ToString())) {
+                        if (JSONPostPedidosProntoParaManuseio(drVenda["ide_pedido_remessa"].ToString())) {
                             sRecibo = Publicas.objDATA.TimeStamp(1);
                             BD_AlteraStatuseCommerce("Q", drVenda, sRecibo);
                         }

@@ -83,7 +83,7 @@ namespace clseCommerce.Forms
         {
             switch (m.Msg)
             {
-                case (int)0x47:
+                case 0x47:
                     {
                         // Reactivates only when this form is the most recently opened one. The
                         // match is by Name, so any form named FormDadosRastreio passes.
@@ -98,7 +98,7 @@ namespace clseCommerce.Forms
                     }
                 // When WParam equals 61472, the app-wide handler runs and the method returns
                 // before base.WndProc, so the default handling never happens.
-                case (int)0x0112:
+                case 0x0112:
                     {
                         if (m.WParam.ToInt32() == 61472)
                         {

@@ -186,8 +186,8 @@ namespace clseCommerce.Forms
                 this.listViewPLPs.FullRowSelect = true;
                 this.listViewPLPs.GridLines = true;
 
-                this.listViewPLPs.Columns.Add(new ColumnHeader { Text = "PLPs", Name = "ide_plp", Width = (int)100, TextAlign = HorizontalAlignment.Left });
-                this.listViewPLPs.Columns.Add(new ColumnHeader { Text = "Dt Fechamento", Name = "dta_hra_fechamentoplp", Width = (int)150, TextAlign = HorizontalAlignment.Center });
+                this.listViewPLPs.Columns.Add(new ColumnHeader { Text = "PLPs", Name = "ide_plp", Width = 100, TextAlign = HorizontalAlignment.Left });
+                this.listViewPLPs.Columns.Add(new ColumnHeader { Text = "Dt Fechamento", Name = "dta_hra_fechamentoplp", Width = 150, TextAlign = HorizontalAlignment.Center });
 
                 // Holds one cell per column, so every new item has a subitem at each index read at
                 // 242. The first two cells are the fixed columns and the rest stay empty, so a new
