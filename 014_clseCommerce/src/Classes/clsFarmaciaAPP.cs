@@ -694,7 +694,7 @@ namespace clseCommerce.Classes
         {
             JSON.RetornoHTTP.Rootobject result;
             System.IO.StreamReader oStreamReader = null;
-            string sURL, sURLComp, sData;
+            string sURL, sURLComp;
             byte[] requestBytes;
             string sMethod = "";
 
