@@ -1197,7 +1197,7 @@ namespace clseCommerce.Classes
                 if (System.IO.File.Exists(sCaminhoXML))
                 {
                     string sTXT = System.IO.File.ReadAllText(sCaminhoXML);
-                    oTXTPromoProdutos = (eCommerce.TXT_PromoProdutos)this.oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(sTXT);
+                    oTXTPromoProdutos = this.oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(sTXT);
 
                     if (oTXTPromoProdutos != null)
                     {
@@ -1246,7 +1246,7 @@ namespace clseCommerce.Classes
                 if (System.IO.File.Exists(sCaminhoXML))
                 {
                     string sTXT = System.IO.File.ReadAllText(sCaminhoXML);
-                    oJasper = (XML.clsA7EstoqueExport.jasperPrint)this.oJSONAux.GerarXMLToClass01<XML.clsA7EstoqueExport.jasperPrint>(sTXT);
+                    oJasper = this.oJSONAux.GerarXMLToClass01<XML.clsA7EstoqueExport.jasperPrint>(sTXT);
                 }
 
                 if (oJasper != null && oJasper.page != null && oJasper.page.Count() > 0)
@@ -1709,7 +1709,7 @@ namespace clseCommerce.Classes
                             llError = true;
                         else
                         {
-                            oRetorno = (JSON.FAPP_Produto_Retorno)this.oJSONAux.GerarJSonToClass<JSON.FAPP_Produto_Retorno>(oRet.APIRestResult);
+                            oRetorno = this.oJSONAux.GerarJSonToClass<JSON.FAPP_Produto_Retorno>(oRet.APIRestResult);
                             if (oRetorno != null && oRetorno.offer != null && !string.IsNullOrEmpty(oRetorno.offer.sku))
                                 iResult = 1;
                             else
@@ -1718,7 +1718,7 @@ namespace clseCommerce.Classes
                     }
                     else if (oRet.RetornoCodigo == 404)
                     {
-                        oErro = (JSON.FAPP_Erro_Ex)this.oJSONAux.GerarJSonToClass<JSON.FAPP_Erro_Ex>(oRet.APIRestResult);
+                        oErro = this.oJSONAux.GerarJSonToClass<JSON.FAPP_Erro_Ex>(oRet.APIRestResult);
                         if (oErro != null && oErro.errors != null && oErro.errors.Count() > 0)
                         {
                             iResult = (oErro.errors[0].code == 1) ? -1 : -500015;
@@ -1771,7 +1771,7 @@ namespace clseCommerce.Classes
                             llError = true;
                         else
                         {
-                            oRetorno = (JSON.Transportadora_Retorno.Rootobject)this.oJSONAux.GerarJSonToClass<JSON.Transportadora_Retorno.Rootobject>(oRet.APIRestResult);
+                            oRetorno = this.oJSONAux.GerarJSonToClass<JSON.Transportadora_Retorno.Rootobject>(oRet.APIRestResult);
                             if (oRetorno == null)
                                 llError = true;
                         }
@@ -1866,7 +1866,7 @@ namespace clseCommerce.Classes
                         {
                             if (oRet.APIRestResult != string.Empty)
                             {
-                                oRetorno = (Pedidos_Invoice_Retorno.Rootobject)this.oJSONAux.GerarJSonToClass<Pedidos_Invoice_Retorno.Rootobject>(oRet.APIRestResult);
+                                oRetorno = this.oJSONAux.GerarJSonToClass<Pedidos_Invoice_Retorno.Rootobject>(oRet.APIRestResult);
                                 if (oRetorno != null)
                                     sRecibo = oRetorno.receipt;
 
@@ -1976,7 +1976,7 @@ namespace clseCommerce.Classes
                         {
                             if (oRet.APIRestResult != string.Empty)
                             {
-                                oRetorno = (JSON.Pedidos_Invoice_Retorno.Rootobject)this.oJSONAux.GerarJSonToClass<JSON.Pedidos_Invoice_Retorno.Rootobject>(oRet.APIRestResult);
+                                oRetorno = this.oJSONAux.GerarJSonToClass<JSON.Pedidos_Invoice_Retorno.Rootobject>(oRet.APIRestResult);
                                 if (oRetorno != null)
                                 {
                                     sRecibo = oRetorno.receipt;
@@ -2154,7 +2154,7 @@ namespace clseCommerce.Classes
                         {
                             System.IO.File.AppendAllText("FarmaciaAPP_PEDIDOID_" + Publicas.objDATA.DToS(DateTime.Now) + ".TXT", oRet.APIRestResult + "\n\n");
 
-                            oRetorno = (Pedidos_Retorno02.Rootobject)this.oJSONAux.GerarJSonToClass<Pedidos_Retorno02.Rootobject>(oRet.APIRestResult);
+                            oRetorno = this.oJSONAux.GerarJSonToClass<Pedidos_Retorno02.Rootobject>(oRet.APIRestResult);
 
                             lError = (oRetorno == null);
 
@@ -2215,7 +2215,7 @@ namespace clseCommerce.Classes
                         if (oRet.APIRestResult != string.Empty)
                         {
                             System.IO.File.AppendAllText("FarmaciaAPP_PEDIDOS_" + Publicas.objDATA.DToS(DateTime.Now) + ".TXT", oRet.APIRestResult + "\n\n");
-                            oRetorno = (JSON.Pedidos_Retorno.Rootobject)this.oJSONAux.GerarJSonToClass<JSON.Pedidos_Retorno.Rootobject>(oRet.APIRestResult);
+                            oRetorno = this.oJSONAux.GerarJSonToClass<JSON.Pedidos_Retorno.Rootobject>(oRet.APIRestResult);
 
                             if (oRetorno == null)
                                 lError = true;

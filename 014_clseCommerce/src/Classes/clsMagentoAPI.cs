@@ -1243,7 +1243,7 @@ namespace clseCommerce.Classes
                 if (File.Exists(sNomeArq))
                 {
                     string conteudoPrjt = File.ReadAllText(sNomeArq);
-                    oTXTPromoProdutos = (eCommerce.TXT_PromoProdutos)oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(conteudoPrjt);
+                    oTXTPromoProdutos = oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(conteudoPrjt);
 
                     if (oTXTPromoProdutos != null)
                     {
@@ -1296,7 +1296,7 @@ namespace clseCommerce.Classes
                 if (File.Exists(sNomeArq))
                 {
                     string conteudoPrjt = File.ReadAllText(sNomeArq);
-                    oListaPedido = (clsA7EstoqueExport.jasperPrint)oJSONAux.GerarXMLToClass01<clsA7EstoqueExport.jasperPrint>(conteudoPrjt);
+                    oListaPedido = oJSONAux.GerarXMLToClass01<clsA7EstoqueExport.jasperPrint>(conteudoPrjt);
                 }
 
                 if (oListaPedido != null && oListaPedido.page != null && oListaPedido.page.Count() > 0)

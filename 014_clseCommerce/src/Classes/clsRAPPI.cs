@@ -401,7 +401,7 @@ namespace clseCommerce.Classes
                 {
                     string                          sTemp;
                     sTemp                          = File.ReadAllText(sTxtPromoProdutos);
-                    oTXTPromoProdutos              = (eCommerce.TXT_PromoProdutos)oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(sTemp);
+                    oTXTPromoProdutos              = oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(sTemp);
                     // Every loaded entry starts as "E". Only products that come back from the
                     // current query are set back to "A" (unchanged) or kept after a successful
                     // send. Products no longer in the promotion therefore drop out of the file

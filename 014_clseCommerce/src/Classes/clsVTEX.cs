@@ -966,7 +966,7 @@ namespace clseCommerce.Classes
                 {
                     var sTXT = System.IO.File.ReadAllText(sDirTXT);
                     oTXTPromoProdutos =
-                        (eCommerce.TXT_PromoProdutos) oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(sTXT);
+                        oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(sTXT);
                     if (oTXTPromoProdutos != null)
                         oTXTPromoProdutos.oProdutos.ForEach(delegate(eCommerce.TXT_PromoProdutos.DadosProdutosMD5 oItem)
                         {

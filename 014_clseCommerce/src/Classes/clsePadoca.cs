@@ -538,7 +538,7 @@ namespace clseCommerce.Classes
 
                         if (oRetorno != null && !string.IsNullOrEmpty(oRetorno.APIRestResult))
                         {
-                            oeToken = (Classes.JSON.ePadoca_Token_Retorno.Token_Retorno)oJSONAux.GerarJSonToClass<Classes.JSON.ePadoca_Token_Retorno.Token_Retorno>(oRetorno.APIRestResult);
+                            oeToken = oJSONAux.GerarJSonToClass<Classes.JSON.ePadoca_Token_Retorno.Token_Retorno>(oRetorno.APIRestResult);
                             if (oeToken != null && !string.IsNullOrEmpty(oeToken.access_token))
                             {
                                 oDadoseCommerce.Token = oeToken.access_token;
@@ -1097,7 +1097,7 @@ namespace clseCommerce.Classes
                 {
                     // LENDO O XML
                     string sFileContent = System.IO.File.ReadAllText(sPathFileName);
-                    oTXTPromoProdutos = (eCommerce.TXT_PromoProdutos)oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(sFileContent);
+                    oTXTPromoProdutos = oJSONAux.GerarXMLToClass01<eCommerce.TXT_PromoProdutos>(sFileContent);
                     oTXTPromoProdutos.oProdutos.ForEach(oItem =>
                     {
                         if (oItem.Status != "E")
@@ -1144,7 +1144,7 @@ namespace clseCommerce.Classes
                 {
                     // LENDO O XML
                     string sFileContent = System.IO.File.ReadAllText(sPathFileName);
-                    oXMLProdutosEstoque = (clsA7EstoqueExport.jasperPrint)oJSONAux.GerarXMLToClass01<clsA7EstoqueExport.jasperPrint>(sFileContent);
+                    oXMLProdutosEstoque = oJSONAux.GerarXMLToClass01<clsA7EstoqueExport.jasperPrint>(sFileContent);
                 }
 
                 if (oXMLProdutosEstoque != null && oXMLProdutosEstoque.page != null && oXMLProdutosEstoque.page.Count() > 0)
@@ -1540,7 +1540,7 @@ namespace clseCommerce.Classes
                     {
                         if (oRetPorJson.APIRestResult != string.Empty)
                         {
-                            oRootEstoque = (List<Classes.JSON.Estoque_EstoqueListByProductId_Retorno.Rootobject>)oJSONAux.GerarJSonToClass<List<Classes.JSON.Estoque_EstoqueListByProductId_Retorno.Rootobject>>(oRetPorJson.APIRestResult);
+                            oRootEstoque = oJSONAux.GerarJSonToClass<List<Classes.JSON.Estoque_EstoqueListByProductId_Retorno.Rootobject>>(oRetPorJson.APIRestResult);
                             if (oRootEstoque != null && oRootEstoque.Count > 0)
                             {
                                 iRetorno = oRootEstoque[0].Id;
@@ -1605,7 +1605,7 @@ namespace clseCommerce.Classes
                         }
                         else
                         {
-                            oTokenRespLocal = (List<Classes.JSON.ePadoca_LojasAcesso_Retorno.LojasAcesso_Retorno>)oJSONAux.GerarJSonToClass<List<Classes.JSON.ePadoca_LojasAcesso_Retorno.LojasAcesso_Retorno>>(oRetPorJson.APIRestResult);
+                            oTokenRespLocal = oJSONAux.GerarJSonToClass<List<Classes.JSON.ePadoca_LojasAcesso_Retorno.LojasAcesso_Retorno>>(oRetPorJson.APIRestResult);
                             if (oTokenRespLocal != null && oTokenRespLocal.Count > 0)
                             {
                                 if (oTokenRespLocal[0].isOnline)
@@ -1682,7 +1682,7 @@ namespace clseCommerce.Classes
                         if (oRetPorJson.APIRestResult != string.Empty)
                         {
                             File.AppendAllText("ePadoca_PEDIDOS_" + Publicas.objDATA.DToS(DateTime.Now) + ".TXT", oRetPorJson.APIRestResult + "\n\n");
-                            oCanPedido = (List<Classes.JSON.ePadoca_Pedidos_Retorno.Pedidos_Retorno>)oJSONAux.GerarJSonToClass<List<Classes.JSON.ePadoca_Pedidos_Retorno.Pedidos_Retorno>>(oRetPorJson.APIRestResult);
+                            oCanPedido = oJSONAux.GerarJSonToClass<List<Classes.JSON.ePadoca_Pedidos_Retorno.Pedidos_Retorno>>(oRetPorJson.APIRestResult);
                             if (oCanPedido == null)
                             {
                                 bErro = true;
