@@ -1285,21 +1285,17 @@ namespace clseCommerce.Classes
             {
                 if (sFuncao == "K")
                 {
-                    key = oVenda["key_eletronica"].ToString().Trim();
-                    return key;
+                    return oVenda["key_eletronica"].ToString().Trim();
                 }
-                key = oVenda["nro_nota"].ToString().Trim();
-                return key;
+                return oVenda["nro_nota"].ToString().Trim();
             }
             if ((oVenda["key_acesso"] != DBNull.Value) && (oVenda["key_acesso"].ToString() != string.Empty))
             {
                 if (sFuncao == "K")
                 {
-                    key = oVenda["key_acesso"].ToString().Trim();
-                    return key;
+                    return oVenda["key_acesso"].ToString().Trim();
                 }
-                key = oVenda["nro_controle"].ToString().Trim();
-                return key;
+                return oVenda["nro_controle"].ToString().Trim();
             }
             if ((oVenda["coo"] != DBNull.Value) && (oVenda["coo"].ToString() != string.Empty))
             {
