@@ -262,7 +262,7 @@ Public Class ClassConciliadora
 
                         ' A tsStatus above 10 stops the loop. The batch in progress is dropped,
                         ' while days already uploaded stay marked as sent.
-                        If oClassIntegracoes.tsStatus > 10 Then
+                        If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then
                             oXMLEnvioVenda.registro = Nothing
                             Exit For
                         End If
@@ -429,7 +429,7 @@ Public Class ClassConciliadora
 
                     ' Also catches a status that rose after the last row, so the final day is not
                     ' sent.
-                    If oClassIntegracoes.tsStatus > 10 Then
+                    If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then
                         oXMLEnvioVenda.registro = Nothing
                     End If
 

@@ -111,7 +111,7 @@ Public Class ClassIntegracoes
             ' Stoped all end it. Values below 11 are running states and 11 to 15 are pause states.
             ' Another thread can change the status at any time, and it is rechecked once per
             ' one-second pass.
-            While prtsStatus < 900
+            While prtsStatus < ThreadStatus.Cancelada
                 If Not prtsStatus = ThreadStatus.Pausada Then
                     If Not (proAtivos Is Nothing) AndAlso proAtivos.Count > 0 Then
                         If Not sCodLoja = String.Empty AndAlso drEmpresa IsNot Nothing Then
@@ -138,7 +138,7 @@ Public Class ClassIntegracoes
                             ' Start goes back to Started only if no pause or stop was requested
                             ' while the list was reloading. Overwriting unconditionally would lose
                             ' that request.
-                            If prtsStatus < 11 Then prtsStatus = ThreadStatus.Started
+                            If prtsStatus < ThreadStatus.Pausada Then prtsStatus = ThreadStatus.Started
 
                             ' Se chamado Pausar executa novamente
                         Case ThreadStatus.Pausar
@@ -146,7 +146,7 @@ Public Class ClassIntegracoes
                             onDisplayMessage("Integracoes Pausada", bDebugDSV)
                             ' A stop request that arrives while pausing takes precedence over
                             ' Pausada.
-                            If prtsStatus < 900 Then prtsStatus = ThreadStatus.Pausada
+                            If prtsStatus < ThreadStatus.Cancelada Then prtsStatus = ThreadStatus.Pausada
                     End Select
                 End If
                 Thread.Sleep(1000)
@@ -620,7 +620,7 @@ Public Class ClassIntegracoes
             For Each integr In proAtivos
                 ' Any status above Started (a pause or stop request) ends the pass between two
                 ' integrations, without waiting for the rest.
-                If prtsStatus > 10 Then
+                If prtsStatus > ThreadStatus.Started Then
                     Exit For
                 Else
                     If IsIntegracoesEnumFromDescription(integr.Codigo) Then

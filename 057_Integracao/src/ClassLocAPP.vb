@@ -101,7 +101,7 @@ Public Class ClassLocAPP
                 Dim oTituloFinanceiroBLL As New BLL.TituloFinanceiroBLL()
                 For Each oTit As GetTitulos.Titulo In oPostDN.Titulos
                     ' A stop request ends the import, and titles already written stay written.
-                    If oClassIntegracoes.tsStatus > 10 Then
+                    If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then
                         Exit For
                     End If
 
@@ -213,7 +213,7 @@ Public Class ClassLocAPP
 
                 For Each drCliente As DataRow In dtClientesBKP.Rows
                     ' A stop request empties the pending batch before leaving, so it is not sent.
-                    If oClassIntegracoes.tsStatus > 10 Then
+                    If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then
                         oPostClientes = New List(Of PostClientes)
 
                         Exit For
@@ -362,7 +362,7 @@ Public Class ClassLocAPP
 
                 ' A stop request drops the last partial batch, so it is not sent and the
                 ' checkpoint is not advanced.
-                If oClassIntegracoes.tsStatus > 10 Then
+                If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then
                     oPostClientes = Nothing
                     sultData = ""
                 End If

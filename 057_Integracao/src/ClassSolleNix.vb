@@ -345,7 +345,7 @@ Public Class ClassSolleNix
         Dim sID As String
 
         Try
-            If oClassIntegracoes.tsStatus > 10 Then Exit Sub
+            If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then Exit Sub
 
             oClassIntegracoes.onDisplayMessageClasses("(IBRFARMA) Compras", True)
 
@@ -368,7 +368,7 @@ Public Class ClassSolleNix
             ' In range mode this clears the log of every day in the range, so those days are sent
             ' again in full. It then prunes log days older than ten days before prDtMovimento.
             Me.VerificarControleDiario(sFuncao, prDtInicio, prDtFim, prDtMovimento, iPosKeyF6Datas > -1)
-            If oClassIntegracoes.tsStatus > 10 Then Exit Sub
+            If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then Exit Sub
 
             oDtCompras = Nothing
             If GetComprasItensSolleNix(oDtCompras, prDtInicio & " 00:00:00", prDtFim & " 23:59:59", CType(1, Auxiliares.Auxiliar.TipoConexao)) Then
@@ -382,7 +382,7 @@ Public Class ClassSolleNix
                 For i As Integer = 0 To oDtCompras.Rows.Count - 1
                     ' Once tsStatus is above 10 the step stops, and the batch being built is
                     ' dropped unsent.
-                    If oClassIntegracoes.tsStatus > 10 Then oEnvio_dados_compras = Nothing : Exit For
+                    If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then oEnvio_dados_compras = Nothing : Exit For
                     oDrCompras = oDtCompras.Rows(i)
                     dDtMov = oDrCompras("dta_hra_nota")
                     sDtMov = objDATA.DToS(dDtMov)
@@ -393,7 +393,7 @@ Public Class ClassSolleNix
                     ' It relies on the query returning rows ordered by dta_hra_nota. If a day's
                     ' rows are not next to each other, that day is sent as several batches.
                     While dDtMov.Date = CDate(oDrCompras("dta_hra_nota")).Date
-                        If oClassIntegracoes.tsStatus > 10 Then oEnvio_dados_compras = Nothing : Exit While
+                        If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then oEnvio_dados_compras = Nothing : Exit While
 
                         ' sDados is the note number followed by the HHmmss of dta_hra_nota, taken
                         ' from the second space-separated part of DToST. For example, note 123 at
@@ -460,7 +460,7 @@ Public Class ClassSolleNix
 
                         i += 1
                         If i > oDtCompras.Rows.Count - 1 Then
-                            If oClassIntegracoes.tsStatus > 10 Then oEnvio_dados_compras = Nothing : Exit For
+                            If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then oEnvio_dados_compras = Nothing : Exit For
                             Exit While
                         End If
                         oDrCompras = oDtCompras.Rows(i)
@@ -496,7 +496,7 @@ Public Class ClassSolleNix
         Dim sID2 As String
         Dim sDtPgt As String
         Try
-            If oClassIntegracoes.tsStatus > 10 Then Exit Sub
+            If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then Exit Sub
 
             oClassIntegracoes.onDisplayMessageClasses("(IBRFARMA) Contas Pagar", True)
 
@@ -514,7 +514,7 @@ Public Class ClassSolleNix
             If prDtMovimento = "" Then Exit Sub
 
             Me.VerificarControleDiario(sFuncao, prDtInicio, prDtFim, prDtMovimento, iPosKeyF6Datas > -1)
-            If oClassIntegracoes.tsStatus > 10 Then Exit Sub
+            If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then Exit Sub
 
             oDtContasPagar = Nothing
             If GetTitulosPagarSolleNix(oDtContasPagar, prDtInicio & " 00:00:00", prDtFim & " 23:59:59", CType(1, Auxiliares.Auxiliar.TipoConexao)) Then
@@ -525,7 +525,7 @@ Public Class ClassSolleNix
                 oEnvio_dados_contaspagar = Nothing
                 Dim sDMAnt As String = ""
                 For i As Integer = 0 To oDtContasPagar.Rows.Count - 1
-                    If oClassIntegracoes.tsStatus > 10 Then oEnvio_dados_contaspagar = Nothing : Exit For
+                    If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then oEnvio_dados_contaspagar = Nothing : Exit For
                     oDrContasPagar = oDtContasPagar.Rows(i)
                     dDtMov = oDrContasPagar("dta_titulo_financeiro")
                     sDtMov = objDATA.DToS(dDtMov)
@@ -535,7 +535,7 @@ Public Class ClassSolleNix
                     ' Collects one day of titles into one batch. It relies on rows ordered by
                     ' dta_titulo_financeiro.
                     While dDtMov.Date = CDate(oDrContasPagar("dta_titulo_financeiro")).Date
-                        If oClassIntegracoes.tsStatus > 10 Then oEnvio_dados_contaspagar = Nothing : Exit While
+                        If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then oEnvio_dados_contaspagar = Nothing : Exit While
 
                         sDados = oDrContasPagar.Item("nro_titulo_financeiro").ToString.Trim & objSTR.RetString(objDATA.DToST(oDrContasPagar.Item("dta_titulo_financeiro"), False).Trim, " ", 2).Substring(0, 8).Replace(":", "")
                         sID = sDados & "_" & oDrContasPagar.Item("cod_relacionado").ToString.Trim & "_" & oDrContasPagar.Item("nro_parcela_atual").ToString.Trim
@@ -579,7 +579,7 @@ Public Class ClassSolleNix
 
                         i += 1
                         If i > oDtContasPagar.Rows.Count - 1 Then
-                            If oClassIntegracoes.tsStatus > 10 Then oEnvio_dados_contaspagar = Nothing : Exit For
+                            If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then oEnvio_dados_contaspagar = Nothing : Exit For
                             Exit While
                         End If
                         oDrContasPagar = oDtContasPagar.Rows(i)
@@ -610,7 +610,7 @@ Public Class ClassSolleNix
         Dim dDtMovRow As Date
         Dim sDtMovRow As String
         Try
-            If oClassIntegracoes.tsStatus > 10 Then Exit Sub
+            If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then Exit Sub
 
             oClassIntegracoes.onDisplayMessageClasses("(IBRFARMA) Estoque", True)
 
@@ -632,7 +632,7 @@ Public Class ClassSolleNix
                 oEnvio_dados_estoque.dados = New List(Of ClassEnvioSolleNix.Dados_Estoque.Dado)
 
                 For Each oDrEstoque As DataRow In oDtEstoque.Rows
-                    If oClassIntegracoes.tsStatus > 10 Then oEnvio_dados_estoque = Nothing : Exit For
+                    If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then oEnvio_dados_estoque = Nothing : Exit For
 
                     ' Keyed by cod_produto, so each product is sent at most once per snapshot day.
                     If Me.ControlarINI(sDtMov, sFuncao, oDrEstoque.Item("cod_produto"), "T") <> "O" Then
@@ -700,7 +700,7 @@ Public Class ClassSolleNix
         Dim sPBM As String
         Dim sParceiro As String
         Try
-            If oClassIntegracoes.tsStatus > 10 Then Exit Sub
+            If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then Exit Sub
 
             oClassIntegracoes.onDisplayMessageClasses("(IBRFARMA) Vendas", True)
 
@@ -718,7 +718,7 @@ Public Class ClassSolleNix
             If prDtMovimento = "" Then Exit Sub
 
             Me.VerificarControleDiario(sFuncao, prDtInicio, prDtFim, prDtMovimento, iPosKeyF6Datas > -1)
-            If oClassIntegracoes.tsStatus > 10 Then Exit Sub
+            If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then Exit Sub
 
             oDtVendas = Nothing
             If GetVendasItensSolleNix(oDtVendas, prDtInicio & " 00:00:00", prDtFim & " 23:59:59", CType(0, Auxiliares.Auxiliar.TipoConexao)) Then
@@ -730,7 +730,7 @@ Public Class ClassSolleNix
                 Dim sDMAnt As String = ""
                 Dim iQtdItens As Integer = 0
                 For i As Integer = 0 To oDtVendas.Rows.Count - 1
-                    If oClassIntegracoes.tsStatus > 10 Then oEnvio_dados_venda = Nothing : Exit For
+                    If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then oEnvio_dados_venda = Nothing : Exit For
                     oDrVendas = oDtVendas.Rows(i)
                     dDtMov = oDrVendas("dta_hra_venda")
                     sDtMov = objDATA.DToS(dDtMov)
@@ -741,7 +741,7 @@ Public Class ClassSolleNix
                     ' Collects one day of sale items into one batch. It relies on rows ordered by
                     ' dta_hra_venda.
                     While dDtMov.Date = CDate(oDrVendas("dta_hra_venda")).Date
-                        If oClassIntegracoes.tsStatus > 10 Then oEnvio_dados_venda = Nothing : Exit While
+                        If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then oEnvio_dados_venda = Nothing : Exit While
                         dPer_Comissao = 0
                         ' The commission is computed before the status mapping below negates
                         ' vlr_liquido. A return therefore carries the commission of the positive
@@ -893,7 +893,7 @@ Public Class ClassSolleNix
 
                         i += 1
                         If i > oDtVendas.Rows.Count - 1 Then
-                            If oClassIntegracoes.tsStatus > 10 Then oEnvio_dados_venda = Nothing : Exit For
+                            If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then oEnvio_dados_venda = Nothing : Exit For
                             Exit While
                         End If
                         oDrVendas = oDtVendas.Rows(i)

@@ -57,7 +57,7 @@ Public Class ClassWSRalsaNex
             If Periodo(iPosKeyF6Datas, GetDataUltimoMovimento(sData, Auxiliares.Auxiliar.TipoConexao.SQLServer), sIni, sFim) AndAlso
                GetVendasItensWSRalsaNex(dtItens, sIni & " 00:00:00", sFim & " 23:59:59", Auxiliares.Auxiliar.TipoConexao.SQLServer) Then
                 For Each oRow As DataRow In dtItens.Rows
-                    If oClassIntegracoes.tsStatus > 10 Then Exit For
+                    If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then Exit For
                     Dim sID As String = oRow("nro_venda").ToString.Trim & "_" & oRow("cod_terminal").ToString.Trim & "_" & oRow("ide_seqfis").ToString.Trim & "_" & oRow("cod_produto").ToString.Trim
                     Dim sDtMov As String = objDATA.DToS(oRow("dta_hra_venda"))
                     If Marca("sellout", sDtMov, sID, "T") <> "O" Then
@@ -76,10 +76,10 @@ Public Class ClassWSRalsaNex
             End If
 
             dtItens = Nothing
-            If oClassIntegracoes.tsStatus <= 10 AndAlso Periodo(iPosKeyF6Datas, GetDataUltimaCompra(sData, Auxiliares.Auxiliar.TipoConexao.SQLServer), sIni, sFim) AndAlso
+            If oClassIntegracoes.tsStatus <= ClassIntegracoes.ThreadStatus.Started AndAlso Periodo(iPosKeyF6Datas, GetDataUltimaCompra(sData, Auxiliares.Auxiliar.TipoConexao.SQLServer), sIni, sFim) AndAlso
                GetComprasItensWSRalsaNex(dtItens, sIni & " 00:00:00", sFim & " 23:59:59", Auxiliares.Auxiliar.TipoConexao.SQLServer) Then
                 For Each oRow As DataRow In dtItens.Rows
-                    If oClassIntegracoes.tsStatus > 10 Then Exit For
+                    If oClassIntegracoes.tsStatus > ClassIntegracoes.ThreadStatus.Started Then Exit For
                     Dim sID As String = oRow("nro_nota").ToString.Trim & "_" & oRow("nro_serie").ToString.Trim & "_" & oRow("nro_cnpj").ToString.Trim & "_" & oRow("cod_produto").ToString.Trim & "_" & CDbl(oRow("vlr_item")).ToString(Globalization.CultureInfo.InvariantCulture)
                     Dim sDtMov As String = objDATA.DToS(oRow("dta_hra_nota"))
                     If Marca("sellin", sDtMov, sID, "T") <> "O" Then
