@@ -77,7 +77,6 @@ Public Class ClassCalrelia
         Dim sPerfil As String = New String(String.Empty)
 
         Dim Obj As Auxiliares.Data = New Auxiliares.Data
-        Dim sXML As String
         Dim xDoc As New XmlDocument
 
         Try
