@@ -128,8 +128,7 @@ Public Class ClassSolleNix
         Dim sRet As String = sDefault
         objINI.VarInis("Geral", sFuncao & " " & sSecao, "V", Me.FileINIInt, "RW")
         objINI.VarInis(sFuncao & " " & sSecao, sChave, sRet, Me.FileINIInt, "RW")
-        sRet = If(sRet, "")
-        Return sRet
+        Return If(sRet, "")
     End Function
 
     Public Sub EnviarDadosCompra(oEnvio_dados_compras As ClassEnvioSolleNix.Dados_Compras, sSecao As String, sData As String)
