@@ -22,7 +22,6 @@ namespace clsCorreios.Classes
         /// </summary>
         public static string SemAcento(string sString)
         {
-            string resultado = "";
             int posicao;
             int indice;
             // Both strings are matched by index, so they must keep the same length and order.
@@ -40,8 +39,7 @@ namespace clsCorreios.Classes
                 }
             }
 
-            resultado = sString;
-            return resultado;
+            return sString;
         }
     }
 }
