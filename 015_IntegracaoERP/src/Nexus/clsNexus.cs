@@ -962,7 +962,7 @@ namespace Nexus
                     oProdutos[i].qtde = Math.Abs((int)nVal3);
                     if (sFuncao != "T")
                     {
-                        oProdutos[i].desconto = (float)((decimal)nVal4);
+                        oProdutos[i].desconto = (float)nVal4;
                         oProdutos[i].valor_unitario = (float)((decimal)oVendaProdutos[i]["vlr_item"]);
                         oProdutos[i].valor_total = (float)((decimal)oVendaProdutos[i]["vlr_liquido"]);
                     }
