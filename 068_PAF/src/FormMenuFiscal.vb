@@ -524,42 +524,42 @@ Public Class FormMenuFiscal
         Dim bTemFuncao As Boolean = False
 
         Try
-            ' The cases are list indices. The list is filled from Enum.GetValues, which orders by
+            ' iTipo is a list index. The list is filled from Enum.GetValues, which orders by
             ' value, so an index equals its enum value only while the values are consecutive from
             ' 0. The literal codes the starters send to Gerar (0 LX, 1 LMF, 2 MF, 3 MFD, 4 AC
             ' 1704, 9 Espelho) must match those same values. Inserting or renumbering a member
             ' shifts every item below it.
             Select Case iTipo
-                Case 4
+                Case ClassFuncoes.enumMenuFiscal.Arq_AC_1704
                     ArquivoAC1704(_drTerminal("COD_IMPRESSORA_FISCAL").ToString)
-                Case 2
+                Case ClassFuncoes.enumMenuFiscal.Arq_MF
                     ArquivoMF(_drTerminal("COD_IMPRESSORA_FISCAL").ToString)
-                Case 3
+                Case ClassFuncoes.enumMenuFiscal.Arq_MFD
                     ArquivoMFD(_drTerminal("COD_IMPRESSORA_FISCAL").ToString)
-                Case 11
+                Case ClassFuncoes.enumMenuFiscal.Envio_FISCO_ESTOQUE
                     'Inventario Mensal FISCO
                     Call FISCO_Enviar("LIX")
-                Case 10
+                Case ClassFuncoes.enumMenuFiscal.Envio_FISCO_REDUÇÃOZ
                     'Reducao Z FISCO
                     Call FISCO_Enviar("LVIII")
-                Case 9
+                Case ClassFuncoes.enumMenuFiscal.Espelho_MFD
                     EspelhoMFD(_drTerminal("COD_IMPRESSORA_FISCAL").ToString)
-                Case 5
+                Case ClassFuncoes.enumMenuFiscal.Identificação_do_PAF_ECF
                     Identificacao(_drTerminal("COD_IMPRESSORA_FISCAL").ToString, _sNroTerminal)
-                Case 1
+                Case ClassFuncoes.enumMenuFiscal.LMF
                     GerarLMF(_drTerminal("COD_IMPRESSORA_FISCAL").ToString, _sNroTerminal)
-                Case 0
+                Case ClassFuncoes.enumMenuFiscal.LX
                     GerarLX(_drTerminal("COD_IMPRESSORA_FISCAL").ToString)
-                Case 7
+                Case ClassFuncoes.enumMenuFiscal.Parametros_de_Configuracao
                     Call Perfil(_drTerminal("COD_IMPRESSORA_FISCAL").ToString, _sNroTerminal, Publicas.drEmpresa("UF").ToString)
-                Case 8
+                Case ClassFuncoes.enumMenuFiscal.Registros_do_PAF_ECF
                     Call RegistraPaf(_drTerminal("COD_IMPRESSORA_FISCAL").ToString, ProPublicas.sCodLoja, _sNroTerminal)
-                Case 6
+                Case ClassFuncoes.enumMenuFiscal.Tab_Indice_Tecnico_Producao
                     Call Indice()
-                Case 12
+                Case ClassFuncoes.enumMenuFiscal.Vendas_Identificadas_CPFCNPJ
                     'Vendas Identificadas
                     Call Venda_Identificada()
-                Case 13
+                Case ClassFuncoes.enumMenuFiscal.Bloco_X
                     'BLOCOX
                     Call BlocoX()
             End Select
