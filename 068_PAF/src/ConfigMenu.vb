@@ -155,11 +155,6 @@ Public Class ConfigMenu
 
                 sCertTipo = "A1"
             End If
-            Dim sNroCredenciamento As String = TextBoxNrCredenciamento.Text.Trim
-            Dim sUrlEnvio As String = TextBoxUrlSefaz.Text.Trim
-
-            Dim sArqCertificado As String = TextBoxArqCertificado.Text.Trim
-            Dim sSenhaCertificado As String = TextBoxSenhaCertificado.Text.Trim
 
             ' This key is read or written according to sFuncao, like the keys below.
             Auxiliares.Publicas.objINI.VarInis(_sSecao, "Uso do Sistema Interno NumeroCredenciamento", TextBoxNrCredenciamento.Text, _sFileINI, sFuncao)

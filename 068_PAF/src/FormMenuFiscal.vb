@@ -65,10 +65,8 @@ Public Class FormMenuFiscal
     End Sub
 
     Private Function AC1704(ByVal sParametro As String) As Boolean
-        Dim sArquivo As New String(String.Empty)
         Dim sChave As New String(String.Empty)
         Dim sMfadicional As New String(String.Empty)
-        Dim sLinhaDigitavel As New String(String.Empty)
         Dim sNroSerie As New String(String.Empty)
         Dim sDir As New String(String.Empty)
         Dim sChvPrivada As New String(String.Empty)
@@ -454,10 +452,7 @@ Public Class FormMenuFiscal
     End Function
 
     Private Function ESPELHO(ByVal sParametro As String) As Boolean
-        Dim sArquivo As New String(String.Empty)
-        Dim sCodBarras As New String(String.Empty)
         Dim sMfadicional As New String(String.Empty)
-        Dim sLinhaDigitavel As New String(String.Empty)
         Dim sNroSerie As New String(String.Empty)
         Dim sDir As New String(String.Empty)
         Dim sChave As New String(String.Empty)
@@ -792,7 +787,6 @@ Public Class FormMenuFiscal
         Dim sAliq As New String(String.Empty)
         Dim sDtI As New String(String.Empty)
         Dim sDtF As New String(String.Empty)
-        Dim bPorCrz As New String(String.Empty)
         Dim sTermianl As New String(String.Empty)
 
         Try
@@ -849,7 +843,6 @@ Public Class FormMenuFiscal
         'Leitura X
         Dim sSenha As New String(String.Empty)
         Dim sNroTerminal As New String(String.Empty)
-        Dim sArquivo As New String(String.Empty)
 
         Try
             LX = False
@@ -899,12 +892,9 @@ Public Class FormMenuFiscal
 
     Private Function MF(ByVal sParametro As String) As Boolean
         Dim sArquivo As New String(String.Empty)
-        Dim sSenha As New String(String.Empty)
         Dim sNroTerminal As New String(String.Empty)
         Dim sPath As New String(String.Empty)
-        Dim sNome As New String(String.Empty)
         Dim objGrava As StreamWriter = Nothing
-        Dim sTexto As New String(String.Empty)
         Dim sNomeasc As New String(String.Empty)
         Dim sChvPublica As New String(String.Empty)
 
@@ -961,15 +951,10 @@ Public Class FormMenuFiscal
 
     Private Function MFD(ByVal sParametro As String) As Boolean
         Dim sArquivo As New String(String.Empty)
-        Dim sSenha As New String(String.Empty)
         Dim sMfadicional As New String(String.Empty)
-        Dim sLinhaDigitavel As New String(String.Empty)
         Dim sNroSerie As New String(String.Empty)
-        Dim sDir As New String(String.Empty)
         Dim sPath As New String(String.Empty)
-        Dim sNome As New String(String.Empty)
         Dim objGrava As StreamWriter = Nothing
-        Dim sTexto As New String(String.Empty)
         Dim bData As Boolean
         Dim sLinha As New String(String.Empty)
 
@@ -983,7 +968,6 @@ Public Class FormMenuFiscal
                 bData = Publicas.objSTR.RetString(sParametro, ";", 2)
                 sMfadicional = Publicas.objSTR.RetString(sParametro, ";", 3)
                 sNroSerie = Publicas.objSTR.RetString(sParametro, ";", 4)
-                Dim sModulo As String = Publicas.objSTR.RetString(sParametro, ";", 5)
                 sArquivo = CurDir() & "\COTEPE\ArquivoMFD.BIN"
                 Tela("Gerando Arquivo MFD!", True)
 
@@ -1324,7 +1308,6 @@ Public Class FormMenuFiscal
 #End Region
 
     Private Function VerificaImpressora() As Boolean
-        Dim oDt As New System.Data.DataTable
         Dim oFrm As New FormPesquisa
         Try
             VerificaImpressora = False
