@@ -104,7 +104,6 @@ Public Class FormPesquisa
                              "Terminal", Nothing, True) _
                              AndAlso _dtTerminal.Rows.Count > 0 Then
 
-                ''REQ063 - Desbloquear produto na balança'
                 'se tiver apenas um registro deve atribu-lo if gravando o conteúdo da primeira linha do datable em _drPesquisa()
                 If _dtTerminal.Rows.Count = 1 Then
                     _drPesquisa = _dtTerminal.Rows(0)
@@ -187,8 +186,6 @@ Public Class FormPesquisa
             ' 13 is the key code for Enter.
             If TerminalDataGridView.Rows.Count > 0 AndAlso e.KeyValue = 13 Then
                 x = TerminalDataGridView.CurrentRow.Index
-                ''REQ063 - Desbloquear produto na balança'
-                'inicio da alteração
                 For i = 0 To _dtTerminal.Rows.Count - 1
                     ' The row is found by terminal code, not by grid position. With a duplicate
                     ' code the loop keeps running after Sair, so the last match wins.
@@ -197,7 +194,6 @@ Public Class FormPesquisa
                         Sair()
                     End If
                 Next
-                'fim da alteração
             End If
 
         Catch ex As Exception
