@@ -253,8 +253,7 @@ Public Class SAT
         End Try
 
         If doc IsNot Nothing Then
-            Dim xmlreturn As String = LimpaXML(doc.ToString)
-            Return xmlreturn
+            Return LimpaXML(doc.ToString)
         Else
             Return String.Empty
         End If
