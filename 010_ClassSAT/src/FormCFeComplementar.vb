@@ -168,7 +168,6 @@ Public Class FormCFeComplementar
                 ' Clearing first means a failed load leaves no data from the previous receipt.
                 LimparTela()
 
-                Dim xJson = New clsXMLJSonClass()
                 Dim sXML As String = ""
 
                 TextBoxChave.Text = ""
@@ -428,8 +427,7 @@ Public Class FormCFeComplementar
 
             Dim iNroCFOP, [iN], iProd As Integer
             Dim dVlDescontos, dVlAcrescimos As Decimal
-            Dim sVl, sDescontos, sAcrescimos As String
-            Dim iLinha As Integer = 0
+            Dim sVl As String
 
             [iN] = 1
             iNroCFOP = 0

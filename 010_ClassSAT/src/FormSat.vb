@@ -551,7 +551,6 @@ Public Class FormSat
     Dim sPathTemp As String = New String(String.Empty)
     Dim sFileName As String = New String(String.Empty)
     Dim sChav As String = New String(String.Empty)
-    Dim sMSG As String = New String(String.Empty)
     Dim sw As StreamWriter = Nothing
     Dim sLogDir As String = String.Empty
     ImpressaoLocal = False
@@ -681,7 +680,6 @@ Public Class FormSat
   Private Function LerArquivo(ByRef strVendaRet As ClassSAT.SAT.VendaSat, ByRef sLog As String, ByRef strRetorno As ClassSAT.SAT.RetornoSat) As Boolean
     Dim srArq As System.IO.StreamReader = Nothing
 
-    Dim bArquivoValido As Boolean = False
     Dim sCpo As String = New String(String.Empty)
     Dim sSlinha As String = New String(String.Empty)
 
