@@ -333,7 +333,6 @@ namespace ZENDABEX
         /// </summary>
         private bool Inicializar()
             {
-                bool retFunc = false;
                 uint nRet = m_NSearch.InitEngine();
                 if (nRet != NBioAPI.Error.NONE)
                 {
@@ -344,9 +343,7 @@ namespace ZENDABEX
                     NBioAPI.Type.VERSION nVersion = new NBioAPI.Type.VERSION();
                     m_NBioAPI.GetVersion(out nVersion);
                 }
-                retFunc = (nRet == NBioAPI.Error.NONE);
- 
-                return retFunc;
+                return nRet == NBioAPI.Error.NONE;
             }
         /// <summary>
         /// aArr[iPos] must hold numeric text. FingerID and SampleNumber must also fit in a byte, or
@@ -354,8 +351,7 @@ namespace ZENDABEX
         /// </summary>
         private uint RemoverInDB(int iPos, ref listSearchDB[] aArr)
             {
-                uint nRetFunc = m_NSearch.RemoveData(Convert.ToUInt32(aArr[iPos].id),Convert.ToByte(aArr[iPos].FingerID),Convert.ToByte(aArr[iPos].SampleNumber));
-                return nRetFunc;
+                return m_NSearch.RemoveData(Convert.ToUInt32(aArr[iPos].id),Convert.ToByte(aArr[iPos].FingerID),Convert.ToByte(aArr[iPos].SampleNumber));
             }
         /// <summary>
         /// Builds the "code|description" text used for MsgErro, for example "5|" followed by the
