@@ -46,7 +46,7 @@ public class GerenciarDLXmlNFe
 
         // Only FSIST has a handler; DEFAULT, including any name that failed to parse, ends up in
         // the else branch with error -11.
-        eGerenciadores SGerenciadores = this.StrToEnumDigitalizadores(Gerenciadores);
+        eGerenciadores SGerenciadores = this.StrToEnumGerenciadores(Gerenciadores);
 
         if (SGerenciadores == eGerenciadores.FSIST)
         {
@@ -91,7 +91,7 @@ public class GerenciarDLXmlNFe
 
         FSist objFSist;
 
-        eGerenciadores SGerenciadores = this.StrToEnumDigitalizadores(Gerenciadores);
+        eGerenciadores SGerenciadores = this.StrToEnumGerenciadores(Gerenciadores);
 
         if (SGerenciadores == eGerenciadores.FSIST)
         {
@@ -128,13 +128,13 @@ public class GerenciarDLXmlNFe
         return bRetorno;
     }
 
-    private eGerenciadores StrToEnumDigitalizadores(string sDigitalizadores)
+    private eGerenciadores StrToEnumGerenciadores(string sGerenciadores)
     {
         try
         {
             // The parse ignores case, so "fsist" and "1" both select FSIST. A null, empty or
             // unknown name throws and falls back to DEFAULT.
-            return (eGerenciadores)Enum.Parse(typeof(eGerenciadores), sDigitalizadores, true);
+            return (eGerenciadores)Enum.Parse(typeof(eGerenciadores), sGerenciadores, true);
         }
         catch (Exception)
         {
