@@ -586,7 +586,7 @@ namespace clsTEF.Class
                     {
                         try
                         {
-                            double dMontanreversao;
+                            double dVlr;
                             string[] sLines = null;
                             sLines = File.ReadAllLines(sFile);
                             var oSTRTxt = new clsTxtArquivo();
@@ -610,7 +610,7 @@ namespace clsTEF.Class
                                 if (oSTRTxt.s001_000 == s001_000 || s001_000 == "PENDENTE")
                                 {
                                     _ltemp = new List<string>();
-                                    dMontanreversao = 0.0;
+                                    dVlr = 0.0;
                                     clsResult._Funcao = oSTRTxt.s000_000;
                                     if (!string.IsNullOrEmpty(oSTRTxt.s002_000))
                                     {
@@ -627,16 +627,16 @@ namespace clsTEF.Class
                                     if (!string.IsNullOrEmpty(oSTRTxt.s003_000))
                                     {
                                         oSTRTxt.s003_000 = oSTRTxt.s003_000.Replace(",", "").Replace(".", "");
-                                        double.TryParse(oSTRTxt.s003_000, out dMontanreversao);
+                                        double.TryParse(oSTRTxt.s003_000, out dVlr);
                                     }
                                     else if (!string.IsNullOrEmpty(this.s003_000))
                                     {
-                                        double.TryParse(this.s003_000, out dMontanreversao);
+                                        double.TryParse(this.s003_000, out dVlr);
                                         _ltemp.Add("003-000" + cstSeparaCampos + this.s003_000);
                                     }
                                     // File amounts are in cents, so 1250 becomes 12.5. If the
                                     // field is missing or can't be parsed, the value stays 0.
-                                    clsResult._dVlrTrn = dMontanreversao /100;
+                                    clsResult._dVlrTrn = dVlr /100;
                                     if (!string.IsNullOrEmpty(oSTRTxt.s009_000))
                                     {
                                         clsResult._CdTEFRet = oSTRTxt.s009_000;
@@ -706,17 +706,17 @@ namespace clsTEF.Class
                                         }
                                         if (!string.IsNullOrEmpty(oSTRTxt.s018_000))
                                         {
-                                            dMontanreversao = 0.0;
-                                            double.TryParse(oSTRTxt.s018_000, out dMontanreversao);
+                                            dVlr = 0.0;
+                                            double.TryParse(oSTRTxt.s018_000, out dVlr);
                                         }
                                         else
                                         {
-                                            dMontanreversao = 1.0;
+                                            dVlr = 1.0;
                                         }
                                         // The installment count defaults to 1 when the field is
                                         // missing. A value that can't be parsed gives 0, and a
                                         // fractional value is truncated.
-                                        clsResult._TEFQtdeParcelas = (int)dMontanreversao;
+                                        clsResult._TEFQtdeParcelas = (int)dVlr;
                                         if (!string.IsNullOrEmpty(oSTRTxt.s010_000))
                                         {
                                             clsResult._TEFNomeCartaoOuAdministradora = oSTRTxt.s010_000;
