@@ -111,8 +111,8 @@ namespace wfrmAguarde
                 this.TopMost = true; this.BringToFront(); this.Focus();
                 this.Activate();
                 // Obtém as coordenadas da janela
-                locx = (int)this.Location.X;
-                locy = (int)this.Location.Y;
+                locx = this.Location.X;
+                locy = this.Location.Y;
                 curx = 0; cury = 0;
                 // Move o mouse para a posição atual da janela
                 SetCursorPos(locx + curx, locy + cury);
