@@ -26,7 +26,7 @@ namespace DistNFe
                 // cancelled.
                 comando.CommandTimeout = 120;//120 segundos, 2 minutos.
                 // Returns the affected row count as reported by ExecuteNonQuery.
-                return Convert.ToInt32(comando.ExecuteNonQuery());
+                return comando.ExecuteNonQuery();
             }
             catch (Exception e)
             {
