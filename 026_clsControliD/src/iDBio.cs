@@ -675,9 +675,7 @@ namespace clsControliD
 
         private UInt32 RemoverInDB(Int32 iPos, ref Int64[] aArr)
         {
-            UInt32 uiresult = 0;
-
-            return uiresult;
+            return 0;
         }
 
         // Salvar o banco de dados
