@@ -936,8 +936,8 @@ Public Class FormAdm
                     strVdaSat.sNroVda = String.Empty
 
                     ' Each case is a position in the list filled for SAT, so the Sat enum and the
-                    ' order of the .Add calls must stay in step. Index 13 is the "Exportar XMLs"
-                    ' entry and is routed to TipoSatOutras.
+                    ' order of the .Add calls must stay in step. ExportarXMLs is routed to
+                    ' TipoSatOutras.
                     Select Case AdmListBox.SelectedIndex
                         Case Sat.AssociarAssinatura
                             sTipo = ClassSAT.SAT.TipoSat.AssociarAssinatura.ToString
@@ -982,7 +982,7 @@ Public Class FormAdm
                             End If
                         Case Sat.TesteFimaFim
                             sTipo = ClassSAT.SAT.TipoSat.TesteFimAFim.ToString
-                        Case 13
+                        Case Sat.ExportarXMLs
                             sTipo = ClassSAT.SAT.TipoSatOutras.ExportarXMLs.ToString
                     End Select
 
@@ -1049,8 +1049,8 @@ Public Class FormAdm
                     ' terminal.
                     If FuncaoClass.VerTEFPendente(Me, TerminalComboBox.SelectedValue, dt.Rows(0)) Then
                         Select Case AdmListBox.SelectedIndex
-                            ' Index 0 is TEF_Padrao.Administrativo, the only entry.
-                            Case 0
+                            ' TEF_Padrao.Administrativo is the only entry.
+                            Case TEF_Padrao.Administrativo
                                 frmT = New clsTEF.clsTEF(Me)
 
                                 strRet = New clsTEF.clsRetornoComprovante
