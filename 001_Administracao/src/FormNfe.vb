@@ -354,7 +354,6 @@ Inutilizar:
     ''' and a series is configured.
     ''' </summary>
     Private Sub FormCfe_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim sMsgErro As String
         Dim drTerm As DataRow
         Dim sSerie As String
         Try
