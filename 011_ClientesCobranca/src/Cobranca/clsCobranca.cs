@@ -75,7 +75,7 @@ namespace Cobranca
             {
                 oCadastroBanco = new CadastroBanco(oTela, oCommand);
             }
-            catch (Exception e)
+            catch (Exception)
             {
                 throw;
             }
@@ -222,7 +222,7 @@ namespace Cobranca
                                         "", Almevik.ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.MsSql,
                                         "W");
             }
-            catch (Exception e)
+            catch (Exception)
             {
                 throw;
             }
