@@ -449,7 +449,6 @@ Public Class FormAdm
     'FIM CONSULTA ELLO MAIS
 
     Private Sub ConsultaEpharma()
-        Dim sResp As String = String.Empty
         Dim FormE As PBM.FormEpharma = Nothing
         Dim RetEpharma As New PBM.Epharma.GeralEnvio
 
@@ -519,9 +518,6 @@ Public Class FormAdm
         Dim sPortaCfg As New String(String.Empty)
         Dim sMsgErro As New String(String.Empty)
         Dim sPorta As New String(String.Empty)
-        Dim sCnpjSwHouse As New String(String.Empty)
-        Dim sPathXML As New String(String.Empty)
-        Dim sPathRetorno As New String(String.Empty)
         Dim strNFCe As New ProPublicas.DadosNfcE
         Dim strVdaNfcE As New ProPublicas.VendaNfcE
         Dim frmCFE As FormCfe
@@ -922,7 +918,6 @@ Public Class FormAdm
         Dim strRet As New ClassSAT.SAT.RetornoSat
         Dim dt As New DataTable
         Dim sTipo As New String(String.Empty)
-        Dim sPortaTef As New String(String.Empty)
         Dim bCancSat As Boolean
 
         Try

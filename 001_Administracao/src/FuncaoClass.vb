@@ -85,8 +85,6 @@ Public Class FuncaoClass
             ocmd = New GenericCommand
             Conectar(wMe, ocmd, TipoConexao.Caixa)
 
-            Dim sUsuario As String = ProPublicas.sUser
-
             clsResult._NSU = If(clsResult._NSU, "").Trim
             clsResult._TEFCodigoAutorizacao = If(clsResult._TEFCodigoAutorizacao, "").Trim
             clsResult._TEFCodigoControle = If(clsResult._TEFCodigoControle, "").Trim
