@@ -2182,7 +2182,6 @@ Public Class ADOSeven
                                        , Optional ByVal bRede As Boolean = True) As Boolean
 
             Dim sError As String = New String(ControlChars.NullChar, 0)
-            Dim sDBFPath As String = New String(ControlChars.NullChar, 0)
             Dim bDbfOk As Boolean = False
 
             Try
