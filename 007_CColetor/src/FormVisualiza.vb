@@ -350,7 +350,6 @@ Public Class FormVisualiza
   End Function
 
   Private Function AlimentaProdutosZera(dgGrid As DataGridView, icount As Integer, ByRef iSeq As Integer) As String
-    Dim sCmdLoc As New String(String.Empty)
     Dim sFlgOpe As New String(String.Empty)
     Dim dQtdPed As Decimal = 0
     Try
