@@ -43,7 +43,6 @@ namespace Clientes_Cobranca
             DataTable oDTSelectCobranca = new DataTable();
             DataTable oDTRegistrados = new DataTable();
             DataTable oDTRejeitados = new DataTable();
-            DataTable oDTTitCom = new DataTable();
             int iCont = 0;
             FrmShowAlert oShowAlert = new FrmShowAlert();
             FormBanco oTelaBanco = new FormBanco();

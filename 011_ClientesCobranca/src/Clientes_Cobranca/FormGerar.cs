@@ -1063,7 +1063,6 @@ namespace Clientes_Cobranca
                     Exception ex = new Exception();
 
                     System.Text.StringBuilder sbExecuta = new StringBuilder();
-                    ArrayList strErrEmail = new ArrayList();
                     FormEmail oFormEmail = new FormEmail();
                     List<string> sArqPath = new List<string>();
 
