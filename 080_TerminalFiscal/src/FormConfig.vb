@@ -37,7 +37,6 @@ Public Class FormConfig
                         Select Case _sTipo.ToUpper
                             Case "B"
                                 'Balança
-                                Dim sDiagnostico As String = String.Empty
                                 ' The scale settings are static and must all be set before
                                 ' Diagnostico runs.
                                 clsBalanca.Balanca._CodBalanca = drDados(0).Item("COD_BALANCA")
