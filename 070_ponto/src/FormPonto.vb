@@ -65,7 +65,6 @@ Public Class FormPonto
     Private Sub LixeiraButton_Click(sender As Object, e As EventArgs) Handles LixeiraButton.Click
 
         Dim oDatas As New FormDat002
-        Dim oFormRelatorio As New FrmShowAlert
         Try
             If LixeiraButton.Enabled Then
                 LixeiraButton.Enabled = False
