@@ -324,7 +324,6 @@ Public Class FormLojas
     End Sub
 
     Private Sub FormLojas_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
-        Dim dt As New DataTable
         Dim sPath As String = String.Empty
 
         Try
