@@ -508,7 +508,6 @@ Public Class FormPped01
     ''' rows.
     ''' </summary>
     Private Sub FormPped01_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
-        Dim dtP As New DataTable
         Try
             oPsq = New FormPesquisa
             oPsq.ShowDialog()
