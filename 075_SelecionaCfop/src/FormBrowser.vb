@@ -28,7 +28,6 @@ Public Class FormBrowser
     ''' </summary>
     Private Function conectar() As Boolean
         Dim produtos As New TorneRia.publica
-        Dim sLog As String = String.Empty
 
         Try
             conectar = False
