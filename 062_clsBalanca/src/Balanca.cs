@@ -269,7 +269,6 @@ namespace clsBalanca
         /// </summary>
         public static bool ReceberSerial(ref string sResposta)
         {
-            Stopwatch oCRONO = Stopwatch.StartNew();
             bool bOK = false;
 
             Auxiliar.IniciaShow(ref _oMsg, "Aguardando Resposta", null, 0, false);
