@@ -416,7 +416,6 @@ namespace Estoque_Imprime
             Data oData = new Data();
             FrmSel001 oSel = new FrmSel001();
             ReportDataSource relatNivelServico = new ReportDataSource();
-            DataTable NovoNivelServico = new DataTable();
             DataTable dtQueryNivel;
             string sInicio, sFinal;
             DataSet dtNivel = new DataSet();
