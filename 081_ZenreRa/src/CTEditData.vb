@@ -406,7 +406,7 @@ Public Class TEditData
                     sDigi = CStr(vDif.CurrencyDecimalDigits)
                     sSepa = vDif.CurrencyDecimalSeparator
                     sGrup = vDif.CurrencyGroupSeparator
-                    vDif.CurrencyDecimalDigits = CInt("2")
+                    vDif.CurrencyDecimalDigits = 2
                     vDif.CurrencyDecimalSeparator = "."
                     vDif.CurrencyGroupSeparator = ""
                 Case "C"c
