@@ -58,7 +58,7 @@ namespace clsBalanca
 
                 // When price sending is off or the value is not a positive number, nothing is sent
                 // and the call still reports success.
-                if (Balanca._EnviarPreco == "S" && dValor > (decimal)0)
+                if (Balanca._EnviarPreco == "S" && dValor > 0)
                 {
                     sComando = sValorProduto.Replace(".", ",").Trim();
                     sComando = sComando.PadLeft(6);
