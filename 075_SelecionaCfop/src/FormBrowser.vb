@@ -27,7 +27,7 @@ Public Class FormBrowser
     ''' connects. A failing state read counts as not connected.
     ''' </summary>
     Private Function conectar() As Boolean
-        Dim produtos As New TorneRia.publica
+        Dim oPub As New TorneRia.publica
 
         Try
             conectar = False
@@ -39,12 +39,12 @@ Public Class FormBrowser
             End Try
             'conecta com o banco.
             If Not conectar Then
-                If Not produtos.ConfigHost(produtos.dados, "O") Then
+                If Not oPub.ConfigHost(oPub.dados, "O") Then
                     conectar = False
                 Else
                     ' The result of GenericConnect is overwritten by the state check below, so the
                     ' connection state alone decides the return value.
-                    conectar = _oAdo.GenericConnect(Conexao.GenericCommand.GenericConnection, produtos.dados, False, True)
+                    conectar = _oAdo.GenericConnect(Conexao.GenericCommand.GenericConnection, oPub.dados, False, True)
                     Try
                         conectar = Conexao.GenericCommand.GenericConnection.State <> ConnectionState.Closed
                     Catch ex As Exception
