@@ -93,10 +93,10 @@ Public Class FormCur001
                     ' The command object is shared by every query on this form, so its parameters
                     ' are cleared before each band.
                     .Clear()
-                    .AddWithValue("@IDEABC", CType(sIdeABC, String))
-                    .AddWithValue("@FLGABC", CType(sFlgABC, String))
-                    .AddWithValue("@PERABC", Convert.ToDecimal(dPerABC))
-                    .AddWithValue("@CODLOJA", CType(sCodLoja, String))
+                    .AddWithValue("@IDEABC", sIdeABC)
+                    .AddWithValue("@FLGABC", sFlgABC)
+                    .AddWithValue("@PERABC", dPerABC)
+                    .AddWithValue("@CODLOJA", sCodLoja)
                     _oCommand.CommandText = CommandCurvas.UpdateCurvas()
                     _bVerifica = _oAdo.GenericExecSqlNonQuery(_oCommand, True, False, True, True)
                     ' Stops at the first band that fails to update. Bands written on earlier
@@ -177,7 +177,7 @@ Public Class FormCur001
 
             With _oCommand.Parameters
                 .Clear()
-                .AddWithValue("@CODLOJA", CType(Trim(drEmpresa.Item("COD_LOJA")), String))
+                .AddWithValue("@CODLOJA", Trim(drEmpresa.Item("COD_LOJA")))
                 _oCommand.CommandText = CommandCurvas.SelectCurvas
                 _oAdo.GenericReadSql(_dtCurva, _oCommand, "Curvas")
                 If _dtCurva.Rows.Count > 0 Then
