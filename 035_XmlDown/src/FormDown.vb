@@ -4,7 +4,7 @@ Public Class FormDown
     ''' Result handed to the caller after the form closes: the chosen XML path, or empty when
     ''' cancelled with F9. F5 and F12 also reuse it as a working folder while running.
     ''' </summary>
-    Public _sPath As New String(CStr(String.Empty))
+    Public _sPath As New String(String.Empty)
 
     Private Sub ButtonConfigurar_Click(sender As Object, e As EventArgs) Handles ButtonConfigurar.Click
         Dim frmShow As Auxiliares.FrmShowAlert = Nothing
@@ -34,8 +34,8 @@ Public Class FormDown
     End Sub
     Private Sub F5Button_Click(sender As System.Object, e As System.EventArgs) Handles F5Button.Click
 
-        Dim sAppDistNfe As New String(CStr(String.Empty))
-        Dim sCertificado As New String(CStr(String.Empty))
+        Dim sAppDistNfe As New String(String.Empty)
+        Dim sCertificado As New String(String.Empty)
 
         Try
 
@@ -176,8 +176,8 @@ Public Class FormDown
     End Sub
     Private Sub F12Button_Click(sender As System.Object, e As System.EventArgs) Handles F12Button.Click
 
-        Dim sMsg As New String(CStr(String.Empty))
-        Dim sNome As New String(CStr(String.Empty))
+        Dim sMsg As New String(String.Empty)
+        Dim sNome As New String(String.Empty)
 
         Try
 
@@ -299,7 +299,7 @@ Public Class FormDown
     End Sub
     Private Sub PesquisaButton_Click(sender As System.Object, e As System.EventArgs) Handles PesquisaButton.Click
         Dim Result As DialogResult = Nothing
-        Dim sExtensao As New String(CStr(String.Empty))
+        Dim sExtensao As New String(String.Empty)
         Try
 
             sExtensao = "xml"
