@@ -15,7 +15,7 @@ Public Class ComandoAvaliacao
     Public Shared Function SelInventario(ByVal sCodLoja As String, ByVal sDtaInicio As String, ByVal sDtaFim As String, ByVal iCasasQtd As Integer) As String
         Dim sMov As String = " FROM TB_ITENS_MOVIMENTACAO M WHERE M.COD_LOJA = IP.COD_LOJA AND M.COD_PRODUTO = IP.COD_PRODUTO AND " &
                              " M.DTA_MOVIMENTACAO >= '" & SqlTexto(sDtaInicio) & "' AND M.DTA_MOVIMENTACAO <= '" & SqlTexto(sDtaFim) & "' AND M.FLG_MOVIMENTACAO <> 'I'"
-        Dim sCasas As String = CStr(CInt(iCasasQtd))
+        Dim sCasas As String = CStr(iCasasQtd)
 
         Return " SELECT " & vbCrLf &
                "  IP.COD_LOJA, " & vbCrLf &
