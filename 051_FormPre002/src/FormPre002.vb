@@ -113,7 +113,7 @@ Public Class FormPre002
                 F3Button.BackColor = Color.WhiteSmoke
                 If ProdutosDataGridView.Rows.Count > 0 Then
                     ProdutosDataGridView.Select()
-                    ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(0).Cells(4)
+                    ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(0).Cells(Colunas.Compra)
                 End If
                 Habilita("C", False)
             End If
@@ -173,7 +173,7 @@ Public Class FormPre002
                 End With
 
                 ProdutosDataGridView.Rows(ProdutosDataGridView.RowCount - 1).Selected = True
-                ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(ProdutosDataGridView.RowCount - 1).Cells(4)
+                ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(ProdutosDataGridView.RowCount - 1).Cells(Colunas.Compra)
             End If
 
         Catch ex As Exception
@@ -213,19 +213,19 @@ Public Class FormPre002
                         ' processed.
                         If .Cells(Colunas.Venda).Value <= 0 Then
                             MessageBox.Show(Me, "Valor de Venda Inválido .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(6)
+                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(Colunas.Venda)
                             .Cells(Colunas.Check).Value = False
                             GoTo Sair
                         End If
                         If .Cells(Colunas.Margem).Value <= 0 Then
                             MessageBox.Show(Me, "Valor de Margem Inválido .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(5)
+                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(Colunas.Margem)
                             .Cells(Colunas.Check).Value = False
                             GoTo Sair
                         End If
                         If .Cells(Colunas.Compra).Value <= 0 Then
                             MessageBox.Show(Me, "Valor de Compra Inválido .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(4)
+                            ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(Colunas.Compra)
                             .Cells(Colunas.Check).Value = False
                             GoTo Sair
                         End If
@@ -411,7 +411,7 @@ Sair:
                 Case "A"
                     If ProdutosDataGridView.Rows.Count > 0 Then
                         For iCont As Integer = 0 To ProdutosDataGridView.Rows.Count - 1
-                            If _drProd.Item("COD_PRODUTO") = ProdutosDataGridView.Rows(iCont).Cells(0).Value Then
+                            If _drProd.Item("COD_PRODUTO") = ProdutosDataGridView.Rows(iCont).Cells(Colunas.Codigo).Value Then
                                 Existe = True
                                 Exit For
                             End If
@@ -420,7 +420,7 @@ Sair:
                 Case "B"
                     If sCodProd <> String.Empty Then
                         For iCont As Integer = 0 To ProdutosDataGridView.RowCount - 1
-                            If ProdutosDataGridView.Rows(iCont).Cells(0).Value = sCodProd Then
+                            If ProdutosDataGridView.Rows(iCont).Cells(Colunas.Codigo).Value = sCodProd Then
                                 Existe = True
                                 Exit For
                             End If
@@ -452,7 +452,7 @@ Sair:
                 Habilita("A", False)
                 ProdutosDataGridView.Select()
                 ProdutoTextBox.Focus()
-                ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(0).Cells(4)
+                ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(0).Cells(Colunas.Compra)
             Else
                 Habilita("D", False)
                 ProdutoTextBox.HideSelection = False
@@ -786,19 +786,19 @@ Sair:
                 With ProdutosDataGridView.Rows(iCont)
                     If .Cells(Colunas.Venda).Value <= 0 Then
                         MessageBox.Show(Me, "Valor de Venda Inválido .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                        ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(6)
+                        ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(Colunas.Venda)
                         .Cells(Colunas.Check).Value = False
                         GoTo Final
                     End If
                     If .Cells(Colunas.Margem).Value <= 0 Then
                         MessageBox.Show(Me, "Valor de Margem Inválido .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                        ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(5)
+                        ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(Colunas.Margem)
                         .Cells(Colunas.Check).Value = False
                         GoTo Final
                     End If
                     If .Cells(Colunas.Compra).Value <= 0 Then
                         MessageBox.Show(Me, "Valor de Compra Inválido .", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                        ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(4)
+                        ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(iCont).Cells(Colunas.Compra)
                         .Cells(Colunas.Check).Value = False
                         GoTo Final
                     End If
@@ -879,7 +879,7 @@ Final:
                 If ProdutosDataGridView.Rows.Count > 0 Then
                     ProdutosDataGridView.Select()
                     ProdutosDataGridView.Focus()
-                    ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(0).Cells(4)
+                    ProdutosDataGridView.CurrentCell = ProdutosDataGridView.Rows(0).Cells(Colunas.Compra)
                     ProdutosDataGridView.CurrentCell.Selected = True
                 Else
                     ProdutoTextBox.HideSelection = False
@@ -1464,8 +1464,8 @@ Final:
                 End If
 
                 ' The package becomes the factor only above 1. At 0 or 1 the prices are per unit.
-                If ProdutosDataGridView.Rows(iLinha).Cells(3).Value > 1 Then
-                    dFator = ProdutosDataGridView.Rows(iLinha).Cells(3).Value
+                If ProdutosDataGridView.Rows(iLinha).Cells(Colunas.Embalagem).Value > 1 Then
+                    dFator = ProdutosDataGridView.Rows(iLinha).Cells(Colunas.Embalagem).Value
                 End If
 
                 With ProdutosDataGridView.Rows(iLinha)
