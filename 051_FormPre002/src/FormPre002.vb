@@ -1491,13 +1491,13 @@ Final:
                                     ' Example: (12 + 12*50/100) / 12 = 1.50.
                                     dValor = CDec((.Cells(Colunas.Compra).Value * .Cells(Colunas.Margem).Value) / 100)
                                     dValor += .Cells(Colunas.Compra).Value
-                                    dValor = CDec(dValor / dFator)
+                                    dValor = dValor / dFator
                                     .Cells(Colunas.Venda).Value = Convert.ToDecimal(publicas.objAUX.FormatDec(dValor, iCasasVlr, True))
                                 End If
                             Case Colunas.Margem
                                 dValor = CDec((.Cells(Colunas.Compra).Value * .Cells(Colunas.Margem).Value) / 100)
                                 dValor += .Cells(Colunas.Compra).Value
-                                dValor = CDec(dValor / dFator)
+                                dValor = dValor / dFator
                                 .Cells(Colunas.Venda).Value = Convert.ToDecimal(publicas.objAUX.FormatDec(dValor, iCasasVlr, True)) ' 19/09/2020
                             Case Colunas.Venda
                                 If .Cells(Colunas.Fixa).Value = "N" Then
