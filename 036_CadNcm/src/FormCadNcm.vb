@@ -88,7 +88,7 @@ Public Class FormCadNcm
 
                 ' With fewer than five columns no group is read, and sGrpProd is not updated.
                 If dtExcel.Columns.Count >= 5 Then
-                  Select Case .Item(4).ToString.ToUpper
+                  Select Case .Item(colunas.COD_GRUPO_PRODUTO).ToString.ToUpper
                     Case "P", "PO", "+" : sGrpProd = "PO"
                     Case "N", "NE", "-" : sGrpProd = "NE"
                     Case "0", "OU" : sGrpProd = "OU"
@@ -97,9 +97,9 @@ Public Class FormCadNcm
                 End If
 
                 ' A row missing the product code or the NCM adds no SQL.
-                If .Item(0).ToString <> String.Empty AndAlso
-                   .Item(2).ToString <> String.Empty Then
-                  sb.AppendLine(ClassComando.AtualizaProd(.Item(0).ToString, .Item(2).ToString, .Item(3).ToString, sGrpProd, bInicio))
+                If .Item(colunas.COD_PRODUTO).ToString <> String.Empty AndAlso
+                   .Item(colunas.DSC_CLASSIFICACAO).ToString <> String.Empty Then
+                  sb.AppendLine(ClassComando.AtualizaProd(.Item(colunas.COD_PRODUTO).ToString, .Item(colunas.DSC_CLASSIFICACAO).ToString, .Item(colunas.DSC_CEST).ToString, sGrpProd, bInicio))
                 End If
 
                 ' A send happens when i is a multiple of 30, so the first batch holds rows 0 to 30
