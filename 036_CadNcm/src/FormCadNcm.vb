@@ -82,7 +82,7 @@ Public Class FormCadNcm
 
             For i As Integer = 0 To dtExcel.Rows.Count - 1
 
-              GravaMsg("Verificando Dados " & CInt(i + 1), False, False)
+              GravaMsg("Verificando Dados " & (i + 1), False, False)
 
               With dtExcel.Rows(i)
 
@@ -109,7 +109,7 @@ Public Class FormCadNcm
 
                   _oCommand.CommandText = sb.ToString()
 
-                  GravaMsg("Gravando Dados " & CInt(i + 1), False, False)
+                  GravaMsg("Gravando Dados " & (i + 1), False, False)
 
                   If _oAdo.GenericExecSqlNonQuery(_oCommand, True, False, True, True) Then
                     sb.Clear()
@@ -128,7 +128,7 @@ Public Class FormCadNcm
             ' sb and goes out with the next file's rows.
             If sb.Length > 0 Then
               _oCommand.CommandText = sb.ToString()
-              GravaMsg("Gravando Dados " & CInt(dtExcel.Rows.Count), False, False)
+              GravaMsg("Gravando Dados " & dtExcel.Rows.Count, False, False)
               If _oAdo.GenericExecSqlNonQuery(_oCommand, True, False, True, True) Then
                 sb.Clear()
                 bInicio = True
