@@ -53,9 +53,9 @@ Public Class FormHist001
                 For oReg As Integer = 0 To ProdutoDataGridView.RowCount - 1
                     With ProdutoDataGridView.Rows(oReg)
                         If Not _bMensal Then
-                            st = st & Auxiliares.Publicas.objSTR.PadR(.Cells(0).Value, 16, " ") & Auxiliares.Publicas.objSTR.PadL(.Cells(1).Value, 12, " ") &
-                                Auxiliares.Publicas.objSTR.PadL(.Cells(2).Value, 12, " ") & Auxiliares.Publicas.objSTR.PadL(.Cells(3).Value, 12, " ") &
-                                Auxiliares.Publicas.objSTR.PadL(.Cells(4).Value, 12, " ") & Auxiliares.Publicas.objSTR.PadL(.Cells(5).Value, 12, " ") & Space(5) & .Cells(6).Value & vbNewLine
+                            st = st & Auxiliares.Publicas.objSTR.PadR(.Cells(colunas.DataMov).Value, 16, " ") & Auxiliares.Publicas.objSTR.PadL(.Cells(colunas.EstInicial).Value, 12, " ") &
+                                Auxiliares.Publicas.objSTR.PadL(.Cells(colunas.Compra).Value, 12, " ") & Auxiliares.Publicas.objSTR.PadL(.Cells(colunas.Entrada).Value, 12, " ") &
+                                Auxiliares.Publicas.objSTR.PadL(.Cells(colunas.Saida).Value, 12, " ") & Auxiliares.Publicas.objSTR.PadL(.Cells(colunas.Venda).Value, 12, " ") & Space(5) & .Cells(colunas.Status).Value & vbNewLine
                         Else
                             st = st & Auxiliares.Publicas.objSTR.PadR(.Cells(1).Value, 16, " ") & Auxiliares.Publicas.objSTR.PadL(.Cells(2).Value, 12, " ") &
                                Auxiliares.Publicas.objSTR.PadL(.Cells(3).Value, 12, " ") & Auxiliares.Publicas.objSTR.PadL(.Cells(4).Value, 12, " ") &
