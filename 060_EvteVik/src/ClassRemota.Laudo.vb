@@ -267,9 +267,9 @@ Proximo:
                 ProPublicas.Configuracao(wTela, "CALRELIA", "COMUNICACAO", sProvedor, ProPublicas.ConfiguracaoEnum.CadastroLoja, String.Empty, sCodLoja)
                 If Not objAUX.TestNumero(sProvedor) Then sProvedor = "1"
                 Select Case Convert.ToInt32(sProvedor)
-                    Case Modo_Calrelia.XML
+                    Case FormSistema.ModoCalrelia.XML
                         Calrelia(iTipo, wTela)
-                    Case Modo_Calrelia.JSON
+                    Case FormSistema.ModoCalrelia.JSON
                         CalreliaJson(iTipo, wTela)
                     Case Else
                         Exit Sub
