@@ -233,16 +233,16 @@ Partial Public Module Publicas
                             Else
                                 Try
                                     If dateDe <> Nothing AndAlso objAUX.TestData(dateDe) Then
-                                        Configuracao(oTela, "PraLojas", "Inicio", oData.DToS(dateDe) & " 00:00:00", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Extrato", "Inicio", oData.DToS(dateDe) & " 00:00:00", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                     If dateAte <> Nothing AndAlso objAUX.TestData(dateAte) Then
-                                        Configuracao(oTela, "PraLojas", "Fim", oData.DToS(dateAte) & " 23:59:59", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Extrato", "Fim", oData.DToS(dateAte) & " 23:59:59", ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
-                                    If oRetorno <> String.Empty Then Configuracao(oTela, "PraLojas", "Ordem", oRetorno, ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                    If oRetorno <> String.Empty Then Configuracao(oTela, "Extrato", "Ordem", oRetorno, ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     If oDepDepDataRow IsNot Nothing AndAlso GetValueDBNull(oDepDepDataRow.Item("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
-                                        Configuracao(oTela, "PraLojas", "Consumidor", oDepDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Extrato", "Consumidor", oDepDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     ElseIf oDepDataRow IsNot Nothing AndAlso GetValueDBNull(oDepDataRow.Item("COD_CONSUMIDOR"), String.Empty) <> String.Empty Then
-                                        Configuracao(oTela, "PraLojas", "Consumidor", oDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
+                                        Configuracao(oTela, "Extrato", "Consumidor", oDepDataRow.Item("COD_CONSUMIDOR"), ProPublicas.ConfiguracaoEnum.strExterno, String.Empty, sCodLoja, Auxiliar.TipoConexao.SqlServer, "W")
                                     End If
                                 Catch ex As Exception
                                 End Try

@@ -27,6 +27,7 @@ Namespace P002
             oLoja.Executa(Auxiliares.Script.Alimenta_MeioPagto)
             oLoja.Executa("DELETE FROM TB_CLI_OBS DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_DADOS_VENDAS DELETE FROM TB_VENDAS " &
                           "DELETE FROM TB_CONSUMIDOR_SEC DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = @C " &
+                          "DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO IN ('RELATORIOS-EXTERNO', 'EXTRATO') " &
                           "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA IN ('V1', 'V2') DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA IN ('V1', 'V2') " &
                           "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG, MASTER, LIM_DESC_DIGITADO) VALUES ('V1', 'VERA', 'A', 'N', 10) " &
                           "INSERT INTO TB_ACESSOS (COD_LOJA, COD_USUARIO_SISTEMA, ID_MODULO) VALUES ('0001', 'V1', 601) " &
@@ -212,6 +213,25 @@ Namespace P002
             Assert.Contains("TITULO".PadLeft(30) & " " & "40,00".PadLeft(8), lsLinhas(iTitulo))
             Assert.StartsWith("0001 000010", lsLinhas(iTitulo + 1))
             Assert.Contains("SABONETE", lsLinhas(iTitulo + 1))
+        End Sub
+
+        <Fact>
+        Public Sub ExtratoPorProgramaExternoLhePassaPeriodoEOrdemNaSecaoDoExtrato()
+            ' The statement program set for this customer; any program does, here true, reached from the store's folder.
+            ProPublicas.Configuracao(Nothing, "RELATORIOS-EXTERNO", "EXTRATO-" & Cliente, "..\..\..\..\..\..\..\..\bin\true", ProPublicas.ConfiguracaoEnum.strTabela,
+                                     String.Empty, ProPublicas.sCodLoja, Auxiliares.Auxiliar.TipoConexao.SqlServer, "W")
+            publica.oCliDataRow = oLoja.Ler("SELECT * FROM TB_CLIENTE WHERE COD_CLIENTE = @C", "@C", Cliente).Rows(0)
+            publica.dateDe = New Date(2024, 4, 1)
+            publica.dateAte = New Date(2024, 4, 30)
+            For i As Integer = 0 To Publicas.ttRelatorio.Length - 1
+                Publicas.ttRelatorio(i) = New Publicas.tRelatorio With {.sCodigo = "EXTRATO", .bMarcado = (i = 0)}
+            Next
+            Publicas.GeraTxtRelatorio("V1", New DataGridView, Nothing, "DATA")
+            publica.oCliDataRow = Nothing
+            publica.dateDe = Nothing
+            publica.dateAte = Nothing
+            Assert.Equal({"FIM=20240430 23:59:59", "INICIO=20240401 00:00:00", "ORDEM=DATA"},
+                         oLoja.Ler("SELECT DSC_CHAVE, DSC_VALOR FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'EXTRATO' ORDER BY DSC_CHAVE").AsEnumerable.Select(Function(r) r(0) & "=" & r(1)).ToArray)
         End Sub
 
         <Fact>
