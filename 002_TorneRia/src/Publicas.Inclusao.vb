@@ -17,13 +17,13 @@ Partial Module Publicas
         Dim vAux As New Auxiliares.Auxiliar
         Try
             ' Each line is "A" plus sFunc, then six fixed-width fields, each preceded by
-            ' cstSepEnv, then a trailing cstSepEnv and CRLF. Example: widths 10, 7, 7, 10, 4 and 1
-            ' give 39 field characters plus seven separators.
+            ' cstSepEnv, then a trailing cstSepEnv and CRLF. Example: widths 10, 7, 7, 17, 4 and 1
+            ' give 46 field characters plus seven separators.
             osFile.AddText(fs, ("A" + sFunc) & _
                          cstSepEnv & objSTR.PadL(GetValueNothing(ListaVenda.sCodConsumidor, "?"), 10, " "c) & _
                          cstSepEnv & objSTR.PadL(GetValueNothing(ListaVenda.sCodCliente, "?"), 7, " "c) & _
                          cstSepEnv & objSTR.PadR(GetValueNothing(ListaVenda.sNroVenda, "?"), 7, " "c) & _
-                         cstSepEnv & objSTR.PadL(GetValueNothing(ListaVenda.sCodConsumidor, "?"), 10, " "c) & _
+                         cstSepEnv & objSTR.PadL(GetValueNothing(ListaVenda.sDtaHraVenda, "?"), 17, " "c) & _
                          cstSepEnv & objSTR.PadL(GetValueNothing(ListaVenda.sCodLoja, "?"), 4, " "c) & _
                          cstSepEnv & objSTR.PadL(GetValueNothing(ListaVenda.sStatusVenda, "?"), 1, " "c) & _
                          cstSepEnv & vbCrLf)

@@ -235,6 +235,16 @@ Namespace P002
         End Sub
 
         <Fact>
+        Public Sub LinhaDeAtualizacaoDaVendaLevaADataEHoraDaVenda()
+            Dim sArquivo As String = Path.Combine(oLoja.Pasta, "ATUVDA.TXT")
+            Using fs As New FileStream(sArquivo, FileMode.Create)
+                Assert.True(Publicas.GravaTxtAtuVda(New Publicas.Venda With {.sCodConsumidor = "1", .sCodCliente = Cliente, .sNroVenda = "000010",
+                                                    .sDtaHraVenda = "20240410 10:00:00", .sCodLoja = "0001", .sStatusVenda = "A"}, "I", fs))
+            End Using
+            Assert.Equal("AI|         1| 000123|000010 |20240410 10:00:00|0001|A|" & vbCrLf, File.ReadAllText(sArquivo))
+        End Sub
+
+        <Fact>
         Public Sub AnaliticoDeQuitacoesListaCadaItemUmaVezComDoisPagamentosAPrazo()
             ' Sale 000012, settled by title 901, paid half on credit (4) and half on current account (9).
             oLoja.Executa("DELETE FROM TB_TITULO_VENDA WHERE COD_CLIENTE = @C DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '000012' " &
