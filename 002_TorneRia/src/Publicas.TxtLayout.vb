@@ -915,6 +915,7 @@ Partial Public Module Publicas
                     End If
 
                     arquivo.Close()
+                    GeraTxtLayout = True
 
                     oMsg.lblMSG.Text = "TXT Gerado com Sucesso !"
                     oMsg.Refresh()
