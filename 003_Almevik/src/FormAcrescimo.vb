@@ -44,17 +44,17 @@ Public Class FormAcrescimo
                 AcrescimoTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(0, 2, True)
             End If
 
+            ' Above 99.99 with percentage checked, the field resets to zero and the dialog stays
+            ' open; _dAcrescimo and _bValor keep what they held.
+            If PorcentagemRadioButton.Checked AndAlso CDec(Auxiliares.Publicas.objAUX.FormatDec(AcrescimoTextBox.Text, 2, True)) > 99.99 Then
+                AcrescimoTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(0, 2, True)
+                Exit Sub
+            End If
+
             ' FormatDec normalizes the text to two decimals before CDec, which parses with the
             ' current culture, as in "0,00".
             _dAcrescimo = CDec(Auxiliares.Publicas.objAUX.FormatDec(AcrescimoTextBox.Text, 2, True)) 'transforma string para decimal
             _bValor = ValorRadioButton.Checked
-
-            ' Above 99.99 with percentage checked, the field resets to zero and the dialog stays
-            ' open; _dAcrescimo and _bValor have already been overwritten by this point.
-            If PorcentagemRadioButton.Checked AndAlso _dAcrescimo > 99.99 Then
-                AcrescimoTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(0, 2, True)
-                Exit Sub
-            End If
 
             If _bPessoas Then
                 ' An empty or zero count becomes 1. Non-numeric text throws, the error is shown,

@@ -17,16 +17,15 @@ Public Class FormAcrescimoBKP
             If Trim(AcrescimoTextBox.Text) = String.Empty Then
                 AcrescimoTextBox.Text = objAUX.FormatDec(CStr(0), 2, True)
             End If
-            _dAcrescimo = CDec(objAUX.FormatDec(AcrescimoTextBox.Text, 2, True))
 
-            ' Captured before the percentage check, so it is updated even when the entry is
-            ' rejected.
-            _bValor = ValorRadioButton.Checked
+            ' Checked before the fields are set, so a rejected entry leaves the caller's values.
             'Validar acréscimo superior a 100%
-            If PorcentagemRadioButton.Checked AndAlso Convert.ToDouble(_dAcrescimo) > 99.99 Then
+            If PorcentagemRadioButton.Checked AndAlso Convert.ToDouble(CDec(objAUX.FormatDec(AcrescimoTextBox.Text, 2, True))) > 99.99 Then
                 AcrescimoTextBox.Text = objAUX.FormatDec(CStr(0), 2, True)
                 Return
             End If
+            _dAcrescimo = CDec(objAUX.FormatDec(AcrescimoTextBox.Text, 2, True))
+            _bValor = ValorRadioButton.Checked
 
             If _bPessoas Then
                 ' Empty or zero becomes 1 person; non-numeric text throws, is shown by the Catch

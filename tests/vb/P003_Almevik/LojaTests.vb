@@ -160,6 +160,32 @@ Namespace P003
             Assert.Equal(dCusto, dPmu)
         End Sub
 
+        ''' <summary>
+        ''' The surcharge dialogs: 150% refused with F9, then the dialog left without confirming (Alt+F4); the caller
+        ''' reads back the surcharge it had set, not the refused one.
+        ''' </summary>
+        <Theory>
+        <InlineData(GetType(FormAcrescimo))>
+        <InlineData(GetType(FormAcrescimoBKP))>
+        Public Sub AcrescimoRecusadoNaoVoltaAoFechar(ByVal tTela As Type)
+            Conectar()
+            Dim oForm As Object = Activator.CreateInstance(tTela)
+            oForm._dAcrescimo = 5D
+            oForm._bAutori = True
+            Dim sErro As String = Nothing
+            Tela.Durante(Function() oForm.ShowDialog(),
+                         Sub(f)
+                             If f IsNot oForm Then sErro = f.Text
+                             If f Is oForm Then
+                                 Tela.Controle(Of TextBox)(f, "AcrescimoTextBox").Text = "150,00"
+                                 Tela.Tecla(f, Keys.F9)
+                             End If
+                             f.Close()
+                         End Sub)
+            Assert.Null(sErro)
+            Assert.Equal(5D, CDec(oForm._dAcrescimo))
+        End Sub
+
         ''' <summary>A selection by expiry month (saved as yyyyMM) lists the store's products with a lot expiring in that month, and no other.</summary>
         <Fact>
         Public Sub SelecaoPorVencimentoTrazOsLotesDoMes()
