@@ -186,6 +186,16 @@ Namespace P003
             Assert.Equal(5D, CDec(oForm._dAcrescimo))
         End Sub
 
+        ''' <summary>Two and a half units received on a new lot, as the receiving screens record it: the lot and its entry keep the fraction.</summary>
+        <Fact>
+        Public Sub LoteRecebidoGuardaAQuantidadeFracionada()
+            Executa("DELETE FROM TB_LOTE WHERE COD_PRODUTO = 'LOT1' DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = 'LOT1' " &
+                    "INSERT INTO TB_PRODUTO_ESTOQUE (COD_PRODUTO, COD_LOJA, STATUS_PRODUTO, QTA_ESTOQUE) VALUES ('LOT1', '0001', 'A', 0)")
+            Executa(StringConexao.InsertLote("L1", "LOT1", "A", 2.5D, New Date(2030, 12, 31), Nothing, "0001", "77", "20240429", "1", False))
+            Dim drLote As DataRow = Ler("SELECT QTA_LOTE, QTA_ENTRADA FROM TB_LOTE WHERE COD_PRODUTO = 'LOT1'").Rows(0)
+            Assert.Equal({2.5D, 2.5D}, {CDec(drLote("QTA_LOTE")), CDec(drLote("QTA_ENTRADA"))})
+        End Sub
+
         ''' <summary>A selection by expiry month (saved as yyyyMM) lists the store's products with a lot expiring in that month, and no other.</summary>
         <Fact>
         Public Sub SelecaoPorVencimentoTrazOsLotesDoMes()
