@@ -227,9 +227,9 @@ Partial Public Class ProPublicas
                             ' returns False.
                             dtCabecalho.Rows(dtCabecalho.Rows.Count - 1).Item("DTA_EMISSAO") = sLinha.Substring(.Item("NUM_INICIO"), .Item("NUM_TAMANHO"))
                         Case "HORA EMISSÃO"
-                            dtCabecalho.Rows(dtCabecalho.Rows.Count - 1).Item("HRA_EMISSÃO") = sLinha.Substring(.Item("NUM_INICIO"), .Item("NUM_TAMANHO"))
+                            dtCabecalho.Rows(dtCabecalho.Rows.Count - 1).Item("HRA_EMISSAO") = sLinha.Substring(.Item("NUM_INICIO"), .Item("NUM_TAMANHO"))
                         Case "CNPJ CLIENTE"
-                            dtCabecalho.Rows(dtCabecalho.Rows.Count - 1).Item("CNPF_CPF") = sLinha.Substring(.Item("NUM_INICIO"), .Item("NUM_TAMANHO"))
+                            dtCabecalho.Rows(dtCabecalho.Rows.Count - 1).Item("CNPJ_CPF") = sLinha.Substring(.Item("NUM_INICIO"), .Item("NUM_TAMANHO"))
                         Case "CÓDIGO PEDIDO FORNECEDOR"
                             dtCabecalho.Rows(dtCabecalho.Rows.Count - 1).Item("COD_PEDIDO_FORNECEDOR") = sLinha.Substring(.Item("NUM_INICIO"), .Item("NUM_TAMANHO"))
                         Case "CÓDIGO CLIENTE FORNECEDOR"
