@@ -253,7 +253,7 @@ Partial Public Class ProPublicas
                         Case "SERIE DA NOTA"
                             dtCabecalho.Rows(dtCabecalho.Rows.Count - 1).Item("NRO_SERIE") = sLinha.Substring(.Item("NUM_INICIO"), .Item("NUM_TAMANHO"))
                         Case "MODELO DA NOTA"
-                            dtCabecalho.Rows(dtCabecalho.Rows.Count - 1).Item("NRO_NOTA") = sLinha.Substring(.Item("NUM_INICIO"), .Item("NUM_TAMANHO"))
+                            dtCabecalho.Rows(dtCabecalho.Rows.Count - 1).Item("NRO_MODELO") = sLinha.Substring(.Item("NUM_INICIO"), .Item("NUM_TAMANHO"))
                         Case "BASE ICMS SUBSTITUICAO"
                             dtCabecalho.Rows(dtCabecalho.Rows.Count - 1).Item("VLR_BASE_SUBSTITUICAO") = sLinha.Substring(.Item("NUM_INICIO"), .Item("NUM_TAMANHO"))
                             ' With FLAG_DECIMAL "N" the file holds no decimal point and QTA_CASAS

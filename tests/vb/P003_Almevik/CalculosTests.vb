@@ -111,6 +111,31 @@ Namespace P003
             Assert.StartsWith("CalculaComissao", ex.Message)
         End Sub
 
+        ''' <summary>
+        ''' A supplier file's header line read by its layout: number, model, time and customer's CNPJ each land in their own
+        ''' column.
+        ''' </summary>
+        <Fact>
+        Public Sub ArquivoDoFornecedorLidoPeloLeiaute()
+            Dim dtLeiaute As New DataTable
+            For Each sColuna As String In {"DSC_CAMPO", "NUM_INICIO", "NUM_TAMANHO", "FLAG_DECIMAL", "QTA_CASAS"}
+                dtLeiaute.Columns.Add(sColuna)
+            Next
+            dtLeiaute.Rows.Add("NÚMERO DA NOTA", 0, 6, "S", 0)
+            dtLeiaute.Rows.Add("MODELO DA NOTA", 6, 2, "S", 0)
+            dtLeiaute.Rows.Add("HORA EMISSÃO", 8, 5, "S", 0)
+            dtLeiaute.Rows.Add("CNPJ CLIENTE", 13, 14, "S", 0)
+            Dim dtCabecalho As New DataTable
+            Dim sErro As String = Nothing
+            Dim Fecha As Action(Of Windows.Forms.Form) = Sub(f)
+                                                             sErro = f.Text
+                                                             f.Close()
+                                                         End Sub
+            Assert.True(Tela.Durante(Function() ProPublicas.AlimentaCabecalho("00012355" & "10:30" & "11222333000181", dtLeiaute, dtCabecalho), Fecha), sErro)
+            Dim drNota As DataRow = dtCabecalho.Rows(0)
+            Assert.Equal(New Object() {"000123", "55", "10:30", "11222333000181"}, New Object() {drNota("NRO_NOTA"), drNota("NRO_MODELO"), drNota("HRA_EMISSAO"), drNota("CNPJ_CPF")})
+        End Sub
+
     End Class
 
 End Namespace
