@@ -367,6 +367,7 @@ Partial Public Class ProPublicas
                 .Columns.Add("COD_SITUACAO")
                 .Columns.Add("PER_ICMS")
                 .Columns.Add("VLR_DESCONTO")
+                .Columns.Add("PER_DESCONTO")
                 .Columns.Add("VLR_LIQUIDO")
                 .Columns.Add("VLR_BRUTO")
                 .Columns.Add("DSC_PRODUTO")

@@ -112,8 +112,8 @@ Namespace P003
         End Sub
 
         ''' <summary>
-        ''' A supplier file's header line read by its layout: number, model, time and customer's CNPJ each land in their own
-        ''' column.
+        ''' A supplier file read by its layout: the header's number, model, time and customer's CNPJ each land in their own
+        ''' column, and an item's discount percentage in its own.
         ''' </summary>
         <Fact>
         Public Sub ArquivoDoFornecedorLidoPeloLeiaute()
@@ -134,6 +134,11 @@ Namespace P003
             Assert.True(Tela.Durante(Function() ProPublicas.AlimentaCabecalho("00012355" & "10:30" & "11222333000181", dtLeiaute, dtCabecalho), Fecha), sErro)
             Dim drNota As DataRow = dtCabecalho.Rows(0)
             Assert.Equal(New Object() {"000123", "55", "10:30", "11222333000181"}, New Object() {drNota("NRO_NOTA"), drNota("NRO_MODELO"), drNota("HRA_EMISSAO"), drNota("CNPJ_CPF")})
+            dtLeiaute.Rows.Clear()
+            dtLeiaute.Rows.Add("PERCENTAGEM DE DESCONTO", 0, 5, "S", 0)
+            Dim dtCorpo As New DataTable
+            Assert.True(Tela.Durante(Function() ProPublicas.AlimentaCorpo("10,50", dtLeiaute, dtCorpo), Fecha), sErro)
+            Assert.Equal("10,50", dtCorpo.Rows(0)("PER_DESCONTO"))
         End Sub
 
     End Class
