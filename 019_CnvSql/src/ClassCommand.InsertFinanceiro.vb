@@ -5,46 +5,46 @@ Partial Public Class ClassCommand
 	Public Shared Function InsertFinanceiro(strTitulo As TB_TITULO_FINANCEIRO) As String
 		Dim strCommand As String
 		Try
-			If strTitulo.sCOD_BAIXA Is Nothing Then strTitulo.sCOD_BAIXA = String.Empty
-			If strTitulo.sCOD_BANCO Is Nothing Then strTitulo.sCOD_BANCO = String.Empty
-			If strTitulo.sCOD_CAIXA Is Nothing Then strTitulo.sCOD_CAIXA = String.Empty
-			If strTitulo.sCOD_ESTADO_TITULO Is Nothing Then strTitulo.sCOD_ESTADO_TITULO = String.Empty
-			If strTitulo.sCOD_LOJA Is Nothing Then strTitulo.sCOD_LOJA = String.Empty
-			If strTitulo.sCOD_MOTIVO_ESTORNO Is Nothing OrElse strTitulo.sCOD_MOTIVO_ESTORNO = String.Empty Then strTitulo.sCOD_MOTIVO_ESTORNO = "NULL" Else strTitulo.sCOD_MOTIVO_ESTORNO = "'" & strTitulo.sCOD_MOTIVO_ESTORNO & "'"
-			If strTitulo.sCOD_PLANO_CONTAS Is Nothing Then strTitulo.sCOD_PLANO_CONTAS = String.Empty
-			If strTitulo.sCOD_RELACIONADO Is Nothing Then strTitulo.sCOD_RELACIONADO = String.Empty
-			If strTitulo.sCOD_SALDO Is Nothing Then strTitulo.sCOD_SALDO = String.Empty
-			If strTitulo.sCOD_TIPO_DOCUMENTO Is Nothing Then strTitulo.sCOD_TIPO_DOCUMENTO = String.Empty
-			If strTitulo.sDDD_TELEFONE Is Nothing Then strTitulo.sDDD_TELEFONE = String.Empty
-			If strTitulo.sDSC_CARTAO Is Nothing Then strTitulo.sDSC_CARTAO = String.Empty
-			If strTitulo.sDSC_OBSERVACAO Is Nothing Then strTitulo.sDSC_OBSERVACAO = String.Empty
-			If strTitulo.sDTA_EMISSAO Is Nothing Then strTitulo.sDTA_EMISSAO = String.Empty
-			If strTitulo.sDTA_HRA_MOVIMENTACAO Is Nothing Then strTitulo.sDTA_HRA_MOVIMENTACAO = String.Empty
-			If strTitulo.sDTA_PAGAMENTO Is Nothing OrElse strTitulo.sDTA_PAGAMENTO = String.Empty Then strTitulo.sDTA_PAGAMENTO = "Null" Else strTitulo.sDTA_PAGAMENTO = "'" & strTitulo.sDTA_PAGAMENTO & "'"
-			If strTitulo.sDTA_PAGAMENTO_ANTERIOR Is Nothing Then strTitulo.sDTA_PAGAMENTO_ANTERIOR = String.Empty
-			If strTitulo.sDTA_TITULO_FINANCEIRO Is Nothing Then strTitulo.sDTA_TITULO_FINANCEIRO = String.Empty
-			If strTitulo.sDTA_VENCIMENTO Is Nothing Then strTitulo.sDTA_VENCIMENTO = String.Empty
-			If strTitulo.sFLG_CTA Is Nothing Then strTitulo.sFLG_CTA = String.Empty
-			If strTitulo.sFLG_DATA_FIXA Is Nothing Then strTitulo.sFLG_DATA_FIXA = String.Empty
-			If strTitulo.sFLG_PAGAMENTO Is Nothing Then strTitulo.sFLG_PAGAMENTO = String.Empty
-			If strTitulo.sFLG_SERVICO Is Nothing Then strTitulo.sFLG_SERVICO = String.Empty
-			If strTitulo.sFLG_TITULO_FINANCEIRO Is Nothing Then strTitulo.sFLG_TITULO_FINANCEIRO = String.Empty
-			If strTitulo.sNRO_AGENCIA Is Nothing Then strTitulo.sNRO_AGENCIA = String.Empty
-			If strTitulo.sNRO_AUTORIZACAO Is Nothing Then strTitulo.sNRO_AUTORIZACAO = String.Empty
-			If strTitulo.sNRO_CGCPF Is Nothing Then strTitulo.sNRO_CGCPF = String.Empty
-			If strTitulo.sNRO_CHEQUE Is Nothing Then strTitulo.sNRO_CHEQUE = String.Empty
-			If strTitulo.sNRO_CONTA Is Nothing Then strTitulo.sNRO_CONTA = String.Empty
-			If strTitulo.sNRO_CONTROLE Is Nothing Then strTitulo.sNRO_CONTROLE = String.Empty
-			If strTitulo.sNRO_DOCUMENTO Is Nothing Then strTitulo.sNRO_DOCUMENTO = String.Empty
-			If strTitulo.sNRO_DOCUMENTO_PAGO Is Nothing Then strTitulo.sNRO_DOCUMENTO_PAGO = String.Empty
-			If strTitulo.sNRO_PAGAMENTO Is Nothing Then strTitulo.sNRO_PAGAMENTO = String.Empty
-			If strTitulo.sNRO_PEDIDO Is Nothing Then strTitulo.sNRO_PEDIDO = String.Empty
-			If strTitulo.sNRO_PRACA Is Nothing Then strTitulo.sNRO_PRACA = String.Empty
-			If strTitulo.sNRO_TELEFONE Is Nothing Then strTitulo.sNRO_TELEFONE = String.Empty
-			If strTitulo.sNRO_TITULO_BANCARIO Is Nothing Then strTitulo.sNRO_TITULO_BANCARIO = String.Empty
-			If strTitulo.sNRO_TITULO_FINANCEIRO Is Nothing Then strTitulo.sNRO_TITULO_FINANCEIRO = String.Empty
-			If strTitulo.sNRO_TITULO_GERADO Is Nothing Then strTitulo.sNRO_TITULO_GERADO = String.Empty
-			If strTitulo.sSTS_TITULO_FINANCEIRO Is Nothing Then strTitulo.sSTS_TITULO_FINANCEIRO = String.Empty
+			strTitulo.sCOD_BAIXA = Txt(strTitulo.sCOD_BAIXA)
+			strTitulo.sCOD_BANCO = Txt(strTitulo.sCOD_BANCO)
+			strTitulo.sCOD_CAIXA = Txt(strTitulo.sCOD_CAIXA)
+			strTitulo.sCOD_ESTADO_TITULO = Txt(strTitulo.sCOD_ESTADO_TITULO)
+			strTitulo.sCOD_LOJA = Txt(strTitulo.sCOD_LOJA)
+			If strTitulo.sCOD_MOTIVO_ESTORNO Is Nothing OrElse strTitulo.sCOD_MOTIVO_ESTORNO = String.Empty Then strTitulo.sCOD_MOTIVO_ESTORNO = "NULL" Else strTitulo.sCOD_MOTIVO_ESTORNO = "'" & Txt(strTitulo.sCOD_MOTIVO_ESTORNO) & "'"
+			strTitulo.sCOD_PLANO_CONTAS = Txt(strTitulo.sCOD_PLANO_CONTAS)
+			strTitulo.sCOD_RELACIONADO = Txt(strTitulo.sCOD_RELACIONADO)
+			strTitulo.sCOD_SALDO = Txt(strTitulo.sCOD_SALDO)
+			strTitulo.sCOD_TIPO_DOCUMENTO = Txt(strTitulo.sCOD_TIPO_DOCUMENTO)
+			strTitulo.sDDD_TELEFONE = Txt(strTitulo.sDDD_TELEFONE)
+			strTitulo.sDSC_CARTAO = Txt(strTitulo.sDSC_CARTAO)
+			strTitulo.sDSC_OBSERVACAO = Txt(strTitulo.sDSC_OBSERVACAO)
+			strTitulo.sDTA_EMISSAO = Txt(strTitulo.sDTA_EMISSAO)
+			strTitulo.sDTA_HRA_MOVIMENTACAO = Txt(strTitulo.sDTA_HRA_MOVIMENTACAO)
+			If strTitulo.sDTA_PAGAMENTO Is Nothing OrElse strTitulo.sDTA_PAGAMENTO = String.Empty Then strTitulo.sDTA_PAGAMENTO = "Null" Else strTitulo.sDTA_PAGAMENTO = "'" & Txt(strTitulo.sDTA_PAGAMENTO) & "'"
+			strTitulo.sDTA_PAGAMENTO_ANTERIOR = Txt(strTitulo.sDTA_PAGAMENTO_ANTERIOR)
+			strTitulo.sDTA_TITULO_FINANCEIRO = Txt(strTitulo.sDTA_TITULO_FINANCEIRO)
+			strTitulo.sDTA_VENCIMENTO = Txt(strTitulo.sDTA_VENCIMENTO)
+			strTitulo.sFLG_CTA = Txt(strTitulo.sFLG_CTA)
+			strTitulo.sFLG_DATA_FIXA = Txt(strTitulo.sFLG_DATA_FIXA)
+			strTitulo.sFLG_PAGAMENTO = Txt(strTitulo.sFLG_PAGAMENTO)
+			strTitulo.sFLG_SERVICO = Txt(strTitulo.sFLG_SERVICO)
+			strTitulo.sFLG_TITULO_FINANCEIRO = Txt(strTitulo.sFLG_TITULO_FINANCEIRO)
+			strTitulo.sNRO_AGENCIA = Txt(strTitulo.sNRO_AGENCIA)
+			strTitulo.sNRO_AUTORIZACAO = Txt(strTitulo.sNRO_AUTORIZACAO)
+			strTitulo.sNRO_CGCPF = Txt(strTitulo.sNRO_CGCPF)
+			strTitulo.sNRO_CHEQUE = Txt(strTitulo.sNRO_CHEQUE)
+			strTitulo.sNRO_CONTA = Txt(strTitulo.sNRO_CONTA)
+			strTitulo.sNRO_CONTROLE = Txt(strTitulo.sNRO_CONTROLE)
+			strTitulo.sNRO_DOCUMENTO = Txt(strTitulo.sNRO_DOCUMENTO)
+			strTitulo.sNRO_DOCUMENTO_PAGO = Txt(strTitulo.sNRO_DOCUMENTO_PAGO)
+			strTitulo.sNRO_PAGAMENTO = Txt(strTitulo.sNRO_PAGAMENTO)
+			strTitulo.sNRO_PEDIDO = Txt(strTitulo.sNRO_PEDIDO)
+			strTitulo.sNRO_PRACA = Txt(strTitulo.sNRO_PRACA)
+			strTitulo.sNRO_TELEFONE = Txt(strTitulo.sNRO_TELEFONE)
+			strTitulo.sNRO_TITULO_BANCARIO = Txt(strTitulo.sNRO_TITULO_BANCARIO)
+			strTitulo.sNRO_TITULO_FINANCEIRO = Txt(strTitulo.sNRO_TITULO_FINANCEIRO)
+			strTitulo.sNRO_TITULO_GERADO = Txt(strTitulo.sNRO_TITULO_GERADO)
+			strTitulo.sSTS_TITULO_FINANCEIRO = Txt(strTitulo.sSTS_TITULO_FINANCEIRO)
 
 			If strTitulo.sFLG_SERVICO = "PD" OrElse strTitulo.sFLG_SERVICO = "IN" OrElse strTitulo.sFLG_SERVICO = "IV" Then
 				strTitulo.sCOD_PLANO_CONTAS = strTitulo.sFLG_SERVICO

@@ -370,6 +370,13 @@ Namespace P019
                                                                           DBNull.Value, DBNull.Value, "X", "A", "124", "S", DBNull.Value, "0001", "C", DBNull.Value))
         End Sub
 
+        <Fact>
+        Public Sub TituloDoFinanceiroLevaObservacaoComAspas()
+            Executa(CnvSql.ClassCommand.InsertFinanceiro(New CnvSql.ClassEstrutura.TB_TITULO_FINANCEIRO With {.sNRO_TITULO_FINANCEIRO = "88", .sCOD_RELACIONADO = "C01", .sCOD_LOJA = "0001",
+                                                         .sDTA_TITULO_FINANCEIRO = "20240310", .sDSC_OBSERVACAO = "PAGO NA D'AJUDA", .iNRO_PARCELA_ATUAL = 1}))
+            Assert.Equal("PAGO NA D'AJUDA", Le("SELECT DSC_OBSERVACAO FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO = '88'").Rows(0)(0).ToString)
+        End Sub
+
     End Class
 
 End Namespace
