@@ -272,6 +272,23 @@ Partial Public Class ClassCommand
         'carrega o comando
         Dim strCOMMAND As String
 
+        sCODRELACIONADO = SqlTexto(sCODRELACIONADO)
+        sCODLOJA = SqlTexto(sCODLOJA)
+        sDTATITULOFINANCEIRO = SqlTexto(sDTATITULOFINANCEIRO)
+        sDTAPAGAMENTO = SqlTexto(sDTAPAGAMENTO)
+        sNROTITULOBANCARIO = SqlTexto(sNROTITULOBANCARIO)
+        sFLGTITULOFINANCEIRO = SqlTexto(sFLGTITULOFINANCEIRO)
+        sSTSTITULOFINANCEIRO = SqlTexto(sSTSTITULOFINANCEIRO)
+        sDTAVENCIMENTO = SqlTexto(sDTAVENCIMENTO)
+        sDTAEMISSAO = SqlTexto(sDTAEMISSAO)
+        sNRODOCUMENTO = SqlTexto(sNRODOCUMENTO)
+        sCODPLANOCONTAS = SqlTexto(sCODPLANOCONTAS)
+        sNROCGCPF = SqlTexto(sNROCGCPF)
+        sFLGCTA = SqlTexto(sFLGCTA)
+        sFLGSERVICO = SqlTexto(sFLGSERVICO)
+        sCaixa = SqlTexto(sCaixa)
+        sNROTITULOFINANCEIRO = SqlTexto(sNROTITULOFINANCEIRO)
+
         strCOMMAND = " IF NOT EXISTS (SELECT NRO_TITULO_FINANCEIRO FROM TB_TITULO_FINANCEIRO (NOLOCK) " & vbNewLine & _
                                     "										    WHERE " & vbNewLine & _
                                     "											 COD_RELACIONADO = '" & sCODRELACIONADO & "' AND " & vbNewLine & _

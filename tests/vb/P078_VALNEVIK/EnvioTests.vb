@@ -134,8 +134,9 @@ Namespace P078
 
         ''' <summary>
         ''' A day whose sale takes one unit of lot L78, which the online database holds for this store and for store 0002, the
-        ''' other store's row altered last, and whose settled title carries an observation with an apostrophe: this store's lot
-        ''' goes down by the unit, the other store's stays, and the title goes up with its observation.
+        ''' other store's row altered last, whose settled title carries an observation with an apostrophe and whose withdrawal paid
+        ''' to a supplier carries a title number with one: this store's lot goes down by the unit, the other store's stays, and
+        ''' both titles go up with their texts.
         ''' </summary>
         <Fact>
         Public Sub LoteDaLojaETituloComApostrofoEnviados()
@@ -146,7 +147,10 @@ Namespace P078
                     "VALUES ('000579', '20240429 16:40:00', '0001', '7890000000579', 1, 1, 8, 'A', 'V', 1, 0, 'L78', '20250131', '20240105') " &
                     "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, COD_LOJA, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, STS_PAGAMENTO, IDE_SEQFIS) VALUES ('000579', '20240429 16:40:00', '0001', '01', 8, 'Q', 1) " &
                     "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, DTA_TITULO_FINANCEIRO, COD_RELACIONADO, VLR_TITULO, VLR_PAGAMENTO, VLR_DESCONTO, VLR_ACRESCIMO, VLR_JUROS, STS_TITULO_FINANCEIRO, FLG_TITULO_FINANCEIRO, COD_LOJA, NRO_PARCELA_ATUAL, DTA_PAGAMENTO, DSC_OBSERVACAO) " &
-                    "VALUES ('79', '20240401', '000124', 20, 20, 0, 0, 0, 'Q', 'C', '0001', 1, '20240429 16:50:00', 'PAGO NA D''AJUDA')")
+                    "VALUES ('79', '20240401', '000124', 20, 20, 0, 0, 0, 'Q', 'C', '0001', 1, '20240429 16:50:00', 'PAGO NA D''AJUDA') " &
+                    "INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, DTA_TITULO_FINANCEIRO, COD_RELACIONADO, VLR_TITULO, VLR_PAGAMENTO, VLR_DESCONTO, VLR_JUROS, STS_TITULO_FINANCEIRO, FLG_TITULO_FINANCEIRO, COD_LOJA, NRO_PARCELA, NRO_PARCELA_ATUAL, DTA_PAGAMENTO, " &
+                    "NRO_TITULO_BANCARIO, DTA_VENCIMENTO, DTA_EMISSAO, NRO_DOCUMENTO, COD_PLANO_CONTAS, NRO_CGCPF, FLG_CTA, FLG_SERVICO, COD_CAIXA) " &
+                    "VALUES ('80', '20240429', 'F01', 15, 15, 0, 0, 'Q', 'F', '0001', 1, 1, '20240429 17:00:00', 'NF D''OESTE', '20240429', '20240429', '80', '001', '', 'S', 'SG', '01')")
             Executa(Web, "INSERT INTO TB_LOTE (NRO_LOTE, COD_PRODUTO, COD_LOJA, STATUS_LOTE, QTA_LOTE, DTA_VENCIMENTO, DTA_FABRICACAO, NRO_MOVIMENTACAO, DTA_ULT_ALTERACAO) VALUES " &
                          "('L78', '7890000000579', '0001', 'A', 10, '20250131', '20240105', '000100', '20240401'), ('L78', '7890000000579', '0002', 'A', 10, '20250131', '20240105', '000200', '20240420')")
             Try
@@ -158,10 +162,11 @@ Namespace P078
                     Assert.True(.Rows.Count = 1, sMensagens)
                     Assert.StartsWith("PAGO NA D'AJUDA", .Rows(0)(0).ToString)
                 End With
+                Assert.Equal(1, Ler(Web, "SELECT NRO_TITULO_BANCARIO FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_BANCARIO = 'NF D''OESTE'").Rows.Count)
             Finally
                 For Each sBanco As String In {P021Banco.StandIn.Loja, Web}
                     Executa(sBanco, "DELETE FROM TB_VENDAS WHERE NRO_VENDA = '000579' DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO = '000579' " &
-                                    "DELETE FROM TB_PAGAMENTOS WHERE NRO_PAGAMENTO = '000579' DELETE FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO = '79' DELETE FROM TB_LOTE WHERE NRO_LOTE = 'L78'")
+                                    "DELETE FROM TB_PAGAMENTOS WHERE NRO_PAGAMENTO = '000579' DELETE FROM TB_TITULO_FINANCEIRO WHERE NRO_TITULO_FINANCEIRO IN ('79', '80') DELETE FROM TB_LOTE WHERE NRO_LOTE = 'L78'")
                 Next
             End Try
         End Sub
