@@ -12,6 +12,8 @@ Partial Public Class FormSol001
         Dim con As New SqlClient.SqlConnection
         Dim oCmd As New GenericCommand
         Dim sIp As String = String.Empty
+        Dim sUser As String = "fiscal"
+        Dim sSenha As String = "<password>"
 
         Try
             CadastraImp = False
@@ -21,13 +23,16 @@ Partial Public Class FormSol001
             If sUf <> String.Empty Then
                 ' The default server is placed in sIp before the INI call. If the call leaves sIp
                 ' empty, the default is put back, so the connection string always has a Data
-                ' Source.
+                ' Source. The login and password come from the same section, the built-in account
+                ' where the file names none.
                 sIp = "203.0.113.10"
                 Publicas.objINI.VarInis("Fiscal", "IP", sIp, CurDir() & "/ObdaLin.ini", "RW")
                 If sIp = String.Empty Then
                     sIp = "203.0.113.10"
                 End If
-                con.ConnectionString = "Data Source=" & sIp & ";User Id=fiscal;Initial Catalog=Fiscal;Password=<password>;"
+                Publicas.objINI.VarInis("Fiscal", "User", sUser, CurDir() & "/ObdaLin.ini", "R")
+                Publicas.objINI.VarInis("Fiscal", "Senha", sSenha, CurDir() & "/ObdaLin.ini", "R")
+                con.ConnectionString = "Data Source=" & sIp & ";User Id=" & sUser & ";Initial Catalog=Fiscal;Password=" & sSenha & ";"
                 con.Open()
 
                 If con.State <> ConnectionState.Closed Then

@@ -123,6 +123,29 @@ Namespace P077
             oFechada.Close()
         End Sub
 
+        ''' <summary>The tax download signs in to the fiscal server with the account that ObdaLin.ini's [Fiscal] gives beside its IP.</summary>
+        <Fact>
+        Public Sub ImpostosDoServidorFiscalComAContaDoObdaLinIni()
+            Using oFiscal As SqlConnection = oBanco.Conectar("Fiscal")
+                Executar(oFiscal, "IF OBJECT_ID('TB_IMPOSTO') IS NULL CREATE TABLE TB_IMPOSTO (DSC_CLASSIFICACAO VARCHAR(20) NOT NULL, UF VARCHAR(2) NOT NULL, IDE_EXCECAO INT, IDE_TABELA VARCHAR(2), " &
+                                  "PER_NACIONAL DECIMAL(5,2), PER_IMPORTADO DECIMAL(5,2), PER_ESTADUAL DECIMAL(5,2), PER_MUNICIPAL DECIMAL(5,2), DTA_INICIO DATETIME, DTA_FINAL DATETIME, " &
+                                  "IDE_VERSAO VARCHAR(20), DSC_FONTE VARCHAR(50), DSC_IMPOSTO VARCHAR(500), DSC_CHAVE VARCHAR(20), DTA_ULT_ALTERACAO DATETIME) " &
+                                  "DELETE FROM TB_IMPOSTO INSERT INTO TB_IMPOSTO VALUES ('30049099', 'SP', 0, '0', 13.45, 15.2, 18, 0, '20240101', '20241231', '24.1.A', 'IBPT', 'MEDICAMENTOS', 'A1B2', GETDATE()) " &
+                                  "IF NOT EXISTS (SELECT name FROM sys.sql_logins WHERE name = 'fiscal') CREATE LOGIN fiscal WITH PASSWORD = 'Loja2024' " &
+                                  "IF NOT EXISTS (SELECT name FROM sys.sysusers WHERE name = 'fiscal') CREATE USER fiscal FOR LOGIN fiscal")
+            End Using
+            Executar(oLocal, "DELETE FROM TB_IMPOSTO WHERE DSC_CLASSIFICACAO = '30049099'")
+            For Each aChave As String() In {({"IP", "127.0.0.1," & oBanco.Porta}), ({"User", "fiscal"}), ({"Senha", "Loja2024"})}
+                objINI.VarIni("Fiscal", aChave(0), aChave(1), Path.Combine(sPasta, "ObdaLin.ini"), "W")
+            Next
+
+            Assert.True(CBool(GetType(ObdaLin.FormSol001).GetMethod("CadastraImp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(oForm, {String.Empty, "'30049099'", "SP"})))
+
+            Using oCmd As New SqlCommand("SELECT PER_NACIONAL FROM TB_IMPOSTO WHERE DSC_CLASSIFICACAO = '30049099' AND UF = 'SP'", oLocal)
+                Assert.Equal(13.45D, CDec(oCmd.ExecuteScalar()))
+            End Using
+        End Sub
+
         ''' <summary>
         ''' The window pauses, resumes and stops 057's integration thread (as at its closing, Reinicia and the data
         ''' update), each call waiting until the thread reports the state asked for.
