@@ -70,6 +70,8 @@ Partial Public Class FormRecPen
     Dim dtbDad As New System.Data.DataTable
     Dim bAux As Boolean
     Dim cServerPreco As String = New String(String.Empty)
+    Dim cUserPreco As String = "Preco"
+    Dim cSenhaPreco As String = "SENHA_AQUI"
     Try
 
       If ProPublicas.bMultiloja AndAlso _sCodLoja <> Publicas.drEmpresa("COD_LOJA").ToString.Trim Then
@@ -89,8 +91,10 @@ Partial Public Class FormRecPen
         If cServerPreco.Trim = String.Empty Then
           Exit Try
         End If
+        ProPublicas.Configuracao(Me, "Preco", "User", cUserPreco, ConfiguracaoEnum.ADICIONAR, String.Empty, ProPublicas.sCodLoja, Auxiliar.TipoConexao.SqlServer, "R")
+        ProPublicas.Configuracao(Me, "Preco", "Senha", cSenhaPreco, ConfiguracaoEnum.ADICIONAR, String.Empty, ProPublicas.sCodLoja, Auxiliar.TipoConexao.SqlServer, "R")
 
-        cnPreco.ConnectionString = "Data Source=" & cServerPreco & "; User Id=Preco" & "; Initial Catalog=Precos;Password=SENHA_AQUI;"
+        cnPreco.ConnectionString = "Data Source=" & cServerPreco & "; User Id=" & cUserPreco & "; Initial Catalog=Precos;Password=" & cSenhaPreco & ";"
         cnPreco.Open()
 
         If cnPreco.State <> ConnectionState.Closed Then
