@@ -247,8 +247,8 @@ Partial Public Class FormRecPen
                       Auxiliares.Publicas.drEmpresa.Item("DSC_USUARIO").ToString().Trim() <> String.Empty AndAlso
                       Auxiliares.Publicas.drEmpresa.Item("PWD_BANCO").ToString().Trim() <> String.Empty Then
 
-                sUsuario = "Fiscalw"
-                sSenha = "<FISCAL_DB_PASSWORD>"
+                sUsuario = Auxiliares.Publicas.drEmpresa.Item("DSC_USUARIO").ToString().Trim()
+                sSenha = Auxiliares.Publicas.drEmpresa.Item("PWD_BANCO").ToString()
 
                 adoConexao.ConnectionString = String.Concat("Data Source=", Auxiliares.Publicas.drEmpresa.Item("NRO_IP").ToString().Trim(), ";",
                           "Initial Catalog=", Auxiliares.Publicas.drEmpresa.Item("DSC_BANCO").ToString().Trim(), ";",

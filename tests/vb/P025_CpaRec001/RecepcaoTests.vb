@@ -316,6 +316,29 @@ Namespace P025
                   Roteiro.Aviso("Cnpj/Cpf Inválido", "Yes"))
         End Sub
 
+        ''' <summary>The store's fiscal database is opened with the login and password that its row holds (Manutenção → Lojas) and that the check asks to be filled.</summary>
+        <Fact>
+        Public Sub BancoFiscalAbreComAContaDaLoja()
+            Using oCmd As New SqlClient.SqlCommand("IF NOT EXISTS (SELECT name FROM sys.sql_logins WHERE name = 'Fiscalw') CREATE LOGIN Fiscalw WITH PASSWORD = 'Loja251' " &
+                                                   "IF NOT EXISTS (SELECT name FROM sys.sysusers WHERE name = 'Fiscalw') CREATE USER Fiscalw FOR LOGIN Fiscalw", oBanco.Conectar("FISCAL251"))
+                oCmd.ExecuteNonQuery()
+                oCmd.Connection.Close()
+            End Using
+            Dim drEmpresa As DataRow = Auxiliares.Publicas.drEmpresa
+            Dim dt As New DataTable
+            For Each sColuna As String In {"FLG_FISCAL", "NRO_IP", "DSC_BANCO", "DSC_USUARIO", "PWD_BANCO"}
+                dt.Columns.Add(sColuna)
+            Next
+            Auxiliares.Publicas.drEmpresa = dt.Rows.Add("B", "127.0.0.1," & oBanco.Porta, "FISCAL251", "Fiscalw", "Loja251")
+            Try
+                Using oTela As New CpaRec001.FormRecPen()
+                    Assert.True(CBool(GetType(CpaRec001.FormRecPen).GetMethod("VerificaFiscal", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(oTela, Nothing)))
+                End Using
+            Finally
+                Auxiliares.Publicas.drEmpresa = drEmpresa
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
