@@ -59,6 +59,7 @@ Partial Public Class ComandoClass
 
     Public Shared Function SelectCartao(sCartao As String, Optional dValor As String = "0") As String
         Try
+            sCartao = EscapaAspas(sCartao)
             If sCartao = String.Empty Then
                 SelectCartao = "     SELECT COD_BANCO, DSC_BANCO" & vbCrLf & _
                        "       FROM TB_BANCO" & vbCrLf & _

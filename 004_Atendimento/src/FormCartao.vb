@@ -165,15 +165,16 @@ Public Class FormCartao
             objINI.VarIni("CHECKOUT", "CARTAO", sConfArquivo, CurDir() & "\ONLINE.INI", "RW")
 
             Dim iLinha As Integer
-            ' Card codes from ONLINE.INI are separated by ";". Each is quoted and joined with
-            ' commas, e.g. 10 and 20 give '10','20'.
+            ' Card codes from ONLINE.INI are separated by ";". Each goes as a parameter, whose
+            ' names are joined with commas, e.g. 10 and 20 give @CARTAO1,@CARTAO2.
             If sConfArquivo <> String.Empty Then
                 objAUX.AjeitaPath(sConfArquivo, ";")
                 For iLinha = 1 To objSTR.Occurs(sConfArquivo, ";")
                     If sListaCartao <> String.Empty Then
                         sListaCartao = sListaCartao & ","
                     End If
-                    sListaCartao = sListaCartao & "'" & objSTR.RetString(sConfArquivo, ";", iLinha) & "'"
+                    sListaCartao = sListaCartao & "@CARTAO" & iLinha
+                    _oComando.Parameters.AddWithValue("@CARTAO" & iLinha, objSTR.RetString(sConfArquivo, ";", iLinha))
 
                 Next
                 _oComando.CommandText = ComandoClass.SelectCartaoConfig(sListaCartao, _dValor)

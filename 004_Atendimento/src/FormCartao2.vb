@@ -152,10 +152,11 @@ Public Class FormCartao2
             objINI.VarIni("CHECKOUT", "CARTAO", sInibindo, CurDir() & "\ONLINE.INI", "RW")
             If sInibindo <> String.Empty Then
                 objAUX.AjeitaPath(sInibindo, ";")
-                ' Each item is quoted and joined with commas, so two items give 'x','y'.
+                ' Each item goes as a parameter, whose names are joined with commas, so two items give @CARTAO1,@CARTAO2.
                 For i As Integer = 1 To objSTR.Occurs(sInibindo, ";")
                     If sWhere <> String.Empty Then sWhere = sWhere & ","
-                    sWhere = sWhere & "'" & objSTR.RetString(sInibindo, ";", i) & "'"
+                    sWhere = sWhere & "@CARTAO" & i
+                    _oComando.Parameters.AddWithValue("@CARTAO" & i, objSTR.RetString(sInibindo, ";", i))
                 Next
                 _oComando.CommandText = ComandoClass.SelectCartaoConfig(sWhere, _dValor)
             Else

@@ -93,6 +93,35 @@ Namespace P004
             Assert.Equal({"Q", "10"}, {drTitulo(0).ToString.Trim, CDec(drTitulo(1)).ToString("0.##")})
         End Sub
 
+        ''' <summary>
+        ''' The checkout's cards limited in online.ini ([CHECKOUT] CARTAO) to card D'OR: the card list offers it, and the
+        ''' 10,00 card paid with it (its authorisation typed, F12) leaves the sale's receivable on that card.
+        ''' </summary>
+        <Fact>
+        Public Sub CartaoDoOnlineIniPagaNoCheckOut()
+            oLoja.Executa("DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_BANCO WHERE COD_BANCO = 'D''OR' " &
+                          "INSERT INTO TB_BANCO (COD_BANCO, DSC_BANCO, STS_BANCO, FLG_TIPO, NRO_DIAPRC, NRO_DIAS, PER_TAXA_FINANCEIRA) VALUES ('D''OR', 'CARTAO D''OR', 'A', 'A', 0, 0, 0)")
+            Auxiliares.Publicas.objINI.VarIni("CHECKOUT", "CARTAO", "D'OR;", IO.Path.Combine(oLoja.Pasta, "online.ini"), "W")
+            Dim oSat = Integrador()
+            Try
+                Abre("C", AtePagamento.Concat({
+                     Quando(Of Atendimento.FormPagamentoPix)(Function(f) True, Sub(f)
+                                                                                  Controle(Of TextBox)(f, "CartaoTextBox").Text = "10,00"
+                                                                                  Tecla(Controle(Of Control)(f, "CartaoTextBox"), Keys.Enter)
+                                                                              End Sub),
+                     Quando(Of Atendimento.FormCartao)(AddressOf Mostrada, Sub(f)
+                                                                              Controle(Of Control)(f, "AutorizacaoTextBox").Text = "123456"
+                                                                              Tecla(f, Keys.F12)
+                                                                          End Sub),
+                     Aviso("Confirma Pagamento ?", "Yes"),
+                     Quando(Of Atendimento.FormCheckOut)(Function(f) Linhas(f) = 0, Sub(f) Tecla(f, Keys.F9)),
+                     Aviso("Confirma Abandono do Check-Out ?", "Yes")}).ToArray)
+            Finally
+                oLoja.Executa("DELETE FROM TB_BANCO WHERE COD_BANCO = 'D''OR'")
+            End Try
+            Assert.Equal("D'OR", Assert.Single(oLoja.Ler("SELECT COD_BANCO FROM TB_TITULO_FINANCEIRO").Rows.Cast(Of DataRow))(0).ToString.Trim)
+        End Sub
+
     End Class
 
 End Namespace
