@@ -195,7 +195,7 @@ Partial Public Class FormCheckOut
                     _strPrdFiscal.sUnitario = objAUX.FormatDec(dPercVlrOri, iCasasVlr, True)
                     _strPrdFiscal.sVlDesconto = objAUX.FormatDec(dVlrDesPro, 2, True)
                     _strPrdFiscal.iSisCsDcQt = iCasasQtd
-                    _strPrdFiscal.iSisCsDcQt = iCasasVlr
+                    _strPrdFiscal.iSisCsDcVl = iCasasVlr
 
                     _strPrdFiscal.sVlAcrescimo = "0"
                     _strPrdFiscal.sFlgArredondamento = Trim(.Item("FLAG_ARREDONDAMENTO").ToString)

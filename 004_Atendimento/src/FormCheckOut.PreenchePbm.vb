@@ -236,7 +236,7 @@ Partial Public Class FormCheckOut
                     ' The discount sent is the whole line's discount, not the unit discount.
                     _strPrdFiscal.sVlDesconto = Math.Round(dVlrTotDesc, 2)
                     _strPrdFiscal.iSisCsDcQt = Almevik.ProPublicas.iCasasQtd
-                    _strPrdFiscal.iSisCsDcQt = Almevik.ProPublicas.iCasasVlr
+                    _strPrdFiscal.iSisCsDcVl = Almevik.ProPublicas.iCasasVlr
                     _strPrdFiscal.sVlAcrescimo = "0"
                     _strPrdFiscal.sFlgArredondamento = "N"
                     _strEstPrdFiscal = New EstProduto()

@@ -59,6 +59,7 @@ namespace ImpressoraFiscal
             public string sVlAcrescimo;
             public string sFlgArredondamento;
             public int iSisCsDcQt;
+            public int iSisCsDcVl;
         }
 
         /// <summary>What the printer answers for a printed item.</summary>
