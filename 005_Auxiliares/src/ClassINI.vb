@@ -16,6 +16,7 @@ Public Class ClassINI
     ''' <summary>
     ''' sModo "R" reads the key into sValor, which keeps its value when the key is absent; "W" writes
     ''' sValor; "RW" reads, and writes sValor when the key is absent, so the file gets the default.
+    ''' Read with no key, sValor gets the names of the section's keys, each ended by a null character.
     ''' </summary>
     Public Sub VarIni(ByVal sSecao As String, ByVal sChave As String, ByRef sValor As String, ByVal sArquivo As String, Optional ByVal sModo As String = "R")
         Dim lLinhas As New List(Of String)
@@ -23,6 +24,7 @@ Public Class ClassINI
         Dim iChave As Integer = -1
         Dim iFim As Integer
         Dim sLinha As String
+        Dim sChaves As String = String.Empty
 
         SyncLock oTrava
             sArquivo = Existente(sArquivo)
@@ -34,6 +36,7 @@ Public Class ClassINI
                     If iSecao >= 0 Then Exit For
                     If String.Equals(sLinha.Substring(1, sLinha.Length - 2).Trim, sSecao, StringComparison.OrdinalIgnoreCase) Then iSecao = i
                 ElseIf iSecao >= 0 AndAlso sLinha.Contains("=") Then
+                    sChaves &= sLinha.Substring(0, sLinha.IndexOf("=")).Trim & vbNullChar
                     If String.Equals(sLinha.Substring(0, sLinha.IndexOf("=")).Trim, sChave, StringComparison.OrdinalIgnoreCase) Then
                         iChave = i
                         Exit For
@@ -42,6 +45,10 @@ Public Class ClassINI
             Next
 
             sModo = ("" & sModo).ToUpper
+            If sModo.Contains("R") AndAlso sChave Is Nothing AndAlso iSecao >= 0 Then
+                sValor = sChaves
+                Return
+            End If
             If sModo.Contains("R") AndAlso iChave >= 0 Then
                 sLinha = lLinhas(iChave)
                 sValor = sLinha.Substring(sLinha.IndexOf("=") + 1).Trim

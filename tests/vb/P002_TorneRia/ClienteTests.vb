@@ -244,6 +244,28 @@ Namespace P002
             Assert.Equal("AI|         1| 000123|000010 |20240410 10:00:00|0001|A|" & vbCrLf, File.ReadAllText(sArquivo))
         End Sub
 
+        ''' <summary>
+        ''' The customer's output layout (Layout de Saída) as layout.ini beside the program sets it: a line of each sale's
+        ''' fields where INICIO places them, then the footer, in the file that CAMINHO names.
+        ''' </summary>
+        <Fact>
+        Public Sub LayoutDeSaidaGravaOsCamposDeCadaVendaEORodape()
+            Dim sIni As String = Path.Combine(Application.StartupPath, "layout.ini")
+            Dim sArquivo As String = Path.Combine(oLoja.Pasta, "LAYOUT.TXT")
+            File.WriteAllLines(sIni, {"[" & Cliente & "-SAIDA-CORPO]", "01=VALOR BRUTO DA COMPRA|TAMANHO=8|INICIO=0|ZEROS=SIM|",
+                                      "02=DATA DA COMPRA|DATA=DDMMAAAA|TAMANHO=8|INICIO=10|", "CAMINHO=" & sArquivo & "|",
+                                      "[" & Cliente & "-SAIDA-RODAPE]", "01=TOTAL BRUTO DA COMPRA|TAMANHO=8|INICIO=0|ZEROS=SIM|"})
+            Dim bGerou As Boolean
+            Try
+                Passos.Executar(Sub() bGerou = Publicas.GeraTxtLayout(Cliente, "DATA", New DataGridView))
+            Finally
+                File.Delete(sIni)
+            End Try
+            Assert.True(bGerou)
+            ' The footer's total of the open sales goes as the database holds it, with four decimals.
+            Assert.Equal({"00025,00  10042024", "00005,00  12042024", "025,0000"}, File.ReadAllText(sArquivo).Split({vbCrLf}, StringSplitOptions.None))
+        End Sub
+
         <Fact>
         Public Sub AnaliticoDeQuitacoesListaCadaItemUmaVezComDoisPagamentosAPrazo()
             ' Sale 000012, settled by title 901, paid half on credit (4) and half on current account (9).
