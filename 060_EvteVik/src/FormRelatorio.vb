@@ -253,10 +253,10 @@ Public Class FormRelatorio
                 Objaux.Show(Me)
                 Objaux.lblMSG.Refresh()
                 Objaux.Refresh()
-                ' These queries take no parameters. The store code reaches LandeZaOn already
-                ' wrapped in single quotes, and the bounds are text with 00:00:00 and 23:59:59 so
+                ' These queries take no parameters. The store code goes to LandeZaOn bare (LandeZaOn
+                ' quotes it), and the bounds are text with 00:00:00 and 23:59:59 so
                 ' both end days count in full.
-                sSql = LandeZaOn.FichaTecnica("'" & ProPublicas.sCodLoja & "'", String.Empty, oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59", String.Empty)
+                sSql = LandeZaOn.FichaTecnica(ProPublicas.sCodLoja, String.Empty, oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59", String.Empty)
                 _oComando.CommandText = sSql
                 If _oAdo.GenericReadSql(dtReport, _oComando, "FichaTecnica_dtFichaTec", Nothing, True) AndAlso dtReport.Rows.Count > 0 Then
                     Objaux.lblMSG.Text = "Verificando Linhas!"

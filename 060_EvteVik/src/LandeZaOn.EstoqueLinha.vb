@@ -365,17 +365,17 @@ Partial Public Class LandeZaOn
 
             If sCodLoja <> String.Empty Then
                 Select_Ficha_Tecnica &= _
-                "    AND IM.COD_LOJA IN (" & sCodLoja & ")   " & vbCrLf
+                "    AND IM.COD_LOJA IN ('" & ListaLiteral(sCodLoja) & "')   " & vbCrLf
             End If
 
             If sCodLinha <> String.Empty Then
                 Select_Ficha_Tecnica &= _
-                "   AND LP.COD_LINHA_PRODUTO IN ( " & sCodLinha & ")   " & vbCrLf
+                "   AND LP.COD_LINHA_PRODUTO IN ( '" & ListaLiteral(sCodLinha) & "')   " & vbCrLf
             End If
 
             If sVendedor <> String.Empty Then
                 Select_Ficha_Tecnica &= _
-                " AND IM.COD_VENDEDOR IN (" & sVendedor & ") " & vbCrLf
+                " AND IM.COD_VENDEDOR IN ('" & ListaLiteral(sVendedor) & "') " & vbCrLf
             End If
 
             Select_Ficha_Tecnica &= _
