@@ -282,13 +282,13 @@ Public Class FormRelatorio
                     Objaux.lblMSG.Text = "Verificando Metas!"
                     Objaux.lblMSG.Refresh()
                     Objaux.Refresh()
-                    sSql = LandeZaOn.MetaLinha("'" & ProPublicas.sCodLoja & "'", String.Empty, oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59")
+                    sSql = LandeZaOn.MetaLinha(ProPublicas.sCodLoja, String.Empty, oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59")
                     dtAUX = New DataTable
                     _oComando.CommandText = sSql
                     _oAdo.GenericReadSql(dtAUX, _oComando, "Dados3", Nothing, True)
                     dsReport.Tables.Add(dtAUX)
 
-                    sSql = LandeZaOn.MetaUsuario("'" & ProPublicas.sCodLoja & "'", String.Empty, oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59")
+                    sSql = LandeZaOn.MetaUsuario(ProPublicas.sCodLoja, String.Empty, oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59")
                     dtAUX = New DataTable
                     _oComando.CommandText = sSql
                     _oAdo.GenericReadSql(dtAUX, _oComando, "Dados4", Nothing, True)

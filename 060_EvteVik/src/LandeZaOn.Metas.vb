@@ -225,11 +225,11 @@ Partial Public Class LandeZaOn
                " WHERE" & vbNewLine
 
         If sCodLoja <> String.Empty Then
-            sSql += " MET.COD_LOJA IN (" & sCodLoja & ") AND  " & vbNewLine
+            sSql += " MET.COD_LOJA IN ('" & ListaLiteral(sCodLoja) & "') AND  " & vbNewLine
         End If
 
         If sCodLinha <> String.Empty Then
-            sSql += " MET.COD_RELACIONADO IN ( " & sCodLinha & ") AND  " & vbNewLine
+            sSql += " MET.COD_RELACIONADO IN ( '" & ListaLiteral(sCodLinha) & "') AND  " & vbNewLine
         End If
 
         sSql += " MET.COD_USUARIO_SISTEMA = '' " & vbNewLine &
@@ -253,11 +253,11 @@ Partial Public Class LandeZaOn
                " WHERE" & vbNewLine
 
         If sCodLoja <> String.Empty Then
-            sSql += " MET.COD_LOJA IN (" & sCodLoja & ") AND  " & vbNewLine
+            sSql += " MET.COD_LOJA IN ('" & ListaLiteral(sCodLoja) & "') AND  " & vbNewLine
         End If
 
         If sCodLinha <> String.Empty Then
-            sSql += " MET.COD_RELACIONADO IN ( " & sCodLinha & ") AND  " & vbNewLine
+            sSql += " MET.COD_RELACIONADO IN ( '" & ListaLiteral(sCodLinha) & "') AND  " & vbNewLine
         End If
 
         sSql += " MET.FLG_TIPO_RELACIONADO = 'G' " & vbNewLine &
