@@ -263,7 +263,7 @@ Public Class FormRelatorio
                     Objaux.lblMSG.Refresh()
                     Objaux.Refresh()
 
-                    sSql = LandeZaOn.QtdLinha("'" & ProPublicas.sCodLoja & "'", String.Empty, oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59")
+                    sSql = LandeZaOn.QtdLinha(ProPublicas.sCodLoja, String.Empty, oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59")
                     Dim dtAUX As New DataTable
                     _oComando.CommandText = sSql
                     _oAdo.GenericReadSql(dtAUX, _oComando, "Dados2", Nothing, True)
@@ -297,7 +297,7 @@ Public Class FormRelatorio
                     Objaux.lblMSG.Text = "Verificando Vendas!"
                     Objaux.lblMSG.Refresh()
                     Objaux.Refresh()
-                    sSql = LandeZaOn.QtdVenda("'" & ProPublicas.sCodLoja & "'", oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59")
+                    sSql = LandeZaOn.QtdVenda(ProPublicas.sCodLoja, oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59")
                     dtAUX = New DataTable
                     _oComando.CommandText = sSql
                     _oAdo.GenericReadSql(dtAUX, _oComando, "Dados5", Nothing, True)
@@ -306,7 +306,7 @@ Public Class FormRelatorio
                     Objaux.lblMSG.Text = "Verificando Vendedor!"
                     Objaux.lblMSG.Refresh()
                     Objaux.Refresh()
-                    sSql = LandeZaOn.QtdVendaVendedor("'" & ProPublicas.sCodLoja & "'", oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59")
+                    sSql = LandeZaOn.QtdVendaVendedor(ProPublicas.sCodLoja, oDat002.sDtInicio & " 00:00:00", oDat002.sDtFinal & " 23:59:59")
                     dtAUX = New DataTable
                     _oComando.CommandText = sSql
                     _oAdo.GenericReadSql(dtAUX, _oComando, "Dados6", Nothing, True)

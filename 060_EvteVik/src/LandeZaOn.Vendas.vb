@@ -124,11 +124,11 @@ Partial Class LandeZaOn
         Sql = Sql & " IM.IDE_SEQFIS >= 0 AND " & vbNewLine
 
         If sCodLoja <> String.Empty Then
-            Sql = Sql & " IM.COD_LOJA IN (" & sCodLoja & ") AND  " & vbNewLine
+            Sql = Sql & " IM.COD_LOJA IN ('" & ListaLiteral(sCodLoja) & "') AND  " & vbNewLine
         End If
 
         If sCodLinha <> String.Empty Then
-            Sql = Sql & " PB.COD_LINHA_PRODUTO IN ( " & sCodLinha & ") AND  " & vbNewLine
+            Sql = Sql & " PB.COD_LINHA_PRODUTO IN ( '" & ListaLiteral(sCodLinha) & "') AND  " & vbNewLine
         End If
 
         Sql = Sql & " IM.DTA_MOVIMENTACAO >= '" & sDtInicio & "' AND " & vbNewLine
@@ -147,7 +147,7 @@ Partial Class LandeZaOn
         Sql = Sql & " FROM TB_VENDAS (NOLOCK) TV " & vbNewLine
         Sql = Sql & " WHERE " & vbNewLine
         If sCodLoja <> String.Empty Then
-            Sql = Sql & " TV.COD_LOJA IN (" & sCodLoja & ") And  " & vbNewLine
+            Sql = Sql & " TV.COD_LOJA IN ('" & ListaLiteral(sCodLoja) & "') And  " & vbNewLine
         End If
         Sql = Sql & " TV.DTA_HRA_VENDA >= '" & sDtInicio & "'" & vbNewLine
         Sql = Sql & " AND TV.DTA_HRA_VENDA <= '" & sDtFinal & "' " & vbNewLine
@@ -172,7 +172,7 @@ Partial Class LandeZaOn
         Sql = Sql & " IM.DTA_MOVIMENTACAO <= '" & sDtFinal & "' " & vbNewLine
 
         If sCodLoja <> String.Empty Then
-            Sql = Sql & " AND im.COD_LOJA IN (" & sCodLoja & ") "
+            Sql = Sql & " AND im.COD_LOJA IN ('" & ListaLiteral(sCodLoja) & "') "
         End If
 
         Sql = Sql & " GROUP BY ISNULL(IM.COD_VENDEDOR,''), IM.COD_LOJA, IM.NRO_MOVIMENTACAO " & vbNewLine
