@@ -385,10 +385,10 @@ Partial Public Class FormSistema
                     ' Alt+T fetches a token only while TokenTextBox, the other token field, is
                     ' empty. Any other key, or a filled TokenTextBox, does nothing.
                     If (If(TokenTextBox.Text.Trim() = String.Empty, True, False) AndAlso Control.ModifierKeys = Keys.Alt) Then
-                        ' Preset connection data for the token request. The store's own CNPJ is
-                        ' passed separately, from drEmpresa.
+                        ' Preset connection data for the token request; the API's token and address are
+                        ' the program's settings. The store's own CNPJ is passed separately, from drEmpresa.
                         DadosIntegracao.sCnpj = "00000000000000"
-                        DadosIntegracao.sToken = "YOUR_API_TOKEN"
+                        DadosIntegracao.sToken = System.Configuration.ConfigurationManager.AppSettings("YandehToken")
                         DadosIntegracao.sUrl = If(System.Configuration.ConfigurationManager.AppSettings("YandehEndereco"), "https://integration-new.yandeh.com.br")
 
                         FrmEspera.Show(Me)
