@@ -636,7 +636,7 @@ Partial Public Class FormEvteVik
                    sIp,
                    CurDir() & "\ONLINE.INI", "RW")
 
-            cCon.ConnectionString = "Data Source='" & sIp & "';Initial Catalog = 'Fiscal';User ID='FiscalW';Password='YOUR_PASSWORD';"
+            cCon.ConnectionString = "Data Source='" & sIp & "';Initial Catalog = 'Fiscal';User ID='" & System.Configuration.ConfigurationManager.AppSettings("FiscalUsuario") & "';Password='" & System.Configuration.ConfigurationManager.AppSettings("FiscalSenha") & "';"
 
             ' The remote server is queried only after the local connection succeeds and the login
             ' dialog confirms a master user. Closing the login with F9 returns without any
