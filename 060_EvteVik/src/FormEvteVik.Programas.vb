@@ -92,7 +92,7 @@ Partial Public Class FormEvteVik
                             End If
                             sArquivo &= Path.GetExtension(kv.Key)
                             sArquivo = Path.Combine(CurDir(), "setups\" & sArquivo)
-                            bBaixou = Await Auxiliares.Auxiliar.DownLoadArquivoAsync(wc, "http://downloads.example/dl/sistema/Kuiper/" & kv.Key, sArquivo)
+                            bBaixou = Await Auxiliares.Auxiliar.DownLoadArquivoAsync(wc, "https://downloads.example/dl/sistema/Kuiper/" & kv.Key, sArquivo)
                             If Not bBaixou Then Exit For
                             If lstBaixados Is Nothing Then lstBaixados = New List(Of String)
                             lstBaixados.Add(sArquivo)
