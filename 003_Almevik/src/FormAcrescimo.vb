@@ -44,16 +44,18 @@ Public Class FormAcrescimo
                 AcrescimoTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(0, 2, True)
             End If
 
+            ' FormatDec normalizes the text to two decimals before CDec, which parses with the
+            ' current culture, as in "0,00".
+            Dim dAcrescimo As Decimal = CDec(Auxiliares.Publicas.objAUX.FormatDec(AcrescimoTextBox.Text, 2, True)) 'transforma string para decimal
+
             ' Above 99.99 with percentage checked, the field resets to zero and the dialog stays
             ' open; _dAcrescimo and _bValor keep what they held.
-            If PorcentagemRadioButton.Checked AndAlso CDec(Auxiliares.Publicas.objAUX.FormatDec(AcrescimoTextBox.Text, 2, True)) > 99.99 Then
+            If PorcentagemRadioButton.Checked AndAlso dAcrescimo > 99.99 Then
                 AcrescimoTextBox.Text = Auxiliares.Publicas.objAUX.FormatDec(0, 2, True)
                 Exit Sub
             End If
 
-            ' FormatDec normalizes the text to two decimals before CDec, which parses with the
-            ' current culture, as in "0,00".
-            _dAcrescimo = CDec(Auxiliares.Publicas.objAUX.FormatDec(AcrescimoTextBox.Text, 2, True)) 'transforma string para decimal
+            _dAcrescimo = dAcrescimo
             _bValor = ValorRadioButton.Checked
 
             If _bPessoas Then

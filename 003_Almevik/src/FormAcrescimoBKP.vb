@@ -18,13 +18,15 @@ Public Class FormAcrescimoBKP
                 AcrescimoTextBox.Text = objAUX.FormatDec(CStr(0), 2, True)
             End If
 
+            Dim dAcrescimo As Decimal = CDec(objAUX.FormatDec(AcrescimoTextBox.Text, 2, True))
+
             ' Checked before the fields are set, so a rejected entry leaves the caller's values.
             'Validar acréscimo superior a 100%
-            If PorcentagemRadioButton.Checked AndAlso Convert.ToDouble(CDec(objAUX.FormatDec(AcrescimoTextBox.Text, 2, True))) > 99.99 Then
+            If PorcentagemRadioButton.Checked AndAlso Convert.ToDouble(dAcrescimo) > 99.99 Then
                 AcrescimoTextBox.Text = objAUX.FormatDec(CStr(0), 2, True)
                 Return
             End If
-            _dAcrescimo = CDec(objAUX.FormatDec(AcrescimoTextBox.Text, 2, True))
+            _dAcrescimo = dAcrescimo
             _bValor = ValorRadioButton.Checked
 
             If _bPessoas Then
