@@ -36,7 +36,7 @@ Public Class ClassINI
                     If iSecao >= 0 Then Exit For
                     If String.Equals(sLinha.Substring(1, sLinha.Length - 2).Trim, sSecao, StringComparison.OrdinalIgnoreCase) Then iSecao = i
                 ElseIf iSecao >= 0 AndAlso sLinha.Contains("=") Then
-                    sChaves &= sLinha.Substring(0, sLinha.IndexOf("=")).Trim & vbNullChar
+                    If sChave Is Nothing Then sChaves &= sLinha.Substring(0, sLinha.IndexOf("=")).Trim & vbNullChar
                     If String.Equals(sLinha.Substring(0, sLinha.IndexOf("=")).Trim, sChave, StringComparison.OrdinalIgnoreCase) Then
                         iChave = i
                         Exit For
