@@ -533,6 +533,7 @@ Public Class FormSangria
                                 _sSql = f._sSql
 
                                 ValorTextBox.Text = Publicas.objAUX.FormatDec(f._dValor, Almevik.ProPublicas.iCasasVlr, True)
+                                _bVda = True
                             Else
                                 BeginInvoke(New MethodInvoker(AddressOf EspecieComboBox.Select))
                                 Return
