@@ -720,6 +720,7 @@ PlanoContaComboBox.KeyDown, rbEntrada.KeyDown, EspecieComboBox.KeyDown
                                     ValorTextBox.Enabled = False
                                     _sSql = Cartao._sSql
                                     ValorTextBox.Text = Publicas.objAUX.FormatDec(Cartao._dValor, ProPublicas.iCasasVlr, True)
+                                    _bVda = True
 
                                 Else
                                     BeginInvoke(New MethodInvoker(AddressOf EspecieComboBox.Select))
