@@ -24,6 +24,7 @@ Partial Public Class FormCheckOut
     Private Sub AlteraVendedor(bInicia As Boolean)
         'Verifica Vendedor
         Dim FrmLogon As New Conexao.FormLogSql
+        Dim drAnterior As DataRow = _drVendedor
 
         Try
             FrmLogon._sCodLoja = sCodLoja
@@ -35,14 +36,15 @@ Partial Public Class FormCheckOut
             If Not FrmLogon._drUsuario Is Nothing Then
                 If Not FrmLogon._bF9 Then
                     _drVendedor = Nothing
-                    ' The seller row is taken before the access check. The code box and name label
-                    ' change only when access is granted and the typed user is not blank.
+                    ' The seller row is taken before the access check. When access is refused or the
+                    ' typed user is blank, the previous seller, still shown in the code box, stays.
                     _drVendedor = FrmLogon._drUsuario
                     If FrmLogon._bAcesso AndAlso Not Trim(FrmLogon.UsuarioTextBox.Text) = String.Empty Then
                         VendedorTextBox.Text = Trim(FrmLogon.UsuarioTextBox.Text)
                         DscVendedorLabel.Text = _drVendedor.Item("DSC_USUARIO_SISTEMA").ToString
                     Else
                         MessageBox.Show(Me, "Usuário Não Autorizado", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        _drVendedor = drAnterior
                     End If
                 End If
             End If
