@@ -25,7 +25,7 @@ Partial Public Class Script
                   "	               		OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM')) " & vbCrLf &
                   "     BEGIN " & vbCrLf &
                   "           ALTER TABLE TB_ORIGEM " & vbCrLf &
-                  "		      ADD COD_ORIGEM VARCHAR(2) NOT NULL " & vbCrLf &
+                  "		      ADD COD_ORIGEM VARCHAR(2) NOT NULL DEFAULT ('') " & vbCrLf &
                   "     END " & vbCrLf &
                   "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_ORIGEM' AND " & vbCrLf &
                   "              			OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM')) " & vbCrLf &
@@ -78,7 +78,7 @@ Partial Public Class Script
                     " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM_DOCUMENTO')) " & vbCrLf &
                     " 	 BEGIN " & vbCrLf &
                     " 			ALTER TABLE TB_ORIGEM_DOCUMENTO " & vbCrLf &
-                    " 				ADD COD_ORIGEM_DOCUMENTO VARCHAR(7) NOT NULL " & vbCrLf &
+                    " 				ADD COD_ORIGEM_DOCUMENTO VARCHAR(7) NOT NULL DEFAULT ('') " & vbCrLf &
                     " 						  " & vbCrLf &
                     " 	 END " & vbCrLf &
                     " 	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_ORIGEM_DOCUMENTO' AND  " & vbCrLf &
@@ -182,7 +182,7 @@ Partial Public Class Script
                   "									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'IDE_CFOP')" & vbCrLf &
                   "	   BEGIN" & vbCrLf &
                   "			 ALTER TABLE TB_OPERACAO_FISCAL" & vbCrLf &
-                  "				ADD IDE_CFOP INT NOT NULL" & vbCrLf &
+                  "				ADD IDE_CFOP INT NOT NULL DEFAULT (0)" & vbCrLf &
                   "	   END" & vbCrLf &
                   "	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = " & vbCrLf &
                   "									(SELECT OBJECT_ID FROM SYS.TABLES " & vbCrLf &
@@ -406,7 +406,7 @@ Partial Public Class Script
                   "						  NAME = 'COD_SELECAO') " & vbCrLf & _
                   "		BEGIN   " & vbCrLf & _
                   "			ALTER TABLE  TB_PADRAO_SELECAO " & vbCrLf & _
-                  "				ADD  COD_SELECAO VARCHAR(5) NOT NULL " & vbCrLf & _
+                  "				ADD  COD_SELECAO VARCHAR(5) NOT NULL DEFAULT ('') " & vbCrLf & _
                   " " & vbCrLf & _
                   "		END   " & vbCrLf & _
                   "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf & _
