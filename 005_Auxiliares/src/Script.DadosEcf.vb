@@ -8,8 +8,9 @@ Partial Public Class Script
         ' The existence checks make the script safe to run again. Existing columns are never
         ' altered or dropped, so changing a type or nullability here reaches only new tables, and
         ' each column definition appears twice: in the CREATE list and in its ALTER block. Both
-        ' copies must be kept the same. Tables and columns are matched by name only, in any
-        ' schema.
+        ' copies must be kept the same, but for the DEFAULT that a NOT NULL column takes in its
+        ' ALTER block to fill the rows already there. Tables and columns are matched by name only,
+        ' in any schema.
         Dim Retorno As String = " IF NOT EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME ='TB_DADOS_ECF') " & vbCrLf &
                                 " BEGIN " & vbCrLf &
                                 " 	CREATE TABLE TB_DADOS_ECF( " & vbCrLf &
@@ -28,19 +29,19 @@ Partial Public Class Script
                                 " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbCrLf &
                                 " 	BEGIN " & vbCrLf &
                                 " 		 ALTER TABLE TB_DADOS_ECF " & vbCrLf &
-                                " 			ADD DTA_ECF DATETIME NOT NULL " & vbCrLf &
+                                " 			ADD DTA_ECF DATETIME NOT NULL DEFAULT GETDATE() " & vbCrLf &
                                 " 	END " & vbCrLf &
                                 " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_TERMINAL' AND  " & vbCrLf &
                                 " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbCrLf &
                                 " 	BEGIN " & vbCrLf &
                                 " 		 ALTER TABLE TB_DADOS_ECF " & vbCrLf &
-                                " 			ADD NRO_TERMINAL VARCHAR(3) NOT NULL " & vbCrLf &
+                                " 			ADD NRO_TERMINAL VARCHAR(3) NOT NULL DEFAULT '' " & vbCrLf &
                                 " 	END " & vbCrLf &
                                 " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND  " & vbCrLf &
                                 " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbCrLf &
                                 " 	BEGIN " & vbCrLf &
                                 " 		 ALTER TABLE TB_DADOS_ECF " & vbCrLf &
-                                " 			ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                                " 			ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbCrLf &
                                 " 	END " & vbCrLf &
                                 " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_SERIE' AND  " & vbCrLf &
                                 " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbCrLf &
@@ -52,13 +53,13 @@ Partial Public Class Script
                                 " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbCrLf &
                                 " 	BEGIN " & vbCrLf &
                                 " 		 ALTER TABLE TB_DADOS_ECF " & vbCrLf &
-                                " 			ADD COD_TRIBUTADO VARCHAR(4) NOT NULL " & vbCrLf &
+                                " 			ADD COD_TRIBUTADO VARCHAR(4) NOT NULL DEFAULT '' " & vbCrLf &
                                 " 	END " & vbCrLf &
                                 " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'PER_TRIBUTACAO' AND  " & vbCrLf &
                                 " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbCrLf &
                                 " 	BEGIN " & vbCrLf &
                                 " 		 ALTER TABLE TB_DADOS_ECF " & vbCrLf &
-                                " 			ADD PER_TRIBUTACAO DECIMAL(5,2) NOT NULL " & vbCrLf &
+                                " 			ADD PER_TRIBUTACAO DECIMAL(5,2) NOT NULL DEFAULT 0 " & vbCrLf &
                                 " 	END " & vbCrLf &
                                 " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'VLR_VENDA' AND  " & vbCrLf &
                                 " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbCrLf &
@@ -123,70 +124,70 @@ Partial Public Class Script
                                 " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_DADOS_OPERACAO " & vbCrLf &
-                                " 				ADD COD_CLASSIFICACAO VARCHAR(2) NOT NULL " & vbCrLf &
+                                " 				ADD COD_CLASSIFICACAO VARCHAR(2) NOT NULL DEFAULT '1' " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 " 								  WHERE NAME = 'COD_TRIBUTACAO' AND " & vbCrLf &
                                 " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_DADOS_OPERACAO " & vbCrLf &
-                                " 				ADD COD_TRIBUTACAO CHAR(1) NOT NULL " & vbCrLf &
+                                " 				ADD COD_TRIBUTACAO CHAR(1) NOT NULL DEFAULT 'T' " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 " 								  WHERE NAME = 'COD_SITUACAO' AND " & vbCrLf &
                                 " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_DADOS_OPERACAO " & vbCrLf &
-                                " 				ADD COD_SITUACAO VARCHAR(10) NOT NULL " & vbCrLf &
+                                " 				ADD COD_SITUACAO VARCHAR(10) NOT NULL DEFAULT '040' " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 " 								  WHERE NAME = 'FLG_TIPO_OPERACAO' AND " & vbCrLf &
                                 " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_DADOS_OPERACAO " & vbCrLf &
-                                " 				ADD FLG_TIPO_OPERACAO VARCHAR(2) NOT NULL " & vbCrLf &
+                                " 				ADD FLG_TIPO_OPERACAO VARCHAR(2) NOT NULL DEFAULT 'V' " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 " 								  WHERE NAME = 'FLG_OPERACAO' AND " & vbCrLf &
                                 " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_DADOS_OPERACAO " & vbCrLf &
-                                " 				ADD FLG_OPERACAO VARCHAR(1) NOT NULL " & vbCrLf &
+                                " 				ADD FLG_OPERACAO VARCHAR(1) NOT NULL DEFAULT 'S' " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 " 								  WHERE NAME = 'PER_TRIBUTACAO' AND " & vbCrLf &
                                 " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_DADOS_OPERACAO " & vbCrLf &
-                                " 				ADD PER_TRIBUTACAO DECIMAL (6,2) NOT NULL " & vbCrLf &
+                                " 				ADD PER_TRIBUTACAO DECIMAL (6,2) NOT NULL DEFAULT 0 " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 " 								  WHERE NAME = 'FLG_CGCPF' AND " & vbCrLf &
                                 " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_DADOS_OPERACAO " & vbCrLf &
-                                " 				ADD FLG_CGCPF VARCHAR(1) NOT NULL " & vbCrLf &
+                                " 				ADD FLG_CGCPF VARCHAR(1) NOT NULL DEFAULT '' " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 " 								  WHERE NAME = 'FLG_ESTADO' AND " & vbCrLf &
                                 " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_DADOS_OPERACAO " & vbCrLf &
-                                " 				ADD FLG_ESTADO VARCHAR(1) NOT NULL " & vbCrLf &
+                                " 				ADD FLG_ESTADO VARCHAR(1) NOT NULL DEFAULT '' " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 " 								  WHERE NAME = 'COD_LOJA' AND " & vbCrLf &
                                 " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_DADOS_OPERACAO " & vbCrLf &
-                                " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                                " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 " 								  WHERE NAME = 'COD_PRODUTO' AND " & vbCrLf &
                                 " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_DADOS_OPERACAO " & vbCrLf &
-                                " 				ADD COD_PRODUTO VARCHAR(14) NOT NULL " & vbCrLf &
+                                " 				ADD COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT '' " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 " 								  WHERE NAME = 'IDE_CFOP' AND " & vbCrLf &
@@ -260,7 +261,7 @@ Partial Public Class Script
                                 "         					  NAME = 'COD_PLANO_CONTAS') " & vbCrLf &
                                 "         BEGIN  " & vbCrLf &
                                 "         		ALTER TABLE TB_DADOS_SANGRIA " & vbCrLf &
-                                "         				ADD COD_PLANO_CONTAS VARCHAR(3) NOT NULL " & vbCrLf &
+                                "         				ADD COD_PLANO_CONTAS VARCHAR(3) NOT NULL DEFAULT '' " & vbCrLf &
                                 "         END  " & vbCrLf &
                                 " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
                                 "         					WHERE OBJECT_ID =  " & vbCrLf &
@@ -268,7 +269,7 @@ Partial Public Class Script
                                 "         					  NAME = 'COD_RELACIONADO') " & vbCrLf &
                                 "         BEGIN  " & vbCrLf &
                                 "         		ALTER TABLE TB_DADOS_SANGRIA " & vbCrLf &
-                                "         				ADD  COD_RELACIONADO VARCHAR(7) NOT NULL " & vbCrLf &
+                                "         				ADD  COD_RELACIONADO VARCHAR(7) NOT NULL DEFAULT '' " & vbCrLf &
                                 "         END  " & vbCrLf &
                                 " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
                                 "         					WHERE OBJECT_ID =  " & vbCrLf &
@@ -276,7 +277,7 @@ Partial Public Class Script
                                 "         					  NAME = 'FLG_RELACIONADO') " & vbCrLf &
                                 "         BEGIN  " & vbCrLf &
                                 "         		ALTER TABLE TB_DADOS_SANGRIA " & vbCrLf &
-                                "         				ADD FLG_RELACIONADO VARCHAR(2) NOT NULL " & vbCrLf &
+                                "         				ADD FLG_RELACIONADO VARCHAR(2) NOT NULL DEFAULT '' " & vbCrLf &
                                 "         END  " & vbCrLf &
                                 " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
                                 "         					WHERE OBJECT_ID =  " & vbCrLf &
@@ -284,7 +285,7 @@ Partial Public Class Script
                                 "         					  NAME = 'COD_LOJA') " & vbCrLf &
                                 "         BEGIN  " & vbCrLf &
                                 "         		ALTER TABLE TB_DADOS_SANGRIA " & vbCrLf &
-                                "         				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                                "         				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbCrLf &
                                 "         END  " & vbCrLf &
                                 " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
                                 "         					WHERE OBJECT_ID =  " & vbCrLf &
@@ -348,31 +349,31 @@ Partial Public Class Script
                       "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbCrLf &
                       "	    BEGIN" & vbCrLf &
                       "				ALTER TABLE TB_DADOS_VENDAS" & vbCrLf &
-                      "					ADD  NRO_VENDA VARCHAR(7) NOT NULL" & vbCrLf &
+                      "					ADD  NRO_VENDA VARCHAR(7) NOT NULL DEFAULT ''" & vbCrLf &
                       "	    END" & vbCrLf &
                       "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_HRA_VENDA' AND OBJECT_ID = " & vbCrLf &
                       "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbCrLf &
                       "	    BEGIN" & vbCrLf &
                       "				ALTER TABLE TB_DADOS_VENDAS" & vbCrLf &
-                      "					ADD DTA_HRA_VENDA DATETIME NOT NULL" & vbCrLf &
+                      "					ADD DTA_HRA_VENDA DATETIME NOT NULL DEFAULT GETDATE()" & vbCrLf &
                       "	    END" & vbCrLf &
                       "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND OBJECT_ID = " & vbCrLf &
                       "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbCrLf &
                       "	    BEGIN" & vbCrLf &
                       "				ALTER TABLE TB_DADOS_VENDAS" & vbCrLf &
-                      "					ADD COD_LOJA VARCHAR(10) NOT NULL" & vbCrLf &
+                      "					ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ''" & vbCrLf &
                       "	    END" & vbCrLf &
                       "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'STS_VENDA' AND OBJECT_ID = " & vbCrLf &
                       "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbCrLf &
                       "	    BEGIN" & vbCrLf &
                       "				ALTER TABLE TB_DADOS_VENDAS" & vbCrLf &
-                      "					ADD STS_VENDA VARCHAR(1) NOT NULL" & vbCrLf &
+                      "					ADD STS_VENDA VARCHAR(1) NOT NULL DEFAULT ''" & vbCrLf &
                       "	    END" & vbCrLf &
                       "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_DADOS_VENDAS' AND OBJECT_ID = " & vbCrLf &
                       "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbCrLf &
                       "	    BEGIN" & vbCrLf &
                       "				ALTER TABLE TB_DADOS_VENDAS" & vbCrLf &
-                      "					ADD FLG_DADOS_VENDAS VARCHAR(2) NOT NULL" & vbCrLf &
+                      "					ADD FLG_DADOS_VENDAS VARCHAR(2) NOT NULL DEFAULT ''" & vbCrLf &
                       "	    END" & vbCrLf &
                       "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_CLIENTE' AND OBJECT_ID = " & vbCrLf &
                       "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbCrLf &
