@@ -75,19 +75,19 @@ Partial Public Class Script
                             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
                             vbTab & "    BEGIN" & vbNewLine &
                             vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_VENDAS" & vbNewLine &
-                            vbTab & vbTab & vbTab & vbTab & vbTab & "ADD NRO_VENDA VARCHAR(7) NOT NULL" & vbNewLine &
+                            vbTab & vbTab & vbTab & vbTab & vbTab & "ADD NRO_VENDA VARCHAR(7) NOT NULL DEFAULT ''" & vbNewLine &
                             vbTab & "    END" & vbNewLine &
                             vbTab & "    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_HRA_VENDA' AND OBJECT_ID = " & vbNewLine &
                             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
                             vbTab & "    BEGIN" & vbNewLine &
                             vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_VENDAS" & vbNewLine &
-                            vbTab & vbTab & vbTab & vbTab & vbTab & "ADD DTA_HRA_VENDA DATETIME NOT NULL" & vbNewLine &
+                            vbTab & vbTab & vbTab & vbTab & vbTab & "ADD DTA_HRA_VENDA DATETIME NOT NULL DEFAULT GETDATE()" & vbNewLine &
                             vbTab & "    END" & vbNewLine &
                             vbTab & "    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND OBJECT_ID = " & vbNewLine &
                             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
                             vbTab & "    BEGIN" & vbNewLine &
                             vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_VENDAS" & vbNewLine &
-                            vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_LOJA VARCHAR(10) NOT NULL" & vbNewLine &
+                            vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ''" & vbNewLine &
                             vbTab & "    END" & vbNewLine &
                             vbTab & "    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_CAIXA' AND OBJECT_ID = " & vbNewLine &
                             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
@@ -99,7 +99,7 @@ Partial Public Class Script
                             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
                             vbTab & "    BEGIN" & vbNewLine &
                             vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_VENDAS" & vbNewLine &
-                            vbTab & vbTab & vbTab & vbTab & vbTab & "ADD STS_VENDA VARCHAR(1) NOT NULL" & vbNewLine &
+                            vbTab & vbTab & vbTab & vbTab & vbTab & "ADD STS_VENDA VARCHAR(1) NOT NULL DEFAULT ''" & vbNewLine &
                             vbTab & "    END" & vbNewLine &
                             vbTab & "    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_COMISSAO' AND OBJECT_ID = " & vbNewLine &
                             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &

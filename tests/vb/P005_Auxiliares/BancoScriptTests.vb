@@ -56,6 +56,23 @@ Namespace P005
             End Using
         End Sub
 
+        <Fact>
+        Public Sub TabelasAntigasComLinhasRecebemAsColunasObrigatoriasEAChave()
+            Using oCn = oBanco.Conectar("ANTIGA")
+                ' Tables of an older structure, with rows, that lack their NOT NULL columns.
+                For Each sTexto As String In {"CREATE TABLE TB_DADOS_ECF (NRO_SERIE VARCHAR(30))", "INSERT INTO TB_DADOS_ECF (NRO_SERIE) VALUES ('1')",
+                                              "CREATE TABLE TB_OPERACAO_FISCAL (DSC_OPERACAO VARCHAR(100))", "INSERT INTO TB_OPERACAO_FISCAL (DSC_OPERACAO) VALUES ('VENDA')",
+                                              "CREATE TABLE TB_VENDAS (COD_CAIXA VARCHAR(5))", "INSERT INTO TB_VENDAS (COD_CAIXA) VALUES ('1')"}
+                    Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand(sTexto, oCn), False))
+                Next
+                For Each sTexto As String In {Script.Inicial, Script.ScriptGeral(False)}
+                    Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand(sTexto, oCn), True, False, False, True))
+                Next
+                Assert.Equal(3, Contar(oCn, "SELECT COUNT(*) FROM SYS.OBJECTS WHERE NAME IN ('TB_DADOS_ECF_PK', 'TB_OPERACAO_FISCAL_PK', 'TB_VENDAS_PK')"))
+                Assert.Equal(1, Contar(oCn, "SELECT COUNT(*) FROM TB_OPERACAO_FISCAL WHERE IDE_CFOP = 0 AND DSC_OPERACAO = 'VENDA'"))
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
