@@ -244,8 +244,10 @@ Partial Public Class Nota
                             _oMsg.Refresh()
 
                             With oSql
-                                .CommandText += sEstoque
+                                .CommandText = sEstoque
                             End With
+
+                            oRet = oSqlAux.GenericExecSqlNonQuery(oSql, False)
 
                             If oRet Then
 

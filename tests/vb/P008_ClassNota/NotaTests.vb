@@ -164,6 +164,26 @@ Namespace P008
         End Sub
 
         ''' <summary>
+        ''' Nota.CancelaNfe as the stock movements (048 FormMovPrint) call it, on a note whose exit movement took 2
+        ''' boxes out, keeping the stock return (No to the first question): cancelled, the boxes come back.
+        ''' </summary>
+        <Fact>
+        Public Sub NotaCanceladaComRetornoDoEstoque()
+            Dim oNota As Nota.DadosNota
+            Assert.True(Emite(oNota, "1", "CAMPINAS", NaoImprime))
+            oLoja.Executa("DELETE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7891000000017' " &
+                          "INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, VALOR_VENDA, QTA_EMBALAGEM, QTA_ESTOQUE, STATUS_PRODUTO) VALUES ('0001', '7891000000017', 8, 10, 1, 28, 'A') " &
+                          "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, IDE_NOTA) SELECT NRO_NOTA, DTA_HRA_NOTA, COD_LOJA, 'A', IDE_NOTA FROM TB_NOTA WHERE NRO_NOTA = @N " &
+                          "UPDATE TB_ITENS_MOVIMENTACAO SET FLG_OPERACAO = 'S' WHERE NRO_MOVIMENTACAO = @N", "@N", oNota.sNrNfe)
+            Dim bRet As Boolean
+            P043.Passos.Executar(Sub() bRet = Nota.CancelaNfe(Nothing, Conexao.GenericCommand.GenericConnection, Auxiliares.Auxiliar.TipoConexao.GenericConnection, "0001", "V", oNota.sNrNfe, "1", "O"),
+                                 P043.Passos.Responde("Cancelamento de Nota SEM Movimentação de Estoque ?", "No"),
+                                 P043.Passos.Responde("Cancelamento Efetuado com Sucesso !", "OK"))
+            Assert.True(bRet)
+            Assert.Equal(30D, CDec(oLoja.Ler("SELECT QTA_ESTOQUE FROM TB_PRODUTO_ESTOQUE WHERE COD_PRODUTO = '7891000000017'").Rows(0)(0)))
+        End Sub
+
+        ''' <summary>
         ''' Adm → Cancelamento on FormCancelInutiNFe of a note authorised 24 hours and 40 minutes ago: past the
         ''' 24 hours of Ato COTEPE 35/10 it is refused before anything is asked or sent.
         ''' </summary>
