@@ -404,10 +404,6 @@ Partial Public Class Nota
                     End If
                 Case "PIS"
                     If oImp.PIS IsNot Nothing AndAlso oImp.PIS.Item IsNot Nothing Then
-                        ' The PIS CST is assigned Item02 on the passed oImp before it is read.
-                        ' This changes the caller's object, and the result is always the name for
-                        ' Item02.
-                        oImp.PIS.Item.CST = NFeSefaz.TNFeInfNFeDetImpostoPISPISAliqCST.Item02
                         sRet = Auxiliares.clsEnum.ToNameXmlAttrNameFromType(oImp.PIS.Item.CST.GetType(), oImp.PIS.Item.CST)
                     End If
             End Select

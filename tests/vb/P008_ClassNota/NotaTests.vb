@@ -124,6 +124,14 @@ Namespace P008
             Assert.Equal(0D, dST)
         End Sub
 
+        ''' <summary>An item's PIS CST as GetCodigoCST reads it, the item left as it was.</summary>
+        <Fact>
+        Public Sub CstDoPisDoItem()
+            Dim oPis As New NFeSefaz.TNFeInfNFeDetImpostoPISPISAliq With {.CST = NFeSefaz.TNFeInfNFeDetImpostoPISPISAliqCST.Item01}
+            Assert.Equal("01", Nota.GetCodigoCST(New NFeSefaz.TNFeInfNFeDetImposto With {.PIS = New NFeSefaz.TNFeInfNFeDetImpostoPIS With {.Item = oPis}}, "PIS"))
+            Assert.Equal(NFeSefaz.TNFeInfNFeDetImpostoPISPISAliqCST.Item01, oPis.CST)
+        End Sub
+
         ''' <summary>What the Adm functions receive from their callers (as 008 Nota.CancelaNfe builds it for 048).</summary>
         Private Shared Function Envio(ByVal sNumeroInicial As String, ByVal sNumeroFinal As String, ByVal sJustificativa As String) As ClassPublicas.strEnvio
             Return New ClassPublicas.strEnvio With {.sCodInt = "I", .sDscInt = clsInvoicy.WS._sSecaoCfg, .sCNPJEmissor = Servico.CNPJ, .sCodTerminal = "999",
