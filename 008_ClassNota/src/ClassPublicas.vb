@@ -69,6 +69,7 @@ Public Class ClassPublicas
             End If
 
             If Not bConectado Then
+                If _oComando Is Nothing Then _oComando = New Conexao.GenericCommand
                 bConectado = Almevik.ProPublicas.VerDadosInicial(wTela, oServer, _oComando.Connection, False, False, Almevik.ProPublicas.sCodLoja, False, False, False, Auxiliares.Auxiliar.TipoConexao.Local, False)
             End If
         Catch ex As Exception

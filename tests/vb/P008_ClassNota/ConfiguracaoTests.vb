@@ -56,6 +56,14 @@ Namespace P008
             Assert.Equal("2", strCfg.sTpAmb)
         End Sub
 
+        ''' <summary>The stand-alone note screens' connection (ClassPublicas.Conectar) with no command made yet: it opens one.</summary>
+        <Fact>
+        Public Sub ConexaoSemComandoFeito()
+            ClassPublicas._oComando = Nothing
+            Assert.True(ClassPublicas.Conectar(Nothing))
+            Assert.Equal(ConnectionState.Open, ClassPublicas._oComando.Connection.State)
+        End Sub
+
         ''' <summary>The additional NF-e settings (060 FormSistema → Executar_ConfiguracaoAdicionais), kept per terminal.</summary>
         <Fact>
         Public Sub AdicionaisGravadosERelidos()
