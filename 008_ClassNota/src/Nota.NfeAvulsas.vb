@@ -614,7 +614,7 @@ Partial Class Nota
                     ' Db_Nota is replaced by the answer read from the .OK file.
                     Db_Nota = LerNfe("A", strArqIni & Path.GetFileNameWithoutExtension(sArqTxt) & ".OK", lstProdutos, Cliente, oDadosNota.sNrNfe, oDadosNota.sCodOperacao, oDadosNota.sOperacao, oDadosNota.sCodMaq, lstFaturas)
 
-                    If oDadosNota.sCodOperacao = "4" Then
+                    If oDadosNota.sCodOperacao = "4" AndAlso Not oDadosNota.sCodEvento Is Nothing Then
                         ' An event with code "4" succeeds only when sCodRetorno is "1" and
                         ' sCodRetornoSit is "135".
                         bResult = CBool(If(Db_Nota.sCodRetorno, "").ToString = "1" AndAlso If(Db_Nota.sCodRetornoSit, "") = "135")

@@ -448,7 +448,7 @@ Partial Public Class Nota
                     s = LerNfe("S", sPath & Path.GetFileNameWithoutExtension(sNFeArq) & ".OK", lProds, dDest,
                                oDadosNfe.sNrNfe, oDadosNfe.sCodOperacao, oDadosNfe.sOperacao, oDadosNfe.sCodMaq, listFatura)
 
-                    If oDadosNfe.sCodOperacao = "4" Then
+                    If oDadosNfe.sCodOperacao = "4" AndAlso oDadosNfe.sCodEvento IsNot Nothing Then
                         ' An event succeeds only with return "1" and situation "135", the SEFAZ
                         ' status for an event registered and linked to the NF-e.
                         GravaNFeFromXMLWithSimulador = (If(s.sCodRetorno, "").ToString = "1" AndAlso If(s.sCodRetornoSit, "") = "135")
