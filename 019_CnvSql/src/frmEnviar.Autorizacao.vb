@@ -141,11 +141,11 @@ Partial Public Class frmEnviar
                         If sAutori2.ToUpper.Substring(40, 1) = "S" Or bTotal = True Then .Rows.Add({"409"})
                         If sAutori2.ToUpper.Substring(90, 1) = "S" Or bTotal = True Then .Rows.Add({"510"})
                         If sAutori2.ToUpper.Substring(91, 1) = "S" Or bTotal = True Then .Rows.Add({"511"})
+                    End If
 
-                        ' Parent codes are added only inside the sAutori2 block. If sAutori2 is
-                        ' empty or Nothing, the table holds the sAutori1 child codes with no
-                        ' parent codes. These checks must run after both strings are read, because
-                        ' groups 301, 302, 304 and 309 include codes that only sAutori2 adds.
+                        ' Parent codes are added once both strings are read, whether or not
+                        ' sAutori2 is empty, because groups 301, 302, 304 and 309 include codes that
+                        ' only sAutori2 adds.
                         ' Column names in a Select filter resolve without regard to case, so
                         ' "modulo" finds the Modulo column. Each parent is checked once, so it
                         ' appears at most once.
@@ -164,7 +164,6 @@ Partial Public Class frmEnviar
                         If oTable.Select("modulo in ('520')").Length > 0 Then .Rows.Add({"310"})
                         If oTable.Select("modulo in ('540','541','542')").Length > 0 Then .Rows.Add({"311"})
                         If oTable.Select("modulo in ('560','561','562','563','564','565','566','567','568','569')").Length > 0 Then .Rows.Add({"312"})
-                    End If
                 Else
                     ' On the full-access path, parent codes come before their children. On the
                     ' flag path they come after, so the row order differs between the two paths.

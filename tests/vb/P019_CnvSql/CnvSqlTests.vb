@@ -193,12 +193,15 @@ Namespace P019
         Public Sub UsuariosDoDbfEntramComAComissaoDoArquivo()
             Executa("DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA IN ('U1', 'U2') DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA IN ('U1', 'U2')")
             ' The commission is written with a decimal point, as dBASE keeps it.
-            Dbf.Grava(Path.Combine(sDbf, "dbUser.dbf"), {"CD_USER,C,5", "DS_FANTA,C,30", "CD_SENHA,C,10", "PC_CMS,N,5,2", "ST_REG,C,1", "TP_FUN,C,1"},
-                      {"U1", "ANA", "1", "12.50", "A", "N"}, {"U2", "BIA", "2", "2.5", "A", "N"})
+            ' U1 is granted the first module of group 300 in the first flag string alone: it takes its group with it.
+            Dbf.Grava(Path.Combine(sDbf, "dbUser.dbf"), {"CD_USER,C,5", "DS_FANTA,C,30", "CD_SENHA,C,10", "PC_CMS,N,5,2", "ST_REG,C,1", "TP_FUN,C,1", "CD_AUTORI,C,149"},
+                      {"U1", "ANA", "1", "12.50", "A", "N", "S" & New String("N"c, 148)}, {"U2", "BIA", "2", "2.5", "A", "N", ""})
             Dim sLog As String = Converte({41})
             Assert.False(sLog.ToUpper.Contains("DBUSER"), sLog)
             Assert.Equal({"U1|12,5", "U2|2,5"}, Le("SELECT COD_USUARIO_SISTEMA, PC_CMS FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA IN ('U1', 'U2') ORDER BY COD_USUARIO_SISTEMA").Rows.Cast(Of DataRow).
                          Select(Function(r) r(0) & "|" & CDec(r(1)).ToString("0.##")).ToArray)
+            Assert.Equal({"U1|300", "U1|320"}, Le("SELECT COD_USUARIO_SISTEMA, ID_MODULO FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA IN ('U1', 'U2') ORDER BY ID_MODULO").Rows.Cast(Of DataRow).
+                         Select(Function(r) r(0) & "|" & r(1)).ToArray)
         End Sub
 
         <Fact>
