@@ -755,7 +755,7 @@ Public Class FormCFeComplementar
                             ' ItemsElementName(i) names the element held in Items(i), so the index
                             ' found in one array is used in the other. -1 means the element is
                             ' absent.
-                            iPos = CShort(.ItemsElementName.ToList().IndexOf(ItemsChoiceType2.vBC))
+                            iPos = CShort(.ItemsElementName.ToList().IndexOf(ItemsChoiceType2.pCOFINS))
                             If iPos > -1 Then
                                 oImp.pCOFINS = CDec(.Items(iPos).Replace(".", ","))
                             End If
@@ -789,7 +789,7 @@ Public Class FormCFeComplementar
                     With CType(oDet.imposto.PIS.Item, envCFeCFeInfCFeDetImpostoPISPISOutr)
                         oImp.PISCST = .CST
                         If .ItemsElementName IsNot Nothing Then
-                            iPos = CShort(.ItemsElementName.ToList().IndexOf(ItemsChoiceType.vBC))
+                            iPos = CShort(.ItemsElementName.ToList().IndexOf(ItemsChoiceType.pPIS))
                             If iPos > -1 Then
                                 oImp.pPIS = CDec(.Items(iPos).Replace(".", ","))
                             End If

@@ -232,8 +232,8 @@ Namespace P010
             Directory.CreateDirectory(Path.GetDirectoryName(sXml))
             Dim sItem As String = "<det nItem=""{0}""><prod><cProd>{1}</cProd><cEAN>{2}</cEAN><xProd>{3}</xProd><NCM>30049099</NCM><CFOP>5405</CFOP><uCom>UN</uCom>" &
                 "<qCom>2.0000</qCom><vUnCom>5.00</vUnCom><vProd>10.00</vProd><indRegra>A</indRegra><vDesc>0.50</vDesc><vItem>9.50</vItem></prod>" &
-                "<imposto><ICMS><ICMS00><Orig>0</Orig><CST>00</CST><pICMS>18.00</pICMS></ICMS00></ICMS><PIS><PISAliq><CST>01</CST><pPIS>0.0165</pPIS></PISAliq></PIS>" &
-                "<COFINS><COFINSAliq><CST>01</CST><pCOFINS>0.0760</pCOFINS></COFINSAliq></COFINS></imposto></det>"
+                "<imposto><ICMS><ICMS00><Orig>0</Orig><CST>00</CST><pICMS>18.00</pICMS></ICMS00></ICMS><PIS><PISOutr><CST>99</CST><vBC>9.50</vBC><pPIS>0.0165</pPIS></PISOutr></PIS>" &
+                "<COFINS><COFINSOutr><CST>99</CST><vBC>9.50</vBC><pCOFINS>0.0760</pCOFINS></COFINSOutr></COFINS></imposto></det>"
             File.WriteAllText(sXml, "<CFe><infCFe Id=""" & Chave & """><ide><nCFe>000123</nCFe></ide>" &
                               String.Format(sItem, 1, "101", "7891000100103", "DIPIRONA 500MG") & String.Format(sItem, 2, "102", "", "PARACETAMOL 750MG") & "</infCFe></CFe>")
             Dim oSat As Task(Of String()) = Nothing
@@ -272,8 +272,8 @@ Namespace P010
             End Using
 
             Dim aPedido As String() = oSat.Result
-            ' The chosen item: its code the EAN, the receipt's ICMS, and the value it had.
-            Assert.StartsWith("10|1|T1800|0.0000|0.000|D$|0.50|7891000100103|30049099|5405|UN|DIPIRONA 500MG||0|000|0|01|", aPedido(2))
+            ' The chosen item: its code the EAN, the receipt's ICMS, PIS and COFINS rates (not their bases), and the value it had.
+            Assert.StartsWith("10|1|T1800|0.0000|0.000|D$|0.50|7891000100103|30049099|5405|UN|DIPIRONA 500MG||0|000|0|99|1.00|99|7.00|", aPedido(2))
             Assert.EndsWith("|9.50|", aPedido(2))
             Assert.StartsWith("12|", aPedido(3))
             Assert.Equal("14|01|9.50|", aPedido(4))
