@@ -166,9 +166,9 @@ namespace Cobranca
                         // the same number and date is overwritten.
                         System.IO.File.Delete(sArquivo);
 
-                        // StreamWriter writes UTF-8 by default. Non-ASCII characters in names or
-                        // addresses take more than one byte, which shifts the byte columns.
-                        using (StreamWriter outputFile = new StreamWriter(sArquivo))
+                        // Written in the system's ANSI code page, one byte a character, so accented
+                        // names and addresses keep the bank's fixed columns.
+                        using (StreamWriter outputFile = new StreamWriter(sArquivo, false, Encoding.Default))
                             outputFile.Write(sbRemessaTXT.ToString());
 
                         bRetorno = true;

@@ -162,6 +162,8 @@ namespace Tests.P011
         public void RemessaCnab240DoBancoDoBrasil()
         {
             Conta("001", "BANCO DO BRASIL");
+            // An accented address takes one byte a letter, as the bank's fixed columns count them.
+            Pasta.Executar(oBanco.Conexao, "UPDATE TB_CLIENTE SET NOME_LOGRADOURO = 'PRAÇA DAS FLORES' WHERE COD_CLIENTE = 'C11'");
             string sArquivo = null;
             // F4 first: the account's agreement number, saved by F12 in its settings.
             var aConvenio = new[]
@@ -184,7 +186,7 @@ namespace Tests.P011
 
             // Sequence 1, billing date 20/03: R + bank + MMDD + sequence.
             Assert.Equal(Path.Combine("REMESSA", "R001032001.REM"), sArquivo);
-            string[] aLinhas = File.ReadAllText(Path.Combine(oPasta.Caminho, "REMESSA", "R001032001.REM")).Split('\n');
+            string[] aLinhas = File.ReadAllText(Path.Combine(oPasta.Caminho, "REMESSA", "R001032001.REM"), System.Text.Encoding.GetEncoding("ISO-8859-1")).Split('\n');
             // File header, lot header, P/Q/R per title, lot trailer, file trailer: 240 columns each.
             Assert.Equal(10, aLinhas.Length);
             Assert.All(aLinhas, s => Assert.Equal(240, s.Length));
@@ -204,7 +206,7 @@ namespace Tests.P011
             Assert.Equal("Q", sQ.Substring(13, 1));
             Assert.Equal("1" + "000012345678909", sQ.Substring(17, 16));
             Assert.Equal("MARIA DA SILVA", sQ.Substring(33, 40).Trim());
-            Assert.Equal("RUA DAS FLORES,45", sQ.Substring(73, 40).Trim());
+            Assert.Equal("PRAÇA DAS FLORES,45", sQ.Substring(73, 40).Trim());
             Assert.Equal("01310100SAO PAULO      SP", sQ.Substring(128, 25));
             Assert.Equal("R", aLinhas[4].Substring(13, 1));
             Assert.Equal("000000000008000", aLinhas[5].Substring(85, 15));
