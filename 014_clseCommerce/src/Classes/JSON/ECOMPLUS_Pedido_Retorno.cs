@@ -216,15 +216,11 @@ namespace clseCommerce.Classes.JSON
 
             public bool own_hand { get; set; }
 
-            /// <summary>
-            /// Own_hand_price and receipt_price are int while the other prices are float, so a
-            /// fractional value in the reply can fail to deserialize into these two.
-            /// </summary>
-            public int own_hand_price { get; set; }
+            public float own_hand_price { get; set; }
 
             public bool receipt { get; set; }
 
-            public int receipt_price { get; set; }
+            public float receipt_price { get; set; }
 
             public float total_price { get; set; }
 
