@@ -30,10 +30,7 @@ namespace Nexus.JSON
             /// present before an order is saved.
             /// </summary>
             public Faturamento[] faturamento { get; set; }
-            /// <summary>
-            /// Declared int, so a freight total with cents cannot be read into this field.
-            /// </summary>
-            public int total_frete { get; set; }
+            public float total_frete { get; set; }
             public int vendedor_id { get; set; }
             public float total_pedido { get; set; }
             public int integracao_id { get; set; }
