@@ -163,9 +163,10 @@ Partial Public Class FormCpa011
                 Call Valor(Nothing, oTexto, True, iCasasVlr)
                 ProdutoNotaDataGridView.Rows(iRow).Cells(iCol).Value = Convert.ToDecimal(oTexto.Text)
             ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.TRIBUTADO Then
-                ' sSubs is a ";"-separated value whose field 1 is a row index; the pending change
-                ' runs at most once because bSubs and sSubs are cleared first.
-                If bSubs AndAlso sSubs <> String.Empty AndAlso ProdutoNotaDataGridView.CurrentCell.RowIndex = objSTR.RetString(sSubs, ";", 1) AndAlso ProdutoNotaDataGridView.Rows(objSTR.RetString(sSubs, ";", 1)).Cells("TRIBUTADO").Value <> objSTR.RetString(sSubs, ";", 1) Then
+                ' sSubs is a ";"-separated value whose field 1 is a row index and field 2 the taxation
+                ' before the edit; the pending change runs at most once because bSubs and sSubs are
+                ' cleared first.
+                If bSubs AndAlso sSubs <> String.Empty AndAlso ProdutoNotaDataGridView.CurrentCell.RowIndex = objSTR.RetString(sSubs, ";", 1) AndAlso ProdutoNotaDataGridView.Rows(objSTR.RetString(sSubs, ";", 1)).Cells("TRIBUTADO").Value <> objSTR.RetString(sSubs, ";", 2) Then
                     bSubs = False
                     sSubs = String.Empty
                     Application.DoEvents()
@@ -186,6 +187,10 @@ Partial Public Class FormCpa011
                             ProdutoNotaDataGridView.Rows(ProdutoNotaDataGridView.CurrentCell.RowIndex).Cells("SUBSTITUICAO").Value = dImp
                         End If
                     End If
+                ElseIf bSubs AndAlso ProdutoNotaDataGridView.CurrentCell.RowIndex = objSTR.RetString(sSubs, ";", 1) Then
+                    ' Left as it was: nothing is recalculated, and the next edit records its own row.
+                    bSubs = False
+                    sSubs = String.Empty
                 End If
             ElseIf ProdutoNotaDataGridView.Enabled AndAlso ProdutoNotaDataGridView.CurrentCell.ColumnIndex = Coluns.CFOP AndAlso ProdutoNotaDataGridView.CurrentRow.Cells(ProdutoNotaDataGridView.CurrentCell.ColumnIndex).Selected Then
                 ' bGridCfop marks a CFOP edit; a match with another row of the same product lets

@@ -253,6 +253,52 @@ Namespace P024
         End Sub
 
         ''' <summary>
+        ''' On the Nota tab of a finished order (F8 opens its items), substitution chosen in the taxation
+        ''' box of an item that has it already keeps the item's values; chosen for a taxed item, it
+        ''' clears the ICMS and takes the unit cost.
+        ''' </summary>
+        <Fact>
+        Public Sub TributacaoDaNotaRecalculadaSoQuandoMuda()
+            Dim aLinhas As Decimal() = Nothing
+            Try
+                Abrir({"71|2401|2400001:3,2400002:2"},
+                      Auxiliares.Script.Alimenta_Tributacao() & "UPDATE TB_PEDIDO SET STATUS_PEDIDO = 'F' WHERE COD_LOJA = @LOJA AND NRO_PEDIDO = '71' " &
+                      "DELETE FROM TB_NOTA WHERE COD_LOJA = @LOJA DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA " &
+                      "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, COD_TRIBUTACAO, PER_TRIBUTACAO, VLR_ICMS, VLR_SUBSTITUICAO) " &
+                      "VALUES (@LOJA, '2400001', '7101', 'R', '20240316 10:00:00', 1, 3, 5, 15, 'F', 0, 0, 1.35), (@LOJA, '2400002', '7101', 'R', '20240316 10:00:00', 2, 2, 2.5, 5, 'T', 18, 0.9, 0) " &
+                      "INSERT INTO TB_NOTA (COD_LOJA, IDE_PEDIDO, FLAG_RELACIONA, COD_RELACIONA, NRO_NOTA, NRO_CNPJ, DTA_HRA_NOTA, DTA_EMISSAO, VLR_NOTA) " &
+                      "SELECT COD_LOJA, IDE_PEDIDO, 'F', COD_RELACIONA, '7101', '', '20240316 10:00:00', '20240315', 20 FROM TB_PEDIDO WHERE COD_LOJA = @LOJA AND NRO_PEDIDO = '71' " &
+                      "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA = '00024' DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = '00024' " &
+                      "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG, MASTER) VALUES ('00024', 'COMPRADOR', 'A', 'N') " &
+                      "INSERT INTO TB_ACESSOS (COD_USUARIO_SISTEMA, ID_MODULO, COD_LOJA, DTA_ULT_ALTERACAO) VALUES ('00024', 463, @LOJA, GETDATE())",
+                      Lista("71", Keys.Enter),
+                      New Roteiro.Passo With {
+                      .Quando = Function(f) TypeOf f Is CpaMan001.FormCpa011 AndAlso Roteiro.Controle(Of DataGridView)(f, "ProdutoNotaDataGridView").Rows.Count > 0,
+                      .Faz = Sub(f)
+                                 Roteiro.Controle(Of TabControl)(f, "CpaTabControl").SelectedIndex = 1
+                                 Roteiro.Tecla(f, Keys.F8)
+                                 Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "ProdutoNotaDataGridView")
+                                 For Each oLinha As DataGridViewRow In oGrade.Rows
+                                     oGrade.CurrentCell = oLinha.Cells("TRIBUTADO")
+                                     oGrade.BeginEdit(True)
+                                     CType(oGrade.EditingControl, ComboBox).SelectedItem = "SUBSTITUIÇÃO - FONTE"
+                                     oGrade.CurrentCell = oLinha.Cells("CFOP")
+                                 Next
+                                 aLinhas = oGrade.Rows.Cast(Of DataGridViewRow).SelectMany(Function(r) {CDec(r.Cells("ICMS").Value), CDec(r.Cells("SUBSTITUICAO").Value)}).ToArray
+                                 Roteiro.Tecla(f, Keys.F8)
+                                 Roteiro.Tecla(f, Keys.F9)
+                             End Sub},
+                      Roteiro.Aviso("Cancela Operação?", "Yes"),
+                      Sair())
+            Finally
+                Using oProg As New Programa(oBanco, Loja)
+                    oProg.Executar("DELETE FROM TB_NOTA WHERE COD_LOJA = @LOJA DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA", "@LOJA", Loja)
+                End Using
+            End Try
+            Assert.Equal({0D, 1.35D, 0D, 2.5D}, aLinhas)
+        End Sub
+
+        ''' <summary>
         ''' The order's text file (FormManure's ARQUIVO TEXTO) previewed in ReportPedido.rdlc, as the
         ''' store's setting asks, then e-mailed to the supplier through the mail server the store names
         ''' (stubs/Smtp, which keeps what it receives), the message typed as plain text.
