@@ -342,11 +342,12 @@ Public Class FormRegInventario
 
                 End If
                 _strProd.dVlrCmp = .Cells("VALOR_MES").Value
-                _strProd.dVlrCst = .Cells("PMU_MES").Value
+                _strProd.dVlrCst = .Cells(sCampo).Value
                 With _strProd
-                    ' NCP values stock at purchase price (VALOR_MES) and NCT at average cost
-                    ' (PMU_MES). Any other type leaves dVlrPrd and dVlrEst at zero, so the product
-                    ' still gets a table row but adds nothing to the tax totals.
+                    ' NCP values stock at purchase price (VALOR_MES) and NCT at the cost in sCampo
+                    ' (PMU_MES, or VALOR_MES with the sale-value setting). Any other type leaves
+                    ' dVlrPrd and dVlrEst at zero, so the product still gets a table row but adds
+                    ' nothing to the tax totals.
                     If _sTipoRel = "NCP" Then
                         .dVlrPrd = .dVlrCmp
                     ElseIf _sTipoRel = "NCT" Then

@@ -214,6 +214,32 @@ Namespace P039
             Assert.Contains(Outro, sRelatorio)
         End Sub
 
+        ''' <summary>With the "Registro com Valor Venda" setting on, the cost register values the stock at the month's value (VALOR_MES), not at the average cost.</summary>
+        <Fact>
+        Public Sub RegistroDeCustoComValorVendaUsaOValorDoMes()
+            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE COD_LOJA = '0001' AND DSC_CHAVE = 'REGISTRO COM VALOR VENDA' " &
+                          "INSERT INTO TB_CONFIGURACAO (COD_LOJA, DSC_SECAO, DSC_CHAVE, FLG_TIPO, COD_USUARIO_SISTEMA, DSC_VALOR, COD_TERMINAL) VALUES ('0001', 'ESTOQUE', 'REGISTRO COM VALOR VENDA', 1, 'ADMIN', 'S', '')")
+            Dim sTotal As String = Nothing
+            Try
+                Abrir(Selecao().Concat({Lista(5),
+                      P043.Passos.Em(Of FormMesAno)(Sub(f)
+                                                        P043.Passos.Controle(Of Control)(f, "DataMaskedTextBox").Text = "04/2024"
+                                                        P043.Passos.Tecla(f, Keys.F12)
+                                                    End Sub),
+                      P043.Passos.Em(Of FormCat002)(Sub(f) P043.Passos.Tecla(f, Keys.F12)),
+                      P043.Passos.Em(Of FormRegInventario)(Sub(f)
+                                                               sTotal = P043.Passos.Controle(Of Control)(f, "VlrTotalLabel").Text
+                                                               P043.Passos.Tecla(f, Keys.F9)
+                                                           End Sub),
+                      P043.Passos.Em(Of FormCat001.FormCat001)(Sub(f) f.DialogResult = DialogResult.Cancel)}).ToArray)
+            Finally
+                oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE COD_LOJA = '0001' AND DSC_CHAVE = 'REGISTRO COM VALOR VENDA'")
+            End Try
+
+            ' 10 at 2,00 and 5 at 3,00; the average cost is 0.
+            Assert.Equal("35,00", sTotal)
+        End Sub
+
         ''' <summary>The count screen opened from the menu (automatic, not manual) on catalogue 1, page sPagina.</summary>
         Private Shared Function Pagina(ByVal sPagina As String) As Func(Of Form, Boolean)()
             Return {Escolhe("Inventário"),
