@@ -94,6 +94,7 @@ Public Class FormTermo
                         MessageBox.Show(Me, "Não Foi Possível Carregar os Dados da Loja " & _sCodloja & "." & ControlChars.NewLine & _
                                "Por Favor Entre em Contato Com Seu Suporte", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
+                        F7Button.Enabled = True
                         Exit Sub
 
                     End If

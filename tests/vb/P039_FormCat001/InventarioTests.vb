@@ -284,7 +284,7 @@ Namespace P039
             Assert.Equal(10D, Estoque(Produto))
         End Sub
 
-        ''' <summary>The term (Registro → F7 → Termo): it asks for each field before the report, then shows the store's data.</summary>
+        ''' <summary>The term (Registro → F7 → Termo): it asks for each field before the report, and for the store's data, then shows them.</summary>
         <Fact>
         Public Sub TermoPedeOsCamposEMostraOsDadosDaLoja()
             oLoja.Executa("UPDATE TB_EMPRESAS SET DSC_RAZAO_SOCIAL = 'DROGARIA CENTRO LTDA', NRO_CNPJ = '11222333000181', DSC_MUNICIPIO = 'CAMPINAS' WHERE COD_LOJA = '0001'")
@@ -303,6 +303,14 @@ Namespace P039
                                                                                    ({"ContadorTextBox", "JOSE"}), ({"CrcTextBox", "SP123"})}
                                                        P043.Passos.Controle(Of Control)(f, aCampo(0)).Text = aCampo(1)
                                                    Next
+                                                   oLoja.Executa("UPDATE TB_EMPRESAS SET COD_LOJA = '0009' WHERE COD_LOJA = '0001'")
+                                                   P043.Passos.Tecla(f, Keys.F7)
+                                               End Sub),
+                  P043.Passos.Responde("Não Foi Possível Carregar os Dados da Loja 0001." & vbCrLf & "Por Favor Entre em Contato Com Seu Suporte", "OK"),
+                  P043.Passos.Em(Of FormTermo)(Sub(f)
+                                                   ' With the store's data found again, F7 goes on to the report.
+                                                   oLoja.Executa("UPDATE TB_EMPRESAS SET COD_LOJA = '0001' WHERE COD_LOJA = '0009'")
+                                                   Assert.True(P043.Passos.Controle(Of Button)(f, "F7Button").Enabled)
                                                    P043.Passos.Tecla(f, Keys.F7)
                                                End Sub),
                   P043.Passos.Em(Of FormReportViewer)(Sub(f)
