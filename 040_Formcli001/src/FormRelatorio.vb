@@ -115,7 +115,7 @@ Public Class FormRelatorio
                     Param(0) = New ReportParameter("DtInicial", _oData.SToC(_sDtInicial))
                     Param(1) = New ReportParameter("DtFinal", _oData.SToC(_sDtFinal))
                     Param(2) = New ReportParameter("DtGeracao", _oData.SToCT(_sDtGeracao))
-                    Param(3) = New ReportParameter("iCasasQtd", _oData.SToCT(_sDtGeracao))
+                    Param(3) = New ReportParameter("iCasasQtd", CStr(iCasasQtd))
                     GeraRel("Formcli001.ReportProdCliente.rdlc", "DataSet1", _dtRelat, Param)
             End Select
         Catch ex As Exception
