@@ -283,6 +283,15 @@ Partial Public Class FormCpa011
             MessageBox.Show(myException.Message, "Erro ProdutoNotaDataGridView_CellBeginEdit", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         End Try
     End Sub
+    Private Sub ProdutoNotaDataGridView_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles ProdutoNotaDataGridView.EditingControlShowing
+        Try
+            ' Mono opens the taxation box of a list-bound column on its first (empty) item instead
+            ' of the cell's value, which leaving the cell would then keep.
+            If TypeOf e.Control Is ComboBox Then CType(e.Control, ComboBox).SelectedItem = ProdutoNotaDataGridView.CurrentCell.Value
+        Catch myException As Exception
+            MessageBox.Show(myException.Message, "Erro ProdutoNotaDataGridView_EditingControlShowing", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+        End Try
+    End Sub
     Private Sub ProdutoNotaDataGridView_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ProdutoNotaDataGridView.KeyPress
         Try
             If e.KeyChar = ChrW(Keys.Enter) Then

@@ -253,13 +253,15 @@ Namespace P024
         End Sub
 
         ''' <summary>
-        ''' On the Nota tab of a finished order (F8 opens its items), substitution chosen in the taxation
-        ''' box of an item that has it already keeps the item's values; chosen for a taxed item, it
-        ''' clears the ICMS and takes the unit cost.
+        ''' On the Nota tab of a finished order (F8 opens its items), the taxation box opened and left
+        ''' with no choice keeps the item's taxation; substitution chosen there for an item that has it
+        ''' already keeps the item's values, and chosen for a taxed item, it clears the ICMS and takes
+        ''' the unit cost.
         ''' </summary>
         <Fact>
         Public Sub TributacaoDaNotaRecalculadaSoQuandoMuda()
             Dim aLinhas As Decimal() = Nothing
+            Dim sTributado As String = Nothing
             Try
                 Abrir({"71|2401|2400001:3,2400002:2"},
                       Auxiliares.Script.Alimenta_Tributacao() & "UPDATE TB_PEDIDO SET STATUS_PEDIDO = 'F' WHERE COD_LOJA = @LOJA AND NRO_PEDIDO = '71' " &
@@ -278,6 +280,11 @@ Namespace P024
                                  Roteiro.Controle(Of TabControl)(f, "CpaTabControl").SelectedIndex = 1
                                  Roteiro.Tecla(f, Keys.F8)
                                  Dim oGrade As DataGridView = Roteiro.Controle(Of DataGridView)(f, "ProdutoNotaDataGridView")
+                                 ' The box opened and left with no choice keeps the taxation.
+                                 oGrade.CurrentCell = oGrade.Rows(1).Cells("TRIBUTADO")
+                                 oGrade.BeginEdit(True)
+                                 oGrade.CurrentCell = oGrade.Rows(1).Cells("CFOP")
+                                 sTributado = CStr(oGrade.Rows(1).Cells("TRIBUTADO").Value)
                                  For Each oLinha As DataGridViewRow In oGrade.Rows
                                      oGrade.CurrentCell = oLinha.Cells("TRIBUTADO")
                                      oGrade.BeginEdit(True)
@@ -296,6 +303,7 @@ Namespace P024
                 End Using
             End Try
             Assert.Equal({0D, 1.35D, 0D, 2.5D}, aLinhas)
+            Assert.Equal("TRIBUTADO", sTributado)
         End Sub
 
         ''' <summary>
