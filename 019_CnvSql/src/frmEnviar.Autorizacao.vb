@@ -143,27 +143,27 @@ Partial Public Class frmEnviar
                         If sAutori2.ToUpper.Substring(91, 1) = "S" Or bTotal = True Then .Rows.Add({"511"})
                     End If
 
-                        ' Parent codes are added once both strings are read, whether or not
-                        ' sAutori2 is empty, because groups 301, 302, 304 and 309 include codes that
-                        ' only sAutori2 adds.
-                        ' Column names in a Select filter resolve without regard to case, so
-                        ' "modulo" finds the Modulo column. Each parent is checked once, so it
-                        ' appears at most once.
-                        If oTable.Select("modulo in ('320','321','322','323','324','325','326','327',600)").Length > 0 Then .Rows.Add({"300"})
-                        If oTable.Select("modulo in ('340','341','342','343','344','345','346','347','348','349','350','351','352','353','354','355','356')").Length > 0 Then .Rows.Add({"301"})
-                        If oTable.Select("modulo in ('360','361','362','363','364','365','366','367','368','369','370')").Length > 0 Then .Rows.Add({"302"})
-                        If oTable.Select("modulo in ('380','381','382','383','384','385','386','387','388','389','390')").Length > 0 Then .Rows.Add({"303"})
-                        If oTable.Select("modulo in ('400','401','402','403','404','405','406','407','408','409','410','411','412','614','615')").Length > 0 Then .Rows.Add({"304"})
-                        ' Group 305 lists 616, 617 and 601 alongside the 420 block. As a result,
-                        ' its list does not follow the numeric order of the other groups.
-                        If oTable.Select("modulo in ('616','617','601','420','421','422','423','424','425','426')").Length > 0 Then .Rows.Add({"305"})
-                        If oTable.Select("modulo in ('440')").Length > 0 Then .Rows.Add({"306"})
-                        If oTable.Select("modulo in ('460','461','462','463','464','465','466','467','611')").Length > 0 Then .Rows.Add({"307"})
-                        If oTable.Select("modulo in ('480','481','482','483','484','485','486','487','488','490','491')").Length > 0 Then .Rows.Add({"308"})
-                        If oTable.Select("modulo in ('500','501','502','503','504','505','506','507','508','509','510','511')").Length > 0 Then .Rows.Add({"309"})
-                        If oTable.Select("modulo in ('520')").Length > 0 Then .Rows.Add({"310"})
-                        If oTable.Select("modulo in ('540','541','542')").Length > 0 Then .Rows.Add({"311"})
-                        If oTable.Select("modulo in ('560','561','562','563','564','565','566','567','568','569')").Length > 0 Then .Rows.Add({"312"})
+                    ' Parent codes are added once both strings are read, whether or not
+                    ' sAutori2 is empty, because groups 301, 302, 304 and 309 include codes that
+                    ' only sAutori2 adds.
+                    ' Column names in a Select filter resolve without regard to case, so
+                    ' "modulo" finds the Modulo column. Each parent is checked once, so it
+                    ' appears at most once.
+                    If oTable.Select("modulo in ('320','321','322','323','324','325','326','327',600)").Length > 0 Then .Rows.Add({"300"})
+                    If oTable.Select("modulo in ('340','341','342','343','344','345','346','347','348','349','350','351','352','353','354','355','356')").Length > 0 Then .Rows.Add({"301"})
+                    If oTable.Select("modulo in ('360','361','362','363','364','365','366','367','368','369','370')").Length > 0 Then .Rows.Add({"302"})
+                    If oTable.Select("modulo in ('380','381','382','383','384','385','386','387','388','389','390')").Length > 0 Then .Rows.Add({"303"})
+                    If oTable.Select("modulo in ('400','401','402','403','404','405','406','407','408','409','410','411','412','614','615')").Length > 0 Then .Rows.Add({"304"})
+                    ' Group 305 lists 616, 617 and 601 alongside the 420 block. As a result,
+                    ' its list does not follow the numeric order of the other groups.
+                    If oTable.Select("modulo in ('616','617','601','420','421','422','423','424','425','426')").Length > 0 Then .Rows.Add({"305"})
+                    If oTable.Select("modulo in ('440')").Length > 0 Then .Rows.Add({"306"})
+                    If oTable.Select("modulo in ('460','461','462','463','464','465','466','467','611')").Length > 0 Then .Rows.Add({"307"})
+                    If oTable.Select("modulo in ('480','481','482','483','484','485','486','487','488','490','491')").Length > 0 Then .Rows.Add({"308"})
+                    If oTable.Select("modulo in ('500','501','502','503','504','505','506','507','508','509','510','511')").Length > 0 Then .Rows.Add({"309"})
+                    If oTable.Select("modulo in ('520')").Length > 0 Then .Rows.Add({"310"})
+                    If oTable.Select("modulo in ('540','541','542')").Length > 0 Then .Rows.Add({"311"})
+                    If oTable.Select("modulo in ('560','561','562','563','564','565','566','567','568','569')").Length > 0 Then .Rows.Add({"312"})
                 Else
                     ' On the full-access path, parent codes come before their children. On the
                     ' flag path they come after, so the row order differs between the two paths.
