@@ -183,7 +183,7 @@ Public Class ClassFarmaciasAPP
         ' Marks are written only after PostDados returns True, so a failed post leaves the items
         ' unmarked and the next run sends them again. The mark key must equal the key UP_Compras
         ' checks in ControlarINI.
-        If oClassFarmaciasAPPAPI.PostDados(sJson) Then
+        If oClassFarmaciasAPPAPI.PostDados(sJson, oEnvio_dados_compras.cnpj) Then
           For Each oLinha In oEnvio_dados_compras.dados
             objINI.VarInis(sSecao & " " & sData, oLinha.id_compra, "O", FileINIInt, "W")
           Next
@@ -208,7 +208,7 @@ Public Class ClassFarmaciasAPP
       If sJson <> String.Empty Then
         ' Marks only after a successful post, under IdControleWelsarel, which must match the
         ' status-prefixed key checked in UP_ContasPagar.
-        If oClassFarmaciasAPPAPI.PostDados(sJson) Then
+        If oClassFarmaciasAPPAPI.PostDados(sJson, oEnvio_dados_contaspagar.cnpj) Then
           For Each oLinha In oEnvio_dados_contaspagar.dados
             objINI.VarInis(sSecao & " " & sData, oLinha.IdControleWelsarel, "O", FileINIInt, "W")
           Next
@@ -232,7 +232,7 @@ Public Class ClassFarmaciasAPP
       If sJson <> String.Empty Then
         ' Marks only after a successful post, under cod_barra, which holds the same cod_produto
         ' checked in UP_Estoque.
-        If oClassFarmaciasAPPAPI.PostDados(sJson) Then
+        If oClassFarmaciasAPPAPI.PostDados(sJson, oEnvio_dados_estoque.cnpj) Then
           For Each oLinha In oEnvio_dados_estoque.dados
             objINI.VarInis(sSecao & " " & sDtFatat, oLinha.cod_barra, "O", FileINIInt, "W")
           Next
@@ -256,7 +256,7 @@ Public Class ClassFarmaciasAPP
       If sJson <> String.Empty Then
         ' Marks only after a successful post, under id_vendas, which is the same sIdControle
         ' checked in UP_Vendas.
-        If oClassFarmaciasAPPAPI.PostDados(sJson) Then
+        If oClassFarmaciasAPPAPI.PostDados(sJson, oEnvio_dados_venda.cnpj) Then
           For Each oLinha In oEnvio_dados_venda.dados
             objINI.VarInis(sSecao & " " & sData, oLinha.id_vendas, "O", FileINIInt, "W")
           Next

@@ -92,7 +92,7 @@ Public Class ClassFarmaciasAPPAPI
 		Return oRetorno
 	End Function
 
-	Private Function ComunicarRestSharp(ByVal oenumFuncoes As enumFuncoes, ByVal sDadosEnvio As String) As ClassRetornoHTTP
+	Private Function ComunicarRestSharp(ByVal oenumFuncoes As enumFuncoes, ByVal sDadosEnvio As String, ByVal sCNPJ As String) As ClassRetornoHTTP
 		Dim oRetorno As New ClassRetornoHTTP
 		Dim readResponse As IO.StreamReader = Nothing
 
@@ -110,7 +110,7 @@ Public Class ClassFarmaciasAPPAPI
 			System.Net.ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
 			sFuncao = clsEnum.ToDescriptionFromEnum(clsEnum.ToEnumFromString(Of enumMetodos)(oenumFuncoes.ToString))
-			sFuncao = Publicas.objSTR.RetString(sFuncao, " ", 2).Trim()
+			sFuncao = Publicas.objSTR.RetString(sFuncao, " ", 2).Trim().Replace("{cnpj}", sCNPJ)
 
 			Dim objHTTPReq As New RestSharp.RestRequest(RestSharp.Method.POST)
 
@@ -159,14 +159,14 @@ Public Class ClassFarmaciasAPPAPI
 		Return oRetorno
 	End Function
 
-	Public Function PostDados(ByVal sJSON As String) As Boolean
+	Public Function PostDados(ByVal sJSON As String, ByVal sCNPJ As String) As Boolean
 		Dim bRetorno As Boolean
 		Dim oRetornoAPI As ClassRespostaFarmaciasAPP.RetornoAPI
 		Dim oRetornoHTTP As ClassRetornoHTTP
 
 		bRetorno = False
 
-		oRetornoHTTP = Me.ComunicarRestSharp(enumFuncoes.Pedido, sJSON)
+		oRetornoHTTP = Me.ComunicarRestSharp(enumFuncoes.Pedido, sJSON, sCNPJ)
 
 		If Not oRetornoHTTP Is Nothing Then
 
