@@ -867,12 +867,12 @@ Public Class ClassMarka
 
     ''' <summary>
     ''' Search options for MontaBuscaConsumidor. In a new value every String is Nothing and every
-    ''' Integer is 0, and those zeros are sent as they are.
+    ''' number is 0, and those zeros are sent as they are.
     ''' </summary>
     Public Structure BUSCACONSUMIDOR
         Dim sFase As String
-        Dim iCPF As Integer
-        Dim iCNPJ As Integer
+        Dim iCPF As Long
+        Dim iCNPJ As Long
         Dim iCartao As Integer
         Dim sEmail As String
         Dim sTelefone As String
@@ -892,8 +892,8 @@ Public Class ClassMarka
         Dim sFase As String
         Dim sNome As String
         Dim sCartao As String
-        Dim iCPF As Integer
-        Dim iCNPJ As Integer
+        Dim iCPF As Long
+        Dim iCNPJ As Long
         Dim sRG As String
         Dim sNomePortado As String
         Dim sGrupo As String
@@ -976,7 +976,7 @@ Public Class ClassMarka
         Dim dQuantidade As Decimal
         Dim sFase As String
         Dim sCartao As String
-        Dim iCPF As Integer
+        Dim iCPF As Long
         Dim dValor As Decimal
     End Structure
 
