@@ -941,7 +941,7 @@ Public Class ClassMarka
         Dim dValorBruto As Decimal
         Dim dDescontoValor As Decimal
         Dim dValorLiquido As Decimal
-        Dim iEan As Integer
+        Dim iEan As Long
         Dim dEstoque As Decimal
         Dim sPontuar As String
         Dim iCanalVendas As Integer
