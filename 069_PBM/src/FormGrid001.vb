@@ -36,7 +36,7 @@ Public Class FormGrid001
             If e.RowIndex >= 0 AndAlso
                e.ColumnIndex >= 0 Then '--> Click em um row selecionado
 
-                Me.Text = "Pagto Cred ID: " & Me.dgvGrupos.Rows(e.RowIndex).Cells("PAGAMENTO_CRED_ID").Value.ToString
+                Me.Text = "Autoriz: " & Me.dgvGrupos.Rows(e.RowIndex).Cells("AUTOR_NUM").Value.ToString
             End If
         End If
     End Sub

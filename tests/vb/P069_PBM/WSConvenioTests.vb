@@ -272,8 +272,11 @@ Namespace P069
                 End Function,
                 Function(f)
                     If Not TypeOf f Is FormGrid001 Then Return False
-                    Dim oLinha As DataGridViewRow = P043.Passos.Controle(Of DataGridView)(f, "dgvGrupos").Rows(0)
-                    lsCelulas.AddRange({CStr(oLinha.Cells("AUTOR_NUM").Value), CStr(oLinha.Cells("VALOR").Value)})
+                    Dim dgv = P043.Passos.Controle(Of DataGridView)(f, "dgvGrupos")
+                    lsCelulas.AddRange({CStr(dgv.Rows(0).Cells("AUTOR_NUM").Value), CStr(dgv.Rows(0).Cells("VALOR").Value)})
+                    ' A double-click on an authorisation shows its number in the title.
+                    f.GetType().GetMethod("dgvGrupos_CellMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {dgv, New DataGridViewCellMouseEventArgs(1, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))})
+                    lsCelulas.Add(f.Text)
                     P043.Passos.Clica(f, "F9Button")
                     Return True
                 End Function,
@@ -282,7 +285,7 @@ Namespace P069
                     P043.Passos.Clica(f, "F9Button")
                     Return True
                 End Function)
-            Assert.Equal({"16,00", strAut.sNroAutorizacao, "16,00"}, lsCelulas)
+            Assert.Equal({"16,00", strAut.sNroAutorizacao, "16,00", "Autoriz: " & strAut.sNroAutorizacao}, lsCelulas)
         End Sub
 
         <Fact>
