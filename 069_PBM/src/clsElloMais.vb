@@ -688,7 +688,7 @@ Public Class clsElloMais
                     sStatus = "-502"
                     sMsg = "Erro Lendo JSON (Carregando)"
 
-                    If TypeOf objeto Is clsINICIAR_VENDA_COMPLETO_RET Then
+                    If TypeOf objeto Is clsINICIAR_VENDA_COMPLETO_RET.Rootobject Then
 
                         ' For iniciar_venda_completo the status and message sit under transacao.
                         If String.IsNullOrEmpty(objeto.transacao.status) Then
