@@ -61,7 +61,7 @@ Partial Public Class FormEvteVik
                 sURL = objAUX._sURL
             End If
 
-            If sURL.IndexOf("http://") < 0 Then
+            If sURL.IndexOf("http://") < 0 AndAlso sURL.IndexOf("https://") < 0 Then
                 sURL = "http://" & sURL
             End If
 

@@ -40,6 +40,26 @@ Namespace P060
             Assert.Equal(aUrl.Select(Function(u) Arquivo(u.Replace("\", "/"))), File.ReadAllLines(sLista).OrderBy(Function(s) s))
         End Sub
 
+        ''' <summary>A portal address that already names the secure scheme is opened as it is, with no second scheme before it.</summary>
+        <Fact>
+        Public Sub EnderecoSeguroAbreSemOutroPrefixo()
+            Dim sLista As String = Arquivo("urls.txt")
+            Dim sScript As String = Arquivo("https://127.0.0.1/portal/Login.aspx?id_empresa= 77&id_MODULO=F")
+            Directory.CreateDirectory(Path.GetDirectoryName(sScript))
+            File.WriteAllText(sScript, "#!/bin/sh" & vbLf & "printf '%s\n' ""$0"" >> '" & sLista & "'" & vbLf)
+            Using oChmod As Process = Process.Start("chmod", "-R 755 " & Arquivo("https:"))
+                oChmod.WaitForExit()
+            End Using
+            Executa(EvteVik.LandeZaOn.GravaConfig("0001", "WEB", "URL", "5", "", "https://127.0.0.1/portal", Usuario) &
+                    EvteVik.LandeZaOn.GravaConfig("0001", "WEB", "EMPRESA", "5", "", "77", Usuario))
+            Try
+                Abrir(Liberado(), Botao("FinanceiroButton"), Function(oTopo) File.Exists(sLista), Sair())
+            Finally
+                Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'WEB'")
+            End Try
+            Assert.Equal({sScript}, File.ReadAllLines(sLista))
+        End Sub
+
     End Class
 
 End Namespace
