@@ -311,7 +311,7 @@ Partial Class FormSistema
         'Label370
         '
         Me.Label370.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label370.Location = New System.Drawing.Point(256, 233)
+        Me.Label370.Location = New System.Drawing.Point(256, 253)
         Me.Label370.Name = "Label370"
         Me.Label370.Size = New System.Drawing.Size(34, 17)
         Me.Label370.TabIndex = 71
@@ -320,7 +320,7 @@ Partial Class FormSistema
         '
         'DeliveryTextBox
         '
-        Me.DeliveryTextBox.Location = New System.Drawing.Point(187, 231)
+        Me.DeliveryTextBox.Location = New System.Drawing.Point(187, 251)
         Me.DeliveryTextBox.MaxLength = 200
         Me.DeliveryTextBox.Name = "DeliveryTextBox"
         Me.DeliveryTextBox.Size = New System.Drawing.Size(50, 21)
@@ -329,7 +329,7 @@ Partial Class FormSistema
         'Label371
         '
         Me.Label371.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label371.Location = New System.Drawing.Point(10, 231)
+        Me.Label371.Location = New System.Drawing.Point(10, 251)
         Me.Label371.Name = "Label371"
         Me.Label371.Size = New System.Drawing.Size(160, 17)
         Me.Label371.TabIndex = 70
@@ -378,7 +378,7 @@ Partial Class FormSistema
         '
         'DiretorioEntTextBox
         '
-        Me.DiretorioEntTextBox.Location = New System.Drawing.Point(187, 208)
+        Me.DiretorioEntTextBox.Location = New System.Drawing.Point(187, 229)
         Me.DiretorioEntTextBox.MaxLength = 200
         Me.DiretorioEntTextBox.Name = "DiretorioEntTextBox"
         Me.DiretorioEntTextBox.Size = New System.Drawing.Size(183, 21)
@@ -387,7 +387,7 @@ Partial Class FormSistema
         'Label313
         '
         Me.Label313.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label313.Location = New System.Drawing.Point(10, 208)
+        Me.Label313.Location = New System.Drawing.Point(10, 229)
         Me.Label313.Name = "Label313"
         Me.Label313.Size = New System.Drawing.Size(172, 17)
         Me.Label313.TabIndex = 6
@@ -396,7 +396,7 @@ Partial Class FormSistema
         '
         'DiretorioPedTextBox
         '
-        Me.DiretorioPedTextBox.Location = New System.Drawing.Point(187, 185)
+        Me.DiretorioPedTextBox.Location = New System.Drawing.Point(187, 207)
         Me.DiretorioPedTextBox.MaxLength = 200
         Me.DiretorioPedTextBox.Name = "DiretorioPedTextBox"
         Me.DiretorioPedTextBox.Size = New System.Drawing.Size(183, 21)
@@ -405,7 +405,7 @@ Partial Class FormSistema
         'Label312
         '
         Me.Label312.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label312.Location = New System.Drawing.Point(14, 187)
+        Me.Label312.Location = New System.Drawing.Point(14, 209)
         Me.Label312.Name = "Label312"
         Me.Label312.Size = New System.Drawing.Size(172, 17)
         Me.Label312.TabIndex = 3
@@ -414,7 +414,7 @@ Partial Class FormSistema
         '
         'SenhaimshealtTextBox
         '
-        Me.SenhaimshealtTextBox.Location = New System.Drawing.Point(187, 301)
+        Me.SenhaimshealtTextBox.Location = New System.Drawing.Point(187, 317)
         Me.SenhaimshealtTextBox.MaxLength = 200
         Me.SenhaimshealtTextBox.Name = "SenhaimshealtTextBox"
         Me.SenhaimshealtTextBox.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
@@ -424,7 +424,7 @@ Partial Class FormSistema
         'Label303
         '
         Me.Label303.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label303.Location = New System.Drawing.Point(10, 303)
+        Me.Label303.Location = New System.Drawing.Point(10, 319)
         Me.Label303.Name = "Label303"
         Me.Label303.Size = New System.Drawing.Size(172, 17)
         Me.Label303.TabIndex = 18
@@ -433,7 +433,7 @@ Partial Class FormSistema
         '
         'UsuarioimshealtTextBox
         '
-        Me.UsuarioimshealtTextBox.Location = New System.Drawing.Point(187, 277)
+        Me.UsuarioimshealtTextBox.Location = New System.Drawing.Point(187, 295)
         Me.UsuarioimshealtTextBox.MaxLength = 200
         Me.UsuarioimshealtTextBox.Name = "UsuarioimshealtTextBox"
         Me.UsuarioimshealtTextBox.Size = New System.Drawing.Size(183, 21)
@@ -442,7 +442,7 @@ Partial Class FormSistema
         'Label302
         '
         Me.Label302.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label302.Location = New System.Drawing.Point(10, 279)
+        Me.Label302.Location = New System.Drawing.Point(10, 297)
         Me.Label302.Name = "Label302"
         Me.Label302.Size = New System.Drawing.Size(172, 17)
         Me.Label302.TabIndex = 13
@@ -451,7 +451,7 @@ Partial Class FormSistema
         '
         'ftpimshealtTextBox
         '
-        Me.ftpimshealtTextBox.Location = New System.Drawing.Point(82, 254)
+        Me.ftpimshealtTextBox.Location = New System.Drawing.Point(82, 273)
         Me.ftpimshealtTextBox.MaxLength = 200
         Me.ftpimshealtTextBox.Name = "ftpimshealtTextBox"
         Me.ftpimshealtTextBox.Size = New System.Drawing.Size(288, 21)
@@ -460,7 +460,7 @@ Partial Class FormSistema
         'Label301
         '
         Me.Label301.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label301.Location = New System.Drawing.Point(10, 255)
+        Me.Label301.Location = New System.Drawing.Point(10, 274)
         Me.Label301.Name = "Label301"
         Me.Label301.Size = New System.Drawing.Size(55, 17)
         Me.Label301.TabIndex = 11

@@ -65,6 +65,27 @@ Namespace P060
             Assert.Equal({"N"}, SistemaOnline.Mostra("ProdutoQuantidadeTextBox"))
         End Sub
 
+        ''' <summary>The orders folder (tab Empresa 4) clicked where it is drawn, typed and saved: the orders folder holds it, not the stock folder.</summary>
+        <Fact>
+        Public Sub DiretorioPedidosClicadoEGravado()
+            oLoja.Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'IMSHEALTH'")
+            Durante(Function() New EvteVik.FormSistema().ShowDialog(),
+                    New Passo With {.Quando = Function(f) TypeOf f Is EvteVik.FormSistema AndAlso Mostrada(f) AndAlso Controle(Of Button)(f, "F12Button").Enabled,
+                                    .Faz = Sub(f)
+                                               Dim oAba As TabPage = Controle(Of TabPage)(f, "Apotheke3")
+                                               CType(oAba.Parent, TabControl).SelectedTab = oAba
+                                               Teclado.Clica(Controle(Of TextBox)(f, "DiretorioPedTextBox"), Controle(Of TextBox)(f, "DiretorioPedTextBox").ClientRectangle)
+                                               Teclado.Digita(f, "PEDIDOS")
+                                               Teclado.Tecla(f, "F12")
+                                           End Sub},
+                    Aviso("Deseja Gravar as Alterações?", "Yes"),
+                    New Passo With {.Quando = Function(f) TypeOf f Is EvteVik.FormSistema AndAlso Controle(Of Button)(f, "F12Button").Enabled,
+                                    .Faz = Sub(f) Teclado.Tecla(f, "F9")})
+            With oLoja.Ler("SELECT DSC_CHAVE, DSC_VALOR FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'IMSHEALTH'")
+                Assert.Equal({"Diretorio Arquivo Pedido PEDIDOS"}, .Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & " " & r(1).ToString).ToArray)
+            End With
+        End Sub
+
     End Class
 
 End Namespace
