@@ -688,13 +688,12 @@ Public Class FormRelatorio
                                     If arrayDia.Length > 0 Then
                                         For j As Integer = 0 To arrayDia.Count - 1
                                             ' Running net per store: each day's BRUTO - DESCONTO -
-                                            ' DEVOLUCAO is added to dTmp, and then dLiquido adds
-                                            ' the whole of dTmp. Two days netting 100 and 50 make
-                                            ' dTmp 100 and then 150, and add 100 + 150 = 250 to
-                                            ' dLiquido. After the loop, dTmp holds the store's net
-                                            ' for the period, which is 150 here.
+                                            ' DEVOLUCAO is added to dTmp and to dLiquido. Two days
+                                            ' netting 100 and 50 make dTmp 100 and then 150, and add
+                                            ' 100 + 50 = 150 to dLiquido. After the loop, dTmp holds
+                                            ' the store's net for the period, which is 150 here.
                                             dTmp += (arrayDia(j).Item("BRUTO") - arrayDia(j).Item("DESCONTO")) - arrayDia(j).Item("DEVOLUCAO")
-                                            dLiquido += dTmp
+                                            dLiquido += (arrayDia(j).Item("BRUTO") - arrayDia(j).Item("DESCONTO")) - arrayDia(j).Item("DEVOLUCAO")
                                             dBruto += arrayDia(j).Item("BRUTO")
                                             dDesc += arrayDia(j).Item("DESCONTO")
                                             dDevol += arrayDia(j).Item("DEVOLUCAO")
