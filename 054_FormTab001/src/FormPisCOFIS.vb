@@ -499,12 +499,20 @@ Public Class FormPisCOFIS
             VerTabela = False
             With _oComando.Parameters
                 Select Case _sTipo
+                    ' For "C" and "P", the code is in use when a fiscal operation refers to it with
+                    ' the flag on screen.
                     Case "C"
-                        _oComando.CommandText = StringConexao.TBCofins(Trim(CodigoTextBox.Text), String.Empty)
+                        _oComando.CommandText = " SELECT TOP 1 COD_COFINS FROM TB_OPERACAO_FISCAL WHERE COD_COFINS = @CODCOFINS AND FLG_COFINS = @FLAGCOFINS "
                         sTabela = "TB_COFINS"
+                        .Clear()
+                        .AddWithValue("@CODCOFINS", Trim(CodigoTextBox.Text))
+                        .AddWithValue("@FLAGCOFINS", IIf(SaidaRadioButton.Checked, "S", "E"))
                     Case "P"
-                        _oComando.CommandText = StringConexao.TBPis(Trim(CodigoTextBox.Text), String.Empty)
+                        _oComando.CommandText = " SELECT TOP 1 COD_PIS FROM TB_OPERACAO_FISCAL WHERE COD_PIS = @CODPIS AND FLG_PIS = @FLAGPIS "
                         sTabela = "TB_PIS"
+                        .Clear()
+                        .AddWithValue("@CODPIS", Trim(CodigoTextBox.Text))
+                        .AddWithValue("@FLAGPIS", IIf(SaidaRadioButton.Checked, "S", "E"))
                     Case "R"
                         _oComando.CommandText = Comando.IcmsRelacionado(String.Empty, _sPerOrigem)
                         sTabela = "TB_ICMS_RELACIONADO"

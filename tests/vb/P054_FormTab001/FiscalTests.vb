@@ -200,6 +200,21 @@ Namespace P054
                   Sub(p) Assert.Equal("S", p.Executar("SELECT FLG_PRINCIPAL FROM TB_OPERACAO_FISCAL WHERE COD_LOJA = @LOJA", "@LOJA", sLoja).Rows(0)(0)))
         End Sub
 
+        ''' <summary>The COFINS screen as the operation's COFINS list opens it: F8 on a code that no fiscal operation uses deletes it.</summary>
+        <Fact>
+        Public Sub CofinsSemUsoExcluido()
+            Using oPrograma As New Programa(oBanco, sLoja)
+                oPrograma.Executar("INSERT INTO TB_COFINS (COD_COFINS, PER_COFINS, FLAG_COFINS, DTA_ULT_ALTERACAO) VALUES ('00', 0, 'E', GETDATE())")
+                Using oForm As New FormPisCOFIS With {._bF4 = True, ._sTipo = "C", ._sFlag = "E"}
+                    Roteiro.Durante(Function() oForm.ShowDialog(),
+                                    Roteiro.Na(Of FormPisCOFIS)(Sub(f) Roteiro.Tecla(f, Keys.F8)),
+                                    Roteiro.Aviso("Registro Deletado com Sucesso"),
+                                    Roteiro.Na(Of FormPisCOFIS)(Sub(f) f.DialogResult = DialogResult.Cancel))
+                End Using
+                Assert.Equal(0, oPrograma.Executar("SELECT COD_COFINS FROM TB_COFINS WHERE COD_COFINS = '00'").Rows.Count)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
