@@ -50,17 +50,21 @@ Public Class FormKit001
 
     ''' <summary>
     ''' Deletes every marked row from every store in _arrLoja in one batch, then logs the change and
-    ''' reloads the grid from the database.
+    ''' reloads the grid from the database, keeping the unmarked rows not saved yet.
     ''' </summary>
     Private Sub F8Button_Click(sender As Object, e As EventArgs) Handles F8Button.Click
         Dim dta As New DataTable
         Dim sBuffer As String = String.Empty
+        Dim arrNovos As New ArrayList
         Try
             If F8Button.Enabled Then
                 F8Button.Select()
                 F8Button.Enabled = False
                 _oComando.CommandText = String.Empty
                 For i As Integer = 0 To ProdDataGridView.RowCount - 1
+                    If Not ProdDataGridView.Rows(i).Cells("MarcaR").Value AndAlso Not VerTabela(Trim(ProdDataGridView.Rows(i).Cells("codigo").Value), True) Then
+                        arrNovos.Add(New Object() {ProdDataGridView.Rows(i).Cells("CODIGO").Value, ProdDataGridView.Rows(i).Cells("DESCRICAO").Value, ProdDataGridView.Rows(i).Cells("QTD").Value, ProdDataGridView.Rows(i).Cells("VALOR").Value})
+                    End If
                     If ProdDataGridView.Rows(i).Cells("MarcaR").Value Then
                         For J As Integer = 0 To _arrLoja.Count - 1
                             ' SQL Server ignores trailing blanks in string equality, so the space
@@ -78,6 +82,9 @@ Public Class FormKit001
                 Else
                     If sBuffer <> String.Empty Then GravaOcor(sBuffer)
                     Inicio()
+                    For Each oNovo As Object() In arrNovos
+                        ProdDataGridView.Rows.Add(oNovo)
+                    Next
                 End If
                 F8Button.Enabled = True
             End If

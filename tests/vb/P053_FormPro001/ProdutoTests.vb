@@ -230,6 +230,40 @@ Namespace P053
                   End Sub)
         End Sub
 
+        ''' <summary>A component added and not saved yet stays in the kit while a saved one is marked (F5) and deleted (F8); F12 then saves it.</summary>
+        <Fact>
+        Public Sub KitExcluiMarcadoEGuardaONovo()
+            Dim sCodigo As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            Dim sComponente As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            Dim sSalvo As String = "53" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+            sLoja = "K" & Guid.NewGuid.ToString("N").Substring(0, 3).ToUpper
+            bAtivacao = False
+            Abrir(Entrada.Concat({
+                      Tela(Sub(f) Roteiro.Controle(Of CheckBox)(f, "KitCheckBox").Checked = True),
+                      Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                      New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormPro001.FormKit001 AndAlso Roteiro.Mostrada(f),
+                                              .Faz = Sub(f)
+                                                         Teclado.Digita(f, "SABONETE L")
+                                                         Teclado.Tecla(f, "Return")
+                                                         Teclado.Digita(f, "2")
+                                                         Teclado.Envia(f, "Return", "F5", "F8", "F12")
+                                                     End Sub},
+                      Roteiro.Aviso("Confirma Alterações ?", "Yes"),
+                      Tela(Sub(f) f.Close())}).ToArray,
+                  Sub(oPrograma)
+                      Dim dt As DataTable = oPrograma.Executar("SELECT COD_PRODUTO FROM TB_KIT WHERE COD_KIT = @PROD AND COD_LOJA = @LOJA", "@PROD", sCodigo, "@LOJA", sLoja)
+                      Assert.Equal({sComponente}, dt.Rows.Cast(Of DataRow).Select(Function(r) r("COD_PRODUTO").ToString.Trim).ToArray)
+                  End Sub,
+                  Sub(oPrograma)
+                      For Each aProduto In {({sCodigo, "CREME TESTE"}), ({sComponente, "SABONETE LIQUIDO"}), ({sSalvo, "ESPONJA TESTE"})}
+                          oPrograma.Executar("INSERT INTO TB_PRODUTO_BASICO (COD_PRODUTO, DSC_PRODUTO, DSC_TECNICO, COD_LINHA_PRODUTO) VALUES (@PROD, @DSC, @DSC, '53')", "@PROD", aProduto(0), "@DSC", aProduto(1))
+                          oPrograma.Executar("INSERT INTO TB_PRODUTO_ESTOQUE (COD_LOJA, COD_PRODUTO, VALOR_COMPRA, PER_MARGEM, VALOR_VENDA, QTA_EMBALAGEM, FLG_MARGEM, STATUS_PRODUTO) " &
+                                             "VALUES (@LOJA, @PROD, 10, 50, 15, 1, 'S', 'A')", "@LOJA", sLoja, "@PROD", aProduto(0))
+                      Next
+                      oPrograma.Executar("INSERT INTO TB_KIT (COD_KIT, COD_PRODUTO, QTA_PEDIDO, COD_LOJA, DTA_ULT_ALTERACAO) VALUES (@PROD, @COMP, 1, @LOJA, GETDATE())", "@PROD", sCodigo, "@COMP", sSalvo, "@LOJA", sLoja)
+                  End Sub)
+        End Sub
+
         ''' <summary>
         ''' F7 opens the report list (FormImprime): the price row chosen with the arrows and Enter typed through the display
         ''' start the price report, which lists the store's product with its prices.
