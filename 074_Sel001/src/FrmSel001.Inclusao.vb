@@ -43,7 +43,7 @@ Partial Public Class FrmSel001
                             F8Button.Enabled = True
                             Return
                         End If
-                        oSelecionado.iDiasNVda = Convert.ToInt32(DiasNVdaTextBox.Text)
+                        oSalvando.iDiasNVda = Convert.ToInt32(DiasNVdaTextBox.Text)
                     End If
                 End If
 
@@ -57,7 +57,7 @@ Partial Public Class FrmSel001
                             F8Button.Enabled = True
                             Return
                         End If
-                        oSelecionado.iDiasNCpa = Convert.ToInt32(DiasCpaTextBox.Text)
+                        oSalvando.iDiasNCpa = Convert.ToInt32(DiasCpaTextBox.Text)
                     End If
                 End If
 

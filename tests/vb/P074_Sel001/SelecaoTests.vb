@@ -133,6 +133,21 @@ Namespace P074
             Assert.Equal("90", oForm.dtSel.Rows(0).Item("NRO_DIASCPA"))
         End Sub
 
+        ''' <summary>F8 under type T keeps the days without sales and without purchases in the row it adds.</summary>
+        <Fact>
+        Public Sub F8GuardaOsDiasSemVendaNaLinha()
+            Dim oForm = Abrir("T", "1",
+                              Tela(Sub(f)
+                                       Texto(f, "DescricaodeTextBox", "A")
+                                       Texto(f, "DiasNVdaTextBox", "60")
+                                       Texto(f, "DiasCpaTextBox", "90")
+                                       Roteiro.Tecla(f, Keys.F8)
+                                       Roteiro.Tecla(f, Keys.F9)
+                                   End Sub))
+            Assert.Equal("60", oForm.dtSel.Rows(0).Item("NRO_DIASVDA"))
+            Assert.Equal("90", oForm.dtSel.Rows(0).Item("NRO_DIASCPA"))
+        End Sub
+
         ''' <summary>A sales period for type A asks, as the field is left, which benefit programmes count: none ticked is refused, the ticked ones join with ";" in the row confirmed. Mono validates every field again as the screen closes, so the period asks once more.</summary>
         <Fact>
         Public Sub VendasPorPbmGuardaOsProgramasMarcados()
