@@ -126,7 +126,9 @@ namespace SqlServerStandIn
                     case SelectScalarExpression se:
                         {
                             var x = Expr(se.Expression, sc);
-                            string name = se.ColumnName?.Value ?? (se.Expression is ColumnReferenceExpression cr && cr.MultiPartIdentifier != null ? cr.MultiPartIdentifier.Identifiers.Last().Value : "");
+                            var ne = se.Expression;
+                            while (ne is ParenthesisExpression pe) ne = pe.Expression;
+                            string name = se.ColumnName?.Value ?? (ne is ColumnReferenceExpression cr && cr.MultiPartIdentifier != null ? cr.MultiPartIdentifier.Identifiers.Last().Value : "");
                             items.Add(x.S + (name != "" ? " AS " + Q(name) : ""));
                             cols.Add(new OutCol(name, x.T));
                             break;
