@@ -15,14 +15,16 @@ Partial Public Class Comandos_ICMS_IPI
         sCodLoja = Replace(sCodLoja, "'", "''")
         sCodPix = Replace(sCodPix, "'", "''")
 
-        ' Methods 3 and 6 take the bank code from the title; method 12 takes sCodPix. ISNULL keeps
+        ' Methods 3 and 6 take the bank code from the title of the same payment row; method 12
+        ' takes sCodPix. Each item counts for the share of the sale that the row's title (or, with
+        ' no title, the payment itself) paid, out of all the sale's payments (PT). ISNULL keeps
         ' NOT IN from dropping items with no status. Dates must have no time part, so the range
         ' covers whole days.
         sSQL = " SELECT " & vbCrLf & _
                          " '1601' AS REG_1601, " & vbCrLf & _
                          " 'V'+ CASE WHEN P.COD_MEIO_PAGAMENTO IN ('3','6') THEN T.COD_BANCO ELSE '" & sCodPix & "' END  AS  COD_PART_IP,  " & vbCrLf & _
                          " 'V'+ CASE WHEN P.COD_MEIO_PAGAMENTO IN ('3','6') THEN T.COD_BANCO ELSE '" & sCodPix & "' END  AS  COD_PART_IT,  " & vbCrLf & _
-                         " SUM(ISNULL(IM.QTD_PEDIDO, 0) * ISNULL(IM.VLR_ITEM, 0)) As TOT_VS, " & vbCrLf & _
+                         " SUM(ISNULL(IM.QTD_PEDIDO, 0) * ISNULL(IM.VLR_ITEM, 0) * ISNULL(T.VLR_TITULO, P.VLR_PAGAMENTO) / PT.VLR_TOTAL) As TOT_VS, " & vbCrLf & _
                          " 0 as TOT_ISS, " & vbCrLf & _
                          " 0 AS TOT_OUTROS " & vbCrLf & _
                          " FROM TB_ITENS_MOVIMENTACAO (NOLOCK) IM " & vbCrLf & _
@@ -39,10 +41,16 @@ Partial Public Class Comandos_ICMS_IPI
                          " P.COD_LOJA = VD.COD_LOJA AND " & vbCrLf & _
                          " P.DTA_HRA_MOVIMENTACAO = VD.DTA_HRA_VENDA And " & vbCrLf & _
                          " P.NRO_PAGAMENTO = VD.NRO_VENDA " & vbCrLf & _
+                         " LEFT OUTER JOIN (SELECT COD_LOJA, DTA_HRA_MOVIMENTACAO, NRO_PAGAMENTO, SUM(VLR_PAGAMENTO) AS VLR_TOTAL FROM TB_PAGAMENTOS (NOLOCK) " & vbCrLf & _
+                         " GROUP BY COD_LOJA, DTA_HRA_MOVIMENTACAO, NRO_PAGAMENTO) PT ON " & vbCrLf & _
+                         " PT.COD_LOJA = P.COD_LOJA AND " & vbCrLf & _
+                         " PT.DTA_HRA_MOVIMENTACAO = P.DTA_HRA_MOVIMENTACAO And " & vbCrLf & _
+                         " PT.NRO_PAGAMENTO = P.NRO_PAGAMENTO " & vbCrLf & _
                          " LEFT OUTER JOIN TB_TITULO_FINANCEIRO T (NOLOCK) On " & vbCrLf & _
                          " T.COD_LOJA = P.COD_LOJA AND " & vbCrLf & _
                          " T.NRO_PAGAMENTO = P.NRO_PAGAMENTO And " & vbCrLf & _
-                         " T.DTA_HRA_MOVIMENTACAO = P.DTA_HRA_MOVIMENTACAO " & vbCrLf & _
+                         " T.DTA_HRA_MOVIMENTACAO = P.DTA_HRA_MOVIMENTACAO AND " & vbCrLf & _
+                         " T.IDE_SEQFIS = P.IDE_SEQFIS " & vbCrLf & _
                          " LEFT OUTER JOIN TB_TERMINAL TE (NOLOCK) ON " & vbCrLf & _
                          " TE.COD_TERMINAL = VD.COD_TERMINAL AND " & vbCrLf & _
                          " TE.COD_LOJA = VD.COD_LOJA " & vbCrLf & _

@@ -356,7 +356,8 @@ Partial Public Class Comandos_ICMS_IPI
 
 
             ' Bank participants are added only when s1601 is exactly "S". Payment methods '3' and
-            ' '6' take the bank of the financial title. Method '12' uses sCodPix as the bank code.
+            ' '6' take the bank of the payment row's own financial title. Method '12' uses sCodPix
+            ' as the bank code.
             ' Bank columns fall back from B to BPIX, the row for sCodPix.
             If s1601 = "S" Then
                 ' The municipality comes from TB_MUNICIPIO by state and city name, then from
@@ -393,7 +394,8 @@ Partial Public Class Comandos_ICMS_IPI
                   " LEFT OUTER JOIN TB_TITULO_FINANCEIRO T (NOLOCK) On " & vbCrLf & _
                   " T.COD_LOJA = P.COD_LOJA AND " & vbCrLf & _
                   " T.NRO_PAGAMENTO = P.NRO_PAGAMENTO And " & vbCrLf & _
-                  " T.DTA_HRA_MOVIMENTACAO = P.DTA_HRA_MOVIMENTACAO " & vbCrLf & _
+                  " T.DTA_HRA_MOVIMENTACAO = P.DTA_HRA_MOVIMENTACAO AND " & vbCrLf & _
+                  " T.IDE_SEQFIS = P.IDE_SEQFIS " & vbCrLf & _
                   " LEFT OUTER JOIN TB_TERMINAL TE (NOLOCK) ON " & vbCrLf & _
                   " TE.COD_TERMINAL = VD.COD_TERMINAL AND " & vbCrLf & _
                   " TE.COD_LOJA = VD.COD_LOJA " & vbCrLf & _

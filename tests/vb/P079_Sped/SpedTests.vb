@@ -107,6 +107,43 @@ Namespace P079
         End Sub
 
         ''' <summary>
+        ''' Record 1601 on (SPED.INI): a sale of 100,00 paid 60,00 by card, whose title names the card's bank, and
+        ''' 40,00 by instant payment, whose bank SPED.INI names. Each bank is a participant (0150) under its own
+        ''' name, and 1601 gives each the part of the sale that it paid.
+        ''' </summary>
+        <Fact>
+        Public Sub IcmsIpiVendaPagaComCartaoEPix()
+            Using oLoja As New Escrituracao(oBanco)
+                Dim sCartao As String = oLoja.Fornecedor.Substring(0, 4)
+                Dim sPix As String = oLoja.Fornecedor.Substring(3, 4)
+                Dim dVenda As New Date(2026, 3, 10, 11, 0, 0)
+                File.WriteAllLines(Path.Combine(CurDir(), "SPED.INI"), {"[SPED]", "BANCO PIX=" & sPix, "1601=S"})
+                oLoja.Programa.Executar("INSERT INTO TB_BANCO (COD_BANCO, DSC_BANCO, STS_BANCO, FLG_TIPO, NRO_CGCPF) VALUES (@CARTAO, 'BANCO DO CARTAO', 'A', 'A', '33000167000101'), (@PIX, 'BANCO DO PIX', 'A', 'A', '00416968000101')",
+                                        "@CARTAO", sCartao, "@PIX", sPix)
+                oLoja.Programa.Executar("INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('900', @DATA, @LOJA, 'Q', 100)", "@DATA", dVenda, "@LOJA", oLoja.Loja)
+                oLoja.Programa.Executar("INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, DSC_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, COD_TRIBUTACAO, FLG_OPERACAO, QTD_EMBALAGEM) " &
+                                        "VALUES (@LOJA, @PROD, '900', 'V', @DATA, 1, 'DIPIRONA 500MG', 2, 50, 100, 'F', 'S', 1)", "@LOJA", oLoja.Loja, "@PROD", oLoja.Produto, "@DATA", dVenda)
+                oLoja.Programa.Executar("INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, COD_LOJA, DTA_HRA_MOVIMENTACAO, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO) VALUES ('900', @LOJA, @DATA, 1, 3, 60), ('900', @LOJA, @DATA, 2, 12, 40)",
+                                        "@LOJA", oLoja.Loja, "@DATA", dVenda)
+                oLoja.Programa.Executar("INSERT INTO TB_TITULO_FINANCEIRO (NRO_TITULO_FINANCEIRO, COD_RELACIONADO, COD_LOJA, DTA_TITULO_FINANCEIRO, NRO_PARCELA_ATUAL, NRO_PARCELA, VLR_TITULO, COD_BANCO, FLG_SERVICO, FLG_CTA, NRO_PAGAMENTO, DTA_HRA_MOVIMENTACAO, IDE_SEQFIS) " &
+                                        "VALUES ('900', '', @LOJA, @DATA, 1, 1, 60, @CARTAO, 'CA', 'R', '900', @DATA, 1)", "@LOJA", oLoja.Loja, "@DATA", dVenda, "@CARTAO", sCartao)
+                Roteiro.Durante(Function() Executa(Sub() Call New EFD_ICMS_IPI().Main(Nothing, String.Empty, False)),
+                                Escrituracao.Marco(),
+                                Roteiro.Aviso("Geração de SPED ICMS/IPI:", "Gerar"),
+                                Roteiro.Aviso("Geração de Inventário:", "Não"),
+                                Roteiro.Aviso("Arquivo Sped Gerado com Sucesso"))
+                Dim aLinhas As String() = oLoja.Linhas("SPED", "SPED.txt")
+                Dim a1601 = Escrituracao.Registros(aLinhas, "1601")
+                Assert.Equal({"V" & sCartao, "60,00"}, a1601.Single(Function(r) r(2) = "V" & sCartao).Skip(3).Take(2))
+                Assert.Equal({"V" & sPix, "40,00"}, a1601.Single(Function(r) r(2) = "V" & sPix).Skip(3).Take(2))
+                Dim a0150 = Escrituracao.Registros(aLinhas, "0150")
+                Assert.Equal("BANCO DO CARTAO", a0150.Single(Function(r) r(2) = "V" & sCartao)(3))
+                Assert.Equal("BANCO DO PIX", a0150.Single(Function(r) r(2) = "V" & sPix)(3))
+                Escrituracao.ConfereTotais(aLinhas)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' EFD-PIS/COFINS: the company (0140) and its establishment (C010) own the March note (C100)
         ''' and its item (C170); the counts close.
         ''' </summary>
