@@ -8,6 +8,7 @@ Partial Public Class Formimprime
     Inherits System.Windows.Forms.Form
 
     Public Sub RelGer206(ByRef slinha As String, ByRef sfile As FileStream, ByRef path As String, Optional ByVal DataDe As String = "", Optional ByVal DataAte As String = "")
+        Dim ods As New Auxiliares.Data
         Try
             Dim dtRel As New DataTable
             Dim dtLojas As New DataTable
@@ -16,7 +17,6 @@ Partial Public Class Formimprime
             Dim dtProdu As New DataTable
             Dim dtSoma As New DataTable
             Dim dsPedido As New DataSet
-            Dim ods As New Auxiliares.Data
             Dim dTotal As Decimal = 0
             Dim dValorPerdcao As Decimal = 0
             Dim dTotalJuros As Decimal = 0
@@ -31,8 +31,8 @@ Partial Public Class Formimprime
             Dim sTotal As New String(String.Empty)
             Dim sDtaPara As New String(String.Empty)
 
-            ' The culture is switched for the duration of the report and switched back before
-            ' leaving the Try.
+            ' The culture is switched for the duration of the report and switched back in the
+            ' Finally, on every way out.
             ods.CultureChange("A")
 
             oComando.Connection = GenericCommand.GenericConnection
@@ -207,8 +207,6 @@ Partial Public Class Formimprime
 
             End If
 
-            ods.CultureChange("V")
-
         Catch ex As Exception
             Try
                 If sfile IsNot Nothing Then
@@ -224,6 +222,7 @@ Partial Public Class Formimprime
             If sfile IsNot Nothing Then
                 sfile.Close()
             End If
+            ods.CultureChange("V")
         End Try
     End Sub
 
