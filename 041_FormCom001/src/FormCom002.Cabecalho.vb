@@ -73,7 +73,7 @@ Partial Public Class FormCom002
                             Case Cabecalho.RETIRADA : .sRETIRADA = Formata(drCab(i)("NUM_INICIO"), drCab(i)("NUM_FINAL"), drCab(i)("NUM_TAMANHO"),
                                   drCab(i)("FLAG_COMPLETAR"), drCab(i)("FLAG_ALINHAR"), drCab(i)("QTA_CASAS"),
                                   drCab(i)("FLAG_TIPO"), drCab(i)("FLAG_DECIMAL"), drCab(i)("DSC_DESCRICAO"), sLinha, "N")
-                            Case Cabecalho.ESTADUAL_INTERESTADUAL : .sTABELA = Formata(drCab(i)("NUM_INICIO"), drCab(i)("NUM_FINAL"), drCab(i)("NUM_TAMANHO"),
+                            Case Cabecalho.ESTADUAL_INTERESTADUAL : .sESTADUAL = Formata(drCab(i)("NUM_INICIO"), drCab(i)("NUM_FINAL"), drCab(i)("NUM_TAMANHO"),
                                   drCab(i)("FLAG_COMPLETAR"), drCab(i)("FLAG_ALINHAR"), drCab(i)("QTA_CASAS"),
                                   drCab(i)("FLAG_TIPO"), drCab(i)("FLAG_DECIMAL"), drCab(i)("DSC_DESCRICAO"), sLinha, "N")
                         End Select
