@@ -64,7 +64,7 @@ Partial Public Class FormCom002
                         oFile.Close()
                         If (Not (drFtp Is Nothing)) AndAlso (Not (drFtp("DSC_ARQUIVO_FTP").ToString = String.Empty)) _
                     AndAlso (Not (drFtp("DSC_USUARIO").ToString = String.Empty)) AndAlso (Not (drFtp("PWD_ARQUIVO_FTP").ToString = String.Empty)) Then
-                            bEnviar = FtpFile("A", drFtp("DSC_ARQUIVO_FTP"), drFtp("DSC_USUARIO"), drFtp("PWD_ARQUIVO_FTP"), sArq, drFtp("PWD_ARQUIVO_FTP").ToString = "S")
+                            bEnviar = FtpFile("A", drFtp("DSC_ARQUIVO_FTP"), drFtp("DSC_USUARIO"), drFtp("PWD_ARQUIVO_FTP"), sArq, drFtp("FLG_PASSIVE").ToString = "S")
                             If bEnviar Then MessageBox.Show(Me, "Pedido Enviado, Verifique Situação em Manutenção !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         ElseIf (MessageBox.Show("Não Existem Dados de FTP Cadastrados. Continua Mesmo Assim ?", "Atenção", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.No) Then
                             bEnviar = False

@@ -122,7 +122,7 @@ Partial Public Class FormCom002
                                 If Not FtpFile("B", dtFtp.Rows.Item(0).Item("DSC_ARQUIVO_FTP"), _
                                                 dtFtp.Rows.Item(0).Item("DSC_USUARIO"), _
                                                 dtFtp.Rows.Item(0).Item("PWD_ARQUIVO_FTP"), sPathArq, _
-                                                 dtFtp.Rows.Item(0).Item("PWD_ARQUIVO_FTP") = "S") Then
+                                                 dtFtp.Rows.Item(0).Item("FLG_PASSIVE") = "S") Then
 
                                     MessageBox.Show("Download do Arquivo " & System.IO.Path.GetFileName(sPathArq) & " Não Efetuado !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     Continue For
@@ -131,7 +131,7 @@ Partial Public Class FormCom002
                                         If Not FtpFile("C", dtFtp.Rows.Item(0).Item("DSC_ARQUIVO_FTP"), _
                                                     dtFtp.Rows.Item(0).Item("DSC_USUARIO"), _
                                                     dtFtp.Rows.Item(0).Item("PWD_ARQUIVO_FTP"), sPathArq, _
-                                                    dtFtp.Rows.Item(0).Item("PWD_ARQUIVO_FTP") = "S") Then
+                                                    dtFtp.Rows.Item(0).Item("FLG_PASSIVE") = "S") Then
                                             MessageBox.Show("Não Foi Possível deletar do Arquivo " & System.IO.Path.GetFileName(sPathArq) & " do FTP !", "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         End If
 

@@ -139,6 +139,66 @@ Namespace P041
                          Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(sSaida, "PEDIDO.TXT"))))
         End Sub
 
+        ''' <summary>
+        ''' The supplier's FTP is set for passive transfers (FLG_PASSIVE S): the order goes up in
+        ''' passive mode, the only one its server takes, and is marked transmitted.
+        ''' </summary>
+        <Fact>
+        Public Sub PedidoEnviadoPorFtpNoModoPassivoDoFornecedor()
+            Pedido()
+            Dim oServidor As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            oServidor.Start()
+            Dim sRecebido As String = Nothing
+            Dim oFtp As New Thread(Sub() sRecebido = FtpPassivo(oServidor)) With {.IsBackground = True}
+            oFtp.Start()
+            oLoja.Executa("UPDATE TB_ARQUIVO_FTP SET DSC_ARQUIVO_FTP = @HOST, DSC_USUARIO = 'loja', PWD_ARQUIVO_FTP = CONVERT(VARBINARY(50), CONVERT(VARCHAR(50), 'senha')), FLG_PASSIVE = 'S'",
+                          "@HOST", "127.0.0.1:" & CType(oServidor.LocalEndpoint, Net.IPEndPoint).Port)
+
+            Dim lAvisos = Comunicar(Nothing)
+            oFtp.Join(10000)
+            oServidor.Stop()
+
+            Assert.DoesNotContain("Erro FtpFile", lAvisos)
+            Assert.StartsWith("1" & "12345678000190" & "00000123", sRecebido)
+            Assert.Equal("T", oLoja.Ler("SELECT FLAG_PEDIDO FROM TB_PEDIDO WHERE NRO_PEDIDO = '123'").Rows(0)(0).ToString)
+        End Sub
+
+        ''' <summary>An FTP server on loopback for one upload that takes passive transfers only (PORT is refused); gives the file's text.</summary>
+        Private Shared Function FtpPassivo(ByVal oServidor As Net.Sockets.TcpListener) As String
+            Dim sRecebido As String = Nothing
+            Dim oDados As Net.Sockets.TcpListener = Nothing
+            Using oCliente = oServidor.AcceptTcpClient(), oLeitor As New StreamReader(oCliente.GetStream), oEscritor As New StreamWriter(oCliente.GetStream) With {.AutoFlush = True, .NewLine = vbCrLf}
+                oEscritor.WriteLine("220 pronto")
+                Do
+                    Dim sLinha As String = oLeitor.ReadLine()
+                    If sLinha Is Nothing Then Exit Do
+                    Select Case sLinha.Split(" "c)(0).ToUpper
+                        Case "USER" : oEscritor.WriteLine("331 senha")
+                        Case "PASS" : oEscritor.WriteLine("230 entrou")
+                        Case "PWD" : oEscritor.WriteLine("257 ""/""")
+                        Case "PORT", "EPRT", "EPSV" : oEscritor.WriteLine("500 somente passivo")
+                        Case "PASV"
+                            oDados = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+                            oDados.Start()
+                            Dim iPorta As Integer = CType(oDados.LocalEndpoint, Net.IPEndPoint).Port
+                            oEscritor.WriteLine("227 Passivo (127,0,0,1," & (iPorta \ 256) & "," & (iPorta Mod 256) & ")")
+                        Case "STOR"
+                            oEscritor.WriteLine("150 envie")
+                            Using oConexao = oDados.AcceptTcpClient(), oArquivo As New StreamReader(oConexao.GetStream, Text.Encoding.Default)
+                                sRecebido = oArquivo.ReadToEnd()
+                            End Using
+                            oDados.Stop()
+                            oEscritor.WriteLine("226 recebido")
+                        Case "QUIT"
+                            oEscritor.WriteLine("221 fim")
+                            Exit Do
+                        Case Else : oEscritor.WriteLine("200 ok")
+                    End Select
+                Loop
+            End Using
+            Return sRecebido
+        End Function
+
         <Fact>
         Public Sub QuantidadeRepetidaNoProdutoERodapeSemCabecalho()
             Pedido()
