@@ -193,8 +193,8 @@ Partial Public Class FormSped001
                 .AddWithValue("@NROMODELO", ModeloTextBox.Text.Trim)
                 .AddWithValue("@UFNOTA", UFComboBox.Text.Trim)
                 ' Rows(0) needs at least one product row and an IDENOTA column. After
-                ' Limpatela(True) the grid has neither, so this throws, the handler below shows
-                ' it, and the parameter collection is left half filled.
+                ' Limpatela(True) the grid has neither, so this throws, and the handler below shows
+                ' it and rethrows it.
                 .AddWithValue("@IDENOTA", ProdutoNotaDataGridView.Rows(0).Cells("IDENOTA").Value)
                 .AddWithValue("@QTAITENS", Convert.ToDecimal(QtdeLabel.Text.Trim))
                 .AddWithValue("@CODUSUARIO", Almevik.ProPublicas.sUser)
@@ -224,9 +224,10 @@ Partial Public Class FormSped001
             End With
 
         Catch ex As Exception
-            ' Errors are only shown, not rethrown, so the caller cannot tell that the parameters
-            ' are incomplete. The caption uses _sProc.
+            ' Errors are shown here and then rethrown, so the caller runs no save with the parameters
+            ' half filled. The caption uses _sProc.
             MessageBox.Show(Me, ex.Message, "Erro " & _sProc, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Throw
         End Try
 
     End Sub
