@@ -352,7 +352,7 @@ Partial Public Class CommandSql
             ' affected row count. The new COD_CLIENTE is MAX + 1 over the codes that ISNUMERIC
             ' accepts, or 1 when there are none. The name goes into both NOME_FANTASIA and
             ' RAZAO_SOCIAL. The flags, type, status, SENHA and FLAG_GERA_COD_DEPENDENTE are fixed
-            ' values, and DTA_INCLUSAO takes the server clock.
+            ' values, and DTA_INCLUSAO takes the server clock. TB_CLIENTE has no column for sEmail.
             strRetorno = " IF NOT EXISTS(SELECT NOME_FANTASIA FROM TB_CLIENTE WHERE CNPJ_CPF = '" & Replace(sCpf, "'", "''") & "') " & vbNewLine & _
             " BEGIN " & vbNewLine & _
             " INSERT INTO TB_CLIENTE ( " & vbNewLine & _
@@ -365,6 +365,8 @@ Partial Public Class CommandSql
             "                        BAIRRO, " & vbNewLine & _
             "                        MUNICIPIO, " & vbNewLine & _
             "                        NRO_CEP, " & vbNewLine & _
+            "                        UF, " & vbNewLine & _
+            "                        NRO_FONE, " & vbNewLine & _
             "                        DTA_INCLUSAO, " & vbNewLine & _
             "                        FLAG_LIMITE_CREDITO, " & vbNewLine & _
             "                        FLAG_VALOR_CORRIGIDO, " & vbNewLine & _
@@ -384,6 +386,8 @@ Partial Public Class CommandSql
             "                        '" & Replace(sBairro, "'", "''") & "', " & vbNewLine & _
             "                        '" & Replace(sCidade, "'", "''") & "', " & vbNewLine & _
             "                        '" & Replace(sCep, "'", "''") & "', " & vbNewLine & _
+            "                        '" & Replace(sEstado, "'", "''") & "', " & vbNewLine & _
+            "                        '" & Replace(sFone, "'", "''") & "', " & vbNewLine & _
             "                        GETDATE(), " & vbNewLine & _
             "                        'N', " & vbNewLine & _
             "                        'N', " & vbNewLine & _
