@@ -65,9 +65,17 @@ Namespace P005
                                               "CREATE TABLE TB_VENDAS (COD_CAIXA VARCHAR(5))", "INSERT INTO TB_VENDAS (COD_CAIXA) VALUES ('1')"}
                     Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand(sTexto, oCn), False))
                 Next
-                For Each sTexto As String In {Script.Inicial, Script.ScriptGeral(False)}
-                    Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand(sTexto, oCn), True, False, False, True))
-                Next
+                ' The scripts are built as at a first start, with no company row read (Script.Reducao takes the UF default
+                ' from it), whatever an earlier test left there.
+                Dim drEmpresa As DataRow = Publicas.drEmpresa
+                Publicas.drEmpresa = Nothing
+                Try
+                    For Each sTexto As String In {Script.Inicial, Script.ScriptGeral(False)}
+                        Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand(sTexto, oCn), True, False, False, True))
+                    Next
+                Finally
+                    Publicas.drEmpresa = drEmpresa
+                End Try
                 Assert.Equal(3, Contar(oCn, "SELECT COUNT(*) FROM SYS.OBJECTS WHERE NAME IN ('TB_DADOS_ECF_PK', 'TB_OPERACAO_FISCAL_PK', 'TB_VENDAS_PK')"))
                 Assert.Equal(1, Contar(oCn, "SELECT COUNT(*) FROM TB_OPERACAO_FISCAL WHERE IDE_CFOP = 0 AND DSC_OPERACAO = 'VENDA'"))
             End Using
