@@ -626,7 +626,9 @@ Partial Public Module Publicas
                                             End If
 
                                             If MaisDeUm = True Then
-                                                kj = j + 1
+                                                ' Sums the discounts of row j and of the following
+                                                ' rows of the same dependent.
+                                                kj = j
 
                                                 While kj <= dtInfo.Rows.Count - 1 AndAlso dtInfo.Rows(j).Item("cod_dependente") = dtInfo.Rows(kj).Item("cod_dependente")
                                                     If TipoIdent = "I" AndAlso dtInfo.Rows(j).Item("NRO_CRM") <> dtInfo.Rows(kj).Item("NRO_CRM") Then
@@ -638,7 +640,7 @@ Partial Public Module Publicas
                                                         VlrDesc = New Decimal
                                                     End If
 
-                                                    myReg.ds_Conteudo = CStr(Decimal.Parse(myReg.ds_Conteudo.ToString) - Decimal.Parse(CStr(VlrDesc)))
+                                                    myReg.ds_Conteudo = CStr(Decimal.Parse(myReg.ds_Conteudo.ToString) + Decimal.Parse(CStr(VlrDesc)))
                                                     kj = kj + 1
                                                 End While
                                                 myReg.ds_Conteudo = objAUX.FormatDec(myReg.ds_Conteudo.Replace(",", "."), 2, True)

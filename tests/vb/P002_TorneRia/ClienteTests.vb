@@ -26,7 +26,7 @@ Namespace P002
             Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
             oLoja.Executa(Auxiliares.Script.Alimenta_MeioPagto)
             oLoja.Executa("DELETE FROM TB_CLI_OBS DELETE FROM TB_TITULO_FINANCEIRO DELETE FROM TB_PAGAMENTOS DELETE FROM TB_DADOS_VENDAS DELETE FROM TB_VENDAS " &
-                          "DELETE FROM TB_CONSUMIDOR_SEC DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = @C " &
+                          "DELETE FROM TB_CONSUMIDOR_SEC DELETE FROM TB_CONSUMIDOR_PRINC WHERE COD_CLIENTE = @C DELETE FROM TB_CLIENTE WHERE COD_CLIENTE = @C " &
                           "DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO IN ('RELATORIOS-EXTERNO', 'EXTRATO') " &
                           "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA IN ('V1', 'V2') DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA IN ('V1', 'V2') " &
                           "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG, MASTER, LIM_DESC_DIGITADO) VALUES ('V1', 'VERA', 'A', 'N', 10) " &
@@ -264,6 +264,28 @@ Namespace P002
             Assert.True(bGerou)
             ' The footer's total of the open sales goes as the database holds it, with four decimals.
             Assert.Equal({"00025,00  10042024", "00005,00  12042024", "025,0000"}, File.ReadAllText(sArquivo).Split({vbCrLf}, StringSplitOptions.None))
+
+            ' TOTALIZA gives one line per dependent: sale 000013 of 10,00 joins dependent 01, and its discount
+            ' of 1,00 and the 2,00 of sale 000010 make the line's discount.
+            oLoja.Executa("DELETE FROM TB_ITENS_MOVIMENTACAO WHERE NRO_MOVIMENTACAO IN ('000010', '000013') " &
+                          "INSERT INTO TB_CONSUMIDOR_PRINC (COD_CLIENTE, COD_CONSUMIDOR) VALUES (@C, '1') " &
+                          "INSERT INTO TB_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, VLR_VENDA) VALUES ('000013', '20240414 10:00:00', '0001', 'A', 10) " &
+                          "INSERT INTO TB_DADOS_VENDAS (NRO_VENDA, DTA_HRA_VENDA, COD_LOJA, STS_VENDA, FLG_DADOS_VENDAS, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('000013', '20240414 10:00:00', '0001', 'A', 'I', @C, '1') " &
+                          "INSERT INTO TB_PAGAMENTOS (NRO_PAGAMENTO, COD_LOJA, DTA_HRA_MOVIMENTACAO, IDE_SEQFIS, COD_MEIO_PAGAMENTO, VLR_PAGAMENTO, COD_CLIENTE, COD_CONSUMIDOR) VALUES ('000013', '0001', '20240414 10:00:00', 1, 4, 10, @C, '1') " &
+                          "INSERT INTO TB_ITENS_MOVIMENTACAO (FLG_MOVIMENTACAO, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_LOJA, IDE_SEQFIS, COD_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_DESC_CAIXA, VLR_DESC_1, VLR_DESC_2, VLR_DESC_3, STS_ITEM_MOVIMENTACAO) " &
+                          "VALUES ('V', '000010', '20240410 10:00:00', '0001', 1, '1', 1, 25, 2, 0, 0, 0, 'A') " &
+                          "INSERT INTO TB_ITENS_MOVIMENTACAO (FLG_MOVIMENTACAO, NRO_MOVIMENTACAO, DTA_MOVIMENTACAO, COD_LOJA, IDE_SEQFIS, COD_PRODUTO, QTD_PEDIDO, VLR_ITEM, VLR_DESC_CAIXA, VLR_DESC_1, VLR_DESC_2, VLR_DESC_3, STS_ITEM_MOVIMENTACAO) " &
+                          "VALUES ('V', '000013', '20240414 10:00:00', '0001', 1, '1', 1, 10, 1, 0, 0, 0, 'A')",
+                          "@C", Cliente)
+            File.WriteAllLines(sIni, {"[" & Cliente & "-SAIDA-CORPO]", "01=VALOR DO DESCONTO|TAMANHO=8|INICIO=0|ZEROS=SIM|TOTALIZA=S|",
+                                      "CAMINHO=" & sArquivo & "|"})
+            Try
+                Passos.Executar(Sub() bGerou = Publicas.GeraTxtLayout(Cliente, "DATA", New DataGridView))
+            Finally
+                File.Delete(sIni)
+            End Try
+            Assert.True(bGerou)
+            Assert.Equal("00003,00", File.ReadAllText(sArquivo))
         End Sub
 
         <Fact>
