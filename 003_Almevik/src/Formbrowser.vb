@@ -433,6 +433,8 @@ Public Class Formbrowser
                 ' objSTR.Occurs on the key value picks the branch below. Keys follow the
                 ' ';'-per-part layout of _sCampo.
                 iParam = objSTR.Occurs(_sCodBrown, ";")
+                ' Cleared first so that a key with no match yields Nothing.
+                _iCurrenRow = -1
                 ' The loop runs over the grid's row count but reads _objData. The grid shows a
                 ' copy of it, so both have the same number of rows.
                 For iPos = 0 To (DataGrid.RowCount - 1)
