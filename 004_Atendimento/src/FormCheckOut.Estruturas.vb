@@ -186,7 +186,8 @@ Partial Public Class FormCheckOut
 
     ''' <summary>
     ''' Builds one update command for each pending special order that matches the customer,
-    ''' dependent, product and store, and returns them joined together. Returns an empty string when
+    ''' dependent, product and store, in turn until the quantity sold is used up, and returns them
+    ''' joined together. Returns an empty string when
     ''' nothing matches or when an error has already been shown.
     ''' </summary>
     Private Function AlimentaStructEncomenda(ByVal sCliente As String, _
@@ -211,13 +212,16 @@ Partial Public Class FormCheckOut
 
                     For l As Integer = 0 To dtbVenda.Rows.Count - 1
 
+                        ' Once the quantity sold is used up, the remaining orders are left open as
+                        ' they are.
+                        If dQtd <= 0 Then Exit For
+
                         With dtbVenda.Rows(l)
 
                             ' What is still owed on the order minus the quantity sold now. For
                             ' example, ordered 10, delivered 4, sold 3 gives 10 - 4 - 3 = 3.
                             dTotItEncomenda = CType(.Item("QTD_ENCOMENDA") - .Item("QTD_ENTREGA"), Decimal)
-                            ' Each matching row is compared against the full quantity sold; dQtd
-                            ' is not reduced as rows are settled.
+                            ' dQtd is what is left of the sale after the orders settled before.
                             dTotItEncomenda -= dQtd
 
                             strEncomenda = New ClassEstrutura.TB_ENCOMENDAS
@@ -232,6 +236,9 @@ Partial Public Class FormCheckOut
                                 dTotItEntrega = .Item("QTD_ENCOMENDA") - dTotItEncomenda
                                 strEncomenda.sSTS_ENCOMENDA = "A"
                             End If
+                            ' What this order takes comes off the sale, so one sale settles no more
+                            ' than its own quantity across the orders.
+                            dQtd -= dTotItEntrega - .Item("QTD_ENTREGA")
 
                             strEncomenda.sNRO_VENDA = _strOrcamento.sNRO_ORCAMENTO
                             strEncomenda.dQTD_ATENDIDO = .Item("QTD_ATENDIDO")

@@ -425,6 +425,22 @@ Namespace P004
         End Sub
 
         ''' <summary>
+        ''' The store-credit sale of one 400 to customer 4001 while two of its orders for 400, of one each, wait: the sale
+        ''' delivers one order and leaves the other open with nothing delivered.
+        ''' </summary>
+        <Fact>
+        Public Sub VendaDoClienteEntregaSoAsEncomendasQueAtende()
+            oLoja.Executa("DELETE FROM TB_ENCOMENDAS " &
+                          "INSERT INTO TB_ENCOMENDAS (COD_PRODUTO, COD_CLIENTE, COD_LOJA, DTA_ENCOMENDA, QTD_ENCOMENDA, STS_ENCOMENDA, QTD_ATENDIDO, QTD_ENTREGA) " &
+                          "VALUES ('400', '4001', '0001', '20240101', 1, 'A', 0, 0) " &
+                          "INSERT INTO TB_ENCOMENDAS (COD_PRODUTO, COD_CLIENTE, COD_LOJA, DTA_ENCOMENDA, QTD_ENCOMENDA, STS_ENCOMENDA, QTD_ATENDIDO, QTD_ENTREGA) " &
+                          "VALUES ('400', '4001', '0001', '20240102', 1, 'A', 0, 0)")
+            VendaNoCrediarioGeraAsParcelasDoCliente()
+            Dim dtEncomendas As DataTable = oLoja.Ler("SELECT STS_ENCOMENDA, QTD_ENTREGA FROM TB_ENCOMENDAS")
+            Assert.Equal({"A|0", "E|1"}, dtEncomendas.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "|" & CDec(r(1)).ToString("0.##")).OrderBy(Function(s) s))
+        End Sub
+
+        ''' <summary>
         ''' A billing date other than the server's day blocks the checkout: the cash position refuses
         ''' F12, puts the till back as it found it, and the checkout does not open.
         ''' </summary>
