@@ -60,8 +60,9 @@ Partial Public Class FormPosicao
                 Else
                     sPorta = "COM" & _drCaixa("IDE_PORTA")
                 End If
-                ' Copying the file onto the device name sends the raw text straight to the port.
-                File.Copy(sArqImp, sPorta)
+                ' Copying the file onto the device name sends the raw text straight to the port;
+                ' it overwrites, so a name that is an ordinary file takes each print in turn.
+                File.Copy(sArqImp, sPorta, True)
                 File.Delete(sArqImp)
             Else
                 ' The reader must be open before Print, since PrintPage reads from this field.

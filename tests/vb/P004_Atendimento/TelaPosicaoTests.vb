@@ -1,3 +1,4 @@
+Imports System.IO
 Imports Tests.P074.Roteiro
 Imports Xunit
 
@@ -34,6 +35,28 @@ Namespace P004
             If oFalha IsNot Nothing Then Throw oFalha
             Assert.Equal("50,00", sSaldo)
             Assert.Equal("A", oPosicao._drCaixa("STS_CAIXA").ToString)
+        End Sub
+
+        ''' <summary>
+        ''' The till's statement (F2, today's period) printed twice from the cash position of a printer terminal (N) whose
+        ''' port is not a number: both prints go to the USB port, the second as the first, with no error.
+        ''' </summary>
+        <Theory>
+        <InlineData(GetType(Atendimento.FormPosicao))>
+        Public Sub ExtratoImpressoDuasVezesNaPortaUsb(ByVal oTipo As Type)
+            oLoja.Executa("UPDATE TB_TERMINAL SET COD_IMPRESSORA_FISCAL = 'N', IDE_PORTA = 'US' WHERE COD_TERMINAL = '01' " &
+                          "INSERT INTO TB_CAIXA (COD_LOJA, DTA_HRA_VENDA, DTA_HRA_MOVCAIXA, COD_CAIXA, DSC_MOVCAIXA, TIPO_MOVCAIXA, VLR_MOVCAIXA, COD_MEIO_PAGAMENTO) " &
+                          "VALUES ('0001', GETDATE(), GETDATE(), 'V1', 'ENTRADA', 'E', 20, 1)")
+            Dim oPosicao As Object = Activator.CreateInstance(oTipo)
+            oPosicao._drUsuario = oLoja.Ler("SELECT * FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = 'V1'").Rows(0)
+            oPosicao._sCaixa = "V1"
+            oPosicao._bFaturamento = True
+            Dim sPorta As String = Path.Combine(oLoja.Pasta, "USB")
+            Dim Imprime As Passo() = {Quando(Of Form)(Function(f) f Is oPosicao AndAlso Mostrada(f) AndAlso Controle(Of Control)(f, "F2Button").Enabled, Sub(f) Teclado.Tecla(f, "F2")),
+                                      Quando(Of Almevik.FormDat002)(AddressOf Mostrada, Sub(f) Teclado.Tecla(f, "Return", "Return"))}
+            Durante(Function() CType(oPosicao, Form).ShowDialog(),
+                    Imprime.Concat(Imprime).Concat({Quando(Of Form)(Function(f) f Is oPosicao AndAlso Controle(Of Control)(f, "F2Button").Enabled, Sub(f) Teclado.Tecla(f, "F9"))}).ToArray)
+            Assert.Contains("Extrato Cx. V1", File.ReadAllText(sPorta))
         End Sub
 
         ''' <summary>
