@@ -278,8 +278,9 @@ Partial Public Class FormCheckOut
                     tPorta = "COM" & Me._drCaixa("IDE_PORTA")
                 End If
 
-                ' File.Copy sends the receipt file straight to the device name.
-                System.IO.File.Copy(sArquivo, tPorta)
+                ' File.Copy sends the receipt file straight to the device name; it overwrites, so a
+                ' name that is an ordinary file takes each print in turn.
+                System.IO.File.Copy(sArquivo, tPorta, True)
             Else
                 ' The reader is kept in a field so it can be closed in Finally whether or not
                 ' printing succeeded.

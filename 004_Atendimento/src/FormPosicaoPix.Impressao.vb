@@ -46,7 +46,8 @@ Partial Public Class FormPosicaoPix
                 Else
                     sPortaPrinter = "USB"
                 End If
-                System.IO.File.Copy(sArquivo, sPortaPrinter)
+                ' The copy overwrites, so a name that is an ordinary file takes each print in turn.
+                System.IO.File.Copy(sArquivo, sPortaPrinter, True)
                 System.IO.File.Delete(sArquivo)
             Else
                 ' The reader must be open before Print, because prtDoc_PrintPage reads from it,

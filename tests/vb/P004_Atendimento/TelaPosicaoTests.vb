@@ -42,6 +42,7 @@ Namespace P004
         ''' port is not a number: both prints go to the USB port, the second as the first, with no error.
         ''' </summary>
         <Theory>
+        <InlineData(GetType(Atendimento.FormPosicaoPix))>
         <InlineData(GetType(Atendimento.FormPosicao))>
         Public Sub ExtratoImpressoDuasVezesNaPortaUsb(ByVal oTipo As Type)
             oLoja.Executa("UPDATE TB_TERMINAL SET COD_IMPRESSORA_FISCAL = 'N', IDE_PORTA = 'US' WHERE COD_TERMINAL = '01' " &
