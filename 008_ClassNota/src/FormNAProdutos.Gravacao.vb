@@ -136,8 +136,8 @@ Partial Public Class FormNAProdutos
                 _oProdutos(_iPosProduto).prod.qCom = TextBoxQuantidade.Text.Replace(",", ".")
                 _oProdutos(_iPosProduto).prod.vDesc = TextBoxDesconto.Text.Replace(",", ".")
                 _oProdutos(_iPosProduto).prod.vUnCom = TextBoxValorUnitario.Text.Replace(",", ".")
-                ' For example, quantity 2,5 at 10,00 gives 25.
-                _oProdutos(_iPosProduto).prod.vProd = objAUX.IXROVELStrToFloat(TextBoxQuantidade.Text) * objAUX.IXROVELStrToFloat(TextBoxValorUnitario.Text)
+                ' For example, quantity 2,5 at 11,00 gives 27.5, with a dot as above.
+                _oProdutos(_iPosProduto).prod.vProd = (objAUX.IXROVELStrToFloat(TextBoxQuantidade.Text) * objAUX.IXROVELStrToFloat(TextBoxValorUnitario.Text)).ToString().Replace(",", ".")
                 _oProdutos(_iPosProduto).prod.vOutro = TextBoxOutrasDespesas.Text.Replace(",", ".")
                 ' A positive other-expenses value gets a leading minus when "include in base" is
                 ' unchecked, so "5.00" is stored as "-5.00". Zero or negative values are left as
