@@ -259,8 +259,9 @@ Partial Public Class Nota
                     ' match the values just inserted, or a different row could be returned.
                     g_SQL.CommandText = ClassComando.PegaIdeNota(ProPublicas.sCodLoja, strCliente.sCodCliente, strDadosNota.sData, strCliente.sNroCnpj, strNota.sNrNota)
 
-                    ' If no row comes back and no error is stored, sIdeNota keeps its previous
-                    ' value.
+                    ' If no row comes back and no error is stored, sIdeNota stays empty, so no
+                    ' previous note's id is handed on as this one's.
+                    strDadosNota.sIdeNota = String.Empty
                     If ExecuteSQLRead(g_Table, g_SQL, "TB_NOTA", _enumTipoConexao) AndAlso g_Table.Rows.Count > 0 Then
                         strDadosNota.sIdeNota = g_Table.Rows(0)("IDE_NOTA")
                     ElseIf _exResult IsNot Nothing Then
