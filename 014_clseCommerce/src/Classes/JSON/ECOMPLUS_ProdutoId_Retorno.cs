@@ -77,13 +77,9 @@ namespace clseCommerce.Classes.JSON
             public Inventory_Records[] inventory_records { get; set; }
         }
 
-        /// <summary>
-        /// Weight and dimension values are int here, unlike the float values in the order reply, so
-        /// a fractional measure from the store would fail to deserialize.
-        /// </summary>
         public class Weight
         {
-            public int value { get; set; }
+            public float value { get; set; }
 
             public string unit { get; set; }
         }
@@ -99,21 +95,21 @@ namespace clseCommerce.Classes.JSON
 
         public class Width
         {
-            public int value { get; set; }
+            public float value { get; set; }
 
             public string unit { get; set; }
         }
 
         public class Height
         {
-            public int value { get; set; }
+            public float value { get; set; }
 
             public string unit { get; set; }
         }
 
         public class Length
         {
-            public int value { get; set; }
+            public float value { get; set; }
 
             public string unit { get; set; }
         }
