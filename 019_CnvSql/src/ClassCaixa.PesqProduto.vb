@@ -166,10 +166,9 @@ Partial Public Class ClassCaixa
                         End If
                     End If
 
-                    If bOk = True AndAlso sCdRef <> String.Empty Then
-                        ' The stock row is located with the untrimmed cd_prd read from PR1, so the
-                        ' key width matches PR2.
-                        ADOSeven.DBF.Find(iArqPrd2, DBF.FieldAsString(iArqPrd, "cd_prd"), False, False)
+                    ' The stock row is located with the untrimmed cd_prd read from PR1, so the
+                    ' key width matches PR2. A product with no stock row is left out.
+                    If bOk = True AndAlso sCdRef <> String.Empty AndAlso ADOSeven.DBF.Find(iArqPrd2, DBF.FieldAsString(iArqPrd, "cd_prd"), False, False) Then
                         _obs1 = "0"
                         ' _obs1 stays "0" unless FieldCampo reports cd_orig for PR2.
                         If DBF.FieldCampo(iArqPrd2, "cd_orig") = True Then
@@ -294,8 +293,7 @@ Partial Public Class ClassCaixa
                                         End If
                                     End If
                                 End If
-                                If bOk = True AndAlso _codigo <> String.Empty Then
-                                    ADOSeven.DBF.Find(iArqPrd2, DBF.FieldAsString(iArqPrd, "cd_prd"), False, False)
+                                If bOk = True AndAlso _codigo <> String.Empty AndAlso ADOSeven.DBF.Find(iArqPrd2, DBF.FieldAsString(iArqPrd, "cd_prd"), False, False) Then
 
                                     _obs1 = "0"
                                     If DBF.FieldCampo(iArqPrd2, "cd_orig") = True Then
