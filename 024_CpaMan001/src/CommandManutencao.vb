@@ -455,6 +455,7 @@ Public Class CommandManutencao
              " ISNULL(TB_NOTA.VLR_ISENTO,0) AS VLR_ISENTO," & vbCrLf &
              " ISNULL(TB_NOTA.VLR_ICMS,0) AS VLR_ICMS_NOTA," & vbCrLf &
              " ISNULL(TB_PRODUTO_ESTOQUE.QTA_ESTOQUE,0) AS QTA_ESTOQUE," & vbCrLf &
+             " ISNULL(TB_PRODUTO_ESTOQUE.VALOR_IPI,0) AS VALOR_IPI," & vbCrLf &
              " TB_PRODUTO_ESTOQUE.FLAG_CONTROLE, " & vbCrLf &
              " ISNULL(TB_MVA.PER_ESTADUAL, 0 ) AS PER_ESTADUAL, " &
              " ISNULL(TB_MVA.PER_INTER_ESTADUAL, 0) AS PER_INTER_ESTADUAL, " &

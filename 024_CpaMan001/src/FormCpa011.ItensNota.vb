@@ -220,12 +220,12 @@ Partial Public Class FormCpa011
                             dDigitado -= dDesconto
                         End If
 
-                        ' Taxes are computed only for a positive value on rows marked "T", and
-                        ' other rows keep their ICMS, IPI and SUBSTITUICAO cells. ICMS is the
+                        ' Taxes are computed only for a positive value on rows whose taxation
+                        ' label has code "T", and other rows keep their ICMS, IPI and SUBSTITUICAO cells. ICMS is the
                         ' value times the TRIBUTACAO percent: 62.50 × 18 / 100 = 11.25.
                         If dValor > 0 Then
                             'Somente Efetua Desconto de Tribuatado (Ipi, Icms).
-                            If ProdutoNotaDataGridView.Rows(iLin).Cells("TRIBUTADO").Value = "T" Then
+                            If Trim(GetCodTab(CStr(ProdutoNotaDataGridView.Rows(iLin).Cells("TRIBUTADO").Value), "TRIBUTACAO", "", Nothing)) = "T" Then
 
                                 dDesconto = dValor * ProdutoNotaDataGridView.Rows(iLin).Cells("TRIBUTACAO").Value / 100
 
@@ -255,13 +255,13 @@ Partial Public Class FormCpa011
                         ' value with nothing taken off.
                         ProdutoNotaDataGridView.Rows(iLin).Cells("LIQUIDO").Value = Convert.ToDecimal(objAUX.FormatDec(dValor, iCasasVlr, True))
 
-                        ' Product data is written after the taxes, so the IPI cell ends up
-                        ' holding drProduto VALOR_IPI in place of the IPI computed above.
+                        ' Product data is written after the taxes; the product's IPI rate goes
+                        ' to PIPI, as on a new line, and the IPI computed above stays.
                         ProdutoNotaDataGridView.Rows(iLin).Cells("ESTOQUE").Value = drProduto.Item("QTA_ESTOQUE")
                         ProdutoNotaDataGridView.Rows(iLin).Cells("PMU").Value = drProduto.Item("VALOR_PMU")
                         ProdutoNotaDataGridView.Rows(iLin).Cells("VENDA").Value = drProduto.Item("VALOR_VENDA")
 
-                        ProdutoNotaDataGridView.Rows(iLin).Cells("IPI").Value = Convert.ToDecimal(objAUX.FormatDec(drProduto("VALOR_IPI"), iCasasVlr, True))
+                        ProdutoNotaDataGridView.Rows(iLin).Cells("PIPI").Value = Convert.ToDecimal(objAUX.FormatDec(drProduto("VALOR_IPI"), iCasasVlr, True))
                         ProdutoNotaDataGridView.Rows(iLin).Cells("EMBALAGEM").Value = drProduto("QTA_EMBALAGEM")
                         ProdutoNotaDataGridView.Rows(iLin).Cells("ALTERNATIVO").Value = (drProduto("COD_ALTERNATIVO")).ToString
 
@@ -346,8 +346,8 @@ Partial Public Class FormCpa011
                                 End Select
 
                                 ' Values are added by position, so this order must follow the
-                                ' grid's column order. VLR_ITEM fills three columns and
-                                ' VLR_LIQUIDO fills two.
+                                ' grid's column order. VLR_ITEM fills three columns, and PIPI
+                                ' takes the product's IPI rate, as on a new line.
                                 ProdutoNotaDataGridView.Rows.Add(.Item("COD_PRODUTO"),
                                                                .Item("DSC_PRODUTO").ToString,
                                                                objAUX.FormatDec(.Item("QTD_PEDIDO"), iCasasQtd, True),
@@ -363,7 +363,7 @@ Partial Public Class FormCpa011
                                                                objAUX.FormatDec(.Item("VLR_ITEM"), iCasasVlr, True),
                                                                objAUX.FormatDec(.Item("VLR_ICMS"), iCasasVlr, True),
                                                                objAUX.FormatDec(.Item("VLR_IPI"), iCasasVlr, True),
-                                                               objAUX.FormatDec(.Item("VLR_LIQUIDO"), iCasasVlr, True),
+                                                               objAUX.FormatDec(.Item("VALOR_IPI"), iCasasVlr, True),
                                                                .Item("NRO_CFOP").ToString,
                                                                objAUX.FormatDec(.Item("VLR_SUBSTITUICAO"), iCasasVlr, True),
                                                                .Item("COD_ALTERNATIVO").ToString,

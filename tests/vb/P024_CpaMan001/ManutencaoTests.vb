@@ -307,6 +307,51 @@ Namespace P024
         End Sub
 
         ''' <summary>
+        ''' On the Nota tab of a finished order, one more unit received of a taxed item recomputes its ICMS
+        ''' (18% of 3 × 2.50) and its IPI from the product's IPI rate (10%), and that IPI stays on the line.
+        ''' </summary>
+        <Fact>
+        Public Sub RecebidoDeItemTributadoRecalculaOIpiPelaAliquota()
+            Dim sIpi As String = Nothing
+            Try
+                Abrir({"72|2401|2400002:2"},
+                      Auxiliares.Script.Alimenta_Tributacao() & "UPDATE TB_PEDIDO SET STATUS_PEDIDO = 'F' WHERE COD_LOJA = @LOJA AND NRO_PEDIDO = '72' " &
+                      "UPDATE TB_PRODUTO_ESTOQUE SET VALOR_IPI = 10, FLAG_CONTROLE = 'N' WHERE COD_LOJA = @LOJA AND COD_PRODUTO = '2400002' " &
+                      "DELETE FROM TB_NOTA WHERE COD_LOJA = @LOJA DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA " &
+                      "INSERT INTO TB_ITENS_MOVIMENTACAO (COD_LOJA, COD_PRODUTO, NRO_MOVIMENTACAO, FLG_MOVIMENTACAO, DTA_MOVIMENTACAO, IDE_SEQFIS, QTD_PEDIDO, VLR_ITEM, VLR_LIQUIDO, COD_TRIBUTACAO, PER_TRIBUTACAO, VLR_ICMS, VLR_IPI, VLR_SUBSTITUICAO) " &
+                      "VALUES (@LOJA, '2400002', '7201', 'R', '20240316 10:00:00', 1, 2, 2.5, 5, 'T', 18, 0.9, 0.5, 0) " &
+                      "INSERT INTO TB_NOTA (COD_LOJA, IDE_PEDIDO, FLAG_RELACIONA, COD_RELACIONA, NRO_NOTA, NRO_CNPJ, DTA_HRA_NOTA, DTA_EMISSAO, VLR_NOTA) " &
+                      "SELECT COD_LOJA, IDE_PEDIDO, 'F', COD_RELACIONA, '7201', '', '20240316 10:00:00', '20240315', 5 FROM TB_PEDIDO WHERE COD_LOJA = @LOJA AND NRO_PEDIDO = '72' " &
+                      "DELETE FROM TB_ACESSOS WHERE COD_USUARIO_SISTEMA = '00024' DELETE FROM TB_USUARIO_SISTEMA WHERE COD_USUARIO_SISTEMA = '00024' " &
+                      "INSERT INTO TB_USUARIO_SISTEMA (COD_USUARIO_SISTEMA, DSC_USUARIO_SISTEMA, ST_REG, MASTER) VALUES ('00024', 'COMPRADOR', 'A', 'N') " &
+                      "INSERT INTO TB_ACESSOS (COD_USUARIO_SISTEMA, ID_MODULO, COD_LOJA, DTA_ULT_ALTERACAO) VALUES ('00024', 463, @LOJA, GETDATE())",
+                      Lista("72", Keys.Enter),
+                      New Roteiro.Passo With {
+                      .Quando = Function(f) TypeOf f Is CpaMan001.FormCpa011 AndAlso Roteiro.Controle(Of DataGridView)(f, "ProdutoNotaDataGridView").Rows.Count > 0,
+                      .Faz = Sub(f)
+                                 Roteiro.Controle(Of TabControl)(f, "CpaTabControl").SelectedIndex = 1
+                                 Dim oCampo As TextBox = Roteiro.Controle(Of TextBox)(f, "DscProdutoTextBox")
+                                 oCampo.Text = "2400002"
+                                 Roteiro.Tecla(oCampo, Keys.Enter)
+                                 oCampo = Roteiro.Controle(Of TextBox)(f, "RecebidoTextBox")
+                                 oCampo.Text = "1"
+                                 Roteiro.Tecla(oCampo, Keys.Enter)
+                                 Dim oLinha As DataGridViewRow = Roteiro.Controle(Of DataGridView)(f, "ProdutoNotaDataGridView").Rows(0)
+                                 sIpi = CDec(oLinha.Cells("RECEBIDO").Value).ToString("0.00") & "|" & oLinha.Cells("ICMS").Value & "|" & oLinha.Cells("IPI").Value
+                                 Roteiro.Tecla(f, Keys.F9)
+                             End Sub},
+                      Roteiro.Aviso("Produto já Informado.", "No"),
+                      Roteiro.Aviso("Cancela Operação?", "Yes"),
+                      Sair())
+            Finally
+                Using oProg As New Programa(oBanco, Loja)
+                    oProg.Executar("DELETE FROM TB_NOTA WHERE COD_LOJA = @LOJA DELETE FROM TB_ITENS_MOVIMENTACAO WHERE COD_LOJA = @LOJA", "@LOJA", Loja)
+                End Using
+            End Try
+            Assert.Equal("3,00|1,350|0,750", sIpi)
+        End Sub
+
+        ''' <summary>
         ''' The order's text file (FormManure's ARQUIVO TEXTO) previewed in ReportPedido.rdlc, as the
         ''' store's setting asks, then e-mailed to the supplier through the mail server the store names
         ''' (stubs/Smtp, which keeps what it receives), the message typed as plain text.
