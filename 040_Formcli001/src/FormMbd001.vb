@@ -265,9 +265,10 @@ Public Class FormMbd001
 
                     If MessageBox.Show("Confirma Abandono de Limpeza do Banco de Dados?", "Atenção", MessageBoxButtons.YesNo, _
                                    MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-                        ' This only sets the flag. In this file it is read only inside
-                        ' ApagaTitulo.
+                        ' A purge under way is stopped, as on closing; aborting raises
+                        ' ThreadAbortException inside Limpeza, where it is caught without an error.
                         bSair = True
+                        If Limpar.IsAlive Then Limpar.Abort()
                     End If
             End Select
         Catch ex As Exception
