@@ -452,9 +452,8 @@ Public Class ClassSolleNix
                                                                                                               .vlr_unitario = objAUX.FormatDec(Math.Round(oDrCompras.Item("vlr_item"), 2).ToString, 2, True),
                                                                                                               .vlr_unitliq = objAUX.FormatDec(Math.Round(oDrCompras.Item("vlr_liquido") / oDrCompras.Item("qtd_pedido"), 2).ToString, 2, True)})
                         Else
-                            ' Continue For jumps straight to Next. This skips the send and the
-                            ' step back below, so i moves one row past the row already logged.
-                            Continue For
+                            ' A row already logged is passed over and the While goes on to the
+                            ' next row, so the rows gathered before it are still sent.
                         End If
 
                         i += 1
@@ -571,9 +570,8 @@ Public Class ClassSolleNix
                                                                                                                         .vlr_pagar = objAUX.FormatDec(Math.Round(oDrContasPagar.Item("vlr_titulo"), 2).ToString, 2, True),
                                                                                                                         .vlr_pago = objAUX.FormatDec(Math.Round(oDrContasPagar.Item("vlr_pagamento"), 2).ToString, 2, True)})
                         Else
-                            ' Continue For jumps straight to Next. This skips the send and the
-                            ' step back below, so i moves one row past the row already logged.
-                            Continue For
+                            ' A row already logged is passed over and the While goes on to the
+                            ' next row, so the rows gathered before it are still sent.
                         End If
 
                         i += 1
@@ -885,9 +883,8 @@ Public Class ClassSolleNix
                                                                                                                     .vlr_custo = objAUX.FormatDec(oDrVendas.Item("valor_compra").ToString, 2, True), .vlr_desconto = objAUX.FormatDec(oDrVendas.Item("vlr_desc_total").ToString, 2, True), .vlr_pmc = objAUX.FormatDec(oDrVendas.Item("valor_venda").ToString, 2, True),
                                                                                                                     .vlr_unitario = objAUX.FormatDec(oDrVendas.Item("vlr_item").ToString, 2, True), .vlr_total = objAUX.FormatDec(oDrVendas.Item("vlr_liquido").ToString, 2, True)})
                         Else
-                            ' Continue For jumps straight to Next. This skips the send and the
-                            ' step back below, so i moves one row past the row already logged.
-                            Continue For
+                            ' A row already logged is passed over and the While goes on to the
+                            ' next row, so the rows gathered before it are still sent.
                         End If
 
                         i += 1
