@@ -336,7 +336,7 @@ Public Class FormRelatorio
                             ' that row.
                             If dsReport.Tables(0).Rows.Count > 0 Then
                                 'Qtd de Venda para essa linha
-                                oWherearrayLinha = dsReport.Tables(0).Select("COD_LINHA_PRODUTO = '" & sLinha & "'")
+                                oWherearrayLinha = dsReport.Tables(0).Select("COD_LINHA_PRODUTO = '" & sLinha & "' AND COD_LOJA ='" & sCodLoja & "'")
                                 If oWherearrayLinha.Length > 0 Then
                                     dsVTMensal = oWherearrayLinha(0).Item("QTD_LINHA")
                                     dtReport.Rows(i).Item("QTD_LINHA") = dsVTMensal
