@@ -403,7 +403,7 @@ Public Class ClassIntegracoes
         If Not drConfigProds Is Nothing AndAlso drConfigProds.Count > 0 Then
             For Each w In drConfigProds
                 ' Each settings row becomes its own entry, with only one field filled from that
-                ' row.
+                ' row, except the rows of one mapping, which fill that mapping's entry.
                 oResultClass = New IntegracoesDadosProdutos
                 ' Preenche as Propriedades de  ClassIntegracoes.IntegracoesDadosProdutos
                 oResultClass.CodigoIntegracao = EnumDescription(oEnum)
@@ -411,13 +411,15 @@ Public Class ClassIntegracoes
 
                 Dim aCampos As FieldInfo() = GetType(IntegracoesDadosProdutos).GetFields()
                 sCampo = w("dsc_chave").ToString.Trim.ToUpper
-                ' Product keys have the form CODIGO_<CodigoWelsarel>, as written by
-                ' PutIntegracoesDadosProdutos. For example, dsc_chave "codigo_123" with dsc_valor
-                ' "7891" gives Codigo "7891" and CodigoWelsarel "123".
-                If sCampo.IndexOf("CODIGO_") > -1 Then
+                ' Product keys have the form CODIGO_<CodigoWelsarel> or MODALIDADE_<CodigoWelsarel>,
+                ' as written by PutIntegracoesDadosProdutos. For example, dsc_chave "codigo_123"
+                ' with dsc_valor "7891" gives Codigo "7891" and CodigoWelsarel "123".
+                If sCampo.IndexOf("CODIGO_") > -1 OrElse sCampo.IndexOf("MODALIDADE_") > -1 Then
                     Val = objSTR.RetString(sCampo, "_", 2).Trim
                     sCampo = objSTR.RetString(sCampo, "_", 1).Trim
 
+                    Dim iPos As Integer = If(proDadosProdutos Is Nothing, -1, proDadosProdutos.FindIndex(Function(oItem) oItem.CodigoIntegracao = oResultClass.CodigoIntegracao AndAlso oItem.CodigoWelsarel = Val))
+                    If iPos > -1 Then oResultClass = proDadosProdutos(iPos) : proDadosProdutos.RemoveAt(iPos)
                     oResultClass.CodigoWelsarel = Val
                 End If
 
@@ -562,9 +564,10 @@ Public Class ClassIntegracoes
                                     sValor = wO.GetValue(w)
                                 End If
 
-                                If sCampo = "CODIGO" Then
-                                    ' Every mapping needs its own key, so the code becomes for
-                                    ' example CODIGO_123 when CodigoWelsarel is "123".
+                                If sCampo = "CODIGO" OrElse sCampo = "MODALIDADE" Then
+                                    ' Every mapping needs its own keys, so the code becomes for
+                                    ' example CODIGO_123 and the modalidade MODALIDADE_123 when
+                                    ' CodigoWelsarel is "123".
                                     sCampo &= "_" & w.CodigoWelsarel
                                 End If
 

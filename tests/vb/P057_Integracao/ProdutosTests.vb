@@ -42,6 +42,20 @@ Namespace P057
             Assert.Equal("12", Ler("SELECT DSC_VALOR FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'INTEGRACOESOUTRAS_PRODUTOS_CONCILIADORA' AND DSC_CHAVE = 'CODIGO_3'").Rows(0)(0).ToString.Trim)
         End Sub
 
+        ''' <summary>Two cards' links saved with their modalidades: reloaded, each card's link carries its own product and modalidade.</summary>
+        <Fact>
+        Public Sub ModalidadeVoltaComOSeuProduto()
+            Executa("DELETE FROM TB_CONFIGURACAO WHERE DSC_SECAO = 'INTEGRACOESOUTRAS_PRODUTOS_CONCILIADORA'")
+            Dim oIntegracoes As New ClassIntegracoes(Nothing, Auxiliares.Auxiliar.TipoConexao.Local)
+            Dim sCodigo As String = Auxiliares.Publicas.EnumDescription(ClassIntegracoes.enumIntegracao.Conciliadora)
+            oIntegracoes.PutIntegracoesDadosProdutos(New List(Of ClassIntegracoes.IntegracoesDadosProdutos) From {
+                New ClassIntegracoes.IntegracoesDadosProdutos With {.CodigoIntegracao = sCodigo, .DescricaoIntegracao = "Conciliadora", .CodigoWelsarel = "3", .Codigo = "12", .Modalidade = "CREDITO"},
+                New ClassIntegracoes.IntegracoesDadosProdutos With {.CodigoIntegracao = sCodigo, .DescricaoIntegracao = "Conciliadora", .CodigoWelsarel = "4", .Codigo = "21", .Modalidade = "DEBITO"}})
+            oIntegracoes.GetIntegracoes("")
+            Assert.Equal({"3 12 CREDITO", "4 21 DEBITO"}, oIntegracoes.DadosProdutos.Where(Function(o) o.CodigoIntegracao = sCodigo).
+                         Select(Function(o) o.CodigoWelsarel & " " & o.Codigo & " " & o.Modalidade).OrderBy(Function(t) t))
+        End Sub
+
     End Class
 
 End Namespace
