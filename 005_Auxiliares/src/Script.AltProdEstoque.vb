@@ -295,8 +295,25 @@ Partial Public Class Script
         _Sql += " BEGIN " & vbNewLine
         _Sql += " " & vbNewLine
         ' A column inside a primary key cannot be altered while the key exists. The order is: drop
-        ' the key, retype the column, recreate the key. Any existing code longer than 7
-        ' characters, or any NULL code, makes the ALTER fail.
+        ' the foreign keys that reference the key (SQL Server refuses to drop a referenced key;
+        ' Chave_Estrangeira adds those of TB_CLIENTE and TB_EMPRESAS again), drop the key, retype
+        ' the column, recreate the key. Any existing code longer than 7 characters, or any NULL
+        ' code, makes the ALTER fail.
+        _Sql += "	IF EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_PROMO_PRODUTO_TB_PROMOCAO_FK') " & vbNewLine
+        _Sql += "  BEGIN " & vbNewLine
+        _Sql += "    ALTER TABLE TB_PROMO_PRODUTO " & vbNewLine
+        _Sql += "	      DROP CONSTRAINT TB_PROMO_PRODUTO_TB_PROMOCAO_FK " & vbNewLine
+        _Sql += "  END " & vbNewLine
+        _Sql += "	IF EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_PROMOCAO_TB_CLIENTE_FK') " & vbNewLine
+        _Sql += "  BEGIN " & vbNewLine
+        _Sql += "    ALTER TABLE TB_CLIENTE " & vbNewLine
+        _Sql += "	      DROP CONSTRAINT TB_PROMOCAO_TB_CLIENTE_FK " & vbNewLine
+        _Sql += "  END " & vbNewLine
+        _Sql += "	IF EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_EMPRESAS_TB_PROMOCAO_FK') " & vbNewLine
+        _Sql += "  BEGIN " & vbNewLine
+        _Sql += "    ALTER TABLE TB_EMPRESAS " & vbNewLine
+        _Sql += "	      DROP CONSTRAINT TB_EMPRESAS_TB_PROMOCAO_FK " & vbNewLine
+        _Sql += "  END " & vbNewLine
         _Sql += "	IF EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_PROMOCAO_PK') " & vbNewLine
         _Sql += "  BEGIN " & vbNewLine
         _Sql += "    ALTER TABLE TB_PROMOCAO " & vbNewLine

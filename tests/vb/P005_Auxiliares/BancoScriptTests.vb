@@ -57,6 +57,37 @@ Namespace P005
         End Sub
 
         <Fact>
+        Public Sub PromocaoAntigaReferenciadaPelosProdutosTomaOCodigoDeSeteCaracteres()
+            Assert.True(oBanco.Estruturar())
+            Using oCn = oBanco.Conectar(P021Banco.StandIn.Loja)
+                ' An older, longer promotion code, whose key the clients, the stores and the promotion products reference.
+                For Each sTexto As String In {"ALTER TABLE TB_CLIENTE DROP CONSTRAINT TB_PROMOCAO_TB_CLIENTE_FK", "ALTER TABLE TB_EMPRESAS DROP CONSTRAINT TB_EMPRESAS_TB_PROMOCAO_FK",
+                                              "ALTER TABLE TB_PROMOCAO DROP CONSTRAINT TB_PROMOCAO_PK", "ALTER TABLE TB_PROMOCAO ALTER COLUMN COD_PROMOCAO VARCHAR(10) NOT NULL",
+                                              "ALTER TABLE TB_PROMOCAO ADD CONSTRAINT TB_PROMOCAO_PK PRIMARY KEY (COD_PROMOCAO)",
+                                              "ALTER TABLE TB_CLIENTE ADD CONSTRAINT TB_PROMOCAO_TB_CLIENTE_FK FOREIGN KEY (COD_PROMOCAO) REFERENCES TB_PROMOCAO (COD_PROMOCAO)",
+                                              "ALTER TABLE TB_EMPRESAS ADD CONSTRAINT TB_EMPRESAS_TB_PROMOCAO_FK FOREIGN KEY (COD_TABELA_PADRAO) REFERENCES TB_PROMOCAO (COD_PROMOCAO)",
+                                              "ALTER TABLE TB_PROMO_PRODUTO ADD CONSTRAINT TB_PROMO_PRODUTO_TB_PROMOCAO_FK FOREIGN KEY (COD_PROMOCAO) REFERENCES TB_PROMOCAO (COD_PROMOCAO)"}
+                    Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand(sTexto, oCn), False))
+                Next
+                Dim oCmd As New GenericCommand(Script.Alteracao, oCn)
+                oCmd.Parameters.AddWithValue("@CODLOJA", "0001")
+                Assert.True(oSql.GenericExecSqlNonQuery(oCmd, False, False, False, True))
+                Assert.Equal(7, Contar(oCn, "SELECT MAX_LENGTH FROM SYS.COLUMNS WHERE NAME = 'COD_PROMOCAO' AND OBJECT_ID = OBJECT_ID('TB_PROMOCAO')"))
+                Assert.Equal(1, Contar(oCn, "SELECT COUNT(*) FROM SYS.OBJECTS WHERE NAME = 'TB_PROMOCAO_PK'"))
+
+                ' The general script that follows, built as at a first start, adds the clients' and stores' keys again.
+                Dim drEmpresa As DataRow = Publicas.drEmpresa
+                Publicas.drEmpresa = Nothing
+                Try
+                    Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand(Script.ScriptGeral(False), oCn), True, False, False, True))
+                Finally
+                    Publicas.drEmpresa = drEmpresa
+                End Try
+                Assert.Equal(2, Contar(oCn, "SELECT COUNT(*) FROM SYS.OBJECTS WHERE NAME IN ('TB_PROMOCAO_TB_CLIENTE_FK', 'TB_EMPRESAS_TB_PROMOCAO_FK')"))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub TabelasAntigasComLinhasRecebemAsColunasObrigatoriasEAChave()
             Using oCn = oBanco.Conectar("ANTIGA")
                 ' Tables of an older structure, with rows, that lack their NOT NULL columns.
