@@ -93,25 +93,25 @@ Partial Public Class Script
                       vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
                       vbTab & vbTab & "BEGIN" & vbNewLine &
                       vbTab & vbTab & vbTab & " ALTER TABLE TB_TITULO_FINANCEIRO" & vbNewLine &
-                      vbTab & vbTab & vbTab & vbTab & "ADD NRO_TITULO_FINANCEIRO VARCHAR(15) NOT NULL" & vbNewLine &
+                      vbTab & vbTab & vbTab & vbTab & "ADD NRO_TITULO_FINANCEIRO VARCHAR(15) NOT NULL DEFAULT ''" & vbNewLine &
                       vbTab & vbTab & "END" & vbNewLine &
                       vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_RELACIONADO' AND OBJECT_ID = " & vbNewLine &
                       vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
                       vbTab & vbTab & "BEGIN" & vbNewLine &
                       vbTab & vbTab & vbTab & " ALTER TABLE TB_TITULO_FINANCEIRO" & vbNewLine &
-                      vbTab & vbTab & vbTab & vbTab & "ADD COD_RELACIONADO VARCHAR(10) NOT NULL" & vbNewLine &
+                      vbTab & vbTab & vbTab & vbTab & "ADD COD_RELACIONADO VARCHAR(10) NOT NULL DEFAULT ''" & vbNewLine &
                       vbTab & vbTab & "END" & vbNewLine &
                       vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND OBJECT_ID = " & vbNewLine &
                       vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
                       vbTab & vbTab & "BEGIN" & vbNewLine &
                       vbTab & vbTab & vbTab & " ALTER TABLE TB_TITULO_FINANCEIRO" & vbNewLine &
-                      vbTab & vbTab & vbTab & vbTab & "ADD COD_LOJA VARCHAR(10) NOT NULL" & vbNewLine &
+                      vbTab & vbTab & vbTab & vbTab & "ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ''" & vbNewLine &
                       vbTab & vbTab & "END" & vbNewLine &
                       vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_TITULO_FINANCEIRO' AND OBJECT_ID = " & vbNewLine &
                       vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
                       vbTab & vbTab & "BEGIN" & vbNewLine &
                       vbTab & vbTab & vbTab & " ALTER TABLE TB_TITULO_FINANCEIRO" & vbNewLine &
-                      vbTab & vbTab & vbTab & vbTab & "ADD DTA_TITULO_FINANCEIRO DATETIME NOT NULL" & vbNewLine &
+                      vbTab & vbTab & vbTab & vbTab & "ADD DTA_TITULO_FINANCEIRO DATETIME NOT NULL DEFAULT GETDATE()" & vbNewLine &
                       vbTab & vbTab & "END" & vbNewLine &
                       vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_VENCIMENTO' AND OBJECT_ID = " & vbNewLine &
                       vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
