@@ -94,7 +94,8 @@ Namespace P005
                 For Each sTexto As String In {"CREATE TABLE TB_DADOS_ECF (NRO_SERIE VARCHAR(30))", "INSERT INTO TB_DADOS_ECF (NRO_SERIE) VALUES ('1')",
                                               "CREATE TABLE TB_OPERACAO_FISCAL (DSC_OPERACAO VARCHAR(100))", "INSERT INTO TB_OPERACAO_FISCAL (DSC_OPERACAO) VALUES ('VENDA')",
                                               "CREATE TABLE TB_VENDAS (COD_CAIXA VARCHAR(5))", "INSERT INTO TB_VENDAS (COD_CAIXA) VALUES ('1')",
-                                              "CREATE TABLE TB_TITULO_FINANCEIRO (VLR_TITULO DECIMAL(12,4))", "INSERT INTO TB_TITULO_FINANCEIRO (VLR_TITULO) VALUES (10)"}
+                                              "CREATE TABLE TB_TITULO_FINANCEIRO (VLR_TITULO DECIMAL(12,4))", "INSERT INTO TB_TITULO_FINANCEIRO (VLR_TITULO) VALUES (10)",
+                                              "CREATE TABLE TB_DADOS_OPERACAO (IDE_CFOP INT)", "INSERT INTO TB_DADOS_OPERACAO (IDE_CFOP) VALUES (5102)"}
                     Assert.True(oSql.GenericExecSqlNonQuery(New GenericCommand(sTexto, oCn), False))
                 Next
                 ' The scripts are built as at a first start, with no company row read (Script.Reducao takes the UF default
@@ -108,7 +109,7 @@ Namespace P005
                 Finally
                     Publicas.drEmpresa = drEmpresa
                 End Try
-                Assert.Equal(4, Contar(oCn, "SELECT COUNT(*) FROM SYS.OBJECTS WHERE NAME IN ('TB_DADOS_ECF_PK', 'TB_OPERACAO_FISCAL_PK', 'TB_VENDAS_PK', 'TB_TITULO_FINANCEIRO_PK')"))
+                Assert.Equal(5, Contar(oCn, "SELECT COUNT(*) FROM SYS.OBJECTS WHERE NAME IN ('TB_DADOS_ECF_PK', 'TB_OPERACAO_FISCAL_PK', 'TB_VENDAS_PK', 'TB_TITULO_FINANCEIRO_PK', 'TB_DADOS_OPERACAO_PK')"))
                 Assert.Equal(1, Contar(oCn, "SELECT COUNT(*) FROM TB_OPERACAO_FISCAL WHERE IDE_CFOP = 0 AND DSC_OPERACAO = 'VENDA'"))
             End Using
         End Sub
