@@ -626,14 +626,15 @@ Public Class CommandFabricante
     ''' </summary>
     Public Shared Function AlteraRegistro(ByVal sCodFtp As String, ByVal iRegistro As Integer) As String
         Try
-            ' The filter is FTP entry and record number only, so rows of every FLAG_ARQUIVO_LAYOUT
-            ' with that number are moved, unlike DeletaRegistro. To close a gap after deleting
+            ' The filter is FTP entry, record number and the layout flag bound as
+            ' @FLAGARQUIVOLAYOUT, the same rows DeletaRegistro removes. To close a gap after deleting
             ' record 2 of 1..4, call this for 3 and then 4. Running 4 first would turn it into 3,
             ' and the next call would then move both rows to 2.
             AlteraRegistro = " UPDATE TB_ARQUIVO_LAYOUT SET " & _
                              " QTA_REGISTRO = QTA_REGISTRO - 1 " & _
                              " WHERE " & _
                              " COD_ARQUIVO_FTP='" & Literal(sCodFtp) & "' AND " & _
+                             " FLAG_ARQUIVO_LAYOUT = @FLAGARQUIVOLAYOUT AND " & _
                              " QTA_REGISTRO =" & iRegistro & vbCrLf
         Catch ex As Exception
             Return String.Empty

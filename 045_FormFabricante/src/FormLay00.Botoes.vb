@@ -221,7 +221,7 @@ Partial Public Class FormLay00
                     ' failed read, leaves the result empty.
                     For iReg As Integer = 0 To dtRetorno.Rows.Count - 1
                         drRetorno = dtRetorno.Rows(iReg)
-                        sRetorno += CommandFabricante.AlteraRegistro(ManufacturerCode,
+                        sRetorno += CommandFabricante.AlteraRegistro(_drFtp("IDE_ARQUIVO_FTP"),
                                                                      drRetorno("QTA_REGISTRO")) + vbCrLf
                     Next
                 End If

@@ -205,7 +205,7 @@ Partial Public Class FormLay001
                     For Each dr As DataRow In dtSelect.Rows
                         ' For example, rows with QTA_REGISTRO 4 and 5 give two statements, each
                         ' ending in CrLf.
-                        AlteraRegistro += CommandFabricante.AlteraRegistro(ManufacturerCode, CInt(dr.Item("QTA_REGISTRO"))) + ControlChars.CrLf
+                        AlteraRegistro += CommandFabricante.AlteraRegistro(CStr(_drFtp.Item("IDE_ARQUIVO_FTP")), CInt(dr.Item("QTA_REGISTRO"))) + ControlChars.CrLf
                     Next
                 End If
             End If

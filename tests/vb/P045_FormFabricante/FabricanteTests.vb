@@ -22,7 +22,7 @@ Namespace P045
         ''' Opens the register on an empty TB_FABRICANTE plus the rows in aLinhas (code, name, type, status),
         ''' with the company's automatic supplier code on ("S") or off; oBusca answers the search that opens first.
         ''' </summary>
-        Private Sub Abrir(ByVal bPessoas As Boolean, ByVal sCodigoAuto As String, ByVal aLinhas()() As String, ByVal oBusca As Roteiro.Passo, ByVal aPassos() As Roteiro.Passo, ByVal verificar As Action(Of Programa))
+        Private Sub Abrir(ByVal bPessoas As Boolean, ByVal sCodigoAuto As String, ByVal aLinhas()() As String, ByVal oBusca As Roteiro.Passo, ByVal aPassos() As Roteiro.Passo, ByVal verificar As Action(Of Programa), Optional ByVal preparar As Action(Of Programa) = Nothing)
             Dim oForm As New FormFor001 With {._bPessoas = bPessoas}
             Using oPrograma As New Programa(oBanco, "1")
                 Dim dt As New DataTable
@@ -38,6 +38,7 @@ Namespace P045
                                        "VALUES (@COD, @DSC, @DSC + ' LTDA', '', @TIPO, @STATUS, 'N', 'N', 'N', 'N', 'N', 'N', 'N', 'N', '')",
                                        "@COD", aLinha(0), "@DSC", aLinha(1), "@TIPO", aLinha(2), "@STATUS", aLinha(3))
                 Next
+                If preparar IsNot Nothing Then preparar(oPrograma)
                 Roteiro.Durante(Function() oForm.ShowDialog(), {oBusca}.Concat(aPassos).ToArray)
                 verificar(oPrograma)
             End Using
@@ -297,6 +298,50 @@ Namespace P045
                           Assert.Equal("PED", .Rows(0)("DSC_DESCRICAO"))
                           Assert.Equal("1|3|C|1|12", String.Join("|", CStr(.Rows(0)("NUM_INICIO")), CStr(.Rows(0)("NUM_FINAL")), .Rows(0)("FLAG_REGISTRO"), CStr(.Rows(0)("QTA_REGISTRO")), CStr(.Rows(0)("IDE_CAMPO"))))
                       End With
+                  End Sub)
+        End Sub
+
+        ''' <summary>
+        ''' Excluir on record 2 of the incoming file's layout (FTP entry 2, three records), confirmed: its rows go and
+        ''' record 3 becomes 2. The price file's layout of the same manufacturer, kept under FTP entry 1 (the number
+        ''' that is also the manufacturer's code), keeps its three records.
+        ''' </summary>
+        <Fact>
+        Public Sub RegistroExcluidoRenumeraSoOLayoutDoArquivo()
+            Abrir(False, "S", {({"1", "ACHE", "A", "A"})}, Sair,
+                  {Tela(Sub(f) Roteiro.Tecla(f, Keys.F11)),
+                   Roteiro.Na(Of FormLay001)(Sub(f)
+                                                 Dim oEntrada = Roteiro.Controle(Of Control)(f, "EntradaRadioButton")
+                                                 Teclado.Clica(oEntrada, oEntrada.ClientRectangle)
+                                                 Dim oCombo = Roteiro.Controle(Of ComboBox)(f, "RegistrosComboBox")
+                                                 Assert.Equal({"REGISTRO 1", "REGISTRO 2", "REGISTRO 3", "ADICIONAR"}, oCombo.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray)
+                                                 oCombo.SelectedItem = "REGISTRO 2"
+                                                 Dim oExcluir = Roteiro.Controle(Of Button)(f, "ExcluirButton")
+                                                 Teclado.Clica(oExcluir, oExcluir.ClientRectangle)
+                                             End Sub),
+                   Roteiro.Aviso("Confirma Exclusão REGISTRO 2?", "Yes"),
+                   Roteiro.Na(Of FormLay001)(Sub(f)
+                                                 Assert.Equal({"REGISTRO 1", "REGISTRO 2", "ADICIONAR"}, Roteiro.Controle(Of ComboBox)(f, "RegistrosComboBox").Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray)
+                                                 f.DialogResult = DialogResult.Cancel
+                                             End Sub),
+                   Tela(Sub(f) Roteiro.Tecla(f, Keys.F9))},
+                  Sub(p)
+                      Dim dt = p.Executar("SELECT COD_ARQUIVO_FTP, FLAG_ARQUIVO_LAYOUT, QTA_REGISTRO, DSC_DESCRICAO FROM TB_ARQUIVO_LAYOUT ORDER BY COD_ARQUIVO_FTP, QTA_REGISTRO")
+                      Assert.Equal({"1|P|1|P1", "1|P|2|P2", "1|P|3|P3", "2|E|1|E1", "2|E|2|E3"},
+                                   dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", CInt(r(0)), r(1), CInt(r(2)), r(3))).ToArray)
+                  End Sub,
+                  Sub(p)
+                      p.Executar("SET IDENTITY_INSERT TB_ARQUIVO_FTP ON " &
+                                 "INSERT INTO TB_ARQUIVO_FTP (IDE_ARQUIVO_FTP, COD_FABRICANTE, DSC_ARQUIVO_FTP, DSC_USUARIO, FLAG_ARQUIVO_FTP, TMP_COMUNICACAO, FLG_PASSIVE, FLG_COMUNICACAO) " &
+                                 "VALUES (1, '1', 'ftp.precos.local', 'loja', 'P', 0, 'N', 'F'), (2, '1', 'ftp.pedidos.local', 'loja', 'E', 5, 'N', 'F') " &
+                                 "SET IDENTITY_INSERT TB_ARQUIVO_FTP OFF")
+                      For Each aLayout In {({"1", "P"}), ({"2", "E"})}
+                          For iRegistro As Integer = 1 To 3
+                              p.Executar("INSERT INTO TB_ARQUIVO_LAYOUT (COD_ARQUIVO_FTP, COD_CAMPO, DSC_DESCRICAO, NUM_INICIO, NUM_FINAL, NUM_TAMANHO, FLAG_ARQUIVO_LAYOUT, FLAG_REGISTRO, QTA_REGISTRO, NUM_SEQ) " &
+                                         "VALUES (@FTP, 1, @DSC, '1', '3', '3', @FLAG, 'C', @REG, 1)",
+                                         "@FTP", aLayout(0), "@DSC", aLayout(1) & iRegistro, "@FLAG", aLayout(1), "@REG", iRegistro)
+                          Next
+                      Next
                   End Sub)
         End Sub
 
