@@ -256,16 +256,15 @@ Partial Public Class FormLay00
                     Dim dr As DataRow = _dtReg.Rows(iQtaReg)
 
                     If dr.Item("INICIO").ToString.IndexOf(";") < 0 Then
-                        If Convert.ToInt32(dr.Item("INICIO")) < iPosicao AndAlso Convert.ToInt32(dr.Item("FINAL")) > iPosicao Then Continue For
-                        VerRegistro = True
-                        Exit For
+                        ' A position inside any field gives False; one outside them all gives True.
+                        VerRegistro = Not (Convert.ToInt32(dr.Item("INICIO")) < iPosicao AndAlso Convert.ToInt32(dr.Item("FINAL")) > iPosicao)
+                        If Not VerRegistro Then Exit For
                     Else
                         For iQtaOc As Integer = 0 To objSTR.Occurs(dr.Item("INICIO"), ";") - 1
-                            If Convert.ToInt32(objSTR.RetString(dr.Item("INICIO"), ";", iQtaOc + 1)) >= iPosicao OrElse Convert.ToInt32(objSTR.RetString(dr.Item("FINAL"), ";", iQtaOc + 1)) <= iPosicao Then
-                                VerRegistro = True
-                                Exit For
-                            End If
+                            VerRegistro = Convert.ToInt32(objSTR.RetString(dr.Item("INICIO"), ";", iQtaOc + 1)) >= iPosicao OrElse Convert.ToInt32(objSTR.RetString(dr.Item("FINAL"), ";", iQtaOc + 1)) <= iPosicao
+                            If Not VerRegistro Then Exit For
                         Next
+                        If Not VerRegistro Then Exit For
                     End If
                 Next
             End If

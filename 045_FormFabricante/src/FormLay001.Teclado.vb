@@ -223,24 +223,27 @@ Partial Public Class FormLay001
                     With _dtReg.Rows(iLoop)
                         If .Item("INICIO").ToString.IndexOf(";") < 0 Then
                             ' Bounds are exclusive. For INICIO 10 and FINAL 14, positions 11 to 13
-                            ' are inside, while 10 and 14 give True.
+                            ' are inside, while 10 and 14 give True. A position inside any field
+                            ' gives False; one outside them all gives True.
                             If (Convert.ToInt32(.Item("INICIO")) < iPosicao AndAlso Convert.ToInt32(.Item("FINAL")) > iPosicao) Then
-                                Continue For
+                                bRetorno = False
+                                Exit For
                             Else
                                 bRetorno = True
-                                Exit For
                             End If
                         Else
-                            ' Exit For inside this loop leaves only the segment loop. The row loop
-                            ' continues, but bRetorno stays True.
+                            ' Each segment is checked the same way; a position inside one of them
+                            ' ends both loops with False.
                             For iLoop2 = 0 To objSTR.Occurs(.Item("INICIO"), ";") - 1
                                 If Convert.ToInt32(objSTR.RetString(.Item("INICIO"), ";", iLoop2 + 1)) >= iPosicao OrElse
                                    Convert.ToInt32(objSTR.RetString(.Item("FINAL"), ";", iLoop2 + 1)) <= iPosicao Then
                                     bRetorno = True
+                                Else
+                                    bRetorno = False
                                     Exit For
                                 End If
                             Next
-
+                            If Not bRetorno Then Exit For
                         End If
                     End With
                 Next
