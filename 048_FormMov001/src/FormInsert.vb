@@ -105,6 +105,7 @@ Public Class FormInsert
                         _oComando.CommandText = CommandMovimentacao.InsertOcorrencia
                     Else
                         If _sTabela = _sTela Then bTest = False
+                        _oComando.CommandText = StringConexao.OcorrenciaEstoqueUpdate
                     End If
                     With _oComando.Parameters
                         .Clear()
@@ -241,7 +242,7 @@ Proximo:
                             TextBox1.Text = .Item("COD_OCORRENCIA_ESTOQUE").ToString
                             TextBox1.Enabled = False
                             TextBox2.Text = .Item("DSC_OCORRENCIA_ESTOQUE").ToString
-                            TextBox3.Text = .Item("DSC_COMPLEMENTO").ToString
+                            TextBox3.Text = .Item("TIP_OCORRENCIA_ESTOQUE").ToString
                             TextBox4.Text = .Item("FLAG_PSICO").ToString
                             TextBox5.Text = .Item("FLAG_OPERACAO").ToString
                         End With

@@ -222,6 +222,30 @@ Namespace P048
                                     "VALUES (@LOJA, @PROD, '789', 'R', '20240319 10:00:00', 1, 'DIPIRONA 500MG', 10, 10, 2)", "@LOJA", sLoja, "@PROD", sProd))
         End Sub
 
+        ''' <summary>An occurrence opened for editing (FormInsert with its row): its description typed over and F12 saves the change.</summary>
+        <Fact>
+        Public Sub OcorrenciaAlteradaGrava()
+            Using oPrograma As New Programa(oBanco, sLoja)
+                Try
+                    oPrograma.Executar("INSERT INTO TB_OCORRENCIA_ESTOQUE (COD_OCORRENCIA_ESTOQUE, DSC_OCORRENCIA_ESTOQUE, TIP_OCORRENCIA_ESTOQUE, FLAG_OPERACAO, FLAG_PSICO) VALUES (@COD, 'QUEBRA', 'S', 'M', 'N')", "@COD", sLoja & "Q")
+                    Using oForm As New FormInsert With {._sTipo = "O", ._sLoja = sLoja, ._drEmpresa = Auxiliares.Publicas.drEmpresa,
+                                                        ._drHis = oPrograma.Executar("SELECT * FROM TB_OCORRENCIA_ESTOQUE WHERE COD_OCORRENCIA_ESTOQUE = @COD", "@COD", sLoja & "Q").Rows(0)}
+                        Roteiro.Durante(Function() oForm.ShowDialog(),
+                                        New Roteiro.Passo With {.Quando = Function(f) TypeOf f Is FormInsert AndAlso Roteiro.Mostrada(f),
+                                                                .Faz = Sub(f)
+                                                                           Roteiro.Controle(Of TextBox)(f, "TextBox2").Select()
+                                                                           Teclado.Tecla(f, "ctrl+a")
+                                                                           Teclado.Digita(f, "QUEBRA NA LOJA")
+                                                                           Teclado.Tecla(f, "F12")
+                                                                       End Sub})
+                    End Using
+                    Assert.Equal("QUEBRA NA LOJA|S", String.Join("|", oPrograma.Executar("SELECT DSC_OCORRENCIA_ESTOQUE, TIP_OCORRENCIA_ESTOQUE FROM TB_OCORRENCIA_ESTOQUE WHERE COD_OCORRENCIA_ESTOQUE = @COD", "@COD", sLoja & "Q").Rows(0).ItemArray.Select(Function(o) o.ToString.Trim)))
+                Finally
+                    oPrograma.Executar("DELETE FROM TB_OCORRENCIA_ESTOQUE WHERE COD_OCORRENCIA_ESTOQUE = @COD", "@COD", sLoja & "Q")
+                End Try
+            End Using
+        End Sub
+
         ''' <summary>The screen left as it stands.</summary>
         Private Shared ReadOnly Sair As Roteiro.Passo = Tela(Sub(f) f.DialogResult = DialogResult.Cancel)
 
