@@ -109,8 +109,8 @@ Partial Public Class FormTrans001
                             End If
                         End If
                         ' Only a positive excess produces rows. dValTransf starts as the whole
-                        ' excess at source unit cost. The store loop may overwrite it, and the
-                        ' final row uses the value it holds at that point.
+                        ' excess at source unit cost and each store row takes its own share's
+                        ' value; the final row values the excess left at source unit cost.
                         If dExcesso > 0 Then
                             dValTransf = dPMU * dExcesso
                             sCodProduto = .Rows(l).Item("COD_PRODUTO").ToString
@@ -214,7 +214,7 @@ Partial Public Class FormTrans001
                                             dSugestao,
                                             objAUX.FormatDec(.Rows(l).Item("VALOR_COMPRA"), ProPublicas.iCasasVlr),
                                             Convert.ToDecimal(objAUX.FormatDec(.Rows(l).Item("VALOR_COMPRA"), ProPublicas.iCasasVlr)),
-                                            Convert.ToDecimal(objAUX.FormatDec(dValTransf, ProPublicas.iCasasVlr)),
+                                            Convert.ToDecimal(objAUX.FormatDec(dPMU * dExcesso, ProPublicas.iCasasVlr)),
                                             .Rows(l).Item("DSC_LINHA_PRODUTO").ToString,
                                             .Rows(l).Item("DSC_FANTASIA").ToString,
                                             .Rows(l).Item("TRIBUTACAO"),

@@ -88,20 +88,24 @@ Namespace P055
 
         ''' <summary>
         ''' Store 552 gets what it lacks of DIPIRONA (15 of the 20 too many; 5 go to discard/promotion) and
-        ''' the whole excess of PARACETAMOL (25, less than the 40 it lacks), marked. F12 writes the order:
-        ''' its header from 552 to 551 and its two items.
+        ''' the whole excess of PARACETAMOL (25, less than the 40 it lacks), marked; each row's value is its
+        ''' quantity at cost (the discard row's, what is left of the excess). F12 writes the order: its header
+        ''' from 552 to 551 and its two items.
         ''' </summary>
         <Fact>
         Public Sub PedidoDeTransferenciaEntreDuasLojas()
             Dim aSugestao As String() = Nothing
+            Dim aTotal As Decimal() = Nothing
             Abrir(30D, Lojas(), Selecao(),
                   Tela(Sub(f)
                            aSugestao = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("LOJAOR").Value, r.Cells("LOJADEST").Value, CDbl(r.Cells("QTD_PEDIDO").Value), r.Cells("Sel").Value)).ToArray
+                           aTotal = Grade(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) CDec(r.Cells("TOTAL").Value)).ToArray
                            Roteiro.Tecla(f, Keys.F12)
                        End Sub),
                   Roteiro.Aviso("Confirma Geração de Pedido ?", "Yes"),
                   Roteiro.Aviso("Pedido de Transferência Gerado com Sucesso !"))
             Assert.Equal({"552|551|15|True", "Descarte/Promoção|551|5|False", "552|551|25|True", "Descarte/Promoção|551|0|False"}, aSugestao)
+            Assert.Equal({150D, 50D, 100D, 0D}, aTotal)
             Dim dtTrans As DataTable = Ler("SELECT NRO_TRANSLOJA, COD_LOJA_ORIGEM, COD_LOJA_DESTINO, FLAG_TRANSLOJA FROM TB_TRANSLOJA")
             Assert.Equal(1, dtTrans.Rows.Count)
             Assert.Equal("552|551|P", String.Join("|", dtTrans.Rows(0)("COD_LOJA_ORIGEM"), dtTrans.Rows(0)("COD_LOJA_DESTINO"), dtTrans.Rows(0)("FLAG_TRANSLOJA")))
