@@ -256,13 +256,21 @@ Namespace P045
             Preencher(f, "FtpTextBox", "ftp.fornecedor.local", "UsuarioTextBox", "loja", "TimerTextBox", "5", "FtpSenhaTextBox", SenhaLonga)
             Roteiro.Tecla(f, Keys.F12)
             Evento(Roteiro.Controle(Of Control)(f, "CabecalhoRadioButton"), "OnMouseClick")
+            DigitarLinha(f, sDescricao, sFixo, "1", "3", sTamanho)
+        End Sub
+
+        ''' <summary>
+        ''' In the header shown, the grid's field sDescricao clicked and opened with Enter, and aTextos typed through the
+        ''' display into the boxes in the order the field opens them, each left with Enter; an empty text keeps the box's value.
+        ''' </summary>
+        Private Shared Sub DigitarLinha(ByVal f As Form, ByVal sDescricao As String, ParamArray aTextos() As String)
             Dim oGrade = Roteiro.Controle(Of DataGridView)(f, "CampoDataGridView")
             Dim iLinha As Integer = oGrade.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Descricao").Value) = sDescricao).Index
             oGrade.FirstDisplayedScrollingRowIndex = iLinha
             Teclado.Clica(oGrade, oGrade.GetCellDisplayRectangle(oGrade.Columns("Descricao").Index, iLinha, True))
             Teclado.Tecla(f, "Return")
             Assert.Equal(sDescricao, CStr(oGrade.CurrentRow.Cells("Descricao").Value))
-            For Each sTexto As String In {sFixo, "1", "3", sTamanho}
+            For Each sTexto As String In aTextos
                 Teclado.Tecla(f, "ctrl+a")
                 If sTexto <> "" Then Teclado.Digita(f, sTexto)
                 Teclado.Tecla(f, "Return")
@@ -364,6 +372,27 @@ Namespace P045
                                                  f.Close()
                                              End Sub),
                    Roteiro.Aviso("Valor Inválido !"),
+                   Tela(Sub(f) Roteiro.Tecla(f, Keys.F9))},
+                  Sub(p)
+                  End Sub)
+        End Sub
+
+        ''' <summary>
+        ''' With the identifier at 1 to 3 and the order number at 4 to 8 (start, end, fill, size and alignment), a start of 6 typed for
+        ''' the supplier's code lies inside the second field but not the first: it is taken and the end box is next.
+        ''' </summary>
+        <Fact>
+        Public Sub InicioDentroDeUmCampoPosteriorAceito()
+            Abrir(False, "S", {({"1", "ACHE", "A", "A"})}, Sair,
+                  {Tela(Sub(f) Roteiro.Tecla(f, Keys.F11)),
+                   Roteiro.Na(Of FormLay001)(Sub(f)
+                                                 DigitarCampo(f, "IDENTIFICADOR", "PED")
+                                                 DigitarLinha(f, "NÚMERO DO PEDIDO", "4", "8", "", "5", "")
+                                                 Assert.Equal("SSSSSSSS", Texto(f, "RegistroLabel"))
+                                                 DigitarLinha(f, "CÓDIGO NO FORNECEDOR", "6")
+                                                 Assert.Equal("FinalTextBox", f.ActiveControl.Name)
+                                                 f.DialogResult = DialogResult.Cancel
+                                             End Sub),
                    Tela(Sub(f) Roteiro.Tecla(f, Keys.F9))},
                   Sub(p)
                   End Sub)
