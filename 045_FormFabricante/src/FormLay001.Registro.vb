@@ -394,6 +394,13 @@ Partial Public Class FormLay001
             MessageBox.Show(ex.Message, "Erro Sair", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
+
+    ' Mono validates every field as the form closes (WM_CLOSE), so leaving the screen with F9 and the boxes empty
+    ' answered "Erro VerificaHora"; .NET validates none as a dialog closes.
+    Public Overrides Function ValidateChildren() As Boolean
+        Return True
+    End Function
+
     Private Function UpdateRegistro() As Boolean
         Try
             UpdateRegistro = False

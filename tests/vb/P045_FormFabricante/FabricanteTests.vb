@@ -398,6 +398,17 @@ Namespace P045
                   End Sub)
         End Sub
 
+        ''' <summary>The layout screen (F11) left at once with F9 through the display closes without a message.</summary>
+        <Fact>
+        Public Sub LayoutDeixadoComF9()
+            Abrir(False, "S", {({"1", "ACHE", "A", "A"})}, Sair,
+                  {Tela(Sub(f) Roteiro.Tecla(f, Keys.F11)),
+                   Roteiro.Na(Of FormLay001)(Sub(f) Teclado.Tecla(f, "F9")),
+                   Tela(Sub(f) Roteiro.Tecla(f, Keys.F9))},
+                  Sub(p)
+                  End Sub)
+        End Sub
+
         ''' <summary>A header without its identifier field is refused at F12: no field of the record is written.</summary>
         <Fact>
         Public Sub LayoutSemIdentificadorNaoGrava()
