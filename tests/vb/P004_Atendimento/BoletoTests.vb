@@ -28,6 +28,12 @@ Namespace P004
                                 Controle(Of TextBox)(f, aCampo(0)).SelectAll()
                                 Teclado.Digita(f, aCampo(1))
                             Next
+                            ' F12 as a user presses it, once the boxes show what was typed: under load the last key's
+                            ' character could reach its box only after F12's save, which then asked again on F9.
+                            Dim dtFim As Date = Now.AddSeconds(10)
+                            While aCampos.Any(Function(a) Controle(Of TextBox)(f, a(0)).Text <> a(1)) AndAlso Now < dtFim
+                                Application.DoEvents()
+                            End While
                             Teclado.Tecla(f, "F12")
                         End Sub),
                         Aviso("Deseja Gravar as Alterações?", "Yes")}).Concat(
